@@ -1,0 +1,14 @@
+namespace InventoryPlus.Models
+{
+    /// <summary>
+    /// Good is 0 and the default; reordering members changes stored numbers.
+    /// </summary>
+    public enum BackupStatus
+    {
+        Good,
+        Warning,
+        Critical,
+        NotConfigured,
+        InProgress
+    }
+}

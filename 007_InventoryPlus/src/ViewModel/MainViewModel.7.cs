@@ -1,0 +1,158 @@
+using Business.Data;
+using Common;
+using Common.Utilities;
+using DevExpress.Mvvm;
+using DevExpress.Mvvm.ModuleInjection;
+using DevExpress.Xpf.Core;
+using DevExpress.Xpf.Grid;
+using InventoryPlus.Commands;
+using InventoryPlus.Library;
+using InventoryPlus.Library.Model;
+using InventoryPlus.Library.Report;
+using InventoryPlus.Library.ViewModel;
+using InventoryPlus.Models;
+using InventoryPlus.Resources;
+using InventoryPlus.Service;
+using InventoryPlus.UserPreference.View.UserControls;
+using InventoryPlus.ViewModel;
+using InventoryPlus.ViewModel.ExpiryFEFO;
+using NLog;
+using System;
+using System.Collections.ObjectModel;
+using System.Configuration;
+using System.Data;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using System.Threading.Tasks;
+using System.Windows;
+using System.Windows.Interop;
+
+namespace InventoryPlus.ViewModel
+{
+	public partial class MainViewModel : BindableBase
+	{
+		/// <summary>
+		/// Returns the cached BackupStatus once one is set, so the service is called only while it
+		/// is still null. The token is not used. If the call throws, an UnknownStatus result with
+		/// IsBackupConfigured false is returned and nothing is cached, so the next call tries the
+		/// service again.
+		/// </summary>
+		private async Task<BackupStatusInfo> GetBackupStatusAsync(CancellationToken token)
+		{
+			BackupStatusInfo result;
+			try
+			{
+				if (this.BackupStatus == null)
+				{
+					this.BackupStatus = await BackupStatusService.Instance.GetBackupStatusAsync();
+				}
+				result = this.BackupStatus;
+			}
+			catch (Exception a)
+			{
+				MainViewModel.logger.Error(a, Messages.ERRGetBackUpInfo);
+				result = new BackupStatusInfo
+				{
+					Status = InventoryPlus.Models.BackupStatus.UnknownStatus,
+					IsBackupConfigured = false
+				};
+			}
+			return result;
+		}
+		/// <summary>
+		/// BranchId is set and the branch cache is dropped before the check, so even when the id
+		/// matches the current branch the helper instance is reset. Master data and company details
+		/// are reloaded only when the branch actually changes.
+		/// </summary>
+		private async Task LoadBranch(long id)
+		{
+			UserSession.Current.BranchId = id;
+			BranchSqlHelper.Instance.ClearCache(UserSession.Current.CompanyId);
+			BranchSqlHelper.Instance = null;
+			if (UserSession.Current.Branch.Id == id)
+			{
+				return;
+			}
+			ServiceFactory.MasterData.GetMasterDataSet(true);
+			Utility.Instance.TryLoadMasterData();
+			this.RefreshCompanyDetails();
+		}
+		private async Task LoadRecentLoadedCompanyFromFile()
+		{
+			try
+			{
+				// An empty collection stands in while the file is read off the UI thread. Null
+				// from the deserializer and any read failure both fall back to an empty list, so
+				// callers never get null.
+				this.RecentCompanniesColl = new ObservableCollection<RecentCompannies>();
+				this.RecentCompanniesColl = await Task.Run<ObservableCollection<RecentCompannies>>(() => Serializer.DeserializeFromFile<ObservableCollection<RecentCompannies>>("RecentCompannies.xml", Path.Combine(new string[]
+				{
+					ApplicationPaths.AssemblyFolder,
+					"Temp",
+					"LocalCache"
+				}), SerializationFormat.Xml, new Type[0]));
+				if (this.RecentCompanniesColl == null)
+				{
+					this.RecentCompanniesColl = new ObservableCollection<RecentCompannies>();
+				}
+			}
+			catch
+			{
+				this.RecentCompanniesColl = new ObservableCollection<RecentCompannies>();
+			}
+			if (InvPlusDbHelper.Instance.DatabaseType == DatabaseType.Local)
+			{
+				// Only a local database gets the further LoadRecentCompanies pass.
+				await Task.Run(new Action(this.LoadRecentCompanies));
+			}
+		}
+		private async Task<bool> OpenRecentCompany()
+		{
+			if (this.RecentCompanniesColl == null || this.RecentCompanniesColl.Count == 0)
+			{
+				await this.LoadRecentLoadedCompanyFromFile();
+			}
+			if (InvPlusDbHelper.Instance.DatabaseType == DatabaseType.Local)
+			{
+				RecentCompannies recentCompany = this.RecentCompanniesColl.Where(s => s.IsActive).FirstOrDefault();
+				// A UNC path is accepted without a File.Exists check. Only local paths must exist
+				// on disk.
+				if (recentCompany != null && recentCompany.IsActive && (NetworkShare.IsUnc(recentCompany.CompanyPath) || File.Exists(recentCompany.CompanyPath)))
+				{
+					InvPlusDbHelper.Instance.ResetConnection();
+					InvPlusDbHelper.Instance.ConnectionString = recentCompany.CompanyPath;
+					return await Task.FromResult<bool>(true);
+				}
+			}
+			if (InvPlusDbHelper.Instance.DatabaseType == DatabaseType.SqlServer)
+			{
+				string connectionString = ConfigurationManager.ConnectionStrings["ServerConnection"].ConnectionString;
+				RecentCompannies activeCompany = this.RecentCompanniesColl.Where(s => s.IsActive).FirstOrDefault();
+				if (activeCompany != null && activeCompany.IsActive && !string.IsNullOrEmpty(connectionString))
+				{
+					InvPlusDbHelper.Instance.ResetConnection();
+					InvPlusDbHelper.Instance.ConnectionString = connectionString;
+					// For a server database, the active entry's CompanyPath is passed as the
+					// database argument to BuildConnectionString.
+					InvPlusDbHelper.Instance.ConnectionString = InvPlusDbHelper.Instance.BuildConnectionString(InvPlusDbHelper.Instance.ServerName, activeCompany.CompanyPath, InvPlusDbHelper.Instance.UserName, InvPlusDbHelper.Instance.Password);
+					return await Task.FromResult<bool>(true);
+				}
+			}
+			// With no usable active company, false is returned and the connection is left as it
+			// was.
+			return await Task.FromResult<bool>(false);
+		}
+		private async Task GetBackupStatusAsyncCallback(CancellationToken cancellationToken)
+		{
+			try
+			{
+				this.BackupStatus = await this.GetBackupStatusAsync(default(CancellationToken));
+			}
+			catch (Exception a)
+			{
+				MainViewModel.logger.Error(a, Messages.ERRGetBackUpInfo);
+			}
+		}
+	}
+}

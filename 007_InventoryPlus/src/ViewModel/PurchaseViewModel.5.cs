@@ -1,0 +1,178 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using Business.Data;
+using InventoryPlus.Service;
+using System.Threading.Tasks;
+using DevExpress.Mvvm;
+
+namespace InventoryPlus.ViewModel
+{
+    public partial class PurchaseViewModel : BindableBase
+    {
+        public async Task<List<Purchase_invoice>> ImportPurchase(string filePath, long selectedTemplateId)
+        {
+            CsvFileHelper fileHelper = new CsvFileHelper();
+            // Reads every row of the file as a PurchaseInvoiceImport, splitting fields on commas.
+            List<PurchaseInvoiceImport> purchaseInvoiceImports = await fileHelper.ReadCsvFile<PurchaseInvoiceImport>(filePath, ",");
+            // An empty result means no usable rows, so the user is shown the file-format message
+            // with the path and the import stops here.
+            if (purchaseInvoiceImports.Count == 0)
+            {
+#pragma warning disable CS0618 // Type or member is obsolete
+                FlexiMessageBox.ShowMessageBoxOk(string.Format(Common.Constants.FileBrowserFormatErrorWithExcelCsvMessage, filePath), Common.Constants.FileIcon);
+#pragma warning restore CS0618 // Type or member is obsolete
+                // Callers must handle null, which is distinct from a list with no lines.
+                return null;
+            }
+            // The filter is built by string concatenation; selectedTemplateId is a long, so only a
+            // number can end up in the clause. Rows come back in S_No order, which is the
+            // template's column order.
+            List<FileTemplateDetails> FileTempDetailsFullColl = ServiceFactory.CommonService.GetFileTemplateDetails("Where FileTemplateId=" + selectedTemplateId + " Order By S_No Asc");
+            List<FileTemplateDetails> FileTempDetailsColl = new List<FileTemplateDetails>();
+
+            foreach (var item in FileTempDetailsFullColl)
+            {
+                // Id and IsEditable are left out because they are not columns supplied by the
+                // imported file.
+                if (item.columnName != "Id" && item.columnName != "IsEditable")
+                    FileTempDetailsColl.Add(item);
+            }
+
+            // Each import row is cast, not converted, so every element must already be a
+            // Purchase_invoice or the cast throws InvalidCastException.
+            return purchaseInvoiceImports.Cast<Purchase_invoice>().ToList();
+
+        }
+
+        public List<FileTemplateDetails> GetFileTemplateDetailsById(long Id)
+        {
+            // Filters on the detail row's own Id rather than on FileTemplateId, so this yields the
+            // rows whose Id matches.
+            var fileTempDetailsFullColl = RepositoryServiceRouter.Instance.GetFileTemplateDetails("Where Id=" + Id);
+            // Sorting here keeps the same S_No order as the import query, whatever order the
+            // repository returns.
+            return fileTempDetailsFullColl.OrderBy(s => s.s_No).ToList();
+        }
+
+        /// <summary>
+        /// Builds one bill row per line in PurchaseInvoice, all sharing the header fields of
+        /// SelectedPurchaseHeader.
+        /// </summary>
+        public List<PrintSales_Bill> getBillDetails()
+        {
+            var pharmacyMasterItems = BuildTaxReport();
+
+            List<PrintSales_Bill> printSales_Bills = new List<PrintSales_Bill>();
+            foreach (var pPO in PurchaseInvoice)
+            {
+                long ItemId = pPO.Item_code;
+
+                // The row uses items.Name, items.Unit and other members without a null check, so
+                // every Item_code must resolve to an item.
+                Items items = ServiceFactory.Inventory.GetItemById(pPO.Item_code);
+
+
+                float UOMConv = 0;
+                string UnitType = "";
+                // Free quantity is printed only when PharmacyStart is on; otherwise, or when the
+                // value is null or empty, the field is blank.
+                String FreeQuantity = PharmacyStore.PharmacySetting.PharmacyStart ? string.IsNullOrEmpty(pPO.Free_quantity) ? "" : pPO.Free_quantity : "";
+                // A unit type matches if either its name or its Id equals items.Unit; the first
+                // match wins.
+                Unit_type unitType = ServiceFactory.Inventory.GetUnitType(false).Where(R => (R.Unit_Type == items.Unit || R.Id == items.Unit)).FirstOrDefault();
+                // With no match the row keeps a blank unit name and a conversion factor of 0.
+                if (unitType != null)
+                {
+                    UnitType = unitType.Unit_Type;
+                    UOMConv = (float)unitType.Unit_Con;
+                }
+
+
+                // The trader is looked up once per line although it depends only on the header.
+                // Its fields are used without a null check, so the header's TradeId must exist in
+                // TranderColl.
+                Heads trader = TranderColl.Where(R => R.Id == SelectedPurchaseHeader.TradeId
+                ).FirstOrDefault();
+
+                printSales_Bills.Add(new PrintSales_Bill()
+                {
+                    InvoiceNo = SelectedPurchaseHeader.InvoiceNo,
+                    InvoiceDate = SelectedPurchaseHeader.InvoiceDate,
+                    TranName = SelectedPurchaseHeader.TranName,
+                    ItemName = items.Name,
+                    ItemCode = ItemId.ToString(),
+                    Quantity = pPO.Quantity,
+                    FreeQuantity = FreeQuantity,
+                    UOMConvF = UOMConv,
+                    UOMConv = UnitType,
+                    Narration = pPO.Item_code.ToString(),
+                    Mrp = pPO.Mrp,
+
+                    SalesCost = pPO.SaleCost,
+                    ExpiryDate = pPO.ExpiryDate,
+                    AddressLat1 = items.Company,
+                    AddressLat2 = items.ItemTypes1,
+                    AddressLat3 = pPO.Category,
+                    AddressLat4 = items.ModelNo,
+                    AddressLat5 = items.Brand,
+                    AddressLat6 = CommonMethodService.GetItemIdByItemCode(pPO.Item_code),
+                    Addresslat7 = (decimal)items.Tax,
+                    Addresslat8 = pPO.ItemCostQTytax,
+                    Addresslat9 = items.Cess,
+                    SalesValue = pPO.ItemCostQTy,
+                    Local_Sales = 0,
+                    GlobalSales = pPO.ItemCostQty,
+                    Tax = 0,
+                    VAT = 0,
+                    KERALA_FLOOD_CESS = 0,
+                    Tax1 = items.Tax1,
+                    Less_Dis_Percentage = pPO.Less_Dis_Percentage,
+                    Colors = "",
+                    SIZE = "",
+                    siZe = "",
+                    StandardPrice = pPO.StandardPrice,
+                    AddressLat10 = trader.Trader_Name,
+                    Amount = SelectedPurchaseHeader.Total_amt,
+                    KST = items.KST,
+                    Discount = SelectedPurchaseHeader.Discount,
+                    CompanyPhno = trader.Mobile,
+                    Address1 = trader.Address,
+                    PimEmail = SelectedPurchaseHeader.Email,
+                    Compphone = SelectedPurchaseHeader.PhoneNumber,
+                    AddressLat11 = items.Name,
+                    CompanyEmail = "",
+                    NetAmount = pPO.NetAmount,
+                    batchName = pPO.batch,
+                    LocationName = LocationsColl.Where(R => R.Id == items.locationid_).Select(P => P.Name).DefaultIfEmpty("").FirstOrDefault(),
+                    CategoryName = ServiceFactory.Inventory.GetItemCategoryById(items.Category).Item_Category,
+                    BrandName = ServiceFactory.Inventory.GetItemBrandById(items.Brand).Item_Brand,
+                    ItemType = items.ItemType,
+                    Category = items.Category,
+                    ItemGroup = ServiceFactory.Inventory.GetItemsGroupById(items.ItemsGroupId).GroupName,
+                    Section = items.Section,
+                    BrandId = items.Brand,
+                    SupplierInvNo = SelectedPurchaseHeader?.SupplierInvNo,
+                    ItemCode2 = ItemId.ToString(),
+
+                    AddCess = pPO.AddCess,
+                    Amt_withOut_Tax = pPO.Amt_withOut_Tax,
+                    Barcode = Math.Truncate((decimal)(items.Barcode ?? 0)),
+                    CurrentTime = CommonMethodService.GetTime(),
+                    DispQuantity = pPO.Quantity,
+                    HSNCode = items.HsnCode,
+                    ItemRemark = items.Remarks,
+                    ItemStockId = pPO.ItemStockId,
+                    tin = trader.TIN,
+                    of_Dis_Amount = pPO.of_Dis_Amount,
+                    CompanyRegno = trader.TIN,
+                    MinStockQty = items.MinimumStock,
+                    MachineName = CommonMethodService.GetItemRacks(ItemId)
+                });
+
+            }
+            // An empty PurchaseInvoice gives an empty list, never null.
+            return printSales_Bills;
+        }
+    }
+}

@@ -1,0 +1,123 @@
+using System.Collections.Generic;
+using System.Runtime.CompilerServices;
+using System;
+using System.Linq;
+using System.ComponentModel.Composition;
+using System.Threading.Tasks;
+using Microsoft.CSharp.RuntimeBinder;
+using System.Data;
+
+using DevExpress.Mvvm;
+using InventoryPlusPlugIn;
+using InventoryPlus.UI.Model;
+using DevExpress.Xpf.Printing;
+using DevExpress.XtraReports.UI;
+using InventoryPlus.Model;
+using DevExpress.Xpo;
+using InventoryPlus.Library.Output.Reports;
+using InventoryPlusModule.View;
+using InventoryPlusModule.UI;
+using InventoryPlus.UI;
+using InventoryPlus.UI.View;
+using DevExpress.Spreadsheet;
+using DevExpress.Xpf.Spreadsheet.Model;
+using DevExpress.Spreadsheet.Layout;
+using DevExpress.Export;
+using DevExpress.XtraPrinting;
+using BackgroundTask.Library;
+using BackgroundTask.UI;
+using FluentScheduler;
+using DevExpress.Xpf.Charts;
+using BackgroundTask;
+using DevExpress.Xpf.Dialogs;
+using DevExpress.Xpf.Grid;
+using DevExpress.XtraEditors;
+using Newtonsoft.Json.Linq;
+using System.Windows;
+using Newtonsoft.Json;
+using System.Text;
+using System.Security.Cryptography;
+using Microsoft.Win32;
+using System.Windows.Forms;
+using System.Net.Http;
+using DevExpress.Xpf.Core;
+using Business.Data;
+using Business.Data.InventoryLibrary;
+using InventoryPlus.ViewModel;
+using System.IO.Compression;
+using ModelBase;
+using InventoryPlusPlugIn.View;
+using LocalResources;
+
+namespace InventoryPlus.ViewModel
+{
+    /// <summary>
+    /// 發票及銷貨單的ViewModel
+    /// </summary>
+    public partial class SalesViewModel : BindableBase, IDisposable
+    {
+        #region 變數宣告與建構
+
+        public bool IsCustomerAddressChangedVerify(Business.Data.Heads NewData)
+        {
+            Business.Data.Heads old = NewData;
+            // Returns false, meaning no change, when the customer list is not loaded, the data is
+            // null, or it has no customer guid.
+            if (ViewModelFactory.GetCustomerMasterViewModel().CustomerColl == null || old == null ||
+               string.IsNullOrEmpty(old.customerguid) )
+                return false;
+
+            // The stored record must match both the customer guid and the current user's assigned
+            // customer code. If neither matches, cust is null and is passed on as it is.
+            Business.Data.Heads cust = ViewModelFactory.GetCustomerMasterViewModel().CustomerColl
+                .Where(s => s.customerguid == old.customerguid && s.CustomerID == InventoryPlus.Library.Extension.Si(User.Current.指定用戶代碼))
+                .FirstOrDefault();
+            return InventoryPlus.Library.Utility.Instance.IsHeadDataChanged(cust, (old) );
+        }
+        #endregion 變數宣告與建構
+
+        #region 列印銷貨單與發票
+
+        public void UpdatePrintCopies()
+        {
+            // Single quotes are doubled because the printer name is concatenated straight into the
+            // SQL text; a name containing a quote would otherwise end the string literal early.
+            string printerName = (this.DefaultSettings.PrinterName ?? string.Empty).Replace("'", "''");
+            // The company ID is inserted twice, once near the start and again before the closing
+            // fragment. Boolean flags with no value are written as False.
+            string sql = string.Concat(new string[]
+            {
+                ResourceTable.GetString(86842),
+                User.Current.Company.ID.ToString(),
+                ResourceTable.GetString(86814),
+                this.DefaultSettings.AutoPrintNew.GetValueOrDefault(false).ToString(),
+                ResourceTable.GetString(86892),
+                this.DefaultSettings.AutoPrintEdit.GetValueOrDefault(false).ToString(),
+                ResourceTable.GetString(86848),
+                this.DefaultSettings.PrintCopies.ToString(),
+                ResourceTable.GetString(86868),
+                printerName,
+                ResourceTable.GetString(86958),
+                User.Current.CompanyID.ToString(),
+                ResourceTable.GetString(86915)
+            });
+            RepositoryServiceRouter.Instance.Execute(sql);
+            ViewModelFactory.GetSettingsViewModel().SaveSystemParameter();
+        }
+        #endregion 列印銷貨單與發票
+        public async void PrintBill()
+        {
+            // The action 803 permission check runs first, and a refusal returns before anything is
+            // printed or saved. Because the method is async void, callers cannot await it or catch
+            // its exceptions.
+            if (await ViewModelFactory.GetLoginViewModel().UserLogin(actionid: 803, needCheck: false, ac: User.Current.AC) == false)
+            {
+                return;
+            }
+
+            (this.PrintingHierarchyItems.Count > 0 ? this.PrintReport(this.CurrentPrinting, null) : this.OpenDocumentFromService("Commercial_Invoice_A4", this.GetService<ISaveService>(), new TabParameter() { ParameterValue = null as object })).ContinueWith(delegate (Task s) {
+                ViewModelFactory.GetSettingsViewModel().SaveSystemParameter();
+            });
+        }
+    }
+}

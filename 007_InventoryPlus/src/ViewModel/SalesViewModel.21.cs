@@ -1,0 +1,230 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Runtime.CompilerServices;
+using System.Threading;
+using System.Threading.Tasks;
+using Business.Data;
+using DevExpress.Mvvm;
+using InventoryPlus.GeneralSettings;
+using InventoryPlus.Library;
+using InventoryPlus.Service;
+using InventoryPlus.Views;
+using Microsoft.CSharp.RuntimeBinder;
+
+namespace InventoryPlus.ViewModel
+{
+	public partial class SalesViewModel : BindableBase, IDisposable
+	{
+		private async void PrintBill()
+		{
+			InvoicePrintState state = new InvoicePrintState();
+			state.Owner = this;
+			LogWriter.zoe(logger, ResourceTable.GetString(90425));
+			try
+			{
+				state.billdetails = null;
+				if (BillReport == null)
+				{
+					// The layout is built lazily once and reused by later sales while BillReport
+					// stays set.
+					await BuildReportLayoutAsyc(false);
+				}
+				if (dfp.advs(DefaultSettings).HasValue && dfp.advs(DefaultSettings).Value)
+				{
+					// Bill details are loaded only when this setting is on; otherwise no bill is
+					// printed or previewed and no notifications are sent.
+					state.billdetails = getBillDetails();
+					StaticHolder359.abxo(BillReport, state.billdetails);
+					if (ejf.agcy(DefaultSettings).HasValue && ejf.agcy(DefaultSettings).Value)
+					{
+						DxPreview instance = DxPreview.GetInstance();
+						StaticHolder360.abxq(BillReport);
+						PreviewBinder.zju(instance.PreviewControl, BillReport);
+						PreviewShower.zjy(instance, true);
+						WindowOwnerSetter.zsw(instance, ParentWnd);
+						Navigator.zka(instance);
+					}
+					else
+					{
+						Holder338.ainc(BillReport, false);
+						StaticHolder360.abxq(BillReport);
+						Holder339.aine(BillReport, Utility.Instance.GetDefaultPrinter(eje.agcw(CompanyResolver.zqu(SessionProvider.zok()))));
+						// A copy count of 0 or 1 prints only the single sheet above.
+						if (hga.alvu(CompanyResolver.zqu(SessionProvider.zok())) > 1)
+						{
+							// Copy numbering starts at 1 because the first print above is the
+							// unmarked bill; with a configured count of 3 this loop runs copy 1
+							// and 2, giving three sheets in all.
+							for (int copy = 1; copy <= hga.alvu(CompanyResolver.zqu(SessionProvider.zok())) - 1; copy++)
+							{
+								// Copy 1 gets the second-copy watermark, copy 2 the third-copy
+								// watermark, and any later copy falls back to the original
+								// watermark.
+								if (copy == 1)
+								{
+									// Only the first detail row carries the watermark, so an empty
+									// bill list gives null here and the exception is caught and
+									// logged below.
+									hhu.alzi(hlb.amfw(state.billdetails.FirstOrDefault()), PropertySettings.Instance.WaterMark2ndCopy);
+								}
+								else if (copy == 2)
+								{
+									hhu.alzi(hlb.amfw(state.billdetails.FirstOrDefault()), PropertySettings.Instance.WaterMark3ndCopy);
+								}
+								else
+								{
+									hhu.alzi(hlb.amfw(state.billdetails.FirstOrDefault()), PropertySettings.Instance.WaterMarkOriginal);
+								}
+								// Bill details are bound again and the report is rebuilt for each
+								// copy so the watermark just set on the first detail row shows on
+								// that page.
+								StaticHolder359.abxo(BillReport, state.billdetails);
+								StaticHolder360.abxq(BillReport);
+								Holder338.ainc(BillReport, false);
+								// The print handler is created once and cached on the state, so
+								// each pass reuses the same delegate.
+								Holder342.aink(Holder341.aini(BillReport), state.PrintHandler ?? (state.PrintHandler = state.PrintWithWatermark));
+								Holder339.aine(BillReport, Utility.Instance.GetDefaultPrinter(eje.agcw(CompanyResolver.zqu(SessionProvider.zok()))));
+							}
+						}
+					}
+					// Follow-up work runs on separate STA threads so it does not hold up the sales
+					// screen and can use components that need a single-threaded apartment.
+					Thread notificationThread = new Thread(state.SendBillNotifications);
+					notificationThread.SetApartmentState(ApartmentState.STA);
+					notificationThread.Start();
+				}
+				Thread pluginThread = new Thread(state.ApplyVisualPlugin);
+				pluginThread.SetApartmentState(ApartmentState.STA);
+				pluginThread.Start();
+				// Paper type is cleared before the paper-type thread starts so that thread begins
+				// from an empty value.
+				state.PaperType = "";
+				Thread paperTypeThread = new Thread(state.PrintByPaperType);
+				paperTypeThread.SetApartmentState(ApartmentState.STA);
+				paperTypeThread.Start();
+			}
+			catch (Exception ex)
+			{
+				ErrorLogger.zda(logger, ex, ExceptionDescriber.zdc(ex));
+			}
+			LogWriter.zoe(logger, ResourceTable.GetString(90369));
+		}
+
+		/// <summary>
+		/// Resets the form for a new sale: a fresh header with login date, counter and default
+		/// price, an empty invoice, reloaded defaults, the first customer and plugin hookup.
+		/// </summary>
+		private async Task ResetNewSaleAsync()
+		{
+			LogWriter.zoe(logger, ResourceTable.GetString(90383));
+			IsEdit = false;
+			selectedLocation = LocationResolver.adti(SessionProvider.zok());
+			Sales_header header = new Sales_header();
+			header.Date_ = Utility.Instance.LoginDate;
+			header.Payment_type = 0;
+			header.Type1 = SalesType;
+			header.Amount = 0m;
+			header.CounterId = CompanyIdProvider.zpm(SessionProvider.zok());
+			decimal? cashAmount = hma.amhu(ClockService.zom(SessionProvider.zok()));
+			hmb.amhw(header, cashAmount.GetValueOrDefault(decimal.Zero));
+			SingletonHolder94.aema(header, DefaultPriceId);
+			SelectedSalesHeader = header;
+			SalesInvoice = EmptyLedgerFactory.aduu();
+			hlu.amhi(SalesInvoice);
+			DeletedItemsInAmend = new List<amenditems>();
+			hag.alki(SelectedSalesHeader, GetBrokerageId());
+			// Items are reloaded before defaults are read, so the new sale sees current stock.
+			await ServiceFactory.Inventory.LoadAllItemsAsync(false, default(CancellationToken));
+
+			defaults companyDefaults = RepositoryServiceRouter.Instance.Getdefaults(ResourceTable.GetString(90396) + CompanyIdProvider.zpm(SessionProvider.zok()).ToString()).FirstOrDefault();
+			Holder083.ahtm(DefaultSettings, DefaultSettingsResolver.aduw(companyDefaults));
+			Holder084.ahto(DefaultSettings, DefaultSalesLedgerResolver.alke(companyDefaults));
+			// The sale type decides which default feeds the payment type: one type takes the
+			// settings default, any other the default sales ledger.
+			if (SalesType == ResourceTable.GetString(90398))
+			{
+				SelectedSalesHeader.Payment_type = DefaultSettingsResolver.aduw(DefaultSettings);
+			}
+			else
+			{
+				SelectedSalesHeader.Payment_type = DefaultSalesLedgerResolver.alke(DefaultSettings);
+			}
+			OldSelectedSalesHeader = new Sales_header();
+			Counter_cash_received = 0m;
+			Counter_cash_returned = 0m;
+			PaymentTypeDescriptions = "";
+			try
+			{
+				// With no customers loaded, the list is refreshed before the first entry is
+				// picked; failures leave the customer unchanged.
+				if (ServiceFactory.Accounting.GetCustomers(false).Count() == 0)
+				{
+					RefreshInfoCustomer(true, false);
+				}
+				if (ViewModelFactory.GetCustomerMasterViewModel().CustomerColl.Count > 0)
+				{
+					SelectedCustomer = ViewModelFactory.GetCustomerMasterViewModel().CustomerColl[0];
+				}
+			}
+			catch
+			{
+			}
+			CalcualteTotalAmount();
+
+			// Raises property change for each bound field so the view redraws the reset values.
+			Holder203.aics(this, ResourceTable.GetString(90622));
+			Holder203.aics(this, ResourceTable.GetString(90542));
+			Holder203.aics(this, ResourceTable.GetString(90506));
+			Holder203.aics(this, ResourceTable.GetString(90531));
+			Holder203.aics(this, ResourceTable.GetString(90149));
+			Holder203.aics(this, ResourceTable.GetString(90573));
+			Holder203.aics(this, ResourceTable.GetString(90526));
+			Holder203.aics(this, ResourceTable.GetString(90603));
+			Holder203.aics(this, ResourceTable.GetString(90164));
+			try
+			{
+				if (visualPlugin != null)
+				{
+					// Each dynamic call site is created once and cached in a static, then reused
+					// on later resets.
+					if (DynamicCallSites.AssignOwnerSite == null)
+					{
+						DynamicCallSites.AssignOwnerSite = CallSite<Action<CallSite, SalesViewModel, object, object>>.Create(Microsoft.CSharp.RuntimeBinder.Binder.InvokeMember(CSharpBinderFlags.InvokeSimpleName | CSharpBinderFlags.ResultDiscarded, ResourceTable.GetString(90117), null, typeof(SalesViewModel), new CSharpArgumentInfo[]
+						{
+							CSharpArgumentInfo.Create(CSharpArgumentInfoFlags.UseCompileTimeType, null),
+							CSharpArgumentInfo.Create(CSharpArgumentInfoFlags.None, null),
+							CSharpArgumentInfo.Create(CSharpArgumentInfoFlags.None, null)
+						}));
+					}
+					Action<CallSite, SalesViewModel, object, object> assignTarget = DynamicCallSites.AssignOwnerSite.Target;
+					CallSite<Action<CallSite, SalesViewModel, object, object>> assignSite = DynamicCallSites.AssignOwnerSite;
+					if (DynamicCallSites.ObjectReadSite == null)
+					{
+						DynamicCallSites.ObjectReadSite = CallSite<Func<CallSite, object, object>>.Create(Microsoft.CSharp.RuntimeBinder.Binder.GetMember(CSharpBinderFlags.None, ResourceTable.GetString(90130), typeof(SalesViewModel), new CSharpArgumentInfo[]
+						{
+							CSharpArgumentInfo.Create(CSharpArgumentInfoFlags.None, null)
+						}));
+					}
+					object firstValue = DynamicCallSites.ObjectReadSite.Target(DynamicCallSites.ObjectReadSite, (object)visualPlugin);
+					if (DynamicCallSites.ObjectWriteSite == null)
+					{
+						DynamicCallSites.ObjectWriteSite = CallSite<Func<CallSite, object, object>>.Create(Microsoft.CSharp.RuntimeBinder.Binder.GetMember(CSharpBinderFlags.None, ResourceTable.GetString(90219), typeof(SalesViewModel), new CSharpArgumentInfo[]
+						{
+							CSharpArgumentInfo.Create(CSharpArgumentInfoFlags.None, null)
+						}));
+					}
+					// Reads two members from the plugin and passes both, with this view model, to
+					// a method bound by name; any binding failure is swallowed so the reset still
+					// completes.
+					assignTarget(assignSite, this, firstValue, DynamicCallSites.ObjectWriteSite.Target(DynamicCallSites.ObjectWriteSite, (object)visualPlugin));
+				}
+			}
+			catch
+			{
+			}
+			LogWriter.zoe(logger, ResourceTable.GetString(90225));
+		}
+	}
+}

@@ -1,0 +1,148 @@
+using System.Collections.Generic;
+using System.Linq;
+using System.Text;
+using System.Threading.Tasks;
+using Business.Data;
+using DevExpress.Mvvm;
+using InventoryPlus.Service;
+
+namespace InventoryPlus.ViewModel
+{
+    public partial class StockbookViewModel : BindableBase
+    {
+        public List<Custom_field_master> CustomfieldPurchaseHeaderColl = null;
+
+        public List<Custom_field_master> CustomfieldSalesHeaderColl = null;
+
+        public List<InvoiceSummaryReport> InvoiceSummaryColl { get; set; }
+
+
+        public List<InvoiceSummaryReport> GetAllInvoiceSummary(string condition, string ReportType)
+        {
+            InvoiceSummaryColl = [];
+
+            int id = DateNumberCalculator.GetNumber(ClockService.GetCurrent(SessionProvider.GetSession()));
+            string idText = id.ToString();
+            string databaseName = StaticHolder133.GetDatabaseName(InvPlusDbHelper.Instance);
+            StringBuilder sb = new();
+            string purchaseCustomField = "";
+            string saleCustomField = "";
+            if (CustomfieldSalesHeaderColl?.Count > 0 || CustomfieldPurchaseHeaderColl?.Count > 0)
+            {
+                purchaseCustomField = ResourceTable.GetString(127503);
+                saleCustomField = ResourceTable.GetString(127734);
+            }
+            if (ReportType == ResourceTable.GetString(127382) || ReportType == ResourceTable.GetString(127386) || ReportType == ResourceTable.GetString(127384))
+            {
+                sb.Append(string.Concat(
+                    ResourceTable.GetString(127390), databaseName,
+                    ResourceTable.GetString(127165), idText,
+                    ResourceTable.GetString(69472), purchaseCustomField,
+                    ResourceTable.GetString(69176), condition.Replace(ResourceTable.GetString(69067), ResourceTable.GetString(69067)),
+                    ResourceTable.GetString(69071)));
+            }
+            if (ReportType == ResourceTable.GetString(127382))
+            {
+                sb.Append(ResourceTable.GetString(68635));
+            }
+            if (ReportType == ResourceTable.GetString(127382) || ReportType == ResourceTable.GetString(68637) || ReportType == ResourceTable.GetString(68707))
+            {
+                sb.Append(string.Concat(new string[]
+                {
+                    ResourceTable.GetString(68705), databaseName,
+                    ResourceTable.GetString(68406), databaseName,
+                    ResourceTable.GetString(68473), databaseName,
+                    ResourceTable.GetString(68430), idText,
+                    ResourceTable.GetString(68440), databaseName,
+                    ResourceTable.GetString(68498), databaseName,
+                    ResourceTable.GetString(68430), idText,
+                    ResourceTable.GetString(68593), idText,
+                    ResourceTable.GetString(68101), idText,
+                    ResourceTable.GetString(68180), saleCustomField,
+                    ResourceTable.GetString(67842), idText,
+                    ResourceTable.GetString(67918), idText,
+                    ResourceTable.GetString(67596), idText,
+                    ResourceTable.GetString(67746), idText,
+                    ResourceTable.GetString(67821), condition.Replace(ResourceTable.GetString(67266), ResourceTable.GetString(67266)),
+                    ResourceTable.GetString(67270)
+                }));
+            }
+
+            InvoiceSummaryColl = [.. Dapper.SqlMapper.Query<InvoiceSummaryReport>(StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance), sb.ToString())];
+
+            if (ReportType == ResourceTable.GetString(127382) || ReportType == ResourceTable.GetString(68637) || ReportType == ResourceTable.GetString(68707))
+            {
+                if (InvoiceSummaryColl.Count > 0)
+                {
+                    var cashLedgerIds = new HashSet<long>(ServiceFactory.Accounting.GetCashLedgers(false).Select(h => StaticHolder096.GetAccountingHeadId(h)));
+                    var s1 = InvoiceSummaryColl.Where(s => !string.IsNullOrEmpty(s.RevisionNo)
+                        && cashLedgerIds.Contains(s.LedgerId)
+                        && s.CompanyId.GetValueOrDefault(0) > 0
+                        && (s.Document_Type == ResourceTable.GetString(73363) || s.Document_Type == ResourceTable.GetString(73361))).ToList();
+
+                    if (s1.Count > 0)
+                    {
+                        foreach (var sales in s1.Where(IsInvoiceSummaryMatch))
+                        {
+                            Customer_Master cs = ServiceFactory.BusinessData.GetCustomerMasterById(sales.CompanyId.GetValueOrDefault(0));
+                            sales.PartyName = cs.Customer_name + ResourceTable.GetString(66844);
+                            sales.TallyHeadName = cs.Country_name;
+                            sales.TallyCustomerName = cs.Gst_number;
+                            sales.StateName = cs.State_name;
+                        }
+                    }
+                }
+            }
+            Parallel.ForEach(InvoiceSummaryColl.GroupBy(s => s.Document_Type).ToDictionary(g => g.Key, g => g.ToList()), kvp =>
+            {
+                string documentType = kvp.Key;
+                if (documentType == ResourceTable.GetString(73243))
+                {
+                    kvp.Value.ForEach(s => s.TotalAmount = Common.CommonHelper.GetBillTotalHead());
+                }
+                else if (documentType == ResourceTable.GetString(73241))
+                {
+                    kvp.Value.ForEach(s => s.TotalAmount = ReportPrimaryGetter.GetSalesReturnRound());
+                }
+                else if (documentType == ResourceTable.GetString(73247))
+                {
+                    kvp.Value.ForEach(s => s.TotalAmount = ReportSecondaryGetter.GetPurchaseReturnRound());
+                }
+                else if (documentType == ResourceTable.GetString(73245))
+                {
+                    kvp.Value.ForEach(s =>
+                    {
+                        s.TotalAmount = AuditTrailPrefixProvider.GetHead();
+                        s.Reference = s.InvoiceId.ToString();
+                    });
+                }
+                else if (documentType == ResourceTable.GetString(73315))
+                {
+                    kvp.Value.ForEach(s =>
+                    {
+                        s.TotalAmount = AuditTrailSuffixProvider.GetHead();
+                        s.Reference = s.InvoiceId.ToString();
+                        s.RoundOff = (s.RoundOff ?? 0) * (-1);
+                    });
+                }
+            });
+            var cashTempPartyArray = ServiceFactory.Accounting.GetAllHeads(false);
+            var partyArray = cashTempPartyArray.OrderBy(s => StaticHolder096.GetAccountingHeadId(s)).ToArray();
+
+            Parallel.ForEach(InvoiceSummaryColl, currentItem =>
+            {
+                Heads searchHead = StaticHolder254.CreateHead();
+                SingletonHolder468.SetAccountingHeadId(searchHead, currentItem.LedgerId);
+                var index = System.Array.BinarySearch(partyArray, searchHead, Comparer<Heads>.Create((a, b) => StaticHolder096.GetAccountingHeadId(a).CompareTo(StaticHolder096.GetAccountingHeadId(b))));
+                if (index >= 0)
+                {
+                    Common.CommonHelper.InvoiceSummaryHeadWise(currentItem, partyArray[index]);
+                }
+            });
+
+            RaisePropertyChanged(ResourceTable.GetString(66916));
+            return InvoiceSummaryColl;
+        }
+    }
+
+}

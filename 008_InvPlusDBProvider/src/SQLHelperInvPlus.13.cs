@@ -1,0 +1,243 @@
+namespace InvPlusDBProvider
+{
+    using Business.Data;
+    using Common;
+    using Common.Utilities;
+    using Dapper;
+    using IDBProvider;
+    using LocalResources;
+    using NLog;
+    using System;
+    using System.Collections.Generic;
+    using System.Data.SQLite;
+    using System.Linq;
+    using System.Linq.Expressions;
+
+    public partial class SQLHelperInvPlus : ISqlHelper
+    {
+        private sealed partial class DelegateCache
+        {
+            internal bool IsTaxReportMatched(clsTaxReport report)
+            {
+                return SingletonHolder366.cls(report) == EmbeddedResources.GetInt(1);
+            }
+
+            internal void ApplyTaxReport(clsTaxReport report)
+            {
+                SingletonHolder357.cla(report, SingletonHolder367.clu(report));
+            }
+
+            internal bool HasTaxReportValue(clsTaxReport report)
+            {
+                long? value = SingletonHolder368.clw(report);
+                // A null value is treated as GetInt(0) by bmk before comparing.
+                return SingletonHolder037.bmk(ref value, EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
+            }
+
+            internal long GetTaxReportValue(clsTaxReport report)
+            {
+                long? value = SingletonHolder368.clw(report);
+                return SingletonHolder369.cly(ref value);
+            }
+
+            internal bool HasTaxReportBalance(clsTaxReport report)
+            {
+                long? value = SingletonHolder368.clw(report);
+                // Uses the same value and test as HasTaxReportValue.
+                return SingletonHolder037.bmk(ref value, EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
+            }
+
+            internal bool IsPaymentPosted(Invoice_BillWise_payment payment)
+            {
+                return SingletonHolder003.bju(SingletonHolder370.cma(payment), StringTable.bbl(27657));
+            }
+
+            internal void ApplyPaymentAmounts(Invoice_BillWise_payment payment)
+            {
+                decimal? amount = SingletonHolder371.cmc(payment);
+                // Each null amount is replaced with zero by blc before cme runs, so the stored
+                // value is never null.
+                SingletonHolder373.cmg(payment, new decimal?(SingletonHolder372.cme(SingletonHolder020.blc(ref amount, decimal.Zero))));
+                amount = SingletonHolder374.cmi(payment);
+                SingletonHolder375.cmk(payment, new decimal?(SingletonHolder372.cme(SingletonHolder020.blc(ref amount, decimal.Zero))));
+            }
+
+            internal bool IsPaymentValid(Invoice_BillWise_payment payment)
+            {
+                // Payments whose cma value does not match this string fail immediately without
+                // reading the number.
+                if (!SingletonHolder003.bju(SingletonHolder370.cma(payment), StringTable.bbl(27895)))
+                {
+                    return EmbeddedResources.GetInt(0) != 0;
+                }
+                int? number = SingletonHolder376.cmm(payment);
+                int expected = EmbeddedResources.GetInt(0);
+                // Valid only when the cmo result of the payment number equals expected and cmq
+                // also holds; & evaluates both sides even when the first is false.
+                return SingletonHolder377.cmo(ref number) == expected & SingletonHolder378.cmq(ref number);
+            }
+
+            internal bool HasPaymentNumber(Invoice_BillWise_payment payment)
+            {
+                int? number = SingletonHolder376.cmm(payment);
+                // A missing payment number is treated as GetInt(0) by cms, so a null never counts
+                // as present.
+                return SingletonHolder379.cms(ref number, EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
+            }
+
+            internal void SetPaymentDate(Invoice_BillWise_payment payment)
+            {
+                DateTime date = SingletonHolder380.cmu(payment);
+                int? days = SingletonHolder376.cmm(payment);
+                // The due date is computed by bwk from the cmu date and the payment number; a
+                // missing number falls back to GetInt(0) through cms.
+                SingletonHolder381.cmw(payment, new DateTime?(SingletonHolder167.bwk(ref date, SingletonHolder379.cms(ref days, EmbeddedResources.GetInt(0)))));
+            }
+
+            internal bool HasPaymentDateValue(Invoice_BillWise_payment payment)
+            {
+                DateTime? date = SingletonHolder382.cmy(payment);
+                // Compares bqc as 1 or 0 against GetInt(0), so the result is true only when bqc is
+                // false and the returned int is zero.
+                return (SingletonHolder085.bqc(ref date) ? 1 : 0) == EmbeddedResources.GetInt(0);
+            }
+
+            internal bool IsPaymentSettled(Invoice_BillWise_payment payment)
+            {
+                return SingletonHolder003.bju(SingletonHolder370.cma(payment), StringTable.bbl(27893));
+            }
+
+            /// <summary>
+            /// Performs the same steps as ApplyPaymentAmounts on the same fields.
+            /// </summary>
+            internal void ApplyPaymentBalances(Invoice_BillWise_payment payment)
+            {
+                decimal? amount = SingletonHolder371.cmc(payment);
+                SingletonHolder373.cmg(payment, new decimal?(SingletonHolder372.cme(SingletonHolder020.blc(ref amount, decimal.Zero))));
+                amount = SingletonHolder374.cmi(payment);
+                SingletonHolder375.cmk(payment, new decimal?(SingletonHolder372.cme(SingletonHolder020.blc(ref amount, decimal.Zero))));
+            }
+
+            internal bool IsPaymentComplete(Invoice_BillWise_payment payment)
+            {
+                if (!SingletonHolder003.bju(SingletonHolder370.cma(payment), StringTable.bbl(27891)))
+                {
+                    return EmbeddedResources.GetInt(0) != 0;
+                }
+                int expected = EmbeddedResources.GetInt(0);
+                int? number = SingletonHolder376.cmm(payment);
+                // Same number rule as IsPaymentValid, applied only to payments whose cma value
+                // matches a different string.
+                return SingletonHolder377.cmo(ref number) == expected & SingletonHolder378.cmq(ref number);
+            }
+
+            internal void SetNormalizedPaymentDate(Invoice_BillWise_payment payment)
+            {
+                DateTime date = SingletonHolder380.cmu(payment);
+                // The date is passed through bkg before the number is applied, which is the only
+                // difference from SetPaymentDate.
+                date = SingletonHolder009.bkg(ref date);
+                int? days = SingletonHolder376.cmm(payment);
+                SingletonHolder381.cmw(payment, new DateTime?(SingletonHolder167.bwk(ref date, SingletonHolder379.cms(ref days, EmbeddedResources.GetInt(0)))));
+            }
+        }
+
+        private sealed class SalesLookupState
+        {
+            public List<Sales_Ledger> SalesLedgers;
+            public string[] AllowedCodes;
+            public string[] ExcludedCodes;
+            public Items Item;
+            public Func<Items_StockReports, bool> ItemPredicate;
+
+            internal List<Sales_Ledger> CloneSalesLedgers()
+            {
+                // Returns a deep copy, so changes to the result do not alter SalesLedgers.
+                return Common.Utilities.Extensions.DeepClone<List<Sales_Ledger>>(SalesLedgers);
+            }
+
+            internal bool MatchesStockCode(Items_StockReports stock)
+            {
+                // A stock code passes when it is in AllowedCodes; otherwise it passes only if it
+                // is in ExcludedCodes, so a code in either list matches.
+                if (!AllowedCodes.Contains(SingletonHolder327.cis(stock)))
+                {
+                    return ExcludedCodes.Contains(SingletonHolder327.cis(stock));
+                }
+                return EmbeddedResources.GetInt(1) != 0;
+            }
+        }
+
+        private sealed class BatchAllocation
+        {
+            public Items_StockReports CurrentStock;
+            public Sales_Ledger CurrentLedger;
+            public SalesLookupState Filter;
+
+            internal bool MatchesAllowedStock(Items_StockReports stock)
+            {
+                // A stock row matches only when its code is allowed and both the value read by buw
+                // and the value read by bsk equal those of CurrentStock.
+                if (Filter.AllowedCodes.Contains(SingletonHolder327.cis(stock))
+                    && SingletonHolder003.bju(SingletonHolder147.buw(stock), SingletonHolder147.buw(CurrentStock)))
+                {
+                    return SingletonHolder115.bsk(stock) == SingletonHolder115.bsk(CurrentStock);
+                }
+                return EmbeddedResources.GetInt(0) != 0;
+            }
+
+            internal bool MatchesExcludedStock(Items_StockReports stock)
+            {
+                if (Filter.ExcludedCodes.Contains(SingletonHolder327.cis(stock))
+                    && SingletonHolder003.bju(SingletonHolder147.buw(stock), SingletonHolder147.buw(CurrentStock)))
+                {
+                    return SingletonHolder115.bsk(stock) == SingletonHolder115.bsk(CurrentStock);
+                }
+                return EmbeddedResources.GetInt(0) != 0;
+            }
+
+            /// <summary>
+            /// A ledger line matches CurrentStock only when the cna check holds, its item id equals
+            /// Filter.Item's, and the values compared by bju and by cne both equal those of
+            /// CurrentStock; any failed check returns false before quantities are read.
+            /// </summary>
+            internal bool MatchesLedgerEntry(Sales_Ledger ledger)
+            {
+                if (!SingletonHolder383.cna(ledger)
+                    || cp.bio(ledger) != SingletonHolder096.bqy(Filter.Item)
+                    || !SingletonHolder003.bju(SingletonHolder384.cnc(ledger), SingletonHolder147.buw(CurrentStock))
+                    || SingletonHolder385.cne(ledger) != SingletonHolder115.bsk(CurrentStock))
+                {
+                    return EmbeddedResources.GetInt(0) != 0;
+                }
+                // Both quantities are nullable, so the bsg comparison of their byk results is
+                // combined with equal bym results; two nulls or two values must agree on both
+                // parts.
+                decimal? ledgerQuantity = SingletonHolder386.cng(ledger);
+                decimal? stockQuantity = SingletonHolder127.bti(CurrentStock);
+                // A non-short-circuit & is used, so both sides are always evaluated.
+                return SingletonHolder113.bsg(SingletonHolder193.byk(ref ledgerQuantity), SingletonHolder193.byk(ref stockQuantity))
+                    & SingletonHolder194.bym(ref ledgerQuantity) == SingletonHolder194.bym(ref stockQuantity);
+            }
+
+            /// <summary>
+            /// Both unit methods compare the cni result with the cne value of CurrentLedger, so
+            /// CurrentLedger must be set first.
+            /// </summary>
+            internal bool MatchesUnitType(Unit_type unit)
+            {
+                return SingletonHolder387.cni(unit) == SingletonHolder385.cne(CurrentLedger);
+            }
+
+            internal bool IsSameUnitType(Unit_type unit)
+            {
+                return SingletonHolder387.cni(unit) == SingletonHolder385.cne(CurrentLedger);
+            }
+        }
+
+        private sealed partial class BatchInvoiceQuery
+        {
+            public Items Item;
+        }
+    }
+}

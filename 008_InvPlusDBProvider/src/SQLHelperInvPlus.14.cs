@@ -1,0 +1,223 @@
+using System;
+using System.Collections.Generic;
+using System.Data.SqlClient;
+using System.Linq;
+using System.Text;
+using Business.Data;
+using Dapper;
+using IDBProvider;
+using DBProviderBase;
+using NLog;
+
+namespace InvPlusDBProvider
+{
+    public partial class SQLHelperInvPlus : ISqlHelper
+    {
+        private sealed class StockReportFilter
+        {
+            public Items Item;
+            public DateTime AsOfDate;
+            public Func<Items_StockReports, bool> Predicate;
+
+            internal void SetReportItem(Items_StockReports report)
+            {
+                SingletonHolder181.bxm(report, cj.bic(Item));
+            }
+
+            internal bool MatchesReportDate(Items_StockReports report)
+            {
+                string status = SingletonHolder326.ciq(report);
+                // A zero comparison result means the as-of date equals the branch date. That
+                // choice picks which of the two status strings the report must carry.
+                bool sameDate = SingletonHolder166.bwi(ref AsOfDate, SingletonHolder104.bro(BranchContext.bji())) == 0;
+                return SingletonHolder003.bju(status, sameDate ? StringTable.bbl(27814) : StringTable.bbl(27835));
+            }
+        }
+
+        private sealed class UnitIdFilter
+        {
+            public long UnitId;
+
+            internal bool MatchesKey(StockKey<long, string> key)
+            {
+                return key.uom == UnitId;
+            }
+
+            internal bool MatchesUnitType(Unit_type unitType)
+            {
+                return SingletonHolder387.cni(unitType) == UnitId;
+            }
+        }
+
+        private sealed class StockReportKeyFilter
+        {
+            public long ItemId;
+
+            internal bool MatchesItemId(Items_StockReports report)
+            {
+                return SingletonHolder115.bsk(report) == ItemId;
+            }
+
+            /// <summary>
+            /// This has the same test as MatchesItemId. Each is kept as its own predicate for a
+            /// separate query.
+            /// </summary>
+            internal bool MatchesItemIdSecond(Items_StockReports report)
+            {
+                return SingletonHolder115.bsk(report) == ItemId;
+            }
+        }
+
+        private sealed class LedgerExtractContext
+        {
+            public General_Ledger Ledger;
+            public SQLHelperInvPlus Owner;
+            public StringBuilder Sql;
+            public Heads Head;
+            public General_Ledger CurrentLedger;
+
+            internal void LoadLedger()
+            {
+                // Only the first row is taken. Ledger stays null when the query returns nothing.
+                Ledger = SqlMapper.Query<General_Ledger>(Owner.DbInstnace.DbConnection, SingletonHolder041.bms(Sql), null, null, EmbeddedResources.GetInt(1) != 0, null, null).FirstOrDefault();
+            }
+
+            /// <summary>
+            /// Only special heads get their totals recomputed. For any other head the current
+            /// ledger keeps the debit and credit it already had.
+            /// </summary>
+            internal void ApplyLedgerTotals()
+            {
+                string[] specialHeadIds = SingletonHolder272.cem(BranchContext.bji());
+                long headId = SingletonHolder262.cds(Head);
+                // The head id is converted to a string before the lookup, so the special ids from
+                // the branch context are compared as text, not as numbers.
+                bool isSpecialHead = specialHeadIds.Contains(LongConverter.bie(ref headId));
+                if (!isSpecialHead)
+                {
+                    return;
+                }
+
+                // The special extract is taken between the two branch-context values used as the
+                // period bounds, and its rows are summed into the current ledger.
+                List<General_Ledger> extract = Owner.getSpecialLedgerExtract(Head, SingletonHolder104.bro(BranchContext.bji()), SingletonHolder105.brq(BranchContext.bji()));
+                // Debit and credit are both rebuilt from the same extract, so the two totals
+                // always cover the same set of rows.
+                SingletonHolder021.ble(CurrentLedger, extract.Sum(ledger => DelegateCache.Instance.GetLedgerDebit(ledger)));
+                SingletonHolder022.blg(CurrentLedger, extract.Sum(ledger => DelegateCache.Instance.GetLedgerCredit(ledger)));
+            }
+        }
+
+        private sealed class HeadLedgerUpdater
+        {
+            public Heads Head;
+
+            internal void ApplyLedgerUpdate(General_Ledger ledger)
+            {
+                SingletonHolder392.cns(ledger, SingletonHolder391.cnq(Head));
+                SingletonHolder393.cnu(ledger, new long?(SingletonHolder262.cds(Head)));
+                // Debit and credit are read back and normalised through the same helper, so a null
+                // amount is written back as a non-null decimal.
+                decimal? amount = SingletonHolder029.blu(ledger);
+                SingletonHolder021.ble(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
+                amount = SingletonHolder027.blq(ledger);
+                SingletonHolder022.blg(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
+            }
+
+            /// <summary>
+            /// This differs from ApplyLedgerUpdate in that it also attaches the head object itself
+            /// and takes the name-like field from a different head accessor.
+            /// </summary>
+            internal void ApplyLedgerFields(General_Ledger ledger)
+            {
+                SingletonHolder394.cnw(ledger, Head);
+                SingletonHolder392.cns(ledger, SingletonHolder395.cny(Head));
+                SingletonHolder393.cnu(ledger, new long?(SingletonHolder262.cds(Head)));
+                decimal? amount = SingletonHolder029.blu(ledger);
+                SingletonHolder021.ble(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
+                amount = SingletonHolder027.blq(ledger);
+                SingletonHolder022.blg(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
+                // A null entry code skips the kind mapping entirely, and the ledger keeps whatever
+                // kind it had.
+                string entryCode = SingletonHolder031.bly(ledger);
+
+                if (entryCode != null)
+                {
+                    int length = SingletonHolder396.coa(entryCode);
+                    // A one-character code picks the entry kind directly from that character.
+                    // Characters with no branch leave the kind unchanged.
+                    if (length == EmbeddedResources.GetInt(1))
+                    {
+                        char code = SingletonHolder397.coc(entryCode, EmbeddedResources.GetInt(0));
+                        if (code == EmbeddedResources.GetInt(53))
+                        {
+                            SingletonHolder399.cog(ledger, SingletonHolder402.com());
+                        }
+                        else if (code == EmbeddedResources.GetInt(54))
+                        {
+                            SingletonHolder399.cog(ledger, SingletonHolder405.cos());
+                        }
+                        else if (code == EmbeddedResources.GetInt(51))
+                        {
+                            SingletonHolder399.cog(ledger, SingletonHolder403.coo());
+                        }
+                        else if (code == EmbeddedResources.GetInt(51) + 2)
+                        {
+                            SingletonHolder399.cog(ledger, SingletonHolder404.coq());
+                        }
+                        else if (code == EmbeddedResources.GetInt(51) + 3)
+                        {
+                            SingletonHolder399.cog(ledger, SingletonHolder401.cok());
+                        }
+                    }
+                    else if (length == EmbeddedResources.GetInt(4))
+                    {
+                        char code = SingletonHolder397.coc(entryCode, EmbeddedResources.GetInt(1));
+                        if (code == EmbeddedResources.GetInt(51))
+                        {
+                            if (SingletonHolder003.bju(entryCode, StringTable.bbl(27813)))
+                            {
+                                SingletonHolder399.cog(ledger, SingletonHolder398.coe());
+                            }
+                        }
+                        else if (code == EmbeddedResources.GetInt(52))
+                        {
+                            if (SingletonHolder003.bju(entryCode, StringTable.bbl(27808)))
+                            {
+                                SingletonHolder399.cog(ledger, SingletonHolder400.coi());
+                            }
+                        }
+                    }
+                }
+
+                // This check runs after the code mapping, so when the field matches it overrides
+                // any kind set above and also sets the extra default.
+                if (SingletonHolder003.bju(SingletonHolder406.cou(ledger), StringTable.bbl(27823)))
+                {
+                    SingletonHolder399.cog(ledger, SingletonHolder407.cow());
+                    SingletonHolder337.cjm(ledger, SingletonHolder408.coy());
+                }
+            }
+        }
+
+        private sealed class CustomerTaxFilter
+        {
+            public clsTaxReport TaxReport;
+
+            internal bool MatchesCustomerTax(Customer_Master customer)
+            {
+                long customerId = SingletonHolder409.cpa(customer);
+                long? taxCustomerId = SingletonHolder368.clw(TaxReport);
+                // Non-short-circuit & evaluates both sides, so the value read from the nullable id
+                // and the HasValue-style check on it both run. A customer matches only when both
+                // hold.
+                return customerId == SingletonHolder410.cpc(ref taxCustomerId) & SingletonHolder163.bwc(ref taxCustomerId);
+            }
+        }
+
+        private sealed partial class CustomerBalanceContext
+        {
+            public Heads Head;
+        }
+    }
+}

@@ -1,0 +1,327 @@
+using Business.Data;
+using Common;
+using DBProviderBase;
+using Dapper;
+using NLog;
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Text;
+using System.Threading.Tasks;
+using NLog.LayoutRenderers.Wrappers;
+using System.Data;
+using LocalResources;
+
+
+namespace InvPlusDBProvider
+{
+    public partial class SQLHelperInvPlus : IDBProvider.ISqlHelper
+    {
+
+         private decimal CalculateStockCost(int rate_type,Items item, List<Items_StockReports> lst ,long uom, decimal _conversionrate, string Company_Id, Boolean Is_Saleable)
+         {
+             StockReportKeyFilter itemFilter = new StockReportKeyFilter();
+             itemFilter.ItemId = uom;
+             decimal result = 0;
+             decimal? value;
+             List<Items_StockReports> itemLst;
+             if (rate_type == (int)RateType.Sales || rate_type == (int)RateType.SalesLIFO)
+             {
+                 // Sales and SalesLIFO select rows with MatchesItemId, while Purchase uses
+                 // MatchesItemIdSecond, so the two modes can cover different rows for the same
+                 // uom.
+                 itemLst = lst.Where(itemFilter.MatchesItemId).ToList();
+                 // The saleable split applies only when this company-level check passes; otherwise
+                 // saleable and non-saleable rows are valued together.
+                 if (SingletonHolder003.bju(Company_Id, StringTable.bbl(8163)))
+                 {
+                     if (Is_Saleable == true)
+                         itemLst = itemLst.Where(t => t.is_saleable == true).ToList();
+                     else
+                         itemLst = itemLst.Where(t => t.is_saleable == false).ToList();
+                 }
+                 // Rows flagged is_cogs are always excluded from valuation in every list-based
+                 // mode.
+                 itemLst = itemLst.Where(t => t.is_cogs == false).ToList();
+                 if (rate_type == (int)RateType.Sales)
+                 {
+                     // Sales walks the rows oldest sort_date first, so the earliest rows are
+                     // considered first; SalesLIFO walks them newest first.
+                     itemLst = itemLst.OrderBy(p => p.sort_date).ToList();
+                 }
+                 else
+                 {
+                     itemLst = itemLst.OrderByDescending(p => p.sort_date).ToList();
+                 }
+
+                 decimal _Qty = SingletonHolder108.brw(itemLst.Sum(d => d.quantity), _conversionrate);
+                 foreach (Items_StockReports report in itemLst)
+                 {
+                     // This check on the conversion rate runs before each row, so the loop may
+                     // stop early and return the result built so far.
+                     if (SingletonHolder116.bsm(_conversionrate, decimal.Zero))
+                         break;
+
+                     value = SingletonHolder257.cdi(report);
+                     decimal _rate = SingletonHolder020.blc(ref value, decimal.Zero);
+
+                     // The second per-row value is added only when both branch-level checks pass;
+                     // otherwise the first value alone is used.
+                     if (SingletonHolder092.bqq(SingletonHolder091.bqo(BranchContext.bji())))
+                     {
+                         if (SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
+                         {
+                             value = SingletonHolder258.cdk(report);
+                             _rate = SingletonHolder205.bzi(_rate, SingletonHolder020.blc(ref value, decimal.Zero));
+                         }
+                     }
+
+                     // While the running quantity passes this check, a row either reduces it and
+                     // is skipped, or is costed only on the part computed from the remaining
+                     // quantity.
+                     if (SingletonHolder119.bss(_Qty, decimal.Zero))
+                     {
+                         if (SingletonHolder259.cdm(_Qty, _rate))
+                         {
+                             _Qty = SingletonHolder108.brw(_Qty, _rate);
+                             // A row consumed here adds nothing to the result, so rows before the
+                             // remaining-quantity point carry no cost.
+                             continue;
+                         }
+
+                         decimal _cal_Qty = SingletonHolder108.brw(_rate, _Qty);
+                         value = SingletonHolder136.bua(report);
+                         result = SingletonHolder205.bzi(result, SingletonHolder241.ccc(_cal_Qty, SingletonHolder020.blc(ref value, decimal.Zero)));
+                         continue;
+                     }
+
+                     // Rows reached after the quantity branch no longer applies are costed on
+                     // their full computed rate.
+                     value = SingletonHolder136.bua(report);
+                     result = SingletonHolder205.bzi(result, SingletonHolder241.ccc(_rate, SingletonHolder020.blc(ref value, decimal.Zero)));
+                 }
+
+
+             }
+             else if (rate_type == (int)RateType.Purchase)
+             {
+                 decimal _wavg = 0;
+                 decimal _Purchase_Qty = 0;
+
+                 itemLst = lst.Where(itemFilter.MatchesItemIdSecond).ToList();
+
+                 if (SingletonHolder003.bju(Company_Id, StringTable.bbl(8163)))
+                 {
+                     if (Is_Saleable == true)
+                         itemLst = itemLst.Where(t => t.is_saleable == true).ToList();
+                     else
+                         itemLst = itemLst.Where(t => t.is_saleable == false).ToList();
+                 }
+                 itemLst = itemLst.Where(t => t.is_cogs == false).ToList();
+
+                 foreach (Items_StockReports report in itemLst)
+                 {
+                     value = SingletonHolder257.cdi(report);
+                     decimal Purchase_Rate = SingletonHolder020.blc(ref value, decimal.Zero);
+
+
+                     if (SingletonHolder092.bqq(SingletonHolder091.bqo(BranchContext.bji())))
+                     {
+                         if (SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
+                         {
+                             value = SingletonHolder258.cdk(report);
+                             Purchase_Rate = SingletonHolder205.bzi(Purchase_Rate, SingletonHolder020.blc(ref value, decimal.Zero));
+                         }
+                     }
+
+                     value = SingletonHolder136.bua(report);
+                     _wavg = SingletonHolder205.bzi(_wavg, SingletonHolder241.ccc(SingletonHolder020.blc(ref value, decimal.Zero), Purchase_Rate));
+                     _Purchase_Qty = SingletonHolder205.bzi(_Purchase_Qty, Purchase_Rate);
+
+
+                 }
+
+                 decimal rateWavg = 0;
+                 // Both totals must pass the check before dividing, so an empty filtered list
+                 // leaves rateWavg at 0 instead of dividing by zero.
+                 if (SingletonHolder119.bss(_wavg, decimal.Zero) && SingletonHolder119.bss(_Purchase_Qty, decimal.Zero))
+                 {
+                     // The quotient is passed together with a branch-level value, so the weighted
+                     // average is finished by the branch setting rather than used raw.
+                     rateWavg = SingletonHolder246.ccm(SingletonHolder245.cck(_wavg, _Purchase_Qty), SingletonHolder089.bqk(SingletonHolder004.bjw(BranchContext.bji())));
+                 }
+
+                 // The average is taken per base unit and then combined with the conversion rate,
+                 // so the same average yields different results per unit of measure.
+                 result = SingletonHolder241.ccc(_conversionrate, rateWavg);
+
+             }
+             else if (rate_type == (int)RateType.PurchaseStockInHand)
+             {
+                 // A null purchase_rate is passed with zero as the fallback, as elsewhere in this
+                 // method.
+                 value = item.purchase_rate;
+                 result = SingletonHolder241.ccc(_conversionrate, SingletonHolder020.blc(ref value, decimal.Zero));
+             }
+
+             // A rate_type outside the three handled modes returns 0.
+             return result;
+
+         }
+
+
+        /// <summary>
+        /// Builds one SQL text for the head, loads opening and current totals on two parallel
+        /// tasks, then folds both into a single ledger.
+        /// </summary>
+        public General_Ledger getLedgerBalance(Heads head)
+         {
+             Task taskOb, task;
+
+             object[] obArgs;
+
+             string companyclause;
+
+             LedgerExtractContext context = new LedgerExtractContext();
+             context.Owner = this;
+             context.Head = head;
+
+             StringBuilder sb;
+
+             decimal? obValue, currentValue, total;
+
+             companyclause = string.Empty;
+
+             // The company clause is appended only when more than one entry is returned, so
+             // single-company data runs the queries without it.
+             if (SingletonHolder261.cdq(BranchContext.bji()).Count() > 1)
+             {
+                 companyclause = StringTable.bbl(8174) + ResolvedBranchId.ToString();
+             }
+
+             sb = new StringBuilder();
+             context.Sql = sb;
+
+             // The head compared here takes the longer query with an extra transaction block;
+             // every other head gets the shorter form.
+             if (SingletonHolder262.cds(head) == SingletonHolder263.cdu(BranchContext.bji()))
+             {
+                 sb.Append(StringTable.bbl(8159));
+
+                 sb.Append(string.Format(SQLTraderTransactionOB, SingletonHolder026.blo(head), companyclause));
+
+                 sb.Append(StringTable.bbl(7339));
+                 obArgs = new object[5];
+                 obArgs[0] = SingletonHolder026.blo(head);
+                 obArgs[1] = SingletonHolder006.bka(SingletonHolder104.bro(BranchContext.bji()));
+                 obArgs[2] = SingletonHolder006.bka(SingletonHolder105.brq(BranchContext.bji()));
+                 obArgs[3] = StringTable.bbl(7325);
+                 obArgs[4] = companyclause;
+                 sb.Append(string.Format(SQLTraderTransaction, obArgs) + StringTable.bbl(7306));
+
+                 sb.Append(StringTable.bbl(7339));
+                 obArgs = new object[4];
+                 obArgs[0] = SingletonHolder026.blo(head);
+                 obArgs[1] = SingletonHolder006.bka(SingletonHolder104.bro(BranchContext.bji()));
+                 obArgs[2] = SingletonHolder006.bka(SingletonHolder105.brq(BranchContext.bji()));
+                 obArgs[3] = companyclause;
+                 sb.Append(string.Format(StringTable.bbl(7216), obArgs));
+
+                 sb.Append(StringTable.bbl(7525));
+             }
+             else
+             {
+                 sb.Append(StringTable.bbl(7534));
+
+                 sb.Append(string.Format(SQLTraderTransactionOB, SingletonHolder026.blo(head), companyclause));
+
+                 sb.Append(StringTable.bbl(7339));
+                 obArgs = new object[5];
+                 obArgs[0] = SingletonHolder026.blo(head);
+                 obArgs[1] = SingletonHolder006.bka(SingletonHolder104.bro(BranchContext.bji()));
+                 obArgs[2] = SingletonHolder006.bka(SingletonHolder105.brq(BranchContext.bji()));
+                 obArgs[3] = "";
+                 obArgs[4] = companyclause;
+                 // This form strips a fragment from the transaction template and passes an empty
+                 // string for the fourth argument, so its output differs from the branch above.
+                 sb.Append(string.Format(SQLTraderTransaction.Replace(StringTable.bbl(7441), ""), obArgs));
+
+                 sb.Append(StringTable.bbl(7525));
+             }
+
+             // The finished SQL text is logged before any task starts.
+             SingletonHolder098.brc(logger, string.Format(SingletonHolder041.bms(sb), new object[0]));
+
+
+             // Both ledgers start at zero so a task that finds no rows still leaves summable
+             // values.
+             context.Ledger = SingletonHolder264.cdw();
+             SingletonHolder021.ble(context.Ledger, new decimal?(decimal.Zero));
+             SingletonHolder022.blg(context.Ledger, new decimal?(decimal.Zero));
+
+             // Both tasks share context and its Sql builder, so sb must be complete before either
+             // starts.
+             taskOb = SingletonHolder266.cea(SingletonHolder265.cdy(), new Action(context.LoadLedger));
+
+             context.CurrentLedger = SingletonHolder264.cdw();
+             SingletonHolder021.ble(context.CurrentLedger, new decimal?(decimal.Zero));
+             SingletonHolder022.blg(context.CurrentLedger, new decimal?(decimal.Zero));
+
+             task = SingletonHolder266.cea(SingletonHolder265.cdy(), new Action(context.ApplyLedgerTotals));
+
+
+             // Both tasks must finish before their totals are read below.
+             SingletonHolder267.cec(new Task[]
+             {
+                 taskOb, 
+                 task 
+             });
+
+             obValue = SingletonHolder029.blu(context.Ledger);
+             currentValue = SingletonHolder029.blu(context.CurrentLedger);
+             // The non-short-circuit & runs both checks; the sum is kept only when both pass,
+             // otherwise the stored total becomes null.
+             if (SingletonHolder194.bym(ref obValue) & SingletonHolder194.bym(ref currentValue))
+             {
+                 total = new decimal?(SingletonHolder205.bzi(SingletonHolder193.byk(ref obValue), SingletonHolder193.byk(ref currentValue)));
+             }
+             else
+             {
+                 total = null;
+             }
+             SingletonHolder021.ble(context.Ledger, total);
+
+             obValue = SingletonHolder027.blq(context.Ledger);
+             currentValue = SingletonHolder027.blq(context.CurrentLedger);
+             if (SingletonHolder194.bym(ref obValue) & SingletonHolder194.bym(ref currentValue))
+             {
+                 total = new decimal?(SingletonHolder205.bzi(SingletonHolder193.byk(ref obValue), SingletonHolder193.byk(ref currentValue)));
+             }
+             else
+             {
+                 total = null;
+             }
+             SingletonHolder022.blg(context.Ledger, total);
+
+
+             // The same head comparison chooses how the combined ledger is post-processed.
+             if (SingletonHolder262.cds(head) == SingletonHolder263.cdu(BranchContext.bji()))
+             {
+                 context.Ledger = SingletonHolder268.cee(SingletonHolder117.bso(), context.Ledger);
+             }
+             else
+             {
+                 context.Ledger = SingletonHolder269.ceg(SingletonHolder117.bso(), context.Ledger);
+
+             }
+
+
+             SingletonHolder270.cei(context.Ledger, new long?(SingletonHolder026.blo(head)));
+
+             // CurrentLedger is cleared once folded in; only context.Ledger is returned.
+             context.CurrentLedger = (null);
+             return context.Ledger;
+
+         }
+    }
+}

@@ -1,0 +1,344 @@
+Imports System.Data.SqlClient
+Imports DevExpress.XtraReports.UI
+Imports DevExpress.XtraEditors
+Imports System.IO
+Imports DevExpress.XtraPrinting
+Imports System.Net
+Imports System.Text
+Imports System.Web
+
+Partial Public Class frmReceiptsPeriod
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    ''' <summary>
+    ''' Exports the focused receipt as a PDF and sends it by WhatsApp. The two branches below differ
+    ''' only in the report class: rptRecSimple when RecType_Zatca is "0", rptRecCompany otherwise.
+    ''' </summary>
+    Private Sub RepositoryItemButtonPDF_Click(sender As Object, e As EventArgs) Handles RepositoryItemButtonPDF.Click
+        ' Errors outside the inner Try blocks end here silently, with no message.
+        Try
+            Dim gTotal_received As Int16 = 0
+            Dim k As Integer = grdReceipts.FocusedRowHandle
+            Dim Rid As Object = grdReceipts.GetRowCellValue(k, grdReceipts.Columns("R_ID"))
+            Dim RecType_Zatca_Obj As Object = grdReceipts.GetRowCellValue(k, grdReceipts.Columns("RecType_Zatca"))
+
+
+            ' A missing cell value is treated as "0", so it gets the simple layout.
+            Dim RecType_Zatca As String = If(RecType_Zatca_Obj Is Nothing, "0", RecType_Zatca_Obj.ToString)
+            Dim folder As String = Application.StartupPath & "\PDF"
+            If RecType_Zatca = "0" Then
+
+
+                Try
+                    ' If the folder cannot be created, this is only logged. ExportToPdf then
+                    ' fails, and the inner Catch shows that error.
+                    If Not System.IO.Directory.Exists(folder) Then
+                        System.IO.Directory.CreateDirectory(folder)
+                    End If
+                Catch ex As Exception
+                    WriteLog("L1:  Could not create folder.  " & folder & ex.Message)
+                End Try
+
+                Dim result131 As DialogResult = DevExpress.XtraEditors.XtraMessageBox.Show(" هل تريد إضافة رقم جديد لإرسال السند للعميل عبر واتس الآب؟", "", MessageBoxButtons.YesNo)
+
+                If result131 = DialogResult.Yes Then
+                    ' Cleared first so that only a number entered in this dialog is used. An empty
+                    ' value means the customer's stored mobile is used.
+                    getWhatsApp_no = ""
+                    Dim frmWhatsApp As New WhatsAppForm
+                    frmWhatsApp.ShowDialog()
+                End If
+
+                Try
+                    Dim st As String = "select receipt_no, total_received from h_receipts where r_id=@r_id"
+
+                    Using cmdA As SqlCommand = New SqlCommand(st, Conn)
+                        cmdA.Parameters.AddWithValue("@r_id", Rid)
+                        Using dr As SqlDataReader = cmdA.ExecuteReader()
+                            dr.Read()
+                            If dr.HasRows Then
+                                ' Val returns a Double, and assigning it to Int16 rounds it with
+                                ' banker's rounding, so 150.5 gives 150 and 151.5 gives 152. A
+                                ' total above 32767 throws here. The empty Catch then leaves the
+                                ' total at 0, so the amount in words reads zero.
+                                gTotal_received = Val(dr.Item("total_received").ToString)
+
+                            End If
+                        End Using
+                    End Using
+
+
+                Catch ex As Exception
+                End Try
+
+                ' Both results are passed to the report as ParamWordsArab and ParamWordsEng.
+                gNumToWord = NumToWord(CDec(gTotal_received), 2, 0)
+                gNumToWord2 = NumToWord(CDec(gTotal_received), 2, 1)
+                Try
+                    Dim A As New SqlDataAdapter("SELECT * FROM h_receiptsView WHERE [R_ID]= @r_id", Conn)
+                    A.SelectCommand.Parameters.AddWithValue("@r_id", Rid)
+
+                    Dim DS As New DataSet
+                    Dim R As XtraReport = New rptRecSimple
+                    ' With RequestParameters off and the parameters hidden, the viewer shows the
+                    ' report without prompting for these values.
+                    R.RequestParameters = False
+
+                    R.Parameters("ParamPhone").Value = gPhone.ToString
+                    R.Parameters("ParamAddress").Value = gAddress.ToString
+                    R.Parameters("ParamWh_name").Value = gWH_Name.ToString
+                    R.Parameters("ParamWordsArab").Value = gNumToWord
+                    R.Parameters("ParamWordsEng").Value = gNumToWord2
+
+                    R.Parameters("ParamPhone").Visible = False
+                    R.Parameters("ParamAddress").Visible = False
+                    R.Parameters("ParamWh_name").Visible = False
+                    R.Parameters("ParamWordsArab").Visible = False
+                    R.Parameters("ParamWordsEng").Visible = False
+
+                    A.Fill(DS)
+
+                    Dim dt As DataTable
+                    dt = DS.Tables(0)
+
+                    ' When the view has no row, nothing is exported or sent.
+                    If dt.Rows.Count = 0 Then
+                        XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        Exit Sub
+                    End If
+
+                    R.DataSource = dt
+                    R.DataAdapter = A
+                    R.DataMember = "DataTable1"
+                    Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
+                    ' The document is built once and reused by the viewer and by the PDF export.
+                    R.CreateDocument()
+                    Dim FullFilePath As String = ""
+                    MAIN_Reports.DocumentViewer1.DocumentSource = R
+
+                    ' hh is the 12-hour clock, so 13:05:09 and 01:05:09 both stamp 010509.
+                    FullFilePath = Application.StartupPath & "\PDF\" & Format(Now, "hhmmss") & "_" & grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("a_name")) & "_" & gFinancial_name & "_" & grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("Received_From")) & ".pdf"
+
+                    Dim [option] = New PdfExportOptions()
+                    [option].DocumentOptions().Application = "koko"
+                    [option].ImageQuality = PdfJpegImageQuality.High
+                    R.ExportToPdf(FullFilePath, [option])
+
+                    Dim ParseStr As String = FullFilePath
+                    Dim str() = ParseStr.Split(CChar("\"))
+                    Dim x As String = str(str.Length - 1)
+                    Dim str1() = x.Split(CChar("_"))
+                    ' The file name sent is the last underscore-separated part, normally
+                    ' Received_From plus ".pdf". A name that itself contains "_" keeps only the
+                    ' text after its last underscore.
+                    Dim PdfName As String = str1(str1.Length - 1)
+
+                    ' Reopens the shared connection before the mobile lookup if it has been
+                    ' closed.
+                    If Conn.State <> ConnectionState.Open Then
+                        Call OpenConn()
+                    End If
+
+                    ' The inner join returns a row only for a customer with at least one booking.
+                    ' Only the first row is read.
+                    Dim st1 As String = "select c.ch_mobileno  from (h_customer as c inner join h_bookings as b on c.ch_id = b.customer_id)" _
+                            & "  where c.ch_id = @ch_id"
+
+                    Using cmd As SqlCommand = New SqlCommand(st1, Conn)
+                        cmd.Parameters.AddWithValue("@ch_id", grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, "ReceivedFrom_id"))
+                        Using dr As SqlDataReader = cmd.ExecuteReader()
+                            dr.Read()
+                            Dim PdfFilePath As String = (FullFilePath)
+
+                            Dim fileByteAsBase64 As Byte() = File.ReadAllBytes(PdfFilePath)
+                            Dim base64 As String = Convert.ToBase64String(fileByteAsBase64)
+
+                            Dim request As HttpWebRequest = DirectCast(WebRequest.Create("https://api.ultramsg.com/YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
+
+                            ' IIf evaluates both arguments, so ch_mobileno is read even when a
+                            ' typed number is used. With no matching row this throws and no
+                            ' message is sent.
+                            Dim postData As String = "token=YOUR_ULTRAMSG_TOKEN&to=" & IIf(getWhatsApp_no <> "", getWhatsApp_no, dr.Item("ch_mobileno")) & ""
+                            ' Base64 contains '+', '/' and '=', which form decoding would alter,
+                            ' so the payload is URL-encoded.
+                            postData &= "&document=" & System.Web.HttpUtility.UrlEncode(base64) & ""
+                            postData &= "&filename=" & PdfName & ""
+                            postData &= "&caption=" & "نتمنى لكم إقامة سعيدة"
+
+                            Dim encoding As New UTF8Encoding()
+                            Dim bytes As Byte()
+                            bytes = encoding.GetBytes(postData)
+                            Dim sr As StreamReader
+                            request.Method = "POST"
+                            request.ContentType = "application/x-www-form-urlencoded"
+                            request.GetRequestStream().Write(bytes, 0, bytes.Length)
+                            ' GetResponse throws for an HTTP error status, and the Catch below
+                            ' reports it. A successful status whose body reports a failure still
+                            ' reaches the success message, because the body only goes to the
+                            ' console.
+                            sr = New StreamReader(request.GetResponse().GetResponseStream())
+                            Console.WriteLine(sr.ReadToEnd())
+                        End Using
+                    End Using
+
+                    MainForm.SplashScreenManager2.CloseWaitForm()
+                    XtraMessageBox.Show("تم إرسال الملف بنجاح", "PDF", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    ' Reset only on success. After a failure, the typed number stays set for the
+                    ' next send unless the user enters a new one.
+                    getWhatsApp_no = ""
+                Catch ex As Exception
+                    ' The wait form may not be showing when the failure occurs, so it is closed
+                    ' only if visible.
+                    If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                        MainForm.SplashScreenManager2.CloseWaitForm()
+                    End If
+
+                    XtraMessageBox.Show(ex.Message)
+                End Try
+            Else
+
+                ' Same steps as the simple-layout branch. See the notes there.
+                Try
+                    If Not System.IO.Directory.Exists(folder) Then
+                        System.IO.Directory.CreateDirectory(folder)
+                    End If
+                Catch ex As Exception
+                    WriteLog("L1:  Could not create folder.  " & folder & ex.Message)
+                End Try
+
+                Dim result131 As DialogResult = DevExpress.XtraEditors.XtraMessageBox.Show(" هل تريد إضافة رقم جديد لإرسال السند للعميل عبر واتس الآب؟", "", MessageBoxButtons.YesNo)
+
+                If result131 = DialogResult.Yes Then
+                    getWhatsApp_no = ""
+                    Dim frmWhatsApp As New WhatsAppForm
+                    frmWhatsApp.ShowDialog()
+                End If
+
+                Try
+                    Dim st As String = "select receipt_no, total_received from h_receipts where r_id=@r_id"
+
+                    Using cmdA As SqlCommand = New SqlCommand(st, Conn)
+                        cmdA.Parameters.AddWithValue("@r_id", Rid)
+                        Using dr As SqlDataReader = cmdA.ExecuteReader()
+                            dr.Read()
+                            If dr.HasRows Then
+                                gTotal_received = Val(dr.Item("total_received").ToString)
+
+                            End If
+                        End Using
+                    End Using
+
+
+                Catch ex As Exception
+                End Try
+
+                gNumToWord = NumToWord(CDec(gTotal_received), 2, 0)
+                gNumToWord2 = NumToWord(CDec(gTotal_received), 2, 1)
+                Try
+                    Dim A As New SqlDataAdapter("SELECT * FROM h_receiptsView WHERE [R_ID]= @r_id", Conn)
+                    A.SelectCommand.Parameters.AddWithValue("@r_id", Rid)
+
+                    Dim DS As New DataSet
+                    ' The company layout takes the same parameters and data as the simple one.
+                    Dim R As XtraReport = New rptRecCompany
+                    R.RequestParameters = False
+
+                    R.Parameters("ParamPhone").Value = gPhone.ToString
+                    R.Parameters("ParamAddress").Value = gAddress.ToString
+                    R.Parameters("ParamWh_name").Value = gWH_Name.ToString
+                    R.Parameters("ParamWordsArab").Value = gNumToWord
+                    R.Parameters("ParamWordsEng").Value = gNumToWord2
+
+                    R.Parameters("ParamPhone").Visible = False
+                    R.Parameters("ParamAddress").Visible = False
+                    R.Parameters("ParamWh_name").Visible = False
+                    R.Parameters("ParamWordsArab").Visible = False
+                    R.Parameters("ParamWordsEng").Visible = False
+
+                    A.Fill(DS)
+
+                    Dim dt As DataTable
+                    dt = DS.Tables(0)
+
+                    If dt.Rows.Count = 0 Then
+                        XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        Exit Sub
+                    End If
+
+                    R.DataSource = dt
+                    R.DataAdapter = A
+                    R.DataMember = "DataTable1"
+                    Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
+                    R.CreateDocument()
+                    Dim FullFilePath As String = ""
+                    MAIN_Reports.DocumentViewer1.DocumentSource = R
+
+                    ' Same file naming as the simple branch, including the 12-hour stamp.
+                    FullFilePath = Application.StartupPath & "\PDF\" & Format(Now, "hhmmss") & "_" & grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("a_name")) & "_" & gFinancial_name & "_" & grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("Received_From")) & ".pdf"
+
+                    Dim [option] = New PdfExportOptions()
+                    [option].DocumentOptions().Application = "koko"
+                    [option].ImageQuality = PdfJpegImageQuality.High
+                    R.ExportToPdf(FullFilePath, [option])
+
+                    Dim ParseStr As String = FullFilePath
+                    Dim str() = ParseStr.Split(CChar("\"))
+                    Dim x As String = str(str.Length - 1)
+                    Dim str1() = x.Split(CChar("_"))
+                    Dim PdfName As String = str1(str1.Length - 1)
+
+                    If Conn.State <> ConnectionState.Open Then
+                        Call OpenConn()
+                    End If
+
+                    Dim st1 As String = "select c.ch_mobileno  from (h_customer as c inner join h_bookings as b on c.ch_id = b.customer_id)" _
+                            & "  where c.ch_id = @ch_id"
+
+                    Using cmd As SqlCommand = New SqlCommand(st1, Conn)
+                        cmd.Parameters.AddWithValue("@ch_id", grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, "ReceivedFrom_id"))
+                        Using dr As SqlDataReader = cmd.ExecuteReader()
+                            dr.Read()
+                            Dim PdfFilePath As String = (FullFilePath)
+
+                            Dim fileByteAsBase64 As Byte() = File.ReadAllBytes(PdfFilePath)
+                            Dim base64 As String = Convert.ToBase64String(fileByteAsBase64)
+
+                            Dim request As HttpWebRequest = DirectCast(WebRequest.Create("https://api.ultramsg.com/YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
+
+                            ' As in the other branch, both IIf arguments are evaluated, so a
+                            ' customer without a booking row makes this throw.
+                            Dim postData As String = "token=YOUR_ULTRAMSG_TOKEN&to=" & IIf(getWhatsApp_no <> "", getWhatsApp_no, dr.Item("ch_mobileno")) & ""
+                            postData &= "&document=" & System.Web.HttpUtility.UrlEncode(base64) & ""
+                            postData &= "&filename=" & PdfName & ""
+                            postData &= "&caption=" & "نتمنى لكم إقامة سعيدة"
+
+                            Dim encoding As New UTF8Encoding()
+                            Dim bytes As Byte()
+                            bytes = encoding.GetBytes(postData)
+                            Dim sr As StreamReader
+                            request.Method = "POST"
+                            request.ContentType = "application/x-www-form-urlencoded"
+                            request.GetRequestStream().Write(bytes, 0, bytes.Length)
+                            sr = New StreamReader(request.GetResponse().GetResponseStream())
+                            Console.WriteLine(sr.ReadToEnd())
+                        End Using
+                    End Using
+
+                    MainForm.SplashScreenManager2.CloseWaitForm()
+                    XtraMessageBox.Show("تم إرسال الملف بنجاح", "PDF", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    getWhatsApp_no = ""
+                Catch ex As Exception
+                    If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                        MainForm.SplashScreenManager2.CloseWaitForm()
+                    End If
+
+                    XtraMessageBox.Show(ex.Message)
+                End Try
+            End If
+
+
+        Catch ex As Exception
+
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,4 @@
+Partial Class frmreceiptPreview
+    Inherits DevExpress.XtraEditors.XtraForm
+
+End Class
