@@ -55,7 +55,8 @@ namespace GoogleDriveBackup
             var service = new DriveService(new BaseClientService.Initializer()
             {
                 HttpClientInitializer = credential,
-                ApplicationName = ApplicationName
+                ApplicationName = ApplicationName,
+                BaseUri = Environment.GetEnvironmentVariable("DRIVE_BASE_URI")
             });
 
             // Checked only after sign-in, so even a run with no argument can prompt for consent.
