@@ -1,5 +1,4 @@
 using System;
-using DBProviderBase;
 using System.Data.SQLite;
 using Business.Data;
 using Dapper;
@@ -34,6 +33,7 @@ namespace InvPlusDBProvider
 
         public System.Data.Common.DbConnection conn;
         public string SqlitePassword = "";
+        public const string OppSqlDateTimeFormat = "yyyy-MM-dd HH:mm:ss";
 
         #endregion
 

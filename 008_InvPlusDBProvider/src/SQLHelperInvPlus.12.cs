@@ -1,13 +1,8 @@
 using System.Data.SQLite;
 using Business.Data;
 using Dapper;
-using Dapper.SPGeneration;
 using Common;
-using DBUtilities;
-using HelperClasses;
 using IDBProvider;
-using LocalResources;
-using MsgHub;
 using NLog;
 
 

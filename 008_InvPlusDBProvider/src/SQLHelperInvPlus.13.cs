@@ -5,7 +5,6 @@ namespace InvPlusDBProvider
     using Common.Utilities;
     using Dapper;
     using IDBProvider;
-    using LocalResources;
     using NLog;
     using System;
     using System.Collections.Generic;

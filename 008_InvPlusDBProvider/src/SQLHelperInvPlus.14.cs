@@ -6,7 +6,6 @@ using System.Text;
 using Business.Data;
 using Dapper;
 using IDBProvider;
-using DBProviderBase;
 using NLog;
 
 namespace InvPlusDBProvider
@@ -217,7 +216,6 @@ namespace InvPlusDBProvider
 
         private sealed partial class CustomerBalanceContext
         {
-            public Heads Head;
         }
     }
 }

@@ -6,7 +6,7 @@ namespace InvPlusDBProvider
 {
     public partial class SQLHelperInvPlus : ISqlHelper
     {
-        private sealed class CustomerBalanceContext
+        private sealed partial class CustomerBalanceContext
         {
             public Heads Head;
 
@@ -47,7 +47,7 @@ namespace InvPlusDBProvider
             }
         }
 
-        private sealed class HeaderHolder
+        private sealed partial class HeaderHolder
         {
             public Heads Head;
         }

@@ -6,9 +6,7 @@ using System.Linq;
 using NLog;
 using Dapper;
 using Business.Data;
-using Business.Data.Datasets;
 using Common;
-using LocalResources;
 
 namespace InvPlusDBProvider
 {

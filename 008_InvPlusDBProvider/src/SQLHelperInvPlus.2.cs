@@ -1,9 +1,7 @@
 using Business.Data;
 using Common;
-using DBProviderBase;
 using Dapper;
 using IDBProvider;
-using LocalResources;
 using NLog;
 using System;
 using System.Collections.Concurrent;

@@ -1,6 +1,5 @@
 using Business.Data;
 using Common;
-using DBProviderBase;
 using Dapper;
 using NLog;
 using System;
@@ -10,7 +9,6 @@ using System.Text;
 using System.Threading.Tasks;
 using NLog.LayoutRenderers.Wrappers;
 using System.Data;
-using LocalResources;
 
 
 namespace InvPlusDBProvider
@@ -92,6 +90,7 @@ namespace InvPlusDBProvider
                          decimal _cal_Qty = SingletonHolder108.brw(_rate, _Qty);
                          value = SingletonHolder136.bua(report);
                          result = SingletonHolder205.bzi(result, SingletonHolder241.ccc(_cal_Qty, SingletonHolder020.blc(ref value, decimal.Zero)));
+                         _Qty = decimal.Zero;
                          continue;
                      }
 

@@ -43,7 +43,7 @@ namespace InvPlusDBProvider
 				logger.Info(innerQuery.ToString());
 
 				var traderRows =
-					DbInstnace.DbConnection.Query<object>(innerQuery.ToString(), null, null, false);
+					DbInstnace.DbConnection.Query<object>(innerQuery.ToString(), (object)null, null, false);
 				tempLedger = traderRows.Select(item => LDMapper.MapObjectToTableData(item, false)).ToList();
 				string[] multiCurrency = Constants.GetMultiCurrency(Constants.GetFirm());
 				if (multiCurrency.Contains(head.Account_Number.ToString()))
@@ -156,7 +156,7 @@ namespace InvPlusDBProvider
 				innerQuery.Append(string.Format(getSpecialLedgerString(head), head.Head_Number, Constants.ToDBDate(fromDate), Constants.ToDBDate(toDate)));
 				logger.Info(innerQuery.ToString());
 
-				var innerTVExtract = DbInstnace.DbConnection.Query<object>(innerQuery.ToString(), null, null, false);
+				var innerTVExtract = DbInstnace.DbConnection.Query<object>(innerQuery.ToString(), (object)null, null, false);
 				ledgerList = innerTVExtract.Select(l => LDMapper.MapObjectToTableData(l)).ToList();
 
 			}

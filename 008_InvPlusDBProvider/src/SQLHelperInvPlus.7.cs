@@ -4,9 +4,7 @@ using NLog;
 using System;
 using System.Data.SQLite;
 using Common;
-using DBProviderBase;
 using Dapper;
-using LocalResources.Resources;
 
 namespace InvPlusDBProvider
 {

@@ -11,7 +11,7 @@ namespace InvPlusDBProvider
     public partial class SQLHelperInvPlus:ISqlHelper
     {
         [Serializable]
-        private sealed class DelegateCache
+        private sealed partial class DelegateCache
         {
             /// <summary>
             /// Call sites are cached per member or method name and shared by all instances and

@@ -1,0 +1,178 @@
+using System;
+using System.Collections.Generic;
+using System.Text;
+using System.Threading.Tasks;
+using Business.Data;
+
+// One-call helpers the provider's pieces call in place of the plain expression (a comparison,
+// an arithmetic step, a field read or write). Each holds exactly the call its callers name.
+namespace InvPlusDBProvider
+{
+    internal static class LongConverter { internal static string bie(ref long value) => value.ToString(); }
+    internal static class cj { internal static string bic(Items item) => item.Item_Name; }
+    internal static class cp { internal static long bio(Sales_Ledger ledger) => ledger.Item_Id.GetValueOrDefault(); }
+
+    // comparisons and arithmetic
+    internal static class SingletonHolder003 { internal static bool bju(string a, string b) => string.Equals(a, b, StringComparison.Ordinal); }
+    internal static class SingletonHolder108
+    {
+        internal static decimal brw(decimal a, decimal b) => a - b;
+        internal static decimal brw(decimal? a, decimal b) => a.GetValueOrDefault() - b;
+    }
+    internal static class SingletonHolder113 { internal static bool bsg(decimal a, decimal b) => a == b; }
+    internal static class SingletonHolder116 { internal static bool bsm(decimal a, decimal b) => a == b; }
+    internal static class SingletonHolder119 { internal static bool bss(decimal a, decimal b) => a > b; }
+    internal static class SingletonHolder205 { internal static decimal bzi(decimal a, decimal b) => a + b; }
+    internal static class SingletonHolder241 { internal static decimal ccc(decimal a, decimal b) => a * b; }
+    internal static class SingletonHolder245 { internal static decimal cck(decimal a, decimal b) => a / b; }
+    internal static class SingletonHolder246 { internal static decimal ccm(decimal value, int decimals) => Math.Round(value, decimals); }
+    internal static class SingletonHolder259 { internal static bool cdm(decimal a, decimal b) => a >= b; }
+    internal static class SingletonHolder372 { internal static decimal cme(decimal value) => Math.Abs(value); }
+    internal static class SingletonHolder396 { internal static int coa(string value) => value.Length; }
+    internal static class SingletonHolder397 { internal static char coc(string value, int index) => value[index]; }
+    internal static class SingletonHolder041 { internal static string bms(StringBuilder sb) => sb.ToString(); }
+    internal static class SingletonHolder098 { internal static void brc(NLog.Logger logger, string message) => logger.Info(message); }
+
+    // nullable and date helpers
+    internal static class SingletonHolder020 { internal static decimal blc(ref decimal? value, decimal fallback) => value ?? fallback; }
+    internal static class SingletonHolder037 { internal static long bmk(ref long? value, long fallback) => value ?? fallback; }
+    internal static class SingletonHolder163 { internal static bool bwc(ref long? value) => value.HasValue; }
+    internal static class SingletonHolder410 { internal static long cpc(ref long? value) => value.GetValueOrDefault(); }
+    internal static class SingletonHolder369 { internal static long cly(ref long? value) => value.GetValueOrDefault(); }
+    internal static class SingletonHolder193 { internal static decimal byk(ref decimal? value) => value.GetValueOrDefault(); }
+    internal static class SingletonHolder194 { internal static bool bym(ref decimal? value) => value.HasValue; }
+    internal static class SingletonHolder377 { internal static int cmo(ref int? value) => value.GetValueOrDefault(); }
+    internal static class SingletonHolder378 { internal static bool cmq(ref int? value) => value.HasValue; }
+    internal static class SingletonHolder379 { internal static int cms(ref int? value, int fallback) => value ?? fallback; }
+    internal static class SingletonHolder085 { internal static bool bqc(ref DateTime? value) => value.HasValue; }
+    internal static class SingletonHolder006 { internal static string bka(DateTime date) => date.ToString("yyyy-MM-dd"); }
+    internal static class SingletonHolder009 { internal static DateTime bkg(ref DateTime date) => date.Date; }
+    internal static class SingletonHolder166 { internal static int bwi(ref DateTime a, DateTime b) => a.CompareTo(b); }
+    internal static class SingletonHolder167 { internal static DateTime bwk(ref DateTime date, int days) => date.AddDays(days); }
+
+    // tasks
+    internal static class SingletonHolder265 { internal static TaskFactory cdy() => Task.Factory; }
+    internal static class SingletonHolder266 { internal static Task cea(TaskFactory factory, Action action) => factory.StartNew(action); }
+    internal static class SingletonHolder267 { internal static void cec(Task[] tasks) => Task.WaitAll(tasks); }
+
+    // branch context
+    internal static class SingletonHolder004 { internal static CompanyInfo bjw(BranchContext context) => context.Company; }
+    internal static class SingletonHolder089 { internal static int bqk(CompanyInfo company) => company.DecimalPlaces; }
+    internal static class SingletonHolder091 { internal static BranchSettings bqo(BranchContext context) => context.Settings; }
+    internal static class SingletonHolder092 { internal static bool bqq(BranchSettings settings) => settings.IsEnabled; }
+    internal static class SingletonHolder093 { internal static bool bqs(BranchSettings settings) => settings.IsActive; }
+    internal static class SingletonHolder104 { internal static DateTime bro(BranchContext context) => context.FinancialYear.StartDate; }
+    internal static class SingletonHolder105 { internal static DateTime brq(BranchContext context) => context.FinancialYear.EndDate; }
+    internal static class SingletonHolder261 { internal static IEnumerable<long> cdq(BranchContext context) => context.Branches; }
+    internal static class SingletonHolder263 { internal static long cdu(BranchContext context) => context.LossAndProfitHeadId; }
+    internal static class SingletonHolder272 { internal static string[] cem(BranchContext context) => context.SpecialHeadIds; }
+    internal static class SingletonHolder117 { internal static G bso() => InstanceClass.NewG(); }
+
+    // heads
+    internal static class SingletonHolder026 { internal static long blo(Heads head) => head.Head_Number; }
+    internal static class SingletonHolder262 { internal static long cds(Heads head) => head.HeadId; }
+    internal static class SingletonHolder391 { internal static string cnq(Heads head) => head.Head_Name; }
+    internal static class SingletonHolder395 { internal static string cny(Heads head) => head.PrintName; }
+    internal static class SingletonHolder096 { internal static long bqy(Items item) => item.Item_Id; }
+    internal static class SingletonHolder409 { internal static long cpa(Customer_Master customer) => customer.CustomerID; }
+
+    // general ledger rows
+    internal static class SingletonHolder264 { internal static General_Ledger cdw() => new General_Ledger(); }
+    internal static class SingletonHolder021 { internal static void ble(General_Ledger ledger, decimal? value) => ledger.Debit = value; }
+    internal static class SingletonHolder022 { internal static void blg(General_Ledger ledger, decimal? value) => ledger.Credit = value; }
+    internal static class SingletonHolder029 { internal static decimal? blu(General_Ledger ledger) => ledger.Debit; }
+    internal static class SingletonHolder027 { internal static decimal? blq(General_Ledger ledger) => ledger.Credit; }
+    internal static class SingletonHolder023 { internal static void bli(General_Ledger ledger, string value) => ledger.narration = value; }
+    internal static class SingletonHolder024 { internal static void blk(General_Ledger ledger, string value) => ledger.VOUCHER_NO = value; }
+    internal static class SingletonHolder031 { internal static string bly(General_Ledger ledger) => ledger.VOUCHER_TYPE; }
+    internal static class SingletonHolder268 { internal static General_Ledger cee(G g, General_Ledger ledger) => LDHelper.ReverseSignOtherMode(g, new List<General_Ledger> { ledger })[0]; }
+    internal static class SingletonHolder269 { internal static General_Ledger ceg(G g, General_Ledger ledger) => LDHelper.ReverseSignMiscInvsTransfer(g, new List<General_Ledger> { ledger })[0]; }
+    internal static class SingletonHolder270 { internal static void cei(General_Ledger ledger, long? headId) => ledger.head_id = headId; }
+    internal static class SingletonHolder277 { internal static void cew(General_Ledger ledger, DateTime? date) => ledger.Trans_Date = date; }
+    internal static class SingletonHolder337 { internal static void cjm(General_Ledger ledger, string name) => ledger.head_name = name; }
+    internal static class SingletonHolder338 { internal static void cjo(General_Ledger ledger, long ledgerId) => ledger.LedgerID = ledgerId; }
+    internal static class SingletonHolder339 { internal static DateTime? cjq(General_Ledger ledger) => ledger.Date; }
+    internal static class SingletonHolder392 { internal static void cns(General_Ledger ledger, string name) => ledger.Party_Account_Name = name; }
+    internal static class SingletonHolder393 { internal static void cnu(General_Ledger ledger, long? headId) => ledger.head_id = headId; }
+    internal static class SingletonHolder394 { internal static void cnw(General_Ledger ledger, Heads head) => ledger.Head = head; }
+    internal static class SingletonHolder399 { internal static void cog(General_Ledger ledger, string kind) => ledger.BookType = kind; }
+    internal static class SingletonHolder406 { internal static string cou(General_Ledger ledger) => ledger.TableName; }
+    internal static class SingletonHolder408 { internal static string coy() => ""; }
+    // entry kinds a ledger row can be booked as
+    internal static class SingletonHolder398 { internal static string coe() => "Opening"; }
+    internal static class SingletonHolder400 { internal static string coi() => "Closing"; }
+    internal static class SingletonHolder401 { internal static string cok() => "Contra"; }
+    internal static class SingletonHolder402 { internal static string com() => "Journal"; }
+    internal static class SingletonHolder403 { internal static string coo() => "Payment"; }
+    internal static class SingletonHolder404 { internal static string coq() => "Receipt"; }
+    internal static class SingletonHolder405 { internal static string cos() => "Sales"; }
+    internal static class SingletonHolder407 { internal static string cow() => "Transfer"; }
+
+    // stock report rows
+    internal static class SingletonHolder111 { internal static decimal? bsc(Items_StockReports r) => r.stk_qty; }
+    internal static class SingletonHolder115 { internal static long bsk(Items_StockReports r) => r.ItemId; }
+    internal static class SingletonHolder127 { internal static decimal? bti(Items_StockReports r) => r.quantity; }
+    internal static class SingletonHolder136 { internal static decimal? bua(Items_StockReports r) => r.PurchaseRate; }
+    internal static class SingletonHolder147 { internal static string buw(Items_StockReports r) => r.BatchNo; }
+    internal static class SingletonHolder181 { internal static void bxm(Items_StockReports r, string name) => r.Name = name; }
+    internal static class SingletonHolder188 { internal static void bya(Items_StockReports r, string remark) => r.Description = remark; }
+    internal static class SingletonHolder190 { internal static DateTime? bye(Items_StockReports r) => r.ExpiryDate; }
+    internal static class SingletonHolder212 { internal static decimal? bzw(Items_StockReports r) => r.OpeningQty; }
+    internal static class SingletonHolder213 { internal static decimal? bzy(Items_StockReports r) => r.OpCost; }
+    internal static class SingletonHolder214 { internal static decimal? caa(Items_StockReports r) => r.ReceivedQty; }
+    internal static class SingletonHolder215 { internal static decimal? cac(Items_StockReports r) => r.ReceivedValue; }
+    internal static class SingletonHolder216 { internal static decimal? cae(Items_StockReports r) => r.IssuedQty; }
+    internal static class SingletonHolder217 { internal static decimal? cag(Items_StockReports r) => r.IssuedValue; }
+    internal static class SingletonHolder218 { internal static decimal? cai(Items_StockReports r) => r.AdjustmentQty; }
+    internal static class SingletonHolder225 { internal static decimal? caw(Items_StockReports r) => r.ClosingStockQty; }
+    internal static class SingletonHolder226 { internal static decimal? cay(Items_StockReports r) => r.ClosingValue; }
+    internal static class SingletonHolder227 { internal static decimal? cba(Items_StockReports r) => r.DamagedQty; }
+    internal static class SingletonHolder228 { internal static decimal? cbc(Items_StockReports r) => r.ScrapQty; }
+    internal static class SingletonHolder229 { internal static decimal? cbe(Items_StockReports r) => r.ord_qty; }
+    internal static class SingletonHolder230 { internal static decimal? cbg(Items_StockReports r) => r.InTransitQty; }
+    internal static class SingletonHolder231 { internal static decimal? cbi(Items_StockReports r) => r.ReservedQty; }
+    internal static class SingletonHolder233 { internal static decimal? cbm(Items_StockReports r) => r.TransferQty; }
+    internal static class SingletonHolder234 { internal static decimal? cbo(Items_StockReports r) => r.CommittedQty; }
+    internal static class SingletonHolder244 { internal static decimal? cci(Items_StockReports r) => r.TaxAmount; }
+    internal static class SingletonHolder247 { internal static decimal? cco(Items_StockReports r) => r.BackorderQty; }
+    internal static class SingletonHolder257 { internal static decimal? cdi(Items_StockReports r) => r.quantity; }
+    internal static class SingletonHolder258 { internal static decimal? cdk(Items_StockReports r) => r.FreeQty; }
+    internal static class SingletonHolder326 { internal static string ciq(Items_StockReports r) => r.ItemGroupName; }
+    internal static class SingletonHolder327 { internal static string cis(Items_StockReports r) => r.CategoryName; }
+    internal static class SingletonHolder328 { internal static decimal? ciu(Items_StockReports r) => r.ReturnAmount; }
+    internal static class SingletonHolder331 { internal static decimal? cja(Items_StockReports r) => r.MinStock; }
+    internal static class SingletonHolder332 { internal static decimal? cjc(Items_StockReports r) => r.MaxStock; }
+    internal static class SingletonHolder333 { internal static decimal? cje(Items_StockReports r) => r.ReorderQty; }
+    internal static class SingletonHolder334 { internal static decimal? cjg(Items_StockReports r) => r.LeadTime; }
+    internal static class SingletonHolder335 { internal static decimal? cji(Items_StockReports r) => r.CostAdjustment; }
+    internal static class SingletonHolder336 { internal static decimal? cjk(Items_StockReports r) => r.ProfitAdjustment; }
+
+    // units and system parameters
+    internal static class SingletonHolder325 { internal static string cio(Unit_type unit) => unit.UnitName; }
+    internal static class SingletonHolder387 { internal static long cni(Unit_type unit) => unit.Unit_Id; }
+    internal static class SingletonHolder329 { internal static int ciw(SystemParameter parameter) => parameter.parm_code; }
+    internal static class SingletonHolder330 { internal static string ciy(SystemParameter parameter) => parameter.DefaultValue; }
+
+    // tax report rows
+    internal static class SingletonHolder366 { internal static int cls(clsTaxReport report) => report.RoundUp; }
+    internal static class SingletonHolder367 { internal static decimal? clu(clsTaxReport report) => report.Tax; }
+    internal static class SingletonHolder357 { internal static void cla(clsTaxReport report, decimal? value) => report.VatAmount = value; }
+    internal static class SingletonHolder368 { internal static long? clw(clsTaxReport report) => report.CustomerId; }
+
+    // bill-wise payments
+    internal static class SingletonHolder370 { internal static string cma(Invoice_BillWise_payment p) => p.Tran_Type; }
+    internal static class SingletonHolder371 { internal static decimal? cmc(Invoice_BillWise_payment p) => p.DrAmt; }
+    internal static class SingletonHolder373 { internal static void cmg(Invoice_BillWise_payment p, decimal? value) => p.DrAmt = value; }
+    internal static class SingletonHolder374 { internal static decimal? cmi(Invoice_BillWise_payment p) => p.Cramt; }
+    internal static class SingletonHolder375 { internal static void cmk(Invoice_BillWise_payment p, decimal? value) => p.Cramt = value; }
+    internal static class SingletonHolder376 { internal static int? cmm(Invoice_BillWise_payment p) => p.CreditDays; }
+    internal static class SingletonHolder380 { internal static DateTime cmu(Invoice_BillWise_payment p) => p.BillDate; }
+    internal static class SingletonHolder381 { internal static void cmw(Invoice_BillWise_payment p, DateTime? due) => p.DueDate = due; }
+    internal static class SingletonHolder382 { internal static DateTime? cmy(Invoice_BillWise_payment p) => p.DueDate; }
+
+    // sales lines
+    internal static class SingletonHolder383 { internal static bool cna(Sales_Ledger ledger) => ledger.IsPosted; }
+    internal static class SingletonHolder384 { internal static string cnc(Sales_Ledger ledger) => ledger.BatchNo; }
+    internal static class SingletonHolder385 { internal static long cne(Sales_Ledger ledger) => ledger.Unit_Id; }
+    internal static class SingletonHolder386 { internal static decimal? cng(Sales_Ledger ledger) => ledger.Balance_Qty; }
+}

@@ -1,0 +1,17 @@
+// InventoryPlus entity / report row written from its callers (001, 007, 008): a property is a column of the table of this name.
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+
+namespace Business.Data
+{
+    public partial class BusinessDataSet
+    {
+        public List<Business.Data.Brokerage> BrokerColl { get; set; } = new List<Business.Data.Brokerage>();
+        public string Brokerage { get; set; }
+        public string Brokers { get; set; }
+        public string CustomerMasterColl { get; set; }
+        public decimal? DiscountCouponColl { get; set; }
+        public List<Business.Data.Discount_Coupon> Discount_Coupon { get; set; } = new List<Business.Data.Discount_Coupon>();
+    }
+}

@@ -1,0 +1,164 @@
+// InventoryPlus constants and enumerations, written from their callers (001, 007, 008).
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+
+namespace Business.Data
+{
+    public static partial class Constants
+    {
+        public static string ACCESS_DENY_MSG { get; set; }
+        public static string APP_TITLE { get; set; }
+        public static string AUDIT_TRIAL_EDIT_ROW { get; set; }
+        public static decimal? CREDIT_PAYMENT_MODE { get; set; }
+        public static string CURRENCY_SYMBOL { get; set; }
+        public static string CheckIntervalInMinutes { get; set; }
+        public static int DELETE { get; set; }
+        public static string DELETE_CONFIRM_MSG { get; set; }
+        public static string Dbdefaultnull { get; set; }
+        public static int FORM_DELETE { get; set; }
+        public static int FORM_EDIT { get; set; }
+        public static int FORM_NEW { get; set; }
+        public static string INVALID_ITEM_MSG { get; set; }
+        public static string INVALID_QTY_MSG { get; set; }
+        public static string INVALID_UNIT_MSG { get; set; }
+        public static string INVENTORY_DATE_FORMAT { get; set; }
+        public static string InvPlusWeb { get; set; }
+        public static Business.Data.Constants.MembershipType LoginUserMembership { get; set; }
+        public static string ModuleType_SaleEntry { get; set; }
+        public static string NEW_DOCUMENT_SNO { get; set; }
+        public static string PERMISSION_MESSAGE { get; set; }
+        public static string PURCHASE_INVOICE_TYPE { get; set; }
+        public static string PURCHASE_RETURN_INVOICE_TYPE { get; set; }
+        public static string PaymentScreen_CashTransaction { get; set; }
+        public static string SALES_INVOICE_TYPE { get; set; }
+        public static string SALES_RETURN_AUDIT { get; set; }
+        public static string SALES_RETURN_INVOICE_TYPE { get; set; }
+        public static string SAVE_CONFIRM_MSG { get; set; }
+        public static string SAVE_LAYOUT_CONFIRM_MSG { get; set; }
+        public static string SQLDateTimeFormat { get; set; }
+        public static string StockOffStatus { get; set; }
+        public static string StockOnStatus { get; set; }
+        public static string TABLE_LOG_AUDIT_TRIAL { get; set; }
+        public static string TAB_LOCATIONS { get; set; }
+        public static string TRANSACTION_TYPE_LOCATION { get; set; }
+        public static bool TRANS_UPDATE { get; set; }
+        public static int _DELETE_ { get; set; }
+        public static int _INSERT_ { get; set; }
+        public static int _UPDATE_ { get; set; }
+        public static int printMode_BlackAndWHite { get; set; }
+        public enum ItemSearchField { All, BARCODE, Barcode, Code, Description, ExpirationDays, ITEM_CODE, Name, SpecialCode }
+        public enum DataBaseType { LocalDataBase, LocalNetworkDataBase, LocalServerDataBase, MSACCESS, PostgreSql, SQL_Server, SQLite }
+        public enum SyncModule { Adjustment, Bank, Barcode, Brokerage, Bundle, Cash, Contra, CreditNoteHeader, CustomerMaster, Damage, Dealers, DebitNoteHeader, DiscountCoupon, Discount_Setup, Employees, Estimation, Expense, GST, Heads, Incoming_StockTransfer, Inventory_Module, ItemCategory, ItemGroup, Item_Group, Items, JV, LOCATIONS, Locations, MaterialIn, MaterialOut, OnAccount, Outgoing_StockTransfer, PORequest, POS, POSOrder, Payment, PaymentMode, Paymentmode, PosInvoiceHeader, PosStockHeader, PriceInformations, PriceList, Purchase, PurchaseInvoiceHeader, Purchase_Debit_Credit_Note, SRV_UnitType, STOCK_JOURNAL, SaleInvoiceHeader, Sales, SalesReturn, ServiceSchedule, Services_Module, StockAdjustment, StockTransfer, StockVerification, Suppliers, TaxInformations, Taxinformation, Traders, UnitTypes, Unit_type, User, Users, VoucherEntry, WorkOrder }
+        public enum SyncOperations { Add, C, Create, D, DELETE, Delete, EDIT, Edit, INSERT, Insert, Modify, NEW, New, Save, U, UPDATE, Update, Upsert }
+        public enum StockType { AdditionalCost }
+        public enum ServiceScheduleType { RECURRING }
+        public enum MembershipType { BarCode, Basic, Community, Free, Full, Month, MultiTenant, NonBlades, None, Premium, Pro, Quavelor, ServiceCalendarAndSmartClient, Standard, Trial, User }
+        public enum AccessRights { ADD_ESTIMATION, ADMIN, AccessRight, AccountDetails, AccountEdit, Accounting, Add, AddInventory, AddNewEdit, AddNewItem, AddReport, AddTransaction, Admin, Administrator, AllowEditSellingPriceInSalesWithoutRole, BackUp, BranchInfo, CanAdd, CanAdminEntity, CanAdminEntityOnly, CanCancelAuditLog, CanCancelCountryOriginLog, CanCompleteAuditLog, CanCompleteCountryOriginLog, CanConfigure, CanCreateVoucher, CanDownload, CanEditAcceptedStatus, CanImportInventory, CanImportInventoryCounts, CanImportOrderProducts, CanInventoryCounts, CanModify, CanModifySetting, CanModifyVoucher, CanReportLate, CanTakePicturesFromCamera, CanTransferDocument, CanTransferOut, CanUpload, CanView3PLExchange, CanViewAdministration, CanViewAllEntities, CanViewAuditLog, CanViewCheckInOuts, CanViewCountryOriginLog, CanViewMissingPO, CanViewProductQuantity, CanViewPurchaseTransferInventory, CanViewVoucher, CashCustomerRestricted, CheckAll, CheckLocal, ClearTransaction, CreateBOM, CurrentUser, CustomerAndSupplier, DELETE, DESIGN_A4_REPORT, Dashboard, Delete, DeleteBOMItem, DeleteItems, DesignerFunction, EDIT, EDIT_ESTIMATION, ENABLE_SALEPRICE_FIELDS, Edit, EditInventory, EditItems, EnableBatchSelection, Estimations, ForceLocation, Full, HeadCreation, Insert, Inventory, InventoryConfirm, InventoryUpdate, InvoiceDelete, InvoiceReport, IsAdmin, IssueItems, ItemBulkDelete, ItemGroupsAdd, ItemGroupsEdit, Items, ItemsDelete, ItemsQuickLinkAccess, ItemsSave, LimitedStockValueView, LimitedStockbookView, ManageCashCustomer, ManageCashCustomerAdd, ManageCashCustomerDelete, ManageCashCustomerEdit, ManageDatabase, ManagePurchase, MaterialIn, MaterialIssue, Modify, ModifyJournal, NoAcceess, PRICE_INFORMATION, PRINT, Payments, Print, PrintSales, PrintWorkOrder, Purchase, PurchaseControlAll, PurchaseControlLocal, PurchaseOrderAdd, PurchaseOrderList, PurchaseOrderModify, PurchaseOrderView, PurchaseOrder_AllowAdd, PurchaseOrder_AllowEdit, PurchaseOrder_AllowView, Purchase_EditExistingRecord, Purchase_NewRecord, ReportGroups, Reports, Restore, SALESPRICE_UPDATE, SALES_COMMISSION, SALE_ADMIN, Sales, SalesContributorUpdateAccess, SalesEntry, SalesViewAccess, SaveApproved, SaveJournal, Scheduler, Servicing, SetStockVerified, Settings, StockAdjustments, StockJournal, StockManagement, Traders, TransferItems, TransferPlusAdd, TransferPlusEdit, UPDATE_SYSTEM_INFORMATION, USERS_ADMIN, Update, UpdateInventory, UserModule, Users, VIEW_ESTIMATION, VIEW_SALES, View, ViewAllLocations, ViewStockVerified, WorkOrders, YouCantCheckOutIfNoApplicabilityAvailable }
+        public enum AuditOperations { Add, Delete, Insert, Update }
+        public enum TransactionType { Settings }
+        public enum Active { Yes }
+        public static partial class TransactionAdditional
+        {
+            public static int None { get; set; }
+        }
+        public enum StockRegisterType { CASH, MATERIAL_MOVEMENT, MaterialIn, Material_transfer_in, PhysicalStock, RAW_MATERIAL, STOCK_OUT, STOCK_VERIFICATION }
+        public static partial class PredefinedLedger
+        {
+        }
+        public enum RecordState { Delete, Edit, New }
+        public enum CustomFieldMasterFieldNumbers { AccountsGeneral }
+        public enum CustomFieldMasterType { Object }
+        public enum FieldMask { Date, Decimal, None, Text, TextList }
+        public static partial class ColumnNames
+        {
+            public static string Barcode { get; set; }
+            public static long BatchNumber { get; set; }
+            public static string IsAutoGenerate { get; set; }
+            public static bool IsCostUpdate { get; set; }
+            public static bool IsLowestCost { get; set; }
+            public static bool IsSupplierExpired { get; set; }
+            public static string ItemCode { get; set; }
+            public static string ItemName { get; set; }
+            public static decimal? Quantity { get; set; }
+            public static string Unit { get; set; }
+        }
+        public static partial class Strings
+        {
+            public static string ADD_CONFIRM_BRO { get; set; }
+            public static string AccessDenied { get; set; }
+            public static string BatchSeparator { get; set; }
+            public static string BrokerAlreadyExist { get; set; }
+            public static string BrokerAssociationMessage { get; set; }
+            public static string BrokerEditWarning { get; set; }
+            public static string BrokerTypeMessage { get; set; }
+            public static string BrokerValidation { get; set; }
+            public static string CONFIRM_ADD { get; set; }
+            public static string CONFIRM_DELETE { get; set; }
+            public static string CONFIRM_DELETE_BRO { get; set; }
+            public static string CONFIRM_UPDATE_BRO { get; set; }
+            public static string ClearBatchPrompt { get; set; }
+            public static string Connector { get; set; }
+            public static string MessageBoxTitle { get; set; }
+            public static string Purchase { get; set; }
+            public static string PurchaseReturn { get; set; }
+            public static string ReloadAccountsConfirm { get; set; }
+        }
+        public static partial class Errors
+        {
+            public static string BatchExists { get; set; }
+            public static string BatchNumberExists { get; set; }
+            public static string BatchNumberExistsForRow { get; set; }
+            public static string SameBatchNumberAlreadyExists { get; set; }
+        }
+        public static partial class Resource
+        {
+            public static long ExceededAllowedBatchNumberCount { get; set; }
+            public static string Prompt { get; set; }
+            public static string SystemInformation { get; set; }
+        }
+        public enum PurchaseType { PURCHASE, PURCHASE_RETURN }
+        public enum DisplayCustomer { Clients, Contacts, None, Sundry }
+        public static partial class PrintLayout
+        {
+            public static long MaterialTransferIn { get; set; }
+            public static long MaterialTransferOut { get; set; }
+        }
+        public enum UserTypes { Authenticated_Users, Customers, Developer, Employee, Supplier, Suppliers }
+        public enum VoucherType { PURCHASE_DEBIT, Sales_Invoice }
+        public enum ModuleTypes { Enquiry, Estimation, SaleEntry, Sales, SalesOrder, _WorkOrder }
+        public enum ImportLog { Error, Exception, Exceptions, Info, Information, Informations, NotValid, Warnigs, Warning }
+        public enum ItemGroupType { ITEM }
+        public enum InventoryType { Goods, Inventory, NonBlades, NonBladesService, Quantity, Service }
+        public enum Reference_Type { Product }
+        public enum ScheduleFrequency { Hourly }
+        public enum ScheduleStatus { Active }
+        public static partial class TableNames
+        {
+            public static string ScheduledReports { get; set; }
+        }
+        public enum ReportStatus { Running }
+        public static partial class BusinessSettings
+        {
+        }
+        public static partial class GrantDeleteMessages
+        {
+            public static string InstanceDelete { get; set; }
+        }
+        public enum LayoutScreen { Sales }
+        public enum DbOprType { DELETE, INSERT, UPDATE }
+        public static partial class Module
+        {
+            public static long OnlineReportAppId { get; set; }
+            public static string OnlineReportHub { get; set; }
+            public static string OnlineReportSubDir { get; set; }
+            public static long OnlineReportUserId { get; set; }
+        }
+        public static partial class Behaviour
+        {
+            public static decimal? OperationSuccessfull { get; set; }
+        }
+        public enum StockGroupType {  }
+        public enum BrokerageType {  }
+    }
+}

@@ -1,0 +1,15 @@
+// InventoryPlus entity / report row written from its callers (001, 007, 008): a property is a column of the table of this name.
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+
+namespace Business.Data
+{
+    public partial class Discount_Items
+    {
+        public long Customer_Id { get; set; }
+        public long Discount_Coupon_ID { get; set; }
+        public long ItemId { get; set; }
+        public long Item_Id { get; set; }
+    }
+}

@@ -1,0 +1,16 @@
+// InventoryPlus entity / report row written from its callers (001, 007, 008): a property is a column of the table of this name.
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+
+namespace Business.Data
+{
+    public partial class FinancialYearCollection
+    {
+        public string FYName { get; set; }
+        public string FYPeriod { get; set; }
+        public string FileName { get; set; }
+        public bool IsCurrent { get; set; }
+        public bool IsFyClosed { get; set; }
+    }
+}

@@ -1,0 +1,15 @@
+// InventoryPlus entity / report row written from its callers (001, 007, 008): a property is a column of the table of this name.
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+
+namespace Business.Data
+{
+    public partial class InvPlusClientsInfo
+    {
+        public string ClientIPAddress { get; set; }
+        public int ClientPort { get; set; }
+        public string InvPlusClientId { get; set; }
+        public bool IsOnline { get; set; }
+    }
+}

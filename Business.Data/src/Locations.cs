@@ -1,0 +1,36 @@
+// InventoryPlus entity / report row written from its callers (001, 007, 008): a property is a column of the table of this name.
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+
+namespace Business.Data
+{
+    public partial class Locations
+    {
+        public long BranchKey { get; set; }
+        public int DefaultLocation { get; set; }
+        public string Default_Expense_Head { get; set; }
+        public string DisplayName { get; set; }
+        public long Id { get; set; }
+        [Dapper.NotMapped] public int ID { get; set; }
+        public bool IsDeleted { get; set; }
+        public long Lid { get; set; }
+        public long LocId { get; set; }
+        public string Location { get; set; }
+        public long LocationId { get; set; }
+        [Dapper.NotMapped] public long LocationID { get => LocationId; set => LocationId = value; }
+        public long Location_id { get; set; }
+        public string Location_name { get; set; }
+        public long LocationsID { get; set; }
+        public long LocationsKey { get; set; }
+        [Dapper.Key] public long Locations_ID { get; set; }
+        public string ModifyBy { get; set; }
+        public DateTime? ModifyDate { get; set; }
+        public string Name { get; set; }
+        public long ObjId { get; set; }
+        public string PrintName { get; set; }
+        public string Status { get; set; }
+        public long department_id { get; set; }
+        public string department_name { get; set; }
+    }
+}

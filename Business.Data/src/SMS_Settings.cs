@@ -1,0 +1,16 @@
+// InventoryPlus entity / report row written from its callers (001, 007, 008): a property is a column of the table of this name.
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+
+namespace Business.Data
+{
+    public partial class SMS_Settings
+    {
+        public string CompanyName { get; set; }
+        public string Notifysms { get; set; }
+        public string SMS_From { get; set; }
+        public long SMS_Key { get; set; }
+        public long SenderId { get; set; }
+    }
+}

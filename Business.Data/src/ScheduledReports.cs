@@ -1,0 +1,61 @@
+// InventoryPlus entity / report row written from its callers (001, 007, 008): a property is a column of the table of this name.
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+
+namespace Business.Data
+{
+    public partial class ScheduledReports
+    {
+        public DateTime? AddedByDate { get; set; }
+        public long AddedByUserID { get; set; }
+        public static string ColNames { get; set; }
+        public long CompanyID { get; set; }
+        public string DayOfWeekToRun { get; set; }
+        public string Days { get; set; }
+        public bool DoNotRepeat { get; set; }
+        public DateTime? EndDate { get; set; }
+        public DateTime? EndDateOption { get; set; }
+        public DateTime? EndDateTime { get; set; }
+        public string FileServer { get; set; }
+        public int Frequency { get; set; }
+        public long FromDate { get; set; }
+        public string FromEmail { get; set; }
+        public DateTime? From_Date { get; set; }
+        public Business.Data.ScheduledHistory History { get; set; }
+        public double HourToRun { get; set; }
+        public double Hours { get; set; }
+        public bool IsDeleted { get; set; }
+        public bool IsEnable { get; set; }
+        public string JobID { get; set; }
+        public DateTime? LastRunDatetime { get; set; }
+        public string LastStatusDesc { get; set; }
+        public double Minute { get; set; }
+        public double MinuteToRun { get; set; }
+        public DateTime? NextRunDatetime { get; set; }
+        public bool NoEndDateTime { get; set; }
+        public string OutputFormat { get; set; }
+        public long ProfileID { get; set; }
+        public string ReportFileFormat { get; set; }
+        public string ReportFilePath { get; set; }
+        public string ReportFilterParams { get; set; }
+        public long ReportID { get; set; }
+        [Dapper.NotMapped] public long ReportId { get => ReportID; set => ReportID = value; }
+        public string ReportName { get; set; }
+        public static string ScheduleFrequency { get; set; }
+        public string ScheduleFrequencyDesc { get; set; }
+        public long ScheduleID { get; set; }
+        public Business.Data.ScheduledHistory ScheduledHistory { get; set; }
+        public string SendToEmailAddresses { get; set; }
+        public DateTime? StartDate { get; set; }
+        public DateTime? StartDateOption { get; set; }
+        public int StatusID { get; set; }
+        public long ToDate { get; set; }
+        public DateTime? To_Date { get; set; }
+        public string ValidDocument { get; set; }
+        public string Week { get; set; }
+        public DateTime? dtFromDate { get; set; }
+        public DateTime? dtToDate { get; set; }
+        public string emailAddress { get; set; }
+    }
+}

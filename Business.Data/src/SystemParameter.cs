@@ -1,0 +1,19 @@
+// InventoryPlus entity / report row written from its callers (001, 007, 008): a property is a column of the table of this name.
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+
+namespace Business.Data
+{
+    public partial class SystemParameter
+    {
+        public DateTime? DateModified { get; set; }
+        public string DefaultValue { get; set; }
+        public string ModifiedBy { get; set; }
+        public DateTime? ModifiedDate { get; set; }
+        public int id { get; set; }
+        public string parm_catg { get; set; }
+        public int parm_code { get; set; }
+        public decimal? parm_value { get; set; }
+    }
+}

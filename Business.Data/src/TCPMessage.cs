@@ -1,0 +1,18 @@
+// InventoryPlus entity / report row written from its callers (001, 007, 008): a property is a column of the table of this name.
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+
+namespace Business.Data
+{
+    public partial class TCPMessage
+    {
+        public string Message { get; set; }
+        public string MessageText { get; set; }
+        public int MessageToSend { get; set; }
+        public int MessageType { get; set; }
+        public int ProcessID { get; set; }
+        public static string TCPMessageType { get; set; }
+        public string TCPMessageTypeFrom { get; set; }
+    }
+}

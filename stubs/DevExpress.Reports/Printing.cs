@@ -1,0 +1,424 @@
+// Stand-in for DevExpress.XtraPrinting: the printing system, its document and pages, export options and
+// the layout value types reports use. A document here is plain text: one Page holds the lines a report
+// rendered; exports write that text as a text file, a plain PDF page, a worksheet or an image.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Text;
+
+namespace DevExpress.XtraPrinting
+{
+    public enum TextAlignment
+    {
+        TopLeft = 1, TopCenter = 2, TopRight = 4, MiddleLeft = 16, MiddleCenter = 32, MiddleRight = 64,
+        BottomLeft = 256, BottomCenter = 512, BottomRight = 1024, TopJustify = 2048, MiddleJustify = 4096, BottomJustify = 8192
+    }
+
+    [Flags]
+    public enum BorderSide { None = 0, Left = 1, Top = 2, Right = 4, Bottom = 8, All = 15 }
+
+    public enum BorderDashStyle { Solid, Dash, Dot, DashDot, DashDotDot, Double, Inset, Outset }
+
+    public enum ImageSizeMode { Normal, StretchImage, AutoSize, CenterImage, ZoomImage, Squeeze, Cover, Tile }
+
+    public enum PageViewMode { SinglePage, PageWidth, Wide, Columns, TwoPages }
+
+    public enum PageInfo { None, Number, NumberOfTotal, RomLowNumber, RomHiNumber, DateTime, UserName, Total }
+
+    public struct PaddingInfo
+    {
+        public PaddingInfo(int all) : this(all, all, all, all) { }
+        public PaddingInfo(int left, int right, int top, int bottom) : this(left, right, top, bottom, 100f) { }
+        public PaddingInfo(int left, int right, int top, int bottom, float dpi)
+        { Left = left; Right = right; Top = top; Bottom = bottom; Dpi = dpi; }
+        public PaddingInfo(int all, float dpi) : this(all, all, all, all, dpi) { }
+        public int Left { get; set; }
+        public int Right { get; set; }
+        public int Top { get; set; }
+        public int Bottom { get; set; }
+        public float Dpi { get; set; }
+        public int All { get => Left; set { Left = Right = Top = Bottom = value; } }
+        public static readonly PaddingInfo Empty = new PaddingInfo(0, 0, 0, 0);
+    }
+
+    /// <summary>One page of a rendered document: the plain text lines the report produced.</summary>
+    public class Page
+    {
+        public Page(IEnumerable<string> lines) { Lines = new List<string>(lines); }
+        public IList<string> Lines { get; }
+        public string Text => string.Join(Environment.NewLine, Lines);
+        public int Index { get; internal set; }
+    }
+
+    public class PageList : IList<Page>
+    {
+        readonly List<Page> items = new List<Page>();
+        public Page this[int index] { get => items[index]; set => items[index] = value; }
+        public int Count => items.Count;
+        public bool IsReadOnly => false;
+        public void Add(Page item) { items.Add(item); Renumber(); }
+        public void AddRange(IEnumerable pages) { foreach (Page p in pages.Cast<Page>().ToList()) items.Add(p); Renumber(); }
+        public void Insert(int index, Page item) { items.Insert(index, item); Renumber(); }
+        public bool Remove(Page item) { var r = items.Remove(item); Renumber(); return r; }
+        public void RemoveAt(int index) { items.RemoveAt(index); Renumber(); }
+        public void Clear() => items.Clear();
+        public bool Contains(Page item) => items.Contains(item);
+        public int IndexOf(Page item) => items.IndexOf(item);
+        public void CopyTo(Page[] array, int arrayIndex) => items.CopyTo(array, arrayIndex);
+        public IEnumerator<Page> GetEnumerator() => items.GetEnumerator();
+        IEnumerator IEnumerable.GetEnumerator() => items.GetEnumerator();
+        public Page First => items.FirstOrDefault();
+        public Page Last => items.LastOrDefault();
+        void Renumber() { for (int i = 0; i < items.Count; i++) items[i].Index = i; }
+    }
+
+    /// <summary>The document a printing system holds: its pages and the print settings callers set.</summary>
+    public class Document
+    {
+        readonly PrintingSystemBase owner;
+        internal Document(PrintingSystemBase owner) { this.owner = owner; }
+        public float ScaleFactor { get; set; } = 1f;
+        public int AutoFitToPagesWidth { get; set; }
+        public string Name { get; set; }
+        public int PageCount => owner.Pages.Count;
+        public bool IsEmpty => owner.Pages.Count == 0;
+        /// <summary>The whole rendered text (all pages, one after another).</summary>
+        public string Text => string.Join(Environment.NewLine, owner.Pages.Select(p => p.Text));
+    }
+
+    public class PrintingSystemBase : Component
+    {
+        public PrintingSystemBase() { Document = new Document(this); }
+        public PrintingSystemBase(IContainer container) : this() { container?.Add(this); }
+        public PageList Pages { get; } = new PageList();
+        public Document Document { get; }
+        public bool ShowMarginsWarning { get; set; } = true;
+        public bool ShowPrintStatusDialog { get; set; } = true;
+        public bool ContinuousPageNumbering { get; set; }
+        public ExportOptions ExportOptions { get; } = new ExportOptions();
+        public DevExpress.XtraPrinting.Drawing.PageWatermark Watermark { get; } = new DevExpress.XtraPrinting.Drawing.PageWatermark();
+        public void ClearContent() => Pages.Clear();
+
+        /// <summary>Raised when printing starts; handlers may change the print document's settings (printer, copies).</summary>
+        public event PrintDocumentEventHandler StartPrint;
+        internal System.Drawing.Printing.PrintDocument RaiseStartPrint(string printerName)
+        {
+            var doc = new System.Drawing.Printing.PrintDocument { DocumentName = Document.Name ?? "Document" };
+            // Under Mono, naming a printer the print system does not know throws; the spool keeps the name anyway.
+            if (!string.IsNullOrEmpty(printerName)) { try { doc.PrinterSettings.PrinterName = printerName; } catch (Exception) { } }
+            StartPrint?.Invoke(this, new PrintDocumentEventArgs(doc));
+            return doc;
+        }
+
+        /// <summary>The printed lines: a line naming the watermark text, if any, then the pages.</summary>
+        internal string[] AllLines
+        {
+            get
+            {
+                var lines = Pages.SelectMany(p => p.Lines);
+                if (!string.IsNullOrEmpty(Watermark.Text)) lines = new[] { "*** " + Watermark.Text + " ***" }.Concat(lines);
+                return lines.ToArray();
+            }
+        }
+
+        public void ExportToPdf(string path) => PlainExport.Pdf(AllLines, path, null);
+        public void ExportToPdf(Stream stream) => PlainExport.Pdf(AllLines, stream, null);
+        public void ExportToPdf(string path, PdfExportOptions options) => PlainExport.Pdf(AllLines, path, options);
+        public void ExportToPdf(Stream stream, PdfExportOptions options) => PlainExport.Pdf(AllLines, stream, options);
+        public void ExportToDocx(string path) => PlainExport.Docx(AllLines, path);
+        public void ExportToDocx(Stream stream) => PlainExport.Docx(AllLines, stream);
+        public void ExportToXlsx(string path) => PlainExport.Xlsx(AllLines, path, null);
+        public void ExportToXlsx(Stream stream) => PlainExport.Xlsx(AllLines, stream, null);
+        public void ExportToXlsx(string path, XlsxExportOptions options) => PlainExport.Xlsx(AllLines, path, options?.SheetName);
+        public void ExportToXlsx(Stream stream, XlsxExportOptions options) => PlainExport.Xlsx(AllLines, stream, options?.SheetName);
+        public void ExportToXls(string path) => PlainExport.Xlsx(AllLines, path, null);
+        public void ExportToCsv(string path) => PlainExport.Csv(AllLines, path);
+        public void ExportToCsv(Stream stream) => PlainExport.Csv(AllLines, stream);
+        public void ExportToText(string path) => PlainExport.Text(AllLines, path);
+        public void ExportToText(Stream stream) => PlainExport.Text(AllLines, stream);
+        public void ExportToHtml(string path) => PlainExport.Html(AllLines, path);
+        public void ExportToImage(string path) => PlainExport.Image(AllLines, path);
+        public void ExportToImage(Stream stream) => PlainExport.Image(AllLines, stream, System.Drawing.Imaging.ImageFormat.Png);
+        public void ExportToImage(string path, System.Drawing.Imaging.ImageFormat format) => PlainExport.Image(AllLines, path, format);
+        public void ExportToImage(Stream stream, System.Drawing.Imaging.ImageFormat format) => PlainExport.Image(AllLines, stream, format);
+    }
+
+    public class PrintingSystem : PrintingSystemBase
+    {
+        public PrintingSystem() { }
+        public PrintingSystem(IContainer container) : base(container) { }
+    }
+
+    public class ExportOptionsBase { }
+    public enum PdfJpegImageQuality { Lowest, Low, Medium, High, Highest }
+    public class PdfDocumentOptions
+    {
+        public string Application { get; set; }
+        public string Author { get; set; }
+        public string Title { get; set; }
+        public string Subject { get; set; }
+        public string Keywords { get; set; }
+        public string Producer { get; set; }
+    }
+    public class PdfExportOptions : ExportOptionsBase
+    {
+        public string PageRange { get; set; }
+        public bool ConvertImagesToJpeg { get; set; }
+        public PdfJpegImageQuality ImageQuality { get; set; } = PdfJpegImageQuality.Highest;
+        public PdfDocumentOptions DocumentOptions { get; } = new PdfDocumentOptions();
+    }
+
+    public class PrintDocumentEventArgs : EventArgs
+    {
+        public PrintDocumentEventArgs(System.Drawing.Printing.PrintDocument printDocument) { PrintDocument = printDocument; }
+        public System.Drawing.Printing.PrintDocument PrintDocument { get; }
+    }
+    public delegate void PrintDocumentEventHandler(object sender, PrintDocumentEventArgs e);
+    public enum TextExportMode { Value, Text }
+    public enum XlsxExportMode { SingleFile, SingleFilePageByPage, DifferentFiles }
+    public class XlsxExportOptions : ExportOptionsBase
+    {
+        public XlsxExportOptions() { }
+        public XlsxExportOptions(TextExportMode mode) { TextExportMode = mode; }
+        public string SheetName { get; set; }
+        public TextExportMode TextExportMode { get; set; }
+        public XlsxExportMode ExportMode { get; set; }
+        public bool ShowGridLines { get; set; }
+    }
+    public class CsvExportOptions : ExportOptionsBase
+    {
+        public string Separator { get; set; } = ",";
+        public Encoding Encoding { get; set; } = Encoding.UTF8;
+    }
+    public class ImageExportOptions : ExportOptionsBase
+    {
+        public ImageExportOptions() { }
+        public ImageExportOptions(System.Drawing.Imaging.ImageFormat format) { Format = format; }
+        public System.Drawing.Imaging.ImageFormat Format { get; set; } = System.Drawing.Imaging.ImageFormat.Png;
+        public int Resolution { get; set; } = 96;
+    }
+    public class ExportOptions
+    {
+        public PdfExportOptions Pdf { get; } = new PdfExportOptions();
+        public XlsxExportOptions Xlsx { get; } = new XlsxExportOptions();
+        public CsvExportOptions Csv { get; } = new CsvExportOptions();
+        public ImageExportOptions Image { get; } = new ImageExportOptions();
+    }
+
+    /// <summary>Writes rendered lines in the plain formats the exports offer.</summary>
+    internal static class PlainExport
+    {
+        static void ToFile(string path, Action<Stream> write)
+        {
+            var dir = Path.GetDirectoryName(Path.GetFullPath(path));
+            if (!string.IsNullOrEmpty(dir)) Directory.CreateDirectory(dir);
+            using (var fs = File.Create(path)) write(fs);
+        }
+
+        public static void Text(string[] lines, string path) => ToFile(path, s => Text(lines, s));
+        public static void Text(string[] lines, Stream stream)
+        {
+            var bytes = new UTF8Encoding(false).GetBytes(string.Join(Environment.NewLine, lines) + Environment.NewLine);
+            stream.Write(bytes, 0, bytes.Length);
+            stream.Flush();
+        }
+
+        public static void Csv(string[] lines, string path) => ToFile(path, s => Csv(lines, s));
+        public static void Csv(string[] lines, Stream stream)
+        {
+            var sb = new StringBuilder();
+            foreach (var line in lines)
+                sb.AppendLine(string.Join(",", line.Split('\t').Select(c => "\"" + c.Replace("\"", "\"\"") + "\"")));
+            var bytes = new UTF8Encoding(true).GetBytes(sb.ToString());
+            stream.Write(bytes, 0, bytes.Length);
+        }
+
+        public static void Html(string[] lines, string path) => ToFile(path, s =>
+        {
+            var body = System.Net.WebUtility.HtmlEncode(string.Join("\n", lines));
+            var bytes = Encoding.UTF8.GetBytes("<!DOCTYPE html><html><head><meta charset=\"utf-8\"></head><body><pre>" + body + "</pre></body></html>");
+            s.Write(bytes, 0, bytes.Length);
+        });
+
+        public static void Xlsx(string[] lines, string path, string sheet) => ToFile(path, s => Xlsx(lines, s, sheet));
+        public static void Xlsx(string[] lines, Stream stream, string sheet)
+        {
+            using (var wb = new ClosedXML.Excel.XLWorkbook())
+            {
+                var ws = wb.Worksheets.Add(string.IsNullOrEmpty(sheet) ? "Sheet1" : sheet);
+                for (int r = 0; r < lines.Length; r++)
+                {
+                    var cells = lines[r].Split('\t');
+                    for (int c = 0; c < cells.Length; c++) ws.Cell(r + 1, c + 1).Value = cells[c];
+                }
+                wb.SaveAs(stream);
+            }
+        }
+
+        public static void Docx(string[] lines, string path) => ToFile(path, s => Docx(lines, s));
+        public static void Docx(string[] lines, Stream stream)
+        {
+            var ms = new MemoryStream();
+            using (var doc = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Create(ms, DocumentFormat.OpenXml.WordprocessingDocumentType.Document))
+            {
+                var main = doc.AddMainDocumentPart();
+                var body = new DocumentFormat.OpenXml.Wordprocessing.Body();
+                foreach (var line in lines)
+                    body.AppendChild(new DocumentFormat.OpenXml.Wordprocessing.Paragraph(new DocumentFormat.OpenXml.Wordprocessing.Run(
+                        new DocumentFormat.OpenXml.Wordprocessing.Text(line) { Space = DocumentFormat.OpenXml.SpaceProcessingModeValues.Preserve })));
+                main.Document = new DocumentFormat.OpenXml.Wordprocessing.Document(body);
+            }
+            ms.Position = 0;
+            ms.CopyTo(stream);
+        }
+
+        public static void Image(string[] lines, string path) =>
+            Image(lines, path, ImageFormatFor(path));
+        public static void Image(string[] lines, string path, System.Drawing.Imaging.ImageFormat format) =>
+            ToFile(path, s => Image(lines, s, format));
+        public static void Image(string[] lines, Stream stream, System.Drawing.Imaging.ImageFormat format)
+        {
+            using (var font = new Font(FontFamily.GenericMonospace, 10f))
+            {
+                int lineHeight = 18, width = 800, height = Math.Max(1, lines.Length) * lineHeight + 20;
+                using (var bmp = new Bitmap(width, height))
+                using (var g = Graphics.FromImage(bmp))
+                {
+                    g.Clear(Color.White);
+                    for (int i = 0; i < lines.Length; i++) g.DrawString(lines[i], font, Brushes.Black, 10, 10 + i * lineHeight);
+                    bmp.Save(stream, format ?? System.Drawing.Imaging.ImageFormat.Png);
+                }
+            }
+        }
+        static System.Drawing.Imaging.ImageFormat ImageFormatFor(string path)
+        {
+            switch (Path.GetExtension(path ?? "").ToLowerInvariant())
+            {
+                case ".jpg": case ".jpeg": return System.Drawing.Imaging.ImageFormat.Jpeg;
+                case ".bmp": return System.Drawing.Imaging.ImageFormat.Bmp;
+                case ".gif": return System.Drawing.Imaging.ImageFormat.Gif;
+                case ".tif": case ".tiff": return System.Drawing.Imaging.ImageFormat.Tiff;
+                default: return System.Drawing.Imaging.ImageFormat.Png;
+            }
+        }
+
+        /// <summary>A plain PDF: A4 pages of text lines in Helvetica (characters outside Latin-1 become '?').</summary>
+        public static void Pdf(string[] lines, string path, PdfExportOptions options) => ToFile(path, s => Pdf(lines, s, options));
+        public static void Pdf(string[] lines, Stream stream, PdfExportOptions options)
+        {
+            const int perPage = 60;
+            var pages = new List<string[]>();
+            for (int i = 0; i < Math.Max(1, lines.Length); i += perPage) pages.Add(lines.Skip(i).Take(perPage).ToArray());
+            var enc = Encoding.GetEncoding(28591);
+            var objects = new List<string>();
+            // 1 catalog, 2 pages, 3 font, then (page, content) pairs
+            objects.Add("<< /Type /Catalog /Pages 2 0 R >>");
+            var kids = string.Join(" ", pages.Select((p, i) => (4 + 2 * i) + " 0 R"));
+            objects.Add("<< /Type /Pages /Kids [" + kids + "] /Count " + pages.Count + " >>");
+            objects.Add("<< /Type /Font /Subtype /Type1 /BaseFont /Helvetica /Encoding /WinAnsiEncoding >>");
+            var info = options?.DocumentOptions;
+            var infoEntries = new[] { ("Creator", info?.Application), ("Author", info?.Author), ("Title", info?.Title), ("Subject", info?.Subject), ("Keywords", info?.Keywords), ("Producer", info?.Producer) }
+                .Where(e => !string.IsNullOrEmpty(e.Item2)).Select(e => "/" + e.Item1 + " (" + PdfEscape(e.Item2) + ")").ToList();
+            int infoObject = 0;
+            if (infoEntries.Count > 0) { objects.Add("<< " + string.Join(" ", infoEntries) + " >>"); infoObject = objects.Count; }
+            int firstPage = objects.Count + 1;
+            kids = string.Join(" ", pages.Select((p, i) => (firstPage + 2 * i) + " 0 R"));
+            objects[1] = "<< /Type /Pages /Kids [" + kids + "] /Count " + pages.Count + " >>";
+            for (int i = 0; i < pages.Count; i++)
+            {
+                var content = new StringBuilder("BT /F1 10 Tf 40 800 Td 12 TL\n");
+                foreach (var l in pages[i]) content.Append("(").Append(PdfEscape(l)).Append(") Tj T*\n");
+                content.Append("ET");
+                objects.Add("<< /Type /Page /Parent 2 0 R /MediaBox [0 0 595 842] /Resources << /Font << /F1 3 0 R >> >> /Contents " + (firstPage + 1 + 2 * i) + " 0 R >>");
+                objects.Add("<< /Length " + enc.GetByteCount(content.ToString()) + " >>\nstream\n" + content + "\nendstream");
+            }
+            var output = new MemoryStream();
+            void W(string text) { var b = enc.GetBytes(text); output.Write(b, 0, b.Length); }
+            W("%PDF-1.4\n");
+            var offsets = new List<long>();
+            for (int i = 0; i < objects.Count; i++) { offsets.Add(output.Length); W((i + 1) + " 0 obj\n" + objects[i] + "\nendobj\n"); }
+            long xref = output.Length;
+            W("xref\n0 " + (objects.Count + 1) + "\n0000000000 65535 f \n");
+            foreach (var o in offsets) W(o.ToString("D10") + " 00000 n \n");
+            W("trailer\n<< /Size " + (objects.Count + 1) + " /Root 1 0 R" + (infoObject > 0 ? " /Info " + infoObject + " 0 R" : "") + " >>\nstartxref\n" + xref + "\n%%EOF\n");
+            output.Position = 0;
+            output.CopyTo(stream);
+        }
+        static string PdfEscape(string s)
+        {
+            var sb = new StringBuilder();
+            foreach (var ch in s ?? "")
+            {
+                if (ch == '(' || ch == ')' || ch == '\\') sb.Append('\\').Append(ch);
+                else if (ch == '\t') sb.Append("    ");
+                else if (ch < 32) continue;
+                else sb.Append(ch <= 255 ? ch : '?');
+            }
+            return sb.ToString();
+        }
+    }
+}
+
+namespace DevExpress.XtraPrinting.Drawing
+{
+    public enum DirectionMode { Horizontal, ForwardDiagonal, BackwardDiagonal, Vertical }
+
+    public class Watermark
+    {
+        public string Id { get; set; }
+        public string Text { get; set; }
+        public Image Image { get; set; }
+        public ImageSource ImageSource { get; set; }
+        public Color ForeColor { get; set; } = Color.Red;
+        public DirectionMode TextDirection { get; set; } = DirectionMode.ForwardDiagonal;
+        public int TextTransparency { get; set; } = 50;
+        public int ImageTransparency { get; set; }
+        public bool ShowBehind { get; set; } = true;
+        public Font Font { get; set; } = new Font(FontFamily.GenericSansSerif, 36f);
+        public string PageRange { get; set; }
+    }
+
+    public class PageWatermark : Watermark { }
+
+    /// <summary>An image given as an Image, or as a kind ("img", "svg") and base64 text.</summary>
+    public class ImageSource
+    {
+        public ImageSource(Image image) { Image = image; }
+        public ImageSource(string kind, string base64) { Kind = kind; Data = base64; }
+        public ImageSource(bool useSvg, byte[] data) { Kind = useSvg ? "svg" : "img"; Bytes = data; }
+        public string Kind { get; }
+        public string Data { get; }
+        public byte[] Bytes { get; }
+        Image image;
+        public Image Image
+        {
+            get
+            {
+                if (image == null && Kind != "svg")
+                {
+                    var bytes = Bytes ?? (string.IsNullOrEmpty(Data) ? null : Convert.FromBase64String(Data));
+                    if (bytes != null) image = System.Drawing.Image.FromStream(new MemoryStream(bytes));
+                }
+                return image;
+            }
+            private set => image = value;
+        }
+        public static ImageSource FromFile(string path) => new ImageSource(System.Drawing.Image.FromFile(path));
+    }
+}
+
+namespace DevExpress.XtraPrinting
+{
+    /// <summary>A link that prints a component (a grid) through a printing system.</summary>
+    public class PrintableComponentLink : Component
+    {
+        public PrintableComponentLink() { }
+        public PrintableComponentLink(PrintingSystemBase printingSystem) { PrintingSystemBase = printingSystem; }
+        public object Component { get; set; }
+        public PrintingSystemBase PrintingSystemBase { get; set; }
+    }
+}
