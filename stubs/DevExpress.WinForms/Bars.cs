@@ -20,21 +20,13 @@ namespace DevExpress.Utils.Menu
     {
         public DXMenuItem() { }
         public DXMenuItem(string caption) { Caption = caption; }
-        public DXMenuItem(string caption, EventHandler click) : this(caption) { if (click != null) Click += click; }
-        public DXMenuItem(string caption, EventHandler click, Image image) : this(caption, click) { Image = image; }
         public string Caption { get; set; } = "";
-        public bool Enabled { get; set; } = true;
-        public bool Visible { get; set; } = true;
-        public bool BeginGroup { get; set; }
-        public Image Image { get; set; }
-        public DevExpress.XtraEditors.ImageOptions ImageOptions { get; } = new DevExpress.XtraEditors.ImageOptions();
-        public object Tag { get; set; }
         public event EventHandler Click;
-        public void PerformClick() => Click?.Invoke(this, EventArgs.Empty);
+        internal void PerformClick() => Click?.Invoke(this, EventArgs.Empty);
 
         internal virtual ToolStripItem ToToolStripItem()
         {
-            var mi = new ToolStripMenuItem(Caption, Image ?? ImageOptions.Image) { Enabled = Enabled, Visible = Visible };
+            var mi = new ToolStripMenuItem(Caption);
             mi.Click += (s, e) => PerformClick();
             return mi;
         }
@@ -45,14 +37,12 @@ namespace DevExpress.Utils.Menu
     /// <summary>A menu item with sub-items.</summary>
     public class DXSubMenuItem : DXMenuItem
     {
-        public DXSubMenuItem() { }
-        public DXSubMenuItem(string caption) : base(caption) { }
         public DXMenuItemCollection Items { get; } = new DXMenuItemCollection();
 
         internal override ToolStripItem ToToolStripItem()
         {
             var mi = (ToolStripMenuItem)base.ToToolStripItem();
-            foreach (var i in Items) { if (i.BeginGroup && mi.DropDownItems.Count > 0) mi.DropDownItems.Add(new ToolStripSeparator()); mi.DropDownItems.Add(i.ToToolStripItem()); }
+            foreach (var i in Items) mi.DropDownItems.Add(i.ToToolStripItem());
             return mi;
         }
     }
@@ -60,16 +50,10 @@ namespace DevExpress.Utils.Menu
     /// <summary>A popup menu; shown as a context menu strip.</summary>
     public class DXPopupMenu : DXSubMenuItem
     {
-        public DXPopupMenu() { }
-        public ContextMenuStrip ToContextMenu()
+        internal ContextMenuStrip ToContextMenu()
         {
             var cms = new ContextMenuStrip();
-            foreach (var i in Items)
-            {
-                if (!i.Visible) continue;
-                if (i.BeginGroup && cms.Items.Count > 0) cms.Items.Add(new ToolStripSeparator());
-                cms.Items.Add(i.ToToolStripItem());
-            }
+            foreach (var i in Items) cms.Items.Add(i.ToToolStripItem());
             return cms;
         }
     }
@@ -77,14 +61,11 @@ namespace DevExpress.Utils.Menu
 
 namespace DevExpress.XtraBars
 {
-    public enum BarItemVisibility { Always = 0, Never = 1, OnlyInCustomizing = 2, OnlyInRuntime = 3 }
-    public enum BarItemPaintStyle { Standard = 0, Caption = 1, CaptionGlyph = 2, CaptionInMenu = 3 }
 
     public class ItemClickEventArgs : EventArgs
     {
-        public ItemClickEventArgs(BarItem item, BarItemLink link) { Item = item; Link = link; }
+        public ItemClickEventArgs(BarItem item) { Item = item; }
         public BarItem Item { get; }
-        public BarItemLink Link { get; }
     }
     public delegate void ItemClickEventHandler(object sender, ItemClickEventArgs e);
 
@@ -97,8 +78,6 @@ namespace DevExpress.XtraBars
         public Image LargeImage { get => largeImage; set { largeImage = value; Changed?.Invoke(this, EventArgs.Empty); } }
         public DevExpress.Utils.Svg.SvgImage SvgImage { get; set; }
         public Size SvgImageSize { get; set; }
-        public int ImageIndex { get; set; } = -1;
-        public int LargeImageIndex { get; set; } = -1;
     }
 
     /// <summary>A command of a bar, ribbon or menu. ItemClick is raised when one of its links is clicked.</summary>
@@ -106,7 +85,7 @@ namespace DevExpress.XtraBars
     {
         string caption = "";
         bool enabled = true;
-        BarItemVisibility visibility;
+        internal bool Hidden;
         internal readonly List<ToolStripItem> Shown = new List<ToolStripItem>();
 
         public BarItem() { ImageOptions.Changed += (s, e) => UpdateShown(); }
@@ -115,32 +94,17 @@ namespace DevExpress.XtraBars
         public int Id { get; set; }
         public object Tag { get; set; }
         public bool Enabled { get => enabled; set { enabled = value; UpdateShown(); } }
-        public BarItemVisibility Visibility { get => visibility; set { visibility = value; UpdateShown(); } }
         public BarItemImageOptions ImageOptions { get; } = new BarItemImageOptions();
-        public Image Glyph { get => ImageOptions.Image; set => ImageOptions.Image = value; }
-        public Image LargeGlyph { get => ImageOptions.LargeImage; set => ImageOptions.LargeImage = value; }
         public RibbonItemStyles RibbonStyle { get; set; }
-        public BarItemPaintStyle PaintStyle { get; set; }
-        public KeyShortcut ItemShortcut { get; set; }
-        public string Hint { get; set; }
-        public AppearanceObject Appearance { get; } = new AppearanceObject();
-        public AppearanceObject ItemAppearance_Normal { get; } = new AppearanceObject();
-        public BarManager Manager { get; set; }
         public event ItemClickEventHandler ItemClick;
-        public event ItemClickEventHandler ItemPress;
 
-        /// <summary>Raises ItemClick (on the item, then on the ribbon or manager that holds it).</summary>
-        public void PerformClick() => PerformClick(null);
+        /// <summary>Raises ItemClick.</summary>
         internal void PerformClick(BarItemLink link)
         {
             if (!enabled) return;
-            var e = new ItemClickEventArgs(this, link);
-            ItemPress?.Invoke(this, e);
+            var e = new ItemClickEventArgs(this);
             ItemClick?.Invoke(this, e);
-            Ribbon?.RaiseItemClick(e);
-            Manager?.RaiseItemClick(e);
         }
-        internal RibbonControl Ribbon;
 
         internal virtual string DisplayText => caption;
         internal void UpdateShown()
@@ -149,7 +113,7 @@ namespace DevExpress.XtraBars
             {
                 t.Text = DisplayText;
                 t.Enabled = enabled;
-                t.Visible = visibility == BarItemVisibility.Always || visibility == BarItemVisibility.OnlyInRuntime;
+                t.Visible = !Hidden;
                 var img = ImageOptions.LargeImage ?? ImageOptions.Image;
                 if (img != null) t.Image = img;
             }
@@ -169,7 +133,7 @@ namespace DevExpress.XtraBars
         void UpdateShownOne(ToolStripItem t)
         {
             t.Text = DisplayText; t.Enabled = enabled;
-            t.Visible = visibility == BarItemVisibility.Always || visibility == BarItemVisibility.OnlyInRuntime;
+            t.Visible = !Hidden;
             var img = ImageOptions.LargeImage ?? ImageOptions.Image;
             if (img != null) t.Image = img;
         }
@@ -181,12 +145,9 @@ namespace DevExpress.XtraBars
     public class BarButtonItem : BarItem
     {
         public BarButtonItem() { }
-        public BarButtonItem(BarManager manager, string caption) { Manager = manager; Caption = caption; }
-        public BarButtonStyle ButtonStyle { get; set; }
-        public bool Down { get; set; }
+        public BarButtonItem(BarManager manager, string caption) { Caption = caption; }
         public PopupMenu DropDownControl { get; set; }
     }
-    public enum BarButtonStyle { Default = 0, Check = 1, DropDown = 2, CheckDropDown = 3 }
 
     /// <summary>A text in a bar or status bar.</summary>
     public class BarStaticItem : BarItem
@@ -202,30 +163,8 @@ namespace DevExpress.XtraBars
         }
     }
 
-    /// <summary>An editor in a bar: its value shown as text.</summary>
-    public class BarEditItem : BarItem
-    {
-        object editValue;
-        public DevExpress.XtraEditors.Repository.RepositoryItem Edit { get; set; }
-        public object EditValue { get => editValue; set { editValue = value; UpdateShown(); EditValueChanged?.Invoke(this, EventArgs.Empty); } }
-        public int EditWidth { get; set; }
-        public event EventHandler EditValueChanged;
-        internal override string DisplayText => string.IsNullOrEmpty(Caption) ? Convert.ToString(editValue) : Caption + " " + Convert.ToString(editValue);
-    }
-
-    /// <summary>A menu item with sub-items.</summary>
-    public class BarSubItem : BarItem
-    {
-        public BarItemLinkCollection ItemLinks { get; } = new BarItemLinkCollection();
-        internal override ToolStripItem CreateToolStripItem(BarItemLink link, bool inMenu)
-        {
-            ToolStripDropDownItem t = inMenu ? (ToolStripDropDownItem)new ToolStripMenuItem() : new ToolStripDropDownButton();
-            foreach (var l in ItemLinks) t.DropDownItems.Add(l.Item.CreateToolStripItem(l, true));
-            Shown.Add(t);
-            UpdateShown();
-            return t;
-        }
-    }
+    /// <summary>An editor in a bar (shown as its caption).</summary>
+    public class BarEditItem : BarItem { }
 
     /// <summary>Skin chooser items (held only).</summary>
     public class SkinDropDownButtonItem : BarItem { }
@@ -236,18 +175,12 @@ namespace DevExpress.XtraBars
     {
         internal BarItemLink(BarItem item) { Item = item; }
         public BarItem Item { get; }
-        public bool BeginGroup { get; set; }
-        public string Caption => Item.Caption;
-        public bool Visible { get; set; } = true;
     }
 
     public class BarItemLinkCollection : Collection<BarItemLink>
     {
         internal event EventHandler Changed;
         public BarItemLink Add(BarItem item) { var l = new BarItemLink(item); Add(l); return l; }
-        public BarItemLink Add(BarItem item, bool beginGroup) { var l = Add(item); l.BeginGroup = beginGroup; return l; }
-        public void AddRange(BarItem[] items) { foreach (var i in items) Add(i); }
-        public void Remove(BarItem item) { var l = this.FirstOrDefault(x => x.Item == item); if (l != null) Remove(l); }
         protected override void InsertItem(int index, BarItemLink item) { base.InsertItem(index, item); Changed?.Invoke(this, EventArgs.Empty); }
         protected override void RemoveItem(int index) { base.RemoveItem(index); Changed?.Invoke(this, EventArgs.Empty); }
         protected override void ClearItems() { base.ClearItems(); Changed?.Invoke(this, EventArgs.Empty); }
@@ -255,63 +188,30 @@ namespace DevExpress.XtraBars
 
     public class BarItems : Collection<BarItem>
     {
-        internal event Action<BarItem> Added;
         public void AddRange(BarItem[] items) { foreach (var i in items) Add(i); }
-        protected override void InsertItem(int index, BarItem item) { base.InsertItem(index, item); Added?.Invoke(item); }
     }
 
-    /// <summary>The owner of bar items outside a ribbon; raises ItemClick for all of them.</summary>
-    public class BarManager : Component, ISupportInitialize
+    /// <summary>The owner of bar items outside a ribbon.</summary>
+    public class BarManager : Component
     {
-        public BarManager() { Items.Added += i => i.Manager = this; }
-        public BarManager(IContainer container) : this() { container?.Add(this); }
-        public BarItems Items { get; } = new BarItems();
         public Control Form { get; set; }
-        public int MaxItemId { get; set; }
-        public event ItemClickEventHandler ItemClick;
-        internal void RaiseItemClick(ItemClickEventArgs e) => ItemClick?.Invoke(this, e);
-        public void BeginInit() { }
-        public void EndInit() { }
     }
 
-    /// <summary>A popup menu of bar items; ShowPopup shows it as a context menu strip.</summary>
-    public class PopupMenu : Component, ISupportInitialize
+    /// <summary>A popup menu of bar items, shown as a context menu strip.</summary>
+    public class PopupMenu : Component
     {
-        public PopupMenu() { }
-        public PopupMenu(IContainer container) { container?.Add(this); }
-        public PopupMenu(BarManager manager) { Manager = manager; }
-        public BarItemLinkCollection ItemLinks { get; } = new BarItemLinkCollection();
-        public BarManager Manager { get; set; }
-        public RibbonControl Ribbon { get; set; }
-        public string Name { get; set; }
-        public event CancelEventHandler BeforePopup;
-        public event EventHandler Popup;
-        public event EventHandler CloseUp;
         ContextMenuStrip shown;
-
+        public PopupMenu(BarManager manager) { }
+        internal BarItemLinkCollection ItemLinks { get; } = new BarItemLinkCollection();
         public void AddItem(BarItem item) => ItemLinks.Add(item);
-        public void AddItems(BarItem[] items) => ItemLinks.AddRange(items);
 
-        public void ShowPopup(Point screenPoint)
+        internal void ShowPopup(Point screenPoint)
         {
-            var e = new CancelEventArgs();
-            BeforePopup?.Invoke(this, e);
-            if (e.Cancel) return;
             shown?.Dispose();
             shown = new ContextMenuStrip();
-            foreach (var l in ItemLinks)
-            {
-                if (l.BeginGroup && shown.Items.Count > 0) shown.Items.Add(new ToolStripSeparator());
-                shown.Items.Add(l.Item.CreateToolStripItem(l, true));
-            }
-            shown.Closed += (s, a) => CloseUp?.Invoke(this, EventArgs.Empty);
-            Popup?.Invoke(this, EventArgs.Empty);
+            foreach (var l in ItemLinks) shown.Items.Add(l.Item.CreateToolStripItem(l, true));
             shown.Show(screenPoint);
         }
-        public void ShowPopup(BarManager manager, Point screenPoint) => ShowPopup(screenPoint);
-        public void HidePopup() => shown?.Close();
-        public void BeginInit() { }
-        public void EndInit() { }
     }
 }
 
@@ -321,12 +221,10 @@ namespace DevExpress.XtraBars.Ribbon
 
     public enum RibbonItemStyles { Default = 0, Large = 1, SmallWithText = 2, SmallWithoutText = 4, All = 7 }
     public enum RibbonPageGroupAlignment { Default = 0, Near = 1, Far = 2 }
-    public enum RibbonControlStyle { Default = 0, Office2007 = 1, Office2010 = 2, Office2013 = 3, Office2019 = 4, OfficeUniversal = 5 }
 
     public class RibbonPageGroupEventArgs : EventArgs
     {
-        public RibbonPageGroupEventArgs(RibbonPageGroup group) { PageGroup = group; }
-        public RibbonPageGroup PageGroup { get; }
+        internal RibbonPageGroupEventArgs() { }
     }
     public delegate void RibbonPageGroupEventHandler(object sender, RibbonPageGroupEventArgs e);
 
@@ -334,15 +232,11 @@ namespace DevExpress.XtraBars.Ribbon
     public class RibbonPageGroup : Component
     {
         string text = "";
-        bool visible = true;
         internal RibbonPage Page;
         public RibbonPageGroup() { ItemLinks.Changed += (s, e) => Page?.Changed(); }
         public RibbonPageGroup(string text) : this() { this.text = text; }
         public string Text { get => text; set { text = value ?? ""; Page?.Changed(); } }
         public string Name { get; set; } = "";
-        public bool Visible { get => visible; set { visible = value; Page?.Changed(); } }
-        public bool AllowTextClipping { get; set; } = true;
-        public bool ShowCaptionButton { get; set; } = true;
         public RibbonPageGroupAlignment Alignment { get; set; }
         public BarItemLinkCollection ItemLinks { get; } = new BarItemLinkCollection();
         public event RibbonPageGroupEventHandler CaptionButtonClick;
@@ -362,15 +256,11 @@ namespace DevExpress.XtraBars.Ribbon
     public class RibbonPage : Component
     {
         string text = "";
-        bool visible = true;
         internal RibbonControl Ribbon;
         public RibbonPage() { Groups = new RibbonPageGroupCollection(this); }
-        public RibbonPage(string text) : this() { this.text = text; }
         public string Text { get => text; set { text = value ?? ""; Changed(); } }
         public string Name { get; set; } = "";
-        public bool Visible { get => visible; set { visible = value; Changed(); } }
         public RibbonPageGroupCollection Groups { get; }
-        public DevExpress.XtraBars.BarItemImageOptions ImageOptions { get; } = new DevExpress.XtraBars.BarItemImageOptions();
         internal void Changed() => Ribbon?.ScheduleRebuild();
     }
 
@@ -396,29 +286,20 @@ namespace DevExpress.XtraBars.Ribbon
             Dock = DockStyle.Top;
             Height = 110;
             Pages = new RibbonPageCollection(this);
-            Items.Added += i => i.Ribbon = this;
             Items.Add(ExpandCollapseItem);
             Controls.Add(tabs);
-            tabs.SelectedIndexChanged += (s, e) => SelectedPageChanged?.Invoke(this, EventArgs.Empty);
         }
 
         public RibbonPageCollection Pages { get; }
         public BarItems Items { get; } = new BarItems();
-        public BarItem ExpandCollapseItem { get; } = new BarButtonItem { Visibility = BarItemVisibility.Never };
+        public BarItem ExpandCollapseItem { get; } = new BarButtonItem { Hidden = true };
         public int MaxItemId { get; set; }
         public RibbonStatusBar StatusBar { get; set; }
-        public RibbonControlStyle RibbonStyle { get; set; }
-        public bool ShowApplicationButton { get; set; }
-        public bool ShowPageHeadersMode { get; set; }
-        public bool Minimized { get; set; }
-        public RibbonPage SelectedPage
+        RibbonPage SelectedPage
         {
             get => tabs.SelectedTab?.Tag as RibbonPage;
             set { foreach (TabPage t in tabs.TabPages) if (t.Tag == value) tabs.SelectedTab = t; }
         }
-        public event ItemClickEventHandler ItemClick;
-        public event EventHandler SelectedPageChanged;
-        internal void RaiseItemClick(ItemClickEventArgs e) => ItemClick?.Invoke(this, e);
 
         internal void ScheduleRebuild()
         {
@@ -435,17 +316,13 @@ namespace DevExpress.XtraBars.Ribbon
             tabs.TabPages.Clear();
             foreach (var page in Pages)
             {
-                if (!page.Visible) continue;
-                var tab = new TabPage(page.Text) { Tag = page };
+                    var tab = new TabPage(page.Text) { Tag = page };
                 var strip = new ToolStrip { Dock = DockStyle.Fill, GripStyle = ToolStripGripStyle.Hidden, ImageScalingSize = new Size(32, 32) };
                 foreach (var group in page.Groups)
                 {
-                    if (!group.Visible) continue;
                     if (strip.Items.Count > 0) strip.Items.Add(new ToolStripSeparator());
                     foreach (var link in group.ItemLinks)
                     {
-                        if (link.BeginGroup && strip.Items.Count > 0) strip.Items.Add(new ToolStripSeparator());
-                        if (link.Item.Ribbon == null) link.Item.Ribbon = this;
                         strip.Items.Add(link.Item.CreateToolStripItem(link, false));
                     }
                 }
@@ -482,7 +359,6 @@ namespace DevExpress.XtraBars.Ribbon
     {
         public RibbonControl Ribbon { get; set; }
         public RibbonStatusBar StatusBar { get; set; }
-        public bool AllowFormGlass { get; set; }
     }
 }
 

@@ -27,7 +27,7 @@ namespace DevExpress.XtraEditors
     /// <summary>Image settings of a button or label.</summary>
     public class ImageOptions
     {
-        public event EventHandler Changed;
+        internal event EventHandler Changed;
         Image image;
         public Image Image { get => image; set { image = value; Changed?.Invoke(this, EventArgs.Empty); } }
         public Image LargeImage { get; set; }
@@ -66,7 +66,6 @@ namespace DevExpress.XtraEditors
         public ImageAlignToText ImageAlignToText { get; set; }
         public bool LineVisible { get; set; }
         public LineLocation LineLocation { get; set; }
-        public bool AllowHtmlString { get; set; }
 
         void ApplyAppearance()
         {
@@ -74,7 +73,7 @@ namespace DevExpress.XtraEditors
             if (a.Font != null) Font = a.Font;
             if (!a.ForeColor.IsEmpty) ForeColor = a.ForeColor;
             if (!a.BackColor.IsEmpty) BackColor = a.BackColor;
-            if (a.Options.UseTextOptions) TextAlign = a.TextOptions.ToContentAlignment();
+            if (a.UsesTextOptions) TextAlign = a.TextOptions.ToContentAlignment();
         }
     }
 
@@ -95,7 +94,6 @@ namespace DevExpress.XtraEditors
         public ImageOptions ImageOptions { get; } = new ImageOptions();
         public PaintStyles PaintStyle { get; set; }
         public new BorderStyles BorderStyle { get; set; }
-        public bool AllowFocus { get => TabStop; set => TabStop = value; }
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
     }
 
@@ -160,7 +158,6 @@ namespace DevExpress.XtraEditors
     public static class WindowsFormsSettings
     {
         public static Font DefaultMenuFont { get; set; }
-        public static Font DefaultFont { get; set; }
     }
 
     // ---- tiles ----
@@ -168,13 +165,12 @@ namespace DevExpress.XtraEditors
     /// <summary>Appearances of a tile or tile element in its states.</summary>
     public class TileItemAppearances
     {
-        public event EventHandler Changed;
+        internal event EventHandler Changed;
         public TileItemAppearances()
         {
-            foreach (var a in new[] { Normal, Hovered, Pressed, Selected }) a.Changed += (s, e) => Changed?.Invoke(this, EventArgs.Empty);
+            foreach (var a in new[] { Normal, Pressed, Selected }) a.Changed += (s, e) => Changed?.Invoke(this, EventArgs.Empty);
         }
         public AppearanceObject Normal { get; } = new AppearanceObject();
-        public AppearanceObject Hovered { get; } = new AppearanceObject();
         public AppearanceObject Pressed { get; } = new AppearanceObject();
         public AppearanceObject Selected { get; } = new AppearanceObject();
     }
@@ -183,7 +179,7 @@ namespace DevExpress.XtraEditors
     public class TileItemElement
     {
         string text = "";
-        public event EventHandler Changed;
+        internal event EventHandler Changed;
         public TileItemElement() { Appearance.Changed += (s, e) => OnChanged(); }
         public string Text { get => text; set { text = value ?? ""; OnChanged(); } }
         public TileItemContentAlignment TextAlignment { get; set; }
@@ -191,8 +187,6 @@ namespace DevExpress.XtraEditors
         public ImageOptions ImageOptions { get; } = new ImageOptions();
         public Image Image { get => ImageOptions.Image; set => ImageOptions.Image = value; }
         public TileItemContentAlignment ImageAlignment { get; set; }
-        public TileItemImageScaleMode ImageScaleMode { get; set; }
-        public Point TextLocation { get; set; }
         public Point AnchorOffset { get; set; }
         protected void OnChanged() => Changed?.Invoke(this, EventArgs.Empty);
     }
@@ -211,7 +205,6 @@ namespace DevExpress.XtraEditors
     {
         public Image BackgroundImage { get; set; }
         public TileItemElementCollection Elements { get; } = new TileItemElementCollection();
-        public TileItemContentAnimationType Animation { get; set; }
         public int Interval { get; set; }
     }
 
@@ -226,7 +219,7 @@ namespace DevExpress.XtraEditors
     public class TileItem : Component
     {
         public TileItem() { Elements.Changed += (s, e) => OnChanged(); AppearanceItem.Changed += (s, e) => OnChanged(); }
-        public event EventHandler Changed;
+        internal event EventHandler Changed;
         public TileItemElementCollection Elements { get; } = new TileItemElementCollection();
         public List<TileItemFrame> Frames { get; } = new List<TileItemFrame>();
         public TileItemAppearances AppearanceItem { get; } = new TileItemAppearances();
@@ -250,11 +243,8 @@ namespace DevExpress.XtraEditors
         }
 
         public event TileItemClickEventHandler ItemClick;
-        public event TileItemClickEventHandler RightItemClick;
         protected internal virtual void RaiseItemClick() => ItemClick?.Invoke(this, new TileItemEventArgs(this));
-        protected internal virtual void RaiseRightItemClick() => RightItemClick?.Invoke(this, new TileItemEventArgs(this));
         protected void OnChanged() => Changed?.Invoke(this, EventArgs.Empty);
-        public void PerformClick() => RaiseItemClick();
     }
 
     public class TileItemCollection : Collection<TileItem>
@@ -312,9 +302,9 @@ namespace DevExpress.XtraEditors
     }
 
     /// <summary>Draws one tile (back colour, background image, element texts) and reports clicks.</summary>
-    public class TilePanel : Control
+    internal class TilePanel : Control
     {
-        public TilePanel(TileItem item)
+        internal TilePanel(TileItem item)
         {
             Item = item;
             SetStyle(ControlStyles.OptimizedDoubleBuffer | ControlStyles.AllPaintingInWmPaint | ControlStyles.UserPaint | ControlStyles.ResizeRedraw, true);
@@ -322,9 +312,9 @@ namespace DevExpress.XtraEditors
             Cursor = Cursors.Hand;
             item.Changed += (s, e) => Invalidate();
         }
-        public TileItem Item { get; }
-        public event EventHandler TileClick;
-        public event EventHandler TileRightClick;
+        internal TileItem Item { get; }
+        internal event EventHandler TileClick;
+        internal event EventHandler TileRightClick;
 
         internal static Size SizeOf(TileItemSize s) => s == TileItemSize.Small ? new Size(70, 70) : s == TileItemSize.Wide ? new Size(250, 120) : s == TileItemSize.Large ? new Size(250, 250) : new Size(120, 120);
 
@@ -333,7 +323,7 @@ namespace DevExpress.XtraEditors
             base.OnMouseUp(e);
             if (!ClientRectangle.Contains(e.Location)) return;
             if (e.Button == MouseButtons.Left) TileClick?.Invoke(this, EventArgs.Empty);
-            else if (e.Button == MouseButtons.Right) { TileRightClick?.Invoke(this, EventArgs.Empty); Item.RaiseRightItemClick(); }
+            else if (e.Button == MouseButtons.Right) TileRightClick?.Invoke(this, EventArgs.Empty);
         }
 
         protected override void OnPaint(PaintEventArgs e)
@@ -399,8 +389,6 @@ namespace DevExpress.XtraEditors.Controls
             current = index;
             Image = index >= 0 && index < Images.Count ? Images[index] : null;
         }
-        public void SlideNext() { if (Images.Count > 0) Show((current + 1) % Images.Count); }
-        public void SlidePrev() { if (Images.Count > 0) Show((current - 1 + Images.Count) % Images.Count); }
         public void BeginInit() { }
         public void EndInit() { }
 
@@ -418,8 +406,7 @@ namespace DevExpress.XtraTab
 {
     public class TabPageChangedEventArgs : EventArgs
     {
-        public TabPageChangedEventArgs(XtraTabPage prevPage, XtraTabPage page) { PrevPage = prevPage; Page = page; }
-        public XtraTabPage PrevPage { get; }
+        public TabPageChangedEventArgs(XtraTabPage prevPage, XtraTabPage page) { Page = page; }
         public XtraTabPage Page { get; }
     }
     public delegate void TabPageChangedEventHandler(object sender, TabPageChangedEventArgs e);
@@ -430,8 +417,7 @@ namespace DevExpress.XtraTab
         XtraTabPage previous;
         public XtraTabControl() { TabPages = new XtraTabPageCollection(this); }
         public new XtraTabPageCollection TabPages { get; }
-        public XtraTabPage SelectedTabPage { get => SelectedTab as XtraTabPage; set => SelectedTab = value; }
-        public int SelectedTabPageIndex { get => SelectedIndex; set => SelectedIndex = value; }
+        public XtraTabPage SelectedTabPage { get => SelectedTab as XtraTabPage; set { if (value != null && base.TabPages.Contains(value)) SelectedTab = value; } }
         public event TabPageChangedEventHandler SelectedPageChanged;
         protected override void OnSelectedIndexChanged(EventArgs e)
         {
@@ -481,7 +467,6 @@ namespace DevExpress.XtraTab
         bool pageVisible = true;
         internal XtraTabControl Owner;
         public bool PageVisible { get => pageVisible; set { pageVisible = value; Owner?.UpdatePageVisibility(this); } }
-        public bool PageEnabled { get => Enabled; set => Enabled = value; }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
     }
 }

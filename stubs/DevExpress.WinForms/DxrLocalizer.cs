@@ -12,6 +12,23 @@ namespace DevExpress.Utils.Localization
         protected virtual void PopulateStringTable() { }
         protected void AddString(T id, string text) => strings[id] = text;
         public virtual string GetLocalizedString(T id) => strings.TryGetValue(id, out var s) ? s : id.ToString();
+        // Added by helper dxwpf for 012_ObroBexWpf (App), which replaces the WPF message-box and grid texts this way.
+        /// <summary>The localizer in use for the ids of T, as a program sets it (null until then).</summary>
+        public static XtraLocalizer<T> Active { get; set; }
+        public static void SetActiveLocalizerProvider(ActiveLocalizerProvider<T> provider) => Active = provider.GetActiveLocalizer();
+    }
+
+    /// <summary>Hands out the active localizer (added by helper dxwpf for 012_ObroBexWpf).</summary>
+    public abstract class ActiveLocalizerProvider<T> where T : struct
+    {
+        readonly XtraLocalizer<T> localizer;
+        protected ActiveLocalizerProvider(XtraLocalizer<T> localizer) { this.localizer = localizer; }
+        public virtual XtraLocalizer<T> GetActiveLocalizer() => localizer;
+    }
+
+    public class DefaultActiveLocalizerProvider<T> : ActiveLocalizerProvider<T> where T : struct
+    {
+        public DefaultActiveLocalizerProvider(XtraLocalizer<T> localizer) : base(localizer) { }
     }
 }
 

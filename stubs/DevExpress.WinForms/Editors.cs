@@ -58,10 +58,7 @@ namespace DevExpress.XtraEditors
         [Browsable(false)]
         public RepositoryItem Properties => properties;
 
-        public virtual string EditorTypeName => GetType().Name;
-
         public event EventHandler EditValueChanged;
-        public event ChangingEventHandler EditValueChanging;
 
         /// <summary>The editor's value. Setting it updates the shown text and raises EditValueChanged when it differs.</summary>
         [Bindable(true)]
@@ -79,11 +76,7 @@ namespace DevExpress.XtraEditors
                 if (!fromInner) SyncInner();
                 return;
             }
-            var changing = new ChangingEventArgs(editValue, value);
-            EditValueChanging?.Invoke(this, changing);
-            properties.RaiseEditValueChanging(this, changing);
-            if (changing.Cancel) { SyncInner(); return; }
-            editValue = changing.NewValue;
+            editValue = value;
             if (!fromInner) SyncInner();
             OnEditValueChanged();
         }
@@ -129,11 +122,8 @@ namespace DevExpress.XtraEditors
         protected override void OnBackColorChanged(EventArgs e) { base.OnBackColorChanged(e); if (inner != null && !(inner is CheckBox)) inner.BackColor = BackColor; }
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); if (inner != null && !inner.Focused && inner.CanFocus) inner.Focus(); }
 
-        public bool IsModified { get; set; }
         public string ToolTip { get; set; }
         public ToolTipIconType ToolTipIconType { get; set; }
-        public virtual bool DoValidate() => Validate();
-        public void Reset() => EditValue = null;
         public virtual void SelectAll() { (inner as TextBoxBase)?.SelectAll(); }
         public void BeginInit() { }
         public void EndInit() { SyncInner(); OnPropertiesChanged(); }
@@ -155,8 +145,7 @@ namespace DevExpress.XtraEditors
             tb.UseSystemPasswordChar = Properties.UseSystemPasswordChar;
             tb.PasswordChar = Properties.PasswordChar;
             tb.MaxLength = Properties.MaxLength > 0 ? Properties.MaxLength : 32767;
-            tb.CharacterCasing = Properties.CharacterCasing;
-            if (Properties.Appearance.Options.UseTextOptions)
+            if (Properties.Appearance.UsesTextOptions)
                 tb.TextAlign = Properties.Appearance.TextOptions.HAlignment == HorzAlignment.Center ? HorizontalAlignment.Center
                     : Properties.Appearance.TextOptions.HAlignment == HorzAlignment.Far ? HorizontalAlignment.Right : HorizontalAlignment.Left;
         }
@@ -170,10 +159,8 @@ namespace DevExpress.XtraEditors
         }
 
         public int SelectionStart { get => TextBox?.SelectionStart ?? 0; set { if (TextBox != null) TextBox.SelectionStart = value; } }
-        public int SelectionLength { get => TextBox?.SelectionLength ?? 0; set { if (TextBox != null) TextBox.SelectionLength = value; } }
         public string SelectedText { get => TextBox?.SelectedText ?? ""; set { if (TextBox != null) TextBox.SelectedText = value; } }
         public void Select(int start, int length) => TextBox?.Select(start, length);
-        public void DeselectAll() => TextBox?.DeselectAll();
     }
 
     public class MemoEdit : TextEdit
@@ -205,7 +192,6 @@ namespace DevExpress.XtraEditors
         protected virtual bool HasOwnDropDown => false;
 
         public event ButtonPressedEventHandler ButtonClick;
-        public event ButtonPressedEventHandler ButtonPressed;
 
         protected internal override void OnPropertiesChanged()
         {
@@ -222,7 +208,7 @@ namespace DevExpress.XtraEditors
         {
             if (buttonPanel == null) return;
             buttonPanel.Controls.Clear();
-            foreach (var b in Properties.Buttons)
+            foreach (var b in Properties.ShownButtons)
             {
                 if (!b.Visible) continue;
                 if (HasOwnDropDown && (b.Kind == ButtonPredefines.Combo || b.Kind == ButtonPredefines.Down)) continue;
@@ -236,10 +222,9 @@ namespace DevExpress.XtraEditors
         }
 
         /// <summary>Raises ButtonClick (editor and Properties) for one of the buttons.</summary>
-        public void PerformButtonClick(EditorButton button)
+        internal void PerformButtonClick(EditorButton button)
         {
             var e = new ButtonPressedEventArgs(button);
-            ButtonPressed?.Invoke(this, e);
             ButtonClick?.Invoke(this, e);
             Properties.RaiseButtonClick(this, e);
         }
@@ -253,8 +238,7 @@ namespace DevExpress.XtraEditors
         protected override bool HasOwnDropDown => true;
         public event EventHandler Popup;
         public event CancelEventHandler QueryPopUp;
-        public event EventHandler CloseUp;
-        public bool IsPopupOpen { get; protected set; }
+        internal bool IsPopupOpen { get; private set; }
 
         /// <summary>Asks QueryPopUp; false when a handler cancelled.</summary>
         protected bool RaiseQueryPopUp()
@@ -265,9 +249,9 @@ namespace DevExpress.XtraEditors
             return !e.Cancel;
         }
         protected void RaisePopup() { IsPopupOpen = true; Popup?.Invoke(this, EventArgs.Empty); Properties.RaisePopup(this, EventArgs.Empty); }
-        protected void RaiseCloseUp() { IsPopupOpen = false; CloseUp?.Invoke(this, EventArgs.Empty); }
-        public virtual void ShowPopup() { if (RaiseQueryPopUp()) RaisePopup(); }
-        public virtual void ClosePopup() { if (IsPopupOpen) RaiseCloseUp(); }
+        protected void RaiseCloseUp() { IsPopupOpen = false; }
+        internal virtual void ShowPopup() { if (RaiseQueryPopUp()) RaisePopup(); }
+        internal virtual void ClosePopup() { if (IsPopupOpen) RaiseCloseUp(); }
     }
 
     /// <summary>A date editor over a DateTimePicker; EditValue is a DateTime or null.</summary>
@@ -382,7 +366,6 @@ namespace DevExpress.XtraEditors
             if (EditValue is DateTime d && d >= DateTimePicker.MinimumDateTime) ((DateTimePicker)InnerControl).Value = d;
         }
         protected override void OnInnerValueChanged() { }
-        public DateTime Time { get => EditValue is DateTime d ? d : DateTime.MinValue; set => EditValue = value; }
         public override string Text { get => EditValue is DateTime d ? d.ToString("T", CultureInfo.CurrentCulture) : ""; set => EditValue = value; }
     }
 
@@ -415,12 +398,6 @@ namespace DevExpress.XtraEditors
 
         decimal Clamp(decimal d)
         {
-            var p = Properties;
-            if (p.MinValue != 0 || p.MaxValue != 0)
-            {
-                if (d < p.MinValue) d = p.MinValue;
-                if (d > p.MaxValue) d = p.MaxValue;
-            }
             return d;
         }
 
@@ -600,18 +577,10 @@ namespace DevExpress.XtraEditors
 
         public override string Text
         {
-            get { var row = GetSelectedDataRow(); return row == null ? "" : Properties.GetRowText(row); }
+            get { var row = EditValue == null ? null : Properties.GetRowByKeyValue(EditValue); return row == null ? "" : Properties.GetRowText(row); }
             set { var key = Properties.GetKeyValueByDisplayText(value); EditValue = key; }
         }
 
-        /// <summary>The data source row whose value is EditValue, or null.</summary>
-        public object GetSelectedDataRow() => EditValue == null ? null : Properties.GetRowByKeyValue(EditValue);
-        public object GetColumnValue(string fieldName) => DataHelper.GetValue(GetSelectedDataRow(), fieldName);
-        public int ItemIndex
-        {
-            get { int i = 0; foreach (var r in Properties.GetRows()) { if (DataHelper.ValuesEqual(Properties.GetRowValue(r), EditValue)) return i; i++; } return -1; }
-            set { var list = Properties.GetRows(); EditValue = value >= 0 && value < list.Count ? Properties.GetRowValue(list[value]) : null; }
-        }
     }
 
     public class LookUpEdit : LookUpEditBase
@@ -665,7 +634,6 @@ namespace DevExpress.XtraEditors
         public CheckEdit() { base.EditValue = false; }
 
         public event EventHandler CheckedChanged;
-        public event EventHandler CheckStateChanged;
 
         CheckState StateOf(object v)
         {
@@ -685,7 +653,6 @@ namespace DevExpress.XtraEditors
         protected override void OnEditValueChanged()
         {
             base.OnEditValueChanged();
-            CheckStateChanged?.Invoke(this, EventArgs.Empty);
             CheckedChanged?.Invoke(this, EventArgs.Empty);
             Properties.RaiseCheckedChanged(this, EventArgs.Empty);
         }
@@ -697,7 +664,6 @@ namespace DevExpress.XtraEditors
                 c.Text = Properties.Caption;
                 c.AutoCheck = !Properties.ReadOnly;
                 c.ThreeState = Properties.AllowGrayed;
-                c.CheckAlign = RightToLeft == RightToLeft.Yes ? ContentAlignment.MiddleRight : ContentAlignment.MiddleLeft;
             }
         }
 
@@ -739,11 +705,12 @@ namespace DevExpress.XtraEditors
                 popupForm = new Popup.CheckedPopupContainerForm(this);
                 popupForm.OkButton.Click += (s, e) => ApplyPopup();
                 popupForm.CloseButton.Click += (s, e) => ClosePopup();
+                popupForm.Deactivate += (s, e) => { if (popupForm.Visible) ClosePopup(); };
             }
             return popupForm;
         }
 
-        public override void ShowPopup()
+        internal override void ShowPopup()
         {
             if (Properties.ReadOnly || !RaiseQueryPopUp()) return;
             var f = GetPopupEditForm();
@@ -755,7 +722,7 @@ namespace DevExpress.XtraEditors
             if (!f.Visible) f.Show(FindForm());
         }
 
-        public override void ClosePopup()
+        internal override void ClosePopup()
         {
             if (popupForm != null && popupForm.Visible) popupForm.Hide();
             base.ClosePopup();
@@ -771,14 +738,12 @@ namespace DevExpress.XtraEditors
         }
 
         /// <summary>Sets EditValue from the items' check states.</summary>
-        public void RefreshEditValue()
+        internal void RefreshEditValue()
         {
             var text = Properties.GetCheckedValuesText();
             SetEditValue(text, false);
         }
 
-        public void CheckAll() { foreach (var i in Properties.Items) i.CheckState = CheckState.Checked; RefreshEditValue(); }
-        public void SetEditValue(object value) => EditValue = value;
 
         protected override void UpdateInner()
         {
@@ -793,10 +758,16 @@ namespace DevExpress.XtraEditors
                 i.CheckState = on ? CheckState.Checked : CheckState.Unchecked;
                 if (on) texts.Add(i.ToString());
             }
-            InnerControl.Text = texts.Count > 0 ? string.Join(Properties.SeparatorChar + " ", texts) : (EditValue == null ? Properties.NullText : "");
+            InnerControl.Text = string.Join(Properties.SeparatorChar + " ", texts);
         }
         protected override void OnInnerValueChanged() { }
-        protected internal override void OnPropertiesChanged() { base.OnPropertiesChanged(); }
+        protected internal override void OnPropertiesChanged()
+        {
+            base.OnPropertiesChanged();
+            if (TextBox == null) return;
+            TextBox.ReadOnly = true;
+            UpdateInner();
+        }
         public override string Text { get => InnerControl.Text; set => EditValue = value; }
     }
 
@@ -822,10 +793,7 @@ namespace DevExpress.XtraEditors
         protected internal override void OnPropertiesChanged()
         {
             base.OnPropertiesChanged();
-            if (InnerControl is PictureBox b)
-                b.SizeMode = Properties.SizeMode == PictureSizeMode.Clip ? PictureBoxSizeMode.Normal : Properties.SizeMode == PictureSizeMode.Stretch ? PictureBoxSizeMode.StretchImage : PictureBoxSizeMode.Zoom;
         }
-        public Image Image { get => Box.Image; set => EditValue = value; }
     }
 
     /// <summary>A progress bar; Position is the value.</summary>
@@ -879,12 +847,10 @@ namespace DevExpress.XtraEditors.Popup
 
         public CheckedPopupContainerForm(CheckedComboBoxEdit owner) : base(owner)
         {
-            OwnerEdit = owner;
             Controls.Add(list);
             list.BringToFront();
         }
 
-        public CheckedComboBoxEdit OwnerEdit { get; }
 
         internal void Fill(CheckedListBoxItemCollection items)
         {

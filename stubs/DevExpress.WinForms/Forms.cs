@@ -43,10 +43,6 @@ namespace DevExpress.XtraEditors
         public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) => MessageBox.Show(text, caption, buttons, icon);
         public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon, MessageBoxDefaultButton defaultButton) => MessageBox.Show(text, caption, buttons, icon, defaultButton);
         public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon, DefaultBoolean allowHtmlText) => MessageBox.Show(text, caption, buttons, icon);
-        public static DialogResult Show(IWin32Window owner, string text) => MessageBox.Show(owner, text);
-        public static DialogResult Show(IWin32Window owner, string text, string caption) => MessageBox.Show(owner, text, caption);
-        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons) => MessageBox.Show(owner, text, caption, buttons);
-        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) => MessageBox.Show(owner, text, caption, buttons, icon);
     }
 }
 
@@ -75,9 +71,8 @@ namespace DevExpress.XtraWaitForm
             return null;
         }
 
-        public virtual void SetCaption(string caption) { var p = FindPanel(this); if (p != null) p.Caption = caption; }
-        public virtual void SetDescription(string description) { var p = FindPanel(this); if (p != null) p.Description = description; }
-        public virtual void ProcessCommand(Enum cmd, object arg) { }
+        internal virtual void SetCaption(string caption) { var p = FindPanel(this); if (p != null) p.Caption = caption; }
+        internal virtual void SetDescription(string description) { var p = FindPanel(this); if (p != null) p.Description = description; }
     }
 
     /// <summary>A panel with a caption and a description line.</summary>

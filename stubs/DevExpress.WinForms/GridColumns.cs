@@ -25,7 +25,7 @@ namespace DevExpress.XtraGrid
         {
             SummaryType = summaryType; FieldName = fieldName; DisplayFormat = displayFormat;
         }
-        public SummaryItemType SummaryType { get; set; }
+        internal SummaryItemType SummaryType { get; set; }
         public string FieldName { get; set; } = "";
         public string DisplayFormat { get; set; } = "";
         public SummaryMode Mode { get; set; }
@@ -44,7 +44,7 @@ namespace DevExpress.XtraGrid
         }
 
         /// <summary>The text shown in the footer.</summary>
-        public string GetDisplayText(object value) => GetFormatDisplayText(string.IsNullOrEmpty(DisplayFormat) ? "{0}" : DisplayFormat, value);
+        internal string GetDisplayText(object value) => GetFormatDisplayText(string.IsNullOrEmpty(DisplayFormat) ? "{0}" : DisplayFormat, value);
     }
 
     public class GridColumnSummaryItem : GridSummaryItem
@@ -80,7 +80,6 @@ namespace DevExpress.XtraGrid
 
 namespace DevExpress.XtraGrid.Columns
 {
-    public enum FixedStyle { None = 0, Left = 1, Right = 2 }
 
     [TypeConverter(typeof(ExpandableObjectConverter))]
     public class OptionsColumn
@@ -89,23 +88,11 @@ namespace DevExpress.XtraGrid.Columns
         public bool ReadOnly { get; set; }
         public bool AllowShowHide { get; set; } = true;
         public bool AllowSort { get; set; } = true;
-        public bool AllowMove { get; set; } = true;
-        public bool AllowSize { get; set; } = true;
-        public bool AllowFocus { get; set; } = true;
-        public bool AllowGroup { get; set; } = true;
-        public bool FixedWidth { get; set; }
         public bool Printable { get; set; } = true;
         public bool ShowCaption { get; set; } = true;
         public bool TabStop { get; set; } = true;
     }
 
-    [TypeConverter(typeof(ExpandableObjectConverter))]
-    public class OptionsColumnFilter
-    {
-        public bool AllowFilter { get; set; } = true;
-        public bool AllowAutoFilter { get; set; } = true;
-        public DevExpress.Data.Filtering.FilterCondition AutoFilterCondition { get; set; }
-    }
 
     /// <summary>A column of a view: a field of the data source with caption, visibility and format.</summary>
     public class GridColumn : Component
@@ -117,12 +104,10 @@ namespace DevExpress.XtraGrid.Columns
             Summary = new GridColumnSummaryItemCollection(this);
         }
         internal ColumnView View;
-        public ColumnView ViewOwner => View;
         public string Name { get; set; } = "";
         public string FieldName { get; set; } = "";
         public string Caption { get => caption; set { caption = value ?? ""; View?.OnColumnsChanged(); } }
-        public string CustomizationCaption { get; set; }
-        public string GetCaption() => string.IsNullOrEmpty(caption) ? FieldName : caption;
+        internal string GetCaption() => string.IsNullOrEmpty(caption) ? FieldName : caption;
         public int VisibleIndex
         {
             get => visibleIndex;
@@ -140,16 +125,12 @@ namespace DevExpress.XtraGrid.Columns
         }
         public int Width { get; set; } = 75;
         public int MinWidth { get; set; }
-        public int MaxWidth { get; set; }
-        public int AbsoluteIndex => View == null ? -1 : View.Columns.IndexOf(this);
-        public int ColumnHandle => AbsoluteIndex;
         public RepositoryItem ColumnEdit { get; set; }
         public UnboundColumnType UnboundType { get; set; }
         public string UnboundExpression { get; set; }
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public DevExpress.XtraEditors.ImageOptions ImageOptions { get; } = new DevExpress.XtraEditors.ImageOptions();
         public OptionsColumn OptionsColumn { get; } = new OptionsColumn();
-        public OptionsColumnFilter OptionsFilter { get; } = new OptionsColumnFilter();
         public AppearanceObject AppearanceCell { get; } = new AppearanceObject();
         public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
         public GridColumnSummaryItemCollection Summary { get; }
@@ -161,19 +142,13 @@ namespace DevExpress.XtraGrid.Columns
                 return Summary[0];
             }
         }
-        public string SummaryText => Summary.Count == 0 || Summary[0].SummaryType == SummaryItemType.None ? "" : Summary[0].GetDisplayText(Summary[0].SummaryValue);
-        public int GroupIndex { get; set; } = -1;
-        public ColumnSortOrder SortOrder { get; set; }
         public ColumnSortMode SortMode { get; set; }
-        public FixedStyle Fixed { get; set; }
         public string ToolTip { get; set; }
         public object Tag { get; set; }
-        public bool IsUnbound => UnboundType != UnboundColumnType.Bound;
-        public void BestFit() { }
+        internal bool IsUnbound => UnboundType != UnboundColumnType.Bound;
         public override string ToString() => GetCaption();
     }
 
-    public enum ColumnSortOrder { None = 0, Ascending = 1, Descending = 2 }
 
     /// <summary>A tile view's column.</summary>
     public class TileViewColumn : GridColumn { }
@@ -190,7 +165,7 @@ namespace DevExpress.XtraGrid.Columns
             foreach (var c in this) if (string.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase)) return c;
             return null;
         }
-        public GridColumn ColumnByName(string name)
+        internal GridColumn ColumnByName(string name)
         {
             foreach (var c in this) if (c.Name == name) return c;
             return null;
@@ -203,8 +178,6 @@ namespace DevExpress.XtraGrid.Columns
             Add(c);
             return c;
         }
-        public GridColumn AddVisible(string fieldName) { var c = AddField(fieldName); c.Visible = true; return c; }
-        public GridColumn AddVisible(string fieldName, string caption) { var c = AddVisible(fieldName); c.Caption = caption; return c; }
         public void AddRange(GridColumn[] columns) { foreach (var c in columns) Add(c); }
         protected override void InsertItem(int index, GridColumn item)
         {

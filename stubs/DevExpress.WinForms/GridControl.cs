@@ -25,13 +25,12 @@ namespace DevExpress.XtraGrid
     public class GridLevelNode
     {
         public string RelationName { get; set; }
-        public BaseView LevelTemplate { get; set; }
         public GridLevelNodeCollection Nodes { get; } = new GridLevelNodeCollection();
     }
 
     public class GridLevelNodeCollection : Collection<GridLevelNode>
     {
-        public GridLevelNode Add(string relationName, BaseView template) { var n = new GridLevelNode { RelationName = relationName, LevelTemplate = template }; Add(n); return n; }
+        public GridLevelNode Add(string relationName, BaseView template) { var n = new GridLevelNode { RelationName = relationName }; Add(n); return n; }
         public void AddRange(GridLevelNode[] nodes) { foreach (var n in nodes) Add(n); }
     }
 
@@ -49,10 +48,8 @@ namespace DevExpress.XtraGrid
 
     public class GridControl : UserControl, ISupportInitialize
     {
-        public const int InvalidRowHandle = int.MinValue;
-        public const int NewItemRowHandle = int.MinValue + 1;
-        public const int AutoFilterRowHandle = int.MinValue + 2;
-
+        internal const int InvalidRowHandle = int.MinValue;
+        
         readonly DataGridView table;
         readonly FooterPanel footer;
         readonly FlowLayoutPanel tiles;
@@ -91,8 +88,6 @@ namespace DevExpress.XtraGrid
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
         public GridLevelNode LevelTree { get; } = new GridLevelNode();
         public ControlNavigator EmbeddedNavigator { get; } = new ControlNavigator();
-        public bool UseEmbeddedNavigator { get; set; }
-        public bool ShowOnlyPredefinedDetails { get; set; }
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         public bool IsPrintingAvailable => true;
 
@@ -110,9 +105,7 @@ namespace DevExpress.XtraGrid
                 else ScheduleRender(value);
             }
         }
-        public BaseView DefaultView => MainView;
         public BaseView FocusedView { get => MainView; set { } }
-        public IEnumerable<BaseView> Views => ViewCollection;
 
         public object DataSource
         {
@@ -129,7 +122,6 @@ namespace DevExpress.XtraGrid
             set { dataMember = value; if (dataSource != null && MainView is ColumnView cv) cv.SetDataSource(dataSource, dataMember); }
         }
 
-        public void RefreshDataSource() { if (MainView is ColumnView cv) cv.RefreshData(); }
         public void ForceInitialize() { if (renderPending) RenderPending(); }
         public void BeginUpdate() { }
         public void EndUpdate() { }
@@ -139,11 +131,7 @@ namespace DevExpress.XtraGrid
         // ---- exports of the main view ----
         ColumnView View => MainView as ColumnView;
         public void ExportToXlsx(string filePath) => View?.ExportToXlsx(filePath);
-        public void ExportToXls(string filePath) => View?.ExportToXls(filePath);
-        public void ExportToCsv(string filePath) => View?.ExportToCsv(filePath);
         public void ExportToPdf(string filePath) => View?.ExportToPdf(filePath);
-        public void ExportToText(string filePath) => View?.ExportToText(filePath);
-        public void ExportToHtml(string filePath) => View?.ExportToHtml(filePath);
 
         /// <summary>A plain preview: the main view's rows as text in a window.</summary>
         public void ShowPrintPreview()
@@ -155,7 +143,6 @@ namespace DevExpress.XtraGrid
                 f.ShowDialog(FindForm());
             }
         }
-        public void ShowRibbonPrintPreview() => ShowPrintPreview();
         public void Print() { }
 
         // ---- rendering ----
@@ -202,10 +189,9 @@ namespace DevExpress.XtraGrid
             for (int h = 0; h < view.Rows.Count; h++)
             {
                 var item = view.CreateItem(h);
-                var panel = new DevExpress.XtraEditors.TilePanel(item) { Size = view.OptionsTiles.ItemSize, Margin = new Padding(Math.Max(1, view.OptionsTiles.IndentBetweenItems / 2)) };
+                var panel = new DevExpress.XtraEditors.TilePanel(item) { Size = view.OptionsTiles.ItemSize, Margin = new Padding(4) };
                 panel.TileClick += (s, e) => view.RaiseItemClick(item);
                 panel.TileRightClick += (s, e) => view.RaiseItemRightClick(item);
-                panel.DoubleClick += (s, e) => view.RaiseItemDoubleClick(item);
                 tiles.Controls.Add(panel);
             }
             tiles.ResumeLayout();
@@ -272,7 +258,7 @@ namespace DevExpress.XtraGrid
             if (edit is RepositoryItemCheckEdit || edit == null && fieldType == typeof(bool)) dc = new DataGridViewCheckBoxColumn();
             else if (edit is RepositoryItemButtonEdit be && IsPlainButtonEdit(be))
             {
-                var text = be.Buttons.Count > 0 ? be.Buttons[0].DisplayText : "…";
+                var text = be.ShownButtons[0].DisplayText;
                 dc = new DataGridViewButtonColumn { Text = text, UseColumnTextForButtonValue = be.TextEditStyle == DevExpress.XtraEditors.Controls.TextEditStyles.HideTextEditor };
             }
             else if (edit is RepositoryItemPictureEdit || edit == null && (fieldType == typeof(byte[]) || fieldType != null && typeof(Image).IsAssignableFrom(fieldType)))
@@ -350,13 +336,6 @@ namespace DevExpress.XtraGrid
             return list.ToArray();
         }
 
-        internal void SelectRow(ColumnView view, int handle, bool select)
-        {
-            if (view == mainView && !renderPending && handle >= 0 && handle < table.Rows.Count) table.Rows[handle].Selected = select;
-        }
-        internal void ClearSelection(ColumnView view) { if (view == mainView) table.ClearSelection(); }
-        internal void SelectAllRows(ColumnView view) { if (view == mainView) table.SelectAll(); }
-        internal bool IsEditing(ColumnView view) => view == mainView && table.IsCurrentCellInEditMode;
         internal void BeginEdit(ColumnView view) { if (view == mainView && table.CurrentCell != null) table.BeginEdit(true); }
         internal void EndEdit(ColumnView view) { if (view == mainView && table.IsCurrentCellInEditMode) table.EndEdit(); }
 
@@ -434,7 +413,7 @@ namespace DevExpress.XtraGrid
                 base.OnMouseUp(e);
                 if (e.Button != MouseButtons.Right || !(owner.mainView is GridView gv)) return;
                 var cell = CellAt(e.Location);
-                var hit = new GridHitInfo { HitTest = GridHitTest.Footer, View = gv, Column = cell?.Column, HitPoint = e.Location, FooterCell = new GridFooterCellInfoArgs(cell?.Column, cell?.Item) };
+                var hit = new GridHitInfo { HitTest = GridHitTest.Footer, View = gv, Column = cell?.Column, FooterCell = new GridFooterCellInfoArgs(cell?.Column, cell?.Item) };
                 owner.ShowMenu(gv, GridMenuType.Summary, hit, PointToScreen(e.Location));
             }
         }
@@ -451,7 +430,6 @@ namespace DevExpress.XtraGrid
                 v.OnGridFocusedColumn(table.Columns[cell.ColumnIndex].Tag as GridColumn);
                 v.OnGridFocusedRow(cell.RowIndex);
             };
-            table.SelectionChanged += (s, e) => { if (!filling && mainView is ColumnView v) v.RaiseSelectionChanged(); };
             table.CellFormatting += OnCellFormatting;
             table.CurrentCellDirtyStateChanged += (s, e) => { if (table.IsCurrentCellDirty && table.CurrentCell is DataGridViewCheckBoxCell) table.CommitEdit(DataGridViewDataErrorContexts.Commit); };
             table.CellValueChanged += OnCellValueChanged;
@@ -473,25 +451,22 @@ namespace DevExpress.XtraGrid
                 var hit = CalcHitInfo(gv, table.PointToClient(Cursor.Position));
                 var col = e.ColumnIndex >= 0 ? table.Columns[e.ColumnIndex].Tag as GridColumn : null;
                 gv.RaiseRowClick(new RowClickEventArgs(me, e.RowIndex, hit));
-                if (col != null) gv.RaiseRowCellClick(new RowCellClickEventArgs(me, e.RowIndex, col, gv.GetRowCellValue(e.RowIndex, col), hit));
             };
             table.MouseUp += (s, e) =>
             {
                 if (mainView is BaseView bv) bv.RaiseMouseUp(e);
                 if (e.Button != MouseButtons.Right || !(mainView is GridView gv)) return;
                 var hit = CalcHitInfo(gv, e.Location);
-                if (hit.InRow && hit.RowHandle >= 0) gv.FocusedRowHandle = hit.RowHandle;
-                var type = hit.InColumn ? GridMenuType.Column : hit.InRow ? GridMenuType.Row : GridMenuType.User;
+                bool inRow = hit.HitTest == GridHitTest.RowCell || hit.HitTest == GridHitTest.RowIndicator;
+                if (inRow && hit.RowHandle >= 0) gv.FocusedRowHandle = hit.RowHandle;
+                var type = hit.HitTest == GridHitTest.Column ? GridMenuType.Column : inRow ? GridMenuType.Row : GridMenuType.User;
                 ShowMenu(gv, type, hit, table.PointToScreen(e.Location));
             };
             table.MouseDown += (s, e) => mainView?.RaiseMouseDown(e);
-            table.MouseMove += (s, e) => mainView?.RaiseMouseMove(e);
             table.MouseEnter += (s, e) => mainView?.RaiseMouseEnter(e);
-            table.MouseLeave += (s, e) => mainView?.RaiseMouseLeave(e);
             table.Click += (s, e) => mainView?.RaiseClick(e);
             table.DoubleClick += (s, e) => mainView?.RaiseDoubleClick(e);
             table.KeyDown += (s, e) => mainView?.RaiseKeyDown(e);
-            table.KeyUp += (s, e) => mainView?.RaiseKeyUp(e);
             table.KeyPress += (s, e) => mainView?.RaiseKeyPress(e);
             table.GotFocus += (s, e) => mainView?.RaiseGotFocus(e);
             table.LostFocus += (s, e) => mainView?.RaiseLostFocus(e);
@@ -538,8 +513,12 @@ namespace DevExpress.XtraGrid
             var dc = table.Columns[e.ColumnIndex];
             if (!(dc.Tag is GridColumn col) || dc is DataGridViewButtonColumn) return;
             var value = table.Rows[e.RowIndex].Cells[e.ColumnIndex].Value;
-            view.RaiseCellValueChanging(e.RowIndex, col, value);
-            view.SetRowCellValue(e.RowIndex, col, value);
+            try { view.SetRowCellValue(e.RowIndex, col, value); }
+            catch (Exception ex) when (ex is ArgumentException || ex is FormatException || ex is InvalidCastException || ex is System.Data.DataException)
+            {
+                // a value the field cannot take: the cell shows the row's value again
+                BeginInvoke((Action)(() => RefreshRow(view, e.RowIndex)));
+            }
         }
 
         void OnCellContentClick(object sender, DataGridViewCellEventArgs e)
@@ -549,7 +528,7 @@ namespace DevExpress.XtraGrid
             if (!(dc is DataGridViewButtonColumn) || !(dc.Tag is GridColumn col) || !(col.ColumnEdit is RepositoryItemButtonEdit be)) return;
             view.FocusedRowHandle = e.RowIndex;
             be.RaiseClick(this, EventArgs.Empty);
-            if (be.Buttons.Count > 0) be.RaiseButtonClick(this, new DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(be.Buttons[0]));
+            be.RaiseButtonClick(this, new DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(be.ShownButtons[0]));
         }
 
         /// <summary>Raises PopupMenuShowing and shows the items the handlers added.</summary>
@@ -565,7 +544,7 @@ namespace DevExpress.XtraGrid
         /// <summary>What is under a point (grid control coordinates).</summary>
         internal GridHitInfo CalcHitInfo(GridView view, Point p)
         {
-            var hit = new GridHitInfo { View = view, HitPoint = p };
+            var hit = new GridHitInfo { View = view };
             if (view != mainView) return hit;
             if (footer.Visible && footer.Bounds.Contains(p))
             {

@@ -29,8 +29,7 @@ namespace DevExpress.XtraGrid.Views.Base
 
     public class FocusedRowChangedEventArgs : EventArgs
     {
-        public FocusedRowChangedEventArgs(int prevFocusedRowHandle, int focusedRowHandle) { PrevFocusedRowHandle = prevFocusedRowHandle; FocusedRowHandle = focusedRowHandle; }
-        public int PrevFocusedRowHandle { get; }
+        public FocusedRowChangedEventArgs(int prevFocusedRowHandle, int focusedRowHandle) { FocusedRowHandle = focusedRowHandle; }
         public int FocusedRowHandle { get; }
     }
     public delegate void FocusedRowChangedEventHandler(object sender, FocusedRowChangedEventArgs e);
@@ -53,7 +52,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public object Row { get; }
         public object Value { get; set; }
         public bool IsGetData { get; }
-        public bool IsSetData => !IsGetData;
     }
     public delegate void CustomColumnDataEventHandler(object sender, CustomColumnDataEventArgs e);
 
@@ -65,7 +63,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public object Value { get; }
         public string DisplayText { get; set; }
         public int ListSourceRowIndex { get; }
-        public bool IsForGroupRow => false;
     }
     public delegate void CustomColumnDisplayTextEventHandler(object sender, CustomColumnDisplayTextEventArgs e);
 
@@ -80,7 +77,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public AppearanceObject Appearance { get; }
         public bool Handled { get; set; }
         public Graphics Graphics { get; set; }
-        public Rectangle Bounds { get; set; }
     }
     public delegate void RowCellCustomDrawEventHandler(object sender, RowCellCustomDrawEventArgs e);
 
@@ -101,40 +97,31 @@ namespace DevExpress.XtraGrid.Views.Base
         public event EventHandler Click;
         public event EventHandler DoubleClick;
         public event KeyEventHandler KeyDown;
-        public event KeyEventHandler KeyUp;
         public event KeyPressEventHandler KeyPress;
         public event MouseEventHandler MouseDown;
         public event MouseEventHandler MouseUp;
-        public event MouseEventHandler MouseMove;
         public event EventHandler MouseEnter;
-        public event EventHandler MouseLeave;
         public event EventHandler GotFocus;
         public event EventHandler LostFocus;
         internal void RaiseClick(EventArgs e) => Click?.Invoke(this, e);
         internal void RaiseDoubleClick(EventArgs e) => DoubleClick?.Invoke(this, e);
         internal void RaiseKeyDown(KeyEventArgs e) => KeyDown?.Invoke(this, e);
-        internal void RaiseKeyUp(KeyEventArgs e) => KeyUp?.Invoke(this, e);
         internal void RaiseKeyPress(KeyPressEventArgs e) => KeyPress?.Invoke(this, e);
         internal void RaiseMouseDown(MouseEventArgs e) => MouseDown?.Invoke(this, e);
         internal void RaiseMouseUp(MouseEventArgs e) => MouseUp?.Invoke(this, e);
-        internal void RaiseMouseMove(MouseEventArgs e) => MouseMove?.Invoke(this, e);
         internal void RaiseMouseEnter(EventArgs e) => MouseEnter?.Invoke(this, e);
-        internal void RaiseMouseLeave(EventArgs e) => MouseLeave?.Invoke(this, e);
         internal void RaiseGotFocus(EventArgs e) => GotFocus?.Invoke(this, e);
         internal void RaiseLostFocus(EventArgs e) => LostFocus?.Invoke(this, e);
-        public bool IsDetailView => false;
         public virtual void BeginInit() { }
         public virtual void EndInit() { }
         public void BeginUpdate() { updateLevel++; }
         public void EndUpdate() { if (updateLevel > 0 && --updateLevel == 0) LayoutChanged(); }
         protected int updateLevel;
-        public virtual void LayoutChanged() { }
-        public virtual void RefreshData() { }
+        internal virtual void LayoutChanged() { }
+        internal virtual void RefreshData() { }
         public virtual bool PostEditor() => true;
         public virtual bool UpdateCurrentRow() => true;
         public virtual void CopyToClipboard() { }
-        public void Invalidate() => GridControl?.Invalidate();
-        public bool IsFocusedView => GridControl != null && GridControl.FocusedView == this;
     }
 
     /// <summary>A view with columns over data source rows.</summary>
@@ -147,7 +134,6 @@ namespace DevExpress.XtraGrid.Views.Base
         internal List<object> Rows = new List<object>();
         bool dirty;
         int focusedRowHandle = GridControl.InvalidRowHandle;
-        readonly HashSet<object> selected = new HashSet<object>();
 
         public ColumnView() { Columns = new GridColumnCollection(this); }
         public ColumnView(GridControl grid) : this() { GridControl = grid; }
@@ -160,26 +146,19 @@ namespace DevExpress.XtraGrid.Views.Base
         public ViewPrintOptions OptionsPrint { get; } = new ViewPrintOptions();
         public ClipboardOptions OptionsClipboard { get; } = new ClipboardOptions();
         public GridFormatRuleCollection FormatRules { get; } = new GridFormatRuleCollection();
-        public string ActiveFilterString { get; set; } = "";
-        public bool ActiveFilterEnabled { get; set; } = true;
 
         internal virtual GridColumn CreateColumn() => new GridColumn();
         internal int NextVisibleIndex() => Columns.Count(c => c.Visible);
 
         public event FocusedRowChangedEventHandler FocusedRowChanged;
-        public event EventHandler FocusedColumnChanged;
         public event CellValueChangedEventHandler CellValueChanged;
-        public event CellValueChangedEventHandler CellValueChanging;
         public event CustomColumnDataEventHandler CustomUnboundColumnData;
         public event CustomColumnDisplayTextEventHandler CustomColumnDisplayText;
-        public event EventHandler SelectionChanged;
-        public event EventHandler DataSourceChanged;
-        public event CancelEventHandler ShowingEditor;
 
         // ---- data ----
 
         /// <summary>Gives the view its rows (the grid control's DataSource, or a lookup's).</summary>
-        public void SetDataSource(object source, string member = null)
+        internal void SetDataSource(object source, string member = null)
         {
             if (watched != null) watched.ListChanged -= OnListChanged;
             dataSource = source; dataMember = member;
@@ -187,9 +166,7 @@ namespace DevExpress.XtraGrid.Views.Base
             watched = sourceList as IBindingList;
             if (watched != null) watched.ListChanged += OnListChanged;
             if (Columns.Count == 0 && OptionsBehavior.AutoPopulateColumns && !(source is string) && source != null) PopulateColumnsCore(source, member);
-            selected.Clear();
             Reload(true);
-            DataSourceChanged?.Invoke(this, EventArgs.Empty);
         }
 
         public object DataSource => dataSource;
@@ -217,7 +194,6 @@ namespace DevExpress.XtraGrid.Views.Base
             var previous = focusedRowHandle >= 0 && focusedRowHandle < Rows.Count ? Rows[focusedRowHandle] : null;
             Rows = new List<object>();
             if (sourceList != null) foreach (var r in sourceList) Rows.Add(r);
-            selected.RemoveWhere(r => !Rows.Contains(r));
             GridControl?.RenderView(this);
             int newFocus = Rows.Count == 0 ? GridControl.InvalidRowHandle : 0;
             if (!resetFocus && previous != null) { int i = Rows.IndexOf(previous); if (i >= 0) newFocus = i; else newFocus = Math.Min(Math.Max(focusedRowHandle, 0), Rows.Count - 1); }
@@ -232,29 +208,21 @@ namespace DevExpress.XtraGrid.Views.Base
             focusedRowHandle = focusedRow == null ? focusedRowHandle : Rows.IndexOf(focusedRow);
         }
 
-        public override void RefreshData() { Reload(false); }
-        public override void LayoutChanged() { if (updateLevel == 0) GridControl?.RenderView(this); }
+        internal override void RefreshData() { Reload(false); }
+        internal override void LayoutChanged() { if (updateLevel == 0) GridControl?.RenderView(this); }
         internal void OnColumnsChanged() { if (updateLevel == 0 && GridControl != null && GridControl.MainView == this && !GridControl.Initializing) GridControl.ScheduleRender(this); }
 
         public int RowCount { get { EnsureRows(); return Rows.Count; } }
         public int DataRowCount => RowCount;
-        public bool IsValidRowHandle(int rowHandle) { EnsureRows(); return rowHandle >= 0 && rowHandle < Rows.Count; }
-        public bool IsDataRow(int rowHandle) => IsValidRowHandle(rowHandle);
-        public bool IsNewItemRow(int rowHandle) => rowHandle == GridControl.NewItemRowHandle;
-        public bool IsGroupRow(int rowHandle) => false;
+        internal bool IsValidRowHandle(int rowHandle) { EnsureRows(); return rowHandle >= 0 && rowHandle < Rows.Count; }
 
+        public int GetVisibleRowHandle(int visibleIndex) => visibleIndex;
         public object GetRow(int rowHandle) => IsValidRowHandle(rowHandle) ? Rows[rowHandle] : null;
         public DataRow GetDataRow(int rowHandle)
         {
             var r = GetRow(rowHandle);
             return r is DataRowView drv ? drv.Row : r as DataRow;
         }
-        public object GetFocusedRow() => GetRow(FocusedRowHandle);
-        public DataRow GetFocusedDataRow() => GetDataRow(FocusedRowHandle);
-        public int GetDataSourceRowIndex(int rowHandle) { var r = GetRow(rowHandle); return r == null || sourceList == null ? -1 : sourceList.IndexOf(r); }
-        public int GetRowHandle(int dataSourceIndex) { EnsureRows(); if (sourceList == null || dataSourceIndex < 0 || dataSourceIndex >= sourceList.Count) return GridControl.InvalidRowHandle; return Rows.IndexOf(sourceList[dataSourceIndex]); }
-        public int GetVisibleIndex(int rowHandle) => rowHandle;
-        public int GetVisibleRowHandle(int visibleIndex) => visibleIndex;
 
         /// <summary>The value of a field of a row: a data field, or an unbound column's value.</summary>
         internal object GetRowValue(object row, GridColumn column, string fieldName)
@@ -288,8 +256,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public string GetRowCellDisplayText(int rowHandle, GridColumn column) => column == null ? "" : GetDisplayText(GetRow(rowHandle), column);
         public string GetRowCellDisplayText(int rowHandle, string fieldName) => GetRowCellDisplayText(rowHandle, Columns.ColumnByFieldName(fieldName));
         public string GetFocusedDisplayText() => GetRowCellDisplayText(FocusedRowHandle, FocusedColumn);
-        public string GetFocusedRowCellDisplayText(string fieldName) => GetRowCellDisplayText(FocusedRowHandle, fieldName);
-        public string GetFocusedRowCellDisplayText(GridColumn column) => GetRowCellDisplayText(FocusedRowHandle, column);
 
         internal string GetDisplayText(object row, GridColumn column)
         {
@@ -347,10 +313,7 @@ namespace DevExpress.XtraGrid.Views.Base
             }
             SetRowCellValue(rowHandle, col, value);
         }
-        public void SetFocusedRowCellValue(GridColumn column, object value) => SetRowCellValue(FocusedRowHandle, column, value);
-        public void SetFocusedRowCellValue(string fieldName, object value) => SetRowCellValue(FocusedRowHandle, fieldName, value);
         internal void RaiseCellValueChanged(int rowHandle, GridColumn column, object value) => CellValueChanged?.Invoke(this, new CellValueChangedEventArgs(rowHandle, column, value));
-        internal void RaiseCellValueChanging(int rowHandle, GridColumn column, object value) => CellValueChanging?.Invoke(this, new CellValueChangedEventArgs(rowHandle, column, value));
 
         /// <summary>Deletes a row from the data source.</summary>
         public void DeleteRow(int rowHandle)
@@ -363,7 +326,6 @@ namespace DevExpress.XtraGrid.Views.Base
             if (!(sourceList is IBindingList)) { dirty = true; }
             Reload(false);
         }
-        public void DeleteSelectedRows() { foreach (var h in GetSelectedRows().OrderByDescending(h => h)) DeleteRow(h); }
 
         // ---- focus and selection ----
 
@@ -389,47 +351,28 @@ namespace DevExpress.XtraGrid.Views.Base
         public GridColumn FocusedColumn
         {
             get => focusedColumn ?? Columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex).FirstOrDefault();
-            set { if (focusedColumn == value) return; focusedColumn = value; GridControl?.ShowFocusedRow(this, focusedRowHandle); FocusedColumnChanged?.Invoke(this, EventArgs.Empty); }
+            set { if (focusedColumn == value) return; focusedColumn = value; GridControl?.ShowFocusedRow(this, focusedRowHandle); }
         }
-        internal void OnGridFocusedColumn(GridColumn column) { if (column != null && column != focusedColumn) { focusedColumn = column; FocusedColumnChanged?.Invoke(this, EventArgs.Empty); } }
+        internal void OnGridFocusedColumn(GridColumn column) { if (column != null) focusedColumn = column; }
 
         public int[] GetSelectedRows()
         {
             EnsureRows();
             var grid = GridControl?.GetSelectedHandles(this);
             if (grid != null) return grid;
-            var list = new List<int>();
-            for (int i = 0; i < Rows.Count; i++) if (selected.Contains(Rows[i])) list.Add(i);
-            if (list.Count == 0 && focusedRowHandle >= 0) list.Add(focusedRowHandle);
-            return list.ToArray();
+            return focusedRowHandle >= 0 ? new[] { focusedRowHandle } : new int[0];
         }
-        public int SelectedRowsCount => GetSelectedRows().Length;
-        public bool IsRowSelected(int rowHandle) => GetSelectedRows().Contains(rowHandle);
-        public void SelectRow(int rowHandle) { var r = GetRow(rowHandle); if (r != null) { selected.Add(r); GridControl?.SelectRow(this, rowHandle, true); SelectionChanged?.Invoke(this, EventArgs.Empty); } }
-        public void UnselectRow(int rowHandle) { var r = GetRow(rowHandle); if (r != null) { selected.Remove(r); GridControl?.SelectRow(this, rowHandle, false); SelectionChanged?.Invoke(this, EventArgs.Empty); } }
-        public void ClearSelection() { selected.Clear(); GridControl?.ClearSelection(this); SelectionChanged?.Invoke(this, EventArgs.Empty); }
-        public void SelectAll() { EnsureRows(); foreach (var r in Rows) selected.Add(r); GridControl?.SelectAllRows(this); SelectionChanged?.Invoke(this, EventArgs.Empty); }
-        internal void RaiseSelectionChanged() => SelectionChanged?.Invoke(this, EventArgs.Empty);
 
-        public void MoveFirst() => FocusedRowHandle = 0;
-        public void MoveLast() => FocusedRowHandle = RowCount - 1;
-        public void MoveNext() => FocusedRowHandle = FocusedRowHandle + 1;
-        public void MovePrev() => FocusedRowHandle = FocusedRowHandle - 1;
 
         // ---- editing ----
 
         public DevExpress.XtraEditors.BaseEdit ActiveEditor => null;
-        public bool IsEditing => GridControl?.IsEditing(this) ?? false;
         public void ShowEditor()
         {
-            var e = new CancelEventArgs();
-            ShowingEditor?.Invoke(this, e);
-            if (!e.Cancel) GridControl?.BeginEdit(this);
+            GridControl?.BeginEdit(this);
         }
-        public void CloseEditor() => GridControl?.EndEdit(this);
         public override bool PostEditor() { GridControl?.EndEdit(this); return true; }
         public override bool UpdateCurrentRow() { GridControl?.EndEdit(this); return true; }
-        public void HideEditor() => GridControl?.EndEdit(this);
 
         // ---- columns ----
 
@@ -455,13 +398,7 @@ namespace DevExpress.XtraGrid.Views.Base
             OnColumnsChanged();
         }
 
-        public GridColumn GetVisibleColumn(int index) => Columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex).ElementAtOrDefault(index);
-        public IEnumerable<GridColumn> VisibleColumnsInOrder => Columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex);
-        public void ClearColumnsFilter() { ActiveFilterString = ""; }
-        public void ClearSorting() { }
-        public void BestFitColumns() { }
-        public void BeginDataUpdate() => BeginUpdate();
-        public void EndDataUpdate() { EndUpdate(); Reload(false); }
+        internal IEnumerable<GridColumn> VisibleColumnsInOrder => Columns.Where(c => c.Visible).OrderBy(c => c.VisibleIndex);
 
         // ---- summaries ----
 
@@ -497,7 +434,6 @@ namespace DevExpress.XtraGrid.Views.Base
         }
 
         public void UpdateTotalSummary() => GridControl?.UpdateFooter(this);
-        public void UpdateSummary() => GridControl?.UpdateFooter(this);
 
         // ---- export ----
 
@@ -549,7 +485,7 @@ namespace DevExpress.XtraGrid.Views.Base
             return s.Length == 0 ? "Sheet1" : s;
         }
 
-        public void ExportToCsv(string filePath)
+        internal void ExportToCsv(string filePath)
         {
             var sb = new StringBuilder();
             foreach (var row in GetTextTable()) sb.AppendLine(string.Join(",", row.Select(Csv)));
@@ -558,10 +494,8 @@ namespace DevExpress.XtraGrid.Views.Base
         static string Csv(string s) => s.IndexOfAny(new[] { ',', '"', '\n', '\r' }) >= 0 ? "\"" + s.Replace("\"", "\"\"") + "\"" : s;
 
         /// <summary>Plain-text export (tab-separated lines), used for PDF, XLS, text and HTML.</summary>
-        public void ExportToText(string filePath) => File.WriteAllText(filePath, GetPlainText(), Encoding.UTF8);
+        internal void ExportToText(string filePath) => File.WriteAllText(filePath, GetPlainText(), Encoding.UTF8);
         public void ExportToPdf(string filePath) => ExportToText(filePath);
-        public void ExportToXls(string filePath) => ExportToText(filePath);
-        public void ExportToHtml(string filePath) => ExportToText(filePath);
         internal string GetPlainText()
         {
             var sb = new StringBuilder();
@@ -670,12 +604,8 @@ namespace DevExpress.XtraGrid.Views.Base
     {
         public bool Editable { get; set; } = true;
         public bool ReadOnly { get; set; }
-        public bool AutoPopulateColumns { get; set; } = true;
+        internal bool AutoPopulateColumns => true;
         public EditorShowMode EditorShowMode { get; set; }
-        public bool AllowAddRows { get; set; }
-        public bool AllowDeleteRows { get; set; }
-        public bool AutoExpandAllGroups { get; set; }
-        public bool AllowIncrementalSearch { get; set; }
     }
 
     [TypeConverter(typeof(ExpandableObjectConverter))]
@@ -684,8 +614,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool MultiSelect { get; set; }
         public GridMultiSelectMode MultiSelectMode { get; set; }
         public bool EnableAppearanceFocusedCell { get; set; } = true;
-        public bool EnableAppearanceFocusedRow { get; set; } = true;
-        public bool EnableAppearanceHideSelection { get; set; } = true;
     }
 
     [TypeConverter(typeof(ExpandableObjectConverter))]
@@ -704,7 +632,6 @@ namespace DevExpress.XtraGrid.Views.Base
     [TypeConverter(typeof(ExpandableObjectConverter))]
     public class ColumnViewOptionsFilter
     {
-        public bool AllowFilterEditor { get; set; } = true;
         public GridInHeaderSearchMode InHeaderSearchMode { get; set; }
         public ShowInHeaderSearchResultsMode ShowInHeaderSearchResults { get; set; }
     }
@@ -716,9 +643,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public bool EnableAppearanceEvenRow { get; set; }
         public bool PrintPreview { get; set; }
         public bool PrintDetails { get; set; }
-        public bool AutoWidth { get; set; } = true;
-        public bool PrintHeader { get; set; } = true;
-        public bool PrintFooter { get; set; } = true;
     }
 
     [TypeConverter(typeof(ExpandableObjectConverter))]
@@ -727,7 +651,6 @@ namespace DevExpress.XtraGrid.Views.Base
         public DefaultBoolean AllowCopy { get; set; }
         public DefaultBoolean AllowHtmlFormat { get; set; }
         public DefaultBoolean AllowExcelFormat { get; set; }
-        public DefaultBoolean CopyColumnHeaders { get; set; }
     }
 
     /// <summary>The view's conditional-formatting rules (held; not applied).</summary>

@@ -30,10 +30,7 @@ namespace DevExpress.XtraGrid.Views.Grid
         public bool ShowGroupPanel { get; set; } = true;
         public bool ShowColumnHeaders { get; set; } = true;
         public bool ShowIndicator { get; set; } = true;
-        public bool ShowAutoFilterRow { get; set; }
-        public bool ShowViewCaption { get; set; }
         public bool ColumnAutoWidth { get; set; } = true;
-        public bool RowAutoHeight { get; set; }
         public bool EnableAppearanceOddRow { get; set; }
         public bool EnableAppearanceEvenRow { get; set; }
         public bool AllowHtmlDrawHeaders { get; set; }
@@ -57,22 +54,15 @@ namespace DevExpress.XtraGrid.Views.Grid
         public AppearanceObject EvenRow { get; } = new AppearanceObject();
         public AppearanceObject SelectedRow { get; } = new AppearanceObject();
         public AppearanceObject FocusedRow { get; } = new AppearanceObject();
-        public AppearanceObject FocusedCell { get; } = new AppearanceObject();
         public AppearanceObject ViewCaption { get; } = new AppearanceObject();
-        public AppearanceObject FooterPanel { get; } = new AppearanceObject();
-        public AppearanceObject GroupPanel { get; } = new AppearanceObject();
-        public AppearanceObject GroupRow { get; } = new AppearanceObject();
+        internal AppearanceObject FooterPanel { get; } = new AppearanceObject();
         public AppearanceObject Empty { get; } = new AppearanceObject();
         public AppearanceObject FieldValue { get; } = new AppearanceObject();
-        public AppearanceObject FieldCaption { get; } = new AppearanceObject();
-        public AppearanceObject CardCaption { get; } = new AppearanceObject();
     }
 
     [TypeConverter(typeof(ExpandableObjectConverter))]
     public class GridOptionsMenu
     {
-        public bool EnableColumnMenu { get; set; } = true;
-        public bool EnableFooterMenu { get; set; } = true;
         public bool ShowGroupSortSummaryItems { get; set; } = true;
     }
 
@@ -80,9 +70,6 @@ namespace DevExpress.XtraGrid.Views.Grid
     public class GridOptionsCustomization
     {
         public bool AllowSort { get; set; } = true;
-        public bool AllowFilter { get; set; } = true;
-        public bool AllowGroup { get; set; } = true;
-        public bool AllowColumnMoving { get; set; } = true;
     }
 
     public class RowCellStyleEventArgs : EventArgs
@@ -100,7 +87,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public RowStyleEventArgs(int rowHandle, AppearanceObject appearance) { RowHandle = rowHandle; Appearance = appearance; }
         public int RowHandle { get; }
         public AppearanceObject Appearance { get; }
-        public bool HighPriority { get; set; }
     }
     public delegate void RowStyleEventHandler(object sender, RowStyleEventArgs e);
 
@@ -113,13 +99,6 @@ namespace DevExpress.XtraGrid.Views.Grid
     }
     public delegate void RowClickEventHandler(object sender, RowClickEventArgs e);
 
-    public class RowCellClickEventArgs : RowClickEventArgs
-    {
-        public RowCellClickEventArgs(MouseEventArgs e, int rowHandle, GridColumn column, object cellValue, GridHitInfo hitInfo) : base(e, rowHandle, hitInfo) { Column = column; CellValue = cellValue; }
-        public GridColumn Column { get; }
-        public object CellValue { get; }
-    }
-    public delegate void RowCellClickEventHandler(object sender, RowCellClickEventArgs e);
 
     /// <summary>What the footer cell shows; handlers set DisplayText.</summary>
     public class FooterCellInfoArgs
@@ -193,8 +172,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public string LevelName { get; set; } = "";
         public int RowHeight { get; set; } = -1;
         public int DetailHeight { get; set; } = 350;
-        public string GroupPanelText { get; set; }
-        public int GroupCount => 0;
 
         public event RowCellStyleEventHandler RowCellStyle;
         public event RowStyleEventHandler RowStyle;
@@ -203,11 +180,8 @@ namespace DevExpress.XtraGrid.Views.Grid
         public event FooterCellCustomDrawEventHandler CustomDrawRowFooterCell;
         public event PopupMenuShowingEventHandler PopupMenuShowing;
         public event RowClickEventHandler RowClick;
-        public event RowCellClickEventHandler RowCellClick;
         public event MasterRowGetRelationNameEventHandler MasterRowGetRelationDisplayCaption;
-        public event MasterRowGetRelationNameEventHandler MasterRowGetRelationName;
         public event CustomMasterRowEventHandler MasterRowExpanded;
-        public event CustomMasterRowEventHandler MasterRowCollapsed;
 
         internal bool HasRowStyle => RowStyle != null || RowCellStyle != null;
         internal void RaiseRowStyle(RowStyleEventArgs e) => RowStyle?.Invoke(this, e);
@@ -218,7 +192,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         internal void RaiseCustomDrawFooterCell(FooterCellCustomDrawEventArgs e) => CustomDrawFooterCell?.Invoke(this, e);
         internal void RaisePopupMenuShowing(PopupMenuShowingEventArgs e) => PopupMenuShowing?.Invoke(this, e);
         internal void RaiseRowClick(RowClickEventArgs e) => RowClick?.Invoke(this, e);
-        internal void RaiseRowCellClick(RowCellClickEventArgs e) => RowCellClick?.Invoke(this, e);
 
         /// <summary>What is at a point of the grid control.</summary>
         public GridHitInfo CalcHitInfo(Point point) => GridControl?.CalcHitInfo(this, point) ?? new GridHitInfo();
@@ -227,19 +200,13 @@ namespace DevExpress.XtraGrid.Views.Grid
         // master-detail: no detail views are shown
         public void SetMasterRowExpanded(int rowHandle, bool expand) { }
         public void SetMasterRowExpanded(int rowHandle, int relationIndex, bool expand) { }
-        public bool GetMasterRowExpanded(int rowHandle) => false;
         public BaseView GetDetailView(int rowHandle, int relationIndex) => null;
-        public void ExpandAllGroups() { }
-        public void CollapseAllGroups() { }
-        public void ShowFindPanel() { }
-        public void HideFindPanel() { }
-        public string FindFilterText { get; set; } = "";
     }
 }
 
 namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
 {
-    public enum GridHitTest { None = 0, Row = 1, RowCell = 2, Column = 3, ColumnPanel = 4, Footer = 5, RowIndicator = 6, EmptyRow = 7 }
+    internal enum GridHitTest { None = 0, Row = 1, RowCell = 2, Column = 3, ColumnPanel = 4, Footer = 5, RowIndicator = 6, EmptyRow = 7 }
 
     /// <summary>The footer cell under the mouse.</summary>
     public class GridFooterCellInfoArgs
@@ -254,18 +221,12 @@ namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
     public class GridHitInfo
     {
         public GridHitInfo() { }
-        public GridHitTest HitTest { get; set; }
+        internal GridHitTest HitTest { get; set; }
         public int RowHandle { get; set; } = GridControl.InvalidRowHandle;
         public GridColumn Column { get; set; }
-        public Point HitPoint { get; set; }
         public GridFooterCellInfoArgs FooterCell { get; set; }
         public BaseView View { get; set; }
-        public bool InRow => HitTest == GridHitTest.Row || HitTest == GridHitTest.RowCell;
         public bool InRowCell => HitTest == GridHitTest.RowCell;
-        public bool InDataRow => InRow && RowHandle >= 0;
-        public bool InColumn => HitTest == GridHitTest.Column;
-        public bool InColumnPanel => HitTest == GridHitTest.Column || HitTest == GridHitTest.ColumnPanel;
-        public bool InFooter => HitTest == GridHitTest.Footer;
         public bool IsValid => HitTest != GridHitTest.None;
     }
 }
@@ -275,47 +236,29 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
     /// <summary>A band: a header over a group of columns.</summary>
     public class GridBand : Component
     {
-        public GridBand() { Columns = new BandedGridColumnCollection(this); }
+        public GridBand() { }
         public string Caption { get; set; } = "";
         public string Name { get; set; } = "";
         public bool Visible { get; set; } = true;
         public int VisibleIndex { get; set; }
         public int Width { get; set; }
-        public int RowCount { get; set; } = 1;
         public object Tag { get; set; }
         public AppearanceObject AppearanceHeader { get; } = new AppearanceObject();
-        public BandedGridColumnCollection Columns { get; }
+        public BandedGridColumnCollection Columns { get; } = new BandedGridColumnCollection();
         public GridBandCollection Children { get; } = new GridBandCollection();
-        public OptionsBand OptionsBand { get; } = new OptionsBand();
     }
 
-    public class OptionsBand
-    {
-        public bool AllowMove { get; set; } = true;
-        public bool AllowSize { get; set; } = true;
-        public bool ShowCaption { get; set; } = true;
-        public bool AllowPress { get; set; } = true;
-    }
 
     public class GridBandCollection : Collection<GridBand>
     {
         public void AddRange(GridBand[] bands) { foreach (var b in bands) Add(b); }
-        public GridBand AddBand(string caption) { var b = new GridBand { Caption = caption }; Add(b); return b; }
     }
 
-    public class BandedGridColumnCollection : Collection<BandedGridColumn>
-    {
-        readonly GridBand band;
-        internal BandedGridColumnCollection(GridBand band) { this.band = band; }
-        protected override void InsertItem(int index, BandedGridColumn item) { item.OwnerBand = band; base.InsertItem(index, item); }
-    }
+    public class BandedGridColumnCollection : Collection<BandedGridColumn> { }
 
     public class BandedGridColumn : GridColumn
     {
-        public GridBand OwnerBand { get; set; }
         public int RowIndex { get; set; }
-        public int ColVIndex { get; set; }
-        public bool AutoFillDown { get; set; }
     }
 
     /// <summary>A grid view with bands over its columns (shown as a plain table).</summary>
@@ -327,7 +270,6 @@ namespace DevExpress.XtraGrid.Views.BandedGrid
         internal override GridColumn CreateColumn() => new BandedGridColumn();
     }
 
-    public class AdvBandedGridView : BandedGridView { }
 }
 
 namespace DevExpress.XtraGrid.Views.Card
@@ -337,7 +279,6 @@ namespace DevExpress.XtraGrid.Views.Card
     {
         public CardView() { }
         public CardView(GridControl grid) : base(grid) { }
-        public string CardCaptionFormat { get; set; }
         public int CardWidth { get; set; }
         public int MaximumCardRows { get; set; }
     }
@@ -345,7 +286,6 @@ namespace DevExpress.XtraGrid.Views.Card
 
 namespace DevExpress.XtraGrid.Views.Tile
 {
-    public enum TileViewOrientation { Horizontal = 0, Vertical = 1 }
 
     /// <summary>A tile for one row of a TileView.</summary>
     public class TileViewItem : DevExpress.XtraEditors.TileItem
@@ -380,29 +320,8 @@ namespace DevExpress.XtraGrid.Views.Tile
     public class TileViewOptionsTiles
     {
         public Size ItemSize { get; set; } = new Size(248, 120);
-        public TileViewOrientation Orientation { get; set; }
-        public int RowCount { get; set; }
-        public int ColumnCount { get; set; }
-        public Padding Padding { get; set; }
-        public int IndentBetweenItems { get; set; } = 8;
-        public bool ShowGroupText { get; set; } = true;
     }
 
-    public class TileViewColumnSet
-    {
-        public GridColumn GroupColumn { get; set; }
-        public GridColumn BackgroundImageColumn { get; set; }
-        public GridColumn CheckedColumn { get; set; }
-    }
-
-    public class TileViewAppearances
-    {
-        public AppearanceObject ItemNormal { get; } = new AppearanceObject();
-        public AppearanceObject ItemFocused { get; } = new AppearanceObject();
-        public AppearanceObject ItemPressed { get; } = new AppearanceObject();
-        public AppearanceObject ItemHovered { get; } = new AppearanceObject();
-        public AppearanceObject ItemSelected { get; } = new AppearanceObject();
-    }
 
     /// <summary>The tile view: one clickable tile per row, its texts from TileTemplate.</summary>
     public class TileView : ColumnView
@@ -412,11 +331,8 @@ namespace DevExpress.XtraGrid.Views.Tile
         internal override GridColumn CreateColumn() => new TileViewColumn();
         public Collection<TileViewItemElement> TileTemplate { get; } = new Collection<TileViewItemElement>();
         public TileViewOptionsTiles OptionsTiles { get; } = new TileViewOptionsTiles();
-        public TileViewColumnSet ColumnSet { get; } = new TileViewColumnSet();
-        public TileViewAppearances Appearance { get; } = new TileViewAppearances();
         public event TileViewItemCustomizeEventHandler ItemCustomize;
         public event TileViewItemClickEventHandler ItemClick;
-        public event TileViewItemClickEventHandler ItemDoubleClick;
         public event TileViewItemClickEventHandler ItemRightClick;
 
         /// <summary>Builds the tile of a row: template elements filled from the row, then ItemCustomize.</summary>
@@ -430,18 +346,15 @@ namespace DevExpress.XtraGrid.Views.Tile
                     Text = t.Column != null ? GetRowCellDisplayText(rowHandle, t.Column) : t.Text,
                     TextAlignment = t.TextAlignment,
                     ImageAlignment = t.ImageAlignment,
-                    ImageScaleMode = t.ImageScaleMode,
                 };
                 el.Appearance.Normal.Assign(t.Appearance.Normal);
                 item.Elements.Add(el);
             }
-            if (!Appearance.ItemNormal.BackColor.IsEmpty) item.AppearanceItem.Normal.BackColor = Appearance.ItemNormal.BackColor;
             ItemCustomize?.Invoke(this, new TileViewItemCustomizeEventArgs(item));
             return item;
         }
 
         internal void RaiseItemClick(TileViewItem item) { FocusedRowHandle = item.RowHandle; ItemClick?.Invoke(this, new TileViewItemClickEventArgs(item)); }
-        internal void RaiseItemDoubleClick(TileViewItem item) { ItemDoubleClick?.Invoke(this, new TileViewItemClickEventArgs(item)); }
         internal void RaiseItemRightClick(TileViewItem item) { FocusedRowHandle = item.RowHandle; ItemRightClick?.Invoke(this, new TileViewItemClickEventArgs(item)); }
     }
 }

@@ -60,32 +60,21 @@ namespace DevExpress.XtraBars.FluentDesignSystem
 
 namespace DevExpress.XtraLayout
 {
-    /// <summary>A layout container: a panel; its items are held.</summary>
+    /// <summary>A layout container: a panel.</summary>
     public class LayoutControl : Panel, ISupportInitialize
     {
-        public LayoutControlGroup Root { get; set; } = new LayoutControlGroup();
         public void BeginInit() { }
         public void EndInit() { }
     }
 
-    public class BaseLayoutItem : Component
+    public class LayoutControlGroup : Component, ISupportInitialize
     {
-        public string Name { get; set; } = "";
-        public string Text { get; set; } = "";
-        public bool TextVisible { get; set; } = true;
-    }
-
-    public class LayoutControlGroup : BaseLayoutItem, ISupportInitialize
-    {
-        public Collection<BaseLayoutItem> Items { get; } = new Collection<BaseLayoutItem>();
-        public bool GroupBordersVisible { get; set; } = true;
         public void BeginInit() { }
         public void EndInit() { }
     }
 
-    public class LayoutControlItem : BaseLayoutItem, ISupportInitialize
+    public class LayoutControlItem : Component, ISupportInitialize
     {
-        public Control Control { get; set; }
         public void BeginInit() { }
         public void EndInit() { }
     }

@@ -44,8 +44,8 @@ namespace DevExpress.XtraEditors.Controls
             AppearanceObject appearancePressed, AppearanceObject appearanceDisabled, string toolTip, object tag,
             object superTip, ToolTipAnchor toolTipAnchor)
         {
-            Kind = kind; Caption = caption; Width = width; Enabled = enabled; Visible = visible; IsLeft = isLeft;
-            ImageOptions = imageOptions ?? new EditorButtonImageOptions(); Shortcut = shortcut; ToolTip = toolTip; Tag = tag;
+            Kind = kind; Caption = caption; Width = width; Enabled = enabled; Visible = visible;
+            ImageOptions = imageOptions ?? new EditorButtonImageOptions(); ToolTip = toolTip; Tag = tag;
             if (appearance != null) Appearance = appearance;
         }
         public ButtonPredefines Kind { get; set; }
@@ -53,9 +53,7 @@ namespace DevExpress.XtraEditors.Controls
         public int Width { get; set; } = -1;
         public bool Enabled { get; set; } = true;
         public bool Visible { get; set; } = true;
-        public bool IsLeft { get; set; }
         public EditorButtonImageOptions ImageOptions { get; private set; } = new EditorButtonImageOptions();
-        public KeyShortcut Shortcut { get; set; }
         public AppearanceObject Appearance { get; private set; } = new AppearanceObject();
         public string ToolTip { get; set; }
         public object Tag { get; set; }
@@ -84,7 +82,7 @@ namespace DevExpress.XtraEditors.Controls
 
     public class EditorButtonCollection : Collection<EditorButton>
     {
-        public event EventHandler Changed;
+        internal event EventHandler Changed;
         public void AddRange(EditorButton[] buttons) { foreach (var b in buttons) Add(b); }
         protected override void InsertItem(int index, EditorButton item) { base.InsertItem(index, item); Renumber(); }
         protected override void RemoveItem(int index) { base.RemoveItem(index); Renumber(); }
@@ -100,18 +98,11 @@ namespace DevExpress.XtraEditors.Controls
     }
     public delegate void ButtonPressedEventHandler(object sender, ButtonPressedEventArgs e);
 
-    public class ChangingEventArgs : CancelEventArgs
-    {
-        public ChangingEventArgs(object oldValue, object newValue) { OldValue = oldValue; NewValue = newValue; }
-        public object OldValue { get; }
-        public object NewValue { get; set; }
-    }
-    public delegate void ChangingEventHandler(object sender, ChangingEventArgs e);
 
     /// <summary>Items of a combo box editor.</summary>
     public class ComboBoxItemCollection : Collection<object>
     {
-        public event EventHandler Changed;
+        internal event EventHandler Changed;
         public void AddRange(object[] items) { foreach (var i in items) Add(i); }
         public void AddRange(ICollection items) { foreach (var i in items) Add(i); }
         public void BeginUpdate() { }
@@ -142,7 +133,7 @@ namespace DevExpress.XtraEditors.Controls
 
     public class CheckedListBoxItemCollection : Collection<CheckedListBoxItem>
     {
-        public event EventHandler Changed;
+        internal event EventHandler Changed;
         public CheckedListBoxItem Add(object value) { var i = value as CheckedListBoxItem ?? new CheckedListBoxItem(value); base.Add(i); return i; }
         public CheckedListBoxItem Add(object value, string description) { var i = new CheckedListBoxItem(value, description); base.Add(i); return i; }
         public CheckedListBoxItem Add(object value, bool isChecked) { var i = new CheckedListBoxItem(value, isChecked); base.Add(i); return i; }
@@ -165,10 +156,10 @@ namespace DevExpress.XtraEditors.Repository
     {
         readonly Dictionary<string, object> values = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         public void Set(string name, object value) { values[name] = value; }
-        public object Get(string name) => values.TryGetValue(name, out var v) ? v : null;
-        public string MaskExpression { get => Get("mask") as string; set => Set("mask", value); }
-        public Type MaskManagerType { get => Get("MaskManagerType") as Type; set => Set("MaskManagerType", value); }
-        public bool IsNumeric => MaskManagerType == typeof(DevExpress.Data.Mask.NumericMaskManager);
+        internal object Get(string name) => values.TryGetValue(name, out var v) ? v : null;
+        internal string MaskExpression => Get("mask") as string;
+        internal Type MaskManagerType => Get("MaskManagerType") as Type;
+        internal bool IsNumeric => MaskManagerType == typeof(DevExpress.Data.Mask.NumericMaskManager);
     }
 
     /// <summary>The settings of an editor, shared by a stand-alone editor and a grid column's in-place editor.</summary>
@@ -185,8 +176,6 @@ namespace DevExpress.XtraEditors.Repository
         public bool ReadOnly { get => readOnly; set { readOnly = value; OnPropertiesChanged(); } }
         public AppearanceObject Appearance { get; } = new AppearanceObject();
         public AppearanceObject AppearanceFocused { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceDisabled { get; } = new AppearanceObject();
-        public AppearanceObject AppearanceReadOnly { get; } = new AppearanceObject();
         public BorderStyles BorderStyle { get; set; }
         public bool UseReadOnlyAppearance { get; set; } = true;
         public bool AllowFocused { get; set; } = true;
@@ -196,9 +185,7 @@ namespace DevExpress.XtraEditors.Repository
         public object Tag { get; set; }
         public event EventHandler Click;
         public event EventHandler EditValueChanged;
-        public event ChangingEventHandler EditValueChanging;
         public event KeyEventHandler KeyDown;
-        public BaseEdit OwnerEditor => OwnerEdit;
         public virtual void BeginInit() { }
         public virtual void EndInit() { OnPropertiesChanged(); }
         public void BeginUpdate() { }
@@ -206,15 +193,14 @@ namespace DevExpress.XtraEditors.Repository
         protected internal virtual void OnPropertiesChanged() { OwnerEdit?.OnPropertiesChanged(); }
         protected internal virtual void RaiseClick(object sender, EventArgs e) => Click?.Invoke(sender, e);
         protected internal virtual void RaiseEditValueChanged(object sender, EventArgs e) => EditValueChanged?.Invoke(sender, e);
-        protected internal virtual void RaiseEditValueChanging(object sender, ChangingEventArgs e) => EditValueChanging?.Invoke(sender, e);
         protected internal virtual void RaiseKeyDown(object sender, KeyEventArgs e) => KeyDown?.Invoke(sender, e);
         /// <summary>The text the item shows for a value (display format applied).</summary>
-        public virtual string GetDisplayText(object value) => value == null || value is DBNull ? "" : Convert.ToString(value);
+        internal virtual string GetDisplayText(object value) => value == null || value is DBNull ? "" : Convert.ToString(value);
     }
 
     public class RepositoryItemTextEdit : RepositoryItem
     {
-        char passwordChar; bool useSystemPasswordChar; int maxLength; CharacterCasing casing;
+        char passwordChar; bool useSystemPasswordChar; int maxLength;
         public FormatInfo DisplayFormat { get; } = new FormatInfo();
         public FormatInfo EditFormat { get; } = new FormatInfo();
         public MaskSettings MaskSettings { get; } = new MaskSettings();
@@ -223,15 +209,13 @@ namespace DevExpress.XtraEditors.Repository
         public EditValueChangedFiringMode EditValueChangedFiringMode { get; set; }
         public DefaultBoolean AllowNullInput { get; set; } = DefaultBoolean.Default;
         public string NullText { get; set; } = "";
-        public string NullValuePrompt { get; set; }
         public char PasswordChar { get => passwordChar; set { passwordChar = value; OnPropertiesChanged(); } }
         public bool UseSystemPasswordChar { get => useSystemPasswordChar; set { useSystemPasswordChar = value; OnPropertiesChanged(); } }
         public int MaxLength { get => maxLength; set { maxLength = value; OnPropertiesChanged(); } }
-        public CharacterCasing CharacterCasing { get => casing; set { casing = value; OnPropertiesChanged(); } }
         public ContextImageOptions ContextImageOptions { get; } = new ContextImageOptions();
-        public override string GetDisplayText(object value)
+        internal override string GetDisplayText(object value)
         {
-            if (value == null || value is DBNull) return NullText ?? "";
+            if (value == null || value is DBNull) return "";
             return DisplayFormat.IsEmpty ? Convert.ToString(value) : DisplayFormat.GetDisplayText(value);
         }
     }
@@ -256,29 +240,25 @@ namespace DevExpress.XtraEditors.Repository
         public RepositoryItemButtonEdit()
         {
             Buttons.Changed += (s, e) => OnPropertiesChanged();
-            Buttons.Add(new EditorButton(DefaultButtonKind));
         }
-        protected virtual ButtonPredefines DefaultButtonKind => ButtonPredefines.Ellipsis;
+        /// <summary>The buttons shown: the Buttons, or one ellipsis button when there are none.</summary>
+        internal IList<EditorButton> ShownButtons => Buttons.Count > 0 ? (IList<EditorButton>)Buttons : new[] { new EditorButton(ButtonPredefines.Ellipsis) };
         public EditorButtonCollection Buttons { get; } = new EditorButtonCollection();
         public TextEditStyles TextEditStyle { get => textEditStyle; set { textEditStyle = value; OnPropertiesChanged(); } }
         public BorderStyles ButtonsStyle { get; set; }
         public event ButtonPressedEventHandler ButtonClick;
-        public event ButtonPressedEventHandler ButtonPressed;
         protected internal virtual void RaiseButtonClick(object sender, ButtonPressedEventArgs e)
         {
-            ButtonPressed?.Invoke(sender, e);
             ButtonClick?.Invoke(sender, e);
         }
     }
 
     public class RepositoryItemPopupBase : RepositoryItemButtonEdit
     {
-        protected override ButtonPredefines DefaultButtonKind => ButtonPredefines.Combo;
         public AppearanceObject AppearanceDropDown { get; } = new AppearanceObject();
         public bool PopupSizeable { get; set; } = true;
         public ShowDropDown ShowDropDown { get; set; } = ShowDropDown.SingleClick;
         public bool AllowDropDownWhenReadOnly { get; set; }
-        public bool ShowPopupShadow { get; set; } = true;
         public int DropDownRows { get; set; } = 7;
         public event EventHandler Popup;
         public event CancelEventHandler QueryPopUp;
@@ -293,33 +273,22 @@ namespace DevExpress.XtraEditors.Repository
         public DefaultBoolean VistaDisplayMode { get; set; }
         public DateTime NullDate { get; set; } = DateTime.MinValue;
         public DateTime? NullDateCalendarValue { get; set; }
-        public DateTime MinValue { get; set; }
-        public DateTime MaxValue { get; set; }
-        public bool ShowClear { get; set; } = true;
         public bool DrawCellLines { get; set; }
-        public bool ShowToday { get; set; } = true;
     }
 
     public class RepositoryItemTimeEdit : RepositoryItemButtonEdit
     {
-        protected override ButtonPredefines DefaultButtonKind => ButtonPredefines.Combo;
     }
 
     public class RepositoryItemSpinEdit : RepositoryItemButtonEdit
     {
-        protected override ButtonPredefines DefaultButtonKind => ButtonPredefines.Combo;
-        public decimal MinValue { get; set; }
-        public decimal MaxValue { get; set; }
-        public decimal Increment { get; set; } = 1;
-        public bool IsFloatValue { get; set; } = true;
+        internal decimal Increment => 1;
     }
 
     public class RepositoryItemComboBox : RepositoryItemPopupBase
     {
         public RepositoryItemComboBox() { Items.Changed += (s, e) => OnPropertiesChanged(); }
         public ComboBoxItemCollection Items { get; } = new ComboBoxItemCollection();
-        public bool Sorted { get; set; }
-        public bool AutoComplete { get; set; } = true;
         public event EventHandler SelectedIndexChanged;
         protected internal void RaiseSelectedIndexChanged(object sender, EventArgs e) => SelectedIndexChanged?.Invoke(sender, e);
     }
@@ -332,20 +301,12 @@ namespace DevExpress.XtraEditors.Repository
         public StyleIndeterminate NullStyle { get; set; }
         public object ValueChecked { get; set; } = true;
         public object ValueUnchecked { get; set; } = false;
-        public object ValueGrayed { get; set; }
-        public HorzAlignment GlyphAlignment { get; set; }
+        internal object ValueGrayed => null;
         public event EventHandler CheckedChanged;
         protected internal void RaiseCheckedChanged(object sender, EventArgs e) => CheckedChanged?.Invoke(sender, e);
     }
 
-    public class RepositoryItemPictureEdit : RepositoryItem
-    {
-        public PictureSizeMode SizeMode { get; set; }
-        public bool ShowMenu { get; set; } = true;
-        public string NullText { get; set; }
-    }
-
-    public enum PictureSizeMode { Clip = 0, Stretch = 1, Zoom = 2, Squeeze = 3, StretchHorizontal = 4, StretchVertical = 5 }
+    public class RepositoryItemPictureEdit : RepositoryItem { }
 
     /// <summary>Common settings of lookups: a data source with display and value members.</summary>
     public class RepositoryItemLookUpEditBase : RepositoryItemPopupBase
@@ -357,40 +318,39 @@ namespace DevExpress.XtraEditors.Repository
         public bool ShowFooter { get; set; }
         public bool ShowHeader { get; set; } = true;
         public bool ShowLines { get; set; } = true;
-        public bool ImmediatePopup { get; set; }
         public bool ShowClearButton { get; set; } = true;
         public DefaultBoolean SelectFirstRowOnEnterKey { get; set; }
         public PopupFilterMode PopupFilterMode { get; set; }
 
         /// <summary>The rows of the data source, in order.</summary>
-        public IList GetRows() => DataHelper.GetList(dataSource);
-        public object GetRowValue(object row) => DataHelper.GetValue(row, string.IsNullOrEmpty(valueMember) ? null : valueMember);
-        public string GetRowText(object row)
+        internal IList GetRows() => DataHelper.GetList(dataSource);
+        internal object GetRowValue(object row) => DataHelper.GetValue(row, string.IsNullOrEmpty(valueMember) ? null : valueMember);
+        internal string GetRowText(object row)
         {
             var member = !string.IsNullOrEmpty(displayMember) ? displayMember : valueMember;
             var v = DataHelper.GetValue(row, string.IsNullOrEmpty(member) ? null : member);
             return v == null || v is DBNull ? "" : Convert.ToString(v);
         }
-        public object GetRowByKeyValue(object keyValue)
+        internal object GetRowByKeyValue(object keyValue)
         {
             foreach (var row in GetRows()) if (DataHelper.ValuesEqual(GetRowValue(row), keyValue)) return row;
             return null;
         }
-        public object GetDisplayValueByKeyValue(object keyValue)
+        internal object GetDisplayValueByKeyValue(object keyValue)
         {
             var row = GetRowByKeyValue(keyValue);
             return row == null ? null : GetRowText(row);
         }
-        public object GetKeyValueByDisplayText(string text)
+        internal object GetKeyValueByDisplayText(string text)
         {
             foreach (var row in GetRows()) if (GetRowText(row) == text) return GetRowValue(row);
             return null;
         }
-        public override string GetDisplayText(object value)
+        internal override string GetDisplayText(object value)
         {
-            if (value == null || value is DBNull) return NullText ?? "";
+            if (value == null || value is DBNull) return "";
             var row = GetRowByKeyValue(value);
-            return row == null ? (NullText ?? "") : GetRowText(row);
+            return row == null ? "" : GetRowText(row);
         }
     }
 
@@ -457,8 +417,7 @@ namespace DevExpress.XtraEditors.Repository
         public object DataSource { get => dataSource; set { dataSource = value; FillItems(); } }
         public string DisplayMember { get => displayMember; set { displayMember = value ?? ""; FillItems(); } }
         public string ValueMember { get => valueMember; set { valueMember = value ?? ""; FillItems(); } }
-        public char SeparatorChar { get; set; } = ',';
-        public bool SelectAllItemVisible { get; set; } = true;
+        internal char SeparatorChar => ',';
         public bool AllowMultiSelect { get; set; }
 
         /// <summary>Items come from the data source: one an entry, value and description from the members.</summary>
@@ -475,7 +434,7 @@ namespace DevExpress.XtraEditors.Repository
         }
 
         /// <summary>The checked values joined by the separator and a space ("17, 91").</summary>
-        public string GetCheckedValuesText()
+        internal string GetCheckedValuesText()
         {
             var parts = new List<string>();
             foreach (var i in Items) if (i.CheckState == CheckState.Checked) parts.Add(Convert.ToString(i.Value));
@@ -489,7 +448,6 @@ namespace DevExpress.XtraEditors.Repository
         public int Maximum { get; set; } = 100;
         public int Step { get; set; } = 10;
         public bool PercentView { get; set; }
-        public bool ShowTitle { get; set; }
     }
 
     /// <summary>The grid's list of in-place editors.</summary>

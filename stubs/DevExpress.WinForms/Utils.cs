@@ -25,15 +25,17 @@ namespace DevExpress.Utils
     [TypeConverter(typeof(ExpandableObjectConverter))]
     public class TextOptions
     {
-        public HorzAlignment HAlignment { get; set; }
-        public VertAlignment VAlignment { get; set; }
+        HorzAlignment h; VertAlignment v;
+        internal Action Changed;
+        public HorzAlignment HAlignment { get => h; set { h = value; Changed?.Invoke(); } }
+        public VertAlignment VAlignment { get => v; set { v = value; Changed?.Invoke(); } }
         public WordWrap WordWrap { get; set; }
         public Trimming Trimming { get; set; }
         public HKeyPrefix HotkeyPrefix { get; set; }
-        public void Reset() { HAlignment = 0; VAlignment = 0; WordWrap = 0; Trimming = 0; HotkeyPrefix = 0; }
+        public void Reset() { h = 0; v = 0; WordWrap = 0; Trimming = 0; HotkeyPrefix = 0; }
 
         /// <summary>The WinForms content alignment matching HAlignment/VAlignment.</summary>
-        public ContentAlignment ToContentAlignment(bool rightToLeft = false)
+        internal ContentAlignment ToContentAlignment(bool rightToLeft = false)
         {
             int col = HAlignment == HorzAlignment.Center ? 1 : HAlignment == HorzAlignment.Far ? 2 : 0;
             int row = VAlignment == VertAlignment.Top ? 0 : VAlignment == VertAlignment.Bottom ? 2 : 1;
@@ -54,11 +56,11 @@ namespace DevExpress.Utils
 
     /// <summary>Fonts, colours and text options of one element of a control.</summary>
     [TypeConverter(typeof(ExpandableObjectConverter))]
-    public class AppearanceObject : ICloneable
+    public class AppearanceObject
     {
         Font font; Color foreColor, backColor, backColor2, borderColor;
-        public event EventHandler Changed;
-        public AppearanceObject() { }
+        internal event EventHandler Changed;
+        public AppearanceObject() { TextOptions.Changed = OnChanged; }
         public AppearanceOptions Options { get; } = new AppearanceOptions();
         public TextOptions TextOptions { get; } = new TextOptions();
         public Font Font { get => font; set { font = value; Options.UseFont = value != null; OnChanged(); } }
@@ -68,9 +70,8 @@ namespace DevExpress.Utils
         public Color BorderColor { get => borderColor; set { borderColor = value; Options.UseBorderColor = !value.IsEmpty; OnChanged(); } }
         public Image Image { get; set; }
         public FontStyle FontStyleDelta { get; set; }
-        public float FontSizeDelta { get; set; }
-        public System.Drawing.Drawing2D.LinearGradientMode GradientMode { get; set; }
         protected void OnChanged() => Changed?.Invoke(this, EventArgs.Empty);
+        internal bool UsesTextOptions => Options.UseTextOptions || TextOptions.HAlignment != HorzAlignment.Default || TextOptions.VAlignment != VertAlignment.Default;
         public void Reset() { font = null; foreColor = backColor = backColor2 = borderColor = Color.Empty; TextOptions.Reset(); OnChanged(); }
         public void Assign(AppearanceObject source)
         {
@@ -78,9 +79,6 @@ namespace DevExpress.Utils
             font = source.font; foreColor = source.foreColor; backColor = source.backColor; backColor2 = source.backColor2; borderColor = source.borderColor;
             OnChanged();
         }
-        public object Clone() { var a = new AppearanceObject(); a.Assign(this); return a; }
-        /// <summary>The font to draw with: this one, or the fallback when none was set.</summary>
-        public Font GetFont(Font fallback) => font ?? fallback;
     }
 
     public class SerializableAppearanceObject : AppearanceObject { }
@@ -91,16 +89,15 @@ namespace DevExpress.Utils
     {
         public FormatType FormatType { get; set; }
         public string FormatString { get; set; } = "";
-        public IFormatProvider Format { get; set; }
-        public bool IsEmpty => FormatType == FormatType.None && string.IsNullOrEmpty(FormatString);
-        public string GetDisplayText(object value)
+        internal bool IsEmpty => FormatType == FormatType.None && string.IsNullOrEmpty(FormatString);
+        internal string GetDisplayText(object value)
         {
             if (value == null || value is DBNull) return "";
             if (string.IsNullOrEmpty(FormatString) || FormatType == FormatType.None && !(value is IFormattable)) return Convert.ToString(value);
             try
             {
                 var f = FormatString.Contains("{") ? FormatString : "{0:" + FormatString + "}";
-                return string.Format(Format ?? CultureInfo.CurrentCulture, f, value);
+                return string.Format(CultureInfo.CurrentCulture, f, value);
             }
             catch (FormatException) { return Convert.ToString(value); }
         }
@@ -120,7 +117,6 @@ namespace DevExpress.Utils
         public static readonly KeyShortcut Empty = new KeyShortcut(System.Windows.Forms.Keys.None);
         public KeyShortcut(System.Windows.Forms.Keys key) { Key = key; }
         public System.Windows.Forms.Keys Key { get; }
-        public bool IsExist => Key != System.Windows.Forms.Keys.None;
     }
 
 }
@@ -149,7 +145,7 @@ namespace DevExpress.Drawing
         public string Name { get; }
         public float Size { get; }
         public DXFontStyle Style { get; }
-        public Font ToFont() => new Font(Name, Size, (FontStyle)(int)Style);
+        internal Font ToFont() => new Font(Name, Size, (FontStyle)(int)Style);
         public static implicit operator Font(DXFont f) => f?.ToFont();
         public static implicit operator DXFont(Font f) => f == null ? null : new DXFont(f.Name, f.Size, (DXFontStyle)(int)f.Style);
     }
