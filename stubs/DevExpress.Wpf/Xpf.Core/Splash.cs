@@ -1,0 +1,76 @@
+// Stand-in for DevExpress.Xpf.Core.SplashScreenManager / DXSplashScreen / InputBlockMode (DevExpress WPF) and
+// DevExpress.Mvvm.DXSplashScreenViewModel, written from the calls in 007_InventoryPlus and 012_ObroBexWpf: the manager
+// shows the window its factory makes, with the view model as DataContext, and closes it.
+using System;
+using System.Windows;
+using DevExpress.Mvvm;
+
+namespace DevExpress.Mvvm
+{
+    public class DXSplashScreenViewModel : BindableBase
+    {
+        public string Status { get => GetValue<string>(); set => SetValue(value); }
+        public double Progress { get => GetValue<double>(); set => SetValue(value); }
+        public bool IsIndeterminate { get => GetValue<bool>(); set => SetValue(value); }
+        public string Title { get => GetValue<string>(); set => SetValue(value); }
+        public string Subtitle { get => GetValue<string>(); set => SetValue(value); }
+    }
+}
+
+namespace DevExpress.Xpf.Core
+{
+    public enum InputBlockMode { None, Owner, Window, WindowContent }
+
+    public class SplashScreenManager
+    {
+        readonly Func<Window> windowFactory;
+        Window window;
+
+        /// <summary>The view model of the splash shown last (DXSplashScreen.Progress updates it).</summary>
+        internal static DXSplashScreenViewModel ActiveViewModel { get; private set; }
+
+        public SplashScreenManager(Func<Window> windowFactory, DXSplashScreenViewModel viewModel)
+        {
+            this.windowFactory = windowFactory ?? throw new ArgumentNullException(nameof(windowFactory));
+            ViewModel = viewModel ?? new DXSplashScreenViewModel();
+        }
+
+        public static SplashScreenManager Create(Func<Window> windowFactory, DXSplashScreenViewModel viewModel) => new SplashScreenManager(windowFactory, viewModel);
+
+        public DXSplashScreenViewModel ViewModel { get; }
+
+        public void Show() => Show(null, WindowStartupLocation.CenterScreen, true, InputBlockMode.None, 0);
+
+        public void Show(Window owner, WindowStartupLocation startupLocation, bool trackOwnerPosition, InputBlockMode inputBlock, int showDelay)
+        {
+            if (window != null) return;
+            window = windowFactory();
+            window.DataContext = ViewModel;
+            window.WindowStartupLocation = startupLocation;
+            if (owner != null) window.Owner = owner;
+            ActiveViewModel = ViewModel;
+            window.Show();
+        }
+
+        /// <summary>Shows the splash now (the application's start-up).</summary>
+        public void ShowOnStartup(bool autoClose) => Show();
+
+        public void Close()
+        {
+            if (window == null) return;
+            window.Close();
+            window = null;
+            if (ActiveViewModel == ViewModel) ActiveViewModel = null;
+        }
+    }
+
+    public static class DXSplashScreen
+    {
+        /// <summary>Sets the progress (value of maxValue, as a percentage) of the splash being shown.</summary>
+        public static void Progress(double value, double maxValue)
+        {
+            DXSplashScreenViewModel viewModel = SplashScreenManager.ActiveViewModel;
+            if (viewModel != null && maxValue > 0) viewModel.Progress = value * 100 / maxValue;
+        }
+    }
+}
