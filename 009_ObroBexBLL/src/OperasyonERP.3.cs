@@ -52,9 +52,9 @@ namespace ObroBex.BLL
                             double toplam = 0;
                             double total = 0;
 
-                            List<DP_FIS_HAREKETLERI> fissatis = new FisHareketleriRepository().GetAll(a => a.FICHEREF == fis.LOGICALREF).ToList();
+                            List<DP_FIS_HAREKETLERI> fissatisListesi = new FisHareketleriRepository().GetAll(a => a.FICHEREF == fis.LOGICALREF).ToList();
 
-                            foreach (DP_FIS_HAREKETLERI Hareket in fissatis)
+                            foreach (DP_FIS_HAREKETLERI Hareket in fissatisListesi)
                             {
                                 // TOTAL and VAT are read with .Value, so a line with a null TOTAL
                                 // or VAT throws InvalidOperationException and the whole run rolls

@@ -6,10 +6,8 @@ using System.Collections.Generic;
 using System.Data.Entity;
 using System.Linq;
 using System.Transactions;
-using System.Data.Objects;
 using System.Data.Entity.Core.Mapping;
 using System.Data.SqlClient;
-using ObroBex.DTO.Logo;
 using System.Data.Entity.Migrations;
 using System.Data.Entity.Infrastructure;
 

@@ -203,7 +203,7 @@ namespace ObroBex.BLL
         /// Builds the ERP context from the first settings row. If there is no settings row, ayarlar
         /// is null and reading its fields throws.
         /// </summary>
-        public ObroBex.DAL.Models.ObroBexLogoModel ContextGetirERP()
+        public static ObroBex.DAL.Models.ObroBexLogoModel ContextGetirERP()
         {
             ObroBexModel context = new ObroBexModel();
             context.Configuration.ProxyCreationEnabled = false;
@@ -231,7 +231,7 @@ namespace ObroBex.BLL
         /// <summary>
         /// Builds the local context from the values held in MConfigClass.
         /// </summary>
-        private ObroBexModel ContextGetir()
+        private static ObroBexModel ContextGetir()
         {
             ObroBexModel context = new ObroBexModel();
             // With proxies and lazy loading off, entities are plain objects, and navigation

@@ -1,4 +1,3 @@
-using ObroBex.BLL.StaticMethods;
 using ObroBex.DAL.Dto;
 using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
@@ -42,7 +41,7 @@ namespace ObroBex.BLL
         /// basket item. The explicit _trCode, _ficheNo and _date arguments override the defaults
         /// computed here.
         /// </summary>
-        public DP_FIS FisOlustur(string FIRMA_FIS_BASLANGIC_NO, DPV_CARILER cari, DP_KULLANICI oturumAcanKullanici, DP_SATICILAR satici, List<SepetItemDto> SepetdekiUrunler, uint ZNO, uint Z_SIRANO, bool IadeIslemi, string aciklama, OdemeTipi odemeTipi, short? _trCode, string _ficheNo, DateTime? _date, DP_FIS _gelenFis, short? bilgiFisi, DP_SIPARIS _aktifSiparis)
+        public DP_FIS FisOlustur(string FIRMA_FIS_BASLANGIC_NO, DPV_CARILER cari, DP_KULLANICI oturumAcanKullanici, DP_SATICILAR satici, List<SepetItemDto> SepetdekiUrunler, uint ZNO, uint Z_SIRANO, bool IadeIslemi, string aciklama, OdemeTipi odemeTipi, short? _trCode = null, string _ficheNo = null, DateTime? _date = null, DP_FIS _gelenFis = null, short? bilgiFisi = null, DP_SIPARIS _aktifSiparis = null)
         {  
        
 

@@ -6,7 +6,6 @@ using DevExpress.Xpf.Core;
 using DevExpress.Xpf.Grid;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.Localization;
-using ObroBex.Wpf.Services;
 using Microsoft.Extensions.DependencyInjection;
 using Newtonsoft.Json;
 using System;
@@ -144,12 +143,12 @@ namespace ObroBex.Wpf
                 using (var reader = new StreamReader(path))
                 {
                     var text = reader.ReadToEnd();
-                    BaseClass.MConfigClass = JsonConvert.DeserializeObject<MConfigClass>(Base64Prosess.Base64Decode(text));
+                    JsonConvert.DeserializeObject<BaseClass.MConfigClass>(Base64Prosess.Base64Decode(text));
                 }
             }
             else
             {
-                BaseClass.MConfigClass = null;
+                BaseClass.MConfigClass.SqlServer = null;
                 JalmevexMessageBox.Alert("MConfig.cfg Dosyası Bulunamadı..");
                 // The same exit code, 110, is used for a missing config file and for a failed
                 // connection.
@@ -159,7 +158,7 @@ namespace ObroBex.Wpf
                 Shutdown();
             }
 
-            if (BaseClass.MConfigClass != null)
+            if (BaseClass.MConfigClass.SqlServer != null)
             {
                 if (!TestConnection())
                 {

@@ -188,6 +188,7 @@ namespace DevExpress.XtraPrinting
         public TextExportMode TextExportMode { get; set; }
         public XlsxExportMode ExportMode { get; set; }
         public bool ShowGridLines { get; set; }
+        public bool RawDataMode { get; set; }
     }
     public class CsvExportOptions : ExportOptionsBase
     {

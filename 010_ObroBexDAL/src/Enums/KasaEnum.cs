@@ -30,6 +30,60 @@ namespace ObroBex.DAL.Enums
         YemekCeki = 99,
         [StringValue("PARÇALI ÖDEME")]
         ParcaliOdeme = 100,
+        // Other spellings used by the screens; a spelling of the same payment shares its number and text.
+        [StringValue("NAKİT TAHSİLAT")]
+        NAKIT = 1,
+        [StringValue("NAKİT ÖDEME")]
+        Nakit_Odeme = 2,
+        [StringValue("POS")]
+        KrediKarti = 70,
+        [StringValue("POS")]
+        KREDIKARTI = 70,
+        [StringValue("POS")]
+        KREDI_KARTI = 70,
+        [StringValue("POS")]
+        Kredi_Karti = 70,
+        [StringValue("POS")]
+        Kart = 70,
+        [StringValue("POS")]
+        BankaKrediKarti = 70,
+        [StringValue("POS")]
+        POS_Banka_Karti = 70,
+        [StringValue("VERESİYE")]
+        VERESIYE = 0,
+        [StringValue("VERESİYE")]
+        Cari = 0,
+        [StringValue("VERESİYE")]
+        ACIKHESAP = 0,
+        [StringValue("VERESİYE")]
+        OpenAccount = 0,
+        [StringValue("VERESİYE")]
+        Kredi = 0,
+        [StringValue("YEMEK ÇEKİ")]
+        TicketRestaurant = 99,
+        [StringValue("PARÇALI ÖDEME")]
+        Parcali_Odeme = 100,
+        [StringValue("PARÇALI ÖDEME")]
+        Parçalı = 100,
+        // Payments with numbers of their own (Logo transaction codes where Logo has one).
+        [StringValue("GELEN HAVALE/EFT")]
+        Havale_EFT = 20,
+        [StringValue("GÖNDERİLEN HAVALE/EFT")]
+        Havale_EFT_Odeme = 21,
+        [StringValue("ÇEK")]
+        Cek = 61,
+        [StringValue("ÇEK")]
+        CEK = 61,
+        [StringValue("ÇEK ÖDEME")]
+        Cek_Odeme = 63,
+        [StringValue("DOLAR")]
+        Dolar = 101,
+        [StringValue("PARA PUANI")]
+        PARA_PUANI = 102,
+        [StringValue("SERBEST")]
+        Serbest = 103,
+        [StringValue("KEEP")]
+        Keep_ = 104,
     }
 
     /// <summary>
@@ -55,7 +109,12 @@ namespace ObroBex.DAL.Enums
         [StringValue("SAYIM FAZLASI FİŞİ")]
         SayimFazlasiFisi = 50,
         [StringValue("SAYIM EKSİĞİ FİŞİ")]
-        SayimEksigiFisi = 51
+        SayimEksigiFisi = 51,
+        // Payment captions of the day-end report; numbers of their own, not transaction codes.
+        [StringValue("NAKİT")]
+        Nakit = 90,
+        [StringValue("KREDİ KARTI")]
+        KrediKarti = 91
     }
 
     public enum Sign
@@ -86,6 +145,27 @@ namespace ObroBex.DAL.Enums
         SatisaIzinVerme = 1,
         [StringValue("Carini Risk Limiti Aşılmıştır. Lütfen Ödeme Talebinde Bulunun")]
         SatisOncesiUyariver = 2,
+        // Other spellings used by the screens: 1 blocks the sale, 2 warns and lets it go on.
+        [StringValue("Carinin Risk Limiti Aşılmıştır Satış Yapamazsınız")]
+        Blokla = 1,
+        [StringValue("Carinin Risk Limiti Aşılmıştır Satış Yapamazsınız")]
+        Engelle = 1,
+        [StringValue("Carinin Risk Limiti Aşılmıştır Satış Yapamazsınız")]
+        HataliIslem = 1,
+        [StringValue("Carinin Risk Limiti Aşılmıştır Satış Yapamazsınız")]
+        Kullanim_Reddedildi = 1,
+        [StringValue("Carinin Risk Limiti Aşılmıştır Satış Yapamazsınız")]
+        RiskAsimi_KaydetSavma = 1,
+        [StringValue("Carini Risk Limiti Aşılmıştır. Lütfen Ödeme Talebinde Bulunun")]
+        Sor = 2,
+        [StringValue("Carini Risk Limiti Aşılmıştır. Lütfen Ödeme Talebinde Bulunun")]
+        Uyar = 2,
+        [StringValue("Carini Risk Limiti Aşılmıştır. Lütfen Ödeme Talebinde Bulunun")]
+        Uyari = 2,
+        [StringValue("Carini Risk Limiti Aşılmıştır. Lütfen Ödeme Talebinde Bulunun")]
+        Uyari_Goruntulendi = 2,
+        [StringValue("Carini Risk Limiti Aşılmıştır. Lütfen Ödeme Talebinde Bulunun")]
+        RiskAsimi_KaydetInsin = 2,
     }
 
 
@@ -115,7 +195,30 @@ namespace ObroBex.DAL.Enums
         /// </summary>
         [StringValue("Inpos Islemi")]
 
-        InposIslemi = 5
+        InposIslemi = 5,
+        [StringValue("Satış İşlemi")]
+        Satis = 6,
+        // Other spellings used by the screens; a spelling of the same event shares its number and text.
+        [StringValue("Satış İşlemi")]
+        SATIS = 6,
+        [StringValue("Satış Satır Silme")]
+        SepettenUrunCikmasi = 3,
+        [StringValue("Satış Satır Silme")]
+        FisSilme = 3,
+        [StringValue("Satış Satır Silme")]
+        Silindi = 3,
+        [StringValue("Satış İptal")]
+        SepetIptal = 4,
+        [StringValue("Satış İptal")]
+        MusaAdisyonIptal = 4,
+        [StringValue("Satış İptal")]
+        SiparisIptal = 4,
+        [StringValue("Inpos Islemi")]
+        POS = 5,
+        [StringValue("Inpos Islemi")]
+        Yazarkasa = 5,
+        [StringValue("Inpos Islemi")]
+        POS_Yazarkasa_Satislari = 5
     }
 
     public enum TeraziEnum
@@ -130,12 +233,44 @@ namespace ObroBex.DAL.Enums
         CAS_SW_II = 4,
         [StringValue("CAS ED 15")]
         CAS_ED_15 = 5,
+        [StringValue("CAS")]
+        Cas = 6,
+        [StringValue("BIZERBA")]
+        BIZERBA = 7,
+        [StringValue("DIBAL")]
+        DIBAL = 8,
+        [StringValue("BAYKON")]
+        Baykon = 9,
+        [StringValue("CEDES")]
+        Cedes = 10,
+        [StringValue("HEALES1")]
+        HEALES1 = 11,
+        [StringValue("MINEBEA")]
+        MINEBEA = 12,
+        [StringValue("SIMGE")]
+        Simge = 13,
+        [StringValue("TD MOBILE7")]
+        Td_Mobile7 = 14,
+        [StringValue("XM60 XK3190")]
+        XM60_XK3190 = 15,
+        [StringValue("A2")]
+        A2 = 16,
+        [StringValue("SECURITY SM-006")]
+        SECURITY_SM_006 = 17,
+        [StringValue("TOLEDO GOSSEN")]
+        ToledoGossen = 18,
+        [StringValue("YARMARK TSB08")]
+        YarmarkTSB08 = 19,
+        [StringValue("DOGLAS N3")]
+        doglasN3 = 20,
     }
 
     public enum RaporlamaEkranlari
     {
         [StringValue("CARİ EKSTRE RAPORU")]
-        CariEkstreRaporu =1
+        CariEkstreRaporu =1,
+        [StringValue("CARİ EKSTRE STOKLU DÖKÜM")]
+        CariExtreStokluDokum = 2
     }
 
     /// <summary>

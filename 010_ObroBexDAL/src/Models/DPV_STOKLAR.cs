@@ -91,6 +91,10 @@ namespace ObroBex.DAL.Models
         public int? Kisim { get; set; }
         public bool? SecenekliUrun { get; set; }
         public bool? SatistaYazdir { get; set; }
+        /// <summary>The product has extra barcodes (DP_STOK_EK_BARKOD rows).</summary>
+        public bool? HasMultiBarcode { get; set; }
+        /// <summary>The quantity window opens when the product is added at the till.</summary>
+        public bool? CASESOPEN { get; set; }
     }
 
 

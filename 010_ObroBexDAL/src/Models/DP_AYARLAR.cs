@@ -146,5 +146,7 @@ namespace ObroBex.DAL.Models
         public bool? CARILER_ALAN_KONTROL { get; set; }
         public bool? REST_SERVIS_AKTIF { get; set; }
         public string REST_ADRES { get; set; }
+        /// <summary>Open the quantity window for PLU products.</summary>
+        public bool? PLU_MIKTAR_PENCERESI { get; set; }
     }
 }

@@ -1,15 +1,10 @@
-using DevExpress.Data.Filtering.Helpers;
-using DevExpress.Mvvm.UI.Native;
-using DevExpress.Utils.Internal;
 using Inpos;
 using ObroBex.BLL;
 using ObroBex.DAL.Dto;
 using ObroBex.DAL.Models;
 using ObroBex.Report;
-using ObroBex.Wpf.Helper;
 using ObroBex.Wpf.ProgressBar;
 using ObroBex.Wpf.UserControls;
-using ObroBex.Wpf.Windows;
 using Microsoft.Extensions.DependencyInjection;
 using Newtonsoft.Json;
 using System;
@@ -33,8 +28,6 @@ using System.Windows.Threading;
 using Application = System.Windows.Application;
 using System.Windows.Interop;
 using Color = System.Windows.Media.Color;
-using SatisAnaEkran = ObroBex.Wpf.Windows.SatisAnaEkran;
-using ObroBex.Wpf.UserControls.Dialogs;
 
 namespace ObroBex.Wpf.Classes
 {
@@ -113,6 +106,12 @@ namespace ObroBex.Wpf.Classes
         public static void LoadingPanelClose()
         {
             loadingWindow.Hide();
+        }
+
+        /// <summary>Scrolls the basket to its last line, where a new or raised line is.</summary>
+        public static void ScrollSepetSonItem(ScrollViewer scrollViewer)
+        {
+            scrollViewer?.ScrollToEnd();
         }
         public static void BeepPlay()
         {

@@ -1,16 +1,13 @@
-using DevExpress.Data.Linq.Operation;
 using DevExpress.Utils;
 using DevExpress.Xpf.Editors.Helpers;
 using ObroBex.BLL;
 using ObroBex.DAL;
 using ObroBex.DAL.Dto;
 using ObroBex.DAL.Enums;
-using ObroBex.DAL.ObroBexOracle;
 using ObroBex.DAL.Models;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.Popup;
 using ObroBex.Wpf.UserControls;
-using ObroBex.Wpf.ViewModels;
 using Microsoft.Win32;
 using Newtonsoft.Json;
 using System;

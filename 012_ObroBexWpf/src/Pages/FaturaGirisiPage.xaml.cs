@@ -17,7 +17,6 @@ using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.Popup;
 using KeyEventArgs = System.Windows.Input.KeyEventArgs;
 using ObroBex.Report;
-using ObroBex.Wpf.ThreadPool;
 using MessageBox = ObroBex.Wpf.Classes.JalmevexMessageBox;
 using Binding = System.Windows.Data.Binding;
 
@@ -1284,7 +1283,7 @@ namespace ObroBex.Wpf.Pages
 
                                 var faturatarihi = DateTime.Parse(this.FaturaTarihi.EditValue.ToString());
                                 new OperasyonManager().FisOlustur(Genel.AYARLAR.FIS_BASLANGIC_NO, cari, kullanici, satici, sepetDto, 0, 0, false, AciklamaText.Text, OdemeTipi.Nakit, comboindex,
-                                    this.BelgeNo.Text, faturatarihi, _fatura: _fatura);
+                                    this.BelgeNo.Text, faturatarihi, _gelenFis: _fatura);
 
                                 Genel.LoadingPanelClose();
                                 MessageBox.Information("Kayıt İşlemi Tamamlandı !");
@@ -1562,7 +1561,7 @@ namespace ObroBex.Wpf.Pages
         {
             this.Opacity = 0.9;
             DP_STOKLAR stokKart = new StokKartRepository().FirstOrDefault(a => a.Logicalref == seciliUrunID);
-            JalmevexPopup _popup = new JalmevexPopup(new StokKartTanimlamaPopup(stokKart));
+            JalmevexPopup _popup = new JalmevexPopup(new StokKartTanimlamaPopup(stokKart, false));
             _popup.Baslik = "Stok Kartı Düzenleme";
             _popup.ShowDialog();
 

@@ -1,14 +1,11 @@
 using ClosedXML.Excel;
 using DevExpress.Data;
 using DevExpress.Mvvm;
-using DevExpress.Mvvm.Native;
 using DevExpress.Utils;
 using DevExpress.Xpf.Bars;
-using DevExpress.Xpf.Data;
 using DevExpress.Xpf.Grid;
 using DevExpress.Xpf.LayoutControl;
 using ObroBex.BLL;
-using ObroBex.DAL.DTO;
 using ObroBex.DAL.Models;
 using ObroBex.Report;
 using ObroBex.Wpf.Classes;
@@ -24,11 +21,9 @@ using System.Windows.Documents;
 using System.Windows.Input;
 using System.Windows.Media;
 using System.Windows.Media.Animation;
-using static ObroBex.Wpf.Pages.BarkodPage;
 using DevExpress.Xpf.Core.Serialization;
 using System.IO;
 using System.Threading.Tasks;
-using DevExpress.Xpf.Core.Internal;
 using System.Windows.Threading;
 
 namespace ObroBex.Wpf.Pages
@@ -242,7 +237,7 @@ namespace ObroBex.Wpf.Pages
                 // The page is dimmed while the modal dialog is open and restored once ShowDialog
                 // returns.
                 this.Opacity = 0.9;
-                Classes.JalmevexPopup Popup = new Classes.JalmevexPopup(new Popup.StokKartTanimlamaPopup(null), true);
+                Classes.JalmevexPopup Popup = new Classes.JalmevexPopup(new Popup.StokKartTanimlamaPopup(null, false), true);
                 Popup.Baslik = "Stok Kartı Ekle";
                 Popup.ShowDialog();
 
@@ -275,7 +270,7 @@ namespace ObroBex.Wpf.Pages
                 stok = new StokKartRepository().FirstOrDefault(a => a.Logicalref == seciliStok.Logicalref);
 
             this.Opacity = 0.9;
-            Classes.JalmevexPopup Popup = new Classes.JalmevexPopup(new Popup.StokKartTanimlamaPopup(stok), true);
+            Classes.JalmevexPopup Popup = new Classes.JalmevexPopup(new Popup.StokKartTanimlamaPopup(stok, false), true);
             Popup.Baslik = "Stok Kartı Düzenleme";
             Popup.ShowDialog();
 

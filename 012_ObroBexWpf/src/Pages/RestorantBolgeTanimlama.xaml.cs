@@ -1,6 +1,5 @@
 using ObroBex.BLL;
 using ObroBex.DAL.Models;
-using ObroBex.DAL.Models.Enums;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.Popup;
 using System;

@@ -1,16 +1,12 @@
 using DevExpress.Xpf.Core.Serialization;
 using DevExpress.Xpf.Editors.Helpers;
 using DevExpress.Xpf.Grid;
-using DevExpress.XtraPrinting.Native;
 using FontAwesome.Sharp;
 using ObroBex.BLL;
-using ObroBex.Core;
 using ObroBex.DAL;
 using ObroBex.DAL.Dto;
 using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
-using ObroBex.DAL.Models.ViewModel;
-using ObroBex.DAL.Utils;
 using ObroBex.DAL.Xml;
 using ObroBex.Report;
 using ObroBex.Wpf.Classes;
@@ -33,8 +29,6 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using System.Xml;
 using System.Xml.Serialization;
-using ObroBex.BLL.ERP.Logo;
-using ObroBex.BLL.ERP;
 using Newtonsoft.Json;
 
 namespace ObroBex.Wpf.Pages

@@ -16,9 +16,9 @@ using BaseClass;
 
 
 using System.Threading.Tasks;
-using ObroBex.DAL.Xml.nakit_xml;
+using static ObroBex.DAL.Xml.nakit_xml;
 using DevExpress.Xpf.Core;
-using ObroBex.DAL.Xml.kredi_xml;
+using static ObroBex.DAL.Xml.kredi_xml;
 using System.Xml;
 using System.Xml.Serialization;
 using System.IO;
@@ -26,7 +26,6 @@ using DevExpress.Data;
 using System.Runtime;
 using DevExpress.Xpf.Editors.Helpers;
 using DevExpress.Mvvm;
-using DevExpress.Data.Browsing;
 
 namespace ObroBex.Wpf.Pages
 {
@@ -151,7 +150,7 @@ namespace ObroBex.Wpf.Pages
             // whatever the result.
             this.Opacity = 0.9;
             // The second argument picks collection (true) or payment (false) in the same popup.
-            JalmevexPopup popup = new JalmevexPopup(new TahsilatIslemiPopup(null, true), true);
+            JalmevexPopup popup = new JalmevexPopup(new TahsilatIslemiPopup(null, true, null), true);
             popup.Baslik = "Tahsilat İşlemi";
             popup.ShowDialog();
             if (popup.DialogResult == true)
@@ -164,7 +163,7 @@ namespace ObroBex.Wpf.Pages
         private void btn_Odeme_Click(object sender, RoutedEventArgs e)
         {
             this.Opacity = 0.9;
-            JalmevexPopup popup = new JalmevexPopup(new TahsilatIslemiPopup(null, false), true);
+            JalmevexPopup popup = new JalmevexPopup(new TahsilatIslemiPopup(null, false, null), true);
             popup.Baslik = "Ödeme İşlemi";
             popup.ShowDialog();
             if (popup.DialogResult == true)

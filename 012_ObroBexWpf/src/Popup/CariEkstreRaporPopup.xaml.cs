@@ -416,7 +416,7 @@ namespace ObroBex.Wpf.Popup
                             // The row is read by reflection. An item without an IsDetailRow
                             // property counts as a normal row.
                             bool isDetailRowC = GetPropertyValue(item, "IsDetailRow") as bool? == true;
-                            BaseColor rowColor = isDetailRowC ? detailColor : (alternate ? alternateColor : BaseColor.WHITE);
+                            BaseColor rowColor = isDetailRowC ? detailColor : (alternate ? alternateColor : BaseColor.White);
                             object dateObj = GetPropertyValue(item, "DATE_");
                             object ficheno = GetPropertyValue(item, "FICHENO");
                             object trcodeexp = GetPropertyValue(item, "TRCODEEXP");
@@ -526,17 +526,17 @@ namespace ObroBex.Wpf.Popup
         private void AddCustomerInfoRow(iTextSharp.text.pdf.PdfPTable table, string label1, string value1, string label2, string value2,
             iTextSharp.text.Font labelFont, iTextSharp.text.Font valueFont)
         {
-            AddCellToTable(table, label1, labelFont, BaseColor.WHITE, Element.ALIGN_LEFT);
-            AddCellToTable(table, value1, valueFont, BaseColor.WHITE, Element.ALIGN_LEFT);
-            AddCellToTable(table, label2, labelFont, BaseColor.WHITE, Element.ALIGN_LEFT);
-            AddCellToTable(table, value2, valueFont, BaseColor.WHITE, Element.ALIGN_LEFT);
+            AddCellToTable(table, label1, labelFont, BaseColor.White, Element.ALIGN_LEFT);
+            AddCellToTable(table, value1, valueFont, BaseColor.White, Element.ALIGN_LEFT);
+            AddCellToTable(table, label2, labelFont, BaseColor.White, Element.ALIGN_LEFT);
+            AddCellToTable(table, value2, valueFont, BaseColor.White, Element.ALIGN_LEFT);
         }
 
         private void AddSummaryRow(iTextSharp.text.pdf.PdfPTable table, string label, string value, iTextSharp.text.Font labelFont, iTextSharp.text.Font valueFont)
         {
-            AddCellToTable(table, label, labelFont, BaseColor.WHITE, Element.ALIGN_RIGHT);
-            AddCellToTable(table, ":", labelFont, BaseColor.WHITE, Element.ALIGN_CENTER);
-            AddCellToTable(table, value, valueFont, BaseColor.WHITE, Element.ALIGN_RIGHT);
+            AddCellToTable(table, label, labelFont, BaseColor.White, Element.ALIGN_RIGHT);
+            AddCellToTable(table, ":", labelFont, BaseColor.White, Element.ALIGN_CENTER);
+            AddCellToTable(table, value, valueFont, BaseColor.White, Element.ALIGN_RIGHT);
         }
         private void AddCellToTable(iTextSharp.text.pdf.PdfPTable table, string text, iTextSharp.text.Font font,
             BaseColor backColor, int alignment)

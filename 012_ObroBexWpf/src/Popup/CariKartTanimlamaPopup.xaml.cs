@@ -292,7 +292,7 @@ namespace ObroBex.Wpf.Popup
                     JalmevexMessageBox.Information("Cari Kodu Daha Önceden Eklenmiş");
                     return;
                 }
-                var model = AutoBind.ModelDoldur<DP_CARILER>(content: content);
+                var model = AutoBind.ModelDoldur<DP_CARILER>(null, content);
                 // New cards are always saved with EINVOICETYP 0, whatever the E-Fatura box shows.
                 model.EINVOICETYP = 0;
                 model.ACTIVE = (short)(CHECK_ACTIVE.IsChecked == true ? 1 : 0);

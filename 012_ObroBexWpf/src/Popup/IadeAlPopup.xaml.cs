@@ -1,4 +1,3 @@
-using DevExpress.Mvvm.Native;
 using DevExpress.Xpf.Printing;
 using ObroBex.BLL;
 using ObroBex.DAL.Models;

@@ -1,5 +1,3 @@
-using DevExpress.Printing.Utils;
-using ObroBex.BLL.Managers;
 using ObroBex.DAL;
 using ObroBex.DAL.Dto;
 using ObroBex.Wpf.Classes;

@@ -4,6 +4,7 @@ using ObroBex.Wpf.UserControls;
 using System;
 using System.Windows;
 using System.Windows.Controls;
+using System.Windows.Input;
 
 namespace ObroBex.Wpf.Popup
 {

@@ -2,6 +2,7 @@ using ObroBex.Wpf.Classes;
 using System;
 using System.Windows;
 using System.Windows.Controls;
+using System.Windows.Input;
 
 namespace ObroBex.Wpf.Popup
 {

@@ -1,6 +1,4 @@
-using DevExpress.Mvvm.UI.Native;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Cls;
 using System;
 using System.Collections.Generic;
 using System.Linq;

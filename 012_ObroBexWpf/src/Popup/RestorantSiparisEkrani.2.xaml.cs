@@ -1,32 +1,14 @@
 using DevExpress.Utils;
 using DevExpress.XtraPrinting;
 using FontAwesome.Sharp;
-using Inpos.InposExt.DotNet.Domain.Enums;
-using Inpos.InposExt.DotNet.Domain.SerializableClass;
-using Inpos.InposExt.DotNet.InposErrorHandle;
-using Inpos.InposExt.DotNet.Services;
 using ObroBex.BLL;
 using ObroBex.DAL;
 using ObroBex.DAL.Enums;
-using ObroBex.DAL.EnvanterModels;
 using ObroBex.DAL.Models;
-using ObroBex.Printer;
 using ObroBex.Report;
-using ObroBex.Report.SubReports;
-using ObroBex.Report.YazarkasaReport;
-using ObroBex.Report.YazarkasaReport.ZDisiReport;
-using ObroBex.Report.YazarkasaReport.ZiciReport;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Classes.Yazarkasa;
 using ObroBex.Wpf.Popup;
 using ObroBex.Wpf.UserControls;
-using ObroBex.YazarkasaCihazi;
-using ObroBex.Yazarkasalar.ExtUrunler;
-using ObroBex.Yazarkasalar.ExtUrunler.Hugin;
-using ObroBex.YazarkasaModel.ExtModel;
-using ObroBex.YazarkasaModel.ExtModel.Inpos;
-using ObroBex.YazarkasaRaporlari.Verifone.Model.Request;
-using ObroBex.YazarkasaRaporlari.Verifone.VerifoneModel;
 using System;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
@@ -91,7 +73,7 @@ namespace ObroBex.Wpf.Popup
         {
             kategorilistesi = new List<DP_KATEGORI>();
             // Only active categories are loaded, then ordered by SIRALAMA for display.
-            List<DP_KATEGORI> kategoriler = new KategoriRepository().GetAll(a => a.DURUM == true);
+            List<DP_KATEGORI> kategoriler = new KategoriRepository().GetAll(a => a.DURUM == true).ToList();
             kategorilistesi = kategoriler.OrderBy(a => a.SIRALAMA).ToList();
             KategoriListesiDoldur();
         }
@@ -759,13 +741,13 @@ namespace ObroBex.Wpf.Popup
                 }
                 else
                 {
-                    KasaOperasyonu(odemeTipi);
+                    KasaOperasyonu(odemeTipi, 0, 0);
                     fisbasildimi = false;
                 }
             }
             else
             {
-                KasaOperasyonu(odemeTipi);
+                KasaOperasyonu(odemeTipi, 0, 0);
                 fisbasildimi = false;
             }
         }

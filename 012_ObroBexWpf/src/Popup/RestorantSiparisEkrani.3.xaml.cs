@@ -4,15 +4,8 @@ using ObroBex.BLL;
 using ObroBex.DAL;
 using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
-using ObroBex.DAL.ViewModel;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Functions;
-using ObroBex.Wpf.UserControl;
 using ObroBex.Wpf.UserControls;
-using ObroBex.Wpf.UserControls.RestoranUserControls;
-using ObroBex.WpfUI.UserControls;
-using ObroBex.WpfUI.UserControls.RestoranUserControls;
-using ObroBex.WpfUI.UserControls.Restorant;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using System;
@@ -152,7 +145,7 @@ namespace ObroBex.Wpf.Popup
                     // Over the legal receipt limit the sale is still recorded, but no receipt is
                     // printed. The operator has to issue an invoice separately.
                     MessageBox.Show("Perakende Satış Fişi Yasal Tutarını Aşmanız Sebebi İle Satış Gerçekleşecek, Fakat Yazarkasaya Fiş Gönderilmeyecektir. Faturalama işlemini Yapmayı Unutmayınız!");
-                    KasaOperasyonu(odemeTipi);
+                    KasaOperasyonu(odemeTipi, 0, 0);
                     fisbasildimi = false;
                 }
             }
@@ -161,7 +154,7 @@ namespace ObroBex.Wpf.Popup
                 // With no register connected the payment is still recorded. fisbasildimi = false
                 // marks that no receipt was printed.
                 JalmevexMessageBox.Alert("Yazar Kasa Bağlantı Kurulamadı");
-                KasaOperasyonu(odemeTipi);
+                KasaOperasyonu(odemeTipi, 0, 0);
                 fisbasildimi = false;
             }
         }
@@ -543,9 +536,9 @@ namespace ObroBex.Wpf.Popup
 
                                 item2.unit = Unit.Adet;
                                 InposExtError errortest = InposExt.AddSaleItem(timeout, ref item2, ref totals);
-                                string mesaj = "b0 Tek Ürün Eklendi" + errortest.ToString();
+                                string mesaj12 = "b0 Tek Ürün Eklendi" + errortest.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj12, Genel.AktifKullanici().ADI_SOYADI);
                             }
                             else
                             {
@@ -648,7 +641,7 @@ namespace ObroBex.Wpf.Popup
                         MessageBox.Show("Perakende Satış Fişi Yasal Tutarını Aşmanız Sebebi İle Satış Gerçekleşecek, Fakat Yazarkasaya Fiş Gönderilmeyecektir. Faturalama işlemini Yapmayı Unutmayınız!");
                         // Same fallback as the plain receipt path: the sale is recorded and no
                         // receipt is sent.
-                        KasaOperasyonu(odemeTipi);
+                        KasaOperasyonu(odemeTipi, 0, 0);
                         fisbasildimi = false;
                     }
                 }
@@ -659,7 +652,7 @@ namespace ObroBex.Wpf.Popup
                 // The register connection is checked before anything else. Without a connection
                 // neither the receipt path nor the invoice path is attempted.
                 JalmevexMessageBox.Alert("Yazar Kasa Bağlantı Kurulamadı");
-                KasaOperasyonu(odemeTipi);
+                KasaOperasyonu(odemeTipi, 0, 0);
                 fisbasildimi = false;
             }
         }

@@ -1,19 +1,15 @@
 using DevExpress.XtraPrinting.BarCode;
 using ObroBex.BLL;
 using ObroBex.DAL.Models;
-using ObroBex.DAL.ViewModels;
 using ObroBex.Report;
-using ObroBex.Report.Rapor;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.UserControls;
-using ObroBex.Wpf.Window;
 using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows;
 using System.Windows.Documents;
 using System.Windows.Input;
-using static ObroBex.Wpf.Popup.OdemePopup;
 using Image = System.Windows.Controls.Image;
 
 namespace ObroBex.Wpf.Popup
@@ -180,7 +176,7 @@ namespace ObroBex.Wpf.Popup
                                 if (stokUrun != null)
                                 {
                                     // The scale value is added as the line quantity.
-                                    SepeteUrunEkle(stokUrun, tartim, Barkoddanmi: true);
+                                    SepeteUrunEkle(stokUrun, tartim);
                                 }
                                 else
                                 {
@@ -198,7 +194,7 @@ namespace ObroBex.Wpf.Popup
                                             JalmevexPopup a = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
                                             {
                                                 Barcode = txtBarcode.Text,
-                                            }, bagimsizmi: true), true);
+                                            }, true), true);
                                             a.Baslik = "Stok Karti Ekle";
                                             a.ShowDialog();
                                             if (a.DialogResult == true)
@@ -210,7 +206,7 @@ namespace ObroBex.Wpf.Popup
                                                 var v = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text).FirstOrDefault();
                                                 if (v != null)
                                                 {
-                                                    SepeteUrunEkle(v, Barkoddanmi: true);
+                                                    SepeteUrunEkle(v);
                                                 }
                                             }
                                         }
@@ -268,7 +264,7 @@ namespace ObroBex.Wpf.Popup
                                         {
                                             Barcode = txtBarcode.Text,
                                             Code = txtBarcode.Text,
-                                        }, bagimsizmi: true), true);
+                                        }, true), true);
                                         a.Baslik = "Stok Karti Ekle";
                                         a.ShowDialog();
                                         if (a.DialogResult == true)
@@ -360,7 +356,7 @@ namespace ObroBex.Wpf.Popup
                                             JalmevexPopup a = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
                                             {
                                                 Barcode = barkod,
-                                            }, bagimsizmi: true), true);
+                                            }, true), true);
                                             a.Baslik = "Stok Karti Ekle";
                                             a.ShowDialog();
                                             if (a.DialogResult == true)
@@ -431,7 +427,7 @@ namespace ObroBex.Wpf.Popup
                                     JalmevexPopup a = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
                                     {
                                         Barcode = txtBarcode.Text,
-                                    }, bagimsizmi: true), true);
+                                    }, true), true);
                                     a.Baslik = "Stok Karti Ekle";
                                     a.ShowDialog();
                                     if (a.DialogResult == true)

@@ -62,7 +62,7 @@ namespace ObroBex.Wpf.Popup
             // go to the product grid instead.
             if (serachResult.Count == 1)
             {
-                SepeteUrunEkle(serachResult.FirstOrDefault(), adet, isHalfKasap: false, isTerazi: null, pesinatNo: "");
+                SepeteUrunEkle(serachResult.FirstOrDefault(), adet, false, null, "");
             }
             else
             {
@@ -103,6 +103,7 @@ namespace ObroBex.Wpf.Popup
             SiparisKaydetVeyaGuncelle();
         }
 
+        private decimal uc;
         public decimal ToplamIade { get => uc; set => uc = value; }
 
         public decimal ToplamTutar

@@ -82,7 +82,7 @@ namespace ObroBex.Wpf.Popup
             if (SeciliVeresiye.LOGICALREF == Classes.Genel.ONTANIMLICARI.LOGICALREF)
             {
                 var popup = new Classes.JalmevexPopup(
-                    new Pages.CariKartlariPage(true));
+                    new Pages.CariKartlariPage(true, ""));
                 popup.Baslik = "Cari Kartı Seç";
                 popup.ShowDialog();
                 if (popup.PopupDialogResult)
@@ -227,7 +227,7 @@ namespace ObroBex.Wpf.Popup
         private void btn_son_fis_yazdir_my_Click(object sender, EventArgs e)
         {
             this.Opacity = 0.9;
-            var popupPage = new SonSatisFisiPopup();
+            var popupPage = new SonSatisFisiPopup(null);
             var popup = new Classes.JalmevexPopup(popupPage);
             popup.Baslik = "Son Satış Fişleri";
             popup.ShowDialog();
@@ -306,7 +306,7 @@ namespace ObroBex.Wpf.Popup
         private void btn_veresiye_my_Click(object sender, RoutedEventArgs e)
         {
             var popup = new Classes.JalmevexPopup(
-                                         new Pages.CariKartlariPage(true));
+                                         new Pages.CariKartlariPage(true, ""));
             popup.Baslik = "Cari Kartı Seç";
             popup.ShowDialog();
             // Cancelling keeps the current customer. No credit check happens at this point.

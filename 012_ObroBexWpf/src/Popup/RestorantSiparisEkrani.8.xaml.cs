@@ -9,7 +9,6 @@ using BaseClass;
 using DevExpress.Xpf.Printing;
 using DevExpress.XtraPrinting;
 using DevExpress.XtraReports.UI;
-using ez.StokMobil.GUI;
 using ObroBex.BLL;
 using ObroBex.DAL;
 using ObroBex.DAL.Dto;
@@ -18,7 +17,6 @@ using ObroBex.DAL.Models;
 using ObroBex.Report;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.UserControls;
-using ObroBex.Wpf.Views;
 
 namespace ObroBex.Wpf.Popup
 {

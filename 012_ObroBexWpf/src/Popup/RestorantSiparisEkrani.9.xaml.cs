@@ -22,7 +22,7 @@ namespace ObroBex.Wpf.Popup
         /// quantity dialog. A non-null sipHareket skips the option dialog, adds no option prices,
         /// and takes the line name from its LINEEXP.
         /// </summary>
-        public async void Bas(DPV_STOKLAR Urun, decimal? miktar = null, bool? miktarPencereAcma = null, DP_SIPARIS_HAREKETLERI sipHareket = null,string urunAltAciklama = null)
+        public async void SepeteUrunEkle(DPV_STOKLAR Urun, decimal? miktar = null, bool? miktarPencereAcma = null, DP_SIPARIS_HAREKETLERI sipHareket = null,string urunAltAciklama = null)
         {
             // Settings are reread on every tap so that new lines are built with the current
             // configuration.

@@ -20,14 +20,12 @@ namespace ObroBex.Wpf.Popup
     using ObroBex.BLL;
     using ObroBex.DAL.Dto;
     using ObroBex.DAL.Models;
-    using ObroBex.DAL.ViewModels;
     using ObroBex.Report;
     using ObroBex.Wpf.Classes;
     using ObroBex.Wpf.UserControls;
     using Microsoft.Extensions.DependencyInjection;
     using Microsoft.Win32;
     using static ObroBex.Wpf.Classes.HotKeyPress;
-    using ObroBex.Wpf.Yeni;
 
     using System.Windows.Threading;
     using Newtonsoft.Json;

@@ -1,9 +1,7 @@
-using DevExpress.Data.NetCompatibility.Extensions;
 using DevExpress.Utils;
 using DevExpress.Xpf.Editors;
 using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
-using ObroBex.Report.Logclass;
 using ObroBex.Wpf.Classes;
 using System;
 using System.Linq;

@@ -1,7 +1,6 @@
 using DevExpress.XtraPrinting;
 using ObroBex.BLL;
 using ObroBex.DAL.Models;
-using ObroBex.DAL.Models.Dto;
 using ObroBex.Wpf.Classes;
 using System;
 using System.Collections.Generic;

@@ -1,7 +1,6 @@
 using ObroBex.BLL;
 using ObroBex.DAL.Models;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Themes;
 using System;
 using System.Collections.Generic;
 using System.Globalization;

@@ -1,14 +1,10 @@
 using DevExpress.Xpf.Editors.Helpers;
 using DevExpress.XtraReports.UI;
-using InposExt.Net;
 using ObroBex.BLL;
-using ObroBex.BLL.TypeSafe;
 using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
-using ObroBex.DAL.ModelsExt;
 using ObroBex.Report;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.MyType.CariExtreType;
 using System;
 using System.Collections.Generic;
 using System.Linq;

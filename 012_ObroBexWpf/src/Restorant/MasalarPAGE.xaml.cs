@@ -4,14 +4,9 @@ using LiveCharts;
 using LiveCharts.Wpf;
 using ObroBex.DAL.Models;
 using ObroBex.BLL;
-using ObroBex.Util;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Modules;
 using ObroBex.Wpf.Popup;
-using ObroBex.Wpf.Yardimcilar;
-using ObroBex.Wpf.Yonetim;
 using System.Runtime;
-using InposExt.Net;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -23,11 +18,7 @@ using System.Windows.Input;
 using System.Windows.Media;
 using System.Windows.Threading;
 using static ObroBex.Wpf.Classes.Genel;
-using ObroBex.Wpf.YonetimDashboard;
-using ObroBex.Middleware;
 using DevExpress.XtraPrinting;
-using ObroBex.Wpf.Yardimcilar.YonetimDashboard;
-using static ObroBex.Wpf.Classes.Repositoryler;
 
 namespace ObroBex.Wpf.Restorant
 {
@@ -535,7 +526,7 @@ namespace ObroBex.Wpf.Restorant
             noMasaText.Text = "Bu bölgede henüz masa bulunmamaktadır.";
           }
           noMasaText.FontSize = 24;
-          noMasaText.TextAlignment = TextAlignment.Center;
+          noMasaText.TextAlignment = System.Windows.TextAlignment.Center;
           noMasaText.Foreground = Brushes.Gray;
           MasaPanel.Children.Add(noMasaText);
           return;

@@ -1,10 +1,8 @@
 using DevExpress.Mvvm;
 using DevExpress.Xpf.Core;
-using ObroBex.BLL.Services;
 using ObroBex.DAL;
 using ObroBex.DAL.Models;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Extensions;
 using ObroBex.Wpf.Popup;
 using System;
 using System.Collections.Generic;

@@ -1,16 +1,9 @@
-using DevExpress.Mvvm.Native;
 using LiveCharts.Wpf;
 using ObroBex.BLL;
 using ObroBex.DAL;
 using ObroBex.DAL.Models;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.Popup;
-using ObroBex.Wpf.Printer;
-using ObroBex.Wpf.Report;
-using ObroBex.Wpf.Report.Ayarlar;
-using ObroBex.Wpf.Report.TümRaporlar;
-using ObroBex.Wpf.Report.TümRaporlar.MalzemeDağılım;
-using ObroBex.Wpf.RestoranClasses;
 using Microsoft.Win32;
 using System;
 using System.Collections.Generic;

@@ -1,12 +1,9 @@
 using DevExpress.Mvvm;
-using DevExpress.Printing.Core;
 using DevExpress.XtraPrinting;
 using ObroBex.BLL;
-using ObroBex.DAL.InputClasses;
 using ObroBex.DAL.Models;
 using ObroBex.DAL.Enums;
 using ObroBex.Report;
-using ObroBex.Service;
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -34,7 +31,6 @@ using ObroBex.Wpf.Classes;
 using DevExpress.XtraReports;
 using System.IO.Ports;
 using System.Runtime.InteropServices;
-using ObroBex.Wpf.DevexGridGroup;
 
 namespace ObroBex.Wpf.UserControls
 {

@@ -1,12 +1,9 @@
-using DevExpress.Mvvm.Native;
 using DevExpress.XtraPrinting;
 using Inpos;
 using ObroBex.BLL;
 using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Classes.TEMELCLASSLAR;
-using ObroBex.Wpf.Commands;
 using ObroBex.Wpf.Popup;
 using System;
 using System.Collections.Concurrent;
@@ -15,10 +12,7 @@ using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media.Media3D;
-using Logo;
-using Klavye;
 using ObroBex.DAL.Dto;
-using ObroBex.DAL.Dto.MikroTypes;
 using System.Runtime;
 
 namespace ObroBex.Wpf.UserControls

@@ -1,9 +1,6 @@
-using DevExpress.Mvvm.Native;
 using DevExpress.Xpf.Bars;
 using DevExpress.Xpf.Core;
-using DevExpress.Xpf.DataPager;
 using DevExpress.Xpf.Grid;
-using DevExpress.Xpf.Grid.Themes;
 using DevExpress.Xpf.LayoutControl;
 using DevExpress.Xpf.PivotGrid;
 using DevExpress.Xpf.Printing;
@@ -24,15 +21,10 @@ using ObroBex.BLL;
 using ObroBex.DAL;
 using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
-using ObroBex.DAL.ViewModel;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.Popup;
-using ObroBex.Wpf.User_Controls;
 using ObroBex.Wpf.UserControls;
-using ObroBex.Wpf.UserControls.RaporOnizleme;
-using ObroBex.Wpf.UserControls.SettingsPanels;
 using System.Windows.Threading;
-using ObroBex.DAL.ParaModels;
 
 namespace ObroBex.Wpf.UserControls
 {
@@ -41,17 +33,8 @@ namespace ObroBex.Wpf.UserControls
     /// </summary>
     public partial class AraSatisAlisEkrani : UserControl
     {
-        private DPV_CARILER seciliveresiye;
-        private readonly SatisAnaEkran _anaEkran;
-        public List<SepetItem> SepeturunListesi;
-        InposEcrMultipleSaleItems saleItems;
-        uint timeout = 1000000;
-        InposExtError error;
-        public bool odemebutonubasildi;
-        private bool fisbasildimi;
         
         InposSaleReceipt receipt = new InposSaleReceipt();
-        public decimal ToplamTutar { get; set; }
         
         /// <summary>
         /// Sends the basket to the fiscal register and books the sale. There are three outcomes. If

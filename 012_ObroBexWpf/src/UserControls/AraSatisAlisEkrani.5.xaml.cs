@@ -1,4 +1,3 @@
-using DevExpress.Mvvm.Native;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -10,21 +9,18 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using System.Windows.Media;
 using ObroBex.DAL.Dto;
+using ObroBex.DAL.Enums;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.İndirimler;
 using ObroBex.Wpf.Popup;
 using ObroBex.DAL.Models;
-using DevExpress.Xpf.Core.Native;
 using DevExpress.XtraReports.Parameters;
 
 using Newtonsoft.Json;
 using Newtonsoft.Json.Converters;
 using DevExpress.Xpf.Grid;
 using FontAwesome.Sharp;
-using ObroBex.Wpf.Siparis;
 using Inpos;
 using System.Windows.Threading;
-using ObroBex.Wpf.Popup.Bankalar;
 using DevExpress.Xpf.LayoutControl;
 
 namespace ObroBex.Wpf.UserControls
@@ -68,7 +64,7 @@ namespace ObroBex.Wpf.UserControls
                     // short.Parse throws FormatException if bilgiFisiAktif does not render as a
                     // number in the short range.
                     bilgifisi = short.Parse(_anaEkran.bilgiFisiAktif.ToString());
-                    yeniFis = new BLL.OperasyonManager().FisOlustur(Genel.AYARLAR.FIS_BASLANGIC_NO, SeciliVeresiye, Genel.AktifKullanici(), SeciliSatisiDanismani, sepetlistesi, ZNO, Z_SIRANO, IadeIslemi, IadeFisNo, odemeTipi, bilgifisi: bilgifisi);
+                    yeniFis = new BLL.OperasyonManager().FisOlustur(Genel.AYARLAR.FIS_BASLANGIC_NO, SeciliVeresiye, Genel.AktifKullanici(), SeciliSatisiDanismani, sepetlistesi, ZNO, Z_SIRANO, IadeIslemi, IadeFisNo, odemeTipi, bilgiFisi: bilgifisi);
                     _seciliFis = yeniFis;
                     new BLL.OperasyonManager().Log_Olustur(DAL.Enums.LogIslemTuru.Satis, $"Ara Satış Kasa Ödeme:{yeniFis.FICHENO} -- {odemeTipi.ToString()}", Genel.AktifKullanici().ADI_SOYADI);
                     // Only cash, free and credit card payments get collection records. Other types
@@ -230,7 +226,7 @@ namespace ObroBex.Wpf.UserControls
                         short bilgifisi = 0;
                         bilgifisi = short.Parse(_anaEkran.bilgiFisiAktif.ToString());
                         // Receipts created here carry 0 for both Z number and Z sequence.
-                        yeniFis2 = new BLL.OperasyonManager().FisOlustur(Genel.AYARLAR.FIS_BASLANGIC_NO, SeciliVeresiye, Genel.AktifKullanici(), SeciliSatisiDanismani, sepetlistesi, 0, 0, IadeIslemi, IadeFisNo, OdemeTipi.Parcali_Odeme, bilgifisi: bilgifisi);
+                        yeniFis2 = new BLL.OperasyonManager().FisOlustur(Genel.AYARLAR.FIS_BASLANGIC_NO, SeciliVeresiye, Genel.AktifKullanici(), SeciliSatisiDanismani, sepetlistesi, 0, 0, IadeIslemi, IadeFisNo, OdemeTipi.Parcali_Odeme, bilgiFisi: bilgifisi);
                         _seciliFis = yeniFis2;
                         foreach (var odeme in odemeReferanslari)
                         {
@@ -473,7 +469,7 @@ namespace ObroBex.Wpf.UserControls
         /// Adds a product to the basket, updates the customer display, and may open the quantity
         /// window.
         /// </summary>
-        async void SepeteUrunEkle(DPV_STOKLAR Urun, decimal? miktar, bool? miktarPencereAcma)
+        async void SepeteUrunEkle(DPV_STOKLAR Urun, decimal? miktar = null, bool? miktarPencereAcma = null)
         {
             decimal urunFiyat = fiyatGetir(Urun);
 

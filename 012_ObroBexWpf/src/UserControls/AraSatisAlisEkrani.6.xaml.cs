@@ -1,4 +1,3 @@
-using DevExpress.Utils.CommonDialogs.Internal;
 using DevExpress.Xpf.Dialogs;
 using DevExpress.Xpf.LayoutControl;
 using DevExpress.XtraPrinting;
@@ -8,10 +7,7 @@ using ObroBex.DAL;
 using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
 using ObroBex.Report;
-using ObroBex.Report.ReportTasarimlari;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Dialogs.CustomerDisplayControl;
-using ObroBex.Wpf.Dialogs.MesajKutulari;
 using ObroBex.Wpf.Pages;
 using Microsoft.Extensions.DependencyInjection.Extensions;
 using System;

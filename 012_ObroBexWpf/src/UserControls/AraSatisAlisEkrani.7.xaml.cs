@@ -4,14 +4,9 @@ using ObroBex.BLL;
 using ObroBex.DAL;
 using ObroBex.DAL.Models;
 using ObroBex.Report;
-using ObroBex.Utility.InposToVega;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Classes.DinamikKontrolSistemi;
-using ObroBex.Wpf.Classes.Genel;
+using static ObroBex.Wpf.Classes.Genel;
 using ObroBex.Wpf.Popup;
-using ObroBex.Wpf.Popup.AraSatisEkrani;
-using ObroBex.Wpf.UserControls.Genel;
-using ObroBex.Wpf.Views.Genel;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -31,8 +26,6 @@ using MessageBoxButton = System.Windows.MessageBoxButton;
 using UserControl = System.Windows.Controls.UserControl;
 using FontAwesome.Sharp;
 using Brushes = System.Windows.Media.Brushes;
-using ObroBex.Wpf.Classes.Genel.CustomDisplayServices;
-using ObroBex.Wpf.Popup.Dashboard;
 using System.Windows.Threading;
 
 namespace ObroBex.Wpf.UserControls
@@ -42,22 +35,6 @@ namespace ObroBex.Wpf.UserControls
     /// </summary>
     public partial class AraSatisAlisEkrani : UserControl
     {
-        public List<SepetItem> SepeturunListesi = new List<SepetItem>();
-        /// <summary>
-        /// Products shown on the main product grid. They are redrawn when search mode ends.
-        /// </summary>
-        List<DPV_STOKLAR> PLUUrunListesi;
-
-        /// <summary>
-        /// When true, Enter runs a product search and Backspace on an empty box returns to the
-        /// product grid. When false, the keys edit the basket and add barcodes.
-        /// </summary>
-        public bool AramaAktifMi { get; set; }
-
-        /// <summary>
-        /// When null, Plus, Minus and Delete act on the first basket line.
-        /// </summary>
-        public SepetItem SeciliSepetItem { get; set; }
 
         /// <summary>
         /// Handles basket keys and barcode entry in normal mode, and search keys in search mode.

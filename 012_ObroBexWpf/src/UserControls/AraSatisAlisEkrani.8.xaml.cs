@@ -26,19 +26,6 @@ namespace ObroBex.Wpf.UserControls
     /// </summary>
     public partial class AraSatisAlisEkrani : UserControl
     {
-        public Report.SepetdekiUrunlerFisiReport SonYazdirilanFis { get; set; }
-        SepetItem secilisepet;
-        public SepetItem SeciliSepetItem { get; set; }
-        SerialPort serial1;
-        public DPV_CARILER SeciliVeresiye { get; set; }
-        public string IadeFisNo { get; set; }
-        public bool Terazi1Sabitmi { get; set; }
-        public bool IadeIslemi { get; set; }
-        bool iadeIslemi;
-        public List<SepetItem> SepeturunListesi = new List<SepetItem>();
-        uint timeout = 5000;
-        public double TeraziValue { get; set; }
-        public DP_SATICILAR SeciliSatisiDanismani { get; set; }
 
         public async void UrunAramaYap(string key)
         {
@@ -97,7 +84,6 @@ namespace ObroBex.Wpf.UserControls
         }
 
 
-        private List<DPV_STOKLAR> PLUUrunListesi;
         decimal toplamtutar = 0;
         private decimal tj = 0;
         public decimal ToplamIade { get { return tj; } set { tj = value; } }
@@ -515,7 +501,7 @@ namespace ObroBex.Wpf.UserControls
             if (SeciliVeresiye.LOGICALREF.Equals(Genel.ONTANIMLICARI.LOGICALREF))
             {
                 JalmevexPopup popup;
-                popup = new JalmevexPopup(new CariKartlariPage(true));
+                popup = new JalmevexPopup(new CariKartlariPage(true, ""));
                 popup.Baslik = "Cari Kartı Seç";
                 popup.ShowDialog();
                 if (popup.PopupDialogResult)
@@ -575,7 +561,7 @@ namespace ObroBex.Wpf.UserControls
 
                     if (SECIMYAPILDIMI)
                     {
-                        KasaButtonIslem();
+                        KasaButtonIslem(OdemeTipi.Veresiye);
                     }
                 }
                 else
@@ -677,7 +663,7 @@ namespace ObroBex.Wpf.UserControls
         {
             this.Opacity = 0.9;
             JalmevexPopup popup;
-            popup = new JalmevexPopup(new SonSatisFisiPopup());
+            popup = new JalmevexPopup(new SonSatisFisiPopup(null));
             popup.Baslik = "Son Satış Fişleri";
             popup.ShowDialog();
             this.Opacity = 1;

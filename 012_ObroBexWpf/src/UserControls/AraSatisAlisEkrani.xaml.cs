@@ -13,23 +13,11 @@ using System.Windows.Media;
 using System.Windows.Threading;
 using Inpos;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Windows;
 using ObroBex.BLL;
 using ObroBex.DAL.Models;
 using ObroBex.DAL.Dto;
-using ObroBex.Wpf.Classes.HardwareLib;
-using ObroBex.Wpf.Classes.Interface;
-using ObroBex.Wpf.Windows.Pivots;
 using ObroBex.DAL;
-using ObroBex.Wpf.UserControls.Veresiye;
 using ObroBex.Report;
-using ObroBex.Wpf.DTO;
-using ObroBex.Actions;
-using ObroBex.Wpf.Classes.TeraziLib;
-using ObroBex.Wpf.Classes.SpeechToText;
-using ObroBex.Wpf.Classes.PosClient;
-using ObroBex.Wpf.Classes.PosClient.Interfaces;
-using BaseClass = ObroBex.Actions.BaseClass;
 
 
 namespace ObroBex.Wpf.UserControls
@@ -244,7 +232,6 @@ namespace ObroBex.Wpf.UserControls
         }
 
         bool fisbasildimi;
-        Inpos.InposSaleReceipt receipt;
         DP_FIS _seciliFis = new DP_FIS();
 
         #region properties
@@ -258,15 +245,10 @@ namespace ObroBex.Wpf.UserControls
         public bool odemebutonubasildi;
 
         string arasatisadi;
-        decimal toplamtutar;
-        decimal tj;
         decimal sonodenentutar;
-        decimal toplamkdvtutar;
-        decimal toplamaratutar;
         public List<SepetItem> SepeturunListesi = new List<SepetItem>();
         uint timeout = 6000;
         InposExtError error;
-        bool _aramaAktifMi;
 
         private TextBlock _lbl_sonsatis
         {

@@ -103,7 +103,7 @@ namespace ObroBex.Wpf.UserControls
 
         private void btn_veresiye_my_Click(object sender, RoutedEventArgs e)
         {
-            var xx = new JalmevexPopup(new CariKartlariPage(true),true);
+            var xx = new JalmevexPopup(new CariKartlariPage(true, ""),true);
             xx.Baslik = "Cari Kartı Seç";
 
             xx.ShowDialog();
@@ -133,7 +133,7 @@ namespace ObroBex.Wpf.UserControls
         private void btn_tahsilat_Click(object sender, RoutedEventArgs e)
         {
             this.Opacity=0.9;
-            var xx = new JalmevexPopup(new TahsilatIslemiPopup(SeciliSatisiDanismani, true),true);
+            var xx = new JalmevexPopup(new TahsilatIslemiPopup(SeciliSatisiDanismani, true, null),true);
             xx.Baslik = "Tahsilat İşlemi";
             xx.ShowDialog();
             this.Opacity = 1;

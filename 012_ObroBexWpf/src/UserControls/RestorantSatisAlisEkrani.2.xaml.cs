@@ -1,28 +1,13 @@
 using ClosedXML.Excel;
-using DevExpress.Utils.Filtering;
 using Inpos;
 using LiveCharts;
 using LiveCharts.Configurations;
 using ObroBex.BLL;
 using ObroBex.DAL;
 using ObroBex.DAL.Enums;
-using ObroBex.DAL.EntityFramework;
 using ObroBex.DAL.Models;
-using ObroBex.DAL.Models.Interfaces;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.LocalSettings;
 using ObroBex.Report;
-using ObroBex.Wpf.UserControls.Iskonto;
-using ObroBex.Wpf.UserControls.IskontoArttirim;
-using ObroBex.Wpf.UserControls.RestoranSatisEkrani;
-using ObroBex.Wpf.UserControls.RestoranSatisEkrani.Table;
-using ObroBex.Wpf.UserControls.Siparis;
-using ObroBex.Wpf.UserControls.SiparisTakip;
-using ObroBex.Wpf.UserControls.SiparisTakip.Urunler.Siparis;
-using ObroBex.Wpf.UserControls.Veresiye;
-using ObroBex.Wpf.Windows;
-using ObroBex.Wpf.Windows.Reports;
-using JalmevexYazarKasaLib;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using Newtonsoft.Json.Serialization;
@@ -46,21 +31,8 @@ using System.Windows.Input;
 using System.Windows.Media;
 using System.Windows.Media.Animation;
 using System.Windows.Threading;
-using WindowsFormsApplication1.TSPL;
-using static DevExpress.XtraPrinting.Native.ExportOptionsPropertiesNames;
-using static ObroBex.DAL.Enums.MyDatabase;
 using static ObroBex.DAL.Enums.MyEnum;
-using static ObroBex.Report.EtiketYazdir;
 using static ObroBex.Wpf.Classes.Genel;
-using static ObroBex.Wpf.Classes.Hardware;
-using static ObroBex.Wpf.Classes.MyProperties;
-using static ObroBex.Wpf.Classes.SanalKlavye;
-using static ObroBex.Wpf.UserControls.KategoriUserControl;
-using static ObroBex.Wpf.UserControls.Siparis.Urunler.AddUrun;
-using static ObroBex.Wpf.UserControls.SiparisTakip.OdemeList;
-using static ObroBex.Wpf.UserControls.Veresiye.VeresiyeCariList;
-using static ObroBex.Wpf.Windows.Tamamdialog;
-using static JalmevexYazarKasaLib.JalmevexYaziliFis;
 using Brushes = System.Windows.Media.Brushes;
 using CheckBox = System.Windows.Controls.CheckBox;
 using ComboBox = System.Windows.Controls.ComboBox;
@@ -69,27 +41,13 @@ using Grid = System.Windows.Controls.Grid;
 using MessageBox = System.Windows.MessageBox;
 using MouseEventArgs = System.Windows.Input.MouseEventArgs;
 using MouseEventHandler = System.Windows.Forms.MouseEventHandler;
-using static ObroBex.Wpf.LocalSettings.Custom_TamamdialogFisAlinsinMi;
-using static ObroBex.Wpf.UserControls.SatisEkrani.TableButton;
 using DataRow = System.Data.DataRow;
 using Microsoft.Extensions.DependencyInjection;
-using static ObroBex.Wpf.Classes.GorseliSec.uygulamaAyarlari;
-using ObroBex.Wpf.Classes.GorseliSec;
-using ObroBex.Wpf.Classes.Extensions;
 using LiveCharts.Wpf;
-using ObroBex.BLL.Reklampix;
-using ObroBex.Wpf.UserControls.RestoranSatisEkrani.TableArtirim;
 
-using ObroBex.Wpf.UserControls.SpikGelirGider;
-using LauncherRefresh;
 using System.Threading;
-using static DevExpress.Drawing.Printing.Internal.DXPageSizeInfo;
 using System.Runtime.CompilerServices;
-using static ObroBex.Wpf.Custom_Features.Dyno;
-using ObroBex.Wpf.UserControls.Bile;
 using DevExpress.Xpf.Editors;
-using DevExpress.Data.ExpressionEditor;
-using DevExpress.XtraPrinting.Native;
 using System.Windows.Media.Media3D;
 
 namespace ObroBex.Wpf.UserControls
@@ -120,7 +78,7 @@ namespace ObroBex.Wpf.UserControls
 
         private async Task LoadUrunlerAsync()
         {
-            await Task.Run(th);
+            await Task.Run(UrunGetir);
         }
 
         private void InitializeGrid()

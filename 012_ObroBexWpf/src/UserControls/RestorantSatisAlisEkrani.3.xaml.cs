@@ -1,10 +1,8 @@
-using DevExpress.Mvvm.Native;
 using DevExpress.Xpf.Grid;
 using Inpos;
 using ObroBex.BLL;
 using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
-using ObroBex.Utilities;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.Popup;
 using System;

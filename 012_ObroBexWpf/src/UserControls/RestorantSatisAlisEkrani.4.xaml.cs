@@ -2,21 +2,11 @@ using DevExpress.Xpf.LayoutControl;
 using FontAwesome.Sharp;
 using Inpos;
 using ObroBex.BLL;
-using ObroBex.Core;
-using ObroBex.DAL.Database;
 using ObroBex.DAL.Dto;
 using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
-using ObroBex.DAL.Repository;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.Popup;
-using ObroBex.Wpf.UserControls.ArasatisEkranlari;
-using ObroBex.Wpf.UserControls.AraSatisEkranlari;
-using ObroBex.Wpf.UserControls.IslemEkranlari;
-using ObroBex.Wpf.UserControls.MasaYonetimiSiparisEkrani;
-using ObroBex.Wpf.UserControls.RaporEkranlari;
-using ObroBex.Wpf.UserControls.RestoranSatis;
-using ObroBex.Wpf.UserControls.SatisAlisEkranlari;
 using System;
 using System.Collections.Generic;
 using System.Data.Entity;
@@ -68,7 +58,7 @@ namespace ObroBex.Wpf.UserControls
                     }
                     aktifFis = new OperasyonManager().FisOlustur(
                         Genel.AYARLAR.FIS_BASLANGIC_NO, SeciliVeresiye, Genel.AktifKullanici(),
-                        SeciliSatisiDanismani, dsepets, ZNO, Z_SIRANO, IadeIslemi, IadeFisNo, odemeTipi, fisHareketGrupNo: fisHareketGrupNo, siparis: null);
+                        SeciliSatisiDanismani, dsepets, ZNO, Z_SIRANO, IadeIslemi, IadeFisNo, odemeTipi, bilgiFisi: fisHareketGrupNo, _aktifSiparis: null);
                     _seciliFis = aktifFis;
                     if (odemeTipi == OdemeTipi.Nakit || odemeTipi == OdemeTipi.Kart || odemeTipi == OdemeTipi.Dolar)
                     {
@@ -81,7 +71,7 @@ namespace ObroBex.Wpf.UserControls
                             // the Cari and TahsilatEdilenTutar of the group's first entry.
                             new OperasyonManager().TahsilatOlustur(aktifFis, odememodu.FirstOrDefault().Cari, Genel.AktifKullanici(),
                                         SeciliSatisiDanismani, Convert.ToDouble(odememodu.FirstOrDefault().TahsilatEdilenTutar),
-                                        ZNO, Z_SIRANO, odememodu.FirstOrDefault().OdemeTipi, IadeIslemi);
+                                        ZNO, Z_SIRANO, odememodu.FirstOrDefault().OdemeTipi, IadeIslemi, 0);
                         }
                     }
 
@@ -106,7 +96,7 @@ namespace ObroBex.Wpf.UserControls
                     {
                         // kasaOperasyonuBasarili is only true after FisOlustur ran, so aktifFis
                         // here is the receipt just created.
-                        FisBas(aktifFis.FICHENO, SeciliVeresiye);
+                        FisBas(aktifFis.FICHENO, SeciliVeresiye, "");
                     }
                 }
                 SonOdenenTutar = SepeturunListesi.Sum(p => p.Tutar);
@@ -244,7 +234,7 @@ namespace ObroBex.Wpf.UserControls
                         }
                         aktifFis = new OperasyonManager().FisOlustur(
                             Genel.AYARLAR.FIS_BASLANGIC_NO, SeciliVeresiye, Genel.AktifKullanici(),
-                            SeciliSatisiDanismani, dsepets, 0, 0, IadeIslemi, IadeFisNo, OdemeTipi.Parçalı, fisHareketGrupNo: fisHareketGrupNo, siparis: aktifSiparis);
+                            SeciliSatisiDanismani, dsepets, 0, 0, IadeIslemi, IadeFisNo, OdemeTipi.Parçalı, bilgiFisi: fisHareketGrupNo, _aktifSiparis: aktifSiparis);
 
                         _seciliFis = aktifFis;
 
@@ -257,7 +247,7 @@ namespace ObroBex.Wpf.UserControls
                             {
                                 new OperasyonManager().TahsilatOlustur(aktifFis, odememodu.FirstOrDefault().Cari, Genel.AktifKullanici(),
                                             SeciliSatisiDanismani, Convert.ToDouble(odememodu.FirstOrDefault().TahsilatEdilenTutar),
-                                            0, 0, odemeTipi, IadeIslemi);
+                                            0, 0, odemeTipi, IadeIslemi, 0);
                             }
                         }
 
@@ -273,7 +263,7 @@ namespace ObroBex.Wpf.UserControls
                         {
                             if (Genel.TerminalAyar.FIS_YAZICI_AKTIF == true)
                             {
-                                FisBas(aktifFis.FICHENO, SeciliVeresiye);
+                                FisBas(aktifFis.FICHENO, SeciliVeresiye, "");
                             }
                         }
                         SonOdenenTutar = SepeturunListesi.Sum(p => p.Tutar);
@@ -349,7 +339,7 @@ namespace ObroBex.Wpf.UserControls
                 SatisFiyatTarife == 4 ? Convert.ToDecimal(Urun.Price4) :
                 Convert.ToDecimal(Urun.Price1);
         }
-        private async void SepeteUrunEkle(DPV_STOKLAR Urun, decimal? miktar, bool? miktarPencereAcma)
+        private async void SepeteUrunEkle(DPV_STOKLAR Urun, decimal? miktar = null, bool? miktarPencereAcma = null)
         {
             // Yields once, so the caller's code after this call runs before the product is added.
             await Task.Delay(1);
@@ -357,7 +347,7 @@ namespace ObroBex.Wpf.UserControls
             bool eklenmismi = false;
             foreach (SepetItemRestoran item1 in SepeturunListesi)
             {
-                if (item1.UrunId == Urun.LogicalRef)
+                if (item1.UrunId == Urun.Logicalref)
                 {
                     eklenmismi = true;
                     if (Urun.HasMultiBarcode == true)
@@ -381,10 +371,10 @@ namespace ObroBex.Wpf.UserControls
                 decimal urunMiktar = miktar == null ? miktarpenceresi == 1 ? 1 : -1 : (decimal)miktar;
                     
                 item.SatisEkranindanmi = true;
-                item.UrunId = Urun.LogicalRef;
+                item.UrunId = Urun.Logicalref;
                 item.UrunAdi = Urun.Name;
                 item.Miktar = urunMiktar;
-                item.KDV = Convert.ToDouble(Urun.VatRate);
+                item.KDV = Convert.ToDouble(Urun.VAT);
                 item.STOK = Urun;
                 item.BirimFiyati = fiyatGetir(Urun);
                 // Line totals: 2 × 50.00 at 10% VAT gives AraTutar 100.00, KDVTutar 10.00 and
@@ -394,7 +384,7 @@ namespace ObroBex.Wpf.UserControls
                 item.IskontoTutar = 0;
                 item.Tutar = item.AraTutar + item.KDVTutar;
 
-                item.KalanStokMiktari = Urun.Stock;
+                item.KalanStokMiktari = (decimal)Urun.AMOUNT;
                 item.JalmevexButtonClick += İtem_JalmevexSepetItemClick;
                 item.IadeMi = IadeIslemi;
                 SepetLayoutEkle(item);
@@ -419,8 +409,8 @@ namespace ObroBex.Wpf.UserControls
                     item.Miktar += (decimal)miktar;
                 }
 
-                item.KalanStokMiktari = Urun.Stock;
-                SepetyenidenHesapla(item);
+                item.KalanStokMiktari = (decimal)Urun.AMOUNT;
+                item.TutarHesapla();
                 Genel.ScrollSepetSonItem(Scrollviewer);
                 TutarHesapla();
                 SeciliSepetItem = item;

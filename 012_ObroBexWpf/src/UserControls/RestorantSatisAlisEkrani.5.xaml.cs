@@ -9,7 +9,6 @@ using ObroBex.Wpf.Classes;
 using ObroBex.DAL.Models;
 using ObroBex.DAL.Enums;
 using ObroBex.Wpf.Pages;
-using ObroBex.Wpf.Windows;
 using Application = System.Windows.Application;
 using Control = System.Windows.Controls.Control;
 using HorizontalAlignment = System.Windows.HorizontalAlignment;
@@ -17,8 +16,6 @@ using KeyEventArgs = System.Windows.Input.KeyEventArgs;
 using MessageBox = System.Windows.MessageBox;
 using UserControl = System.Windows.Controls.UserControl;
 using System.IO.Ports;
-using ObroBex.Report.Report;
-using ObroBex.Wpf.Printer;
 using System.Data;
 
 namespace ObroBex.Wpf.UserControls

@@ -3,12 +3,10 @@ using DevExpress.XtraPrinting;
 using DevExpress.XtraReports.UI;
 using ObroBex.BLL;
 using ObroBex.DAL.Enums;
-using ObroBex.DAL.Helpers;
 using ObroBex.DAL.Models;
 using ObroBex.Report;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.Popup;
-using ObroBex.Wpf.Thermal;
 using System;
 using System.Collections.Generic;
 using System.Data.Entity;
@@ -40,7 +38,7 @@ namespace ObroBex.Wpf.UserControls
             // branch.
             if (SeciliVeresiye.LOGICALREF == Genel.ONTANIMLICARI.LOGICALREF)
             {
-                JalmevexPopup jalmevexPopup = new JalmevexPopup(new Pages.CariKartlariPage(true), true);
+                JalmevexPopup jalmevexPopup = new JalmevexPopup(new Pages.CariKartlariPage(true, ""), true);
 
                 jalmevexPopup.Baslik = "Cari Kartı Seç";
                 jalmevexPopup.ShowDialog();
@@ -176,7 +174,7 @@ namespace ObroBex.Wpf.UserControls
         private void btn_son_fis_yazdir_my_Click(object sender, EventArgs e)
         {
             this.Opacity = 0.9;
-            JalmevexPopup popup_sonsatisfis = new JalmevexPopup(new Popup.SonSatisFisiPopup(), true);
+            JalmevexPopup popup_sonsatisfis = new JalmevexPopup(new Popup.SonSatisFisiPopup(null), true);
             popup_sonsatisfis.Baslik = "Son Satış Fişleri";
             popup_sonsatisfis.ShowDialog();
             this.Opacity = 1;
@@ -261,7 +259,7 @@ namespace ObroBex.Wpf.UserControls
 
         private void btn_veresiye_my_Click(object sender, RoutedEventArgs e)
         {
-            JalmevexPopup jalmevexPopup = new JalmevexPopup(new Pages.CariKartlariPage(true), true);
+            JalmevexPopup jalmevexPopup = new JalmevexPopup(new Pages.CariKartlariPage(true, ""), true);
             jalmevexPopup.Baslik = "Cari Kartı Seç";
             jalmevexPopup.ShowDialog();
 
@@ -290,7 +288,7 @@ namespace ObroBex.Wpf.UserControls
         private void btn_tahsilat_Click(object sender, RoutedEventArgs e)
         {
             this.Opacity = 0.9;
-            JalmevexPopup popup_tahsilat = new JalmevexPopup(new Popup.TahsilatIslemiPopup(SeciliSatisiDanismani, true), true);
+            JalmevexPopup popup_tahsilat = new JalmevexPopup(new Popup.TahsilatIslemiPopup(SeciliSatisiDanismani, true, null), true);
             popup_tahsilat.Baslik = "Tahsilat İşlemi";
             popup_tahsilat.ShowDialog();
             this.Opacity = 1;

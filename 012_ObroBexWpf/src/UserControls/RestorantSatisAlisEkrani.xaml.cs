@@ -20,7 +20,6 @@ using ObroBex.BLL;
 using ObroBex.DAL.Models;
 using ObroBex.Report;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Windows.Main.SubWindows;
 
 namespace ObroBex.Wpf.UserControls
 {
@@ -102,64 +101,7 @@ public partial class RestorantSatisAlisEkrani : UserControl
 	private decimal toplamaratutar;
 
 	private bool _aramaAktifMi;
-		internal LayoutGroup stack_normal_butonlar;
-		internal Button btn_veresiye;
-		internal Button btn_para_ustu;
-		internal Button btn_fis_yazdir;
-		internal Button btn_son_fis_yazdir;
-		internal Button btn_tumu_iptal;
-		internal Button btn_sepetliste_indirim;
-		internal Button btn_arasatis;
-		internal Button btn_arasatis_kapat;
-		internal LayoutGroup stack_sepet_secili_button;
-		internal Button btn_sepet_urun_arttir;
-		internal Button btn_sepet_urun_eksilt;
-		internal Button btn_sepet_urun_iptal;
-		internal Button btn_sepet_urun_cikart;
-		internal Button btn_sepet_urun_terazi;
-		internal Button btn_sepet_urun_indirim;
-		internal Button btn_sepet_urun_fiyat_degistir;
-		internal Button btn_sepet_miktar_degistir;
-		internal Button btn_hediye_fisi;
-		internal LayoutGroup odeme_btn_group;
-		internal Button btn_siparis_kaydet;
-		internal Button btn_veresiye_satis_yap;
-		internal Button btn_parcali_odeme;
-		internal Button btn_POS_satis_yap;
-		internal Button btn_nakit_satis_yap;
-		internal TextBlock txt_nakit_Satis;
-		internal LayoutControl kategori_listesi;
-		internal Button btn_urunara;
-		internal Border barkodBorder;
-		internal TextBox txtBarcode;
-		internal LayoutItem terazi_item;
-		internal Border terazi_border;
-		internal TextBox txt_terazi;
-		internal FlowKontrol SepetLayout;
-		internal Border border_veresiye;
-		internal TextBlock lbl_veresiye;
-		internal Button btn_veresiye_iptal;
-		internal Label lbl_aratoplam;
-		internal Label lbl_toplamkdvtutar;
-		internal LayoutItem lbl_veresiye2;
-		internal TextBox lbl_TOPLAMTUTAR;
-		internal Label lbl_tarife;
-		internal LayoutItem btn_KlavyeGoster;
-		internal Button btn_Klavye;
-		internal LayoutItem btn_erp_satislar;
-		internal Button btn_erp_satislari_gonder;
-		internal LayoutItem btn_Sayimlay;
-		internal Button btn_Sayim;
-		internal Button btn_cekmece_ac;
-		internal Button btn_urun_fiyat_degistir;
-		internal TextBlock txtblockFiyatDegistir;
-		internal LayoutItem btn_tahsilat_item;
-		internal Button btn_tahsilat;
-		internal LayoutItem btn_iade_al_item;
-		internal Button btn_iade_al_popup;
-		internal TextBlock txt_iade_text;
-		internal Grid UrunlerGrid;
-		internal TextBlock watersayfaadi;
+		// The named controls (stack_normal_butonlar ... watersayfaadi) are declared by RestorantSatisAlisEkrani.xaml.
 
 		public SepetdekiUrunlerFisiReport SonYazdirilanFis { get; set; }
 

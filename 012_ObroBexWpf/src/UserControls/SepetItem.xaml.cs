@@ -1,5 +1,4 @@
 using ObroBex.DAL.Models;
-using ObroBex.Extensions;
 using System;
 using System.Windows;
 using System.Windows.Controls;

@@ -2,7 +2,6 @@ using System;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media;
-using ObroBex.Extensions;
 
 using ObroBex.DAL.Models;
 
@@ -66,6 +65,10 @@ namespace ObroBex.Wpf.UserControls
         private bool longpressclick;
         public DPV_STOKLAR STOK;
         private System.Windows.Threading.DispatcherTimer dispatcherTimer = new System.Windows.Threading.DispatcherTimer();
+
+        public SepetItemRestoran() : this(null, null)
+        {
+        }
 
         public SepetItemRestoran(DPV_STOKLAR stok, DP_AYARLAR ayar)
         {
@@ -408,6 +411,18 @@ namespace ObroBex.Wpf.UserControls
         public bool islemYapilmasin { get; set; }
 
         public event EventHandler JalmevexSepetItemClick;
+
+        /// <summary>Line added from the quick-sale screen (RestorantSatisAlisEkrani.SepeteUrunEkle).</summary>
+        public bool SatisEkranindanmi { get; set; }
+
+        /// <summary>The same click event under the name the sales screen subscribes with.</summary>
+        public event EventHandler JalmevexButtonClick { add { JalmevexSepetItemClick += value; } remove { JalmevexSepetItemClick -= value; } }
+
+        /// <summary>Raises the item click in code, as a tap on the line would.</summary>
+        public void SepetItemClick()
+        {
+            JalmevexSepetItemClick?.Invoke(this, EventArgs.Empty);
+        }
 
         public event EventHandler LongPress;
 

@@ -1,9 +1,6 @@
-using DevExpress.Mvvm.Native;
 using DevExpress.Xpf.Printing;
 using ObroBex.DAL.Models;
 using ObroBex.Wpf.Classes;
-using ObroBex.Wpf.Pencereler;
-using ObroBex.Wpf.windows;
 using System;
 using System.Collections.Generic;
 using System.Runtime.CompilerServices;

@@ -1,0 +1,150 @@
+namespace ObroBex.DAL.Models.LogoModel
+{
+    using System;
+    using System.ComponentModel.DataAnnotations;
+
+    /// <summary>
+    /// Logo ERP cash-box line (LG_fff_pp_KSLINES); the table name is set in ObroBexLogoModel.OnModelCreating.
+    /// Columns are the ones the ObroBex code writes or reads.
+    /// </summary>
+    public class LOGO_KSLINES
+    {
+        [Key]
+        public int LOGICALREF { get; set; }
+        public string TRANNO { get; set; }
+        public string FICHENO { get; set; }
+        public int? SALESMANREF { get; set; }
+        public DateTime? DATE_ { get; set; }
+        public double? AMOUNT { get; set; }
+        public double? TRNET { get; set; }
+        public short? DEPARTMENT { get; set; }
+        public string GUID { get; set; }
+        public int? CARDREF { get; set; }
+        public int? VCARDREF { get; set; }
+        public int? TRANSREF { get; set; }
+        public int? ACCREF { get; set; }
+        public int? CENTERREF { get; set; }
+        public int? CSACCREF { get; set; }
+        public int? CSCENTERREF { get; set; }
+        public short? HOUR_ { get; set; }
+        public short? MINUTE_ { get; set; }
+        public short? TRCODE { get; set; }
+        public short? BRANCH { get; set; }
+        public short? DESTBRANCH { get; set; }
+        public short? DESTDEPARTMENT { get; set; }
+        public string SPECODE { get; set; }
+        public string CYPHCODE { get; set; }
+        public string CUSTTITLE { get; set; }
+        public string LINEEXP { get; set; }
+        public double? REPORTRATE { get; set; }
+        public double? REPORTNET { get; set; }
+        public double? TRRATE { get; set; }
+        public short? TRCURR { get; set; }
+        public short? SIGN { get; set; }
+        public short? ACCOUNTED { get; set; }
+        public short? CANCELLED { get; set; }
+        public int? ACCFICHEREF { get; set; }
+        public short? PRINTCNT { get; set; }
+        public short? CAPIBLOCK_CREATEDBY { get; set; }
+        public DateTime? CAPIBLOCK_CREADEDDATE { get; set; }
+        public short? CAPIBLOCK_CREATEDHOUR { get; set; }
+        public short? CAPIBLOCK_CREATEDMIN { get; set; }
+        public short? CAPIBLOCK_CREATEDSEC { get; set; }
+        public short? CAPIBLOCK_MODIFIEDBY { get; set; }
+        public DateTime? CAPIBLOCK_MODIFIEDDATE { get; set; }
+        public short? CAPIBLOCK_MODIFIEDHOUR { get; set; }
+        public short? CAPIBLOCK_MODIFIEDMIN { get; set; }
+        public short? CAPIBLOCK_MODIFIEDSEC { get; set; }
+        public short? CANCELLEDACC { get; set; }
+        public short? GENEXCTYP { get; set; }
+        public short? LINEEXCTYP { get; set; }
+        public string TRADINGGRP { get; set; }
+        public short? TEXTINC { get; set; }
+        public short? SITEID { get; set; }
+        public short? RECSTATUS { get; set; }
+        public int? ORGLOGICREF { get; set; }
+        public short? WFSTATUS { get; set; }
+        public short? GPOPTYPE { get; set; }
+        public double? GPINCOMETACRAT { get; set; }
+        public double? GPFUNDSHARERAT { get; set; }
+        public string GPPLATE { get; set; }
+        public short? GPTAXACC { get; set; }
+        public short? GPFUNDACC { get; set; }
+        public string GPADDR { get; set; }
+        public double? SMMVATRATE { get; set; }
+        public int? SMMVATACREF { get; set; }
+        public int? SMMVATCENTREF { get; set; }
+        public string SMMDOCODE { get; set; }
+        public short? INFIDX { get; set; }
+        public string TRANGRPNO { get; set; }
+        public short? TRANGRPLINENO { get; set; }
+        public string ORGLOGOID { get; set; }
+        public short? VATINC { get; set; }
+        public double? VATRAT { get; set; }
+        public int? VATACCREF { get; set; }
+        public double? VATTOT { get; set; }
+        public int? PROJECTREF { get; set; }
+        public int? CSTRANSREF { get; set; }
+        public short? STATUS { get; set; }
+        public int? WFLOWCRDREF { get; set; }
+        public short? AFFECTCOLLATRL { get; set; }
+        public short? GRPFIRMTRANS { get; set; }
+        public string DOCODE { get; set; }
+        public short? AFFECTRISK { get; set; }
+        public short? REFLECTED { get; set; }
+        public int? REFLACCFICHEREF { get; set; }
+        public short? CANCELLEDREFLACC { get; set; }
+        public string TAXNR { get; set; }
+        public short? APPROVE { get; set; }
+        public DateTime? APPROVEDATE { get; set; }
+        public string TCKNO { get; set; }
+        public short? ISPERSCOMP { get; set; }
+        public short? EXIMTYPE { get; set; }
+        public int? EXIMFILEREF { get; set; }
+        public short? EXIMPROCNR { get; set; }
+        public short? EIDISTFLNNR { get; set; }
+        public short? EISRVDSTTYP { get; set; }
+        public short? EXIMDISTTYP { get; set; }
+        public DateTime? DOCDATE { get; set; }
+        public int? OFFERREF { get; set; }
+        public int? EMFLINEREF { get; set; }
+        public short? CANDEDUCT { get; set; }
+        public short? DEDUCTIONPART1 { get; set; }
+        public short? DEDUCTIONPART2 { get; set; }
+        public short? UNDERDEDUCTLIMIT { get; set; }
+        public double? VATDEDUCTRATE { get; set; }
+        public int? VATDEDUCTACCREF { get; set; }
+        public int? VATDEDUCTOTHACCREF { get; set; }
+        public int? VATDEDUCTCENREF { get; set; }
+        public int? VATDEDUCTOTHCENREF { get; set; }
+        public short? CANTCREDEDUCT { get; set; }
+        public short? CLTRCURR { get; set; }
+        public double? CLTRRATE { get; set; }
+        public double? CLTRNET { get; set; }
+        public double? BRUTAMOUNT { get; set; }
+        public double? NETAMOUNT { get; set; }
+        public double? BRUTAMOUNTTR { get; set; }
+        public double? NETAMOUNTTR { get; set; }
+        public double? BRUTAMOUNTREP { get; set; }
+        public double? NETAMOUNTREP { get; set; }
+        public short? CRCARDWZD { get; set; }
+        public string SMMSERIALCODE { get; set; }
+        public int? CASHACCREF { get; set; }
+        public int? CASHCENREF { get; set; }
+        public DateTime? PRINTDATE { get; set; }
+        public double? INCDEDUCTAMNT { get; set; }
+        public short? AFFECTCOST { get; set; }
+        public string CUSTTITLE2 { get; set; }
+        public string TYPECODE { get; set; }
+        public short? EINVOICE { get; set; }
+        public string DEDUCTCODE { get; set; }
+        public int? TIME_ { get; set; }
+        public string SERVREASONDEF { get; set; }
+        public short? ELECTDOC { get; set; }
+        public int? NOTIFYCRDREF { get; set; }
+        public int? GIBACCFICHEREF { get; set; }
+        public int? PARTIALCSPAYREF { get; set; }
+        public string CUSTTITLE3 { get; set; }
+        public int? GIBINCMTAXREF { get; set; }
+    }
+}
