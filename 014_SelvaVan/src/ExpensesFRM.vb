@@ -849,7 +849,7 @@ Public Class ExpensesFRM
             Dim html As String = Await client.DownloadStringTaskAsync(ftpUrl)
 
             ' Filter the results based on the hotel id and today's date
-            Dim regex As New Text.RegularExpressions.Regex("<a href=""(.*?\.jpg)""", Text.RegularExpressions.RegexOptions.IgnoreCase)
+            Dim regex As New Text.RegularExpressions.Regex("<a href=""(.*?\.jpg)""", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             Dim matches As Text.RegularExpressions.MatchCollection = regex.Matches(html)
 
             For Each match As Text.RegularExpressions.Match In matches

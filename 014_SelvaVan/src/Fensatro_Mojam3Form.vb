@@ -368,7 +368,7 @@ LEFT OUTER JOIN
                                 ' If several rows match, the last one read wins.
                                 While dr1.Read
                                     GlobalModule.dbName = dr1.GetString(0)
-                                    gConnString = ("Data Source= 203.0.113.10,1433;Initial Catalog= " & GlobalModule.dbName & " ;User ID=app_user;Password=YOUR_PASSWORD;MultipleActiveResultSets=true")
+                                    gConnString = ("Data Source= " & My.Settings.XServer & ";Initial Catalog= " & GlobalModule.dbName & " ;User ID=app_user;Password=YOUR_PASSWORD;MultipleActiveResultSets=true")
                                 End While
 
 

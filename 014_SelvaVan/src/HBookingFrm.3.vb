@@ -13,10 +13,6 @@ Partial Public Class HBookingFrm
     Inherits System.Windows.Forms.Form
 
 #Region "Properties"
-    Public Property ApartmentName As String
-    Public Property ApartmentId As Integer
-    Public Property NormalPrice As Decimal
-    Public Property RefershRoomTiles As Boolean
     Public Property PeakPrice() As Integer
         Get
             Return _peakPrice
@@ -57,22 +53,6 @@ Partial Public Class HBookingFrm
             End If
         End Set
     End Property
-    Public Property DayPeakPrice As Decimal
-
-    Public Property DayPrice As Decimal
-
-    Public Property DayMinPrice As Decimal
-
-    Public Property MonthPrice() As Decimal
-
-    Public Property MontyMinPric() As Decimal
-
-    Public Property HourPrice() As Decimal
-
-    Public Property HourMinPrice() As Decimal
-
-    Public Property PeakDays As Integer
-
     Public Property TotalAmt() As Decimal
         Get
             Return _totalAmt
@@ -127,20 +107,6 @@ Partial Public Class HBookingFrm
 
         End Set
     End Property
-    Public Property VatRate() As Decimal
-    Public Property VatAmount() As Decimal
-    Public Property LodgingTaxRate As Decimal
-    Public Property LodgingTaxAmount As Decimal
-
-
-    Public Property Dependants() As Integer
-    Public Property BookingId As Integer
-    Public Property CustomerId As Integer
-    Public Property CustomerName As String
-    Public Property AidOld As Integer
-
-    Public Property IsApartmentChanged As Boolean
-
     Public Property CompanyId() As Integer
         Get
             Return _companyId

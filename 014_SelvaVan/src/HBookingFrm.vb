@@ -77,9 +77,7 @@ Partial Public Class HBookingFrm
     ''' These public properties read 0 until a caller sets them, and nothing here tells an unset
     ''' rate or amount apart from a real zero.
     ''' </summary>
-    Public Property VatRate As Decimal
     Public Property VatAmount As Decimal
-    Public Property LodgingTaxRate As Decimal
     Public Property LodgingTaxAmount As Decimal
     Public Property Dependants As Integer
     Public Property BookingId As Integer

@@ -114,6 +114,7 @@ Public Class LoginForm
             Me.Authenticated = True
 
             gLoginName = Me.LoginName_TXT.Text
+            gLogin_id = 1
             Me.Hide()
             If grole_id = 1 Then
                 MainForm.Show()

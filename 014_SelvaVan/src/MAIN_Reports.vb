@@ -37,6 +37,7 @@ Partial Public Class MAIN_Reports
     Friend WithEvents SimpleButton3 As DevExpress.XtraEditors.SimpleButton
     Friend WithEvents BarButtonItem1 As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents CMB_YEAR As DevExpress.XtraEditors.ComboBoxEdit
+    Dim UserDt As New DataTable
 
     Private Sub MAIN_Reports_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         From_dtp.EditValue = Date.Now

@@ -13,26 +13,6 @@ Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
     ''' <summary>
-    ''' All rates are Integer, so they can hold only whole amounts and any fraction cannot be
-    ''' stored.
-    ''' </summary>
-    Public Property DayPeakPrice As Integer
-    Public Property DayPeakPriceM As Integer
-    Public Property a_price_mp As Integer
-    Public Property a_price_mpm As Integer
-    Public Property a_price_mdp As Integer
-    Public Property a_price_mdpm As Integer
-    Public Property DayPrice As Integer
-    Public Property DayMinPrice As Integer
-    Public Property MonthPrice As Integer
-    Public Property MontyMinPric As Integer
-    Public Property HourPrice As Integer
-    Public Property HourMinPrice As Integer
-    Public Property DailyPrice As Integer
-    Public Property MonthlyPrice As Integer
-    Public Property mRental As String
-
-    ''' <summary>
     ''' Date.Now is read once so the date and time parts shown come from the same instant.
     ''' </summary>
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick

@@ -11,7 +11,7 @@ Partial Public Class MainForm
     ''' b_uploaded=1 only when the server replies "success". Any receipt not marked stays at 0 and
     ''' is sent again on the next call.
     ''' </summary>
-    Private Sub Upload_Receipt()
+    Public Sub Upload_Receipt()
         Dim ts As String = ""
         Dim Sid As String = ""
         ' The shared connection is opened here when needed and stays open after the method ends.

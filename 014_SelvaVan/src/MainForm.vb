@@ -45,7 +45,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' At class level Dim means Private, so these fields are as closed to other classes as the
     ''' Private ones below. Until assigned, the Boolean fields read False, the Integer fields 0, and
-    ''' the table, view and adapter fields Nothing, so reading a table before it is filled throws.
+    ''' the view and adapter fields Nothing; dtFloor starts as an empty table.
     ''' </summary>
     Dim messageSent As Boolean
     Dim ApartmentId As Integer
@@ -53,7 +53,7 @@ Partial Public Class MainForm
     Dim internet_conn As Integer
     Dim MDC As clsWork
     Dim adapter As System.Data.SqlClient.SqlDataAdapter
-    Dim dtFloor As DataTable
+    Dim dtFloor As New DataTable
     Dim COTDT As DataTable
     Dim COTDA As SqlClient.SqlDataAdapter
     Dim dv As DataView
@@ -61,11 +61,12 @@ Partial Public Class MainForm
     Dim CloseDailyDone As Boolean
     ''' <summary>
     ''' These are plain Public fields, not properties, so Windows Forms data binding cannot see
-    ''' them. They start at 0, False or Nothing and keep their last value until overwritten.
+    ''' them. They start at 0, False or Nothing (isOpenedFirstTime at True, until the form closes)
+    ''' and keep their last value until overwritten.
     ''' </summary>
     Public bookingId As Integer
     Public CustomerId As Integer
-    Public isOpenedFirstTime As Boolean
+    Public isOpenedFirstTime As Boolean = True
     Private ApartmentName As String
     Private ApartmentTypename As String
     Private CustomerN As String
@@ -118,5 +119,5 @@ Partial Public Class MainForm
     ''' </summary>
     Public Property _mRental As String
     Dim _status As String
-    Dim UserDt As DataTable
+    Dim UserDt As New DataTable
 End Class

@@ -30,7 +30,7 @@ Partial Public Class Main_Reports_shops
     Friend WithEvents GridLookUpEdit1View As DevExpress.XtraGrid.Views.Grid.GridView
     Friend WithEvents SimpleButton1 As DevExpress.XtraEditors.SimpleButton
 
-    Private Sub Main_Reports_shops_Load(sender As Object, e As EventArgs)
+    Private Sub Main_Reports_shops_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' Both dates default to today, so the first report covers a single day.
         From_dtp.EditValue = DateTime.Now

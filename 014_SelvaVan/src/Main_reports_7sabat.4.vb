@@ -364,7 +364,7 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
 
     End Sub
 
-    Private Sub MAIN_Reports_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub MAIN_Reports_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         getCustomerFirstNameSTR = 0
     End Sub
 
@@ -381,9 +381,9 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
         ' come first. gConnString gets the same string as Conn, so both point at the picked
         ' building's catalog.
         Conn.Close()
-        gConnString = "Data Source=203.0.113.10,1433;Initial Catalog= " & cbDataBase.Text & " ;User ID=hotel_user;Password=<password>;MultipleActiveResultSets=true"
+        gConnString = "Data Source=" & My.Settings.XServer & ";Initial Catalog= " & cbDataBase.Text & " ;User ID=hotel_user;Password=<password>;MultipleActiveResultSets=true"
         Try
-            Conn.ConnectionString = "Data Source=203.0.113.10,1433;Initial Catalog= " & cbDataBase.Text & " ;User ID=hotel_user;Password=<password>;MultipleActiveResultSets=true"
+            Conn.ConnectionString = "Data Source=" & My.Settings.XServer & ";Initial Catalog= " & cbDataBase.Text & " ;User ID=hotel_user;Password=<password>;MultipleActiveResultSets=true"
             OpenConn()
 
         Catch ex As Exception

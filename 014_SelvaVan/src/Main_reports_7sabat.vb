@@ -37,7 +37,7 @@ Partial Public Class Main_reports_7sabat
     ''' PopulateAllBranch catches its own errors, so CloseWaitForm is always reached and the wait
     ''' form never stays open.
     ''' </summary>
-    Private Sub Main_reports_7sabat_Load(sender As Object, e As EventArgs)
+    Private Sub Main_reports_7sabat_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         MainForm.SplashScreenManager2.ShowWaitForm()
         From_dtp.EditValue = Date.Now()
         ToDate_dtp.EditValue = Date.Now()

@@ -3,8 +3,6 @@ Imports System.Data.SqlClient
 Partial Public Class PersonForm
     Inherits System.Windows.Forms.Form
 
-    Property IsBlocked As Boolean
-
 #Region "Drag"
     ''' <summary>
     ''' When several files are dropped, each replaces the last, so only the final file stays shown.

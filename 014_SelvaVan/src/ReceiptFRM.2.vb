@@ -4,10 +4,6 @@ Imports System.Globalization
 Partial Public Class ReceiptFRM
     Inherits System.Windows.Forms.Form
 
-    Public Property IsRecordSaved As Boolean
-    Public Property VatRate As Decimal
-    Public Property VatAmount As Decimal
-    Public Property LodgingRate As Decimal
     Public Property BookingId As Integer
         Get
             Return _bookingId
@@ -29,8 +25,6 @@ Partial Public Class ReceiptFRM
         End Set
     End Property
 
-    Public Property ReceiptId As Integer
-    Public Property logid As Integer
     Public Property ApartmentId As Integer
         Get
             Return _apartmentId
@@ -42,8 +36,6 @@ Partial Public Class ReceiptFRM
             SetApartnemtnName()
         End Set
     End Property
-
-    Public Property PersonId As Integer
 
     Public Property ViewMode As String
         Get

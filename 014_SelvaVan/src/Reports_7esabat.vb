@@ -31,7 +31,7 @@ Partial Public Class Reports_7esabat
     Friend WithEvents ToDate_dtp As DevExpress.XtraEditors.DateEdit
     Friend WithEvents From_dtp As DevExpress.XtraEditors.DateEdit
 
-    Private Sub Reports_7esabat_Load(sender As Object, e As EventArgs)
+    Private Sub Reports_7esabat_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Both pickers start on today, so the default range is a single day.
         From_dtp.EditValue = Date.Now
         ToDate_dtp.EditValue = Date.Now

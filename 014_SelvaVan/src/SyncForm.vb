@@ -1727,7 +1727,7 @@ Public Class SyncForm
                 ' related tables, so anything that still needs those rows has to stay before that
                 ' step.
                 Try
-                    Upload_Booking()
+                    MainForm.Upload_Booking()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
                     Me.PB1.Value = Me.PB1.Value + Val
@@ -1736,7 +1736,7 @@ Public Class SyncForm
                     MsgBox(ex.Message)
                 End Try
                 Try
-                    Upload_Receipt()
+                    MainForm.Upload_Receipt()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
                     Me.PB1.Value = Me.PB1.Value + Val

@@ -135,11 +135,11 @@ Partial Class frmConnectionDBData
         '
         'cbServer
         '
-        Me.cbServer.EditValue = "203.0.113.10,1433"
+        Me.cbServer.EditValue = Global.SelvaVan.My.MySettings.Default.XServer
         Me.cbServer.Location = New System.Drawing.Point(45, 151)
         Me.cbServer.Name = "cbServer"
         Me.cbServer.Properties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo)})
-        Me.cbServer.Properties.Items.AddRange(New Object() {"192.168.0.201,1433"})
+        Me.cbServer.Properties.Items.AddRange(New Object() {Global.SelvaVan.My.MySettings.Default.XServer})
         Me.cbServer.Properties.ReadOnly = True
         Me.cbServer.Properties.UseSystemPasswordChar = True
         Me.cbServer.Size = New System.Drawing.Size(366, 22)

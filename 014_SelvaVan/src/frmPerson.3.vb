@@ -5,8 +5,6 @@ Imports DevExpress.XtraGrid.Views.Base
 Partial Public Class frmPerson
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Public IdTypesTable As DataTable
-
     Public Function GetCustomerData(ByVal customerId As Integer, ByVal whId As Integer) As CustomerData
 
 

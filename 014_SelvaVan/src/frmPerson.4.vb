@@ -95,7 +95,7 @@ Partial Public Class frmPerson
             Dim readerDB = cmd.ExecuteReader()
             While readerDB.Read()
                 dbName = readerDB.GetString(0)
-                gConnString = "Data Source= 203.0.113.10,1433;Initial Catalog= " + dbName + " ;User ID=<db-user>;Password=<db-password>;MultipleActiveResultSets=true"
+                gConnString = "Data Source= " & My.Settings.XServer & ";Initial Catalog= " + dbName + " ;User ID=<db-user>;Password=<db-password>;MultipleActiveResultSets=true"
 
 
             End While
@@ -343,7 +343,7 @@ Partial Public Class frmPerson
 
             End Using
             '===============================================================================================================
-            AddLogWatch("شاشة تعديل العملاء", "تعديل عميل", FirstName_TXT.Text, "", My.Settings.UserName, CInt(gWh_ID.ToString.ToString))
+            MyLog.AddLogWatch("شاشة تعديل العملاء", "تعديل عميل", FirstName_TXT.Text, "", My.Settings.UserName, CInt(gWh_ID.ToString.ToString))
 
             ' The Tag is reset together with getPersonId on every exit path.
             PictureBox1.Tag = ""
@@ -436,7 +436,7 @@ Partial Public Class frmPerson
 
         While readerDB.Read()
             dbName = readerDB.GetString(0)
-            gConnString = "Data Source= 203.0.113.10,1433;Initial Catalog= " + dbName + " ;User ID=<db-user>;Password=<db-password>;MultipleActiveResultSets=true"
+            gConnString = "Data Source= " & My.Settings.XServer & ";Initial Catalog= " + dbName + " ;User ID=<db-user>;Password=<db-password>;MultipleActiveResultSets=true"
         End While
 
         Dim affectedRows As Integer = 0

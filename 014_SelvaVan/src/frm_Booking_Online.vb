@@ -67,7 +67,7 @@ Public Class frm_Booking_Online
             Dim file As New OpenFileDialog
             If (file.ShowDialog() = Windows.Forms.DialogResult.OK) Then
                 Dim excelFileLocation As String = file.FileName
-                Dim constr As New SqlConnection("Data Source= sql-server.example,19910;Initial Catalog= Oblalin1 ;User ID=app_user;Password=<password>;MultipleActiveResultSets=true")
+                Dim constr As New SqlConnection("Data Source= " & My.Settings.XServer & ";Initial Catalog= Oblalin1 ;User ID=app_user;Password=<password>;MultipleActiveResultSets=true")
                 Dim cmd As New SqlCommand("INSERT INTO book (buld_name, location, customer_name, Genius, arrival_date, departure_date, book_date, status, total, comm, coin, book_no) VALUES (@buld_name, @location, @customer_name, @Genius, @arrival_date, @departure_date, @book_date, @status, @total, @comm, @coin, @book_no)", constr)
                 constr.Open()
 

@@ -125,7 +125,7 @@ Public Class frm_GuardHR
             Dim filePath As String = openFileDialog.FileName
 
             ' Create SQL connection and command for the inserts
-            Dim sqlConnection As New SqlConnection("Data Source= sqlhost.example,19910;Initial Catalog= Oblalin1 ;User ID=app_user;Password=<password>;MultipleActiveResultSets=true")
+            Dim sqlConnection As New SqlConnection("Data Source= " & My.Settings.XServer & ";Initial Catalog= Oblalin1 ;User ID=app_user;Password=<password>;MultipleActiveResultSets=true")
             Dim sqlCommand As New SqlCommand("INSERT INTO h_employee (no, name, res_no, wh_id) VALUES (@no, @name, @res_no, @wh_id)", sqlConnection)
 
             ' Open the SQL connection

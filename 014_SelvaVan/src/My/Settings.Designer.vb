@@ -510,7 +510,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("203.0.113.10,1433")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1,1433")>  _
         Public Property XServer() As String
             Get
                 Return CType(Me("XServer"),String)
@@ -619,7 +619,7 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=sqlserver.example,10263;Initial Catalog=RHotel_db;Persis"& _ 
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=127.0.0.1,1433;Initial Catalog=RHotel_db;Persis"& _ 
             "t Security Info=True;User ID=hoteluser;Password=YOUR_PASSWORD")>  _
         Public ReadOnly Property RHotel_dbConnectionString1() As String
             Get
@@ -629,7 +629,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("\\203.0.113.10\SharedFolder\")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("\\127.0.0.1\SharedFolder\")>  _
         Public Property ServerPath() As String
             Get
                 Return CType(Me("ServerPath"),String)
@@ -642,12 +642,60 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=203.0.113.10;Initial Catalog=Oblalin1;Persist Security Info=True;User ID"& _ 
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=127.0.0.1,1433;Initial Catalog=Oblalin1;Persist Security Info=True;User ID"& _ 
             "=hoteluser;Password=YOUR_PASSWORD")>  _
         Public ReadOnly Property Oblalin1ConnectionString() As String
             Get
                 Return CType(Me("Oblalin1ConnectionString"),String)
             End Get
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public Property Permission() As String
+            Get
+                Return CType(Me("Permission"),String)
+            End Get
+            Set
+                Me("Permission") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.ConnectionString),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property HOTELSConnectionString() As String
+            Get
+                Return CType(Me("HOTELSConnectionString"),String)
+            End Get
+            Set
+                Me("HOTELSConnectionString") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/hotel/")>  _
+        Public Property Address_srvr() As String
+            Get
+                Return CType(Me("Address_srvr"),String)
+            End Get
+            Set
+                Me("Address_srvr") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("?")>  _
+        Public Property xmlUserPass() As String
+            Get
+                Return CType(Me("xmlUserPass"),String)
+            End Get
+            Set
+                Me("xmlUserPass") = value
+            End Set
         End Property
     End Class
 End Namespace

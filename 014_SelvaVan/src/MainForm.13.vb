@@ -1,0 +1,159 @@
+Imports System.Data.SqlClient
+Imports System.Net
+Imports System.Xml
+
+''' <summary>
+''' MainForm members that its other pieces (and RebookingForm) call but that no piece held at the
+''' first commit; written from those callers.
+''' </summary>
+Partial Public Class MainForm
+    Inherits DevExpress.XtraBars.Ribbon.RibbonForm
+
+    ''' <summary>
+    ''' Puts the board's captions into the user's language (ar, en or ur); called after every
+    ''' reload of the room tiles.
+    ''' </summary>
+    Public Sub SetLang_Apartments(pLang As String)
+        Try
+            If pLang = "en" Then
+                PictureBox2.Caption = "Refresh"
+                CheckInOut_LBL.Caption = "All"
+                CheckOut_LBL.Caption = "Occupied"
+                CheckIn_LBL.Caption = "Vacant"
+                Maintenance_LBL.Caption = "Maintenance"
+                Cleaning_LBL.Caption = "Cleaning"
+                TodayCheckOut_LBL.Caption = "Check-out today"
+                NotPaid_LBL.Caption = "Not paid"
+                V.Text = "Vacant" : C.Text = "Cleaning" : M.Text = "Maintenance" : btn.Text = "Temporary"
+                btnAddRec.Text = "Receipt" : btnAddRefund.Text = "Refund" : btnRebooking.Text = "Move guest" : btnCancelRoom.Text = "Check out"
+            Else
+                PictureBox2.Caption = "تحديث"
+                CheckInOut_LBL.Caption = "الكل"
+                CheckOut_LBL.Caption = "مشغول"
+                CheckIn_LBL.Caption = "شاغر"
+                Maintenance_LBL.Caption = "صيانة"
+                Cleaning_LBL.Caption = "تنظيف"
+                TodayCheckOut_LBL.Caption = "مغادرة اليوم"
+                NotPaid_LBL.Caption = "غير مدفوع"
+                V.Text = "شاغر" : C.Text = "تنظيف" : M.Text = "صيانة" : btn.Text = "مؤقت"
+                btnAddRec.Text = "سند قبض" : btnAddRefund.Text = "سند صرف" : btnRebooking.Text = "نقل النزيل" : btnCancelRoom.Text = "تسجيل المغادرة"
+            End If
+            UserName_LBL.Caption = gU_Name
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>A click on a room tile opens the room's booking screen (Action); no booking opens a new one.</summary>
+    Private Sub TileView1_ItemClick(sender As Object, e As DevExpress.XtraGrid.Views.Tile.TileViewItemClickEventArgs) Handles TileView1.ItemClick
+        Dim view = CType(sender, DevExpress.XtraGrid.Views.Tile.TileView)
+        Dim row As Integer = e.Item.RowHandle
+        Action(CInt(Val(view.GetRowCellValue(row, "a_id").ToString())), CInt(Val(view.GetRowCellValue(row, "Booking_id").ToString())),
+               view.GetRowCellValue(row, "a_name").ToString(), view.GetRowCellValue(row, "atype_name").ToString(),
+               CInt(Val(view.GetRowCellValue(row, "Customer_id").ToString())))
+    End Sub
+
+    ''' <summary>The number of rows a query returns (0 when it fails).</summary>
+    Public Function GetNumbers(pSql As String) As Integer
+        Try
+            Dim dt As New DataTable
+            Using da As New SqlDataAdapter(pSql, Conn)
+                da.Fill(dt)
+            End Using
+            Return dt.Rows.Count
+        Catch ex As Exception
+            WriteLog("GetNumbers: " & ex.Message)
+            Return 0
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Readies the room menu for the right-clicked room: its current status is ticked, and the
+    ''' booking items (receipt, refund, move, check-out) are offered only for an occupied room.
+    ''' </summary>
+    Private Sub SetColors()
+        V.Checked = (_status = "V")
+        C.Checked = (_status = "C")
+        M.Checked = (_status = "M")
+        btn.Checked = (_status = "T")
+        Dim occupied As Boolean = (_status = "O")
+        V.Enabled = Not occupied
+        C.Enabled = Not occupied
+        M.Enabled = Not occupied
+        btn.Enabled = Not occupied
+        btnAddRec.Enabled = occupied
+        btnAddRefund.Enabled = occupied
+        btnRebooking.Enabled = occupied
+        btnCancelRoom.Enabled = occupied
+    End Sub
+
+    ''' <summary>Cuts a value down to the given number of decimal places (never rounds up).</summary>
+    Private Function RoundDown(pValue As Decimal, pDigits As Integer) As Decimal
+        Dim factor As Decimal = CDec(Math.Pow(10, pDigits))
+        Return Math.Floor(pValue * factor) / factor
+    End Function
+
+    ''' <summary>Lists the branches in the branch filter.</summary>
+    Public Sub fillcomboxEdit()
+        Try
+            Dim associatedAdapter = New SqlDataAdapter("SELECT  wh_name , wh_id  FROM [Baha1].dbo.[vCombinedConfig] ORDER BY wh_delivery ", Conn)
+            Dim dTab1 As New DataTable()
+            associatedAdapter.Fill(dTab1)
+
+            CheckedComboBoxEdit1.Properties.DataSource = dTab1
+            CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
+            CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"
+
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>Loads the settings of the building chosen in cbxAPARTMENTS and reloads the board.</summary>
+    Private Sub New_Load()
+        Using cmd As New SqlCommand("SELECT * FROM config WHERE wh_id=@wh_id", Conn)
+            cmd.Parameters.AddWithValue("@wh_id", If(cbxAPARTMENTS.SelectedValue, CObj("")))
+            Using reader As SqlDataReader = cmd.ExecuteReader()
+                While reader.Read()
+                    gWh_ID = CInt(Val(reader("wh_id").ToString))
+                    gWH_Name = reader("wh_name").ToString
+                    gcity_id = CInt(Val(reader("city_id").ToString))
+                End While
+            End Using
+        End Using
+        Me.Text = gWH_Name
+        RefreshDataSet()
+        SetLang_Apartments(gLang)
+    End Sub
+
+    ''' <summary>
+    ''' Uploads each active room not yet uploaded as one GET request, and sets b_uploaded=1 when
+    ''' the server replies "success" (as SyncUp's upload does).
+    ''' </summary>
+    Private Sub Upload_Apartment()
+        If Conn.State <> ConnectionState.Open Then Conn.Open()
+        Dim rooms As New DataTable
+        Using da As New SqlDataAdapter("SELECT * FROM h_apartment WHERE (b_uploaded=0 OR b_uploaded IS NULL) AND a_active=1 ORDER BY a_id", Conn)
+            da.Fill(rooms)
+        End Using
+        For Each row As DataRow In rooms.Rows
+            Try
+                Dim query As String = "a_id=" & row("a_id").ToString & "&a_status=" & row("a_status").ToString & "&a_flat_apart=" & row("a_flat_apart").ToString &
+                    "&a_active=" & row("a_active").ToString & "&kind_of_room=" & row("kind_of_room").ToString & "&a_price_d=" & row("a_price_d").ToString &
+                    "&a_price_dm=" & row("a_price_dm").ToString & "&a_price_m=" & row("a_price_m").ToString & "&a_price_mm=" & row("a_price_mm").ToString &
+                    "&atype_id=" & row("atype_id").ToString & "&Booking_id=" & If(IsDBNull(row("Booking_id")), "0", row("Booking_id").ToString)
+                Dim doc As New XmlDocument
+                doc.LoadXml(New WebClient().DownloadString(Address_srvr & "apartment_xmladd.php?" & query.Replace("#", "%23")))
+                For Each node As XmlNode In doc.GetElementsByTagName("apartments")
+                    If node.SelectSingleNode("descendant::apartment").InnerText = "success" Then
+                        Using cmd As New SqlCommand("UPDATE h_apartment SET b_uploaded=1 WHERE a_id=@a_id", Conn)
+                            cmd.Parameters.AddWithValue("@a_id", row("a_id"))
+                            cmd.ExecuteNonQuery()
+                        End Using
+                    End If
+                Next
+            Catch ex As Exception
+                WriteLog("Upload_Apartment: " & ex.Message)
+            End Try
+        Next
+    End Sub
+
+End Class

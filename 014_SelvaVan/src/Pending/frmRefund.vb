@@ -1,0 +1,13 @@
+''' <summary>
+''' Placeholder for frmRefund, a form that MainForm opens but that is missing from the first commit.
+''' It exists so that MainForm compiles and opens an empty window; the form itself is written
+''' in issue 6, which replaces this file.
+''' </summary>
+Public Class frmRefund
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Public Sub New()
+        Text = "frmRefund"
+        StartPosition = FormStartPosition.CenterParent
+    End Sub
+End Class
