@@ -116,6 +116,7 @@ namespace SqlServer.Tests
         {
             using (var c = Open("Branch1"))
             {
+                Exec(c, "IF DB_ID('Central1') IS NULL CREATE DATABASE Central1");
                 Exec(c, "CREATE TABLE [Central1].dbo.h_customer (ch_id int, ch_name nvarchar(50)); INSERT INTO [Central1].dbo.h_customer VALUES (7, N'Ali')");
                 Exec(c, "CREATE TABLE h_receipts (r_id int, receivedfrom_id int); INSERT INTO h_receipts VALUES (1, 7)");
                 Assert.Equal("Ali", Scalar(c, "SELECT cu.ch_name FROM h_receipts r JOIN [Central1].dbo.h_customer cu ON cu.ch_id = r.receivedfrom_id"));
@@ -149,6 +150,33 @@ namespace SqlServer.Tests
                     tx.Rollback();
                 }
                 Assert.Equal(0, Scalar(c, "SELECT COUNT(*) FROM tblLogWatch"));
+            }
+        }
+
+        // faults the programs met: SelvaVan's HQ grids read a central view of the branch database from the branch's
+        // connection; ObroBex's EF model reads a view column that is CAST to bit
+
+        [Fact]
+        public void CentralViewOfBranchReadsFromBranchConnection()
+        {
+            using (var c = Open("Branch3"))
+            {
+                Exec(c, "IF DB_ID('Central3') IS NULL CREATE DATABASE Central3");
+                Exec(c, "CREATE TABLE config (wh_id int, wh_name nvarchar(50)); INSERT INTO config VALUES (1, N'Selva')");
+                using (var central = Open("Central3"))
+                    Exec(central, "CREATE VIEW vCombinedConfig AS SELECT cfg.* FROM Branch3.dbo.config AS cfg");
+                Assert.Equal("Selva", Scalar(c, "SELECT [Central3].[dbo].[vCombinedConfig].wh_name FROM [Central3].dbo.[vCombinedConfig] WHERE vCombinedConfig.wh_id = 1"));
+            }
+        }
+
+        [Fact]
+        public void BitCastColumnOfViewReadsAsBoolean()
+        {
+            using (var c = Open("Views"))
+            {
+                Exec(c, "CREATE TABLE DP_STOKLAR (Code nvarchar(20), ACTIVE bit NULL); INSERT INTO DP_STOKLAR VALUES (N'a', NULL)");
+                Exec(c, "CREATE VIEW DPV_STOKLAR AS SELECT s.Code, CAST(ISNULL(s.ACTIVE, 0) AS bit) AS ACTIVE FROM DP_STOKLAR s");
+                Assert.Equal(false, Scalar(c, "SELECT [Extent1].[ACTIVE] FROM (SELECT [DPV_STOKLAR].[ACTIVE] AS [ACTIVE] FROM [dbo].[DPV_STOKLAR] AS [DPV_STOKLAR]) AS [Extent1]"));
             }
         }
     }

@@ -441,6 +441,17 @@ namespace SqlServerStub.Sql
             }
             else
                 RunSql($"CREATE VIEW {schema}.{Q(name)}{(colList != null ? " (" + colList + ")" : "")} AS {tr.Sql}", null);
+            // SQLite keeps no type for a view column that is an expression (CAST(x AS bit)): the SQL Server types are kept
+            if (schema != "temp")
+            {
+                var names = colList?.Split(", ").Select(x => x.Trim('"')).ToList();
+                foreach (var (k, type) in tr.OrdinalHints)
+                {
+                    string col = names != null ? (k < names.Count ? names[k] : null) : tr.OrdinalNames.TryGetValue(k, out var n) ? n : null;
+                    if (col != null)
+                        RunSql($"INSERT OR REPLACE INTO {schema}.__tds_objects (name, kind, body) VALUES ({Lit(name + "." + col)}, 'VT', {Lit(type)})", null);
+                }
+            }
         }
 
         bool ExistsObject(string schema, string name)
@@ -451,6 +462,7 @@ namespace SqlServerStub.Sql
 
         void DropView(string schema, string name, string db, bool ifExists)
         {
+            if (schema != "temp") RunSql($"DELETE FROM {schema}.__tds_objects WHERE kind = 'VT' AND name LIKE {Lit(name.Replace("_", "!_").Replace("%", "!%") + ".%")} ESCAPE '!'", null);
             var r = RunSql($"SELECT 1 FROM {schema}.sqlite_master WHERE type = 'view' AND name = {Lit(name)} COLLATE NOCASE", null);
             if (r.Rows.Count > 0) { RunSql($"DROP VIEW {schema}.{Q(name)}", null); return; }
             r = RunSql($"SELECT 1 FROM {schema}.__tds_objects WHERE kind = 'V' AND name = {Lit(name)}", null);

@@ -103,6 +103,19 @@ namespace SqlServerStub.Sql
                 return Directory.GetFiles(opt.DataDir, "*.db").Select(Path.GetFileNameWithoutExtension).OrderBy(x => x, StringComparer.OrdinalIgnoreCase).ToList();
         }
 
+        /// <summary>Database ids as sys.databases numbers them: the system databases, then the others by name.</summary>
+        public List<string> DatabaseIds()
+        {
+            var system = new[] { "master", "tempdb", "model", "msdb" };
+            return system.Concat(DatabaseNames().Where(x => !system.Contains(x, StringComparer.OrdinalIgnoreCase))).ToList();
+        }
+
+        long? DatabaseId(string name)
+        {
+            int i = name == null ? -1 : DatabaseIds().FindIndex(x => x.Equals(name.Trim('[', ']'), StringComparison.OrdinalIgnoreCase));
+            return i < 0 ? null : i + 1;
+        }
+
         void Open(string db)
         {
             string path = DbPath(db, true);
@@ -116,6 +129,9 @@ namespace SqlServerStub.Sql
             c.CreateFunction("error_state", () => 1L);
             c.CreateFunction("error_line", () => 1L);
             c.CreateFunction("error_procedure", () => (string)null);
+            c.CreateFunction("tds_db_id", () => DatabaseId(CurrentDb));
+            c.CreateFunction("tds_db_id", (string name) => DatabaseId(name));
+            c.CreateFunction("tds_db_name", (long? id) => id == null ? null : DatabaseIds().ElementAtOrDefault((int)id.Value - 1));
             conn = c;
             Raw("PRAGMA busy_timeout = 30000");
             Raw("PRAGMA journal_mode = WAL");
@@ -148,7 +164,7 @@ namespace SqlServerStub.Sql
             if (db == null || db.Equals(CurrentDb, StringComparison.OrdinalIgnoreCase) || attached.Contains(db) || db.Equals("temp", StringComparison.OrdinalIgnoreCase)) return;
             if (db.Equals("master", StringComparison.OrdinalIgnoreCase) || db.Equals("tempdb", StringComparison.OrdinalIgnoreCase) || db.Equals("msdb", StringComparison.OrdinalIgnoreCase))
                 throw new SqlError(208, "System database '" + db + "' holds no user objects in this server.");
-            string path = DbPath(db, true);
+            string path = DbPath(db, false) ?? throw new SqlError(911, "Database '" + db + "' does not exist. Make sure that the name is entered correctly.");
             if (tranCount > 0) throw new SqlError(3930, "Database '" + db + "' is first used inside a transaction; reference it once before BEGIN TRANSACTION.");
             Raw($"ATTACH DATABASE {Lit(path)} AS {Q(db)}");
             attached.Add(db);
@@ -482,6 +498,12 @@ namespace SqlServerStub.Sql
                     if (!tr.OrdinalHints.TryGetValue(i, out hint)) tr.NameHints.TryGetValue(r.Names[i], out hint);
                     if (hint != null) type = ColType.Parse(hint);
                 }
+                if (type == null && tr != null)
+                    foreach (var table in tr.Tables)
+                    {
+                        var vt = ViewColumnType(table, r.Names[i]);
+                        if (vt != null) { type = ColType.Parse(vt); break; }
+                    }
                 if (type == null) type = InferType(r.Rows, i);
                 // convert; a value that does not fit the type turns the column into text
                 var converted = new object[r.Rows.Count];
@@ -603,7 +625,7 @@ namespace SqlServerStub.Sql
             foreach (var row in r.Rows)
             {
                 string kind = (string)row[1];
-                string k = kind == "ID" ? "ID:" + row[0] : kind == "P" ? "P:" + row[0] : (string)row[0];
+                string k = kind == "ID" || kind == "P" || kind == "VT" ? kind + ":" + row[0] : (string)row[0];
                 d[k] = (kind, row[2] as string, row[3] as string);
             }
             objectCache[key] = d;
@@ -676,7 +698,25 @@ namespace SqlServerStub.Sql
             }
             if (!cols.TryGetValue(column, out var type)) return null;
             if (type == "INTEGER") type = IdentityType(table.Db, table.Name, column) ?? "int";
+            if (string.IsNullOrEmpty(type)) type = ViewColumnType(table, column);
             return type;
+        }
+
+        /// <summary>SQL Server type of a view column kept when the view was made (a view of another database: its
+        /// per-connection TEMP view is named db.view).</summary>
+        string ViewColumnType(TableRef table, string column)
+        {
+            string db = table.Db, name = table.Name;
+            if (db != null && db.Equals("temp", StringComparison.OrdinalIgnoreCase))
+            {
+                int dot = name.IndexOf('.');
+                if (dot <= 0) return null;
+                db = name.Substring(0, dot); name = name.Substring(dot + 1);
+            }
+            if (db != null && tranCount > 0 && !attached.Contains(db) && !db.Equals(CurrentDb, StringComparison.OrdinalIgnoreCase)) return null;
+            Dictionary<string, (string kind, string parms, string body)> objs;
+            try { objs = Objects(db == null || db.Equals(CurrentDb, StringComparison.OrdinalIgnoreCase) ? null : db); } catch (SqlError) { return null; }
+            return objs.TryGetValue("VT:" + name + "." + column, out var o) ? o.body : null;
         }
 
         public string VariableType(string name) => vars.TryGetValue(name, out var v) ? v.Type : null;
@@ -799,6 +839,7 @@ namespace SqlServerStub.Sql
         {
             if (db.Equals(CurrentDb, StringComparison.OrdinalIgnoreCase)) return;
             if (tranCount > 0) throw new SqlError(3902, "USE is not allowed inside a transaction in the SQL Server stand-in.");
+            if (DbPath(db, false) == null) throw new SqlError(911, "Database '" + db + "' does not exist. Make sure that the name is entered correctly.");
             string old = CurrentDb;
             Open(db);
             outputs?.Add(new EnvChangeOut { Kind = EnvKind.Database, NewValue = CurrentDb, OldValue = old });

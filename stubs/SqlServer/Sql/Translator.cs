@@ -42,6 +42,8 @@ namespace SqlServerStub.Sql
     {
         public string Sql;
         public List<Tok> Tokens;
+        /// <summary>Tables and views the statement reads (FROM/JOIN/UPDATE/INTO items).</summary>
+        public List<TableRef> Tables = new List<TableRef>();
         public readonly Dictionary<int, string> OrdinalHints = new Dictionary<int, string>();
         public readonly Dictionary<string, string> NameHints = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
         public readonly HashSet<string> Databases = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
@@ -70,6 +72,7 @@ namespace SqlServerStub.Sql
             var t = InlineFunctions(toks, 0);
             t = ResolveNames(t);
             tables = CollectTables(t);
+            res.Tables = tables;
             CollectHints(t);
             t = RewriteLevel(t);
             res.Tokens = t;
@@ -197,13 +200,20 @@ namespace SqlServerStub.Sql
                     if (single != null) { o.AddRange(single); i = end - 1; continue; }
                     bool tablePos = IsTablePosition(t, i) && !(end < t.Count && t[end].IsOp("("));
                     string v = tablePos ? ctx.ResolveView(ForeignDefault ? DefaultDb : null, parts[0]) : null;
-                    if (v != null) { o.Add(Tok.W("temp")); o.Add(Tok.O(".")); o.Add(Tok.Q(v)); continue; }
+                    if (v != null) { o.Add(Tok.W("temp")); o.Add(Tok.O(".")); o.Add(Tok.Q(v)); AliasBareName(o, t, i, end, parts[0]); continue; }
                     if (tablePos && ForeignDefault && !parts[0].StartsWith("#"))
                     {
                         res.Databases.Add(DefaultDb);
                         o.Add(Tok.Q(DefaultDb)); o.Add(Tok.O("."));
                     }
                     o.Add(t[i]);
+                    continue;
+                }
+                if (parts.Count == 4 && !IsTablePosition(t, i) && (parts[1].Equals("dbo", StringComparison.OrdinalIgnoreCase) || parts[1] == ""))
+                {
+                    // db.dbo.table.column: the column of an unaliased FROM item (which is exposed by its bare name)
+                    o.Add(Tok.Q(parts[2])); o.Add(Tok.O(".")); o.Add(Tok.Q(parts[3]));
+                    i = end - 1;
                     continue;
                 }
                 if (parts.Count >= 4 && (parts[2].Equals("dbo", StringComparison.OrdinalIgnoreCase) || parts[2] == ""))
@@ -231,8 +241,10 @@ namespace SqlServerStub.Sql
                     i = end - 1;
                     continue;
                 }
-                if (db != null && (db.Equals(ctx.CurrentDb, StringComparison.OrdinalIgnoreCase))) db = null;
-                if (db == null && schema == null && ForeignDefault && IsTablePosition(t, i)) db = DefaultDb;
+                // a name of the connection's own database (in a view of another database) stays there
+                bool namedCurrent = db != null && db.Equals(ctx.CurrentDb, StringComparison.OrdinalIgnoreCase);
+                if (namedCurrent) db = null;
+                if (db == null && schema == null && ForeignDefault && !namedCurrent && IsTablePosition(t, i)) db = DefaultDb;
                 if (db != null && db.Equals("tempdb", StringComparison.OrdinalIgnoreCase)) db = "temp";
                 var virt = VirtualObject(db, schema, rest[0], t, i, end);
                 if (virt != null) { o.AddRange(virt); i = end - 1; continue; }
@@ -245,6 +257,7 @@ namespace SqlServerStub.Sql
                 if (view != null)
                 {
                     o.Add(Tok.W("temp")); o.Add(Tok.O(".")); o.Add(Tok.Q(view));
+                    AliasBareName(o, t, i, end, rest[0]);
                 }
                 else
                 {
@@ -263,6 +276,13 @@ namespace SqlServerStub.Sql
                 i = end - 1;
             }
             return o;
+        }
+
+        /// <summary>An unaliased FROM item that became a per-connection view keeps its bare name for column qualifiers.</summary>
+        static void AliasBareName(List<Tok> o, List<Tok> t, int i, int end, string name)
+        {
+            if ((t[i - 1].Is("FROM") || t[i - 1].Is("JOIN") || t[i - 1].IsOp(",")) && !(end < t.Count && (t[end].Is("AS") || t[end].IsName && !TokenUtil.IsKeyword(t[end]))))
+            { o.Add(Tok.W("AS")); o.Add(Tok.Q(name)); }
         }
 
         static bool IsTablePosition(List<Tok> t, int i)
@@ -318,9 +338,9 @@ namespace SqlServerStub.Sql
             else if ((s == "sys" && (n == "tables" || n == "views" || n == "objects" || n == "all_objects")) || (s == null && n == "sysobjects"))
             {
                 string where = n == "tables" ? "type = 'table'" : n == "views" ? "type = 'view'" : "type IN ('table','view','index')";
-                string fnWhere = n == "tables" ? "0" : n == "views" ? "kind = 'V'" : "1";
+                string fnWhere = n == "tables" ? "0" : n == "views" ? "kind = 'V'" : "kind IN ('V','IF','FN','P')";
                 sql = $"SELECT name, rowid AS object_id, rowid AS id, 1 AS schema_id, CASE type WHEN 'table' THEN 'U' WHEN 'view' THEN 'V' ELSE 'PK' END AS type, CASE type WHEN 'table' THEN 'U' WHEN 'view' THEN 'V' ELSE 'PK' END AS xtype, CASE type WHEN 'table' THEN 'USER_TABLE' WHEN 'view' THEN 'VIEW' ELSE 'INDEX' END AS type_desc FROM {sch}.sqlite_master WHERE {where} AND {objFilter}"
-                    + $" UNION ALL SELECT name, -rowid, -rowid, 1, kind, kind, CASE kind WHEN 'V' THEN 'VIEW' WHEN 'IF' THEN 'SQL_INLINE_TABLE_VALUED_FUNCTION' ELSE 'SQL_SCALAR_FUNCTION' END FROM {sch}.__tds_objects WHERE {fnWhere}";
+                    + $" UNION ALL SELECT name, -rowid, -rowid, 1, kind, kind, CASE kind WHEN 'V' THEN 'VIEW' WHEN 'IF' THEN 'SQL_INLINE_TABLE_VALUED_FUNCTION' WHEN 'P' THEN 'SQL_STORED_PROCEDURE' ELSE 'SQL_SCALAR_FUNCTION' END FROM {sch}.__tds_objects WHERE {fnWhere}";
             }
             else if (s == "sys" && n == "columns" || (s == null && n == "syscolumns"))
                 sql = $"SELECT p.name AS name, m.rowid AS object_id, m.rowid AS id, p.cid + 1 AS column_id, CASE WHEN p.\"notnull\" THEN 0 ELSE 1 END AS is_nullable FROM {sch}.sqlite_master m JOIN pragma_table_info(m.name, '{(db == null ? "main" : db == "temp" ? "temp" : Esc(db))}') p WHERE m.type IN ('table','view')";
@@ -1196,15 +1216,9 @@ namespace SqlServerStub.Sql
                             + (n.Value.schema == "temp" ? "NULL" : $"(SELECT -rowid FROM {n.Value.schema}.__tds_objects WHERE name = '{Esc(n.Value.name)}' COLLATE NOCASE AND {objType})") + "))");
                     }
                 case "DB_NAME":
-                    return args.Count == 0 ? new List<Tok> { Tok.S(ctx.CurrentDb) } : null;
+                    return args.Count == 0 ? new List<Tok> { Tok.S(ctx.CurrentDb) } : Call("tds_db_name", args);
                 case "DB_ID":
-                    {
-                        if (args.Count == 0) return new List<Tok> { Tok.N("5") };
-                        if (args[0].Count != 1 || args[0][0].Kind != TokKind.Str) return null;
-                        var names = ctx.DatabaseNames().ToList();
-                        int idx = names.FindIndex(x => x.Equals(args[0][0].Text, StringComparison.OrdinalIgnoreCase));
-                        return new List<Tok> { idx < 0 ? Tok.W("NULL") : Tok.N((idx + 5).ToString(CultureInfo.InvariantCulture)) };
-                    }
+                    return Call("tds_db_id", args);
                 case "USER_NAME": case "SUSER_NAME": case "SUSER_SNAME": case "USER":
                     return new List<Tok> { Tok.S("dbo") };
                 case "HOST_NAME": case "APP_NAME":

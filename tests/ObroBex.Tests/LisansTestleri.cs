@@ -1,0 +1,16 @@
+// The licence check (LisansKontrol) stays in force: no registration key on this machine, nothing passes.
+using System;
+using Xunit;
+
+namespace ObroBex.Tests
+{
+    public class LisansTestleri
+    {
+        [Fact]
+        public void LisansKontrolu_KayitliAnahtarOlmadanVeSuresiGecinceGecilmez()
+        {
+            Assert.Equal("Lisans kaydı bulunamadı. Lütfen programı lisanslayınız.", ObroBex.LisansKontrol.Check(DateTime.Today.AddYears(1)));
+            Assert.Equal("Lisans süreniz dolmuştur. Lütfen yetkili satıcınızla görüşünüz.", ObroBex.LisansKontrol.Check(DateTime.Today.AddDays(-1)));
+        }
+    }
+}
