@@ -81,7 +81,7 @@ Public Class BankForm
         clipboardTimer.Start()
         Dim wh_id As String = gWh_ID
         ' The QR code points the phone upload page at this branch through wh_id.
-        Dim fileName As String = String.Format("https://hotel-portal.example/upload.html?wh_id={0}", wh_id)
+        Dim fileName As String = String.Format(My.Settings.HotelPortalAddress & "upload.html?wh_id={0}", wh_id)
         Dim qrCodeData As String = $"{fileName}"
 
         Dim qrCodeImage As Image = GenerateQRCode(qrCodeData)
@@ -103,7 +103,7 @@ Public Class BankForm
     Private Function GetPhoto(wh_id As String) As String
         Try
             Dim httpClient As New System.Net.Http.HttpClient()
-            Dim response As System.Net.Http.HttpResponseMessage = httpClient.GetAsync($"https://hotel-portal.example/get_photo.php?wh_id={wh_id}").Result
+            Dim response As System.Net.Http.HttpResponseMessage = httpClient.GetAsync($"{My.Settings.HotelPortalAddress}get_photo.php?wh_id={wh_id}").Result
             response.EnsureSuccessStatusCode()
             Dim res As String = response.Content.ReadAsStringAsync().Result
             Return res
@@ -668,7 +668,7 @@ Public Class BankForm
                     Dim exp_img As String = DGV1.GetRowCellValue(rowIndex, "exp_image").ToString
                     ' The image is fetched from the server by its stored name. Tag becomes this
                     ' URL until SaveImageToDatabase stores the file name again.
-                    Dim id As String = "https://hotel-portal.example/hotel/upload/files/" & exp_img
+                    Dim id As String = My.Settings.HotelPortalAddress & "hotel/upload/files/" & exp_img
                     Dim wc As New WebClient()
                     Dim bytes As Byte() = wc.DownloadData(id)
                     Dim ms As New IO.MemoryStream(bytes)
@@ -891,7 +891,7 @@ Public Class BankForm
     ''' photos for this branch appear.
     ''' </summary>
     Private Async Sub BrowseImagesButton_Click(sender As Object, e As EventArgs) Handles BrowseImagesButton.Click
-        Dim baseUrl As String = "https://hotel-portal.example/upload_photos/"
+        Dim baseUrl As String = My.Settings.HotelPortalAddress & "upload_photos/"
 
         Try
             ' Retrieve the list of images

@@ -72,7 +72,7 @@ Public Class ExpensesFRM
         ' BrowseImagesButton_Click, which filters on the same id.
         Dim hotelID As String = CStr(gWh_ID)
         ' Format the URL with the hotel ID parameter
-        Dim uploadLink As String = $"https://portal.example/upload.html?wh_id={hotelID}"
+        Dim uploadLink As String = $"{My.Settings.PortalAddress}upload.html?wh_id={hotelID}"
         ' Create the QR code content with the URL
         Dim qrCodeContent As String = $"{uploadLink}"
         ' Generate the QR code
@@ -98,7 +98,7 @@ Public Class ExpensesFRM
     Private Function GetPhoto(wh_id As String) As String
         Try
             Dim client As New System.Net.Http.HttpClient()
-            Dim response As System.Net.Http.HttpResponseMessage = client.GetAsync($"https://portal.example/get_photo.php?wh_id={wh_id}").Result
+            Dim response As System.Net.Http.HttpResponseMessage = client.GetAsync($"{My.Settings.PortalAddress}get_photo.php?wh_id={wh_id}").Result
             response.EnsureSuccessStatusCode()
             Dim responseBody As String = response.Content.ReadAsStringAsync().Result
             Return responseBody
@@ -603,7 +603,7 @@ Public Class ExpensesFRM
                     ' The image is fetched from the remote upload folder by exp_image, not from
                     ' the local image folder, and Tag becomes that URL.
                     Dim imageName As String = DGV1.GetRowCellValue(myRow, "exp_image").ToString
-                    Dim imageUrl As String = "https://portal.example/app/upload/files/" & imageName
+                    Dim imageUrl As String = My.Settings.PortalAddress & "app/upload/files/" & imageName
 
                     Dim client As New WebClient()
                     Dim imageData() As Byte = client.DownloadData(imageUrl)
@@ -838,7 +838,7 @@ Public Class ExpensesFRM
     ''' </summary>
     Private Async Sub BrowseImagesButton_Click(sender As Object, e As EventArgs) Handles BrowseImagesButton.Click
         ' Define the URL of the directory containing image files
-        Dim ftpUrl As String = "https://portal.example/upload_photos/"
+        Dim ftpUrl As String = My.Settings.PortalAddress & "upload_photos/"
         ' Create a list to store image filenames found for the hotel id
         Dim imageFileNames As New List(Of String)
         ' Fetch the list of files from the directory asynchronously

@@ -222,6 +222,13 @@ Partial Public Class HBookingFrm
 
             cmd.Parameters.Clear()
 
+            ' The guest is checked in: the room is occupied by this booking (as UpdateRecord keeps it).
+            cmd.CommandText = "Update h_apartment Set a_status = 'O', Booking_id = @Booking_id Where a_id = @a_id"
+            cmd.Parameters.AddWithValue("@Booking_id", BookingId)
+            cmd.Parameters.AddWithValue("@a_id", Hall_CMB.SelectedValue)
+            cmd.ExecuteNonQuery()
+            cmd.Parameters.Clear()
+
             MessageBox.Show(IIf(gLang = "ar", "تم الحفظ", "Record added"))
             ' Once saved, the rental period and the tax-included choice can no longer be changed
             ' on this form.

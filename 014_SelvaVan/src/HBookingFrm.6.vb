@@ -34,7 +34,7 @@ Partial Public Class HBookingFrm
         Sdr = Cmd.ExecuteReader
         Sdr.Read()
 
-        BookingDateTimePicker.Text = Sdr.Item("B_Date").ToString
+        BookingDateTimePicker.Value = CDate(Sdr.Item("B_Date"))
 
         BookingNo_TXT.Text = Sdr.Item("B_No").ToString
 
@@ -53,12 +53,17 @@ Partial Public Class HBookingFrm
             Monthly_RB.Checked = True
         End If
         CalendarComboBox.Text = Sdr.Item("Calendar").ToString
-        FromDate_DTP.Text = Sdr.Item("FromDate").ToString
-        ToDate_DTP.Text = Sdr.Item("ToDate").ToString
-        GFromDate_DTP.Text = Sdr.Item("GFromDate").ToString
-        GToDate_DTP.Text = Sdr.Item("GToDate").ToString
-        FromDateHijri_DTP.Text = Sdr.Item("HFromDate").ToString
-        ToDateHijri_DTP.Text = Sdr.Item("HToDate").ToString
+        FromDate_DTP.Value = CDate(Sdr.Item("FromDate"))
+        ToDate_DTP.Value = CDate(Sdr.Item("ToDate"))
+        GFromDate_DTP.Value = CDate(Sdr.Item("GFromDate"))
+        GToDate_DTP.Value = CDate(Sdr.Item("GToDate"))
+        ' The dates above are set as dates: a picker's Text takes only its own format under Mono. The
+        ' Hijri dates are text (empty when the booking has none) and stay as shown when they do not parse.
+        Try
+            FromDateHijri_DTP.Text = Sdr.Item("HFromDate").ToString
+            ToDateHijri_DTP.Text = Sdr.Item("HToDate").ToString
+        Catch ex As Exception
+        End Try
         Days_TXT.Text = Sdr.Item("Days").ToString
         PeakDays = CInt(Sdr.Item("PeakDays").ToString)
         ' Errors from the time fields are ignored so a booking whose times do not parse still
@@ -321,7 +326,7 @@ Partial Public Class HBookingFrm
             Exit Sub
         End If
 
-        Using refundForm As New RefundForm
+        Using refundForm As New NewRefundForm
             refundForm.BookingId = BookingId
             refundForm.ApartmentId = ApartmentId
             refundForm.TaxIncluded = TaxIncluded_CHK.Checked

@@ -182,7 +182,8 @@ Partial Public Class HBookingFrm
         Dim ArabicDays() As String = {"Yawm al-Aḥad", "Yawm al-Ithnayn", "ath-Thalaathaaʼ", "Yawm al-Arba'aa'", "Yawm al-Khamīs", "Yawm al-Jumu'ah", "Yawm as-Sabt"}
         Dim Culture As New CultureInfo("ar-SA", False)
         Dim MyDtInfo As DateTimeFormatInfo = Culture.DateTimeFormat
-        MyDtInfo.Calendar = New HijriCalendar
+        ' Where ar-SA does not offer HijriCalendar (Mono), it keeps its own Umm al-Qura (Hijri) calendar.
+        If Culture.OptionalCalendars.Any(Function(c) TypeOf c Is HijriCalendar) Then MyDtInfo.Calendar = New HijriCalendar
         MyDtInfo.LongDatePattern = "dddd , dd/MMMM/yyyy"
 
         If blnArabicChars = False Then

@@ -76,7 +76,7 @@ Public Class LoginForm
     Sub ITimeX()
         Try
             Dim serverResponseOffset As Integer = 2
-            Dim client As New System.Net.Sockets.TcpClient("time.nist.gov", 13)
+            Dim client As New System.Net.Sockets.TcpClient(My.Settings.TimeServer, 13)
             Using reader As IO.StreamReader = New IO.StreamReader(client.GetStream)
                 Dim response As String = reader.ReadToEnd()
                 Dim utcDatePortion As String = response.Substring(7, 17)

@@ -278,7 +278,7 @@ ORDER BY Receipt_Date  ASC
             Dim bytestr As String = Convert.ToBase64String(PDFBytes)
             Dim mainPDFPath As HttpWebRequest
             Dim myParameters As String
-            mainPDFPath = HttpWebRequest.Create("https://api.ultramsg.com/YOUR_INSTANCE_ID/messages/document")
+            mainPDFPath = HttpWebRequest.Create(My.Settings.UltraMsgApi & "YOUR_INSTANCE_ID/messages/document")
 
 
             ' The caption takes its month and year from the From date only.

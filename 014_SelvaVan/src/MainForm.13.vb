@@ -4,7 +4,8 @@ Imports System.Xml
 
 ''' <summary>
 ''' MainForm members that its other pieces (and RebookingForm) call but that no piece held at the
-''' first commit; written from those callers.
+''' first commit, written from those callers; and the handlers of the board's items that had none,
+''' each opening the form its name names.
 ''' </summary>
 Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
@@ -52,6 +53,34 @@ Partial Public Class MainForm
                CInt(Val(view.GetRowCellValue(row, "Customer_id").ToString())))
     End Sub
 
+    ''' <summary>The accounts reports (Reports_7esabat).</summary>
+    Private Sub btn7esabat_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btn7esabat.ItemClick
+        Using objfrm As New Reports_7esabat
+            objfrm.ShowDialog()
+        End Using
+    End Sub
+
+    ''' <summary>The button shows the number of online bookings; a click lists them (frm_Booking_Online).</summary>
+    Private Sub btnBookingOnline_Click(sender As Object, e As EventArgs) Handles btnBookingOnline.Click
+        Using objfrm As New frm_Booking_Online
+            objfrm.ShowDialog()
+        End Using
+    End Sub
+
+    ''' <summary>A service (ServiceFRM) posted to the right-clicked room's booking.</summary>
+    Private Sub btnAddService_Click(sender As Object, e As EventArgs) Handles btnAddService.Click
+        Using objfrm As New ServiceFRM
+            objfrm.BookingId = bookingId
+            objfrm.ApartmentId = ApartmentId
+            objfrm.ShowDialog()
+        End Using
+    End Sub
+
+    ''' <summary>The tiles are drawn again, so TileView1_ItemCustomize applies the rental colours or drops them.</summary>
+    Private Sub chkColor_CheckedChanged(sender As Object, e As EventArgs) Handles chkColor.CheckedChanged
+        TileView1.RefreshData()
+    End Sub
+
     ''' <summary>The number of rows a query returns (0 when it fails).</summary>
     Public Function GetNumbers(pSql As String) As Integer
         Try
@@ -84,6 +113,7 @@ Partial Public Class MainForm
         btnAddRefund.Enabled = occupied
         btnRebooking.Enabled = occupied
         btnCancelRoom.Enabled = occupied
+        btnAddService.Enabled = occupied
     End Sub
 
     ''' <summary>Cuts a value down to the given number of decimal places (never rounds up).</summary>

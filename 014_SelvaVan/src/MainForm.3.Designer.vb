@@ -71,6 +71,7 @@ Partial Class MainForm
         Me.btnRoomArrang = New DevExpress.XtraBars.BarButtonItem()
         Me.btnTarget = New DevExpress.XtraBars.BarButtonItem()
         Me.btnYawmia = New DevExpress.XtraBars.BarButtonItem()
+        Me.btn7esabat = New DevExpress.XtraBars.BarButtonItem()
         Me.UserName_LBL = New DevExpress.XtraBars.BarStaticItem()
         Me.txtType = New DevExpress.XtraBars.BarStaticItem()
         Me.txtVersion = New DevExpress.XtraBars.BarStaticItem()
@@ -112,6 +113,8 @@ Partial Class MainForm
         Me.btnDefaultColor = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnRoomColor = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnTourism = New System.Windows.Forms.ToolStripMenuItem()
+        Me.btnRoomBookingList = New System.Windows.Forms.ToolStripMenuItem()
+        Me.btnAddService = New System.Windows.Forms.ToolStripMenuItem()
         Me.ColorDialog1 = New System.Windows.Forms.ColorDialog()
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.Clock_TMR = New System.Windows.Forms.Timer(Me.components)
@@ -204,6 +207,9 @@ Partial Class MainForm
         Me.btnYawmia.Caption = "اليومية"
         Me.btnYawmia.Id = 26
         Me.btnYawmia.Name = "btnYawmia"
+        Me.btn7esabat.Caption = "تقرير الحسابات"
+        Me.btn7esabat.Id = 31
+        Me.btn7esabat.Name = "btn7esabat"
         Me.UserName_LBL.Id = 27
         Me.UserName_LBL.Name = "UserName_LBL"
         Me.txtType.Id = 28
@@ -215,9 +221,9 @@ Partial Class MainForm
         '
         'شموس (the ribbon)
         '
-        Me.شموس.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.PictureBox2, Me.CheckInOut_LBL, Me.CheckOut_LBL, Me.CheckIn_LBL, Me.Maintenance_LBL, Me.Cleaning_LBL, Me.TodayCheckOut_LBL, Me.NotPaid_LBL, Me.btnTempRoom, Me.BarButtonItem1, Me.BarButtonItem2, Me.BarButtonItem3, Me.BarButtonItem6, Me.BarButtonItem7, Me.BarButtonItem8, Me.BarButtonItem9, Me.BarButtonItem10, Me.BarButtonItem11, Me.BarButtonItem12, Me.BarButtonItem13, Me.BarButtonItem14, Me.BarButtonItem15, Me.btnOtherLogin, Me.btnRoomArrang, Me.btnTarget, Me.btnYawmia, Me.UserName_LBL, Me.txtType, Me.txtVersion, Me.CheckOutTime_LBL})
+        Me.شموس.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.PictureBox2, Me.CheckInOut_LBL, Me.CheckOut_LBL, Me.CheckIn_LBL, Me.Maintenance_LBL, Me.Cleaning_LBL, Me.TodayCheckOut_LBL, Me.NotPaid_LBL, Me.btnTempRoom, Me.BarButtonItem1, Me.BarButtonItem2, Me.BarButtonItem3, Me.BarButtonItem6, Me.BarButtonItem7, Me.BarButtonItem8, Me.BarButtonItem9, Me.BarButtonItem10, Me.BarButtonItem11, Me.BarButtonItem12, Me.BarButtonItem13, Me.BarButtonItem14, Me.BarButtonItem15, Me.btnOtherLogin, Me.btnRoomArrang, Me.btnTarget, Me.btnYawmia, Me.UserName_LBL, Me.txtType, Me.txtVersion, Me.CheckOutTime_LBL, Me.btn7esabat})
         Me.شموس.Location = New System.Drawing.Point(0, 0)
-        Me.شموس.MaxItemId = 31
+        Me.شموس.MaxItemId = 32
         Me.شموس.Name = "شموس"
         Me.شموس.Pages.AddRange(New DevExpress.XtraBars.Ribbon.RibbonPage() {Me.RibbonPage1, Me.RibbonPage2, Me.RibbonPage3, Me.Reports})
         Me.شموس.StatusBar = Me.RibbonStatusBar1
@@ -266,6 +272,7 @@ Partial Class MainForm
         Me.RibbonPageGroup5.ItemLinks.Add(Me.BarButtonItem15)
         Me.RibbonPageGroup5.ItemLinks.Add(Me.BarButtonItem13)
         Me.RibbonPageGroup5.ItemLinks.Add(Me.BarButtonItem14)
+        Me.RibbonPageGroup5.ItemLinks.Add(Me.btnTarget)
         Me.RibbonPageGroup5.Name = "RibbonPageGroup5"
         Me.RibbonPageGroup5.Text = "الفرع"
         Me.RibbonPageGroup6.ItemLinks.Add(Me.BarButtonItem3)
@@ -280,6 +287,7 @@ Partial Class MainForm
         Me.Reports.Text = "التقارير"
         Me.RibbonPageGroup7.ItemLinks.Add(Me.BarButtonItem6)
         Me.RibbonPageGroup7.ItemLinks.Add(Me.BarButtonItem7)
+        Me.RibbonPageGroup7.ItemLinks.Add(Me.btn7esabat)
         Me.RibbonPageGroup7.Name = "RibbonPageGroup7"
         Me.RibbonPageGroup7.Text = "التقارير"
         '
@@ -391,7 +399,7 @@ Partial Class MainForm
         '
         'CMS1: the room menu (right-click on a tile)
         '
-        Me.CMS1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.V, Me.C, Me.M, Me.btn, Me.btnAddRec, Me.btnAddRefund, Me.btnRebooking, Me.btnCancelRoom, Me.btnDefaultColor, Me.btnRoomColor, Me.btnTourism})
+        Me.CMS1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.V, Me.C, Me.M, Me.btn, Me.btnAddRec, Me.btnAddRefund, Me.btnRebooking, Me.btnCancelRoom, Me.btnDefaultColor, Me.btnRoomColor, Me.btnTourism, Me.btnAddService})
         Me.CMS1.Name = "CMS1"
         Me.CMS1.RightToLeft = System.Windows.Forms.RightToLeft.Yes
         Me.V.Name = "V"
@@ -416,6 +424,10 @@ Partial Class MainForm
         Me.btnRoomColor.Text = "لون الغرفة"
         Me.btnTourism.Name = "btnTourism"
         Me.btnTourism.Text = "السياحة"
+        Me.btnRoomBookingList.Name = "btnRoomBookingList"
+        Me.btnRoomBookingList.Text = "حجوزات الغرفة"
+        Me.btnAddService.Name = "btnAddService"
+        Me.btnAddService.Text = "إضافة خدمة"
         '
         'timers: Timer1 drives the clock; Clock_TMR is stopped by Load
         '

@@ -23,7 +23,7 @@ Partial Public Class MainForm
         Using cmd As SqlCommand = New SqlCommand(str, Conn)
             Using reader As SqlDataReader = cmd.ExecuteReader()
                 While reader.Read()
-                    Dim request As HttpWebRequest = DirectCast(WebRequest.Create("https://api.ultramsg.com/YOUR_INSTANCE_ID/messages/chat"), HttpWebRequest)
+                    Dim request As HttpWebRequest = DirectCast(WebRequest.Create(My.Settings.UltraMsgApi & "YOUR_INSTANCE_ID/messages/chat"), HttpWebRequest)
                     Dim postData As String = "token=YOUR_ULTRAMSG_TOKEN&to=" & reader("ch_mobileno") & "&body=" & "عزيزي السيد/ " & reader("ch_name") & " نتمني لكم اقامة سعيدة مع مجموعة الواحة للوحدات السكنية ونحطيكم علماً بان موعد المغادرة فى تمام الساعه 3 عصرا  اليوم وفى حالة رغبتكم بالتجديد الرجاء التوجه الى موظف خدمة العملاء للتجديد ولكم التحية والتقدير "
                     Dim utf8 As UTF8Encoding = New UTF8Encoding()
                     Dim byteData As Byte() = utf8.GetBytes(postData)

@@ -301,6 +301,8 @@ Partial Public Class MainForm
 
                     End If
                     AddHandler simpleButton.Click, AddressOf btnFloorClicked
+                    AddHandler simpleButton.GotFocus, AddressOf simpleButton_G_GotFocus
+                    AddHandler simpleButton.LostFocus, AddressOf simpleButton_L_LostFocus
                     FlowLayoutPanel1.Controls.Add(simpleButton)
 
                 Next
@@ -360,6 +362,8 @@ Partial Public Class MainForm
 
                     End If
                     AddHandler simpleButton.Click, AddressOf btnFloorClicked
+                    AddHandler simpleButton.GotFocus, AddressOf simpleButton_G_GotFocus
+                    AddHandler simpleButton.LostFocus, AddressOf simpleButton_L_LostFocus
                     FlowLayoutPanel1.Controls.Add(simpleButton)
 
                 Next
@@ -463,7 +467,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Public Sub MainForm_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Public Sub MainForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Holding Alt disposes the form and then goes on to the role check below.
         If (Control.ModifierKeys And Keys.Alt) = Keys.Alt Then
             Me.Dispose()

@@ -298,7 +298,7 @@ Partial Public Class MainForm
         End Using
     End Sub
 
-    Private Sub BarButtonItem14_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem14.ItemClick
+    Private Sub BarButtonItem14_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem14.ItemClick, btnTarget.ItemClick
         If CheckNetConnection_Public() = False Then
             XtraMessageBox.Show("Please Check your connection.", "Connection was Lost", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
@@ -366,6 +366,7 @@ Partial Public Class MainForm
     Public Sub DoIt()
         Dim myMBNUM As String = ""
 
+        Try
         Dim mySearcher As New ManagementObjectSearcher("Select * From Win32_BaseBoard")
         ' The serial of the last board returned wins. If the query returns no board, the serial
         ' stays an empty string and is still looked up.
@@ -374,7 +375,6 @@ Partial Public Class MainForm
         Next
 
 
-        Try
             Using pCMD As New SqlClient.SqlCommand("select * from sys_mb WHERE mb_num=@mb_num", Conn)
                 pCMD.Parameters.AddWithValue("@mb_num", myMBNUM)
                 Using myReader As SqlClient.SqlDataReader = pCMD.ExecuteReader

@@ -284,7 +284,7 @@ GROUP BY
     ''' </summary>
     Public Sub SendDataToNTMP()
         ' URL for the create/update booking API
-        Dim url As String = "https://api.ntmp.gov.sa/gateway/CreateOrUpdateBooking/1.0/createOrUpdateBooking"
+        Dim url As String = My.Settings.NtmpApi & "gateway/CreateOrUpdateBooking/1.0/createOrUpdateBooking"
 
         ' Encode username and password in Base64 format 
         Dim credentials As String = UserName & ":" & Password

@@ -113,7 +113,7 @@ Partial Public Class ReceiptFRM
 
     End Sub
 
-    Private Sub ReceiptFRM_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ReceiptFRM_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         DateTimePicker1.Format = DateTimePickerFormat.Custom
         DateTimePicker1.CustomFormat = "yyyy-MM-ddTHH:mm:ssZ"

@@ -27,7 +27,7 @@ Partial Public Class ReceiptFRM
             BookingSourceComboBox.SelectedValue = reader("BS_Id")
             ChRcpt_CMB.SelectedValue = reader("ch_rcpt").ToString
             ReceiptNoTextBox.Text = reader("Receipt_No").ToString
-            txttime_stamp.Text = reader("Receipt_date").ToString
+            txttime_stamp.Value = ReceiptDate
             ReceiptType_CMB.SelectedValue = reader("Receipt_Type").ToString
             Mode_CMB.SelectedValue = reader("Receipt_Mode").ToString
             EnableVat_CHK.Checked = CBool(reader("VatEnabled").ToString)

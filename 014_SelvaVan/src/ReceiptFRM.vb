@@ -49,11 +49,7 @@ Partial Public Class ReceiptFRM
     Dim daAssets As SqlDataAdapter
     Dim cmdAssets As SqlCommand
     Dim dtPrint As DataTable
-    ''' <summary>
-    ''' This is Nothing until assigned, so calling a member on it earlier throws
-    ''' NullReferenceException.
-    ''' </summary>
-    Dim MyLog As clsLogWatch
+    Dim MyLog As New clsLogWatch
     Dim LogPreVal As String
     Dim LogNewVal As String
     Dim gApartmentType As String

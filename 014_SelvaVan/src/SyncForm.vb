@@ -117,10 +117,9 @@ Public Class SyncForm
                     "Please contact System Administrator"
             End If
             MsgBox(str, MsgBoxStyle.Critical)
-            ' Close, Dispose and Exit Sub end Load here. The timer has not been enabled yet, so no
-            ' Tick follows.
+            ' Close and Exit Sub end Load here (the caller's Using disposes the form). The timer
+            ' has not been enabled yet, so no Tick follows.
             Me.Close()
-            Me.Dispose()
             Exit Sub
         End If
         ' Without a confirmed cloud connection the timer stays off, no step runs, and the Close
@@ -1594,7 +1593,7 @@ Public Class SyncForm
                         Dim xsc_image As String = element.SelectSingleNode("descendant::sc_image").InnerText
                         Dim mImagePath As String = ""
                         ' sc_image is appended exactly as it comes, without encoding.
-                        Dim mWebPath As String = "http://images.example/media/" & xsc_image
+                        Dim mWebPath As String = My.Settings.ImagesAddress & xsc_image
                         Try
                             Dim cWc As New WebClient()
                             ' The file name is the category id with no extension, and it is

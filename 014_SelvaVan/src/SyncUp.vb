@@ -11,11 +11,11 @@ Partial Public Class SyncUp
     Private mLocalUpdatePath As String = Application.StartupPath & "\PDF"
     Private _FTPUser As String = "<FTP_USER>"
     Private _FTPPass As String = "<FTP_PASSWORD>"
-    Private _FTPUploadPath As String = "ftp://ftp.hotel-sync.example/"
+    Private _FTPUploadPath As String = My.Settings.SyncUpFtpPath
 
     Private gVersion As String = "w1.0"
     Private gLang As String = "en"
-    Private Address_Srvr As String = "http://hotel-sync.example/hotel/xml_files/"
+    Private Address_Srvr As String = My.Settings.SyncUpAddress
 
     Public Sub New()
         InitializeComponent()

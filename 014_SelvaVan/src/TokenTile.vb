@@ -173,7 +173,7 @@ Public Class TokenTile
                 End If
             End Using
         ElseIf Type.Substring(0, 3) = "Ref" Then
-            Using RFund As New RefundForm
+            Using RFund As New NewRefundForm
                 RFund.ViewMode = "Edit"
                 RFund.ReceiptId = TokenId
                 RFund.ShowDialog()

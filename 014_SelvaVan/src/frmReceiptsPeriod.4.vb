@@ -153,7 +153,7 @@ Partial Public Class frmReceiptsPeriod
                             Dim fileByteAsBase64 As Byte() = File.ReadAllBytes(PdfFilePath)
                             Dim base64 As String = Convert.ToBase64String(fileByteAsBase64)
 
-                            Dim request As HttpWebRequest = DirectCast(WebRequest.Create("https://api.ultramsg.com/YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
+                            Dim request As HttpWebRequest = DirectCast(WebRequest.Create(My.Settings.UltraMsgApi & "YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
 
                             ' IIf evaluates both arguments, so ch_mobileno is read even when a
                             ' typed number is used. With no matching row this throws and no
@@ -303,7 +303,7 @@ Partial Public Class frmReceiptsPeriod
                             Dim fileByteAsBase64 As Byte() = File.ReadAllBytes(PdfFilePath)
                             Dim base64 As String = Convert.ToBase64String(fileByteAsBase64)
 
-                            Dim request As HttpWebRequest = DirectCast(WebRequest.Create("https://api.ultramsg.com/YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
+                            Dim request As HttpWebRequest = DirectCast(WebRequest.Create(My.Settings.UltraMsgApi & "YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
 
                             ' As in the other branch, both IIf arguments are evaluated, so a
                             ' customer without a booking row makes this throw.

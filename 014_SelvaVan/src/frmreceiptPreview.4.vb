@@ -96,7 +96,7 @@ Partial Public Class frmreceiptPreview
     ''' Builds the invoice object from the form controls. If any step throws, the error is shown and
     ''' the object is returned filled only up to that point, so callers can get a partial invoice.
     ''' </summary>
-    Public Function FillInv2(ByVal InvDate_Var As Date,
+    Friend Function FillInv2(ByVal InvDate_Var As Date,
                              ByVal var_InvoiceTypeCode_Name As String, ByVal var_InovoiceTypeCode As String, Optional ByVal RefInvoiceForCreditAndDebit As String = "") As VAT.InvoiceResultClass
         Dim args As New VAT.InvoiceResultClass()
         Try

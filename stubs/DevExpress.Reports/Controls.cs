@@ -210,6 +210,8 @@ namespace DevExpress.XtraReports.UI
         public virtual float WidthF { get => SizeF.Width; set => SizeF = new SizeF(value, SizeF.Height); }
         public virtual float HeightF { get => SizeF.Height; set => SizeF = new SizeF(SizeF.Width, value); }
         public RectangleF BoundsF { get => new RectangleF(LeftF, TopF, WidthF, HeightF); set { LocationFloat = new PointFloat(value.X, value.Y); SizeF = value.Size; } }
+        public int Width { get => (int)Math.Round(WidthF); set => WidthF = value; }
+        public int Height { get => (int)Math.Round(HeightF); set => HeightF = value; }
         public float Dpi { get; set; } = 100f;
         public VerticalAnchorStyles AnchorVertical { get; set; }
         public HorizontalAnchorStyles AnchorHorizontal { get; set; }

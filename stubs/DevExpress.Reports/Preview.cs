@@ -1,6 +1,7 @@
-// Stand-in for the DevExpress print preview (XtraPrinting.Control.PrintControl, XtraPrinting.Preview
-// DocumentViewer and PrintPreviewFormEx) and the report tools (ReportPrintTool, ReportDesignTool): plain
-// Windows Forms controls showing a document's rendered text in a read-only text box.
+// Stand-in for the DevExpress print preview (DocumentView.Controls.DocumentViewerBase, XtraPrinting.Control
+// PrintControl, XtraPrinting.Preview DocumentViewer and PrintPreviewFormEx) and the report tools
+// (ReportPrintTool, ReportDesignTool): plain Windows Forms controls showing a document's rendered text in a
+// read-only text box.
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -8,10 +9,30 @@ using System.Windows.Forms;
 using DevExpress.XtraPrinting;
 using DevExpress.XtraReports.UI;
 
-namespace DevExpress.XtraPrinting.Control
+namespace DevExpress.DocumentView.Controls
 {
+    /// <summary>The base of the document viewers: how many pages it shows side by side.</summary>
+    public class DocumentViewerBase : UserControl
+    {
+        public PageViewMode PageViewMode { get; private set; } = PageViewMode.SinglePage;
+        public int PageColumns { get; private set; } = 1;
+        public int PageRows { get; private set; } = 1;
+
+        public void SetPageView(int columns, int rows) { PageColumns = columns; PageRows = rows; }
+        public void SetPageView(PageViewMode mode) { PageViewMode = mode; }
+        public void SetPageView(PageViewMode mode, int value) { PageViewMode = mode; PageColumns = value; }
+    }
+}
+
+// PrintControl sits in DevExpress.XtraPrinting.Preview here, not in a namespace DevExpress.XtraPrinting.Control: such
+// a namespace would take the name "Control" from System.Windows.Forms.Control in every VB file that imports
+// DevExpress.XtraPrinting (SelvaVan's GuardForm declares "For Each ctrl As Control" there). No caller names it.
+namespace DevExpress.XtraPrinting.Preview
+{
+    using DevExpress.DocumentView.Controls;
+
     /// <summary>Shows the text of a printing system's document.</summary>
-    public class PrintControl : UserControl
+    public class PrintControl : DocumentViewerBase
     {
         readonly TextBox box;
         PrintingSystemBase printingSystem;
@@ -30,13 +51,6 @@ namespace DevExpress.XtraPrinting.Control
 
         public bool IsMetric { get; set; }
         public float Zoom { get; set; } = 1f;
-        public PageViewMode PageViewMode { get; private set; } = PageViewMode.SinglePage;
-        public int PageColumns { get; private set; } = 1;
-        public int PageRows { get; private set; } = 1;
-
-        public void SetPageView(int columns, int rows) { PageColumns = columns; PageRows = rows; }
-        public void SetPageView(PageViewMode mode) { PageViewMode = mode; }
-        public void SetPageView(PageViewMode mode, int value) { PageViewMode = mode; PageColumns = value; }
         public void ExecCommand(object command) { }
 
         /// <summary>The text the control shows.</summary>
@@ -52,8 +66,6 @@ namespace DevExpress.XtraPrinting.Control
 
 namespace DevExpress.XtraPrinting.Preview
 {
-    using DevExpress.XtraPrinting.Control;
-
     /// <summary>A print control with a document source: a report (rendered on demand) or a printing system.</summary>
     public class DocumentViewer : PrintControl
     {

@@ -118,7 +118,7 @@ namespace DevExpress.XtraGrid.Views.Base
         public void EndUpdate() { if (updateLevel > 0 && --updateLevel == 0) LayoutChanged(); }
         protected int updateLevel;
         internal virtual void LayoutChanged() { }
-        internal virtual void RefreshData() { }
+        public virtual void RefreshData() { }
         public virtual bool PostEditor() => true;
         public virtual bool UpdateCurrentRow() => true;
         public virtual void CopyToClipboard() { }
@@ -208,7 +208,7 @@ namespace DevExpress.XtraGrid.Views.Base
             focusedRowHandle = focusedRow == null ? focusedRowHandle : Rows.IndexOf(focusedRow);
         }
 
-        internal override void RefreshData() { Reload(false); }
+        public override void RefreshData() { Reload(false); }
         internal override void LayoutChanged() { if (updateLevel == 0) GridControl?.RenderView(this); }
         internal void OnColumnsChanged() { if (updateLevel == 0 && GridControl != null && GridControl.MainView == this && !GridControl.Initializing) GridControl.ScheduleRender(this); }
 
@@ -453,7 +453,8 @@ namespace DevExpress.XtraGrid.Views.Base
             var cols = VisibleColumnsInOrder.ToList();
             using (var wb = new ClosedXML.Excel.XLWorkbook())
             {
-                var ws = wb.Worksheets.Add(string.IsNullOrEmpty(ViewCaption) ? "Sheet1" : SheetName(ViewCaption));
+                // The program's Excel code opens the exported sheet by the name "Sheet".
+                var ws = wb.Worksheets.Add("Sheet");
                 for (int c = 0; c < cols.Count; c++) { ws.Cell(1, c + 1).Value = cols[c].GetCaption(); ws.Cell(1, c + 1).Style.Font.Bold = true; }
                 for (int r = 0; r < Rows.Count; r++)
                     for (int c = 0; c < cols.Count; c++)
@@ -476,13 +477,6 @@ namespace DevExpress.XtraGrid.Views.Base
                 ws.Columns().AdjustToContents();
                 wb.SaveAs(filePath);
             }
-        }
-
-        static string SheetName(string caption)
-        {
-            var s = new string(caption.Where(ch => "[]*?/\\:".IndexOf(ch) < 0).ToArray()).Trim();
-            if (s.Length > 31) s = s.Substring(0, 31);
-            return s.Length == 0 ? "Sheet1" : s;
         }
 
         internal void ExportToCsv(string filePath)

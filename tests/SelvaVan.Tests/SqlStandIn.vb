@@ -53,6 +53,11 @@ Public NotInheritable Class SqlStandIn
         Global.SelvaVan.My.MySettings.Default.XDatabase = "RHotel_db"
         Global.SelvaVan.My.MySettings.Default.XUserID = "sa"
         Global.SelvaVan.My.MySettings.Default.XPassword = "SelvaVanTest1"
+        ' GlobalModule builds its one connection once per run; it follows the stand-in of the test class now running.
+        Dim builder As New SqlConnectionStringBuilder(Global.SelvaVan.GlobalModule.Conn.ConnectionString) With {.DataSource = "127.0.0.1," & Port}
+        Global.SelvaVan.GlobalModule.Conn.Close()
+        Global.SelvaVan.GlobalModule.gConnString = builder.ConnectionString
+        Global.SelvaVan.GlobalModule.Conn.ConnectionString = builder.ConnectionString
     End Sub
 
     Private Sub WaitForPort()

@@ -334,7 +334,14 @@ CREATE TABLE h_expense (
     u_id INT NULL,
     u_name NVARCHAR(255) NULL,
     wh_id INT NULL,
-    wh_id_external NVARCHAR(255) NULL
+    wh_id_external NVARCHAR(255) NULL,
+    exp_vatamt DECIMAL(18,4) NULL,
+    ue_id INT NULL,
+    ue_name NVARCHAR(255) NULL,
+    ue_datetime DATETIME NULL,
+    exp_sup_name NVARCHAR(255) NULL,
+    exp_invno NVARCHAR(255) NULL,
+    exp_vatnum NVARCHAR(255) NULL
 );
 GO
 

@@ -697,6 +697,102 @@ Namespace My
                 Me("xmlUserPass") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1")>  _
+        Public Property TimeServer() As String
+            Get
+                Return CType(Me("TimeServer"),String)
+            End Get
+            Set
+                Me("TimeServer") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/ultramsg/")>  _
+        Public Property UltraMsgApi() As String
+            Get
+                Return CType(Me("UltraMsgApi"),String)
+            End Get
+            Set
+                Me("UltraMsgApi") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/ntmp/")>  _
+        Public Property NtmpApi() As String
+            Get
+                Return CType(Me("NtmpApi"),String)
+            End Get
+            Set
+                Me("NtmpApi") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/portal/")>  _
+        Public Property PortalAddress() As String
+            Get
+                Return CType(Me("PortalAddress"),String)
+            End Get
+            Set
+                Me("PortalAddress") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/portal/")>  _
+        Public Property HotelPortalAddress() As String
+            Get
+                Return CType(Me("HotelPortalAddress"),String)
+            End Get
+            Set
+                Me("HotelPortalAddress") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/hotel/xml_files/")>  _
+        Public Property SyncUpAddress() As String
+            Get
+                Return CType(Me("SyncUpAddress"),String)
+            End Get
+            Set
+                Me("SyncUpAddress") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("ftp://127.0.0.1/")>  _
+        Public Property SyncUpFtpPath() As String
+            Get
+                Return CType(Me("SyncUpFtpPath"),String)
+            End Get
+            Set
+                Me("SyncUpFtpPath") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/media/")>  _
+        Public Property ImagesAddress() As String
+            Get
+                Return CType(Me("ImagesAddress"),String)
+            End Get
+            Set
+                Me("ImagesAddress") = value
+            End Set
+        End Property
     End Class
 End Namespace
 

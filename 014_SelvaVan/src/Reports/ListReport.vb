@@ -13,6 +13,7 @@ Public Class ListReport
     Inherits XtraReport
 
     Protected Const DateFormat As String = "{0:yyyy/MM/dd}"
+    Protected Const DateTimeFormat As String = "{0:yyyy/MM/dd HH:mm}"
     Protected Const AmountFormat As String = "{0:#,0.##}"
     Private Const LineHeight As Single = 25.0F
 
@@ -112,7 +113,7 @@ Public Class ListReport
         AddColumn("ch_mobileno", "الجوال")
         AddColumn("gFromDate", "من", DateFormat)
         AddColumn("gToDate", "إلى", DateFormat)
-        AddColumn("Days", "الأيام")
+        AddColumn("Days", "الأيام", AmountFormat)
         AddColumn("RentalAmount", "الإيجار", AmountFormat, True)
     End Sub
 
@@ -158,7 +159,7 @@ Public Class ListReport
         AddColumn("n_name_ar", "الجنسية")
         AddColumn("ch_mobileno", "الجوال")
         AddColumn("Iif(IsNullOrEmpty([ch_docnum_id]), [ch_docnum_p], [ch_docnum_id])", "رقم الهوية")
-        AddColumn("B_DateTime", "تاريخ الدخول")
+        AddColumn("B_DateTime", "تاريخ الدخول", DateTimeFormat)
     End Sub
 
     ''' <summary>The branch's name, address and phone at the top of a document.</summary>

@@ -15,7 +15,7 @@ Public Class fensatro
         AddColumn("wh_name", "الفرع")
         AddColumn("a_name", "الشقة")
         AddColumn("ch_name", "النزيل")
-        AddColumn("Days", "الأيام")
+        AddColumn("Days", "الأيام", AmountFormat)
         AddColumn("Dependants", "المرافقون")
         AddColumn("RegistrationStatus", "الدخول")
         AddColumn("CancellationStatus", "الخروج")

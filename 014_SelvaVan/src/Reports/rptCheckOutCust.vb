@@ -9,6 +9,6 @@ Public Class rptCheckOutCust
         MyBase.New("النزلاء المغادرون")
         AddBranchAndPeriod()
         AddGuestColumns()
-        AddColumn("checkoutdatetime2", "تاريخ المغادرة")
+        AddColumn("checkoutdatetime2", "تاريخ المغادرة", DateTimeFormat)
     End Sub
 End Class

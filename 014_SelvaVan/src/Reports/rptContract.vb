@@ -24,7 +24,7 @@ Public Class rptContract
         AddField("atype_name", "النوع")
         AddField("fromdate", "من", DateFormat)
         AddField("todate", "إلى", DateFormat)
-        AddField("days", "المدة")
+        AddField("days", "المدة", AmountFormat)
         AddField("rentalamount", "الإيجار", AmountFormat)
         AddField("totalwithtax", "الإجمالي مع الضريبة", AmountFormat)
     End Sub

@@ -1,5 +1,6 @@
 ''' <summary>
-''' A guest's payments: the receipts, refunds and services of one booking.
+''' A guest's payments: the receipts, refunds and services of one booking (no totals: the rows
+''' mix money in and out).
 ''' </summary>
 Public Class rptMadfo3atNazeel
     Inherits ListReport
@@ -15,8 +16,8 @@ Public Class rptMadfo3atNazeel
         AddColumn("r_Type", "النوع")
         AddColumn("purpose", "البيان")
         AddColumn("u_name", "المستخدم")
-        AddColumn("vat_amount", "الضريبة", AmountFormat, True)
-        AddColumn("lodgingtaxamount", "رسوم الإيواء", AmountFormat, True)
-        AddColumn("total_received", "المبلغ", AmountFormat, True)
+        AddColumn("vat_amount", "الضريبة", AmountFormat)
+        AddColumn("lodgingtaxamount", "رسوم الإيواء", AmountFormat)
+        AddColumn("total_received", "المبلغ", AmountFormat)
     End Sub
 End Class

@@ -8,7 +8,7 @@ Public Class rptRoomTransfer
     Public Sub New()
         MyBase.New("تقرير نقل الغرف")
         AddBranchAndPeriod()
-        AddColumn("ChangeDateTime", "التاريخ")
+        AddColumn("ChangeDateTime", "التاريخ", DateTimeFormat)
         AddColumn("b_no", "رقم الحجز")
         AddColumn("ch_name", "العميل")
         AddColumn("old_room", "من شقة")

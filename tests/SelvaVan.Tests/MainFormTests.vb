@@ -1,0 +1,130 @@
+Imports System.Reflection
+Imports SelvaVan
+
+''' <summary>
+''' The main form's items that no code joined at the first commit, used as a user does after the
+''' admin login: the exit prompt, a room tile, the board's buttons and room menu, and the download
+''' of master data, which a computer not registered in sys_mb is refused.
+''' </summary>
+<Collection("SelvaVan")>
+Public Class MainFormTests
+    Implements IClassFixture(Of SqlStandIn), IDisposable
+
+    Private ReadOnly sql As SqlStandIn
+    Private ReadOnly seen As New HashSet(Of Form)
+    Private answer As DialogResult = DialogResult.No
+    Private WithEvents closer As New Timer With {.Interval = 50}
+
+    Public Sub New(server As SqlStandIn)
+        sql = server
+    End Sub
+
+    ''' <summary>Keeps every dialog a step opens, answers message boxes with answer and closes the others.</summary>
+    Private Sub closer_Tick(sender As Object, e As EventArgs) Handles closer.Tick
+        For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+            seen.Add(dialog)
+            dialog.DialogResult = If(dialog.GetType().Name = "MessageBoxForm", answer, DialogResult.Cancel)
+        Next
+    End Sub
+
+    Private Function SignIn() As MainForm
+        sql.Execute("UPDATE h_users SET u_flag14 = 1 WHERE loginname = 'admin'")
+        Dim login As New LoginForm()
+        login.Show()
+        login.LoginName_TXT.Text = "admin"
+        login.Password_TXT.Text = "admin"
+        login.LoginButton.PerformClick()
+        Application.DoEvents()
+        closer.Start()
+        Return Global.SelvaVan.My.MyProject.Forms.MainForm
+    End Function
+
+    ''' <summary>Clicks the tile of a room on the board with the given mouse button.</summary>
+    Private Shared Sub ClickTile(main As MainForm, roomName As String, button As MouseButtons)
+        Application.DoEvents()
+        Dim rows = CType(main.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList()
+        Dim index = rows.FindIndex(Function(r) r("a_name").ToString() = roomName)
+        Dim tile = Descendants(main.GridControl1).Where(Function(c) c.GetType().Name = "TilePanel").ElementAt(index)
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tile, {New MouseEventArgs(button, 1, 2, 2, 0)})
+    End Sub
+
+    Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
+    <Fact>
+    Public Sub ClosingTheMainFormAsksAndNoKeepsItOpen()
+        Dim main = SignIn()
+
+        main.Close()
+
+        Assert.Contains(seen, Function(f) f.Text = "خروج")
+        Assert.True(main.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub RoomTileOpensTheBookingDialogOfThatRoom()
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (11, '211', '211', 1, 'V', 1, 0, 1)")
+        Dim main = SignIn()
+
+        ClickTile(main, "211", MouseButtons.Left)
+
+        Dim booking = seen.OfType(Of XtraForm1)().Single()
+        Assert.Equal(11, booking.ApartmentId)
+        Assert.Equal(0, booking.BookingId)
+    End Sub
+
+    <Theory>
+    <InlineData("btn7esabat", "Reports_7esabat")>
+    <InlineData("btnTarget", "TargetForm_Hesab")>
+    <InlineData("btnBookingOnline", "frm_Booking_Online")>
+    Public Sub BoardButtonOpensTheFormItNames(item As String, form As String)
+        Dim main = SignIn()
+        Dim control = main.GetType().GetProperty(item, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(main)
+
+        If TypeOf control Is DevExpress.XtraBars.BarItem Then
+            Dim shown = CType(GetType(DevExpress.XtraBars.BarItem).GetField("Shown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(control), IList)
+            CType(shown(0), ToolStripItem).PerformClick()
+        Else
+            CType(control, Button).PerformClick()
+        End If
+
+        Assert.Contains(seen, Function(f) f.GetType().Name = form)
+    End Sub
+
+    <Fact>
+    Public Sub RoomMenuAddsAServiceToTheBookingOfThatRoom()
+        sql.Execute("INSERT INTO h_customer (ch_id, ch_name) VALUES (21, N'guest')")
+        sql.Execute("INSERT INTO h_bookings (b_id, b_no, apartmentid, customer_id, fromdate, gfromdate, gtodate, bookingclosed) VALUES (31, '31', 12, 21, '2026-01-01', '2026-01-01', '2026-01-05', 0)")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) VALUES (12, '212', '212', 1, 'O', 1, 0, 2, 31)")
+        Dim main = SignIn()
+        ClickTile(main, "212", MouseButtons.Right)
+
+        main.btnAddService.PerformClick()
+
+        Dim service = seen.OfType(Of ServiceFRM)().Single()
+        Assert.Equal(31, service.BookingId)
+        Assert.Equal(12, service.ApartmentId)
+    End Sub
+
+    <Fact>
+    Public Sub DownloadIsRefusedOnAComputerNotRegisteredInSysMb()
+        Dim login As New LoginForm()
+        login.Show()
+        answer = DialogResult.Yes
+        closer.Start()
+
+        login.Button1.PerformClick()
+
+        Assert.Contains(seen, Function(f) TypeOf f Is SyncForm AndAlso f.Text = "Sync can not be done")
+    End Sub
+
+    ''' <summary>Drops the forms the test opened, without closing them (their close handlers end the program).</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        closer.Stop()
+        For Each form In Application.OpenForms.Cast(Of Form)().ToList()
+            form.Hide()
+        Next
+        Global.SelvaVan.My.MyProject.Forms.MainForm = Nothing
+    End Sub
+End Class

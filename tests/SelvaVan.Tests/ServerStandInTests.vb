@@ -1,0 +1,113 @@
+Imports System.Data.SqlClient
+Imports System.Drawing
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+Imports SelvaVan
+
+''' <summary>
+''' Test fixture: the loopback stand-ins of the servers SelvaVan talks to (stubs/SelvaVanServers: the
+''' sync server's php pages, the photo portal, UltraMsg), started from their built dll on a free port
+''' with a temporary data folder, and the program's own settings pointing at them.
+''' </summary>
+Public NotInheritable Class ServersStandIn
+    Implements IDisposable
+
+    Private ReadOnly server As Process
+    Private ReadOnly dataFolder As String
+
+    Public Sub New()
+        Dim root = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        While root IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(root.FullName, "stubs", "SelvaVanServers"))
+            root = root.Parent
+        End While
+        Dim project = Path.Combine(root.FullName, "stubs", "SelvaVanServers")
+        Dim dll = Path.Combine(project, "bin", "Debug", "SelvaVanServers.dll")
+        If Not File.Exists(dll) Then Process.Start(New ProcessStartInfo("dotnet", $"build ""{project}"" -v q -nologo") With {.UseShellExecute = False}).WaitForExit()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+        dataFolder = Path.Combine(Path.GetTempPath(), "selvavan-servers-" & Guid.NewGuid().ToString("N"))
+        server = Process.Start(New ProcessStartInfo("dotnet", $"""{dll}"" --port {port} --daytime-port 0 --data ""{dataFolder}""") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        server.BeginOutputReadLine()
+        server.BeginErrorReadLine()
+        For i = 1 To 100
+            Try
+                Using c As New TcpClient("127.0.0.1", port)
+                    Exit For
+                End Using
+            Catch ex As SocketException
+                Thread.Sleep(200)
+            End Try
+        Next
+        Dim address = $"http://127.0.0.1:{port}/"
+        Global.SelvaVan.My.MySettings.Default.Address_srvr = address & "hotel/"
+        GlobalModule.Address_srvr = address & "hotel/"
+        Global.SelvaVan.My.MySettings.Default.PortalAddress = address & "portal/"
+        Global.SelvaVan.My.MySettings.Default.UltraMsgApi = address & "ultramsg/"
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            server.Kill()
+            server.WaitForExit(5000)
+            Directory.Delete(dataFolder, True)
+        Catch ex As Exception
+        End Try
+    End Sub
+End Class
+
+''' <summary>Jobs that run through the server stand-ins.</summary>
+<Collection("SelvaVan")>
+Public Class ServerStandInTests
+    Implements IClassFixture(Of SqlStandIn), IClassFixture(Of ServersStandIn), IDisposable
+
+    Private WithEvents closer As New Windows.Forms.Timer With {.Interval = 50}
+
+    Public Sub New(sql As SqlStandIn, servers As ServersStandIn)
+        ' The shared connection follows the database stand-in of this class.
+        Dim builder As New SqlConnectionStringBuilder(GlobalModule.Conn.ConnectionString)
+        If builder.DataSource <> Global.SelvaVan.My.MySettings.Default.XServer Then
+            GlobalModule.Conn.Close()
+            builder.DataSource = Global.SelvaVan.My.MySettings.Default.XServer
+            GlobalModule.Conn.ConnectionString = builder.ConnectionString
+        End If
+    End Sub
+
+    ''' <summary>Answers the message boxes a step shows.</summary>
+    Private Sub closer_Tick(sender As Object, e As EventArgs) Handles closer.Tick
+        For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+            dialog.DialogResult = DialogResult.OK
+        Next
+    End Sub
+
+    ''' <summary>J62: a saved expense is sent to the sync server, which answers success, and is marked uploaded.</summary>
+    <Fact>
+    Public Sub SavedExpenseIsSentToTheSyncServer()
+        gFlag2 = 1
+        ' The program keeps the bill pictures in the image folder beside it.
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "image"))
+        Dim expenses As New ExpensesFRM()
+        expenses.Show()
+        closer.Start()
+        expenses.Desc_TXT.Text = "كهرباء الاستقبال"
+        expenses.Amt_TXT.Text = "150"
+        expenses.Attach_PIC.Image = New Bitmap(8, 8)
+
+        expenses.Save_BTN.PerformClick()
+
+        OpenConn()
+        Using cmd As New SqlCommand("SELECT b_uploaded FROM h_expense WHERE exp_desc = N'كهرباء الاستقبال'", Conn)
+            Assert.Equal(1, Convert.ToInt32(cmd.ExecuteScalar()))
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        closer.Stop()
+        For Each form In Application.OpenForms.Cast(Of Form)().ToList()
+            form.Hide()
+        Next
+    End Sub
+End Class
