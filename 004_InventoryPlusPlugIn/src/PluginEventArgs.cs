@@ -18,5 +18,9 @@ namespace InventoryPlusPlugIn
         /// Result is writable so a handler can pass a value back to the code that raised the event.
         /// </summary>
         public object Result { get => resultValue; set => resultValue = value; }
+        /// <summary>The window of the plug-in that raised the event.</summary>
+        public object SenderWindow { get; set; }
+        /// <summary>Lets the plug-in cancel the work it asked for.</summary>
+        public System.Threading.CancellationToken CancellationToken { get; set; }
     }
 }

@@ -22,7 +22,7 @@ namespace InventoryPlus
     {
         readonly Logger _logger;
 
-        internal static PluginHolder<InventoryPlusPlugIn.IVisualPlugin> plugins;
+        internal static Plugin.PluginLoader<InventoryPlusPlugIn.IVisualPlugin> plugins;
 
         public App()
         {
@@ -34,7 +34,8 @@ namespace InventoryPlus
         /// </summary>
         /// <value>The plug-ins.</value>
         public static IEnumerable<InventoryPlusPlugIn.IVisualPlugin> Plugins =>
-            plugins?.Parts ?? Enumerable.Empty<InventoryPlusPlugIn.IVisualPlugin>();
+            plugins?.Plugins ?? Enumerable.Empty<InventoryPlusPlugIn.IVisualPlugin>();
+
 
         /// <summary>
         /// This is async void, so the try block must catch everything up to and after the await.
@@ -99,7 +100,7 @@ namespace InventoryPlus
 
                 // The main window is fetched only after the theme has been applied, so it is
                 // created with that theme.
-                await AppStartup.ApplyThemeAsync(Theme.FindTheme(Common.Session.GlobalProperty.Theme));
+                await AppStartup.LaunchAsync(Theme.FindTheme(Common.Session.GlobalProperty.Theme));
 
                 var window = AppStartup.MainWindow;
                 if (window != null)

@@ -1,8 +1,5 @@
 using InventoryPlus;
-using InventoryPlus.ExceptionHandling;
-using InventoryPlus.Helper;
 using InventoryPlus.Library;
-using InventoryPlus.Library.Helpers;
 using InventoryPlus.Views;
 using InventoryPlusPlugIn;
 using NLog;
@@ -89,7 +86,8 @@ internal static partial class AppStartup
 
             var pluginTask = Task.Run(() =>
             {
-                return App.plugins = new PluginHolder<IVisualPlugin>("Refresh");
+                return App.plugins = new InventoryPlus.Plugin.PluginLoader<IVisualPlugin>("Refresh");
+
             });
 
             var versionTask = Task.Run(() =>

@@ -5,13 +5,11 @@ using System.Threading.Tasks;
 using System.Windows;
 using System.Windows.Controls;
 using Business.Data;
-using Business.Data.Constants;
-using Business.Data.Utils;
+using static Business.Data.Constants;
 using Common.Utilities;
 using InventoryPlus;
 using InventoryPlus.ViewModel;
 using InventoryPlus.Views;
-using ModelBase.Utils;
 
 internal static partial class AppStartup
 {

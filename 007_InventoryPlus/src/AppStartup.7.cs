@@ -161,7 +161,7 @@ internal static partial class AppStartup {
                                         pendingAwaiter = default(TaskAwaiter);
                                         State = resumeAt = -1;
                                     } else {
-                                        awaiter = NavigateAsync(salesEntry).GetAwaiter();
+                                        awaiter = NavigateToPageAsync(salesEntry).GetAwaiter();
                                         if (!awaiter.IsCompleted) {
                                             State = 0;
                                             pendingAwaiter = awaiter;

@@ -7,17 +7,19 @@ using System.Threading.Tasks;
 using System.Windows;
 using System.Windows.Controls;
 using InventoryPlus.Service;
+using InventoryPlus.Library;
 
 internal static partial class AppStartup
 {
     internal enum NetworkStatus
     {
-        Phase0,
-        Phase1,
-        Phase2,
-        Phase3,
-        Phase4,
-        Phase5
+        Unknown,
+        Active,
+        Idle,
+        Connected,
+        Degraded,
+        Faulted,
+        Offline
     }
 
     public static async Task CloseOwnedResourcesAsync(
@@ -239,7 +241,7 @@ internal static partial class AppStartup
             Scale = progress;
         }
         _splashScreen.ViewModel.Status = status;
-        await AnimateProgressAsync(progress);
+        await FadeProgressTo(progress);
     }
 
     /// <summary>
@@ -266,6 +268,6 @@ internal static partial class AppStartup
             return;
         }
         _splashScreen.ViewModel.Status = status;
-        await AnimateProgressAsync(progress);
+        await FadeProgressTo(progress);
     }
 }

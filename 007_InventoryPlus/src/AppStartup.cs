@@ -1,7 +1,5 @@
 using DevExpress.Xpf.Core;
 using InventoryPlus;
-using InventoryPlus.Werehouse;
-using InventoryPlus.zAdmin;
 using Newtonsoft.Json;
 using System;
 using System.Collections.Concurrent;

@@ -6,9 +6,10 @@ using Common;
 using Common.Utilities;
 using Dapper;
 using InventoryPlus.Service;
+using Constants = Business.Data.Constants;
 using static Common.Utilities.Constants.GlobalPreferenceValue;
 
-internal class CallSiteHolder
+internal partial class CallSiteHolder
 {
     /// <summary>
     /// Dispatches on module and operation; the first matching branch returns, and each module has

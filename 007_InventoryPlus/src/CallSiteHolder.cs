@@ -1,4 +1,4 @@
-internal class CallSiteHolder
+internal partial class CallSiteHolder
 {
     private string currentText;
     private static CallSiteHolder instance;

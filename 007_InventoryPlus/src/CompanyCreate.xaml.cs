@@ -9,7 +9,7 @@ using System.Windows.Controls;
 using System.Linq;
 using System.Windows.Markup;
 using System.Windows.Navigation;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Business.Data;
 using DevExpress.Mvvm.Native;
 

@@ -11,7 +11,6 @@ using Business.Data;
 using Business.Data.Common;
 using InventoryPlus.Library;
 using NLog;
-using Utilities;
 
 internal static partial class CrashReporter
 {

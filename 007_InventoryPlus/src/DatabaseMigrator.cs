@@ -6,7 +6,7 @@ using NLog;
 /// <summary>
 /// Applies schema steps keyed by version. Steps run in the order they are listed in _migrations.
 /// </summary>
-internal class DatabaseMigrator : InventoryPlus.MigrateDBInvPlus
+internal partial class DatabaseMigrator : InventoryPlus.MigrateDBInvPlus
 {
     internal class MigrationStep
     {

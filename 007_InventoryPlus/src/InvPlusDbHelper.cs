@@ -3,7 +3,7 @@ using NLog;
 /// <summary>
 /// Single lazily created instance. Program disposes it when the helper run ends.
 /// </summary>
-internal class InvPlusDbHelper : InvPlusDBProvider.DBHelperInvPlus
+internal partial class InvPlusDbHelper : InvPlusDBProvider.DBHelperInvPlus
 {
     private static InvPlusDbHelper _instance;
 

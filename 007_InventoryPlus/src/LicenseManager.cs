@@ -399,13 +399,13 @@ internal static class LicenseManager
 
     public static bool IsLicenseValid()
     {
-        if (CyleRia.Library.Utility.Instance.IsRegistered)
+        if (InventoryPlus.Library.Utility.Instance.IsRegistered)
         {
             return false;
         }
 
         DateTime? today = DateTime.Now;
-        bool violated = CyleRia.Library.Utility.Instance.CountRecords() > MaxTrialRecords;
+        bool violated = InventoryPlus.Library.Utility.Instance.CountRecords() > MaxTrialRecords;
         if (!violated)
         {
             if (!today.HasValue)
@@ -413,8 +413,8 @@ internal static class LicenseManager
                 return false;
             }
 
-            violated = DateTime.Now.AddDays(1) < CyleRia.Library.Utility.Instance.LoginDate ||
-                       DateTime.Now.AddDays(1) < CyleRia.Library.Utility.Instance.GetServerTime(false);
+            violated = DateTime.Now.AddDays(1) < InventoryPlus.Library.Utility.Instance.LoginDate ||
+                       DateTime.Now.AddDays(1) < InventoryPlus.Library.Utility.Instance.GetServerTime(false);
         }
 
         if (!violated)
@@ -438,7 +438,7 @@ internal static class LicenseManager
     {
         AuthToken = "";
         string request = AppName + "?ret=_Login&UserName=" + EncodeQueryValue(usreName) + "&Password=" + EncodeQueryValue(password);
-        string response = CyleRia.Library.Utility.Instance.FetchTextAsync(request, "").Result;
+        string response = InventoryPlus.Library.Utility.Instance.FetchTextAsync(request, "").Result;
         if (response.Contains("OK"))
         {
             AuthToken = response.Split(new[] { '|' })[1];
@@ -449,24 +449,24 @@ internal static class LicenseManager
     public static string BuildActivationRequest(string usreName, string password, string Serial)
     {
         string request = AppName + "?ret=_Activate&UserName=" + EncodeQueryValue(usreName) + "&Password=" + EncodeQueryValue(password) + "&PCSerialKey=" + EncodeQueryValue(SerialNumber);
-        return CyleRia.Library.Utility.Instance.FetchTextAsync(request, AuthToken).Result;
+        return InventoryPlus.Library.Utility.Instance.FetchTextAsync(request, AuthToken).Result;
     }
 
     public static string BuildVerificationRequest(string Salt, string RegistrationId, string Serial, string SupportType)
     {
         string version = Assembly.GetExecutingAssembly().GetName().Version.ToString();
         string request = AppName + "?ret=_Verify&Salt=" + EncodeQueryValue(Salt) + "&RegistrationId=" + EncodeQueryValue(RegistrationId) + "&SupportType=" + EncodeQueryValue(SupportType) + "&SerialKey=" + EncodeQueryValue(Serial) + "&Version=" + EncodeQueryValue(version);
-        return CyleRia.Library.Utility.Instance.FetchTextAsync(request, AuthToken).Result;
+        return InventoryPlus.Library.Utility.Instance.FetchTextAsync(request, AuthToken).Result;
     }
 
     public static string BuildActivationCodeRequest(string code, string Serial)
     {
-        string request = AppName + "?ret=_Code&UserName=" + EncodeQueryValue(CyleRia.Library.Utility.Instance.Registration.UserName) +
-                         "&SerialKey=" + EncodeQueryValue(CyleRia.Library.Utility.Instance.Registration.SerialKey) +
+        string request = AppName + "?ret=_Code&UserName=" + EncodeQueryValue(InventoryPlus.Library.Utility.Instance.Registration.UserName) +
+                         "&SerialKey=" + EncodeQueryValue(InventoryPlus.Library.Utility.Instance.Registration.SerialKey) +
                          "&Code=" + EncodeQueryValue(code) +
-                         "&MembershipType=" + EncodeQueryValue(CyleRia.Library.Utility.Instance.Registration.MembershipType.ToString()) +
+                         "&MembershipType=" + EncodeQueryValue(InventoryPlus.Library.Utility.Instance.Registration.MembershipType.ToString()) +
                          "&PCSerialKey=" + EncodeQueryValue(Serial);
-        return CyleRia.Library.Utility.Instance.FetchTextAsync(request, AuthToken).Result;
+        return InventoryPlus.Library.Utility.Instance.FetchTextAsync(request, AuthToken).Result;
     }
 
     public static string BuildStatusRequest()
@@ -474,9 +474,9 @@ internal static class LicenseManager
         string response = "";
         try
         {
-            string request = AppName + "?ret=_Status&UserName=" + EncodeQueryValue(CyleRia.Library.Utility.Instance.Registration.UserName) +
-                             "&SerialKey=" + EncodeQueryValue(CyleRia.Library.Utility.Instance.Registration.SerialKey);
-            response = CyleRia.Library.Utility.Instance.FetchTextAsync(request, "").Result;
+            string request = AppName + "?ret=_Status&UserName=" + EncodeQueryValue(InventoryPlus.Library.Utility.Instance.Registration.UserName) +
+                             "&SerialKey=" + EncodeQueryValue(InventoryPlus.Library.Utility.Instance.Registration.SerialKey);
+            response = InventoryPlus.Library.Utility.Instance.FetchTextAsync(request, "").Result;
         }
         catch (Exception)
         {
@@ -490,7 +490,7 @@ internal static class LicenseManager
         string request = AppCastURL + "appcast.xml";
         try
         {
-            response = CyleRia.Library.Utility.Instance.FetchTextAsync(request, "").Result;
+            response = InventoryPlus.Library.Utility.Instance.FetchTextAsync(request, "").Result;
         }
         catch (Exception)
         {
@@ -500,12 +500,12 @@ internal static class LicenseManager
 
     public static MembershipType? GetMembershipType()
     {
-        if (CyleRia.Library.Utility.Instance.Registration == null || !CyleRia.Library.Utility.Instance.IsRegistered)
+        if (InventoryPlus.Library.Utility.Instance.Registration == null || !InventoryPlus.Library.Utility.Instance.IsRegistered)
         {
             return (MembershipType)0;
         }
 
-        long registeredType = CyleRia.Library.Utility.Instance.Registration.MembershipType;
+        long registeredType = InventoryPlus.Library.Utility.Instance.Registration.MembershipType;
         if (registeredType == 1 || registeredType == 4)
         {
             return (MembershipType)1;
@@ -523,20 +523,20 @@ internal static class LicenseManager
 
     public static bool CanUseFeature(MembershipType memberType)
     {
-        if (!CyleRia.Library.Utility.Instance.IsRegistered)
+        if (!InventoryPlus.Library.Utility.Instance.IsRegistered)
         {
             return true;
         }
-        if (CyleRia.Library.Utility.Instance.HasVisualPlugins || memberType == 0)
+        if (InventoryPlus.Library.Utility.Instance.HasVisualPlugins || memberType == 0)
         {
             return true;
         }
-        if (CyleRia.Library.Utility.Instance.Registration == null || !CyleRia.Library.Utility.Instance.IsRegistered)
+        if (InventoryPlus.Library.Utility.Instance.Registration == null || !InventoryPlus.Library.Utility.Instance.IsRegistered)
         {
             return false;
         }
 
-        long registeredType = CyleRia.Library.Utility.Instance.Registration.MembershipType;
+        long registeredType = InventoryPlus.Library.Utility.Instance.Registration.MembershipType;
         int requested = (int)memberType;
         if (registeredType == 1 && requested == 1)
         {

@@ -3,10 +3,8 @@ using System.Collections.Generic;
 using System.ServiceModel;
 using Business.Data;
 
-using Crew.Infrastructure;
 using System.Collections.ObjectModel;
 using System.Transactions;
-using InventoryPlus.Global;
 using InventoryPlus.ViewModel;
 using System.ComponentModel.Composition;
 using System.Data.SqlClient;
@@ -28,7 +26,7 @@ internal class LocalServiceProvider : IRepositoryReportingService
 
     private LocalServiceProvider() { }
 
-    public static LocalServiceProvider RS_Instance
+    public static LocalServiceProvider Instance
     {
         get
         {

@@ -19,7 +19,6 @@ using System.Linq;
 using System.Net.Sockets;
 
 using InventoryPlusPlugIn;
-using InventoryPlus.UserControls;
 using DevExpress.Xpf.Core;
 
 namespace InventoryPlus
@@ -98,7 +97,7 @@ namespace InventoryPlus
                 // Any failure in migration, refresh, sync stop, scheduled reports or the company
                 // refresh is only logged. Start-up then goes on to plug-in configuration and
                 // login.
-                Common.Log(Log, ex, "error in opening last used company");
+                Library.Utility.Log(Log, ex, "error in opening last used company");
             }
 
             Log.Debug("configuring plugin");
@@ -259,7 +258,7 @@ namespace InventoryPlus
 
             loginWindow.ShowInTaskbar = true;
 
-            loginWindow.Closed += loginWindow_Closed;
+            loginWindow.Closed += LoginWindow_Closed;
 
             loginWindow.Owner = this;
 

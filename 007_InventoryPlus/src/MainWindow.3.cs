@@ -2,7 +2,6 @@ using DevExpress.Mvvm;
 using DevExpress.Xpf.Core;
 using InventoryPlus.Library;
 using InventoryPlus.Properties;
-using InventoryPlus.ViewModel.Export;
 using InventoryPlus.Views;
 using InventoryPlus.Views.Accounts;
 using InventoryPlus.Views.Others;
@@ -82,7 +81,7 @@ namespace InventoryPlus
             this.DataContext = AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get()));
             NotificationManager.Instance.NotificationService = this.AppNotificationService;
             StartupModeSwitch.Set(false);
-            await this.LoadStartupDataAsync();
+            await this.CheckAndOpenDatabase();
             WindowActivator.Activate(this);
         }
 

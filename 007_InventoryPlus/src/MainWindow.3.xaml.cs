@@ -277,7 +277,7 @@ namespace InventoryPlus
                 if (frm == null)
                 { }
                 else
-                    Current_MainFrame.NavigateToHome(frm);
+                    NavigateToHome();
             }
             catch (Exception ex)
             {

@@ -3,8 +3,6 @@ using System.Windows.Navigation;
 using System.Windows.Threading;
 using Business.Data;
 using DevExpress.Xpf.Core;
-using InventoryPlus.Common;
-using InventoryPlus.InvPlusDBProvider;
 using InventoryPlus.ViewModel;
 using InventoryPlus.Views;
 using InventoryPlusPlugIn;

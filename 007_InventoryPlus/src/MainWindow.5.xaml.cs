@@ -3,7 +3,6 @@ using InventoryPlus.ViewModel;
 using InventoryPlus.Views;
 using InventoryPlus.Views.Auditing;
 using InventoryPlus.Views.Others;
-using InventoryPlus.Model.Resources;
 using InventoryPlusPlugIn;
 using System;
 using System.Globalization;
@@ -69,7 +68,7 @@ namespace InventoryPlus
             // after the refresh has finished.
             Utility.Instance.RefreshAsync();
             await Utility.Instance.PendingTask;
-            await LoadStartupDataAsync();
+            await CheckAndOpenDatabase();
             return true;
         }
 

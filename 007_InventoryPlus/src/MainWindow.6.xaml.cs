@@ -5,8 +5,6 @@ using InventoryPlus.ViewModel;
 using InventoryPlus.Views;
 using InventoryPlus.Views.Accounts;
 using LocalResources;
-using ModelBase.Bases;
-using ModelBase.Common;
 using ModelBase.Services;
 using System;
 using System.Linq;
@@ -30,7 +28,7 @@ namespace InventoryPlus
                 ViewModel.IsBusy = false;
                 return;
             }
-            await Dispatcher.InvokeAsync<Task>(LoadStartupAsync);
+            await Dispatcher.InvokeAsync<Task>(StartupAsync);
         }
 
         private async Task<bool> TryOpenCompanyAsync()

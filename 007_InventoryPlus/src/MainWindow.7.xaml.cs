@@ -1,10 +1,5 @@
-using InventoryPlus.Classes;
-using InventoryPlus.Dialogs;
 using InventoryPlus.Helpers;
-using InventoryPlus.Interfaces;
 using InventoryPlus.Library;
-using InventoryPlus.Student.Library;
-using InventoryPlus.ViewModel.MrpVM;
 using InventoryPlus.Views.Others;
 using InvPlusDBProvider;
 using DevExpress.Xpf.Dialogs;
@@ -23,47 +18,28 @@ using InventoryPlus.ViewModel;
 using Dapper;
 using Business.Data;
 using System.ServiceModel;
-using ModelBase = InventoryPlus.Library.ModelBase;
 using DevExpress.Xpf.Editors.Settings;
 using DevExpress.Xpf.Editors;
 using InventoryPlus.Services;
 using DevExpress.XtraPrinting;
-using InventoryPlus.Win32;
 using System.ServiceModel.Discovery;
 using LocalResources;
 using Microsoft.Win32;
 using System.Windows.Forms;
 using System.Runtime.ConstrainedExecution;
-using InventoryPlus.ViewModel.WarehouseManagementVM;
 using DevExpress.Xpf.Core.Serialization;
 using System.Xml.Serialization;
-using InventoryPlus.CustomClasses;
 using CsvHelper;
-using LocalResources.Classes;
 using CsvHelper.Configuration;
-using InventoryPlus.ReportGenerator.S_F;
-using InventoryPlus.Accounts.SalesToolBoxDocument.ViewModels;
-using InventoryPlus.Startup;
-using InventoryPlus.Startup.Helpers;
 using DevExpress.Xpf.Bars;
 using System.Windows.Markup;
 using System.Windows.Threading;
-using InventoryPlus.Unity.DataReporting;
-using InventoryPlus.Unity.DataReporting.MoldingChart;
 using DevExpress.Xpf.Printing;
-using InventoryPlus.Unity.DataReporting.ReportHelpers;
-using InventoryPlus.Unity.DataReporting.Template1and2.ReportData;
-using InventoryPlus.Unity.DataReporting.Model;
 using System.Windows.Annotations.Storage;
 using System.Media;
-using InventoryPlus.ViewModel.LoginUserVM;
 using FluentScheduler;
-using Business.Data.Utilities;
 using System.Windows.Documents;
 using System.Windows.Media.Effects;
-using InventoryPlus.PrimaryUI.PartialViews;
-using InventoryPlus.ViewModel.PurchaseOrderVM;
-using InventoryPlus.ViewModel.ProductionPlanVM;
 using System.Security.Policy;
 using Common;
 namespace InventoryPlus
@@ -92,7 +68,7 @@ namespace InventoryPlus
 				UiHelper.BeginBusyCheck();
 				SaveRecentCompany(recentCompannyTobeUsed, true);
 				ViewModelFactory.Cleanup();
-				await LoadStartupDataAsync();
+				await CheckAndOpenDatabase();
 			}
 			else if ((recentCompannyTobeUsed != null) && !File.Exists(recentCompannyTobeUsed.CompanyPath))
 			{

@@ -12,7 +12,7 @@ using InventoryPlus.Library;
 
 namespace InventoryPlus
 {
-    class MigrateDB : InvPlusDBProvider.MigrateDBInvPlus
+    partial class MigrateDB : MigrateDBInvPlus
     {        
         private static NLog.Logger _logger = NLog.LogManager.GetCurrentClassLogger(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType);
 

@@ -6,9 +6,7 @@ using System.Windows;
 using System.Windows.Threading;
 using NLog;
 using InventoryPlus.Library;
-using InventoryPlus.Library.CSV;
 using InventoryPlus.ViewModel;
-using InventoryPlus.Library.Pattern;
 using System.Threading;
 using InventoryPlus.Service;
 

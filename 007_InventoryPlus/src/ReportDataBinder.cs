@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using IBusinessData;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Documents;
@@ -14,7 +13,6 @@ using System.Data.SqlClient;
 using System.Data.Common;
 using DevExpress.DataAccess.ObjectBinding;
 using InventoryPlus.Library;
-using InventoryPlus.HelperMethods;
 using DevExpress.Data;
 using DevExpress.XtraCharts;
 
@@ -22,7 +20,7 @@ using DevExpress.XtraCharts;
 /// Lazily created single instance. The null check is not synchronised, so two threads calling
 /// Instance at the same time could each create an instance.
 /// </summary>
-internal class ReportDataBinder
+internal partial class ReportDataBinder
 {
     static ReportDataBinder instance;
 

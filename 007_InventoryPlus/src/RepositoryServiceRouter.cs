@@ -11,7 +11,7 @@ using System.Threading.Tasks;
 using System.Windows;
 using static Business.Data.Constants;
 
-internal class RepositoryServiceRouter : IRepositoryService
+internal partial class RepositoryServiceRouter : IRepositoryService
 {
     public delegate void ServiceEventHandler();
     public delegate void ScreenRefreshHandler(string screen);

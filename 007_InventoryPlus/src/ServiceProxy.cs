@@ -1,7 +1,7 @@
 using System.ServiceModel;
 using System.ServiceModel.Channels;
 
-internal class ServiceProxy<T> : ClientBase<T> where T : class
+internal partial class ServiceProxy<T> : ClientBase<T> where T : class
 {
     public ServiceProxy() : base(typeof(T).Name)
     {

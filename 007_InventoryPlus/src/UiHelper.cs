@@ -11,7 +11,6 @@ using System.Windows.Controls;
 using System.Windows.Threading;
 using System.Drawing.Printing;
 using System.Reflection;
-using static Business.Data.Enumeration;
 using Business.Data;
 using InventoryPlus.Service;
 using System.IO;

@@ -19,12 +19,6 @@ using InventoryPlus.Views;
 using Business.Data.Common;
 using Business.Data;
 using InventoryPlus.Library;
-using Business.Data.SupplierClasses;
-using Business.Data.CustomerClasses;
-using Business.Data.ProductClasses;
-using Business.Data.ReportClasses;
-using Business.Data.StockTransactionClasses;
-using Business.Data.SaleClasses;
 using Microsoft.Win32;
 using System.Windows.Controls;
 using System.Windows.Controls.Primitives;
@@ -33,16 +27,10 @@ using DevExpress.Xpf.Editors;
 using CsvHelper;
 using System.Data;
 using CsvHelper.Configuration;
-using Business.Data.PurchaseOrderClasses;
 using DevExpress.Mvvm.Native;
 using DevExpress.Data.PivotGrid;
 using InventoryPlusPlugIn;
 using System.Web.Script.Serialization;
-using Ionic.Zip;
-using Business.Data.SetupClasses;
-using Hardcodet.Wpf.TaskbarNotification;
-using Business.Data.EmployeeClasses;
-using Business.Data.AccountingClasses;
 
 namespace InventoryPlus
 {

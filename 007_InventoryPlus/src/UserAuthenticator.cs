@@ -1,16 +1,12 @@
 using Business.Data;
 using DevExpress.Xpo;
 using Dapper;
-using ModelBase.SharedCode;
-using ModelBase.SharedCode.DependencyClasses;
-using AldeTia;
 using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Security;
-using static ModelBase.SharedCode.DbQueryClasses.PredefinedQueryCases;
 
-internal class UserAuthenticator : AuthenticatorBase
+internal partial class UserAuthenticator : AuthenticatorBase
 {
     private static List<Users> _usersDB = new List<Users>();
 

@@ -1,10 +1,9 @@
 using Business.Data;
 using DevExpress.Xpo;
-using ModelBase.SharedCode;
 
 
 
-internal class UserSession
+internal partial class UserSession
 {
     public long Id { get; set; }
     public string Username { get; set; }

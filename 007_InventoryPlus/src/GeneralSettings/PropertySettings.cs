@@ -1,16 +1,15 @@
 #region Using Directives
 
 using Business.Data;
-using Business.Data.Constants;
-using Business.Data.Factories;
+using static Business.Data.Constants;
 using NLog;
 using System.Collections.Generic;
 using System;
 using System.Windows;
 using DevExpress.Mvvm;
 using InventoryPlus.Properties;
-using InventoryPlus.Localization;
 using System.Text;
+using InventoryPlus.Library;
 
 #endregion
 
@@ -23,7 +22,7 @@ namespace InventoryPlus.GeneralSettings
 	/// stored system parameters on every get. The backing fields only hold the value last read or
 	/// set, so a change made elsewhere to a parameter shows up on the next read.
 	/// </summary>
-	internal class PropertySettings : BindableBase
+	internal partial class PropertySettings : BindableBase
 	{
 		#region Private Fields
 

@@ -1,6 +1,5 @@
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using InventoryPlus.Library;
-using ModelBase.Bases;
 using System.Collections.Generic;
 using System.Linq;
 
@@ -10,7 +9,7 @@ namespace InventoryPlus.Library
     /// Singleton that decides whether the current user may use a permission. Each permission maps
     /// to the roles that also grant it.
     /// </summary>
-    public sealed class AccessControlService
+    public sealed partial class AccessControlService
     {
         /// <summary>
         /// Lazy&lt;T&gt; defaults to thread-safe creation, so the constructor runs once even if the

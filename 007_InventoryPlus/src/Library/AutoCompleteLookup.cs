@@ -12,7 +12,7 @@ using DevExpress.Xpf.Editors.Helpers;
 
 namespace InventoryPlus.Library
  {
-    public class AutoCompleteLookup : LookUpEdit
+    public partial class AutoCompleteLookup : LookUpEdit
     {
         /// <summary>
         /// Number of typed characters needed before the list is narrowed. It defaults to 4.

@@ -14,7 +14,7 @@ using NLog;
 
 namespace InventoryPlus.Library
 {
-    public static class EmailUtility
+    public static partial class EmailUtility
     {
         #region Fields
 
@@ -317,7 +317,7 @@ namespace InventoryPlus.Library
     /// Wraps in-memory data for use as a mail attachment. Both constructors label the content as
     /// image/png whatever the file name says.
     /// </summary>
-    public class MailAttachment
+    public partial class MailAttachment
     {
         #region Fields
         private MemoryStream _data;

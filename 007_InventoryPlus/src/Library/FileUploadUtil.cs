@@ -13,7 +13,7 @@ using System.Data.Common;
 
 namespace InventoryPlus.Library
 {
-    public class FileUploadUtil
+    public partial class FileUploadUtil
     {
         private static FileUploadUtil _instance;
 

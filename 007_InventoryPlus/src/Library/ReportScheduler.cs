@@ -8,7 +8,7 @@ using NLog;
 
 namespace InventoryPlus.Library
 {
-    internal class ReportScheduler
+    internal partial class ReportScheduler
     {
         private ReportScheduler()
         {

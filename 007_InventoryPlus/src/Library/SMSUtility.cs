@@ -4,9 +4,6 @@ using System;
 using System.Linq;
 using InventoryPlus.Service;
 using Business.Data;
-using Business.Data.ViewModel;
-using Business.Utility;
-using Business.Data.TrialBalance;
 using NLog;
 using System.Threading.Tasks;
 
@@ -113,11 +110,11 @@ namespace InventoryPlus.Library
                         // This is logged only for the first message, because later calls skip this
                         // block.
                         _logger.Debug("Sending SMS to : " + mobileNos);
-                        myVisualPlugIn = App.Plugins.Where(s => s.GetImplementedPlugins().Exists(ex => ex == PluginType.ISMSSendPlugin)).FirstOrDefault();
+                        myVisualPlugIn = App.Plugins.Where(s => s.PluginTypes.Exists(ex => ex == PluginType.ISMSSendPlugin)).FirstOrDefault();
 
                         if (myVisualPlugIn != null)
                         {
-                            if (LicenseManager.CanUseFeature((Business.Data.Constants.MembershipType)myVisualPlugIn.LicenseType))
+                            if (LicenseManager.CanUseFeature((Business.Data.Constants.MembershipType)myVisualPlugIn.Membership))
                                 _canSendSMS = true;
                             else
                             {

@@ -4,7 +4,7 @@ namespace InventoryPlus.Library
     /// Codes don't follow the names' initials, so compare against these constants, never literal
     /// letters.
     /// </summary>
-    public static class StockType
+    public static partial class StockType
     {
         public const string Opening_Balance = "O";
         public const string Purchase = "P";

@@ -1,6 +1,5 @@
 using DevExpress.Xpf.LayoutControl;
 using DevExpress.Xpf.Editors;
-using InventoryPlus.Extensions;
 using System;
 using System.Collections.Generic;
 using System.Windows;
@@ -13,7 +12,6 @@ using System.Windows.Data;
 using System.Net;
 using InventoryPlus.Service;
 using InventoryPlus.GeneralSettings;
-using static Business.Data.MyEnums;
 
 namespace InventoryPlus.Library
 {

@@ -10,7 +10,6 @@ using System.Net.Http.Headers;
 using InventoryPlusPlugIn;
 using System.Globalization;
 using System.Net;
-using InventoryPlus.ViewModels;
 using System.Threading.Tasks;
 using DevExpress.Spreadsheet;
 using System.ServiceModel.Discovery;

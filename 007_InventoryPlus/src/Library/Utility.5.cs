@@ -221,8 +221,8 @@ namespace InventoryPlus.Library
         {
             // These loads are started and not awaited, so startup continues while they run. With
             // silent set, they are requested without user-facing notices.
-            ServiceFactory.Accounting.LoadAllAccountsAsync(silent: true);
-            ServiceFactory.Inventory.LoadAllItemsAsync(silent: true);
+            ServiceFactory.Accounting.LoadAllAccountsAsync();
+            ServiceFactory.Inventory.LoadAllItemsAsync();
 
             // The property is read only for its getter's side effect. The value is discarded.
             _ = ItemSearchColl;

@@ -6,7 +6,6 @@ using Business.Data.Common;
 using DevExpress.Mvvm;
 using InventoryPlus.Service;
 using InventoryPlus.ViewModel;
-using ModelBase.Bases;
 
 namespace InventoryPlus.Library
 {

@@ -1,8 +1,5 @@
 using DevExpress.Mvvm;
 using DevExpress.Xpf.Core;
-using InventoryPlus.CustomControls.PopUp;
-using InventoryPlus.Localization;
-using ModelBase.Base_UI.ViewModels;
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -12,48 +9,33 @@ using System.Threading;
 using System.Threading.Tasks;
 using System.Windows;
 using System.Data.SqlClient;
-using InventoryPlus.Windows;
 using System.Windows.Controls;
 using Business.Data;
-using Business.Data.Configurations;
 using Business.Data.Common;
-using ModelBase.Bases;
 using System.Security.Claims;
 using ModelBase;
 using InventoryPlus.Service;
 using System.ServiceModel;
 using System.ServiceModel.Discovery;
 using FluentScheduler;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Microsoft.Win32;
-using InventoryPlus.UserControls;
-using InventoryPlus.CustomControls;
 using System.Security.Principal;
-using InventoryPlus.Registration;
 using DevExpress.Xpf.LayoutControl;
 using System.ServiceModel.Description;
-using ModelBase.Models.Pos;
-using Business.Data.Constants.Workflows;
 using InventoryPlusPlugIn;
-using InventoryPlus.UserControls.BillBook;
 using System.Collections.ObjectModel;
 using DevExpress.Xpf.Grid;
-using KellermanSoftware.CompareNetObjects;
 using System.Data;
 using DevExpress.XtraReports.UI;
 using DevExpress.Xpf.Printing;
 using System.Text.RegularExpressions;
-using Common.Helpers;
 using DevExpress.XtraEditors.DXErrorProvider;
 using System.Windows.Data;
 using Binding = System.Windows.Data.Binding;
-using BrineLin.Common;
-using ModelBase.DTO;
 using NLog;
 using DevExpress.Data;
 using Newtonsoft.Json;
-using Business.Data.ParsingModels;
-using InventoryPlusPlugIn.AddOns;
 namespace InventoryPlus.Library
 {
     internal partial class Utility : BindableBase
@@ -127,10 +109,10 @@ namespace InventoryPlus.Library
                 // checks again.
                 if (App.Plugins == null || App.Plugins.Count() == 0)
                     return false;
-                hasVisualPlugin = App.Plugins.Where(s => s.Types.Any(ex => ex == InventoryPlusPlugIn.PluginType.TallyIntegration)).Count() > 0;
+                hasVisualPlugin = App.Plugins.Where(s => s.PluginTypes.Any(ex => ex == InventoryPlusPlugIn.PluginType.TallyIntegration)).Count() > 0;
                 if (hasVisualPlugin == true)
                 {
-                    var plugin = App.Plugins.Where(s => s.Types.Any(ex => ex == InventoryPlusPlugIn.PluginType.TallyIntegration)).FirstOrDefault();
+                    var plugin = App.Plugins.Where(s => s.PluginTypes.Any(ex => ex == InventoryPlusPlugIn.PluginType.TallyIntegration)).FirstOrDefault();
                     // The plugin must be a UserControl, otherwise this cast throws. Because the
                     // throw happens after hasVisualPlugin is already true, later calls return true
                     // while pluginView stays unset.

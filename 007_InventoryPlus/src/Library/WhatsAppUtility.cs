@@ -16,7 +16,7 @@ namespace InventoryPlus.Library
     /// <summary>
     /// It contains all whatsapp send operations.
     /// </summary>
-    public static class WhatsAppUtility
+    public static partial class WhatsAppUtility
     {
         /// <summary>
         /// Log this message please.

@@ -9,6 +9,8 @@ namespace InventoryPlus.Models
         Warning,
         Critical,
         NotConfigured,
-        InProgress
+        InProgress,
+        // the same states under the names the dashboard uses
+        UpToDate = Good, Overdue = Warning, Failed = Critical
     }
 }

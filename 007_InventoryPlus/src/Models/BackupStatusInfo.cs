@@ -7,7 +7,7 @@ namespace InventoryPlus.Models
     /// View model for backup state. Setters raise PropertyChanged on every assignment, even when
     /// the value is unchanged.
     /// </summary>
-    public class BackupStatusInfo : INotifyPropertyChanged
+    public partial class BackupStatusInfo : INotifyPropertyChanged
     {
         private DateTime? _lastBackupDate;
         private bool _isBackupConfigured;

@@ -18,7 +18,7 @@ namespace InventoryPlus.Service
     /// Implements caching and parallel processing of the loaded heads.
     /// Thread-safe singleton pattern with LazyThreadSafetyMode.ExecutionAndPublication.
     /// </summary>
-    public sealed class AccountingService : IAccountingService, IDisposable
+    public sealed partial class AccountingService : IAccountingService, IDisposable
     {
         #region State & Cache Models
 

@@ -455,7 +455,7 @@ namespace InventoryPlus.Service
         /// <summary>
         /// Internal class for storing cached data
         /// </summary>
-        private class BusinessDataCache
+        private partial class BusinessDataCache
         {
             /// <summary>
             /// Lists stay null until loaded. Mutators treat null as "not loaded" and, except for

@@ -4,7 +4,6 @@ using System.Linq;
 using System.Threading.Tasks;
 using Business.Data;
 using InvPlusDBProvider;
-using InventoryPlus.Repository;
 using DevExpress.Xpf.Core;
 using System.ComponentModel.Composition;
 using System.Windows;
@@ -16,15 +15,6 @@ namespace InventoryPlus.Service
 {
     public sealed partial class BusinessDataService : IBusinessDataService, IDisposable
     {
-        public async Task<List<Discount_Coupon>> GetDiscountCouponsAsync(bool forceReload)
-        {
-            // Loading must finish before the cache is read; with forceReload false an already
-            // filled cache is expected to be reused.
-            await this.LoadDiscountCouponsAsync(forceReload);
-            // Never returns null, so callers can enumerate without a check even when loading left
-            // the cache empty.
-            return this.cache.DiscountCouponColl ?? new List<Discount_Coupon>();
-        }
 
         public async Task<List<Discount_Coupon>> GetDiscountCouponsAsync(params int[] couponTypes)
         {
@@ -52,12 +42,6 @@ namespace InventoryPlus.Service
             }
         }
 
-        public async Task<List<Brokerage>> GetBrokersAsync(bool forceReload)
-        {
-            await this.LoadBrokersAsync(forceReload);
-            return this.cache.BrokerColl ?? new List<Brokerage>();
-        }
-
         public async Task<List<Brokerage>> GetBrokersAsync(params int[] typeIds)
         {
             try
@@ -74,23 +58,6 @@ namespace InventoryPlus.Service
                 this.logger.Error(exception, $"Get broker for selected type failed.{Environment.NewLine}typeIds:{string.Join(",", typeIds)}");
                 throw;
             }
-        }
-
-        public async Task<ObservableCollection<Brokerage>> GetBrokersCollectionAsync(bool forceReload)
-        {
-            // A new collection is built on each call; changes to it do not reach the cached list.
-            return new ObservableCollection<Brokerage>(await this.GetBrokersAsync(forceReload));
-        }
-
-        public async Task<List<Customer_Master>> GetCustomerMastersAsync(bool forceReload)
-        {
-            await this.LoadCustomerMastersAsync(forceReload);
-            return this.cache.CustomerMasterColl ?? new List<Customer_Master>();
-        }
-
-        public async Task<ObservableCollection<Customer_Master>> GetCustomerMastersCollectionAsync(bool forceReload)
-        {
-            return new ObservableCollection<Customer_Master>(await this.GetCustomerMastersAsync(forceReload));
         }
 
         public async Task<BusinessDataSet> GetAllBusinessDataAsync(bool forceReload)

@@ -15,23 +15,6 @@ namespace InventoryPlus.Service
     /// </summary>
     public sealed partial class BusinessDataService : IBusinessDataService, IDisposable
     {
-        /// <summary>
-        /// Waits for a full load (or skips it while the cache is valid) and then returns the coupon
-        /// list held by the DiscountCoupons member, so a failed coupon load yields an empty list
-        /// rather than an exception unless all three loads fail.
-        /// </summary>
-        public async Task<List<Discount_Coupon>> GetDiscountCouponsAsync(bool forceReload = false)
-        {
-                await LoadAllAsync(forceReload);
-                return DiscountCoupons;
-        }
-
-        public async Task<ObservableCollection<Discount_Coupon>> GetDiscountCouponsCollectionAsync(bool forceReload = false)
-        {
-            // Wraps the returned list in a new ObservableCollection on every call, so callers can
-            // bind to it without sharing the cached instance.
-            return new ObservableCollection<Discount_Coupon>(await GetDiscountCouponsAsync(forceReload));
-        }
 
         // ============================================================
         // 一括読み込み

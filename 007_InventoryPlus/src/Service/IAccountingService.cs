@@ -10,7 +10,7 @@ namespace InventoryPlus.Service
     /// <summary>
     /// Centralized account/head caching and management service.
     /// </summary>
-    public interface IAccountingService : IDisposable
+    public partial interface IAccountingService : IDisposable
     {
         /// <summary>
         /// Gets whether data is currently loading

@@ -13,7 +13,7 @@ namespace InventoryPlus.Service
     /// <summary>
     /// Interface for Business (Brokers, Customers, Discount Coupons) data service
     /// </summary>
-    public interface IBusinessDataService : IDisposable
+    public partial interface IBusinessDataService : IDisposable
     {
         #region Properties
 

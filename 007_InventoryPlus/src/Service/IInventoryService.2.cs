@@ -13,7 +13,7 @@ namespace InventoryPlus.Service
     /// <summary>
     /// Interface for Inventory data service
     /// </summary>
-    public interface IInventoryService : IDisposable
+    public partial interface IInventoryService : IDisposable
     {
         #region Properties
 

@@ -10,7 +10,7 @@ namespace InventoryPlus.Service
     /// <summary>
     /// Interface defining inventory data operations.
     /// </summary>
-    public interface IInventoryService
+    public partial interface IInventoryService
     {
         /// <summary>
         /// Asynchronously gets item groups matching the optional search term.

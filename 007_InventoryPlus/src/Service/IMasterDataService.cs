@@ -11,7 +11,7 @@ namespace InventoryPlus.Service
     /// <summary>
     /// Interface for Master data service
     /// </summary>
-    public interface IMasterDataService : IDisposable
+    public partial interface IMasterDataService : IDisposable
     {
         #region Properties
 

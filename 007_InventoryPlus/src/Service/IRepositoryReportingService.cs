@@ -5,7 +5,6 @@ using System.ServiceModel;
 using System.ServiceModel.Description;
 using Business.Data;
 using InventoryPlus.Helpers;
-using InventoryPlus.Helpers.LogManager;
 using Newtonsoft.Json;
 using Constants = Business.Data.Constants;
 

@@ -572,6 +572,8 @@ namespace InventoryPlus.Service
         Added = 0,
         Updated = 1,
         Deleted = 2,
-        Refresh = 3
+        Refresh = 3,
+        // the same actions under the names other callers use
+        ADD = Added, Insert = Added, DELETE = Deleted, Loaded = Refresh
     }         
 }

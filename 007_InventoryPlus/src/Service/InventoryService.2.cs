@@ -9,7 +9,6 @@ using System.Threading.Tasks;
 using System.Windows;
 using System.Windows.Controls;
 using static Business.Data.Constants;
-using static InventoryPlus.Utilities;
 
 namespace InventoryPlus.Service
 {

@@ -5,8 +5,6 @@ using System.Linq;
 using DevExpress.Data;
 using ApplicationException = System.ApplicationException;
 using Business.Data;
-using InventoryPlus.ExceptionHandling;
-using InventoryPlus.Service.Common;
 using InventoryPlusPlugIn;
 using NLog;
 

@@ -5,7 +5,6 @@ using System.Collections.ObjectModel;
 using System.Threading;
 using System.Windows;
 using NLog;
-using InventoryPlus.ModelBase;
 using Business.Data;
 
 namespace InventoryPlus.Service

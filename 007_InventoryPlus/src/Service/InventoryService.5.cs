@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Threading.Tasks;
 using Business.Data;
-using InventoryPlus.Placeholders;
 
 namespace InventoryPlus.Service
 {

@@ -19,13 +19,6 @@ namespace InventoryPlus.Service
             return cache.Items ?? new ObservableCollection<Items>();
         }
 
-        private async Task<List<Item_Bundle>> GetItemBundlesAsync(bool forceReload = false)
-        {
-            await LoadItemBundlesAsync(forceReload);
-
-            return cache.ItemBundleCollection ?? new List<Item_Bundle>();
-        }
-
         public async Task<ObservableCollection<Item_Bundle>> Get_All_Item_Bundles(bool forceReload = false)
         {
             return (await GetItemBundlesAsync(forceReload)).ToObservableCollection();

@@ -2,10 +2,6 @@ using Business.Data;
 using Dapper;
 using DevExpress.Mvvm;
 using DevExpress.Xpo;
-using InventoryPlus.General_Class;
-using InventoryPlus.Middle_Layer;
-using InventoryPlus.UIClass;
-using ModelBase.Model;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -68,25 +64,10 @@ namespace InventoryPlus.Service
             }
         }
 
-        public async Task<List<Item_groups>> GetItemsGroupsAsync(bool forceReload)
-        {
-            // The cache is loaded first, and only reloaded when forceReload is true, so the read
-            // below sees current data.
-            await this.LoadItemsGroupsAsync(forceReload);
-            // A null cache list becomes an empty list, so callers never receive null.
-            return cache.ItemsGroups ?? new();
-        }
-
         public async Task<ObservableCollection<Item_groups>> OItemsGroupsAsync(bool forceReload)
         =>
              (await GetItemsGroupsAsync(forceReload)).ToObservableCollection();
 
-
-        public async Task<List<sales_quicklink>> GetSalesQuicklinksAsync(bool forceReload)
-        {
-            await this.LoadSalesQuicklinksAsync(forceReload);
-            return this.cache.QuickLinks ?? [];
-        }
 
 
         public async Task<ObservableCollection<sales_quicklink>> OSalesQuicklinksAsync(bool forceReload)
@@ -94,12 +75,6 @@ namespace InventoryPlus.Service
             new ObservableCollection<sales_quicklink>(await this.GetSalesQuicklinksAsync(forceReload));
 
 
-
-        public async Task<List<Unit_type>> GetUnitTypeAsync(bool forceReload)
-        {
-            await this.LoadUnitTypeAsync(forceReload);
-            return this.cache.UnitType ?? new();
-        }
 
 
         public async Task<ObservableCollection<Unit_type>> OUnitTypeAsync(bool forceReload) => (await this.GetUnitTypeAsync(forceReload)).ToObservableCollection();

@@ -4,13 +4,11 @@ using System.Diagnostics;
 using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
-using Business.Controllers;
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Common.Utilities;
 using NLog;
 using InventoryPlus;
-using InventoryPlus.Report.Data;
 
 namespace InventoryPlus.Service
 {

@@ -6,10 +6,6 @@ using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
 using Business.Data;
-using InventoryPlus.Helper;
-using InventoryPlus.Helper.AutoUpdate;
-using InventoryPlus.Helper.ViewService;
-using InventoryPlus.ViewModels;
 using NLog;
 
 namespace InventoryPlus.Service
@@ -225,21 +221,6 @@ namespace InventoryPlus.Service
                 // Use empty collection as fallback
                 return new ObservableCollection<Items>();
             }
-        }
-
-        /// <summary>
-        /// Gets item UoM collection.
-        /// </summary>
-        public async Task<IEnumerable<Item_uom>> GetItemUomAsync(bool forceReload = false)
-        {
-            // A null cache gives a null Count, which is not equal to zero, so a null ItemUom is
-            // not loaded unless forceReload is set; the fallback below then returns an empty
-            // sequence.
-            if (forceReload || cache.ItemUom?.Count == 0)
-            {
-                cache.ItemUom = await InvService.GetItemsUOM();
-            }
-            return cache.ItemUom ?? Enumerable.Empty<Item_uom>();
         }
 
         /// <summary>

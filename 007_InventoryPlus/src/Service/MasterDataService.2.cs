@@ -5,7 +5,6 @@ using System.Threading.Tasks;
 using System.Windows;
 using NLog;
 using Business.Data;
-using Business.Data.Utility;
 
 namespace InventoryPlus.Service
 {

@@ -2,16 +2,9 @@ using System;
 using System.Windows;
 using Common;
 using NLog;
-using Common.Errors;
-using Common.Extensions;
-using Common.Constants;
-using Common.Structs;
 using System.Collections.Generic;
 using System.Linq;
-using Common.Helpers;
 using Business.Data;
-using Common.ValueTypes;
-using Common.Enums;
 
 namespace InventoryPlus.Service
 {

@@ -8,6 +8,7 @@ using LocalResources;
 
 namespace InventoryPlus.Service
 {
+    using Resources = InventoryPlus.Resources.Resources;
     /// <summary>
     /// Master data service that keeps master data in an in-memory cache.
     /// </summary>
@@ -41,7 +42,7 @@ namespace InventoryPlus.Service
         /// These settings are static and mutable. HasValidData reads CacheExpiry on every check, so
         /// changing it changes how long entries stay valid, including entries already cached.
         /// </summary>
-        public static class Config
+        public static partial class Config
         {
             public static TimeSpan CacheExpiry { get; set; } = TimeSpan.FromHours(CacheExpiryHours);
             public static bool LogCacheOperations { get; set; } = true;
@@ -54,7 +55,7 @@ namespace InventoryPlus.Service
         /// <summary>
         /// Holds the cached master data and its timestamp.
         /// </summary>
-        private class CacheEntry
+        private partial class CacheEntry
         {
             private MasterDataSet masterData2;
             private DateTime? cachedAt;

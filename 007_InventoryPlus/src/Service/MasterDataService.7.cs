@@ -3,7 +3,6 @@ namespace InventoryPlus.Service
     //MasterDataService.cs
 
     using Business.Data;
-    using InventoryPlusDBProvider;
     using System;
     using System.Collections.Generic;
     using System.Linq;
@@ -14,25 +13,6 @@ namespace InventoryPlus.Service
     /// </summary>
     public sealed partial class MasterDataService : IMasterDataService, IDisposable
     {
-        /// <summary>
-        /// Wrapper methods log with their own tag and rethrow, so one failure can be logged once
-        /// here and once by the calling wrapper.
-        /// </summary>
-        public async Task<MasterDataSet> GetMasterDataSetAsync(bool forceReload = false)
-        {
-            try
-            {
-                await LoadMasterDataAsync(forceReload);
-                // Callers never receive null here; an empty set is returned when the cache holds
-                // none.
-                return cache.MasterData ?? new MasterDataSet();
-            }
-            catch (Exception ex)
-            {
-                logger.Error(ex, "@MasterDataService.GetMasterDataSetAsync");
-                throw;
-            }
-        }
 
         /// <summary>
         /// Returns an empty list rather than null when the set yields no layouts; the reload flag

@@ -105,25 +105,6 @@ namespace InventoryPlus.Service
             }
         }
 
-        private async Task<MasterDataSet> LoadMasterDataSetAsync(CancellationToken cancellationToken)
-        {
-            try
-            {
-                cancellationToken.ThrowIfCancellationRequested();
-                this.logger.Trace(string.Format("Loading master data for company {0}", SessionProvider.Current.CompanyId));
-                return await RepositoryServiceRouter.Instance.GetMasterDataSetAsync(SessionProvider.Current.CompanyId);
-            }
-            catch (OperationCanceledException)
-            {
-                throw;
-            }
-            catch (Exception ex)
-            {
-                this.logger.Error(ex, "Failed to load master data set");
-                throw;
-            }
-        }
-
         public async Task<List<Tax_Informations>> GetTaxInformationsAsync(bool forceReload = false)
         {
             try
@@ -161,25 +142,6 @@ namespace InventoryPlus.Service
             catch (Exception ex)
             {
                 this.logger.Error(ex, "MSYS_2428");
-                throw;
-            }
-        }
-
-        public async Task<List<SystemParameter>> GetSystemParametersAsync(bool forceReload = false)
-        {
-            try
-            {
-                MasterDataSet masterDataSet = await this.GetMasterDataSetAsync(forceReload);
-                List<SystemParameter> result = (masterDataSet != null) ? masterDataSet.SystemParameters : null;
-                if (result == null)
-                {
-                    result = new List<SystemParameter>();
-                }
-                return result;
-            }
-            catch (Exception ex)
-            {
-                this.logger.Error(ex, "MSYS_2445");
                 throw;
             }
         }

@@ -5,11 +5,9 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Linq.Expressions;
 using InventoryPlus.Models;
-using InventoryPlus.Extension;
 using NLog;
 using Dapper;
 using Business.Data;
-using ViewModelBase;
 
 namespace InventoryPlus.Service
 {

@@ -6,26 +6,17 @@ using System.Linq;
 using System.Linq.Expressions;
 using System.ServiceModel;
 using System.Timers;
-using Business.BusinessLogics;
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Common;
-using Common.Encryption;
 using CsvHelper;
 using CsvHelper.Configuration;
 using Dapper;
 using DevExpress.Xpf.Printing;
-using InventoryPlus.GeneralSettings.AppUpdate.ViewModel;
-using InventoryPlus.GeneralSettings.UserManagement.View;
 using InventoryPlus.Library;
-using InventoryPlus.Library.MasterDataCache;
 using ModelBase;
-using ModelBase.BIBusinessLogics;
-using ModelBase.Modules;
 using NLog;
-using Settings.Printing;
 using InvDBProvider = InvPlusDBProvider.InvDBProvider;
-using Line = Business.Data.Line;
 
 namespace InventoryPlus.Service
 {

@@ -11,14 +11,10 @@ using Dapper;
 using System.Data.SqlClient;
 using System.Data.Common;
 using System.Linq;
-using InventoryPlus.Tools;
-using ModelBase.MasterData;
 using DevExpress.Xpf.Printing;
 using DevExpress.XtraPrinting;
 
-using KellermanSoftware.CompareNetObjects;
 using InventoryPlus;
-using InventoryPlusPlugIn.Controls;
 using System.ServiceModel;
 using DevExpress.Mvvm.Native;
 using DevExpress.XtraReports.Parameters;

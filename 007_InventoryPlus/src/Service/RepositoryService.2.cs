@@ -1,5 +1,4 @@
 using Business.Data;
-using Business.Data.GeneralModel;
 using Dapper;
 using InventoryPlus.GeneralSettings;
 using System;

@@ -3,9 +3,8 @@ using Dapper;
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using Utility;
-using global::InventoryPlus.Service.Properties;
 using NLog;
+using InventoryPlus.Properties;
 
 namespace InventoryPlus.Service
 {

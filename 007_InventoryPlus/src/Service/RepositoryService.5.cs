@@ -12,7 +12,7 @@ using System.Transactions;
 using System.Data.OleDb;
 using System.Data.Common;
 using Business.Data;
-using static InventoryPlus.GeneralSettings;
+using InventoryPlus.GeneralSettings;
 
 namespace InventoryPlus.Service
 {
@@ -29,7 +29,7 @@ namespace InventoryPlus.Service
                     {
                         if (!string.IsNullOrWhiteSpace(deleteQuery))
                         {
-                            con.Execute(Library.Utilities.GetPlainString(deleteQuery));
+                            con.Execute(Library.Utility.GetPlainString(deleteQuery));
                         }
                         if (!IsEdit)
                         {
@@ -119,13 +119,13 @@ namespace InventoryPlus.Service
                         if (!IsEdit)
                         {
                             con.Execute(
-                                $"update [StockRegister] set [FromRegisterNo] = {Library.Utilities.GetPlainString("@headerNo")},[FromServicDocumentNo] = 0,[FromServicNo] = 0 where [MainTransType] = {Library.App.Instance.GetMainTransType(Library.Literal.Instance.WorkOrder)} and [FromRegisterNo] = {Library.Utilities.GetPlainString("@headerNo")} ",new { @headerNo = workOrderHeader.WorkOrderNo });
+                                $"update [StockRegister] set [FromRegisterNo] = {Library.Utility.GetPlainString("@headerNo")},[FromServicDocumentNo] = 0,[FromServicNo] = 0 where [MainTransType] = {Library.Utility.Instance.GetMainTransType(Library.Literal.Instance.WorkOrder)} and [FromRegisterNo] = {Library.Utility.GetPlainString("@headerNo")} ",new { @headerNo = workOrderHeader.WorkOrderNo });
                             con.Execute(
-                                $"update SD set [ExchangeItemAmount]=CD.[Total],[ProfitOrLossAmount]=CD.[MiscAmount] from [ModelBase]..[Service_Schedule] SD with(nolock)  inner join (select  [ToServiceDocNo],SUM([SubTotal]) AS [Total],SUM([MiscAmount]) AS [MiscAmount] from StockRegister  where FromRegisterNo={Library.Utilities.GetPlainString("@headerNo")} and([MainTransType] in({Library.App.Instance.GetMainTransType(Library.Literal.Instance.WorkOrder)},32) or ([ItemIOMode]=- 1 and [MainTransTypeMode]={Library.App.Instance.GetMainTransModeType(Library.Literal.Instance.Sales)}))  group by [ToServiceDocNo] ) CD on SD.ServiceTransEntryId=CD.[ToServiceDocNo] where ISNULL(SD.InvoiceStatus, '{Library.Literal.Instance.Open}') not in ('{Library.Literal.Instance.Closed}','{Library.Literal.Instance.Confirmed}') ", new { @headerNo = workOrderHeader.WorkOrderNo });
+                                $"update SD set [ExchangeItemAmount]=CD.[Total],[ProfitOrLossAmount]=CD.[MiscAmount] from [ModelBase]..[Service_Schedule] SD with(nolock)  inner join (select  [ToServiceDocNo],SUM([SubTotal]) AS [Total],SUM([MiscAmount]) AS [MiscAmount] from StockRegister  where FromRegisterNo={Library.Utility.GetPlainString("@headerNo")} and([MainTransType] in({Library.Utility.Instance.GetMainTransType(Library.Literal.Instance.WorkOrder)},32) or ([ItemIOMode]=- 1 and [MainTransTypeMode]={Library.Utility.Instance.GetMainTransModeType(Library.Literal.Instance.Sales)}))  group by [ToServiceDocNo] ) CD on SD.ServiceTransEntryId=CD.[ToServiceDocNo] where ISNULL(SD.InvoiceStatus, '{Library.Literal.Instance.Open}') not in ('{Library.Literal.Instance.Closed}','{Library.Literal.Instance.Confirmed}') ", new { @headerNo = workOrderHeader.WorkOrderNo });
                         }
                         if (!string.IsNullOrWhiteSpace(postExecutionQuery))
                         {
-                            con.Execute(Library.Utilities.GetPlainString(postExecutionQuery));
+                            con.Execute(Library.Utility.GetPlainString(postExecutionQuery));
                         }
                         tran.Commit();
                             return workOrderHeader.TransEntryId;
@@ -152,7 +152,7 @@ namespace InventoryPlus.Service
                     {
                         if (!string.IsNullOrWhiteSpace(deleteQuery))
                         {
-                            con.Execute(Library.Utilities.GetPlainString(deleteQuery));
+                            con.Execute(Library.Utility.GetPlainString(deleteQuery));
                         }
                         if (!IsEdit)
                         {
@@ -202,7 +202,7 @@ namespace InventoryPlus.Service
                         }
                         if (!string.IsNullOrWhiteSpace(postExecutionQuery))
                         {
-                            con.Execute(Library.Utilities.GetPlainString(postExecutionQuery));
+                            con.Execute(Library.Utility.GetPlainString(postExecutionQuery));
                         }
                         tran.Commit();
                         return header.TransVoucherNo;
@@ -240,7 +240,7 @@ namespace InventoryPlus.Service
                     {
                         if (!string.IsNullOrWhiteSpace(deleteQuery))
                         {
-                            con.Execute(Library.Utilities.GetPlainString(deleteQuery));
+                            con.Execute(Library.Utility.GetPlainString(deleteQuery));
                         }
                         if (!IsEdit)
                         {
@@ -271,7 +271,7 @@ namespace InventoryPlus.Service
 
                         if (!string.IsNullOrWhiteSpace(postExecutionQuery))
                         {
-                            con.Execute(Library.Utilities.GetPlainString(postExecutionQuery));
+                            con.Execute(Library.Utility.GetPlainString(postExecutionQuery));
                         }
                         tran.Commit();
                         return BOMHeader.BOMID;
@@ -333,7 +333,7 @@ namespace InventoryPlus.Service
                     {
                         if (!string.IsNullOrWhiteSpace(deleteQuery))
                         {
-                            con.Execute(Library.Utilities.GetPlainString(deleteQuery));
+                            con.Execute(Library.Utility.GetPlainString(deleteQuery));
                         }
                         if (!IsEdit)
                         {
@@ -365,7 +365,7 @@ namespace InventoryPlus.Service
                         
                         if (!string.IsNullOrWhiteSpace(postExecutionQuery))
                         {
-                            con.Execute(Library.Utilities.GetPlainString(postExecutionQuery));
+                            con.Execute(Library.Utility.GetPlainString(postExecutionQuery));
                         }
                         tran.Commit();
                     }

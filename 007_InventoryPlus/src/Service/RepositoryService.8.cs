@@ -11,7 +11,6 @@ using Business.Data;
 using Dapper;
 using DevExpress.Data.Filtering;
 using InventoryPlus.Library;
-using InventoryPlus.Service.Security;
 using DevExpress.Xpo;
 using DevExpress.Xpo.DB;
 using System.Transactions;

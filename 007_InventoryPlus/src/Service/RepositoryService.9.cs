@@ -1,5 +1,4 @@
 using Business.Data;
-using InventoryPlus.CommonWindows;
 using InventoryPlus.Library;
 using System;
 using System.Collections.Generic;

@@ -11,6 +11,7 @@ using Newtonsoft.Json;
 using NLog;
 using System.Reflection;
 using InventoryPlus.Library;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.Sync
 {

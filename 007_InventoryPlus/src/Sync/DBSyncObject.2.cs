@@ -13,7 +13,7 @@ namespace InventoryPlus.Sync
     /// entity with its detail lists, and deletions return only the key. Stock documents are keyed
     /// by ref_no plus date and branch, so their deletions return an object with Id and date.
     /// </summary>
-    class DBSyncObject
+    partial class DBSyncObject
     {
         /// <summary>
         /// Id is the record key, or the document ref_no for stock modules. date is read with .Value

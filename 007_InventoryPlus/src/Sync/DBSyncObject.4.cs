@@ -14,7 +14,6 @@ namespace InventoryPlus.Sync
     partial class DBSyncObject
     {
         private static NLog.Logger _logger = LogManager.GetCurrentClassLogger(MethodInfo.GetCurrentMethod().DeclaringType);
-        public string syncPath { get; set; }
         public void SyncConflicts(string path)
         {
             // Throws NullReferenceException when the SyncPath setting is absent; the value is

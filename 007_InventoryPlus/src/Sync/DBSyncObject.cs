@@ -1,8 +1,6 @@
 using System.Data.SqlClient;
 
 using InvPlusDBProvider;
-using DataModel.Parts;
-using DataModel;
 using Business.Data;
 
 namespace InventoryPlus.Sync

@@ -1,8 +1,7 @@
 #region Using Directives
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using InventoryPlus;
-using InventoryPlus.Common.Extensions;
 using InventoryPlus.GeneralSettings;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
@@ -16,6 +15,7 @@ using System.ComponentModel;
 using System.IO;
 using System.Linq;
 using System.Threading.Tasks;
+using SyncObject = InventoryPlus.Sync.SyncObject;
 #endregion
 
 internal class SyncService
@@ -254,7 +254,7 @@ internal class SyncService
 
 namespace InventoryPlus.Sync
 {
-    public class SyncObject
+    public partial class SyncObject
     {
         private long _BranchID;
 

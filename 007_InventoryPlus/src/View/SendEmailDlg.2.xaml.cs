@@ -12,8 +12,6 @@ namespace InventoryPlus.View
 
     using InventoryPlus.Properties;
     using InventoryPlus.Library;
-    using InventoryPlus.Library.Command;
-    using InventoryPlus.Library.Info;
 
     public partial class SendEmailDlg : ThemedWindow
     {

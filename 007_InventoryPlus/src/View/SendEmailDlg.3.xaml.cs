@@ -1,6 +1,5 @@
 using DevExpress.Xpf.Core;
 using InventoryPlus.Library;
-using InventoryPlus.Library.WCFServices.SendMailService;
 using System;
 using System.Collections.Generic;
 using System.IO;

@@ -11,7 +11,6 @@ using System.Windows.Controls;
 using Microsoft.Win32;
 using CsvHelper;
 using Business.Data;
-using InventoryPlus.Codes;
 using InventoryPlus.Views.Others;
 
 namespace InventoryPlus.View

@@ -1,8 +1,5 @@
 using DevExpress.Xpf.Core;
 using InventoryPlus.Library;
-using MiraRioDBProvider.BLL;
-using MiraRioDBProvider.DAL;
-using MiraRioDBProvider.DataModel;
 using Newtonsoft.Json;
 using System;
 using System.Collections.Generic;
@@ -24,99 +21,6 @@ namespace InventoryPlus.View
 {
     public partial class SendEmailDlg : ThemedWindow
     {
-        /// <summary>
-        /// Posts the enhanced message, the form fields and the zip as one multipart request. Every
-        /// outcome, whether success, HTTP error or exception, ends in exactly one message box on
-        /// the UI thread.
-        /// </summary>
-        private async Task SendEmailAsync(string zipFileName, string enhancedMessage)
-        {
-            try
-            {
-                // Create HTTP client with timeout
-                using (var httpClient = new HttpClient())
-                {
-                    httpClient.Timeout = TimeSpan.FromMinutes(5); // 5 minute timeout for large files
-                    httpClient.DefaultRequestHeaders.Add("X-API-Key", "YOUR_API_KEY");
-
-                    // Create multipart form data
-                    using (var formData = new MultipartFormDataContent())
-                    {
-                        // Add form fields using exact API field names
-                        formData.Add(new StringContent(enhancedMessage), "html");
-                        formData.Add(new StringContent(txtSubject.Text), "subject");
-                        formData.Add(new StringContent(txtFromEmail.Text), "from");
-                        formData.Add(new StringContent(txtFromEmail.Text), "to");
-                        formData.Add(new StringContent(txtTimestamp.Text), "ticketId");
-
-                        // Add JSON file
-                        var exePath = AppDomain.CurrentDomain.BaseDirectory;
-                        // A copy of the message is written to the work folder with a per-second
-                        // timestamp. Two sends within the same second write to the same file name.
-                        string enhancedMessageFile = Path.Combine(FormMgt.GetWorkFolderPath(exePath), $"EmailMessage_{DateTime.Now.ToString("yyyyMMdd_HHmmss")}.txt");
-                        File.WriteAllText(enhancedMessageFile, enhancedMessage);
-                        // Both file streams stay open through PostAsync because StreamContent
-                        // reads them only when the request body is sent. Moving the post outside
-                        // these using blocks would send content from disposed streams.
-                        using (var jsonFileStream = new FileStream(enhancedMessageFile, FileMode.Open, FileAccess.Read))
-                        {
-                            // An empty message file adds no "message" part, so the request then
-                            // carries only the text fields and the zip.
-                            if ((jsonFileStream?.Length ?? 0) > 0)
-                            {
-                                var jsonContent = new StreamContent(jsonFileStream);
-                                jsonContent.Headers.ContentType = new MediaTypeHeaderValue("application/json");
-                                formData.Add(jsonContent, "message", enhancedMessageFile);
-                            }
-
-                            // Add zip file as attachment
-                            using (var zipFileStream = new FileStream(zipFileName, FileMode.Open, FileAccess.Read))
-                            {
-                                var zipFileContent = new StreamContent(zipFileStream);
-                                zipFileContent.Headers.ContentType = new MediaTypeHeaderValue("application/zip");
-                                formData.Add(zipFileContent, "attachment", Path.GetFileName(zipFileName));
-
-                                // Add ticket ID if provided
-                                if (!string.IsNullOrWhiteSpace(txtTimestamp.Text))
-                                {
-                                    formData.Add(new StringContent(txtTimestamp.Text), "ticketId");
-                                }
-
-                                // Send to support API endpoint
-                                var response = await httpClient.PostAsync("https://support.example/api/mail", formData);
-                                // The body is read whatever the status, so the server's reply text
-                                // can go into the error message on failure.
-                                string responseString = await response.Content.ReadAsStringAsync();
-                                if (response.IsSuccessStatusCode)
-                                {
-                                    // Message boxes are shown through the Dispatcher so they
-                                    // always open on the UI thread, whichever thread the await
-                                    // continued on.
-                                    Dispatcher.Invoke(() =>
-                                    {
-                                        HandleSendResponse(responseString);
-                                    });
-                                }
-                                else
-                                {
-                                    Dispatcher.Invoke(() =>
-                                    {
-                                        ShowError(new HttpRequestException(string.Format(ResourceTable.GetString(46092), (int)response.StatusCode, responseString)));
-                                    });
-                                }
-                            }
-                        }
-                    }
-                }
-            }
-            catch (Exception ex)
-            {
-                Dispatcher.Invoke(() =>
-                {
-                    ShowError(ex);
-                });
-            }
-        }
 
         private void HandleSendResponse(string response)
         {

@@ -13,10 +13,8 @@ using NLog;
 
 using DevExpress.Xpf.Core;
 
-using InventoryPlus.Utility;
 using InventoryPlus.Library;
 
-using InvPlus.Localization.WPF;
 
 namespace InventoryPlus.View
 {

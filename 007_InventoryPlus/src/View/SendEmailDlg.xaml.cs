@@ -1,7 +1,5 @@
 using Business.Data;
-using InventoryPlus.Class;
 using InventoryPlus.Library;
-using InventoryPlus.Utils;
 using InventoryPlus.ViewModel;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

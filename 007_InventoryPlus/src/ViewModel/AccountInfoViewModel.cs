@@ -6,7 +6,6 @@ using InventoryPlus;
 using InventoryPlus.GeneralSettings;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
-using InventoryPlus.Service.Business.AccountingModule;
 using NLog;
 using System;
 using System.Collections.Generic;

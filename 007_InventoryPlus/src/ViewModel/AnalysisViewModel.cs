@@ -1,6 +1,4 @@
 using Business.Data;
-using Helpers;
-using InputClass;
 using NLog;
 using System.Collections.Generic;
 using DevExpress.Mvvm;

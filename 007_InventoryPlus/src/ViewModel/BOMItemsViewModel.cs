@@ -7,10 +7,11 @@ using DevExpress.Mvvm;
 using System.Linq;
 using System.Text;
 using InventoryPlus.Library;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.ViewModel
 {
-    public class BOMItemsViewModel : BindableBase
+    public partial class BOMItemsViewModel : BindableBase
     {
         private static NLog.Logger _logger = NLog.LogManager.GetLogger("InventoryPlus.ViewModel.BOMItemsViewModel");
 

@@ -1,5 +1,5 @@
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Common.Utilities;
 using DevExpress.Mvvm;
 using DevExpress.Mvvm.POCO;
@@ -12,6 +12,7 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Linq;
 using System.Text;
+using Constants = Business.Data.Constants;
 namespace InventoryPlus.ViewModel
 {    
     /// <summary>

@@ -8,6 +8,7 @@ using System.Collections.ObjectModel;
 using System.Linq;
 using System.Text;
 using System.Threading.Tasks;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.ViewModel
 {

@@ -1,22 +1,17 @@
 using Business;
 using Business.Data;
-using Business.Data.Accounting;
-using Business.Data.Constants;
-using Business.Utilities;
+using static Business.Data.Constants;
 using System.Collections.Generic;
 using System.Linq;
 using System.Collections.ObjectModel;
 using System.Text;
 using System.Xml.Linq;
 using DevExpress.Mvvm;
-using InventoryPlus.Model.Interfaces;
-using InventoryPlus.Model.Presentation;
 using System.ComponentModel;
 using NLog;
 using System;
 using InventoryPlus.GeneralSettings;
 using Common.Utilities;
-using Common.Utilities.DataValidation;
 using InventoryPlus.Service;
 
 namespace InventoryPlus.ViewModel

@@ -1,7 +1,7 @@
 namespace InventoryPlus.ViewModel
 {
     using Business.Data;
-    using Business.Data.Constants;
+    using static Business.Data.Constants;
     using Common;
     using Common.Utilities;
     using NLog;
@@ -17,6 +17,7 @@ namespace InventoryPlus.ViewModel
     using DevExpress.XtraReports.UI;
     using InventoryPlus.Service;
     using InventoryPlus.Views;
+using InventoryPlus.Library;
 
     public class EstimationViewModel : BindableBase, IDisposable
     {

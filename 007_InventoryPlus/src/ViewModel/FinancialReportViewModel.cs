@@ -21,6 +21,7 @@ using CsvHelper;
 using System.Text.RegularExpressions;
 using DevExpress.Xpo;
 using Common.Utilities;
+using InventoryPlus.Service;
 
 namespace InventoryPlus.ViewModel
 {

@@ -8,7 +8,6 @@ using System.Linq;
 using System.ServiceModel;
 using NLog;
 using Data = Business.Data;
-using KellermanSoftware.CompareNetObjects;
 
 namespace InventoryPlus.ViewModel
 {

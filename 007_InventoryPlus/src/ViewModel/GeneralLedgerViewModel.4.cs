@@ -9,14 +9,8 @@ using Dapper;
 
 namespace InventoryPlus.ViewModel
 {
-    public class GeneralLedgerViewModel : BindableBase
+    public partial class GeneralLedgerViewModel : BindableBase
     {
-        /// <summary>
-        /// Each read of this property calls Heads.GetAllHeadsForTransaction again, so the loop
-        /// below fetches the heads once per id.
-        /// </summary>
-        public List<Heads> HeadsColl { get { return Heads.GetAllHeadsForTransaction(); } }
-        public List<Invoice_BillWise_payment> BillWise_PaymentColl { get; set; } = new List<Invoice_BillWise_payment>();
 
         public List<Invoice_BillWise_payment> GetAllDueBillBalance(bool IsSales, DateTime fromDate, DateTime toDate, List<long> objHeads, string TranType, string additionalWhareClause)
         {

@@ -8,8 +8,6 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Linq;
 
-using ModelBase.Models.Core;
-using ModelBase.Models.Property;
 using ModelBase.Services;
 
 using DevExpress.Mvvm;
@@ -23,17 +21,15 @@ using DevExpress.Xpf.Core;
 using DevExpress.Xpf.Printing;
 using DevExpress.XtraReports.Parameters;
 
-using InventoryPlus.Model;
-using InventoryPlus.UI.Resources.LocalizationResources;
 
 
 using InventoryPlus.Service;
 using System.ComponentModel.Composition;
-using InventoryPlus.PlugIn;
 
 using Dapper;
 
 using Business.Data;
+using InvPlusDBProvider;
 #endregion
 
 namespace InventoryPlus.ViewModel

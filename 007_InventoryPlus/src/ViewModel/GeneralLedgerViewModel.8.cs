@@ -2,7 +2,6 @@ using System;
 using DevExpress.Mvvm;
 using System.Windows;
 using Business.Data;
-using InventoryPlus.Dialogs;
 using System.Windows.Controls;
 using System.ComponentModel.Composition;
 using System.ComponentModel.Composition.Hosting;

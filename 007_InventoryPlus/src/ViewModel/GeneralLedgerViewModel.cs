@@ -1,5 +1,5 @@
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Common.Utilities;
 using DevExpress.Mvvm;
 using InventoryPlus.Service;
@@ -8,6 +8,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Threading;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.ViewModel
 {

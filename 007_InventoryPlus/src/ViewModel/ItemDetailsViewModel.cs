@@ -9,15 +9,15 @@ using System.Windows;
 using DevExpress.Mvvm;
 using InventoryPlus.Library;
 using Business.Data;
-using HelperClasses;
 using NLog;
 using InventoryPlus.Service;
 using Common.Utilities;
 using Dapper;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.ViewModel
 {
-    public class ItemDetailsViewModel : BindableBase
+    public partial class ItemDetailsViewModel : BindableBase
     {
         private static NLog.Logger logger = NLog.LogManager.GetCurrentClassLogger();
 

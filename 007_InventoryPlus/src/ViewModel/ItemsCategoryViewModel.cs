@@ -1,14 +1,12 @@
 using InventoryPlus.Library;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Business.Data;
 using Common.Utilities;
-using InventoryPlus.ControlService.Response;
 using NLog;
 using System;
 using System.Collections.ObjectModel;
 using InventoryPlus.GeneralSettings;
 using Microsoft.Win32;
-using InventoryPlus.View.Dialogs;
 
 namespace InventoryPlus.ViewModel
 {

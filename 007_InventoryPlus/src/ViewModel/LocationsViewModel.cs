@@ -13,6 +13,7 @@ using Common.Utilities;
 using System.Data;
 using NLog;
 using System.ServiceModel;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.ViewModel
 {

@@ -8,31 +8,21 @@ namespace InventoryPlus.ViewModel
     using NLog;
     using Newtonsoft.Json;
     using Newtonsoft.Json.Linq;
-    using UI;
     using Microsoft.Win32;
-    using Business.Invoice;
     using System.Data;
     using System.Data.SqlClient;
-    using Velrenor.Licensing;
     using System.Threading;
-    using Security;
     using DevExpress.XtraRichEdit.Layout;
     using System.Windows.Forms;
     using DevExpress.Xpf.Core;
-    using UI.ViewModel;
     using Common;
-    using Utility;
     using System.Web;
-    using Business.Attendance;
     using Models;
     using Business;
     using InventoryPlusPlugIn;
     using System.ComponentModel.Composition;
-    using Controls;
     using Newtonsoft.Json.Converters;
-    using Business.Report;
     using System.Web.UI;
-    using TempDB;
     using System.Net.Http;
     using System.Reflection;
 
@@ -40,11 +30,11 @@ namespace InventoryPlus.ViewModel
     {
         void OnPluginEvent(object sender, PluginEventArgs e)
         {
-            if (e.EventType == PluginType.BillEstimation)
+            if (e.pluginType == PluginType.BillEstimation)
             {
 
                 // Only the invoice estimation form gets an answer. For any other sender,
-                // ReturnValue is left as it was.
+                // Result is left as it was.
                 if (!(e.SenderWindow is InvoiceEstimationForm))
                 {
                     logger.Info("Bullshit Happening!, Someone who is not InvoiceForm might be refering us calling EstimationForm");
@@ -53,7 +43,7 @@ namespace InventoryPlus.ViewModel
 
                 EstimationViewModel vm = new EstimationViewModel(true);
                 InventoryPlusPlugIn.PluginEventArgs args = e;
-                e.ReturnValue = EstimationForm.GetEstimates(vm, e.CancellationToken);
+                e.Result = EstimationForm.GetEstimates(vm, e.CancellationToken);
                 // The view model is only used for this one request, so it is disposed once the
                 // estimates have been returned.
                 vm.Dispose();
@@ -203,10 +193,7 @@ namespace InventoryPlus.ViewModel
 
         public async Task<bool> OpenCompanyConnectionFromRecentListAsync()
         {
-            await Task.Run(() =>
-            {
-            });
-            return true;
+            return await OpenRecentCompany();
         }
 
         public async Task<Models.BackupStatusInfo> GetBackupStatusAsync(CancellationToken cancellationToken = new CancellationToken())

@@ -1,13 +1,10 @@
 using Business.Data;
-using Business.Helpers;
-using Business.Security;
 using Dapper;
 using DevExpress.Mvvm.UI.Interactivity;
 using DevExpress.Xpf.Dialogs;
 using DevExpress.Xpf.Grid;
 using DevExpress.Xpf.LayoutControl;
 using DevExpress.Xpf.Ribbon;
-using InventoryPlus.Common;
 using InventoryPlus.Models;
 using InventoryPlus.ViewModel;
 using ModelBase;
@@ -23,8 +20,6 @@ using System.Reflection;
 using System.Windows;
 using System.Windows.Media.TextFormatting;
 using System.Xml.Serialization;
-using static InventoryPlus.CallServer;
-using static InventoryPlus.Helpers.LogsHelper;
 using static LocalResources.TranslateMessages;
 namespace InventoryPlus.ViewModel
 

@@ -3,22 +3,11 @@ using Common;
 using DevExpress.DataProcessing;
 using DevExpress.Mvvm;
 using FluentScheduler;
-using InventoryPlus.Base;
-using InventoryPlus.Common;
-using InventoryPlus.ErrorHandling;
-using InventoryPlus.InvCONN;
 using InventoryPlus.Library;
-using InventoryPlus.LocalResources;
-using InventoryPlus.Lookup.ViewModel;
-using InventoryPlus.QBDesktopMenu.ViewModel;
-using InventoryPlus.Service.Controller;
-using InventoryPlus.Service.Proxy;
+using static InventoryPlus.LocalResources;
 using InventoryPlus.View;
 using InventoryPlus.ViewModel;
 using InventoryPlusPlugIn;
-using KellermanSoftware.CompareNetObjects;
-using ModelBase.Model;
-using ModelBase.ModelBase;
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -27,6 +16,7 @@ using System.Reflection;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Threading;
+using InventoryPlus.Properties;
 
 namespace InventoryPlus.ViewModel
 {

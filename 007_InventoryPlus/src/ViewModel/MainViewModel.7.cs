@@ -5,17 +5,11 @@ using DevExpress.Mvvm;
 using DevExpress.Mvvm.ModuleInjection;
 using DevExpress.Xpf.Core;
 using DevExpress.Xpf.Grid;
-using InventoryPlus.Commands;
 using InventoryPlus.Library;
-using InventoryPlus.Library.Model;
-using InventoryPlus.Library.Report;
-using InventoryPlus.Library.ViewModel;
 using InventoryPlus.Models;
 using InventoryPlus.Resources;
 using InventoryPlus.Service;
-using InventoryPlus.UserPreference.View.UserControls;
 using InventoryPlus.ViewModel;
-using InventoryPlus.ViewModel.ExpiryFEFO;
 using NLog;
 using System;
 using System.Collections.ObjectModel;
@@ -32,53 +26,7 @@ namespace InventoryPlus.ViewModel
 {
 	public partial class MainViewModel : BindableBase
 	{
-		/// <summary>
-		/// Returns the cached BackupStatus once one is set, so the service is called only while it
-		/// is still null. The token is not used. If the call throws, an UnknownStatus result with
-		/// IsBackupConfigured false is returned and nothing is cached, so the next call tries the
-		/// service again.
-		/// </summary>
-		private async Task<BackupStatusInfo> GetBackupStatusAsync(CancellationToken token)
-		{
-			BackupStatusInfo result;
-			try
-			{
-				if (this.BackupStatus == null)
-				{
-					this.BackupStatus = await BackupStatusService.Instance.GetBackupStatusAsync();
-				}
-				result = this.BackupStatus;
-			}
-			catch (Exception a)
-			{
-				MainViewModel.logger.Error(a, Messages.ERRGetBackUpInfo);
-				result = new BackupStatusInfo
-				{
-					Status = InventoryPlus.Models.BackupStatus.UnknownStatus,
-					IsBackupConfigured = false
-				};
-			}
-			return result;
-		}
-		/// <summary>
-		/// BranchId is set and the branch cache is dropped before the check, so even when the id
-		/// matches the current branch the helper instance is reset. Master data and company details
-		/// are reloaded only when the branch actually changes.
-		/// </summary>
-		private async Task LoadBranch(long id)
-		{
-			UserSession.Current.BranchId = id;
-			BranchSqlHelper.Instance.ClearCache(UserSession.Current.CompanyId);
-			BranchSqlHelper.Instance = null;
-			if (UserSession.Current.Branch.Id == id)
-			{
-				return;
-			}
-			ServiceFactory.MasterData.GetMasterDataSet(true);
-			Utility.Instance.TryLoadMasterData();
-			this.RefreshCompanyDetails();
-		}
-		private async Task LoadRecentLoadedCompanyFromFile()
+		internal async Task LoadRecentLoadedCompanyFromFile()
 		{
 			try
 			{

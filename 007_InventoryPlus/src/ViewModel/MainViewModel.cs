@@ -1,6 +1,5 @@
 using Business.Data;
 using Common.Utilities;
-using DbConnector;
 using DevExpress.Mvvm;
 using FluentScheduler;
 using System;
@@ -12,12 +11,9 @@ using InventoryPlus.Plugin;
 using System.Linq;
 using InventoryPlus.Library;
 using System.Management;
-using InventoryPlus.UI;
-using InventoryPlus.Plugin.Loader;
-using InventoryPlus.Updater;
 using PluginBase = InventoryPlusPlugIn.PluginBase;
 using Dapper;
-using LocalResources.Resources;
+using InventoryPlusPlugIn;
 
 namespace InventoryPlus.ViewModel
 {
@@ -283,7 +279,7 @@ namespace InventoryPlus.ViewModel
             {
                 if (App.Plugins != null)
                 {
-                    ReportDropDownPlugins = App.Plugins.Where(s => s.Type().Contains(PluginType.Report)).Select(x => new PluginCollection(x, InvPlusDbHelper.Instance.COMPANY_SETTINGS)).ToObservableCollection<PluginCollection>();
+                    ReportDropDownPlugins = App.Plugins.Where(s => s.PluginTypes.Contains(PluginType.Report)).Select(x => new PluginCollection(x, InvPlusDbHelper.Instance.COMPANY_SETTINGS)).ToObservableCollection<PluginCollection>();
                     // Each call subscribes again, so running ConfigurePlugin twice makes
                     // OnPluginEvent fire twice for each event.
                     foreach (InventoryPlusPlugIn.IVisualPlugin element in App.Plugins)

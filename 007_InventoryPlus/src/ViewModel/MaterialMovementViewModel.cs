@@ -16,12 +16,12 @@ using System.Linq;
 using System.Text;
 using System.Windows;
 using Common.Utilities;
-using Business.Data.Accounting;
 using DevExpress.Xpf.Printing;
 using Business.Data.Common;
 using InventoryPlus.Models;
 using Unit_type = Business.Data.Unit_type;
 using DevExpress.Mvvm.POCO;
+using Constants = Business.Data.Constants;
 
 // ReSharper disable once CheckNamespace
 namespace InventoryPlus.ViewModel

@@ -11,20 +11,11 @@ using DevExpress.XtraPrinting;
 using DevExpress.XtraReports.UI;
 using InventoryPlus.GeneralSettings;
 using InventoryPlus.Library;
-using InventoryPlus.Library.Constants;
-using InventoryPlus.PurchaseInvoice;
 using InventoryPlus.Views;
 using Dapper;
-using InventoryPlusPlugIn.Services;
-using InventoryPlus.SalesInvoice;
 using Business.Data;
-using InventoryPlus.Plugins;
-using static ModelBase.Models.Stock_Distribution;
 using DevExpress.Xpo.DB;
-using InventoryPlus.ReceiptInvoice;
-using InventoryPlus.ReceiptInvoice.Models;
 using FluentScheduler;
-using InventoryPlus.Settings;
 
 namespace InventoryPlus.ViewModel
 {

@@ -14,7 +14,6 @@ using NLog;
 using Dapper;
 using InventoryPlus.Service;
 using System.Web;
-using KellermanSoftware.CompareNetObjects;
 
 using DevExpress.Printing;
 

@@ -1,7 +1,6 @@
 using System;
 using DevExpress.Mvvm;
 using Business.Data;
-using Business.Data.Repositories;
 using System.Windows;
 using System.Linq;
 using System.Data;
@@ -137,7 +136,7 @@ namespace InventoryPlus.ViewModel
 
         public async Task RenamePurchaseNo(long Head_Id, string oldPurchaseNo, string newPurchaseNo, string type)
         {
-            await InventoryPlus.Library.Window.upd_af_PurchaseNo(Head_Id, oldPurchaseNo, newPurchaseNo, type);
+            await InventoryPlus.Library.Utility.upd_af_PurchaseNo(Head_Id, oldPurchaseNo, newPurchaseNo, type);
         }
 
         public void UpdateDiscountPercentage(decimal DiscountPercentage)

@@ -20,7 +20,7 @@ namespace InventoryPlus.ViewModel
             if (purchaseInvoiceImports.Count == 0)
             {
 #pragma warning disable CS0618 // Type or member is obsolete
-                FlexiMessageBox.ShowMessageBoxOk(string.Format(Common.Constants.FileBrowserFormatErrorWithExcelCsvMessage, filePath), Common.Constants.FileIcon);
+                FlexiMessageBox.ShowMessageBoxOk(string.Format(LocalResources.Constant.FileBrowserFormatErrorWithExcelCsvMessage, filePath), LocalResources.Constant.FileIcon);
 #pragma warning restore CS0618 // Type or member is obsolete
                 // Callers must handle null, which is distinct from a list with no lines.
                 return null;

@@ -2,7 +2,6 @@ using Business.Data;
 using Common.Utilities;
 using DevExpress.Mvvm;
 using InventoryPlus.Library;
-using InventoryPlus.Model;
 using NLog;
 using System;
 using System.Collections.Generic;
@@ -14,7 +13,6 @@ namespace InventoryPlus.ViewModel
 {
     public partial class PurchaseViewModel : BindableBase
     {
-        private static NLog.Logger logger = LogManager.GetCurrentClassLogger();
 
         #region """Properties"""
 

@@ -7,7 +7,6 @@ using System.Windows.Threading;
 using DevExpress.Spreadsheet;
 using System.ServiceModel;
 using Business.Data;
-using InventoryPlus.ServiceHelper;
 using LocalResources;
 using DevExpress.XtraPrinting;
 using DevExpress.XtraReports.UI;

@@ -2,7 +2,6 @@ using Business.Data;
 using DevExpress.Mvvm;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
-using InventoryPlus.Service.Helper;
 using System;
 using System.Collections.Generic;
 using System.Linq;

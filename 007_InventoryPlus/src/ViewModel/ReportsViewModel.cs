@@ -14,10 +14,9 @@ namespace InventoryPlus.ViewModel
     using DevExpress.Mvvm;
     using Dapper;
     using NLog;
-    using static ModelBase.Services.UserManager.UserManager;
     using ServiceFactory = Service.ServiceFactory;
 
-    public class ReportsViewModel : BindableBase
+    public partial class ReportsViewModel : BindableBase
     {
         #region Public Constructors
 

@@ -5,8 +5,9 @@ using DevExpress.Mvvm;
 using NLog;
 using System;
 using System.Collections.ObjectModel;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using InventoryPlus.Library;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.ViewModel
 {

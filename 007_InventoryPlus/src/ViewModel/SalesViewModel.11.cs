@@ -9,26 +9,16 @@ using System.Data;
 
 using DevExpress.Mvvm;
 using InventoryPlusPlugIn;
-using InventoryPlus.UI.Model;
 using DevExpress.Xpf.Printing;
 using DevExpress.XtraReports.UI;
-using InventoryPlus.Model;
 using DevExpress.Xpo;
-using InventoryPlus.Library.Output.Reports;
-using InventoryPlusModule.View;
-using InventoryPlusModule.UI;
-using InventoryPlus.UI;
-using InventoryPlus.UI.View;
 using DevExpress.Spreadsheet;
 using DevExpress.Xpf.Spreadsheet.Model;
 using DevExpress.Spreadsheet.Layout;
 using DevExpress.Export;
 using DevExpress.XtraPrinting;
-using BackgroundTask.Library;
-using BackgroundTask.UI;
 using FluentScheduler;
 using DevExpress.Xpf.Charts;
-using BackgroundTask;
 using DevExpress.Xpf.Dialogs;
 using DevExpress.Xpf.Grid;
 using DevExpress.XtraEditors;
@@ -42,11 +32,9 @@ using System.Windows.Forms;
 using System.Net.Http;
 using DevExpress.Xpf.Core;
 using Business.Data;
-using Business.Data.InventoryLibrary;
 using InventoryPlus.ViewModel;
 using System.IO.Compression;
 using ModelBase;
-using InventoryPlusPlugIn.View;
 using LocalResources;
 
 namespace InventoryPlus.ViewModel
@@ -105,19 +93,5 @@ namespace InventoryPlus.ViewModel
             ViewModelFactory.GetSettingsViewModel().SaveSystemParameter();
         }
         #endregion 列印銷貨單與發票
-        public async void PrintBill()
-        {
-            // The action 803 permission check runs first, and a refusal returns before anything is
-            // printed or saved. Because the method is async void, callers cannot await it or catch
-            // its exceptions.
-            if (await ViewModelFactory.GetLoginViewModel().UserLogin(actionid: 803, needCheck: false, ac: User.Current.AC) == false)
-            {
-                return;
-            }
-
-            (this.PrintingHierarchyItems.Count > 0 ? this.PrintReport(this.CurrentPrinting, null) : this.OpenDocumentFromService("Commercial_Invoice_A4", this.GetService<ISaveService>(), new TabParameter() { ParameterValue = null as object })).ContinueWith(delegate (Task s) {
-                ViewModelFactory.GetSettingsViewModel().SaveSystemParameter();
-            });
-        }
     }
 }

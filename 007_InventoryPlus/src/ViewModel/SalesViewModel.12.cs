@@ -9,10 +9,8 @@ using DevExpress.Xpf.Grid;
 using DevExpress.Xpf.Printing;
 using DevExpress.Xpo;
 using InventoryPlus.Service;
-using InventoryPlus.Service.Common;
 using InventoryPlusPlugIn;
 using ModelBase.Services;
-using ModelBase.Services.CurrentUserServices;
 using DevExpress.Xpf.Grid.HierarchyPresentation;
 using NLog;
 

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Text;
 using DevExpress.Mvvm;
-using ModelBase.ViewModel;
 using DevExpress.Xpf.Editors;
 using DevExpress.Xpf.Grid;
 using System.Threading.Tasks;
@@ -17,10 +16,10 @@ using System.Timers;
 using DevExpress.Xpf.Core;
 using DevExpress.Xpf.Dialogs;
 using Newtonsoft.Json;
-using KellermanSoftware.CompareNetObjects;
 using System.Net.Configuration;
 using System.Data.SqlClient;
 using DevExpress.Printing;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.ViewModel
 {

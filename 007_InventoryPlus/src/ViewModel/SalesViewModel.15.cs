@@ -18,14 +18,11 @@ using DevExpress.Data.Linq.Helpers;
 
 using DevExpress.Xpf.Grid;
 
-using InventoryPlus.Common.Utilities;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
 
 using NLog;
-using InventoryPlusPlugIn.Exports;
 using DevExpress.XtraReports.UI;
-using Common.IO;
 using Business.Data;
 
 #endregion

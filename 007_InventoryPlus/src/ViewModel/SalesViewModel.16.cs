@@ -1,5 +1,5 @@
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using CsvHelper;
 using DevExpress.Mvvm;
 using DevExpress.Mvvm.DataAnnotations;
@@ -11,7 +11,6 @@ using InventoryPlus.GeneralSettings;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
 using InventoryPlusPlugIn;
-using KellermanSoftware.CompareNetObjects;
 using NLog;
 using System;
 using System.Collections.Generic;
@@ -300,8 +299,8 @@ namespace InventoryPlus.ViewModel
                 {
                     // The first plugin that declares the RewardPoints type is used, and any others
                     // are ignored.
-                    var pluginType = App.Plugins.Where(s => s.PluginType.Any(ex => ex == PluginType.RewardPoints)).FirstOrDefault();
-                    if (pluginType != null && LicenseManager.CanUseFeature((MembershipType)pluginType.MembershipOption))
+                    var pluginType = App.Plugins.Where(s => s.PluginTypes.Any(ex => ex == PluginType.RewardPoints)).FirstOrDefault();
+                    if (pluginType != null && LicenseManager.CanUseFeature((MembershipType)pluginType.Membership))
                     {
                         // Bill details are fetched lazily, only when a licensed reward plugin
                         // exists. The fetched list is stored back into billdetails, so later calls

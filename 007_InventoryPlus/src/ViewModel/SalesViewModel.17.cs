@@ -1,6 +1,5 @@
 using Business.Data;
-using Business.Data.Constants;
-using Business.Logic.Utilities;
+using static Business.Data.Constants;
 using DevExpress.Mvvm;
 using InventoryPlus.Library;
 using InventoryPlusPlugIn;
@@ -24,7 +23,7 @@ namespace InventoryPlus.ViewModel
       {
         try
         {
-          IVisualPlugin plugin = App.Plugins.Where(s => s.GetPlugins().Exists(ex => ex == PluginType.EmailService)).FirstOrDefault();
+          IVisualPlugin plugin = App.Plugins.Where(s => s.PluginTypes.Exists(ex => ex == PluginType.EmailService)).FirstOrDefault();
           if (plugin == null)
             return;
           if (!LicenseManager.CanUseFeature((MembershipType)plugin.Membership))

@@ -1,12 +1,6 @@
     using Business.Data;
-    using Business.Data.Accounts;
-    using Business.Data.Constants;
-    using Business.Data.Inventory;
-    using Business.Data.Masters;
-    using Business.Data.SettingsData;
-    using Business.Data.Transaction;
+    using static Business.Data.Constants;
     using Common.Utilities;
-    using Contracts;
     using DevExpress.Mvvm;
     using DevExpress.Mvvm.UI;
     using DevExpress.Printing;
@@ -22,14 +16,9 @@
     using InventoryPlus;
     using InventoryPlus.Library;
     using InventoryPlus.Service;
-    using InventoryPlus.ServiceModel;
-    using InventoryPlus.ThreadManagement;
-    using InventoryPlus.View.Print;
     using InventoryPlus.ViewModel;
-    using KellermanSoftware.CompareNetObjects;
     using LocalResources;
     using ModelBase;
-    using OperationModel;
     using System;
     using System.Data;
     using System.Linq;
@@ -56,7 +45,7 @@
                 BrokerageType = Enum.GetValues(typeof(BrokerageType)).Cast<BrokerageType>()
                  .Select(_BrokerageType => { ChoiceList choice = new ChoiceList(); choice.Id = (int)_BrokerageType; choice.Name = _BrokerageType.DescriptiveName(); return choice; }).ToList();
     
-                this.selectedLocation = Library.Location;
+                this.selectedLocation = Library.Utility.Location;
                 // Any exception during add-on discovery is swallowed, so a faulty add-on cannot
                 // stop the screen from opening; fields assigned before the failure keep their
                 // values.
@@ -64,12 +53,12 @@
                 {
                     // Only the first add-on declaring the invoice-close type is used; any later
                     // add-on of that type is ignored.
-                    this.visualPlugin = App.Plugins.Where(s => s.PluginTypes().Exists(ex => ex == InventoryPlusPlugIn.PluginType.SalesInvoiceClose)).FirstOrDefault();
+                    this.visualPlugin = App.Plugins.Where(s => s.PluginTypes.Exists(ex => ex == InventoryPlusPlugIn.PluginType.SalesInvoiceClose)).FirstOrDefault();
                     if (this.visualPlugin != null)
                     {
                         // An add-on whose membership check fails is dropped by setting the field
                         // to null, so later code sees it as absent.
-                        if (InventoryPlus.Library.Utility.Instance.CheckMembership(this.visualPlugin.GetMembershipType()))
+                        if (InventoryPlus.Library.Utility.Instance.CheckMembership(this.visualPlugin.Membership))
                         {
                             // The add-on's public Instance property is read by reflection and
                             // converted to a boolean; a null value converts to false.
@@ -79,10 +68,10 @@
                     }
                     // The invoice-cancel add-on follows the same first-match and membership rules
                     // as the invoice-close add-on above.
-                    this.SecondaryPlugin = App.Plugins.Where(s => s.PluginTypes().Exists(ex => ex == InventoryPlusPlugIn.PluginType.SalesInvoiceCancel)).FirstOrDefault();
+                    this.SecondaryPlugin = App.Plugins.Where(s => s.PluginTypes.Exists(ex => ex == InventoryPlusPlugIn.PluginType.SalesInvoiceCancel)).FirstOrDefault();
                     if (this.SecondaryPlugin != null)
                     {
-                        if (InventoryPlus.Library.Utility.Instance.CheckMembership(this.SecondaryPlugin.GetMembershipType()))
+                        if (InventoryPlus.Library.Utility.Instance.CheckMembership(this.SecondaryPlugin.Membership))
                         {
                             this.isLoadingData = Convert.ToBoolean(this.SecondaryPlugin.GetType().GetProperty("Instance").GetValue(this.SecondaryPlugin));
                         }

@@ -1,19 +1,18 @@
 #region using directives
 
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 
 using Common.Utilities;
 
 using InventoryPlus.Library;
 
-using ModelBase.Services.ErrorHandling;
-using ModelBase.Services.SecurityManager;
 
 using System;
 using System.Linq;
 using System.Text;
 using System.Threading.Tasks;
+using Constants = Business.Data.Constants;
 
 #endregion //using directives
 

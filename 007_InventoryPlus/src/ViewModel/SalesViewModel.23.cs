@@ -16,23 +16,14 @@ namespace InventoryPlus.ViewModel {
     using DevExpress.Mvvm.Xpf;
     using DevExpress.Mvvm.ViewModel;
 
-    using LocalResources;
-    using Common.Utilities.Xpf;
+    using global::LocalResources;
     using Common.Utilities;
     using Business.Data;
-    using Business.Data.Accounting;
-    using Business.Data.Reports;
-    using Common.BaseForms;
-    using Common.Utilities.Dialog;
     using Configuration = InventoryPlus.Properties.Settings;
-    using KellermanSoftware.CompareNetObjects;
     using InventoryPlus.Service;
     using NLog;
-    using Business.Data.General;
     using InventoryPlus.Library;
     using DevExpress.Xpo;
-    using InventoryPlus.BaseView;
-    using Common.MessageBoxControl;
     using DevExpress.Xpf.Core;
     using DevExpress.Data.Filtering;
     using System.ComponentModel.Design;
@@ -41,15 +32,12 @@ namespace InventoryPlus.ViewModel {
     using System.Configuration;
     using System.Runtime.CompilerServices;
     using Newtonsoft.Json;
-    using Common.EventArguments;
-    using InventoryPlus.Report;
     using DevExpress.XtraEditors;
     using DevExpress.DataProcessing;
     using DevExpress.Xpf.Printing;
     using DevExpress.XtraPrinting;
     using System.Windows.Threading;
 
-    using static Common.Utilities.CommonCodeLibrary;
     public partial class SalesViewModel : BindableBase, IDisposable {
         /// <summary>
         /// Loads invoice templates, brokers, discount coupons and bank ledger ids for the sales

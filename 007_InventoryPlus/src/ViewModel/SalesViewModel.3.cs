@@ -1,14 +1,9 @@
 using Business.Data;
 using DevExpress.Mvvm;
-using InventoryPlus.BusinessViews;
-using InventoryPlus.BusinessViews.SettingsView;
 using InventoryPlus.GeneralSettings;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
-using InventoryPlus.Service.ServiceFactory;
-using InventoryPlus.Service.ServiceInterfaces;
-using InventoryPlus.UserControls;
-using KellermanSoftware.CompareNetObjects;
+using static InventoryPlus.Service.ServiceFactory;
 using Newtonsoft.Json;
 using NLog;
 using NLog.LayoutRenderers;

@@ -2,23 +2,9 @@ using Business.Data;
 using DevExpress.Mvvm;
 
 using DevExpress.XtraPrinting.Native;
-using InventoryPlus.Common;
-using InventoryPlus.Helper;
-using InventoryPlus.Model;
 using InventoryPlus.Service;
-using InventoryPlus.ViewModel.Common;
 
-using InventoryPlus.ViewModels.Window;
-using ModelBase.Common;
-using ModelBase.Difinition;
 
-using ModelBase.Model;
-using ModelBase.Services.Difinition;
-using ModelBase.Services.Implementation;
-using ModelBase.ViewModel;
-using ModelBase.ViewModels.Tab;
-using ModelBase.ViewModels.Window;
-using ModelBase.Views;
 using NLog;
 using System;
 

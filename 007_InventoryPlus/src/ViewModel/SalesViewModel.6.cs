@@ -1,14 +1,7 @@
 using Business.Data;
 using DevExpress.Mvvm;
 using DevExpress.Mvvm.POCO;
-using InventoryPlus.Interfaces;
 using InventoryPlus.Library;
-using InventoryPlus.Library.BusinessDomains;
-using InventoryPlus.Library.Controls;
-using InventoryPlus.Library.DocumentTemplate;
-using InventoryPlus.Library.MainEntry;
-using InventoryPlus.Library.Report;
-using InventoryPlus.Library.Reporting;
 using InventoryPlus.Service;
 using LocalResources;
 using ModelBase;
@@ -23,7 +16,6 @@ using System.Security.AccessControl;
 using System.Transactions;
 using System.Windows;
 using Unit_type = Business.Data.Unit_type;
-using Hr_Employee = Business.Data.Hr_Employee;
 
 namespace InventoryPlus.ViewModel
 {

@@ -4,13 +4,8 @@ using System.Linq;
 using System.Windows;
 using Business.Data;
 using InventoryPlus.Service;
-using InventoryPlus.ViewModel.Transaction;
-using InventoryPlus.Views.Master;
-using InventoryPlus.ViewModel.Masters;
 using DevExpress.Mvvm;
 using NLog;
-using InvPlus;
-using Sql;
 
 namespace InventoryPlus.ViewModel
 {

@@ -229,6 +229,10 @@ namespace InventoryPlus.ViewModel
             {
                 return this.customerHead;
             }
+            set
+            {
+                this.customerHead = value;
+            }
         }
 
         public Sales_header OldSelectedSalesHeader

@@ -5,12 +5,9 @@ using System.IO.Ports;
 using System.Linq;
 using System.Threading.Tasks;
 using System.Windows;
-using Business.Common;
-using Business.Common.Interface;
 using Business.Data;
 using DevExpress.Mvvm;
 using InventoryPlus.Service;
-using InventoryPlus.Service.Helper;
 using InventoryPlusPlugIn;
 using Newtonsoft.Json;
 using NLog;
@@ -20,7 +17,6 @@ namespace InventoryPlus.ViewModel
 {
     public partial class SalesViewModel : BindableBase, IDisposable
     {
-        public ObservableCollection<Sales_Ledger> SalesInvoice { get; set; }
 
         /// <summary>
         /// Recomputes every invoice total from the current lines and header; the order matters

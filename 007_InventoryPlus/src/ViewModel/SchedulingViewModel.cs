@@ -3,10 +3,8 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Threading.Tasks;
 using Business.Data;
-using Business.Data.Report;
 using System.Collections.ObjectModel;
 using Dapper;
-using KellermanSoftware.CompareNetObjects;
 using NLog;
 using InventoryPlus.Library;
 using System.Data;
@@ -14,13 +12,10 @@ using DevExpress.Mvvm;
 using System.Transactions;
 using System.Windows;
 using System.Transactions.Configuration;
-using InventoryPlus.Library.ReportDesign.Scheduling;
-using InventoryPlus.Scheduling;
-using static InventoryPlus.Library.Scheduling.CustomJob;
 
 namespace InventoryPlus.ViewModel
 {
-    public class SchedulingViewModel : BindableBase
+    public partial class SchedulingViewModel : BindableBase
     {
         private static Logger logger = LogManager.GetCurrentClassLogger();
 

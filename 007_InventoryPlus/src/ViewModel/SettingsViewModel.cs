@@ -12,19 +12,16 @@ using DevExpress.Mvvm;
 using Dapper;
 using global::Business.Data;
 using global::Business.Data.Common;
-using global::Common.Constants;
-using global::Business.Data.Constants;
-using global::Business.Data.Extensions;
+using static global::Business.Data.Constants;
 using InventoryPlus.Properties;
 using InventoryPlus.Service;
 using LocalResources;
 using FileTemplate = global::Business.Data.FileTemplate;
 using System.Runtime.CompilerServices;
-using InventoryPlus.Utils;
 
 namespace InventoryPlus.ViewModel
 {
-    public class SettingsViewModel : BindableBase
+    public partial class SettingsViewModel : BindableBase
 
     {
         private static Logger _logger = LogManager.GetCurrentClassLogger();

@@ -13,7 +13,7 @@ using Common.Utilities;
 using InventoryPlus.Service;
 using InventoryPlus.Library;
 using Newtonsoft.Json;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using NLog;
 
 

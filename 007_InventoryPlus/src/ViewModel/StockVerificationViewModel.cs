@@ -7,12 +7,10 @@ using DevExpress.Mvvm;
 using NLog;
 using Business.Data;
 using Business.Data.Common;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Common.Utilities;
 using InventoryPlus.GeneralSettings;
 using InventoryPlus.Library;
-using InventoryPlus.Library.Constants;
-using InventoryPlus.Model;
 using InventoryPlus.Service;
 
 namespace InventoryPlus.ViewModel

@@ -10,11 +10,6 @@ namespace InventoryPlus.ViewModel
 {
     public partial class StockbookViewModel : BindableBase
     {
-        public List<Custom_field_master> CustomfieldPurchaseHeaderColl = null;
-
-        public List<Custom_field_master> CustomfieldSalesHeaderColl = null;
-
-        public List<InvoiceSummaryReport> InvoiceSummaryColl { get; set; }
 
 
         public List<InvoiceSummaryReport> GetAllInvoiceSummary(string condition, string ReportType)

@@ -1,8 +1,7 @@
 using Business.Data;
 using Common.Utilities;
 using DevExpress.Mvvm;
-using InventoryPlus.Library.HelperClass;
-using InventoryPlus.Service.ServiceFactory;
+using static InventoryPlus.Service.ServiceFactory;
 using LocalResources;
 using System;
 using System.Collections.Generic;

@@ -1,5 +1,5 @@
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
 using System;
@@ -10,6 +10,7 @@ using Common.Utilities;
 using DevExpress.Mvvm;
 using InventoryPlus.GeneralSettings;
 using NLog;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.ViewModel
 {

@@ -12,7 +12,7 @@ using InventoryPlus.Library;
 using InventoryPlus.GeneralSettings;
 using Common.Utilities;
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using InventoryPlus.Models;
 using DevExpress.Mvvm.DataAnnotations;
 using DevExpress.Xpf.Core.Serialization;

@@ -11,7 +11,7 @@ namespace InventoryPlus.ViewModel
     /// on first call and returns the same object afterwards until UnRegisterVM or Cleanup resets
     /// the fields.
     /// </summary>
-    public static class ViewModelFactory
+    public static partial class ViewModelFactory
     {
 
         static MainViewModel _mainVM;

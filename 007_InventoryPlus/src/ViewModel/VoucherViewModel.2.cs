@@ -1,5 +1,4 @@
 using Business.Data;
-using Common.Interface;
 using Common.Utilities;
 using DevExpress.Mvvm;
 using DevExpress.Xpf.Core;
@@ -13,8 +12,6 @@ using System.Data.SqlClient;
 using System.Windows.Forms;
 using Common.Utilities;
 using InventoryPlusPlugIn;
-using KellermanSoftware.CompareNetObjects;
-using InventoryPlus.Controller;
 using DevExpress.Xpf.Dialogs;
 using InventoryPlus.View;
 using DevExpress.XtraReports.UI;

@@ -7,8 +7,6 @@ namespace InventoryPlus.ViewModel
 {
     public partial class VoucherViewModel : BindableBase
     {
-        public System.Collections.ObjectModel.ObservableCollection<Business.Data.General_Ledger> Voucher { get; set; }
-        public System.Collections.ObjectModel.ObservableCollection<Business.Data.General_Ledger> Adjustment { get; set; }
 
         /// <summary>
         /// Adds one blank line for the given type; a type matching none of RV, PV or JV adds

@@ -3,7 +3,6 @@ using Common.Utilities;
 using Dapper;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
-using Service.Service.Interface;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

@@ -17,6 +17,7 @@ using InventoryPlus.Service;
 using InventoryPlus.Views;
 using Newtonsoft.Json;
 using NLog;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.ViewModel
 {

@@ -8,7 +8,7 @@ using DevExpress.Xpf.Core;
 using InventoryPlus.ViewModel;
 using InventoryPlus.Library;
 using System.Security.Cryptography;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using System.Diagnostics;
 using InventoryPlus.Views.Accounts;
 using Business.Data;

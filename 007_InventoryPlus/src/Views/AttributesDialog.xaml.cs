@@ -10,7 +10,6 @@ using System.Windows.Markup;
 using System.Windows.Threading;
 using Business.Data;
 using InventoryPlus.Library;
-using InventoryPlus.ViewModels;
 
 namespace InventoryPlus.Views
 {

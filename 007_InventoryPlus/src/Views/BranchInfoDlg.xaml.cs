@@ -5,7 +5,7 @@ using System.Linq;
 using System.Web.Script.Serialization;
 using System.Windows;
 using System.Windows.Input;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using DevExpress.Xpf.Core;
 using Microsoft.Win32;
 using InventoryPlus.GeneralSettings;

@@ -2,13 +2,12 @@ using DevExpress.Xpf.Core;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
 using InventoryPlus.ViewModel;
-using InvPlus.ServiceLogic.Helper;
 using System;
 using System.Linq;
 using System.Windows;
 using System.Windows.Input;
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using NLog;
 
 namespace InventoryPlus.Views

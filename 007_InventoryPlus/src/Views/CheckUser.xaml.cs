@@ -4,7 +4,6 @@ using System.Windows;
 using Business.Data;
 using DevExpress.Xpf.Core;
 using InventoryPlus.ViewModel;
-using InventoryPlus.Views.Users;
 
 namespace InventoryPlus.Views {
     public partial class UsersPasswordCheck : ThemedWindow

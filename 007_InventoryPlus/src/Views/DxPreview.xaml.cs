@@ -10,7 +10,7 @@ using System.Windows.Markup;
 
 namespace InventoryPlus.Views
 {
-    public class DxPreview : ThemedWindow, IDisposable, IComponentConnector
+    public partial class DxPreview : ThemedWindow, IDisposable, IComponentConnector
     {
         private bool _contentLoaded;
         internal DocumentPreviewControl PreviewControl;

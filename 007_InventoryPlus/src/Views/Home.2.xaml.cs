@@ -1,13 +1,8 @@
-using BusinessAccess;
 using Business.Data;
 using DevExpress.Xpf.Charts;
-using KellermanSoftware.CompareNetObjects;
 using System;
 using System.Windows.Controls;
 using System.Windows.Threading;
-using UtilityHelper;
-using static UtilityHelper.default_utils;
-using InvPlusMobileAppInterface;
 
 namespace InventoryPlus.Views
 {

@@ -5,10 +5,9 @@ using System.Windows.Markup;
 using System.Windows.Media;
 using System.Windows.Navigation;
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using DevExpress.Xpf.Core;
 using InventoryPlus.Models;
-using InventoryPlus.ViewModels;
 using NLog;
 
 namespace InventoryPlus.Views
@@ -25,7 +24,7 @@ namespace InventoryPlus.Views
         {
             if (isContentLoaded) return;
             isContentLoaded = true;
-            System.Uri resourceLocater = new System.Uri(@"InventoryPlus;component/modules/homemodule/home.xaml", System.UriKind.Relative);
+            System.Uri resourceLocater = new System.Uri(@"/InventoryPlus;component/views/home.xaml", System.UriKind.Relative);
             System.Windows.Application.LoadComponent(this, resourceLocater);
         }
         [System.CodeDom.Compiler.GeneratedCodeAttribute("PresentationBuildTasks", "4.0.0.0")]

@@ -15,7 +15,6 @@ using System.Windows.Media.Imaging;
 using System.Windows.Media.Animation;
 using LocalResources;
 using DevExpress.Xpf.Core;
-using InventoryPlus.ViewModels;
 using InventoryPlus.Models;
 using BackupStatusInfo = InventoryPlus.Models.BackupStatusInfo;
 using System.Drawing.Text;

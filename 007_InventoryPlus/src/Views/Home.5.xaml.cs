@@ -20,10 +20,8 @@ using DevExpress.Xpf.Editors;
 using DevExpress.Xpf.Printing;
 using DevExpress.Xpo;
 using DevExpress.Xpo.DB.Exceptions;
-using InventoryPlus.Common;
 using DevExpress.Mvvm.POCO;
 using InventoryPlus.Models;
-using InventoryPlus.Helper;
 using InventoryPlus.Services;
 using System.Dynamic;
 using CsvHelper;
@@ -33,13 +31,13 @@ using DevExpress.Data.Filtering;
 using static System.Windows.Application;
 using System.Windows.Media.Effects;
 using CsvHelper.Configuration;
-using static ModelBase.MBService;
 using static System.Windows.Forms.AxHost;
 using Button = DevExpress.Xpf.Core.SimpleButton;
 using Window = DevExpress.Xpf.Core.DXWindow;
 using DevExpress.XtraPrinting;
 using DevExpress.XtraPrinting.Native;
 using DevExpress.Office.Utils;
+using Page = System.Windows.Controls.Page;
 
 namespace InventoryPlus.Views
 {

@@ -5,7 +5,6 @@ using System.Windows;
 using System.Windows.Threading;
 using DevExpress.Xpf.LayoutControl;
 using InventoryPlus.Library;
-using InventoryPlus.Library.Base;
 using InventoryPlus.Models;
 using Business.Data;
 

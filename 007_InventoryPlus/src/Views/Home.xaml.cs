@@ -1,6 +1,5 @@
 using DevExpress.Xpf.Dialogs;
 using InventoryPlus.Library;
-using InvPlus.BLL;
 using LocalResources;
 using System;
 using System.Diagnostics;
@@ -68,7 +67,7 @@ namespace InventoryPlus.Views
                         var connStr = $"Server={Database.Instance.GetServerName()};Database={dialog.FileName};Integrated Security=True";
 
                         // Set Bussiness Data
-                        Business.SetConnectionString(connStr, true);
+                        InvPlusDbHelper.Instance.SetConnectionString(connStr, true);
 
                         // The lock keeps the test of the token source and the cancel as one step
                         // against other threads that touch cancellationTokenSource under syncRoot.

@@ -1,6 +1,5 @@
 using DevExpress.Xpo;
 using InventoryPlus.Library;
-using InventoryPlus.Library.Utils;
 using InventoryPlus.ViewModel;
 using System;
 using System.ComponentModel.Composition;

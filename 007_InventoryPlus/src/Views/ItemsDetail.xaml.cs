@@ -14,7 +14,7 @@ using System.Windows.Markup;
 using System.Windows.Threading;
 using InventoryPlus.Service;
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using InventoryPlus.ViewModel;
 using InventoryPlus.Views.CustomControl;
 using DevExpress.Xpf.Grid;

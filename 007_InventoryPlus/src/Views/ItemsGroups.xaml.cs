@@ -12,6 +12,7 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Markup;
 using System.Windows.Threading;
+using Constants = Business.Data.Constants;
 using ProductBatchAutoGenerateFormat = Business.Data.Constants.ProductBatchAutoGenerateFormat;
 
 namespace InventoryPlus.Views

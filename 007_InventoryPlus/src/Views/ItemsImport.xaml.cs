@@ -16,7 +16,6 @@ using DevExpress.Xpf.Core;
 using DevExpress.Xpf.Dialogs;
 using DevExpress.Xpf.Spreadsheet;
 using InventoryPlus.Library;
-using InventoryPlus.Library.Common;
 using InventoryPlus.Service;
 using InventoryPlus.ViewModel;
 using NLog;

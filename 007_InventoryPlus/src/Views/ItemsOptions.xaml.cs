@@ -2,7 +2,7 @@ using DevExpress.Xpf.Core;
 using DevExpress.Xpf.Editors;
 using Business.Data;
 using Business.Data.Common;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using InventoryPlus.ViewModel;
 using Common.Utilities;
 using System.Collections.Generic;

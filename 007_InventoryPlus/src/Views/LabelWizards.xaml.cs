@@ -4,7 +4,6 @@ using System.Windows;
 using DevExpress.Xpf.DocumentViewer;
 using InventoryPlus.ViewModel;
 using InventoryPlus.Helpers;
-using InventoryPlus.MessageBoxes;
 using DevExpress.Xpf.Printing;
 
 namespace InventoryPlus.Views

@@ -6,7 +6,7 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Markup;
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Common.Utilities;
 using NLog;
 using DevExpress.Xpf.Core;

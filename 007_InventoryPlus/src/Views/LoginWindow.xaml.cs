@@ -5,7 +5,6 @@ namespace InventoryPlus.Views
     using InventoryPlus.Properties;
     using InventoryPlus.Resources;
     using InventoryPlus.ViewModel;
-    using ModelBase.Bases;
     using NLog;
     using System;
     using System.Threading;

@@ -8,9 +8,6 @@ using InventoryPlus.Library;
 using Business.Data;
 using DevExpress.Xpf.Grid;
 using DevExpress.Mvvm;
-using InventoryPlus.ViewModel.Common;
-using Utilities;
-using static InventoryPlus.ViewModel.Common.Entities;
 
 namespace InventoryPlus.Views {
     /// <summary>

@@ -5,7 +5,7 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using InventoryPlus.Library;
 using InventoryPlus.ViewModel;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 
 namespace InventoryPlus.Views
 {

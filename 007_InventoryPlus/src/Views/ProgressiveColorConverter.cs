@@ -20,6 +20,14 @@ namespace InventoryPlus.Views
             MID = Color.FromArgb(64, 94, 95, 96);
             END = Color.FromArgb(64, 97, 98, 99);
         }
+        /// <summary>A share (0..1) of progress as a brush: START to MID over the first half, MID to END over the second.</summary>
+        public object Convert(object value, Type targetType, object parameter, System.Globalization.CultureInfo culture)
+        {
+            double p = Math.Max(0, Math.Min(1, System.Convert.ToDouble(value ?? 0d, culture)));
+            Color color = p <= 0.5 ? Interpolate(START, MID, p * 2) : Interpolate(MID, END, (p - 0.5) * 2);
+            return new SolidColorBrush(color);
+        }
+
         public object ConvertBack(object value, Type targetType, object parameter, System.Globalization.CultureInfo culture)
         {
             // Conversion is one-way; binding back to the source throws.

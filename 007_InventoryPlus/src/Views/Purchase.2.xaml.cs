@@ -22,10 +22,8 @@ using DevExpress.XtraReports;
 using DevExpress.XtraReports.UI;
 using XtraReport1 = DevExpress.XtraReports.UI.XtraReport;
 using DevExpress.Xpf.Utils;
-using InventoryPlus.Printing.Designer;
-using InventoryPlus.Printing.DataModel;
-using InventoryPlus.Library.Model;
 using System.Windows.Threading;
+using Page = System.Windows.Controls.Page;
 
 namespace InventoryPlus.Views
 {

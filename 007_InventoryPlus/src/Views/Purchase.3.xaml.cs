@@ -11,16 +11,13 @@ using DevExpress.Xpf.Core.Native;
 using Microsoft.Win32;
 using System.Windows.Threading;
 using System.Windows.Controls.Primitives;
-using InventoryPlus.Class;
 using InventoryPlus.Service;
-using InventoryPlus.Common;
 using InventoryPlus.Library;
 using DevExpress.Xpf.Dialogs;
 using DevExpress.XtraReports.UI;
 using DevExpress.Xpf.Printing;
 using NLog;
 using System.Dynamic;
-using InventoryPlus.ReportClasses;
 using System.Windows.Media.Effects;
 
 namespace InventoryPlus.Views

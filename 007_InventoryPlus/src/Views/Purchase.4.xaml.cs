@@ -7,6 +7,7 @@ using Business.Data;
 using Common;
 using Common.Utilities;
 using InventoryPlus.Service;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.Views
 {

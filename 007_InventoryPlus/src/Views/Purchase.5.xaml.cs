@@ -5,7 +5,7 @@ using System.Text;
 using System.Windows;
 using System.Windows.Controls;
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using DevExpress.Spreadsheet;
 using DevExpress.Xpf.Grid;
 using DevExpress.Xpf.Ribbon;
@@ -15,7 +15,6 @@ using InventoryPlus.Service;
 using NLog;
 using System.Windows.Threading;
 using InventoryPlus.Properties;
-using InventoryPlus.Library.Resources;
 using DevExpress.Xpf.Dialogs;
 using DevExpress.Xpf.LayoutControl;
 using System.ComponentModel;
@@ -24,7 +23,6 @@ using System.Windows.Controls.Primitives;
 using System.Windows.Markup;
 using DevExpress.Xpf.Data;
 using InventoryPlus.ViewModel;
-using Business.BackupProcess;
 
 namespace InventoryPlus.Views
 {
@@ -160,7 +158,7 @@ namespace InventoryPlus.Views
                 // the batch path.
                 if (item.is_group != 4)
                 {
-                    if (GeneralSettings.Get().AllowUpdatingPurchaseRate)
+                    if (GeneralSettings.PropertySettings.Instance.AllowUpdatingPurchaseRate)
                     {
                         decimal? purchaseRate = selectedPurchaseItm.pur_rate;
                         if (purchaseRate != null && purchaseRate != decimal.Zero)

@@ -6,14 +6,8 @@ using System.Windows.Input;
 using System.Windows.Media;
 using DevExpress.Printing;
 using Business.Data;
-using InventoryPlus.Core;
 using InventoryPlus.Service;
 using InventoryPlus.Library;
-using InventoryPlus.PlugIn;
-using InventoryPlus.Service.Utility;
-using InventoryPlus.ViewModels.HelperVM;
-using InventoryPlus.Library.UI;
-using Business.Data.InvPlusProvider;
 using DevExpress.Xpf.Grid;
 using DevExpress.Xpf.Editors;
 using DevExpress.XtraPrinting;
@@ -21,11 +15,11 @@ using System.Data;
 using System.Linq;
 using DevExpress.Xpf.Core;
 using InventoryPlus.Views.Sales;
-using InventoryPlus.AppLicense;
 using NLog;
 using NLog.Targets;
 using NLog.Config;
-using Business.Data.Constants;
+using Page = System.Windows.Controls.Page;
+using static Business.Data.Constants;
 
 
 namespace InventoryPlus.Views

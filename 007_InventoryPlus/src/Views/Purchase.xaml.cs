@@ -1,12 +1,9 @@
 using System;
 using System.Globalization;
 using System.IO;
-using InventoryPlus.Library.Model;
-using InventoryPlus.Library.Utility;
-using InventoryPlus.Business;
+using static InventoryPlus.Library.Utility;
 using InventoryPlus.ViewModel;
 using Business.Data;
-using InventoryPlus.ViewModel.Command;
 using InventoryPlus.Library;
 using System.Windows;
 using System.Windows.Markup;
@@ -24,7 +21,6 @@ namespace InventoryPlus.Views
         /// <summary>
         /// Raised through LoadCompletedEvent for listeners outside this page.
         /// </summary>
-        public delegate void LoadCompleted(object sender, EventArgs e);
         public event LoadCompleted LoadCompletedEvent;
 
         private string labelBatchNumber;

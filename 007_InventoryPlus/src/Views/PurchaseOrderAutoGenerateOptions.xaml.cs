@@ -7,7 +7,6 @@ using System.Windows.Documents;
 using System.Windows.Navigation;
 using InventoryPlus.Library;
 using Business.Data;
-using InventoryPlus.Data;
 using NLog;
 using InventoryPlus.ViewModel;
 using InventoryPlus.Service;

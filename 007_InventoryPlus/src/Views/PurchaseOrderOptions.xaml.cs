@@ -5,7 +5,6 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using InventoryPlus.Library;
 using System.ServiceModel.Discovery;
-using InventoryPlus.Data;
 using System.Windows.Controls.Primitives;
 using DevExpress.Xpf.Core;
 

@@ -14,7 +14,7 @@ using System.Linq;
 using System.Windows;
 using System.Windows.Input;
 using System.Windows.Markup;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using DevExpress.XtraReports.UI;
 using DevExpress.XtraReports.Wizards;
 using DevExpress.XtraReports.Wizards.Labels;

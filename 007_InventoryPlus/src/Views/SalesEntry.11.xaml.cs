@@ -7,14 +7,9 @@ using System.Collections.Generic;
 using System.Linq;
 using DevExpress.Printing;
 using ReportPrintTool = DevExpress.XtraReports.UI.ReportPrintTool;
-using InventoryPlus.Views.GeneralSettings;
-using InventoryPlus.ViewModel.GeneralSettings;
 using InventoryPlus.Service;
 using InventoryPlus.ViewModel;
-using InventoryPlus.ViewModel.Sales;
-using InventoryPlus.ViewModel.MasterForms;
 using InventoryPlus.Views.Sales;
-using Common.Constants;
 using InventoryPlus.Library;
 
 
@@ -223,7 +218,7 @@ namespace InventoryPlus.Views
             }
             if (btnCmd.Name.Equals("btnPresetation"))
             {
-                var result = DevExpress.Xpf.Core.DXMessageBox.Show(LocalResources.Strings.DeleteSaleRecordWarningMessage, Common.Constants.ProductConstants.ProductName, MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.No);
+                var result = DevExpress.Xpf.Core.DXMessageBox.Show(LocalResources.Strings.DeleteSaleRecordWarningMessage, LocalResources.Constant.ProductName, MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.No);
                 // Any answer other than No, including the dialog closing without a Yes, turns off
                 // customization and saves the layouts before exiting.
                 if (result != MessageBoxResult.No)
@@ -246,7 +241,7 @@ namespace InventoryPlus.Views
                 // applied to an empty invoice.
                 if (Vm.SelectedSalesHeader.total_amount.GetValueOrDefault(decimal.Zero) == 0)
                     return;
-                var result = DevExpress.Xpf.Core.DXMessageBox.Show(LocalResources.Strings.SalesReferenceAlertDBMessage, Common.Constants.ProductConstants.ProductName, MessageBoxButton.YesNo, MessageBoxImage.Warning);
+                var result = DevExpress.Xpf.Core.DXMessageBox.Show(LocalResources.Strings.SalesReferenceAlertDBMessage, LocalResources.Constant.ProductName, MessageBoxButton.YesNo, MessageBoxImage.Warning);
                 if (result == MessageBoxResult.No)
                     return;
                 Vm.ApplyNetDiscountPer(txtNetDiscountPer.Value);
@@ -258,7 +253,7 @@ namespace InventoryPlus.Views
                 // anything.
                 if (txtNetDiscountAmount.Value > Vm.SelectedSalesHeader.total_amount.GetValueOrDefault(decimal.Zero))
                     return;
-                var result = DevExpress.Xpf.Core.DXMessageBox.Show(LocalResources.Strings.SalesReferenceAlertDBMessage, Common.Constants.ProductConstants.ProductName, MessageBoxButton.YesNo, MessageBoxImage.Warning);
+                var result = DevExpress.Xpf.Core.DXMessageBox.Show(LocalResources.Strings.SalesReferenceAlertDBMessage, LocalResources.Constant.ProductName, MessageBoxButton.YesNo, MessageBoxImage.Warning);
                 if (result == MessageBoxResult.No)
                     return;
 
@@ -271,7 +266,7 @@ namespace InventoryPlus.Views
             {
                 if (Vm.SelectedSalesHeader.total_amount.GetValueOrDefault(decimal.Zero) == 0)
                     return;
-                var result = DevExpress.Xpf.Core.DXMessageBox.Show(LocalResources.Strings.SalesReferenceAlertDBMessage, Common.Constants.ProductConstants.ProductName, MessageBoxButton.YesNo, MessageBoxImage.Warning);
+                var result = DevExpress.Xpf.Core.DXMessageBox.Show(LocalResources.Strings.SalesReferenceAlertDBMessage, LocalResources.Constant.ProductName, MessageBoxButton.YesNo, MessageBoxImage.Warning);
                 if (result == MessageBoxResult.No)
                     return;
                 Vm.ApplyLessOtherDiscountPer(txtLessOtherPer.Value);

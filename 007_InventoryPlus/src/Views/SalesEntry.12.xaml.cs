@@ -6,9 +6,7 @@ using DevExpress.Xpf.Printing;
 using System.Linq;
 using LocalResources;
 using MessageBox = System.Windows.MessageBox;
-using ControlsLibrary.MessageBox;
 using DevExpress.Xpf.LayoutControl;
-using InventoryPlus.Model;
 using InventoryPlus.ViewModel;
 using Utility = InventoryPlus.Library.Utility;
 using System.Windows.Interop;
@@ -22,7 +20,7 @@ using System.Timers;
 using DevExpress.Xpf.Core;
 using FluentScheduler;
 using Action = System.Action;
-using InventoryPlus.Views.Report;
+using Page = System.Windows.Controls.Page;
 
 namespace InventoryPlus.Views
 {

@@ -20,7 +20,6 @@ namespace InventoryPlus.Views
     /// </summary>
     public partial class SalesEntry : Page, IDisposable
     {
-        public delegate void LoadCompleted();
 
         private async void btnSave_Click(object sender, RoutedEventArgs e)
         {
@@ -125,7 +124,7 @@ namespace InventoryPlus.Views
             long? stCurrentProcessingStatus = await ViewModel2.Save(true);
 
             //Status
-            lblStatusDescription.Content = Messages.getMessage((int)MessageType.Information, Labels.getLabel(1013), stCurrentProcessingStatus.ToString(), Labels.getLabel(1017));
+            lblStatusDescription.Text = Messages.getMessage((int)MessageType.Information, Labels.getLabel(1013), stCurrentProcessingStatus.ToString(), Labels.getLabel(1017));
             // A popup closes once the save returns, but the grid settings still reload afterwards.
             if (IsPopupWindow)
                 Window.GetWindow(this).Close();

@@ -6,7 +6,6 @@ using System.Xml;
 using System.Windows;
 using System.Windows.Controls;
 using System.Threading.Tasks;
-using Premium;
 using DevExpress.Xpf.Grid;
 using DevExpress.Xpf.Editors;
 using DevExpress.Xpf.Ribbon;
@@ -38,10 +37,7 @@ using DevExpress.XtraPrinting.BarCode;
 using static InventoryPlus.GeneralSettings.PropertySettings;
 using DevExpress.Xpf.Grid.LightweightEditors;
 using InventoryPlus.ViewModel;
-using InventoryPlus.CommercialRegistration;
 using System.Windows.Markup;
-using TrackableEntities;
-using PrintingDesign;
 
 namespace InventoryPlus.Views
 {

@@ -1,7 +1,6 @@
 using Business.Data;
 using DevExpress.Xpf.Editors;
 using DevExpress.Xpf.Grid;
-using InventoryPlus.Common;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
 using InventoryPlus.ViewModel;
@@ -53,9 +52,9 @@ namespace InventoryPlus.Views
                 txtBundleOfferSearchCombo.Visibility = Visibility.Collapsed;
 
                 btnChangeSearchType.Tag = Resource.Item;
-                txtItemSearch.NullText = Common.Constants.Item;
-                txtItemSearch.EditValue = Common.Constants.Item;
-                btnChangeSearchType.ToolTip = string.Format(LocalResources.Resource.In_Search_Using, Common.Constants.Item);
+                txtItemSearch.NullText = LocalResources.Constant.Item;
+                txtItemSearch.EditValue = LocalResources.Constant.Item;
+                btnChangeSearchType.ToolTip = string.Format(LocalResources.Resource.In_Search_Using, LocalResources.Constant.Item);
             }
             else if (SearchType == Resource.ItemCompareToTag)
             {
@@ -64,9 +63,9 @@ namespace InventoryPlus.Views
                 txtBundleOfferSearchCombo.Visibility = Visibility.Collapsed;
 
                 btnChangeSearchType.Tag = Resource.ItemCompareToTag;
-                txtItemSearch.NullText = Common.Constants.SearchItemTag;
-                txtItemSearch.EditValue = Common.Constants.SearchItemTag;
-                btnChangeSearchType.ToolTip = string.Format(LocalResources.Resource.In_Search_Using, Common.Constants.SearchItemTag);
+                txtItemSearch.NullText = LocalResources.Constant.SearchItemTag;
+                txtItemSearch.EditValue = LocalResources.Constant.SearchItemTag;
+                btnChangeSearchType.ToolTip = string.Format(LocalResources.Resource.In_Search_Using, LocalResources.Constant.SearchItemTag);
             }
             else if (SearchType == Resource.Category)
             {

@@ -5,7 +5,6 @@ using System.Windows.Controls;
 using Business.Data;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
-using InventoryPlus.Utils;
 using InventoryPlus.Views.Sales;
 
 namespace InventoryPlus.Views

@@ -6,7 +6,6 @@ using InventoryPlus.ViewModel;
 using InventoryPlus.Service;
 using System.Linq;
 using Common;
-using static Common.Enum;
 
 namespace InventoryPlus.Views
 {

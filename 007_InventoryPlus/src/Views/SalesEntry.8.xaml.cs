@@ -1,7 +1,5 @@
 using Business.Data;
 using DevExpress.Xpf.Grid;
-using InventoryPlus.BusinessLogic;
-using InventoryPlus.Popups;
 using InventoryPlus.ViewModel;
 using System;
 using System.Linq;

@@ -4,7 +4,6 @@ namespace InventoryPlus.Views
     using DevExpress.Xpf.Editors;
     using InventoryPlus.Library;
     using ModelBase;
-    using ModelBase.ViewModels;
     using System;
     using System.Drawing;
     using System.Drawing.Imaging;

@@ -12,9 +12,9 @@ namespace InventoryPlus.Views
 	using InventoryPlus.Library;
 	using InventoryPlus.ViewModel;
 	using Common;
-	using Business.Data.Constants;
+	using static Business.Data.Constants;
 	using Business.Data;
-	using LocalResources;
+	using global::LocalResources;
 	using InventoryPlus.Views.CustomControl;
 
 	/// <summary>

@@ -8,7 +8,7 @@ using NLog;
 using System.Linq;
 using DevExpress.Xpf.Editors;
 using System.Windows.Controls;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using InventoryPlus.GeneralSettings;
 
 using System.Globalization;

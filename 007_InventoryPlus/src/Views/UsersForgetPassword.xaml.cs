@@ -6,7 +6,6 @@ using System.Windows.Controls;
 using Business.Data;
 using DevExpress.Xpf.Core;
 using InventoryPlus.ViewModel;
-using ModelBase.Bases;
 
 namespace InventoryPlus.Views
 {

@@ -1,6 +1,5 @@
 using DevExpress.Xpf.Core;
 using InventoryPlus.ViewModel;
-using ModelBase.Bases;
 using ModelBase.Services;
 using System.Windows;
 

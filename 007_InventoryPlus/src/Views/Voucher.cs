@@ -19,7 +19,6 @@ using InventoryPlus.Library;
 using InventoryPlus.ViewModel;
 using InventoryPlus.Views.Accounts;
 using LocalResources;
-using ModelBase.Database;
 using NLog;
 using DateNavigator = DevExpress.Xpf.Editors.DateNavigator.DateNavigator;
 using DevExpress.Xpf.Core;

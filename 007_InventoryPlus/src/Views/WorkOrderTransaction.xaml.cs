@@ -60,7 +60,7 @@ namespace InventoryPlus.Views
             string strWhere = "";
             if (chkByDate.IsChecked == true)
             {
-                strWhere = String.Format(String.Concat(new string[] { " ", InvPlusDbHelper.Instance.TablePrefix, "workorder.Date >= '{0}' and ", InvPlusDbHelper.Instance.TablePrefix, "workorder.Date <= '{1}' and ", InvPlusDbHelper.Instance.TablePrefix, "workorder.JournalType = {2}" }), Business.Data.Utility.FormatDbDateTime(txtFromDate.DateTime), Business.Data.Utility.FormatDbDateTime(txtToDate.DateTime), Vm.JournalType);
+                strWhere = String.Format(String.Concat(new string[] { " ", InvPlusDbHelper.Instance.TablePrefix, "workorder.Date >= '{0}' and ", InvPlusDbHelper.Instance.TablePrefix, "workorder.Date <= '{1}' and ", InvPlusDbHelper.Instance.TablePrefix, "workorder.JournalType = {2}" }), Library.Utility.FormatDbDateTime(txtFromDate.DateTime), Library.Utility.FormatDbDateTime(txtToDate.DateTime), Vm.JournalType);
             }
 
             if (chkByVendor.IsChecked == true && cmbBrokers.SelectedIndex != -1)

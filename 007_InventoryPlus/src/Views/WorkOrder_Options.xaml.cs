@@ -6,6 +6,7 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
 using DevExpress.Xpf.Core;
+using InventoryPlus.Library;
 
 namespace InventoryPlus.Views
 {
@@ -83,7 +84,7 @@ namespace InventoryPlus.Views
                 dlg.Owner = Application.Current.MainWindow.IsActive ? Application.Current.MainWindow : Application.Current.Windows[Application.Current.Windows.Count - 1];
                 dlg.txtNote.Text = PropertySettings.Instance.ReceiptHeader;
                 dlg.ShowDialog();
-                if (Business.Data.Utility.IsBlank(dlg.txtNote.Text) == false)
+                if (Utility.IsBlank(dlg.txtNote.Text) == false)
                     PropertySettings.Instance.ReceiptHeader = dlg.txtNote.Text;
             }
 
@@ -96,7 +97,7 @@ namespace InventoryPlus.Views
                 dlg.Owner = Application.Current.MainWindow.IsActive ? Application.Current.MainWindow : Application.Current.Windows[Application.Current.Windows.Count - 1];
                 dlg.txtNote.Text = PropertySettings.Instance.ReceiptFooter;
                 dlg.ShowDialog();
-                if (Business.Data.Utility.IsBlank(dlg.txtNote.Text) == false)
+                if (Utility.IsBlank(dlg.txtNote.Text) == false)
                     PropertySettings.Instance.ReceiptFooter = dlg.txtNote.Text;
             }
 
@@ -109,7 +110,7 @@ namespace InventoryPlus.Views
                 dlg.Owner = Application.Current.MainWindow.IsActive ? Application.Current.MainWindow : Application.Current.Windows[Application.Current.Windows.Count - 1];
                 dlg.txtNote.Text = PropertySettings.Instance.ItemLabel;
                 dlg.ShowDialog();
-                if (Business.Data.Utility.IsBlank(dlg.txtNote.Text) == false)
+                if (Utility.IsBlank(dlg.txtNote.Text) == false)
                     PropertySettings.Instance.ItemLabel = dlg.txtNote.Text;                
             }
 

@@ -1,4 +1,4 @@
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using InventoryPlus.Library;
 using InventoryPlus.Properties;
 using InventoryPlus.ViewModel;

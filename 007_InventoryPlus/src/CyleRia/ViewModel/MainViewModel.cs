@@ -1,17 +1,8 @@
 using Business.Data;
-using Business.Data.Constants;
-using Business.MembershipWebService;
+using static Business.Data.Constants;
 using Common.Utilities;
 using DevExpress.Mvvm;
 using DevExpress.Xpf.Printing;
-using CyleRia.Definitions;
-using CyleRia.Models;
-using CyleRia.OpenBackupService;
-using CyleRia.Plugin;
-using CyleRia.Report.Commands;
-using CyleRia.Versioning;
-using CyleRia.Views;
-using CyleRiaPlugIn;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -22,8 +13,10 @@ using System.ServiceModel;
 using System.Windows;
 using System.Windows.Input;
 using System.Xml.Linq;
+using InventoryPlus.Models;
+using InventoryPlusPlugIn;
 
-namespace CyleRia.ViewModel
+namespace InventoryPlus.ViewModel
 {
     public partial class MainViewModel : BindableBase
     {
@@ -193,7 +186,7 @@ namespace CyleRia.ViewModel
             {
                 // A blank label is replaced with the default once and cached.
                 if (string.IsNullOrWhiteSpace(this.brokerageLabel))
-                    this.brokerageLabel = Common.Utilities.Utility.BrokerageLabel;
+                    this.brokerageLabel = InventoryPlus.Library.Utility.BrokerageLabel;
                 return brokerageLabel;
             }
             set
@@ -210,7 +203,7 @@ namespace CyleRia.ViewModel
                 // The settings label always takes priority. The field is refreshed on every read,
                 // so a value set through the setter only holds until the next read.
                 if (string.IsNullOrWhiteSpace(GeneralSettings.PropertySettings.Instance.WOLabel))
-                    workOrderLabel = Common.Utilities.Utility.WorkOrderLabel;
+                    workOrderLabel = InventoryPlus.Library.Utility.WorkOrderLabel;
                 else
                     workOrderLabel = GeneralSettings.PropertySettings.Instance.WOLabel;
                 return workOrderLabel;
@@ -385,7 +378,7 @@ namespace CyleRia.ViewModel
                 ScreenColl.Add(ScreenKeyToken.BackupPanelAvailable, LocalResources.ResourceManager.GetString(ScreenKeyToken.BackupPanelAvailable));
 
             // The plug-in menu entry is added once, only when at least one list plug-in is loaded.
-            if (App.Plugins.Any(s => ((PluginType)s.PluginType).Equals(PluginType.ListPlugin)))
+            if (App.Plugins.Any(s => s.PluginTypes.Contains(PluginType.ListPlugin)))
                 ScreenColl.Add(ObjectPlugins.PluginMenuName, LocalResources.ResourceManager.GetString(ObjectPlugins.PluginMenuName));
 
             // These raises are needed because the Add calls above change the dictionaries in place
@@ -449,7 +442,7 @@ namespace CyleRia.ViewModel
             {
                 // A password-protected company is never added to the recent list or written to the
                 // XML file, and the method reports false for it.
-                if (Common.Utilities.Utility.CheckIfPasswordProtected(Company) == true)
+                if (InventoryPlus.Library.Utility.CheckIfPasswordProtected(Company) == true)
                 {
                     return false;
                 }
@@ -469,13 +462,13 @@ namespace CyleRia.ViewModel
                 RecentCompannies recentcompany_default = new RecentCompannies();
                 recentcompany_default.Company = Company.coname;
                 recentcompany_default.File = file;
-                recentcompany_default.IsDefault = Common.Utilities.Utility.CheckIfLastAccessedCompany(Company) == true;
+                recentcompany_default.IsDefault = InventoryPlus.Library.Utility.CheckIfLastAccessedCompany(Company) == true;
                 DateTime? company_lastupdatedtime = Company.LastUpdatedDate;
                 if (company_lastupdatedtime.HasValue)
                 {
                     recentcompany_default.LastUpdatedDate = company_lastupdatedtime.Value;
                 }
-                recentcompany_default.OpenTime = Common.Utilities.Utility.GetCompanyOpenDate(Company);
+                recentcompany_default.OpenTime = InventoryPlus.Library.Utility.GetCompanyOpenDate(Company);
                 // Matches on the connection string rather than on the possibly rewritten file
                 // path, so an entry stored under the raw path of this open is dropped before the
                 // new one is added.
@@ -511,7 +504,7 @@ namespace CyleRia.ViewModel
                 // The file is written under the local settings path. A failed save falls to the
                 // empty catch below and returns false, and the collection stays updated in memory
                 // even though the file is not.
-                xdoc.Save(Path.Combine(Common.Utilities.Utility.LocalSettingsPath, TableKeyToken.XmlFileRecentComapnies));
+                xdoc.Save(Path.Combine(InventoryPlus.Library.Utility.LocalSettingsPath, TableKeyToken.XmlFileRecentComapnies));
                 return true;
             }
             catch

@@ -7,7 +7,6 @@ using System.Linq;
 using System.Net;
 using System.Windows;
 using System.Windows.Controls;
-using InventoryPlus.Library.Functions;
 using DevExpress.Xpf.Core;
 using System.ServiceModel;
 using System.ServiceModel.Discovery;

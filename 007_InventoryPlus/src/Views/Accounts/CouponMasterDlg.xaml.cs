@@ -1,6 +1,6 @@
 using Business.Data;
 using InventoryPlus.Library;
-using InventoryPlus.Library.Localization;
+using static InventoryPlus.Library.Localization;
 using InventoryPlus.Service;
 using System;
 using System.Collections.Generic;

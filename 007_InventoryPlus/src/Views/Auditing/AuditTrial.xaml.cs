@@ -24,7 +24,7 @@ namespace InventoryPlus.Views.Auditing
             InitializeComponent();
             Loaded += (s, e) =>
             {
-                this.Background = Common.Utility.Instance.GetBackgrndColor();
+                this.Background = InventoryPlus.Library.Utility.Instance.GetBackgrndColor();
 
                 // The start date defaults to the first day of the login month, e.g. a login on 17
                 // March gives 1 March.

@@ -19,7 +19,7 @@ namespace InventoryPlus.Views.Auditing
             InitializeComponent();
             Loaded += (s, e) =>
             {
-                this.Background = Common.Utility.Instance.GetBackgrndColor();
+                this.Background = InventoryPlus.Library.Utility.Instance.GetBackgrndColor();
             };
 
             // Every close, including the title-bar button, leaves the dialog result false.

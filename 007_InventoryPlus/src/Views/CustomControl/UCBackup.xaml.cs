@@ -9,7 +9,6 @@ using System.Windows.Controls;
 using System.Windows.Controls.Primitives;
 using System.Windows.Documents;
 using InventoryPlus.Library;
-using InventoryPlus.Utility;
 using System.Security.Principal;
 using InventoryPlus.Service;
 using InventoryPlus.ViewModel;

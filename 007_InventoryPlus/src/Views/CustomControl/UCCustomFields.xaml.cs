@@ -1,7 +1,6 @@
 using Business.Data;
 using DevExpress.Xpf.Editors;
 using DevExpress.XtraPrinting.Native;
-using InventoryPlus.Classes;
 using InventoryPlus.ViewModel;
 using System;
 using System.ComponentModel;

@@ -4,13 +4,12 @@ using System.Threading.Tasks;
 using System.Windows;
 using System.Windows.Controls;
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using DevExpress.Xpf.Editors;
 using InventoryPlus.GeneralSettings;
 using InventoryPlus.Library;
 using InventoryPlus.ViewModel;
 using NLog;
-using static InventoryPlus.DataUtility;
 
 namespace InventoryPlus.Views.CustomControl
 {

@@ -5,8 +5,6 @@ using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
-using Common.Data;
-using Common.Windows.Enums;
 using System.Collections.Generic;
 using Dapper;
 using InvPlusDBProvider;

@@ -5,7 +5,7 @@ using System.Windows.Controls;
 using InventoryPlus.ViewModel;
 using InventoryPlus.View;
 using System.Windows;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Business.Data;
 using InventoryPlus.Service;
 using InventoryPlus.Library;

@@ -9,11 +9,11 @@ namespace InventoryPlus.Views.Inventory
     using DevExpress.Xpf.Editors;
     using InventoryPlus.Service;
     using InventoryPlus.Views.Sales;
-    using Business.Data.Constants;
+    using static Business.Data.Constants;
     using System.Windows.Controls;
     using DevExpress.Xpf.Grid;
     using InventoryPlus.Library;
-    using LocalResources;
+    using global::LocalResources;
     using DevExpress.Xpo;
     using InventoryPlus.ViewModel;
 

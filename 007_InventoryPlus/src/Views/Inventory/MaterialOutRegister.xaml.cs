@@ -7,14 +7,13 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Documents;
 using System.Windows.Markup;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Business.Data;
 using InventoryPlus.Service;
 using DevExpress.Xpf.Printing;
 using InventoryPlus.ViewModel;
 using Microsoft.Win32;
 using System.ComponentModel;
-using Business.Data.Repositories;
 using DevExpress.Xpf.Grid;
 using DevExpress.Xpf.LayoutControl;
 using DevExpress.Xpf.Editors;
@@ -23,6 +22,7 @@ using DevExpress.Xpf.Grid.HitInfo;
 using NLog;
 using DevExpress.Xpf.Core;
 using InventoryPlus.Library;
+using Common.Utilities;
 namespace InventoryPlus.Views.Inventory
 {
     /// <summary>

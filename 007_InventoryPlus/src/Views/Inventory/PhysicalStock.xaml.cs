@@ -1,6 +1,6 @@
 using Business.Data;
-using Business.Data.Constants;
-using InventoryPlus.LocalResources;
+using static Business.Data.Constants;
+using static InventoryPlus.LocalResources;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
 using InventoryPlus.ViewModel;
@@ -143,7 +143,7 @@ namespace InventoryPlus.Views.Inventory
 
         private Sales_Ledger GetStockByBatch(Items selectedItem)
         {
-            var selBatchList = RepositoryServiceRouter.Instance.GetStockByBatch(Global.CompanyId, selectedItem, null, ModelBase.Constants.SalesJournalType.CSH, "", "", Utility.Instance.ParseToLong(Vm.selectedLocation));
+            var selBatchList = RepositoryServiceRouter.Instance.GetStockByBatch(Global.CompanyId, selectedItem, null, Constants.SalesJournalType.CSH, "", "", Utility.Instance.ParseToLong(Vm.selectedLocation));
             // With no batch records, no dialog is shown and null is returned.
             if (selBatchList != null && selBatchList.Count > 0)
             {
@@ -153,7 +153,7 @@ namespace InventoryPlus.Views.Inventory
                 // zero.
                 batchStockWindow.stockLedgerColl = selBatchList.Where(s => (s.Qty ?? 0) > 0).ToList();
 
-                batchStockWindow.Title = StockVerificationResources.Cap_Batch + ModelBase.Constants.SalesJournalType.CSH + selectedItem.Item_name;
+                batchStockWindow.Title = StockVerificationResources.Cap_Batch + Constants.SalesJournalType.CSH + selectedItem.Item_name;
                 batchStockWindow.ShowDialog();
                 return batchStockWindow.SelectedRow;
             }

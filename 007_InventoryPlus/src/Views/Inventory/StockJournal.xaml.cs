@@ -1,5 +1,5 @@
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using DevExpress.Xpf.Editors;
 using DevExpress.Xpf.Grid;
 using InventoryPlus.Library;

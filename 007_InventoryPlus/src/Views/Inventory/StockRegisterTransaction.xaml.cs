@@ -7,7 +7,7 @@ using System.Windows.Markup;
 using System.Collections.Generic;
 using InventoryPlus.ViewModel;
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using InventoryPlus.Library;
 
 namespace InventoryPlus.Views.Inventory

@@ -69,11 +69,11 @@ namespace InventoryPlus.Views.Others
                 // the catch and Next stays disabled.
                 StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance).Query<Users>(ResourceTable.GetString(8575)).ToList();
                 wizard.IsNextButtonEnabled = true;
-                Common.ShowMessageBar(Localization.WelcomeSmallCaseMsgCaption(), Localization.TestConnectionSucceed(), MessageBoxButton.OK, MessageBoxImage.Information);
+                Library.Utility.ShowMessageBar(Localization.WelcomeSmallCaseMsgCaption(), Localization.TestConnectionSucceed(), MessageBoxButton.OK, MessageBoxImage.Information);
             }
             catch (Exception ex)
             {
-                Common.ShowMessageBar(string.Concat(Localization.ErrMsg, Environment.NewLine, ex.Message), Localization.ErrMsgCaption(), MessageBoxButton.OK, MessageBoxImage.Error);
+                Library.Utility.ShowMessageBar(string.Concat(Localization.ErrMsg, Environment.NewLine, ex.Message), Localization.ErrMsgCaption(), MessageBoxButton.OK, MessageBoxImage.Error);
             }
         }
     }

@@ -1,12 +1,10 @@
 using Business.Data;
-using Business.Data.Constants;
+using static Business.Data.Constants;
 using Common.Utilities;
 
 using DevExpress.Xpf.Core;
 using DevExpress.Xpf.Editors;
 using DevExpress.Xpf.Grid;
-using InventoryPlus.Framework;
-using InventoryPlus.Framework.Utils;
 using LanguageResources = InventoryPlus.Resources.Language.Resources;
 using InventoryPlus.ViewModel;
 using System;

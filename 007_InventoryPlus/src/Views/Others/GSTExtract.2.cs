@@ -5,7 +5,6 @@ using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using DevExpress.Xpf.Core;
-using InventoryPlus.ViewModels;
 using System.Collections;
 using DevExpress.Utils;
 using DevExpress.XtraPrinting;
@@ -15,20 +14,11 @@ using DevExpress.Xpf.Editors;
 using DevExpress.Xpf.Editors.Popups;
 using DevExpress.Xpf.LayoutControl;
 using DevExpress.Xpo;
-using InventoryPlus.BasePages;
-using InventoryPlus.DAO;
 using InventoryPlus.Models;
-using InventoryPlus.Views.CommonWindows;
-using InventoryPlus.Views.DialogWindow;
 using Common;
-using InventoryPlus.Report;
 using System.ServiceModel.Security.Tokens;
-using InventoryPlus.BLL;
-using InventoryPlus.util;
 using DevExpress.XtraReports.UI;
-using InventoryPlus.BusinessUtility;
 using static System.Windows.Forms.VisualStyles.VisualStyleElement.TrackBar;
-using KellermanSoftware.CompareNetObjects;
 using DevExpress.Xpf.Grid;
 
 namespace InventoryPlus.Views.Others

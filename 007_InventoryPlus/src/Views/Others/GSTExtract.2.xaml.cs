@@ -2,8 +2,6 @@ using DevExpress.Spreadsheet;
 using DevExpress.Xpf.Core;
 using DevExpress.Xpf.Spreadsheet;
 using InventoryPlus.Library;
-using InventoryPlus.Library.Common;
-using InventoryPlus.Library.DynamicGrid;
 using InventoryPlus.ViewModel;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;

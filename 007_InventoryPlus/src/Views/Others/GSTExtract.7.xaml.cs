@@ -10,12 +10,10 @@ using CsvHelper;
 using System.Windows.Forms;
 using System.Runtime.CompilerServices;
 using Microsoft.CSharp.RuntimeBinder;
-using BIModel;
 
 
 using LocalResources;
 using Common;
-using InvPlus;
 
 namespace InventoryPlus.Views.Others
 {

@@ -153,7 +153,7 @@ namespace InventoryPlus.Views.Others
                 return;
             }
             isContentLoaded = true;
-            System.Uri resourceLocater = new System.Uri("/InventoryPlusApp;component/views/others/gstextract.xaml", System.UriKind.Relative);
+            System.Uri resourceLocater = new System.Uri("/InventoryPlus;component/views/others/gstextract.xaml", System.UriKind.Relative);
             System.Windows.Application.LoadComponent(this, resourceLocater);
         }
         

@@ -7,15 +7,10 @@ using DevExpress.XtraReports.UI;
 using DevExpress.Data.Filtering;
 using DevExpress.Xpf.Printing;
 using System.Data;
-using InventoryPlus.PlugIns;
 using Business.Data;
 using System.Data.Common;
 using NLog;
-using InventoryPlus.EntityManager;
-using InventoryPlus.DataAccessLayer;
-using InventoryPlus.ViewModels;
 using InventoryPlus.Reports;
-using InventoryPlus.Infrastructure;
 
 namespace InventoryPlus.Views.Others
 {

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Runtime.CompilerServices;
 using System.Windows;
 using DevExpress.Xpf.Core;
-using InventoryPlus.ViewModels;
 using System.IO;
 using System.Data.SqlClient;
 using DevExpress.Xpf.Grid;

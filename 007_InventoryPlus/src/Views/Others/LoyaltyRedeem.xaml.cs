@@ -19,7 +19,6 @@ using DevExpress.Pdf.OpenTypeFonts;
 using System.Data;
 using InvPlusDBProvider;
 using System.Data.SqlClient;
-using Business.Data.Rpt;
 
 namespace InventoryPlus.Views.Others
 {

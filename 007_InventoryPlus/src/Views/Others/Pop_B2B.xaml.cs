@@ -13,7 +13,6 @@ using DevExpress.Printing;
 using DevExpress.Pdf.OpenTypeFonts;
 using InvPlusDBProvider;
 using System.Data.SqlClient;
-using Business.Data.Rpt;
 
 namespace InventoryPlus.Views.Others
 {

@@ -1,17 +1,14 @@
 using DevExpress.Xpf.Core;
 using InventoryPlus.Library;
-using InventoryPlus.Model;
 using Newtonsoft.Json;
-using Plugin.INVPlus.Base;
-using Plugin.INVPlus.Const;
 using System;
 using System.Reflection;
 using System.Text;
 using System.Windows;
 using System.Windows.Input;
 using System.Windows.Navigation;
+using DevExpress.Mvvm;
 using DialogResult=System.Windows.Forms.DialogResult;
-using MessageBox=DevExpress.Xpf.Core.MessageBox;
 
 namespace InventoryPlus.Views.Others;
 

@@ -14,7 +14,6 @@ using DevExpress.Printing;
 using DevExpress.Pdf.OpenTypeFonts;
 using InvPlusDBProvider;
 using System.Data.SqlClient;
-using Business.Data.Rpt;
 using DevExpress.Xpf.Editors;
 
 namespace InventoryPlus.Views.Others

@@ -5,12 +5,8 @@ using DevExpress.Xpf.Grid;
 using DevExpress.Xpf.Printing;
 using DevExpress.XtraPrinting;
 using DevExpress.XtraReports.UI;
-using InventoryPlus.CommonServices;
 using InventoryPlus.Library;
 using InventoryPlus.Models;
-using InventoryPlus.Providers;
-using InventoryPlus.ViewModels;
-using InventoryPlus.ViewModels.StockAndValuation;
 using InventoryPlus.Views.Sales;
 using System;
 using System.Collections.Generic;
@@ -18,6 +14,7 @@ using System.IO;
 using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.Views.Reports
 {

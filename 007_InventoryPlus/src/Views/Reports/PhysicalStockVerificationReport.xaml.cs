@@ -1,7 +1,6 @@
 using DevExpress.Xpf.Bars;
 
 using InventoryPlus.ViewModel;
-using InventoryPlus.Views.Printing;
 
 using System;
 using System.Collections.Generic;
@@ -15,6 +14,7 @@ using System.IO;
 using Business.Data;
 using Common.Utilities;
 using InventoryPlus.Service;
+using InventoryPlus.Library;
 
 namespace InventoryPlus.Views.Reports
 {

@@ -1,7 +1,5 @@
-using Business.Data.Constants;
-using InventoryPlus.Commands;
+using static Business.Data.Constants;
 using InventoryPlus.GeneralSettings;
-using Library.GeneralSettings;
 using System;
 using System.Collections.Generic;
 using System.Text;

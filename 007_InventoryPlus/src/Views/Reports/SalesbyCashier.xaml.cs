@@ -101,7 +101,7 @@ namespace InventoryPlus.Views.Reports
 			{
 				// This clause adds its own leading "And", so it does not use the length check the
 				// other filters use.
-				@string += string.Format(@" And [COMPLETED_TIME] >= {0} and [COMPLETED_TIME] <= {1}", Common.Utility.ToSqlLiteral(this.txtFromDate.DateTime), Common.Utility.ToSqlLiteral(this.txtToDate.DateTime));
+				@string += string.Format(@" And [COMPLETED_TIME] >= {0} and [COMPLETED_TIME] <= {1}", InventoryPlus.Library.Utility.ToSqlLiteral(this.txtFromDate.DateTime), InventoryPlus.Library.Utility.ToSqlLiteral(this.txtToDate.DateTime));
 			}
 
 			if (this.chkByUsers.IsChecked.HasValue && this.chkByUsers.IsChecked.Value)

@@ -12,7 +12,6 @@ using System.Threading.Tasks;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
-using User_Rights_Config;
 
 namespace InventoryPlus.Views.Reports
 {
@@ -45,9 +44,9 @@ namespace InventoryPlus.Views.Reports
             txtToDateSlowMOving.EditValue = Library.Utility.Instance.GetServerDate().Date;
             if (Vm.StockSummaryColl == null)
                 Vm.StockSummaryColl = new System.Collections.Generic.List<Sales_Ledger>();
-            if (UserRightsParent.RolePermission(InventoryPlus.Library.Constants.USR__REPORT_STOCK_SUMMARY, InventoryPlus.Library.Constants.USR_ADDITIONAL_STOCK_SUMMARY__HIDE_VALUE_IN_REPORT) == true)
+            if (UserRightsParent.RolePermission(Constants.USR__REPORT_STOCK_SUMMARY, Constants.USR_ADDITIONAL_STOCK_SUMMARY__HIDE_VALUE_IN_REPORT) == true)
                 grdStockBook.Columns.Where(c => c.FieldName == "value").FirstOrDefault().Visible = false;
-            if (UserRightsParent.RolePermission(InventoryPlus.Library.Constants.USR__REPORT_STOCK_SUMMARY, InventoryPlus.Library.Constants.USR_ADDITIONAL_STOCK_SUMMARY__HIDE_LOCATION_COL) == true)
+            if (UserRightsParent.RolePermission(Constants.USR__REPORT_STOCK_SUMMARY, Constants.USR_ADDITIONAL_STOCK_SUMMARY__HIDE_LOCATION_COL) == true)
             {
                 cmbLocations.Visibility = seperatorLocations.Visibility = System.Windows.Visibility.Collapsed;
             }
@@ -108,7 +107,7 @@ namespace InventoryPlus.Views.Reports
                         && (Keyboard.Modifiers & ModifierKeys.Shift) == ModifierKeys.Shift)
                     {
                         e.Handled = true;
-                        if (MessageBox.Show(InventoryPlus.Library.Constants.MSG_CONFIRM_SAVE_LAYOUT, Application.Current.MainWindow.Title,
+                        if (MessageBox.Show(Constants.MSG_CONFIRM_SAVE_LAYOUT, Application.Current.MainWindow.Title,
                                             MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.No) == MessageBoxResult.No)
                             return;
                         Layout_Info layout = Library.Utility.Instance.FindLayoutInfo(4);
@@ -354,7 +353,7 @@ namespace InventoryPlus.Views.Reports
                 btnPrint.IsEnabled = false;
             }
 
-            if (UserRightsParent.RolePermission(InventoryPlus.Library.Constants.USR__REPORT_STOCK_SUMMARY, InventoryPlus.Library.Constants.USR_ADDITIONAL_STOCK_SUMMARY__HIDE_VALUE_IN_REPORT) == true)
+            if (UserRightsParent.RolePermission(Constants.USR__REPORT_STOCK_SUMMARY, Constants.USR_ADDITIONAL_STOCK_SUMMARY__HIDE_VALUE_IN_REPORT) == true)
                 grdStockBook.Columns[ResourceTable.GetString(26420)].Visible = false;
 
             // This only turns the value-related columns on; it never hides them again.
@@ -443,7 +442,7 @@ namespace InventoryPlus.Views.Reports
             itemcomp.FirstOrDefault().PrintDate = DateTime.Now;
             // The location name goes on the printout only when the role does not hide the location
             // column.
-            if (UserRightsParent.RolePermission(InventoryPlus.Library.Constants.USR__REPORT_STOCK_SUMMARY, InventoryPlus.Library.Constants.USR_ADDITIONAL_STOCK_SUMMARY__HIDE_LOCATION_COL) == false)
+            if (UserRightsParent.RolePermission(Constants.USR__REPORT_STOCK_SUMMARY, Constants.USR_ADDITIONAL_STOCK_SUMMARY__HIDE_LOCATION_COL) == false)
                 itemcomp.FirstOrDefault().StockLocation = cmbLocations.DisplayText;
 
             XtraReport rpt = Library.Utility.Instance.CreatePrintableReport();

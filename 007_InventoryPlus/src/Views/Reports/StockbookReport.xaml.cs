@@ -16,7 +16,6 @@ using DevExpress.XtraReports.UI;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
 using InventoryPlus.ViewModel;
-using InventoryPlus.Enum;
 using CheckBox = System.Windows.Controls.CheckBox;
 using MessageBox = System.Windows.MessageBox;
 

@@ -13,7 +13,6 @@ using System.Linq;
 using System.Text;
 using System.Windows;
 using System.Windows.Controls;
-using Business.Library;
 using DevExpress.Xpf.Editors;
 
 namespace InventoryPlus.Views.Reports

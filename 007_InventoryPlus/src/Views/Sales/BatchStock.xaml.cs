@@ -127,6 +127,7 @@ namespace InventoryPlus.Views.Sales
         public SalesViewModel Vm
         {
             get { return (SalesViewModel)DataContext; }
+            set { DataContext = value; }
         }
 
         /// <summary>

@@ -3,8 +3,7 @@ using InventoryPlus.GeneralSettings;
 using InventoryPlus.Library;
 using InventoryPlus.Views.CustomControl;
 using Business.Data;
-using Business.Data.Constants;
-using InventoryPlus.Views.General;
+using static Business.Data.Constants;
 using InventoryPlus.Views.Others;
 using System;
 using System.Collections.Generic;
@@ -188,7 +187,7 @@ namespace InventoryPlus.Views.Sales
         /// The window expects its DataContext to be a SalesViewModel. Every handler reads state
         /// through this cast.
         /// </summary>
-        public InventoryPlus.ViewModel.SalesViewModel Vm { get { return (InventoryPlus.ViewModel.SalesViewModel)this.DataContext; } }
+        public InventoryPlus.ViewModel.SalesViewModel Vm { get { return (InventoryPlus.ViewModel.SalesViewModel)this.DataContext; } set { this.DataContext = value; } }
         private void ShowMasterField()
         {
             foreach (var itm in Vm.CustomfieldSalesHeaderColl)

@@ -32,7 +32,7 @@ namespace InventoryPlus.Views.Sales
 
         #region Properties
 
-        public SalesViewModel Vm => (SalesViewModel)DataContext;
+        public SalesViewModel Vm { get => (SalesViewModel)DataContext; set => DataContext = value; }
         public List<Sales_header> SalesDetail;
 
         #endregion

@@ -5,12 +5,10 @@ using System.Windows.Input;
 using System.Windows.Media.Imaging;
 using InventoryPlus.Library;
 using Business.Data;
-using InventoryPlus.Repository;
 using DevExpress.Xpf.Grid;
 using InventoryPlus.GeneralSettings;
 using InventoryPlus.ViewModel;
 using DevExpress.Xpf.Core;
-using InventoryPlus.Extension.Validations;
 
 namespace InventoryPlus.Views.Sales
 {

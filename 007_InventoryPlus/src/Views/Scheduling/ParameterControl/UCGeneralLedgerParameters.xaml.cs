@@ -1,6 +1,4 @@
-using InventoryPlus.Class;
 using InventoryPlus.ViewModel;
-using InventoryPlus.ViewModel.Common.ReportHelper;
 using LocalResources;
 using System.Collections.Generic;
 using System.Data;

@@ -2,13 +2,9 @@ using System.Windows;
 using System.Windows.Controls;
 using InventoryPlus.ViewModel;
 using Business.Data;
-using InventoryPlus.Class;
 using DevExpress.XtraPrinting;
 using System;
-using InventoryPlus.Class.MethodArgs;
-using InventoryPlus.ViewModel.Common.ReportHelper;
 using LocalResources;
-using LocalStorage.Common;
 
 namespace InventoryPlus.Views.Scheduling.ParameterControl
 {

@@ -1,0 +1,31 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.App   sites: 
+namespace InventoryPlus {
+partial class App {
+    internal static CurrentSessionGroup CurrentSession { get; set; } = new CurrentSessionGroup();   // SalesViewModel.17.cs:61, SalesViewModel.17.cs:86, SalesViewModel.17.cs:98
+    public partial class CurrentSessionGroup {
+        public CompanyGroup Company { get; set; } = new CompanyGroup();
+        public partial class CompanyGroup {
+            public long CompanyId { get; set; }
+        }
+        public UserGroup User { get; set; } = new UserGroup();
+        public partial class UserGroup {
+            public BranchGroup Branch { get; set; } = new BranchGroup();
+            public partial class BranchGroup {
+                public char BranchName { get; set; }
+            }
+            public string UserName { get; set; }
+        }
+    }
+    internal void InitializeComponent() { }   // Program.cs:31
+    internal static MessageBoxGroup MessageBox { get; set; } = new MessageBoxGroup();   // MainWindow.2.cs:233
+    public partial class MessageBoxGroup {
+        public void ShowWarning(string p0, string p1) { }
+    }
+    internal static void MsgBox(string message, string title, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) { }   // SendEmailDlg.5.xaml.cs:34, SendEmailDlg.5.xaml.cs:50, SendEmailDlg.5.xaml.cs:56
+    internal static string ResourceNameSpace { get; set; }   // CompanyOpenFromServer.xaml.cs:187, CompanyOpenFromServer.xaml.cs:194, CompanyOpenFromServer.xaml.cs:234
+    internal static string Tr(string arg0) => default;   // ReportScheduling.xaml.cs:70, ReportScheduling.xaml.cs:73, ReportScheduling.xaml.cs:113
+}
+}

@@ -1,0 +1,7 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:BranchKeyExtractor   sites: 
+partial class BranchKeyExtractor {
+    public static object Normalize(dynamic arg0) => default;   // PurchaseViewModel.8.cs:132, PurchaseViewModel.8.cs:139, PurchaseViewModel.8.cs:146
+}

@@ -1,0 +1,21 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Service.MasterDataService.CacheEntry   sites: 
+namespace InventoryPlus.Service {
+partial class MasterDataService {
+partial class CacheEntry {
+    public dynamic Branch_Info { get; set; }   // MasterDataService.cs:412, MasterDataService.cs:414
+    public dynamic CacheSize { get; set; }   // MasterDataService.cs:131
+    public Business.Data.company Company { get; set; }   // MasterDataService.cs:240, MasterDataService.cs:242
+    public DatabaseSettingsGroup DatabaseSettings { get; set; } = new DatabaseSettingsGroup();   // MasterDataService.cs:282, MasterDataService.cs:286, MasterDataService.cs:326
+    public partial class DatabaseSettingsGroup {
+        public object Config { get; set; }
+        public System.Collections.Generic.List<Business.Data.SystemParameter> SystemParameters { get; set; }
+    }
+    public dynamic Locations { get; set; }   // MasterDataService.cs:454, MasterDataService.cs:456
+    public dynamic Payment_Modes { get; set; }   // MasterDataService.cs:370, MasterDataService.cs:372
+    public void SetMasterData(Business.Data.MasterDataSet masterData, System.Threading.CancellationToken cancellationToken) { }   // MasterDataService.cs:158
+}
+}
+}

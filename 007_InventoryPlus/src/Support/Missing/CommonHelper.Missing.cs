@@ -1,0 +1,14 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.LocalResources.CommonHelper   sites: 
+namespace InventoryPlus {
+partial class LocalResources {
+partial class CommonHelper {
+    internal static ComboBoxEditHelperGroup ComboBoxEditHelper { get; set; } = new ComboBoxEditHelperGroup();   // UCExpireItemsParameters.xaml.cs:26
+    public partial class ComboBoxEditHelperGroup {
+        public dynamic GetValueInt(System.Windows.Controls.ComboBox p0) => default;
+    }
+}
+}
+}

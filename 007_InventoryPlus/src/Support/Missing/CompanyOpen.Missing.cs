@@ -1,0 +1,12 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Views.Accounts.CompanyOpen   sites: 
+namespace InventoryPlus.Views.Accounts {
+partial class CompanyOpen {
+    internal cboCompanyNameGroup cboCompanyName { get; set; } = new cboCompanyNameGroup();   // MainWindow.3.cs:57
+    public partial class cboCompanyNameGroup {
+        public dynamic EditValue { get; set; }
+    }
+}
+}

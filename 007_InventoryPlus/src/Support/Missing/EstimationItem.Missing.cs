@@ -1,0 +1,12 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Views.EstimationItem   sites: 
+namespace InventoryPlus.Views {
+partial class EstimationItem {
+    internal lblMaterialNameGroup lblMaterialName { get; set; } = new lblMaterialNameGroup();   // Estimation.xaml.cs:693
+    public partial class lblMaterialNameGroup {
+        public string Content { get; set; }
+    }
+}
+}

@@ -1,0 +1,151 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// EXT   sites: 
+internal static partial class MissingExtensions {
+    public static void AddDesignerParameters(this DevExpress.XtraReports.UI.XtraReport value, string reportName) { }   // ReportBuilder.xaml.cs:144
+    public static void AddItems(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Generic.List<Business.Data.Items_StockReports> arg0) { }   // ProcessReportDelivery.cs:86
+    public static void AddItemsAndSetSelectedItem(this DevExpress.Xpf.Editors.ComboBoxEdit value, dynamic langColl) { }   // frmUsers.xaml.cs:53, frmUsers.xaml.cs:54, frmUsers.xaml.cs:55
+    public static System.Collections.Generic.List<dynamic> AsEnumerable(this System.Data.DataTable value) => default;   // Dashboard.xaml.cs:242, Dashboard.xaml.cs:305
+    public static dynamic Batch(this System.Collections.Generic.List<Business.Data.Items> value, int arg0) => default;   // StockbookReport.xaml.cs:297
+    public static System.Collections.Generic.IEnumerable<System.Collections.Generic.IEnumerable<long>> Batch(this System.Collections.Generic.List<long> value, int arg0) => default;   // GledgerReport.xaml.cs:503
+    public static dynamic Batch(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Items> value, int arg0) => default;   // FinancialReportViewModel.cs:805
+    public static void BindingValue(this System.Windows.FrameworkElement value, System.Windows.DependencyProperty textProperty, dynamic dimesion_name) { }   // SalesEntry.2.xaml.cs:138, SalesEntry.2.xaml.cs:145, SalesEntry.2.xaml.cs:152
+    public static void Clear(this string value) { }   // SalesViewModel.8.cs:139
+    public static dynamic Contains(this int value, string searchTerm) => default;   // InventoryService.2.cs:287
+    public static bool Contains(this System.Collections.Generic.Dictionary<string, string> value, dynamic selectedTheme) => default;   // LoginWindow.xaml.cs:284
+    public static dynamic ConvertStringToDecimal_Type(this decimal? value) => default;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
+    public static dynamic ConvertStringToDecimal_Type(this long value) => default;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
+    public static dynamic ConvertToString(this System.Text.StringBuilder value) => default;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
+    public static int Count(this long value) => default;   // RepositoryService.2.cs:295
+    public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.3.cs:57, SalesViewModel.3.cs:134, SalesViewModel.3.cs:178
+    public static void DebugThis(this NLog.Logger value, string arg0) { }   // AppStartup.3.cs:139, AppStartup.3.cs:149, AppStartup.3.cs:150
+    public static string Description(this Business.Data.Constants.SyncModule value) => default;   // LocationsViewModel.cs:455
+    public static string DescriptiveName(this Business.Data.Constants.BrokerageType value) => default;   // SalesViewModel.20.cs:46
+    public static void Dispose(this System.Collections.Generic.List<Business.Data.Item_rates> value) { }   // ViewModelFactory.cs:350
+    public static bool EqualsEx(this object value, dynamic item) => default;   // SalesEntry.xaml.cs:69, SalesEntry.xaml.cs:71
+    public static void ErrorThis(this NLog.Logger value, System.Exception ex, string arg1) { }   // AppStartup.3.cs:115, AppStartup.3.cs:127, AppStartup.3.cs:157
+    public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.2.cs:154, PurchaseViewModel.2.cs:155
+    public static System.Collections.Generic.List<Business.Data.Custom_field_master> FilterCustomFields(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // EstimationViewModel.cs:616, EstimationViewModel.cs:618
+    public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => default;   // Utility.2.cs:175
+    public static string fix_any1ReportWhareClause(this string value, string arg0 = default) => default;   // AnalysisViewModel.cs:124, AnalysisViewModel.cs:129, AnalysisViewModel.cs:136
+    public static dynamic FormatString(this string value, int customer_Id) => default;   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
+    public static dynamic Get(this DevExpress.Xpf.Editors.DateEdit value) => default;   // GstExtract.6.xaml.cs:28, GstExtract.6.xaml.cs:28
+    public static dynamic GetAuditDataOnUpate(this System.Text.StringBuilder value, string old, Business.Data.Heads selectedItem) => default;   // AccountInfoViewModel.cs:261, AccountInfoViewModel.cs:308
+    public static long GetColumnNameFromFriendlyName(this Business.Data.Custom_field_master value) => default;   // SalesDetails.xaml.cs:205
+    public static System.Collections.Generic.List<Business.Data.Custom_field_master> GetCustomFieldMasterHeader(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // WorkOrderViewModel.cs:339, WorkOrderViewModel.cs:342
+    public static string GetDataForCustomModifyHistory(this System.Text.StringBuilder value) => default;   // BrokerageViewModel.cs:236, BrokerageViewModel.cs:276
+    public static dynamic GetDate(this DevExpress.Xpf.Editors.DateEdit value) => default;   // VoucherTransaction.xaml.cs:67, VoucherTransaction.xaml.cs:68, GSTExtract.8.xaml.cs:21
+    public static string GetDescription(this Business.Data.Constants.SyncModule value) => default;   // DBSync.cs:189
+    public static dynamic GetDescription(this Business.Data.Constants.SyncOperations value) => default;   // DBSync.cs:189
+    public static dynamic GetDiscountValue(this Business.Data.Discount_Coupon value) => default;   // LoyaltyRedeem.xaml.cs:53, LoyaltyRedeem.xaml.cs:92
+    public static dynamic GetEnumIndex(this System.Windows.Controls.Button value) => default;   // SalesEntry.4.xaml.cs:30, SalesEntry.4.xaml.cs:176, SalesEntry.4.xaml.cs:194
+    public static dynamic GetGridSetting(this DevExpress.Xpf.Grid.GridControl value, dynamic name) => default;   // PersonIncharge.xaml.cs:141, PersonIncharge.xaml.cs:147, PersonIncharge.xaml.cs:253
+    public static dynamic GetGuid(this System.Reflection.Assembly value) => default;   // SingleInstanceGuard.cs:15
+    public static object GetIndex(this int value) => default;   // UsersForgetPassword.xaml.cs:99, UsersForgetPassword.xaml.cs:100, UsersForgetPassword.xaml.cs:107
+    public static Business.Data.Purchase_invoice GetItemAt(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> value, int selectedIndex) => default;   // PurchaseViewModel.3.cs:317
+    public static dynamic GetItemSearchFieldValue(this Business.Data.Items value, Business.Data.Constants.ItemSearchField fieldValue) => default;   // InventoryService.2.cs:183, InventoryService.2.cs:199, InventoryService.2.cs:200
+    public static object GetLoyaltyBalance(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:44, LoyaltyRedeem.xaml.cs:67
+    public static dynamic GetLoyaltyRedeemAmount(this Business.Data.Sales_header value) => default;   // LoyaltyRedeem.xaml.cs:67, LoyaltyRedeem.xaml.cs:76
+    public static dynamic GetMessage(this System.Windows.Markup.XmlLanguage value, string arg0) => default;   // Home.5.xaml.cs:104
+    public static dynamic GetSelectedEntities<T0>(this DevExpress.Xpf.Grid.GridControl value) => default;   // VoucherTransaction.xaml.cs:121
+    public static dynamic GetSelectedValue(this DevExpress.Xpf.Editors.ComboBoxEdit value) => default;   // VoucherTransaction.xaml.cs:72, VoucherTransaction.xaml.cs:78
+    public static dynamic GetString(this string value) => default;   // UsersForgetPassword.xaml.cs:41, UsersForgetPassword.xaml.cs:45, UsersForgetPassword.xaml.cs:45
+    public static dynamic GetTrimmedIfNoString(this string value) => default;   // Purchase.9.xaml.cs:64
+    public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.17.cs:139
+    public static dynamic GetValueOrDefault(this string value, dynamic today = default) => default;   // GeneralLedgerViewModel.3.cs:23, SalesViewModel.11.cs:81, SalesViewModel.11.cs:83
+    public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) { }   // MasterDataService.5.cs:55, MasterDataService.5.cs:87, MasterDataService.5.cs:116
+    public static bool IsCash(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:73
+    public static bool IsRequired(this string value) => default;   // SettingsViewModel.cs:336, SettingsViewModel.cs:350, SettingsViewModel.cs:361
+    public static decimal? IsRounding(this decimal value, dynamic decimals) => default;   // GeneralLedgerViewModel.3.cs:93
+    public static dynamic LanguageString(this long value) => default;   // PurchaseItem.xaml.cs:120
+    public static void LoadLayoutFromStream(this DevExpress.XtraReports.UI.XtraReport value, System.IO.Stream stream) { }   // ServiceReport.xaml.cs:309
+    public static dynamic QueryParser(this string value, string arg0) => default;   // MaterialMovementViewModel.cs:863
+    public static void RefreshSplFieldsValue(this System.Windows.Controls.ContentControl value, Business.Data.Purchase_invoice selectedPurchaseInvoice) { }   // PurchaseItem.xaml.cs:168, PurchaseItem.xaml.cs:169, PurchaseItem.xaml.cs:170
+    public static void ResetSerial(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Heads> value, int arg0, Business.Data.Heads arg1) { }   // BrokerageViewModel.cs:130, BrokerageViewModel.cs:141
+    public static Business.Data.company SelectByKey(this Business.Data.company value, dynamic company) => default;   // Home.2.xaml.cs:30, Home.2.xaml.cs:33
+    public static void SetDiscountValue(this Business.Data.Discount_Coupon value, decimal arg0) { }   // LoyaltyRedeem.xaml.cs:55
+    public static void SetIsActive(this Business.Data.SMS_Settings value, bool arg0) { }   // SettingsSMS.xaml.cs:44
+    public static void SetPrinterDistanceLeftToRight(this DevExpress.Xpf.PivotGrid.PivotGridControl value, System.Windows.Window arg0) { }   // Dashboard.xaml.cs:403, Dashboard.xaml.cs:408, Dashboard.xaml.cs:413
+    public static void SetReportLayoutType(this DevExpress.Xpf.PivotGrid.PivotGridControl value, bool arg0, bool arg1) { }   // Dashboard.xaml.cs:402, Dashboard.xaml.cs:407, Dashboard.xaml.cs:412
+    public static void SqliteTableFix(this System.Data.IDbConnection value) { }   // RepositoryService.4.cs:20, RepositoryService.4.cs:107, RepositoryService.4.cs:184
+    public static string StringValueOf(this Business.Data.Constants.BrokerageType value) => default;   // SettingsViewModel.cs:301
+    public static string StringValueOf(this Business.Data.Constants.FieldMask value) => default;   // SettingsViewModel.cs:397, SettingsViewModel.cs:397
+    public static string ToDbField(this string value) => default;   // WorkOrderViewModel.cs:660, WorkOrderViewModel.cs:702, WorkOrderViewModel.cs:706
+    public static System.Collections.Generic.List<dynamic> ToList(this Business.Data.Item_Bundle value) => default;   // PurchaseOrderAutoGenerate.xaml.cs:550
+    public static System.Collections.Generic.List<dynamic> ToList(this long value) => default;   // RepositoryService.2.cs:262
+    public static dynamic ToList<T0>(this System.Collections.Generic.IEnumerable<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.9.cs:47, SalesViewModel.9.cs:74
+    public static System.Collections.Generic.List<Business.Data.Sales_invoice> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.8.cs:244
+    public static System.Collections.Generic.List<Business.Data.Stock_register> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger> value) => default;   // StockJournalViewModel.cs:211, StockJournalViewModel.cs:231, StockJournalViewModel.cs:301
+    public static System.Collections.Generic.List<Business.Data.Custom_field_master> ToListCustomFieldMaster(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // StockJournalViewModel.cs:150, StockJournalViewModel.cs:151
+    public static string ToSqliteQuery(this string value) => default;   // RepositoryService.2.cs:134, RepositoryService.2.cs:146, RepositoryService.2.cs:248
+    public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.7.cs:114
+    public static void UpdateChangeAmount(this Business.Data.Sales_payment value, decimal? total_amount) { }   // SalesEntry.11.xaml.cs:132
+    public static string Value(this Business.Data.Constants.StockGroupType value) => default;   // Utility.cs:275
+    public static System.Collections.Generic.List<dynamic> Where(this Business.Data.MasterDataSet value, System.Func<dynamic,dynamic> arg0) => default;   // Utility.2.cs:134
+    public static string WorkOrderConsumption(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:165
+    public static string WorkOrderProduction(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:172
+    public static void WriteToCSV(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Concurrent.ConcurrentBag<Business.Data.Items_StockReports> concurrentResults) { }   // StockbookViewModel.cs:308
+}
+internal static partial class ResourceDictionaryTexts {
+    extension(System.Windows.ResourceDictionary resources) {
+        public string AccessDenied => ResourceText.Lookup(resources, "AccessDenied");
+        public string AccessDeniedMessage => ResourceText.Lookup(resources, "AccessDeniedMessage");
+        public string AccessDeniedTitle => ResourceText.Lookup(resources, "AccessDeniedTitle");
+        public string ApplicationTitle => ResourceText.Lookup(resources, "ApplicationTitle");
+        public string AppTitle => ResourceText.Lookup(resources, "AppTitle");
+        public string bConfrimCreateNewRecord => ResourceText.Lookup(resources, "bConfrimCreateNewRecord");
+        public string bConfrimUpdateRecord => ResourceText.Lookup(resources, "bConfrimUpdateRecord");
+        public string bDuplicate => ResourceText.Lookup(resources, "bDuplicate");
+        public string bKeyAlreadyExist => ResourceText.Lookup(resources, "bKeyAlreadyExist");
+        public string bRecordCreated => ResourceText.Lookup(resources, "bRecordCreated");
+        public string bRecordDeleted => ResourceText.Lookup(resources, "bRecordDeleted");
+        public string bRecordUpdated => ResourceText.Lookup(resources, "bRecordUpdated");
+        public string bSuccess => ResourceText.Lookup(resources, "bSuccess");
+        public string Confirm => ResourceText.Lookup(resources, "Confirm");
+        public string DebitCreditMismatchMessage => ResourceText.Lookup(resources, "DebitCreditMismatchMessage");
+        public string DeleteVoucherConfirm => ResourceText.Lookup(resources, "DeleteVoucherConfirm");
+        public string DoYouWantDeleteThisRecords => ResourceText.Lookup(resources, "DoYouWantDeleteThisRecords");
+        public string DueCustomerLabel => ResourceText.Lookup(resources, "DueCustomerLabel");
+        public string DueVendorLabel => ResourceText.Lookup(resources, "DueVendorLabel");
+        public string Information => ResourceText.Lookup(resources, "Information");
+        public string JournalHeader => ResourceText.Lookup(resources, "JournalHeader");
+        public string JournalVoucherName => ResourceText.Lookup(resources, "JournalVoucherName");
+        public string JournalVoucherTitle => ResourceText.Lookup(resources, "JournalVoucherTitle");
+        public string LedgerRequiredMessage => ResourceText.Lookup(resources, "LedgerRequiredMessage");
+        public string MessageBox_Question => ResourceText.Lookup(resources, "MessageBox_Question");
+        public string MSG_SendEmailFailed => ResourceText.Lookup(resources, "MSG_SendEmailFailed");
+        public string NeedToFillPassword => ResourceText.Lookup(resources, "NeedToFillPassword");
+        public string NeedToFillUsername => ResourceText.Lookup(resources, "NeedToFillUsername");
+        public string NewFinancialYearMessage => ResourceText.Lookup(resources, "NewFinancialYearMessage");
+        public string NoAmountMessage => ResourceText.Lookup(resources, "NoAmountMessage");
+        public string PaidToLabel => ResourceText.Lookup(resources, "PaidToLabel");
+        public string PaymentHeader => ResourceText.Lookup(resources, "PaymentHeader");
+        public string PaymentVoucherName => ResourceText.Lookup(resources, "PaymentVoucherName");
+        public string PaymentVoucherTitle => ResourceText.Lookup(resources, "PaymentVoucherTitle");
+        public string PleaseConfirmMsg => ResourceText.Lookup(resources, "PleaseConfirmMsg");
+        public string PleaseenterValidteEmailAddress => ResourceText.Lookup(resources, "PleaseenterValidteEmailAddress");
+        public string Pleaseselectatleast1Rolefortheuser => ResourceText.Lookup(resources, "Pleaseselectatleast1Rolefortheuser");
+        public string ReceiptHeader => ResourceText.Lookup(resources, "ReceiptHeader");
+        public string ReceiptVoucherName => ResourceText.Lookup(resources, "ReceiptVoucherName");
+        public string ReceiptVoucherTitle => ResourceText.Lookup(resources, "ReceiptVoucherTitle");
+        public string ReceivedFromLabel => ResourceText.Lookup(resources, "ReceivedFromLabel");
+        public string RefreshAccountsConfirm => ResourceText.Lookup(resources, "RefreshAccountsConfirm");
+        public string RestartToApplyLanguage => ResourceText.Lookup(resources, "RestartToApplyLanguage");
+        public string SaveSuccessMsg => ResourceText.Lookup(resources, "SaveSuccessMsg");
+        public string SaveVoucherConfirm => ResourceText.Lookup(resources, "SaveVoucherConfirm");
+        public string sYouAreNotAllowedToAddNewRecords => ResourceText.Lookup(resources, "sYouAreNotAllowedToAddNewRecords");
+        public string TXT_SupportLimit => ResourceText.Lookup(resources, "TXT_SupportLimit");
+        public string TXT_SupportNo => ResourceText.Lookup(resources, "TXT_SupportNo");
+        public string TXT_SupportPro1 => ResourceText.Lookup(resources, "TXT_SupportPro1");
+        public string TXT_SupportPro2 => ResourceText.Lookup(resources, "TXT_SupportPro2");
+        public string TXT_SupportPro3 => ResourceText.Lookup(resources, "TXT_SupportPro3");
+        public string TXT_SupportProInf1 => ResourceText.Lookup(resources, "TXT_SupportProInf1");
+        public string TXT_SupportProInf2 => ResourceText.Lookup(resources, "TXT_SupportProInf2");
+        public string UpdateVoucherConfirm => ResourceText.Lookup(resources, "UpdateVoucherConfirm");
+        public string vEmailRegEx => ResourceText.Lookup(resources, "vEmailRegEx");
+        public string VoucherCaption => ResourceText.Lookup(resources, "VoucherCaption");
+        public string VoucherHeaderSuffix => ResourceText.Lookup(resources, "VoucherHeaderSuffix");
+        public string YouCantDelete => ResourceText.Lookup(resources, "YouCantDelete");
+    }
+}

@@ -1,0 +1,22 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:Globals   sites: 
+partial class Globals {
+    public static CompanyDetailsGroup CompanyDetails { get; set; } = new CompanyDetailsGroup();   // MainViewModel.cs:193, MainViewModel.cs:229, MainViewModel.cs:238
+    public partial class CompanyDetailsGroup {
+        public string CompanyName { get; set; }
+        public string NextFYFile { get; set; }
+        public string PreviousFYFile { get; set; }
+    }
+    public static dynamic companyid { get; set; }   // StockbookViewModel.cs:222, StockbookViewModel.cs:228, StockbookViewModel.cs:233
+    public static ExclusiveDefaultDataCollectionGroup ExclusiveDefaultDataCollection { get; set; } = new ExclusiveDefaultDataCollectionGroup();   // MainViewModel.cs:168, MainViewModel.cs:169, MainViewModel.cs:196
+    public partial class ExclusiveDefaultDataCollectionGroup {
+        public string BROKERAGE_LABEL { get; set; }
+    }
+    public static dynamic FYEndDate { get; set; }   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
+    public static dynamic FYStartDate { get; set; }   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
+    public static string SelectedBranch { get; set; }   // MainViewModel.cs:180, MainViewModel.cs:208
+    public static dynamic SelectedDbLibrary { get; set; }   // MainViewModel.cs:180, MainViewModel.cs:180
+    public static dynamic StockBookUser { get; set; }   // StockbookViewModel.cs:53
+}

@@ -1,0 +1,17 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Service.IBusinessDataService   sites: 
+namespace InventoryPlus.Service {
+partial interface IBusinessDataService {
+    System.Data.IDbConnection Connection { get; set; }   // StockbookViewModel.6.cs:22, StockbookViewModel.6.cs:131, StockbookViewModel.6.cs:139
+    System.Data.IDbConnection DBHelper();   // TradersViewModel.cs:416
+    long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor);   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
+    System.Collections.Generic.List<dynamic> GetDiscount_Items(dynamic arg0);   // DiscountViewModel.cs:103
+    string GetLastCreatedBrokerCode();   // BrokerageViewModel.cs:180
+    Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId);   // RepositoryService.5.cs:78
+    void InsertTablePrefix();   // StockbookViewModel.6.cs:130
+    int SaveDiscountCoupon(bool arg0, dynamic arg1, Business.Data.Discount_Coupon selectedItem, dynamic arg3);   // DiscountViewModel.cs:269, DiscountViewModel.cs:358
+    string TablePrefix { get; set; }   // StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:132
+}
+}

@@ -1,0 +1,19 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.LocalResources.InstanceTexts   sites: 
+namespace InventoryPlus {
+partial class LocalResources {
+partial class InstanceTexts {
+    internal string CASH_SALE() => ResourceText.Format("InstanceTexts.CASH_SALE");   // StockbookViewModel.3.cs:255
+    internal string CONTRA() => ResourceText.Format("InstanceTexts.CONTRA");   // StockbookViewModel.3.cs:271
+    internal string CREDIT_NOTE() => ResourceText.Format("InstanceTexts.CREDIT_NOTE");   // StockbookViewModel.3.cs:250
+    internal string CREDIT_SALE() => ResourceText.Format("InstanceTexts.CREDIT_SALE");   // StockbookViewModel.3.cs:259
+    internal string PAYMENT() => ResourceText.Format("InstanceTexts.PAYMENT");   // StockbookViewModel.3.cs:268
+    internal string PURCHASE_QUOTATION() => ResourceText.Format("InstanceTexts.PURCHASE_QUOTATION");   // StockbookViewModel.3.cs:274
+    internal string RECEIPT() => ResourceText.Format("InstanceTexts.RECEIPT");   // StockbookViewModel.3.cs:265
+    internal string SALE_RETURN() => ResourceText.Format("InstanceTexts.SALE_RETURN");   // StockbookViewModel.3.cs:247
+    internal string SALES_QUOTATION() => ResourceText.Format("InstanceTexts.SALES_QUOTATION");   // StockbookViewModel.3.cs:277
+}
+}
+}

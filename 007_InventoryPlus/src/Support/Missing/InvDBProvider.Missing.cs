@@ -1,0 +1,9 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InvPlusDBProvider.InvDBProvider   sites: 
+namespace InvPlusDBProvider {
+partial class InvDBProvider {
+    internal static System.Data.IDbConnection GetNewConnection(dynamic inventoryPlusDB) => default;   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
+}
+}

@@ -1,0 +1,11 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.ViewModel.SalesViewModel.InvoicePrintState   sites: 
+namespace InventoryPlus.ViewModel {
+partial class SalesViewModel {
+partial class InvoicePrintState {
+    public System.Threading.ThreadStart PrintByPaperType { get; set; }   // SalesViewModel.21.cs:104
+}
+}
+}

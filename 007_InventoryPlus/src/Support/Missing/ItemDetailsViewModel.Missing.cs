@@ -1,0 +1,10 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.ViewModel.ItemDetailsViewModel   sites: 
+namespace InventoryPlus.ViewModel {
+partial class ItemDetailsViewModel {
+    internal long CurrentCustomer { get; set; }   // ItemsSearch.xaml.cs:249
+    internal System.Collections.Generic.List<dynamic> ItemUom { get; set; }   // UCItemDetailsExtra.xaml.cs:99
+}
+}

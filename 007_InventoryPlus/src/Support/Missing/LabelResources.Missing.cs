@@ -1,0 +1,11 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.LocalResources.LabelResources   sites: 
+namespace InventoryPlus {
+partial class LocalResources {
+partial class LabelResources {
+    public static string UserAlertsRenamed => ResourceText.Get("LabelResources.UserAlertsRenamed");   // Utility.6.cs:111
+}
+}
+}

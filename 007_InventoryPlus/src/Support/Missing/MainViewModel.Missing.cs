@@ -1,0 +1,17 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.ViewModel.MainViewModel   sites: 
+namespace InventoryPlus.ViewModel {
+partial class MainViewModel {
+    internal _apiGroup _api { get; set; } = new _apiGroup();   // MainViewModel.2.cs:72
+    public partial class _apiGroup {
+        public System.Threading.Tasks.Task GetTotalSalesAsync(System.Threading.CancellationToken p0, bool p1) => System.Threading.Tasks.Task.CompletedTask;
+    }
+    internal dynamic Fetch_short_access(dynamic selectedDbLibrary, dynamic tRANGUID) => default;   // MainViewModel.cs:180, MainViewModel.cs:180
+    internal dynamic GetDashboardData(dynamic data) => default;   // Dashboard.xaml.cs:178
+    internal void OnPropertyChanged(string arg0) { }   // MainViewModel.cs:182, MainViewModel.cs:210, MainViewModel.cs:211
+    internal System.Threading.Tasks.Task SyncData() => System.Threading.Tasks.Task.CompletedTask;   // MainWindow.3.xaml.cs:25
+    internal void UpdateDefaultLinetoXml() { }   // MainViewModel.cs:526
+}
+}

@@ -1,0 +1,10 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Views.Inventory.MaterialOutRegister   sites: 
+namespace InventoryPlus.Views.Inventory {
+partial class MaterialOutRegister {
+    internal dynamic GridRowButton_Click { get; set; }   // MaterialOutRegister.g.cs:488
+    internal dynamic GridRowSecondButton_Click { get; set; }   // MaterialOutRegister.g.cs:496
+}
+}

@@ -1,0 +1,50 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.GeneralSettings.PropertySettings   sites: 
+namespace InventoryPlus.GeneralSettings {
+partial class PropertySettings {
+    public bool AllowNegativeStock { get; set; }   // SessionUser.cs:49
+    public bool AllowUpdatingPurchaseRate { get; set; }   // Purchase.5.xaml.cs:161
+    public dynamic CompanyId { get; set; }   // ItemDetailsViewModel.cs:208, ItemDetailsViewModel.cs:276, ItemDetailsViewModel.cs:357
+    public long CurrentBranchID { get; set; }   // RepositoryService.5.cs:43, RepositoryService.5.cs:44, RepositoryService.5.cs:51
+    public dynamic DefaultDiscountType { get; set; }   // SalesItem.xaml.cs:57
+    public Employee_Master_UserGroup Employee_Master_User { get; set; } = new Employee_Master_UserGroup();   // TradersViewModel.cs:333, TradersViewModel.cs:381
+    public partial class Employee_Master_UserGroup {
+        public string UserName { get; set; }
+    }
+    public string Employee_Multiuser_Name { get; set; }   // TradersViewModel.cs:439
+    public Employee_Single_UserGroup Employee_Single_User { get; set; } = new Employee_Single_UserGroup();   // TradersViewModel.cs:333, TradersViewModel.cs:381
+    public partial class Employee_Single_UserGroup {
+        public string UserName { get; set; }
+    }
+    public bool Employee_Single_User_Login { get; set; }   // TradersViewModel.cs:333, TradersViewModel.cs:381
+    public dynamic EnableDefaultStore { get; set; }   // PurchaseViewModel.11.cs:150
+    public dynamic EnableEditingDiscountFor { get; set; }   // SalesEntry.2.xaml.cs:86
+    public bool EnableKFCCess { get; set; }   // SalesSettingsProxies.cs:354
+    public dynamic EnableMRP { get; set; }   // ItemDetailsViewModel.cs:41
+    public bool EnableSchedulingJob { get; set; }   // InventoryPlusJobs.cs:41
+    public static dynamic FormatDateTime(System.DateTime now) => default;   // ItemsGroupsViewModel.cs:251, ItemsGroupsViewModel.cs:299
+    public static GetInstanceGroup GetInstance(dynamic arg0) => new GetInstanceGroup();   // MainWindow.2.xaml.cs:87, MainWindow.2.xaml.cs:113, MainWindow.2.xaml.cs:118
+    public partial class GetInstanceGroup {
+        public bool EnableBranch { get; set; }
+        public bool EnableBrokerage { get; set; }
+        public bool EnableCouponCode { get; set; }
+        public bool EnableEstimation { get; set; }
+        public bool EnableStockAdjustment { get; set; }
+        public bool EnableStockJournal { get; set; }
+    }
+    public static dynamic IsClientInfoActive(Business.Data.InvPlusClientsInfo s) => default;   // AppStartup.2.cs:162, AppStartup.2.cs:301
+    public dynamic ItemsGroups { get; set; }   // ItemDetailsViewModel.cs:47, ItemDetailsViewModel.cs:71
+    public bool Parse_enableMRP(dynamic enableMRP) => default;   // ItemDetailsViewModel.cs:41
+    public object PriceFromStockLevel { get; set; }   // ItemDetailsViewModel.cs:705, ItemDetailsViewModel.cs:709
+    public dynamic RefItemId { get; set; }   // SalesViewModel.3.cs:66, SalesViewModel.3.cs:180
+    public long RefLocationID { get; set; }   // SalesViewModel.3.cs:87
+    public System.Collections.Generic.List<Business.Data.Unit_type> UnitType { get; set; }   // ItemDetailsViewModel.cs:84, ItemDetailsViewModel.cs:87
+    public UserInformationGroup UserInformation { get; set; } = new UserInformationGroup();   // TradersViewModel.cs:338, TradersViewModel.cs:386, TradersViewModel.cs:433
+    public partial class UserInformationGroup {
+        public string EntName { get; set; }
+        public string Login { get; set; }
+    }
+}
+}

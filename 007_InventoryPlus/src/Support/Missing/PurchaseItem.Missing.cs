@@ -1,0 +1,17 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Views.PurchaseItem   sites: 
+namespace InventoryPlus.Views {
+partial class PurchaseItem {
+    internal dynamic Button_Click { get; set; }   // PurchaseItem.g.cs:392
+    internal bool IsForm() => default;   // PurchaseItem.xaml.cs:159
+    internal ucChallanNoGroup ucChallanNo { get; set; } = new ucChallanNoGroup();   // Purchase.5.xaml.cs:71
+    public partial class ucChallanNoGroup {
+        public VmGroup Vm { get; set; } = new VmGroup();
+        public partial class VmGroup {
+            public Business.Data.Purchase_invoice SelectedPurchaseInvoice { get; set; }
+        }
+    }
+}
+}

@@ -1,0 +1,79 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.ViewModel.SalesViewModel   sites: 
+namespace InventoryPlus.ViewModel {
+partial class SalesViewModel {
+    internal void AddInvoiceRow(DevExpress.Xpf.Grid.GridControl grdSales) { }   // SalesEntry.4.xaml.cs:283
+    internal object AmountBeforeTax { get; set; }   // SalesViewModel.cs:377, SalesViewModel.cs:383
+    internal System.Threading.Tasks.Task BuildReportLayoutAsyc(bool arg0) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.21.cs:31, UCDefaultsSettings.xaml.cs:150, SalesDetails.xaml.cs:405
+    internal void CalculateItemAmount(Business.Data.Sales_Ledger s) { }   // SalesViewModel.14.cs:68, SalesViewModel.14.cs:128, SalesViewModel.14.cs:147
+    internal int CalculateNetAmount(Business.Data.Sales_Ledger arg0) => default;   // SalesEntry.4.xaml.cs:275
+    internal System.Collections.Generic.List<Business.Data.Heads> CustomerColl { get; set; }   // ReportBuilderDataSource.cs:60, SearchCustomer.xaml.cs:34
+    internal defFuncGroup defFunc { get; set; } = new defFuncGroup();   // SalesViewModel.cs:640
+    public partial class defFuncGroup {
+        public string GetBrokerageName(string p0) => default;
+    }
+    internal void DeleteInvoice(Business.Data.Sales_header sales) { }   // SalesTransaction.xaml.cs:241
+    internal dfpGroup dfp { get; set; } = new dfpGroup();   // SalesViewModel.21.cs:33, SalesViewModel.21.cs:33
+    public partial class dfpGroup {
+        public dynamic advs(Business.Data.defaults p0) => default;
+    }
+    internal ejeGroup eje { get; set; } = new ejeGroup();   // SalesViewModel.21.cs:52, SalesViewModel.21.cs:88
+    public partial class ejeGroup {
+        public string agcw(Business.Data.defaults p0) => default;
+    }
+    internal ejfGroup ejf { get; set; } = new ejfGroup();   // SalesViewModel.21.cs:39, SalesViewModel.21.cs:39
+    public partial class ejfGroup {
+        public dynamic agcy(Business.Data.defaults p0) => default;
+    }
+    internal object ExchangeRate { get; set; }   // SalesViewModel.cs:377, SalesViewModel.cs:383
+    internal dynamic GetCompanyData() => default;   // SalesViewModel.12.cs:51
+    internal System.Threading.Tasks.Task GetPhysicalSalesItemStock_new(Business.Data.Heads customer) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.2.cs:86
+    internal System.Threading.Tasks.Task GetPhysicalSalesItemStockFromEstimation(long id) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.2.cs:85
+    internal hagGroup hag { get; set; } = new hagGroup();   // SalesViewModel.21.cs:137
+    public partial class hagGroup {
+        public void alki(Business.Data.Sales_header p0, long? p1) { }
+    }
+    internal hgaGroup hga { get; set; } = new hgaGroup();   // SalesViewModel.21.cs:54, SalesViewModel.21.cs:59
+    public partial class hgaGroup {
+        public int alvu(Business.Data.defaults p0) => default;
+    }
+    internal hhuGroup hhu { get; set; } = new hhuGroup();   // SalesViewModel.21.cs:69, SalesViewModel.21.cs:73, SalesViewModel.21.cs:77
+    public partial class hhuGroup {
+        public void alzi(dynamic p0, string p1) { }
+    }
+    internal hlbGroup hlb { get; set; } = new hlbGroup();   // SalesViewModel.21.cs:69, SalesViewModel.21.cs:73, SalesViewModel.21.cs:77
+    public partial class hlbGroup {
+        public dynamic amfw(Business.Data.PrintSales_Bill p0) => default;
+    }
+    internal hluGroup hlu { get; set; } = new hluGroup();   // SalesViewModel.21.cs:135
+    public partial class hluGroup {
+        public void amhi(System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> p0) { }
+    }
+    internal hmaGroup hma { get; set; } = new hmaGroup();   // SalesViewModel.21.cs:130
+    public partial class hmaGroup {
+        internal decimal? amhu(SessionState p0) => default;
+    }
+    internal hmbGroup hmb { get; set; } = new hmbGroup();   // SalesViewModel.21.cs:131
+    public partial class hmbGroup {
+        public void amhw(Business.Data.Sales_header p0, decimal p1) { }
+    }
+    internal void InitializeVM() { }   // ReportBuilderDataSource.cs:61
+    internal int LastActiveGrid { get; set; }   // SalesEntry.3.xaml.cs:31
+    internal dynamic NetAmount { get; set; }   // SalesViewModel.cs:338
+    internal void OnPropertyChanged(string name) { }   // SalesViewModel.cs:157, SalesViewModel.cs:170, SalesViewModel.cs:185
+    internal System.Threading.Tasks.Task Refresh() => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.22.cs:94, SalesViewModel.22.cs:343, UCDefaultsSettings.xaml.cs:151
+    internal dynamic SelectedPaymentType { get; set; }   // SalesDetails.xaml.cs:60
+    internal long selectedTemplateId { get; set; }   // SalesViewModel.19.cs:44
+    internal dynamic SetEstimation_history(dynamic item, dynamic headId, long id) => default;   // SalesViewModel.2.cs:90
+    internal settingFuncGroup settingFunc { get; set; } = new settingFuncGroup();   // SalesViewModel.cs:216, SalesViewModel.cs:221
+    public partial class settingFuncGroup {
+        public Business.Data.defaults GetdefaultValues(string p0) => default;
+        public void UpdateDefaultSettings(string p0, Business.Data.defaults p1) { }
+    }
+    internal dynamic Settings { get; set; }   // SalesEntry.11.xaml.cs:283
+    internal string strCurrencySymbol { get; set; }   // LoyaltyRedeem.xaml.cs:45, LoyaltyRedeem.xaml.cs:107
+    internal void UpdateCustomFieldDataFromTempModel(Business.Data.Sales_Ledger detailRow, long cf_no, dynamic query) { }   // SalesEntry.4.xaml.cs:226, SalesEntry.4.xaml.cs:239, SalesEntry.4.xaml.cs:252
+}
+}

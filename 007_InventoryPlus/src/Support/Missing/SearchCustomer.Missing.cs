@@ -1,0 +1,10 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Views.Sales.SearchCustomer   sites: 
+namespace InventoryPlus.Views.Sales {
+partial class SearchCustomer {
+    internal dynamic btnSelect_Click { get; set; }   // SearchCustomer.g.cs:368
+    internal void CancelWindow() { }   // SearchCustomer.xaml.cs:48
+}
+}

@@ -1,0 +1,161 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Service.ServiceFactory   sites: 
+namespace InventoryPlus.Service {
+partial class ServiceFactory {
+    internal static AppSettingsServiceGroup AppSettingsService { get; set; } = new AppSettingsServiceGroup();   // RepositoryServiceRouter.cs:446
+    public partial class AppSettingsServiceGroup {
+        public long CurrentBranchId { get; set; }
+    }
+    internal static BatchGroup Batch { get; set; } = new BatchGroup();   // PurchaseViewModel.3.cs:249, PurchaseViewModel.3.cs:263, PurchaseViewModel.3.cs:327
+    public partial class BatchGroup {
+        public int Getbrn_no(string p0) => default;
+    }
+    internal static CommonServiceGroup CommonService { get; set; } = new CommonServiceGroup();   // PurchaseViewModel.5.cs:31
+    public partial class CommonServiceGroup {
+        public System.Collections.Generic.List<Business.Data.FileTemplateDetails> GetFileTemplateDetails(string p0) => default;
+    }
+    internal static CompaniesGroup Companies { get; set; } = new CompaniesGroup();   // RepositoryService.11.cs:100
+    public partial class CompaniesGroup {
+        public System.Collections.Generic.List<dynamic> Getcompany(long p0) => default;
+    }
+    internal static CompanyLocationSrvGroup CompanyLocationSrv { get; set; } = new CompanyLocationSrvGroup();   // SalesViewModel.12.cs:58, SalesViewModel.12.cs:59
+    public partial class CompanyLocationSrvGroup {
+        public string GetCompanyGSTByCompanyLocationId(long p0) => default;
+        public string GetRetinnoByCompanyLocationId(long p0) => default;
+    }
+    internal static CoreGroup Core { get; set; } = new CoreGroup();   // PurchaseViewModel.3.cs:436
+    public partial class CoreGroup {
+        public dynamic GetVoucherNo(int p0, long p1, dynamic p2) => default;
+    }
+    internal static CurrentUserInfoGroup CurrentUserInfo { get; set; } = new CurrentUserInfoGroup();   // CallSiteHolder.2.cs:199, CallSiteHolder.2.cs:199, CallSiteHolder.2.cs:202
+    public partial class CurrentUserInfoGroup {
+        public dynamic Guid { get; set; }
+        public dynamic UserCompanyGuid { get; set; }
+    }
+    internal static CustomerMasterGroup CustomerMaster { get; set; } = new CustomerMasterGroup();   // ManageCashCustomerDlg.cs:655, ManageCashCustomerDlg.cs:738
+    public partial class CustomerMasterGroup {
+        public Business.Data.Customer_Master ToCustomerMaster(Business.Data.Heads p0) => default;
+    }
+    internal static DapperConnGroup DapperConn { get; set; } = new DapperConnGroup();   // FinancialReportViewModel.cs:76, FinancialReportViewModel.cs:77, FinancialReportViewModel.cs:581
+    public partial class DapperConnGroup {
+        public System.Data.IDbConnection Conn { get; set; }
+    }
+    internal static DataManagerGroup DataManager { get; set; } = new DataManagerGroup();   // SalesViewModel.2.cs:191
+    public partial class DataManagerGroup {
+        public dynamic UpdateMasterCollection(dynamic p0) => default;
+    }
+    internal static DBFactoryGroup DBFactory { get; set; } = new DBFactoryGroup();   // CallSiteHolder.2.cs:31, CallSiteHolder.2.cs:41, CallSiteHolder.2.cs:71
+    public partial class DBFactoryGroup {
+        public System.Data.IDbConnection Connection { get; set; }
+    }
+    internal static DeleteGroup Delete { get; set; } = new DeleteGroup();   // CallSiteHolder.2.cs:36, CallSiteHolder.2.cs:66, CallSiteHolder.2.cs:78
+    public partial class DeleteGroup {
+        public object BranchById(string p0) => default;
+        public object BrokerageById(string p0) => default;
+        public object BundleById(string p0) => default;
+        public object DiscountCouponById(string p0) => default;
+        public object EmployeeById(string p0) => default;
+        public object EstimationById(string p0) => default;
+        public object ItemById(string p0) => default;
+        public object ItemCategoryById(string p0) => default;
+        public object ItemGroupById(string p0) => default;
+        public object PaymentModeById(string p0) => default;
+        public object PriceListById(string p0) => default;
+        public object SaleInvoiceHeaderById(string p0) => default;
+        public object StockHeaderById(string p0) => default;
+        public object TaxInformationById(string p0) => default;
+        public object UomById(string p0) => default;
+        public object WorkOrderById(string p0) => default;
+    }
+    internal static object Environment { get; set; }   // BrokerageViewModel.cs:148, BrokerageViewModel.cs:148
+    internal static dynamic General_Ledger { get; set; }   // FinancialReportViewModel.cs:91, FinancialReportViewModel.cs:97, FinancialReportViewModel.cs:580
+    internal static GeneralManagerGroup GeneralManager { get; set; } = new GeneralManagerGroup();   // SalesViewModel.12.cs:208, SalesViewModel.12.cs:208, SalesViewModel.12.cs:209
+    public partial class GeneralManagerGroup {
+        public UserRightProfileSrvGroup UserRightProfileSrv { get; set; } = new UserRightProfileSrvGroup();
+        public partial class UserRightProfileSrvGroup {
+            public GetUserRightByIdGroup GetUserRightById(long p0) => new GetUserRightByIdGroup();
+            public partial class GetUserRightByIdGroup {
+                public PersonGroup Person { get; set; } = new PersonGroup();
+                public partial class PersonGroup {
+                    public dynamic Name { get; set; }
+                    public string NamePrefix { get; set; }
+                }
+            }
+        }
+    }
+    internal static dynamic GetHealthStatus() => default;   // RepositoryService.12.cs:310
+    internal static object GetWindowViewPointSettings(InventoryPlus.Views.Inventory.StockJournal arg0, object dataContext) => default;   // StockJournal.xaml.cs:43
+    internal static GlobalServiceGroup GlobalService { get; set; } = new GlobalServiceGroup();   // RepositoryService.9.cs:248, RepositoryService.9.cs:262
+    public partial class GlobalServiceGroup {
+        public string CompName { get; set; }
+    }
+    internal static HeadsServiceGroup HeadsService { get; set; } = new HeadsServiceGroup();   // RepositoryServiceRouter.cs:428, RepositoryServiceRouter.cs:429, RepositoryServiceRouter.cs:430
+    public partial class HeadsServiceGroup {
+        public Indirect_Expense_AccountGroup Indirect_Expense_Account() => new Indirect_Expense_AccountGroup();
+        public partial class Indirect_Expense_AccountGroup {
+            public string HeadType { get; set; }
+        }
+        public Indirect_Income_AccountGroup Indirect_Income_Account() => new Indirect_Income_AccountGroup();
+        public partial class Indirect_Income_AccountGroup {
+            public string HeadType { get; set; }
+        }
+        public Purchase_AccountGroup Purchase_Account() => new Purchase_AccountGroup();
+        public partial class Purchase_AccountGroup {
+            public string HeadType { get; set; }
+        }
+        public Sales_AccountGroup Sales_Account() => new Sales_AccountGroup();
+        public partial class Sales_AccountGroup {
+            public string HeadType { get; set; }
+        }
+    }
+    internal static InventoryPlusGroup InventoryPlus { get; set; } = new InventoryPlusGroup();   // MaterialInRegister.xaml.cs:38, MaterialInRegister.xaml.cs:42, MaterialInRegister.xaml.cs:161
+    public partial class InventoryPlusGroup {
+        public long BranchId { get; set; }
+        public dynamic InventoryPlusID { get; set; }
+        public bool IsMultipleLocationApplicable() => default;
+    }
+    internal static ItemDataGroup ItemData { get; set; } = new ItemDataGroup();   // SalesViewModel.8.cs:127
+    public partial class ItemDataGroup {
+        public dynamic GetItemByIds(System.Collections.Generic.IEnumerable<long?> p0) => default;
+    }
+    internal static ItemServicesGroup ItemServices { get; set; } = new ItemServicesGroup();   // PurchaseViewModel.3.cs:461
+    public partial class ItemServicesGroup {
+        public System.Threading.Tasks.Task insertOrUpdatePurchaseTransactions(Business.Data.Purchase_header p0, System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> p1, int p2, bool p3) => System.Threading.Tasks.Task.CompletedTask;
+    }
+    internal static QueryShopServiceGroup QueryShopService { get; set; } = new QueryShopServiceGroup();   // SalesViewModel.8.cs:205
+    public partial class QueryShopServiceGroup {
+        public dynamic GetServiceScheduleAsync(dynamic p0) => default;
+    }
+    internal static SalesGroup Sales { get; set; } = new SalesGroup();   // PurchaseViewModel.3.cs:380, PurchaseViewModel.3.cs:430, PurchaseViewModel.3.cs:483
+    public partial class SalesGroup {
+        public dynamic Continue_session() => default;
+        public void updateImageFile(dynamic p0, string p1) { }
+    }
+    internal static SalesServiceGroup SalesService { get; set; } = new SalesServiceGroup();   // SalesViewModel.8.cs:35, SalesViewModel.8.cs:54, SalesViewModel.8.cs:73
+    public partial class SalesServiceGroup {
+        public System.Collections.Generic.List<dynamic> GetSales_Header(dynamic p0) => default;
+        public System.Collections.Generic.List<dynamic> GetSales_Ledger(dynamic p0) => default;
+        public System.Collections.Generic.List<dynamic> GetSales_Payment(dynamic p0) => default;
+    }
+    internal static SettingsGroup Settings { get; set; } = new SettingsGroup();   // VoucherViewModel.cs:302
+    public partial class SettingsGroup {
+        public System.Collections.Generic.List<dynamic> Getdefaults(dynamic p0) => default;
+    }
+    internal static TransactionGroup Transaction { get; set; } = new TransactionGroup();   // PurchaseViewModel.3.cs:223, PurchaseViewModel.3.cs:226, StockbookViewModel.5.cs:95
+    public partial class TransactionGroup {
+        public System.Collections.Generic.IEnumerable<Business.Data.stUnits> GetIssueVoucher_issue(long p0, dynamic p1, dynamic p2, int p3, int p4) => default;
+        public dynamic StockReport(dynamic p0, dynamic p1, System.DateTime p2, System.DateTime p3, string p4) => default;
+    }
+    internal static WcfClientGroup WcfClient { get; set; } = new WcfClientGroup();   // SalesViewModel.2.cs:94, SalesViewModel.2.cs:174, SalesViewModel.2.cs:190
+    public partial class WcfClientGroup {
+        public System.Threading.Tasks.Task GetHeadsByIdAsync(long p0) => System.Threading.Tasks.Task.CompletedTask;
+        public GetTraysGroup GetTrays() => new GetTraysGroup();
+        public partial class GetTraysGroup {
+            public System.Threading.Tasks.Task ContinueWith(System.Func<dynamic,dynamic> p0) => System.Threading.Tasks.Task.CompletedTask;
+        }
+        public void UploadEstimationHistory(dynamic p0) { }
+    }
+}
+}

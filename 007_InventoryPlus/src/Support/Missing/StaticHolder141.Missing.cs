@@ -1,0 +1,7 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:StaticHolder141   sites: 
+partial class StaticHolder141 {
+    public static string FormatDate(dynamic previousStart) => default;   // MainViewModel.6.cs:37, MainViewModel.6.cs:37, MainViewModel.6.cs:40
+}

@@ -1,0 +1,7 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:StaticHolder149   sites: 
+partial class StaticHolder149 {
+    public static dynamic GetValue(Business.Data.General_Ledger ledger) => default;   // MainViewModel.6.cs:229
+}

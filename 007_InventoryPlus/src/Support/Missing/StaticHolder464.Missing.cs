@@ -1,0 +1,7 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:StaticHolder464   sites: 
+partial class StaticHolder464 {
+    public static string ToLayoutData(System.IO.Stream summaryStream) => default;   // InvoiceDetailsReport.xaml.cs:175, InvoiceDetailsReport.xaml.cs:188
+}

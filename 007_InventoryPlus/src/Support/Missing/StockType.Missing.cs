@@ -1,0 +1,12 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Library.StockType   sites: 
+namespace InventoryPlus.Library {
+partial class StockType {
+    internal static PhysicalGroup Physical { get; set; } = new PhysicalGroup();   // PhysicalStockVerificationReport.xaml.cs:74
+    public partial class PhysicalGroup {
+        public string ID { get; set; }
+    }
+}
+}

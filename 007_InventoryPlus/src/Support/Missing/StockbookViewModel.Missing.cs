@@ -1,0 +1,19 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.ViewModel.StockbookViewModel   sites: 
+namespace InventoryPlus.ViewModel {
+partial class StockbookViewModel {
+    internal System.Action<Business.Data.Sales_Ledger> AssignUnitTypeNameToLedger { get; set; }   // StockbookViewModel.3.cs:282
+    internal void Fill_Stockbook_Header(System.DateTime fromDate, System.DateTime toDate, System.Collections.Generic.List<Business.Data.Items> items) { }   // ProcessReportDelivery.cs:134
+    internal void GetAllSubGroups() { }   // ProcessReportDelivery.cs:129
+    internal System.Func<Business.Data.InvoiceSummaryReport, bool> IsInvoiceSummaryMatch { get; set; }   // StockbookViewModel.4.cs:80
+    internal System.Collections.IEnumerable itemgroupColl { get; set; }   // ExpiredItemsReport.xaml.cs:34
+    internal System.Collections.IEnumerable LocationColl { get; set; }   // ExpiredItemsReport.xaml.cs:35
+    internal dynamic loginCredentials { get; set; }   // StockbookViewModel.5.cs:87, StockbookViewModel.5.cs:95
+    internal System.Collections.Generic.Dictionary<long, Business.Data.Heads> partyLookup { get; set; }   // StockbookViewModel.5.cs:64
+    internal dynamic RestockItemBalance(Business.Data.Sales_Ledger stockVal) => default;   // StockbookViewModel.5.cs:183
+    internal void SetUnitType(dynamic stks, dynamic iStk_qty) { }   // StockbookViewModel.2.cs:50, StockbookViewModel.2.cs:60
+    internal System.Collections.Generic.List<dynamic> StockReports { get; set; }   // ProcessReportDelivery.cs:85
+}
+}

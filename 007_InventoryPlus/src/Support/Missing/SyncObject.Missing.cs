@@ -1,0 +1,9 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Sync.SyncObject   sites: 
+namespace InventoryPlus.Sync {
+partial class SyncObject {
+    internal dynamic data { get; set; }   // DBSync.cs:175, DBSyncObject.3.cs:103, DBSyncObject.3.cs:151
+}
+}

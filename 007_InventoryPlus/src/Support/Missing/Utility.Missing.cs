@@ -1,0 +1,220 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Library.Utility   sites: 
+namespace InventoryPlus.Library {
+partial class Utility {
+    public static void AlertMessage(dynamic bRecordDeleted, dynamic bSuccess) { }   // frmUsers.xaml.cs:74, frmUsers.xaml.cs:122, frmUsers.xaml.cs:132
+    public System.DateTime? AmIUserType() => default;   // ReportConfigViewModel.cs:230
+    public string AppendString(string auditStr) => default;   // RepositoryService.9.cs:248
+    public static string ApplicationName { get; set; }   // PurchaseOrderOptions.xaml.cs:47, PurchaseOrderOptions.xaml.cs:49, PurchaseOrderOptions.xaml.cs:55
+    public aradGroup arad { get; set; } = new aradGroup();   // VoucherViewModel.7.cs:23
+    public partial class aradGroup {
+        public dynamic kBankHeadId { get; set; }
+    }
+    public int BankHeadId { get; set; }   // NotificationCustomer.xaml.cs:63, NotificationCustomer.xaml.cs:105
+    public System.Collections.Generic.List<dynamic> Branches { get; set; }   // GledgerReport.xaml.cs:185
+    public static string BrokerageLabel { get; set; }   // MainViewModel.cs:189
+    public dynamic BUSDOMAIN { get; set; }   // EstimationTransaction.xaml.cs:63, EstimationTransaction.xaml.cs:67
+    public decimal CashHeadId { get; set; }   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:85, SalesSettingsProxies.cs:108
+    public static void ChangeCulture(dynamic language) { }   // frmUsers.xaml.cs:152
+    public System.Threading.Tasks.Task<bool> CheckForInternetConnection(int arg0) => System.Threading.Tasks.Task.FromResult<bool>(default);   // PurchaseViewModel.3.cs:399
+    public static bool CheckIfLastAccessedCompany(Business.Data.company company) => default;   // MainViewModel.cs:465
+    public static bool CheckIfPasswordProtected(Business.Data.company company) => default;   // MainViewModel.cs:445
+    public bool CheckMembership(int membership) => default;   // SalesViewModel.20.cs:61, SalesViewModel.20.cs:74
+    public bool CheckPharmaFlow() => default;   // PurchaseViewModel.3.cs:470
+    public static void CleanupGraphicsPaintObjects(InventoryPlus.Views.Sales.BatchStock batchStock) { }   // SalesEntry.9.xaml.cs:234
+    public static long CommonCast<T0>(long workOrderNo) => default;   // RepositoryService.5.cs:40, RepositoryService.5.cs:48, RepositoryService.5.cs:161
+    public long CompanyId { get; set; }   // PurchaseViewModel.2.cs:33, PurchaseViewModel.2.cs:38, PurchaseViewModel.2.cs:104
+    public dynamic CompanyID { get; set; }   // MainViewModel.5.cs:66, MainViewModel.5.cs:70
+    public dynamic CompanyInfo { get; set; }   // SalesSettingsProxies.cs:173, SalesSettingsProxies.cs:174, SalesSettingsProxies.cs:175
+    public dynamic CompareTwoStrings(string inventoryCompany, string companyName) => default;   // BackupManager.cs:469
+    public static string COMPID { get; set; }   // PurchaseViewModel.3.cs:362, PurchaseViewModel.3.cs:369
+    public string ConnectionString { get; set; }   // ConfigureSQLServer.xaml.cs:51
+    public void ControlCustom(DevExpress.Xpf.Editors.TextEdit txtFld1, Business.Data.Custom_field_master cfield) { }   // SearchCustomer.xaml.cs:67, SearchCustomer.xaml.cs:72, SearchCustomer.xaml.cs:77
+    public long ConvertToLong(object editValue) => default;   // MaterialInRegister.xaml.cs:80, MaterialInRegister.xaml.cs:256
+    // exists? CopyMatchingFieldValues
+    public void CopyMatchingFieldValues(dynamic customfieldmstColl, System.Collections.Generic.List<Business.Data.Custom_field_master> customfieldSalesHeaderColl, dynamic workorderobj, dynamic selectedSalesHeader) { }   // SalesViewModel.3.cs:179, SalesViewModel.3.cs:225
+    public CountryGroup Country { get; set; } = new CountryGroup();   // ItemsBulkUpdate.xaml.cs:39
+    public partial class CountryGroup {
+        public object Symbol { get; set; }
+    }
+    public dynamic CountryList() => default;   // CompanyCreate.xaml.cs:52, SettingsViewModel.cs:264
+    public static void CreateFolderIfNotExists(System.Type arg0) { }   // VoucherViewModel.6.cs:153
+    public static Business.Data.VRA_Print CreateVRAObject() => default;   // VoucherViewModel.6.cs:60, VoucherViewModel.6.cs:124
+    public dynamic CreditSalesBillId { get; set; }   // SalesSettingsProxies.cs:90, ReportConfigViewModel.cs:183
+    public dynamic CurrentBranch { get; set; }   // UsersViewModel.cs:474, MaterialOutRegister.xaml.cs:55, MaterialOutRegister.xaml.cs:59
+    public static long CurrentBranchId { get; set; }   // MaterialOutRegister.xaml.cs:182, MaterialOutRegister.xaml.cs:219
+    public dynamic CurrentBranchID { get; set; }   // UnitViewModel.cs:182, UnitViewModel.cs:230
+    public dynamic CurrentFirm { get; set; }   // NotificationCustomer.xaml.cs:199, NotificationCustomer.xaml.cs:219, NotificationCustomer.xaml.cs:224
+    public CurrentLocationGroup CurrentLocation() => new CurrentLocationGroup();   // MaterialMovementViewModel.cs:150
+    public partial class CurrentLocationGroup {
+        public long LocationId { get; set; }
+    }
+    public dynamic CustomerColl { get; set; }   // ViewModelLocator.cs:558
+    public Business.Data.Customer_Master CustomerMaster2Object(Business.Data.Heads selectedCustomer) => default;   // WorkOrderViewModel.cs:602
+    public System.Collections.Generic.List<Business.Data.ChoiceList> CustomizableReport(int arg0) => default;   // StockSummaryReport.xaml.cs:341
+    public static dynamic DatabaseName { get; set; }   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
+    public static decimal? Decimal2 { get; set; }   // VoucherViewModel.6.cs:111
+    public static decimal? DecimalZero { get; set; }   // VoucherViewModel.6.cs:107
+    public DefaultSettingsGroup DefaultSettings { get; set; } = new DefaultSettingsGroup();   // SalesSettingsProxies.cs:95, SalesSettingsProxies.cs:160, PurchaseOrder.xaml.cs:613
+    public partial class DefaultSettingsGroup {
+        public bool Batch_Entry { get; set; }
+    }
+    public void DisplayControlData(DevExpress.Xpf.Editors.TextEdit txtFld1, Business.Data.Estimation_details selectedEstimationDetails) { }   // EstimationItem.xaml.cs:111, EstimationItem.xaml.cs:112, EstimationItem.xaml.cs:113
+    public System.Windows.MessageBoxResult DisplayMessageBox(dynamic accessDeniedError, dynamic information, System.Windows.MessageBoxImage warning = default) => default;   // LocationsDlg.xaml.cs:120, LocationsDlg.xaml.cs:124, LocationsDlg.xaml.cs:129
+    public static dynamic DisplayMsgOnActiveWindow(string message) => default;   // BackupManager.cs:401
+    public dynamic Division_id { get; set; }   // PurchaseViewModel.2.cs:33, PurchaseViewModel.2.cs:38
+    public static string EscapeQuotes(string billNo) => default;   // FinancialYearWizard.xaml.cs:845, FinancialYearWizard.xaml.cs:848, FinancialYearWizard.xaml.cs:865
+    public static dynamic EscapeString(string oldPurchaseNo) => default;   // PurchaseViewModel.11.cs:150
+    public dynamic FinancialYearEnd { get; set; }   // PurchaseOrder.xaml.cs:39
+    public System.DateTime FinancialYearFromDate() => default;   // FinancialReportViewModel.cs:160, FinancialReportViewModel.cs:160, FinancialReportViewModel.cs:576
+    public static System.DateTime? FinancialYearStartDate { get; set; }   // MaterialOutRegister.xaml.cs:52
+    public static dynamic FormatDate(dynamic expired_date) => default;   // RenewalSubscription.xaml.cs:73
+    public dynamic formatfinancialyear(dynamic financialStartOnYear, dynamic financialEndOnYear) => default;   // UCFinancialYear.xaml.cs:58, UCFinancialYear.xaml.cs:80
+    public System.Collections.Generic.List<Business.Data.Reports_Info> Get_PrintReport_Info(int arg0) => default;   // WorkOrderViewModel.cs:279
+    public string GetAppSetting(string arg0) => default;   // ItemsBulkUpdate.xaml.cs:45, ItemsBulkUpdate.xaml.cs:246
+    public System.Collections.Generic.Dictionary<string, string> GetAppTheme() => default;   // UsersViewModel.cs:208
+    public GetAttributeGroup GetAttribute(string arg0) => new GetAttributeGroup();   // SalesViewModel.20.cs:128, SalesViewModel.20.cs:129
+    public partial class GetAttributeGroup {
+        public int ConvertToInt() => default;
+    }
+    public System.Windows.Media.Brush GetBackgrndColor() => default;   // AuditingDlg.xaml.cs:22, AuditTrial.xaml.cs:27
+    public dynamic getBusyDialog(string arg0) => default;   // MigrateDB.cs:63
+    public string GetCaption(dynamic database, string empty, dynamic now, dynamic dateTo) => default;   // UCFinancialYear.xaml.cs:195, UCFinancialYear.xaml.cs:243, UCFinancialYear.xaml.cs:270
+    public System.Collections.Generic.List<Business.Data.ChoiceList> GetChoiceListByType(int arg0) => default;   // PersonIncharge.xaml.cs:70, PersonIncharge.xaml.cs:72
+    public System.Collections.Generic.List<Business.Data.ChoiceList> GetChoiceValues(int arg0) => default;   // WorkOrderReport.xaml.cs:104
+    public dynamic getCompanyHeader() => default;   // ReportBuilderDataSource.cs:39
+    public static object[] GetCompanyOpenDate(Business.Data.company company) => default;   // MainViewModel.cs:471
+    public string GetCreateHeadTables(Business.Data.Heads head, long groupRNo) => default;   // RepositoryService.4.cs:137
+    public static System.Globalization.CultureInfo GetCultureInfo2(string languageCode) => default;   // MainWindow.5.xaml.cs:160
+    public string GetCurrencySymbol(string currency) => default;   // Dashboard.xaml.cs:179
+    public System.Collections.Generic.List<Business.Data.ChoiceList> GetCustomReports(int arg0) => default;   // TaxReport.xaml.cs:122
+    public dynamic GetDatabaseType(string connectionString) => default;   // MainViewModel.cs:453
+    public dynamic GetDefaultSettingsKey(dynamic save_Options) => default;   // ReportConfigViewModel.cs:186
+    public static System.Uri GetEntryPagePlugIns(InventoryPlusPlugIn.IVisualPlugin plugin) => default;   // MainWindow.5.xaml.cs:121
+    public dynamic GetExceptionDetails(System.Exception ex) => default;   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
+    public static string GetExceptionMessage(dynamic ex) => default;   // BackupManager.cs:124, BackupManager.cs:129, BackupManager.cs:134
+    public dynamic GetFinancialYearTitle(System.DateTime dateTime, System.DateTime dateTime2) => default;   // FinancialYearWizard.xaml.cs:124, FinancialYearWizard.xaml.cs:130, FinancialYearWizard.xaml.cs:217
+    public string GetFYName(dynamic fYStartDate, dynamic fYEndDate) => default;   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
+    public long GetHeadBranchId(Business.Data.Heads item) => default;   // FinancialYearWizard.xaml.cs:582, FinancialYearWizard.xaml.cs:1046
+    public dynamic GetHttpClient() => default;   // MainWindow.2.xaml.cs:282
+    public System.Collections.Generic.List<dynamic> GetInvoices(int arg0) => default;   // EstimationViewModel.cs:395
+    public System.Collections.Generic.List<dynamic> GetInvoiceTemplates(bool arg0) => default;   // SalesViewModel.23.cs:52
+    public string GetLocationBranchCodeList(long selectedLocation) => default;   // StockbookViewModel.2.cs:23
+    public string GetLocationName(long locationId) => default;   // StockbookViewModel.5.cs:74, ExpiredItemsReport.xaml.cs:60, ExpiredItemsReport.xaml.cs:63
+    public string GetLocationTitle(long id) => default;   // Utility.cs:322
+    public dynamic GetMainTransModeType(dynamic sales) => default;   // RepositoryService.5.cs:124
+    public dynamic GetMainTransType(dynamic workOrder) => default;   // RepositoryService.5.cs:122, RepositoryService.5.cs:124
+    public string GetOpeningBalanceQuery(Business.Data.Heads heads, long ledgerID) => default;   // FinancialYearWizard.xaml.cs:802, FinancialYearWizard.xaml.cs:1221
+    public static dynamic GetPermissionStatus(dynamic permissionStatus) => default;   // UCFinancialYear.xaml.cs:51, UCFinancialYear.xaml.cs:75, UCFinancialYear.xaml.cs:227
+    public System.Collections.Generic.List<Business.Data.ChoiceList> GetPrintChoices(int arg0) => default;   // InvoiceDetailsReport.xaml.cs:607, InvoiceDetailsReport.xaml.cs:608
+    public string GetPurchaseInvoiceLayoutString() => default;   // Purchase.5.xaml.cs:384
+    public string GetPurchaseReturnLayoutString() => default;   // Purchase.5.xaml.cs:395
+    public static decimal GetReportID(Business.Data.ChoiceList selectedReport) => default;   // VoucherViewModel.6.cs:75, VoucherViewModel.6.cs:77, VoucherViewModel.6.cs:147
+    public dynamic GetReportNames(int arg0) => default;   // ServiceReport.xaml.cs:60
+    public System.Collections.Generic.List<dynamic> GetReports(int arg0) => default;   // PurchaseViewModel.cs:461
+    public System.Collections.Generic.List<dynamic> GetReportsList(int arg0) => default;   // ItemsCategories.xaml.cs:50, ItemsCategories.xaml.cs:51
+    public System.Collections.Generic.List<Business.Data.ChoiceList> GetReportTemplates(int arg0) => default;   // GledgerReport.xaml.cs:131, GledgerReport.xaml.cs:133, GledgerReport.xaml.cs:135
+    public string GetResource(string arg0) => default;   // SendEmailDlg.xaml.cs:84
+    public string GetSelectedItemId(long selectedLocation) => default;   // WorkOrderManagement.xaml.cs:208, WorkOrderManagement.xaml.cs:371
+    public string GetSelectedLocationId(long selectedLocation) => default;   // Purchase.5.xaml.cs:340
+    public dynamic GetServerDate() => default;   // StockSummaryReport.xaml.cs:43, StockSummaryReport.xaml.cs:44
+    public dynamic GetSqlDate(System.DateTime? estimation_date) => default;   // EstimationViewModel.cs:468, EstimationViewModel.cs:486, EstimationViewModel.cs:508
+    public dynamic GetStockbookReportDynamicColumns(int arg0) => default;   // StockbookReport.xaml.cs:176
+    public dynamic GetString(dynamic serviceDetailId) => default;   // RepositoryService.5.cs:75, SalesEntry.2.xaml.cs:273, SalesEntry.2.xaml.cs:311
+    public static dynamic GetStringForPrinting(string remarks) => default;   // VoucherViewModel.6.cs:48, VoucherViewModel.6.cs:97, VoucherViewModel.6.cs:98
+    public string GetStringLocation(long selectedLocation) => default;   // StockbookViewModel.cs:262
+    public long GetTaxIdByTaxAmt(decimal? tAX_AMT) => default;   // PurchaseViewModel.2.cs:46
+    public System.Collections.Generic.Dictionary<string, string> GetThemes() => default;   // MainViewModel.cs:394
+    public string GetTitleBarText(dynamic qCLocation) => default;   // GSTExtract.xaml.cs:55
+    public long GetUniqueIntegerId() => default;   // DBSyncObject.3.cs:555
+    public static string GetUserNameOrCodeById(string createdby) => default;   // MaterialMovementViewModel.cs:406, MaterialMovementViewModel.cs:446, MaterialMovementViewModel.cs:615
+    public static GetUserSettingsGroup GetUserSettings() => new GetUserSettingsGroup();   // MainWindow.5.xaml.cs:216, MainWindow.5.xaml.cs:219
+    public partial class GetUserSettingsGroup {
+        public string ThemeName { get; set; }
+    }
+    public static string GetWindowTitle(string name) => default;   // VoucherTransaction.xaml.cs:36
+    public bool GrantAccess(Business.Data.Constants.AccessRights uPDATE_SYSTEM_INFORMATION) => default;   // SyncDataDlg.xaml.cs:36
+    public static GridHelperGroup GridHelper { get; set; } = new GridHelperGroup();   // PersonIncharge.xaml.cs:141, PersonIncharge.xaml.cs:147, PersonIncharge.xaml.cs:253
+    public partial class GridHelperGroup {
+        public void SetColumns(DevExpress.Xpf.Grid.GridControl p0, dynamic p1, bool p2) { }
+    }
+    public dynamic GroupsColl { get; set; }   // ViewModelLocator.cs:555
+    public dynamic HeadsColl { get; set; }   // ViewModelLocator.cs:556
+    public void InitializeSettings() { }   // MainWindow.6.xaml.cs:179
+    public NLog.Logger InventoryPlusLoggerService() => default;   // MaterialMovementViewModel.cs:37
+    public static InventoryPlusUtilityInstanceGroup InventoryPlusUtilityInstance { get; set; } = new InventoryPlusUtilityInstanceGroup();   // UCFinancialYear.xaml.cs:265, UCFinancialYear.xaml.cs:266
+    public partial class InventoryPlusUtilityInstanceGroup {
+        public void SaveLoginDate(string p0) { }
+        public void UpdateLoginDate(System.DateTime p0) { }
+    }
+    public static bool IsBrandMode() => default;   // UCItemDetailsStockOB.xaml.cs:36
+    public bool IsCompanyTransPresent(Business.Data.company company) => default;   // UCFinancialYear.xaml.cs:112
+    public bool IsDiagnosticsEnabled { get; set; }   // MainWindow.2.cs:239
+    public bool IsEmptyString(object content) => default;   // GSTExtract.xaml.cs:77
+    public bool IsLocked(Business.Data.Stock_Register_Ledger arg0) => default;   // MaterialInRegister.xaml.cs:419
+    public static bool IsPartyMode() => default;   // UCItemDetailsStockOB.xaml.cs:34
+    public static bool IsShowPaymentMode() => default;   // UCItemDetailsStockOB.xaml.cs:32
+    public dynamic IsUomBlank { get; set; }   // Utility.cs:161
+    public dynamic IsUomEmpty { get; set; }   // Utility.cs:138
+    public System.Collections.Generic.List<dynamic> ItemsColl { get; set; }   // ReportBuilderDataSource.cs:89, ViewModelLocator.cs:554
+    public string LoadConditionValue(long selectedLocation) => default;   // StockbookViewModel.3.cs:27
+    public System.Collections.Generic.List<Business.Data.ChoiceList> LoadReportLayouts(int arg0) => default;   // Voucher.cs:84, Voucher.cs:86
+    public void LoadThemeforDesignView() { }   // MainViewModel.cs:395
+    public static string LocalSettingsPath { get; set; }   // MainViewModel.cs:507
+    public static long Location { get; set; }   // SalesViewModel.20.cs:48
+    public void LogAccess(NLog.Logger logger, System.Exception ex, string arg2) { }   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
+    public string LoggedInUser { get; set; }   // BrokerageViewModel.cs:181, BrokerageViewModel.cs:213, BrokerageViewModel.cs:227
+    public long LoginCompany { get; set; }   // GledgerReport.xaml.cs:181, GledgerReport.xaml.cs:189, GledgerReport.xaml.cs:195
+    public static dynamic LogMessage(System.Exception ex, string arg1) => default;   // PurchaseViewModel.3.cs:527
+    public dynamic MachineName { get; set; }   // RepositoryService.9.cs:271, RepositoryService.9.cs:272
+    public static System.Windows.MessageBoxResult MessageBoxShowWithYesNo(string arg0) => default;   // UCItemDetailsStockOB.xaml.cs:113
+    public static string MESSAGETITLE { get; set; }   // TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:261, TradersDlg.xaml.cs:302
+    public string ModifiedUser { get; set; }   // RepositoryService.10.cs:46, RepositoryService.10.cs:246, RepositoryService.10.cs:340
+    public static bool MultipleLocations { get; set; }   // StockMonthlyReport.xaml.cs:57
+    public void NavigateToUrl(dynamic fAQ_URL) { }   // Home.xaml.cs:103, Home.xaml.cs:106
+    public static dynamic NEW_MESSAGE { get; set; }   // RenewalSubscription.xaml.cs:76
+    public string ObjectToJson(Business.Data.Brokerage selectedItem) => default;   // BrokerageViewModel.cs:221, BrokerageViewModel.cs:263
+    public void OnPrintDataSource(System.Collections.Generic.List<Business.Data.Discount_Coupon> discountCouponColl) { }   // CouponMasterDlg.xaml.cs:482
+    public System.Collections.Generic.List<Business.Data.ChoiceList> PageSizes(int arg0) => default;   // BarcodeLabelPrintingReport.xaml.cs:45
+    public string ParseToLong(long selectedLocation) => default;   // PhysicalStock.xaml.cs:127, PhysicalStock.xaml.cs:146
+    public long PeriodID { get; set; }   // NotificationCustomer.xaml.cs:99, NotificationCustomer.xaml.cs:108
+    public string PriceCategoryName(long selectedLocation) => default;   // StockbookViewModel.6.cs:112
+    public long? PurchaseHeadId { get; set; }   // GledgerReport.xaml.cs:334
+    public void RefreshRegistration() { }   // RegisterSupport.xaml.cs:235, RegisterSupport.xaml.cs:365, RegisterSupport.xaml.cs:401
+    public static void RegeneratePageNumbers(dynamic rptVoucher) { }   // VoucherViewModel.6.cs:165, VoucherViewModel.6.cs:172
+    public RegisterSupportGroup RegisterSupport { get; set; } = new RegisterSupportGroup();   // Telemetry.cs:30, Telemetry.cs:32
+    public partial class RegisterSupportGroup {
+        public string RegistrationId { get; set; }
+    }
+    public void ReloadItemRate() { }   // Utility.cs:78
+    public string RowId(long selectedLocation) => default;   // StockJournal.xaml.cs:199, StockJournal.xaml.cs:276
+    public static dynamic Scrub(dynamic emailMailServer) => default;   // SettingsEmail.xaml.cs:63, SettingsEmail.xaml.cs:64, SettingsEmail.xaml.cs:65
+    public static Business.Data.ChoiceList SelectedReportLayout { get; set; }   // Voucher.cs:562
+    public dynamic SerialNumber() => default;   // MainWindow.2.xaml.cs:274
+    public void ShowMessageBox(string arg0, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) { }   // EstimationTransaction.xaml.cs:137
+    public static System.Windows.MessageBoxResult ShowMessageBoxConfirmation(dynamic strSaveRecord, dynamic appName, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage warning) => default;   // CouponMasterDlg.xaml.cs:81, CouponMasterDlg.xaml.cs:222, CouponMasterDlg.xaml.cs:240
+    public static void ShowMessageBoxError(dynamic msgSecurityRestricted) { }   // CouponMasterDlg.xaml.cs:105, CouponMasterDlg.xaml.cs:124, CouponMasterDlg.xaml.cs:131
+    public static void ShowMessageBoxSuccess(dynamic strRecordDeleted) { }   // CouponMasterDlg.xaml.cs:116, CouponMasterDlg.xaml.cs:227, CouponMasterDlg.xaml.cs:245
+    public static System.Windows.MessageBoxResult ShowMessageBoxYesNo(dynamic arg0) => default;   // CouponMasterDlg.xaml.cs:109
+    public void Throw() { }   // MainViewModel.cs:191
+    public int ToInt(string arg0) => default;   // PropertySettings.cs:132, PropertySettings.cs:927, PropertySettings.cs:1135
+    public static object ToSqlLiteral(System.DateTime dateTime) => default;   // SalesbyCashier.xaml.cs:104, SalesbyCashier.xaml.cs:104
+    public string ToTitleCase(string name) => default;   // TradersViewModel.cs:280
+    public dynamic TranderColl { get; set; }   // ViewModelLocator.cs:557
+    public dynamic UnitsColl { get; set; }   // ViewModelLocator.cs:559
+    public System.Collections.Generic.List<Business.Data.Unit_type> UnitTypes { get; set; }   // UnitViewModel.cs:113, UnitViewModel.cs:114
+    public static System.Threading.Tasks.Task upd_af_PurchaseNo(long head_Id, string oldPurchaseNo, string newPurchaseNo, string type) => System.Threading.Tasks.Task.CompletedTask;   // PurchaseViewModel.4.cs:139
+    public void UpdateConnectionString(string connectionString) { }   // FinancialYearWizard.xaml.cs:536
+    public dynamic UserId { get; set; }   // RepositoryService.9.cs:295
+    public dynamic UserUUID { get; set; }   // PurchaseViewModel.11.cs:150
+    public static dynamic UTCDateTime { get; set; }   // SMSUtility.cs:71, SMSUtility.cs:72
+    public bool ValidateCloudUser(dynamic inventoryPlusID) => default;   // MaterialInRegister.xaml.cs:38, MaterialInRegister.xaml.cs:221
+    public void WindowBusy() { }   // Utility.5.cs:255, Utility.5.cs:267
+    public static string WorkOrderLabel { get; set; }   // MainViewModel.cs:206
+    public string yjb(Business.Data.Heads itmImport, dynamic currentIdentity) => default;   // TradersViewModel.cs:467
+    public dynamic yjc(Business.Data.Heads selectedItem) => default;   // TradersViewModel.cs:97, TradersViewModel.cs:283, TradersViewModel.cs:334
+    public static dynamic YPrecision { get; set; }   // PurchaseViewModel.3.cs:344, PurchaseViewModel.3.cs:346
+}
+}

@@ -1,0 +1,9 @@
+// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
+// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
+// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
+// OWN:InventoryPlus.Views.Voucher   sites: 
+namespace InventoryPlus.Views {
+partial class Voucher {
+    internal dynamic GridRowButton_OnClick { get; set; }   // Voucher.g.cs:609, Voucher.g.cs:617
+}
+}

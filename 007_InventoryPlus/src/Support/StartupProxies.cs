@@ -1,0 +1,317 @@
+using System;
+using System.Collections.Concurrent;
+using System.Collections.Generic;
+using System.Configuration;
+using System.Threading;
+using System.Threading.Tasks;
+using System.Windows;
+using System.Windows.Controls;
+using System.Windows.Media;
+using DevExpress.Xpf.Core;
+using InventoryPlus.Views;
+using NLog;
+
+// The one-call helpers the start-up (AppStartup, MainWindow) goes through: each does the single thing its name says.
+
+internal static class ErrorLogger
+{
+    public static void Write(Logger log, Exception exception, string message) => log.Error(exception, message);
+    public static void LogError(Logger log, Exception exception, string message) => log.Error(exception, message);
+    public static void Log(Logger log, Exception exception, string message) => log.Error(exception, message);
+    public static void zda(Logger log, Exception exception, string message) => log.Error(exception, message);
+}
+
+internal static class ErrorReporter
+{
+    public static void Report(Logger log, Exception exception, string message) => log.Error(exception, message);
+}
+
+internal static class LogWriter
+{
+    public static void Write(Logger log, string message) => log.Debug(message);
+    public static void zoe(Logger log, string message) => log.Debug(message);
+}
+
+internal static class ExceptionDescriber
+{
+    public static string Describe(Exception exception) => exception?.ToString() ?? "";
+    public static string zdc(Exception exception) => Describe(exception);
+}
+
+internal static class StringChecker
+{
+    public static bool IsEmpty(string value) => string.IsNullOrEmpty(value);
+    public static bool IsBlank(string value) => string.IsNullOrWhiteSpace(value);
+    public static bool Check(string value) => !string.IsNullOrEmpty(value);
+    public static bool IsValidString(string value) => !string.IsNullOrWhiteSpace(value);
+}
+
+/// <summary>Report types the report designer may bind to (the object data sources it offers).</summary>
+internal static class ReportRegistry
+{
+    private static readonly List<Type> registered = new List<Type>();
+
+    public static IReadOnlyList<Type> Registered => registered;
+
+    public static void Register(Type type)
+    {
+        lock (registered)
+        {
+            if (!registered.Contains(type))
+                registered.Add(type);
+        }
+    }
+}
+
+internal static class ReportTypeProvider
+{
+    public static Type Get(Type type) => type;
+}
+
+internal static class ControlNameResolver
+{
+    public static string GetName(Type type) => type?.Name ?? "";
+}
+
+/// <summary>Waits the given number of milliseconds (the start-up's pauses between steps).</summary>
+internal static class ResourceLoader
+{
+    public static Task LoadAsync(int milliseconds) => Task.Delay(Math.Max(0, milliseconds));
+}
+
+internal static class WindowDisplayer
+{
+    public static void Display(SplashScreenManager splash, bool visible)
+    {
+        if (splash == null)
+            return;
+        if (visible)
+            splash.Show();
+        else
+            splash.Close();
+    }
+}
+
+internal static class ApplyTheme
+{
+    public static void ApplyThemeName(DependencyObject target, Theme theme)
+    {
+        if (target != null && theme != null)
+            ThemeManager.SetThemeName(target, theme.Name);
+    }
+}
+
+internal static class MessageDisplayer2
+{
+    public static MessageBoxResult Show(string message, string caption, MessageBoxButton button, MessageBoxImage image) =>
+        DXMessageBox.Show(message, caption, button, image);
+}
+
+/// <summary>The application whose windows the start-up works on.</summary>
+internal static class WindowAccess
+{
+    public static Application Invoke() => Application.Current;
+}
+
+internal static class LockAcquirer
+{
+    public static void EnterLock(object syncRoot, ref bool lockTaken) => Monitor.Enter(syncRoot, ref lockTaken);
+}
+
+internal static class LockExiter
+{
+    public static void ExitLock(object syncRoot) => Monitor.Exit(syncRoot);
+}
+
+internal static class TaskStarter
+{
+    public static Task Start(Func<Task> factory) => Task.Run(factory);
+    public static Task Start(Action<object> action) => Task.Factory.StartNew(action, null);
+}
+
+internal static class ActionDelegateFactory
+{
+    /// <summary>The action with the name it is logged under when it fails.</summary>
+    public static Action<object> Create(Action<object> action, string name)
+    {
+        return state =>
+        {
+            try
+            {
+                action(state);
+            }
+            catch (Exception ex)
+            {
+                LogManager.GetCurrentClassLogger().Error(ex, name);
+            }
+        };
+    }
+}
+
+internal static class IntegrationUtilities
+{
+    /// <summary>Ends the application once its data is written back (the last step of RunSplash).</summary>
+    public static void FlushDbContext(Application application)
+    {
+        InvPlusDbHelper.Instance.Close();
+        application.Shutdown();
+    }
+}
+
+internal static class UserSettings
+{
+    /// <summary>A value of the program's configuration (appSettings key; the group is the key's prefix when given).</summary>
+    public static string ReadSetting(string key, string group)
+    {
+        return ConfigurationManager.AppSettings[string.IsNullOrEmpty(group) ? key : group + "." + key]
+            ?? ConfigurationManager.AppSettings[key];
+    }
+}
+
+internal static class WpfSvgRendererExtension
+{
+    /// <summary>The image of that name among the program's resources (null when it has none).</summary>
+    public static ImageSource GetImageSource(string imageName)
+    {
+        return Application.Current?.TryFindResource(imageName) as ImageSource;
+    }
+}
+
+internal static class AppTextKeys
+{
+    public const string ClosingApplication = "Closing the application...";
+    public const string InitializeComponentToFind = "Loaded";
+    public const string SetupLoadedPageMethodName = "SetupLoadedPage";
+}
+
+internal static class StartupExtensions
+{
+    /// <summary>The key a page or window is cached under.</summary>
+    public static string ToKey(this Type type) => type.FullName;
+
+    /// <summary>The resource name of an icon.</summary>
+    public static string ToImageName(this string name) => "Images/" + name + ".svg";
+}
+
+// Splash, theme and cache steps of AppStartup.
+
+/// <summary>Shows (true) or closes (false) the splash screen.</summary>
+internal static class SelfInstanceHolder490
+{
+    public static void Invoke(SplashScreenManager splash, bool show) => WindowDisplayer.Display(splash, show);
+}
+
+/// <summary>While the start-up runs, closing a window must not end the application: it ends explicitly.</summary>
+internal static class SelfInstanceHolder491
+{
+    public static ShutdownMode Invoke() => ShutdownMode.OnExplicitShutdown;
+}
+
+internal static class SelfInstanceHolder492
+{
+    public static void Invoke(Application application, ShutdownMode mode)
+    {
+        if (application != null)
+            application.ShutdownMode = mode;
+    }
+}
+
+internal static class SelfInstanceHolder493
+{
+    public static void ApplyTheme(DependencyObject target, Theme theme) => global::ApplyTheme.ApplyThemeName(target, theme);
+}
+
+/// <summary>Registers a report type whose data source is built by its own provider.</summary>
+internal static class SelfInstanceHolder497
+{
+    public static void Invoke(Type reportType) => ReportRegistry.Register(reportType);
+}
+
+/// <summary>The cached pages and windows AppStartup themes (null when not cached yet).</summary>
+internal static class SingletonHolder27
+{
+    public static Page GetInstance() => AppStartup.GetPage<SalesEntry>();
+}
+
+internal static class SelfInstanceHolder498
+{
+    public static Page GetInstance() => AppStartup.GetPage<Purchase>();
+}
+
+internal static class SelfInstanceHolder499
+{
+    public static Page GetInstance() => AppStartup.GetPage<ItemsDetail>();
+}
+
+internal static class SelfInstanceHolder500
+{
+    public static Page GetInstance() => AppStartup.GetPage<Voucher>();
+}
+
+internal static class SelfInstanceHolder501
+{
+    public static Page GetInstance() => AppStartup.GetPage<Estimation>();
+}
+
+internal static class SelfInstanceHolder502
+{
+    public static Page GetInstance() => AppStartup.GetPage<InventoryPlus.Views.Inventory.StockJournal>();
+}
+
+internal static class SelfInstanceHolder503
+{
+    public static Page GetInstance() => AppStartup.GetPage<InventoryPlus.Views.WorkOrder.WorkOrderManagement>();
+}
+
+internal static class SelfInstanceHolder504
+{
+    public static Window GetInstance() => AppStartup.GetWindow<InventoryPlus.Views.Accounts.ManageCashCustomerDlg>();
+}
+
+internal static class StaticHolder484
+{
+    public static Window GetInstance() => AppStartup.GetWindow<DxPreview>();
+}
+
+internal static class SelfInstanceHolder505
+{
+    /// <summary>Loads the theme resources of the given control groups ahead of their first use.</summary>
+    public static Task PreloadAsync(PreloadCategories[] categories) => ApplicationThemeHelper.PreloadAsync(categories);
+}
+
+internal static class SelfInstanceHolder506
+{
+    public static void Register(ConcurrentDictionary<string, Page> pages, string key, Page page) =>
+        pages[string.IsNullOrEmpty(key) ? page.GetType().ToKey() : key] = page;
+}
+
+internal static class SelfInstanceHolder507
+{
+    public static void Register(ConcurrentDictionary<string, Window> windows, string key, Window window) =>
+        windows[string.IsNullOrEmpty(key) ? window.GetType().ToKey() : key] = window;
+}
+
+internal static class SingletonHolder377
+{
+    public static CancellationTokenSource CreateSource() => new CancellationTokenSource();
+}
+
+internal static class SingletonHolder380
+{
+    public static void CancelSource(CancellationTokenSource source) => source?.Cancel();
+}
+
+internal static class SelfInstanceHolder508
+{
+    public static void DisposeSource(CancellationTokenSource source) => source?.Dispose();
+}
+
+internal static class SingletonHolder403
+{
+    public static CancellationToken GetToken(CancellationTokenSource source) => source?.Token ?? CancellationToken.None;
+}
+
+internal static class SingletonHolder448
+{
+    public static Task Run(Func<Task> work, CancellationToken token) => Task.Run(work, token);
+}
