@@ -65,9 +65,10 @@ Public Class ServerStandInTests
     Implements IClassFixture(Of SqlStandIn), IClassFixture(Of ServersStandIn), IDisposable
 
     Private WithEvents closer As New Windows.Forms.Timer With {.Interval = 50}
+    Private ReadOnly previousConnection As String = GlobalModule.Conn.ConnectionString
 
     Public Sub New(sql As SqlStandIn, servers As ServersStandIn)
-        ' The shared connection follows the database stand-in of this class.
+        ' The shared connection follows the database stand-in of this class (and is given back afterwards).
         Dim builder As New SqlConnectionStringBuilder(GlobalModule.Conn.ConnectionString)
         If builder.DataSource <> Global.SelvaVan.My.MySettings.Default.XServer Then
             GlobalModule.Conn.Close()
@@ -109,5 +110,7 @@ Public Class ServerStandInTests
         For Each form In Application.OpenForms.Cast(Of Form)().ToList()
             form.Hide()
         Next
+        GlobalModule.Conn.Close()
+        GlobalModule.Conn.ConnectionString = previousConnection
     End Sub
 End Class

@@ -154,7 +154,8 @@ namespace SqlServer.Tests
         }
 
         // faults the programs met: SelvaVan's HQ grids read a central view of the branch database from the branch's
-        // connection; ObroBex's EF model reads a view column that is CAST to bit
+        // connection; its report hubs order by an output column that two joined tables have; ObroBex's EF model reads
+        // a view column that is CAST to bit
 
         [Fact]
         public void CentralViewOfBranchReadsFromBranchConnection()
@@ -166,6 +167,17 @@ namespace SqlServer.Tests
                 using (var central = Open("Central3"))
                     Exec(central, "CREATE VIEW vCombinedConfig AS SELECT cfg.* FROM Branch3.dbo.config AS cfg");
                 Assert.Equal("Selva", Scalar(c, "SELECT [Central3].[dbo].[vCombinedConfig].wh_name FROM [Central3].dbo.[vCombinedConfig] WHERE vCombinedConfig.wh_id = 1"));
+            }
+        }
+
+        [Fact]
+        public void OrderByOutputColumnThatJoinedTablesShare()
+        {
+            using (var c = Open("Reports"))
+            {
+                Exec(c, "CREATE TABLE h_receipts (r_id int, receipt_no nvarchar(10), receipt_fromdate datetime); CREATE TABLE h_refunds (rcpt_id_used int, receipt_fromdate datetime); "
+                    + "INSERT INTO h_receipts VALUES (1, N'R2', '2024-02-01'), (2, N'R1', '2024-01-01')");
+                Assert.Equal("R1", Scalar(c, "SELECT r.receipt_no, r.receipt_fromdate FROM h_receipts AS r LEFT JOIN h_refunds AS f ON r.r_id = f.rcpt_id_used ORDER BY receipt_fromdate ASC"));
             }
         }
 

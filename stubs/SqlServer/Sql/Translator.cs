@@ -658,6 +658,7 @@ namespace SqlServerStub.Sql
                 else t.Add(input[i]);
             }
             t = CrossApply(t);
+            t = OrderByOutputNames(t);
             t = RemoveTableHints(t);
             t = BitLiterals(t);
             t = DmlKeywords(t);
@@ -667,6 +668,34 @@ namespace SqlServerStub.Sql
             t = Functions(t);
             t = SystemVariables(t);
             return t;
+        }
+
+        /// <summary>ORDER BY a bare name of an output column (select item t.col): SQL Server binds it to that item
+        /// first, SQLite finds the name ambiguous where joined tables both have it, so it becomes t.col.</summary>
+        static List<Tok> OrderByOutputNames(List<Tok> t)
+        {
+            if (t.Count == 0 || !t[0].Is("SELECT") || TokenUtil.FindTop(t, 0, "UNION", "EXCEPT", "INTERSECT") >= 0) return t;
+            int ob = TokenUtil.FindTop(t, 0, "ORDER");
+            if (ob < 0 || ob + 1 >= t.Count || !t[ob + 1].Is("BY")) return t;
+            var items = SelectList(t, 0).Where(x => x.Count >= 3 && x.Count % 2 == 1 && TokenUtil.ReadName(x, 0, out int e) != null && e == x.Count).ToList();
+            if (items.Count == 0) return t;
+            var o = t.GetRange(0, ob + 2);
+            bool termStart = true;
+            int depth = 0;
+            for (int i = ob + 2; i < t.Count; i++)
+            {
+                var k = t[i];
+                if (k.IsOp("(")) depth++;
+                else if (k.IsOp(")")) depth--;
+                if (depth == 0 && termStart && k.IsName && !TokenUtil.IsKeyword(k) && !(i + 1 < t.Count && (t[i + 1].IsOp(".") || t[i + 1].IsOp("("))))
+                {
+                    var item = items.FirstOrDefault(x => x[x.Count - 1].Name.Equals(k.Name, StringComparison.OrdinalIgnoreCase));
+                    if (item != null) { o.AddRange(item); termStart = false; continue; }
+                }
+                termStart = depth == 0 && k.IsOp(",");
+                o.Add(k);
+            }
+            return o;
         }
 
         /// <summary>CROSS/OUTER APPLY (SELECT TOP 1 ... ) alias: SQLite has no lateral joins, so each column of the
