@@ -95,7 +95,7 @@ Partial Public Class HBookingFrm
         LodgingTaxAmount = CDec(Val(Sdr.Item("LodgingTaxAmount").ToString))
         Dependants = CInt(Val(Sdr.Item("Dependants").ToString))
         Discount_CMB.Text = Sdr.Item("Discount_R_amt").ToString
-        DiscountType_CMB.SelectedValue = Val(Sdr.Item("dt_id").ToString)
+        DiscountType_CMB.SelectedValue = CInt(Val(Sdr.Item("dt_id").ToString))
         ' Only a stored value of 1 counts as tax included.
         TaxIncluded_CHK.Checked = IIf(Sdr.Item("taxincluded") = 1, True, False)
 

@@ -67,6 +67,14 @@ Partial Public Class MainForm
         End Using
     End Sub
 
+    ''' <summary>The bookings of the right-clicked room (frmSingleBookings lists those of its ApartmentId).</summary>
+    Private Sub btnRoomBookingList_Click(sender As Object, e As EventArgs) Handles btnRoomBookingList.Click
+        Using objfrm As New frmSingleBookings
+            objfrm.ApartmentId = ApartmentId
+            objfrm.ShowDialog()
+        End Using
+    End Sub
+
     ''' <summary>A service (ServiceFRM) posted to the right-clicked room's booking.</summary>
     Private Sub btnAddService_Click(sender As Object, e As EventArgs) Handles btnAddService.Click
         Using objfrm As New ServiceFRM

@@ -399,7 +399,7 @@ Partial Class MainForm
         '
         'CMS1: the room menu (right-click on a tile)
         '
-        Me.CMS1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.V, Me.C, Me.M, Me.btn, Me.btnAddRec, Me.btnAddRefund, Me.btnRebooking, Me.btnCancelRoom, Me.btnDefaultColor, Me.btnRoomColor, Me.btnTourism, Me.btnAddService})
+        Me.CMS1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.V, Me.C, Me.M, Me.btn, Me.btnAddRec, Me.btnAddRefund, Me.btnRebooking, Me.btnCancelRoom, Me.btnDefaultColor, Me.btnRoomColor, Me.btnTourism, Me.btnRoomBookingList, Me.btnAddService})
         Me.CMS1.Name = "CMS1"
         Me.CMS1.RightToLeft = System.Windows.Forms.RightToLeft.Yes
         Me.V.Name = "V"

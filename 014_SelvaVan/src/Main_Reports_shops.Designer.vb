@@ -192,55 +192,55 @@ Partial Class Main_Reports_shops
         '
         Me.btnDaily_rpt.Location = New System.Drawing.Point(10, 26)
         Me.btnDaily_rpt.Name = "btnDaily_rpt"
-        Me.btnDaily_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnDaily_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnDaily_rpt.TabIndex = 0
         Me.btnDaily_rpt.Text = "تقرير اليومية"
         '
         'btnIncome_rpt
         '
-        Me.btnIncome_rpt.Location = New System.Drawing.Point(10, 58)
+        Me.btnIncome_rpt.Location = New System.Drawing.Point(10, 54)
         Me.btnIncome_rpt.Name = "btnIncome_rpt"
-        Me.btnIncome_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnIncome_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnIncome_rpt.TabIndex = 1
         Me.btnIncome_rpt.Text = "الإيرادات"
         '
         'btnExpense_rpt
         '
-        Me.btnExpense_rpt.Location = New System.Drawing.Point(10, 90)
+        Me.btnExpense_rpt.Location = New System.Drawing.Point(10, 82)
         Me.btnExpense_rpt.Name = "btnExpense_rpt"
-        Me.btnExpense_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnExpense_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnExpense_rpt.TabIndex = 2
         Me.btnExpense_rpt.Text = "المصروفات"
         '
         'btnBank_rpt
         '
-        Me.btnBank_rpt.Location = New System.Drawing.Point(10, 122)
+        Me.btnBank_rpt.Location = New System.Drawing.Point(10, 110)
         Me.btnBank_rpt.Name = "btnBank_rpt"
-        Me.btnBank_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnBank_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnBank_rpt.TabIndex = 3
         Me.btnBank_rpt.Text = "الإيداعات البنكية"
         '
         'btnNetwork_rpt
         '
-        Me.btnNetwork_rpt.Location = New System.Drawing.Point(10, 154)
+        Me.btnNetwork_rpt.Location = New System.Drawing.Point(10, 138)
         Me.btnNetwork_rpt.Name = "btnNetwork_rpt"
-        Me.btnNetwork_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnNetwork_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnNetwork_rpt.TabIndex = 4
         Me.btnNetwork_rpt.Text = "الشبكة"
         '
         'btnCMonth
         '
-        Me.btnCMonth.Location = New System.Drawing.Point(10, 186)
+        Me.btnCMonth.Location = New System.Drawing.Point(10, 166)
         Me.btnCMonth.Name = "btnCMonth"
-        Me.btnCMonth.Size = New System.Drawing.Size(180, 28)
+        Me.btnCMonth.Size = New System.Drawing.Size(180, 25)
         Me.btnCMonth.TabIndex = 5
         Me.btnCMonth.Text = "تقفيل الفترة"
         '
         'SimpleButton1
         '
-        Me.SimpleButton1.Location = New System.Drawing.Point(10, 218)
+        Me.SimpleButton1.Location = New System.Drawing.Point(10, 194)
         Me.SimpleButton1.Name = "SimpleButton1"
-        Me.SimpleButton1.Size = New System.Drawing.Size(180, 28)
+        Me.SimpleButton1.Size = New System.Drawing.Size(180, 25)
         Me.SimpleButton1.TabIndex = 6
         Me.SimpleButton1.Text = "كل المحلات"
         '

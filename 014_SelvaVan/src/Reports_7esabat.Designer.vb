@@ -179,114 +179,114 @@ Partial Class Reports_7esabat
         '
         Me.btnDaily_rpt.Location = New System.Drawing.Point(10, 26)
         Me.btnDaily_rpt.Name = "btnDaily_rpt"
-        Me.btnDaily_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnDaily_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnDaily_rpt.TabIndex = 0
         Me.btnDaily_rpt.Text = "تقرير اليومية"
         '
         'btnIncome_rpt
         '
-        Me.btnIncome_rpt.Location = New System.Drawing.Point(10, 58)
+        Me.btnIncome_rpt.Location = New System.Drawing.Point(10, 54)
         Me.btnIncome_rpt.Name = "btnIncome_rpt"
-        Me.btnIncome_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnIncome_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnIncome_rpt.TabIndex = 1
         Me.btnIncome_rpt.Text = "الإيرادات"
         Me.btnIncome_rpt.Visible = False
         '
         'btnExpense_rpt
         '
-        Me.btnExpense_rpt.Location = New System.Drawing.Point(10, 58)
+        Me.btnExpense_rpt.Location = New System.Drawing.Point(10, 54)
         Me.btnExpense_rpt.Name = "btnExpense_rpt"
-        Me.btnExpense_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnExpense_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnExpense_rpt.TabIndex = 2
         Me.btnExpense_rpt.Text = "المصروفات"
         Me.btnExpense_rpt.Visible = False
         '
         'btnBank_rpt
         '
-        Me.btnBank_rpt.Location = New System.Drawing.Point(10, 58)
+        Me.btnBank_rpt.Location = New System.Drawing.Point(10, 54)
         Me.btnBank_rpt.Name = "btnBank_rpt"
-        Me.btnBank_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnBank_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnBank_rpt.TabIndex = 3
         Me.btnBank_rpt.Text = "الإيداعات البنكية"
         Me.btnBank_rpt.Visible = False
         '
         'btnNetwork_rpt
         '
-        Me.btnNetwork_rpt.Location = New System.Drawing.Point(10, 58)
+        Me.btnNetwork_rpt.Location = New System.Drawing.Point(10, 54)
         Me.btnNetwork_rpt.Name = "btnNetwork_rpt"
-        Me.btnNetwork_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnNetwork_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnNetwork_rpt.TabIndex = 4
         Me.btnNetwork_rpt.Text = "الشبكة"
         Me.btnNetwork_rpt.Visible = False
         '
         'btnLedger_rpt
         '
-        Me.btnLedger_rpt.Location = New System.Drawing.Point(10, 58)
+        Me.btnLedger_rpt.Location = New System.Drawing.Point(10, 54)
         Me.btnLedger_rpt.Name = "btnLedger_rpt"
-        Me.btnLedger_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnLedger_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnLedger_rpt.TabIndex = 5
         Me.btnLedger_rpt.Text = "حساب النقدية"
         Me.btnLedger_rpt.Visible = False
         '
         'btnCMonth
         '
-        Me.btnCMonth.Location = New System.Drawing.Point(10, 58)
+        Me.btnCMonth.Location = New System.Drawing.Point(10, 54)
         Me.btnCMonth.Name = "btnCMonth"
-        Me.btnCMonth.Size = New System.Drawing.Size(180, 28)
+        Me.btnCMonth.Size = New System.Drawing.Size(180, 25)
         Me.btnCMonth.TabIndex = 6
         Me.btnCMonth.Text = "تقفيل الشهر"
         Me.btnCMonth.Visible = False
         '
         'btnMogha_rpt
         '
-        Me.btnMogha_rpt.Location = New System.Drawing.Point(10, 58)
+        Me.btnMogha_rpt.Location = New System.Drawing.Point(10, 54)
         Me.btnMogha_rpt.Name = "btnMogha_rpt"
-        Me.btnMogha_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnMogha_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnMogha_rpt.TabIndex = 7
         Me.btnMogha_rpt.Text = "المغادرون"
         Me.btnMogha_rpt.Visible = False
         '
         'btnCheckOutCust
         '
-        Me.btnCheckOutCust.Location = New System.Drawing.Point(10, 58)
+        Me.btnCheckOutCust.Location = New System.Drawing.Point(10, 54)
         Me.btnCheckOutCust.Name = "btnCheckOutCust"
-        Me.btnCheckOutCust.Size = New System.Drawing.Size(180, 28)
+        Me.btnCheckOutCust.Size = New System.Drawing.Size(180, 25)
         Me.btnCheckOutCust.TabIndex = 8
         Me.btnCheckOutCust.Text = "النزلاء المغادرون"
         Me.btnCheckOutCust.Visible = False
         '
         'btnCheckINCust
         '
-        Me.btnCheckINCust.Location = New System.Drawing.Point(10, 58)
+        Me.btnCheckINCust.Location = New System.Drawing.Point(10, 54)
         Me.btnCheckINCust.Name = "btnCheckINCust"
-        Me.btnCheckINCust.Size = New System.Drawing.Size(180, 28)
+        Me.btnCheckINCust.Size = New System.Drawing.Size(180, 25)
         Me.btnCheckINCust.TabIndex = 9
         Me.btnCheckINCust.Text = "النزلاء الساكنون"
         Me.btnCheckINCust.Visible = False
         '
         'btnBooking
         '
-        Me.btnBooking.Location = New System.Drawing.Point(10, 58)
+        Me.btnBooking.Location = New System.Drawing.Point(10, 54)
         Me.btnBooking.Name = "btnBooking"
-        Me.btnBooking.Size = New System.Drawing.Size(180, 28)
+        Me.btnBooking.Size = New System.Drawing.Size(180, 25)
         Me.btnBooking.TabIndex = 10
         Me.btnBooking.Text = "البوكينج"
         Me.btnBooking.Visible = False
         '
         'btnRefund_rpt
         '
-        Me.btnRefund_rpt.Location = New System.Drawing.Point(10, 58)
+        Me.btnRefund_rpt.Location = New System.Drawing.Point(10, 54)
         Me.btnRefund_rpt.Name = "btnRefund_rpt"
-        Me.btnRefund_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnRefund_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnRefund_rpt.TabIndex = 11
         Me.btnRefund_rpt.Text = "سندات الصرف"
         Me.btnRefund_rpt.Visible = False
         '
         'btnBaladi_rpt
         '
-        Me.btnBaladi_rpt.Location = New System.Drawing.Point(10, 58)
+        Me.btnBaladi_rpt.Location = New System.Drawing.Point(10, 54)
         Me.btnBaladi_rpt.Name = "btnBaladi_rpt"
-        Me.btnBaladi_rpt.Size = New System.Drawing.Size(180, 28)
+        Me.btnBaladi_rpt.Size = New System.Drawing.Size(180, 25)
         Me.btnBaladi_rpt.TabIndex = 12
         Me.btnBaladi_rpt.Text = "تقرير البلدية"
         Me.btnBaladi_rpt.Visible = False

@@ -228,7 +228,12 @@ namespace DevExpress.XtraGrid
                 {
                     var r = new DataGridViewRow { Tag = row };
                     r.CreateCells(table);
-                    for (int c = 0; c < cols.Count; c++) r.Cells[c].Value = CellValue(view, row, cols[c], table.Columns[c]);
+                    for (int c = 0; c < cols.Count; c++)
+                    {
+                        // a button showing its column's text has no value (Mono's button cell cannot take one before its row is in the grid)
+                        if (table.Columns[c] is DataGridViewButtonColumn bc && bc.UseColumnTextForButtonValue) continue;
+                        r.Cells[c].Value = CellValue(view, row, cols[c], table.Columns[c]);
+                    }
                     rows.Add(r);
                 }
                 table.Rows.AddRange(rows.ToArray());

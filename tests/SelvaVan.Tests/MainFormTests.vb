@@ -3,8 +3,9 @@ Imports SelvaVan
 
 ''' <summary>
 ''' The main form's items that no code joined at the first commit, used as a user does after the
-''' admin login: the exit prompt, a room tile, the board's buttons and room menu, and the download
-''' of master data, which a computer not registered in sys_mb is refused.
+''' admin login: the exit prompt, the board's buttons and room menu, and the download of master
+''' data, which a computer not registered in sys_mb is refused. (The room tile that opens the
+''' booking dialog is in BookingTests.)
 ''' </summary>
 <Collection("SelvaVan")>
 Public Class MainFormTests
@@ -62,18 +63,6 @@ Public Class MainFormTests
         Assert.True(main.Visible)
     End Sub
 
-    <Fact>
-    Public Sub RoomTileOpensTheBookingDialogOfThatRoom()
-        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (11, '211', '211', 1, 'V', 1, 0, 1)")
-        Dim main = SignIn()
-
-        ClickTile(main, "211", MouseButtons.Left)
-
-        Dim booking = seen.OfType(Of XtraForm1)().Single()
-        Assert.Equal(11, booking.ApartmentId)
-        Assert.Equal(0, booking.BookingId)
-    End Sub
-
     <Theory>
     <InlineData("btn7esabat", "Reports_7esabat")>
     <InlineData("btnTarget", "TargetForm_Hesab")>
@@ -92,19 +81,22 @@ Public Class MainFormTests
         Assert.Contains(seen, Function(f) f.GetType().Name = form)
     End Sub
 
-    <Fact>
-    Public Sub RoomMenuAddsAServiceToTheBookingOfThatRoom()
+    <Theory>
+    <InlineData("btnAddService", "ServiceFRM")>
+    <InlineData("btnRoomBookingList", "frmSingleBookings")>
+    Public Sub RoomMenuOpensItsFormForThatRoom(item As String, form As String)
+        sql.Execute("DELETE FROM h_apartment WHERE a_id = 12; DELETE FROM h_bookings WHERE b_id = 31; DELETE FROM h_customer WHERE ch_id = 21")
         sql.Execute("INSERT INTO h_customer (ch_id, ch_name) VALUES (21, N'guest')")
         sql.Execute("INSERT INTO h_bookings (b_id, b_no, apartmentid, customer_id, fromdate, gfromdate, gtodate, bookingclosed) VALUES (31, '31', 12, 21, '2026-01-01', '2026-01-01', '2026-01-05', 0)")
         sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) VALUES (12, '212', '212', 1, 'O', 1, 0, 2, 31)")
         Dim main = SignIn()
         ClickTile(main, "212", MouseButtons.Right)
 
-        main.btnAddService.PerformClick()
+        CType(main.GetType().GetProperty(item, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main), ToolStripItem).PerformClick()
 
-        Dim service = seen.OfType(Of ServiceFRM)().Single()
-        Assert.Equal(31, service.BookingId)
-        Assert.Equal(12, service.ApartmentId)
+        Dim opened As Object = seen.Single(Function(f) f.GetType().Name = form)
+        Assert.Equal(12, CInt(opened.ApartmentId))
+        If TypeOf opened Is ServiceFRM Then Assert.Equal(31, CInt(opened.BookingId))
     End Sub
 
     <Fact>

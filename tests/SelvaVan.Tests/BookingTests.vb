@@ -1,0 +1,322 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports SelvaVan
+
+''' <summary>
+''' The booking dialog's jobs as a user does them from the room board, after logging in: a click on
+''' a vacant room books and checks a guest in, the room menu's receipt, refund and check-out items,
+''' and the rules that stop a refund above what was paid and a check-out with a balance. The
+''' dialogs are modal; a DialogDriver plays the user on them. Rows use ids 700-799.
+''' </summary>
+<Collection("SelvaVan")>
+Public Class BookingTests
+    Implements IClassFixture(Of SqlStandIn), IDisposable
+
+    Private ReadOnly sql As SqlStandIn
+    Private ReadOnly main As MainForm
+    Private ReadOnly guestId As Integer
+
+    Public Sub New(server As SqlStandIn)
+        sql = server
+        Cleanup()
+        sql.Execute("INSERT INTO h_apartmenttype (atype_id, atype_name, atype_name_ar) VALUES (701, 'Suite', N'جناح');
+            INSERT INTO h_bookingsource (bs_id, bs_name, bs_name_ar, show_order) VALUES (701, 'Walk-in', N'مباشر', 1);
+            INSERT INTO h_discounttype (dt_id, dt_name) VALUES (701, 'None');
+            INSERT INTO h_customer (ch_name, ch_block, ch_mobileno) VALUES ('Guest 701', 0, '0500000701');")
+        For Each room In {701, 702}
+            sql.Execute($"INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, atype_id, a_price_d, a_price_dm, a_price_m, show_order)
+                VALUES ({room}, '{room}', '{room}', 1, 'V', 1, 0, 701, 200, 0, 3000, {room})")
+        Next
+        main = SignIn()
+        guestId = CInt(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = 'Guest 701'"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Cleanup()
+        main.RefreshDataSet()
+    End Sub
+
+    Private Sub Cleanup()
+        sql.Execute("DELETE FROM h_refunds WHERE b_id IN (SELECT b_id FROM h_bookings WHERE apartmentid IN (701, 702));
+            DELETE FROM h_receipts WHERE b_id IN (SELECT b_id FROM h_bookings WHERE apartmentid IN (701, 702));
+            DELETE FROM h_bookingdays WHERE a_id IN (701, 702); DELETE FROM h_bookings WHERE apartmentid IN (701, 702);
+            DELETE FROM h_apartment WHERE a_id IN (701, 702); DELETE FROM h_apartmenttype WHERE atype_id = 701;
+            DELETE FROM h_bookingsource WHERE bs_id = 701; DELETE FROM h_discounttype WHERE dt_id = 701;
+            DELETE FROM h_customer WHERE ch_name = 'Guest 701';")
+    End Sub
+
+    Private Shared Function SignIn() As MainForm
+        Dim main = Global.SelvaVan.My.MyProject.Forms.MainForm
+        If Not main.Visible Then
+            Dim login As New LoginForm()
+            login.Show()
+            login.LoginName_TXT.Text = "admin"
+            login.Password_TXT.Text = "admin"
+            login.LoginButton.PerformClick()
+            Application.DoEvents()
+        End If
+        Return main
+    End Function
+
+    Private Shared Function Scalar(query As String) As Object
+        OpenConn()
+        Using cmd As New SqlCommand(query, Conn)
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>A guest in room 702 since yesterday: the booking, its day charge and the occupied room.</summary>
+    Private Function CheckedInBooking(dayTotal As Decimal, Optional received As Decimal = 0) As Integer
+        Dim yesterday = Today.AddDays(-1).ToString("yyyy-MM-dd"), thisDay = Today.ToString("yyyy-MM-dd")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, normalprice, rentalamount, days, peakdays, hours, months, ispeakprice, peakprice, company_id,
+            discount, discount_r_amt, dt_id, taxincluded, vatrate, lodgingtaxrate, gfromdate, gtodate, fromdate, todate, bs_id, bookingclosed, b_calcbalance, s1, s2, s3, s4, s5, s6, hdate, comments, wh_id)
+            VALUES ('SV-702', '{yesterday}', {guestId}, 702, 'd', 'Gregorian', 200, 200, 1, 0, 0, 0, 0, 0, 0, 0, 0, 701, 0, 15, 2.5, '{yesterday}', '{thisDay}', '{yesterday}', '{thisDay}', 701, 0,
+            {dayTotal - received}, 0, 0, 0, 0, 0, 0, '', '', 1)")
+        Dim bookingId = CInt(Scalar("SELECT MAX(b_id) FROM h_bookings WHERE apartmentid = 702"))
+        sql.Execute($"INSERT INTO h_bookingdays (b_id, a_id, dv_date, dv_price, dv_total) VALUES ({bookingId}, 702, '{Today.AddDays(-1):yyyy-MM-dd}', 200, {dayTotal});
+            UPDATE h_apartment SET a_status = 'O', booking_id = {bookingId} WHERE a_id = 702;")
+        If received > 0 Then sql.Execute($"INSERT INTO h_receipts (b_id, apartment_id, receipt_no, receipt_date, receipt_type, receipt_mode, total_received, checked1, u_id, wh_id) VALUES ({bookingId}, 702, 'SV-R702', '{thisDay}', 'R', 'C', {received}, 0, 1, 1)")
+        main.RefreshDataSet()
+        Return bookingId
+    End Function
+
+    ''' <summary>Clicks (left) or right-clicks the room's tile on the board.</summary>
+    Private Sub ClickRoom(roomName As String, button As MouseButtons)
+        Dim tile = Descendants(main.GridControl1).First(Function(c) c.GetType().Name = "TilePanel" AndAlso
+            CType(c.GetType().GetProperty("Item", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(c), DevExpress.XtraEditors.TileItem).Elements(0).Text = roomName)
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tile, {New MouseEventArgs(button, 1, 5, 5, 0)})
+    End Sub
+
+    Private Shared Iterator Function Descendants(parent As Control) As IEnumerable(Of Control)
+        For Each c As Control In parent.Controls
+            Yield c
+            For Each d In Descendants(c)
+                Yield d
+            Next
+        Next
+    End Function
+
+    Private Shared Sub ClickRibbon(item As DevExpress.XtraBars.BarItem)
+        GetType(DevExpress.XtraBars.BarItem).GetMethod("PerformClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item, {Nothing})
+    End Sub
+
+    Private Sub RoomMenu(item As ToolStripMenuItem)
+        ClickRoom("702", MouseButtons.Right)
+        main.CMS1.Close()
+        item.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnVacantRoomBooksAndChecksTheGuestIn()
+        main.RefreshDataSet()
+        Using driver As New DialogDriver
+            driver.Then(Of XtraForm1)(Sub(f)
+                                          f.PersonId = guestId
+                                          f.BeginInvoke(Sub() f.SaveButton.PerformClick())
+                                      End Sub)
+            driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) f.BookingId > 0)
+            ClickRoom("701", MouseButtons.Left)
+            driver.AssertDone()
+        End Using
+        Dim bookingId = Scalar("SELECT b_id FROM h_bookings WHERE apartmentid = 701 AND customer_id = " & guestId)
+        Assert.NotNull(bookingId)
+        Assert.Equal(235.75D, CDec(Scalar("SELECT SUM(dv_total) FROM h_bookingdays WHERE b_id = " & bookingId)))
+        Assert.Equal("O", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 701"))
+        Assert.Equal(CInt(bookingId), CInt(Scalar("SELECT booking_id FROM h_apartment WHERE a_id = 701")))
+    End Sub
+
+    <Fact>
+    Public Sub ReceiptFromRoomMenuIsSavedWithTaxesAndMovesThePaidDate()
+        Dim bookingId = CheckedInBooking(235.75D)
+        Using driver As New DialogDriver
+            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() f.SaveReceipt_BTN.PerformClick()), Function(f) f.AmtRcvd_TXT.Text = "200")
+            driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) f.AmtRcvd_TXT.Text = "0")
+            RoomMenu(main.btnAddRec)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(235.75D, CDec(Scalar("SELECT total_received FROM h_receipts WHERE receipt_type = 'R' AND b_id = " & bookingId)))
+        Assert.Equal(Today.AddDays(1), CDate(Scalar("SELECT todate FROM h_bookings WHERE b_id = " & bookingId)))
+        Assert.Equal(0D, CDec(Scalar("SELECT b_calcbalance FROM h_bookings WHERE b_id = " & bookingId)))
+    End Sub
+
+    <Fact>
+    Public Sub RefundFromRoomMenuIsSavedAgainstTheBooking()
+        Dim bookingId = CheckedInBooking(200D, 300D)
+        Using driver As New DialogDriver
+            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() f.NewRefund_BTN.PerformClick()))
+            driver.Then(Of NewRefundForm)(Sub(f)
+                                              f.AmtRcvd_TXT.Text = "100"
+                                              f.BeginInvoke(Sub() f.Save_BTN.PerformClick())
+                                          End Sub)
+            driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) f.grdRefunds.RowCount = 1)
+            RoomMenu(main.btnAddRefund)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(100D, CDec(Scalar("SELECT total_received FROM h_refunds WHERE receipt_type = 'F' AND b_id = " & bookingId)))
+        Assert.Equal(0D, CDec(Scalar("SELECT b_calcbalance FROM h_bookings WHERE b_id = " & bookingId)))
+    End Sub
+
+    <Fact>
+    Public Sub RefundAboveWhatWasPaidIsRefused()
+        Dim bookingId = CheckedInBooking(200D, 150D)
+        Using driver As New DialogDriver, refund As New NewRefundForm With {.BookingId = bookingId, .ApartmentId = 702}
+            driver.Then(Of NewRefundForm)(Sub(f)
+                                              f.AmtRcvd_TXT.Text = "151"
+                                              f.BeginInvoke(Sub() f.Save_BTN.PerformClick())
+                                          End Sub)
+            driver.Then(Of NewRefundForm)(Sub(f) f.Close(), Function(f) driver.Messages.Count = 1)
+            refund.ShowDialog()
+            driver.AssertDone()
+            Assert.Contains("(150", driver.Messages(0))
+        End Using
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM h_refunds WHERE b_id = " & bookingId)))
+    End Sub
+
+    <Fact>
+    Public Sub RoomChangeMovesTheGuestAndSetsBothRooms()
+        Dim bookingId = CheckedInBooking(235.75D)
+        Using driver As New DialogDriver
+            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.ApartmentChange_PIC, {EventArgs.Empty})))
+            driver.Then(Of ApartmentChangeForm)(Sub(f)
+                                                    f.NewRoom_CMB.EditValue = 701
+                                                    f.CustomPrice_TXT.Text = "250"
+                                                    f.Reason_TXT.Text = "AC broken"
+                                                    f.BeginInvoke(Sub() f.Change_BTN.PerformClick())
+                                                End Sub)
+            driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) f.ApartmentId = 701 AndAlso Not f.IsApartmentChanged)
+            ClickRoom("702", MouseButtons.Left)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(701, CInt(Scalar("SELECT apartmentid FROM h_bookings WHERE b_id = " & bookingId)))
+        Assert.Equal("O", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 701"))
+        Assert.Equal("C", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
+        Assert.Equal("AC broken", Scalar("SELECT reason FROM h_abhistory WHERE a_id = 702 AND b_id = " & bookingId))
+    End Sub
+
+    <Fact>
+    Public Sub RebookingReopensTheRoomsLastClosedBookingInAFreeRoom()
+        Dim closedId = CheckedInBooking(235.75D)
+        sql.Execute($"UPDATE h_bookings SET bookingclosed = 1 WHERE b_id = {closedId}")
+        Dim occupantId = CheckedInBooking(235.75D)
+        Using driver As New DialogDriver
+            driver.Then(Of RebookingForm)(Sub(f) f.BeginInvoke(Sub() f.btnRebook.PerformClick()), Function(f) f.btnRebook.Enabled)
+            driver.Then(Of RebookingForm)(Sub(f)
+                                              f.CMB_RoomsAval.SelectedValue = 701
+                                              f.BeginInvoke(Sub() f.btnRebook.PerformClick())
+                                          End Sub, Function(f) f.CMB_RoomsAval.Items.Count > 0)
+            RoomMenu(main.btnRebooking)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(0, CInt(Scalar("SELECT bookingclosed FROM h_bookings WHERE b_id = " & closedId)))
+        Assert.Equal(closedId, CInt(Scalar("SELECT booking_id FROM h_apartment WHERE a_id = 701")))
+        Assert.Equal(occupantId, CInt(Scalar("SELECT booking_id FROM h_apartment WHERE a_id = 702")))
+    End Sub
+
+    <Fact>
+    Public Sub ReceiptsOfTheDayAreListedWithTheirTotal()
+        CheckedInBooking(235.75D, 120D)
+        Dim numbers As String(), total As Decimal, sum As Decimal
+        Using driver As New DialogDriver
+            driver.Then(Of frmReceiptsPeriod)(Sub(f)
+                                                   Dim rows = Enumerable.Range(0, f.grdReceipts.RowCount)
+                                                   numbers = rows.Select(Function(r) f.grdReceipts.GetRowCellValue(r, "Receipt_No").ToString()).ToArray()
+                                                   sum = rows.Sum(Function(r) CDec(f.grdReceipts.GetRowCellValue(r, "total_received")))
+                                                   total = CDec(f.TextEdit1.EditValue)
+                                                   f.Close()
+                                               End Sub, Function(f) f.grdReceipts.RowCount > 0)
+            ClickRibbon(main.BarButtonItem9)
+            driver.AssertDone()
+        End Using
+        Assert.Contains("SV-R702", numbers)
+        Assert.Equal(sum, total)
+    End Sub
+
+    <Fact>
+    Public Sub CheckOutFromRoomMenuClosesTheBookingAndFreesTheRoom()
+        Dim bookingId = CheckedInBooking(200D, 200D)
+        Using driver As New DialogDriver
+            driver.Then(Of frmConfirm)(Sub(f)
+                                           f.LoginName_TXT.Text = "admin"
+                                           f.Password_TXT.Text = "admin"
+                                           f.BeginInvoke(Sub() f.LoginButton.PerformClick())
+                                       End Sub)
+            RoomMenu(main.btnCancelRoom)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(1, CInt(Scalar("SELECT bookingclosed FROM h_bookings WHERE b_id = " & bookingId)))
+        Assert.NotNull(Scalar("SELECT checkoutdatetime FROM h_bookings WHERE b_id = " & bookingId))
+        Assert.Equal("C", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
+        Assert.True(IsDBNull(Scalar("SELECT booking_id FROM h_apartment WHERE a_id = 702")))
+    End Sub
+
+    <Fact>
+    Public Sub CheckOutWithABalanceIsRefused()
+        Dim bookingId = CheckedInBooking(200D, 50D)
+        Using driver As New DialogDriver
+            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() f.CloseBookingButton.PerformClick()))
+            driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) driver.Messages.Count = 1)
+            ClickRoom("702", MouseButtons.Left)
+            driver.AssertDone()
+            Assert.Contains("(150)", driver.Messages(0))
+        End Using
+        Assert.Equal(0, CInt(Scalar("SELECT bookingclosed FROM h_bookings WHERE b_id = " & bookingId)))
+        Assert.Equal("O", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
+    End Sub
+End Class
+
+''' <summary>
+''' Plays the user on the program's modal dialogs: a timer takes the top modal form, answers a
+''' message box ("Yes"/"OK", noting its text) or hands the form to the next step when the step's
+''' condition holds. Steps post their clicks, so the dialogs a click opens run in their own loop.
+''' A run that is not done in 60 s closes its dialogs and fails.
+''' </summary>
+Friend NotInheritable Class DialogDriver
+    Implements IDisposable
+
+    Private ReadOnly timer As New Timer With {.Interval = 100}
+    Private ReadOnly steps As New List(Of Tuple(Of Func(Of Form, Boolean), Action(Of Form)))
+    Private ReadOnly answered As New HashSet(Of Form)
+    Private ReadOnly started As DateTime = Now
+    Private timedOut As Boolean
+    Public ReadOnly Messages As New List(Of String)
+
+    Public Sub New()
+        AddHandler timer.Tick, AddressOf OnTick
+        timer.Start()
+    End Sub
+
+    Public Sub [Then](Of T As Form)(action As Action(Of T), Optional ready As Func(Of T, Boolean) = Nothing)
+        steps.Add(Tuple.Create(Of Func(Of Form, Boolean), Action(Of Form))(
+            Function(f) TypeOf f Is T AndAlso (ready Is Nothing OrElse ready(DirectCast(f, T))), Sub(f) action(DirectCast(f, T))))
+    End Sub
+
+    Private Sub OnTick(sender As Object, e As EventArgs)
+        Dim top = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
+        If top Is Nothing Then Return
+        If (Now - started).TotalSeconds > 60 Then
+            timedOut = True
+            Messages.Add("open: " & top.GetType().Name & ", steps left: " & steps.Count)
+            top.Close()
+        ElseIf top.GetType().Name = "MessageBoxForm" Then
+            If Not answered.Add(top) Then Return
+            Messages.Add(CStr(top.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(top)))
+            Dim buttons = top.Controls.OfType(Of Button)().ToList()
+            Dim answer = If(buttons.FirstOrDefault(Function(b) b.Text = "Yes" OrElse b.Text = "OK"), buttons.First())
+            top.BeginInvoke(Sub() answer.PerformClick())
+        ElseIf steps.Count > 0 AndAlso steps(0).Item1.Invoke(top) Then
+            Dim [step] = steps(0)
+            steps.RemoveAt(0)
+            [step].Item2.Invoke(top)
+        End If
+    End Sub
+
+    Public Sub AssertDone()
+        Assert.False(timedOut, "the dialogs did not finish: " & String.Join(" | ", Messages))
+        Assert.True(steps.Count = 0, "steps left; messages: " & String.Join(" | ", Messages))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        timer.Stop()
+        timer.Dispose()
+    End Sub
+End Class

@@ -1,0 +1,170 @@
+Imports SelvaVan
+
+''' <summary>
+''' The report side: the report hubs fill their lookups from the database and show their reports in
+''' their viewer, a receipt prints through its report class, a booking's transactions and the
+''' bookings calendar fill from the database. A message box the program shows (no data, an error)
+''' is closed and kept, so a test fails instead of waiting on it.
+''' </summary>
+<Collection("SelvaVan")>
+Public Class ReportTests
+    Implements IClassFixture(Of SqlStandIn), IDisposable
+
+    Private ReadOnly sql As SqlStandIn
+    Private ReadOnly messages As New List(Of String)
+    Private WithEvents dialogCloser As New Timer With {.Interval = 50}
+
+    Public Sub New(server As SqlStandIn)
+        sql = server
+        ' What the login leaves: the shared connection open and the financial year picked.
+        OpenConn()
+        gFromDate = #1/1/2026#
+        gTodate = #12/31/2026#
+        dialogCloser.Start()
+    End Sub
+
+    Private Sub dialogCloser_Tick(sender As Object, e As EventArgs) Handles dialogCloser.Tick
+        For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+            messages.Add(box.Text)
+            box.Close()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub BranchHubListsTheYearsAndShowsTheDailyReport()
+        sql.Execute("INSERT INTO h_customer (ch_id, ch_name) VALUES (601, N'Guest 601')")
+        sql.Execute("INSERT INTO h_bookings (b_id, b_no, checked1, customer_id, apartmentid) VALUES (601, 'B601', 0, 601, 1)")
+        sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, total_received, receipt_mode, receivedfrom_id, apartment_id, checked1, u_datetime) VALUES (601, 'R601', '2026-03-10', 1150, 'C', 601, 1, 0, '2026-03-10 10:00')")
+        sql.Execute("INSERT INTO h_refunds (b_id, receipt_no, receipt_date, total_received, receivedfrom_id, apartment_id, u_datetime) VALUES (601, 'F601', '2026-03-11', 200, 601, 1, '2026-03-11 09:00')")
+        Using hub As New MAIN_Reports()
+            hub.Show()
+            Assert.Contains("2026", hub.CMB_YEAR.Properties.Items.Cast(Of Object)().Select(Function(i) i.ToString()))
+            hub.From_dtp.EditValue = #3/1/2026#
+            hub.ToDate_dtp.EditValue = #3/31/2026#
+            hub.btnDaily_rpt.PerformClick()
+            Dim lines = hub.DocumentViewer1.DocumentText.Split({Environment.NewLine}, StringSplitOptions.None)
+            Assert.Empty(messages)
+            Assert.Contains(lines, Function(l) l.Contains("R601") AndAlso l.Contains("Guest 601") AndAlso l.Contains("1,150"))
+            Assert.Contains(lines, Function(l) l.Contains("F601") AndAlso l.Contains("200"))
+            Assert.Contains(lines, Function(l) l.StartsWith("الإجمالي") AndAlso l.EndsWith("1,150 | 200"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShopsHubListsTheShopsAndShowsOneShopsExpenses()
+        sql.Execute("INSERT INTO h_floor (floor_id, floor_name, wh_id) VALUES (679, N'Shop A', 860), (680, N'Shop B', 860)")
+        sql.Execute("INSERT INTO h_expcat (expcat_id, expcat_name) VALUES (601, N'Cleaning')")
+        sql.Execute("INSERT INTO h_expense (exp_no, exp_amt, exp_desc, exp_date, expcat_id, floor_id) VALUES ('E1', 75, N'soap for A', '2026-04-02', 601, 679), ('E2', 90, N'soap for B', '2026-04-03', 601, 680)")
+        Using hub As New Main_Reports_shops()
+            hub.Show()
+            Dim shops = CType(hub.Shops_CMB.Properties.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("Text").ToString().Trim())
+            Assert.Equal({"All  الكل", "Shop A", "Shop B"}, shops.ToArray())
+            hub.Shops_CMB.EditValue = 679
+            hub.From_dtp.EditValue = #4/1/2026#
+            hub.ToDate_dtp.EditValue = #4/30/2026#
+            hub.btnExpense_rpt.PerformClick()
+
+            Dim text = hub.DocumentViewer1.DocumentText
+            Assert.Empty(messages)
+            Assert.Contains("Shop A", text)
+            Assert.Contains("soap for A", text)
+            Assert.DoesNotContain("soap for B", text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AccountsHubListsTheBuildingsAndReportsOnTheChosenOne()
+        sql.Execute("INSERT INTO h_DataBasesName (wh_id, city_id, db_name) VALUES (1, 1, 'RHotel_db')")
+        sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, receipt_type, total_received, vat_amount, lodgingtaxamount, checked1) VALUES (605, 'R605', '2026-08-04', 'R', 115, 15, 0, 0)")
+        gFlag8 = 1
+        Using hub As New Main_reports_7sabat()
+            hub.Show()
+            Assert.Equal("RHotel_db", CType(hub.cbDataBase.Properties.DataSource, DataTable).Rows(0)("db_name"))
+            hub.cbDataBase.EditValue = 1
+            hub.From_dtp.EditValue = #8/1/2026#
+            hub.ToDate_dtp.EditValue = #8/31/2026#
+            hub.btnIncome_rpt.PerformClick()
+
+            Dim text = hub.DocumentViewer1.DocumentText
+            Assert.Empty(messages)
+            Assert.Contains("SelvaVan", text)
+            Assert.Contains("2026/08/04 | 100", text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AccountsReportSumsEveryBranchsReceiptsByMode()
+        sql.Execute("INSERT INTO h_receipts (receipt_no, receipt_date, receipt_type, receipt_mode, total_received, vat_amount, lodgingtaxamount, checked1, wh_id) VALUES ('R606', '2026-09-01', 'R', 'C', 1000, 0, 0, 0, 1), ('R607', '2026-09-02', 'R', 'N', 500, 0, 0, 0, 1)")
+        Using hub As New Reports_7esabat()
+            hub.Show()
+            hub.From_dtp.EditValue = #9/1/2026#
+            hub.ToDate_dtp.EditValue = #9/30/2026#
+            hub.btnDaily_rpt.PerformClick()
+
+            Dim text = hub.DocumentViewer1.DocumentText
+            Assert.Empty(messages)
+            Assert.Contains("SelvaVan | 1,500 |  | 1,000 | 500", text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExpensesByCategoryListsThePeriodsExpensesButBankDeposits()
+        sql.Execute("INSERT INTO h_expcat (expcat_id, expcat_name) VALUES (17, N'Power'), (712, N'Bank')")
+        sql.Execute("INSERT INTO h_expense (exp_no, exp_amt, exp_desc, exp_date, expcat_id) VALUES ('E3', 60, N'power bill', '2026-10-05', 17), ('E4', 900, N'deposit', '2026-10-06', 712)")
+        Using frm As New ExpenseForm_RPT()
+            frm.Show()
+            frm.From_dtp.EditValue = #10/1/2026#
+            frm.ToDate_dtp.EditValue = #10/31/2026#
+            frm.btnExpense_rpt.PerformClick()
+            Dim rows = CType(frm.GridControl2.DataSource, DataTable).Rows.Cast(Of DataRow)()
+            Assert.Equal({"power bill"}, rows.Select(Function(r) r("exp_desc").ToString()).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReceiptPrintsWithItsAmountInWords()
+        sql.Execute("INSERT INTO h_receipts (receipt_no, receipt_date, received_from, total_received, vat_amount, receipt_mode, checked1) VALUES ('R602', '2026-05-01', N'Guest 602', 230, 30, 'N', 0)")
+        Using da As New SqlClient.SqlDataAdapter("SELECT * FROM h_receiptsView WHERE receipt_no = 'R602'", Conn)
+            Dim dt As New DataTable
+            da.Fill(dt)
+            Dim report As New rptRecSimple With {.RequestParameters = False, .DataSource = dt}
+            report.Parameters("ParamWh_name").Value = "SelvaVan"
+            report.Parameters("ParamWordsArab").Value = NumToWord(230D, 2, 0)
+            report.CreateDocument()
+
+            Dim text = report.PrintingSystem.Document.Text
+            Assert.Contains("R602", text)
+            Assert.Contains("Guest 602", text)
+            Assert.Contains("230", text)
+            Assert.Contains(NumToWord(230D, 2, 0), text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BookingTransactionsListReceiptsRefundsAndServices()
+        sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, receipt_type, total_received, checked1) VALUES (603, 'R603', '2026-06-01', 'R', 500, 0)")
+        sql.Execute("INSERT INTO h_refunds (b_id, receipt_no, receipt_date, receipt_type, total_received) VALUES (603, 'F603', '2026-06-05', 'I', 100)")
+        sql.Execute("INSERT INTO h_ServiceTrans (b_id, st_no, st_date, netprice, service_details) VALUES (603, 'S603', '2026-06-03', 40, N'laundry')")
+        Using frm As New SReport()
+            frm.SetDbA_TList(603)
+            Dim text = frm.DocumentViewer1.DocumentText
+            Assert.True(text.IndexOf("R603") < text.IndexOf("S603") AndAlso text.IndexOf("S603") < text.IndexOf("F603"), text)
+            Assert.Contains("laundry", text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CalendarShowsTheBookingOnTheNightsItHoldsTheApartment()
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_active, show_order) VALUES (604, '604', 1, 604)")
+        sql.Execute("INSERT INTO h_bookings (b_no, apartmentid, fromdate, todate, checked1) VALUES ('B604', 604, '2026-07-10', '2026-07-12', 0)")
+        Using frm As New CalendarForm()
+            frm.FillCalendar(#7/15/2026#)
+            Dim room = CType(frm.GridControl1.DataSource, DataTable).Select("a_name = '604'").Single()
+            Assert.Equal({"", "B604", "B604", ""}, {room("9"), room("10"), room("11"), room("12")}.Select(Function(v) v.ToString()).ToArray())
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        dialogCloser.Stop()
+    End Sub
+End Class
