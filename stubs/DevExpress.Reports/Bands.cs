@@ -67,6 +67,14 @@ namespace DevExpress.XtraReports.UI
         public override BandKind BandKind => BandKind.Detail;
         public GroupFieldCollection SortFields { get; } = new GroupFieldCollection();
         public bool KeepTogetherWithDetailReports { get; set; }
+        /// <summary>The band's multi-column settings (the plain renderer prints one column).</summary>
+        public MultiColumn MultiColumn { get; } = new MultiColumn();
+    }
+
+    public class MultiColumn
+    {
+        /// <summary>The gap between columns, in report units.</summary>
+        public float ColumnSpacing { get; set; }
     }
 
     public class GroupHeaderBand : Band
@@ -261,8 +269,10 @@ namespace DevExpress.XtraReports.UI
         public void ExportToXlsx(string path, XlsxExportOptions options) { EnsureDocument(); PrintingSystem.ExportToXlsx(path, options); }
         public void ExportToXlsx(Stream stream, XlsxExportOptions options) { EnsureDocument(); PrintingSystem.ExportToXlsx(stream, options); }
         public void ExportToXls(string path) { EnsureDocument(); PrintingSystem.ExportToXls(path); }
+        public void ExportToXls(Stream stream) { EnsureDocument(); PrintingSystem.ExportToXls(stream); }
         public void ExportToDocx(string path) { EnsureDocument(); PrintingSystem.ExportToDocx(path); }
         public void ExportToDocx(Stream stream) { EnsureDocument(); PrintingSystem.ExportToDocx(stream); }
+        public void ExportToDocx(Stream stream, DocxExportOptions options) => ExportToDocx(stream);
         public void ExportToCsv(string path) { EnsureDocument(); PrintingSystem.ExportToCsv(path); }
         public void ExportToCsv(Stream stream) { EnsureDocument(); PrintingSystem.ExportToCsv(stream); }
         public void ExportToText(string path) { EnsureDocument(); PrintingSystem.ExportToText(path); }

@@ -136,6 +136,7 @@ namespace DevExpress.XtraPrinting
         public void ExportToXlsx(string path, XlsxExportOptions options) => PlainExport.Xlsx(AllLines, path, options?.SheetName);
         public void ExportToXlsx(Stream stream, XlsxExportOptions options) => PlainExport.Xlsx(AllLines, stream, options?.SheetName);
         public void ExportToXls(string path) => PlainExport.Xlsx(AllLines, path, null);
+        public void ExportToXls(Stream stream) => PlainExport.Xlsx(AllLines, stream, null);
         public void ExportToCsv(string path) => PlainExport.Csv(AllLines, path);
         public void ExportToCsv(Stream stream) => PlainExport.Csv(AllLines, stream);
         public void ExportToText(string path) => PlainExport.Text(AllLines, path);
@@ -189,6 +190,9 @@ namespace DevExpress.XtraPrinting
         public XlsxExportMode ExportMode { get; set; }
         public bool ShowGridLines { get; set; }
         public bool RawDataMode { get; set; }
+    }
+    public class DocxExportOptions : ExportOptionsBase
+    {
     }
     public class CsvExportOptions : ExportOptionsBase
     {

@@ -232,6 +232,24 @@ Public Class BookingTests
     End Sub
 
     <Fact>
+    Public Sub RefundsOfTheDayAreListedWithTheirTotal()
+        Dim bookingId = CheckedInBooking(235.75D, 300D)
+        sql.Execute($"INSERT INTO h_refunds (b_id, apartment_id, receipt_no, receipt_date, receipt_type, receipt_mode, total_received, wh_id) VALUES ({bookingId}, 702, 'SV-F702', '{Today:yyyy-MM-dd}', 'F', 'C', 64.25, 1)")
+        Dim numbers As String(), total As Decimal
+        Using driver As New DialogDriver
+            driver.Then(Of frmRefund)(Sub(f)
+                                          numbers = Enumerable.Range(0, f.grdRefunds.RowCount).Select(Function(r) f.grdRefunds.GetRowCellValue(r, "Receipt_No").ToString()).ToArray()
+                                          total = CDec(f.TextEdit1.EditValue)
+                                          f.Close()
+                                      End Sub, Function(f) f.grdRefunds.RowCount > 0)
+            ClickRibbon(main.BarButtonItem10)
+            driver.AssertDone()
+        End Using
+        Assert.Equal({"SV-F702"}, numbers)
+        Assert.Equal(64.25D, total)
+    End Sub
+
+    <Fact>
     Public Sub CheckOutFromRoomMenuClosesTheBookingAndFreesTheRoom()
         Dim bookingId = CheckedInBooking(200D, 200D)
         Using driver As New DialogDriver
