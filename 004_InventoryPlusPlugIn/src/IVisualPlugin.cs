@@ -33,6 +33,9 @@ namespace InventoryPlusPlugIn
         /// <summary>Shows two lines on the customer display.</summary>
         void VFDRefresh(string firstLine, string secondLine);
 
+        /// <summary>Hands the open company's settings to the plug-in when the program has loaded it.</summary>
+        void Initialize(object companySettings);
+
         /// <summary>Hands a document (for example a closed sales bill) to the plug-in.</summary>
         void CallPlUGINHandler(object param);
     }

@@ -42,6 +42,14 @@ namespace InventoryPlusPlugIn
         {
         }
 
+        /// <summary>The open company's settings, handed over by <see cref="Initialize"/>.</summary>
+        protected object CompanySettings { get; private set; }
+
+        public virtual void Initialize(object companySettings)
+        {
+            CompanySettings = companySettings;
+        }
+
         public virtual void CallPlUGINHandler(object param)
         {
         }

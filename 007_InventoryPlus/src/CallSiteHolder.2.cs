@@ -326,7 +326,7 @@ internal partial class CallSiteHolder
                            Service_Schedule scheduleSinlge = schedule.FirstOrDefault(s => s.ItemGuid == x.ItemGuid);
                            if ((scheduleSinlge == null ? 0 : 1) == 1)
                            {
-                               x.ItemSchedule.Schedule = scheduleSinlge;
+                               x.ServiceSchedule = scheduleSinlge;
                                // A matched schedule is removed from the list, so each schedule is
                                // given to at most one line. When an item appears on several lines,
                                // the first of those lines gets it.

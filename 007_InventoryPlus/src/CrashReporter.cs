@@ -41,7 +41,7 @@ internal static partial class CrashReporter
     static CrashReporter()
     {
         _uploadRetrySemaphore = new SemaphoreSlim(1, 1);
-        _apiURL = "https://crashreports.example/api/reports";
+        _apiURL = System.Configuration.ConfigurationManager.AppSettings["CrashReportUrl"] ?? "http://127.0.0.1/crashreports/api/reports";
         _failedLogURIs = new ConcurrentQueue<string>();
         _clientID = "YOUR_API_KEY";
         _client = new HttpClient();

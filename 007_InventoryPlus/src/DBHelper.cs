@@ -30,5 +30,8 @@ namespace InventoryPlus
                 return instance;
             }
         }        
+
+        /// <summary>The database of the open company, the one InvPlusDbHelper opens.</summary>
+        public override string ConnectionString => InvPlusDbHelper.Instance.ConnectionString;
     }
 }

@@ -95,12 +95,31 @@ internal partial class InvPlusDbHelper
     public DbConnection connection => DbConnection;
     public DbConnection invDB => DbConnection;
 
-    /// <summary>A new, open connection to the company database, for the caller to dispose.</summary>
+    /// <summary>A new, open connection to the company database, for the caller to dispose. Some callers open it again
+    /// themselves (the connection helpers were several in the program), so a second Open is let pass.</summary>
     public DbConnection CreateDbConnection()
     {
-        DbConnection newConnection = GetNewConnection();
+        DbConnection newConnection = new OpenOnceConnection(GetNewConnection());
         newConnection.Open();
         return newConnection;
+    }
+
+    /// <summary>A connection whose Open does nothing when it is already open.</summary>
+    private sealed class OpenOnceConnection : DbConnection
+    {
+        private readonly DbConnection inner;
+        public OpenOnceConnection(DbConnection inner) { this.inner = inner; }
+        public override string ConnectionString { get => inner.ConnectionString; set => inner.ConnectionString = value; }
+        public override string Database => inner.Database;
+        public override string DataSource => inner.DataSource;
+        public override string ServerVersion => inner.ServerVersion;
+        public override ConnectionState State => inner.State;
+        public override void ChangeDatabase(string databaseName) => inner.ChangeDatabase(databaseName);
+        public override void Close() => inner.Close();
+        public override void Open() { if (inner.State != ConnectionState.Open) inner.Open(); }
+        protected override DbTransaction BeginDbTransaction(IsolationLevel isolationLevel) => inner.BeginTransaction(isolationLevel);
+        protected override DbCommand CreateDbCommand() => inner.CreateCommand();
+        protected override void Dispose(bool disposing) { if (disposing) inner.Dispose(); base.Dispose(disposing); }
     }
 
     public DbConnection GetDbConnection() => CreateDbConnection();
@@ -164,7 +183,7 @@ internal partial class InvPlusDbHelper
     public string BranchItemIdRange => "0 AND " + long.MaxValue;
     public int RecordOffset => 0;
     public string FinancialYearStart => Business.Data.Common.GlobalProperty.FinancialYearFrom.ToString("yyyy-MM-dd");
-    public string ToDbDate(DateTime date) => date.ToString("yyyy-MM-dd");
+    public static string ToDbDate(DateTime date) => date.ToString("yyyy-MM-dd");
 
     /// <summary>The folder the program keeps its working files in, beside the company file.</summary>
     public string StorageFolderName() => BaseLocation;

@@ -430,7 +430,7 @@ internal static class LicenseManager
     {
         get
         {
-            return "https://licensing.example/api.php";
+            return System.Configuration.ConfigurationManager.AppSettings["LicensingServerUrl"] ?? "http://127.0.0.1/licensing/api.php";
         }
     }
 

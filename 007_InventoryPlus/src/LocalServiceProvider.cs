@@ -161,7 +161,7 @@ internal class LocalServiceProvider : IRepositoryReportingService
             objStockbookVM.LoadContent();
         }
 
-        objStockbookVM.StockSummaryColl = new ObservableCollection<StockSummaryView>();
+        objStockbookVM.StockSummaryColl = new List<Sales_Ledger>();
 
         return objStockbookVM.GetStockSummaryReportAllItems(Itms, null);
     }

@@ -62,7 +62,7 @@ namespace InventoryPlus
             InvPlusDbHelper.Instance.LastDatabasenameUsed = fullPath;
             ViewModel.IsBusy = true;
             ViewModel.UpdateNewCompanyDetails(dlgCompanyNew.txtCompanyName.Text, yearStart, version.ToString(),
-                Convert.ToString(dlgCompanyNew.cmbBusinessType.SelectedItem), dlgCompanyNew.cmbCountry.EditValue.ToString());
+                Convert.ToInt32(dlgCompanyNew.cmbBusinessType.SelectedValue), dlgCompanyNew.cmbCountry.EditValue.ToString());
             ViewModel.AddCompany(fullPath);
             // Refresh is started and then awaited through PendingTask, so startup data loads only
             // after the refresh has finished.
@@ -228,7 +228,7 @@ namespace InventoryPlus
             {
                 // The branch is fully loaded before navigating home, so the home page shows the
                 // new branch.
-                await ViewModel.LoadBranch(MenuItem.Name);
+                await ViewModel.LoadBranch(MenuItem.Name.ToLong());
                 NavigatetoHome();
             }
         }

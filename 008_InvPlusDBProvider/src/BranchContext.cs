@@ -43,6 +43,9 @@ namespace InvPlusDBProvider
         public DateTime FiscalYearStart { get; set; }
         public string fiscal_year { get; set; }
         public int DecimalPlaces { get; set; } = 2;
+
+        /// <summary>Language code of the open company's GST report texts (007 GeneralLedgerViewModel passes it to the GST queries).</summary>
+        public static string LangCode { get; set; }
     }
 
     public class BranchSettings

@@ -123,12 +123,22 @@ namespace InvPlusDBProvider
         {
             get
             {
+                if (!string.IsNullOrEmpty(connectionString)) return connectionString;
                 // Example: with no password, path "C:\inv.db" gives "Data
                 // Source=C:\inv.db;Version=3;New=False;Compress=False;".
                 return $"Data Source={DBCompanyNamePath};Version=3;"
                 + (SqlitePassword == "" ? "New=False;Compress=False;" : $"Password={SqlitePassword};");
             }
+            set
+            {
+                // A value holding '=' is a whole connection string and is kept as given; any other value
+                // names the company database file.
+                if (value != null && value.Contains("=")) connectionString = value;
+                else { connectionString = null; DBCompanyNamePath = value; }
+            }
         }
+
+        private string connectionString;
 
         public System.Data.Common.DbConnection DbConnection
         {

@@ -45,6 +45,11 @@ namespace InvPlusDBProvider
         {
         }
 
+        /// <summary>The helper of the open branch (branch 0 reads BranchContext.Current when first asked).</summary>
+        public SQLHelperInvPlus(DBHelperInvPlus dbInstnace) : this(dbInstnace, 0)
+        {
+        }
+
         public SQLHelperInvPlus(DBHelperInvPlus dbInstnace, long branchId)
         {
             stockByQtyQuery = "";

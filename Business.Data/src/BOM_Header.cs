@@ -9,8 +9,8 @@ namespace Business.Data
     {
         [Dapper.Key] public long BOMID { get; set; }
         public long HD_ID { get; set; }
-        public decimal? HD_Qty { get; set; }
-        public string ID { get; set; }
+        public decimal HD_Qty { get; set; }
+        public long ID { get; set; }
         [Dapper.NotMapped] public long Id { get; set; }
         public List<Business.Data.BOM_Details> ItemDetails { get; set; } = new List<Business.Data.BOM_Details>();
         public DateTime? LastUpdate { get; set; }

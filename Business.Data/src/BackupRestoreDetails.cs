@@ -9,6 +9,7 @@ namespace Business.Data
     {
         public DateTime? BackupSetFinishDateTimeUTC { get; set; }
         public string DatabaseType { get; set; }
+        [Dapper.NotMapped] public string File_name { get => FileName; set => FileName = value; }
         public string FileName { get; set; }
         public string InventoryCompany { get; set; }
         public DateTime? ModifiedDate { get; set; }

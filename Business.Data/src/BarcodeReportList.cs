@@ -5,7 +5,7 @@ using System.Collections.ObjectModel;
 
 namespace Business.Data
 {
-    public partial class BarcodeReportList
+    public partial class BarcodeReportList : BarcodeSticker
     {
         public string BarCode { get; set; }
         [Dapper.NotMapped] public string barcode { get => BarCode; set => BarCode = value; }

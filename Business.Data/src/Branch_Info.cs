@@ -7,7 +7,9 @@ namespace Business.Data
 {
     public partial class Branch_Info
     {
+        [Dapper.NotMapped] public long Branch_Id { get => BranchID; set => BranchID = value; }
         [Dapper.Key] public long BranchID { get; set; }
+        [Dapper.NotMapped] public long BranchId { get => BranchID; set => BranchID = value; }
         public List<Business.Data.Branch_Locations> BranchLocations { get; set; } = new List<Business.Data.Branch_Locations>();
         public string BranchName { get; set; }
         public long Branch_InfoKey { get; set; }
@@ -16,11 +18,15 @@ namespace Business.Data
         public string FileName { get; set; }
         public long Id { get; set; }
         [Dapper.NotMapped] public long id { get => Id; set => Id = value; }
+        [Dapper.NotMapped] public long ID { get => Id; set => Id = value; }
         public long LocationKey { get; set; }
         public string ModifyBy { get; set; }
         public DateTime? ModifyDate { get; set; }
         public string Name { get; set; }
+        [Dapper.NotMapped] public string NAME { get => Name; set => Name = value; }
+        [Dapper.NotMapped] public string name { get => Name; set => Name = value; }
         public string SRN { get; set; }
+        public string syncCode { get; set; }
         public string SyncFolders { get; set; }
         public string TRANGUID { get; set; }
     }

@@ -12,6 +12,7 @@ namespace Business.Data
         public long AccountLedgerId { get; set; }
         public bool Active { get; set; }
         public decimal? Amount { get; set; }
+        public int BillType { get; set; }
         [Dapper.Key] public long BROKER_ID { get; set; }
         [Dapper.NotMapped] public long Broker_ID { get => BROKER_ID; set => BROKER_ID = value; }
         public long Broker { get; set; }
@@ -24,6 +25,7 @@ namespace Business.Data
         public long BrokerageID { get; set; }
         public string BrokerageModelNo { get; set; }
         public string City { get; set; }
+        public string Code { get; set; }
         public string Commission { get; set; }
         public string CommissionType { get; set; }
         public long HeadID { get; set; }

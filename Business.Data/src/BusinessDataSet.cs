@@ -8,10 +8,10 @@ namespace Business.Data
     public partial class BusinessDataSet
     {
         public List<Business.Data.Brokerage> BrokerColl { get; set; } = new List<Business.Data.Brokerage>();
-        public string Brokerage { get; set; }
-        public string Brokers { get; set; }
-        public string CustomerMasterColl { get; set; }
-        public decimal? DiscountCouponColl { get; set; }
+        public List<Business.Data.Brokerage> Brokerage { get; set; }
+        public List<Business.Data.Brokerage> Brokers { get; set; } = new List<Business.Data.Brokerage>();
+        public List<Business.Data.Customer_Master> CustomerMasterColl { get; set; }
+        public List<Business.Data.Discount_Coupon> DiscountCouponColl { get; set; }
         public List<Business.Data.Discount_Coupon> Discount_Coupon { get; set; } = new List<Business.Data.Discount_Coupon>();
     }
 }

@@ -9,13 +9,16 @@ namespace Business.Data
     {
         public string AdditionalValue1 { get; set; }
         public string AdditionalValue2 { get; set; }
-        public long ChoiceId { get; set; }
+        public int ChoiceId { get; set; }
+        [Dapper.NotMapped] public int ChoiceID { get => ChoiceId; set => ChoiceId = value; }
         public string ChoiceItem { get; set; }
         public int ChoiceListId { get; set; }
         public string Comment { get; set; }
+        public string cText { get; set; }
         public string Description { get; set; }
         [Dapper.NotMapped] public string description { get => Description; set => Description = value; }
         public string DisplayMember { get; set; }
+        public string DisplayString { get; set; }
         public int ID { get; set; }
         [Dapper.NotMapped] public int Id { get => ID; set => ID = value; }
         [Dapper.NotMapped] public int id { get => ID; set => ID = value; }
@@ -27,6 +30,7 @@ namespace Business.Data
         public int ListCode { get; set; }
         public string ListName { get; set; }
         public string Name { get; set; }
+        public int Number { get; set; }
         public int Status { get; set; }
         public string StringValue { get; set; }
         public string Text { get; set; }
@@ -40,5 +44,6 @@ namespace Business.Data
         public long itemId { get; set; }
         public string pd_description { get; set; }
         public long pd_id { get; set; }
+        public int ValueID { get; set; }
     }
 }

@@ -9,13 +9,16 @@ namespace Business.Data
     {
         public static string ACCESS_DENY_MSG { get; set; }
         public static string APP_TITLE { get; set; }
+        /// <summary>The backup-schedule service (a setting; this machine unless the program's config names another).</summary>
+        public static string BackupScheduleBaseUrl { get; set; } = System.Configuration.ConfigurationManager.AppSettings["BackupScheduleBaseUrl"] ?? "http://127.0.0.1/backupschedule";
         public static string AUDIT_TRIAL_EDIT_ROW { get; set; }
+        public static string ClientCode { get; set; } = System.Configuration.ConfigurationManager.AppSettings["ClientCode"] ?? "";
         public static decimal? CREDIT_PAYMENT_MODE { get; set; }
         public static string CURRENCY_SYMBOL { get; set; }
-        public static string CheckIntervalInMinutes { get; set; }
+        public static int CheckIntervalInMinutes { get; set; }
         public static int DELETE { get; set; }
         public static string DELETE_CONFIRM_MSG { get; set; }
-        public static string Dbdefaultnull { get; set; }
+        public static decimal? Dbdefaultnull { get; set; }
         public static int FORM_DELETE { get; set; }
         public static int FORM_EDIT { get; set; }
         public static int FORM_NEW { get; set; }
@@ -26,6 +29,7 @@ namespace Business.Data
         public static string InvPlusWeb { get; set; }
         public static Business.Data.Constants.MembershipType LoginUserMembership { get; set; }
         public static string ModuleType_SaleEntry { get; set; }
+        public static string MSG_CONFIRM_SAVE_LAYOUT { get; set; }
         public static string NEW_DOCUMENT_SNO { get; set; }
         public static string PERMISSION_MESSAGE { get; set; }
         public static string PURCHASE_INVOICE_TYPE { get; set; }
@@ -36,6 +40,7 @@ namespace Business.Data
         public static string SALES_RETURN_INVOICE_TYPE { get; set; }
         public static string SAVE_CONFIRM_MSG { get; set; }
         public static string SAVE_LAYOUT_CONFIRM_MSG { get; set; }
+        public static int ServiceItemType { get; set; }
         public static string SQLDateTimeFormat { get; set; }
         public static string StockOffStatus { get; set; }
         public static string StockOnStatus { get; set; }
@@ -43,19 +48,20 @@ namespace Business.Data
         public static string TAB_LOCATIONS { get; set; }
         public static string TRANSACTION_TYPE_LOCATION { get; set; }
         public static bool TRANS_UPDATE { get; set; }
-        public static int _DELETE_ { get; set; }
-        public static int _INSERT_ { get; set; }
-        public static int _UPDATE_ { get; set; }
+        // BOM save kinds: ItemsBOM passes CHAR_D / CHAR_S / CHAR_E ('D', 'S', 'E') and BOMItemsViewModel.SaveBOM compares them with these.
+        public const int _DELETE_ = 'D';
+        public const int _INSERT_ = 'S';
+        public const int _UPDATE_ = 'E';
         public static int printMode_BlackAndWHite { get; set; }
         public enum ItemSearchField { All, BARCODE, Barcode, Code, Description, ExpirationDays, ITEM_CODE, Name, SpecialCode }
-        public enum DataBaseType { LocalDataBase, LocalNetworkDataBase, LocalServerDataBase, MSACCESS, PostgreSql, SQL_Server, SQLite }
+        public enum DataBaseType { CSV, LocalDataBase, LocalNetworkDataBase, LocalServerDataBase, MSACCESS, PostgreSql, SQL_Server, SQLite }
         public enum SyncModule { Adjustment, Bank, Barcode, Brokerage, Bundle, Cash, Contra, CreditNoteHeader, CustomerMaster, Damage, Dealers, DebitNoteHeader, DiscountCoupon, Discount_Setup, Employees, Estimation, Expense, GST, Heads, Incoming_StockTransfer, Inventory_Module, ItemCategory, ItemGroup, Item_Group, Items, JV, LOCATIONS, Locations, MaterialIn, MaterialOut, OnAccount, Outgoing_StockTransfer, PORequest, POS, POSOrder, Payment, PaymentMode, Paymentmode, PosInvoiceHeader, PosStockHeader, PriceInformations, PriceList, Purchase, PurchaseInvoiceHeader, Purchase_Debit_Credit_Note, SRV_UnitType, STOCK_JOURNAL, SaleInvoiceHeader, Sales, SalesReturn, ServiceSchedule, Services_Module, StockAdjustment, StockTransfer, StockVerification, Suppliers, TaxInformations, Taxinformation, Traders, UnitTypes, Unit_type, User, Users, VoucherEntry, WorkOrder }
         public enum SyncOperations { Add, C, Create, D, DELETE, Delete, EDIT, Edit, INSERT, Insert, Modify, NEW, New, Save, U, UPDATE, Update, Upsert }
         public enum StockType { AdditionalCost }
         public enum ServiceScheduleType { RECURRING }
         public enum MembershipType { BarCode, Basic, Community, Free, Full, Month, MultiTenant, NonBlades, None, Premium, Pro, Quavelor, ServiceCalendarAndSmartClient, Standard, Trial, User }
-        public enum AccessRights { ADD_ESTIMATION, ADMIN, AccessRight, AccountDetails, AccountEdit, Accounting, Add, AddInventory, AddNewEdit, AddNewItem, AddReport, AddTransaction, Admin, Administrator, AllowEditSellingPriceInSalesWithoutRole, BackUp, BranchInfo, CanAdd, CanAdminEntity, CanAdminEntityOnly, CanCancelAuditLog, CanCancelCountryOriginLog, CanCompleteAuditLog, CanCompleteCountryOriginLog, CanConfigure, CanCreateVoucher, CanDownload, CanEditAcceptedStatus, CanImportInventory, CanImportInventoryCounts, CanImportOrderProducts, CanInventoryCounts, CanModify, CanModifySetting, CanModifyVoucher, CanReportLate, CanTakePicturesFromCamera, CanTransferDocument, CanTransferOut, CanUpload, CanView3PLExchange, CanViewAdministration, CanViewAllEntities, CanViewAuditLog, CanViewCheckInOuts, CanViewCountryOriginLog, CanViewMissingPO, CanViewProductQuantity, CanViewPurchaseTransferInventory, CanViewVoucher, CashCustomerRestricted, CheckAll, CheckLocal, ClearTransaction, CreateBOM, CurrentUser, CustomerAndSupplier, DELETE, DESIGN_A4_REPORT, Dashboard, Delete, DeleteBOMItem, DeleteItems, DesignerFunction, EDIT, EDIT_ESTIMATION, ENABLE_SALEPRICE_FIELDS, Edit, EditInventory, EditItems, EnableBatchSelection, Estimations, ForceLocation, Full, HeadCreation, Insert, Inventory, InventoryConfirm, InventoryUpdate, InvoiceDelete, InvoiceReport, IsAdmin, IssueItems, ItemBulkDelete, ItemGroupsAdd, ItemGroupsEdit, Items, ItemsDelete, ItemsQuickLinkAccess, ItemsSave, LimitedStockValueView, LimitedStockbookView, ManageCashCustomer, ManageCashCustomerAdd, ManageCashCustomerDelete, ManageCashCustomerEdit, ManageDatabase, ManagePurchase, MaterialIn, MaterialIssue, Modify, ModifyJournal, NoAcceess, PRICE_INFORMATION, PRINT, Payments, Print, PrintSales, PrintWorkOrder, Purchase, PurchaseControlAll, PurchaseControlLocal, PurchaseOrderAdd, PurchaseOrderList, PurchaseOrderModify, PurchaseOrderView, PurchaseOrder_AllowAdd, PurchaseOrder_AllowEdit, PurchaseOrder_AllowView, Purchase_EditExistingRecord, Purchase_NewRecord, ReportGroups, Reports, Restore, SALESPRICE_UPDATE, SALES_COMMISSION, SALE_ADMIN, Sales, SalesContributorUpdateAccess, SalesEntry, SalesViewAccess, SaveApproved, SaveJournal, Scheduler, Servicing, SetStockVerified, Settings, StockAdjustments, StockJournal, StockManagement, Traders, TransferItems, TransferPlusAdd, TransferPlusEdit, UPDATE_SYSTEM_INFORMATION, USERS_ADMIN, Update, UpdateInventory, UserModule, Users, VIEW_ESTIMATION, VIEW_SALES, View, ViewAllLocations, ViewStockVerified, WorkOrders, YouCantCheckOutIfNoApplicabilityAvailable }
-        public enum AuditOperations { Add, Delete, Insert, Update }
+        public enum AccessRights { ADD_ESTIMATION, ADMIN, AccessRight, AccountDetails, AccountEdit, Accounting, Add, AddInventory, AddNewEdit, AddNewItem, AddReport, AddTransaction, Admin, Administrator, AllowEditSellingPriceInSalesWithoutRole, BackUp, BranchInfo, CanAdd, CanAdminEntity, CanAdminEntityOnly, CanCancelAuditLog, CanCancelCountryOriginLog, CanCompleteAuditLog, CanCompleteCountryOriginLog, CanConfigure, CanCreateVoucher, CanDownload, CanEditAcceptedStatus, CanImportInventory, CanImportInventoryCounts, CanImportOrderProducts, CanInventoryCounts, CanModify, CanModifySetting, CanModifyVoucher, CanReportLate, CanTakePicturesFromCamera, CanTransferDocument, CanTransferOut, CanUpload, CanView3PLExchange, CanViewAdministration, CanViewAllEntities, CanViewAuditLog, CanViewCheckInOuts, CanViewCountryOriginLog, CanViewMissingPO, CanViewProductQuantity, CanViewPurchaseTransferInventory, CanViewVoucher, CashCustomerRestricted, CheckAll, CheckLocal, ClearTransaction, CreateBOM, CurrentUser, CustomerAndSupplier, DELETE, DESIGN_A4_REPORT, Dashboard, Delete, DeleteBOMItem, DeleteItems, DesignerFunction, EDIT, EDIT_ESTIMATION, ENABLE_SALEPRICE_FIELDS, Edit, EditInventory, EditItems, EnableBatchSelection, Estimations, ForceLocation, Full, HeadCreation, Insert, Inventory, InventoryConfirm, InventoryUpdate, InvoiceDelete, InvoiceReport, IsAdmin, IssueItems, ItemBulkDelete, ItemGroupsAdd, ItemGroupsEdit, Items, ItemsDelete, ItemsQuickLinkAccess, ItemsSave, LimitedStockValueView, LimitedStockbookView, ManageCashCustomer, ManageCashCustomerAdd, ManageCashCustomerDelete, ManageCashCustomerEdit, ManageDatabase, ManagePurchase, MaterialIn, MaterialIssue, Modify, ModifyJournal, NoAcceess, Notes, OrderManagement, PRICE_INFORMATION, PRINT, Payments, Print, PrintSales, PrintWorkOrder, Purchase, PurchaseControlAll, PurchaseControlLocal, PurchaseOrderAdd, PurchaseOrderList, PurchaseOrderModify, PurchaseOrderView, PurchaseOrder_AllowAdd, PurchaseOrder_AllowEdit, PurchaseOrder_AllowView, Purchase_EditExistingRecord, Purchase_NewRecord, ReportGroups, Reports, Restore, SALESPRICE_UPDATE, SALES_COMMISSION, SALE_ADMIN, Sales, SalesContributorUpdateAccess, SalesEntry, SalesViewAccess, SaveApproved, SaveJournal, Scheduler, Servicing, SetStockVerified, Settings, StockAdjustments, StockJournal, StockManagement, TableManagement, Traders, TransferItems, TransferPlusAdd, TransferPlusEdit, UPDATE_SYSTEM_INFORMATION, USERS_ADMIN, Update, UpdateInventory, UserModule, Users, VIEW_ESTIMATION, VIEW_SALES, View, ViewAllLocations, ViewStockVerified, WorkOrders, YouCantCheckOutIfNoApplicabilityAvailable }
+        public enum AuditOperations { Add, Delete, Insert, Update, UpdateRecord }
         public enum TransactionType { Settings }
         public enum Active { Yes }
         public static partial class TransactionAdditional
@@ -73,14 +79,14 @@ namespace Business.Data
         public static partial class ColumnNames
         {
             public static string Barcode { get; set; }
-            public static long BatchNumber { get; set; }
+            public static string BatchNumber { get; set; }
             public static string IsAutoGenerate { get; set; }
-            public static bool IsCostUpdate { get; set; }
-            public static bool IsLowestCost { get; set; }
-            public static bool IsSupplierExpired { get; set; }
+            public static string IsCostUpdate { get; set; }
+            public static string IsLowestCost { get; set; }
+            public static string IsSupplierExpired { get; set; }
             public static string ItemCode { get; set; }
             public static string ItemName { get; set; }
-            public static decimal? Quantity { get; set; }
+            public static string Quantity { get; set; }
             public static string Unit { get; set; }
         }
         public static partial class Strings
@@ -125,6 +131,9 @@ namespace Business.Data
             public static long MaterialTransferOut { get; set; }
         }
         public enum UserTypes { Authenticated_Users, Customers, Developer, Employee, Supplier, Suppliers }
+        public static string USR__REPORT_STOCK_SUMMARY { get; set; }
+        public static string USR_ADDITIONAL_STOCK_SUMMARY__HIDE_LOCATION_COL { get; set; }
+        public static string USR_ADDITIONAL_STOCK_SUMMARY__HIDE_VALUE_IN_REPORT { get; set; }
         public enum VoucherType { PURCHASE_DEBIT, Sales_Invoice }
         public enum ModuleTypes { Enquiry, Estimation, SaleEntry, Sales, SalesOrder, _WorkOrder }
         public enum ImportLog { Error, Exception, Exceptions, Info, Information, Informations, NotValid, Warnigs, Warning }
@@ -156,9 +165,24 @@ namespace Business.Data
         }
         public static partial class Behaviour
         {
-            public static decimal? OperationSuccessfull { get; set; }
+            public static string OperationSuccessfull { get; set; }
         }
         public enum StockGroupType {  }
+        public enum GroupType { DIRECT_INCOME, FIXED_ASSET, PURCHASE }
+        public enum ProductBatchAutoGenerateFormat { UserDefinedType }
+        public enum WorkOrderStatus {  }
+        public enum BOM_Type {  }
+        public enum CostingMethod {  }
+        public static partial class ItemBundleGridViewResourceKeys
+        {
+            public static string DISCOUNT_AMOUNT { get; set; }
+            public static string DISCOUNT_PERCENTAGE { get; set; }
+            public static string QTY { get; set; }
+        }
+        public static partial class SalesJournalType
+        {
+            public const string CSH = nameof(CSH);
+        }
         public enum BrokerageType {  }
     }
 }

@@ -5,13 +5,5 @@ using System.Collections.ObjectModel;
 
 namespace Business.Data
 {
-    public partial class Coupon_Type
-    {
-        public static int Amount { get; set; }
-        public static int Percent { get; set; }
-        public static int PercentageType { get; set; }
-        public static string PromotionCoupon { get; set; }
-        public static string RedeemOnTakeAway { get; set; }
-        public static int Scheme { get; set; }
-    }
+    public enum Coupon_Type { Amount, Percent, PercentageType, PromotionCoupon, RedeemOnTakeAway, Scheme }
 }

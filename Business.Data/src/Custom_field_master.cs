@@ -8,12 +8,14 @@ namespace Business.Data
     public partial class Custom_field_master
     {
         public long Cfid { get; set; }
-        public string Cm_cnt { get; set; }
+        public int Cm_cnt { get; set; }
         public string Cm_name { get; set; }
+        public int custom_field_no { get; set; }
         public string CustomFieldType { get; set; }
         public string CustomValues { get; set; }
         public string Custom_Field_Mask { get; set; }
         public bool Customers { get; set; }
+        public string dimesion_name { get; set; }
         public long FieldId { get; set; }
         public string FieldLabel { get; set; }
         public string FieldValues { get; set; }
@@ -22,7 +24,7 @@ namespace Business.Data
         public string Field_Label { get; set; }
         public long field_number { get; set; }
         [Dapper.NotMapped] public int Field_number { get; set; }
-        public string Form_Type { get; set; }
+        public int Form_Type { get; set; }
         public short Head_transaction { get; set; }
         public bool Items { get; set; }
         public bool Journal_Details { get; set; }
@@ -45,11 +47,11 @@ namespace Business.Data
         public long cf_no { get; set; }
         public string clm_name { get; set; }
         public long custom_field_id { get; set; }
-        public string customfield { get; set; }
+        public int customfield { get; set; }
         public string data_type { get; set; }
         public string default_value { get; set; }
         public string field_name { get; set; }
         public string fieldname { get; set; }
-        public string pos { get; set; }
+        public int pos { get; set; }
     }
 }

@@ -18,6 +18,7 @@ namespace Business.Data
         public string CustomerMobile { get; set; }
         public string CustomerName { get; set; }
         [Dapper.NotMapped] public string customerName { get => CustomerName; set => CustomerName = value; }
+        public string CUSTOMERNO { get; set; }
         public string CustomerNumber { get; set; }
         public string CustomerPIN { get; set; }
         public string CustomerPhone { get; set; }
@@ -60,18 +61,18 @@ namespace Business.Data
         public string FirstName { get; set; }
         public string FullName { get; set; }
         public string GenderSexJSON { get; set; }
-        public long Gst_number { get; set; }
+        public string Gst_number { get; set; }
         public long ID { get; set; }
         public string Label { get; set; }
         public string LastName { get; set; }
-        public long LedgerID { get; set; }
+        [Dapper.NotMapped] public Business.Data.Heads LedgerID { get; set; }
         public decimal? MarketProfendAmt { get; set; }
         public string Mobile { get; set; }
         public string Name { get; set; }
         public string Phone { get; set; }
         public string Photo { get; set; }
         public long RecId { get; set; }
-        public long Register_No { get; set; }
+        public string Register_No { get; set; }
         public string State_name { get; set; }
         public string cptype { get; set; }
         public string cusaddress { get; set; }

@@ -12,9 +12,10 @@ namespace Business.Data
         public bool ByOther { get; set; }
         public int CHP_Applicable_Months { get; set; }
         public string Code { get; set; }
+        [Dapper.NotMapped] public string Coupon_Title { get => Title; set => Title = value; }
         public string CouponCode { get; set; }
         public long CouponId { get; set; }
-        public string CouponType { get; set; }
+        public Business.Data.Coupon_Type CouponType { get; set; }
         public string Coupon_Code { get; set; }
         public int Coupon_Type { get; set; }
         [Dapper.NotMapped] public int coupon_type { get => Coupon_Type; set => Coupon_Type = value; }
@@ -42,20 +43,20 @@ namespace Business.Data
         public DateTime? LastEdit_Date_Time { get; set; }
         public long Location_Id { get; set; }
         public bool Loyalty_Programs { get; set; }
-        public long MaxDiscount { get; set; }
+        public decimal? MaxDiscount { get; set; }
         public int MaxUsage { get; set; }
         public int MaxUsageByCustomer { get; set; }
-        public string MinPurchase { get; set; }
+        public decimal? MinPurchase { get; set; }
         public DateTime? Post_Date_Time { get; set; }
         public bool Post_Status { get; set; }
         public DateTime? StartDate { get; set; }
         public bool Temporary_Customer { get; set; }
-        public long Title { get; set; }
+        public string Title { get; set; }
         public int UsageCount { get; set; }
-        public string active { get; set; }
-        public string coupon_can_be_used { get; set; }
-        public string coupon_can_be_used_by_user { get; set; }
-        public decimal? coupon_value { get; set; }
+        public int active { get; set; }
+        public int coupon_can_be_used { get; set; }
+        public int coupon_can_be_used_by_user { get; set; }
+        public decimal coupon_value { get; set; }
         public long dc_id { get; set; }
         public string dc_name { get; set; }
         public decimal? discount_amount_on { get; set; }

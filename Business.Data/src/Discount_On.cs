@@ -5,7 +5,5 @@ using System.Collections.ObjectModel;
 
 namespace Business.Data
 {
-    public partial class Discount_On
-    {
-    }
+    public enum Discount_On { }
 }

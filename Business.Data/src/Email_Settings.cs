@@ -16,10 +16,11 @@ namespace Business.Data
         public string EmailUser { get; set; }
         public long EmailUserId { get; set; }
         public bool EnableSsl { get; set; }
-        public string Notifyemail { get; set; }
+        public int Notifyemail { get; set; }
         public string PaymentBody { get; set; }
         public string PaymentSubject { get; set; }
         public string SalesBody { get; set; }
         public string SalesSubject { get; set; }
+        public bool? UseSSL { get; set; }
     }
 }

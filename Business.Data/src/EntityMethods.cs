@@ -72,6 +72,19 @@ namespace Business.Data
         }
     }
 
+    public partial class PluginCollection
+    {
+        /// <summary>A report plug-in offered in the main window's report drop-down, with the company settings it runs with.</summary>
+        public PluginCollection(object plugin, object companySettings)
+        {
+            Plugin = plugin;
+            CompanySettings = companySettings;
+        }
+
+        public object Plugin { get; }
+        public object CompanySettings { get; }
+    }
+
     public partial class Discount_ItemsCollection : List<Discount_Items>
     {
     }
@@ -199,7 +212,6 @@ namespace Business.Data
         }
 
         /// <summary>The expiry date to show, or null where the screen shows none.</summary>
-        public DateTime? DisplayExpireDate(bool display) => display ? Item_Expiry_Date : null;
 
         public List<Purchase_invoice> GetBatches() => Batches ?? new List<Purchase_invoice>();
 
@@ -251,6 +263,13 @@ namespace Business.Data
     public partial class MasterDataSet
     {
         public List<Price_Informations> GetPriceList() => Price_Informations ?? new List<Price_Informations>();
+
+        /// <summary>The lists the master data query loaded (007 MasterDataService hands them out).</summary>
+        public List<Layout_Info> GetMasterDataLayout() => Layout_Info;
+        public List<Locations> GetMasterDataLocation() => Locations;
+        public List<Label_Info> GetMasterDataLabel() => Label_Info;
+        public List<Payment_mode> GetMasterDataPayment_Informations() => Payment_modes;
+        public List<Reports_Info> GetMasterDataReports_Info() => Reports_Info;
     }
 
     public partial class PaperKindData
@@ -321,6 +340,8 @@ namespace Business.Data
 
         public string GetDiscountCatogary() => Discount_Category;
 
+        public List<Sales_payment> GetSalesPayment() => Sales_Payment;
+
         public void SetLoyaltyRedeemAmount(decimal? amount) => Loyalty_Redeem_Amount = amount;
 
         public void SetLoyaltyRedeemPoints(int points) => Loyalty_Redeem_Points = points;
@@ -328,7 +349,7 @@ namespace Business.Data
 
     public partial class Stock_Register_Ledger
     {
-        public bool IsFixedAsset() => string.Equals(Group_Type, "FIXED_ASSET", StringComparison.OrdinalIgnoreCase);
+        public bool IsFixedAsset() => StockType == ((long)Constants.GroupType.FIXED_ASSET).ToString();
     }
 
     public partial class Stock_register_header
@@ -368,6 +389,12 @@ namespace Business.Data
         public void FillVoucher(List<General_Ledger> lines) => Voucher = lines ?? new List<General_Ledger>();
         public void FillVoucherType(cashbook header) => VoucherHeader = header;
         public void Title(string title) => TitleText = title;
+
+        [Dapper.NotMapped] public string AgingHead { get; set; }
+        [Dapper.NotMapped] public List<Invoice_BillWise_payment> Adjustments { get; set; } = new List<Invoice_BillWise_payment>();
+
+        public void CreateAging(string mainHead) => AgingHead = mainHead;
+        public void FillAdjustment(List<Invoice_BillWise_payment> adjustments) => Adjustments = adjustments ?? new List<Invoice_BillWise_payment>();
     }
 
     public partial class WorkOrder_header
@@ -394,9 +421,9 @@ namespace Business.Data
     /// <summary>Helpers 007 calls on any entity.</summary>
     public static class EntityExtensions
     {
-        public static bool IsNull<T>(this T entity) where T : class => entity == null;
+        public static bool IsNull<T>(this T entity) => entity == null;
 
-        public static bool IsNotNull<T>(this T entity) where T : class => entity != null;
+        public static bool IsNotNull<T>(this T entity) => entity != null;
 
         /// <summary>Takes over the values of the properties the source shares with the entity.</summary>
         public static void CopyPropertiesFrom<T>(this T entity, object source) => PropertyCopier.CopyInto(source, entity);

@@ -15,18 +15,18 @@ namespace Business.Data
         public decimal? CGST_Amount { get; set; }
         public decimal? CGST_Percentage { get; set; }
         public decimal? Cess_Amount { get; set; }
-        public decimal? Cess_Compound { get; set; }
+        public bool Cess_Compound { get; set; }
         public decimal? Cess_Per_Qty { get; set; }
         public decimal? Cess_Percentage { get; set; }
         public decimal? Cess_Qty_Amount { get; set; }
         public string Color { get; set; }
         public string Comments { get; set; }
         public DateTime? CreatedDate { get; set; }
-        public long CreatedUserId { get; set; }
+        public long? CreatedUserId { get; set; }
         public long Customer_id { get; set; }
         public string Description { get; set; }
         public decimal? DiscountAmount { get; set; }
-        public long? Discount_Amount { get; set; }
+        public decimal? Discount_Amount { get; set; }
         public decimal? Discount_percentage { get; set; }
         public long EstHeader_RNo { get; set; }
         public DateTime? Estimate_Date { get; set; }
@@ -81,7 +81,7 @@ namespace Business.Data
         public int Sync_Status { get; set; }
         public decimal? TaxPerc { get; set; }
         public bool Tax_Inclusive { get; set; }
-        public decimal? Tax_amount { get; set; }
+        public decimal Tax_amount { get; set; }
         public decimal? Tax_type { get; set; }
         public long UnitId { get; set; }
         public string UnitName { get; set; }

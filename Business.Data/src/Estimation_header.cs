@@ -7,14 +7,14 @@ namespace Business.Data
 {
     public partial class Estimation_header
     {
-        public string Additional_Charges { get; set; }
+        public decimal? Additional_Charges { get; set; }
         public long BranchId { get; set; }
         public long Branch_RNO { get; set; }
         public long? Brokerage_id { get; set; }
         public long? Cash_Cust_Id { get; set; }
         public DateTime? CreatedDate { get; set; }
         public long CreatedOn { get; set; }
-        public long CreatedUserId { get; set; }
+        public long? CreatedUserId { get; set; }
         public long CustomerId { get; set; }
         [Dapper.NotMapped] public long CustomerID { get => CustomerId; set => CustomerId = value; }
         public long Customer_RNo { get; set; }
@@ -24,10 +24,11 @@ namespace Business.Data
         public List<Business.Data.Estimation_details> Details { get; set; } = new List<Business.Data.Estimation_details>();
         public DateTime? Estimate_Date { get; set; }
         public long Estimate_No { get; set; }
+        [Dapper.NotMapped] public long EstimateNo { get => Estimate_No; set => Estimate_No = value; }
         public DateTime EstimationDate { get; set; }
         public List<Business.Data.Estimation_details> EstimationDetails { get; set; } = new List<Business.Data.Estimation_details>();
         public long EstimationNo { get; set; }
-        public DateTime? Estimation_date { get; set; }
+        public DateTime Estimation_date { get; set; }
         public long Estimation_header_PKey { get; set; }
         public long Estimation_header_id { get; set; }
         public long Estimation_id { get; set; }
@@ -41,7 +42,7 @@ namespace Business.Data
         public long Location_id { get; set; }
         public DateTime? ModifiedDate { get; set; }
         public long ModifiedUserId { get; set; }
-        public long Name { get; set; }
+        public string Name { get; set; }
         public decimal? Net_Amount { get; set; }
         public string Notes { get; set; }
         public string Num_Text { get; set; }
@@ -55,7 +56,7 @@ namespace Business.Data
         public long SalesBillId { get; set; }
         public string Serial { get; set; }
         public int Status { get; set; }
-        public long Store_id { get; set; }
+        public long? Store_id { get; set; }
         public int Sync_Status { get; set; }
         public DateTime? Transaction_date { get; set; }
         public string Valid_Till { get; set; }

@@ -10,6 +10,6 @@ namespace Business.Data
         public string fieldName { get; set; }
         [Dapper.NotMapped] public string FieldName { get => fieldName; set => fieldName = value; }
         public string FileHeaderFieldName { get; set; }
-        public string fieldId { get; set; }
+        public long fieldId { get; set; }
     }
 }

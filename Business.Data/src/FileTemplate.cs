@@ -15,6 +15,7 @@ namespace Business.Data
         public string ModifiedBy { get; set; }
         public string ModifiedOn { get; set; }
         public int fileType { get; set; }
+        public string Sheet_name { get; set; }
         public string templateName { get; set; }
     }
 }

@@ -23,7 +23,7 @@ namespace Business.Data
         public long BranchId { get; set; }
         public string CD_Text { get; set; }
         public long COMP_ID { get; set; }
-        public string CREATED_BY { get; set; }
+        public long? CREATED_BY { get; set; }
         public DateTime? CREATED_DATE { get; set; }
         public decimal? CREDIT { get; set; }
         [Dapper.NotMapped] public decimal? Credit { get => CREDIT; set => CREDIT = value; }
@@ -31,12 +31,15 @@ namespace Business.Data
         public DateTime? Cheque_Date { get; set; }
         public string Company { get; set; }
         public long ConsignDepositID { get; set; }
+        public decimal? credit_balance { get; set; }
         public DateTime? DATE { get; set; }
         [Dapper.NotMapped] public DateTime? Date { get => DATE; set => DATE = value; }
         public decimal? DEBIT { get; set; }
         [Dapper.NotMapped] public decimal? Debit { get => DEBIT; set => DEBIT = value; }
         [Dapper.NotMapped] public decimal? debit { get => DEBIT; set => DEBIT = value; }
         public long? DateStamp { get; set; }
+        public decimal? debit_balance { get; set; }
+        public string entry_type { get; set; }
         public string FinYear { get; set; }
         public string G { get; set; }
         public string GENERAL_REMARKS { get; set; }
@@ -56,7 +59,8 @@ namespace Business.Data
         public bool IsVoucherEntry { get; set; }
         public string L { get; set; }
         public DateTime? LAST_UPDATE { get; set; }
-        public string LEDGER_HEAD { get; set; }
+        public long LEDGER_HEAD { get; set; }
+        public string ledger_mode { get; set; }
         public decimal? LedgerBalance { get; set; }
         public long LedgerID { get; set; }
         public int LedgerIdx { get; set; }
@@ -66,6 +70,7 @@ namespace Business.Data
         public string PR { get; set; }
         public string Party_Account_Name { get; set; }
         public ObservableCollection<Business.Data.Invoice_BillWise_payment> PaymentCollection { get; set; } = new ObservableCollection<Business.Data.Invoice_BillWise_payment>();
+        public string ProcessType { get; set; }
         public string Remarks { get; set; }
         public string ST { get; set; }
         public string SU { get; set; }
@@ -93,10 +98,10 @@ namespace Business.Data
         public string effect { get; set; }
         public string ex2 { get; set; }
         public string ex4 { get; set; }
-        public string fic_cre_bal { get; set; }
-        public string fic_deb_bal { get; set; }
+        public decimal? fic_cre_bal { get; set; }
+        public decimal? fic_deb_bal { get; set; }
         public string head_group { get; set; }
-        public string head_group_id { get; set; }
+        public long head_group_id { get; set; }
         public string head_name { get; set; }
         public string header { get; set; }
         public long iHeadId { get; set; }

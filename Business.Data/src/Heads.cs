@@ -7,8 +7,10 @@ namespace Business.Data
 {
     public partial class Heads
     {
+        public long Account_Id { get; set; }
         public long AcHeadId { get; set; }
         public long Account_Number { get; set; }
+        public long? ACNO { get; set; }
         public string Address { get; set; }
         public string Address1 { get; set; }
         public string Address2 { get; set; }
@@ -26,7 +28,7 @@ namespace Business.Data
         public string Base_transaction_type { get; set; }
         public long Cash_Cust_Id { get; set; }
         public string City { get; set; }
-        public long Code { get; set; }
+        public string Code { get; set; }
         public string Company { get; set; }
         public long CompanyId { get; set; }
         public string CompanyName { get; set; }
@@ -40,19 +42,24 @@ namespace Business.Data
         public DateTime? CreatedTimestamp { get; set; }
         public string Createdby { get; set; }
         public long Creator { get; set; }
+        public decimal? Credit_Limit { get; set; }
         public int CreditDays { get; set; }
         public decimal? Credit_amt { get; set; }
         [Dapper.NotMapped] public decimal? credit_amt { get => Credit_amt; set => Credit_amt = value; }
         public string CstNo1 { get; set; }
+        public string Customer_Code { get; set; }
+        public string customer_display_name { get; set; }
+        [Dapper.NotMapped] public long Customer_ID { get => CustomerID; set => CustomerID = value; }
         public string CustomField1 { get; set; }
         public string CustomField10 { get; set; }
         public string CustomField5 { get; set; }
         public string CustomField8 { get; set; }
         public string CustomField9 { get; set; }
-        public string CustomerDetails { get; set; }
+        [Dapper.NotMapped] public Business.Data.Customer_Master CustomerDetails { get; set; }
         public long CustomerID { get; set; }
         public long CustomerKey { get; set; }
         public long CustomerMasterId { get; set; }
+        public decimal? Deposit_amt { get; set; }
         public string DESCRIPTION { get; set; }
         public string Dc { get; set; }
         public string Declaration { get; set; }
@@ -71,7 +78,7 @@ namespace Business.Data
         public string HA_Name { get; set; }
         public string HAccounttype { get; set; }
         public long HEAD_ID { get; set; }
-        [Dapper.NotMapped] public int Head_Id { get; set; }
+        [Dapper.NotMapped] public long Head_Id { get; set; }
         [Dapper.NotMapped] public long Head_id { get => HEAD_ID; set => HEAD_ID = value; }
         [Dapper.NotMapped] public long head_id { get => HEAD_ID; set => HEAD_ID = value; }
         [Dapper.NotMapped] public long Head_ID { get => HEAD_ID; set => HEAD_ID = value; }
@@ -79,6 +86,7 @@ namespace Business.Data
         [Dapper.NotMapped] public long HeadId { get => HeadID; set => HeadID = value; }
         public string HeadName { get; set; }
         [Dapper.Key] public long HeadRNo { get; set; }
+        public string HeadsCode { get; set; }
         public string HeadType { get; set; }
         public string Head_Name { get; set; }
         [Dapper.NotMapped] public string head_name { get => Head_Name; set => Head_Name = value; }
@@ -102,6 +110,8 @@ namespace Business.Data
         public string Image { get; set; }
         public string IncludeFC { get; set; }
         public long Income_Tax_NO { get; set; }
+        public int Is_Blacklisted { get; set; }
+        public bool Is_itmwse_sls_exp { get; set; }
         public bool IsActive { get; set; }
         [Dapper.NotMapped] public bool isActive { get => IsActive; set => IsActive = value; }
         public bool IsCreditBalance { get; set; }
@@ -117,8 +127,9 @@ namespace Business.Data
         [Dapper.NotMapped] public long LedgerID { get; set; }
         public string LedgerName { get; set; }
         public long ledger_id { get; set; }
-        public decimal? Loyalty_Balance { get; set; }
+        public decimal Loyalty_Balance { get; set; }
         public string Mobile { get; set; }
+        [Dapper.NotMapped] public string MobileNo { get => Mobile_no; set => Mobile_no = value; }
         public string MobileNoForSMS { get; set; }
         public string Mobile_no { get; set; }
         public string Mobile_number { get; set; }
@@ -129,7 +140,7 @@ namespace Business.Data
         public string Name_in_english { get; set; }
         public string OBType { get; set; }
         public long ObjLkUId { get; set; }
-        public string ObjectType { get; set; }
+        public long ObjectType { get; set; }
         public decimal? OpeningBalance { get; set; }
         public string OpeningBalanceType { get; set; }
         public long PAN_Number { get; set; }
@@ -138,6 +149,7 @@ namespace Business.Data
         public long Parent_Id { get; set; }
         public long PartyID { get; set; }
         public string PartyName { get; set; }
+        public string Payment_Type { get; set; }
         public string Phone { get; set; }
         public string PhoneNo { get; set; }
         public string Pincode { get; set; }
@@ -157,6 +169,7 @@ namespace Business.Data
         public string State_Code { get; set; }
         public string Status { get; set; }
         public string Str_head_code { get; set; }
+        public string Text { get; set; }
         public string TIN { get; set; }
         public string TinNo1 { get; set; }
         public string Title { get; set; }
@@ -197,13 +210,13 @@ namespace Business.Data
         public string h_desc { get; set; }
         public long h_id { get; set; }
         public bool? has_subLedger { get; set; }
-        public decimal? hdsbalance { get; set; }
+        public string hdsbalance { get; set; }
         public long hdsid { get; set; }
         public string head { get; set; }
         public long head_group_id { get; set; }
-        public string iMasterID1 { get; set; }
+        public long iMasterID1 { get; set; }
         public bool isSubHead { get; set; }
-        public string isroot { get; set; }
+        public int isroot { get; set; }
         public long item_id { get; set; }
         public string item_name { get; set; }
         public string java_record_id { get; set; }

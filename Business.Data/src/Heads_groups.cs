@@ -9,7 +9,7 @@ namespace Business.Data
     {
         public string group_name { get; set; }
         [Dapper.NotMapped] public string Group_name { get => group_name; set => group_name = value; }
-        public string ID { get; set; }
+        public long ID { get; set; }
         [Dapper.NotMapped] public long Id { get; set; }
         public string head { get; set; }
         public long head_id { get; set; }

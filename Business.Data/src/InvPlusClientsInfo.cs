@@ -10,6 +10,7 @@ namespace Business.Data
         public string ClientIPAddress { get; set; }
         public int ClientPort { get; set; }
         public string InvPlusClientId { get; set; }
+        public bool IsActive { get; set; }
         public bool IsOnline { get; set; }
     }
 }

@@ -11,7 +11,7 @@ namespace Business.Data
         public string Customer { get; set; }
         public long CustomerID { get; set; }
         [Dapper.NotMapped] public long? CustomerId { get; set; }
-        public long Customer_Id { get; set; }
+        public long? Customer_Id { get; set; }
         public string Customer_name { get; set; }
         public string Document_Type { get; set; }
         public string GroupName { get; set; }
@@ -30,7 +30,10 @@ namespace Business.Data
         public string Refno { get; set; }
         public string RetailerName { get; set; }
         public string RevisionNo { get; set; }
-        public string RoundOff { get; set; }
+        public decimal? RoundOff { get; set; }
+        public string StateName { get; set; }
+        public string TallyCustomerName { get; set; }
+        public string TallyHeadName { get; set; }
         public decimal? TotalAmount { get; set; }
         public long TraderId { get; set; }
         public string cptype { get; set; }

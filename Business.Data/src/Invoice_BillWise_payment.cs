@@ -13,7 +13,7 @@ namespace Business.Data
         public decimal? AdjAmtCr { get; set; }
         public decimal? AdjAmtDr { get; set; }
         public string AdvanceOriginalOutstanding { get; set; }
-        public DateTime? BILL_DATE { get; set; }
+        public DateTime BILL_DATE { get; set; }
         public long BILL_ID { get; set; }
         public string BILL_NO { get; set; }
         public string BILL_TYPE { get; set; }
@@ -27,6 +27,8 @@ namespace Business.Data
         public string BillNo { get; set; }
         public string BillWiseType { get; set; }
         public long Billwiseid { get; set; }
+        public long BranchId { get; set; }
+        [Dapper.NotMapped] public Business.Data.cashbook ContraLedger { get; set; }
         public decimal? Cramt { get; set; }
         public string Crdr { get; set; }
         public int? CreditDays { get; set; }

@@ -10,6 +10,7 @@ namespace Business.Data
         public long Bill_Sequence { get; set; }
         public List<Business.Data.Item_Bundle_Details> BundleDetails { get; set; } = new List<Business.Data.Item_Bundle_Details>();
         public List<Business.Data.Item_Bundle_Details> Bundle_Details { get; set; } = new List<Business.Data.Item_Bundle_Details>();
+        public string BundleName { get; set; }
         public string CreatedBy { get; set; }
         public DateTime? CreatedDate { get; set; }
         public List<Business.Data.Item_Bundle_Details> Details { get; set; } = new List<Business.Data.Item_Bundle_Details>();

@@ -9,6 +9,7 @@ namespace Business.Data
     {
         public DateTime Added_At { get; set; }
         public long AssignedBranchId { get; set; }
+        [Dapper.NotMapped] public long CategoryId { get => category_id; set => category_id = value; }
         public long Id { get; set; }
         public bool IsDeleted { get; set; }
         public string ItemCategory { get; set; }
@@ -18,6 +19,7 @@ namespace Business.Data
         public DateTime? ModifyDate { get; set; }
         public string Name { get; set; }
         [Dapper.NotMapped] public string name { get => Name; set => Name = value; }
+        public long Number { get; set; }
         public long Parent_Id { get; set; }
         public string Print_Type { get; set; }
         public string Printer_name { get; set; }

@@ -17,21 +17,27 @@ namespace Business.Data
         public string BatchNumbering { get; set; }
         public long BatchSequence { get; set; }
         public string Batch_Numbering { get; set; }
-        public string Behavior { get; set; }
+        public int Behavior { get; set; }
         public long Branch_Id { get; set; }
+        public bool bulk { get; set; }
         public long Current_No { get; set; }
+        public string custom_field_values { get; set; }
+        public string description { get; set; }
+        public string description_memo_text { get; set; }
+        public string diamondtype { get; set; }
         public string Discount_perc { get; set; }
         public bool? DisplayExpireDate { get; set; }
         public bool Generate_Batch_Label { get; set; }
+        [Dapper.NotMapped] public long Group_ID { get => Item_groups_ID; set => Item_groups_ID = value; }
         public long GroupId { get; set; }
         public string GroupName { get; set; }
-        public string GroupState { get; set; }
-        public string GroupType { get; set; }
+        public long GroupState { get; set; }
+        public long GroupType { get; set; }
         public string group_name { get; set; }
         [Dapper.NotMapped] public string Group_Name { get => group_name; set => group_name = value; }
         [Dapper.NotMapped] public string Group_name { get => group_name; set => group_name = value; }
-        public string Group_Type { get; set; }
-        [Dapper.NotMapped] public string group_type { get => Group_Type; set => Group_Type = value; }
+        public int Group_Type { get; set; }
+        [Dapper.NotMapped] public int group_type { get => Group_Type; set => Group_Type = value; }
         public string Grouping { get; set; }
         public long GrpId { get; set; }
         public string HSNCode { get; set; }
@@ -43,6 +49,7 @@ namespace Business.Data
         public long Id { get; set; }
         [Dapper.NotMapped] public long id { get => Id; set => Id = value; }
         [Dapper.NotMapped] public long ID { get => Id; set => Id = value; }
+        public bool is_hidden { get; set; }
         public bool IsActive { get; set; }
         public bool? IsBakery { get; set; }
         public bool IsBatchWise { get; set; }
@@ -50,6 +57,7 @@ namespace Business.Data
         public bool IsLot { get; set; }
         public bool IsProduction { get; set; }
         public bool Is_batch_item { get; set; }
+        [Dapper.NotMapped] public long item_groups_id { get => Item_groups_ID; set => Item_groups_ID = value; }
         public string ItemGroupFields7 { get; set; }
         public long ItemGroupID { get; set; }
         public long ItemGroupsId { get; set; }
@@ -57,20 +65,23 @@ namespace Business.Data
         public string Item_Group_Code { get; set; }
         public long Item_Group_Id { get; set; }
         public string Item_Group_Name { get; set; }
-        public string Item_Name { get; set; }
+        public int Item_Name { get; set; }
         public int Item_type { get; set; }
-        [Dapper.NotMapped] public string Item_Type { get; set; }
+        [Dapper.NotMapped] public int Item_Type { get; set; }
         [Dapper.Key] public long Item_groups_ID { get; set; }
         public long Last_Batch_Number { get; set; }
+        [Dapper.NotMapped] public string Name { get => GroupName; set => GroupName = value; }
         public string PackingType { get; set; }
         public long Parent_Id { get; set; }
         public bool Per_Design_Rate { get; set; }
         public bool Per_Piece_Rate { get; set; }
         public string Perc_method { get; set; }
         public int Precision { get; set; }
-        public string PricingType { get; set; }
+        public int PricingType { get; set; }
         public bool RootId { get; set; }
+        public decimal? SellingPrice { get; set; }
         public string Serial_No { get; set; }
+        public string service_policy { get; set; }
         public string ServiceInterval { get; set; }
         public string Service_Category_id { get; set; }
         public string Service_Description { get; set; }
@@ -79,9 +90,11 @@ namespace Business.Data
         public string Service_Required_id { get; set; }
         public long Service_Type_Id { get; set; }
         public string Service_Types { get; set; }
-        public string Service_status { get; set; }
+        public int Service_status { get; set; }
         public string service_type { get; set; }
         [Dapper.NotMapped] public string Service_type { get => service_type; set => service_type = value; }
+        public string Services { get; set; }
+        public string Statuses { get; set; }
         public DateTime? Sync_Date { get; set; }
         public long User_Id { get; set; }
         public string attribute1_options { get; set; }

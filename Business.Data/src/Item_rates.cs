@@ -8,27 +8,33 @@ namespace Business.Data
     public partial class Item_rates
     {
         public long CompanyId { get; set; }
+        public decimal? discount_percentage { get; set; }
         public bool Enable { get; set; }
+        public decimal? ex_vat { get; set; }
         public long Id { get; set; }
         public long ItemId { get; set; }
         public long Item_Id { get; set; }
         [Dapper.NotMapped] public long item_id { get => Item_Id; set => Item_Id = value; }
         public long Key { get; set; }
         public decimal? LSQty { get; set; }
-        public string MarkUp { get; set; }
+        public decimal? MarkUp { get; set; }
+        [Dapper.NotMapped] public decimal? markup { get => MarkUp; set => MarkUp = value; }
         public string MarkUpPer { get; set; }
         public decimal? Mrp { get; set; }
-        public long Pdis { get; set; }
+        public decimal? Pdis { get; set; }
+        public long Price_Id { get; set; }
         public long PriceId { get; set; }
-        public decimal? PriceName { get; set; }
+        public string PriceName { get; set; }
         public decimal? Rate { get; set; }
+        [Dapper.NotMapped] public decimal? rate { get => Rate; set => Rate = value; }
+        public decimal? tax_type { get; set; }
         public decimal Value { get; set; }
-        public string WSQty { get; set; }
+        public decimal? WSQty { get; set; }
         public decimal? Whsrate { get; set; }
         public decimal? actual_rate { get; set; }
         public long astid { get; set; }
         public long cat_id { get; set; }
-        public long discount { get; set; }
+        public decimal? discount { get; set; }
         public decimal? discount_amount { get; set; }
         public decimal? discount_rate { get; set; }
         public string hsn_code { get; set; }
@@ -43,7 +49,7 @@ namespace Business.Data
         public string rate_name { get; set; }
         public decimal? retail_price { get; set; }
         public decimal? selling_price { get; set; }
-        public decimal? selling_rate { get; set; }
+        public decimal selling_rate { get; set; }
         public decimal? selling_rate_with_tax { get; set; }
         public decimal? srate { get; set; }
         public long t_id { get; set; }

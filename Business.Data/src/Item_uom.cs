@@ -18,6 +18,7 @@ namespace Business.Data
         public decimal Conversion { get; set; }
         public decimal? Conversion_Pur_Qty { get; set; }
         public decimal? Conversion_Qty { get; set; }
+        public decimal? cost { get; set; }
         public string Flag { get; set; }
         public long Id { get; set; }
         public long ItemId { get; set; }
@@ -38,7 +39,7 @@ namespace Business.Data
         public long UTypeId { get; set; }
         public long UnitOfMeasureId { get; set; }
         public decimal? UnitValue { get; set; }
-        public string Unit_type { get; set; }
+        [Dapper.NotMapped] public Business.Data.Unit_type Unit_type { get; set; }
         [Dapper.NotMapped] public long unit_type { get; set; }
         public string Unit_type_Code { get; set; }
         public long UomId { get; set; }
@@ -49,7 +50,7 @@ namespace Business.Data
         public long conversion_uom { get; set; }
         public decimal converter { get; set; }
         public decimal? factor { get; set; }
-        public string item_UOM { get; set; }
+        public long item_UOM { get; set; }
         public decimal? item_cost { get; set; }
         public decimal item_qty { get; set; }
         public long link_inv_id { get; set; }
@@ -65,9 +66,9 @@ namespace Business.Data
         public string u_unitname { get; set; }
         public long unit { get; set; }
         public long unit_type_id { get; set; }
-        public string uom { get; set; }
+        public long uom { get; set; }
         public decimal uom_conv { get; set; }
-        public string uom_item_uom { get; set; }
+        public long uom_item_uom { get; set; }
         public decimal uom_qty { get; set; }
     }
 }

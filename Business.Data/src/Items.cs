@@ -9,6 +9,8 @@ namespace Business.Data
     {
         public string AdditionalInfo { get; set; }
         public bool Allow_negative_inventory { get; set; }
+        public decimal? Alt_rate1 { get; set; }
+        public decimal? Alt_rate2 { get; set; }
         public string AutoID { get; set; }
         public decimal? Avg_Cost { get; set; }
         public decimal? Balance_Value { get; set; }
@@ -22,12 +24,13 @@ namespace Business.Data
         [Dapper.NotMapped] public string brand { get; set; }
         public long brand_id { get; set; }
         [Dapper.NotMapped] public long Brand_Id { get => brand_id; set => brand_id = value; }
-        public string CalcTaxRate { get; set; }
+        public decimal? CalcTaxRate { get; set; }
         public long Categories { get; set; }
         public string Category { get; set; }
-        [Dapper.NotMapped] public string category { get => Category; set => Category = value; }
+        [Dapper.NotMapped] public long? category { get => category_id; set => category_id = value; }
+        [Dapper.NotMapped] public long Category_id { get => CategoryId; set => CategoryId = value; }
         public long CategoryId { get; set; }
-        public string Cess { get; set; }
+        public decimal? Cess { get; set; }
         public string Class { get; set; }
         public string Code { get; set; }
         public long Color_Id { get; set; }
@@ -50,14 +53,17 @@ namespace Business.Data
         public long Design_Id { get; set; }
         public string Details { get; set; }
         public string DisplayCode { get; set; }
+        [Dapper.NotMapped] public bool? DisplayExpireDate { get => Display_Expire_Date; set => Display_Expire_Date = value ?? false; }
         public string DisplayName { get; set; }
         public bool Display_Expire_Date { get; set; }
         public decimal? ExRate { get; set; }
         public double FYValue { get; set; }
         public string FieldName { get; set; }
-        public string GovtSubsidy { get; set; }
-        public string GovtSubsidyPerc { get; set; }
+        public decimal? GovtSubsidy { get; set; }
+        public decimal? GovtSubsidyPerc { get; set; }
+        [Dapper.NotMapped] public long Group { get => Group_id; set => Group_id = value; }
         public long GroupCode { get; set; }
+        public string GroupHead { get; set; }
         public long GroupId { get; set; }
         public bool GroupIsBulk { get; set; }
         public long GroupType { get; set; }
@@ -73,13 +79,16 @@ namespace Business.Data
         [Dapper.Key] public long ID { get; set; }
         [Dapper.NotMapped] public long Id { get => ID; set => ID = value; }
         [Dapper.NotMapped] public long id { get => ID; set => ID = value; }
+        public long IdInvItem { get; set; }
         public byte[] Image { get; set; }
         public bool IsCombineItem { get; set; }
         public bool IsDeleted { get; set; }
         public bool IsModified { get; set; }
+        public bool IsProduction { get; set; }
         public bool IsSelected { get; set; }
         public int Is_Active { get; set; }
         public bool Is_Serial_tracking { get; set; }
+        public string item_expiration_days { get; set; }
         public string ItemCode { get; set; }
         public string ItemEnglishName { get; set; }
         public Business.Data.Item_groups ItemGroup { get; set; }
@@ -96,6 +105,8 @@ namespace Business.Data
         [Dapper.NotMapped] public string itemname { get => ItemName; set => ItemName = value; }
         public List<Business.Data.Item_rates> itemRates { get; set; } = new List<Business.Data.Item_rates>();
         [Dapper.NotMapped] public List<Business.Data.Item_rates> ItemRates { get => itemRates; set => itemRates = value; }
+        public string ItemSearchCode { get; set; }
+        public string ItemSearchName { get; set; }
         public int ItemType { get; set; }
         public string ItemTypes1 { get; set; }
         public decimal? Item_AvgPurchasePrice { get; set; }
@@ -108,9 +119,9 @@ namespace Business.Data
         public decimal? Item_Cost_price { get; set; }
         public string Item_Description { get; set; }
         public DateTime? Item_Expiry_Date { get; set; }
-        public long Item_Group { get; set; }
+        [Dapper.NotMapped] public Business.Data.Item_groups Item_Group { get; set; }
         [Dapper.NotMapped] public Business.Data.Item_groups Item_group { get; set; }
-        [Dapper.NotMapped] public long item_group { get => Item_Group; set => Item_Group = value; }
+        [Dapper.NotMapped] public long item_group { get => Group_id; set => Group_id = value; }
         public long Item_Group_Id { get; set; }
         [Dapper.NotMapped] public long Item_group_id { get => Item_Group_Id; set => Item_Group_Id = value; }
         [Dapper.NotMapped] public long item_group_id { get => Item_Group_Id; set => Item_Group_Id = value; }
@@ -123,7 +134,7 @@ namespace Business.Data
         [Dapper.NotMapped] public long Item_ID { get => Item_Id; set => Item_Id = value; }
         public string Item_Image { get; set; }
         public bool Item_IsBatch { get; set; }
-        public string Item_Master_Units { get; set; }
+        [Dapper.NotMapped] public List<Business.Data.Item_uom> Item_Master_Units { get; set; } = new List<Business.Data.Item_uom>();
         public string Item_Masterbarcode { get; set; }
         public DateTime? Item_Mfd_Date { get; set; }
         public string Item_Model { get; set; }
@@ -141,19 +152,19 @@ namespace Business.Data
         public Business.Data.Item_groups Item_Serial_No { get; set; }
         public string Item_Size { get; set; }
         public string Item_Specification { get; set; }
-        public string Item_Type { get; set; }
+        public int Item_Type { get; set; }
         [Dapper.NotMapped] public int Item_type { get; set; }
-        [Dapper.NotMapped] public string item_type { get => Item_Type; set => Item_Type = value; }
+        [Dapper.NotMapped] public int item_type { get => Item_Type; set => Item_Type = value; }
         public List<Business.Data.Item_uom> Item_UoM { get; set; } = new List<Business.Data.Item_uom>();
         [Dapper.NotMapped] public List<Business.Data.Item_uom> Item_uom { get => Item_UoM; set => Item_UoM = value; }
-        [Dapper.NotMapped] public long item_uom { get; set; }
+        [Dapper.NotMapped] public List<Business.Data.Item_uom> item_uom { get => Item_UoM; set => Item_UoM = value; }
         public string Item_Warranty { get; set; }
         public string Item_Weight { get; set; }
         public long? Item_category_id { get; set; }
         public decimal? Item_cost { get; set; }
         [Dapper.NotMapped] public decimal? item_cost { get => Item_cost; set => Item_cost = value; }
         public bool Item_service { get; set; }
-        public string Item_unit { get; set; }
+        [Dapper.NotMapped] public Business.Data.Unit_type Item_unit { get; set; }
         public List<Business.Data.Item_uom> Item_units { get; set; } = new List<Business.Data.Item_uom>();
         public List<Business.Data.Item_uom> item_uoms { get; set; } = new List<Business.Data.Item_uom>();
         [Dapper.NotMapped] public List<Business.Data.Item_uom> Item_uoms { get => item_uoms; set => item_uoms = value; }
@@ -161,7 +172,7 @@ namespace Business.Data
         public long ItemsGroupId { get; set; }
         public Business.Data.Item_groups ItemsGroups { get; set; }
         public string Itm_Name { get; set; }
-        public string Itm_Type { get; set; }
+        public int Itm_Type { get; set; }
         public string KST { get; set; }
         public decimal? Last_Purchase_Rate { get; set; }
         public string LocalDescription { get; set; }
@@ -200,7 +211,7 @@ namespace Business.Data
         public int Precision { get; set; }
         public int PricingType { get; set; }
         public string PrintName { get; set; }
-        public string ProductType { get; set; }
+        public int ProductType { get; set; }
         public decimal? PurchasePrice { get; set; }
         public decimal? PurchaseRate { get; set; }
         public decimal? purchase_rate { get; set; }
@@ -211,17 +222,24 @@ namespace Business.Data
         public string RackLocation { get; set; }
         public decimal? Rate { get; set; }
         public List<Business.Data.Item_rates> Rates { get; set; } = new List<Business.Data.Item_rates>();
-        public decimal? Re_Order_Quantity { get; set; }
+        public short? Re_Order_Quantity { get; set; }
         public string Remarks { get; set; }
-        public string ReorderLevel { get; set; }
+        public decimal? ReorderLevel { get; set; }
         public decimal? Reorder_Factor { get; set; }
-        public string Reorder_Level { get; set; }
+        public decimal? Reorder_Level { get; set; }
         public decimal? RetailPrice { get; set; }
+        [Dapper.NotMapped] public decimal? Sale_price { get => SalePrice; set => SalePrice = value; }
+        [Dapper.NotMapped] public string saleitem_barcode { get => BarCode; set => BarCode = value; }
+        [Dapper.NotMapped] public string saleitem_code { get => ItemCode; set => ItemCode = value; }
+        [Dapper.NotMapped] public string saleitem_desc { get => Description; set => Description = value; }
+        [Dapper.NotMapped] public string saleitem_name { get => ItemName; set => ItemName = value; }
+        public string saleitem_spec_code { get; set; }
         public decimal? SalePrice { get; set; }
         public decimal? SalesPrice { get; set; }
         public decimal? SalesPriceInclusiveofTax { get; set; }
         public decimal? SalesRate { get; set; }
         public decimal? Sales_Price { get; set; }
+        [Dapper.NotMapped] public long Searchable_Item_id { get => ID; set => ID = value; }
         public string Section { get; set; }
         public decimal Selling_Retail { get; set; }
         public decimal? selling_price { get; set; }
@@ -236,7 +254,7 @@ namespace Business.Data
         public string Status { get; set; }
         public decimal Stock { get; set; }
         public decimal? StockQty { get; set; }
-        public string StockVal { get; set; }
+        public decimal? StockVal { get; set; }
         public IEnumerable<Business.Data.Purchase_invoice> Stock_Information { get; set; }
         public string Stock_item_name { get; set; }
         public string Style { get; set; }
@@ -262,11 +280,11 @@ namespace Business.Data
         [Dapper.NotMapped] public long unit_id { get => Unit_id; set => Unit_id = value; }
         public string Unit_Name { get; set; }
         public decimal? Unit_price { get; set; }
-        public string Unit_type { get; set; }
-        public string Units { get; set; }
+        [Dapper.NotMapped] public Business.Data.Unit_type Unit_type { get; set; }
+        [Dapper.NotMapped] public Business.Data.Unit_type Units { get; set; }
         public decimal UomId { get; set; }
         public List<Business.Data.Item_uom> Uoms { get; set; } = new List<Business.Data.Item_uom>();
-        public string WSP { get; set; }
+        public decimal? WSP { get; set; }
         public decimal? WholesalePrice { get; set; }
         public decimal? WholesaleRate { get; set; }
         public decimal? actual_rate { get; set; }
@@ -300,9 +318,9 @@ namespace Business.Data
         public long ig_id { get; set; }
         public string imei_no { get; set; }
         public bool is_deleted { get; set; }
-        public bool is_group { get; set; }
+        public int is_group { get; set; }
         public List<Business.Data.Item_uom> itemUom { get; set; } = new List<Business.Data.Item_uom>();
-        public string item_category { get; set; }
+        public long? item_category { get; set; }
         public string item_code1 { get; set; }
         public long item_group_iden { get; set; }
         public long item_groups_id { get; set; }

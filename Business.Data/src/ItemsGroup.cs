@@ -7,5 +7,6 @@ namespace Business.Data
 {
     public partial class ItemsGroup
     {
+        public bool bulk { get; set; }
     }
 }

@@ -16,8 +16,8 @@ namespace Business.Data
         public decimal? Balance_QTY { get; set; }
         public decimal? Balance_Value { get; set; }
         public string BatchNo { get; set; }
-        public string BatchRetail { get; set; }
-        public string Batches { get; set; }
+        [Dapper.NotMapped] public Business.Data.Sales_Ledger BatchRetail { get; set; }
+        [Dapper.NotMapped] public List<Business.Data.Sales_Ledger> Batches { get; set; } = new List<Business.Data.Sales_Ledger>();
         public string CategoryName { get; set; }
         public decimal? ClosingStockQty { get; set; }
         public decimal? ClosingValue { get; set; }
@@ -32,7 +32,7 @@ namespace Business.Data
         public DateTime? CreatedDate { get; set; }
         public decimal? DamagedQty { get; set; }
         public string Deleted { get; set; }
-        public string Depreciation { get; set; }
+        public decimal? Depreciation { get; set; }
         public string Description { get; set; }
         public decimal? Disp_Qty { get; set; }
         public DateTime? EndDate { get; set; }
@@ -91,6 +91,7 @@ namespace Business.Data
         public long Stores_Id { get; set; }
         public decimal? TaxAmount { get; set; }
         public decimal? TransferQty { get; set; }
+        public long TransTypeCaption { get; set; }
         public string UnitName { get; set; }
         public string UnitType { get; set; }
         public long Unit_Id { get; set; }
@@ -102,6 +103,8 @@ namespace Business.Data
         public decimal? sls_qty { get; set; }
         public DateTime? sort_date { get; set; }
         public decimal? stk_qty { get; set; }
-        public string valuation { get; set; }
+        [Dapper.NotMapped] public string uom { get => Uom; set => Uom = value; }
+        public decimal? valuation { get; set; }
+        public DateTime WK_DATE { get; set; }
     }
 }

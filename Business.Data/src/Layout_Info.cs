@@ -14,6 +14,8 @@ namespace Business.Data
         public long Form_ID { get; set; }
         public long Host_Id { get; set; }
         public DateTime? LastUpdated { get; set; }
+        public byte[] layout_content { get; set; }
+        [Dapper.NotMapped] public long layout_Id { get => Layout_ID; set => Layout_ID = value; }
         public byte[] LayoutData { get; set; }
         public byte[] LayoutInfo { get; set; }
         public byte[] LayoutInfoData { get; set; }

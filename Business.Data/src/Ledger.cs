@@ -9,7 +9,9 @@ namespace Business.Data
     {
         public decimal? Cramt { get; set; }
         public decimal? Dramt { get; set; }
+        public long Id { get; set; }
         public string Tran_Type { get; set; }
+        public DateTime? TransDate { get; set; }
         public string VoucherType { get; set; }
     }
 }

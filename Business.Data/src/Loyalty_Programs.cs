@@ -5,7 +5,5 @@ using System.Collections.ObjectModel;
 
 namespace Business.Data
 {
-    public partial class Loyalty_Programs
-    {
-    }
+    public enum Loyalty_Programs { }
 }

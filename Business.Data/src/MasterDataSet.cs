@@ -8,12 +8,12 @@ namespace Business.Data
     public partial class MasterDataSet
     {
         public Business.Data.Backup_details BackupDetails { get; set; }
-        public string Backup_details { get; set; }
+        public Business.Data.Backup_details Backup_details { get; set; }
         public List<Business.Data.Branch_Info> BranchInfo { get; set; } = new List<Business.Data.Branch_Info>();
-        public string branch_info { get; set; }
-        [Dapper.NotMapped] public string Branch_Info { get => branch_info; set => branch_info = value; }
+        [Dapper.NotMapped] public List<Business.Data.Branch_Info> branch_info { get => Branch_Info; set => Branch_Info = value; }
+        public List<Business.Data.Branch_Info> Branch_Info { get; set; } = new List<Business.Data.Branch_Info>();
         public Business.Data.Backup_details CBackupdetails { get; set; }
-        public string CCustom_field_masterColl { get; set; }
+        [Dapper.NotMapped] public List<Business.Data.Custom_field_master> CCustom_field_masterColl { get => Custom_field_master; set => Custom_field_master = value; }
         public Business.Data.Email_Settings CEmail_Settings { get; set; }
         public List<Business.Data.Price_Informations> CPriceInformationsColl { get; set; } = new List<Business.Data.Price_Informations>();
         public List<Business.Data.Reports_Info> CReports_InfoColl { get; set; } = new List<Business.Data.Reports_Info>();
@@ -24,21 +24,21 @@ namespace Business.Data
         public List<Business.Data.Custom_field_master> Custom_field_master { get; set; } = new List<Business.Data.Custom_field_master>();
         public Business.Data.defaults DefaultSettings { get; set; }
         public Business.Data.Email_Settings EmailSettings { get; set; }
-        public string Email_Settings { get; set; }
+        public Business.Data.Email_Settings Email_Settings { get; set; }
         public List<Business.Data.Label_Info> LabelInfo { get; set; } = new List<Business.Data.Label_Info>();
         public List<Business.Data.Label_Info> LabelInfos { get; set; } = new List<Business.Data.Label_Info>();
-        public string Label_Info { get; set; }
+        public List<Business.Data.Label_Info> Label_Info { get; set; } = new List<Business.Data.Label_Info>();
         public List<Business.Data.Layout_Info> LayoutInfo { get; set; } = new List<Business.Data.Layout_Info>();
         public List<Business.Data.Layout_Info> LayoutInfos { get; set; } = new List<Business.Data.Layout_Info>();
-        public string Layout_Info { get; set; }
+        public List<Business.Data.Layout_Info> Layout_Info { get; set; } = new List<Business.Data.Layout_Info>();
         public List<Business.Data.Layout_Info> Layout_Infos { get; set; } = new List<Business.Data.Layout_Info>();
         public List<Business.Data.Locations> Locations { get; set; } = new List<Business.Data.Locations>();
-        [Dapper.NotMapped] public string locations { get; set; }
+        [Dapper.NotMapped] public List<Business.Data.Locations> locations { get => Locations; set => Locations = value; }
         public List<Business.Data.Payment_mode> PaymentMode { get; set; } = new List<Business.Data.Payment_mode>();
         public List<Business.Data.Payment_mode> PaymentModes { get; set; } = new List<Business.Data.Payment_mode>();
         public List<Business.Data.Payment_mode> Payment_Mode { get; set; } = new List<Business.Data.Payment_mode>();
-        [Dapper.NotMapped] public string payment_mode { get; set; }
-        public string Payment_modes { get; set; }
+        [Dapper.NotMapped] public List<Business.Data.Payment_mode> payment_mode { get => Payment_modes; set => Payment_modes = value; }
+        public List<Business.Data.Payment_mode> Payment_modes { get; set; } = new List<Business.Data.Payment_mode>();
         public List<Business.Data.Price_Informations> PriceInformations { get; set; } = new List<Business.Data.Price_Informations>();
         public List<Business.Data.Price_Informations> Price_Info { get; set; } = new List<Business.Data.Price_Informations>();
         public List<Business.Data.Price_Informations> Price_Informations { get; set; } = new List<Business.Data.Price_Informations>();
@@ -46,16 +46,16 @@ namespace Business.Data
         public List<Business.Data.Reports_Info> Reports_Info { get; set; } = new List<Business.Data.Reports_Info>();
         public Business.Data.SMS_Settings SMSSettings { get; set; }
         [Dapper.NotMapped] public Business.Data.SMS_Settings SmsSettings { get => SMSSettings; set => SMSSettings = value; }
-        public string SMS_Settings { get; set; }
+        public Business.Data.SMS_Settings SMS_Settings { get; set; }
         public List<Business.Data.Sync_Module> SyncModules { get; set; } = new List<Business.Data.Sync_Module>();
         public List<Business.Data.Sync_Module> Sync_Module { get; set; } = new List<Business.Data.Sync_Module>();
         public List<Business.Data.SystemParameter> SystemParameters { get; set; } = new List<Business.Data.SystemParameter>();
         public List<Business.Data.Tax_Informations> TaxInformations { get; set; } = new List<Business.Data.Tax_Informations>();
         public List<Business.Data.Tax_Informations> Tax_Informations { get; set; } = new List<Business.Data.Tax_Informations>();
-        public string banks { get; set; }
+        public List<Business.Data.Heads> banks { get; set; }
         public long branchId { get; set; }
-        public List<Business.Data.company> company { get; set; } = new List<Business.Data.company>();
-        public List<Business.Data.defaults> defaults { get; set; } = new List<Business.Data.defaults>();
-        public string system_parameter { get; set; }
+        public Business.Data.company company { get; set; }
+        public Business.Data.defaults defaults { get; set; }
+        [Dapper.NotMapped] public List<Business.Data.SystemParameter> system_parameter { get => SystemParameters; set => SystemParameters = value; }
     }
 }

@@ -11,7 +11,7 @@ namespace Business.Data
         public string Bar_Code { get; set; }
         public string Barcode { get; set; }
         public decimal? Batch_Qty { get; set; }
-        public string Bill_No { get; set; }
+        public long? Bill_No { get; set; }
         public string Company_GUID { get; set; }
         public decimal? Existing_Rate { get; set; }
         public long FKReferenceRNo { get; set; }

@@ -11,10 +11,11 @@ namespace Business.Data
         public long ID { get; set; }
         [Dapper.NotMapped] public long Id { get => ID; set => ID = value; }
         [Dapper.NotMapped] public long id { get => ID; set => ID = value; }
-        public string Id_physical_stock { get; set; }
-        public bool Is_default { get; set; }
+        public int Id_physical_stock { get; set; }
+        public int Is_default { get; set; }
         public string ModifiedBy { get; set; }
         public string Name { get; set; }
+        [Dapper.NotMapped] public string Payment_mode_name { get => Name; set => Name = value; }
         [Dapper.Key] public long PaymentModeId { get; set; }
         public long Payment_mode_id { get; set; }
         public string Payment_type { get; set; }

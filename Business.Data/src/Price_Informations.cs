@@ -15,7 +15,7 @@ namespace Business.Data
         public string Name { get; set; }
         public long PriceId { get; set; }
         public long PriceInformationId { get; set; }
-        public decimal? PriceName { get; set; }
+        public string PriceName { get; set; }
         public long Price_Informations_Id { get; set; }
         public long Price_info_id { get; set; }
         public bool is_default { get; set; }

@@ -9,7 +9,7 @@ namespace Business.Data
     {
         public decimal? AddCess { get; set; }
         public decimal? AdditionalChargesAmt { get; set; }
-        public string Additional_Charges { get; set; }
+        public decimal? Additional_Charges { get; set; }
         public string Address { get; set; }
         public string Address1 { get; set; }
         public string AddressLat1 { get; set; }
@@ -38,7 +38,7 @@ namespace Business.Data
         public int Bill_Custom_One { get; set; }
         public int Bill_Custom_Two { get; set; }
         public string Bill_No { get; set; }
-        public string BrandId { get; set; }
+        public long BrandId { get; set; }
         public string BrandName { get; set; }
         public string BrokerCommission { get; set; }
         public string BrokerCommissionType { get; set; }
@@ -47,7 +47,7 @@ namespace Business.Data
         public decimal? CGST_Amount { get; set; }
         public decimal? CGST_Percentage { get; set; }
         public decimal? CashReceived { get; set; }
-        public string Cash_Party { get; set; }
+        [Dapper.NotMapped] public Business.Data.Heads Cash_Party { get; set; }
         public decimal? CashorCreditCust { get; set; }
         public bool CashorCreditCustbool { get; set; }
         public string Category { get; set; }
@@ -89,7 +89,7 @@ namespace Business.Data
         public string Company_State { get; set; }
         public string Company_Terms { get; set; }
         public string Company_Website { get; set; }
-        public long Compphone { get; set; }
+        public string Compphone { get; set; }
         public string Currency_Symbol { get; set; }
         public DateTime? CurrentTime { get; set; }
         public string Customer_Address1 { get; set; }
@@ -115,7 +115,7 @@ namespace Business.Data
         public string Customer_State_Code { get; set; }
         public string Customer_email { get; set; }
         public string Customer_name { get; set; }
-        public DateTime? Date { get; set; }
+        public DateTime Date { get; set; }
         public string Delivery_Terms { get; set; }
         public string Description { get; set; }
         public decimal Discount { get; set; }
@@ -133,7 +133,7 @@ namespace Business.Data
         public string FreeQuantity { get; set; }
         public decimal? Free_Qty { get; set; }
         public decimal? GlobalSales { get; set; }
-        public string GrQty { get; set; }
+        public decimal GrQty { get; set; }
         public string GrpName { get; set; }
         public string HSNCode { get; set; }
         public string HSN_Code { get; set; }
@@ -201,7 +201,7 @@ namespace Business.Data
         public decimal? MRP { get; set; }
         [Dapper.NotMapped] public decimal? Mrp { get => MRP; set => MRP = value; }
         public string MachineName { get; set; }
-        public string MinStockQty { get; set; }
+        public decimal MinStockQty { get; set; }
         public long Model_No { get; set; }
         public string Narration { get; set; }
         public decimal? NetAmount { get; set; }
@@ -234,7 +234,7 @@ namespace Business.Data
         public string RetailerEmail { get; set; }
         public string RetailerGSTNo1 { get; set; }
         public string RetailerIFSCCode { get; set; }
-        public long RetailerMobileNo { get; set; }
+        public string RetailerMobileNo { get; set; }
         public string RetailerName { get; set; }
         public decimal? RetailerOBBalanceAmt { get; set; }
         public string RetailerOBBalanceCrDb { get; set; }
@@ -260,7 +260,7 @@ namespace Business.Data
         public long SaleReturnId { get; set; }
         public decimal? SaleableNetAmount { get; set; }
         public decimal? SalesCost { get; set; }
-        public string SalesMaster { get; set; }
+        public object SalesMaster { get; set; }
         public string SalesType { get; set; }
         public decimal? SalesValue { get; set; }
         public string SalesmanName { get; set; }
@@ -295,7 +295,7 @@ namespace Business.Data
         public int VAT { get; set; }
         public string Valid_Till { get; set; }
         public string VehicleNo { get; set; }
-        public string WSP { get; set; }
+        public decimal? WSP { get; set; }
         public string Warranty { get; set; }
         public string adddetails1 { get; set; }
         public string batchName { get; set; }

@@ -13,13 +13,13 @@ namespace Business.Data
         public Business.Data.WorkOrder_header Header { get; set; }
         public string LedgerCaption { get; set; }
         public string OrderStatus { get; set; }
-        public DateTime? Order_Date { get; set; }
-        public string Party_Details { get; set; }
+        public DateTime Order_Date { get; set; }
+        [Dapper.NotMapped] public Business.Data.Heads Party_Details { get; set; }
         public List<Business.Data.Stock_Register_Ledger> SourceItems { get; set; } = new List<Business.Data.Stock_Register_Ledger>();
         public string Status { get; set; }
         public List<Business.Data.Stock_Register_Ledger> TargetItems { get; set; } = new List<Business.Data.Stock_Register_Ledger>();
         public string Technician { get; set; }
-        public string WorkOrder { get; set; }
+        [Dapper.NotMapped] public Business.Data.WorkOrder_header WorkOrder { get; set; }
         public long Work_Order_No { get; set; }
     }
 }

@@ -11,11 +11,16 @@ namespace Business.Data
         public long Branch_Id { get; set; }
         public long BusinessId { get; set; }
         public DateTime? Consignment_Date { get; set; }
+        public decimal conv_rate { get; set; }
         public DateTime? Date { get; set; }
         public decimal Discount { get; set; }
         public string Email { get; set; }
+        public decimal? fright_amt { get; set; }
+        public decimal? fright_per { get; set; }
+        public long fy_id { get; set; }
         public int Head_Id { get; set; }
         public long HeadsOwnerDocId { get; set; }
+        public long in_sup { get; set; }
         public decimal? InvAmount { get; set; }
         public DateTime? InvDate { get; set; }
         public DateTime? Inv_Date { get; set; }
@@ -39,6 +44,7 @@ namespace Business.Data
         [Dapper.NotMapped] public string Refno { get => RefNo; set => RefNo = value; }
         public string remark { get; set; }
         [Dapper.NotMapped] public string Remark { get => remark; set => remark = value; }
+        public string SupplierInvNo { get; set; }
         public decimal? Total_amt { get; set; }
         public decimal? Total_receivable { get; set; }
         public decimal? TradeAmt { get; set; }
@@ -52,9 +58,9 @@ namespace Business.Data
         public string ex1 { get; set; }
         public string ex3 { get; set; }
         public long gate_outward_no { get; set; }
-        public string genseries { get; set; }
+        public int genseries { get; set; }
         public long h_id { get; set; }
-        public string in_pur { get; set; }
+        public int in_pur { get; set; }
         public long location_id { get; set; }
         public DateTime? login_date { get; set; }
         public long login_id { get; set; }
@@ -75,6 +81,7 @@ namespace Business.Data
         public long transaction_id { get; set; }
         public string transaction_type { get; set; }
         public string type { get; set; }
+        public long u_id { get; set; }
         public long veh_no { get; set; }
         public DateTime? voc_date { get; set; }
         public int voc_type { get; set; }

@@ -52,7 +52,7 @@ namespace Business.Data
         public DateTime? ExpiryDate { get; set; }
         public DateTime? Expiry_Date { get; set; }
         public string Flag { get; set; }
-        public string Free { get; set; }
+        public decimal? Free { get; set; }
         public decimal? FreeQty { get; set; }
         public string Free_quantity { get; set; }
         public decimal Gross_Amount { get; set; }
@@ -82,8 +82,8 @@ namespace Business.Data
         [Dapper.NotMapped] public string item { get; set; }
         public string ItemAltName { get; set; }
         public decimal? ItemCostQTy { get; set; }
-        [Dapper.NotMapped] public string ItemCostQty { get; set; }
-        public string ItemCostQTytax { get; set; }
+        [Dapper.NotMapped] public decimal? ItemCostQty { get; set; }
+        public decimal? ItemCostQTytax { get; set; }
         public decimal? ItemDiscRate { get; set; }
         public long ItemID { get; set; }
         [Dapper.NotMapped] public long ItemId { get => ItemID; set => ItemID = value; }
@@ -109,7 +109,7 @@ namespace Business.Data
         public decimal? MRPRate { get; set; }
         public DateTime? Manu_Date { get; set; }
         public decimal? NetAmount { get; set; }
-        public decimal? NetAmt { get; set; }
+        public decimal NetAmt { get; set; }
         public decimal? Net_Value { get; set; }
         public decimal? Net_WithoutVAT_Cost { get; set; }
         public decimal? OfferDiscountRate { get; set; }
@@ -125,7 +125,7 @@ namespace Business.Data
         public string PurchaseItem_batchNo { get; set; }
         public decimal? PurchaseItem_cost_amount { get; set; }
         public long PurchaseItem_discount { get; set; }
-        public string PurchaseItem_iden { get; set; }
+        public long PurchaseItem_iden { get; set; }
         public decimal? PurchaseItem_orderQuantity { get; set; }
         public decimal? PurchaseItem_quantity { get; set; }
         public decimal? PurchaseItem_quantity_balance { get; set; }
@@ -138,7 +138,7 @@ namespace Business.Data
         public decimal? Purchase_Rate { get; set; }
         public string Purchase_TransferNo { get; set; }
         public string Purchase_Transporter { get; set; }
-        public string Purchase_header { get; set; }
+        [Dapper.NotMapped] public Business.Data.Purchase_header Purchase_header { get; set; }
         public decimal? Purchase_invoice_GST_percent { get; set; }
         public decimal? Purchase_invoice_GST_total { get; set; }
         public decimal? Purchase_invoice_IGST_total { get; set; }
@@ -165,7 +165,7 @@ namespace Business.Data
         public decimal? Sold_Qty { get; set; }
         public decimal? Spl_Disc_Rate { get; set; }
         public decimal? StandardPrice { get; set; }
-        public string status { get; set; }
+        public int status { get; set; }
         [Dapper.NotMapped] public int Status { get; set; }
         public decimal? StockQty { get; set; }
         public decimal? TAX_AMT { get; set; }
@@ -177,7 +177,7 @@ namespace Business.Data
         public decimal? Tax_2 { get; set; }
         public decimal? Tax_3 { get; set; }
         public decimal? Tax_4 { get; set; }
-        public decimal? Tax_Amount { get; set; }
+        public decimal Tax_Amount { get; set; }
         public decimal? Tax_Amount_1 { get; set; }
         public decimal? Tax_Amount_2 { get; set; }
         public decimal? Tax_Amount_3 { get; set; }
@@ -208,7 +208,7 @@ namespace Business.Data
         public decimal? basecost { get; set; }
         public decimal? baseqty { get; set; }
         public string batch { get; set; }
-        public int branch { get; set; }
+        public long branch { get; set; }
         public long brand_id { get; set; }
         public string brand_name { get; set; }
         public string brn_no { get; set; }
@@ -225,7 +225,7 @@ namespace Business.Data
         public long department_id { get; set; }
         public decimal? det_avg_cost { get; set; }
         public decimal? disc_amt { get; set; }
-        public string discount { get; set; }
+        public decimal? discount { get; set; }
         public decimal? except_tax_price { get; set; }
         public DateTime? expire_date { get; set; }
         public decimal expiry { get; set; }
@@ -238,19 +238,19 @@ namespace Business.Data
         public decimal? igst_amt_tp { get; set; }
         public decimal? igst_tp { get; set; }
         public int item_disc { get; set; }
-        public int item_disc1 { get; set; }
+        public decimal? item_disc1 { get; set; }
         public decimal? item_fr { get; set; }
         public decimal? item_lcost { get; set; }
         public decimal? item_unit_qty { get; set; }
         public long itm_location_id { get; set; }
         public decimal? lcost { get; set; }
-        public string location { get; set; }
+        public long location { get; set; }
         public long location_id { get; set; }
         public decimal? marate { get; set; }
         public decimal? max_selling_rate { get; set; }
         public long measurement_unit { get; set; }
         public decimal mfg_date { get; set; }
-        public string o_s { get; set; }
+        public int o_s { get; set; }
         public decimal? of_Dis_Amount { get; set; }
         public decimal? original_qty { get; set; }
         public decimal? paid_amount { get; set; }

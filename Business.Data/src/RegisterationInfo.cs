@@ -9,6 +9,7 @@ namespace Business.Data
     {
         public string AgentCode { get; set; }
         public string BusinessEntity { get; set; }
+        public string CompanyRegNo { get; set; }
         public string CUSTOMER_NAME { get; set; }
         public string CertificateNo { get; set; }
         public string CompanyName { get; set; }
@@ -21,7 +22,7 @@ namespace Business.Data
         public DateTime EndDat { get; set; }
         public DateTime? ExpireDate { get; set; }
         public string FRegDat { get; set; }
-        public string ICN { get; set; }
+        public int ICN { get; set; }
         public long Id { get; set; }
         public bool InMigration { get; set; }
         public bool IsAgent { get; set; }
@@ -33,8 +34,9 @@ namespace Business.Data
         public int MaxNumberofLicensedClients { get; set; }
         public long MaxUserCount { get; set; }
         public long MembershipType { get; set; }
-        public string MemeberShipUpto { get; set; }
+        public DateTime? MemeberShipUpto { get; set; }
         public string Plan { get; set; }
+        public string RegistrationCode { get; set; }
         public string RegistrationKey { get; set; }
         public string RegistrationNumber { get; set; }
         public int RegistrationType { get; set; }

@@ -41,9 +41,9 @@ namespace Business.Data
         public string Title { get; set; }
         public long keyCode { get; set; }
         public byte[] lpx { get; set; }
-        public decimal rpt_description { get; set; }
+        public string rpt_description { get; set; }
         public string rpt_id { get; set; }
         public string rpt_name { get; set; }
-        public decimal rpt_type { get; set; }
+        public string rpt_type { get; set; }
     }
 }

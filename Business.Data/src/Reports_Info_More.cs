@@ -10,7 +10,7 @@ namespace Business.Data
         public string Created_By { get; set; }
         public DateTime? Created_On { get; set; }
         public byte[] Data { get; set; }
-        public int ImageEmbedded { get; set; }
+        public byte[] ImageEmbedded { get; set; }
         public long InventoryReports_ID { get; set; }
         public DateTime? Last_Updated_By { get; set; }
         public string Name { get; set; }

@@ -8,7 +8,7 @@ namespace Business.Data
     public partial class SMS_Settings
     {
         public string CompanyName { get; set; }
-        public string Notifysms { get; set; }
+        public int Notifysms { get; set; }
         public string SMS_From { get; set; }
         public long SMS_Key { get; set; }
         public long SenderId { get; set; }

@@ -8,13 +8,13 @@ namespace Business.Data
     public partial class Sales_Header_Ledger
     {
         public decimal CardReceived { get; set; }
-        public string CashReceived { get; set; }
-        public string Cashier { get; set; }
-        public string CashierUser { get; set; }
+        public decimal? CashReceived { get; set; }
+        public long? Cashier { get; set; }
+        [Dapper.NotMapped] public Business.Data.Users CashierUser { get; set; }
         public string Change { get; set; }
         public long CounterId { get; set; }
-        public string CreatedUser { get; set; }
-        public string CreatedUserUser { get; set; }
+        public long? CreatedUser { get; set; }
+        [Dapper.NotMapped] public Business.Data.Users CreatedUserUser { get; set; }
         public DateTime? Date { get; set; }
         public long Id { get; set; }
         public long InvoiceNumber { get; set; }

@@ -5,7 +5,7 @@ using System.Collections.ObjectModel;
 
 namespace Business.Data
 {
-    public partial class Sales_Invoice
+    public partial class Sales_Invoice : ObservableCollection<Sales_Ledger>
     {
     }
 }

@@ -11,13 +11,13 @@ namespace Business.Data
         public decimal? AdditionalTaxPerc { get; set; }
         public long AddlDiscount { get; set; }
         public string Alt_Uom { get; set; }
-        public decimal? Amount { get; set; }
+        public decimal Amount { get; set; }
         public decimal? ApproxCostPrice { get; set; }
         public string ArticalNo { get; set; }
         public long Auto_Stock_Id { get; set; }
-        public string Available_Stock { get; set; }
+        public decimal? Available_Stock { get; set; }
         public decimal? Avg_Cost { get; set; }
-        public string BILLNO { get; set; }
+        public long BILLNO { get; set; }
         public string BalType { get; set; }
         public decimal? Balance { get; set; }
         public decimal? BalanceAmount { get; set; }
@@ -48,6 +48,7 @@ namespace Business.Data
         public bool CGST { get; set; }
         public decimal? CGST_SalesTaxAmount { get; set; }
         public decimal? CGST_TaxPer { get; set; }
+        public decimal Cost_Per_Unit { get; set; }
         public string CUSTOMER { get; set; }
         public decimal? CalculatedDiscAmt { get; set; }
         public decimal CashDiscount { get; set; }
@@ -63,14 +64,17 @@ namespace Business.Data
         public decimal? CostRate { get; set; }
         public decimal? Cost_amount { get; set; }
         public long CrdLocID { get; set; }
-        public decimal? CreditAmnt { get; set; }
+        public decimal CreditAmnt { get; set; }
         public string CustomField1 { get; set; }
+        public string CustomField2 { get; set; }
+        public string CustomField3 { get; set; }
         public string CustomField4 { get; set; }
+        public string CustomField5 { get; set; }
         public string CustomField7 { get; set; }
         public string CustomField8 { get; set; }
         public string CustomField9 { get; set; }
         public DateTime? Date { get; set; }
-        public decimal? DebitAmnt { get; set; }
+        public decimal DebitAmnt { get; set; }
         public long DefaultUnitTypeID { get; set; }
         public string Deleted { get; set; }
         public long Department_ID { get; set; }
@@ -84,9 +88,9 @@ namespace Business.Data
         public decimal? DiscountPercentage { get; set; }
         public decimal? DiscountValue { get; set; }
         public decimal? Discount_Amount { get; set; }
-        [Dapper.NotMapped] public decimal? discount_amount { get => Discount_Amount; set => Discount_Amount = value; }
+        [Dapper.NotMapped] public decimal discount_amount { get => Discount_Amount ?? 0; set => Discount_Amount = value; }
         public decimal? Discount_item { get; set; }
-        public string Discount_value { get; set; }
+        public decimal Discount_value { get; set; }
         public decimal? Disp_Qty { get; set; }
         public DateTime? Due_Date { get; set; }
         public decimal? EnteredQty { get; set; }
@@ -158,17 +162,17 @@ namespace Business.Data
         public decimal? ItemProfit { get; set; }
         public decimal? ItemProfitPercentage { get; set; }
         public Business.Data.Items ItemProp { get; set; }
-        public string ItemQty { get; set; }
+        public decimal? ItemQty { get; set; }
         public decimal? ItemRate { get; set; }
         public int ItemType { get; set; }
         public long Item_ID { get; set; }
         [Dapper.NotMapped] public long? Item_Id { get; set; }
-        [Dapper.NotMapped] public Business.Data.Items Item_id { get; set; }
+        [Dapper.NotMapped] public long Item_id { get => Item_ID; set => Item_ID = value; }
         [Dapper.NotMapped] public long item_id { get => Item_ID; set => Item_ID = value; }
         public string Item_Image { get; set; }
-        public decimal? Item_ItemMaster_Rates1 { get; set; }
+        [Dapper.NotMapped] public Business.Data.Item_rates Item_ItemMaster_Rates1 { get; set; }
         public decimal? Item_MRP { get; set; }
-        public string Item_Master_Units { get; set; }
+        [Dapper.NotMapped] public List<Business.Data.Item_uom> Item_Master_Units { get; set; } = new List<Business.Data.Item_uom>();
         public string Item_Name { get; set; }
         [Dapper.NotMapped] public string Item_name { get => Item_Name; set => Item_Name = value; }
         [Dapper.NotMapped] public string item_name { get => Item_Name; set => Item_Name = value; }
@@ -203,10 +207,10 @@ namespace Business.Data
         public DateTime? MfgDate { get; set; }
         public DateTime? Mfg_Date { get; set; }
         public decimal MinDisc { get; set; }
-        public string NO { get; set; }
+        public long NO { get; set; }
         public string Narration { get; set; }
         public decimal? NetAmount { get; set; }
-        public decimal? Net_amt { get; set; }
+        public decimal Net_amt { get; set; }
         public decimal NoofPacks { get; set; }
         public int OfferType { get; set; }
         public decimal? OpeningFreeQty { get; set; }
@@ -222,7 +226,7 @@ namespace Business.Data
         public Business.Data.Heads Party { get; set; }
         public long PartyID { get; set; }
         public string PartyName { get; set; }
-        public string Pieces { get; set; }
+        public decimal? Pieces { get; set; }
         public string Pkg_Unit { get; set; }
         public decimal? PreQty { get; set; }
         public decimal? PreRate { get; set; }
@@ -242,13 +246,13 @@ namespace Business.Data
         public decimal? QtyClosing { get; set; }
         public decimal? QtyOut { get; set; }
         public decimal Quantity { get; set; }
-        [Dapper.NotMapped] public decimal? quantity { get; set; }
+        [Dapper.NotMapped] public decimal quantity { get; set; }
         public string RackLocation { get; set; }
         public decimal? RackStockQty { get; set; }
         public long Rack_id { get; set; }
         public decimal Rate { get; set; }
         [Dapper.NotMapped] public decimal? rate { get; set; }
-        public string ReOrderLvl { get; set; }
+        public decimal? ReOrderLvl { get; set; }
         public long RefBatchID { get; set; }
         public long RefItemTypeID { get; set; }
         public string RefNo { get; set; }
@@ -259,6 +263,7 @@ namespace Business.Data
         public string ReportPartyInvoiceNo { get; set; }
         public decimal? Retail_Rate { get; set; }
         public string RowNo { get; set; }
+        [Dapper.NotMapped] public Business.Data.Service_Schedule ServiceScheduleRow { get => Service_Schedule; set => Service_Schedule = value; }
         public bool SGST { get; set; }
         public decimal? SGST_SalesTaxAmount { get; set; }
         public decimal? SGST_TaxPer { get; set; }
@@ -267,7 +272,7 @@ namespace Business.Data
         public DateTime? SalesDate { get; set; }
         public long SalesHeaderID { get; set; }
         public decimal? SalesProfitBase { get; set; }
-        public double SalesRate { get; set; }
+        public decimal? SalesRate { get; set; }
         public decimal? SalesReturnSecQuantity { get; set; }
         public decimal? SalesTax { get; set; }
         public string SalesType { get; set; }
@@ -283,7 +288,7 @@ namespace Business.Data
         public int Serial_no { get; set; }
         [Dapper.NotMapped] public string Serial_No { get; set; }
         [Dapper.NotMapped] public string serial_no { get; set; }
-        public string Service_Schedule { get; set; }
+        [Dapper.NotMapped] public Business.Data.Service_Schedule Service_Schedule { get; set; }
         public decimal? Sett_Amt { get; set; }
         public decimal? Sett_Qty { get; set; }
         public string Shade { get; set; }
@@ -291,18 +296,18 @@ namespace Business.Data
         public decimal? State_Tax_amount { get; set; }
         public decimal? State_Tax_percentage { get; set; }
         public decimal? StickerPrice { get; set; }
-        public string Stk_Hold { get; set; }
-        public string Stk_Reserve { get; set; }
+        public decimal? Stk_Hold { get; set; }
+        public decimal? Stk_Reserve { get; set; }
         public DateTime? StockDate { get; set; }
         public DateTime StockPosted { get; set; }
         public decimal? StockQuantity { get; set; }
         public string StockReference { get; set; }
         public decimal? Stock_QTY { get; set; }
         [Dapper.NotMapped] public decimal? stock_qty { get => Stock_QTY; set => Stock_QTY = value; }
-        public string Stock_conversion { get; set; }
+        public decimal Stock_conversion { get; set; }
         public long Store_Id { get; set; }
         public string Store_Name { get; set; }
-        public decimal? Sub_total { get; set; }
+        public decimal Sub_total { get; set; }
         public string TagNo { get; set; }
         public long Tag_No { get; set; }
         public decimal? Tax { get; set; }
@@ -310,7 +315,7 @@ namespace Business.Data
         public decimal? TaxCharges { get; set; }
         public decimal? TaxPerc { get; set; }
         public decimal? Tax_Amount { get; set; }
-        [Dapper.NotMapped] public decimal? Tax_amount { get => Tax_Amount; set => Tax_Amount = value; }
+        [Dapper.NotMapped] public decimal Tax_amount { get => Tax_Amount ?? 0; set => Tax_Amount = value; }
         [Dapper.NotMapped] public decimal? tax_amount { get => Tax_Amount; set => Tax_Amount = value; }
         public decimal? Tax_Percent { get; set; }
         [Dapper.NotMapped] public decimal? Tax_percent { get => Tax_Percent; set => Tax_Percent = value; }
@@ -321,16 +326,16 @@ namespace Business.Data
         public decimal? ToItemUomCost { get; set; }
         public string To_Date { get; set; }
         public decimal? TotalAmount { get; set; }
-        public decimal? TotalCalculatedDiscAmt { get; set; }
+        public decimal TotalCalculatedDiscAmt { get; set; }
         public decimal? TotalSales { get; set; }
         public string TransactionType { get; set; }
-        public string Unit { get; set; }
+        public decimal Unit { get; set; }
         [Dapper.NotMapped] public long unit { get; set; }
-        public string UnitConversion { get; set; }
+        public decimal? UnitConversion { get; set; }
         public long UnitID { get; set; }
         public string UnitName { get; set; }
         public string UnitOfMeasure { get; set; }
-        public decimal? UnitPrice { get; set; }
+        public decimal UnitPrice { get; set; }
         public decimal? UnitRate { get; set; }
         public string UnitType { get; set; }
         public long UnitTypeID { get; set; }
@@ -343,6 +348,7 @@ namespace Business.Data
         public string Unit_Name { get; set; }
         public string Unit_conversion { get; set; }
         public string Uom { get; set; }
+        [Dapper.NotMapped] public string uom { get => Uom; set => Uom = value; }
         public decimal? UomBaseCost { get; set; }
         public string UomFromUnit { get; set; }
         public string UomUnit { get; set; }
@@ -352,11 +358,12 @@ namespace Business.Data
         public decimal? VAT_amount { get; set; }
         public decimal? VAT_percentage { get; set; }
         public double ValueQty { get; set; }
+        public string VoucherType { get; set; }
         public decimal? Wac_Rate { get; set; }
         public string Weight { get; set; }
-        public decimal? avgrate { get; set; }
+        public string avgrate { get; set; }
         public long base_uom_id { get; set; }
-        public decimal? before_tax_amount { get; set; }
+        public decimal before_tax_amount { get; set; }
         public string bill_no { get; set; }
         public decimal? cessTaxAmount { get; set; }
         public decimal? cess_rate { get; set; }
@@ -369,7 +376,7 @@ namespace Business.Data
         public decimal? current_stock { get; set; }
         public string d_item_code { get; set; }
         public decimal? d_selling_price { get; set; }
-        public decimal? discount_per { get; set; }
+        public decimal discount_per { get; set; }
         public decimal? discount_percent { get; set; }
         public bool dry_run { get; set; }
         public string estq { get; set; }
@@ -387,9 +394,9 @@ namespace Business.Data
         public long itemTransId { get; set; }
         public decimal? item_balance { get; set; }
         public long item_group_id { get; set; }
-        public decimal? item_rate { get; set; }
+        public decimal item_rate { get; set; }
         public long item_rate_id { get; set; }
-        public string item_type { get; set; }
+        public int item_type { get; set; }
         public decimal? item_unit_qty { get; set; }
         public List<Business.Data.Item_uom> item_uom { get; set; } = new List<Business.Data.Item_uom>();
         public long itm_id { get; set; }

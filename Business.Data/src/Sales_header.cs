@@ -12,8 +12,9 @@ namespace Business.Data
         public decimal? Advance_amount { get; set; }
         public string AgainstForm { get; set; }
         public decimal? Amount { get; set; }
+        public decimal? BalanceAmount { get; set; }
         public DateTime? BillDate { get; set; }
-        public long BillDiscount { get; set; }
+        public decimal? BillDiscount { get; set; }
         public string BillNo { get; set; }
         public DateTime? Bill_date { get; set; }
         [Dapper.NotMapped] public DateTime? Bill_Date { get => Bill_date; set => Bill_date = value; }
@@ -23,8 +24,9 @@ namespace Business.Data
         public decimal? BrokerageAmount { get; set; }
         public long? BrokerageID { get; set; }
         public decimal? BrokeragePercentage { get; set; }
+        public decimal? Cash_Received { get; set; }
         public decimal? CGSTTaxAmt { get; set; }
-        public decimal Cashorcredcust { get; set; }
+        public bool Cashorcredcust { get; set; }
         public long CounterId { get; set; }
         public string CouponCode { get; set; }
         public string CouponDiscountId { get; set; }
@@ -34,7 +36,12 @@ namespace Business.Data
         public long Cust_Id { get; set; }
         public string CustomField1 { get; set; }
         public string CustomField10 { get; set; }
+        public string CustomField2 { get; set; }
+        public string CustomField3 { get; set; }
+        public string CustomField4 { get; set; }
         public string CustomField5 { get; set; }
+        public string CustomField6 { get; set; }
+        public string CustomField7 { get; set; }
         public string CustomField8 { get; set; }
         public string CustomField9 { get; set; }
         public long? CustomerID { get; set; }
@@ -49,7 +56,7 @@ namespace Business.Data
         public DateTime? DueDate { get; set; }
         public int EstimationStatus { get; set; }
         public int? Extra_charge { get; set; }
-        public string Freight_charge { get; set; }
+        public decimal? Freight_charge { get; set; }
         public long Head_id { get; set; }
         public long ID { get; set; }
         [Dapper.NotMapped] public long? Id { get; set; }
@@ -62,7 +69,7 @@ namespace Business.Data
         public bool IsGST { get; set; }
         public decimal? KFCCessAmount { get; set; }
         public long LocationId { get; set; }
-        public string MakingCharge { get; set; }
+        public decimal? MakingCharge { get; set; }
         public long Modified_user { get; set; }
         public string Narration { get; set; }
         public decimal? NetAmount { get; set; }
@@ -71,9 +78,9 @@ namespace Business.Data
         public decimal? Net_amt { get; set; }
         [Dapper.NotMapped] public decimal? Net_Amt { get => Net_amt; set => Net_amt = value; }
         public string OrderSourceBillMsg { get; set; }
-        public string Other_charge { get; set; }
-        public string Packing_charge { get; set; }
-        public int Payment_type { get; set; }
+        public decimal? Other_charge { get; set; }
+        public decimal? Packing_charge { get; set; }
+        public long Payment_type { get; set; }
         public DateTime? PostedDate { get; set; }
         public long PriceInformationID { get; set; }
         public long? Price_Id { get; set; }
@@ -85,6 +92,9 @@ namespace Business.Data
         public decimal? Returns_amount { get; set; }
         public string RoundOff { get; set; }
         public decimal? Round_off { get; set; }
+        public long Sales_Datetime { get; set; }
+        [Dapper.NotMapped] public List<Business.Data.Sales_payment> Sales_payments { get => Sales_Payment; set => Sales_Payment = value; }
+        public long Sales_Tid { get; set; }
         public decimal? SGSTTaxAmt { get; set; }
         public string SaleOrderBillIds { get; set; }
         public decimal? SaleableNetAmount { get; set; }
@@ -100,7 +110,7 @@ namespace Business.Data
         public string Sales_Type { get; set; }
         public long Sales_no { get; set; }
         public List<Business.Data.Sales_payment> Sales_payments_collection { get; set; } = new List<Business.Data.Sales_payment>();
-        public string Service_charge { get; set; }
+        public decimal? Service_charge { get; set; }
         public long Session_id { get; set; }
         public string Special { get; set; }
         public decimal? SubTotalAmount { get; set; }

@@ -9,10 +9,11 @@ namespace Business.Data
     {
         public decimal? Amount { get; set; }
         public decimal? Amount_payment { get; set; }
-        public string Cash_Recd { get; set; }
+        public decimal? Cash_Recd { get; set; }
         public decimal? ChangeTheBalance { get; set; }
-        public string Head { get; set; }
+        public long? Head { get; set; }
         public bool IsReceipt { get; set; }
+        public decimal? PaidAmt { get; set; }
         public long Pay_Mode_Id { get; set; }
         public long PaymentModeID { get; set; }
         public string Payment_Mode { get; set; }
@@ -23,6 +24,7 @@ namespace Business.Data
         public decimal? credit_payment_mode_index { get; set; }
         public DateTime? dateAdded { get; set; }
         public decimal paid { get; set; }
-        public decimal? paidamount { get; set; }
+        public decimal paidamount { get; set; }
+        public decimal? ReceivedAmt { get; set; }
     }
 }

@@ -8,7 +8,7 @@ namespace Business.Data
     public partial class ScheduledHistory
     {
         public string Body { get; set; }
-        public static string ColNames { get; set; }
+        public static class ColNames { public const string StatusDesc = nameof(StatusDesc); }
         public long CompanyID { get; set; }
         public string Email { get; set; }
         public string ErrorDetails { get; set; }
@@ -28,6 +28,6 @@ namespace Business.Data
         public string Status { get; set; }
         public string StatusDesc { get; set; }
         public string Subject { get; set; }
-        public static string TableName { get; set; }
+        public const string TableName = nameof(ScheduledHistory);
     }
 }

@@ -9,19 +9,19 @@ namespace Business.Data
     {
         public DateTime? AddedByDate { get; set; }
         public long AddedByUserID { get; set; }
-        public static string ColNames { get; set; }
+        public static class ColNames { public const string CompanyID = nameof(CompanyID), EndDateTime = nameof(EndDateTime), Frequency = nameof(Frequency), IsDeleted = nameof(IsDeleted), LastRunDatetime = nameof(LastRunDatetime), NextRunDatetime = nameof(NextRunDatetime), ReportID = nameof(ReportID), ScheduleID = nameof(ScheduleID), StatusID = nameof(StatusID), ValidDocument = nameof(ValidDocument); }
         public long CompanyID { get; set; }
         public string DayOfWeekToRun { get; set; }
         public string Days { get; set; }
         public bool DoNotRepeat { get; set; }
         public DateTime? EndDate { get; set; }
-        public DateTime? EndDateOption { get; set; }
+        public int EndDateOption { get; set; }
         public DateTime? EndDateTime { get; set; }
         public string FileServer { get; set; }
         public int Frequency { get; set; }
         public long FromDate { get; set; }
         public string FromEmail { get; set; }
-        public DateTime? From_Date { get; set; }
+        public int From_Date { get; set; }
         public Business.Data.ScheduledHistory History { get; set; }
         public double HourToRun { get; set; }
         public double Hours { get; set; }
@@ -42,16 +42,16 @@ namespace Business.Data
         public long ReportID { get; set; }
         [Dapper.NotMapped] public long ReportId { get => ReportID; set => ReportID = value; }
         public string ReportName { get; set; }
-        public static string ScheduleFrequency { get; set; }
+        public enum ScheduleFrequency { OneTime, Hourly, Daily, Weekly, Monthly }
         public string ScheduleFrequencyDesc { get; set; }
         public long ScheduleID { get; set; }
         public Business.Data.ScheduledHistory ScheduledHistory { get; set; }
         public string SendToEmailAddresses { get; set; }
         public DateTime? StartDate { get; set; }
-        public DateTime? StartDateOption { get; set; }
+        public int StartDateOption { get; set; }
         public int StatusID { get; set; }
         public long ToDate { get; set; }
-        public DateTime? To_Date { get; set; }
+        public int To_Date { get; set; }
         public string ValidDocument { get; set; }
         public string Week { get; set; }
         public DateTime? dtFromDate { get; set; }

@@ -7,6 +7,7 @@ namespace Business.Data
 {
     public partial class Service_Schedule
     {
+        public long Assigned_TechId { get; set; }
         public string BillType { get; set; }
         public DateTime? Booked_Date { get; set; }
         public Business.Data.Brokerage Broker { get; set; }
@@ -24,10 +25,11 @@ namespace Business.Data
         public string FromServiceBillDocumentType { get; set; }
         public decimal FromServiceBillTransEntryId { get; set; }
         public string FromServiceBillType { get; set; }
-        public string Heads { get; set; }
+        [Dapper.NotMapped] public Business.Data.Heads Heads { get; set; }
         public string InvoiceStatus { get; set; }
         public bool Is_Completed { get; set; }
         public bool Is_Inactive { get; set; }
+        [Dapper.NotMapped] public bool IsCompleted { get => Is_Completed; set => Is_Completed = value; }
         public string ItemGroupName { get; set; }
         public long ItemGuid { get; set; }
         public string ItemName { get; set; }
@@ -42,18 +44,24 @@ namespace Business.Data
         public DateTime? NextServiceDateTime { get; set; }
         public string PreScanDetails2 { get; set; }
         public DateTime PrescanDetail1 { get; set; }
+        public string Priority { get; set; }
         public string ProductName { get; set; }
         public long Product_RNo { get; set; }
         public long RefItemID { get; set; }
         public string Remarks { get; set; }
+        public long Sales_ledger_id { get; set; }
         public DateTime? ScheduleDate { get; set; }
+        public string Service_Completed_id { get; set; }
+        public DateTime? Service_CreationDate { get; set; }
+        [Dapper.NotMapped] public int Service_status { get => Service_Status; set => Service_Status = value; }
+        public DateTime? ServiceDueDt { get; set; }
         public string ServiceName { get; set; }
         public int Service_Duration { get; set; }
         public string Service_Interval { get; set; }
         public string Service_Name { get; set; }
         public DateTime? Service_Scheduled_Date { get; set; }
         public int Service_Status { get; set; }
-        public string Service_Type { get; set; }
+        public long Service_Type { get; set; }
         public long SourceTransactionId { get; set; }
         public DateTime? Start_Date { get; set; }
         public int Status { get; set; }

@@ -5,27 +5,24 @@ using System.Collections.ObjectModel;
 
 namespace Business.Data
 {
-    public partial class Stock_Register_Ledger
+    public partial class Stock_Register_Ledger : Stock_register
     {
         public decimal? Additional_Cost { get; set; }
-        public decimal? Amount { get; set; }
-        [Dapper.NotMapped] public decimal? amount { get => Amount; set => Amount = value; }
+        [Dapper.NotMapped] public decimal? amount { get => Amount; set => Amount = value ?? 0; }
         public string ApproxWeight { get; set; }
         public long AuthFromBranchID { get; set; }
         public long AuthToBranchID { get; set; }
         public long Auto_Stock_Id { get; set; }
         public decimal? Avg_Cost { get; set; }
-        public decimal? Balance { get; set; }
         public decimal? Balance_Quantity { get; set; }
         public long BatchId { get; set; }
         public string BatchNo { get; set; }
         public string Batch_No { get; set; }
         [Dapper.NotMapped] public string batch_no { get => Batch_No; set => Batch_No = value; }
         public long Batch_number { get; set; }
-        public long Branch_Id { get; set; }
         public long Brand_Id { get; set; }
         public long Color_Id { get; set; }
-        public decimal? CostingMethod { get; set; }
+        public Business.Data.Constants.CostingMethod? CostingMethod { get; set; }
         public long DepartmentId { get; set; }
         public long Design_Id { get; set; }
         public bool Display { get; set; }
@@ -34,7 +31,7 @@ namespace Business.Data
         public DateTime? Expiry_Date { get; set; }
         [Dapper.NotMapped] public DateTime? expiry_date { get => Expiry_Date; set => Expiry_Date = value; }
         public string FieldName { get; set; }
-        public string Group_Type { get; set; }
+        public int Group_Type { get; set; }
         public string HSN { get; set; }
         public decimal? IN_Quantity { get; set; }
         public decimal? IN_Stock_Qty_Multiplier { get; set; }
@@ -49,30 +46,25 @@ namespace Business.Data
         public decimal? Issued_Quantity { get; set; }
         public Business.Data.Items Item { get; set; }
         public Business.Data.Items ItemDetail { get; set; }
-        public long ItemId { get; set; }
-        public string ItemLength { get; set; }
         public string ItemName { get; set; }
-        public long ItemUnitId { get; set; }
         public string ItemUnitName { get; set; }
         public decimal? ItemWeight { get; set; }
         public string Item_Code { get; set; }
         public decimal? Item_Cost_price { get; set; }
-        public long Item_Id { get; set; }
         [Dapper.NotMapped] public long item_id { get => Item_Id; set => Item_Id = value; }
         [Dapper.NotMapped] public long Item_ID { get => Item_Id; set => Item_Id = value; }
         public string Item_Image { get; set; }
         public decimal? Item_MRP { get; set; }
-        public string Item_Name { get; set; }
+        [Dapper.NotMapped] public string Item_Name { get => Item_name; set => Item_name = value; }
         public decimal? Item_Purchase_Price { get; set; }
         public decimal? Item_SalesPrice { get; set; }
         public decimal? Item_SalesPrice_Inclusive_of_Tax { get; set; }
-        public string Item_WSP { get; set; }
+        public decimal? Item_WSP { get; set; }
         public decimal? Item_Warehouse_Balance_Quantity_End { get; set; }
         public string Item_description { get; set; }
         public long Item_ref_no { get; set; }
         public Business.Data.Items Items { get; set; }
         public int JournalType { get; set; }
-        public long JournalTypeId { get; set; }
         public long LedgerCode { get; set; }
         public long location { get; set; }
         [Dapper.NotMapped] public long Location { get => location; set => location = value; }
@@ -84,11 +76,10 @@ namespace Business.Data
         public int Material_movement_type { get; set; }
         public DateTime? MfgDate { get; set; }
         public decimal? OUT_Quantity { get; set; }
-        public string OtherCharge { get; set; }
+        public decimal? OtherCharge { get; set; }
         public decimal? Physical_Quantity { get; set; }
         public decimal? Physical_Total { get; set; }
         public decimal? Purchase_Rate { get; set; }
-        public double? Qty { get; set; }
         public double? QtyCBF { get; set; }
         public decimal? Quantity { get; set; }
         [Dapper.NotMapped] public decimal? quantity { get => Quantity; set => Quantity = value; }
@@ -98,28 +89,23 @@ namespace Business.Data
         public string Reference_id { get; set; }
         public string Remarks { get; set; }
         [Dapper.NotMapped] public string remarks { get => Remarks; set => Remarks = value; }
-        public string Retail_Rate { get; set; }
+        public decimal? Retail_Rate { get; set; }
         public string Row_Hash { get; set; }
         public decimal? SalePrice { get; set; }
         public Business.Data.Items SelectedItem { get; set; }
         public string Serial_No { get; set; }
         [Dapper.NotMapped] public string serial_no { get => Serial_No; set => Serial_No = value; }
-        public Business.Data.Service_Schedule ServiceSchedule { get; set; }
-        public Business.Data.Service_Schedule Service_Schedule { get; set; }
         public long Size_Id { get; set; }
         public int Status_Code { get; set; }
         public decimal? Stock { get; set; }
-        public long StockType { get; set; }
-        public long Stock_Register_Header_ID { get; set; }
         public long Style_Id { get; set; }
-        public DateTime? Takendate { get; set; }
+        public DateTime Takendate { get; set; }
         public string To_Branch_Name { get; set; }
         public long To_Loc_Id { get; set; }
         public long TransactionNo { get; set; }
         public string TransactionType { get; set; }
         public string Transaction_Code { get; set; }
         public string Txn_Type { get; set; }
-        public string UOM { get; set; }
         public long UOMId { get; set; }
         public int UOM_Unit { get; set; }
         public decimal? UnitCost { get; set; }
@@ -136,7 +122,7 @@ namespace Business.Data
         public string Units { get; set; }
         public decimal? Value { get; set; }
         public int VoucherType { get; set; }
-        public string WSP { get; set; }
+        public decimal? WSP { get; set; }
         public decimal? Weighted_Avg_Purchase_Price { get; set; }
         public decimal? WholeSalePrice { get; set; }
         public int adjust_type { get; set; }
@@ -160,7 +146,7 @@ namespace Business.Data
         public string m_Description { get; set; }
         public long m_Location { get; set; }
         public decimal? m_Value { get; set; }
-        public string material_transfer_in { get; set; }
+        public decimal? material_transfer_in { get; set; }
         public DateTime? mfd_dt { get; set; }
         public decimal? new_qty { get; set; }
         public decimal? old_qty { get; set; }

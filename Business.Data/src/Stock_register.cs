@@ -8,8 +8,9 @@ namespace Business.Data
     public partial class Stock_register
     {
         public string Added_by { get; set; }
-        public decimal? Amount { get; set; }
+        public decimal Amount { get; set; }
         public decimal? Balance { get; set; }
+        public long Branch_Id { get; set; }
         public long BranchId { get; set; }
         public long CompanyId { get; set; }
         public long DefaultCostCentreId { get; set; }
@@ -32,7 +33,9 @@ namespace Business.Data
         public long Ref_Tax_ID { get; set; }
         public decimal? SalesRate { get; set; }
         public string SerialBatchName { get; set; }
-        public string ServiceSchedule { get; set; }
+        [Dapper.NotMapped] public Business.Data.Service_Schedule Service_Schedule { get; set; }
+        [Dapper.NotMapped] public Business.Data.Service_Schedule ServiceSchedule { get => Service_Schedule; set => Service_Schedule = value; }
+        public long ServiceScheduleEmp_Id { get; set; }
         public string StockType { get; set; }
         public long Stock_Register_Header_ID { get; set; }
         public decimal? TaxAmount { get; set; }

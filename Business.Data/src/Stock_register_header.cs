@@ -56,13 +56,13 @@ namespace Business.Data
         public DateTime? login_on { get; set; }
         public DateTime? m_Date { get; set; }
         public long m_RowId { get; set; }
-        public long memo_id { get; set; }
+        public long? memo_id { get; set; }
         public long? model_id { get; set; }
         public DateTime? ref_date { get; set; }
         public DateTime? ref_dt { get; set; }
         public long ref_no { get; set; }
         public string staff_name { get; set; }
-        public DateTime? trans_datetime { get; set; }
+        public DateTime trans_datetime { get; set; }
         public DateTime transaction_date { get; set; }
         public int transaction_type { get; set; }
         public long transfer_Branch_Id { get; set; }

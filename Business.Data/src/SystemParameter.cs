@@ -14,6 +14,7 @@ namespace Business.Data
         public int id { get; set; }
         public string parm_catg { get; set; }
         public int parm_code { get; set; }
+        public string parm_name { get; set; }
         public decimal? parm_value { get; set; }
     }
 }

@@ -7,12 +7,17 @@ namespace Business.Data
 {
     public partial class TCPMessage
     {
+        public int allBranches { get; set; }
+        public TCPCommand command { get; set; }
+        public string data { get; set; }
         public string Message { get; set; }
         public string MessageText { get; set; }
         public int MessageToSend { get; set; }
         public int MessageType { get; set; }
         public int ProcessID { get; set; }
-        public static string TCPMessageType { get; set; }
-        public string TCPMessageTypeFrom { get; set; }
+        public enum TCPMessageType { Server }
+        public TCPMessageType TCPMessageTypeFrom { get; set; }
     }
+
+    public enum TCPCommand { INVALIDATECACHE }
 }

@@ -9,34 +9,41 @@ namespace Business.Data
     {
         public string AccountLedgerCode { get; set; }
         public long BranchID { get; set; }
-        public decimal? CESS_Name { get; set; }
-        [Dapper.NotMapped] public decimal? Cess_name { get => CESS_Name; set => CESS_Name = value; }
+        public string CESS_Name { get; set; }
+        [Dapper.NotMapped] public string Cess_name { get => CESS_Name; set => CESS_Name = value; }
         public decimal? CESS_Per { get; set; }
-        public decimal? CGST_Name { get; set; }
+        public string CGST_Name { get; set; }
         public decimal? CGST_Per { get; set; }
         public decimal? Cess_percent { get; set; }
         public DateTime? CreateDate { get; set; }
         public string FormulaType { get; set; }
-        public decimal? IGST_Name { get; set; }
-        [Dapper.NotMapped] public decimal? IGST_name { get => IGST_Name; set => IGST_Name = value; }
+        public string IGST_Name { get; set; }
+        [Dapper.NotMapped] public string IGST_name { get => IGST_Name; set => IGST_Name = value; }
         public decimal? IGST_Per { get; set; }
         public decimal? IGST_percent { get; set; }
         public long Id { get; set; }
+        public bool Is_Additional_Cess { get; set; }
+        [Dapper.NotMapped] public bool Is_Cess { get => IsCess; set => IsCess = value; }
+        public bool Is_Tcs { get; set; }
         public bool IsActive { get; set; }
         public bool IsCGST { get; set; }
         public bool IsCess { get; set; }
         public bool IsSGST { get; set; }
         public bool IsShowInPurchase { get; set; }
         public string ModifiedBy { get; set; }
-        public decimal? SGST_Name { get; set; }
+        public string SGST_Name { get; set; }
         public decimal? SGST_Per { get; set; }
         public string ST_name { get; set; }
         public decimal? ST_percent { get; set; }
+        public string Tax_Type { get; set; }
         public decimal? TaxCategory { get; set; }
         public long TaxId { get; set; }
         [Dapper.NotMapped] public long TaxID { get => TaxId; set => TaxId = value; }
         public long TaxInfoId { get; set; }
         public string Tax_Name { get; set; }
+        public bool TaxRuleOne { get; set; }
+        public bool TaxRuleThree { get; set; }
+        public bool TaxRuleTwo { get; set; }
         public string Vat_name { get; set; }
         public decimal? Vat_percent { get; set; }
         public bool cess_compound { get; set; }

@@ -17,13 +17,15 @@ namespace Business.Data
         public float Factor { get; set; }
         public long Id { get; set; }
         [Dapper.NotMapped] public long ID { get => Id; set => Id = value; }
-        [Dapper.NotMapped] public string id { get; set; }
+        [Dapper.NotMapped] public long id { get => Id; set => Id = value; }
         public bool IsDeleted { get; set; }
+        public decimal? Multiplyier { get; set; }
         public string Name { get; set; }
-        public decimal? Qty1 { get; set; }
-        public decimal? Qty2 { get; set; }
+        public string Qty1 { get; set; }
+        public string Qty2 { get; set; }
         public string Symble { get; set; }
         public string TypeName { get; set; }
+        [Dapper.NotMapped] public string Unit_name { get => unit_name; set => unit_name = value; }
         public long UTypeId { get; set; }
         public long UnitID { get; set; }
         public string UnitName { get; set; }
@@ -40,8 +42,8 @@ namespace Business.Data
         [Dapper.NotMapped] public long Unit_id { get => Unit_Id; set => Unit_Id = value; }
         public string unit_name { get; set; }
         [Dapper.NotMapped] public string Unit_Name { get => unit_name; set => unit_name = value; }
-        public string unit_type { get; set; }
-        [Dapper.NotMapped] public string Unit_Type { get => unit_type; set => unit_type = value; }
+        public int unit_type { get; set; }
+        [Dapper.NotMapped] public int Unit_Type { get => unit_type; set => unit_type = value; }
         [Dapper.Key] public long unit_type_ID { get; set; }
         [Dapper.NotMapped] public long unit_type_id { get => unit_type_ID; set => unit_type_ID = value; }
         [Dapper.NotMapped] public long Unit_type_id { get => unit_type_ID; set => unit_type_ID = value; }
@@ -51,7 +53,7 @@ namespace Business.Data
         public bool Visible { get; set; }
         public long m_RowId { get; set; }
         public long name_id { get; set; }
-        public string type { get; set; }
+        public long type { get; set; }
         public string unit_abbr { get; set; }
         public string unit_code { get; set; }
         public int unit_qty { get; set; }

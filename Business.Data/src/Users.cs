@@ -7,6 +7,7 @@ namespace Business.Data
 {
     public partial class Users
     {
+        public string arad { get; set; }
         public long BranchId { get; set; }
         public long Branch_Id { get; set; }
         public string CreatedBy { get; set; }
@@ -31,8 +32,10 @@ namespace Business.Data
         public string SecurityQuesId2 { get; set; }
         public string SecurityQuestion1 { get; set; }
         public string SecurityQuestion2 { get; set; }
+        [Dapper.NotMapped] public string SelectedTheme { get => ThemeName; set => ThemeName = value; }
         public string ThemeName { get; set; }
-        public long UserId { get; set; }
+        [Dapper.NotMapped] public string User_name { get => UserName; set => UserName = value; }
+        public string UserId { get; set; }
         public string UserName { get; set; }
         [Dapper.NotMapped] public string Username { get => UserName; set => UserName = value; }
         public List<Business.Data.UsersRole> UserRoles { get; set; } = new List<Business.Data.UsersRole>();

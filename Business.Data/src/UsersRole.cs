@@ -12,6 +12,7 @@ namespace Business.Data
         public bool IsEnabled { get; set; }
         public bool IsSelected { get; set; }
         public string Role { get; set; }
+        public string RoleName { get; set; }
         public string Roles { get; set; }
         public long User_Id { get; set; }
         public long Users_ID { get; set; }

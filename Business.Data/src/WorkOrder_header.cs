@@ -20,11 +20,11 @@ namespace Business.Data
         public List<Business.Data.Stock_register_header> IN_Registers { get; set; } = new List<Business.Data.Stock_register_header>();
         public List<Business.Data.Stock_register_header> IN_Registers_Without_Costing { get; set; } = new List<Business.Data.Stock_register_header>();
         public long? Inventory_Header_Id { get; set; }
-        public long Invoice_Header_Id { get; set; }
+        public long? Invoice_Header_Id { get; set; }
         public bool IsCashOut { get; set; }
         public int JournalTypeId { get; set; }
         public int LastWorkorder_status { get; set; }
-        public long LedgerAccountId { get; set; }
+        public long? LedgerAccountId { get; set; }
         public long LedgerID { get; set; }
         public string Num_Text { get; set; }
         public long RefCashAccountID { get; set; }
@@ -40,6 +40,8 @@ namespace Business.Data
         public DateTime? Transaction_Date { get; set; }
         public DateTime? UpdatedBy { get; set; }
         public DateTime? UpdatedOn { get; set; }
+        [Dapper.NotMapped] public DateTime? WoDate { get => Date; set => Date = value; }
+        [Dapper.NotMapped] public long WoID { get => Id; set => Id = value; }
         public long WONumber { get; set; }
         public long WorkOrderNo { get; set; }
         public long WorkOrder_header_PKey { get; set; }

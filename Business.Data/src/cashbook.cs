@@ -10,7 +10,7 @@ namespace Business.Data
         public string A { get; set; }
         public long BILL_CASH_HEAD { get; set; }
         public string BookType { get; set; }
-        public string CREATED_BY { get; set; }
+        public long? CREATED_BY { get; set; }
         public DateTime? CREATED_DATE { get; set; }
         public decimal? CREDIT { get; set; }
         [Dapper.NotMapped] public decimal? Credit { get => CREDIT; set => CREDIT = value; }

@@ -9,6 +9,7 @@ namespace Business.Data
     {
         public string Additional_Country { get; set; }
         public string Additional_Currency { get; set; }
+        public long BranchID { get; set; }
         public string CompanyName { get; set; }
         public string Country { get; set; }
         public string Currency { get; set; }
@@ -20,11 +21,13 @@ namespace Business.Data
         public DateTime FinancialYear { get; set; }
         public DateTime FinancialYearStart { get; set; }
         public DateTime FiscalYearStart { get; set; }
+        public int home_cr { get; set; }
+        [Dapper.Key] public long ID { get; set; }
         public bool IsDefault { get; set; }
         public DateTime? LastUpdatedDate { get; set; }
         public DateTime LastUpdatedtimestamp { get; set; }
         public string Region { get; set; }
-        public object[] coname { get; set; }
+        public string coname { get; set; }
         public string fiscal_year { get; set; }
         public string home_cr_symbol { get; set; }
         public string sender_email { get; set; }

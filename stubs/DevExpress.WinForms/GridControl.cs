@@ -21,17 +21,24 @@ using DevExpress.XtraGrid.Views.Tile;
 
 namespace DevExpress.XtraGrid
 {
-    /// <summary>A node of the grid's level tree (detail views by relation name; held only).</summary>
+    /// <summary>A node of the grid's level tree: the view (LevelTemplate) that shows the rows of a relation of the master rows.</summary>
     public class GridLevelNode
     {
+        internal GridControl Owner;
+        public GridLevelNode() { Nodes = new GridLevelNodeCollection(this); }
         public string RelationName { get; set; }
-        public GridLevelNodeCollection Nodes { get; } = new GridLevelNodeCollection();
+        public BaseView LevelTemplate { get; set; }
+        public GridLevelNodeCollection Nodes { get; }
     }
 
     public class GridLevelNodeCollection : Collection<GridLevelNode>
     {
-        public GridLevelNode Add(string relationName, BaseView template) { var n = new GridLevelNode { RelationName = relationName }; Add(n); return n; }
+        readonly GridLevelNode parent;
+        public GridLevelNodeCollection() { }
+        internal GridLevelNodeCollection(GridLevelNode parent) { this.parent = parent; }
+        public GridLevelNode Add(string relationName, BaseView template) { var n = new GridLevelNode { RelationName = relationName, LevelTemplate = template }; Add(n); return n; }
         public void AddRange(GridLevelNode[] nodes) { foreach (var n in nodes) Add(n); }
+        protected override void InsertItem(int index, GridLevelNode item) { base.InsertItem(index, item); parent?.Owner?.ShowDetail(); }
     }
 
     public class ViewRepositoryCollection : Collection<BaseView>
@@ -61,6 +68,7 @@ namespace DevExpress.XtraGrid
 
         public GridControl()
         {
+            LevelTree = new GridLevelNode { Owner = this };
             AutoScaleMode = AutoScaleMode.None;
             table = new DataGridView
             {
@@ -86,7 +94,26 @@ namespace DevExpress.XtraGrid
         internal bool Initializing => initLevel > 0;
         public ViewRepositoryCollection ViewCollection { get; } = new ViewRepositoryCollection();
         public RepositoryItemCollection RepositoryItems { get; } = new RepositoryItemCollection();
-        public GridLevelNode LevelTree { get; } = new GridLevelNode();
+        public GridLevelNode LevelTree { get; }
+
+        GridControl detail;
+        /// <summary>
+        /// Master-detail: the first level's view shows, below the rows, the related rows of the
+        /// focused row (DataRowView.CreateChildView of the level's relation), editable in place.
+        /// </summary>
+        internal void ShowDetail()
+        {
+            var node = LevelTree.Nodes.FirstOrDefault(n => n.LevelTemplate is ColumnView);
+            if (node == null || !(mainView is ColumnView master)) return;
+            if (detail == null)
+            {
+                detail = new GridControl { Dock = DockStyle.Bottom, Height = Math.Max(150, Height / 2) };
+                Controls.Add(detail);
+                detail.MainView = node.LevelTemplate;
+                master.FocusedRowChanged += (s, e) => ShowDetail();
+            }
+            detail.DataSource = (master.GetRow(master.FocusedRowHandle) as System.Data.DataRowView)?.CreateChildView(node.RelationName);
+        }
         public ControlNavigator EmbeddedNavigator { get; } = new ControlNavigator();
         public DevExpress.LookAndFeel.UserLookAndFeel LookAndFeel { get; } = new DevExpress.LookAndFeel.UserLookAndFeel();
         public bool IsPrintingAvailable => true;
@@ -242,6 +269,7 @@ namespace DevExpress.XtraGrid
             finally { filling = false; }
             ShowFocusedRow(view, view.FocusedRowHandle);
             UpdateFooter(view);
+            ShowDetail();
         }
 
         static void Apply(AppearanceObject a, DataGridViewCellStyle style)
@@ -274,7 +302,7 @@ namespace DevExpress.XtraGrid
             dc.Tag = col;
             dc.ReadOnly = !editable || !col.OptionsColumn.AllowEdit || col.OptionsColumn.ReadOnly || dc is DataGridViewButtonColumn;
             dc.SortMode = dc is DataGridViewTextBoxColumn && col.OptionsColumn.AllowSort ? DataGridViewColumnSortMode.Automatic : DataGridViewColumnSortMode.NotSortable;
-            if (col.Width > 0) { dc.Width = col.Width; dc.FillWeight = col.Width; }
+            if (col.Width > 0) { dc.Width = Math.Max(col.Width, dc.MinimumWidth); dc.FillWeight = col.Width; }
             if (col.MinWidth > 0) dc.MinimumWidth = col.MinWidth;
             Apply(col.AppearanceCell, dc.DefaultCellStyle);
             Apply(col.AppearanceHeader, dc.HeaderCell.Style);

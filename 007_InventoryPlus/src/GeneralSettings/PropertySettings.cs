@@ -367,8 +367,7 @@ namespace InventoryPlus.GeneralSettings
 		// ItemLabel
 		public string ItemLabel
 		{
-			// This is a read-only label taken from the stored parameters. It is changed outside
-			// this class.
+			// The label is taken from the stored parameters and saved to them when set.
 			get
 			{
 
@@ -377,6 +376,13 @@ namespace InventoryPlus.GeneralSettings
 				SetProperty(() => itemLabel, itemLabel);
 
 				return base.GetProperty(() => itemLabel);
+			}
+			set
+			{
+				itemLabel = value;
+				SetProperty(() => itemLabel, value);
+				SaveSystemParameter(ConstantProvider.DecodeInt(29), value);
+				RaisePropertyChanged(() => ItemLabel);
 			}
 		}
 
@@ -468,7 +474,7 @@ namespace InventoryPlus.GeneralSettings
 
 
 		/// <summary>
-		/// The report title is read-only here. It is read fresh from the parameters on each access.
+		/// The report title is read fresh from the parameters on each access and saved to them when set.
 		/// </summary>
 		public string ReportTitle
 		{
@@ -480,10 +486,17 @@ namespace InventoryPlus.GeneralSettings
 				SetProperty(() => reportTitle, reportTitle);
 				return base.GetProperty(() => reportTitle);
 			}
+			set
+			{
+				reportTitle = value;
+				SetProperty(() => reportTitle, value);
+				SaveSystemParameter(ConstantProvider.DecodeInt(33), value);
+				RaisePropertyChanged(() => ReportTitle);
+			}
 		}
 
 		/// <summary>
-		/// The report subtitle is read-only here and is read fresh on each access.
+		/// The report subtitle is read fresh on each access and saved to the parameters when set.
 		/// </summary>
 		public string ReportSubtitle
 		{
@@ -494,6 +507,13 @@ namespace InventoryPlus.GeneralSettings
 				SetProperty(() => reportSubtitle, reportSubtitle);
 
 				return base.GetProperty(() => reportSubtitle);
+			}
+			set
+			{
+				reportSubtitle = value;
+				SetProperty(() => reportSubtitle, value);
+				SaveSystemParameter(ConstantProvider.DecodeInt(34), value);
+				RaisePropertyChanged(() => ReportSubtitle);
 			}
 		}
 
@@ -510,6 +530,13 @@ namespace InventoryPlus.GeneralSettings
 				SetProperty(() => dateFormat, dateFormat);
 
 				return base.GetProperty(() => dateFormat);
+			}
+			set
+			{
+				dateFormat = value;
+				SetProperty(() => dateFormat, value);
+				SaveSystemParameter(ConstantProvider.DecodeInt(124), value);
+				RaisePropertyChanged(() => DateFormat);
 			}
 		}
 
@@ -769,8 +796,8 @@ namespace InventoryPlus.GeneralSettings
 		}
 
 		/// <summary>
-		/// The tax label is read-only here. The field keeps its previous value if the guarded read
-		/// is skipped.
+		/// The tax label is saved to the parameters when set. The field keeps its previous value if the
+		/// guarded read is skipped.
 		/// </summary>
 		public string TaxLabel
 		{
@@ -785,6 +812,13 @@ namespace InventoryPlus.GeneralSettings
 				}
 
 				return base.GetProperty(() => taxLabel);
+			}
+			set
+			{
+				taxLabel = value;
+				SetProperty(() => taxLabel, value);
+				SaveSystemParameter(ConstantProvider.DecodeInt(55), value);
+				RaisePropertyChanged(() => TaxLabel);
 			}
 		}
 
@@ -1087,7 +1121,7 @@ namespace InventoryPlus.GeneralSettings
 		}
 
 		/// <summary>
-		/// The service label is read-only here and is read fresh on each access.
+		/// The service label is read fresh on each access and saved to the parameters when set.
 		/// </summary>
 		public string ServiceLabel
 		{
@@ -1098,6 +1132,13 @@ namespace InventoryPlus.GeneralSettings
 		Library.Utility.Instance.GetSystemParameterValue(ConstantProvider.DecodeInt(108));
 				SetProperty(() => serviceLabel, serviceLabel);
 				return base.GetProperty(() => serviceLabel);
+			}
+			set
+			{
+				serviceLabel = value;
+				SetProperty(() => serviceLabel, value);
+				SaveSystemParameter(ConstantProvider.DecodeInt(108), value);
+				RaisePropertyChanged(() => ServiceLabel);
 			}
 		}
 
@@ -1130,13 +1171,20 @@ namespace InventoryPlus.GeneralSettings
 				if (records != null)
 				{
 					// The stored text is converted to an int giving the default number of currency
-					// decimals, for example 2 shows 10.50. This property is read-only here.
+					// decimals, for example 2 shows 10.50.
 					defaultCurrencyScale =
 				  Utility.Instance.ToInt(Library.Utility.Instance.GetSystemParameterValue(ConstantProvider.DecodeInt(122)));
 					SetProperty(() => defaultCurrencyScale, defaultCurrencyScale);
 				}
 
 				return base.GetProperty(() => defaultCurrencyScale);
+			}
+			set
+			{
+				defaultCurrencyScale = value;
+				SetProperty(() => defaultCurrencyScale, value);
+				SaveSystemParameter(ConstantProvider.DecodeInt(122), value.ToString());
+				RaisePropertyChanged(() => DefaultCurrencyScale);
 			}
 		}
 

@@ -158,14 +158,14 @@ namespace InventoryPlus.Library
                 if (_item != null && option == "{DEFAULT:ITEM_CODE}")
                 {
                     // A null item_code becomes "0".
-                    options[i] = (_item.item_code ?? 0m).ToString();
+                    options[i] = (_item.item_code ?? "0").ToString();
                 }
                 
                 // Add {DEFAULT:ITEM_NAME} for item value replacement
                 if (_item != null && option == "{DEFAULT:ITEM_NAME}")
                 {
                     // This fills from item_code1; a null value becomes "0".
-                    options[i] = (_item.item_code1 ?? 0m).ToString();
+                    options[i] = (_item.item_code1 ?? "0").ToString();
                 }
             }
             return options;

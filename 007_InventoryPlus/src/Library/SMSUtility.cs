@@ -157,7 +157,7 @@ namespace InventoryPlus.Library
             try
             {
                 SMS_Settings setting = ServiceFactory.MasterData.GetSMSSettings(false);
-                var apiUrlMessage = string.Format("http://sms-gateway.example/api/v1/push?apikey={0}&mobile={1}&sender={2}&to={3}&message={4}",
+                var apiUrlMessage = string.Format((System.Configuration.ConfigurationManager.AppSettings["SmsGatewayUrl"] ?? "http://127.0.0.1/sms-gateway/api/v1/push") + "?apikey={0}&mobile={1}&sender={2}&to={3}&message={4}",
                                                    EncodeQueryValue(setting.SMS_Key), EncodeQueryValue(setting.SMS_From), EncodeQueryValue(setting.SenderId),
                                                    EncodeQueryValue(mobileNos), EncodeQueryValue(message));
                 // Blocking on Result is done on the background task thread, so it holds that

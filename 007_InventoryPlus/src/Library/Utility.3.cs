@@ -332,7 +332,7 @@ namespace InventoryPlus.Library
         public long GetSelectedBranchId()
         {
             // The branch comes from file only when multiple branches are enabled.
-            string input = PropertySettings.Instance.EnableMultipleBranch ? Branch.ReadFromFile().ToString() : string.Empty;
+            string input = PropertySettings.Instance.EnableMultipleBranch ? Branch.ReadFromFile().ToString() : "0";
 
             return Convert.ToInt64(input);
         }
@@ -372,7 +372,7 @@ namespace InventoryPlus.Library
         {
             string prefixValue= "x";
             // A null unit is looked up as 0.
-            float? sz = ServiceFactory.Inventory.GetUnitTypeById(unit.GetValueOrDefault());
+            float? sz = ServiceFactory.Inventory.GetUnitTypeById(unit.GetValueOrDefault())?.Conversion_factor;
             // A missing size falls back to 1, giving "x1"; a size of 12 gives "x12".
             var szx= $"{prefixValue}{sz.GetValueOrDefault(1f)}";
             return szx;

@@ -31,8 +31,19 @@ namespace InventoryPlus.Library
             }
             Registration = registration;
             IsRegistered = registration != null && IsKeyForThisMachine(registration);
-            // IsLicenseValid reports a broken trial (too many records or a clock set back).
-            IsLicensed = IsRegistered || !LicenseManager.IsLicenseValid();
+            // IsLicenseValid reports a broken trial (too many records or a clock set back). A trial that cannot be checked
+            // (its record count query fails) counts as broken.
+            bool trialBroken;
+            try
+            {
+                trialBroken = LicenseManager.IsLicenseValid();
+            }
+            catch (Exception ex)
+            {
+                logger.Warn(ex, "checking the trial");
+                trialBroken = true;
+            }
+            IsLicensed = IsRegistered || !trialBroken;
             logger.Info("licence: registered={0} licensed={1} window={2}", IsRegistered, IsLicensed, owner?.GetType().Name);
         }
 

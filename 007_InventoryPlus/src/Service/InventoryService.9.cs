@@ -131,7 +131,7 @@ namespace InventoryPlus.Service
                     // least 12000, so an index of 9000 to 11999 stays in Items but is left out of
                     // FilteredItems. The kept items are then ordered by Manage.GetName, so
                     // FilteredItems is sorted by name and not in source order.
-                    cache.FilteredItems = new ObservableCollection<Items>(cache.Items.Where(s => { return s.saleitem_idx <= 8999 || s.saleitem_idx >= 12000; }).OrderBy(s => { return Manage.GetName(s); }));
+                    cache.FilteredItems = new ObservableCollection<Items>(cache.Items.Where(s => { return s.saleitem_idx.ToInt() <= 8999 || s.saleitem_idx.ToInt() >= 12000; }).OrderBy(s => { return Manage.GetName(s); }));
                     logger.Debug("Number of items loaded: {0}", cache.Items.Count);
                 }
                 catch (Exception ex)
@@ -173,7 +173,7 @@ namespace InventoryPlus.Service
             {
                 logger.Debug($"Searching item bundles for term: '{searchTerm}' (max results: {maxResults})");
 
-                var bundles = await GetItemBundlesAsync(useCache: true);
+                var bundles = await GetItemBundlesAsync(forceReload: false);
 
                 // Bundle names are matched as an ordinal, case-insensitive substring, in source
                 // order, and the first maxResults matches are kept. A null bundle_name throws
@@ -287,7 +287,7 @@ namespace InventoryPlus.Service
                 logger.Debug("SearchItemsAsync for term: '{0}', field: {1}, ExactMatch: {2}, MaxResults: {3}", searchTerm, field, exactMatch, maxResults);
                 // useCache is false, so every search asks for a fresh item list rather than
                 // reusing the one stored by LoadFormItemFilter.
-                var items = await GetAllItemsAsync(useCache: false);
+                var items = await GetAllItemsAsync(forceReload: true);
                 // Pre-compile the search term for faster comparison
                 Func<string, string, bool> matchFunc;
 

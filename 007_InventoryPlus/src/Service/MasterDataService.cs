@@ -235,17 +235,15 @@ namespace InventoryPlus.Service
             try
             {
                 // A null Company is treated as a cache miss even when the cache is valid, so the
-                // set is fetched again. An empty company list then yields null from
-                // FirstOrDefault.
+                // set is fetched again. An empty company table then yields null.
                 if (!forceReload && cache.HasValidData && cache.Company != null)
                 {
                     return cache.Company;
                 }
 
                 var masterData = await GetMasterDataSetAsync(forceReload);
-                // FirstOrDefault keeps only the first company row and returns null when the table
-                // is empty.
-                return masterData.company.FirstOrDefault();
+                // The set holds the first company row, null when the table is empty.
+                return masterData.company;
             }
             catch (Exception ex)
             {
@@ -331,7 +329,7 @@ namespace InventoryPlus.Service
                 }
 
                 var masterData = await GetMasterDataSetAsync(forceReload);
-                return masterData.defaults.FirstOrDefault();
+                return masterData.defaults;
             }
             catch (Exception ex)
             {

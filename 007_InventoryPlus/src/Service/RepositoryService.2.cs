@@ -336,7 +336,7 @@ namespace InventoryPlus.Service
             }
             if (IsEdit)
             {
-                ServiceFactory.Inventory.UpdateItemInCache(productDetails, useLocker: true);
+                ServiceFactory.Inventory.UpdateItemInCache(productDetails, true);
             }
             else
             {

@@ -47,7 +47,7 @@ namespace InventoryPlus.Service
                                 {
                                     continue;
                                 }
-                                if (estimation.Product.ItemType != ItemType.Service)
+                                if (ServiceFactory.Inventory.GetItemById(estimation.Product_RNo)?.ItemType != (int)ItemType.Service)
                                 {
                                     continue;
                                 }
@@ -61,7 +61,7 @@ namespace InventoryPlus.Service
                                     service.Product_RNo = estimation.Product_RNo;
                                     service.entryuser = SelectedEstimationHeader.entryuser;
                                     service.CreatedOn = DateTime.Now;
-                                    service.Status = ResourceTable.GetString(157499);
+                                    service.Status = ResourceTable.GetString(157499).ToInt();
                                     service.WorkOrder_RNo = SelectedEstimationHeader.WorkOrderRNo;
                                     long? branchRno = SelectedEstimationHeader.Branch_RNO;
                                     if (branchRno.HasValue && branchRno.GetValueOrDefault(0) > 0)

@@ -72,7 +72,7 @@ namespace InventoryPlus.Service
                                 }
                                 if (s.ServiceDetailId != null)
                                 {
-                                    if (Utility.GetString(s.ServiceDetailId) != string.Empty && s.ServiceDetailId != 0)
+                                    if (Utility.GetString(s.ServiceDetailId) != string.Empty && s.ServiceDetailId != "0")
                                     {
                                         Service_Schedule scheduleDetail;
                                         scheduleDetail = ServiceFactory.BusinessData.GetServiceSchedule(s.ServiceDetailId);

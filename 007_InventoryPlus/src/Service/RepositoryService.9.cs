@@ -27,7 +27,6 @@ namespace InventoryPlus.Service
         {
             using (var db = DataAccess.INVENTORYPLUS_DBDataAccess.GetOpenConnection())
             {
-                Dapper.SqlMapper.DetermineCommandTimeout(db);
                 using (var transaction = db.BeginTransaction())
                 {
                     try
@@ -56,7 +55,6 @@ namespace InventoryPlus.Service
         {
             using (var db = DataAccess.INVENTORYPLUS_DBDataAccess.GetOpenConnection())
             {
-                Dapper.SqlMapper.DetermineCommandTimeout(db);
                 using (var transaction = db.BeginTransaction())
                 {
                     try
@@ -83,7 +81,6 @@ namespace InventoryPlus.Service
         {
             using (var db = DataAccess.INVENTORYPLUS_DBDataAccess.GetOpenConnection())
             {
-                Dapper.SqlMapper.DetermineCommandTimeout(db);
                 using (var transaction = db.BeginTransaction())
                 {
                     try
@@ -176,7 +173,6 @@ namespace InventoryPlus.Service
         {
             using (var db = DataAccess.INVENTORYPLUS_DBDataAccess.GetOpenConnection())
             {
-                Dapper.SqlMapper.DetermineCommandTimeout(db);
                 using (var transaction = db.BeginTransaction())
                 {
                     try
@@ -207,7 +203,6 @@ namespace InventoryPlus.Service
             string auditStr = "";
             using (var db = DataAccess.INVENTORYPLUS_DBDataAccess.GetOpenConnection())
             {
-                Dapper.SqlMapper.DetermineCommandTimeout(db);
                 using (var transaction = db.BeginTransaction())
                 {
                     try
@@ -252,7 +247,6 @@ namespace InventoryPlus.Service
         {
             using (var db = DataAccess.INVENTORYPLUS_DBDataAccess.GetOpenConnection())
             {
-                Dapper.SqlMapper.DetermineCommandTimeout(db);
                 if (InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableAuditTrial)
                 {
                     try
@@ -287,7 +281,6 @@ namespace InventoryPlus.Service
         {
             using (var db = DataAccess.INVENTORYPLUS_DBDataAccess.GetOpenConnection())
             {
-                Dapper.SqlMapper.DetermineCommandTimeout(db);
                 using (var transaction = db.BeginTransaction())
                 {
                     try

@@ -34,7 +34,7 @@ public partial class GlobalProperty
     public string CompanyCode { get; set; }
     public long DefaultLocation { get; set; }
     public defaults DefaultSettings { get; set; }
-    public defaults Defaults => DefaultSettings;
+    public defaults Defaults { get => DefaultSettings; set => DefaultSettings = value; }
     public DateTime FyearStart { get; set; } = FinancialYearFrom;
     public DateTime FyearEnd { get; set; } = FinancialYearFrom.AddYears(1).AddDays(-1);
     public ObservableCollection<Item_groups> ItemsGroups { get; set; } = new ObservableCollection<Item_groups>();

@@ -27,7 +27,7 @@ internal static class InventoryPlusExtensions
     public static long ToLong(this object value) => (long)ToDecimal(value);
     public static long ToLong(this string value) => (long)ToDecimal(value);
     public static decimal ToDecimal(this decimal value) => value;
-    public static decimal? ToDecimal(this decimal? value) => value;
+    public static decimal ToDecimal(this decimal? value) => value ?? 0m;
     public static decimal ToDecimal(this string value)
         => decimal.TryParse(value, NumberStyles.Any, CultureInfo.CurrentCulture, out var d) ? d
          : decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, out d) ? d : 0m;
@@ -50,10 +50,20 @@ internal static class InventoryPlusExtensions
     public static decimal NullOrEmptyToZero(this decimal? value) => value ?? 0m;
     public static string StringValue(this decimal? value) => value?.ToString(CultureInfo.CurrentCulture) ?? "";
     public static bool NullSafeEquals(this decimal? value, decimal? other) => (value ?? 0m) == (other ?? 0m);
+    /// <summary>Removes the items that match from an observable list (as List.RemoveAll does), raising its change events.</summary>
+    public static int RemoveAll<T>(this ObservableCollection<T> items, Predicate<T> match)
+    {
+        var matching = items.Where(i => match(i)).ToList();
+        foreach (var item in matching)
+            items.Remove(item);
+        return matching.Count;
+    }
     public static string ToStr(this object value) => value == null || value is DBNull ? "" : value.ToString();
     public static string ToStr(this long value) => value.ToString(CultureInfo.InvariantCulture);
     public static string ToNullSafeString(this object value) => value?.ToString() ?? "";
     public static string Currency(this decimal value) => value.ToString("C", CultureInfo.CurrentCulture);
+    /// <summary>The amount with the given currency symbol in front (the current culture's format when none is set).</summary>
+    public static string Currency(this decimal value, string symbol) => string.IsNullOrEmpty(symbol) ? Currency(value) : symbol + " " + value.ToString("N2", CultureInfo.CurrentCulture);
     public static DateTime? ToDateTime(this object value)
         => value == null || value is DBNull ? (DateTime?)null : value is DateTime dt ? dt
          : DateTime.TryParse(value.ToString(), CultureInfo.CurrentCulture, DateTimeStyles.None, out var d) ? d : (DateTime?)null;
@@ -132,12 +142,12 @@ internal static class InventoryPlusExtensions
 
     #region Exception texts
     private static IEnumerable<Exception> Chain(Exception ex) { for (var e = ex; e != null; e = e.InnerException) yield return e; }
-    public static Exception DeepException(this Exception ex) => Chain(ex).LastOrDefault();
+    public static string DeepException(this Exception ex) => Chain(ex).LastOrDefault()?.Message ?? "";
     public static string GetFullMessage(this Exception ex) => string.Join(" --> ", Chain(ex).Select(e => e.Message));
     public static string GetExceptionWithInnerExceptions(this Exception ex) => GetFullMessage(ex);
     public static string ExceptionNestedErrorMessage(this Exception ex) => GetFullMessage(ex);
     public static string ToExceptionMessage(this Exception ex) => GetFullMessage(ex);
-    public static string GetFriendlyMessage(this Exception ex) => DeepException(ex)?.Message ?? "";
+    public static string GetFriendlyMessage(this Exception ex) => DeepException(ex);
     public static string getErrorMessage(this Exception ex) => GetFriendlyMessage(ex);
     public static string JMessage(this Exception ex) => GetFriendlyMessage(ex);
     public static string ToStr(this Exception ex) => ex?.ToString() ?? "";

@@ -239,7 +239,7 @@ internal static class InvoiceNumberReader
 internal static class InvoiceSecondaryReader
 {
     public static long? GetValue(Sales_header h) => h.BrokerageID;
-    public static long? Read(Sales_header h) => h.BrokerageID;
+    public static string Read(Sales_header h) => h.BrokerageID?.ToString();
 }
 
 internal static class DiscountCouponResolver
@@ -362,12 +362,12 @@ internal static class SingletonHolder230
 
 internal static class SingletonHolder283
 {
-    public static decimal? Read(Sales_Ledger l) => l.Tax_Amount;
+    public static decimal Read(Sales_Ledger l) => ((decimal?)l.Tax_Amount).GetValueOrDefault();
 }
 
 internal static class SingletonHolder103
 {
-    public static decimal? Read(Sales_Ledger l) => l.Sub_total;
+    public static decimal Read(Sales_Ledger l) => ((decimal?)l.Sub_total).GetValueOrDefault();
 }
 
 internal static class SingletonHolder285
@@ -401,7 +401,7 @@ internal static class LedgerAmountReaderThree
 internal static class NullableAmountReader
 {
     public static decimal? Read(Sales_Ledger l) => l.Amount;
-    public static decimal alqk(Sales_Ledger l) => l.Amount.GetValueOrDefault();
+    public static decimal alqk(Sales_Ledger l) => ((decimal?)l.Amount).GetValueOrDefault();
 }
 
 internal static class AmountFromLedgerReader
@@ -621,12 +621,12 @@ internal static class SingletonHolder286
 
 internal static class PaymentModeWriter
 {
-    public static void Write(Sales_payment p, string modeName) { p.Payment_Mode = modeName; }
+    public static void Write(Sales_payment p, long modeId) { p.PaymentModeID = modeId; }
 }
 
 internal static class SingletonHolder287
 {
-    public static string Read(Payment_mode mode) => mode.Name;
+    public static long Read(Payment_mode mode) => mode.Payment_mode_id;
 }
 
 internal static class PaymentModeIdReader
@@ -658,7 +658,7 @@ internal static class PaymentText1
 
 internal static class PaymentText2
 {
-    public static string Read(Sales_payment p) => p.Cash_Recd;
+    public static string Read(Sales_payment p) => Convert.ToString(p.Cash_Recd);
 }
 
 internal static class SalesPaymentCounter
@@ -705,7 +705,7 @@ internal static class CustomerKeyReader
 
 internal static class CustomerBalanceResolver
 {
-    public static decimal Read(Heads head) => head.Loyalty_Balance.GetValueOrDefault();
+    public static decimal Read(Heads head) => ((decimal?)head.Loyalty_Balance).GetValueOrDefault();
 }
 
 internal static class StaticHolder272
@@ -816,7 +816,7 @@ internal static class IdListConverter
 
 internal static partial class WorkOrderDateProvider
 {
-    public static DateTime? Read(WorkOrder_header workOrder) => workOrder.Date;
+    public static DateTime Read(WorkOrder_header workOrder) => ((DateTime?)workOrder.Date).GetValueOrDefault();
 }
 
 internal static class SingletonHolder484
@@ -1054,7 +1054,7 @@ internal static class SingletonHolder81
 
 internal static class StaticHolder544
 {
-    public static long GetUserId(Users user) => user.UserId;
+    public static long GetUserId(Users user) => user.Id;
 }
 
 internal static class LedgerValueReader

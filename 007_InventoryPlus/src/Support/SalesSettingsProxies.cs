@@ -145,8 +145,20 @@ internal static class DiscountType
 
 internal static class EntryType
 {
-    public static string Debit => "D";
-    public static string Credit => "C";
+    public static EntryCode Debit => new EntryCode("D", 1);
+    public static EntryCode Credit => new EntryCode("C", 2);
+}
+
+/// <summary>A ledger entry side: the code stored in Sales_Ledger.EntryType ("D"/"C") and its number (SalesViewModel.2.cs:154
+/// stores (long)EntryType.Debit in Come_from_area).</summary>
+internal readonly struct EntryCode
+{
+    private readonly string text;
+    private readonly long number;
+    public EntryCode(string text, long number) { this.text = text; this.number = number; }
+    public static implicit operator string(EntryCode code) => code.text;
+    public static explicit operator long(EntryCode code) => code.number;
+    public override string ToString() => text;
 }
 
 internal static class ErrorParser
@@ -269,7 +281,7 @@ internal static class ServiceSchedule_Status
 internal static class SettingsProperties
 {
     public static bool IsFrench(string language) => (language ?? "").StartsWith("fr", StringComparison.OrdinalIgnoreCase);
-    public static object getCustomControlSettings() => new Dictionary<string, object>();
+    public static object getCustomControlSettings() => new System.Dynamic.ExpandoObject();
 }
 
 internal static class StringResources
@@ -331,7 +343,7 @@ internal static class StaticHolder356
 
 internal static class StaticHolder359
 {
-    public static void abxo(XtraReport report, List<PrintSales_Bill> bills) { report.DataSource = bills; }
+    public static void abxo(XtraReport report, System.Collections.IList rows) { report.DataSource = rows; }
 }
 
 internal static class StaticHolder360

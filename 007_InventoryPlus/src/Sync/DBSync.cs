@@ -199,7 +199,7 @@ namespace InventoryPlus.Sync
             {
                 _logger.Trace("watcher_EventHandler : File started processing " + path);
                 SyncObject obj = JsonConvert.DeserializeObject<SyncObject>(EncryptionHelper.DecryptSimple(File.ReadAllText(path)));
-                DBSyncObject.Instance.UploadData(obj.Id, obj.Date, obj, (Constants.SyncModule)obj.SyncModule, (Constants.SyncOperations)obj.SyncOperations, path);
+                DBSyncObject.Instance.UploadData(obj.Id, obj.Date, obj, (int)(Constants.SyncModule)obj.SyncModule, (int)(Constants.SyncOperations)obj.SyncOperations, path);
                 _logger.Trace("DownloadSync : File processing done " + path);
                 // The file is deleted only after UploadData returns without throwing. A failed
                 // file stays in the folder and is tried again by the next startup replay.

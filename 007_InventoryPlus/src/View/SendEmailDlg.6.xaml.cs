@@ -183,7 +183,7 @@ namespace InventoryPlus.View
 
             string messageFile = Path.Combine(folder, string.Concat("Message_", SystemInfo, ".txt"));
 
-            string messageBody = this.BuildMessageBody();
+            string messageBody = txtMessage.Text;
 
             // Recent files must be added before zipping so they land in the archive.
             this.AddRecentFileAttachments();

@@ -15,7 +15,7 @@ namespace InventoryPlus.View
     /// </summary>
     public partial class SendEmailDlg : ThemedWindow
     {
-        private TextBlock ticketIdLabel;
+        private Label ticketIdLabel;
         private TextBlock attachmentSummaryText;
         private TextBlock fileNameText;
         private TextBlock attachmentCountLabel;
@@ -74,7 +74,7 @@ namespace InventoryPlus.View
                 // Company defaults are loaded after the attachment list is bound, so a failure
                 // here is caught below and still leaves the list bound.
                 LoadCompanyDefaults();
-                SendEmailAsync();
+                _ = TestConnectionAsync();
                 UpdateFileDetails();
             }
             catch (Exception ex)
@@ -92,7 +92,7 @@ namespace InventoryPlus.View
         /// </summary>
         private void FindTextBlocks()
         {
-            ticketIdLabel = this.FindName("txtProgressMessage") as TextBlock;
+            ticketIdLabel = this.FindName("txtProgressMessage") as Label;
             attachmentSummaryText = this.FindName("txtProgressContent") as TextBlock;
             fileNameText = this.FindName("txtProgressDetail") as TextBlock;
             attachmentCountLabel = this.FindName("txtProgressBlank") as TextBlock;

@@ -131,7 +131,7 @@ namespace InventoryPlus.ViewModel
                     ChoiceList cItem = new ChoiceList();
                     // The combobox value is the enum's integer and its text is the enum member
                     // name, so renaming a member changes what the user sees.
-                    cItem.Value = (int)_stockType;
+                    cItem.Value = ((int)_stockType).ToString();
                     cItem.Name = _stockType.ToString();
                     return cItem;
                 }

@@ -170,7 +170,7 @@ namespace InventoryPlus.ViewModel
             StringBuilder sb = new StringBuilder();
             switch (saveType)
             {
-                case Constants.RecordState.New:
+                case (int)Constants.RecordState.New:
                     if (SelectedItem != null)
                     {
                         try
@@ -205,7 +205,7 @@ namespace InventoryPlus.ViewModel
 
                     }
                     break;
-                case Constants.RecordState.Edit:
+                case (int)Constants.RecordState.Edit:
                     if (SelectedItem != null)
                     {
                         try
@@ -247,7 +247,7 @@ namespace InventoryPlus.ViewModel
 
                     }
                     break;
-                case Constants.RecordState.Delete:
+                case (int)Constants.RecordState.Delete:
                     if (SelectedItem != null)
                     {
                         try

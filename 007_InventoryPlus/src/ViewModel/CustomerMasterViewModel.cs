@@ -168,7 +168,7 @@ namespace InventoryPlus.ViewModel
             // list is first filled.
             RefreshCashAndCarryCustomers(false);
             onLoad(false);
-            CustomfieldCustomerColl = ServiceFactory.MasterData.GetCustomFieldMaster(false).Where(s => s.Field_number == (int)Constants.CustomFieldMasterFieldNumbers.AccountsGeneral && s.Master_type == Constants.CustomFieldMasterType.Object).ToList();
+            CustomfieldCustomerColl = ServiceFactory.MasterData.GetCustomFieldMaster(false).Where(s => s.Field_number == (int)Constants.CustomFieldMasterFieldNumbers.AccountsGeneral && s.Master_type == Constants.CustomFieldMasterType.Object.ToString()).ToList();
             RefreshCustomers(false);
         }
         public void onLoad(bool ReloadFromDB = false)

@@ -366,7 +366,7 @@ using InventoryPlus.Library;
                 OldCaption = DataManager.Instance.GetDefaultSettings().Brokerage_Name;
                 if (System.String.IsNullOrEmpty(OldCaption))
                 {
-                    OldCaption = Common.Common.GetDefaultBrokerageLabel();
+                    OldCaption = global::Common.Common.GetDefaultBrokerageLabel();
                 }
                 return OldCaption;
             }

@@ -85,7 +85,7 @@ namespace InventoryPlus.ViewModel
                         // The global defaults win. Only when the global receivable is zero are the
                         // broker's own rate and bill type used, and then both together, so a rate
                         // is never paired with the other source's bill type.
-                        BillType = Global.GetDefaultValue("SalesBillType");
+                        BillType = (int)Global.GetDefaultValue("SalesBillType");
                         BrokerageReceivable= Global.GetDefaultValue("SalesBrokerageReceivable");
                         if (BrokerageReceivable == 0)
                         {
@@ -231,7 +231,7 @@ namespace InventoryPlus.ViewModel
                         // precedence rule is the same: the broker's values are used only when the
                         // global receivable is zero.
                         BrokerageReceivable = Global.GetDefaultValue("SalesBrokerageReceivable");
-                        BillType= Global.GetDefaultValue("SalesBillType");
+                        BillType= (int)Global.GetDefaultValue("SalesBillType");
                         if (BrokerageReceivable == 0)
                         {
                             BrokerageReceivable = s.Rate ?? 0;
@@ -348,7 +348,7 @@ namespace InventoryPlus.ViewModel
                         // percentage is in BrokerageReceivable.
                         int rate = 0;
                         BrokerageReceivable = Global.GetDefaultValue("SalesBrokerageReceivable");
-                        rate = Global.GetDefaultValue("SalesBillType");
+                        rate = (int)Global.GetDefaultValue("SalesBillType");
                         if (BrokerageReceivable == 0)
                         {
                             BrokerageReceivable = s.Rate ?? 0;
@@ -454,7 +454,7 @@ namespace InventoryPlus.ViewModel
                         int rate = 0;
 
                         BrokerageReceivable = Global.GetDefaultValue("SalesBrokerageReceivable");
-                        rate = Global.GetDefaultValue("SalesBillType");
+                        rate = (int)Global.GetDefaultValue("SalesBillType");
                         if (BrokerageReceivable == 0)
                         {
                             BrokerageReceivable = s.Rate ?? 0;

@@ -12,12 +12,12 @@ namespace InventoryPlus.ViewModel
     {
         private void AssignPrimaryHeadName(General_Ledger s)
         {
-            s.InvItemIds = "Ledger Heads" + s.InvItemIds + "Ledger_Head" + HeadsColl.Where(hds => hds.Company == s.Company).Select(sl => sl.Heads).DefaultIfEmpty("").First();
+            s.InvItemIds = "Ledger Heads" + s.InvItemIds + "Ledger_Head" + HeadsColl.Where(hds => hds.Company == s.Company).Select(sl => sl.Name).DefaultIfEmpty("").First();
         }
 
         private void AssignSecondaryHeadName(General_Ledger s)
         {
-            s.InvItemIds = "Journal Heads" + s.InvItemIds + "Journal_Head" + HeadsColl.Where(hds => hds.Company == s.Company).Select(sl => sl.Heads).DefaultIfEmpty("").First();
+            s.InvItemIds = "Journal Heads" + s.InvItemIds + "Journal_Head" + HeadsColl.Where(hds => hds.Company == s.Company).Select(sl => sl.Name).DefaultIfEmpty("").First();
         }
 
         private static NLog.Logger diagnosticLog = NLog.LogManager.GetCurrentClassLogger();

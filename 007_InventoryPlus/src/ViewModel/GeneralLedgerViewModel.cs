@@ -1,4 +1,5 @@
 using Business.Data;
+using Dapper;
 using static Business.Data.Constants;
 using Common.Utilities;
 using DevExpress.Mvvm;
@@ -279,7 +280,7 @@ namespace InventoryPlus.ViewModel
             #region Modules
             // Each ModuleTypes value becomes a choice, with its integer value as ID and its
             // description as display text.
-            Modules = Enum.GetValues(typeof(ModuleTypes)).Cast<ModuleTypes>().Select(_ModuleTypes => new ChoiceList
+            Modules = Enum.GetValues(typeof(Constants.ModuleTypes)).Cast<Constants.ModuleTypes>().Select(_ModuleTypes => new ChoiceList
             { ID = (int)(_ModuleTypes), DisplayMember = Constants.GetDescription(_ModuleTypes) }).ToList();
             #endregion
 
@@ -297,7 +298,7 @@ namespace InventoryPlus.ViewModel
             GroupColl = InventoryPlus.DataBaseHandler.InventoryVault.db.Query<Heads_groups>(QueryConstants.QueryHeads_groups).ToList();
             // Only active heads (Status 1) of customer or supplier type are offered as parties,
             // sorted by name.
-            PartyColl = HeadsColl.Where(s => (s.Head_type == (long)HeadTypes.Customers || s.Head_type == (long)HeadTypes.Suppliers) && s.Status == 1).OrderBy(s => s.Name).ToList();
+            PartyColl = HeadsColl.Where(s => (s.Head_type == (long)HeadTypes.Customers || s.Head_type == (long)HeadTypes.Suppliers) && s.Status == "1").OrderBy(s => s.Name).ToList();
             #endregion
 
             #region Brokerage

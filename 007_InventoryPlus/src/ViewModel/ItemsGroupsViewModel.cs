@@ -245,7 +245,7 @@ namespace InventoryPlus.ViewModel
                                 // Action : 2, Date : ..., User ID : 7, Details : ...". Action 2
                                 // marks an edit.
                                 string[] str = { "Module : ", 11.ToString(),
-                                                    ", Company : ", GlobalProperty.Instance.CompanyId.ToString(),
+                                                    ", Company : ", GlobalProperty.CompanyId.ToString(),
                                                     ", User : ", user,
                                                     ", Action : ", 2.ToString(),
                                                     ", Date : ", GeneralSettings.PropertySettings.FormatDateTime(DateTime.Now),
@@ -293,7 +293,7 @@ namespace InventoryPlus.ViewModel
                                 StringBuilder sb = result;
                                 // Same audit line as an edit, but Action 3 marks a delete.
                                 string[] str = { "Module : ", 11.ToString(),
-                                        ", Company : ", GlobalProperty.Instance.CompanyId.ToString(),
+                                        ", Company : ", GlobalProperty.CompanyId.ToString(),
                                         ", User : ", user,
                                         ", Action : ", 3.ToString(),
                                         ", Date : ", GeneralSettings.PropertySettings.FormatDateTime(DateTime.Now),

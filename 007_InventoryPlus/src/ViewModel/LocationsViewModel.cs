@@ -451,7 +451,7 @@ VALUES(@LogAuditTrialKey,{9},{10},'{11}',{12},'{13}',{14},'{15}');",
             // its description.
             var _SyncModuleColl = Enum.GetValues(typeof(Constants.SyncModule)).Cast<Constants.SyncModule>().Select(_SyncModule => new ChoiceList
             {
-                Value = ((int)_SyncModule),
+                Value = ((int)_SyncModule).ToString(),
                 Text = _SyncModule.Description()
             });
 

@@ -25,6 +25,7 @@ namespace InventoryPlus.ViewModel
     using System.Web.UI;
     using System.Net.Http;
     using System.Reflection;
+    using Constants = Business.Data.Constants;
 
     public partial class MainViewModel : BindableBase
     {
@@ -201,7 +202,7 @@ namespace InventoryPlus.ViewModel
             var url = Constants.BackupScheduleBaseUrl.Sb()
                 .Append("/")
                 .Append(Constants.ClientCode)
-                .Append("?code=").Append(Common.DatabaseInfo.Default.EncyptedSerialNumber).ToString();
+                .Append("?code=").Append(global::Common.DatabaseInfo.Default.EncyptedSerialNumber).ToString();
             try
             {
                 using (var http = new HttpClient())
@@ -237,7 +238,7 @@ namespace InventoryPlus.ViewModel
             try
             {
                 using (var http = new HttpClient())
-                using (var response = await http.PostAsync(url, new StringContent(Common.DatabaseInfo.Default.EncyptedSerialNumber)))
+                using (var response = await http.PostAsync(url, new StringContent(global::Common.DatabaseInfo.Default.EncyptedSerialNumber)))
                 {
                     return response.IsSuccessStatusCode;
                 }

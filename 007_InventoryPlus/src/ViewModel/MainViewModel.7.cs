@@ -39,7 +39,7 @@ namespace InventoryPlus.ViewModel
 					ApplicationPaths.AssemblyFolder,
 					"Temp",
 					"LocalCache"
-				}), SerializationFormat.Xml, new Type[0]));
+				}), Common.Utilities.SerializationFormat.Xml, new Type[0]));
 				if (this.RecentCompanniesColl == null)
 				{
 					this.RecentCompanniesColl = new ObservableCollection<RecentCompannies>();

@@ -395,7 +395,7 @@ namespace InventoryPlus.ViewModel
                             {
                                 stockRegisterLedger.Branch_Id = InventoryPlus.Library.Utility.Instance.GetSelectedBranchId();
                             }
-                            if (string.IsNullOrEmpty(stockRegisterLedger.Row_Hash) && ServiceFactory.Inventory.GetItemById(stockRegisterLedger.Item_Id).Unit.Group_Type == 2)
+                            if (string.IsNullOrEmpty(stockRegisterLedger.Row_Hash) && ServiceFactory.Inventory.GetItemById(stockRegisterLedger.Item_Id).Item_Group.Group_Type == 2)
                             {
                                 stockRegisterLedger.Row_Hash = InventoryPlus.Library.Utility.Instance.ComputeBillHash(stockRegisterLedger.Material_movement_no.ToString(), stockRegisterLedger.Takendate.ToString("yyyy/MM/dd"), "IN", stockRegisterLedger.Reference_id, stockRegisterLedger.Expiry_Date, stockRegisterLedger.Qty ?? decimal.Zero, stockRegisterLedger.Unit_Id);
                             }
@@ -593,7 +593,7 @@ namespace InventoryPlus.ViewModel
                             {
                                 stockRegisterLedger.Branch_Id = InventoryPlus.Library.Utility.Instance.GetSelectedBranchId();
                             }
-                            if (string.IsNullOrEmpty(stockRegisterLedger.Row_Hash) && ServiceFactory.Inventory.GetItemById(stockRegisterLedger.Item_Id).Unit.Group_Type == 2)
+                            if (string.IsNullOrEmpty(stockRegisterLedger.Row_Hash) && ServiceFactory.Inventory.GetItemById(stockRegisterLedger.Item_Id).Item_Group.Group_Type == 2)
                             {
                                 stockRegisterLedger.Row_Hash = InventoryPlus.Library.Utility.Instance.ComputeBillHash(stockRegisterLedger.Material_movement_no.ToString(), stockRegisterLedger.Takendate.ToString("yyyy/MM/dd"), "IN", stockRegisterLedger.Reference_id, stockRegisterLedger.Expiry_Date, stockRegisterLedger.Qty ?? decimal.Zero, stockRegisterLedger.Unit_Id);
                             }

@@ -62,7 +62,7 @@ namespace InventoryPlus.ViewModel
                     });
                     // A missing or zero location falls back to DefaultPriceId. For example, null
                     // or 0 becomes DefaultPriceId.
-                    if ((invoiceLocId ?? 0) == 0) { invoiceLocId = DefaultPriceId; }
+                    if (invoiceLocId == 0) { invoiceLocId = DefaultPriceId; }
                     SelectedPurchaseHeader.location_id = invoiceLocId;
                 }
                 else

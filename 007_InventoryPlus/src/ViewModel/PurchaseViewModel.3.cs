@@ -326,7 +326,7 @@ namespace InventoryPlus.ViewModel
                 {
                     long brn_no = (long)InventoryPlus.Service.ServiceFactory.Batch.Getbrn_no(selectedInvColl.brn_no);
                     Item_group_properties itemProp = new Item_group_properties();
-                    itemProp = DataGenerator.ReferInvoiceAttributes(Library.LocalDataCollection.Instance.ItemsGroups.Where(x => x.IG_id == System.Linq.Enumerable.FirstOrDefault<decimal>(Library.LocalDataCollection.Instance.items.Where(y => y.id == selectedInvColl.item_id).Select(y => y.IG_id))).FirstOrDefault());
+                    itemProp = DataGenerator.ReferInvoiceAttributes(Library.LocalDataCollection.Instance.ItemsGroups.Where(x => x.IG_id == System.Linq.Enumerable.FirstOrDefault<decimal>(Library.LocalDataCollection.Instance.items.Where(y => y.id == selectedInvColl.item_id).Select(y => (decimal)y.IG_id))).FirstOrDefault());
                     if (itemProp != null)
                     {
                         if (System.Linq.Enumerable.FirstOrDefault<Heads>(TranderColl.Where((Heads s) => s.h_id == SelectedPurchaseHeader.party_id))?.Is_itmwse_sls_exp == false)
@@ -342,7 +342,7 @@ namespace InventoryPlus.ViewModel
                     }
                     selectedInvColl.lcost = (((selectedInvColl.srate / ((selectedInvColl.cnv_fctr == 0 ? 1 : selectedInvColl.cnv_fctr)))) * (selectedInvColl.fk_rate)) * ((selectedInvColl.item_lcost == null ? 0 : (decimal)selectedInvColl.item_lcost) + (selectedInvColl.item_fr == null ? 0 : (decimal)selectedInvColl.item_fr));
                     selectedInvColl.lcost = Math.Round((decimal)selectedInvColl.lcost, (int)InventoryPlus.Library.Utility.YPrecision, MidpointRounding.AwayFromZero);
-                    selectedInvColl.marate = (decimal)Math.Round(((selectedInvColl.srate / ((selectedInvColl.cnv_fctr == 0 ? 1 : selectedInvColl.cnv_fctr))) * (selectedInvColl.fk_rate)) * Convert.ToDecimal(selectedInvColl.Purchase_header.conv_rate), 3, MidpointRounding.AwayFromZero);
+                    selectedInvColl.marate = (decimal)Math.Round((((selectedInvColl.srate / ((selectedInvColl.cnv_fctr == 0 ? 1 : selectedInvColl.cnv_fctr))) * (selectedInvColl.fk_rate)) * Convert.ToDecimal(selectedInvColl.Purchase_header.conv_rate)).GetValueOrDefault(), 3, MidpointRounding.AwayFromZero);
                     selectedInvColl.marate = Math.Round((decimal)selectedInvColl.marate, (int)InventoryPlus.Library.Utility.YPrecision, MidpointRounding.AwayFromZero);
                     RefreshMasterData();
                 }

@@ -84,7 +84,7 @@ namespace InventoryPlus.ViewModel
                 // With no match the row keeps a blank unit name and a conversion factor of 0.
                 if (unitType != null)
                 {
-                    UnitType = unitType.Unit_Type;
+                    UnitType = unitType.Unit_Type.ToString();
                     UOMConv = (float)unitType.Unit_Con;
                 }
 
@@ -115,7 +115,7 @@ namespace InventoryPlus.ViewModel
                     AddressLat2 = items.ItemTypes1,
                     AddressLat3 = pPO.Category,
                     AddressLat4 = items.ModelNo,
-                    AddressLat5 = items.Brand,
+                    AddressLat5 = items.Brand.ToString(),
                     AddressLat6 = CommonMethodService.GetItemIdByItemCode(pPO.Item_code),
                     Addresslat7 = (decimal)items.Tax,
                     Addresslat8 = pPO.ItemCostQTytax,
@@ -157,7 +157,7 @@ namespace InventoryPlus.ViewModel
 
                     AddCess = pPO.AddCess,
                     Amt_withOut_Tax = pPO.Amt_withOut_Tax,
-                    Barcode = Math.Truncate((decimal)(items.Barcode ?? 0)),
+                    Barcode = Math.Truncate((items.Barcode ?? "0").ToDecimal()),
                     CurrentTime = CommonMethodService.GetTime(),
                     DispQuantity = pPO.Quantity,
                     HSNCode = items.HsnCode,

@@ -55,7 +55,7 @@ namespace InventoryPlus.ViewModel
         {
             switch (SaveType)
             {
-                case Constants.RecordState.New:
+                case (int)Constants.RecordState.New:
                     SelectedSalesQuicklink.created_by = Utility.Instance.LoggedInUser;
                     SelectedSalesQuicklink.created_at = DateTime.Now;
                     break;

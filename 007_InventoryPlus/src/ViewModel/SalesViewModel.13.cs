@@ -387,7 +387,7 @@ namespace InventoryPlus.ViewModel
             // them the same way. The tax total comes from the line TaxAmount values, not from the
             // summaries above.
             string invoiceTotal = (SelectedSalesHeader.NetAmount ?? 0).ToString(ResourceTable.GetString(93311));
-            string taxTotal = SalesInvoice.Sum(s => s.TaxAmount).ToString(ResourceTable.GetString(93311));
+            string taxTotal = SalesInvoice.Sum(s => s.TaxAmount).GetValueOrDefault().ToString(ResourceTable.GetString(93311));
             sm.QRCodeData = InvoiceQRCode.Generate(sellerName, sellerTaxNumber, SelectedSalesHeader.Bill_Date, invoiceTotal, taxTotal);
 
             return sm;

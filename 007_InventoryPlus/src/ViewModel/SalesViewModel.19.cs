@@ -662,7 +662,7 @@ namespace InventoryPlus.ViewModel
                             // The cell has already been counted, so the row can still be kept with
                             // that field unset.
                             ImportExceptionLogs($"{ExceptionMessages.ExceptionOccurred} {ex.ToSerializedString()}", Constants.ImportLog.Error);
-                            Extensions.LogException(logger, ex, $"{ExceptionMessages.ExceptionOccurred} {ex.ToSerializedString()}");
+                            logger.Error(ex, $"{ExceptionMessages.ExceptionOccurred} {ex.ToSerializedString()}");
                         }
                     }
                     // Keeps only rows whose every cell was reached. In practice only the

@@ -262,7 +262,7 @@ namespace InventoryPlus.ViewModel
             {
                 // The narration is built from the header id, invoice number and this line's
                 // fields, so it is set after the header changes above.
-                item.Narration = Utility.Instance.ComputeBillHash(SelectedSalesHeader.id.ToString(), Convert.ToString(SelectedSalesHeader.InvoiceNo), item.Batch, item.Unit, item.Expire, item.Quantity, item.Item_id);
+                item.Narration = Utility.Instance.ComputeBillHash(SelectedSalesHeader.id.ToString(), Convert.ToString(SelectedSalesHeader.InvoiceNo), item.Batch, item.Unit.ToString(), item.Expire, item.Quantity, item.Item_id);
                 CalculateItemAmount(item);
             }
             CalcualteTotalAmount();

@@ -92,7 +92,7 @@
                 // below are read from it.
                 InventoryPlus.Library.Utility.Instance.TryLoadMasterData();
                 companyInfo = Library.Company.ToSafeCompany();
-                DefaultSettings = Library.DefaultSettings;
+                DefaultSettings = InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings();
                 PriceInformationsColl = InventoryPlus.Service.ServiceFactory.MasterData.GetPriceInformations();
                 TaxInformationsColl = InventoryPlus.Service.ServiceFactory.MasterData.GetTaxInformations();
                 SalesPaymentModeColl = (InventoryPlus.Service.ServiceFactory.MasterData.GetPaymentModes()).ToObservableCollection();

@@ -133,7 +133,7 @@ namespace InventoryPlus.ViewModel
 			SelectedSalesHeader = header;
 			SalesInvoice = EmptyLedgerFactory.aduu();
 			hlu.amhi(SalesInvoice);
-			DeletedItemsInAmend = new List<amenditems>();
+			DeletedItemsInAmend = new List<Sales_Ledger>();
 			hag.alki(SelectedSalesHeader, GetBrokerageId());
 			// Items are reloaded before defaults are read, so the new sale sees current stock.
 			await ServiceFactory.Inventory.LoadAllItemsAsync(false, default(CancellationToken));

@@ -20,7 +20,7 @@ namespace InventoryPlus.ViewModel
 {
     partial class SalesViewModel
     {
-        async Task<long?> Save(int saveType)
+        internal async Task<long?> Save(int saveType)
         {
             logger.Trace(ResourceTable.GetString(90182));
 

@@ -47,7 +47,7 @@ namespace InventoryPlus.ViewModel
                                 // selected customer then shows the cash account's record but still
                                 // carries the estimate's head ID.
                                 custmst.ID = estHeader.RefHeadID;
-                                SelectedCustomer = custmst;
+                                SelectedCustomer = custmst.ToHead();
                             }
                         }
                     }
@@ -142,7 +142,7 @@ namespace InventoryPlus.ViewModel
                 // The message appears only when at least one item was skipped for stock. Skipped
                 // items never stop the import.
                 if (unavailableBatch.Length > 0)
-                    CWMessageBox.Instance.Show(Strings.NonstockAvailability + Environment.NewLine + unavailableBatch, "", MessageBoxButton.OK, MessageBoxImage.Information);
+                    CWMessageBox.Instance.Show(Strings.NonstockAvailability + System.Environment.NewLine + unavailableBatch, "", MessageBoxButton.OK, MessageBoxImage.Information);
             }
             // The caller receives the estimate's detail rows, including those skipped for stock.
             // The list is empty when the estimate has no lines.
@@ -247,7 +247,7 @@ namespace InventoryPlus.ViewModel
                 // The collected note is appended after any existing narration, followed by a new
                 // line.
                 if (strWONote.Length > 0)
-                    SelectedSalesHeader.Narration = SelectedSalesHeader.Narration + strWONote + Environment.NewLine;
+                    SelectedSalesHeader.Narration = SelectedSalesHeader.Narration + strWONote + System.Environment.NewLine;
             }
             return true;
         }

@@ -274,7 +274,7 @@ namespace InventoryPlus.ViewModel
                 }
                 foreach (Item_uom uom in selectedItem.item_uoms)
                 {
-                    uom.uom = UnitType.Where(s => s.unit_id == uom.uom_id).Select(s => s.unit_code).DefaultIfEmpty("").FirstOrDefault();
+                    uom.Unit_type_Code = UnitType.Where(s => s.unit_id == uom.uom_id).Select(s => s.unit_code).DefaultIfEmpty("").FirstOrDefault();
                 }
             }
             return selectedItem;

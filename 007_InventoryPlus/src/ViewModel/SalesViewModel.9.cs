@@ -31,7 +31,7 @@ namespace InventoryPlus.ViewModel
                 {
                     var companyHead = CurrentAppSettings.GetCompanyHead();
                     companyHead.customer_display_name = ((IEnumerable<Heads>)ViewModelFactory.GetCustomerMasterViewModel().CustomerColl).Where(x => x.head_id == itm.customer_id).Select(x => x.head_name).DefaultIfEmpty("").First();
-                    itm.customer_master = companyHead;
+                    itm.customer_master = new Customer_Master().FromHeads(companyHead);
                 }
                 else
                 {

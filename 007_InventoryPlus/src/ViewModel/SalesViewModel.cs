@@ -80,7 +80,7 @@ namespace InventoryPlus.ViewModel
         public Layout_Info ScreenLayout;
         public Layout_Info SalesScreenControls;
         public company_Info companyInfo;
-        public object ControlCustomization;
+        public dynamic ControlCustomization;
         public Window ParentWnd;
         public static XtraReport _cachedSalesBillReport;
         private static bool isReportCacheReady;

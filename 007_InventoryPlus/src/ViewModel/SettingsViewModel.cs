@@ -263,9 +263,9 @@ namespace InventoryPlus.ViewModel
                     Library.Utility.Instance.TryLoadMasterData();
                     CountryList = Library.Utility.Instance.CountryList().ToObservableCollection();
                     // Only templates with a positive Code appear in the invoice template list.
-                    InvoiceTemplateColl = GetReportsInfo(1).Where(s => s.Code > 0).ToObservableCollection();
+                    InvoiceTemplateColl = GetReportsInfo(1).Where(s => s.Code.ToInt() > 0).ToObservableCollection();
                     BackupDetails = Service.ServiceFactory.MasterData.GetMasterDataSet().CBackupdetails;
-                    SalesPaymentModeColl = Service.ServiceFactory.MasterData.GetPaymentModes();
+                    SalesPaymentModeColl = Service.ServiceFactory.MasterData.GetPaymentModes().ToObservableCollection();
                     HeadsColl = Service.ServiceFactory.Accounting.GetAllHeads();
                     CustomfieldmasterColl =
                         Service.ServiceFactory.MasterData.GetMasterDataSet().CCustom_field_masterColl.ToObservableCollection();
@@ -673,7 +673,7 @@ namespace InventoryPlus.ViewModel
             // Passing true forces a refresh of the cached payment modes; the next call then
             // returns the refreshed list.
             ServiceFactory.MasterData.GetPaymentModes(true);
-            SalesPaymentModeColl = Service.ServiceFactory.MasterData.GetPaymentModes();
+            SalesPaymentModeColl = Service.ServiceFactory.MasterData.GetPaymentModes().ToObservableCollection();
         }
 
         public void SaveLabelInfo()

@@ -245,7 +245,7 @@ namespace InventoryPlus.ViewModel
                             data.unit_type = 1;
 
                         if (string.IsNullOrWhiteSpace(data.barcode))
-                            data.barcode = InventoryPlus.Library.Utility.Instance.ComputeBillHash(data.stock_header_id.ToString(), data.ref_datetime.ToString("MM-dd-yyyy HH:mm:ss"), ((int)Common.GlobalVariable.SaveType.SAVE_NEW_JOURNAL).ToString(), data.source_ref1, data.expiry_date, data.cost ?? 0m, data.unit_type);
+                            data.barcode = InventoryPlus.Library.Utility.Instance.ComputeBillHash(data.stock_header_id.ToString(), data.ref_datetime.GetValueOrDefault().ToString("MM-dd-yyyy HH:mm:ss"), ((int)Common.GlobalVariable.SaveType.SAVE_NEW_JOURNAL).ToString(), data.source_ref1, data.expiry_date, data.cost ?? 0m, data.unit_type);
 
                         if (data.location == 0)
                             data.location = InventoryPlus.Library.Utility.Instance.GetSelectedBranchId();
@@ -326,7 +326,7 @@ namespace InventoryPlus.ViewModel
                                 data.unit_type = 1;
 
                             if (string.IsNullOrWhiteSpace(data.barcode))
-                                data.barcode = InventoryPlus.Library.Utility.Instance.ComputeBillHash(data.stock_header_id.ToString(), data.ref_datetime.ToString("MM-dd-yyyy HH:mm:ss"), ((int)Common.GlobalVariable.SaveType.SAVE_NEW_JOURNAL).ToString(), data.source_ref1, data.expiry_date, data.cost ?? 0m, data.unit_type);
+                                data.barcode = InventoryPlus.Library.Utility.Instance.ComputeBillHash(data.stock_header_id.ToString(), data.ref_datetime.GetValueOrDefault().ToString("MM-dd-yyyy HH:mm:ss"), ((int)Common.GlobalVariable.SaveType.SAVE_NEW_JOURNAL).ToString(), data.source_ref1, data.expiry_date, data.cost ?? 0m, data.unit_type);
 
                             data.company_code = GlobalProperty.Instance.CompanyCode;
                             data.stock_header_id = SelectedStockheader.id;

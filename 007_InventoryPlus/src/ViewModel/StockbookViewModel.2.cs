@@ -25,10 +25,10 @@ namespace InventoryPlus.ViewModel
             // so a range shorter than a week still yields one pass.
             for (DateTime currDt = fromDate; currDt <= toDate; currDt = currDt.AddDays(7))
             {
-                List<ItemsGroup> itmGrp = default;
+                List<Item_groups> itmGrp = default;
                 if (IncludeDetailedStock)
                 {
-                    itmGrp = new List<ItemsGroup> { ServiceFactory.Inventory.GetItemsGroupById(Itm.itmgrpId) };
+                    itmGrp = new List<Item_groups> { ServiceFactory.Inventory.GetItemsGroupById(Itm.itmgrpId) };
                 }
                 // Both date arguments are currDt, so each pass queries stock for that single start
                 // date.
@@ -56,7 +56,7 @@ namespace InventoryPlus.ViewModel
                         // item itself.
                         var stks = tempItmStockReports.FirstOrDefault();
                         List<Sales_Ledger> iStk_qty = new List<Sales_Ledger>();
-                        iStk_qty.AddRange(getStockListFromItem(Itm));
+                        iStk_qty.Add(getStockListFromItem(Itm));
                         SetUnitType(stks, iStk_qty);
                     }
                 }

@@ -257,7 +257,7 @@ namespace InventoryPlus.ViewModel
                         else
                         {
                             invoiceColl.ForEach(s => s.Description = LocalResources.Instance.CREDIT_SALE());
-                            invoiceColl.ForEach(s => s.Party_ID = s.Due_Date.Value.Day);
+                            invoiceColl.ForEach(s => s.HeadId = s.Due_Date.Value.Day);
                             invoiceColl.ForEach(s => s.Due_Date = null);
                         }
                         break;

@@ -234,7 +234,7 @@ namespace InventoryPlus.ViewModel
             Sl.SalePrice = Convert.ToDecimal(stockVal.Batches[0].SalePrice);
             Sl.PurchaseRate = stockVal.PurchasePrice;
             Sl.GST = (double)stockVal.GST;
-            Sl.SalesRate = stockVal.SalePrice == null ? 0 : (double)stockVal.SalePrice;
+            Sl.SalesRate = stockVal.SalePrice == null ? 0 : (decimal)stockVal.SalePrice;
             // Free quantity is valued only when the paid balance is zero. For example, balance 0
             // with 4 free at rate 25 gives 100.
             Sl.ValueQty = Sl.BalanceQty == 0 ? Sl.BalanceFreeQty * (double)Sl.BatchPurchaseRate : Sl.BalanceQty * (double)Sl.BatchPurchaseRate;
@@ -244,8 +244,8 @@ namespace InventoryPlus.ViewModel
             // empty string.
             Sl.LocationName = LocationsColl.Where(l => l.LocationId == selectedLocId).Select(l => l.PrintName ?? "").DefaultIfEmpty(Global.LocationName ?? "").First();
             // If no unit type matches, the unit name is empty.
-            Sl.Unit = ServiceFactory.Inventory.GetUnitType(false).Where(s => s.Id == Itm.BasicUnitId).Select(s => s.TypeName).DefaultIfEmpty("").First();
-            Sl.SalesUnit = ServiceFactory.Inventory.GetUnitType(false).Where(s => s.Id == stockVal.BatchRetail.SalesUnit).Select(s => s.TypeName).DefaultIfEmpty("").First();
+            Sl.UnitName = ServiceFactory.Inventory.GetUnitType(false).Where(s => s.Id == Itm.BasicUnitId).Select(s => s.TypeName).DefaultIfEmpty("").First();
+            Sl.SalesUnit = ServiceFactory.Inventory.GetUnitType(false).Where(s => s.Id.ToString() == stockVal.BatchRetail.SalesUnit).Select(s => s.TypeName).DefaultIfEmpty("").First();
 
             StockSummaryColl.Add(Sl);
         }

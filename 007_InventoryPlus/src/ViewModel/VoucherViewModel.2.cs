@@ -36,7 +36,7 @@ namespace InventoryPlus.ViewModel
             {
                 // Only receipts are checked against the cashbook, and only rows with the inactive
                 // status count, so a receipt stored under any other status stops the load here.
-                if (RepositoryServiceRouter.Instance.RecordCount(SQLQuery: "select*from dbo.cashbook where statusid=" + CommanData.statusInActive + " and voucher_no=" + Number + " and convert(date,ref_date)='" + selectedDT.ToString("yyyyMMdd") + "' and receipt_type='" + type + "'") <= 0)
+                if (RepositoryServiceRouter.Instance.RecordCount("select*from dbo.cashbook where statusid=" + CommanData.statusInActive + " and voucher_no=" + Number + " and convert(date,ref_date)='" + selectedDT.ToString("yyyyMMdd") + "' and receipt_type='" + type + "'") <= 0)
                 {
                     logger.Info("Receipt voucher not found in cashbook");
                     return false;
@@ -49,7 +49,7 @@ namespace InventoryPlus.ViewModel
                 // Rows are matched on cashbook_no, while the adjustment query below matches on
                 // ref_no. The date is compared as yyyyMMdd after convert(date,...), so the time of
                 // day is ignored.
-                Voucher = RepositoryServiceRouter.Instance.GetGeneral_Ledger(SQLQuery: "select g.*,h.has_subLedger,ih.branchid as bid,ih.IsGlobal from dbo.general_ledger g left join dbo.Heads h on g.ledger_id=h.headid left join dbo.invoicelefthead il on il.receiptno=g.ref_no left outer join dbo.invoiceheader ih on ih.invid=il.invid where g.StatusId!=3 and g.cashbook_no=" + Number + " and convert(date,g.ref_date)='" + selectedDT.ToString("yyyyMMdd") + "' and g.receipt_type='" + type + "'").ToObservableCollection();
+                Voucher = RepositoryServiceRouter.Instance.GetGeneral_Ledger("select g.*,h.has_subLedger,ih.branchid as bid,ih.IsGlobal from dbo.general_ledger g left join dbo.Heads h on g.ledger_id=h.headid left join dbo.invoicelefthead il on il.receiptno=g.ref_no left outer join dbo.invoiceheader ih on ih.invid=il.invid where g.StatusId!=3 and g.cashbook_no=" + Number + " and convert(date,g.ref_date)='" + selectedDT.ToString("yyyyMMdd") + "' and g.receipt_type='" + type + "'").ToObservableCollection();
 
                 if (Voucher.Count > 0)
                 {
@@ -110,7 +110,7 @@ namespace InventoryPlus.ViewModel
                                     // Uses Header.ref_date, falling back to today when it is null,
                                     // rather than selectedDT. Only settlements whose invoice has
                                     // isglobal = 1 are loaded.
-                                    x.PaymentCollection = RepositoryServiceRouter.Instance.GetInvoice_payment(SQLQuery: "select method.ledgerid as LedgerId,method.ledgerhead as LedgerHead,method.longmarketprice as PayAmount,method.strdatastamp as DateStamp,bindata.CommonString as UserName,method.methodid as MethodId from INVOICE_PAYMENT method inner join INVOICEHEADEROP inv on inv.invheaderid = method.invheaderid left join LEDGERS ledger on ledger.LEDGERID = method.LEDGERID left join AAUTHENTICATION bindata on bindata.UserId=ledger.BindUserId where Method.STATUSID != 3 and inv.isglobal = 1 and method.receiptno=" + Number + " and convert(date,ref_date)='" + (Header.ref_date ?? DateTime.Now).ToString("yyyyMMdd") + "' and receipt_type='" + type + "'").ToObservableCollection();
+                                    x.PaymentCollection = RepositoryServiceRouter.Instance.GetInvoice_payment("select method.ledgerid as LedgerId,method.ledgerhead as LedgerHead,method.longmarketprice as PayAmount,method.strdatastamp as DateStamp,bindata.CommonString as UserName,method.methodid as MethodId from INVOICE_PAYMENT method inner join INVOICEHEADEROP inv on inv.invheaderid = method.invheaderid left join LEDGERS ledger on ledger.LEDGERID = method.LEDGERID left join AAUTHENTICATION bindata on bindata.UserId=ledger.BindUserId where Method.STATUSID != 3 and inv.isglobal = 1 and method.receiptno=" + Number + " and convert(date,ref_date)='" + (Header.ref_date ?? DateTime.Now).ToString("yyyyMMdd") + "' and receipt_type='" + type + "'").ToObservableCollection();
                                     if (x.PaymentCollection != null && x.PaymentCollection.Count > 0)
                                     {
                                         // Each settlement points back to Header as its contra
@@ -154,7 +154,7 @@ namespace InventoryPlus.ViewModel
                                 {
                                     getCustomer(x.DateStamp ?? 0);
 
-                                    x.PaymentCollection = RepositoryServiceRouter.Instance.GetInvoice_payment(SQLQuery: "select method.ledgerid as LedgerId,method.ledgerhead as LedgerHead,method.longmarketprice as PayAmount,method.strdatastamp as DateStamp,bindata.CommonString as UserName,method.methodid as MethodId from INVOICE_PAYMENT method inner join INVOICEHEADEROP inv on inv.invheaderid = method.invheaderid left join LEDGERS ledger on ledger.LEDGERID = method.LEDGERID left join AAUTHENTICATION bindata on bindata.UserId=ledger.BindUserId where Method.STATUSID != 3 and inv.isglobal = 1 and method.receiptno=" + Number + " and convert(date,ref_date)='" + (Header.ref_date ?? DateTime.Now).ToString("yyyyMMdd") + "' and receipt_type='" + type + "'").ToObservableCollection();
+                                    x.PaymentCollection = RepositoryServiceRouter.Instance.GetInvoice_payment("select method.ledgerid as LedgerId,method.ledgerhead as LedgerHead,method.longmarketprice as PayAmount,method.strdatastamp as DateStamp,bindata.CommonString as UserName,method.methodid as MethodId from INVOICE_PAYMENT method inner join INVOICEHEADEROP inv on inv.invheaderid = method.invheaderid left join LEDGERS ledger on ledger.LEDGERID = method.LEDGERID left join AAUTHENTICATION bindata on bindata.UserId=ledger.BindUserId where Method.STATUSID != 3 and inv.isglobal = 1 and method.receiptno=" + Number + " and convert(date,ref_date)='" + (Header.ref_date ?? DateTime.Now).ToString("yyyyMMdd") + "' and receipt_type='" + type + "'").ToObservableCollection();
                                     if (x.PaymentCollection != null && x.PaymentCollection.Count > 0)
                                     {
                                         x.PaymentCollection.ForEachParallel(pay => pay.ContraLedger = Header);
@@ -171,7 +171,7 @@ namespace InventoryPlus.ViewModel
 
             if (type == "Adjust")
             {
-                Adjustment = RepositoryServiceRouter.Instance.GetGeneral_Ledger(SQLQuery: "select*from dbo.general_ledger where StatusId!=3 and ref_no=" + Number + " and convert(date,ref_date)='" + selectedDT.ToString("yyyyMMdd") + "' and receipt_type='" + type + "'").ToObservableCollection();
+                Adjustment = RepositoryServiceRouter.Instance.GetGeneral_Ledger("select*from dbo.general_ledger where StatusId!=3 and ref_no=" + Number + " and convert(date,ref_date)='" + selectedDT.ToString("yyyyMMdd") + "' and receipt_type='" + type + "'").ToObservableCollection();
                 OnPropertyChanged("Adjustment");
 
                 if (Adjustment.Count > 0)

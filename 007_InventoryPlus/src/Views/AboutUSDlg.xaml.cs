@@ -293,7 +293,7 @@ namespace InventoryPlus.Views
                         // Renewal mode needs ValidRegisterationInfo and its RegistrationKey to be
                         // non-null; otherwise the call throws and the outer catch swallows it, so
                         // nothing opens.
-                        Process.Start(String.Format("http://www.store-portal.example/buy-online.php?CGKEY={0}", GetEncodedString(ValidRegisterationInfo.RegistrationKey.Trim())));
+                        Process.Start(String.Format((System.Configuration.ConfigurationManager.AppSettings["StorePortalUrl"] ?? "http://127.0.0.1/store") + "/buy-online.php?CGKEY={0}", GetEncodedString(ValidRegisterationInfo.RegistrationKey.Trim())));
                         e.Handled = true;
                         return;
                     }
@@ -320,7 +320,7 @@ namespace InventoryPlus.Views
                             }
                         }
                     }
-                    Process.Start(String.Format("http://www.store-portal.example/buyonline.php?A={0}", strAgentCode));
+                    Process.Start(String.Format((System.Configuration.ConfigurationManager.AppSettings["StorePortalUrl"] ?? "http://127.0.0.1/store") + "/buyonline.php?A={0}", strAgentCode));
                     e.Handled = true;
                 }
                 catch (Exception)

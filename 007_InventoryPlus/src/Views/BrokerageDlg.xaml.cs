@@ -12,6 +12,7 @@ using NLog;
 
 namespace InventoryPlus.Views
 {
+    using Strings = Business.Data.Constants.Strings;
     /// <summary>
     /// Interaction logic for BrokerageDlg.xaml
     /// </summary>

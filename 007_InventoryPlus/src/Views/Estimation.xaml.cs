@@ -73,7 +73,7 @@ namespace InventoryPlus.Views
             grdEstimation.Columns[ResourceTable.GetString(737)].Visible = false;
             grdEstimation.Columns[ResourceTable.GetString(650)].Visible = false;
             grdEstimation.Columns[ResourceTable.GetString(744)].Visible = false;
-            bool? defaultSettings = Vm.DefaultSettings;
+            bool? defaultSettings = Vm.DefaultSettings.Batch_Entry;
             if (defaultSettings.GetValueOrDefault())
             {
                 grdEstimation.Columns[ResourceTable.GetString(758)].Visible = true;
@@ -285,7 +285,7 @@ namespace InventoryPlus.Views
             {
                 this.grdEstimation.CurrentItem = this.Vm.EstimationDetails[this.Vm.EstimationDetails.Count - 1];
             }
-            bool? defaultSettings = this.Vm.DefaultSettings;
+            bool? defaultSettings = this.Vm.DefaultSettings.Batch_Entry;
             if (defaultSettings.GetValueOrDefault())
             {
                 this.FocusCell(this.Vm.SelectedIndex, ResourceTable.GetString(307));
@@ -521,7 +521,7 @@ namespace InventoryPlus.Views
                     int row = this.Vm.SelectedIndex;
                     int col = this.GetFieldIndex(this.grdEstimation.CurrentColumn.FieldName);
                     Business.Data.Estimation_details itm = (Business.Data.Estimation_details)this.grdEstimation.CurrentItem;
-                    bool? defaultSettings = this.Vm.DefaultSettings;
+                    bool? defaultSettings = this.Vm.DefaultSettings.Batch_Entry;
                     if (defaultSettings.GetValueOrDefault(false)
                         && this.grdEstimation.CurrentColumn.FieldName == ResourceTable.GetString(485)
                         && (itm == null || itm.batch == null || itm.batch.Length == 0))
@@ -632,7 +632,7 @@ namespace InventoryPlus.Views
             {
                 e.Handled = true;
                 ItemsSearch.Instance.ShowDialog();
-                if (ItemsSearch.Instance.tbProductDetails.Text.Length == 0 && ItemsSearch.Instance.SelectedItem > 0 && this.Vm.SelectedIndex >= 0)
+                if (ItemsSearch.Instance.tbProductDetails.SelectedIndex == 0 && ItemsSearch.Instance.SelectedItem > 0 && this.Vm.SelectedIndex >= 0)
                 {
                     this.Vm.EstimationDetails[this.Vm.SelectedIndex].pid = ItemsSearch.Instance.SelectedItem;
                     this.FocusCell(this.Vm.SelectedIndex, this.grdEstimation.Columns[ResourceTable.GetString(497)].FieldName);

@@ -27,10 +27,10 @@ namespace InventoryPlus.Views
             {
                 // The company row is read twice, once for the symbol and once for the decimal
                 // count. If it is missing, no symbol is appended and amounts get two decimals.
-                company Company = new company(DBConnectionName).SelectByKey(CompanySetting.Company);
+                company Company = InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();
                 var currenyCode = (Company == null ? "" : Company.home_cr_symbol) ?? "";
 
-                var homeCr = new company(DBConnectionName).SelectByKey(CompanySetting.Company);
+                var homeCr = InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();
                 int companyCr = (homeCr == null ? 2 : homeCr.home_cr);
 
                 if (data.UnPaidSaleInvoicesCount != null)

@@ -4,6 +4,7 @@ using System;
 using System.Linq;
 using System.Windows;
 using System.Windows.Input;
+using Constants = Business.Data.Constants;
 
 namespace InventoryPlus.Views
 {

@@ -10,6 +10,7 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Markup;
 using AccessRights = Business.Data.Constants.AccessRights;
+using Constants = InventoryPlus.Library.ScreenConstants;
 
 namespace InventoryPlus.Views
 {

@@ -6,6 +6,7 @@ using System.Windows.Input;
 using InventoryPlus.Library;
 using InventoryPlus.ViewModel;
 using static Business.Data.Constants;
+using Constants = InventoryPlus.Library.ScreenConstants;
 
 namespace InventoryPlus.Views
 {

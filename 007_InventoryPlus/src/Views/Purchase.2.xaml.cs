@@ -148,7 +148,7 @@ namespace InventoryPlus.Views
             if (Vm.PurchaseInvoice.Count() > 0)
                 grdPurchase.CurrentItem = Vm.PurchaseInvoice.ElementAt(Vm.PurchaseInvoice.Count() - 1);
 
-            if (Vm.DefaultSettings)
+            if (Vm.DefaultSettings.Barcode_Entry == true)
             {
                 ExecuteGridAction(Vm.SelectedIndex, ResourceTable.GetString(3328));
             }

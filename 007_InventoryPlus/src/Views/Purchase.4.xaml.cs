@@ -37,7 +37,7 @@ namespace InventoryPlus.Views
                     var currentSelectedRow = Vm.SelectedIndex;
                     var currentSelectedColumn = FindGridColumn(grdPurchase.CurrentColumn.FieldName);
                     var selectedPurchaseSav = (Purchase_invoice)grdPurchase.SelectedItem;
-                    bool? defaultValue = Vm.DefaultSettings;
+                    bool? defaultValue = Vm.DefaultSettings.Barcode_Entry;
                     // With default settings on and no item named yet, the cursor stays on this
                     // column instead of moving on.
                     if (defaultValue == true && grdPurchase.CurrentColumn.FieldName == Constants.ColumnNames.IsAutoGenerate)
@@ -158,7 +158,7 @@ namespace InventoryPlus.Views
                             {
                                 // Answering No clears the batch under default settings, or sends
                                 // the cursor back to the barcode column otherwise.
-                                if (Vm.DefaultSettings == true)
+                                if (Vm.DefaultSettings.Batch_Entry == true)
                                 {
                                     selectedPurchaseSav.btch_no = "";
                                     ExecuteGridAction(currentSelectedRow, Constants.ColumnNames.IsAutoGenerate);

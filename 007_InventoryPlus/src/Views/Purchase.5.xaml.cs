@@ -44,10 +44,10 @@ namespace InventoryPlus.Views
                 purchaseItemDlg.Vm = Vm;
                 purchaseItemDlg.item = RepositoryServiceRouter.Instance.GetItemById(selectedItm.item_id);
                 purchaseItemDlg.SelectedPurchaseInvoice = selectedItm;
-                purchaseItemDlg.lblMaterialName.Text = purchaseItemDlg.item.item_name;
+                purchaseItemDlg.lblMaterialName.Content = purchaseItemDlg.item.item_name;
 
                 // Missing supplier or plant ids are passed as their default of 0.
-                purchaseItemDlg.grdItemTransactions.ItemsSource = Vm.getItemPartyTransactions(selectedItm.item_id, Vm.SelectedPurchaseHeader.supplier_id.GetValueOrDefault(), Vm.SelectedPurchaseHeader.plant_id.GetValueOrDefault());
+                purchaseItemDlg.grdItemTransactions.ItemsSource = Vm.getItemPartyTransactions(selectedItm.item_id, Vm.SelectedPurchaseHeader.supplier_id.GetValueOrDefault(), Vm.SelectedPurchaseHeader.plant_id.GetValueOrDefault().ToString());
                 purchaseItemDlg.cmbLocations.ItemsSource = Vm.LocationsColl;
 
                 // Unit pickers are shown only for items that have alternate units. Unit type 9 is
@@ -337,15 +337,15 @@ namespace InventoryPlus.Views
         /// </summary>
         private Sales_Ledger SelectBatchStock(Items selectedItem)
         {
-            var stockLedgerColl = RepositoryServiceRouter.Instance.GetStockByBatch(SiteContext.CurrentSite, selectedItem, null, "Purchase", "", "", Utility.Instance.GetSelectedLocationId(Vm.selectedLocation));
+            List<Sales_Ledger> stockLedgerColl = RepositoryServiceRouter.Instance.GetStockByBatch(SiteContext.CurrentSite, selectedItem, null, "Purchase", "", "", Utility.Instance.GetSelectedLocationId(Vm.selectedLocation));
 
             if (stockLedgerColl != null)
             {
                 if (stockLedgerColl.Count() > 0)
                 {
                     InventoryPlus.Views.Sales.BatchStock batchStockDlg = new InventoryPlus.Views.Sales.BatchStock();
-                    batchStockDlg.Vm = Vm;
-                    batchStockDlg.stockLedgerColl = stockLedgerColl.Where(s => (s.quantity ?? 0) > 0).ToList();
+                    batchStockDlg.DataContext = Vm;
+                    batchStockDlg.stockLedgerColl = stockLedgerColl.Where(s => s.quantity > 0).ToList();
                     batchStockDlg.Title = string.Format(Application.Current.Resources["frmBatchStock"].ToString(), "Purchase", selectedItem.item_name);
 
                     batchStockDlg.ShowDialog();

@@ -105,7 +105,7 @@ namespace InventoryPlus.Views
 						// With exactly one file template, the import runs directly on that
 						// template's sheet; otherwise the import dialog is opened with the path
 						// filled in.
-						Vm.PurchaseInvoice = Vm.ImportPurchase(filePath, Vm.FileTemplateColl.FirstOrDefault()?.Sheet_name).Result.ToObservableCollection<Purchase_invoice>();
+						Vm.PurchaseInvoice = Vm.ImportPurchase(filePath, Vm.FileTemplateColl.FirstOrDefault()?.FileTemplateId ?? 0).Result.ToObservableCollection<Purchase_invoice>();
 					}
 					else
 					{

@@ -241,7 +241,7 @@ namespace InventoryPlus.Views
             grdPurchase.View.CommitEditing();
             int requirCount = ViewModel.PurchaseInvoice.Where(s => s.Itm_Id == 0).Count();
             int pricecount = ViewModel.PurchaseInvoice.Where(s => s.Price <= 0).Count();
-            int unitcount = ViewModel.PurchaseInvoice.Where(s => s.Unit == 0).Count();
+            int unitcount = ViewModel.PurchaseInvoice.Where(s => s.Unit.ToInt() == 0).Count();
             // A row with no item, a price of zero or below, or no unit stops the save. Only one
             // message is shown, in that order.
             if ((pricecount > 0) || (requirCount > 0) || (unitcount > 0))
@@ -585,7 +585,7 @@ namespace InventoryPlus.Views
                             if (UoM.Item_Id != 0)
                             {
                                 itm = InventoryPlus.Service.ServiceFactory.Inventory.GetItemById(UoM.Item_Id);
-                                if (itm != null && UoM.Uom_Id == itm.U_Name)
+                                if (itm != null && UoM.Uom_Id == itm.UnitId)
                                     purchaseItem.Qty = UoM.Conversion_Qty;
                                 else
                                 {

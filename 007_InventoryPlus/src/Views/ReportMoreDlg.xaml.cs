@@ -177,7 +177,7 @@ namespace InventoryPlus.Views
             if (string.IsNullOrEmpty(Vm.SelectedReportsMoreInfo.Name)) return;
             UiHelper.BeginBusyCheck();
 
-            var widnwLabelReport = Common.Utilities.Extensions.CreateThemedWindow();
+            var widnwLabelReport = new ThemedWindow();
 
             widnwLabelReport.Height = 500;
             widnwLabelReport.Width = 1100;

@@ -121,7 +121,7 @@ namespace InventoryPlus.Views
             #endregion
 
             UiHelper.BeginBusyCheck();
-            long? stCurrentProcessingStatus = await ViewModel2.Save(true);
+            long? stCurrentProcessingStatus = await ViewModel2.Save(1);
 
             //Status
             lblStatusDescription.Text = Messages.getMessage((int)MessageType.Information, Labels.getLabel(1013), stCurrentProcessingStatus.ToString(), Labels.getLabel(1017));

@@ -189,7 +189,7 @@ namespace InventoryPlus.Views
                      // SaveLayoutsAndExit uses the same ids, so both paths write the same records.
                      this.ViewModel2.GridLayout.layout_Id = 4;
                  }
-                 this.ViewModel2.GridLayout.layout_content = stream.ReadToEnd();
+                 this.ViewModel2.GridLayout.layout_content = Encoding.UTF8.GetBytes(stream.ReadToEnd());
                  Library.Utility.Instance.SaveLayout(this.ViewModel2.GridLayout);
              }
         }
@@ -308,7 +308,7 @@ namespace InventoryPlus.Views
                         // current columns.
                         try
                         {
-                            this.grdSales.RestoreLayoutFromStream(Library.Utility.Instance.GetString(this.ViewModel2.GridLayout.layout_content));
+                            this.grdSales.RestoreLayoutFromStream(new MemoryStream(this.ViewModel2.GridLayout.layout_content));
                         }
                         catch (Exception ex)
                         {

@@ -164,10 +164,10 @@ namespace InventoryPlus.Views
                             SelectedStore.Quantity = (int)selectedStoreItem.Quantity;
                             SelectedStore.Discount = 0;
                             SelectedStore.Tax = GetDefaultTaxFromDB();
-                            // On an invoice whose SalesInvoice is above zero, a line that already
+                            // On an invoice that already has lines, a line that already
                             // has an Amount gets Tax_Amount 0. Any other line gets null.
                             // Discount_Amount is 0 in both branches.
-                            if (Vm.SalesInvoice > 0 && (grdSales.CurrentItem as Sales_Ledger) != null && (grdSales.CurrentItem as Sales_Ledger).Amount > 0)
+                            if (Vm.SalesInvoice.Count > 0 && (grdSales.CurrentItem as Sales_Ledger) != null && (grdSales.CurrentItem as Sales_Ledger).Amount > 0)
                             {
                                 SelectedStore.Discount_Amount = 0;
                                 SelectedStore.Tax_Amount = 0;
@@ -209,7 +209,7 @@ namespace InventoryPlus.Views
                         Items item = ServiceFactory.Inventory.GetItemById(itemId);
                         if (ProcessSelectedItem(item))
                         {
-                            if (Vm.SalesInvoice > 0 &&
+                            if (Vm.SalesInvoice.Count > 0 &&
                                 grdSales.CurrentItem != null)
                             {
                                 // On an invoice whose SalesInvoice is above zero, a current line

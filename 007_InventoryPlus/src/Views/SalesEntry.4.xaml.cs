@@ -48,7 +48,7 @@ namespace InventoryPlus.Views
           selectedItem = Service.ServiceFactory.Inventory.SearchItemsAsync(searchData.ItemName
             , 1
             , Constants.ItemSearchField.ITEM_CODE
-            , preciseMatch: true).Result.FirstOrDefault();
+            , exactMatch: true).Result.FirstOrDefault();
           if (selectedItem == null)
           {
             if(Vm.EnableWeighingMachineBarcodeScanning && txtItemSearch.Text.Length > Vm.WeighingScaleCheckSum.Length )
@@ -66,14 +66,14 @@ namespace InventoryPlus.Views
                 if(barcode.Length == (Vm.WeighingScalePLUCodeWidth + Vm.WeighingScaleWeightWidth))
                 {
                   var itemCode = barcode.Substring(0, Vm.WeighingScalePLUCodeWidth);
-                  selectedItem = Service.ServiceFactory.Inventory.SearchItemsAsync(itemCode, 1, Constants.ItemSearchField.ITEM_CODE, preciseMatch: true).Result.FirstOrDefault();
+                  selectedItem = Service.ServiceFactory.Inventory.SearchItemsAsync(itemCode, 1, Constants.ItemSearchField.ITEM_CODE, exactMatch: true).Result.FirstOrDefault();
                   if (selectedItem != null)
                   {
                     // The weight digits are read as a plain number. For example, "00250" gives
                     // 250, and with a unit quantity of 1000 it becomes 0.25.
                     inlineItemQty = Convert.ToDecimal(barcode.Substring(Vm.WeighingScalePLUCodeWidth, Vm.WeighingScaleWeightWidth));
 
-                    var uomQtyList = Service.ServiceFactory.Inventory.GetUnitType(config: false).Where(x => x.id == selectedItem.item_uom);
+                    var uomQtyList = Service.ServiceFactory.Inventory.GetUnitType(forceReload: false).Where(x => x.id == selectedItem.UnitId);
                     // When the item's unit type is not found, a unit quantity of 1 leaves the
                     // weight undivided. The int cast drops any fraction of unit_qty.
                     var uomQty = uomQtyList.DefaultIfEmpty(new Unit_type
@@ -106,11 +106,11 @@ namespace InventoryPlus.Views
                       // Which quantity is used depends on which side of the unit-of-measure pair
                       // matches the item's own unit. When neither matches, the item is kept but no
                       // quantity is set.
-                      if (selectedItem != null && uomList.item_UOM == selectedItem.item_uom)
+                      if (selectedItem != null && uomList.item_UOM == selectedItem.UnitId)
                       {
                         inlineUomQty = uomList.item_qty;
                       }
-                      else if (selectedItem != null && uomList.uom_item_uom == selectedItem.item_uom)
+                      else if (selectedItem != null && uomList.uom_item_uom == selectedItem.UnitId)
                       {
 
                         inlineUomQty = uomList.uom_qty;
@@ -128,7 +128,7 @@ namespace InventoryPlus.Views
                 selectedItem = Service.ServiceFactory.Inventory.SearchItemsAsync(searchData.ItemName
                   , 1
                   , Constants.ItemSearchField.ITEM_CODE
-                  , preciseMatch: false).Result.FirstOrDefault();
+                  , exactMatch: false).Result.FirstOrDefault();
               }
             }
           }
@@ -179,7 +179,7 @@ namespace InventoryPlus.Views
           {
             selectedItem = Service.ServiceFactory.Inventory.SearchItemsAsync(searchData.ItemName
             , 1, Constants.ItemSearchField.BARCODE
-            , preciseMatch: true).Result.FirstOrDefault()
+            , exactMatch: true).Result.FirstOrDefault()
           };
 
           IsValidSearch = ProcessSelectedItem(item.selectedItem);

@@ -15,6 +15,7 @@ using InventoryPlus.Library;
 using System.Drawing.Printing;
 using System.Windows.Interop;
 using InventoryPlus.Reports;
+using InventoryPlus.Converters;
 using System.Windows.Threading;
 using InventoryPlus.Views.Accounts;
 using InventoryPlus.Views.Sales;

@@ -98,7 +98,7 @@ namespace InventoryPlus.Views
                     item.UomBaseCost = item.ItemRate;
                     // When the rate is converted for the unit, Handled is set so the grid does not
                     // overwrite the new rate.
-                    if (item.ItemPackage != item.ItemRate && item.ToItemUomCost != item.UomBaseCost)
+                    if (item.ItemPackage.ToDecimal() != item.ItemRate && item.ToItemUomCost != item.UomBaseCost)
                     {
                         e.Handled = true;
                         item.ItemRate = GlobalUtil.GetItemUOM(item, itemUom);

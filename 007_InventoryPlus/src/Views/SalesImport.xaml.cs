@@ -287,13 +287,13 @@ public partial class SalesImport : ThemedWindow
                 // lines in the group are overwritten with them.
                 var sl = objSales.Where(s => s.NO == item).FirstOrDefault();
                 Vm.IsEdit = true;
-                Vm.SelectedSalesHeader.InvNo = item;
+                Vm.SelectedSalesHeader.InvNo = item.ToString();
                 Vm.SelectedSalesHeader.InvoiceDate = sl.INVDATE ?? InventoryPlus.Library.Utility.Instance.LoginDate;
                 Vm.OldSelectedSalesHeader = new Sales_header();
                 Vm.OldSelectedSalesHeader.InvNo = Vm.SelectedSalesHeader.InvNo;
                 Vm.OldSelectedSalesHeader.InvoiceDate = Vm.SelectedSalesHeader.InvoiceDate;
                 Vm.OldSelectedSalesHeader.DueDate = Vm.SelectedSalesHeader.DueDate;
-                if (sl.CUSTOMER > 0)
+                if (sl.CUSTOMER.ToLong() > 0)
                 {
                     Vm.SelectedSalesHeader.CustomerTra = sl.CUSTOMER;
                 }

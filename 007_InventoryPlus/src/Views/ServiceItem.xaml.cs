@@ -54,7 +54,7 @@ namespace InventoryPlus.Views
                                 SelectedWorkOder.Service_Schedule.Service_status = 2;
                                 // The first configured service type becomes the default, as in
                                 // "Repair,Check" giving "Repair".
-                                SelectedWorkOder.Service_Schedule.Service_type = itemParent.description_memo_text?.Split(',').FirstOrDefault();
+                                SelectedWorkOder.Service_Schedule.service_type_enum = itemParent.description_memo_text?.Split(',').FirstOrDefault();
                                 SelectedWorkOder.Service_Schedule.Service_CreationDate = DateTime.Now;
                                 SelectedWorkOder.Service_Schedule.IsCompleted = false;
                             }
@@ -110,7 +110,7 @@ namespace InventoryPlus.Views
                         }).ToList();
                         cmbServiceStatus.ItemsSource = mstrServiceStatus.ToList();
 
-                        var lstEmps = ServiceFactory.BusinessData.GetBrokers(false);
+                        IEnumerable<object> lstEmps = ServiceFactory.BusinessData.GetBrokers(false);
                         lstEmps = lstEmps ?? Enumerable.Empty<object>();
                         var chargingrefs = (lstEmps) ?? Enumerable.Empty<object>();
                         mstrServiceTechnician = chargingrefs.Select(emp => new ChoiceList()

@@ -61,10 +61,10 @@ namespace InventoryPlus.Views
 
 			// Save re-runs the full credential match instead of trusting the earlier Validate
 			// click, because the fields can be edited after validation. If nothing matches, val is
-			// null and is passed to UpdatePassword as is.
+			// null and id 0 is passed to UpdatePassword, which then updates no user.
 			var val = Vm.UsersColl.Where(isCorrectCredentails).FirstOrDefault();
 			// The confirmation value is saved; it equals the new password by this point.
-			if (Vm.UpdatePassword(val, txtCnfPassword.Password))
+			if (Vm.UpdatePassword(val?.Id ?? 0, txtCnfPassword.Password))
 			{
 				MessagesHelper.ShowSaveMessage();
 				DialogResult = true;

@@ -52,7 +52,7 @@ namespace InventoryPlus.Views {
             }
                 
             
-            if (Vm.UpdatePassword(Vm.SelectedItem, txtCnfPassword.Password))
+            if (Vm.UpdatePassword(Vm.SelectedItem.Id, txtCnfPassword.Password))
             {
                 new UserAuthenticator().Logout();
                 FCMessageBox.Show(Inventoryplus.Resources_Account.PasswordChangedLoginAgain, LocalResources.Resource.ErrorMessage, MessageBoxButton.OK, MessageBoxImage.Information);

@@ -444,7 +444,7 @@ namespace InventoryPlus.Views
 
             // When no voucher matches the number and date, the screen resets for a new voucher but
             // keeps the typed number and date, so the user's key is not lost.
-            if (!Vm.loadVoucher(Convert.ToString(txtNumber.EditValue), txtDate.DateTime, voucherType))
+            if (!Vm.loadVoucher(Convert.ToInt64(txtNumber.EditValue), txtDate.DateTime, voucherType))
             {
                 string voucherNo = Vm.Header.VoucherNo;
                 DateTime? voucherDate = Vm.Header.Date;

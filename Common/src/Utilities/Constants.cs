@@ -18,6 +18,11 @@ namespace Common.Utilities
     {
         public static Firm CurrentFirm { get; set; } = new Firm();
 
+        /// <summary>Holder of the global preference values (007 CallSiteHolder imports it with using static).</summary>
+        public static class GlobalPreferenceValue
+        {
+        }
+
         public static Firm GetFirm() => CurrentFirm;
 
         public static List<long> GetBranches(Firm firm) => firm.Branches;

@@ -59,5 +59,33 @@ namespace Common.Utilities
             if (value == null) return "";
             return trim ? value.Trim() : value;
         }
+
+        /// <summary>Whether the branch keeps its stock in more than one location.</summary>
+        public static bool HasMultiLocation(Business.Data.Branch_Info branch) => (branch?.BranchLocations?.Count ?? 0) > 1;
+
+        /// <summary>Serial number of the machine's first disk drive (the audit trail's machine code); "" where it cannot be read.</summary>
+        public static string GetHdIndSerialNumber()
+        {
+            try
+            {
+                using (var searcher = new System.Management.ManagementObjectSearcher("SELECT SerialNumber FROM Win32_DiskDrive"))
+                {
+                    foreach (var drive in searcher.Get())
+                        return (drive["SerialNumber"] as string ?? "").Trim();
+                }
+            }
+            catch (Exception)
+            {
+                // No WMI (Mono, Linux): no serial.
+            }
+            return "";
+        }
+
+        /// <summary>The file <paramref name="file"/> (given as "\name") in <paramref name="folder"/>, read into memory.</summary>
+        public static Stream LoadStreamFromTextFile(string folder, string file)
+        {
+            var path = Path.Combine(folder ?? "", (file ?? "").TrimStart('\\', '/'));
+            return new MemoryStream(File.ReadAllBytes(path));
+        }
     }
 }

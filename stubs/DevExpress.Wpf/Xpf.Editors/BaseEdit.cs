@@ -78,7 +78,9 @@ namespace DevExpress.Xpf.Editors
         }
 
         /// <summary>The text the editor shows for its EditValue.</summary>
-        public string DisplayText => GetDisplayText(EditValue);
+        string displayText;
+        /// <summary>The text the editor shows: the one set, else the value as text.</summary>
+        public string DisplayText { get => displayText ?? GetDisplayText(EditValue); set => displayText = value; }
 
         public event EditValueChangedEventHandler EditValueChanged
         {

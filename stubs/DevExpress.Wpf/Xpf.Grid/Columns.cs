@@ -131,5 +131,12 @@ namespace DevExpress.Xpf.Grid
 
     public class GridSummaryItemCollection : ObservableCollection<GridSummaryItem>
     {
+        /// <summary>Adds a summary of the kind over the field and returns it.</summary>
+        public GridSummaryItem Add(SummaryItemType summaryType, string fieldName)
+        {
+            var item = new GridSummaryItem { SummaryType = summaryType, FieldName = fieldName };
+            Add(item);
+            return item;
+        }
     }
 }

@@ -291,6 +291,13 @@ namespace DevExpress.Xpf.Grid
             ActiveEditor = new TextEdit { EditValue = args.Value };
         }
 
+        /// <summary>Opens the editor as ShowEditor() does; selectAll selects its whole text.</summary>
+        public void ShowEditor(bool selectAll)
+        {
+            ShowEditor();
+            if (selectAll) (ActiveEditor as TextEdit)?.SelectAll();
+        }
+
         /// <summary>Writes the open editor's value into the cell (through the view's validation) and keeps the editor open.</summary>
         public bool PostEditor()
         {
@@ -308,6 +315,14 @@ namespace DevExpress.Xpf.Grid
         {
             bool committed = PostEditor();
             if (committed) ActiveEditor = null;
+            return committed;
+        }
+
+        /// <summary>As CommitEditing(); force closes the editor even where validation refuses the value.</summary>
+        public bool CommitEditing(bool force)
+        {
+            bool committed = CommitEditing();
+            if (force) ActiveEditor = null;
             return committed;
         }
 

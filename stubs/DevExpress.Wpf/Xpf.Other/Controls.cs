@@ -52,6 +52,9 @@ namespace DevExpress.Xpf.Charts
     {
         public object Palette { get; set; }
 
+        /// <summary>The chart's legends.</summary>
+        public LegendCollection Legends { get; } = new LegendCollection();
+
         /// <summary>Reads the data source again (this stand-in draws nothing, so there is nothing to redraw).</summary>
         public void UpdateData() { }
 
@@ -65,6 +68,14 @@ namespace DevExpress.Xpf.Charts
             get { return GetValue(DataSourceProperty); }
             set { SetValue(DataSourceProperty, value); }
         }
+    }
+
+    public class Legend : Control
+    {
+    }
+
+    public class LegendCollection : System.Collections.ObjectModel.ObservableCollection<Legend>
+    {
     }
 }
 

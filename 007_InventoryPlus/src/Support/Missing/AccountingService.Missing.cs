@@ -4,6 +4,7 @@
 // OWN:InventoryPlus.Service.AccountingService   sites: 
 namespace InventoryPlus.Service {
 partial class AccountingService {
-    public Business.Data.Heads GetHeadById(dynamic cashHeadId) => default;   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:108
+    // the head of that id among the cached heads
+    public Business.Data.Heads GetHeadById(long headId) => System.Linq.Enumerable.FirstOrDefault(GetAllHeads(), h => h.Id == headId);   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:108
 }
 }

@@ -14,7 +14,7 @@ partial class App {
         public partial class UserGroup {
             public BranchGroup Branch { get; set; } = new BranchGroup();
             public partial class BranchGroup {
-                public char BranchName { get; set; }
+                public string BranchName { get; set; }
             }
             public string UserName { get; set; }
         }

@@ -4,8 +4,20 @@
 // OWN:InventoryPlus.Views.Reports.BarcodeLabelPrintingReport   sites: 
 namespace InventoryPlus.Views.Reports {
 partial class BarcodeLabelPrintingReport {
-    internal dynamic btnEditRow_Click { get; set; }   // BarcodeLabelPrintingReport.g.cs:223
-    internal dynamic btnRemoveRow_Click { get; set; }   // BarcodeLabelPrintingReport.g.cs:231
+    // the row buttons of grdBarcode (BarcodeLabelPrintingReport.xaml): Edit focuses the row and opens the item editor, as AddNewRow does
+    void btnEditRow_Click(object sender, System.Windows.RoutedEventArgs e) {   // BarcodeLabelPrintingReport.g.cs:223
+        int index = ObjbarcodeReportList.IndexOf(sender.RowOf() as Business.Data.BarcodeReportList);
+        if (index < 0) return;
+        grdBarcode.View.FocusedRowHandle = index;
+        grdBarcode.CurrentColumn = grdBarcode.Columns[1];
+        grdBarcode.View.ShowEditor(true);
+    }
+    // Remove drops the row; Print stays enabled only while rows remain
+    void btnRemoveRow_Click(object sender, System.Windows.RoutedEventArgs e) {   // BarcodeLabelPrintingReport.g.cs:231
+        if (!ObjbarcodeReportList.Remove(sender.RowOf() as Business.Data.BarcodeReportList)) return;
+        grdBarcode.RefreshData();
+        btnPrint.IsEnabled = ObjbarcodeReportList.Count > 0;
+    }
     internal void ShowPreviewDialog() { }   // MainWindow.3.xaml.cs:185
 }
 }

@@ -4,7 +4,9 @@
 // OWN:InventoryPlus.Views.Sales.BatchStock   sites: 
 namespace InventoryPlus.Views.Sales {
 partial class BatchStock {
-    internal dynamic LabelText { get; set; }   // StockJournal.xaml.cs:289
-    internal InventoryPlus.ViewModel.SalesViewModel ViewModel { get; set; }   // SalesEntry.13.xaml.cs:284
+    // the caption callers give the batch list (MaterialOutRegister sets Title the same way)
+    internal string LabelText { get => Title; set => Title = value; }   // StockJournal.xaml.cs:289
+    // the dialog's view model under the name SalesEntry.13 uses (Vm)
+    internal InventoryPlus.ViewModel.SalesViewModel ViewModel { get => Vm; set => Vm = value; }   // SalesEntry.13.xaml.cs:284
 }
 }

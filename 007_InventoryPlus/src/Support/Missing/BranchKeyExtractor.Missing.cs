@@ -3,5 +3,6 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:BranchKeyExtractor   sites: 
 partial class BranchKeyExtractor {
-    public static object Normalize(dynamic arg0) => default;   // PurchaseViewModel.8.cs:132, PurchaseViewModel.8.cs:139, PurchaseViewModel.8.cs:146
+    // a name without the spaces around it
+    public static string Normalize(string name) => name?.Trim();   // PurchaseViewModel.8.cs:132, PurchaseViewModel.8.cs:139, PurchaseViewModel.8.cs:146
 }

@@ -4,7 +4,15 @@
 // OWN:InventoryPlus.Views.BrokerageDlg   sites: 
 namespace InventoryPlus.Views {
 partial class BrokerageDlg {
-    internal dynamic btnEdit_Click { get; set; }   // BrokerageDlg.g.cs:290
-    internal void CloseDialog() { }   // BrokerageDlg.xaml.cs:229
+    // the row's "..." button (Tag = the broker's ID): the broker becomes the one edited in the entry fields
+    void btnEdit_Click(object sender, System.Windows.RoutedEventArgs e) {   // BrokerageDlg.g.cs:290
+        long id = System.Convert.ToInt64((sender as System.Windows.FrameworkElement)?.Tag ?? 0L);
+        var broker = Vm.BrokerColl?.Find(b => b.ID == id);
+        if (broker == null) return;
+        Vm.SelectedItem = broker;
+        txtName.Focus();
+    }
+    // the Close button (btnClose_Click) closes the dialog
+    internal void CloseDialog() => Close();   // BrokerageDlg.xaml.cs:229
 }
 }

@@ -5,25 +5,31 @@
 namespace InventoryPlus.Service {
 partial class BusinessDataService {
 partial class BusinessDataCache {
+    // the service's pieces name the same three lists and the one load time in several ways: they are joined here onto
+    // BrokerColl, DiscountCoupons, CustomerMasters and lastUpdated (kept in UTC, as IsExpired reads it)
     public System.Collections.ObjectModel.ObservableCollection<Business.Data.Brokerage> BrokerCollection { get; set; }   // BusinessDataService.cs:220, BusinessDataService.cs:358, BusinessDataService.cs:362
-    public void ClearBrokers() { }   // BusinessDataService.cs:238
-    public void ClearCustomerMasters() { }   // BusinessDataService.cs:318
-    public void ClearDiscountCoupons() { }   // BusinessDataService.cs:278
-    public dynamic CustomerColl { get; set; }   // BusinessDataService.6.cs:125, BusinessDataService.6.cs:129, BusinessDataService.6.cs:141
-    public System.Collections.Generic.List<Business.Data.Customer_Master> CustomerMasterColl { get; set; }   // BusinessDataService.5.cs:71, BusinessDataService.cs:88, BusinessDataService.cs:304
+    public void ClearBrokers() { BrokerColl = null; BrokerCollection = null; }   // BusinessDataService.cs:238
+    public void ClearCustomerMasters() { CustomerMasters = null; CustomerMasterCollection = null; }   // BusinessDataService.cs:318
+    public void ClearDiscountCoupons() { DiscountCoupons = null; DiscountCouponCollection = null; }   // BusinessDataService.cs:278
+    public System.Collections.Generic.List<Business.Data.Customer_Master> CustomerColl { get => CustomerMasters; set => CustomerMasters = value; }   // BusinessDataService.6.cs:125, BusinessDataService.6.cs:129, BusinessDataService.6.cs:141
+    public System.Collections.Generic.List<Business.Data.Customer_Master> CustomerMasterColl { get => CustomerMasters; set => CustomerMasters = value; }   // BusinessDataService.5.cs:71, BusinessDataService.cs:88, BusinessDataService.cs:304
     public System.Collections.ObjectModel.ObservableCollection<Business.Data.Customer_Master> CustomerMasterCollection { get; set; }   // BusinessDataService.cs:305, BusinessDataService.cs:422, BusinessDataService.cs:426
-    public dynamic DiscCouponColl { get; set; }   // BusinessDataService.2.cs:291, BusinessDataService.2.cs:294, BusinessDataService.2.cs:298
-    public System.Collections.Generic.List<dynamic> DiscountColl { get; set; }   // BusinessDataService.6.cs:124, BusinessDataService.6.cs:128, BusinessDataService.6.cs:140
-    public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscountCouponColl { get; set; }   // BusinessDataService.5.cs:70, BusinessDataService.cs:83, BusinessDataService.cs:264
+    public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscCouponColl { get => DiscountCoupons; set => DiscountCoupons = value; }   // BusinessDataService.2.cs:291, BusinessDataService.2.cs:294, BusinessDataService.2.cs:298
+    public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscountColl { get => DiscountCoupons; set => DiscountCoupons = value; }   // BusinessDataService.6.cs:124, BusinessDataService.6.cs:128, BusinessDataService.6.cs:140
+    public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscountCouponColl { get => DiscountCoupons; set => DiscountCoupons = value; }   // BusinessDataService.5.cs:70, BusinessDataService.cs:83, BusinessDataService.cs:264
     public System.Collections.ObjectModel.ObservableCollection<Business.Data.Discount_Coupon> DiscountCouponCollection { get; set; }   // BusinessDataService.cs:265, BusinessDataService.cs:390, BusinessDataService.cs:394
-    public bool HasValidBrokers() => default;   // BusinessDataService.cs:336, BusinessDataService.cs:356
-    public bool HasValidCustomerMasters() => default;   // BusinessDataService.cs:404, BusinessDataService.cs:420
-    public bool HasValidDiscountCoupons() => default;   // BusinessDataService.cs:372, BusinessDataService.cs:388
-    public bool IsCacheValid { get; set; }   // BusinessDataService.cs:93
+    // a list is valid while it is loaded and the cache has not expired
+    public bool HasValidBrokers() => BrokerColl != null && !IsExpired;   // BusinessDataService.cs:336, BusinessDataService.cs:356
+    public bool HasValidCustomerMasters() => CustomerMasters != null && !IsExpired;   // BusinessDataService.cs:404, BusinessDataService.cs:420
+    public bool HasValidDiscountCoupons() => DiscountCoupons != null && !IsExpired;   // BusinessDataService.cs:372, BusinessDataService.cs:388
+    public bool IsCacheValid => HasValidBrokers() && HasValidDiscountCoupons() && HasValidCustomerMasters();   // BusinessDataService.cs:93
     public System.DateTime LastDiscountCouponsRefresh { get; set; }   // BusinessDataService.7.cs:109
-    public System.DateTime? LastLoadTime { get; set; }   // BusinessDataService.2.cs:126, BusinessDataService.2.cs:176, BusinessDataService.2.cs:186
-    public System.DateTime? LoadTime { get; set; }   // BusinessDataService.cs:73, BusinessDataService.cs:223, BusinessDataService.cs:266
-    public Business.Data.BusinessDataSet ToBusinessMasterDataSet() => default;   // BusinessDataService.cs:440
+    public System.DateTime? LastLoadTime { get => lastUpdated?.ToLocalTime(); set => lastUpdated = value?.ToUniversalTime(); }   // BusinessDataService.2.cs:126, BusinessDataService.2.cs:176, BusinessDataService.2.cs:186
+    public System.DateTime? LoadTime { get => LastLoadTime; set => LastLoadTime = value; }   // BusinessDataService.cs:73, BusinessDataService.cs:223, BusinessDataService.cs:266
+    public Business.Data.BusinessDataSet ToBusinessMasterDataSet() => new Business.Data.BusinessDataSet {   // BusinessDataService.cs:440
+        BrokerColl = BrokerColl, Brokerage = BrokerColl, Brokers = BrokerColl,
+        DiscountCouponColl = DiscountCoupons, Discount_Coupon = DiscountCoupons, CustomerMasterColl = CustomerMasters
+    };
 }
 }
 }

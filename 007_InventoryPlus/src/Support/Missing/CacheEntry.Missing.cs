@@ -6,7 +6,7 @@ namespace InventoryPlus.Service {
 partial class MasterDataService {
 partial class CacheEntry {
     public dynamic Branch_Info { get; set; }   // MasterDataService.cs:412, MasterDataService.cs:414
-    public dynamic CacheSize { get; set; }   // MasterDataService.cs:131
+    public int CacheSize { get; set; }   // MasterDataService.cs:131
     public Business.Data.company Company { get; set; }   // MasterDataService.cs:240, MasterDataService.cs:242
     public DatabaseSettingsGroup DatabaseSettings { get; set; } = new DatabaseSettingsGroup();   // MasterDataService.cs:282, MasterDataService.cs:286, MasterDataService.cs:326
     public partial class DatabaseSettingsGroup {

@@ -4,9 +4,11 @@
 // OWN:InventoryPlus.Views.Accounts.CompanyOpen   sites: 
 namespace InventoryPlus.Views.Accounts {
 partial class CompanyOpen {
-    internal cboCompanyNameGroup cboCompanyName { get; set; } = new cboCompanyNameGroup();   // MainWindow.3.cs:57
-    public partial class cboCompanyNameGroup {
-        public dynamic EditValue { get; set; }
+    // MainWindow.3.cs:57 reads the company picked in this dialog as cboCompanyName.EditValue (a combo of another version of the
+    // dialog); here the pick is the grid row's company file, CompanyFullPath (Button_Click sets it)
+    internal PickedCompany cboCompanyName => new PickedCompany { EditValue = CompanyFullPath };   // MainWindow.3.cs:57
+    internal sealed class PickedCompany {
+        public object EditValue { get; set; }
     }
 }
 }

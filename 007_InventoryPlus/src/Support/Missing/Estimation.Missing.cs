@@ -4,9 +4,19 @@
 // OWN:InventoryPlus.Views.Estimation   sites: 
 namespace InventoryPlus.Views {
 partial class Estimation {
-    internal dynamic cos { get; set; }   // Estimation.xaml.cs:354
-    internal dynamic cou { get; set; }   // Estimation.xaml.cs:369
-    internal dynamic RowActionButton_Click { get; set; }   // Estimation.g.cs:614
-    internal dynamic RowSecondActionButton_Click { get; set; }   // Estimation.g.cs:622
+    // the two row buttons of grdEstimation (Estimation.xaml): the first opens the line's item transactions (as the
+    // transactions key does), the second deletes the line (as the delete key does)
+    void RowActionButton_Click(object sender, System.Windows.RoutedEventArgs e) {   // Estimation.g.cs:614
+        if (SelectRowOf(sender)) ShowItemTransactions(Vm.EstimationDetails[Vm.SelectedIndex]);
+    }
+    void RowSecondActionButton_Click(object sender, System.Windows.RoutedEventArgs e) {   // Estimation.g.cs:622
+        if (SelectRowOf(sender)) DeleteSelectedRow();
+    }
+    bool SelectRowOf(object sender) {
+        int index = Vm.EstimationDetails.IndexOf(sender.RowOf() as Business.Data.Estimation_details);
+        if (index < 0) return false;
+        Vm.SelectedIndex = index;
+        return true;
+    }
 }
 }

@@ -4,6 +4,16 @@
 // OWN:InventoryPlus.Views.Sales.EstimationTransaction   sites: 
 namespace InventoryPlus.Views.Sales {
 partial class EstimationTransaction {
-    internal dynamic Button_Click { get; set; }   // EstimationTransaction.g.cs:220, EstimationTransaction.g.cs:229, EstimationTransaction.g.cs:240
+    // the buttons of the estimation list (EstimationTransaction.xaml), told apart by their text: Search runs the search, a row's
+    // Open picks that estimation (Estimation.BtnTransaction_Click loads it when IsSelected) and closes; the view model has no
+    // print or delete of listed estimations, so Print and Delete do nothing here
+    void Button_Click(object sender, System.Windows.RoutedEventArgs e) {   // EstimationTransaction.g.cs:220, EstimationTransaction.g.cs:229, EstimationTransaction.g.cs:240
+        string action = System.Convert.ToString((sender as System.Windows.Controls.Button)?.Content);
+        if (action == "Search") { SearchEstimation(); return; }
+        if (action != "Open" || !(sender.RowOf() is Business.Data.InvoiceSummaryReport row)) return;
+        Vm.SelectedEstimationHeader.Estimation_header_id = row.InvoiceId;
+        IsSelected = true;
+        Close();
+    }
 }
 }

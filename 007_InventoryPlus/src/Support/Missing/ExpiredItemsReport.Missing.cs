@@ -4,6 +4,5 @@
 // OWN:InventoryPlus.Views.Reports.ExpiredItemsReport   sites: 
 namespace InventoryPlus.Views.Reports {
 partial class ExpiredItemsReport {
-    internal dynamic FindParent<T0>() => default;   // ExpiredItemsReport.xaml.cs:282
 }
 }

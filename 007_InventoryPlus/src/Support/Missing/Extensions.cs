@@ -3,17 +3,31 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // EXT   sites: 
 internal static partial class MissingExtensions {
+    // an enum value's [Description] text, else its name (CompanyCreate.xaml.cs:39)
+    public static string GetDescriptionOrValue(this System.Enum value) {
+        var field = value.GetType().GetField(value.ToString());
+        var attr = field == null ? null : (System.ComponentModel.DescriptionAttribute)System.Attribute.GetCustomAttribute(field, typeof(System.ComponentModel.DescriptionAttribute));
+        return attr?.Description ?? value.ToString();
+    }
+    public static string GetDisplayText(this System.Enum value) => GetDescriptionOrValue(value);   // WorkOrderViewModel.cs:273
+    // a text builder starting with the text (MainViewModel.2.cs:202)
+    public static System.Text.StringBuilder Sb(this string value) => new System.Text.StringBuilder(value);
+    // a text, or the given default where it is empty (CallSiteHolder.2.cs:320)
+    public static string DefaultIfEmpty(this string value, string defaultValue) => string.IsNullOrEmpty(value) ? defaultValue : value;
     public static void AddDesignerParameters(this DevExpress.XtraReports.UI.XtraReport value, string reportName) { }   // ReportBuilder.xaml.cs:144
     public static void AddItems(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Generic.List<Business.Data.Items_StockReports> arg0) { }   // ProcessReportDelivery.cs:86
     public static void AddItemsAndSetSelectedItem(this DevExpress.Xpf.Editors.ComboBoxEdit value, dynamic langColl) { }   // frmUsers.xaml.cs:53, frmUsers.xaml.cs:54, frmUsers.xaml.cs:55
     public static System.Collections.Generic.List<dynamic> AsEnumerable(this System.Data.DataTable value) => default;   // Dashboard.xaml.cs:242, Dashboard.xaml.cs:305
-    public static dynamic Batch(this System.Collections.Generic.List<Business.Data.Items> value, int arg0) => default;   // StockbookReport.xaml.cs:297
-    public static System.Collections.Generic.IEnumerable<System.Collections.Generic.IEnumerable<long>> Batch(this System.Collections.Generic.List<long> value, int arg0) => default;   // GledgerReport.xaml.cs:503
-    public static dynamic Batch(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Items> value, int arg0) => default;   // FinancialReportViewModel.cs:805
-    public static void BindingValue(this System.Windows.FrameworkElement value, System.Windows.DependencyProperty textProperty, dynamic dimesion_name) { }   // SalesEntry.2.xaml.cs:138, SalesEntry.2.xaml.cs:145, SalesEntry.2.xaml.cs:152
+    // the items in runs of at most size, in order (120 items by 50: 50, 50, 20)   StockbookReport.xaml.cs:297, GledgerReport.xaml.cs:503, FinancialReportViewModel.cs:805
+    public static System.Collections.Generic.IEnumerable<System.Collections.Generic.List<T>> Batch<T>(this System.Collections.Generic.IEnumerable<T> value, int size) {
+        var run = new System.Collections.Generic.List<T>(size);
+        foreach (T item in value) { run.Add(item); if (run.Count == size) { yield return run; run = new System.Collections.Generic.List<T>(size); } }
+        if (run.Count > 0) yield return run;
+    }
     public static void Clear(this string value) { }   // SalesViewModel.8.cs:139
     public static dynamic Contains(this int value, string searchTerm) => default;   // InventoryService.2.cs:287
-    public static bool Contains(this System.Collections.Generic.Dictionary<string, string> value, dynamic selectedTheme) => default;   // LoginWindow.xaml.cs:284
+    // whether the theme map names the theme (as key or as value)   LoginWindow.xaml.cs:284
+    public static bool Contains(this System.Collections.Generic.Dictionary<string, string> value, string selectedTheme) => value != null && selectedTheme != null && (value.ContainsKey(selectedTheme) || value.ContainsValue(selectedTheme));
     public static dynamic ConvertStringToDecimal_Type(this decimal? value) => default;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
     public static dynamic ConvertStringToDecimal_Type(this long value) => default;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
     public static dynamic ConvertToString(this System.Text.StringBuilder value) => default;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
@@ -23,11 +37,13 @@ internal static partial class MissingExtensions {
     public static string Description(this Business.Data.Constants.SyncModule value) => default;   // LocationsViewModel.cs:455
     public static string DescriptiveName(this Business.Data.Constants.BrokerageType value) => default;   // SalesViewModel.20.cs:46
     public static void Dispose(this System.Collections.Generic.List<Business.Data.Item_rates> value) { }   // ViewModelFactory.cs:350
-    public static bool EqualsEx(this object value, dynamic item) => default;   // SalesEntry.xaml.cs:69, SalesEntry.xaml.cs:71
+    // the value's text equals the other's, letter case aside   SalesEntry.xaml.cs:69, SalesEntry.xaml.cs:71
+    public static bool EqualsEx(this object value, object item) => string.Equals(value?.ToString(), item?.ToString(), System.StringComparison.OrdinalIgnoreCase);
     public static void ErrorThis(this NLog.Logger value, System.Exception ex, string arg1) { }   // AppStartup.3.cs:115, AppStartup.3.cs:127, AppStartup.3.cs:157
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.2.cs:154, PurchaseViewModel.2.cs:155
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> FilterCustomFields(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // EstimationViewModel.cs:616, EstimationViewModel.cs:618
-    public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => default;   // Utility.2.cs:175
+    // the company header (company_Info row) of the open company
+    public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => RepositoryServiceRouter.Instance.GetCompanyHeader("select * from company_Info");   // Utility.2.cs:175
     public static string fix_any1ReportWhareClause(this string value, string arg0 = default) => default;   // AnalysisViewModel.cs:124, AnalysisViewModel.cs:129, AnalysisViewModel.cs:136
     public static dynamic FormatString(this string value, int customer_Id) => default;   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
     public static dynamic Get(this DevExpress.Xpf.Editors.DateEdit value) => default;   // GstExtract.6.xaml.cs:28, GstExtract.6.xaml.cs:28
@@ -35,7 +51,6 @@ internal static partial class MissingExtensions {
     public static long GetColumnNameFromFriendlyName(this Business.Data.Custom_field_master value) => default;   // SalesDetails.xaml.cs:205
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> GetCustomFieldMasterHeader(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // WorkOrderViewModel.cs:339, WorkOrderViewModel.cs:342
     public static string GetDataForCustomModifyHistory(this System.Text.StringBuilder value) => default;   // BrokerageViewModel.cs:236, BrokerageViewModel.cs:276
-    public static dynamic GetDate(this DevExpress.Xpf.Editors.DateEdit value) => default;   // VoucherTransaction.xaml.cs:67, VoucherTransaction.xaml.cs:68, GSTExtract.8.xaml.cs:21
     public static string GetDescription(this Business.Data.Constants.SyncModule value) => default;   // DBSync.cs:189
     public static dynamic GetDescription(this Business.Data.Constants.SyncOperations value) => default;   // DBSync.cs:189
     public static dynamic GetDiscountValue(this Business.Data.Discount_Coupon value) => default;   // LoyaltyRedeem.xaml.cs:53, LoyaltyRedeem.xaml.cs:92
@@ -48,8 +63,6 @@ internal static partial class MissingExtensions {
     public static object GetLoyaltyBalance(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:44, LoyaltyRedeem.xaml.cs:67
     public static dynamic GetLoyaltyRedeemAmount(this Business.Data.Sales_header value) => default;   // LoyaltyRedeem.xaml.cs:67, LoyaltyRedeem.xaml.cs:76
     public static dynamic GetMessage(this System.Windows.Markup.XmlLanguage value, string arg0) => default;   // Home.5.xaml.cs:104
-    public static dynamic GetSelectedEntities<T0>(this DevExpress.Xpf.Grid.GridControl value) => default;   // VoucherTransaction.xaml.cs:121
-    public static dynamic GetSelectedValue(this DevExpress.Xpf.Editors.ComboBoxEdit value) => default;   // VoucherTransaction.xaml.cs:72, VoucherTransaction.xaml.cs:78
     public static dynamic GetString(this string value) => default;   // UsersForgetPassword.xaml.cs:41, UsersForgetPassword.xaml.cs:45, UsersForgetPassword.xaml.cs:45
     public static dynamic GetTrimmedIfNoString(this string value) => default;   // Purchase.9.xaml.cs:64
     public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.17.cs:139
@@ -63,14 +76,13 @@ internal static partial class MissingExtensions {
     public static dynamic QueryParser(this string value, string arg0) => default;   // MaterialMovementViewModel.cs:863
     public static void RefreshSplFieldsValue(this System.Windows.Controls.ContentControl value, Business.Data.Purchase_invoice selectedPurchaseInvoice) { }   // PurchaseItem.xaml.cs:168, PurchaseItem.xaml.cs:169, PurchaseItem.xaml.cs:170
     public static void ResetSerial(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Heads> value, int arg0, Business.Data.Heads arg1) { }   // BrokerageViewModel.cs:130, BrokerageViewModel.cs:141
-    public static Business.Data.company SelectByKey(this Business.Data.company value, dynamic company) => default;   // Home.2.xaml.cs:30, Home.2.xaml.cs:33
     public static void SetDiscountValue(this Business.Data.Discount_Coupon value, decimal arg0) { }   // LoyaltyRedeem.xaml.cs:55
     public static void SetIsActive(this Business.Data.SMS_Settings value, bool arg0) { }   // SettingsSMS.xaml.cs:44
     public static void SetPrinterDistanceLeftToRight(this DevExpress.Xpf.PivotGrid.PivotGridControl value, System.Windows.Window arg0) { }   // Dashboard.xaml.cs:403, Dashboard.xaml.cs:408, Dashboard.xaml.cs:413
     public static void SetReportLayoutType(this DevExpress.Xpf.PivotGrid.PivotGridControl value, bool arg0, bool arg1) { }   // Dashboard.xaml.cs:402, Dashboard.xaml.cs:407, Dashboard.xaml.cs:412
     public static void SqliteTableFix(this System.Data.IDbConnection value) { }   // RepositoryService.4.cs:20, RepositoryService.4.cs:107, RepositoryService.4.cs:184
-    public static string StringValueOf(this Business.Data.Constants.BrokerageType value) => default;   // SettingsViewModel.cs:301
-    public static string StringValueOf(this Business.Data.Constants.FieldMask value) => default;   // SettingsViewModel.cs:397, SettingsViewModel.cs:397
+    // the text of an enum value: its [Description], else its name (SettingsViewModel.cs:301, 305, 397)
+    public static string StringValueOf(this System.Enum value) => GetDescriptionOrValue(value);
     public static string ToDbField(this string value) => default;   // WorkOrderViewModel.cs:660, WorkOrderViewModel.cs:702, WorkOrderViewModel.cs:706
     public static System.Collections.Generic.List<dynamic> ToList(this Business.Data.Item_Bundle value) => default;   // PurchaseOrderAutoGenerate.xaml.cs:550
     public static System.Collections.Generic.List<dynamic> ToList(this long value) => default;   // RepositoryService.2.cs:262

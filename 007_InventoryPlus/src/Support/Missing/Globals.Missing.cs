@@ -13,6 +13,7 @@ partial class Globals {
     public static ExclusiveDefaultDataCollectionGroup ExclusiveDefaultDataCollection { get; set; } = new ExclusiveDefaultDataCollectionGroup();   // MainViewModel.cs:168, MainViewModel.cs:169, MainViewModel.cs:196
     public partial class ExclusiveDefaultDataCollectionGroup {
         public string BROKERAGE_LABEL { get; set; }
+        public string company_name { get; set; }
     }
     public static dynamic FYEndDate { get; set; }   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
     public static dynamic FYStartDate { get; set; }   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232

@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Service.IAccountingService   sites: 
 namespace InventoryPlus.Service {
 partial interface IAccountingService {
-    Business.Data.Heads GetHeadById(dynamic cashHeadId);   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:108
+    Business.Data.Heads GetHeadById(long headId);   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:108
 }
 }

@@ -8,7 +8,7 @@ partial interface IInventoryService {
     Business.Data.cashbook GetAccountOB(long accountId, System.DateTime fromDate);   // CallSiteHolder.2.cs:44
     dynamic GetAverageItemTransactions(long item_id, long arg1, bool is_tax_inclusive, int arg3, int arg4, dynamic arg5, dynamic supplier_date);   // PurchaseViewModel.3.cs:75
     System.Collections.Generic.List<dynamic> GetBranches();   // CallSiteHolder.2.cs:206, CallSiteHolder.2.cs:214, CallSiteHolder.2.cs:254
-    dynamic GetItem(dynamic loginCredentials, long id);   // StockbookViewModel.5.cs:87
+    Business.Data.Items GetItem(object loginCredentials, long id);   // StockbookViewModel.5.cs:87
     dynamic GetItemBrandById(long brand);   // PurchaseViewModel.5.cs:149
     dynamic GetItemCategoryById(string category);   // PurchaseViewModel.5.cs:148
     dynamic GetItemStockAll(Business.Data.Items tempItem);   // StockbookViewModel.6.cs:32

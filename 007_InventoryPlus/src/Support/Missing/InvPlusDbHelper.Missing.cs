@@ -3,7 +3,7 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:InvPlusDbHelper   sites: 
 partial class InvPlusDbHelper {
-    public dynamic COMPANY_SETTINGS { get; set; }   // MainViewModel.cs:282, MainViewModel.cs:289
+    public object COMPANY_SETTINGS { get; set; }   // MainViewModel.cs:282, MainViewModel.cs:289
     // exists? CreateConnection
     public dynamic CreateConnection(string masterConnectionString) => default;   // FinancialYearWizard.xaml.cs:521
     public void SetConnectionString(string connStr, bool arg1) { }   // Home.xaml.cs:70

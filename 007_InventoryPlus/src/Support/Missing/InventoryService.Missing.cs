@@ -4,15 +4,30 @@
 // OWN:InventoryPlus.Service.InventoryService   sites: 
 namespace InventoryPlus.Service {
 partial class InventoryService {
-    internal dynamic _dbCache { get; set; }   // InventoryService.2.cs:27, InventoryService.2.cs:42, InventoryService.2.cs:53
-    internal dynamic _lockObject { get; set; }   // InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
+    internal DbCache _dbCache { get; } = new DbCache();   // InventoryService.2.cs:27, InventoryService.2.cs:42, InventoryService.2.cs:53
+    // lists cached by name; an entry made before the given time stamp (the last refresh of the store) is made again
+    internal sealed class DbCache {
+        private readonly System.Collections.Concurrent.ConcurrentDictionary<string, System.Tuple<object, System.DateTime>> entries =
+            new System.Collections.Concurrent.ConcurrentDictionary<string, System.Tuple<object, System.DateTime>>();
+        public T GetOrCreate<T>(string key, System.Func<T> factory, System.DateTime timeStamp) {
+            if (entries.TryGetValue(key, out var entry) && entry.Item2 >= timeStamp && entry.Item1 is T value)
+                return value;
+            value = factory();
+            entries[key] = System.Tuple.Create((object)value, timeStamp);
+            return value;
+        }
+        public T Get<T>(string key) => entries.TryGetValue(key, out var entry) && entry.Item1 is T value ? value : default;
+    }
+    internal System.Threading.SemaphoreSlim _lockObject { get; } = new System.Threading.SemaphoreSlim(1, 1);   // InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
     public dynamic CreateStockRegisterLedger() => default;   // MaterialInRegister.xaml.cs:212
     public Business.Data.cashbook GetAccountOB(long accountId, System.DateTime fromDate) => default;   // CallSiteHolder.2.cs:44
-    internal System.Threading.Tasks.Task GetAllItemGroupsAsync(bool useCache) => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.9.cs:230
+    // the item groups: the cached list, or read again from the database
+    internal async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_groups>> GetAllItemGroupsAsync(bool useCache) => useCache ? await GetItemsGroupsAsync() : await InvService.GetAllItemGroupsAsync();   // InventoryService.9.cs:230
     public dynamic GetAverageItemTransactions(long item_id, long arg1, bool is_tax_inclusive, int arg3, int arg4, dynamic arg5, dynamic supplier_date) => default;   // PurchaseViewModel.3.cs:75
     public System.Collections.Generic.List<dynamic> GetBranches() => default;   // CallSiteHolder.2.cs:206, CallSiteHolder.2.cs:214, CallSiteHolder.2.cs:254
-    internal dynamic GetCacheTimeStamp() => default;   // InventoryService.2.cs:33, InventoryService.2.cs:44, InventoryService.2.cs:59
-    public dynamic GetItem(dynamic loginCredentials, long id) => default;   // StockbookViewModel.5.cs:87
+    // the time the store was last loaded: cached lists older than it are read again
+    internal System.DateTime GetCacheTimeStamp() => cache.LastRefreshed ?? System.DateTime.MinValue;   // InventoryService.2.cs:33, InventoryService.2.cs:44, InventoryService.2.cs:59
+    public Business.Data.Items GetItem(object loginCredentials, long id) => GetItemById(id);   // StockbookViewModel.5.cs:87
     public dynamic GetItemBrandById(long brand) => default;   // PurchaseViewModel.5.cs:149
     public dynamic GetItemCategoryById(string category) => default;   // PurchaseViewModel.5.cs:148
     public dynamic GetItemStockAll(Business.Data.Items tempItem) => default;   // StockbookViewModel.6.cs:32
@@ -26,8 +41,11 @@ partial class InventoryService {
     public bool IsAccountLocked(System.DateTime? voc_date) => default;   // PurchaseViewModel.3.cs:392
     internal itemServiceGroup itemService { get; set; } = new itemServiceGroup();   // InventoryService.2.cs:44, InventoryService.2.cs:70
     public partial class itemServiceGroup {
-        public dynamic GetItemGroups() => default;
-        public dynamic GetUnitType() => default;
+        // the company's item groups and unit types, read from the database
+        public System.Collections.Generic.List<Business.Data.Item_groups> GetItemGroups() =>
+            System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetItem_groupsAsync("select * from Item_groups").GetAwaiter().GetResult());
+        public System.Collections.Generic.List<Business.Data.Unit_type> GetUnitType() =>
+            System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetUnit_typeAsync("select * from Unit_type").GetAwaiter().GetResult());
     }
     public int RecordCount(dynamic arg0) => default;   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:284, PurchaseViewModel.3.cs:369
     internal System.Threading.Tasks.Task SaveItemsAsync(dynamic items, System.Threading.CancellationToken cancellationToken) => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.8.cs:209, InventoryService.cs:106, InventoryService.cs:111

@@ -4,6 +4,10 @@
 // OWN:InventoryPlus.Views.ItemBundleDlg   sites: 
 namespace InventoryPlus.Views {
 partial class ItemBundleDlg {
-    internal dynamic BtnRemoveItem_Click { get; set; }   // ItemBundleDlg.g.cs:258
+    // the row's "X" (ItemBundleDlg.xaml): the line leaves the bundle (BtnAddNewBundle_Click adds them)
+    void BtnRemoveItem_Click(object sender, System.Windows.RoutedEventArgs e) {   // ItemBundleDlg.g.cs:258
+        if (Vm.SelectedBundle?.Item_Bundle_Details?.Remove(sender.RowOf() as Business.Data.Item_Bundle_Details) == true)
+            grdBundleItem.RefreshData();
+    }
 }
 }

@@ -5,6 +5,6 @@
 namespace InventoryPlus.ViewModel {
 partial class ItemDetailsViewModel {
     internal long CurrentCustomer { get; set; }   // ItemsSearch.xaml.cs:249
-    internal System.Collections.Generic.List<dynamic> ItemUom { get; set; }   // UCItemDetailsExtra.xaml.cs:99
+    internal System.Collections.Generic.List<Business.Data.Item_uom> ItemUom { get; set; } = new System.Collections.Generic.List<Business.Data.Item_uom>();   // UCItemDetailsExtra.xaml.cs:99
 }
 }

@@ -3,5 +3,6 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:ItemNameFormatter   sites: 
 partial class ItemNameFormatter {
-    public static string GetName(Business.Data.Items i) => default;   // InventoryService.5.cs:104, PurchaseViewModel.8.cs:132
+    // the item's name
+    public static string GetName(Business.Data.Items i) => i?.ItemName;   // InventoryService.5.cs:104, PurchaseViewModel.8.cs:132
 }

@@ -4,6 +4,14 @@
 // OWN:InventoryPlus.Views.ItemsDetail   sites: 
 namespace InventoryPlus.Views {
 partial class ItemsDetail {
-    internal dynamic btnBOM_Click { get; set; }   // ItemsDetail.g.cs:629, ItemsDetail.g.cs:638, ItemsDetail.g.cs:647
+    // the BOM / Taxation / Item Bundle tool buttons and the grid's "..." (ItemsDetail.xaml) share this handler: Item Bundle opens
+    // the bundle dialog, BOM and the row button the bill-of-materials dialog, as Options/Categories open theirs; the repository
+    // holds no taxation dialog, so Taxation opens nothing
+    void btnBOM_Click(object sender, System.Windows.RoutedEventArgs e) {   // ItemsDetail.g.cs:629, ItemsDetail.g.cs:638, ItemsDetail.g.cs:647
+        System.Windows.Window dialog = sender == btnItemBundle ? new ItemBundleDlg() : sender == btnTaxation ? null : (System.Windows.Window)new ItemsBOM();
+        if (dialog == null) return;
+        dialog.Owner = System.Windows.Window.GetWindow(this);
+        dialog.ShowDialog();
+    }
 }
 }

@@ -6,7 +6,7 @@ namespace InventoryPlus.ViewModel {
 partial class MainViewModel {
     internal _apiGroup _api { get; set; } = new _apiGroup();   // MainViewModel.2.cs:72
     public partial class _apiGroup {
-        public System.Threading.Tasks.Task GetTotalSalesAsync(System.Threading.CancellationToken p0, bool p1) => System.Threading.Tasks.Task.CompletedTask;
+        public System.Threading.Tasks.Task<object> GetTotalSalesAsync(System.Threading.CancellationToken p0, bool p1) => System.Threading.Tasks.Task.FromResult<object>(null);
     }
     internal dynamic Fetch_short_access(dynamic selectedDbLibrary, dynamic tRANGUID) => default;   // MainViewModel.cs:180, MainViewModel.cs:180
     internal dynamic GetDashboardData(dynamic data) => default;   // Dashboard.xaml.cs:178

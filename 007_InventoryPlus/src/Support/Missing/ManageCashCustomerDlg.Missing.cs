@@ -4,7 +4,10 @@
 // OWN:InventoryPlus.Views.Accounts.ManageCashCustomerDlg   sites: 
 namespace InventoryPlus.Views.Accounts {
 partial class ManageCashCustomerDlg {
-    internal dynamic btnGridAction_Click { get; set; }   // ManageCashCustomerDlg.g.cs:548
+    // the row's "..." (ManageCashCustomerDlg.xaml): the customer of the row is selected for editing, as a row focus does
+    void btnGridAction_Click(object sender, System.Windows.RoutedEventArgs e) {   // ManageCashCustomerDlg.g.cs:548
+        if (sender.RowOf() is Business.Data.Heads customer) SelectCustomer(customer);
+    }
     internal void UpdateCashCarryActions() { }   // ManageCashCustomerDlg.cs:316
 }
 }

@@ -6,7 +6,7 @@ namespace InventoryPlus.GeneralSettings {
 partial class PropertySettings {
     public bool AllowNegativeStock { get; set; }   // SessionUser.cs:49
     public bool AllowUpdatingPurchaseRate { get; set; }   // Purchase.5.xaml.cs:161
-    public dynamic CompanyId { get; set; }   // ItemDetailsViewModel.cs:208, ItemDetailsViewModel.cs:276, ItemDetailsViewModel.cs:357
+    public long CompanyId { get; set; }   // ItemDetailsViewModel.cs:208, ItemDetailsViewModel.cs:276, ItemDetailsViewModel.cs:357
     public long CurrentBranchID { get; set; }   // RepositoryService.5.cs:43, RepositoryService.5.cs:44, RepositoryService.5.cs:51
     public dynamic DefaultDiscountType { get; set; }   // SalesItem.xaml.cs:57
     public Employee_Master_UserGroup Employee_Master_User { get; set; } = new Employee_Master_UserGroup();   // TradersViewModel.cs:333, TradersViewModel.cs:381
@@ -20,11 +20,12 @@ partial class PropertySettings {
     }
     public bool Employee_Single_User_Login { get; set; }   // TradersViewModel.cs:333, TradersViewModel.cs:381
     public dynamic EnableDefaultStore { get; set; }   // PurchaseViewModel.11.cs:150
-    public dynamic EnableEditingDiscountFor { get; set; }   // SalesEntry.2.xaml.cs:86
+    public ItemDiscountType EnableEditingDiscountFor { get; set; }   // SalesEntry.2.xaml.cs:86
     public bool EnableKFCCess { get; set; }   // SalesSettingsProxies.cs:354
     public dynamic EnableMRP { get; set; }   // ItemDetailsViewModel.cs:41
     public bool EnableSchedulingJob { get; set; }   // InventoryPlusJobs.cs:41
-    public static dynamic FormatDateTime(System.DateTime now) => default;   // ItemsGroupsViewModel.cs:251, ItemsGroupsViewModel.cs:299
+    // a date and time as the audit notes write it
+    public static string FormatDateTime(System.DateTime now) => now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);   // ItemsGroupsViewModel.cs:251, ItemsGroupsViewModel.cs:299
     public static GetInstanceGroup GetInstance(dynamic arg0) => new GetInstanceGroup();   // MainWindow.2.xaml.cs:87, MainWindow.2.xaml.cs:113, MainWindow.2.xaml.cs:118
     public partial class GetInstanceGroup {
         public bool EnableBranch { get; set; }
@@ -34,11 +35,13 @@ partial class PropertySettings {
         public bool EnableStockAdjustment { get; set; }
         public bool EnableStockJournal { get; set; }
     }
-    public static dynamic IsClientInfoActive(Business.Data.InvPlusClientsInfo s) => default;   // AppStartup.2.cs:162, AppStartup.2.cs:301
-    public dynamic ItemsGroups { get; set; }   // ItemDetailsViewModel.cs:47, ItemDetailsViewModel.cs:71
+    public static bool IsClientInfoActive(Business.Data.InvPlusClientsInfo s) => s.IsActive;   // AppStartup.2.cs:162, AppStartup.2.cs:301
+    // the item groups the item screens offer (the inventory service's list)
+    public System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> ItemsGroups { get => itemsGroups ?? (itemsGroups = InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupsCollection()); set => itemsGroups = value; }
+    private System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> itemsGroups;   // ItemDetailsViewModel.cs:47, ItemDetailsViewModel.cs:71
     public bool Parse_enableMRP(dynamic enableMRP) => default;   // ItemDetailsViewModel.cs:41
     public object PriceFromStockLevel { get; set; }   // ItemDetailsViewModel.cs:705, ItemDetailsViewModel.cs:709
-    public dynamic RefItemId { get; set; }   // SalesViewModel.3.cs:66, SalesViewModel.3.cs:180
+    public long RefItemId { get; set; }   // SalesViewModel.3.cs:66, SalesViewModel.3.cs:180
     public long RefLocationID { get; set; }   // SalesViewModel.3.cs:87
     public System.Collections.Generic.List<Business.Data.Unit_type> UnitType { get; set; }   // ItemDetailsViewModel.cs:84, ItemDetailsViewModel.cs:87
     public UserInformationGroup UserInformation { get; set; } = new UserInformationGroup();   // TradersViewModel.cs:338, TradersViewModel.cs:386, TradersViewModel.cs:433

@@ -9,18 +9,29 @@ partial class Purchase {
     internal dynamic _errMsgSaveLayoutChanges { get; set; }   // Purchase.2.xaml.cs:66
     internal dynamic _infoQuestionTitle { get; set; }   // Purchase.2.xaml.cs:66, Purchase.2.xaml.cs:199, Purchase.2.xaml.cs:229
     internal void AfterSave() { }   // Purchase.9.xaml.cs:100
-    internal dynamic ApplyControlSettings() => default;   // Purchase.8.xaml.cs:65, Purchase.8.xaml.cs:155
+    internal void ApplyControlSettings() { }   // Purchase.8.xaml.cs:65, Purchase.8.xaml.cs:155
     internal void ApplyItemDetails(Business.Data.Purchase_invoice selectedPurchaseSav) { }   // Purchase.4.xaml.cs:105, Purchase.4.xaml.cs:310, Purchase.4.xaml.cs:321
-    internal dynamic btnChangeExpDate_Click { get; set; }   // Purchase.7.xaml.cs:344
-    internal dynamic btnDelete_Click { get; set; }   // Purchase.7.xaml.cs:199
-    internal dynamic btnExtraDiscount_Click { get; set; }   // Purchase.7.xaml.cs:350
-    internal dynamic btnRefresh_Click { get; set; }   // Purchase.7.xaml.cs:215
+    // handlers the hand-written connector (Purchase.7.xaml.cs) names, joined to the page's own pieces:
+    // the row template's expiry button opens the line's expiry date cell, the extra-discount button its special discount cell
+    void btnChangeExpDate_Click(object sender, System.Windows.RoutedEventArgs e) => EditRowCell(sender, "DateofExpiry");   // Purchase.7.xaml.cs:344
+    void btnExtraDiscount_Click(object sender, System.Windows.RoutedEventArgs e) => EditRowCell(sender, "Spl_Disc_Rate");   // Purchase.7.xaml.cs:350
+    void EditRowCell(object sender, string fieldName) {
+        int index = Vm.PurchaseInvoice.IndexOf(sender.RowOf() as Business.Data.Purchase_invoice);
+        if (index >= 0) ExecuteGridAction(index, fieldName);
+    }
+    // Delete Row removes the focused line (Purchase.2's delete command), Refresh clears the page after asking (ClearPurchase)
+    void btnDelete_Click(object sender, System.Windows.RoutedEventArgs e) => DeletePuchaseCommand_Executed(sender, e);   // Purchase.7.xaml.cs:199
+    void btnRefresh_Click(object sender, System.Windows.RoutedEventArgs e) => ClearPurchase();   // Purchase.7.xaml.cs:215
     internal void gridControl1_CellValueChange(Business.Data.Purchase_invoice item) { }   // Purchase.6.xaml.cs:178
-    internal dynamic HandleDropAsync { get; set; }   // Purchase.xaml.cs:102, Purchase.xaml.cs:113
-    internal dynamic loadCompleted { get; set; }   // Purchase.8.xaml.cs:87
-    internal dynamic LoadPurchaseAsync { get; set; }   // Purchase.7.xaml.cs:207
-    internal dynamic OnPageLoaded { get; set; }   // Purchase.xaml.cs:92
-    internal System.Windows.Input.KeyEventHandler PageKeyDown { get; set; }   // Purchase.xaml.cs:101, Purchase.xaml.cs:110
+    // a file dropped on the page is imported as on the import button (btnImport_Drop)
+    void HandleDropAsync(object sender, System.Windows.DragEventArgs e) => btnImport_Drop(sender, e);   // Purchase.xaml.cs:102, Purchase.xaml.cs:113
+    // the page's LoadCompletedEvent, raised when a load has finished
+    internal LoadCompleted loadCompleted => LoadCompletedEvent;   // Purchase.8.xaml.cs:87
+    // btnDeletePurchase's handler in the connector: loads the purchase of the entered number (LoadPurchase)
+    void LoadPurchaseAsync(object sender, System.Windows.RoutedEventArgs e) => LoadPurchase();   // Purchase.7.xaml.cs:207
+    // the page's Loaded (Purchase.8's Page_Loaded) and its key handling (Purchase.2's Window_PreviewKeyDown)
+    void OnPageLoaded(object sender, System.Windows.RoutedEventArgs e) => Page_Loaded(sender, e);   // Purchase.xaml.cs:92
+    void PageKeyDown(object sender, System.Windows.Input.KeyEventArgs e) => Window_PreviewKeyDown(sender, e);   // Purchase.xaml.cs:101, Purchase.xaml.cs:110
     internal void PrepareNextEntry() { }   // Purchase.8.xaml.cs:40, Purchase.8.xaml.cs:156
     internal void RefreshInvoiceRow(Business.Data.Purchase_invoice selectedPurchaseItm) { }   // Purchase.5.xaml.cs:275
     internal void RefreshPurchaseInvoiceLayout() { }   // Purchase.5.xaml.cs:385, Purchase.5.xaml.cs:396

@@ -4,8 +4,10 @@
 // OWN:InventoryPlus.Views.PurchaseItem   sites: 
 namespace InventoryPlus.Views {
 partial class PurchaseItem {
-    internal dynamic Button_Click { get; set; }   // PurchaseItem.g.cs:392
-    internal bool IsForm() => default;   // PurchaseItem.xaml.cs:159
+    // the OK button (PurchaseItem.xaml): the line's edits are already bound to it, the dialog closes
+    void Button_Click(object sender, System.Windows.RoutedEventArgs e) => Close();   // PurchaseItem.g.cs:392
+    // whether the dialog edits a purchase line (Purchase.5 sets SelectedPurchaseInvoice before ShowDialog)
+    internal bool IsForm() => SelectedPurchaseInvoice != null;   // PurchaseItem.xaml.cs:159
     internal ucChallanNoGroup ucChallanNo { get; set; } = new ucChallanNoGroup();   // Purchase.5.xaml.cs:71
     public partial class ucChallanNoGroup {
         public VmGroup Vm { get; set; } = new VmGroup();

@@ -4,7 +4,19 @@
 // OWN:InventoryPlus.Views.PurchaseOrderAutoGenerate   sites: 
 namespace InventoryPlus.Views {
 partial class PurchaseOrderAutoGenerate {
-    internal dynamic btnGridRow_Click { get; set; }   // PurchaseOrderAutoGenerate.g.cs:255
-    internal dynamic btnGridRowOption_Click { get; set; }   // PurchaseOrderAutoGenerate.g.cs:263
+    // the two row buttons of grdPurchase (PurchaseOrderAutoGenerate.xaml): the row button deletes the line (as Delete does),
+    // the option button opens the line's item details (as the details key does)
+    void btnGridRow_Click(object sender, System.Windows.RoutedEventArgs e) {   // PurchaseOrderAutoGenerate.g.cs:255
+        if (SelectRowOf(sender)) DeleteSelectedItem();
+    }
+    void btnGridRowOption_Click(object sender, System.Windows.RoutedEventArgs e) {   // PurchaseOrderAutoGenerate.g.cs:263
+        if (SelectRowOf(sender)) ShowItemDetails(Vm.PurchaseInvoice[Vm.SelectedIndex]);
+    }
+    bool SelectRowOf(object sender) {
+        int index = Vm.PurchaseInvoice.IndexOf(sender.RowOf() as Business.Data.PO_invoice);
+        if (index < 0) return false;
+        Vm.SelectedIndex = index;
+        return true;
+    }
 }
 }

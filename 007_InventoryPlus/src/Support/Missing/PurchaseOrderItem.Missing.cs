@@ -4,6 +4,7 @@
 // OWN:InventoryPlus.Views.PurchaseOrderItem   sites: 
 namespace InventoryPlus.Views {
 partial class PurchaseOrderItem {
-    internal dynamic Button_Click { get; set; }   // PurchaseOrderItem.g.cs:287, PurchaseOrderItem.g.cs:314
+    // the dialog's button and the transactions' row button (PurchaseOrderItem.xaml): the line's edits are bound to it, the dialog closes
+    void Button_Click(object sender, System.Windows.RoutedEventArgs e) => Close();   // PurchaseOrderItem.g.cs:287, PurchaseOrderItem.g.cs:314
 }
 }

@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.ViewModel.ReportsViewModel   sites: 
 namespace InventoryPlus.ViewModel {
 partial class ReportsViewModel {
-    internal dynamic UserAccess { get; set; }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
+    internal int UserAccess { get; set; }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
 }
 }

@@ -4,5 +4,19 @@
 // OWN:RepositoryServiceRouter   sites: 
 partial class RepositoryServiceRouter {
     public dynamic CheckExistsSDP(System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> purchaseInvoice) => default;   // PurchaseViewModel.2.cs:71, PurchaseViewModel.2.cs:77, PurchaseViewModel.2.cs:79
+    // estimates and work orders by their number, read from the company database (SalesViewModel.3.cs imports them into a sale)
+    public System.Collections.Generic.IEnumerable<Business.Data.Estimation_details> GetEstimation_details(object EstimationNumber) =>   // SalesViewModel.3.cs:28
+        QueryByKey<Business.Data.Estimation_details>("select * from Estimation_details where Estimate_No = @key", EstimationNumber);
+    public System.Collections.Generic.IEnumerable<Business.Data.Estimation_header> GetEstimation_header(object EstimationNumber) =>   // SalesViewModel.3.cs:34
+        QueryByKey<Business.Data.Estimation_header>("select * from Estimation_header where Estimate_No = @key", EstimationNumber);
+    public System.Collections.Generic.IEnumerable<Business.Data.WorkOrder_header> GetWorkOrder_header(object WONumber) =>   // SalesViewModel.3.cs:165
+        QueryByKey<Business.Data.WorkOrder_header>("select * from WorkOrder_header where WONumber = @key", WONumber);
+    public System.Collections.Generic.IEnumerable<Business.Data.Stock_register> GetStock_register(long ServiceID, int ServiceType) => new System.Collections.Generic.List<Business.Data.Stock_register>();   // SalesViewModel.3.cs:170
+    public System.Threading.Tasks.Task<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>> GetServiceScheduleAsync(int ServiceType, long ItemID, object EstimateNo = null, object WONumber = null, int Status = 0) =>   // SalesViewModel.3.cs:66, SalesViewModel.3.cs:180
+        System.Threading.Tasks.Task.FromResult<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>>(new System.Collections.Generic.List<Business.Data.Service_Schedule>());
+    private static System.Collections.Generic.List<T> QueryByKey<T>(string sql, object key) {
+        using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+            return System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<T>(connection, sql, new { key = System.Convert.ToString(key) }));
+    }
     public void SaveBomDetails(Business.Data.BOM_Header selectedBOMItem, System.Collections.Generic.List<Business.Data.BOM_Details> arg1) { }   // BOMItemsViewModel.cs:178, BOMItemsViewModel.cs:179, BOMItemsViewModel.cs:209
 }

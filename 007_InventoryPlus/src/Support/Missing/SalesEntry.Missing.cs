@@ -15,41 +15,21 @@ partial class SalesEntry {
     public partial class dbProviderFactoryGroup {
         public dynamic MethodByName(string p0, dynamic p1, dynamic p2, string p3 = default) => default;
     }
-    internal dspLinqBundleItemsSourceGroup dspLinqBundleItemsSource { get; set; } = new dspLinqBundleItemsSourceGroup();   // SalesEntry.2.xaml.cs:289, SalesEntry.2.xaml.cs:290, SalesEntry.9.xaml.cs:242
-    public partial class dspLinqBundleItemsSourceGroup {
-        public dynamic ListSource { get; set; }
-        public void Refresh() { }
-    }
-    internal dspLinqItemImageSourceGroup dspLinqItemImageSource { get; set; } = new dspLinqItemImageSourceGroup();   // SalesEntry.2.xaml.cs:283, SalesEntry.2.xaml.cs:284, SalesEntry.9.xaml.cs:238
-    public partial class dspLinqItemImageSourceGroup {
-        public dynamic ListSource { get; set; }
-        public void Refresh() { }
-    }
     internal decimal? GetDefaultTaxFromDB() => default;   // SalesEntry.3.xaml.cs:166
-    internal void InitializeAsync() { }   // AppStartup.4.cs:178, SalesEntry.xaml.cs:41
+    // the page's start: its view model (made where the page has none), report layout, sales data and customer (SalesEntry.12)
+    internal void InitializeAsync() => StartGetDataBatches();   // AppStartup.4.cs:178, SalesEntry.xaml.cs:41
     internal void InitilizeEvent() { }   // SalesEntry.xaml.cs:128
     internal bool IsReady() => default;   // SalesEntry.9.xaml.cs:48
-    internal dynamic loadCompletedHandler { get; set; }   // SalesEntry.13.xaml.cs:291, SalesEntry.13.xaml.cs:292
+    // the page's LoadCompletedEvent, raised when a load has finished (GledgerReport and InvoiceDetailsReport listen to it)
+    internal LoadCompleted loadCompletedHandler => LoadCompletedEvent;   // SalesEntry.13.xaml.cs:291, SalesEntry.13.xaml.cs:292
     internal System.Threading.Tasks.Task LoadDataAsync() => System.Threading.Tasks.Task.CompletedTask;   // SalesEntry.11.xaml.cs:51, SalesEntry.13.xaml.cs:109, SalesEntry.13.xaml.cs:124
-    internal mnuBUNDLEOFFERGroup mnuBUNDLEOFFER { get; set; } = new mnuBUNDLEOFFERGroup();   // SalesEntry.xaml.cs:170, SalesEntry.xaml.cs:171
-    public partial class mnuBUNDLEOFFERGroup {
-        public bool IsEnabled { get; set; }
-        public bool IsVisible { get; set; }
-    }
     internal dynamic OpenItemSearchForm() => default;   // SalesEntry.3.xaml.cs:33
     internal void PerformButtonAction() { }   // SalesEntry.6.xaml.cs:303
     internal System.Threading.Tasks.Task RefreshScreen() => System.Threading.Tasks.Task.CompletedTask;   // SalesEntry.11.xaml.cs:61, SalesEntry.13.xaml.cs:97
     internal string ReplaceForDisplayText(dynamic manufacturer) => default;   // SalesEntry.3.xaml.cs:88, SalesEntry.3.xaml.cs:89, SalesEntry.3.xaml.cs:90
     internal System.Threading.Tasks.Task ResetSalesState() => System.Threading.Tasks.Task.CompletedTask;   // SalesEntry.2.xaml.cs:49
     internal void ShowItemInformation() { }   // SalesEntry.13.xaml.cs:69
-    internal txtCustPhoneGroup txtCustPhone { get; set; } = new txtCustPhoneGroup();   // SalesEntry.9.xaml.cs:201, SalesEntry.9.xaml.cs:205
-    public partial class txtCustPhoneGroup {
-        public TextGroup Text { get; set; } = new TextGroup();
-        public partial class TextGroup {
-            public string GetInt() => default;
-            public bool IsNullOrEmptyTrimmed() => default;
-        }
-    }
-    internal dynamic ViewModel2 { get; set; }   // SalesEntry.13.xaml.cs:35, SalesEntry.13.xaml.cs:77, SalesEntry.13.xaml.cs:78
+    // the page's sales view model (the pieces SalesEntry.13/14 name it ViewModel2)
+    internal InventoryPlus.ViewModel.SalesViewModel ViewModel2 => Vm;   // SalesEntry.13.xaml.cs:35, SalesEntry.13.xaml.cs:77, SalesEntry.13.xaml.cs:78
 }
 }

@@ -29,8 +29,8 @@ partial class SalesViewModel {
     }
     internal object ExchangeRate { get; set; }   // SalesViewModel.cs:377, SalesViewModel.cs:383
     internal dynamic GetCompanyData() => default;   // SalesViewModel.12.cs:51
-    internal System.Threading.Tasks.Task GetPhysicalSalesItemStock_new(Business.Data.Heads customer) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.2.cs:86
-    internal System.Threading.Tasks.Task GetPhysicalSalesItemStockFromEstimation(long id) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.2.cs:85
+    internal System.Threading.Tasks.Task<System.Collections.Generic.List<dynamic>> GetPhysicalSalesItemStock_new(Business.Data.Heads customer) => System.Threading.Tasks.Task.FromResult(new System.Collections.Generic.List<dynamic>());   // SalesViewModel.2.cs:86
+    internal System.Threading.Tasks.Task<System.Collections.Generic.List<dynamic>> GetPhysicalSalesItemStockFromEstimation(long id) => System.Threading.Tasks.Task.FromResult(new System.Collections.Generic.List<dynamic>());   // SalesViewModel.2.cs:85
     internal hagGroup hag { get; set; } = new hagGroup();   // SalesViewModel.21.cs:137
     public partial class hagGroup {
         public void alki(Business.Data.Sales_header p0, long? p1) { }
@@ -75,5 +75,9 @@ partial class SalesViewModel {
     internal dynamic Settings { get; set; }   // SalesEntry.11.xaml.cs:283
     internal string strCurrencySymbol { get; set; }   // LoyaltyRedeem.xaml.cs:45, LoyaltyRedeem.xaml.cs:107
     internal void UpdateCustomFieldDataFromTempModel(Business.Data.Sales_Ledger detailRow, long cf_no, dynamic query) { }   // SalesEntry.4.xaml.cs:226, SalesEntry.4.xaml.cs:239, SalesEntry.4.xaml.cs:252
+    // the lifetime offer of an item group (minimum quantity, discount rate) and an item's own discount rate (SalesEntry's grid)
+    internal decimal GetLifeTimeOfferMinQty(long itemGroupId) => default;   // SalesEntry.7.xaml.cs:143
+    internal decimal GetLifeTimeOfferDiscountRate(long itemGroupId) => default;   // SalesEntry.7.xaml.cs:145
+    internal decimal GetItemDiscountRate(string itemCode) => default;   // SalesEntry.7.xaml.cs:161, SalesEntry.7.xaml.cs:163
 }
 }

@@ -4,6 +4,11 @@
 // OWN:InventoryPlus.ViewModel.SchedulingViewModel   sites: 
 namespace InventoryPlus.ViewModel {
 partial class SchedulingViewModel {
-    internal System.Transactions.TransactionScope GetTransactionScope() => default;   // SchedulingViewModel.cs:242, SchedulingViewModel.cs:313, SchedulingViewModel.cs:385
+    // a transaction around one schedule's database work
+    internal System.Transactions.TransactionScope GetTransactionScope() => new System.Transactions.TransactionScope();   // SchedulingViewModel.cs:242, SchedulingViewModel.cs:313, SchedulingViewModel.cs:385
+    // Common.GetDefaultDate() in the schedule queries: the date a schedule that never ran counts as last run on
+    internal static class Common {
+        public static System.DateTime GetDefaultDate() => new System.DateTime(1900, 1, 1);   // SchedulingViewModel.cs:223-231
+    }
 }
 }

@@ -4,7 +4,13 @@
 // OWN:InventoryPlus.Views.Sales.SearchCustomer   sites: 
 namespace InventoryPlus.Views.Sales {
 partial class SearchCustomer {
-    internal dynamic btnSelect_Click { get; set; }   // SearchCustomer.g.cs:368
-    internal void CancelWindow() { }   // SearchCustomer.xaml.cs:48
+    // the row's button (SearchCustomer.xaml): that customer is taken, as focusing the row does, and the dialog closes accepted
+    void btnSelect_Click(object sender, System.Windows.RoutedEventArgs e) {   // SearchCustomer.g.cs:368
+        if (!(sender.RowOf() is Business.Data.Heads customer)) return;
+        RefereshCustomerInformation(customer);
+        DialogResult = true;
+    }
+    // Escape: the dialog closes without a pick
+    internal void CancelWindow() => DialogResult = false;   // SearchCustomer.xaml.cs:48
 }
 }

@@ -40,7 +40,8 @@ partial class ServiceFactory {
     }
     internal static DapperConnGroup DapperConn { get; set; } = new DapperConnGroup();   // FinancialReportViewModel.cs:76, FinancialReportViewModel.cs:77, FinancialReportViewModel.cs:581
     public partial class DapperConnGroup {
-        public System.Data.IDbConnection Conn { get; set; }
+        // the open company database
+        public System.Data.IDbConnection Conn => InvPlusDbHelper.Instance.connection;
     }
     internal static DataManagerGroup DataManager { get; set; } = new DataManagerGroup();   // SalesViewModel.2.cs:191
     public partial class DataManagerGroup {
@@ -118,11 +119,12 @@ partial class ServiceFactory {
     }
     internal static ItemDataGroup ItemData { get; set; } = new ItemDataGroup();   // SalesViewModel.8.cs:127
     public partial class ItemDataGroup {
-        public dynamic GetItemByIds(System.Collections.Generic.IEnumerable<long?> p0) => default;
+        // the items of those ids
+        public System.Collections.Generic.List<Business.Data.Items> GetItemByIds(System.Collections.Generic.IEnumerable<long?> ids) => System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetItemByIds(System.Linq.Enumerable.Select(System.Linq.Enumerable.Where(ids, i => i.HasValue), i => i.Value)));
     }
     internal static ItemServicesGroup ItemServices { get; set; } = new ItemServicesGroup();   // PurchaseViewModel.3.cs:461
     public partial class ItemServicesGroup {
-        public System.Threading.Tasks.Task insertOrUpdatePurchaseTransactions(Business.Data.Purchase_header p0, System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> p1, int p2, bool p3) => System.Threading.Tasks.Task.CompletedTask;
+        public System.Threading.Tasks.Task<System.Tuple<bool, string>> insertOrUpdatePurchaseTransactions(Business.Data.Purchase_header p0, System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> p1, int p2, bool p3) => System.Threading.Tasks.Task.FromResult(System.Tuple.Create(false, (string)null));
     }
     internal static QueryShopServiceGroup QueryShopService { get; set; } = new QueryShopServiceGroup();   // SalesViewModel.8.cs:205
     public partial class QueryShopServiceGroup {
@@ -136,8 +138,8 @@ partial class ServiceFactory {
     internal static SalesServiceGroup SalesService { get; set; } = new SalesServiceGroup();   // SalesViewModel.8.cs:35, SalesViewModel.8.cs:54, SalesViewModel.8.cs:73
     public partial class SalesServiceGroup {
         public System.Collections.Generic.List<dynamic> GetSales_Header(dynamic p0) => default;
-        public System.Collections.Generic.List<dynamic> GetSales_Ledger(dynamic p0) => default;
-        public System.Collections.Generic.List<dynamic> GetSales_Payment(dynamic p0) => default;
+        public System.Collections.Generic.List<Business.Data.Sales_Ledger> GetSales_Ledger(object p0) => new System.Collections.Generic.List<Business.Data.Sales_Ledger>();
+        public System.Collections.Generic.List<Business.Data.Sales_payment> GetSales_Payment(object p0) => new System.Collections.Generic.List<Business.Data.Sales_payment>();
     }
     internal static SettingsGroup Settings { get; set; } = new SettingsGroup();   // VoucherViewModel.cs:302
     public partial class SettingsGroup {
@@ -150,7 +152,8 @@ partial class ServiceFactory {
     }
     internal static WcfClientGroup WcfClient { get; set; } = new WcfClientGroup();   // SalesViewModel.2.cs:94, SalesViewModel.2.cs:174, SalesViewModel.2.cs:190
     public partial class WcfClientGroup {
-        public System.Threading.Tasks.Task GetHeadsByIdAsync(long p0) => System.Threading.Tasks.Task.CompletedTask;
+        // the account head of that id
+        public System.Threading.Tasks.Task<Business.Data.Heads> GetHeadsByIdAsync(long headId) => System.Threading.Tasks.Task.Run(() => RepositoryServiceRouter.Instance.GetHeadById(headId));
         public GetTraysGroup GetTrays() => new GetTraysGroup();
         public partial class GetTraysGroup {
             public System.Threading.Tasks.Task ContinueWith(System.Func<dynamic,dynamic> p0) => System.Threading.Tasks.Task.CompletedTask;

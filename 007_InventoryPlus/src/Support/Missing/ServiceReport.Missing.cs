@@ -4,6 +4,5 @@
 // OWN:InventoryPlus.Views.Reports.ServiceReport   sites: 
 namespace InventoryPlus.Views.Reports {
 partial class ServiceReport {
-    internal dynamic TryFindParent<T0>() => default;   // ServiceReport.xaml.cs:343
 }
 }

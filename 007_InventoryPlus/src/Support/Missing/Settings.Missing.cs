@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.Properties.Settings   sites: 
 namespace InventoryPlus.Properties {
 partial class Settings {
-    [System.Configuration.UserScopedSetting][System.Configuration.DefaultSettingValue("")] public string BackupNotificationDate { get => (string)this["BackupNotificationDate"]; set => this["BackupNotificationDate"] = value; }
+    [System.Configuration.UserScopedSetting][System.Configuration.DefaultSettingValue("2000-01-01")] public System.DateTime BackupNotificationDate { get => (System.DateTime)this["BackupNotificationDate"]; set => this["BackupNotificationDate"] = value; }
     [System.Configuration.UserScopedSetting][System.Configuration.DefaultSettingValue("")] public string CompanyName { get => (string)this["CompanyName"]; set => this["CompanyName"] = value; }
     [System.Configuration.UserScopedSetting][System.Configuration.DefaultSettingValue("0")] public Business.Data.Constants.DataBaseType DataBase_Type { get => (Business.Data.Constants.DataBaseType)this["DataBase_Type"]; set => this["DataBase_Type"] = value; }
     [System.Configuration.UserScopedSetting][System.Configuration.DefaultSettingValue("")] public string DBConnectionString { get => (string)this["DBConnectionString"]; set => this["DBConnectionString"] = value; }

@@ -4,6 +4,10 @@
 // OWN:InventoryPlus.Views.Inventory.StockRegisterTransaction   sites: 
 namespace InventoryPlus.Views.Inventory {
 partial class StockRegisterTransaction {
-    internal dynamic Button_Click { get; set; }   // StockRegisterTransaction.g.cs:179, StockRegisterTransaction.g.cs:188, StockRegisterTransaction.g.cs:218
+    // the buttons of the list (StockRegisterTransaction.xaml): Search runs btnSearch_Click; the repository holds no print of
+    // this list or opening of a listed entry from here, so Print and the rows' open buttons do nothing
+    void Button_Click(object sender, System.Windows.RoutedEventArgs e) {   // StockRegisterTransaction.g.cs:179, StockRegisterTransaction.g.cs:188, StockRegisterTransaction.g.cs:218
+        if (sender == btnSearch) btnSearch_Click(sender, e);
+    }
 }
 }

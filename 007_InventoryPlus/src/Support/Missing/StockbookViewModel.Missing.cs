@@ -10,10 +10,10 @@ partial class StockbookViewModel {
     internal System.Func<Business.Data.InvoiceSummaryReport, bool> IsInvoiceSummaryMatch { get; set; }   // StockbookViewModel.4.cs:80
     internal System.Collections.IEnumerable itemgroupColl { get; set; }   // ExpiredItemsReport.xaml.cs:34
     internal System.Collections.IEnumerable LocationColl { get; set; }   // ExpiredItemsReport.xaml.cs:35
-    internal dynamic loginCredentials { get; set; }   // StockbookViewModel.5.cs:87, StockbookViewModel.5.cs:95
+    internal object loginCredentials { get; set; }   // StockbookViewModel.5.cs:87, StockbookViewModel.5.cs:95
     internal System.Collections.Generic.Dictionary<long, Business.Data.Heads> partyLookup { get; set; }   // StockbookViewModel.5.cs:64
     internal dynamic RestockItemBalance(Business.Data.Sales_Ledger stockVal) => default;   // StockbookViewModel.5.cs:183
-    internal void SetUnitType(dynamic stks, dynamic iStk_qty) { }   // StockbookViewModel.2.cs:50, StockbookViewModel.2.cs:60
+    internal void SetUnitType(Business.Data.Items_StockReports stks, System.Collections.Generic.List<Business.Data.Sales_Ledger> iStk_qty) { }   // StockbookViewModel.2.cs:50, StockbookViewModel.2.cs:60
     internal System.Collections.Generic.List<dynamic> StockReports { get; set; }   // ProcessReportDelivery.cs:85
 }
 }

@@ -4,6 +4,7 @@
 // OWN:InventoryPlus.Views.TradersDlg   sites: 
 namespace InventoryPlus.Views {
 partial class TradersDlg {
-    internal dynamic btnHideImage_Loaded { get; set; }   // TradersDlg.g.cs:453
+    // the button of SelectImageButtonTemplate (TradersDlg.xaml, a Click despite the name): hides the picture editor again
+    void btnHideImage_Loaded(object sender, System.Windows.RoutedEventArgs e) => btnSelectImage.Visibility = System.Windows.Visibility.Collapsed;   // TradersDlg.g.cs:453
 }
 }

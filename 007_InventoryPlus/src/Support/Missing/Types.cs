@@ -6,10 +6,15 @@ public static partial class AccessControlSP {
     public static dynamic AccessControl_GetUserTotalSales(int arg0) => default;   // Utility.7.cs:95
 }
 // AccessDataClass   sites: BusinessDataService.cs:210, BusinessDataService.cs:260, BusinessDataService.cs:300
+// the business master lists of the open company database
 public static partial class AccessDataClass {
-    public static dynamic LoadBrokerage() => default;   // BusinessDataService.cs:210
-    public static dynamic LoadCustomerMaster() => default;   // BusinessDataService.cs:300
-    public static dynamic LoadDiscountCoupon() => default;   // BusinessDataService.cs:260
+    public static System.Collections.Generic.List<Business.Data.Brokerage> LoadBrokerage() => Load<Business.Data.Brokerage>("select * from Brokerage");   // BusinessDataService.cs:210
+    public static System.Collections.Generic.List<Business.Data.Customer_Master> LoadCustomerMaster() => Load<Business.Data.Customer_Master>("select * from Customer_Master");   // BusinessDataService.cs:300
+    public static System.Collections.Generic.List<Business.Data.Discount_Coupon> LoadDiscountCoupon() => Load<Business.Data.Discount_Coupon>("select * from Discount_Coupon");   // BusinessDataService.cs:260
+    private static System.Collections.Generic.List<T> Load<T>(string sql) {
+        using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+            return System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<T>(connection, sql));
+    }
 }
 // AccessPolicy   sites: StockJournal.xaml.cs:580, StockJournal.xaml.cs:581, StockJournal.xaml.cs:599
 public static partial class AccessPolicy {
@@ -67,7 +72,12 @@ public static partial class AddressText {
 // AppConstants   sites: MainViewModel.cs:61, MainViewModel.cs:69
 public partial class AppConstants {
     public static AppConstants Instance { get; set; } = new AppConstants();
-    public dynamic ModifiedDate { get; set; }   // MainViewModel.cs:61, MainViewModel.cs:69
+    public string ModifiedDate { get; set; }   // MainViewModel.cs:61, MainViewModel.cs:69
+}
+// AppConfigHelper   sites: Utility.7.cs:73
+// the item OnAllItemsChangedTrigger reports after the whole list was reloaded: none in particular
+public static partial class AppConfigHelper {
+    public static Business.Data.Items Instance => null;   // Utility.7.cs:73
 }
 // AppDB   sites: PurchaseViewModel.11.cs:150
 public static partial class AppDB {
@@ -175,7 +185,7 @@ public partial class AppSettingsViewModel {
 }
 // AppState   sites: 
 public partial class AppState {
-    public dynamic Current { get; set; }   // ViewModelLocator.cs:547
+    public static object Current { get; set; }   // ViewModelLocator.cs:547
 }
 // AppTitleProvider   sites: MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
 public static partial class AppTitleProvider {
@@ -214,11 +224,8 @@ public static partial class AuditTrailPrefixProvider {
 public partial class AuditTrailSuffixProvider {
     public static string Get() => default;   // ReportsViewModel.cs:144, ReportsViewModel.cs:175, ReportsViewModel.cs:178
     public static decimal? GetHead() => default;   // StockbookViewModel.4.cs:118
-    public dynamic GetSuffix() => default;   // GeneralLedgerViewModel.7.cs:27
+    public static string GetSuffix() => default;   // GeneralLedgerViewModel.7.cs:27
     public static string GetValue() => default;   // GeneralLedgerViewModel.2.cs:60
-}
-// AuditTrialDetail   sites: AuditTrial.xaml.cs:37
-public partial class AuditTrialDetail {
 }
 // AuthenticationMessages   sites: ItemsBOM.xaml.cs:78, ItemsBOM.xaml.cs:78, ItemsBOM.xaml.cs:101
 public static partial class AuthenticationMessages {
@@ -226,8 +233,9 @@ public static partial class AuthenticationMessages {
     public static string UserMustBeAdmin => ResourceText.Get("AuthenticationMessages.UserMustBeAdmin");   // ItemsBOM.xaml.cs:78, ItemsBOM.xaml.cs:101
 }
 // AuthenticatorBase   sites: UserAuthenticator.cs:9, frmUsers.xaml.cs:52, LoginWindow.xaml.cs:24
-public partial class AuthenticatorBase {
-    public dynamic Authenticate(string text = default, string password = default) => default;   // frmUsers.xaml.cs:52, LoginWindow.xaml.cs:209
+// the log-in check the login window holds (UserAuthenticator overrides it)
+internal partial class AuthenticatorBase {
+    public virtual UserSession Authenticate(string username = default, string clearTextPassword = default) => default;   // frmUsers.xaml.cs:52, LoginWindow.xaml.cs:209
 }
 // AuthorisationPoint   sites: Utility.7.cs:93
 public static partial class AuthorisationPoint {
@@ -243,6 +251,7 @@ public partial class BackupRefreshContext {
     public dynamic data { get; set; }   // MainViewModel.8.cs:29, MainViewModel.8.cs:30, MainViewModel.8.cs:31
     public bool onlineReport { get; set; }   // MainViewModel.8.cs:28
     public InventoryPlus.ViewModel.MainViewModel viewModel { get; set; }   // MainViewModel.8.cs:27
+    public void RunBackupRefresh() { }   // MainViewModel.8.cs:155
 }
 // BarCodeBillingScreen   sites: SalesEntry.11.xaml.cs:182
 public static partial class BarCodeBillingScreen {
@@ -300,10 +309,6 @@ public static partial class BillTotalProvider {
 public static partial class Bini {
     public static dynamic SelectItems(dynamic uploadEsthist) => default;   // SalesViewModel.2.cs:94, SalesViewModel.2.cs:191
 }
-// BitmapToImageSourceConverter   sites: 
-public partial class BitmapToImageSourceConverter {
-    public System.Windows.Media.ImageSource ConvertBitmapToImageSource(dynamic inventoryPlusIcon) => default;   // PurchaseOrderAutoGenerateOptions.xaml.cs:37, PurchaseOrderOptions.xaml.cs:37
-}
 // BizLogicUtils   sites: SalesEntry.4.xaml.cs:200, SalesEntry.4.xaml.cs:202
 public static partial class BizLogicUtils {
     public static decimal IntValue(dynamic itemId) => default;   // SalesEntry.4.xaml.cs:200, SalesEntry.4.xaml.cs:202
@@ -319,32 +324,41 @@ public static partial class BranchNormalizer {
     public static string aakw(string format) => default;   // WhatsAppUtility.cs:117, WhatsAppUtility.cs:122, WhatsAppUtility.cs:127
 }
 // BranchSqlHelper   sites: InventoryService.8.cs:63, InventoryService.8.cs:63, RepositoryService.2.cs:163
-public partial class BranchSqlHelper {
-    public BranchSqlHelper(long branchId) { }
-    public static BranchSqlHelper Instance { get; set; } = new BranchSqlHelper(default);
+// the provider's SQL helper (008 SQLHelperInvPlus) for one branch; Instance is the one of the selected branch, made again
+// after it is cleared (FinancialYearWizard, SettingsViewModel, ViewModelFactory set it to null when the branch or file changes;
+// branch 0 is the provider's current branch)
+public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
+    public BranchSqlHelper(long branchId) : base(InventoryPlus.DBHelper.Instance, branchId) { }
+    private static BranchSqlHelper instance;
+    public static BranchSqlHelper Instance {
+        get => instance ?? (instance = new BranchSqlHelper(0));
+        set => instance = value;
+    }
     public string BranchFilter { get; set; }   // SalesViewModel.14.cs:198
+    // the helper works on the provider's shared connection: nothing of its own to close
     public void CloseDb(int arg0) { }   // RepositoryService.cs:263, RepositoryService.cs:276, RepositoryService.cs:289
     public void CloseSqlConnection() { }   // GeneralLedgerViewModel.cs:346
     public void Dispose() { }   // RepositoryService.2.cs:166, RepositoryService.2.cs:181
-    public dynamic GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, dynamic includeStockForLocations) => default;   // StockbookViewModel.2.cs:35, StockbookViewModel.2.cs:76
-    public Business.Data.Items GetFirstLevelItem(long id) => default;   // StockbookViewModel.3.cs:22, StockbookViewModel.3.cs:68
-    public Business.Data.General_Ledger GetHeadBalance(Business.Data.Heads head) => default;   // RepositoryService.2.cs:164, RepositoryService.2.cs:178
-    public dynamic GetInvoiceLedger_Size(Business.Data.Items itm, object arg1, string arg2, string arg3, string arg4, dynamic includeStockForLocations) => default;   // StockbookViewModel.2.cs:44
-    public Business.Data.Items GetItem(dynamic item_Id) => default;   // StockbookViewModel.7.cs:427, StockSummaryReport.xaml.cs:305
-    public Business.Data.Items GetItemById(long id) => default;   // ItemDetailsViewModel.cs:187, ItemDetailsViewModel.cs:930, PurchaseOrderAutoGenerate.xaml.cs:672
-    public dynamic GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime arg2, string fil) => default;   // StockbookViewModel.3.cs:41
-    public dynamic GetMonthlySale(Business.Data.Items itm, object arg1, dynamic arg2, string arg3, string arg4, string arg5) => default;   // StockbookViewModel.3.cs:73, StockbookViewModel.3.cs:75
-    public System.Collections.Generic.List<dynamic> GetPurchaseBillPayments(Business.Data.Heads head, string arg1, string arg2) => default;   // FinancialYearWizard.xaml.cs:685, FinancialYearWizard.xaml.cs:1141
-    public System.Collections.Generic.List<dynamic> GetPurchaseDueBills(Business.Data.Heads selectedCustomer, string arg1, string filter) => default;   // Voucher.cs:710
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Items_StockReports>();   // StockbookViewModel.2.cs:35, StockbookViewModel.2.cs:76
+    public Business.Data.Items GetFirstLevelItem(long id) => getItem(id);   // StockbookViewModel.3.cs:22, StockbookViewModel.3.cs:68
+    public Business.Data.General_Ledger GetHeadBalance(Business.Data.Heads head) => getLedgerBalance(head);   // RepositoryService.2.cs:164, RepositoryService.2.cs:178
+    public System.Collections.Generic.List<Business.Data.Sales_Ledger> GetInvoiceLedger_Size(Business.Data.Items itm, object arg1, string arg2, string arg3, string arg4, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Sales_Ledger>();   // StockbookViewModel.2.cs:44
+    public Business.Data.Items GetItem(long item_Id) => getItem(item_Id);   // StockbookViewModel.7.cs:427, StockSummaryReport.xaml.cs:305
+    public Business.Data.Items GetItemById(long id) => getItem(id);   // ItemDetailsViewModel.cs:187, ItemDetailsViewModel.cs:930, PurchaseOrderAutoGenerate.xaml.cs:672
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime arg2, string fil) => new System.Collections.Generic.List<Business.Data.Items_StockReports>();   // StockbookViewModel.3.cs:41
+    public System.Collections.Generic.List<dynamic> GetMonthlySale(Business.Data.Items itm, object arg1, object arg2, string arg3, string arg4, string arg5) => new System.Collections.Generic.List<dynamic>();   // StockbookViewModel.3.cs:73, StockbookViewModel.3.cs:75
+    public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseBillPayments(Business.Data.Heads head, string type, string filter) => getVendorTranBalance(head, type, filter);   // FinancialYearWizard.xaml.cs:685, FinancialYearWizard.xaml.cs:1141
+    public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseDueBills(Business.Data.Heads selectedCustomer, string type, string filter) => getVendorTranBalance(selectedCustomer, type, filter);   // Voucher.cs:710
     public System.DateTime? GetRate(Business.Data.Items item, string rate) => default;   // StockbookViewModel.6.cs:118
-    public System.Collections.Generic.List<dynamic> GetSalesBillPayments(Business.Data.Heads head, string arg1, string arg2) => default;   // FinancialYearWizard.xaml.cs:678, FinancialYearWizard.xaml.cs:1134
-    public System.Collections.Generic.List<dynamic> GetSalesDueBills(Business.Data.Heads selectedCustomer, string arg1, string filter) => default;   // Voucher.cs:704
-    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetStockReports(Business.Data.Items item, System.DateTime fromDate, System.DateTime toDate, string locationSelected) => default;   // StockbookViewModel.7.cs:438
-    public System.Collections.Generic.List<Business.Data.clsTaxReport> GetTaxReports(System.DateTime fromDate, System.DateTime toDate, bool groupByHSNCode) => default;   // GeneralLedgerViewModel.2.cs:23
-    public bool IsValidCompanyFile(string fileName, bool arg1, string databasePath) => default;   // FinancialYearWizard.xaml.cs:236, FinancialYearWizard.xaml.cs:263, FinancialYearWizard.xaml.cs:291
+    public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetSalesBillPayments(Business.Data.Heads head, string type, string filter) => getCustomerTranBalance(head, type, filter);   // FinancialYearWizard.xaml.cs:678, FinancialYearWizard.xaml.cs:1134
+    public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetSalesDueBills(Business.Data.Heads selectedCustomer, string type, string filter) => getCustomerTranBalance(selectedCustomer, type, filter);   // Voucher.cs:704
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetStockReports(Business.Data.Items item, System.DateTime fromDate, System.DateTime toDate, string locationSelected) => getStockValueByItem(item, fromDate, toDate, locationSelected);   // StockbookViewModel.7.cs:438
+    public System.Collections.Generic.List<Business.Data.clsTaxReport> GetTaxReports(System.DateTime fromDate, System.DateTime toDate, bool groupByHSNCode) => getTaxReports(fromDate, toDate, groupByHSNCode);   // GeneralLedgerViewModel.2.cs:23
+    public bool IsValidCompanyFile(string fileName, bool moveToNextFy, string connectionString) => CheckValidFinancialYearFileSelected(fileName, moveToNextFy, connectionString);   // FinancialYearWizard.xaml.cs:236, FinancialYearWizard.xaml.cs:263, FinancialYearWizard.xaml.cs:291
     public string ItemTransactionsQuery { get; set; }   // ItemDetailsViewModel.cs:878
     public string MemTenant { get; set; }   // InventoryService.8.cs:63, InventoryService.8.cs:63
-    public void Reset(int arg0) { }   // FinancialYearWizard.xaml.cs:564, FinancialYearWizard.xaml.cs:594, FinancialYearWizard.xaml.cs:627
+    // switches the helper to another branch
+    public void Reset(int branchId) => SetBranchId(branchId);   // FinancialYearWizard.xaml.cs:564, FinancialYearWizard.xaml.cs:594, FinancialYearWizard.xaml.cs:627
 }
 // BuildConfiguration   sites: BackupManager.cs:40, BackupManager.cs:42
 public static partial class BuildConfiguration {
@@ -364,8 +378,9 @@ public static partial class ApplicationState {
 // Business.Controller   sites: RepositoryService.5.cs:23, RepositoryService.5.cs:26, RepositoryService.5.cs:146
 namespace Business {
 public static partial class Controller {
-    public static System.Data.IDbConnection GetConnection(dynamic mainDatabase) => default;   // RepositoryService.5.cs:23, RepositoryService.5.cs:146, RepositoryService.5.cs:223
-    public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => default;   // RepositoryService.5.cs:26, RepositoryService.5.cs:149, RepositoryService.5.cs:237
+    // a new connection to the company database (the callers open it), and a transaction on an open one
+    public static System.Data.IDbConnection GetConnection(object mainDatabase) => InvPlusDbHelper.Instance.GetNewConnection();   // RepositoryService.5.cs:23, RepositoryService.5.cs:146, RepositoryService.5.cs:223
+    public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => con.BeginTransaction();   // RepositoryService.5.cs:26, RepositoryService.5.cs:149, RepositoryService.5.cs:237
 }
 }
 // Business.Data.Extentions   sites: TradersDlg.xaml.cs:243
@@ -440,7 +455,7 @@ public static partial class Main {
 }
 // BusinessDateTime   sites: VoucherViewModel.4.cs:95, VoucherViewModel.4.cs:116, VoucherViewModel.4.cs:174
 public static partial class BusinessDateTime {
-    public static System.DateTime? Now { get; set; }   // VoucherViewModel.4.cs:95, VoucherViewModel.4.cs:116, VoucherViewModel.4.cs:174
+    public static System.DateTime Now => System.DateTime.Now;   // the business clock is this machine's; VoucherViewModel.4.cs:95, VoucherViewModel.4.cs:116, VoucherViewModel.4.cs:174
 }
 // BusinessDomain   sites: EstimationTransaction.xaml.cs:63, EstimationTransaction.xaml.cs:67
 public static partial class BusinessDomain {
@@ -595,7 +610,7 @@ public static partial class Common {
 namespace Common {
 public static partial class CommonHelper {
     public static decimal? GetBillTotalHead() => default;   // StockbookViewModel.4.cs:96
-    public static void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, byte arg1) { }   // StockbookViewModel.4.cs:134
+    public static void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, Business.Data.Heads head) { }   // StockbookViewModel.4.cs:134
 }
 }
 // Common.DatabaseInfo   sites: MainViewModel.2.cs:204, MainViewModel.2.cs:240
@@ -661,16 +676,11 @@ public static partial class WPF {
 }
 }
 // CommonCache   sites: RepositoryService.7.cs:47, RepositoryService.7.cs:55
+// the cached company record and default settings of the open company
 public partial class CommonCache {
     public static CommonCache Instance { get; set; } = new CommonCache();
-    public Company_InfoGroup Company_Info() => new Company_InfoGroup();   // RepositoryService.7.cs:47
-    public partial class Company_InfoGroup {
-        public dynamic DeepClone() => default;
-    }
-    public Default_ConfigurationGroup Default_Configuration() => new Default_ConfigurationGroup();   // RepositoryService.7.cs:55
-    public partial class Default_ConfigurationGroup {
-        public dynamic DeepClone() => default;
-    }
+    public Business.Data.company Company_Info() => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();   // RepositoryService.7.cs:47
+    public Business.Data.defaults Default_Configuration() => InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings();   // RepositoryService.7.cs:55
 }
 // CommonClass   sites: SalesTransaction.xaml.cs:165, SalesTransaction.xaml.cs:173, SalesTransaction.xaml.cs:221
 public static partial class CommonClass {
@@ -751,7 +761,7 @@ public static partial class Commons {
 // CommonSetings   sites: RepositoryService.4.cs:356, RepositoryService.4.cs:372
 public partial class CommonSetings {
     public static CommonSetings Instance { get; set; } = new CommonSetings();
-    public dynamic branchid { get; set; }   // RepositoryService.4.cs:356, RepositoryService.4.cs:372
+    public long branchid => InventoryPlus.Library.Utility.Instance.GetSelectedBranchId();   // the selected branch; RepositoryService.4.cs:356, RepositoryService.4.cs:372
 }
 // CommonSort   sites: VoucherViewModel.cs:372, VoucherViewModel.cs:376, VoucherViewModel.cs:381
 public static partial class CommonSort {
@@ -806,10 +816,6 @@ public static partial class CompanyServices {
         public long Unit_ID() => default;
     }
 }
-// CompanySetting   sites: Home.2.xaml.cs:30, Home.2.xaml.cs:33
-public static partial class CompanySetting {
-    public static dynamic Company { get; set; }   // Home.2.xaml.cs:30, Home.2.xaml.cs:33
-}
 // ComparisionOperator   sites: EstimationTransaction.xaml.cs:104, EstimationTransaction.xaml.cs:105, EstimationTransaction.xaml.cs:117
 public static partial class ComparisionOperator {
     public static dynamic Equal { get; set; }   // EstimationTransaction.xaml.cs:117, EstimationTransaction.xaml.cs:123
@@ -835,6 +841,9 @@ public static partial class ConfigurationSetting {
 }
 // ConfigurationVM   sites: Utility.4.cs:368, Utility.4.cs:368
 public partial class ConfigurationVM {
+    public partial class Config_Js {
+        public void UpdateTimeZone() { }   // Utility.4.cs:369
+    }
 }
 // ConfirmationResources   sites: PhysicalStock.xaml.cs:246, PhysicalStock.xaml.cs:277, PhysicalStock.xaml.cs:280
 public static partial class ConfirmationResources {
@@ -904,12 +913,12 @@ public static partial class CoreDBContext {
     public static System.Collections.Generic.List<Business.Data.ChoiceList> ToChoiceList() => default;   // AnalysisViewModel.cs:106, AnalysisViewModel.cs:112
 }
 // cos   sites: 
-public partial class cos {
-    public string acoc() => default;   // Estimation.xaml.cs:354
+public static partial class cos {
+    public static string acoc() => default;   // Estimation.xaml.cs:354
 }
 // cou   sites: 
-public partial class cou {
-    public string acog() => default;   // Estimation.xaml.cs:369
+public static partial class cou {
+    public static string acog() => default;   // Estimation.xaml.cs:369
 }
 // Country_Names   sites: MainViewModel.cs:108
 public static partial class Country_Names {
@@ -923,7 +932,7 @@ public partial class CryptographyService {
 // CSQL   sites: AccountInfoViewModel.cs:70, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:266
 public static partial class CSQL {
     public static string Eq(string arg0, long id, string arg2 = default, dynamic companyId = default) => default;   // AccountInfoViewModel.cs:70, AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313
-    public static dynamic Eq3(dynamic arg0, bool arg1) => default;   // AccountInfoViewModel.cs:125
+    public static string Eq3(object[] namesAndValues, bool arg1) => default;   // AccountInfoViewModel.cs:125
 }
 // CurrentInstance   sites: VoucherViewModel.5.cs:47, VoucherViewModel.5.cs:69, VoucherViewModel.5.cs:75
 public static partial class CurrentInstance {
@@ -976,15 +985,15 @@ public static partial class CustomizedFieldsGlobalStatic {
 public partial class CustomizeLabelPage {
     public int BottomMargin { get; set; }   // ReportMoreDlg.xaml.cs:214, ReportMoreDlg.xaml.cs:301
     public DevExpress.Drawing.DXGraphicsUnit GraphicsUnit { get; set; }   // ReportMoreDlg.xaml.cs:203, ReportMoreDlg.xaml.cs:207, ReportMoreDlg.xaml.cs:217
-    public decimal HorizontalPitch { get; set; }   // ReportMoreDlg.xaml.cs:220, ReportMoreDlg.xaml.cs:296
-    public decimal LabelHeight { get; set; }   // ReportMoreDlg.xaml.cs:222, ReportMoreDlg.xaml.cs:295
-    public decimal LabelWidth { get; set; }   // ReportMoreDlg.xaml.cs:218, ReportMoreDlg.xaml.cs:220, ReportMoreDlg.xaml.cs:222
+    public float HorizontalPitch { get; set; }   // ReportMoreDlg.xaml.cs:220, ReportMoreDlg.xaml.cs:296
+    public float LabelHeight { get; set; }   // ReportMoreDlg.xaml.cs:222, ReportMoreDlg.xaml.cs:295
+    public float LabelWidth { get; set; }   // ReportMoreDlg.xaml.cs:218, ReportMoreDlg.xaml.cs:220, ReportMoreDlg.xaml.cs:222
     public int LeftMargin { get; set; }   // ReportMoreDlg.xaml.cs:214, ReportMoreDlg.xaml.cs:299
     public System.Collections.Generic.List<Business.Data.PaperKindViewInfo> PaperKinds { get; set; }   // ReportMoreDlg.xaml.cs:286
     public int RightMargin { get; set; }   // ReportMoreDlg.xaml.cs:214, ReportMoreDlg.xaml.cs:300
     public Business.Data.PaperKindViewInfo SelectedPaperKind { get; set; }   // ReportMoreDlg.xaml.cs:288
     public int TopMargin { get; set; }   // ReportMoreDlg.xaml.cs:214, ReportMoreDlg.xaml.cs:298
-    public decimal VerticalPitch { get; set; }   // ReportMoreDlg.xaml.cs:217, ReportMoreDlg.xaml.cs:297
+    public float VerticalPitch { get; set; }   // ReportMoreDlg.xaml.cs:217, ReportMoreDlg.xaml.cs:297
 }
 // CustomMessageBox   sites: Purchase.2.xaml.cs:66, Purchase.2.xaml.cs:199, Purchase.2.xaml.cs:229
 public static partial class CustomMessageBox {
@@ -1012,7 +1021,7 @@ public partial class CustomPrincipal {
     public partial class UserDetailsGroup {
         public dynamic TotalSales { get; set; }
     }
-    public decimal UserId { get; set; }   // MainWindow.2.xaml.cs:207, MainWindow.2.xaml.cs:211
+    public long UserId { get; set; }   // MainWindow.2.xaml.cs:207, MainWindow.2.xaml.cs:211
     public UsernameGroup Username { get; set; } = new UsernameGroup();   // UsersForgetPassword.xaml.cs:36
     public partial class UsernameGroup {
         public string ToUid() => default;
@@ -1042,7 +1051,7 @@ public partial class CWMessageBox {
 }
 // cyf   sites: 
 public partial class cyf {
-    internal string adha(SessionState arg0) => default;   // WhatsAppUtility.cs:330
+    internal static string adha(SessionState arg0) => default;   // WhatsAppUtility.cs:330
 }
 // DAL   sites: 
 public partial class DAL {
@@ -1057,12 +1066,13 @@ public partial class DAL {
 }
 // DalForFileLib   sites: GeneralLedgerViewModel.cs:345
 public static partial class DalForFileLib {
-    public static dynamic FindHeads(dynamic locaLDataEngine, Business.Data.Heads headItm, System.DateTime fromDate, System.DateTime toDate) => default;   // GeneralLedgerViewModel.cs:345
+    // the head's ledger rows between the dates, read through the branch's provider
+    public static System.Collections.Generic.List<Business.Data.General_Ledger> FindHeads(BranchSqlHelper locaLDataEngine, Business.Data.Heads headItm, System.DateTime fromDate, System.DateTime toDate) => locaLDataEngine.getLedgerTransactions(headItm, fromDate, toDate);   // GeneralLedgerViewModel.cs:345
 }
 // DapperORM   sites: GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64, GeneralLedgerViewModel.5.cs:69
 public static partial class DapperORM {
-    public static System.Collections.Generic.List<dynamic> DynamicQuery(dynamic arg0, dynamic arg1, dynamic arg2, object arg3) => default;   // GeneralLedgerViewModel.5.cs:76, GeneralLedgerViewModel.5.cs:146
-    public static object DynamicQuerySingle(dynamic arg0, dynamic arg1, dynamic arg2, string arg3 = default) => default;   // GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64, GeneralLedgerViewModel.5.cs:69
+    public static System.Collections.Generic.List<dynamic> DynamicQuery(string sql, string fromDate, string toDate, object arg3) => new System.Collections.Generic.List<dynamic>();   // GeneralLedgerViewModel.5.cs:76, GeneralLedgerViewModel.5.cs:146
+    public static object DynamicQuerySingle(string sql, string fromDate, string toDate, string arg3 = default) => default;   // GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64, GeneralLedgerViewModel.5.cs:69
 }
 // Data   sites: AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313
 public static partial class Data {
@@ -1078,7 +1088,8 @@ public static partial class Data {
 public static partial class DataAccess {
     public static INVENTORYPLUS_DBDataAccessGroup INVENTORYPLUS_DBDataAccess { get; set; } = new INVENTORYPLUS_DBDataAccessGroup();   // RepositoryService.9.cs:17, RepositoryService.9.cs:28, RepositoryService.9.cs:57
     public partial class INVENTORYPLUS_DBDataAccessGroup {
-        public dynamic GetOpenConnection() => default;
+        // an open connection to the company database, for the caller to dispose
+        public System.Data.Common.DbConnection GetOpenConnection() => InvPlusDbHelper.Instance.CreateDbConnection();
     }
     public static IOGroup IO { get; set; } = new IOGroup();   // ProcessReportDelivery.cs:104
     public partial class IOGroup {
@@ -1176,7 +1187,8 @@ public partial class DataManager {
 public static partial class DataProvider {
     public static DapperGroup Dapper { get; set; } = new DapperGroup();   // ReportsViewModel.cs:68, ReportsViewModel.cs:81, ReportsViewModel.cs:164
     public partial class DapperGroup {
-        public System.Data.IDbConnection Connection() => default;
+        // the open company database
+        public System.Data.IDbConnection Connection() => InvPlusDbHelper.Instance.connection;
     }
     public static dynamic MemoryStream() => default;   // Home.4.xaml.cs:210
     public static SessionGroup Session { get; set; } = new SessionGroup();   // Home.4.xaml.cs:169
@@ -1206,7 +1218,8 @@ public static partial class DateConverter {
 }
 // DateExtension   sites: GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64
 public static partial class DateExtension {
-    public static dynamic GetUKDateTime(System.DateTime fromDate) => default;   // GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64
+    // the date as the UK writes it (day/month/year)
+    public static string GetUKDateTime(System.DateTime date) => date.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture);   // GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64
 }
 // DateHelper   sites: RegisterSupport.xaml.cs:201, RegisterSupport.xaml.cs:209, RegisterSupport.xaml.cs:218
 public static partial class DateHelper {
@@ -1453,11 +1466,11 @@ public static partial class EnumUtils {
 }
 // epr   sites: 
 public partial class epr {
-    public string agps(Business.Data.Email_Settings settings) => default;   // WhatsAppUtility.cs:205
+    public static string agps(Business.Data.Email_Settings settings) => default;   // WhatsAppUtility.cs:205
 }
 // ept   sites: 
 public partial class ept {
-    public string agpw(Business.Data.Email_Settings settings) => default;   // WhatsAppUtility.cs:206
+    public static string agpw(Business.Data.Email_Settings settings) => default;   // WhatsAppUtility.cs:206
 }
 // ERPConst   sites: Utility.4.cs:143, Utility.4.cs:144, Utility.4.cs:410
 public static partial class ERPConst {
@@ -1559,8 +1572,15 @@ public static partial class FieldNames {
     public static dynamic Receipt_Voucher { get; set; }   // StockbookReport.xaml.cs:147, StockbookReport.xaml.cs:167, StockbookReport.xaml.cs:168
 }
 // FieldTypes   sites: FileTemplateDlg.xaml.cs:39, FileTemplateDlg.xaml.cs:39
-public partial class FieldTypes {
-    public string GetDescription() => default;   // FileTemplateDlg.xaml.cs:43
+// the kinds of import file a template describes (FileTemplate.fileType): the program's import screens
+public enum FieldTypes {
+    [System.ComponentModel.Description("Items")] Items = 1,
+    [System.ComponentModel.Description("Purchase")] Purchase = 2,
+    [System.ComponentModel.Description("Sales")] Sales = 3
+}
+internal static partial class FieldTypesExtensions {
+    // the member's [Description] text (FileTemplateDlg.xaml.cs:43)
+    public static string GetDescription(this FieldTypes value) => value.GetDescriptionOrValue();
 }
 // FileUtilities   sites: ReportSyncService.cs:90, ReportSyncService.cs:144, ReportSyncService.cs:204
 public static partial class FileUtilities {
@@ -1568,7 +1588,7 @@ public static partial class FileUtilities {
 }
 // Filters   sites: AccountInfoViewModel.cs:125
 public static partial class Filters {
-    public static string GetStatus(dynamic arg0, bool arg1) => default;   // AccountInfoViewModel.cs:125
+    public static string GetStatus(object[] statuses, bool arg1) => default;   // AccountInfoViewModel.cs:125
 }
 // FinancialYear   sites: PurchaseViewModel.3.cs:436, BalanceSheet.xaml.cs:21, BalanceSheet.xaml.cs:22
 public partial class FinancialYear {
@@ -1590,7 +1610,7 @@ public static partial class FinancialYearConstants {
 }
 // FinancialYearService   sites: StockbookViewModel.3.cs:73
 public static partial class FinancialYearService {
-    public static dynamic GetFinancialNumber() => default;   // StockbookViewModel.3.cs:73
+    public static string GetFinancialNumber() => default;   // StockbookViewModel.3.cs:73
 }
 // FlexiMessageBox   sites: PurchaseViewModel.5.cs:23
 public static partial class FlexiMessageBox {
@@ -1613,7 +1633,7 @@ public static partial class FrameUtility {
 // General   sites: SendEmailDlg.6.xaml.cs:64, SendEmailDlg.6.xaml.cs:64, MainViewModel.cs:61
 public static partial class General {
     public static void ExecuteOnParallelThread(System.Action arg0) { }   // MainViewModel.cs:278
-    public static dynamic FyTableNameComputer(System.DateTime fyear) => default;   // MainViewModel.cs:61
+    public static string FyTableNameComputer(System.DateTime fyear) => default;   // MainViewModel.cs:61
     public static dynamic SelectedBranch { get; set; }   // MainViewModel.cs:174, MainViewModel.cs:202
     public static string STR_ERROR { get; set; }   // SendEmailDlg.6.xaml.cs:64
     public static dynamic STR_ERROR_MSG_EMAIL_ERROR { get; set; }   // SendEmailDlg.6.xaml.cs:64
@@ -1772,16 +1792,16 @@ public static partial class GroupIdProvider {
 public enum GroupType { DIRECT_INCOME, FIXED_ASSET, PURCHASE }
 // GstAmountCalculator   sites: 
 public partial class GstAmountCalculator {
-    public long? akhy(Business.Data.clsGSTExtract extract) => default;   // GeneralLedgerViewModel.9.cs:21
+    public static long? akhy(Business.Data.clsGSTExtract extract) => default;   // GeneralLedgerViewModel.9.cs:21
 }
 // GSTReportQuery   sites: GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64, GeneralLedgerViewModel.5.cs:69
 public static partial class GSTReportQuery {
-    public static dynamic GetGSTExtractNew(dynamic langCode) => default;   // GeneralLedgerViewModel.5.cs:76
-    public static dynamic GetGSTExtractNew_2(dynamic langCode) => default;   // GeneralLedgerViewModel.5.cs:146
-    public static dynamic GSTExtract_5aValue(dynamic langCode) => default;   // GeneralLedgerViewModel.5.cs:204
-    public static dynamic GSTExtract_Input_Tax(dynamic langCode) => default;   // GeneralLedgerViewModel.5.cs:69
-    public static dynamic GSTExtract_Purchase_Tax_2(dynamic langCode) => default;   // GeneralLedgerViewModel.5.cs:64
-    public static dynamic GSTExtract_Sales_Tax(dynamic langCode) => default;   // GeneralLedgerViewModel.5.cs:59
+    public static string GetGSTExtractNew(string langCode) => default;   // GeneralLedgerViewModel.5.cs:76
+    public static string GetGSTExtractNew_2(string langCode) => default;   // GeneralLedgerViewModel.5.cs:146
+    public static string GSTExtract_5aValue(string langCode) => default;   // GeneralLedgerViewModel.5.cs:204
+    public static string GSTExtract_Input_Tax(string langCode) => default;   // GeneralLedgerViewModel.5.cs:69
+    public static string GSTExtract_Purchase_Tax_2(string langCode) => default;   // GeneralLedgerViewModel.5.cs:64
+    public static string GSTExtract_Sales_Tax(string langCode) => default;   // GeneralLedgerViewModel.5.cs:59
 }
 // Head_Constants   sites: DiscountViewModel.cs:194
 public static partial class Head_Constants {
@@ -1815,7 +1835,7 @@ public partial class Helper {
         public string ReportsSchedulerLastError { get; set; }
     }
     public dynamic EscapeSqlString(dynamic compName) => default;   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
-    public static dynamic GeParseddDate(dynamic modifiedDate) => default;   // MainViewModel.cs:69
+    public static string GeParseddDate(string modifiedDate) => default;   // MainViewModel.cs:69
     public dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.5.cs:37, RepositoryService.5.cs:162, RepositoryService.5.cs:167
     public GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup();   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
     public partial class GetSurrogatePriceInformationGroup {
@@ -1855,18 +1875,9 @@ public static partial class Hub {
         public string IDSupplierCOA { get; set; }
     }
 }
-// HubConnectionString   sites: 
-public partial class HubConnectionString {
-    public dynamic Instance { get; set; }   // UCDefaultsSettings.xaml.cs:124
-}
 // IdGenerator   sites: WhatsAppUtility.cs:91
 public static partial class IdGenerator {
     internal static dynamic agns(SessionState arg0) => default;   // WhatsAppUtility.cs:91
-}
-// ImageUtility   sites: SalesQuickLink.xaml.cs:173, SalesQuickLink.xaml.cs:193
-public partial class ImageUtility {
-    public static byte[] BitmapSourceToCompressedByteArray(System.Windows.Media.Imaging.BitmapSource bmpSrc, int arg1 = default, int arg2 = default) => default;   // UCItemDetailsExtra.xaml.cs:66, SalesQuickLink.xaml.cs:173
-    public static byte[] ResizeAndCompressImage(byte[] imageBytes, int arg1 = default, int arg2 = default) => default;   // UCItemDetailsExtra.xaml.cs:77, SalesQuickLink.xaml.cs:193
 }
 // InformationMessage   sites: MaterialMovement_Options.xaml.cs:60, StockRegisterTransaction.xaml.cs:104
 public static partial class InformationMessage {
@@ -2097,7 +2108,8 @@ namespace InventoryPlus {
 public static partial class DataBaseHandler {
     public static InventoryVaultGroup InventoryVault { get; set; } = new InventoryVaultGroup();   // GeneralLedgerViewModel.cs:294, GeneralLedgerViewModel.cs:297, GeneralLedgerViewModel.cs:304
     public partial class InventoryVaultGroup {
-        public System.Data.IDbConnection db { get; set; }
+        // the open company database
+        public System.Data.IDbConnection db => InvPlusDbHelper.Instance.connection;
     }
 }
 }
@@ -2108,9 +2120,47 @@ public static partial class ApplicationSettings {
     public static decimal? FinancialYearFrom { get; set; }   // AnalysisViewModel.cs:132
 }
 }
+// InventoryPlus.Library.ScreenConstants   sites: VoucherTransaction.xaml.cs:60, ItemsBOM.xaml.cs:88, PriceInformationDlg.xaml.cs:93, ReportSchedulingOptionDlg.xaml.cs:68
+// the program's own constants four screens name `Constants.X` through `using InventoryPlus.Library` (a class named Constants in
+// InventoryPlus.Library would clash with Business.Data.Constants in the 25 files that import both namespaces, so those four
+// screens alias `Constants` to this class)
+namespace InventoryPlus.Library {
+public static partial class ScreenConstants {
+    public static string PATTERN => ResourceText.Get("Constants.PATTERN");   // VoucherTransaction.xaml.cs:60, VoucherTransaction.xaml.cs:67
+    public static string MsgboxCaption => ResourceText.Get("Constants.MsgboxCaption");   // ReportSchedulingOptionDlg.xaml.cs:68, ReportSchedulingOptionDlg.xaml.cs:81
+    // the BOM save kinds ItemsBOM passes to BOMItemsViewModel.SaveBOM(int): save, edit, delete
+    public const char CHAR_S = 'S', CHAR_E = 'E', CHAR_D = 'D';   // ItemsBOM.xaml.cs:130, ItemsBOM.xaml.cs:140, ItemsBOM.xaml.cs:88
+    // the save kinds of SettingsViewModel.SavePriceInformationMaster(int) (RepositoryService: 1 add, 4 update, 7 delete)
+    public static class ActionType {   // PriceInformationDlg.xaml.cs:93, PriceInformationDlg.xaml.cs:121, PriceInformationDlg.xaml.cs:136
+        public const int ADD = 1, UPDATE = 4, DELETE = 7;
+    }
+}
+}
 // InventoryPlus.Library.BitmapToImageSourceConverter   sites: PurchaseOrderAutoGenerateOptions.xaml.cs:37, PurchaseOrderOptions.xaml.cs:37
 namespace InventoryPlus.Library {
 public partial class BitmapToImageSourceConverter {
+    // a GDI+ picture (an Icon or an Image, e.g. Properties.Resources.InventoryPlusIcon) as a WPF image: PNG bytes decoded by WPF; null where there is none
+    public System.Windows.Media.ImageSource ConvertBitmapToImageSource(object picture) {   // PurchaseOrderAutoGenerateOptions.xaml.cs:37, PurchaseOrderOptions.xaml.cs:37
+        System.Drawing.Image image = picture as System.Drawing.Image ?? (picture as System.Drawing.Icon)?.ToBitmap();
+        if (image == null) return null;
+        using (var stream = new System.IO.MemoryStream()) {
+            image.Save(stream, System.Drawing.Imaging.ImageFormat.Png);
+            stream.Position = 0;
+            var result = new System.Windows.Media.Imaging.BitmapImage();
+            result.BeginInit(); result.CacheOption = System.Windows.Media.Imaging.BitmapCacheOption.OnLoad; result.StreamSource = stream; result.EndInit();
+            result.Freeze();
+            return result;
+        }
+    }
+}
+}
+// InventoryPlus.Library.Converter   sites: TradersViewModel.cs:158, TradersViewModel.cs:159, TradersViewModel.cs:449, TradersViewModel.cs:452
+// text case conversions of the traders screen; the default brokerage caption is a resource text
+namespace InventoryPlus.Library {
+public static partial class Converter {
+    public static string ConverToNonCapitalize(string text) => text?.ToLower(System.Globalization.CultureInfo.CurrentCulture);   // TradersViewModel.cs:158
+    public static string ConverToUpperCase(string text) => text?.ToUpper(System.Globalization.CultureInfo.CurrentCulture);   // TradersViewModel.cs:449, TradersViewModel.cs:452
+    public static string Brokerage_Financial() => ResourceText.Get("Converter.Brokerage_Financial");   // TradersViewModel.cs:159
 }
 }
 // InventoryPlus.Library.Common   sites: UCFinancialYear.xaml.cs:48, UCFinancialYear.xaml.cs:51, UCFinancialYear.xaml.cs:51
@@ -2186,8 +2236,25 @@ public static partial class Extension {
 // InventoryPlus.Library.ImageUtility   sites: UCItemDetailsExtra.xaml.cs:66, UCItemDetailsExtra.xaml.cs:77
 namespace InventoryPlus.Library {
 public static partial class ImageUtility {
-    public static byte[] BitmapSourceToCompressedByteArray(System.Windows.Media.Imaging.BitmapSource bmpSrc) => default;   // UCItemDetailsExtra.xaml.cs:66
-    public static byte[] ResizeAndCompressImage(byte[] imageBytes) => default;   // UCItemDetailsExtra.xaml.cs:77
+    // the picture as JPEG bytes, scaled to width x height where they are given (SalesQuickLink.xaml.cs:173: 109 x 109)
+    public static byte[] BitmapSourceToCompressedByteArray(System.Windows.Media.Imaging.BitmapSource bmpSrc, int width = 0, int height = 0) {   // UCItemDetailsExtra.xaml.cs:66, SalesQuickLink.xaml.cs:173
+        if (bmpSrc == null) return null;
+        System.Windows.Media.Imaging.BitmapSource source = bmpSrc;
+        if (width > 0 && height > 0 && bmpSrc.PixelWidth > 0 && bmpSrc.PixelHeight > 0)
+            source = new System.Windows.Media.Imaging.TransformedBitmap(bmpSrc,
+                new System.Windows.Media.ScaleTransform((double)width / bmpSrc.PixelWidth, (double)height / bmpSrc.PixelHeight));
+        var encoder = new System.Windows.Media.Imaging.JpegBitmapEncoder { QualityLevel = 85 };
+        encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(source));
+        using (var stream = new System.IO.MemoryStream()) { encoder.Save(stream); return stream.ToArray(); }
+    }
+    // the stored picture decoded, scaled and encoded again as JPEG (UCItemDetailsExtra.xaml.cs:77, SalesQuickLink.xaml.cs:193)
+    public static byte[] ResizeAndCompressImage(byte[] imageBytes, int width = 0, int height = 0) {
+        if (imageBytes == null || imageBytes.Length == 0) return imageBytes;
+        using (var stream = new System.IO.MemoryStream(imageBytes)) {
+            var frame = System.Windows.Media.Imaging.BitmapFrame.Create(stream, System.Windows.Media.Imaging.BitmapCreateOptions.None, System.Windows.Media.Imaging.BitmapCacheOption.OnLoad);
+            return BitmapSourceToCompressedByteArray(frame, width, height);
+        }
+    }
 }
 }
 // InventoryPlus.Library.ItemBundleQueries   sites: ItemBundleDlg.xaml.cs:157, ItemBundleDlg.xaml.cs:176, ItemBundleDlg.xaml.cs:182
@@ -2226,11 +2293,15 @@ public static partial class LocalDataCollection {
 // InventoryPlus.Library.Localization   sites: CouponMasterDlg.xaml.cs:105, CouponMasterDlg.xaml.cs:109, CouponMasterDlg.xaml.cs:124
 namespace InventoryPlus.Library {
 public static partial class Localization {
+    public static string ErrMsg => ResourceText.Get("Localization.ErrMsg");   // ConfigureSQLServer.xaml.cs:76
+    public static string ErrMsgCaption() => ResourceText.Get("Localization.ErrMsgCaption");   // ConfigureSQLServer.xaml.cs:76
+    public static string TestConnectionSucceed() => ResourceText.Get("Localization.TestConnectionSucceed");   // ConfigureSQLServer.xaml.cs:72
+    public static string WelcomeSmallCaseMsgCaption() => ResourceText.Get("Localization.WelcomeSmallCaseMsgCaption");   // ConfigureSQLServer.xaml.cs:72
     public static LocalizeGroup Localize { get; set; } = new LocalizeGroup();   // CouponMasterDlg.xaml.cs:105, CouponMasterDlg.xaml.cs:109, CouponMasterDlg.xaml.cs:124
     public partial class LocalizeGroup {
         public MessageCommonLocalizationGroup MessageCommonLocalization { get; set; } = new MessageCommonLocalizationGroup();
         public partial class MessageCommonLocalizationGroup {
-            public dynamic MsgDeleteConfirmationMessage(string p0) => default;
+            public string MsgDeleteConfirmationMessage(string p0) => ResourceText.Format("MessageCommonLocalizationGroup.MsgDeleteConfirmationMessage", p0);
             public string MsgSecurityRestricted => ResourceText.Get("MessageCommonLocalizationGroup.MsgSecurityRestricted");
         }
     }
@@ -2282,11 +2353,14 @@ public static partial class Messages {
 }
 // InventoryPlus.Service.TCPComm   sites: ServiceManager.cs:131
 namespace InventoryPlus.Service {
-public static partial class TCPComm {
-    public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // ServiceManager.cs:131
-    public partial class InstanceGroup {
-        public void SendMessageToServer(Business.Data.TCPMessage p0) { }
-    }
+// the program's messaging with its other installations on the network (no peer here: the messages go nowhere)
+public partial class TCPComm {
+    public static TCPComm Instance { get; set; } = new TCPComm();
+    public void SendMessageToServer(Business.Data.TCPMessage p0) { }   // ServiceManager.cs:131
+    public void Dispose() { }   // AppStartup.8.cs:140
+    public void SaveConnectedClients(System.Collections.Generic.List<Business.Data.InvPlusClientsInfo> arg0) { }   // RepositoryService.cs:91, RepositoryService.cs:123, RepositoryService.cs:153
+    public void SendMessage(Business.Data.TCPMessage message, string iPaddress) { }   // RepositoryService.4.cs:173
+    public void StopTCPService() { }   // AppStartup.8.cs:135
 }
 }
 // InventoryPlus.ViewModel.BaseViewModel   sites: SalesImport.xaml.cs:335
@@ -2319,13 +2393,17 @@ public static partial class LoadingWindow {
 }
 // InventoryPlus.Views.Reports.HubConnectionString   sites: UCDefaultsSettings.xaml.cs:124
 namespace InventoryPlus.Views.Reports {
-public static partial class HubConnectionString {
-    public static string Instance => ResourceText.Get("HubConnectionString.Instance");   // UCDefaultsSettings.xaml.cs:124
+// the online-report hub's connection: Open reads the connection string kept in the hub file of this user
+public sealed partial class HubConnectionString {
+    public static HubConnectionString Instance { get; } = new HubConnectionString();   // UCDefaultsSettings.xaml.cs:124
+    string connectionString;
+    public void Open(string hubPath) { connectionString = System.IO.File.ReadAllText(hubPath).Trim(); }
 }
 }
-// InventoryPlus.Views.Sales.SalesDlg   sites: GledgerReport.xaml.cs:359
+// InventoryPlus.Views.Sales.SalesDlg   sites: GledgerReport.xaml.cs:359, MainWindow.cs:26, InvoiceDetailsReport.xaml.cs:669/732
+// the window a sales entry page opens in (its Content is a SalesEntry; sized to the calling page, shown or shown modally)
 namespace InventoryPlus.Views.Sales {
-public partial class SalesDlg {
+public partial class SalesDlg : DevExpress.Xpf.Core.ThemedWindow {
 }
 }
 // InventoryPlus.VocSeries   sites: PurchaseViewModel.3.cs:421, PurchaseViewModel.3.cs:421, PurchaseViewModel.3.cs:421
@@ -2342,18 +2420,18 @@ public static partial class VocSeries {
 }
 // InvoiceAmountReader   sites: StockbookViewModel.7.cs:292
 public static partial class InvoiceAmountReader {
-    public static dynamic GetAmount(dynamic s) => default;   // StockbookViewModel.7.cs:292
+    public static decimal? GetAmount(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.7.cs:292
 }
 // InvoiceAmountWriter   sites: StockbookViewModel.7.cs:292
 public static partial class InvoiceAmountWriter {
-    public static void SetAmount(dynamic s, dynamic arg1) { }   // StockbookViewModel.7.cs:292
+    public static void SetAmount(Business.Data.InvoiceSummaryReport s, decimal arg1) { }   // StockbookViewModel.7.cs:292
 }
 // InvoiceEstimationForm   sites: MainViewModel.2.cs:38
 public partial class InvoiceEstimationForm {
 }
 // InvoiceIdReader   sites: StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
 public static partial class InvoiceIdReader {
-    public static dynamic GetId(dynamic s) => default;   // StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
+    public static long GetId(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
 }
 // InvoiceItemGetter   sites: PurchaseViewModel.8.cs:75, PurchaseViewModel.8.cs:278, PurchaseViewModel.8.cs:288
 public static partial class InvoiceItemGetter {
@@ -2373,7 +2451,7 @@ public static partial class InvoiceLocationGetter {
 }
 // InvoiceReferenceWriter   sites: StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
 public static partial class InvoiceReferenceWriter {
-    public static void SetReference(dynamic s, dynamic arg1) { }   // StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
+    public static void SetReference(Business.Data.InvoiceSummaryReport s, string arg1) { }   // StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
 }
 // InvoiceSummaryStatusReader   sites: StockbookViewModel.7.cs:222
 public static partial class InvoiceSummaryStatusReader {
@@ -2387,12 +2465,18 @@ public partial class InvPlusInfo {
     public dynamic CompanyID { get; set; }   // RepositoryService.11.cs:96
 }
 // InvService   sites: InventoryService.cs:161, InventoryService.cs:174, InventoryService.cs:202
+// the lists of the open company database the inventory service caches
 public static partial class InvService {
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_groups>> GetAllItemGroupsAsync() => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Item_groups>>(default);   // InventoryService.cs:161
-    public static System.Threading.Tasks.Task<dynamic> GetItemBundlesAsync() => System.Threading.Tasks.Task.FromResult<dynamic>(default);   // InventoryService.cs:237, InventoryService.cs:256
-    public static System.Threading.Tasks.Task GetItems() => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.cs:202
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.sales_quicklink>> GetSalesQuickLinksAsync() => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.sales_quicklink>>(default);   // InventoryService.cs:272
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Unit_type>> GetUnitTypesAsync() => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Unit_type>>(default);   // InventoryService.cs:174
+    public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_groups>> GetAllItemGroupsAsync() =>   // InventoryService.cs:161
+        System.Linq.Enumerable.ToList(await RepositoryServiceRouter.Instance.GetItem_groupsAsync("select * from Item_groups"));
+    public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_Bundle>> GetItemBundlesAsync() =>   // InventoryService.cs:237, InventoryService.cs:256
+        System.Linq.Enumerable.ToList(await RepositoryServiceRouter.Instance.GetItem_BundleAsync("select * from Item_Bundle"));
+    public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Items>> GetItems() =>   // InventoryService.cs:202
+        System.Linq.Enumerable.ToList(await RepositoryServiceRouter.Instance.GetItemsAsyc("select * from Items"));
+    public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.sales_quicklink>> GetSalesQuickLinksAsync() =>   // InventoryService.cs:272
+        System.Linq.Enumerable.ToList(await RepositoryServiceRouter.Instance.Getsales_quicklinkAsync("select * from sales_quicklink"));
+    public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Unit_type>> GetUnitTypesAsync() =>   // InventoryService.cs:174
+        System.Linq.Enumerable.ToList(await RepositoryServiceRouter.Instance.GetUnit_typeAsync("select * from Unit_type"));
 }
 // IsValidationsHelper   sites: SearchCustomer.xaml.cs:164
 public static partial class IsValidationsHelper {
@@ -2409,11 +2493,8 @@ public static partial class ItemCodeReader {
     public static string GetCode(Business.Data.Items i) => default;   // InventoryService.5.cs:109
 }
 // ItemDiscountType   sites: SalesEntry.2.xaml.cs:88, SalesEntry.2.xaml.cs:94, SalesEntry.2.xaml.cs:98
-public static partial class ItemDiscountType {
-    public static dynamic Discount1 { get; set; }   // SalesEntry.2.xaml.cs:88
-    public static dynamic Discount2 { get; set; }   // SalesEntry.2.xaml.cs:98
-    public static dynamic DiscountRatio { get; set; }   // SalesEntry.2.xaml.cs:94
-}
+// the discount column of a sales line whose editing a setting switches (PropertySettings.EnableEditingDiscountFor)
+public enum ItemDiscountType { Discount1, DiscountRatio, Discount2 }
 // ItemGroupKind   sites: InventoryService.5.cs:142, PurchaseViewModel.8.cs:75, StockbookViewModel.7.cs:430
 public static partial class ItemGroupKind {
     public static long GetGroupId(dynamic i) => default;   // InventoryService.5.cs:142, PurchaseViewModel.8.cs:75
@@ -2477,10 +2558,8 @@ public static partial class LabelConstant {
 public static partial class LabelProductRepositoryFactory {
     public static GetRepositoryGroup GetRepository() => new GetRepositoryGroup();   // ReportMoreDlg.xaml.cs:276
     public partial class GetRepositoryGroup {
-        public PaperKindsGroup PaperKinds { get; set; } = new PaperKindsGroup();
-        public partial class PaperKindsGroup {
-            public System.Collections.Generic.List<dynamic> Values { get; set; }
-        }
+        // the label paper kinds by id (ReportMoreDlg.xaml.cs:276 lists their Values)
+        public System.Collections.Generic.Dictionary<long, Business.Data.PaperKindData> PaperKinds { get; set; } = new System.Collections.Generic.Dictionary<long, Business.Data.PaperKindData>();
     }
 }
 // LabelResources   sites: Utility.6.cs:32, Utility.6.cs:74, Utility.6.cs:78
@@ -2553,17 +2632,18 @@ public static partial class LCL {
 }
 // Ledger2   sites: 
 public partial class Ledger2 {
-    public void ApplyAuditSuffix(Business.Data.Invoice_BillWise_payment s, dynamic arg1) { }   // GeneralLedgerViewModel.7.cs:27
+    public static void ApplyAuditSuffix(Business.Data.Invoice_BillWise_payment s, string suffix) { }   // GeneralLedgerViewModel.7.cs:27
 }
 // LedgerCountReader   sites: StockbookViewModel.7.cs:393
 public static partial class LedgerCountReader {
     public static int GetCount(Business.Data.Sales_Ledger s) => default;   // StockbookViewModel.7.cs:393
 }
 // LicenseType   sites: Home.xaml.cs:153, Home.xaml.cs:154, Home.xaml.cs:155
+// the licence kinds RegisterationInfo.LicenseType (text) holds
 public static partial class LicenseType {
-    public static dynamic None { get; set; }   // Home.xaml.cs:153
-    public static dynamic Subscription { get; set; }   // Home.xaml.cs:155
-    public static dynamic Trial { get; set; }   // Home.xaml.cs:154
+    public const string None = "None";   // Home.xaml.cs:153
+    public const string Subscription = "Subscription";   // Home.xaml.cs:155
+    public const string Trial = "Trial";   // Home.xaml.cs:154
 }
 // Literal   sites: 
 public partial class Literal {
@@ -2580,13 +2660,15 @@ public partial class Literal {
 }
 // LMat   sites: SalesEntry.xaml.cs:69, SalesEntry.xaml.cs:71, SalesEntry.xaml.cs:135
 public static partial class LMat {
-    public static dynamic BundleOffer { get; set; }   // SalesEntry.xaml.cs:71
-    public static System.DateTime Exception { get; set; }   // SalesEntry.xaml.cs:135
-    public static dynamic Item { get; set; }   // SalesEntry.xaml.cs:69
+    public static string BundleOffer => ResourceText.Get("LMat.BundleOffer");   // SalesEntry.xaml.cs:71
+    public static string Exception => ResourceText.Get("LMat.Exception");   // SalesEntry.xaml.cs:135
+    public static string Item => ResourceText.Get("LMat.Item");   // SalesEntry.xaml.cs:69
 }
 // LMes   sites: SalesEntry.xaml.cs:135
 public static partial class LMes {
-    public static void LError(dynamic arg0, string arg1) { }   // SalesEntry.xaml.cs:135
+    // shows the error message, with its detail (the inner exception's message) under it where there is one
+    public static void LError(string message, string detail) =>   // SalesEntry.xaml.cs:135
+        System.Windows.MessageBox.Show(string.IsNullOrEmpty(detail) ? message : message + System.Environment.NewLine + detail, "", System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Error);
 }
 // LoadingWindow   sites: 
 public partial class LoadingWindow {
@@ -2621,17 +2703,6 @@ public static partial class LocalHelper {
     public static string SaleFrmTxt25770 => ResourceText.Get("LocalHelper.SaleFrmTxt25770");   // MaterialInRegister.xaml.cs:317
     public static string SaleFrmTxt25777 => ResourceText.Get("LocalHelper.SaleFrmTxt25777");   // MaterialInRegister.xaml.cs:318
     public static string SalesFrmTxt10023 => ResourceText.Get("LocalHelper.SalesFrmTxt10023");   // MaterialInRegister.xaml.cs:399
-}
-// Localization   sites: 
-public partial class Localization {
-    public LocalizeGroup Localize { get; set; } = new LocalizeGroup();   // CouponMasterDlg.xaml.cs:105, CouponMasterDlg.xaml.cs:109, CouponMasterDlg.xaml.cs:124
-    public partial class LocalizeGroup {
-        public MessageCommonLocalizationGroup MessageCommonLocalization { get; set; } = new MessageCommonLocalizationGroup();
-        public partial class MessageCommonLocalizationGroup {
-            public dynamic MsgDeleteConfirmationMessage(string p0) => default;
-            public dynamic MsgSecurityRestricted { get; set; }
-        }
-    }
 }
 // LocalizationContext   sites: Estimation.xaml.cs:313, Estimation.xaml.cs:853
 public static partial class LocalizationContext {
@@ -2679,7 +2750,7 @@ public static partial class LocationFlagReader {
 }
 // LocationIdGetter   sites: PurchaseViewModel.8.cs:163, StockbookViewModel.7.cs:308, StockbookViewModel.7.cs:309
 public static partial class LocationIdGetter {
-    public static decimal GetId(Business.Data.Locations s) => default;   // PurchaseViewModel.8.cs:163, StockbookViewModel.7.cs:308, StockbookViewModel.7.cs:309
+    public static long GetId(Business.Data.Locations s) => s.LocationId;   // PurchaseViewModel.8.cs:163, StockbookViewModel.7.cs:308, StockbookViewModel.7.cs:309
 }
 // LocationNameGetter   sites: PurchaseViewModel.8.cs:153, StockbookViewModel.7.cs:365, StockbookViewModel.7.cs:376
 public static partial class LocationNameGetter {
@@ -2716,7 +2787,9 @@ public static partial class LogAuditTrialTable {
 }
 // LoggerFactory   sites: BusinessDataService.cs:56
 public static partial class LoggerFactory {
-    public static NLog.Logger GetCurrentLogger() => default;   // BusinessDataService.cs:56
+    // the logger named after the class that asks for it
+    [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
+    public static NLog.Logger GetCurrentLogger() => NLog.LogManager.GetLogger(new System.Diagnostics.StackFrame(1, false).GetMethod()?.DeclaringType?.FullName ?? "InventoryPlus");   // BusinessDataService.cs:56
 }
 // Logging   sites: 
 public partial class Logging {
@@ -2733,7 +2806,8 @@ public partial class LogHelper {
 }
 // Login   sites: ReportsViewModel.cs:81, ReportsViewModel.cs:164
 public static partial class Login {
-    public static dynamic Id { get; set; }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
+    // the signed-in user's id
+    public static long Id => InventoryPlus.Library.Utility.Instance.CurrentIdentity?.UserID ?? 0;   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
 }
 // Logs   sites: PurchaseViewModel.7.cs:30, PurchaseViewModel.7.cs:103
 public static partial class Logs {
@@ -2762,12 +2836,14 @@ public static partial class MasterDataCache {
 }
 // MasterDataServiceExtension   sites: MasterDataService.cs:128
 public static partial class MasterDataServiceExtension {
-    public static System.Threading.Tasks.Task<string> GetBanksAsync() => System.Threading.Tasks.Task.FromResult<string>(default);   // MasterDataService.cs:128
+    // the bank accounts (account heads) of the open company
+    public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Heads>> GetBanksAsync() => System.Linq.Enumerable.ToList(await InventoryPlus.Service.ServiceFactory.Accounting.GetBankAccountsAsync());   // MasterDataService.cs:128
 }
 // MenuKeyToken   sites: MainViewModel.cs:28, MainViewModel.cs:140, MainViewModel.cs:358
+// page / menu keys (the screen dictionaries and the page switch key on them; a key is its name)
 public static partial class MenuKeyToken {
-    public static char BackupMenu { get; set; }   // MainViewModel.cs:140
-    public static string StartPage { get; set; }   // MainViewModel.cs:28, MainViewModel.cs:358, MainViewModel.cs:358
+    public const string BackupMenu = "BackupMenu";   // MainViewModel.cs:140
+    public const string StartPage = "StartPage";   // MainViewModel.cs:28, MainViewModel.cs:358, MainViewModel.cs:358
 }
 // Message   sites: Home.xaml.cs:84, Home.xaml.cs:90, RenewalSubscription.xaml.cs:70
 public partial class Message {
@@ -2829,7 +2905,7 @@ public partial class Messages {
     public static string ItemEditedSuccessfully { get; set; }   // ItemsBOM.xaml.cs:141
     public static string ItemSaveSuccessfully { get; set; }   // ItemsBOM.xaml.cs:131
     public static string ItemWithNameAlreadyExist { get; set; }   // ItemsBOM.xaml.cs:123
-    public static int LimitExceed { get; set; }   // SalesViewModel.5.cs:83
+    public static string LimitExceed => ResourceText.Get("Messages.LimitExceed");   // SalesViewModel.5.cs:83
     public static dynamic Locations_AlreadyExits { get; set; }   // LocationsDlg.xaml.cs:163
     public static string Locations_Delete { get; set; }   // LocationsDlg.xaml.cs:124
     public static dynamic Locations_Deleted { get; set; }   // LocationsDlg.xaml.cs:129
@@ -2869,7 +2945,7 @@ public enum MessageType { Authentication, Heads, Information, Validation }
 public static partial class MetaData {
     public static table_Invoice_BillWise_PaymentGroup table_Invoice_BillWise_Payment { get; set; } = new table_Invoice_BillWise_PaymentGroup();   // PersonIncharge.xaml.cs:253, PersonIncharge.xaml.cs:259
     public partial class table_Invoice_BillWise_PaymentGroup {
-        public dynamic Name { get; set; }
+        public string Name { get; } = "Invoice_BillWise_payment";   // the table's name
     }
 }
 // MIS   sites: ItemsGroups.xaml.cs:204, ItemsGroups.xaml.cs:215
@@ -2985,7 +3061,7 @@ public static partial class ObjectPlugins {
 }
 // ObjectType   sites: BrokerageDlg.xaml.cs:221, BrokerageDlg.xaml.cs:262, BrokerageDlg.xaml.cs:268
 public static partial class ObjectType {
-    public static string SundryCreditors { get; set; }   // BrokerageDlg.xaml.cs:221, BrokerageDlg.xaml.cs:262, BrokerageDlg.xaml.cs:268
+    public static long SundryCreditors { get; set; }   // BrokerageDlg.xaml.cs:221, BrokerageDlg.xaml.cs:262, BrokerageDlg.xaml.cs:268
 }
 // OffsetLabel   sites: WhatsAppUtility.cs:210, WhatsAppUtility.cs:247, WhatsAppUtility.cs:287
 public static partial class OffsetLabel {
@@ -3158,10 +3234,6 @@ public static partial class ProcessMasterColl {
 public partial class Product {
     public string Packing { get; set; }   // ItemsDetail.xaml.cs:458, ItemsDetail.xaml.cs:493
 }
-// ProductBatchAutoGenerateFormat   sites: ItemsGroups.xaml.cs:46, ItemsGroups.xaml.cs:47, ItemsGroups.xaml.cs:48
-public partial class ProductBatchAutoGenerateFormat {
-    public static dynamic UserDefinedType { get; set; }   // ItemsGroups.xaml.cs:297, ItemsGroups.xaml.cs:301, ItemsGroups.xaml.cs:367
-}
 // ProductNameProvider   sites: Estimation.xaml.cs:359
 public static partial class ProductNameProvider {
     public static string acoe() => default;   // Estimation.xaml.cs:359
@@ -3183,6 +3255,7 @@ public static partial class ProviderDB {
     public static dynamic InventoryPlusDB { get; set; }   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
 }
 // PurchaseOrderViewModel   sites: ViewModelFactory.cs:32, ViewModelFactory.cs:156, ViewModelFactory.cs:159
+namespace InventoryPlus.ViewModel {
 public partial class PurchaseOrderViewModel {
     public void AddNewPurchaseInvoice() { }   // PurchaseOrder.xaml.cs:197, PurchaseOrderAutoGenerate.xaml.cs:94
     public void BuildReportLayout() { }   // PurchaseOrder.xaml.cs:298, PurchaseOrderOptions.xaml.cs:79
@@ -3192,15 +3265,7 @@ public partial class PurchaseOrderViewModel {
     public Business.Data.company CompanySettings { get; set; }   // PurchaseOrderOptions.xaml.cs:71
     public System.Collections.Generic.IEnumerable<Business.Data.Custom_field_master> CustomfieldPurchaseDetailsColl { get; set; }   // PurchaseOrderItem.xaml.cs:107
     public System.Collections.Generic.IEnumerable<Business.Data.Custom_field_master> CustomfieldPurchaseHeaderColl { get; set; }   // PurchaseOrder.xaml.cs:168
-    public DefaultSettingsGroup DefaultSettings { get; set; } = new DefaultSettingsGroup();   // PurchaseOrder.xaml.cs:68, PurchaseOrder.xaml.cs:71, PurchaseOrder.xaml.cs:76
-    public partial class DefaultSettingsGroup {
-        public bool? Barcode_Entry { get; set; }
-        public bool Batch_Entry { get; set; }
-        public bool? EnterCharMove_PO { get; set; }
-        public bool ProfitOnLandingCost { get; set; }
-        public bool Show_Mrp { get; set; }
-        public bool ShowBatchNo { get; set; }
-    }
+    public Business.Data.defaults DefaultSettings => CompanyResolver.GetDefaults(SessionProvider.GetCurrent());   // as PurchaseViewModel.DefaultSettings; PurchaseOrder.xaml.cs:68, PurchaseOrder.xaml.cs:71, PurchaseOrder.xaml.cs:76
     public bool EnableQRCodeScanning { get; set; }   // PurchaseOrder.xaml.cs:568, PurchaseOrderAutoGenerate.xaml.cs:705
     public dynamic Errors { get; set; }   // PurchaseOrder.xaml.cs:682, PurchaseOrder.xaml.cs:682, PurchaseOrder.xaml.cs:685
     public void GeneratePurchaseOrder(bool arg0, object editValue, bool arg2, object editValue2, bool arg4, object editValue3, bool arg6, bool arg7, System.DateTime dateTime) { }   // PurchaseOrderAutoGenerateOptions.xaml.cs:53
@@ -3218,7 +3283,7 @@ public partial class PurchaseOrderViewModel {
     public System.Collections.Generic.List<dynamic> PriceInformationsColl { get; set; }   // PurchaseOrder.xaml.cs:868, PurchaseOrder.xaml.cs:869
     public void PrintBill() { }   // PurchaseOrder.xaml.cs:860
     public decimal? ProfitOnLC { get; set; }   // PurchaseOrder.xaml.cs:356, PurchaseOrder.xaml.cs:357, PurchaseOrderAutoGenerate.xaml.cs:369
-    public dynamic PurchaseInvoice { get; set; }   // PurchaseOrder.xaml.cs:196, PurchaseOrder.xaml.cs:196, PurchaseOrder.xaml.cs:196
+    public System.Collections.ObjectModel.ObservableCollection<Business.Data.PO_invoice> PurchaseInvoice { get; set; } = new System.Collections.ObjectModel.ObservableCollection<Business.Data.PO_invoice>();   // PurchaseOrder.xaml.cs:196, PurchaseOrder.xaml.cs:196, PurchaseOrder.xaml.cs:196
     public bool ReadOnlySeIArea { get; set; }   // PurchaseOrderItem.xaml.cs:43
     public void Refresh() { }   // PurchaseOrder.xaml.cs:297, PurchaseOrderOptions.xaml.cs:60
     public void RefreshPurchaseInvoiceItem(dynamic items, dynamic itm_id, bool arg2) { }   // PurchaseOrder.xaml.cs:508, PurchaseOrder.xaml.cs:518, PurchaseOrder.xaml.cs:620
@@ -3231,7 +3296,7 @@ public partial class PurchaseOrderViewModel {
     public partial class SelectedPurchaseHeaderGroup {
         public System.DateTime HasPurchaseCostInSalesTax() => default;
         public System.DateTime Inv_Date { get; set; }
-        public decimal Inv_No { get; set; }
+        public long Inv_No { get; set; }
         public long IsBatchAvailableInPO() => default;
         public string Particulars { get; set; }
         public System.DateTime PO_Date { get; set; }
@@ -3240,13 +3305,14 @@ public partial class PurchaseOrderViewModel {
         public long Price_Info_Id { get; set; }
         public long Price_List_Id { get; set; }
         public long Purchase_Order_Id() => default;
-        public decimal Supplier_Id { get; set; }
+        public long Supplier_Id { get; set; }
     }
     public void SendEmail() { }   // PurchaseOrder.xaml.cs:853
     public bool ShowLocationColumn { get; set; }   // PurchaseOrderItem.xaml.cs:47
     public bool ShowLocationRow { get; set; }   // PurchaseOrderItem.xaml.cs:51
-    public dynamic TaxInformationsColl { get; set; }   // PurchaseOrder.xaml.cs:82, PurchaseOrder.xaml.cs:84, PurchaseOrder.xaml.cs:86
+    public System.Collections.Generic.List<Business.Data.Tax_Informations> TaxInformationsColl { get; set; } = new System.Collections.Generic.List<Business.Data.Tax_Informations>();   // PurchaseOrder.xaml.cs:82, PurchaseOrder.xaml.cs:84, PurchaseOrder.xaml.cs:86
     public System.Collections.Generic.List<dynamic> TranderColl { get; set; }   // PurchaseOrder.xaml.cs:869
+}
 }
 // PURCHASEVOUCHER   sites: VoucherTransaction.xaml.cs:121, VoucherTransaction.xaml.cs:123
 public partial class PURCHASEVOUCHER {
@@ -3262,11 +3328,12 @@ public static partial class QBCommonUtilities {
     public static void Export(System.Collections.ObjectModel.ObservableCollection<Business.Data.RecentCompannies> recentCompanniesColl, string arg1, string arg2) { }   // MainViewModel.5.cs:119
 }
 // QueryConstants   sites: GeneralLedgerViewModel.cs:294, GeneralLedgerViewModel.cs:297, GeneralLedgerViewModel.cs:304
+// the lists the general-ledger report filters on (all rows of each table)
 public static partial class QueryConstants {
-    public static dynamic GetAllBrokeragesQuery { get; set; }   // GeneralLedgerViewModel.cs:304
-    public static dynamic GetAllUsersQuery { get; set; }   // GeneralLedgerViewModel.cs:294
-    public static dynamic GetTaxInformationsQuery { get; set; }   // GeneralLedgerViewModel.cs:306
-    public static dynamic QueryHeads_groups { get; set; }   // GeneralLedgerViewModel.cs:297
+    public const string GetAllBrokeragesQuery = "select * from Brokerage";   // GeneralLedgerViewModel.cs:304
+    public const string GetAllUsersQuery = "select * from Users";   // GeneralLedgerViewModel.cs:294
+    public const string GetTaxInformationsQuery = "select * from Tax_Informations";   // GeneralLedgerViewModel.cs:306
+    public const string QueryHeads_groups = "select * from Heads_groups";   // GeneralLedgerViewModel.cs:297
 }
 // QueryDictionary   sites: MainViewModel.cs:61, MainViewModel.cs:67, MainViewModel.cs:69
 public partial class QueryDictionary {
@@ -3274,12 +3341,12 @@ public partial class QueryDictionary {
     public DASHBOARDGroup DASHBOARD { get; set; } = new DASHBOARDGroup();   // MainViewModel.cs:61, MainViewModel.cs:67, MainViewModel.cs:69
     public partial class DASHBOARDGroup {
         public string ALTER_INVALIDATED_MACHINE_INVENTORY { get; set; }
-        public dynamic CREATE_DEFAULT_BRANCH_ON_NEW_COMPANY_CREATION { get; set; }
-        public dynamic INSERT_INTO_APPMASTER { get; set; }
-        public dynamic INSERT_INTO_NAV_STATION_MASTER { get; set; }
+        public string CREATE_DEFAULT_BRANCH_ON_NEW_COMPANY_CREATION { get; set; }
+        public string INSERT_INTO_APPMASTER { get; set; }
+        public string INSERT_INTO_NAV_STATION_MASTER { get; set; }
         public string UPDATE__LC_RECEIPT_TERM_NO_SHIPMENT_NO { get; set; }
-        public dynamic UPDATE_AV_CLIENT_SOURCE_TABLE_TYPE { get; set; }
-        public dynamic UPDATE_BROKERAGE { get; set; }
+        public string UPDATE_AV_CLIENT_SOURCE_TABLE_TYPE { get; set; }
+        public string UPDATE_BROKERAGE { get; set; }
         public string UPDATE_CANADIAN_DATABASE { get; set; }
         public string UPDATE_CUSTOMER_MEMBERSHIP_ASSIGN_MEMBERSHIP_ID_TO_MEMBERSHIP_PRODUCT_ID { get; set; }
         public string UPDATE_EMPLOYEE_COMMISSION_SETTLEMENT_DETAIL_ADD_EMPLOYEE_SETTELMENT_DETAIL_ID_RECEIVABLE_DETAIL { get; set; }
@@ -3302,7 +3369,7 @@ public static partial class QuickHelper {
 }
 // RegionData   sites: MainViewModel.2.cs:189, MainViewModel.2.cs:189
 public static partial class RegionData {
-    public static dynamic productCode { get; set; }   // MainViewModel.2.cs:189, MainViewModel.2.cs:189
+    public static string productCode { get; set; }   // MainViewModel.2.cs:189, MainViewModel.2.cs:189
 }
 // RegisterInventoryPlus   sites: InventoryPlusTheme.cs:35, Telemetry.cs:60, Telemetry.cs:64
 public static partial class RegisterInventoryPlus {
@@ -3340,14 +3407,14 @@ public static partial class ReportContextFactory {
 }
 // ReportDefaultGetter   sites: GeneralLedgerViewModel.2.cs:37, StockbookViewModel.7.cs:254
 public static partial class ReportDefaultGetter {
-    public static dynamic Get() => default;   // StockbookViewModel.7.cs:254
+    public static string Get() => default;   // StockbookViewModel.7.cs:254
     public static string GetValue() => default;   // GeneralLedgerViewModel.2.cs:37
 }
 // ReportIdItem   sites: CouponMasterDlg.xaml.cs:437
 public enum ReportIdItem { DiscountCoupon }
 // ReportItemConfigurer   sites: StockbookViewModel.7.cs:254, StockbookViewModel.7.cs:260, StockbookViewModel.7.cs:266
 public static partial class ReportItemConfigurer {
-    public static dynamic SetLabel(dynamic s, dynamic arg1) => default;   // StockbookViewModel.7.cs:254, StockbookViewModel.7.cs:260, StockbookViewModel.7.cs:266
+    public static void SetLabel(Business.Data.InvoiceSummaryReport s, string arg1) { }   // StockbookViewModel.7.cs:254, StockbookViewModel.7.cs:260, StockbookViewModel.7.cs:266
 }
 // ReportLoader   sites: AppStartup.5.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.3.cs:235
 public static partial class ReportLoader {
@@ -3355,7 +3422,7 @@ public static partial class ReportLoader {
 }
 // ReportPrimaryGetter   sites: GeneralLedgerViewModel.2.cs:40, PurchaseViewModel.4.cs:167, StockbookViewModel.4.cs:100
 public static partial class ReportPrimaryGetter {
-    public static dynamic Get() => default;   // StockbookViewModel.7.cs:260
+    public static string Get() => default;   // StockbookViewModel.7.cs:260
     public static decimal? GetSalesReturnRound() => default;   // StockbookViewModel.4.cs:100
     public static string GetValue() => default;   // GeneralLedgerViewModel.2.cs:40
     public static string Value { get; set; }   // PurchaseViewModel.4.cs:167
@@ -3379,7 +3446,7 @@ public partial class Reports {
 }
 // ReportSecondaryGetter   sites: GeneralLedgerViewModel.2.cs:48, PurchaseViewModel.4.cs:168, StockbookViewModel.4.cs:104
 public static partial class ReportSecondaryGetter {
-    public static dynamic Get() => default;   // StockbookViewModel.7.cs:266
+    public static string Get() => default;   // StockbookViewModel.7.cs:266
     public static decimal? GetPurchaseReturnRound() => default;   // StockbookViewModel.4.cs:104
     public static string GetValue() => default;   // GeneralLedgerViewModel.2.cs:48
     public static string Value { get; set; }   // PurchaseViewModel.4.cs:168
@@ -3393,9 +3460,7 @@ public static partial class ReportSummaryGetter {
     public static string GetSummary(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.7.cs:227
 }
 // ReportTypes   sites: ReportConfigViewModel.cs:138, ReportConfigViewModel.cs:138
-public partial class ReportTypes {
-    public string ToString() => default;   // ReportConfigViewModel.cs:142
-}
+public enum ReportTypes { }   // ReportConfigViewModel.cs:138 lists its members (none is named in the code)
 // ReportViewType   sites: StockVerificationViewModel.cs:350
 public static partial class ReportViewType {
     public static dynamic RetailerInvoice { get; set; }   // StockVerificationViewModel.cs:350
@@ -3462,14 +3527,6 @@ public partial class SalesDialogContext {
     public dynamic OnSalesDialogClosed { get; set; }   // MainWindow.cs:38
     public dynamic SalesDialog { get; set; }   // MainWindow.cs:26, MainWindow.cs:27, MainWindow.cs:28
     public dynamic salesscr { get; set; }   // MainWindow.cs:22, MainWindow.cs:23
-}
-// SalesDlg   sites: MainWindow.cs:26, InvoiceDetailsReport.xaml.cs:669, InvoiceDetailsReport.xaml.cs:732
-public partial class SalesDlg {
-    public InventoryPlus.Views.SalesEntry Content { get; set; }   // GledgerReport.xaml.cs:379, InvoiceDetailsReport.xaml.cs:687, InvoiceDetailsReport.xaml.cs:750
-    public double Height { get; set; }   // GledgerReport.xaml.cs:378, InvoiceDetailsReport.xaml.cs:686, InvoiceDetailsReport.xaml.cs:749
-    public void Show() { }   // InvoiceDetailsReport.xaml.cs:688, InvoiceDetailsReport.xaml.cs:751
-    public void ShowDialog() { }   // GledgerReport.xaml.cs:380
-    public double Width { get; set; }   // GledgerReport.xaml.cs:377, InvoiceDetailsReport.xaml.cs:685, InvoiceDetailsReport.xaml.cs:748
 }
 // SalesMaster   sites: PurchaseViewModel.6.cs:14, PurchaseViewModel.6.cs:19, PurchaseViewModel.6.cs:19
 public partial class SalesMaster {
@@ -3552,13 +3609,14 @@ public static partial class ScheduleStatus {
     public static string Failed { get; set; }   // ProcessReportDelivery.cs:56, ProcessReportDelivery.cs:75
 }
 // ScreenKeyToken   sites: MainViewModel.cs:139, MainViewModel.cs:344, MainViewModel.cs:344
+// page / menu keys (the screen dictionaries and the page switch key on them; a key is its name)
 public static partial class ScreenKeyToken {
-    public static char Backup_Startup { get; set; }   // MainViewModel.cs:139
-    public static string BackupPanelAvailable { get; set; }   // MainViewModel.cs:378, MainViewModel.cs:378
-    public static string CompanyInfoScreen { get; set; }   // MainViewModel.cs:344, MainViewModel.cs:344
-    public static string PurchaseDetail { get; set; }   // MainViewModel.cs:372, MainViewModel.cs:372
-    public static string SalesInvoices { get; set; }   // MainViewModel.cs:345, MainViewModel.cs:345, MainViewModel.cs:355
-    public static string SalesReport { get; set; }   // MainViewModel.cs:371, MainViewModel.cs:371
+    public const string Backup_Startup = "Backup_Startup";   // MainViewModel.cs:139
+    public const string BackupPanelAvailable = "BackupPanelAvailable";   // MainViewModel.cs:378, MainViewModel.cs:378
+    public const string CompanyInfoScreen = "CompanyInfoScreen";   // MainViewModel.cs:344, MainViewModel.cs:344
+    public const string PurchaseDetail = "PurchaseDetail";   // MainViewModel.cs:372, MainViewModel.cs:372
+    public const string SalesInvoices = "SalesInvoices";   // MainViewModel.cs:345, MainViewModel.cs:345, MainViewModel.cs:355
+    public const string SalesReport = "SalesReport";   // MainViewModel.cs:371, MainViewModel.cs:371
 }
 // ScreenMenues   sites: PersonIncharge.xaml.cs:70, PersonIncharge.xaml.cs:72, PersonIncharge.xaml.cs:318
 public enum ScreenMenues { DueDateReport, DueDateReportDetailed }
@@ -3591,10 +3649,10 @@ public partial class Security {
     public static Security Instance { get; set; } = new Security();
     public CompanyInformationGroup CompanyInformation { get; set; } = new CompanyInformationGroup();   // LoginWindow.xaml.cs:72, LoginWindow.xaml.cs:72, LoginWindow.xaml.cs:235
     public partial class CompanyInformationGroup {
-        public System.DateTime FinancialYear { get; set; }
+        public System.DateTime? FinancialYear { get; set; }
     }
-    public int LocationId { get; set; }   // LoginWindow.xaml.cs:223, LoginWindow.xaml.cs:228, LoginWindow.xaml.cs:231
-    public dynamic Printer { get; set; }   // LoginWindow.xaml.cs:224
+    public long LocationId { get; set; }   // LoginWindow.xaml.cs:223, LoginWindow.xaml.cs:228, LoginWindow.xaml.cs:231
+    public string Printer { get; set; }   // LoginWindow.xaml.cs:224
     public static SecurityTokenGroup SecurityToken { get; set; } = new SecurityTokenGroup();   // SalesDetails.xaml.cs:90, SalesDetails.xaml.cs:204
     public partial class SecurityTokenGroup {
         public string WalkInCustomerName { get; set; }
@@ -3635,7 +3693,7 @@ public static partial class SerializeAndDeserializer {
 public enum SeriesFor { StockIn }
 // ServerDateTime   sites: LocationsViewModel.cs:211, LocationsViewModel.cs:234, LocationsViewModel.cs:263
 public static partial class ServerDateTime {
-    public static System.DateTime? Now { get; set; }   // LocationsViewModel.cs:211, LocationsViewModel.cs:234, LocationsViewModel.cs:263
+    public static System.DateTime Now => System.DateTime.Now;   // the program runs beside its database: the server time is this machine's; LocationsViewModel.cs:211, LocationsViewModel.cs:234, LocationsViewModel.cs:263
 }
 // ServicePriority   sites: EstimationItem.xaml.cs:73, EstimationItem.xaml.cs:74, EstimationItem.xaml.cs:75
 public enum ServicePriority { High, Low, Medium, Urgent }
@@ -3763,8 +3821,13 @@ public static partial class SiteContext {
     public static dynamic CurrentSite { get; set; }   // Purchase.5.xaml.cs:340, Purchase.5.xaml.cs:380, Purchase.5.xaml.cs:394
 }
 // software_type   sites: CompanyCreate.xaml.cs:38, CompanyCreate.xaml.cs:38, CompanyCreate.xaml.cs:38
-public partial class software_type {
-    public dynamic GetDescriptionOrValue() => default;   // CompanyCreate.xaml.cs:39
+// the kinds of business a new company is made for (CompanyCreate's list); the chosen value is the Business_Type the
+// company-creation steps switch on (MainViewModel.cs:73)
+public enum software_type {
+    WholeSaleandRetail = Business_Type.WholeSaleandRetail, ACandRefrigration = Business_Type.ACandRefrigration,
+    AttractionsAndVenues = Business_Type.AttractionsAndVenues, AutomotiveService = Business_Type.AutomotiveService,
+    Cmms = Business_Type.Cmms, GoodsTransport = Business_Type.GoodsTransport, RealEstate = Business_Type.RealEstate,
+    Restaurant = Business_Type.Restaurant
 }
 // SoftwareSpecificConstant   sites: MaterialInRegister.xaml.cs:346, MaterialInRegister.xaml.cs:369, MaterialInRegister.xaml.cs:428
 public static partial class SoftwareSpecificConstant {
@@ -3788,9 +3851,10 @@ public static partial class Sql {
 }
 // SqlHelpers   sites: VoucherTransaction.xaml.cs:67, VoucherTransaction.xaml.cs:77, VoucherTransaction.xaml.cs:84
 public static partial class SqlHelpers {
-    public static string AND { get; set; }   // VoucherTransaction.xaml.cs:77, VoucherTransaction.xaml.cs:84
-    public static dynamic BetweenClause(string arg0, dynamic value, dynamic value2) => default;   // VoucherTransaction.xaml.cs:67
-    public static string EQUAL_TO { get; set; }   // VoucherTransaction.xaml.cs:85
+    public const string AND = " AND ";   // VoucherTransaction.xaml.cs:77, VoucherTransaction.xaml.cs:84
+    // "field BETWEEN 'from' AND 'to'" with the dates as SQL literals
+    public static string BetweenClause(string field, System.DateTime from, System.DateTime to) => field + " BETWEEN " + from.SqlValue() + AND + to.SqlValue();   // VoucherTransaction.xaml.cs:67
+    public const string EQUAL_TO = " = ";   // VoucherTransaction.xaml.cs:85
 }
 // SqlServerSqlHelper   sites: RepositoryService.3.cs:84, RepositoryService.3.cs:116, RepositoryService.3.cs:144
 public static partial class SqlServerSqlHelper {
@@ -3822,10 +3886,11 @@ public static partial class StateManager {
     }
 }
 // Statement   sites: FinancialReportViewModel.cs:76, FinancialReportViewModel.cs:77, FinancialReportViewModel.cs:581
+// the financial reports' queries: the default settings row by @Id, all heads, all head groups
 public static partial class Statement {
-    public static dynamic GetDefaultsDetails { get; set; }   // FinancialReportViewModel.cs:581, FinancialReportViewModel.cs:599, FinancialReportViewModel.cs:717
-    public static string ListHeadsDapper { get; set; }   // FinancialReportViewModel.cs:77
-    public static string ListHeadsGroupsDapper { get; set; }   // FinancialReportViewModel.cs:76
+    public const string GetDefaultsDetails = "select * from defaults where ID = @Id";   // FinancialReportViewModel.cs:581, FinancialReportViewModel.cs:599, FinancialReportViewModel.cs:717
+    public const string ListHeadsDapper = "select * from Heads";   // FinancialReportViewModel.cs:77
+    public const string ListHeadsGroupsDapper = "select * from Heads_groups";   // FinancialReportViewModel.cs:76
 }
 // StaticHolder070   sites: NumberToWordsConverter.cs:50
 public static partial class StaticHolder070 {
@@ -3845,7 +3910,8 @@ public static partial class StaticHolder088 {
 }
 // StaticHolder111   sites: GeneralLedgerViewModel.2.cs:152, GeneralLedgerViewModel.2.cs:173, GeneralLedgerViewModel.2.cs:282
 public static partial class StaticHolder111 {
-    internal static dynamic CreateDbConnection(InvPlusDbHelper instance) => default;   // GeneralLedgerViewModel.2.cs:152, GeneralLedgerViewModel.2.cs:173, GeneralLedgerViewModel.2.cs:282
+    // an open connection to the company database
+    internal static System.Data.Common.DbConnection CreateDbConnection(InvPlusDbHelper instance) => instance.CreateDbConnection();   // GeneralLedgerViewModel.2.cs:152, GeneralLedgerViewModel.2.cs:173, GeneralLedgerViewModel.2.cs:282
 }
 // StaticHolder150   sites: MainViewModel.6.cs:229
 public static partial class StaticHolder150 {
@@ -3865,7 +3931,7 @@ public static partial class StaticHolder162 {
 }
 // StaticHolder176   sites: 
 public partial class StaticHolder176 {
-    public string GetPaymentType(Business.Data.Invoice_BillWise_payment s) => default;   // GeneralLedgerViewModel.7.cs:19
+    public static string GetPaymentType(Business.Data.Invoice_BillWise_payment s) => default;   // GeneralLedgerViewModel.7.cs:19
 }
 // StaticHolder197   sites: Estimation.xaml.cs:386, Estimation.xaml.cs:392, Estimation.xaml.cs:850
 public static partial class StaticHolder197 {
@@ -3909,7 +3975,8 @@ public static partial class StaticHolder306 {
 }
 // StaticHolder341   sites: 
 public partial class StaticHolder341 {
-    public int abwe(ref long? gstAmount, int arg1) => default;   // GeneralLedgerViewModel.9.cs:24
+    // compares the amount (none counts as 0) with the given value
+    public static int abwe(ref long? gstAmount, int arg1) => (gstAmount ?? 0L).CompareTo((long)arg1);   // GeneralLedgerViewModel.9.cs:24
 }
 // StaticHolder354   sites: ReportDataBinder.cs:45
 public static partial class StaticHolder354 {
@@ -3970,10 +4037,10 @@ public partial class StaticMethods {
 }
 // Statics   sites: SettingsDlg.xaml.cs:93, SettingsDlg.xaml.cs:106, SettingsDlg.xaml.cs:112
 public static partial class Statics {
-    public static object LITE_BROWSING { get; set; }   // SettingsDlg.xaml.cs:117
-    public static object LITE_LOGGING { get; set; }   // SettingsDlg.xaml.cs:112
-    public static object LOCAL_LITE_SERVER_MSG { get; set; }   // SettingsDlg.xaml.cs:106
-    public static dynamic LOCAL_SERVER_MSG { get; set; }   // SettingsDlg.xaml.cs:93
+    public static string LITE_BROWSING => ResourceText.Get("Statics.LITE_BROWSING");   // SettingsDlg.xaml.cs:117
+    public static string LITE_LOGGING => ResourceText.Get("Statics.LITE_LOGGING");   // SettingsDlg.xaml.cs:112
+    public static string LOCAL_LITE_SERVER_MSG => ResourceText.Get("Statics.LOCAL_LITE_SERVER_MSG");   // SettingsDlg.xaml.cs:106
+    public static string LOCAL_SERVER_MSG => ResourceText.Get("Statics.LOCAL_SERVER_MSG");   // SettingsDlg.xaml.cs:93
 }
 // StatusPattern   sites: AccountInfoViewModel.cs:125
 public static partial class StatusPattern {
@@ -3982,9 +4049,8 @@ public static partial class StatusPattern {
 // StatusTypes   sites: ItemsDetail.xaml.cs:146, ItemsDetail.xaml.cs:247, ItemsDetail.xaml.cs:311
 public enum StatusTypes { Save = 1, Update = 2, Delete = 3 }
 // StockClosingValueType   sites: ItemsOptions.xaml.cs:44, ItemsOptions.xaml.cs:44
-public partial class StockClosingValueType {
-    public string ToString() => default;   // ItemsOptions.xaml.cs:44
-}
+// how the closing stock is valued (ItemsOptions lists every member; defaults.UseLastPurchaseCost picks the second)
+public enum StockClosingValueType { AverageCost, LastPurchaseCost }
 // StockFigureReaderA   sites: StockbookViewModel.7.cs:115
 public static partial class StockFigureReaderA {
     public static dynamic GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.7.cs:115
@@ -4033,7 +4099,7 @@ public static partial class StockReportUnitNameWriter {
 }
 // StockReportUnitReader   sites: StockbookViewModel.7.cs:98, StockbookViewModel.7.cs:108, StockbookViewModel.7.cs:448
 public static partial class StockReportUnitReader {
-    public static long? GetUnitId(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.7.cs:98, StockbookViewModel.7.cs:108, StockbookViewModel.7.cs:448
+    public static long GetUnitId(Business.Data.Items_StockReports s) => s.Unit_Id;   // StockbookViewModel.7.cs:98, StockbookViewModel.7.cs:108, StockbookViewModel.7.cs:448
 }
 // StockVerificationResources   sites: PhysicalStock.xaml.cs:156
 public static partial class StockVerificationResources {
@@ -4041,7 +4107,9 @@ public static partial class StockVerificationResources {
 }
 // StoredProcedureHelperClass   sites: MainViewModel.cs:165, MainViewModel.cs:195
 public static partial class StoredProcedureHelperClass {
-    public static System.Collections.Generic.List<dynamic> get_all_Branch() => default;   // MainViewModel.cs:165, MainViewModel.cs:195
+    // the branches of the open company
+    public static System.Collections.Generic.List<Business.Data.Branch_Info> get_all_Branch() =>   // MainViewModel.cs:165, MainViewModel.cs:195
+        System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<Business.Data.Branch_Info>(InvPlusDbHelper.Instance.connection, "select * from Branch_Info"));
 }
 // StreamTextReader   sites: InvoiceDetailsReport.xaml.cs:583
 public static partial class StreamTextReader {
@@ -4068,11 +4136,12 @@ public static partial class StringExtension {
     public static object GetDifferences(string oocString) => default;   // LocationsViewModel.cs:265, LocationsViewModel.cs:317
 }
 // StringHelper   sites: SalesItem.xaml.cs:57, SalesItem.xaml.cs:105, SalesItem.xaml.cs:117
+// text helpers of the sales item dialog: values compared and read as their text
 public static partial class StringHelper {
-    public static bool Equals(dynamic serviceInterval, dynamic arg1) => default;   // SalesItem.xaml.cs:105, SalesItem.xaml.cs:117, SalesItem.xaml.cs:156
-    public static bool IsNullOrWhitespace(dynamic defaultDiscountType) => default;   // SalesItem.xaml.cs:57
-    public static int ToInteger(dynamic defaultRoundingPoint) => default;   // SalesItem.xaml.cs:196, SalesItem.xaml.cs:211, SalesItem.xaml.cs:247
-    public static dynamic Trim(string oldValue) => default;   // SalesItem.xaml.cs:156, SalesItem.xaml.cs:156, SalesItem.xaml.cs:307
+    public static new bool Equals(object value, object other) => string.Equals(value?.ToString(), other?.ToString(), System.StringComparison.Ordinal);   // SalesItem.xaml.cs:105, SalesItem.xaml.cs:117, SalesItem.xaml.cs:156
+    public static bool IsNullOrWhitespace(object value) => string.IsNullOrWhiteSpace(System.Convert.ToString(value));   // SalesItem.xaml.cs:57
+    public static int ToInteger(object value) => int.TryParse(System.Convert.ToString(value, System.Globalization.CultureInfo.InvariantCulture), System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, out int number) ? number : 0;   // SalesItem.xaml.cs:196, SalesItem.xaml.cs:211, SalesItem.xaml.cs:247
+    public static string Trim(object value) => System.Convert.ToString(value)?.Trim();   // SalesItem.xaml.cs:156, SalesItem.xaml.cs:156, SalesItem.xaml.cs:307
 }
 // StringJoiner   sites: NumberToWordsConverter.cs:27, UserAuthenticator.cs:19
 public static partial class StringJoiner {
@@ -4083,8 +4152,8 @@ public static partial class StringJoiner {
 public static partial class Strings {
     public static string AlphaNumeric => ResourceText.Get("Strings.AlphaNumeric");   // UCCustomFields.xaml.cs:162
     public static string CashSales => ResourceText.Get("Strings.CashSales");   // SalesViewModel.3.cs:158, SalesViewModel.3.cs:209, SalesViewModel.3.cs:227
-    public static char CommandSeperator { get; set; }   // UCCustomFields.xaml.cs:136
-    public static dynamic CommaSeparator { get; set; }   // UCCustomFields.xaml.cs:106, UCCustomFields.xaml.cs:136, UCCustomFields.xaml.cs:136
+    public const string CommandSeperator = ";";   // UCCustomFields.xaml.cs:136 (a second separator the user may type; turned into commas)
+    public const string CommaSeparator = ",";   // UCCustomFields.xaml.cs:106, UCCustomFields.xaml.cs:136, UCCustomFields.xaml.cs:136
     public static string ConfirmSave => ResourceText.Get("Strings.ConfirmSave");   // UCCustomFields.xaml.cs:74
     public static string CustomValueText => ResourceText.Get("Strings.CustomValueText");   // UCCustomFields.xaml.cs:109, UCCustomFields.xaml.cs:143, UCCustomFields.xaml.cs:145
     public static string EditComboValues => ResourceText.Get("Strings.EditComboValues");   // UCCustomFields.xaml.cs:111
@@ -4100,8 +4169,15 @@ public static partial class StringTrimmer {
 }
 // StringUtils   sites: StockJournal.xaml.cs:102, StockJournal.xaml.cs:129, StockJournal.xaml.cs:449
 public static partial class StringUtils {
-    public static System.DateTime cStrDate(DevExpress.Xpf.Editors.DateEdit txtDate) => default;   // StockJournal.xaml.cs:495
-    public static long Val(string editValue) => default;   // StockJournal.xaml.cs:102, StockJournal.xaml.cs:129, StockJournal.xaml.cs:449
+    // the editor's date (StockJournal.xaml.cs:495 passes it to FindJournal(long, DateTime))
+    public static System.DateTime cStrDate(DevExpress.Xpf.Editors.DateEdit txtDate) => txtDate.DateTime;
+    // as Visual Basic's Val: the whole number the text starts with (sign and digits after leading blanks), 0 where there is none
+    public static long Val(object editValue) {   // StockJournal.xaml.cs:102, StockJournal.xaml.cs:129, StockJournal.xaml.cs:449
+        string text = (System.Convert.ToString(editValue, System.Globalization.CultureInfo.InvariantCulture) ?? "").TrimStart();
+        int end = text.Length > 0 && (text[0] == '-' || text[0] == '+') ? 1 : 0;
+        while (end < text.Length && char.IsDigit(text[end])) end++;
+        return long.TryParse(text.Substring(0, end), System.Globalization.NumberStyles.AllowLeadingSign, System.Globalization.CultureInfo.InvariantCulture, out long value) ? value : 0;
+    }
 }
 // SubscriptionType   sites: MainWindow.2.xaml.cs:144
 public enum SubscriptionType { Laundry }
@@ -4138,21 +4214,7 @@ public static partial class TaxCategory {
     public static decimal? VAT { get; set; }   // Purchase.xaml.cs:148, Purchase.xaml.cs:150
 }
 // TaxvaluationType   sites: SettingsViewModel.cs:304, SettingsViewModel.cs:304
-public partial class TaxvaluationType {
-    public string StringValueOf() => default;   // SettingsViewModel.cs:305
-}
-// TCPComm   sites: AppStartup.8.cs:135, AppStartup.8.cs:140, RepositoryService.2.cs:357
-public partial class TCPComm {
-    public static TCPComm Instance { get; set; } = new TCPComm();
-    public void Dispose() { }   // AppStartup.8.cs:140
-    public void SaveConnectedClients(System.Collections.Generic.List<Business.Data.InvPlusClientsInfo> arg0) { }   // RepositoryService.cs:91, RepositoryService.cs:123, RepositoryService.cs:153
-    public void SendMessage(Business.Data.TCPMessage message, string iPaddress) { }   // RepositoryService.4.cs:173
-    public void StopTCPService() { }   // AppStartup.8.cs:135
-}
-// TCPCommand   sites: RepositoryService.2.cs:360
-public static partial class TCPCommand {
-    public static dynamic INVALIDATECACHE { get; set; }   // RepositoryService.2.cs:360
-}
+public enum TaxvaluationType { }   // SettingsViewModel.cs:304 lists its members (none is named in the code)
 // TCPMessageType   sites: RepositoryService.4.cs:170
 public enum TCPMessageType { DataChanged }
 // TextResources   sites: DateTimeExtensions.cs:15, DateTimeExtensions.cs:26
@@ -4209,7 +4271,8 @@ public static partial class TypeOfVoucher {
     public static dynamic Ledger { get; set; }   // AccountInfoViewModel.cs:125
 }
 // UCCompanySettings   sites: SettingsDlg.xaml.cs:138, SettingsDlg.xaml.cs:179
-public partial class UCCompanySettings {
+// the company-settings pane of the settings dialog (SettingsDlg puts it in plnCompanyDetails); no such pane is in the repository
+public partial class UCCompanySettings : System.Windows.Controls.UserControl {
 }
 // UI   sites: UCBackup.xaml.cs:279, UCBackup.xaml.cs:282, UCBackup.xaml.cs:291
 public partial class UI {
@@ -4249,12 +4312,11 @@ public static partial class UploadIdGetter {
 }
 // UploadValueGetter   sites: PurchaseViewModel.8.cs:132, PurchaseViewModel.8.cs:139, PurchaseViewModel.8.cs:146
 public static partial class UploadValueGetter {
-    public static dynamic GetValue(Business.Data.UploadDataContract columnSelected) => default;   // PurchaseViewModel.8.cs:132, PurchaseViewModel.8.cs:139, PurchaseViewModel.8.cs:146
+    // the value the uploaded sheet holds in that column
+    public static string GetValue(Business.Data.UploadDataContract columnSelected) => columnSelected?.ColumnValue;   // PurchaseViewModel.8.cs:132, PurchaseViewModel.8.cs:139, PurchaseViewModel.8.cs:146
 }
 // UserAccessIds   sites: ReportsViewModel.cs:81, ReportsViewModel.cs:164
-public static partial class UserAccessIds {
-    public static dynamic Approve_Sales_Invoice { get; set; }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
-}
+public enum UserAccessIds { Approve_Sales_Invoice }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
 // UserHelper   sites: UsersViewModel.cs:352
 public static partial class UserHelper {
     public static dynamic UpdateUserRole(Business.Data.UsersRole s, long id) => default;   // UsersViewModel.cs:352
@@ -4280,7 +4342,19 @@ public static partial class UserRightsParent {
 }
 // Utilities   sites: InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
 public static partial class Utilities {
-    public static System.Threading.Tasks.Task<dynamic> ExecuteLockedOperationAsync(dynamic _lockObject, System.Func<System.Threading.Tasks.Task> arg1, string arg2) => System.Threading.Tasks.Task.FromResult<dynamic>(default);   // InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
+    // runs the operation while holding the gate; an operation started inside another one on the same gate (a search that
+    // reads the cached list) runs straight away instead of waiting for itself
+    public static async System.Threading.Tasks.Task<T> ExecuteLockedOperationAsync<T>(System.Threading.SemaphoreSlim gate, System.Func<System.Threading.Tasks.Task<T>> operation, string operationName) {   // InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
+        for (var held = heldGates.Value; held != null; held = held.Outer)
+            if (held.Gate == gate) return await operation();
+        await gate.WaitAsync();
+        var outer = heldGates.Value;
+        heldGates.Value = new HeldGate { Gate = gate, Outer = outer };
+        try { return await operation(); }
+        finally { heldGates.Value = outer; gate.Release(); }
+    }
+    private sealed class HeldGate { public System.Threading.SemaphoreSlim Gate; public HeldGate Outer; }
+    private static readonly System.Threading.AsyncLocal<HeldGate> heldGates = new System.Threading.AsyncLocal<HeldGate>();
     public static string GetTitle(dynamic physicalStock) => default;   // PhysicalStock.xaml.cs:29
     public static GlobalGroup Global { get; set; } = new GlobalGroup();   // FinancialReportViewModel.cs:97
     public partial class GlobalGroup {
@@ -4288,10 +4362,12 @@ public static partial class Utilities {
     }
     public static GlobalPropertyGroup GlobalProperty { get; set; } = new GlobalPropertyGroup();   // FinancialReportViewModel.cs:153, FinancialReportViewModel.cs:581, FinancialReportViewModel.cs:581
     public partial class GlobalPropertyGroup {
-        public GetAppSettingGroup GetAppSetting() => new GetAppSettingGroup();
+        // the open company's settings: its defaults row (ID = the row's id)
+        public GetAppSettingGroup GetAppSetting() => appSetting;
+        private readonly GetAppSettingGroup appSetting = new GetAppSettingGroup();
         public partial class GetAppSettingGroup {
-            public dynamic Defaults { get; set; }
-            public dynamic ID { get; set; }
+            public Business.Data.defaults Defaults { get; set; }
+            public long ID => Dapper.SqlMapper.ExecuteScalar<long>(InvPlusDbHelper.Instance.connection, "select ID from defaults order by ID limit 1");
         }
     }
     public static MessageBoxGroup MessageBox { get; set; } = new MessageBoxGroup();   // SalesEntry.4.xaml.cs:173, SalesEntry.4.xaml.cs:189, SalesEntry.4.xaml.cs:263
@@ -4302,9 +4378,14 @@ public static partial class Utilities {
 }
 // UtilityFunctions   sites: SendEmailDlg.3.xaml.cs:129, SendEmailDlg.3.xaml.cs:172, SendEmailDlg.3.xaml.cs:173
 public static partial class UtilityFunctions {
-    public static string GetExtendedMessage(System.Exception ex) => default;   // SendEmailDlg.3.xaml.cs:129, SendEmailDlg.3.xaml.cs:378
-    public static byte[] GetFileBytes(string fullName) => default;   // SendEmailDlg.3.xaml.cs:205, SendEmailDlg.3.xaml.cs:358
-    public static dynamic GetFileInfo(string f) => default;   // SendEmailDlg.3.xaml.cs:172, SendEmailDlg.3.xaml.cs:173, SendEmailDlg.3.xaml.cs:305
+    // the message of the exception and of its inner exceptions, one a line
+    public static string GetExtendedMessage(System.Exception ex) {   // SendEmailDlg.3.xaml.cs:129, SendEmailDlg.3.xaml.cs:378
+        var text = new System.Text.StringBuilder();
+        for (var e = ex; e != null; e = e.InnerException) text.AppendLine(e.Message);
+        return text.ToString().TrimEnd();
+    }
+    public static byte[] GetFileBytes(string fullName) => System.IO.File.ReadAllBytes(fullName);   // SendEmailDlg.3.xaml.cs:205, SendEmailDlg.3.xaml.cs:358
+    public static System.IO.FileInfo GetFileInfo(string f) => new System.IO.FileInfo(f);   // SendEmailDlg.3.xaml.cs:172, SendEmailDlg.3.xaml.cs:173, SendEmailDlg.3.xaml.cs:305
 }
 // UtilityMessage   sites: MaterialOutRegister.xaml.cs:189, MaterialOutRegister.xaml.cs:227, MaterialOutRegister.xaml.cs:348
 public static partial class UtilityMessage {

@@ -4,7 +4,24 @@
 // OWN:InventoryPlus.Views.CustomControl.UCItemDetailsExtra   sites: 
 namespace InventoryPlus.Views.CustomControl {
 partial class UCItemDetailsExtra {
-    internal dynamic Button_Click { get; set; }   // UCItemDetailsExtra.g.cs:172, UCItemDetailsExtra.g.cs:184, UCItemDetailsExtra.g.cs:193
+    // the buttons of the extra-details pane (UCItemDetailsExtra.xaml): Note edits the item's note in the note dialog (as the
+    // options dialogs edit their texts), New adds a compound unit line for the item, Delete drops the focused one
+    void Button_Click(object sender, System.Windows.RoutedEventArgs e) {   // UCItemDetailsExtra.g.cs:172, UCItemDetailsExtra.g.cs:184, UCItemDetailsExtra.g.cs:193
+        if (sender == btnNote && Vm.SelectedItem != null) {
+            var dlg = new InventoryPlus.Views.Others.NoteDlg { Owner = System.Windows.Window.GetWindow(this) };
+            dlg.txtNote.Text = Vm.SelectedItem.Item_Notes;
+            dlg.ShowDialog();
+            Vm.SelectedItem.Item_Notes = dlg.txtNote.Text;
+        }
+        else if (sender == btnUOMNew && Vm.SelectedItem != null) {
+            Vm.ItemUom.Add(new Business.Data.Item_uom { Item_Id = Vm.SelectedItem.Id });
+            grdCompoundUnit.RefreshData();
+        }
+        else if (sender == btnUOMDelete && grdCompoundUnit.CurrentItem != null) {
+            Vm.ItemUom.Remove(grdCompoundUnit.CurrentItem as Business.Data.Item_uom);
+            grdCompoundUnit.RefreshData();
+        }
+    }
     internal dynamic DatabaseCode { get; set; }   // UCItemDetailsExtra.xaml.cs:29, UCItemDetailsExtra.xaml.cs:34
 }
 }

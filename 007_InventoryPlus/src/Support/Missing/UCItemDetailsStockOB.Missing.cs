@@ -4,6 +4,15 @@
 // OWN:InventoryPlus.Views.CustomControl.UCItemDetailsStockOB   sites: 
 namespace InventoryPlus.Views.CustomControl {
 partial class UCItemDetailsStockOB {
-    internal dynamic btnRowAction_Click { get; set; }   // UCItemDetailsStockOB.g.cs:152
+    // the row's "..." (RowActionTemplate, UCItemDetailsStockOB.xaml): the opening-stock line opens for editing on its quantity
+    // (or rate) cell, as btnAddOpeningBalance_Click opens a new line
+    void btnRowAction_Click(object sender, System.Windows.RoutedEventArgs e) {   // UCItemDetailsStockOB.g.cs:152
+        int index = ((System.Collections.IList)Vm.BatchWiseStock).IndexOf(sender.RowOf());
+        if (index < 0) return;
+        grdBatch.Focus();
+        grdBatch.CurrentColumn = grdBatch.Columns["quantity"].Visible ? grdBatch.Columns["quantity"] : grdBatch.Columns["rate"];
+        grdBatch.View.FocusedRowHandle = index;
+        grdBatch.View.ShowEditor(true);
+    }
 }
 }

@@ -4,7 +4,10 @@
 // OWN:InventoryPlus.Converters.Util   sites: 
 namespace InventoryPlus.Converters {
 partial class Util {
-    internal static bool GetEndKeyState(System.Windows.DependencyObject arg0) => default;   // SalesEntry.13.xaml.cs:42
-    internal static void SetEndKeyState(InventoryPlus.Views.SalesEntry arg0, bool arg1) { }   // SalesEntry.13.xaml.cs:42
+    // the sales page's End-key state: an inherited attached flag, so the page's grid and editors read what is set on the page
+    static readonly System.Windows.DependencyProperty EndKeyStateProperty = System.Windows.DependencyProperty.RegisterAttached("EndKeyState", typeof(bool), typeof(Util),
+        new System.Windows.FrameworkPropertyMetadata(false, System.Windows.FrameworkPropertyMetadataOptions.Inherits));
+    internal static bool GetEndKeyState(System.Windows.DependencyObject element) => element != null && (bool)element.GetValue(EndKeyStateProperty);   // SalesEntry.13.xaml.cs:42
+    internal static void SetEndKeyState(System.Windows.DependencyObject element, bool state) => element?.SetValue(EndKeyStateProperty, state);   // SalesEntry.13.xaml.cs:42, SalesEntry.6.xaml.cs:234
 }
 }

@@ -12,11 +12,11 @@ partial class Utility {
     public partial class aradGroup {
         public dynamic kBankHeadId { get; set; }
     }
-    public int BankHeadId { get; set; }   // NotificationCustomer.xaml.cs:63, NotificationCustomer.xaml.cs:105
+    public long BankHeadId { get; set; }   // NotificationCustomer.xaml.cs:63, NotificationCustomer.xaml.cs:105
     public System.Collections.Generic.List<dynamic> Branches { get; set; }   // GledgerReport.xaml.cs:185
     public static string BrokerageLabel { get; set; }   // MainViewModel.cs:189
     public dynamic BUSDOMAIN { get; set; }   // EstimationTransaction.xaml.cs:63, EstimationTransaction.xaml.cs:67
-    public decimal CashHeadId { get; set; }   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:85, SalesSettingsProxies.cs:108
+    public long CashHeadId { get; set; }   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:85, SalesSettingsProxies.cs:108
     public static void ChangeCulture(dynamic language) { }   // frmUsers.xaml.cs:152
     public System.Threading.Tasks.Task<bool> CheckForInternetConnection(int arg0) => System.Threading.Tasks.Task.FromResult<bool>(default);   // PurchaseViewModel.3.cs:399
     public static bool CheckIfLastAccessedCompany(Business.Data.company company) => default;   // MainViewModel.cs:465
@@ -43,7 +43,8 @@ partial class Utility {
     public static void CreateFolderIfNotExists(System.Type arg0) { }   // VoucherViewModel.6.cs:153
     public static Business.Data.VRA_Print CreateVRAObject() => default;   // VoucherViewModel.6.cs:60, VoucherViewModel.6.cs:124
     public dynamic CreditSalesBillId { get; set; }   // SalesSettingsProxies.cs:90, ReportConfigViewModel.cs:183
-    public dynamic CurrentBranch { get; set; }   // UsersViewModel.cs:474, MaterialOutRegister.xaml.cs:55, MaterialOutRegister.xaml.cs:59
+    // the branch the program works in (its id is the selected branch), among the branches of the open company
+    public Business.Data.Branch_Info CurrentBranch => System.Linq.Enumerable.FirstOrDefault(global::GlobalProperty.Instance.BranchInfo, b => b.BranchID == GetSelectedBranchId()) ?? new Business.Data.Branch_Info { BranchID = GetSelectedBranchId() };   // UsersViewModel.cs:474, MaterialOutRegister.xaml.cs:55, MaterialOutRegister.xaml.cs:59
     public static long CurrentBranchId { get; set; }   // MaterialOutRegister.xaml.cs:182, MaterialOutRegister.xaml.cs:219
     public dynamic CurrentBranchID { get; set; }   // UnitViewModel.cs:182, UnitViewModel.cs:230
     public dynamic CurrentFirm { get; set; }   // NotificationCustomer.xaml.cs:199, NotificationCustomer.xaml.cs:219, NotificationCustomer.xaml.cs:224
@@ -59,6 +60,7 @@ partial class Utility {
     public static decimal? DecimalZero { get; set; }   // VoucherViewModel.6.cs:107
     public DefaultSettingsGroup DefaultSettings { get; set; } = new DefaultSettingsGroup();   // SalesSettingsProxies.cs:95, SalesSettingsProxies.cs:160, PurchaseOrder.xaml.cs:613
     public partial class DefaultSettingsGroup {
+        public string AlternativeCurrency { get; set; }   // SalesSettingsProxies.cs:95, SalesSettingsProxies.cs:160
         public bool Batch_Entry { get; set; }
     }
     public void DisplayControlData(DevExpress.Xpf.Editors.TextEdit txtFld1, Business.Data.Estimation_details selectedEstimationDetails) { }   // EstimationItem.xaml.cs:111, EstimationItem.xaml.cs:112, EstimationItem.xaml.cs:113
@@ -72,7 +74,9 @@ partial class Utility {
     public static System.DateTime? FinancialYearStartDate { get; set; }   // MaterialOutRegister.xaml.cs:52
     public static dynamic FormatDate(dynamic expired_date) => default;   // RenewalSubscription.xaml.cs:73
     public dynamic formatfinancialyear(dynamic financialStartOnYear, dynamic financialEndOnYear) => default;   // UCFinancialYear.xaml.cs:58, UCFinancialYear.xaml.cs:80
-    public System.Collections.Generic.List<Business.Data.Reports_Info> Get_PrintReport_Info(int arg0) => default;   // WorkOrderViewModel.cs:279
+    // the print templates (reports) of one report type, from the loaded master data (as SettingsViewModel.GetReportsInfo reads them)
+    public System.Collections.Generic.List<Business.Data.Reports_Info> Get_PrintReport_Info(int reportType) =>   // WorkOrderViewModel.cs:279
+        System.Linq.Enumerable.ToList(System.Linq.Enumerable.Where(InventoryPlus.Service.ServiceFactory.MasterData.GetMasterDataSet().CReports_InfoColl, s => s.Report_Type == reportType));
     public string GetAppSetting(string arg0) => default;   // ItemsBulkUpdate.xaml.cs:45, ItemsBulkUpdate.xaml.cs:246
     public System.Collections.Generic.Dictionary<string, string> GetAppTheme() => default;   // UsersViewModel.cs:208
     public GetAttributeGroup GetAttribute(string arg0) => new GetAttributeGroup();   // SalesViewModel.20.cs:128, SalesViewModel.20.cs:129
@@ -80,7 +84,10 @@ partial class Utility {
         public int ConvertToInt() => default;
     }
     public System.Windows.Media.Brush GetBackgrndColor() => default;   // AuditingDlg.xaml.cs:22, AuditTrial.xaml.cs:27
-    public dynamic getBusyDialog(string arg0) => default;   // MigrateDB.cs:63
+    // the busy window (WindowBusy, bound to a DXSplashScreenViewModel) showing the given status
+    public System.Windows.Window getBusyDialog(string status) => new InventoryPlus.Views.WindowBusy {   // MigrateDB.cs:63
+        DataContext = new DevExpress.Mvvm.DXSplashScreenViewModel { Status = status, IsIndeterminate = true }
+    };
     public string GetCaption(dynamic database, string empty, dynamic now, dynamic dateTo) => default;   // UCFinancialYear.xaml.cs:195, UCFinancialYear.xaml.cs:243, UCFinancialYear.xaml.cs:270
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetChoiceListByType(int arg0) => default;   // PersonIncharge.xaml.cs:70, PersonIncharge.xaml.cs:72
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetChoiceValues(int arg0) => default;   // WorkOrderReport.xaml.cs:104
@@ -99,8 +106,9 @@ partial class Utility {
     public string GetFYName(dynamic fYStartDate, dynamic fYEndDate) => default;   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
     public long GetHeadBranchId(Business.Data.Heads item) => default;   // FinancialYearWizard.xaml.cs:582, FinancialYearWizard.xaml.cs:1046
     public dynamic GetHttpClient() => default;   // MainWindow.2.xaml.cs:282
-    public System.Collections.Generic.List<dynamic> GetInvoices(int arg0) => default;   // EstimationViewModel.cs:395
-    public System.Collections.Generic.List<dynamic> GetInvoiceTemplates(bool arg0) => default;   // SalesViewModel.23.cs:52
+    public System.Collections.Generic.List<Business.Data.Reports_Info> GetInvoices(int reportType) => Get_PrintReport_Info(reportType);   // EstimationViewModel.cs:395
+    // the invoice print templates (report type 1)
+    public System.Collections.Generic.List<Business.Data.Reports_Info> GetInvoiceTemplates(bool forceReload) => Get_PrintReport_Info(1);   // SalesViewModel.23.cs:52
     public string GetLocationBranchCodeList(long selectedLocation) => default;   // StockbookViewModel.2.cs:23
     public string GetLocationName(long locationId) => default;   // StockbookViewModel.5.cs:74, ExpiredItemsReport.xaml.cs:60, ExpiredItemsReport.xaml.cs:63
     public string GetLocationTitle(long id) => default;   // Utility.cs:322
@@ -111,9 +119,9 @@ partial class Utility {
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetPrintChoices(int arg0) => default;   // InvoiceDetailsReport.xaml.cs:607, InvoiceDetailsReport.xaml.cs:608
     public string GetPurchaseInvoiceLayoutString() => default;   // Purchase.5.xaml.cs:384
     public string GetPurchaseReturnLayoutString() => default;   // Purchase.5.xaml.cs:395
-    public static decimal GetReportID(Business.Data.ChoiceList selectedReport) => default;   // VoucherViewModel.6.cs:75, VoucherViewModel.6.cs:77, VoucherViewModel.6.cs:147
+    public static long GetReportID(Business.Data.ChoiceList selectedReport) => selectedReport?.ID ?? 0;   // VoucherViewModel.6.cs:75, VoucherViewModel.6.cs:77, VoucherViewModel.6.cs:147
     public dynamic GetReportNames(int arg0) => default;   // ServiceReport.xaml.cs:60
-    public System.Collections.Generic.List<dynamic> GetReports(int arg0) => default;   // PurchaseViewModel.cs:461
+    public System.Collections.Generic.List<Business.Data.Reports_Info> GetReports(int reportType) => Get_PrintReport_Info(reportType);   // PurchaseViewModel.cs:461
     public System.Collections.Generic.List<dynamic> GetReportsList(int arg0) => default;   // ItemsCategories.xaml.cs:50, ItemsCategories.xaml.cs:51
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetReportTemplates(int arg0) => default;   // GledgerReport.xaml.cs:131, GledgerReport.xaml.cs:133, GledgerReport.xaml.cs:135
     public string GetResource(string arg0) => default;   // SendEmailDlg.xaml.cs:84
@@ -122,7 +130,10 @@ partial class Utility {
     public dynamic GetServerDate() => default;   // StockSummaryReport.xaml.cs:43, StockSummaryReport.xaml.cs:44
     public dynamic GetSqlDate(System.DateTime? estimation_date) => default;   // EstimationViewModel.cs:468, EstimationViewModel.cs:486, EstimationViewModel.cs:508
     public dynamic GetStockbookReportDynamicColumns(int arg0) => default;   // StockbookReport.xaml.cs:176
-    public dynamic GetString(dynamic serviceDetailId) => default;   // RepositoryService.5.cs:75, SalesEntry.2.xaml.cs:273, SalesEntry.2.xaml.cs:311
+    // a value as text ("" for none), and a stored layout (UTF-8 bytes) as its text
+    public static string GetString(string value) => value ?? string.Empty;   // RepositoryService.5.cs:75
+    public static string ToString(object value) => System.Convert.ToString(value);   // NotificationCustomer.xaml.cs:184, 209, 248, 261
+    public string GetString(byte[] content) => content == null ? string.Empty : System.Text.Encoding.UTF8.GetString(content);   // SalesEntry.2.xaml.cs:273, SalesEntry.2.xaml.cs:311
     public static dynamic GetStringForPrinting(string remarks) => default;   // VoucherViewModel.6.cs:48, VoucherViewModel.6.cs:97, VoucherViewModel.6.cs:98
     public string GetStringLocation(long selectedLocation) => default;   // StockbookViewModel.cs:262
     public long GetTaxIdByTaxAmt(decimal? tAX_AMT) => default;   // PurchaseViewModel.2.cs:46
@@ -143,7 +154,7 @@ partial class Utility {
     public dynamic GroupsColl { get; set; }   // ViewModelLocator.cs:555
     public dynamic HeadsColl { get; set; }   // ViewModelLocator.cs:556
     public void InitializeSettings() { }   // MainWindow.6.xaml.cs:179
-    public NLog.Logger InventoryPlusLoggerService() => default;   // MaterialMovementViewModel.cs:37
+    public NLog.Logger InventoryPlusLoggerService() => NLog.LogManager.GetLogger("InventoryPlus");   // MaterialMovementViewModel.cs:37
     public static InventoryPlusUtilityInstanceGroup InventoryPlusUtilityInstance { get; set; } = new InventoryPlusUtilityInstanceGroup();   // UCFinancialYear.xaml.cs:265, UCFinancialYear.xaml.cs:266
     public partial class InventoryPlusUtilityInstanceGroup {
         public void SaveLoginDate(string p0) { }
@@ -156,8 +167,8 @@ partial class Utility {
     public bool IsLocked(Business.Data.Stock_Register_Ledger arg0) => default;   // MaterialInRegister.xaml.cs:419
     public static bool IsPartyMode() => default;   // UCItemDetailsStockOB.xaml.cs:34
     public static bool IsShowPaymentMode() => default;   // UCItemDetailsStockOB.xaml.cs:32
-    public dynamic IsUomBlank { get; set; }   // Utility.cs:161
-    public dynamic IsUomEmpty { get; set; }   // Utility.cs:138
+    public bool IsUomBlank(Business.Data.Item_uom uom) => default;   // Utility.cs:161
+    public bool IsUomEmpty(Business.Data.Item_uom uom) => default;   // Utility.cs:138
     public System.Collections.Generic.List<dynamic> ItemsColl { get; set; }   // ReportBuilderDataSource.cs:89, ViewModelLocator.cs:554
     public string LoadConditionValue(long selectedLocation) => default;   // StockbookViewModel.3.cs:27
     public System.Collections.Generic.List<Business.Data.ChoiceList> LoadReportLayouts(int arg0) => default;   // Voucher.cs:84, Voucher.cs:86

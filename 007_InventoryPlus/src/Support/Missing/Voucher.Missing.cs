@@ -4,6 +4,11 @@
 // OWN:InventoryPlus.Views.Voucher   sites: 
 namespace InventoryPlus.Views {
 partial class Voucher {
-    internal dynamic GridRowButton_OnClick { get; set; }   // Voucher.g.cs:609, Voucher.g.cs:617
+    // the rows' "X" of the journal and voucher grids (Voucher.xaml): the line is dropped from its grid
+    void GridRowButton_OnClick(object sender, System.Windows.RoutedEventArgs e) {   // Voucher.g.cs:609, Voucher.g.cs:617
+        if (!(sender.RowOf() is Business.Data.General_Ledger line)) return;
+        if (Vm.Adjustment.Remove(line)) grdJournal.RefreshData();
+        else if (Vm.Voucher.Remove(line)) grdVoucher.RefreshData();
+    }
 }
 }

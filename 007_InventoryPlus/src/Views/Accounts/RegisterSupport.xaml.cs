@@ -37,7 +37,7 @@ namespace InventoryPlus.Views.Accounts
                 if (Utility.Instance.HasVisualPlugins && Utility.Instance.pluginView != null)
                 {
                     txtSerialNo.Text = string.Format("Support: {0}" + Environment.NewLine + "Phone: {1}" + Environment.NewLine + "Email: {2}" + Environment.NewLine + Environment.NewLine + "{3}" + Environment.NewLine + "{4}",
-                        Utility.Instance.pluginView.SupportName, Utility.Instance.pluginView.SupportPhone, Utility.Instance.pluginView.SupportEmail,
+                        ((dynamic)Utility.Instance.pluginView).SupportName, ((dynamic)Utility.Instance.pluginView).SupportPhone, ((dynamic)Utility.Instance.pluginView).SupportEmail,
                         "Contact your vendor for registration support.", "Thank you." + Environment.NewLine + "Support team");
                     txtNavigateMembership.Visibility = Visibility.Collapsed;
                 }

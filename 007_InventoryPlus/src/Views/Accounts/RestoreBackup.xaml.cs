@@ -7,6 +7,7 @@ using System.Windows.Shapes;
 using System.Data.SqlClient;
 using DevExpress.Xpf.Dialogs;
 using Business.Data;
+using static Business.Data.Constants;
 using NLog;
 
 namespace InventoryPlus.Views.Accounts

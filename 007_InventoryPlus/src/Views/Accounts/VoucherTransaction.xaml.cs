@@ -7,6 +7,7 @@ using System.Text;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
+using Constants = InventoryPlus.Library.ScreenConstants;
 
 namespace InventoryPlus.Views.Accounts
 {

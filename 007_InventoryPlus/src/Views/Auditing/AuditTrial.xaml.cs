@@ -34,7 +34,7 @@ namespace InventoryPlus.Views.Auditing
                 Vm.LoadContent();
 
                 // Starts with an empty list so the grid shows no entries until Extract is clicked.
-                Vm.TransactionsColl = new List<AuditTrialDetail>();
+                Vm.TransactionsColl = new List<Business.Data.General_Ledger>();
             };
 
             Vm = ViewModelFactory.GetGeneralLedgerViewModel();

@@ -48,15 +48,15 @@ namespace InventoryPlus.Views.Inventory
             this.Language = XmlLanguage.GetLanguage(CultureInfo.CurrentCulture.IetfLanguageTag);
             // The upper limit is the last second of the login date, so any time on that day can be
             // chosen but no later day.
-            txtDate.MaxValue = Utility.LoginDate.Date.AddDays(1).AddSeconds(-1);
+            txtDate.MaxValue = Utility.Instance.LoginDate.Date.AddDays(1).AddSeconds(-1);
             txtDate.MinValue = Utility.FinancialYearStartDate;
             // Movement type 10 is copied into every new ledger row by FindOutLedgerPrior.
             this.Vm.MaterialMovementType = 10;
-            if (!Extensions.IsBranchOffice(Utility.CurrentBranch))
+            if (!Utility.Instance.CurrentBranch.IsBranchOffice())
             {
                 grdSource.Columns[ResourceTable.GetString(25885)].Visible = false;
             }
-            if (Extensions.HasMultiLocation(Utility.CurrentBranch))
+            if (Extensions.HasMultiLocation(Utility.Instance.CurrentBranch))
             {
                 grdSource.Columns[ResourceTable.GetString(25953)].Visible = true;
             }
@@ -153,7 +153,7 @@ namespace InventoryPlus.Views.Inventory
                     LedgerValuePrior.part_no = BatchValue.part_no;
                 }
                 LedgerValuePrior.item_type_id = ItemGroups.Item_type;
-                if (Extensions.AllowNegativeStock(Utility.CurrentBranch))
+                if (Utility.Instance.CurrentBranch.AllowNegativeStock())
                 {
                     // With negative stock allowed, a zero or negative current_stock is replaced by
                     // 88 so the row is not blocked for lack of stock; the same value is used for
@@ -184,7 +184,7 @@ namespace InventoryPlus.Views.Inventory
                 // Stock of exactly zero counts as unavailable, the same as a negative balance.
                 if (_current_stock <= decimal.Zero)
                 {
-                    if (!Extensions.AllowNegativeStock(Utility.CurrentBranch))
+                    if (!Utility.Instance.CurrentBranch.AllowNegativeStock())
                     {
                         MessageBox.Show(UtilityMessage.StockNotAvailableMessage, cmbItemsSourceSelectedItem.Stock_item_name,
                             MessageBoxButton.OK, MessageBoxImage.Error);
@@ -193,7 +193,7 @@ namespace InventoryPlus.Views.Inventory
                 }
                 var LedgerValuePrior = FindOutLedgerPrior(cmbItemsSourceSelectedItem);
                 LedgerValuePrior.item_type_id = ItemGroups.Item_type;
-                if (Extensions.AllowNegativeStock(Utility.CurrentBranch))
+                if (Utility.Instance.CurrentBranch.AllowNegativeStock())
                 {
                     if ((LedgerValuePrior.current_stock ?? 0) <= decimal.Zero)
                         LedgerValuePrior.current_stock = 88;
@@ -243,7 +243,7 @@ namespace InventoryPlus.Views.Inventory
             ledgerPrior.qty_out_kgs_mtrs_nos = 1;
             // Branch offices send stock out at the retail rate excluding tax; other branches use
             // the weighted average cost, which is always stored as cost_rate.
-            if (Extensions.IsBranchOffice(Utility.CurrentBranch))
+            if (Utility.Instance.CurrentBranch.IsBranchOffice())
             {
                 ledgerPrior.rate = selectedItem.retail_rate_excluding_tax ?? 0;
             }

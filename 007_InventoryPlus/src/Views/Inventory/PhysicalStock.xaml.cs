@@ -13,6 +13,7 @@ using System.Linq;
 
 namespace InventoryPlus.Views.Inventory
 {
+    using Messages = InventoryPlus.LocalResources.Messages;
     public partial class PhysicalStock : Page
     {
         public StockVerificationViewModel Vm { get; private set; }
@@ -84,7 +85,7 @@ namespace InventoryPlus.Views.Inventory
 
             selectedItem.Location_Id = Vm.selectedLocation;
             Item_groups itemGroup = ServiceFactory.Inventory.GetItemsGroupById(Convert.ToInt64(selectedItem.ItemGroup_id));
-            selectedItem.ItemGroup = itemGroup.Item_Name;
+            selectedItem.ItemGroup = itemGroup;
             // The group's Item_Name holds the inventory type, and it decides which of the three
             // branches builds the line. If it matches none of them, no line is added, but the
             // method still returns true.

@@ -176,13 +176,13 @@ namespace InventoryPlus.Views.Inventory
                 // The whole remaining quantity of the chosen batch is proposed, and QtyCBF holds
                 // the same figure so validation rejects anything above it. For example, a batch
                 // with ClosingQty 12 starts at Qty 12 and accepts 12 or less.
-                stk.Qty = salesLedger.ClosingQty;
+                stk.Qty = (decimal)salesLedger.ClosingQty;
                 stk.QtyCBF = salesLedger.ClosingQty;
                 stk.MRP = salesLedger.MRP;
                 stk.UnitRate = salesLedger.UnitRate;
                 stk.m_Value = salesLedger.SalesRate;
                 stk.ExpDate = salesLedger.ExpDate;
-                stk.StockType = itmGrp.GroupState;
+                stk.StockType = itmGrp.GroupState.ToString();
                 stk.UOM = Library.Utility.Instance.GetUnitTypeName(stk.UOMId);
                 stk.UOM = InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(false).Where(w => w.m_RowId == stk.UOMId).Select(s => s.UnitName).FirstOrDefault();
                 Vm.StockLedgerSource.Add(stk);
@@ -237,7 +237,7 @@ namespace InventoryPlus.Views.Inventory
                 }
 
                 Stock_Register_Ledger stk = CreateStockEntry(selectedItem);
-                stk.StockType = itmGrp.GroupState;
+                stk.StockType = itmGrp.GroupState.ToString();
                 if (stockQty <= 0)
                 {
                     if (PreferenceManager.Instance.AllowNegativeStock)
@@ -263,7 +263,7 @@ namespace InventoryPlus.Views.Inventory
                 // This group keeps no stock count, so the same large ceiling keeps the Qty
                 // validation from ever rejecting an entry here.
                 stk.QtyCBF = 999999;
-                stk.StockType = itmGrp.GroupState;
+                stk.StockType = itmGrp.GroupState.ToString();
                 Vm.StockLedgerSource.Add(stk);
             }
             return true;
@@ -271,7 +271,7 @@ namespace InventoryPlus.Views.Inventory
 
         private Sales_Ledger SelectBatch(Items selectedItem, Boolean displayExpireDate)
         {
-            selectedItem.DisplayExpireDate(displayExpireDate);
+            selectedItem.DisplayExpireDate = displayExpireDate;
 
             var stockByBatchList = RepositoryServiceRouter.Instance.GetStockByBatch(GlobalData.Instance.LoginEmployeeCode, selectedItem, null, "", "", "", Library.Utility.Instance.RowId(Vm.selectedLocation));
 
@@ -299,7 +299,7 @@ namespace InventoryPlus.Views.Inventory
         {
             Stock_Register_Ledger stk = new Stock_Register_Ledger();
             stk.m_Location = Vm.selectedLocation;
-            stk.LedgerCode = selectedItem.ItemCode;
+            stk.LedgerCode = selectedItem.Id;
             stk.m_Description = selectedItem.ItemName + " - " + selectedItem.LocalDescription;
             stk.Qty = 1;
             stk.MRP = selectedItem.GetMRP();
@@ -315,7 +315,7 @@ namespace InventoryPlus.Views.Inventory
             }
             stk.m_Value = selectedItem.GetSellingRate() ?? 0;
 
-            stk.QtyCBF = selectedItem.Stock;
+            stk.QtyCBF = (double)selectedItem.Stock;
             stk.Display = true;
             stk.Items = selectedItem;
             stk.FieldName = selectedItem.FieldName;
@@ -344,7 +344,7 @@ namespace InventoryPlus.Views.Inventory
             // Every target row is added to the grid first and only then completed with batch data.
             // The stk reference stays live, so the later BatchNo assignments show in the grid.
             Stock_Register_Ledger stk = CreateStockEntry(selectedItem);
-            stk.StockType = itmGrp.GroupState;
+            stk.StockType = itmGrp.GroupState.ToString();
             Vm.StockLedgerTarget.Add(stk);
 
             if (itmGrp.GroupState == (long)GroupType.FIXED_ASSET)
@@ -404,7 +404,7 @@ namespace InventoryPlus.Views.Inventory
             // without a batch number.
             if (!Vm.IsNew)
             {
-                if ((selectedItm.Amount ?? 0) == 0)
+                if (selectedItm.Amount == 0)
                 {
                     return;
                 }

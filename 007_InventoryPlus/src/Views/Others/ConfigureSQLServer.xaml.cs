@@ -8,6 +8,7 @@ using System;
 using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
+using Localization = InventoryPlus.Library.Localization;
 
 
 namespace InventoryPlus.Views.Others

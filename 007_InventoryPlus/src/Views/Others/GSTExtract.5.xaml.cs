@@ -19,7 +19,7 @@ namespace InventoryPlus.Views.Others
         /// </summary>
         private void ExportGstReport()
         {
-            dynamic dt = Vm.GSTExtract(txtFromDate.SelectedDate, txtToDate.SelectedDate, "Gst_Extract");
+            dynamic dt = Vm.GSTExtract(txtFromDate.DateTime, txtToDate.DateTime, "Gst_Extract");
 
             if (dt != null)
             {

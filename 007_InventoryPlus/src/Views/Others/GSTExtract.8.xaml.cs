@@ -26,7 +26,7 @@ namespace InventoryPlus.Views.Others
                     "Sl.No", "InvoiceValue", "Taxable", "Rate"
                 };
                 WriteByFormat("GSTExtract", headers, (IEnumerable<object>)result,
-                    item => new object[]
+                    (dynamic item) => new object[]
                     {
                         (item.Sl_No ?? ""),
                         (item.Invoice_Value ?? 0),

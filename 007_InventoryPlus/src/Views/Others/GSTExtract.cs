@@ -28,8 +28,7 @@ namespace InventoryPlus.Views.Others
             decimal rate = 0;
             decimal taxableValue = 0;
             decimal cess = 0;
-            // SelectedDate.Value throws if either date picker is empty.
-            var res = Vm.GSTExtract(txtFromDate.SelectedDate.Value, txtToDate.SelectedDate.Value, "GST");
+            dynamic res = Vm.GSTExtract(txtFromDate.DateTime, txtToDate.DateTime, "GST");
             if (res == null)
                 return;
             List<b2bcsExtract> exData = new List<b2bcsExtract>();

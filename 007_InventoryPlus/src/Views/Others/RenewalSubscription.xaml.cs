@@ -38,7 +38,7 @@ public partial class RenewalSubscription : ThemedWindow
 
     private void RenewalSubscription_Loaded(object sender, RoutedEventArgs e)
     {
-        var url=$"https://renewal.example/renewal/index.php?u=YOUR_USERNAME&p=YOUR_PASSWORD&registration_id={RegistrationId}";
+        var url=$"{System.Configuration.ConfigurationManager.AppSettings["RenewalUrl"] ?? "http://127.0.0.1/renewal/index.php"}?u=YOUR_USERNAME&p=YOUR_PASSWORD&registration_id={RegistrationId}";
         HtmlHost.Navigate(url);
         HtmlHost.Navigated += wbHtmlHost_OnNavigated;
     }

@@ -26,7 +26,7 @@ namespace InventoryPlus.Views.Reports {
 
         private void btnExtract_Click(object sender, System.Windows.RoutedEventArgs e) {
             UiHelper.BeginBusyCheck();
-            DateTime? date = txtDate.DateTime;
+            DateTime date = txtDate.DateTime;
             var src = ViewModel.Balance_sheet(date);
             List<Profit_Loss> assets = new List<Profit_Loss>();
             string oldName = "";

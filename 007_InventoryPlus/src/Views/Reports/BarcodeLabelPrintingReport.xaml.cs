@@ -56,9 +56,9 @@ namespace InventoryPlus.Views.Reports
             }
             // If any page size has a negative value and a text, the first entry with a negative
             // value is selected instead of the first entry.
-            if (pageMode.Count(s => s.Value < 0 && !string.IsNullOrEmpty(s.Text)) > 0)
+            if (pageMode.Count(s => s.Value.ToInt() < 0 && !string.IsNullOrEmpty(s.Text)) > 0)
             {
-                cmbPageSize.SelectedItem = pageMode.Where(s => s.Value < 0).FirstOrDefault();
+                cmbPageSize.SelectedItem = pageMode.Where(s => s.Value.ToInt() < 0).FirstOrDefault();
             }
             if (GenericProvider.Instance.CurrentCompany.ShowStockValuation)
             {

@@ -176,7 +176,7 @@ namespace InventoryPlus.Views.Reports
                 // every control update below has to go through Dispatcher.BeginInvoke.
                 dynamic data = await vm.TotalSalesAsync(cancelToken, false).ConfigureAwait(false);
                 data = vm.GetDashboardData(data);
-                string currencySymbol = Library.Utility.Instance.GetCurrencySymbol(Library.Utility.Instance.Currency);
+                string currencySymbol = Library.Utility.Instance.GetCurrencySymbol(Library.Utility.Currency);
                 await Dispatcher.BeginInvoke(new Action(() =>
                 {
                     // The data comes back as dynamic, so a missing member fails here at run time
@@ -355,7 +355,7 @@ namespace InventoryPlus.Views.Reports
             string culture = Thread.CurrentThread.CurrentCulture.Name;
             UiHelper.ApplyCulture("en-US");
 
-            string key = InvPlusDbHelper.SalesReportKey.ToString();
+            string key = InvPlusDbHelper.Instance.SalesReportKey.ToString();
             var data = string.Concat(new string[]
             {
                 "WHERE ", key, ".OrderDate >= ", key, ".ToDate('", txtFromDate.DateTime.ToShortDateString(),

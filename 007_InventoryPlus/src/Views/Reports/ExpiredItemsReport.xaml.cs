@@ -105,7 +105,7 @@ namespace InventoryPlus.Views.Reports
                     return;
                 // Only ids of items already loaded in ItemsColl whose ItemGroup equals the chosen
                 // group are used. For ids 4, 9 and 12 the list becomes "4,9,12".
-                var itemIds = Vm.ItemsColl.Where(s => s.ItemGroup == Convert.ToInt64(cmbGroups.EditValue)).Select(s => s.Id.ToString()).ToList();
+                var itemIds = Vm.ItemsColl.Where(s => s.Item_Group_Id == Convert.ToInt64(cmbGroups.EditValue)).Select(s => s.Id.ToString()).ToList();
                 // A group with no loaded items adds no clause, so the query then runs without any
                 // item restriction.
                 if (itemIds.Count() > 0)

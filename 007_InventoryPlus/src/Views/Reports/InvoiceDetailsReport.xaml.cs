@@ -459,12 +459,12 @@ namespace InventoryPlus.Views.Reports
             XtraReport report = Utility.Instance.CreatePrintableReport();
             var companyDetails = new List<company_Info>();
             companyDetails.Add(Utility.Instance.GetCompanyInfo());
-            companyDetails.FirstOrDefault().FromDate = txtFromDate.EditValue;
-            companyDetails.FirstOrDefault().ToDate = txtToDate.EditValue;
+            companyDetails.FirstOrDefault().FromDate = (DateTime?)txtFromDate.EditValue;
+            companyDetails.FirstOrDefault().ToDate = (DateTime?)txtToDate.EditValue;
 
             if (LocationRules.IsLocationEnabled(CompanyResolver.Resolve(SessionProvider.GetSession())))
             {
-                companyDetails.FirstOrDefault().Tra_From_ID = cmbLocations.EditValue;
+                companyDetails.FirstOrDefault().Tra_From_ID = Convert.ToInt64(cmbLocations.EditValue);
             }
 
             // The summary print uses a decoded default report type. A choice picked in the custom
@@ -521,7 +521,7 @@ namespace InventoryPlus.Views.Reports
         /// </summary>
         private static void PopulateLedgerRow(Sales_Ledger itm, List<Item_Category> categories, string rptcontent, List<Brokerage> brokerColl)
         {
-            itm.TmpSortOrder = categories.Where(ct => ct.LeafNodeID == itm.Items.Item_Group)
+            itm.TmpSortOrder = categories.Where(ct => ct.LeafNodeID == itm.Items.Item_Group_Id)
                 .Select(ct => ct.ItemCategory).DefaultIfEmpty("").FirstOrDefault();
 
             // Broker lookup is skipped when the report text lacks the broker marker or no brokers

@@ -11,6 +11,7 @@ using System.ComponentModel;
 using System.Runtime.CompilerServices;
 using InventoryPlus.ViewModel;
 using InventoryPlus.Library;
+using Constants = InventoryPlus.Library.ScreenConstants;
 
 namespace InventoryPlus.Views.Reports
 {

@@ -301,7 +301,7 @@ namespace InventoryPlus.Views.Reports
             {
                 if (this.grdCustomReports.SelectedItem != null)
                 {
-                    reportId = ((ChoiceList)this.grdCustomReports.SelectedItem).itemId;
+                    reportId = (int)((ChoiceList)this.grdCustomReports.SelectedItem).itemId;
                 }
             }
 

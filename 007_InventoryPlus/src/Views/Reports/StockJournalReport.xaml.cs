@@ -92,7 +92,7 @@ public partial class StockJournalReport : Page
     {
         UiHelper.BeginBusyCheck();
         List<company_Info> companyinfo = new List<company_Info>();
-        companyinfo.AddRange(Utility.Instance.GetCompanyInfo());
+        companyinfo.Add(Utility.Instance.GetCompanyInfo());
         CompanyInfoDateSetter.Set(companyinfo.FirstOrDefault(), txtFromDate.DateTime);
         CompanyInfoToDateSetter.Set(companyinfo.FirstOrDefault(), txtToDate.DateTime);
         XtraReport stockJournalReport = Utility.Instance.CreatePrintableReport();

@@ -290,9 +290,8 @@ namespace InventoryPlus.Views.Reports
             }
             else
             {
-                // Unless zero balances are included, only rows with a positive quantity remain. A
-                // null quantity counts as 0 and is dropped.
-                var removedFilter = Vm.StockSummaryColl.Where(s => (s.quantity ?? 0) > 0).ToList();
+                // Unless zero balances are included, only rows with a positive quantity remain.
+                var removedFilter = Vm.StockSummaryColl.Where(s => s.quantity > 0).ToList();
                 Vm.StockSummaryColl = removedFilter;
             }
 
@@ -311,7 +310,7 @@ namespace InventoryPlus.Views.Reports
                         // does not exceed it. With a re-order quantity of 10, a total of 8 stays
                         // and a total of 12 is removed. With a re-order quantity of 0, the rows
                         // are always removed.
-                        decimal quantity = Vm.StockSummaryColl.Where(s => s.ItemId == itm.Item_Id && s.unit == unit).Sum(s => s.quantity ?? 0);
+                        decimal quantity = Vm.StockSummaryColl.Where(s => s.ItemId == itm.Item_Id && s.unit == unit).Sum(s => s.quantity);
                         short reorderQty = item.Re_Order_Quantity.GetValueOrDefault(0);
                         if (reorderQty != 0 && !(quantity > reorderQty))
                             continue;

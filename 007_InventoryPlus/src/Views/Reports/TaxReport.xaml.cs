@@ -341,7 +341,7 @@ namespace InventoryPlus.Views.Reports
             }
 
             var companyInfo = new List<company_Info>();
-            companyInfo.AddRange(InventoryPlus.Library.Utility.Instance.GetCompanyInfo());
+            companyInfo.Add(InventoryPlus.Library.Utility.Instance.GetCompanyInfo());
             // Stamps the print time on the first company record. This throws when the company list
             // is empty.
             companyInfo.FirstOrDefault().PrintDate = DateTime.Now;

@@ -61,7 +61,7 @@ namespace InventoryPlus.Views.Sales
             }
 
             //check if auto make
-            if (Vm.DefaultSettings is true)
+            if (Vm.DefaultSettings.Barcode_Entry is true)
             {
                 txtItemSearch.Visibility = Visibility.Visible;
                 txtItemSearch.Focus();
@@ -131,7 +131,7 @@ namespace InventoryPlus.Views.Sales
 
             // When default settings are off, or unset (null), the barcode box stays hidden, so
             // focus goes back to the lookup.
-            if ((Vm.DefaultSettings ?? false) == false)
+            if ((Vm.DefaultSettings.Barcode_Entry ?? false) == false)
             {
                 cmdItemsSearch.Focus();
                 return;

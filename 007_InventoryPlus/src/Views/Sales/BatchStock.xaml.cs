@@ -212,11 +212,11 @@ namespace InventoryPlus.Views.Sales
 
             sles.PurchaseBatch = "Purchase Stock";
             sles.MRPRate = selectedItem.MRPRate;
-            sles.SellingPrice = selectedItem.HSNCodes.SellingRate;
-            // The rate from HSNCodes is only a starting value, and RefreshSellingRate may change
+            sles.SellingPrice = selectedItem.Selling_Retail;
+            // The item's retail rate is only a starting value, and RefreshSellingRate may change
             // it for this sales type.
             Vm.RefreshSellingRate(sles, selectedItem);
-            sles.ApproxCostPrice = selectedItem.HSNCodes.AppoxCostRate;
+            sles.ApproxCostPrice = selectedItem.Avg_Cost;
 
             return sles;
         }

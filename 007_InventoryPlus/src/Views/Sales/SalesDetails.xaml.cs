@@ -121,23 +121,23 @@ namespace InventoryPlus.Views.Sales
             {
                 // Table and order numbers can be edited only with the matching user right, but the
                 // fields are shown in every case.
-                layoutTableNo.IsEnabled = AccessRights.AccessRight.CurrentUser.TableManagement;
+                layoutTableNo.IsEnabled = AccessControlService.Instance.IsGranted(AccessRights.TableManagement);
                 layoutRefNo.Visibility = System.Windows.Visibility.Visible;
                 layoutTableNo.Visibility = System.Windows.Visibility.Visible;
             }
             else if (PropertySettings.Instance.QuantityDecimalPlaces == Bussinesstype.Tailoring)
             {
-                layoutTableNo.IsEnabled = AccessRights.AccessRight.CurrentUser.OrderManagement;
+                layoutTableNo.IsEnabled = AccessControlService.Instance.IsGranted(AccessRights.OrderManagement);
                 layoutTableNo.Visibility = System.Windows.Visibility.Visible;
                 layoutRefNo.Visibility = System.Windows.Visibility.Visible;
             }
             else if (PropertySettings.Instance.QuantityDecimalPlaces == Bussinesstype.Driving)
             {
-                gpNote.IsEnabled = AccessRights.AccessRight.CurrentUser.Notes;
+                gpNote.IsEnabled = AccessControlService.Instance.IsGranted(AccessRights.Notes);
             }
             else if (PropertySettings.Instance.QuantityDecimalPlaces == Bussinesstype.Corporate)
             {
-                gpNote.IsEnabled = AccessRights.AccessRight.CurrentUser.Notes;
+                gpNote.IsEnabled = AccessControlService.Instance.IsGranted(AccessRights.Notes);
             }
             // Runs last, once the business-specific layout is in place.
             WorkOrderConfig();
@@ -297,12 +297,12 @@ namespace InventoryPlus.Views.Sales
             if (PropertySettings.Instance.QuantityDecimalPlaces == Bussinesstype.Driving ||
                 PropertySettings.Instance.QuantityDecimalPlaces == Bussinesstype.Corporate)
             {
-                dlg.IsEnabled = AccessRights.AccessRight.CurrentUser.Notes;
+                dlg.IsEnabled = AccessControlService.Instance.IsGranted(AccessRights.Notes);
             }
             // The note dialog edits DispatchThrough. An empty result leaves the existing value, so
             // a note cannot be cleared from here.
             dlg.tbBindingSource.Text = Vm.SelectedSalesHeader.DispatchThrough;
-            dlg.Module = ModuleTypes.Sales;
+            dlg.Module = Constants.ModuleTypes.Sales;
             dlg.ShowDialog();
             if (!string.IsNullOrEmpty(dlg.tbBindingSource.Text))
                 Vm.SelectedSalesHeader.DispatchThrough = dlg.tbBindingSource.Text;
@@ -464,9 +464,8 @@ namespace InventoryPlus.Views.Sales
             if (txtWorkorderNo.Text.IsNullOrEmpty())
                 return;
             UiHelper.BeginBusyCheck();
-            // The work order type passed is the selected combo text, or its null-safe form when
-            // nothing is selected.
-            if (Vm.ImportWorkOrder(txtWorkorderNo.Text, cmbWorkOrderSelect.SelectedItem.ToNullSafeString()))
+            // The work order type passed is the position of the selected entry, counted from 1.
+            if (Vm.ImportWorkOrder(txtWorkorderNo.Text, cmbWorkOrderSelect.SelectedIndex + 1))
             {
                 MessageBox.Show(UserMessages.IMPORT_SUCCESS, UserMessages.InfoMessage, MessageBoxButton.OK,
                     MessageBoxImage.Information);

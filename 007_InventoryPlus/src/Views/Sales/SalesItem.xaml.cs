@@ -159,7 +159,7 @@ namespace InventoryPlus.Views.Sales
                 // the stored amounts alone.
                 if (ViewHelper.IsTransactionNew(salesLedger))
                 {
-                    Vm.RefreshSellingRate(salesLedger, salesLedger.Item_id);
+                    Vm.RefreshSellingRate(salesLedger, salesLedger.Items);
                     Vm.CalculateItemAmount(salesLedger);
                     Vm.CalcualteTotalAmount();
                 }

@@ -98,7 +98,7 @@ namespace InventoryPlus.Views.Sales
             {
                 // The same conversion style key is applied to both the column and the literal, so
                 // both sides compare as plain dates in the same format.
-                string key = InvPlusDbHelper.SalesReportKey.ToString();
+                string key = InvPlusDbHelper.Instance.SalesReportKey.ToString();
 
                 sQuery = string.Format(string.Concat(new string[]
                 {

@@ -205,7 +205,7 @@ namespace InventoryPlus.Views.WorkOrder
 
             if (itemGroup.Group_Type == (int)ItemGroupTypes.Merchandise)
             {
-                decimal qty = RepositoryServiceRouter.Instance.GetStockByQty(GlobalVariables.Instance.TransactionDate, selectedItem, Library.Utility.Instance.GetSelectedItemId(Vm.selectedLocation));
+                decimal qty = RepositoryServiceRouter.Instance.GetStockByQty(Library.Utility.CurrentBranchId, selectedItem, Library.Utility.Instance.GetSelectedItemId(Vm.selectedLocation));
                 selectedItem.Quantity = qty;
                 if (qty <= 0)
                 {
@@ -368,7 +368,7 @@ namespace InventoryPlus.Views.WorkOrder
         private Sales_Ledger SelectItemFromStockByBatch(Items selectedItem, bool displayExpireDate)
         {
             selectedItem.Display_Expire_Date = displayExpireDate;
-            List<Sales_Ledger> stockList = RepositoryServiceRouter.Instance.GetStockByBatch(GlobalVariables.Instance.TransactionDate, selectedItem, null, "Batch", "", "", Library.Utility.Instance.GetSelectedItemId(Vm.selectedLocation));
+            List<Sales_Ledger> stockList = RepositoryServiceRouter.Instance.GetStockByBatch(Library.Utility.CurrentBranchId, selectedItem, null, "Batch", "", "", Library.Utility.Instance.GetSelectedItemId(Vm.selectedLocation));
             if (stockList == null || stockList.Count == 0)
             {
                 return null;
@@ -672,7 +672,7 @@ namespace InventoryPlus.Views.WorkOrder
             UiHelper.BeginBusyCheck();
 
             EditNoteDlg dlg = new EditNoteDlg();
-            dlg.tbBindingSource.EditValue = Vm.SelectedWorkOrderheader.Commments;
+            dlg.tbBindingSource.Text = Vm.SelectedWorkOrderheader.Commments;
             dlg.Module = Constants.ModuleTypes._WorkOrder;
             dlg.ShowDialog();
 
@@ -760,7 +760,7 @@ namespace InventoryPlus.Views.WorkOrder
                     {
                         sv.Service_Schedule = new Service_Schedule();
                         sv.Service_Schedule.Item_Id = sv.Item_Id;
-                        sv.Service_Schedule.Service_Type = sv.Item.Item_Groups.Service_Types?.Split(',').FirstOrDefault();
+                        sv.Service_Schedule.service_type_enum = sv.Item.Item_Groups.Service_Types?.Split(',').FirstOrDefault();
                         sv.Service_Schedule.Status = 2;
                         sv.Service_Schedule.Service_Interval = serviceGroup.Service_Intervals?.Split(',').FirstOrDefault();
                         sv.Service_Schedule.Start_Date = DateTime.Now;

@@ -1,9 +1,0 @@
-// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
-// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
-// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
-// OWN:InventoryPlus.Views.Reports.ReportSchedulingOptionDlg   sites: 
-namespace InventoryPlus.Views.Reports {
-partial class ReportSchedulingOptionDlg {
-    internal void CenterWindowOnMouse() { }   // ReportScheduling.xaml.cs:119
-}
-}
