@@ -78,7 +78,7 @@ namespace InventoryPlus
         private async void InitializeMainWindow()
         {
             KeyHandlingToggler.Toggle(this, false);
-            this.DataContext = AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get()));
+            this.DataContext = ViewModel;
             NotificationManager.Instance.NotificationService = this.AppNotificationService;
             StartupModeSwitch.Set(false);
             await this.CheckAndOpenDatabase();

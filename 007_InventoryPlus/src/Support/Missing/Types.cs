@@ -4490,7 +4490,7 @@ public static partial class Where {
 }
 // WindowActivator   sites: MainWindow.3.cs:85
 public static partial class WindowActivator {
-    public static void Activate(InventoryPlus.MainWindow arg0) { }   // MainWindow.3.cs:85
+    public static void Activate(InventoryPlus.MainWindow window) => window?.Activate();   // MainWindow.3.cs:85
 }
 // WindowManager   sites: GSTExtract.xaml.cs:70
 public static partial class WindowManager {
