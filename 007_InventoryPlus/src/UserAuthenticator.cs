@@ -10,7 +10,7 @@ internal partial class UserAuthenticator : AuthenticatorBase
 {
     private static List<Users> _usersDB = new List<Users>();
 
-    public UserSession Authenticate(string username, string clearTextPassword)
+    public override UserSession Authenticate(string username, string clearTextPassword)
     {
         if (_usersDB == null || _usersDB.Count() == 0)
         {

@@ -41,7 +41,7 @@ namespace InventoryPlus.Views
                 Vm.OnLoadUnitType();
             }
 
-            DataContextSetter.Set(this, AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get())));
+            DataContext = Vm;
 
             // Starts with a blank unit selected, so the editors never show a grid row until one is
             // picked.

@@ -34,7 +34,7 @@ namespace InventoryPlus.Views
         #region events
         private void LabelWizards_Loaded(object sender, RoutedEventArgs e)
         {
-            DataContextSetter.aabu(this, AccessRightsFormatter.zho(AccessRightsMapper.zhm(AccessRightsSource.zhk())));
+            DataContext = Vm;
         }
         private void btnClose_Click(object sender, RoutedEventArgs e)
         {

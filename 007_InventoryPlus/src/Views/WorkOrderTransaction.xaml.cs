@@ -34,7 +34,7 @@ namespace InventoryPlus.Views
         }
         private void WorkOrderTransaction_Loaded(object sender, RoutedEventArgs e)
         {
-            DataContext = AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get()));
+            DataContext = Vm;
 
             txtFromDate.EditValue = InventoryPlus.Library.Utility.Instance.LoginDate;
             txtToDate.EditValue = InventoryPlus.Library.Utility.Instance.LoginDate;

@@ -29,7 +29,7 @@ namespace InventoryPlus.Views
 
         private void WorkOrder_Options_Loaded(object sender, RoutedEventArgs e)
         {
-            DataContext = AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get()));
+            DataContext = Vm;
         }
         protected override void OnKeyDown(KeyEventArgs e)
         {

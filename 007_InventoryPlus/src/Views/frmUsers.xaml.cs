@@ -31,7 +31,7 @@ namespace InventoryPlus.Views
 
         private void OnWindowLoaded(object sender, RoutedEventArgs e)
         {
-            DataContextSetter.Apply(this, AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get())));
+            DataContext = Vm;
             ResetForm();
         }
         private void btnNew_Click(object sender, RoutedEventArgs e)

@@ -32,7 +32,8 @@ partial class Resources {
     internal static string ImportPurcahse => ResourceText.Get("Resources.ImportPurcahse");   // PurchaseImport.xaml.cs:38
     internal static string ImportStarted => ResourceText.Get("Resources.ImportStarted");   // PurchaseImport.xaml.cs:75
     internal static string Information => ResourceText.Get("Resources.Information");   // ItemsUnits.xaml.cs:110, ItemsUnits.xaml.cs:139, ItemsUnits.xaml.cs:169
-    internal static string InventoryPlusIcon => ResourceText.Get("Resources.InventoryPlusIcon");   // PurchaseOrderAutoGenerateOptions.xaml.cs:37, PurchaseOrderOptions.xaml.cs:37
+    // the program's icon (the one of its exe), which the options dialogs take as their window icon
+    internal static System.Drawing.Icon InventoryPlusIcon => System.Drawing.Icon.ExtractAssociatedIcon(System.Reflection.Assembly.GetExecutingAssembly().Location);   // PurchaseOrderAutoGenerateOptions.xaml.cs:37, PurchaseOrderOptions.xaml.cs:37
     internal static string LastSavedCompany => ResourceText.Get("Resources.LastSavedCompany");   // AppStartup.4.cs:130
     internal static string LastSavedCompanyGroup => ResourceText.Get("Resources.LastSavedCompanyGroup");   // AppStartup.4.cs:130
     internal static string Log => ResourceText.Get("Resources.Log");   // PurchaseImport.xaml.cs:81, PurchaseImport.xaml.cs:91

@@ -24,17 +24,14 @@ public static partial class AccessPolicy {
 // AccessRightsFormatter   sites: MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
 public static partial class AccessRightsFormatter {
     public static object Format(dynamic arg0) => default;   // MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
-    public static dynamic zho(dynamic arg0) => default;   // LabelWizards.xaml.cs:37
 }
 // AccessRightsMapper   sites: MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
 public static partial class AccessRightsMapper {
     public static dynamic Map(dynamic arg0) => default;   // MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
-    public static dynamic zhm(dynamic arg0) => default;   // LabelWizards.xaml.cs:37
 }
 // AccessRightsSource   sites: MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
 public static partial class AccessRightsSource {
     public static dynamic Get() => default;   // MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
-    public static dynamic zhk() => default;   // LabelWizards.xaml.cs:37
 }
 // Accounting_Master   sites: MaterialMovementViewModel.cs:162
 public static partial class Accounting_Master {
@@ -233,9 +230,11 @@ public static partial class AuthenticationMessages {
     public static string UserMustBeAdmin => ResourceText.Get("AuthenticationMessages.UserMustBeAdmin");   // ItemsBOM.xaml.cs:78, ItemsBOM.xaml.cs:101
 }
 // AuthenticatorBase   sites: UserAuthenticator.cs:9, frmUsers.xaml.cs:52, LoginWindow.xaml.cs:24
-// the log-in check the login window holds (UserAuthenticator overrides it)
+// the log-in check the login window holds (UserAuthenticator overrides the user/password check)
 internal partial class AuthenticatorBase {
-    public virtual UserSession Authenticate(string username = default, string clearTextPassword = default) => default;   // frmUsers.xaml.cs:52, LoginWindow.xaml.cs:209
+    public virtual UserSession Authenticate(string username, string clearTextPassword) => default;   // LoginWindow.xaml.cs:209
+    // the parameterless check the users form runs on reset (cast to the base there); its logic is not visible from the caller
+    public void Authenticate() { }   // frmUsers.xaml.cs:52
 }
 // AuthorisationPoint   sites: Utility.7.cs:93
 public static partial class AuthorisationPoint {
@@ -1141,12 +1140,6 @@ public static partial class DatabaseService {
 // DatabaseTypeResolver   sites: MainWindow.cs:223, MainWindow.cs:228
 public static partial class DatabaseTypeResolver {
     internal static dynamic Resolve(InvPlusDbHelper instance) => default;   // MainWindow.cs:223, MainWindow.cs:228
-}
-// DataContextSetter   sites: frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44, LabelWizards.xaml.cs:37
-public static partial class DataContextSetter {
-    public static void aabu(InventoryPlus.Views.LabelWizards arg0, dynamic arg1) { }   // LabelWizards.xaml.cs:37
-    public static void Apply(dynamic arg0, string arg1) { }   // frmUsers.xaml.cs:34, InvoiceDetailsReport.xaml.cs:91, MaterialMovementReport.xaml.cs:40
-    public static void Set(dynamic arg0, string arg1) { }   // ItemsUnits.xaml.cs:44, StockJournalReport.xaml.cs:33
 }
 // DataConverter   sites: NotificationManager.cs:50
 public static partial class DataConverter {

@@ -88,7 +88,7 @@ namespace InventoryPlus.Views.Reports
         void InvoiceDetailsReport_Loaded(object sender, RoutedEventArgs e)
         {
             // Access rights are applied on load, before any column visibility below is set.
-            DataContextSetter.Apply(this, AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get())));
+            DataContext = Vm;
 
             // The grid gets an empty list on first load, so it has a source before the columns are
             // looked up by caption. A first extract then replaces this list.

@@ -37,7 +37,7 @@ namespace InventoryPlus.Views.Reports
 
         private void OnLoadUserControl(object sender, RoutedEventArgs e)
         {
-            DataContextSetter.Apply(this, AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get())));
+            DataContext = ViewModel2;
             UiHelper.UpdateLabelLayout(this);
             this.grdReportDetails.TotalSummary.Add(SummaryItemType.Sum, ResourceTable.GetString(24116));
 

@@ -46,7 +46,7 @@ namespace InventoryPlus.Views.Reports
 
         private void PhysicalStockVerificationReport_Loaded(object sender, RoutedEventArgs e)
         {
-            DataContextSetter.Apply(this, AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get())));
+            DataContext = Vm;
 
             UiHelper.UpdateLabelLayout(this);
 

@@ -30,7 +30,7 @@ public partial class StockJournalReport : Page
     private void StockJournalReport_Loaded(object sender, RoutedEventArgs e)
     {
         // Access rights are applied on Loaded, once the controls they target exist.
-        DataContextSetter.Set(this, AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get())));
+        DataContext = Vm;
         UiHelper.ApplyColumnSettings(grdReportDetails);
         // The From date defaults to the first day of the login month, so a login on day 17 of
         // month 3 gives day 1 of month 3; the To date is left as it is.
