@@ -153,7 +153,7 @@ namespace ObroBex.Wpf
                 // The same exit code, 110, is used for a missing config file and for a failed
                 // connection.
                 Environment.ExitCode = 110;
-                // Shutdown does not end the constructor. MConfigClass is null, so the block below
+                // Shutdown does not end the constructor. MConfigClass.SqlServer is null, so the block below
                 // is skipped.
                 Shutdown();
             }

@@ -1,3 +1,4 @@
+using System;
 using Newtonsoft.Json;
 
 namespace BaseClass
@@ -15,8 +16,17 @@ namespace BaseClass
         [JsonProperty] public static string Username { get; set; }
         [JsonProperty] public static string Password { get; set; }
 
-        /// <summary>Licence end date, parsed by the callers and handed to LisansKontrol.Check.</summary>
-        [JsonProperty] public static string SonIslemTarihi { get; set; }
+        /// <summary>
+        /// Licence end date, parsed by the callers and handed to LisansKontrol.Check. A date missing from the file or not
+        /// readable as a date reads as the earliest date, so the check refuses (the callers parse it on a worker thread,
+        /// where a parse error would end the check unseen).
+        /// </summary>
+        [JsonProperty] public static string SonIslemTarihi
+        {
+            get => DateTime.TryParse(sonIslemTarihi, out _) ? sonIslemTarihi : DateTime.MinValue.ToString();
+            set => sonIslemTarihi = value;
+        }
+        private static string sonIslemTarihi;
 
         /// <summary>Product grid size of the sales screen; 6 columns as TerminalAyarDto, 5 rows unless the file says otherwise.</summary>
         [JsonProperty] public static int UrunSutunSayisi { get; set; } = 6;

@@ -386,7 +386,11 @@ namespace ObroBex.Wpf.Popup
         private string odemeSekli;
         private bool terazi1flag = false;
 
-        private readonly SatisAnaEkran _anaEkran;
+        // This window holds its table sale itself (MasalarPAGE opens it; no SatisAnaEkran hosts it): ESC closes it through
+        // its own close button, and the info slip follows the settings (DP_AYARLAR.BILGI_FISI_AKTIF, "Bilgi Fişi Aktif").
+        private RestorantSiparisEkrani _anaEkran => this;
+        public int bilgiFisiAktif => Genel.AYARLAR.BILGI_FISI_AKTIF == true ? 1 : 0;
+        public void Btn_arasatis_kapat_my_Click(object sender, RoutedEventArgs e) => btn_arasatis_kapat_Click(sender, e);
         private SerialPort serial1 = new SerialPort();
         private bool iadeIslemi;
         private double terazi;

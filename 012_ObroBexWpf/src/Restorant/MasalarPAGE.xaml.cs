@@ -836,6 +836,7 @@ namespace ObroBex.Wpf.Restorant
         {
           DurdurYenilemeTimer();
           var restorantActionPopup = new KisiSayisiGirisPopup();
+          new JalmevexPopup(restorantActionPopup, true) { Baslik = "Kişi Sayısı" }.ShowDialog();
           if (restorantActionPopup.GirilenMiktar != 0)
           {
             var KisiSayisi = Math.Round(restorantActionPopup.GirilenMiktar, 4);

@@ -1,4 +1,5 @@
 using ObroBex.BLL;
+using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
 using ObroBex.Wpf.Classes;
 using System;
@@ -10,8 +11,9 @@ namespace ObroBex.Wpf
 {
     /// <summary>
     /// Sign-in: lists the active users of DP_KULLANICI, checks the password the way the program stores it
-    /// (DP_KULLANICI.SIFRE), then sets the current user and the settings (Genel.DP_KULLANICI, Genel.AYARLAR,
-    /// Genel.ONTANIMLICARI) and opens MainWindow. Closing it without signing in ends the program.
+    /// (DP_KULLANICI.SIFRE) and logs the attempt (LogIslemTuru.LoginBasarili / LoginBasarisiz), then sets the current
+    /// user and the settings (Genel.DP_KULLANICI, Genel.AYARLAR, Genel.ONTANIMLICARI) and opens MainWindow. Closing it
+    /// without signing in ends the program.
     /// </summary>
     public partial class LoginScreen : Window
     {
@@ -52,6 +54,7 @@ namespace ObroBex.Wpf
             }
             if ((kullanici.SIFRE ?? "") != txt_sifre.Password)
             {
+                new OperasyonManager().Log_Olustur(LogIslemTuru.LoginBasarisiz, kullanici.KULLANICI_ADI, kullanici.ADI_SOYADI);
                 lbl_mesaj.Text = "Hatalı şifre.";
                 txt_sifre.Clear();
                 txt_sifre.Focus();
@@ -65,6 +68,7 @@ namespace ObroBex.Wpf
                 return;
             }
 
+            new OperasyonManager().Log_Olustur(LogIslemTuru.LoginBasarili, kullanici.KULLANICI_ADI, kullanici.ADI_SOYADI);
             Genel.DP_KULLANICI = kullanici;
             Genel.AYARLAR = ayarlar;
             Genel.ONTANIMLICARI = new CarilerViewRepository().FirstOrDefault(a => a.LOGICALREF == ayarlar.ONDEGER_CARI_ID);

@@ -32,6 +32,8 @@ namespace ObroBex.Wpf
         public SatisAnaEkran()
         {
             InitializeComponent();
+            // The switch starts as the settings have it (DP_AYARLAR.BILGI_FISI_AKTIF, "Bilgi Fişi Aktif").
+            chk_bilgi_fisi.IsChecked = Genel.AYARLAR.BILGI_FISI_AKTIF == true;
         }
 
         private void Window_Loaded(object sender, RoutedEventArgs e)

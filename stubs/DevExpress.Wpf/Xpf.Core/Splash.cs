@@ -52,8 +52,15 @@ namespace DevExpress.Xpf.Core
             window.Show();
         }
 
-        /// <summary>Shows the splash now (the application's start-up).</summary>
-        public void ShowOnStartup(bool autoClose) => Show();
+        /// <summary>
+        /// Shows the splash now (the application's start-up); with autoClose it closes once the start-up is done and the
+        /// application's first window is up (the dispatcher turns idle).
+        /// </summary>
+        public void ShowOnStartup(bool autoClose)
+        {
+            Show();
+            if (autoClose) window.Dispatcher.BeginInvoke(new Action(Close), System.Windows.Threading.DispatcherPriority.ApplicationIdle);
+        }
 
         public void Close()
         {
