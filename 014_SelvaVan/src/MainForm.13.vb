@@ -26,7 +26,7 @@ Partial Public Class MainForm
                 TodayCheckOut_LBL.Caption = "Check-out today"
                 NotPaid_LBL.Caption = "Not paid"
                 V.Text = "Vacant" : C.Text = "Cleaning" : M.Text = "Maintenance" : btn.Text = "Temporary"
-                btnAddRec.Text = "Receipt" : btnAddRefund.Text = "Refund" : btnRebooking.Text = "Move guest" : btnCancelRoom.Text = "Check out"
+                btnAddRec.Text = "Receipt" : btnAddRefund.Text = "Refund" : btnRebooking.Text = "Rebook" : btnCancelRoom.Text = "Check out"
             Else
                 PictureBox2.Caption = "تحديث"
                 CheckInOut_LBL.Caption = "الكل"
@@ -37,7 +37,7 @@ Partial Public Class MainForm
                 TodayCheckOut_LBL.Caption = "مغادرة اليوم"
                 NotPaid_LBL.Caption = "غير مدفوع"
                 V.Text = "شاغر" : C.Text = "تنظيف" : M.Text = "صيانة" : btn.Text = "مؤقت"
-                btnAddRec.Text = "سند قبض" : btnAddRefund.Text = "سند صرف" : btnRebooking.Text = "نقل النزيل" : btnCancelRoom.Text = "تسجيل المغادرة"
+                btnAddRec.Text = "سند قبض" : btnAddRefund.Text = "سند صرف" : btnRebooking.Text = "إعادة التسكين" : btnCancelRoom.Text = "تسجيل المغادرة"
             End If
             UserName_LBL.Caption = gU_Name
         Catch ex As Exception
@@ -105,7 +105,8 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Readies the room menu for the right-clicked room: its current status is ticked, and the
-    ''' booking items (receipt, refund, move, check-out) are offered only for an occupied room.
+    ''' booking items (receipt, refund, check-out, service) are offered only for an occupied room;
+    ''' rebooking (a closed booking of the room opened again) is offered for every room.
     ''' </summary>
     Private Sub SetColors()
         V.Checked = (_status = "V")
@@ -119,7 +120,6 @@ Partial Public Class MainForm
         btn.Enabled = Not occupied
         btnAddRec.Enabled = occupied
         btnAddRefund.Enabled = occupied
-        btnRebooking.Enabled = occupied
         btnCancelRoom.Enabled = occupied
         btnAddService.Enabled = occupied
     End Sub

@@ -273,7 +273,7 @@ Partial Public Class PersonForm
     ''' These strings must match exactly the names added to IdTypesTable and set by the tab Enter
     ''' handlers, including the spelling "Residance Permit".
     ''' </summary>
-    Private Sub IDType_CMB_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub IDType_CMB_SelectedIndexChanged(sender As Object, e As EventArgs) Handles IDType_CMB.SelectedIndexChanged
         If IDType_CMB.Text = "ID Card" Then
             Doc_TAB.SelectTab("IDNumber_TP")
         ElseIf IDType_CMB.Text = "Passport" Then

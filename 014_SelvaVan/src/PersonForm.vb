@@ -63,7 +63,7 @@ Partial Public Class PersonForm
     Friend WithEvents Label28 As System.Windows.Forms.Label
     Friend WithEvents Label40 As System.Windows.Forms.Label
 
-    Private MyLog As clsLogWatch
+    Private MyLog As New clsLogWatch
 
     ''' <summary>
     ''' Until a caller or the form assigns them, PersonId and PersonIDNum are 0, PersonName and

@@ -304,7 +304,8 @@ Public Class ServiceFRM
     ''' recomputed from the grid.
     ''' </summary>
     Private Sub DataGridView2_RowsAdded(sender As Object, e As DataGridViewRowsAddedEventArgs) Handles DataGridView2.RowsAdded
-        CalcNetPrice()
+        ' After the event: Mono's Rows.Add(values) raises it before the new row holds its values.
+        BeginInvoke(New Action(AddressOf CalcNetPrice))
     End Sub
 
     Private Sub DiscountAmtTextBox_Leave(sender As Object, e As EventArgs) Handles DiscountAmtTextBox.Leave

@@ -203,7 +203,8 @@ CREATE TABLE h_apartment (
     roomcolor NVARCHAR(255) NULL,
     show_order INT NULL,
     a_flat_apart NVARCHAR(255) NULL,
-    kind_of_room NVARCHAR(255) NULL
+    kind_of_room NVARCHAR(255) NULL,
+    a_typing INT NULL DEFAULT 0
 );
 GO
 
@@ -317,9 +318,9 @@ CREATE TABLE h_expense (
     city_id INT NULL,
     enddate_renew DATETIME NULL,
     exp_amt DECIMAL(18,4) NULL,
-    exp_date DATETIME NULL,
+    exp_date DATE NULL,
     exp_desc NVARCHAR(MAX) NULL,
-    exp_image VARBINARY(MAX) NULL,
+    exp_image NVARCHAR(255) NULL,
     exp_no NVARCHAR(255) NULL,
     exp_non NVARCHAR(255) NULL,
     exp_receipt NVARCHAR(255) NULL,
@@ -529,7 +530,7 @@ CREATE TABLE h_customerCompany (
     r_id INT NULL,
     registrationname NVARCHAR(255) NULL,
     streetname NVARCHAR(255) NULL,
-    taxrecord DECIMAL(18,4) NULL
+    taxrecord NVARCHAR(255) NULL
 );
 GO
 

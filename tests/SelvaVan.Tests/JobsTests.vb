@@ -1,0 +1,397 @@
+Imports System.Data.SqlClient
+Imports System.Drawing
+Imports System.Reflection
+Imports SelvaVan
+
+''' <summary>
+''' The jobs of the main form's other screens, each done as a user does it after the admin login:
+''' a ribbon item or the room menu opens the screen, the test fills it in and presses its buttons
+''' (each screen's dialogs are answered as they open), then reads what the job wrote.
+''' </summary>
+<Collection("SelvaVan")>
+Public Class JobsTests
+    Implements IClassFixture(Of SqlStandIn), IDisposable
+
+    Private ReadOnly sql As SqlStandIn
+    ''' <summary>What to do in a screen when it opens, by its class name; other dialogs are answered Yes.</summary>
+    Private ReadOnly steps As New Dictionary(Of String, Action(Of Form))
+    Private ReadOnly seen As New HashSet(Of Form)
+    Private ReadOnly messages As New List(Of String)
+    Private stepError As Exception
+    Private WithEvents closer As New Timer With {.Interval = 50}
+
+    Public Sub New(server As SqlStandIn)
+        sql = server
+        sql.Execute("UPDATE h_users SET u_flag2 = 1, u_flag3 = 1 WHERE loginname = 'admin'")
+        ' The masters the cloud download gives a branch (guest and ID types, nationality, booking sources...).
+        For Each master In {"h_guesttype (gtype_id, gtype_name, gtype_name_ar) SELECT 1, N'Citizen', N'مواطن'", "h_idtypes (it_id, it_name, it_name2) SELECT 1, N'ID Card', N'بطاقة الأحوال'",
+                            "h_nationality (n_id, n_name, n_name_ar, n_default) SELECT 1, N'Saudi', N'سعودي', 1", "h_bookingsource (bs_id, bs_name, bs_name_ar) SELECT 1, N'Walk-in', N'مباشر'",
+                            "h_discounttype (dt_id, dt_name) SELECT 1, N'None'", "h_DataBasesName (wh_id, db_name) SELECT 1, N'RHotel_db'"}
+            sql.Execute($"INSERT INTO {master} WHERE NOT EXISTS (SELECT 1 FROM {master.Split(" "c)(0)})")
+        Next
+        ' The supervisor's password, whenever a screen asks for it.
+        steps("frmConfirm") = Sub(f)
+                                  Dim confirm = CType(f, frmConfirm)
+                                  confirm.LoginName_TXT.Text = "admin"
+                                  confirm.Password_TXT.Text = "admin"
+                                  confirm.LoginButton.PerformClick()
+                              End Sub
+    End Sub
+
+    Private Sub closer_Tick(sender As Object, e As EventArgs) Handles closer.Tick
+        For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToList()
+            If Not seen.Add(dialog) Then Continue For
+            Dim act As Action(Of Form) = Nothing
+            If steps.TryGetValue(dialog.GetType().Name, act) Then
+                ' Done after this tick, so that the next ticks answer the dialogs the step opens.
+                dialog.BeginInvoke(Sub()
+                                       Try
+                                           act(dialog)
+                                       Catch ex As Exception
+                                           stepError = ex
+                                       End Try
+                                       If Not dialog.IsDisposed AndAlso dialog.Visible Then dialog.DialogResult = DialogResult.Cancel
+                                   End Sub)
+            Else
+                Dim text = dialog.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(dialog)
+                messages.Add(If(text, dialog.Text).ToString())
+                ' No to the main form's exit question: Yes ends the process.
+                dialog.DialogResult = If(dialog.Text = "خروج", DialogResult.No, DialogResult.Yes)
+            End If
+        Next
+    End Sub
+
+    Private Function SignIn() As MainForm
+        Dim login As New LoginForm()
+        login.Show()
+        login.LoginName_TXT.Text = "admin"
+        login.Password_TXT.Text = "admin"
+        login.LoginButton.PerformClick()
+        Application.DoEvents()
+        closer.Start()
+        Return Global.SelvaVan.My.MyProject.Forms.MainForm
+    End Function
+
+    ''' <summary>Clicks a ribbon item of the main form as shown.</summary>
+    Private Shared Sub ClickItem(item As DevExpress.XtraBars.BarItem)
+        Dim shown = CType(GetType(DevExpress.XtraBars.BarItem).GetField("Shown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(item), IList)
+        CType(shown(0), ToolStripItem).PerformClick()
+    End Sub
+
+    ''' <summary>Clicks the tile of a room on the board (right: the room menu).</summary>
+    Private Shared Sub ClickTile(main As MainForm, roomName As String, button As MouseButtons)
+        Application.DoEvents()
+        Dim rows = CType(main.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList()
+        Dim index = rows.FindIndex(Function(r) r("a_name").ToString() = roomName)
+        Dim tile = Descendants(main.GridControl1).Where(Function(c) c.GetType().Name = "TilePanel").ElementAt(index)
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tile, {New MouseEventArgs(button, 1, 2, 2, 0)})
+    End Sub
+
+    ''' <summary>Clicks the button cell of a grid row (a repository button column).</summary>
+    Private Shared Sub ClickGridButton(grid As DevExpress.XtraGrid.GridControl, row As Integer, buttonColumn As DevExpress.XtraGrid.Columns.GridColumn)
+        Dim table = Descendants(grid).OfType(Of DataGridView)().First()
+        Dim column = table.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Tag Is buttonColumn)
+        GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(table, {New DataGridViewCellEventArgs(column.Index, row)})
+    End Sub
+
+    ''' <summary>Clicks a control that has no PerformClick (a picture used as a button).</summary>
+    Private Shared Sub Press(control As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
+    Private Function Scalar(query As String) As Object
+        OpenConn()
+        Using cmd As New SqlCommand(query, Conn)
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>J62: an expense of another category than the default is saved under the branch's next number after the user confirms the category.</summary>
+    <Fact>
+    Public Sub ExpenseIsSavedAndListedForTheDay()
+        sql.Execute("INSERT INTO h_expcat (expcat_id, expcat_name, ch_rcpt, ch_id_bank) VALUES (17, N'وايت', 0, 0), (93, N'كهرباء', 0, 0)")
+        steps("ExpensesFRM") = Sub(f)
+                                   Dim expenses = CType(f, ExpensesFRM)
+                                   expenses.Category_CMB.EditValue = 93
+                                   expenses.Desc_TXT.Text = "فاتورة الاستقبال"
+                                   expenses.Amt_TXT.Text = "150"
+                                   expenses.Attach_PIC.Image = New Bitmap(8, 8)
+                                   expenses.Save_BTN.PerformClick()
+                               End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem2)
+
+        Assert.Contains("هل نوع المصروف مطابق فعلا عما تم تسجيله في صندوق الوصف؟", messages)
+        Assert.Equal("150|فاتورة الاستقبال|exp_SV1.jpeg", Scalar("SELECT CAST(CAST(exp_amt AS INT) AS NVARCHAR(10)) + '|' + exp_desc + '|' + exp_image FROM h_expense WHERE expcat_id = 93 AND exp_no = 'SV1' AND u_id = 1").ToString())
+    End Sub
+
+    ''' <summary>J63: ticking a bank and typing the amount writes the deposit's description; the deposit is saved under that bank.</summary>
+    <Fact>
+    Public Sub BankDepositIsSavedUnderTheTickedBank()
+        sql.Execute("INSERT INTO h_expcat (expcat_id, expcat_name, ch_rcpt, ch_id_bank) VALUES (712, N'الأهلي', 0, 1), (713, N'الراجحي', 0, 1), (714, N'البلاد', 0, 1), (715, N'الرياض', 0, 1)")
+        steps("BankForm") = Sub(f)
+                                Dim bank = CType(f, BankForm)
+                                bank.CheckBox2.Checked = True
+                                bank.Amt_TXT.Text = "500"
+                                bank.Attach_PIC.Image = New Bitmap(8, 8)
+                                bank.Save_BTN.PerformClick()
+                            End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem1)
+
+        Assert.Equal("ايداع بنكي بمبلغ500ريال #" & New BankForm().CheckBox2.Text, Scalar("SELECT exp_desc FROM h_expense WHERE expcat_id = 714").ToString())
+    End Sub
+
+    ''' <summary>J70: the month's target is saved with what the month's receipts less refunds (net of VAT and lodging tax) reached.</summary>
+    <Fact>
+    Public Sub MonthlyTargetIsSavedWithTheMonthsNetIncome()
+        Dim day = New Date(Now.Year, Now.Month, 1).ToString("yyyy-MM-dd")
+        sql.Execute($"INSERT INTO h_receipts (receipt_date, total_received, vat_amount, lodgingtaxamount) VALUES ('{day}', 1150, 150, 0)")
+        sql.Execute($"INSERT INTO h_refunds (receipt_date, total_received, vat_amount, lodgingtaxamount) VALUES ('{day}', 230, 30, 0)")
+        steps("Add_Target") = Sub(f)
+                                  Dim target = CType(f, Add_Target)
+                                  target.txtTarget.Text = "100000"
+                                  target.txtMin.Text = "80"
+                                  target.txtMax.Text = "120"
+                                  target.btnSave.PerformClick()
+                              End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem13)
+
+        Assert.Equal(800D, Convert.ToDecimal(Scalar($"SELECT target_got FROM h_target WHERE target_date = '{day}' AND target_num = 100000")))
+    End Sub
+
+    ''' <summary>J65: new prices given for a room type are set on every room of that type, and the price lists show the rooms.</summary>
+    <Fact>
+    Public Sub RoomTypePricesAreSetOnAllRoomsOfTheType()
+        sql.Execute("INSERT INTO h_floor (floor_id, floor_name) VALUES (1, N'1')")
+        sql.Execute("INSERT INTO h_apartmenttype (atype_id, atype_name) VALUES (1, N'Suite'), (2, N'Single')")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_floorid, atype_id, a_status, a_active, a_active2, show_order, a_price_d) VALUES (31, '301', 1, 1, 'V', 1, 0, 31, 100), (32, '302', 1, 1, 'O', 1, 0, 32, 100), (33, '303', 1, 2, 'V', 1, 0, 33, 100)")
+        Dim vacant As Integer
+        steps("frmPricesRoom") = Sub(f)
+                                     Dim prices = CType(f, frmPricesRoom)
+                                     vacant = prices.grd_V.RowCount
+                                     prices.SearchLookUpEdit2.EditValue = 1
+                                 End Sub
+        steps("frmPricesRoomEdit") = Sub(f)
+                                         Dim edit = CType(f, frmPricesRoomEdit)
+                                         edit.txtMaxDay.Text = "250"
+                                         edit.txtMinDay.Text = "200"
+                                         edit.txtMaxMonth.Text = "5000"
+                                         edit.txtMinMonth.Text = "4500"
+                                         edit.btnSave.PerformClick()
+                                     End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem15)
+
+        Assert.Equal(2, vacant)
+        Assert.Equal(2, Convert.ToInt32(Scalar("SELECT COUNT(*) FROM h_apartment WHERE atype_id = 1 AND a_price_d = 250 AND a_price_mm = 4500")))
+        Assert.Equal(100D, Convert.ToDecimal(Scalar("SELECT a_price_d FROM h_apartment WHERE a_id = 33")))
+    End Sub
+
+    ''' <summary>J40/J44: the guest search lists the guests entered in the last 30 days; the guest opened from it is edited and saved.</summary>
+    <Fact>
+    Public Sub GuestFoundBySearchIsEditedAndSaved()
+        For Each guest In {$"N'Old Guest', '966500000001', '1000000001', '{Now.AddDays(-60):yyyy-MM-dd}'", $"N'New Guest', '966500000002', '1000000002', '{Now.AddDays(-3):yyyy-MM-dd}'"}
+            sql.Execute($"INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_enteredat, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block) VALUES ({guest}, '1990-05-17', 1, 1, 1, 1, 0)")
+        Next
+        Dim found As String() = Nothing
+        steps("PersonSearchForm") = Sub(f)
+                                        Dim search = CType(f, PersonSearchForm)
+                                        found = CType(search.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("ch_name").ToString()).ToArray()
+                                        ClickGridButton(search.GridControl1, 0, search.GridColumn1)
+                                    End Sub
+        steps("frmPerson") = Sub(f)
+                                 Dim person = CType(f, frmPerson)
+                                 person.Mobile_TXT.Text = "966511111111"
+                                 person.txtBirthday.Text = "1990/05/17"
+                                 person.ToolStripButton2.PerformClick()
+                             End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem12)
+
+        Assert.Equal({"New Guest"}, found)
+        Assert.Equal("966511111111", Scalar("SELECT ch_mobileno FROM h_customer WHERE ch_name = N'New Guest'").ToString())
+    End Sub
+
+    ''' <summary>J11: the room menu's status item sets the room's status, marks it for upload and shows it on the board.</summary>
+    <Fact>
+    Public Sub RoomMenuSetsTheRoomStatus()
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, b_uploaded) VALUES (41, '401', '401', 1, 'C', 1, 0, 41, 1)")
+        Dim main = SignIn()
+        ClickTile(main, "401", MouseButtons.Right)
+
+        main.M.PerformClick()
+
+        Assert.Equal("M|0", Scalar("SELECT a_status + '|' + CAST(b_uploaded AS NVARCHAR(10)) FROM h_apartment WHERE a_id = 41").ToString())
+        Dim rows = CType(main.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)()
+        Assert.Equal("M", rows.Single(Function(r) r("a_name").ToString() = "401")("a_status").ToString())
+    End Sub
+
+    ''' <summary>J22: a closed booking of a vacant room is opened again on that room from the room menu.</summary>
+    <Fact>
+    Public Sub ClosedBookingIsOpenedAgainOnItsRoom()
+        sql.Execute("INSERT INTO h_customer (ch_name) VALUES (N'Rebooked')")
+        sql.Execute("INSERT INTO h_bookings (b_no, apartmentid, customer_id, fromdate, gfromdate, gtodate, bookingclosed) VALUES ('B51', 51, 1, '2026-01-01', '2026-01-01', '2026-01-05', 1)")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (51, '501', '501', 1, 'C', 1, 0, 51)")
+        Dim bookingId = Convert.ToInt32(Scalar("SELECT b_id FROM h_bookings WHERE b_no = 'B51'"))
+        steps("RebookingForm") = Sub(f) CType(f, RebookingForm).btnRebook.PerformClick()
+        Dim main = SignIn()
+        ClickTile(main, "501", MouseButtons.Right)
+
+        main.btnRebooking.PerformClick()
+
+        Assert.Equal($"O|{bookingId}", Scalar("SELECT a_status + '|' + CAST(booking_id AS NVARCHAR(10)) FROM h_apartment WHERE a_id = 51").ToString())
+        Assert.Equal(0, Convert.ToInt32(Scalar($"SELECT bookingclosed FROM h_bookings WHERE b_id = {bookingId}")))
+    End Sub
+
+    ''' <summary>J66: the display order of a floor's rooms, changed in the room cards, is written back and the board is told to keep it.</summary>
+    <Fact>
+    Public Sub RoomOrderIsSavedFromTheRoomCards()
+        sql.Execute("INSERT INTO h_floor (floor_id, floor_name) VALUES (7, N'7')")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_floorid, a_status, a_active, a_active2, show_order) VALUES (71, '701', 7, 'V', 1, 0, 1), (72, '702', 7, 'V', 1, 0, 2)")
+        sql.Execute("UPDATE config SET wh_oclock = 1")
+        steps("frmRoomArrange") = Sub(f)
+                                      Dim arrange = CType(f, frmRoomArrange)
+                                      arrange.CheckEdit1.Checked = True
+                                      arrange.GridView1.FocusedRowHandle = CType(arrange.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList().FindIndex(Function(r) r("floor_id").ToString() = "7")
+                                      Application.DoEvents()
+                                      Dim cards = Descendants(Descendants(arrange.GridControl1).OfType(Of DevExpress.XtraGrid.GridControl)().Single()).OfType(Of DataGridView)().First()
+                                      Dim order = cards.Columns.Cast(Of DataGridViewColumn)().First(Function(c) TryCast(c.Tag, DevExpress.XtraGrid.Columns.GridColumn)?.FieldName = "show_order")
+                                      cards.Rows(1).Cells(order.Index).Value = 0
+                                      arrange.btnSave.PerformClick()
+                                  End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem8)
+
+        Assert.Equal(0, Convert.ToInt32(Scalar("SELECT show_order FROM h_apartment WHERE a_id = 72")))
+        Assert.Equal(0, Convert.ToInt32(Scalar("SELECT wh_oclock FROM config")))
+    End Sub
+
+    ''' <summary>J41: a new guest added from the booking dialog of a vacant room is saved after the supervisor's password and becomes the booking's guest.</summary>
+    <Fact>
+    Public Sub NewGuestFromTheBookingDialogIsSaved()
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (81, '801', '801', 1, 'V', 1, 0, 81)")
+        Dim bookingGuest As Integer
+        steps("XtraForm1") = Sub(f)
+                                 Dim booking = CType(f, XtraForm1)
+                                 Press(booking.AddPerson_PIC)
+                                 bookingGuest = booking.PersonId
+                             End Sub
+        steps("PersonForm") = Sub(f)
+                                  Dim person = CType(f, PersonForm)
+                                  person.FirstName_TXT.Text = "Walk-in Guest"
+                                  person.Mobile_TXT.Text = "966533333333"
+                                  person.IdNum_TXT.Text = "1000000003"
+                                  person.txtBirthday.Text = "1985/03/02"
+                                  person.Save_BTN.PerformClick()
+                              End Sub
+        Dim main = SignIn()
+
+        ClickTile(main, "801", MouseButtons.Left)
+
+        Assert.Contains("تم الحفظ", messages)
+        Assert.Equal(bookingGuest, Convert.ToInt32(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = N'Walk-in Guest' AND ch_docnum_id = '1000000003' AND gtype_id = 1")))
+    End Sub
+
+    ''' <summary>J20/J41: the guest search of the booking dialog lists the recent guests; the one picked becomes the booking's guest.</summary>
+    <Fact>
+    Public Sub GuestPickedInTheBookingDialogBecomesItsGuest()
+        sql.Execute($"INSERT INTO h_customer (ch_name, ch_mobileno, ch_block, ch_enteredat) VALUES (N'Regular Guest', '966544444444', 0, '{Now.AddDays(-1):yyyy-MM-dd}')")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (91, '901', '901', 1, 'V', 1, 0, 91)")
+        Dim picked As String = Nothing
+        steps("XtraForm1") = Sub(f)
+                                 Dim booking = CType(f, XtraForm1)
+                                 Press(booking.SearchPerson_PIC)
+                                 picked = booking.PersonId & "|" & booking.Label20.Text
+                             End Sub
+        steps("PersomSearchForm2") = Sub(f)
+                                         Dim search = CType(f, PersomSearchForm2)
+                                         Dim row = CType(search.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList().FindIndex(Function(r) r("ch_name").ToString() = "Regular Guest")
+                                         ClickGridButton(search.GridControl1, row, search.GridColumn111)
+                                     End Sub
+        Dim main = SignIn()
+
+        ClickTile(main, "901", MouseButtons.Left)
+
+        Assert.Equal(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = N'Regular Guest'").ToString() & "|Regular Guest", picked)
+    End Sub
+
+    ''' <summary>J45: the Shomoos screen lists the day's bookings of the branches with their Shomoos state.</summary>
+    <Fact>
+    Public Sub ShomoosScreenListsTheDaysBookings()
+        sql.Execute("INSERT INTO h_customer (ch_name, wh_id) VALUES (N'Shomoos Guest', 1)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, apartmentid, customer_id, wh_id, b_date, b_datetime, todate, bookingclosed) SELECT 'B95', 95, ch_id, 1, '{Now:yyyy-MM-dd}', '{Now:yyyy-MM-dd HH:mm:ss}', '{Now.AddDays(2):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'Shomoos Guest'")
+        Dim listed As DataRow() = Nothing
+        steps("Fensatro_Mojam3Form") = Sub(f) listed = CType(CType(f, Fensatro_Mojam3Form).GridControl1.DataSource, DataTable).Select("B_No = 'B95'")
+        Dim main = SignIn()
+
+        ClickItem(main.btnTempRoom)
+
+        Assert.Equal("Shomoos Guest|لم يدخل إلى شموس|ساكن", String.Join("|", listed.Single()("ch_name"), listed.Single()("RegistrationStatus"), listed.Single()("BookingStatus")))
+    End Sub
+
+    ''' <summary>J103: the online-bookings button lists the imported bookings whose status is valid.</summary>
+    <Fact>
+    Public Sub OnlineBookingsListShowsTheValidOnes()
+        sql.Execute("INSERT INTO Oblalin1.dbo.book (buld_name, customer_name, status, book_no) VALUES (N'SelvaVan', N'Online Guest', N'صحيح', 'OTA1'), (N'SelvaVan', N'Cancelled Guest', N'ملغي', 'OTA2')")
+        Dim listed As String() = Nothing
+        steps("frm_Booking_Online") = Sub(f) listed = CType(CType(f, frm_Booking_Online).GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("book_no").ToString()).ToArray()
+        Dim main = SignIn()
+
+        main.btnBookingOnline.PerformClick()
+
+        Assert.Equal({"OTA1"}, listed)
+    End Sub
+
+    ''' <summary>J58: services picked from a category are posted to the booking of the room after the supervisor's password.</summary>
+    <Fact>
+    Public Sub ServicesArePostedToTheRoomsBooking()
+        sql.Execute("INSERT INTO h_scategory (sc_id, sc_name, sc_active) VALUES (1, N'Laundry', 1)")
+        sql.Execute("INSERT INTO h_service (s_id, s_name, s_price, sc_id, s_active) VALUES (1, N'Shirt', 10, 1, 1), (2, N'Suit', 25, 1, 1)")
+        sql.Execute("INSERT INTO h_customer (ch_name) VALUES (N'Service Guest')")
+        sql.Execute("INSERT INTO h_bookings (b_no, apartmentid, customer_id, fromdate, gfromdate, gtodate, bookingclosed) VALUES ('B61', 61, 1, '2026-01-01', '2026-01-01', '2026-01-05', 0)")
+        Dim bookingId = Convert.ToInt32(Scalar("SELECT b_id FROM h_bookings WHERE b_no = 'B61'"))
+        sql.Execute($"INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) VALUES (61, '601', '601', 1, 'O', 1, 0, 61, {bookingId})")
+        steps("ServiceFRM") = Sub(f)
+                                  Dim service = CType(f, ServiceFRM)
+                                  service.PostToBooking_CHK.Checked = True
+                                  Dim tile = Descendants(service).OfType(Of ServiceCategoryTile)().Single()
+                                  Press(tile.PictureBox1)
+                                  Application.DoEvents()
+                                  service.Save_BTN.PerformClick()
+                              End Sub
+        steps("ServicesListForm") = Sub(f)
+                                        Dim list = CType(f, ServicesListForm)
+                                        list.DGV1.Rows(1).Cells("SelectColumn").Value = True
+                                        list.SelectButton.PerformClick()
+                                    End Sub
+        Dim main = SignIn()
+        ClickTile(main, "601", MouseButtons.Right)
+
+        main.btnAddService.PerformClick()
+
+        Assert.Equal($"{bookingId}|61|25", Scalar("SELECT CAST(b_id AS NVARCHAR(10)) + '|' + CAST(a_id AS NVARCHAR(10)) + '|' + CAST(CAST(total_amt AS INT) AS NVARCHAR(10)) FROM h_ServiceTrans").ToString())
+        Assert.Equal(2, Convert.ToInt32(Scalar("SELECT s_id FROM h_ServiceTrans_d")))
+    End Sub
+
+    ''' <summary>Drops the forms the test opened, without closing them (their close handlers end the program).</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        closer.Stop()
+        For Each form In Application.OpenForms.Cast(Of Form)().ToList()
+            form.Hide()
+        Next
+        Global.SelvaVan.My.MyProject.Forms.MainForm = Nothing
+        If stepError IsNot Nothing Then Throw New Exception("A step failed", stepError)
+    End Sub
+End Class
