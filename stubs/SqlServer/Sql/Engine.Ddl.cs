@@ -106,6 +106,11 @@ namespace SqlServerStub.Sql
             sb.AddRange(tableConstraints);
             string create = (schema == "temp" ? "CREATE TEMP TABLE " + Q(name) : "CREATE TABLE " + schema + "." + Q(name)) + " (" + string.Join(", ", sb) + ")";
             RunSql(create, null);
+            // A DATE column keeps the date alone, whatever time of day the value written to it holds.
+            foreach (var c in cols.Where(c => ColType.Parse(c.Type)?.Kind == ColKind.Date))
+                foreach (var (ev, tag) in new[] { ("INSERT", "i"), ("UPDATE OF " + Q(c.Name), "u") })
+                    Raw((schema == "temp" ? "CREATE TEMP TRIGGER " : "CREATE TRIGGER " + schema + ".") + Q("__tds_date_" + name + "_" + c.Name + "_" + tag)
+                        + $" AFTER {ev} ON {Q(name)} WHEN length(NEW.{Q(c.Name)}) > 10 BEGIN UPDATE {Q(name)} SET {Q(c.Name)} = substr(NEW.{Q(c.Name)}, 1, 10) WHERE rowid = NEW.rowid; END");
             if (identity != null && schema != "temp")
             {
                 if (identity.IdentitySeed != 1)
