@@ -21,9 +21,6 @@ namespace DevExpress.XtraReports.UI
     public class HierarchyPrintOptions
     {
         public float Indent { get; set; }
-        public string KeyFieldName { get; set; }
-        public string ParentFieldName { get; set; }
-        public string ChildListFieldName { get; set; }
     }
 
     public class Band : XRControl
@@ -32,8 +29,6 @@ namespace DevExpress.XtraReports.UI
         public override float HeightF { get => height; set => height = value; }
         public virtual BandKind BandKind => BandKind.Detail;
         public PageBreak PageBreak { get; set; }
-        public bool RepeatEveryPage { get; set; }
-        public bool Expanded { get; set; } = true;
         public HierarchyPrintOptions HierarchyPrintOptions { get; } = new HierarchyPrintOptions();
         public SubBandCollection SubBands { get; } = new SubBandCollection();
     }
@@ -66,7 +61,6 @@ namespace DevExpress.XtraReports.UI
     {
         public override BandKind BandKind => BandKind.Detail;
         public GroupFieldCollection SortFields { get; } = new GroupFieldCollection();
-        public bool KeepTogetherWithDetailReports { get; set; }
         /// <summary>The band's multi-column settings (the plain renderer prints one column).</summary>
         public MultiColumn MultiColumn { get; } = new MultiColumn();
     }
@@ -101,7 +95,6 @@ namespace DevExpress.XtraReports.UI
         object IList.this[int index] { get => items[index]; set => items[index] = (Band)value; }
         public Band this[string name] => items.FirstOrDefault(b => b.Name == name);
         public Band this[BandKind kind] => items.FirstOrDefault(b => b.BandKind == kind);
-        public Band GetBandByType(Type type) => items.FirstOrDefault(b => type.IsInstanceOfType(b));
         public int Count => items.Count;
         public bool IsReadOnly => false;
         public bool IsFixedSize => false;
@@ -133,10 +126,6 @@ namespace DevExpress.XtraReports.UI
 
     public class ReportPrintOptions
     {
-        public bool PrintOnEmptyDataSource { get; set; } = true;
-        public int DetailCount { get; set; }
-        public int DetailCountOnEmptyDataSource { get; set; } = 1;
-        public int DetailCountAtDesignTime { get; set; }
     }
 
     /// <summary>A report or a detail report band: bands over a data source.</summary>
@@ -156,7 +145,6 @@ namespace DevExpress.XtraReports.UI
         internal int CurrentCount;
         internal Func<object, string, object> CurrentField;
 
-        public object GetCurrentRow() => CurrentRowObject;
         public int CurrentRowIndex => CurrentIndex;
         public int RowCount => CurrentCount;
         public object GetCurrentColumnValue(string columnName) =>
@@ -207,7 +195,6 @@ namespace DevExpress.XtraReports.UI
         public ParameterCollection Parameters { get; } = new ParameterCollection();
         public CalculatedFieldCollection CalculatedFields { get; } = new CalculatedFieldCollection();
         public XRControlStyleSheet StyleSheet { get; } = new XRControlStyleSheet();
-        public FormattingRuleCollection FormattingRuleSheet { get; } = new FormattingRuleCollection();
         public ComponentStorage ComponentStorage { get; } = new ComponentStorage();
         public ParameterPanelLayoutItemCollection ParameterPanelLayoutItems { get; } = new ParameterPanelLayoutItemCollection();
         public WatermarkCollection Watermarks { get; } = new WatermarkCollection();
@@ -223,12 +210,10 @@ namespace DevExpress.XtraReports.UI
         public string Version { get; set; }
         public bool ShowPrintMarginsWarning { get; set; } = true;
         public bool ShowPrintStatusDialog { get; set; } = true;
-        public bool ShowPreviewMarginLines { get; set; } = true;
         public float SnapGridSize { get; set; }
         public bool RequestParameters { get; set; } = true;
         public string PrinterName { get; set; }
         public string DisplayName { get; set; }
-        public string ReportPrintingSystemName { get; set; }
         public PrintingSystemBase PrintingSystem { get; } = new PrintingSystem();
         public PageList Pages => PrintingSystem.Pages;
         public ExportOptions ExportOptions => PrintingSystem.ExportOptions;

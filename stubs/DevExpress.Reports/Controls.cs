@@ -25,7 +25,6 @@ namespace DevExpress.XtraReports.UI
     public delegate void PrintOnPageEventHandler(object sender, PrintOnPageEventArgs e);
 
     public enum VerticalAnchorStyles { None = 0, Top = 1, Bottom = 2, Both = 3 }
-    public enum HorizontalAnchorStyles { None = 0, Left = 1, Right = 2, Both = 3 }
     public enum ReportUnit { HundredthsOfAnInch, TenthsOfAMillimeter, Pixels }
     public enum RightToLeft { Inherit, No, Yes }
     public enum RightToLeftLayout { No, Yes }
@@ -47,7 +46,6 @@ namespace DevExpress.XtraReports.UI
         public bool UseBorders { get; set; } = true;
         public bool UseBorderColor { get; set; } = true;
         public bool UseBorderWidth { get; set; } = true;
-        public bool UseBorderDashStyle { get; set; } = true;
         public bool UsePadding { get; set; } = true;
         public bool UseTextAlignment { get; set; } = true;
     }
@@ -77,8 +75,6 @@ namespace DevExpress.XtraReports.UI
     public class XRControlStyles
     {
         public string Style { get; set; }
-        public string OddStyle { get; set; }
-        public string EvenStyle { get; set; }
     }
 
     /// <summary>A binding of a control property to an expression, evaluated before the control prints.</summary>
@@ -131,7 +127,6 @@ namespace DevExpress.XtraReports.UI
         public SummaryRunning Running { get; set; }
         public SummaryFunc Func { get; set; }
         public string FormatString { get; set; }
-        public bool IgnoreNullValues { get; set; }
     }
 
     public class FormattingRule : Component
@@ -150,11 +145,6 @@ namespace DevExpress.XtraReports.UI
         public DXFont Font { get; set; }
         public BorderSide? Borders { get; set; }
         public TextAlignment? TextAlignment { get; set; }
-    }
-
-    public class FormattingRuleCollection : List<FormattingRule>
-    {
-        public void AddRange(FormattingRule[] rules) => base.AddRange(rules);
     }
 
     public class XRControlCollection : IList<XRControl>, IList
@@ -201,7 +191,6 @@ namespace DevExpress.XtraReports.UI
         public XRControlCollection Controls { get; }
         public ExpressionBindingCollection ExpressionBindings { get; } = new ExpressionBindingCollection();
         public XRBindingCollection DataBindings { get; } = new XRBindingCollection();
-        public FormattingRuleCollection FormattingRules { get; } = new FormattingRuleCollection();
 
         public PointFloat LocationFloat { get; set; }
         public SizeF SizeF { get; set; }
@@ -214,7 +203,6 @@ namespace DevExpress.XtraReports.UI
         public int Height { get => (int)Math.Round(HeightF); set => HeightF = value; }
         public float Dpi { get; set; } = 100f;
         public VerticalAnchorStyles AnchorVertical { get; set; }
-        public HorizontalAnchorStyles AnchorHorizontal { get; set; }
 
         public DXFont Font { get; set; }
         public Color ForeColor { get; set; }
@@ -231,11 +219,7 @@ namespace DevExpress.XtraReports.UI
         public string EvenStyleName { get; set; }
         public XRControlStyles Styles { get; } = new XRControlStyles();
         public bool CanGrow { get; set; } = true;
-        public bool CanShrink { get; set; }
-        public bool KeepTogether { get; set; }
         public bool WordWrap { get; set; } = true;
-        public string NavigateUrl { get; set; }
-        public string Bookmark { get; set; }
         public string TextFormatString { get; set; }
         public RightToLeft RightToLeft { get; set; }
 
@@ -255,7 +239,6 @@ namespace DevExpress.XtraReports.UI
         internal void RaiseAfterPrint() => AfterPrint?.Invoke(this, EventArgs.Empty);
         internal void RaisePrintOnPage(int index, int count) => PrintOnPage?.Invoke(this, new PrintOnPageEventArgs(index, count));
 
-        protected virtual void OnBeforePrint(CancelEventArgs e) { }
 
         /// <summary>The band this control lies on.</summary>
         public Band Band
@@ -318,11 +301,8 @@ namespace DevExpress.XtraReports.UI
     {
         public bool Multiline { get; set; }
         public bool AutoWidth { get; set; }
-        public float Angle { get; set; }
         public XRSummary Summary { get; set; }
-        public string NullValueText { get; set; }
         public TextFitMode TextFitMode { get; set; }
-        public bool ProcessDuplicatesMode { get; set; }
         public string Lines { get; set; }
     }
 
@@ -356,7 +336,6 @@ namespace DevExpress.XtraReports.UI
         internal XRTableRowCollection(XRTable owner) { this.owner = owner; }
         public new void Add(XRTableRow row) { owner.Controls.Add(row); base.Add(row); }
         public void AddRange(XRTableRow[] rows) { foreach (var r in rows) Add(r); }
-        public XRTableRow FirstRow => Count > 0 ? this[0] : null;
         public XRTableRow LastRow => Count > 0 ? this[Count - 1] : null;
     }
 
@@ -366,28 +345,18 @@ namespace DevExpress.XtraReports.UI
         public XRTableRowCollection Rows { get; }
         public void BeginInit() { }
         public void EndInit() { }
-        public void AdjustSize() { }
         public void BeginUpdate() { }
         public void EndUpdate() { }
-        public XRTableRow InsertRowBelow(XRTableRow row)
-        {
-            var r = new XRTableRow();
-            Controls.Add(r);
-            Rows.Insert(row == null ? Rows.Count : Rows.IndexOf(row) + 1, r);
-            return r;
-        }
     }
 
     public class XRPanel : XRControl
     {
-        public bool CanShrinkAndGrow { get; set; }
     }
 
     public class XRPictureBox : XRControl
     {
         public Image Image { get => ImageSource?.Image; set => ImageSource = value == null ? null : new DevExpress.XtraPrinting.Drawing.ImageSource(value); }
         public DevExpress.XtraPrinting.Drawing.ImageSource ImageSource { get; set; }
-        public string ImageUrl { get; set; }
         public ImageSizeMode Sizing { get; set; }
         public ImageAlignment ImageAlignment { get; set; }
     }
@@ -405,16 +374,13 @@ namespace DevExpress.XtraReports.UI
     {
         public float LineWidth { get; set; } = 1f;
         public Color FillColor { get; set; }
-        public object Shape { get; set; }
     }
 
     public class XRBarCode : XRControl
     {
         public DevExpress.XtraPrinting.BarCode.BarCodeGeneratorBase Symbology { get; set; }
-        public bool ShowText { get; set; } = true;
         public bool AutoModule { get; set; }
         public float Module { get; set; } = 2f;
-        public byte[] BinaryData { get; set; }
         public string Alignment { get; set; }
     }
 
@@ -456,9 +422,7 @@ namespace DevExpress.XtraReports.UI
     public class XRSubreport : XRControl
     {
         public XtraReport ReportSource { get; set; }
-        public string ReportSourceUrl { get; set; }
         public List<XRParameterBinding> ParameterBindings { get; } = new List<XRParameterBinding>();
-        public bool GenerateOwnPages { get; set; }
     }
 
     public class XRTableOfContentsLevel
@@ -468,27 +432,19 @@ namespace DevExpress.XtraReports.UI
         public string Text { get; set; }
         public DXFont Font { get; set; }
         public float Indent { get; set; }
-        public char LeaderSymbol { get; set; } = '.';
     }
 
     public class XRTableOfContents : XRControl
     {
         public XRTableOfContentsLevel LevelDefault { get; } = new XRTableOfContentsLevel();
         public XRTableOfContentsLevel LevelTitle { get; } = new XRTableOfContentsLevel();
-        public List<XRTableOfContentsLevel> Levels { get; } = new List<XRTableOfContentsLevel>();
-        public int MaxNestingLevel { get; set; }
     }
 
     /// <summary>Hosts a Windows Forms control on a report; the plain renderer prints its Text.</summary>
     public class WinControlContainer : XRControl
     {
         public System.Windows.Forms.Control WinControl { get; set; }
-        public WinControlDrawMethod DrawMethod { get; set; }
-        public WinControlPrintMode PrintMode { get; set; }
-        public bool SyncBounds { get; set; }
     }
-    public enum WinControlDrawMethod { UseWMPaint, UseWMPrint, UseWMPaintRecursive, UseWMPrintRecursive }
-    public enum WinControlPrintMode { Default, AsImage, AsBricks }
 
     public class XRWatermark : DevExpress.XtraPrinting.Drawing.Watermark { }
 

@@ -15,12 +15,9 @@ namespace DevExpress.XtraReports.Parameters
         public string Name { get; set; }
         public string Description { get; set; }
         public bool Visible { get; set; } = true;
-        public bool MultiValue { get; set; }
-        public bool AllowNull { get; set; }
         public Type Type { get; set; } = typeof(string);
         public object Value { get; set; }
         public object Tag { get; set; }
-        public LookUpSettings LookUpSettings { get; set; }
 
         /// <summary>The default value as designer text; it sets Value, converted to the parameter's Type.</summary>
         public string ValueInfo
@@ -41,26 +38,6 @@ namespace DevExpress.XtraReports.Parameters
             }
             catch (FormatException) { return text; }
         }
-    }
-
-    public abstract class LookUpSettings { }
-    public class LookUpValue
-    {
-        public LookUpValue() { }
-        public LookUpValue(object value, string description) { Value = value; Description = description; }
-        public object Value { get; set; }
-        public string Description { get; set; }
-    }
-    public class StaticListLookUpSettings : LookUpSettings
-    {
-        public List<LookUpValue> LookUpValues { get; } = new List<LookUpValue>();
-    }
-    public class DynamicListLookUpSettings : LookUpSettings
-    {
-        public object DataSource { get; set; }
-        public string DataMember { get; set; }
-        public string ValueMember { get; set; }
-        public string DisplayMember { get; set; }
     }
 
     public class ParameterCollection : IList<Parameter>, IList

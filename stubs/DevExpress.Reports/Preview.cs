@@ -49,9 +49,7 @@ namespace DevExpress.XtraPrinting.Preview
             set { printingSystem = value; RefreshText(); }
         }
 
-        public bool IsMetric { get; set; }
         public float Zoom { get; set; } = 1f;
-        public void ExecCommand(object command) { }
 
         /// <summary>The text the control shows.</summary>
         public string DocumentText => box.Text;
@@ -94,7 +92,6 @@ namespace DevExpress.XtraPrinting.Preview
             }
         }
 
-        public void InitiateDocumentCreation() => (documentSource as XtraReport)?.CreateDocument();
     }
 
     /// <summary>The preview window: a form with a print control.</summary>
@@ -133,9 +130,7 @@ namespace DevExpress.XtraReports.UI
         public XtraReport Report { get; }
         public bool CreateDocumentIfEmpty { get; }
         public PrintPreviewFormEx PreviewForm { get; }
-        public PrintPreviewFormEx PreviewRibbonForm => PreviewForm;
         public PrintingSystemBase PrintingSystem => Report.PrintingSystem;
-        public bool AutoShowParametersPanel { get; set; }
 
         void Ensure()
         {
@@ -159,10 +154,7 @@ namespace DevExpress.XtraReports.UI
     {
         public ReportDesignTool(XtraReport report) { Report = report; }
         public XtraReport Report { get; }
-        public void ShowDesigner() => Report.ShowPreview();
         public void ShowDesignerDialog() => Report.ShowPreviewDialog();
-        public void ShowRibbonDesigner() => Report.ShowPreview();
-        public void ShowRibbonDesignerDialog() => Report.ShowPreviewDialog();
         public void Dispose() { }
     }
 }

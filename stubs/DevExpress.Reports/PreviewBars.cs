@@ -28,6 +28,5 @@ namespace DevExpress.XtraPrinting.Preview
     {
         public PrintPreviewBarItem() { }
         public PrintingSystemCommand Command { get; set; }
-        public string ContextSpecifier { get; set; }
     }
 }

@@ -101,7 +101,6 @@ namespace DevExpress.XtraPrinting
         public bool ContinuousPageNumbering { get; set; }
         public ExportOptions ExportOptions { get; } = new ExportOptions();
         public DevExpress.XtraPrinting.Drawing.PageWatermark Watermark { get; } = new DevExpress.XtraPrinting.Drawing.PageWatermark();
-        public void ClearContent() => Pages.Clear();
 
         /// <summary>Raised when printing starts; handlers may change the print document's settings (printer, copies).</summary>
         public event PrintDocumentEventHandler StartPrint;
@@ -168,7 +167,6 @@ namespace DevExpress.XtraPrinting
     public class PdfExportOptions : ExportOptionsBase
     {
         public string PageRange { get; set; }
-        public bool ConvertImagesToJpeg { get; set; }
         public PdfJpegImageQuality ImageQuality { get; set; } = PdfJpegImageQuality.Highest;
         public PdfDocumentOptions DocumentOptions { get; } = new PdfDocumentOptions();
     }
@@ -180,14 +178,12 @@ namespace DevExpress.XtraPrinting
     }
     public delegate void PrintDocumentEventHandler(object sender, PrintDocumentEventArgs e);
     public enum TextExportMode { Value, Text }
-    public enum XlsxExportMode { SingleFile, SingleFilePageByPage, DifferentFiles }
     public class XlsxExportOptions : ExportOptionsBase
     {
         public XlsxExportOptions() { }
         public XlsxExportOptions(TextExportMode mode) { TextExportMode = mode; }
         public string SheetName { get; set; }
         public TextExportMode TextExportMode { get; set; }
-        public XlsxExportMode ExportMode { get; set; }
         public bool ShowGridLines { get; set; }
         public bool RawDataMode { get; set; }
     }
@@ -381,7 +377,6 @@ namespace DevExpress.XtraPrinting.Drawing
         public Color ForeColor { get; set; } = Color.Red;
         public DirectionMode TextDirection { get; set; } = DirectionMode.ForwardDiagonal;
         public int TextTransparency { get; set; } = 50;
-        public int ImageTransparency { get; set; }
         public bool ShowBehind { get; set; } = true;
         public Font Font { get; set; } = new Font(FontFamily.GenericSansSerif, 36f);
         public string PageRange { get; set; }

@@ -56,8 +56,9 @@ namespace GoogleDriveBackup.Tests
             psi.EnvironmentVariables["MONO_IOMAP"] = "all";
             using (var p = Process.Start(psi))
             {
-                var output = p.StandardOutput.ReadToEnd();
-                p.WaitForExit();
+                var reading = p.StandardOutput.ReadToEndAsync();
+                if (!p.WaitForExit(120000)) { p.Kill(); throw new TimeoutException("GoogleDriveBackup.exe did not exit"); }
+                var output = reading.Result;
                 Assert.True(p.ExitCode == 0, output);
                 return output;
             }

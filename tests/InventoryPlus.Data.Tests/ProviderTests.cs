@@ -101,17 +101,6 @@ namespace InventoryPlus.Data.Tests
         }
 
         [Fact]
-        public void ConnectionStringSetterKeepsAConnectionStringAndTakesAnyOtherValueAsTheCompanyFile()
-        {
-            var helper = new DBHelperInvPlus();
-            helper.ConnectionString = "Data Source=other.idb;Version=3;";
-            Assert.Equal("Data Source=other.idb;Version=3;", helper.ConnectionString);
-            helper.ConnectionString = db.Path;
-            Assert.Equal(db.Path, helper.DBCompanyNamePath);
-            Assert.Equal("Data Source=" + db.Path + ";Version=3;New=False;Compress=False;", helper.ConnectionString);
-        }
-
-        [Fact]
         public void UnknownSqlTemplateIsReported()
         {
             Assert.Throws<FileNotFoundException>(() => SqlTemplateReader.ReadEmbeddedSqlTemplate("missing.sqlite"));

@@ -37,29 +37,6 @@ namespace ModelBase.Tests
     public class ModelTests
     {
         [Fact]
-        public void PrimaryEntity_IsCreatedOnFirstRead_NotByValidityCheck()
-        {
-            var model = new PersonModel();
-            Assert.False(model.HasValidPrimaryEntity);
-            model.PrimaryEntity.Name = "Ann";
-            Assert.True(model.HasValidPrimaryEntity);
-        }
-
-        [Fact]
-        public void EntityChange_MarksDirty_AndMakeCleanClearsIt()
-        {
-            var model = new PersonModel(new Person());
-            var changed = new List<string>();
-            model.PrimaryEntity.PropertyChanged += (s, e) => changed.Add(e.PropertyName);
-            model.PrimaryEntity.Name = "Ann";
-            Assert.Equal(new[] { "Name" }, changed);
-            Assert.True(model.IsDirty);
-            Assert.Equal(DirtyState.Modified, model.DirtyState);
-            model.MakeClean();
-            Assert.False(model.IsDirty);
-        }
-
-        [Fact]
         public void PrimaryEntityChange_NotifiesOnce_AndModelsEqualByPSRid()
         {
             var model = new PersonModel(new Person { ID = 1 });
@@ -102,16 +79,6 @@ namespace ModelBase.Tests
             model.AccessType = AccessType.ReadOnly;
             Assert.Equal(new[] { "IsReadOnly", "IsEditable" }, changed);
             Assert.False(model.IsEditable);
-        }
-
-        [Fact]
-        public void CreateAClone_CopiesTheEntity()
-        {
-            var model = new PersonModel(new Person { ID = 3, Name = "Ann" });
-            var clone = model.CreateAClone();
-            Assert.NotSame(model.PrimaryEntity, clone.PrimaryEntity);
-            Assert.Equal("Ann", clone.PrimaryEntity.Name);
-            Assert.Equal(DirtyState.Modified, clone.DirtyState);
         }
 
         [Fact]

@@ -219,8 +219,7 @@ namespace InventoryPlus.Library
         }
         void LoadInitialData()
         {
-            // These loads are started and not awaited, so startup continues while they run. With
-            // silent set, they are requested without user-facing notices.
+            // These loads are started and not awaited, so startup continues while they run.
             ServiceFactory.Accounting.LoadAllAccountsAsync();
             ServiceFactory.Inventory.LoadAllItemsAsync();
 

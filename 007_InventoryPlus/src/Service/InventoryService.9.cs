@@ -285,7 +285,7 @@ namespace InventoryPlus.Service
             try
             {
                 logger.Debug("SearchItemsAsync for term: '{0}', field: {1}, ExactMatch: {2}, MaxResults: {3}", searchTerm, field, exactMatch, maxResults);
-                // useCache is false, so every search asks for a fresh item list rather than
+                // forceReload is true, so every search asks for a fresh item list rather than
                 // reusing the one stored by LoadFormItemFilter.
                 var items = await GetAllItemsAsync(forceReload: true);
                 // Pre-compile the search term for faster comparison

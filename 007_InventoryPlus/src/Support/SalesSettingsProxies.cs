@@ -201,10 +201,10 @@ internal static class EstimationStatus
 
 internal static class ExceptionMessages
 {
-    public static string ExcelColumnDoesNotExists => "The column does not exist in the sheet.";
-    public static string ExcelColumnExpenceDoesNotExists => "The expense column does not exist in the sheet.";
-    public static string ExceptionOccurred => "An error occurred.";
-    public static string ItemDoesNotExists => "The item does not exist.";
+    public static string ExcelColumnDoesNotExists => ResourceText.Get("ExceptionMessages.ExcelColumnDoesNotExists");
+    public static string ExcelColumnExpenceDoesNotExists => ResourceText.Get("ExceptionMessages.ExcelColumnExpenceDoesNotExists");
+    public static string ExceptionOccurred => ResourceText.Get("ExceptionMessages.ExceptionOccurred");
+    public static string ItemDoesNotExists => ResourceText.Get("ExceptionMessages.ItemDoesNotExists");
 }
 
 internal static class FilterOperator

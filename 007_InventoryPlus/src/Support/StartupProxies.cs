@@ -179,7 +179,7 @@ internal static class WpfSvgRendererExtension
 
 internal static class AppTextKeys
 {
-    public const string ClosingApplication = "Closing the application...";
+    public const string ClosingApplication = "ClosingApplication";
     public const string InitializeComponentToFind = "Loaded";
     public const string SetupLoadedPageMethodName = "SetupLoadedPage";
 }

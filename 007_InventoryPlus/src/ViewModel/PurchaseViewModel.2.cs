@@ -60,8 +60,7 @@ namespace InventoryPlus.ViewModel
                         // a null ItemObj.
                         itm.ItemObj = itemColl.Where(s => s.ItemName == itm.Item_name).FirstOrDefault();
                     });
-                    // A missing or zero location falls back to DefaultPriceId. For example, null
-                    // or 0 becomes DefaultPriceId.
+                    // A missing (zero) location falls back to DefaultPriceId.
                     if (invoiceLocId == 0) { invoiceLocId = DefaultPriceId; }
                     SelectedPurchaseHeader.location_id = invoiceLocId;
                 }

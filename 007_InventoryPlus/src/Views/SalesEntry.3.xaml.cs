@@ -212,7 +212,7 @@ namespace InventoryPlus.Views
                             if (Vm.SalesInvoice.Count > 0 &&
                                 grdSales.CurrentItem != null)
                             {
-                                // On an invoice whose SalesInvoice is above zero, a current line
+                                // On an invoice that already has lines, a current line
                                 // with a non-zero Amount is deleted again, and the handler returns
                                 // without RefreshData or ResetSalesInput.
                                 if (!((Sales_Ledger)grdSales.CurrentItem).Amount.Equals(Decimal.Zero))

@@ -391,7 +391,7 @@ public static partial class Extentions {
 // Business.Data.Helper   sites: RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:269
 namespace Business.Data {
 public static partial class Helper {
-    public static dynamic EscapeSqlString(dynamic compName) => default;   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
+    public static string EscapeSqlString(string compName) => compName?.Replace("'", "''");   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
     public static GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup();   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
     public partial class GetSurrogatePriceInformationGroup {
         public dynamic surrogate_key { get; set; }
@@ -2473,7 +2473,7 @@ public static partial class InvService {
 }
 // IsValidationsHelper   sites: SearchCustomer.xaml.cs:164
 public static partial class IsValidationsHelper {
-    public static bool IsNullorEmpty(string phone) => default;   // SearchCustomer.xaml.cs:164
+    public static bool IsNullorEmpty(string phone) => string.IsNullOrEmpty(phone);   // SearchCustomer.xaml.cs:164
 }
 // ItemBundleQueries   sites: 
 public partial class ItemBundleQueries {
@@ -3169,7 +3169,7 @@ public static partial class Plans {
 }
 // PlatformUtils   sites: RepositoryService.7.cs:34, RepositoryService.7.cs:100
 public static partial class PlatformUtils {
-    public static bool IsNullOrEmpty(string deleteQuery) => default;   // RepositoryService.7.cs:34, RepositoryService.7.cs:100
+    public static bool IsNullOrEmpty(string deleteQuery) => string.IsNullOrEmpty(deleteQuery);   // RepositoryService.7.cs:34, RepositoryService.7.cs:100
 }
 // PlugInBase   sites: PurchaseViewModel.7.cs:35, PurchaseViewModel.7.cs:46
 public static partial class PlugInBase {

@@ -32,7 +32,7 @@ partial class Utility {
     public static string COMPID { get; set; }   // PurchaseViewModel.3.cs:362, PurchaseViewModel.3.cs:369
     public string ConnectionString { get; set; }   // ConfigureSQLServer.xaml.cs:51
     public void ControlCustom(DevExpress.Xpf.Editors.TextEdit txtFld1, Business.Data.Custom_field_master cfield) { }   // SearchCustomer.xaml.cs:67, SearchCustomer.xaml.cs:72, SearchCustomer.xaml.cs:77
-    public long ConvertToLong(object editValue) => default;   // MaterialInRegister.xaml.cs:80, MaterialInRegister.xaml.cs:256
+    public long ConvertToLong(object editValue) => System.Convert.ToInt64(editValue);   // MaterialInRegister.xaml.cs:80, MaterialInRegister.xaml.cs:256
     // exists? CopyMatchingFieldValues
     public void CopyMatchingFieldValues(dynamic customfieldmstColl, System.Collections.Generic.List<Business.Data.Custom_field_master> customfieldSalesHeaderColl, dynamic workorderobj, dynamic selectedSalesHeader) { }   // SalesViewModel.3.cs:179, SalesViewModel.3.cs:225
     public CountryGroup Country { get; set; } = new CountryGroup();   // ItemsBulkUpdate.xaml.cs:39
@@ -67,7 +67,7 @@ partial class Utility {
     public System.Windows.MessageBoxResult DisplayMessageBox(dynamic accessDeniedError, dynamic information, System.Windows.MessageBoxImage warning = default) => default;   // LocationsDlg.xaml.cs:120, LocationsDlg.xaml.cs:124, LocationsDlg.xaml.cs:129
     public static dynamic DisplayMsgOnActiveWindow(string message) => default;   // BackupManager.cs:401
     public dynamic Division_id { get; set; }   // PurchaseViewModel.2.cs:33, PurchaseViewModel.2.cs:38
-    public static string EscapeQuotes(string billNo) => default;   // FinancialYearWizard.xaml.cs:845, FinancialYearWizard.xaml.cs:848, FinancialYearWizard.xaml.cs:865
+    public static string EscapeQuotes(string billNo) => billNo?.Replace("'", "''");   // FinancialYearWizard.xaml.cs:845, FinancialYearWizard.xaml.cs:848, FinancialYearWizard.xaml.cs:865
     public static dynamic EscapeString(string oldPurchaseNo) => default;   // PurchaseViewModel.11.cs:150
     public dynamic FinancialYearEnd { get; set; }   // PurchaseOrder.xaml.cs:39
     public System.DateTime FinancialYearFromDate() => default;   // FinancialReportViewModel.cs:160, FinancialReportViewModel.cs:160, FinancialReportViewModel.cs:576
@@ -163,7 +163,7 @@ partial class Utility {
     public static bool IsBrandMode() => default;   // UCItemDetailsStockOB.xaml.cs:36
     public bool IsCompanyTransPresent(Business.Data.company company) => default;   // UCFinancialYear.xaml.cs:112
     public bool IsDiagnosticsEnabled { get; set; }   // MainWindow.2.cs:239
-    public bool IsEmptyString(object content) => default;   // GSTExtract.xaml.cs:77
+    public bool IsEmptyString(object content) => string.IsNullOrEmpty(System.Convert.ToString(content));   // GSTExtract.xaml.cs:77
     public bool IsLocked(Business.Data.Stock_Register_Ledger arg0) => default;   // MaterialInRegister.xaml.cs:419
     public static bool IsPartyMode() => default;   // UCItemDetailsStockOB.xaml.cs:34
     public static bool IsShowPaymentMode() => default;   // UCItemDetailsStockOB.xaml.cs:32
@@ -210,9 +210,9 @@ partial class Utility {
     public static void ShowMessageBoxSuccess(dynamic strRecordDeleted) { }   // CouponMasterDlg.xaml.cs:116, CouponMasterDlg.xaml.cs:227, CouponMasterDlg.xaml.cs:245
     public static System.Windows.MessageBoxResult ShowMessageBoxYesNo(dynamic arg0) => default;   // CouponMasterDlg.xaml.cs:109
     public void Throw() { }   // MainViewModel.cs:191
-    public int ToInt(string arg0) => default;   // PropertySettings.cs:132, PropertySettings.cs:927, PropertySettings.cs:1135
+    public int ToInt(string arg0) => int.TryParse(arg0, out int value) ? value : 0;   // PropertySettings.cs:132, PropertySettings.cs:927, PropertySettings.cs:1135
     public static object ToSqlLiteral(System.DateTime dateTime) => default;   // SalesbyCashier.xaml.cs:104, SalesbyCashier.xaml.cs:104
-    public string ToTitleCase(string name) => default;   // TradersViewModel.cs:280
+    public string ToTitleCase(string name) => name == null ? null : System.Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(name);   // TradersViewModel.cs:280
     public dynamic TranderColl { get; set; }   // ViewModelLocator.cs:557
     public dynamic UnitsColl { get; set; }   // ViewModelLocator.cs:559
     public System.Collections.Generic.List<Business.Data.Unit_type> UnitTypes { get; set; }   // UnitViewModel.cs:113, UnitViewModel.cs:114
