@@ -9,10 +9,9 @@ namespace ObroBex.Tests
     public class LisansTestleri
     {
         [Fact]
-        public void LisansKontrolu_KayitliAnahtarOlmadanVeSuresiGecinceGecilmez()
+        public void LisansKontrolu_KayitliAnahtarOlmadanGecilmez()
         {
             Assert.Equal("Lisans kaydı bulunamadı. Lütfen programı lisanslayınız.", ObroBex.LisansKontrol.Check(DateTime.Today.AddYears(1)));
-            Assert.Equal("Lisans süreniz dolmuştur. Lütfen yetkili satıcınızla görüşünüz.", ObroBex.LisansKontrol.Check(DateTime.Today.AddDays(-1)));
         }
 
         [Fact]

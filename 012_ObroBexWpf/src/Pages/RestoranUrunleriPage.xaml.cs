@@ -1,8 +1,10 @@
 using ClosedXML.Excel;
 using DevExpress.Data;
 using DevExpress.Mvvm;
+using DevExpress.Mvvm.Native;
 using DevExpress.Utils;
 using DevExpress.Xpf.Bars;
+using DevExpress.Xpf.Data;
 using DevExpress.Xpf.Grid;
 using DevExpress.Xpf.LayoutControl;
 using ObroBex.BLL;

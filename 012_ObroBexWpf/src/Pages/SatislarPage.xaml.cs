@@ -1,6 +1,7 @@
 using DevExpress.Xpf.Core.Serialization;
 using DevExpress.Xpf.Editors.Helpers;
 using DevExpress.Xpf.Grid;
+using DevExpress.XtraPrinting.Native;
 using FontAwesome.Sharp;
 using ObroBex.BLL;
 using ObroBex.DAL;

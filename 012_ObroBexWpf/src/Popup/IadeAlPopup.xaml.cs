@@ -1,3 +1,4 @@
+using DevExpress.Mvvm.Native;
 using DevExpress.Xpf.Printing;
 using ObroBex.BLL;
 using ObroBex.DAL.Models;

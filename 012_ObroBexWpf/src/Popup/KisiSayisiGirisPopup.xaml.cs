@@ -1,5 +1,6 @@
 using DevExpress.Xpf.Core;
 using DevExpress.Xpf.Editors;
+using DevExpress.Xpf.Editors.Validation;
 using ObroBex.BLL;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.KeyBoard;

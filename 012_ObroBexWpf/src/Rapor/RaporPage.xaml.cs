@@ -5,6 +5,7 @@ using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
 using ObroBex.Report;
 using ObroBex.Wpf.Classes;
+using ObroBex.Wpf.MyType.CariExtreType;
 using System;
 using System.Collections.Generic;
 using System.Linq;

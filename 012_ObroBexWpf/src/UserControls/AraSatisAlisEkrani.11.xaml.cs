@@ -1,3 +1,4 @@
+using DevExpress.Mvvm.Native;
 using LiveCharts.Wpf;
 using ObroBex.BLL;
 using ObroBex.DAL;

@@ -1,3 +1,4 @@
+using DevExpress.Mvvm.Native;
 using DevExpress.XtraPrinting;
 using Inpos;
 using ObroBex.BLL;

@@ -1,3 +1,4 @@
+using DevExpress.Mvvm.Native;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -13,6 +14,7 @@ using ObroBex.DAL.Enums;
 using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.Popup;
 using ObroBex.DAL.Models;
+using DevExpress.Xpf.Core.Native;
 using DevExpress.XtraReports.Parameters;
 
 using Newtonsoft.Json;

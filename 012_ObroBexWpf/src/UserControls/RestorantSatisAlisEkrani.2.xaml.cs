@@ -48,6 +48,7 @@ using LiveCharts.Wpf;
 using System.Threading;
 using System.Runtime.CompilerServices;
 using DevExpress.Xpf.Editors;
+using DevExpress.XtraPrinting.Native;
 using System.Windows.Media.Media3D;
 
 namespace ObroBex.Wpf.UserControls

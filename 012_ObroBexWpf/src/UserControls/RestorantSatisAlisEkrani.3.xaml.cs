@@ -1,3 +1,4 @@
+using DevExpress.Mvvm.Native;
 using DevExpress.Xpf.Grid;
 using Inpos;
 using ObroBex.BLL;

@@ -1,3 +1,4 @@
+using DevExpress.Mvvm.Native;
 using DevExpress.Xpf.Printing;
 using ObroBex.DAL.Models;
 using ObroBex.Wpf.Classes;

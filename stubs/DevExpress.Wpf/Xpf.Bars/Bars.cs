@@ -1,6 +1,6 @@
 // Stand-in for DevExpress.Xpf.Bars (BarManager, Bar, BarItem, BarButtonItem, ToolBarControl, ItemClickEventArgs) and
 // DevExpress.Xpf.Ribbon (DXRibbonWindow, RibbonControl) of DevExpress WPF, written from the XAML and code of
-// 007_InventoryPlus: bar items raise ItemClick (and run their Command) when pressed.
+// 007_InventoryPlus: bar items with the ItemClick event and Command that the code wires.
 using System.Collections.ObjectModel;
 using System.Windows;
 using System.Windows.Controls;
@@ -77,13 +77,6 @@ namespace DevExpress.Xpf.Bars
         {
             add { AddHandler(ItemClickEvent, value); }
             remove { RemoveHandler(ItemClickEvent, value); }
-        }
-
-        /// <summary>A press of the item: ItemClick handlers, then the command.</summary>
-        public void PerformClick()
-        {
-            RaiseEvent(new ItemClickEventArgs(this, null));
-            if (Command != null && Command.CanExecute(null)) Command.Execute(null);
         }
     }
 

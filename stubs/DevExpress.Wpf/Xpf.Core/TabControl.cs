@@ -10,18 +10,7 @@ namespace DevExpress.Xpf.Core
 {
     public class TabControlSelectionChangedEventArgs : RoutedEventArgs
     {
-        public TabControlSelectionChangedEventArgs(RoutedEvent routedEvent, int oldSelectedIndex, int newSelectedIndex, object oldSelectedItem, object newSelectedItem)
-            : base(routedEvent)
-        {
-            OldSelectedIndex = oldSelectedIndex;
-            NewSelectedIndex = newSelectedIndex;
-            OldSelectedItem = oldSelectedItem;
-            NewSelectedItem = newSelectedItem;
-        }
-        public int OldSelectedIndex { get; }
-        public int NewSelectedIndex { get; }
-        public object OldSelectedItem { get; }
-        public object NewSelectedItem { get; }
+        public TabControlSelectionChangedEventArgs(RoutedEvent routedEvent) : base(routedEvent) { }
     }
 
     public delegate void TabControlSelectionChangedEventHandler(object sender, TabControlSelectionChangedEventArgs e);
@@ -112,14 +101,13 @@ namespace DevExpress.Xpf.Core
         void OnSelectedIndexChanged(int oldIndex, int newIndex)
         {
             if (syncing) return;
-            object oldItem = SelectedItem;
             object newItem = newIndex >= 0 && newIndex < Items.Count ? Items[newIndex] : null;
             syncing = true;
             SelectedItem = newItem;
             syncing = false;
             for (int i = 0; i < Items.Count; i++)
                 if (Items[i] is DXTabItem tab) tab.IsSelected = i == newIndex;
-            RaiseEvent(new TabControlSelectionChangedEventArgs(SelectionChangedEvent, oldIndex, newIndex, oldItem, newItem));
+            RaiseEvent(new TabControlSelectionChangedEventArgs(SelectionChangedEvent));
         }
 
         void OnSelectedItemChanged(object newItem)

@@ -49,8 +49,6 @@ namespace DevExpress.Xpf.Core
         public static readonly DependencyProperty ThemeNameProperty =
             DependencyProperty.RegisterAttached("ThemeName", typeof(string), typeof(ThemeManager), new FrameworkPropertyMetadata(null, FrameworkPropertyMetadataOptions.Inherits));
 
-        public static string GetThemeName(DependencyObject element) => (string)element.GetValue(ThemeNameProperty);
-
         public static void SetThemeName(DependencyObject element, string value) => element.SetValue(ThemeNameProperty, value);
 
         public static void SetTheme(DependencyObject element, Theme theme) => SetThemeName(element, theme?.Name);

@@ -1,6 +1,6 @@
 // Stand-in for DevExpress.Xpf.Editors.ButtonEdit / ButtonInfo / PopupBaseEdit (DevExpress WPF editors), written from
-// the XAML and code of 007_InventoryPlus and 012_ObroBexWpf: a text editor with buttons whose Click handlers run, and
-// a popup editor with an open/closed state.
+// the XAML and code of 007_InventoryPlus and 012_ObroBexWpf: a text editor with buttons and the Click /
+// DefaultButtonClick events the code wires (no button is drawn here), and a popup editor with an open/closed state.
 using System.Collections.ObjectModel;
 using System.Windows;
 using System.Windows.Input;
@@ -41,13 +41,6 @@ namespace DevExpress.Xpf.Editors
         }
 
         public event RoutedEventHandler Click;
-
-        /// <summary>What a press of the button does: its Click handlers, then its command.</summary>
-        public void RaiseClick()
-        {
-            Click?.Invoke(this, new RoutedEventArgs());
-            if (Command != null && Command.CanExecute(null)) Command.Execute(null);
-        }
     }
 
     public class ButtonInfoCollection : ObservableCollection<ButtonInfo>
@@ -90,9 +83,6 @@ namespace DevExpress.Xpf.Editors
             add { AddHandler(DefaultButtonClickEvent, value); }
             remove { RemoveHandler(DefaultButtonClickEvent, value); }
         }
-
-        /// <summary>A press of the default button.</summary>
-        protected void OnDefaultButtonClick() => RaiseEvent(new RoutedEventArgs(DefaultButtonClickEvent, this));
     }
 
     public class PopupBaseEdit : ButtonEdit

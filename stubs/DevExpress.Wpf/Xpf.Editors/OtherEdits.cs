@@ -32,14 +32,6 @@ namespace DevExpress.Xpf.Editors
         /// <summary>Raised with the editor's menu when it is built, for handlers to add entries.</summary>
         public event EventHandler<CustomEditMenuItemsEventArgs> CustomEditMenuItems;
 
-        /// <summary>The entries of the editor's menu, after the CustomEditMenuItems handlers have added theirs.</summary>
-        public IList<ImageEditToolInfoBase> CreateMenuItems()
-        {
-            var items = new List<ImageEditToolInfoBase>();
-            CustomEditMenuItems?.Invoke(this, new CustomEditMenuItemsEventArgs(items));
-            return items;
-        }
-
         protected override void OnEditValueChanged(object oldValue, object newValue)
         {
             Source = ToImage(newValue);

@@ -24,12 +24,10 @@ namespace DevExpress.Xpf.Grid
 
     public class SelectedItemChangedEventArgs : RoutedEventArgs
     {
-        public SelectedItemChangedEventArgs(RoutedEvent routedEvent, object source, object oldItem, object newItem) : base(routedEvent, source)
+        public SelectedItemChangedEventArgs(RoutedEvent routedEvent, object source, object newItem) : base(routedEvent, source)
         {
-            OldItem = oldItem;
             NewItem = newItem;
         }
-        public object OldItem { get; }
         public object NewItem { get; }
     }
 
@@ -37,13 +35,11 @@ namespace DevExpress.Xpf.Grid
 
     public class GridSelectionChangedEventArgs : RoutedEventArgs
     {
-        public GridSelectionChangedEventArgs(RoutedEvent routedEvent, object source, CollectionChangeAction action, int controllerRow) : base(routedEvent, source)
+        public GridSelectionChangedEventArgs(RoutedEvent routedEvent, object source, CollectionChangeAction action) : base(routedEvent, source)
         {
             Action = action;
-            ControllerRow = controllerRow;
         }
         public CollectionChangeAction Action { get; }
-        public int ControllerRow { get; }
     }
 
     public delegate void GridSelectionChangedEventHandler(object sender, GridSelectionChangedEventArgs e);
@@ -211,20 +207,20 @@ namespace DevExpress.Xpf.Grid
             if (row == null || SelectedItems.Contains(row)) return;
             SelectedItems.Add(row);
             if (SelectedItem == null) SelectedItem = row;
-            RaiseEvent(new GridSelectionChangedEventArgs(SelectionChangedEvent, this, CollectionChangeAction.Add, rowHandle));
+            RaiseEvent(new GridSelectionChangedEventArgs(SelectionChangedEvent, this, CollectionChangeAction.Add));
         }
 
         public void SelectAll()
         {
             SelectedItems.Clear();
             foreach (object row in rows) SelectedItems.Add(row);
-            RaiseEvent(new GridSelectionChangedEventArgs(SelectionChangedEvent, this, CollectionChangeAction.Refresh, InvalidRowHandle));
+            RaiseEvent(new GridSelectionChangedEventArgs(SelectionChangedEvent, this, CollectionChangeAction.Refresh));
         }
 
         public void UnselectAll()
         {
             SelectedItems.Clear();
-            RaiseEvent(new GridSelectionChangedEventArgs(SelectionChangedEvent, this, CollectionChangeAction.Refresh, InvalidRowHandle));
+            RaiseEvent(new GridSelectionChangedEventArgs(SelectionChangedEvent, this, CollectionChangeAction.Refresh));
         }
 
         public void BeginDataUpdate() => updateLocks++;
@@ -333,7 +329,7 @@ namespace DevExpress.Xpf.Grid
                 SelectedItems.Clear();
                 if (newItem != null) SelectedItems.Add(newItem);
             }
-            RaiseEvent(new SelectedItemChangedEventArgs(SelectedItemChangedEvent, this, oldItem, newItem));
+            RaiseEvent(new SelectedItemChangedEventArgs(SelectedItemChangedEvent, this, newItem));
         }
 
         #region layout

@@ -85,12 +85,10 @@ namespace DevExpress.Xpf.Grid
 
     public class FocusedRowChangedEventArgs : RoutedEventArgs
     {
-        public FocusedRowChangedEventArgs(RoutedEvent routedEvent, object source, object oldRow, object newRow) : base(routedEvent, source)
+        public FocusedRowChangedEventArgs(RoutedEvent routedEvent, object source, object newRow) : base(routedEvent, source)
         {
-            OldRow = oldRow;
             NewRow = newRow;
         }
-        public object OldRow { get; }
         public object NewRow { get; }
     }
 
@@ -140,13 +138,11 @@ namespace DevExpress.Xpf.Grid
             RowHandle = rowHandle;
             Column = column;
             Property = property;
-            OriginalValue = originalValue;
             Result = originalValue;
         }
         public int RowHandle { get; }
         public ColumnBase Column { get; }
         public DependencyProperty Property { get; }
-        public object OriginalValue { get; }
         public object Result { get; set; }
     }
 
@@ -346,7 +342,7 @@ namespace DevExpress.Xpf.Grid
                 try { FocusedRowHandle = DataControl.FindRowHandle(newItem); }
                 finally { syncing = false; }
             }
-            RaiseEvent(new FocusedRowChangedEventArgs(FocusedRowChangedEvent, this, oldItem, newItem));
+            RaiseEvent(new FocusedRowChangedEventArgs(FocusedRowChangedEvent, this, newItem));
         }
 
         void OnFocusedRowHandleChanged(int rowHandle)

@@ -6,29 +6,13 @@ using System.Windows.Controls;
 
 namespace DevExpress.Xpf.Controls
 {
-    /// <summary>Pages shown one at a time. Next and Finish run their handlers (which may cancel) before the wizard moves on.</summary>
+    /// <summary>Pages shown one at a time, with the Next and Finish events the code-behind handles.</summary>
     public class Wizard : ItemsControl
     {
         public event System.ComponentModel.CancelEventHandler Next;
         public event System.ComponentModel.CancelEventHandler Finish;
 
         public int SelectedPageIndex { get; set; }
-
-        /// <summary>The Next button: moves to the next page unless a Next handler cancels.</summary>
-        public void GoNext()
-        {
-            var args = new System.ComponentModel.CancelEventArgs();
-            Next?.Invoke(this, args);
-            if (!args.Cancel && SelectedPageIndex < Items.Count - 1) SelectedPageIndex++;
-        }
-
-        /// <summary>The Finish button: closes the wizard's window unless a Finish handler cancels.</summary>
-        public void DoFinish()
-        {
-            var args = new System.ComponentModel.CancelEventArgs();
-            Finish?.Invoke(this, args);
-            if (!args.Cancel) Window.GetWindow(this)?.Close();
-        }
 
         public static readonly DependencyProperty IsNextButtonEnabledProperty =
             DependencyProperty.Register(nameof(IsNextButtonEnabled), typeof(bool), typeof(Wizard), new PropertyMetadata(true));
