@@ -24,6 +24,8 @@ namespace InventoryPlus
         {
             _logger.Trace("Main() - Application is starting");
             _logger.Trace("Main() - Args:" + String.Join(", ", args));
+            // Every thread's principal: the login window signs the user in to it (CustomPrincipal.Login).
+            AppDomain.CurrentDomain.SetThreadPrincipal(new CustomPrincipal());
 
             if(args == null || args.Length == 0)
             {

@@ -233,12 +233,6 @@ namespace Business.Data
         public long StockKeepingUnit_ID() => sales_unit;
     }
 
-    public partial class Ledger
-    {
-        /// <summary>The where-clause that shows one ledger's transactions.</summary>
-        public static string ShowLedger(long headId) => " where head_id = " + headId;
-    }
-
     public partial class Locations
     {
         /// <summary>Names the fields that differ from the values first loaded.</summary>

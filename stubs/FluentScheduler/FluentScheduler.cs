@@ -1,6 +1,6 @@
 // Stand-in for the FluentScheduler package (JobManager, Registry, Schedule, TimeUnit, IJob, JobExceptionInfo):
 // only the members 007_InventoryPlus calls. Schedules really run: each one is a System.Threading.Timer that runs its job
-// on the thread pool at its interval; failures are raised through JobManager.JobException.
+// on the thread pool at its interval (an interval of 0 or less leaves it unscheduled); failures are raised through JobManager.JobException.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -106,9 +106,10 @@ namespace FluentScheduler
             _interval = interval;
         }
 
+        /// <summary>An interval of 0 or less is no period: the schedule stays unscheduled (it never runs).</summary>
         public void Minutes()
         {
-            _schedule.Interval = TimeSpan.FromMinutes(_interval);
+            _schedule.Interval = _interval > 0 ? TimeSpan.FromMinutes(_interval) : (TimeSpan?)null;
         }
     }
 

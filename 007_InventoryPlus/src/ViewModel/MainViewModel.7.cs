@@ -26,6 +26,24 @@ namespace InventoryPlus.ViewModel
 {
 	public partial class MainViewModel : BindableBase
 	{
+		/// <summary>
+		/// BranchId is set and the branch cache is dropped before the check, so even when the id
+		/// matches the current branch the helper instance is reset. Master data and company details
+		/// are reloaded only when the branch actually changes.
+		/// </summary>
+		public async Task LoadBranch(long id)
+		{
+			UserSession.Current.BranchId = id;
+			BranchSqlHelper.Instance.ClearCache(UserSession.Current.CompanyId);
+			BranchSqlHelper.Instance = null;
+			if (UserSession.Current.Branch.Id == id)
+			{
+				return;
+			}
+			ServiceFactory.MasterData.GetMasterDataSet(true);
+			Utility.Instance.TryLoadMasterData();
+			this.RefreshCompanyDetails();
+		}
 		internal async Task LoadRecentLoadedCompanyFromFile()
 		{
 			try

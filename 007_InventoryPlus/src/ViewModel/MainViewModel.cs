@@ -157,32 +157,6 @@ namespace InventoryPlus.ViewModel
         }
 
         /// <summary>
-        /// Reloads branches and labels, then appends the selected branch name to CompanyName when
-        /// multiple branches are enabled. Despite being async it awaits nothing and ignores id.
-        /// </summary>
-        public async Task LoadBranch(long id)
-        {
-            BranchInfo = StoredProcedureHelperClass.get_all_Branch().ToObservableCollection<Branch_Info>();
-            // The brokerage label is taken only once default data with a company name has been
-            // loaded.
-            if (Globals.ExclusiveDefaultDataCollection?.company_name != null)
-                Brokerage_Label = Globals.ExclusiveDefaultDataCollection.BROKERAGE_LABEL;
-
-            if (InventoryPlus.GeneralSettings.PropertySettings.Instance?.WOLabel != null)
-                WorkOrder_Label = InventoryPlus.GeneralSettings.PropertySettings.Instance.WOLabel;
-
-            if (General.SelectedBranch != null)
-            {
-                // Both the branch GUID and the selected branch are passed through
-                // Fetch_short_access before comparing, and the matched name is converted the same
-                // way before it is appended.
-                if (InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)
-                    CompanyName = CompanyName + "-" + BranchInfo.Where(s => Fetch_short_access(Globals.SelectedDbLibrary, s.TRANGUID) == Globals.SelectedBranch).Select(s => Fetch_short_access(Globals.SelectedDbLibrary, s.NAME)).DefaultIfEmpty("").FirstOrDefault();
-            }
-            OnPropertyChanged("CompanyName");
-        }
-
-        /// <summary>
         /// Rebuilds the title as company name, separator and financial-year name. The branch is
         /// then appended, and bindings are raised for the title and the resource-named properties.
         /// </summary>
@@ -201,7 +175,7 @@ namespace InventoryPlus.ViewModel
 
             if (General.SelectedBranch != null)
             {
-                // Here GUID and name are compared and appended directly, unlike LoadBranch. When
+                // Here GUID and name are compared and appended directly. When
                 // no branch matches, DefaultIfEmpty leaves only a trailing "-" after the company
                 // name.
                 if (InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)

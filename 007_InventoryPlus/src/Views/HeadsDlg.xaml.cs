@@ -259,8 +259,13 @@ namespace InventoryPlus.Views
         private void Button_Ledger_Click(object sender, RoutedEventArgs e)
         {
             // Opens the ledger for SelectedItem, which may not be the row whose button was
-            // clicked.
-            Ledger.ShowLedger(Vm.SelectedItem.Id);
+            // clicked: the general ledger page in the main window, filtered to this head (as the
+            // page's own ledger filter picks heads by head_id); the dialog closes to show it.
+            var ledger = new Views.Reports.GledgerReport();
+            long headId = Vm.SelectedItem.head_id;
+            ledger.Loaded += (s, a) => { ledger.chkAllFilterByLedger.IsChecked = true; ledger.cbHeads.SelectedItem = new System.Collections.Generic.List<object> { headId }; };
+            ((MainWindow)Application.Current.MainWindow)._mainFrame.Navigate(ledger);
+            this.Close();
         }
 
         #region ***** Grid Events ***** 

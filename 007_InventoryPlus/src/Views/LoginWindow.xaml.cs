@@ -218,7 +218,7 @@ namespace InventoryPlus.Views
                 // The principal receives one string of fields separated by "; " in a fixed order
                 // (id, branch, default location, user name, email, culture, login time, roles);
                 // the parsing side depends on that order and separator.
-                authenicatedUser.Login($@"{usersData.Id}; {usersData.Branch_Id}; {usersData.Default_Loc_Id}; {usersData.Username}; {usersData.Email}; {usersData.LocalCulture}; {DateTime.Now}; {usersData.Roles}");
+                authenicatedUser.Login($@"{usersData.Id}; {usersData.Branch_Id}; {usersData.Default_Loc_Id}; {usersData.Username}; {usersData.Email}; {usersData.LocalCulture}; {DateTime.Now}; {string.Join(",", usersData.Roles ?? new string[0])}");
 
                 Security.Instance.LocationId = usersData.Default_Loc_Id;
                 Security.Instance.Printer = usersData.Printer;

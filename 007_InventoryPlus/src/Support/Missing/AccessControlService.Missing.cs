@@ -5,7 +5,8 @@
 namespace InventoryPlus.Library {
 partial class AccessControlService {
     internal string CompanyId { get; set; }   // Utility.2.cs:32, Utility.2.cs:34
-    internal LoggedUserGroup LoggedUser { get; set; } = new LoggedUserGroup();   // HeadsDlg.xaml.cs:153
+    // the signed-in user (this run's principal)
+    internal LoggedUserGroup LoggedUser => new LoggedUserGroup { Id = (System.Threading.Thread.CurrentPrincipal as CustomPrincipal)?.UserId ?? 0 };   // HeadsDlg.xaml.cs:153
     public partial class LoggedUserGroup {
         public long Id { get; set; }
     }

@@ -19,13 +19,15 @@ partial class App {
             public string UserName { get; set; }
         }
     }
+    // App.xaml holds nothing to load (no StartupUri, empty resources), so WPF generates no InitializeComponent for it
     internal void InitializeComponent() { }   // Program.cs:31
     internal static MessageBoxGroup MessageBox { get; set; } = new MessageBoxGroup();   // MainWindow.2.cs:233
     public partial class MessageBoxGroup {
-        public void ShowWarning(string p0, string p1) { }
+        public void ShowWarning(string p0, string p1) => System.Windows.MessageBox.Show(p0, p1, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Warning);
     }
-    internal static void MsgBox(string message, string title, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) { }   // SendEmailDlg.5.xaml.cs:34, SendEmailDlg.5.xaml.cs:50, SendEmailDlg.5.xaml.cs:56
+    internal static void MsgBox(string message, string title, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(message, title, oK, information);   // SendEmailDlg.5.xaml.cs:34, SendEmailDlg.5.xaml.cs:50, SendEmailDlg.5.xaml.cs:56
     internal static string ResourceNameSpace { get; set; }   // CompanyOpenFromServer.xaml.cs:187, CompanyOpenFromServer.xaml.cs:194, CompanyOpenFromServer.xaml.cs:234
-    internal static string Tr(string arg0) => default;   // ReportScheduling.xaml.cs:70, ReportScheduling.xaml.cs:73, ReportScheduling.xaml.cs:113
+    // the text in the user's language; no translation table is in the repository, so the text stands as written
+    internal static string Tr(string arg0) => arg0;   // ReportScheduling.xaml.cs:70, ReportScheduling.xaml.cs:73, ReportScheduling.xaml.cs:113
 }
 }

@@ -18,6 +18,7 @@ partial class BarcodeLabelPrintingReport {
         grdBarcode.RefreshData();
         btnPrint.IsEnabled = ObjbarcodeReportList.Count > 0;
     }
-    internal void ShowPreviewDialog() { }   // MainWindow.3.xaml.cs:185
+    // the label printing window, shown modally from the menu
+    internal void ShowPreviewDialog() => ShowDialog();   // MainWindow.3.xaml.cs:185
 }
 }

@@ -15,9 +15,10 @@ internal static partial class MissingExtensions {
     // a text, or the given default where it is empty (CallSiteHolder.2.cs:320)
     public static string DefaultIfEmpty(this string value, string defaultValue) => string.IsNullOrEmpty(value) ? defaultValue : value;
     public static void AddDesignerParameters(this DevExpress.XtraReports.UI.XtraReport value, string reportName) { }   // ReportBuilder.xaml.cs:144
-    public static void AddItems(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Generic.List<Business.Data.Items_StockReports> arg0) { }   // ProcessReportDelivery.cs:86
+    public static void AddItems(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Generic.List<Business.Data.Items_StockReports> arg0) { if (arg0 != null) value.AddRange(arg0); }   // ProcessReportDelivery.cs:86
     public static void AddItemsAndSetSelectedItem(this DevExpress.Xpf.Editors.ComboBoxEdit value, dynamic langColl) { }   // frmUsers.xaml.cs:53, frmUsers.xaml.cs:54, frmUsers.xaml.cs:55
-    public static System.Collections.Generic.List<dynamic> AsEnumerable(this System.Data.DataTable value) => default;   // Dashboard.xaml.cs:242, Dashboard.xaml.cs:305
+    // the table's rows
+    public static System.Collections.Generic.List<dynamic> AsEnumerable(this System.Data.DataTable value) => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(value.Rows));   // Dashboard.xaml.cs:242, Dashboard.xaml.cs:305
     // the items in runs of at most size, in order (120 items by 50: 50, 50, 20)   StockbookReport.xaml.cs:297, GledgerReport.xaml.cs:503, FinancialReportViewModel.cs:805
     public static System.Collections.Generic.IEnumerable<System.Collections.Generic.List<T>> Batch<T>(this System.Collections.Generic.IEnumerable<T> value, int size) {
         var run = new System.Collections.Generic.List<T>(size);
@@ -25,21 +26,21 @@ internal static partial class MissingExtensions {
         if (run.Count > 0) yield return run;
     }
     public static void Clear(this string value) { }   // SalesViewModel.8.cs:139
-    public static dynamic Contains(this int value, string searchTerm) => default;   // InventoryService.2.cs:287
     // whether the theme map names the theme (as key or as value)   LoginWindow.xaml.cs:284
     public static bool Contains(this System.Collections.Generic.Dictionary<string, string> value, string selectedTheme) => value != null && selectedTheme != null && (value.ContainsKey(selectedTheme) || value.ContainsValue(selectedTheme));
-    public static dynamic ConvertStringToDecimal_Type(this decimal? value) => default;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
-    public static dynamic ConvertStringToDecimal_Type(this long value) => default;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
-    public static dynamic ConvertToString(this System.Text.StringBuilder value) => default;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
+    public static decimal ConvertStringToDecimal_Type(this decimal? value) => value ?? 0m;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
+    public static decimal ConvertStringToDecimal_Type(this long value) => value;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
+    public static string ConvertToString(this System.Text.StringBuilder value) => value?.ToString() ?? string.Empty;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
     public static int Count(this long value) => default;   // RepositoryService.2.cs:295
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.3.cs:57, SalesViewModel.3.cs:134, SalesViewModel.3.cs:178
-    public static void DebugThis(this NLog.Logger value, string arg0) { }   // AppStartup.3.cs:139, AppStartup.3.cs:149, AppStartup.3.cs:150
-    public static string Description(this Business.Data.Constants.SyncModule value) => default;   // LocationsViewModel.cs:455
-    public static string DescriptiveName(this Business.Data.Constants.BrokerageType value) => default;   // SalesViewModel.20.cs:46
-    public static void Dispose(this System.Collections.Generic.List<Business.Data.Item_rates> value) { }   // ViewModelFactory.cs:350
+    public static void DebugThis(this NLog.Logger value, string arg0) => value.Debug(arg0);   // AppStartup.3.cs:139, AppStartup.3.cs:149, AppStartup.3.cs:150
+    public static string Description(this Business.Data.Constants.SyncModule value) => GetDescriptionOrValue(value);   // LocationsViewModel.cs:455
+    public static string DescriptiveName(this Business.Data.Constants.BrokerageType value) => GetDescriptionOrValue(value);   // SalesViewModel.20.cs:46
+    // drops the loaded rates
+    public static void Dispose(this System.Collections.Generic.List<Business.Data.Item_rates> value) => value.Clear();   // ViewModelFactory.cs:350
     // the value's text equals the other's, letter case aside   SalesEntry.xaml.cs:69, SalesEntry.xaml.cs:71
     public static bool EqualsEx(this object value, object item) => string.Equals(value?.ToString(), item?.ToString(), System.StringComparison.OrdinalIgnoreCase);
-    public static void ErrorThis(this NLog.Logger value, System.Exception ex, string arg1) { }   // AppStartup.3.cs:115, AppStartup.3.cs:127, AppStartup.3.cs:157
+    public static void ErrorThis(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // AppStartup.3.cs:115, AppStartup.3.cs:127, AppStartup.3.cs:157
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.2.cs:154, PurchaseViewModel.2.cs:155
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> FilterCustomFields(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // EstimationViewModel.cs:616, EstimationViewModel.cs:618
     // the company header (company_Info row) of the open company
@@ -51,8 +52,8 @@ internal static partial class MissingExtensions {
     public static long GetColumnNameFromFriendlyName(this Business.Data.Custom_field_master value) => default;   // SalesDetails.xaml.cs:205
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> GetCustomFieldMasterHeader(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // WorkOrderViewModel.cs:339, WorkOrderViewModel.cs:342
     public static string GetDataForCustomModifyHistory(this System.Text.StringBuilder value) => default;   // BrokerageViewModel.cs:236, BrokerageViewModel.cs:276
-    public static string GetDescription(this Business.Data.Constants.SyncModule value) => default;   // DBSync.cs:189
-    public static dynamic GetDescription(this Business.Data.Constants.SyncOperations value) => default;   // DBSync.cs:189
+    public static string GetDescription(this Business.Data.Constants.SyncModule value) => GetDescriptionOrValue(value);   // DBSync.cs:189
+    public static string GetDescription(this Business.Data.Constants.SyncOperations value) => GetDescriptionOrValue(value);   // DBSync.cs:189
     public static dynamic GetDiscountValue(this Business.Data.Discount_Coupon value) => default;   // LoyaltyRedeem.xaml.cs:53, LoyaltyRedeem.xaml.cs:92
     public static dynamic GetEnumIndex(this System.Windows.Controls.Button value) => default;   // SalesEntry.4.xaml.cs:30, SalesEntry.4.xaml.cs:176, SalesEntry.4.xaml.cs:194
     public static dynamic GetGridSetting(this DevExpress.Xpf.Grid.GridControl value, dynamic name) => default;   // PersonIncharge.xaml.cs:141, PersonIncharge.xaml.cs:147, PersonIncharge.xaml.cs:253
@@ -62,15 +63,19 @@ internal static partial class MissingExtensions {
     public static dynamic GetItemSearchFieldValue(this Business.Data.Items value, Business.Data.Constants.ItemSearchField fieldValue) => default;   // InventoryService.2.cs:183, InventoryService.2.cs:199, InventoryService.2.cs:200
     public static object GetLoyaltyBalance(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:44, LoyaltyRedeem.xaml.cs:67
     public static dynamic GetLoyaltyRedeemAmount(this Business.Data.Sales_header value) => default;   // LoyaltyRedeem.xaml.cs:67, LoyaltyRedeem.xaml.cs:76
-    public static dynamic GetMessage(this System.Windows.Markup.XmlLanguage value, string arg0) => default;   // Home.5.xaml.cs:104
+    // a message of the language's table by key; the tables are not in the repository, so the key (as ResourceText gives it)
+    public static string GetMessage(this System.Windows.Markup.XmlLanguage value, string arg0) => ResourceText.Get(arg0);   // Home.5.xaml.cs:104
     public static dynamic GetString(this string value) => default;   // UsersForgetPassword.xaml.cs:41, UsersForgetPassword.xaml.cs:45, UsersForgetPassword.xaml.cs:45
-    public static dynamic GetTrimmedIfNoString(this string value) => default;   // Purchase.9.xaml.cs:64
+    // the text trimmed ("" for none)
+    public static string GetTrimmedIfNoString(this string value) => value?.Trim() ?? string.Empty;   // Purchase.9.xaml.cs:64
     public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.17.cs:139
     public static dynamic GetValueOrDefault(this string value, dynamic today = default) => default;   // GeneralLedgerViewModel.3.cs:23, SalesViewModel.11.cs:81, SalesViewModel.11.cs:83
-    public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) { }   // MasterDataService.5.cs:55, MasterDataService.5.cs:87, MasterDataService.5.cs:116
+    public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // MasterDataService.5.cs:55, MasterDataService.5.cs:87, MasterDataService.5.cs:116
     public static bool IsCash(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:73
-    public static bool IsRequired(this string value) => default;   // SettingsViewModel.cs:336, SettingsViewModel.cs:350, SettingsViewModel.cs:361
-    public static decimal? IsRounding(this decimal value, dynamic decimals) => default;   // GeneralLedgerViewModel.3.cs:93
+    // a value is still required: the text is empty
+    public static bool IsRequired(this string value) => string.IsNullOrWhiteSpace(value);   // SettingsViewModel.cs:336, SettingsViewModel.cs:350, SettingsViewModel.cs:361
+    // the amount rounded to the configured number of decimals
+    public static decimal? IsRounding(this decimal value, dynamic decimals) => System.Math.Round(value, (int)System.Convert.ToInt32(decimals));   // GeneralLedgerViewModel.3.cs:93
     public static dynamic LanguageString(this long value) => default;   // PurchaseItem.xaml.cs:120
     public static void LoadLayoutFromStream(this DevExpress.XtraReports.UI.XtraReport value, System.IO.Stream stream) { }   // ServiceReport.xaml.cs:309
     public static dynamic QueryParser(this string value, string arg0) => default;   // MaterialMovementViewModel.cs:863
@@ -83,7 +88,8 @@ internal static partial class MissingExtensions {
     public static void SqliteTableFix(this System.Data.IDbConnection value) { }   // RepositoryService.4.cs:20, RepositoryService.4.cs:107, RepositoryService.4.cs:184
     // the text of an enum value: its [Description], else its name (SettingsViewModel.cs:301, 305, 397)
     public static string StringValueOf(this System.Enum value) => GetDescriptionOrValue(value);
-    public static string ToDbField(this string value) => default;   // WorkOrderViewModel.cs:660, WorkOrderViewModel.cs:702, WorkOrderViewModel.cs:706
+    // the text as a field inside a quoted SQL literal (quotes doubled), as Utility.EscapeQuotes writes it
+    public static string ToDbField(this string value) => value?.Replace("'", "''");   // WorkOrderViewModel.cs:660, WorkOrderViewModel.cs:702, WorkOrderViewModel.cs:706
     public static System.Collections.Generic.List<dynamic> ToList(this Business.Data.Item_Bundle value) => default;   // PurchaseOrderAutoGenerate.xaml.cs:550
     public static System.Collections.Generic.List<dynamic> ToList(this long value) => default;   // RepositoryService.2.cs:262
     public static dynamic ToList<T0>(this System.Collections.Generic.IEnumerable<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.9.cs:47, SalesViewModel.9.cs:74
@@ -93,7 +99,7 @@ internal static partial class MissingExtensions {
     public static string ToSqliteQuery(this string value) => default;   // RepositoryService.2.cs:134, RepositoryService.2.cs:146, RepositoryService.2.cs:248
     public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.7.cs:114
     public static void UpdateChangeAmount(this Business.Data.Sales_payment value, decimal? total_amount) { }   // SalesEntry.11.xaml.cs:132
-    public static string Value(this Business.Data.Constants.StockGroupType value) => default;   // Utility.cs:275
+    public static string Value(this Business.Data.Constants.StockGroupType value) => GetDescriptionOrValue(value);   // Utility.cs:275
     public static System.Collections.Generic.List<dynamic> Where(this Business.Data.MasterDataSet value, System.Func<dynamic,dynamic> arg0) => default;   // Utility.2.cs:134
     public static string WorkOrderConsumption(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:165
     public static string WorkOrderProduction(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:172

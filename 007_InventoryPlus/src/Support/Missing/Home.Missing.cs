@@ -14,9 +14,12 @@ partial class Home {
         Loaded += (s, e) => { ShowSplashScreenAsync(); _ = LoadingImageSliderAsync(); _ = LoadBusinessLogoAsync(); };
     }
     internal System.Threading.CancellationTokenSource cancellationTokenSource { get; set; }   // Home.5.xaml.cs:88, Home.5.xaml.cs:88, Home.5.xaml.cs:90
-    internal void CancelPendingWorkAsync(dynamic token) { }   // Home.xaml.cs:79
-    internal bool CanLoadDashboard() => default;   // Home.5.xaml.cs:115
-    internal dynamic CheckApplicationUpdateAsync(System.Threading.CancellationToken cancellationToken) => default;   // Home.5.xaml.cs:114
+    // a new company database was chosen: the loads still running for the old one stop
+    internal void CancelPendingWorkAsync(System.Threading.CancellationToken token) => cancellationTokenSource?.Cancel();   // Home.xaml.cs:79
+    // the dashboard loads once a company is open (as InitializeAsync tells it by the company name)
+    internal bool CanLoadDashboard() => !isDesignMode && !string.IsNullOrEmpty(Vm?.CompanyName);   // Home.5.xaml.cs:115
+    // the program's update check (Utility.CheckForUpdates: the app cast named in the configuration, a toast when newer)
+    internal System.Threading.Tasks.Task<bool> CheckApplicationUpdateAsync(System.Threading.CancellationToken cancellationToken) => InventoryPlus.Library.Utility.Instance.CheckApplicationUpdateAsync();   // Home.5.xaml.cs:114
     internal bool isContentLoaded { get; set; }   // Home.3.xaml.cs:25, Home.3.xaml.cs:26, Home.3.xaml.cs:200
     internal bool isDesignMode => System.ComponentModel.DesignerProperties.GetIsInDesignMode(this);   // Home.2.xaml.cs:20, Home.4.xaml.cs:41, Home.4.xaml.cs:51
     internal bool isDisposed { get; set; }   // Home.3.xaml.cs:210, Home.3.xaml.cs:214, Home.3.xaml.cs:234
@@ -28,10 +31,12 @@ partial class Home {
     internal void OnTileClicked(object sender, System.EventArgs e) => BtnTile_OnTile_Click(sender, e as System.Windows.RoutedEventArgs);
     internal dynamic ProcessMenuAction() => default;   // Home.5.xaml.cs:155
     internal dynamic RefreshDashboardAsync() => default;   // Home.6.xaml.cs:180
-    internal void ReleaseResources() { }   // Home.3.xaml.cs:212
-    internal void SetLoginInformation() { }   // Home.5.xaml.cs:105
+    // stops the page's loads and frees their token source
+    internal void ReleaseResources() { lock (syncRoot) { cancellationTokenSource?.Cancel(); cancellationTokenSource?.Dispose(); cancellationTokenSource = null; } }   // Home.3.xaml.cs:212
+    // the login date the page shows (grpLogin)
+    internal void SetLoginInformation() => txtLoginDate.EditValue = InventoryPlus.Library.Utility.Instance.LoginDate;   // Home.5.xaml.cs:105
     internal dynamic SetWaitIndicator() => default;   // Home.5.xaml.cs:149
-    internal void ShowWaitIndicator(string arg0) { }   // Home.5.xaml.cs:104
+    internal void ShowWaitIndicator(string arg0) { dxWait.Content = arg0; dxWait.DeferedVisibility = true; }   // Home.5.xaml.cs:104
     internal readonly object syncRoot = new object();   // guards cancellationTokenSource   // Home.5.xaml.cs:77, Home.6.xaml.cs:170, Home.xaml.cs:74
     internal void UpdateSalesData(dynamic arg0) { }   // Home.4.xaml.cs:276
     internal ViewModel2Group ViewModel2 { get; set; } = new ViewModel2Group();   // Home.3.xaml.cs:484

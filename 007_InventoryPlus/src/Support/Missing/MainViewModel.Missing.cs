@@ -10,7 +10,8 @@ partial class MainViewModel {
     }
     internal dynamic Fetch_short_access(dynamic selectedDbLibrary, dynamic tRANGUID) => default;   // MainViewModel.cs:180, MainViewModel.cs:180
     internal dynamic GetDashboardData(dynamic data) => default;   // Dashboard.xaml.cs:178
-    internal void OnPropertyChanged(string arg0) { }   // MainViewModel.cs:182, MainViewModel.cs:210, MainViewModel.cs:211
+    // raises PropertyChanged for the property (BindableBase)
+    internal void OnPropertyChanged(string arg0) => RaisePropertyChanged(arg0);   // MainViewModel.cs:182, MainViewModel.cs:210, MainViewModel.cs:211
     internal System.Threading.Tasks.Task SyncData() => System.Threading.Tasks.Task.CompletedTask;   // MainWindow.3.xaml.cs:25
     internal void UpdateDefaultLinetoXml() { }   // MainViewModel.cs:526
 }

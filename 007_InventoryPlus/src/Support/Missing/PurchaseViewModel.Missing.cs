@@ -46,7 +46,8 @@ partial class PurchaseViewModel {
     internal string MRP { get; set; }   // PurchaseViewModel.10.cs:148
     internal string NetWithoutVatCost { get; set; }   // PurchaseViewModel.10.cs:181
     internal string OfferDiscountRate { get; set; }   // PurchaseViewModel.10.cs:302
-    internal void OnPropertyChanged(string arg0) { }   // PurchaseViewModel.3.cs:349
+    // raises PropertyChanged for the property (BindableBase)
+    internal void OnPropertyChanged(string arg0) => RaisePropertyChanged(arg0);   // PurchaseViewModel.3.cs:349
     internal string PalletNo { get; set; }   // PurchaseViewModel.10.cs:426
     internal string PaymentType { get; set; }   // PurchaseViewModel.10.cs:436
     internal dynamic PlacesOfSupply { get; set; }   // PurchaseViewModel.9.cs:75

@@ -10,7 +10,8 @@ partial class SalesEntry {
     public partial class bjwGroup {
         internal dynamic aaeq(SessionState p0) => default;
     }
-    internal void CheckBeginInvokeOnUI(System.Action arg0) { }   // SalesEntry.9.xaml.cs:220
+    // runs the work on the page's UI thread: at once when already there, else queued to it
+    internal void CheckBeginInvokeOnUI(System.Action arg0) { if (Dispatcher.CheckAccess()) arg0(); else Dispatcher.BeginInvoke(arg0); }   // SalesEntry.9.xaml.cs:220
     internal dbProviderFactoryGroup dbProviderFactory { get; set; } = new dbProviderFactoryGroup();   // SalesEntry.4.xaml.cs:198, SalesEntry.4.xaml.cs:211
     public partial class dbProviderFactoryGroup {
         public dynamic MethodByName(string p0, dynamic p1, dynamic p2, string p3 = default) => default;
@@ -19,7 +20,8 @@ partial class SalesEntry {
     // the page's start: its view model (made where the page has none), report layout, sales data and customer (SalesEntry.12)
     internal void InitializeAsync() => StartGetDataBatches();   // AppStartup.4.cs:178, SalesEntry.xaml.cs:41
     internal void InitilizeEvent() { }   // SalesEntry.xaml.cs:128
-    internal bool IsReady() => default;   // SalesEntry.9.xaml.cs:48
+    // the totals can be worked out once the page has its view model and invoice lines
+    internal bool IsReady() => Vm?.SalesInvoice != null;   // SalesEntry.9.xaml.cs:48
     // the page's LoadCompletedEvent, raised when a load has finished (GledgerReport and InvoiceDetailsReport listen to it)
     internal LoadCompleted loadCompletedHandler => LoadCompletedEvent;   // SalesEntry.13.xaml.cs:291, SalesEntry.13.xaml.cs:292
     internal System.Threading.Tasks.Task LoadDataAsync() => System.Threading.Tasks.Task.CompletedTask;   // SalesEntry.11.xaml.cs:51, SalesEntry.13.xaml.cs:109, SalesEntry.13.xaml.cs:124

@@ -7,8 +7,8 @@ partial class SettingsViewModel {
     internal dynamic DateFrom { get; set; }   // UCFinancialYear.xaml.cs:243
     internal dynamic DateTo { get; set; }   // UCFinancialYear.xaml.cs:243
     internal System.Collections.Generic.List<dynamic> PaymentModeColl { get; set; }   // PaymentTypes.xaml.cs:61
-    // exists? SaveBackupDetails
-    internal void SaveBackupDetails() { }   // LoginWindow.xaml.cs:259
+    // saves the backup details as they stand (an update, as the backup page's own save: UCBackup.xaml.cs:300)
+    internal void SaveBackupDetails() => SaveBackupDetails(4);   // LoginWindow.xaml.cs:259
     internal SettingsGroups Settings { get; set; } = new SettingsGroups();   // LabelInfoDlg.xaml.cs:62
     public partial class SettingsGroups {
         public dynamic GetLabelInfo(long p0) => default;

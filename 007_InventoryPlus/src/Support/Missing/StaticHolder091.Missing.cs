@@ -5,6 +5,7 @@
 partial class StaticHolder091 {
     public static dynamic abcy(dynamic head) => default;   // WhatsAppUtility.cs:207, WhatsAppUtility.cs:243
     public static string GetHeadLabel(Business.Data.Heads si) => default;   // GeneralLedgerViewModel.7.cs:32
-    public static string GetName(Business.Data.Heads s) => default;   // PurchaseViewModel.8.cs:146, StockbookViewModel.7.cs:30
+    // the head's (ledger's) name
+    public static string GetName(Business.Data.Heads s) => s?.Name;   // PurchaseViewModel.8.cs:146, StockbookViewModel.7.cs:30
     public static dynamic GetValue(Business.Data.Heads x) => default;   // MainViewModel.6.cs:237, MainViewModel.6.cs:238
 }

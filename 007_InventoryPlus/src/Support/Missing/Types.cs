@@ -152,7 +152,7 @@ public partial class ApplicationState {
 }
 // AppMessage   sites: UCCustomFields.xaml.cs:74, UCCustomFields.xaml.cs:77
 public static partial class AppMessage {
-    public static System.Windows.MessageBoxResult ShowMessageBox(dynamic customFields, dynamic confirmSave, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage question) => default;   // UCCustomFields.xaml.cs:74, UCCustomFields.xaml.cs:77
+    public static System.Windows.MessageBoxResult ShowMessageBox(object customFields, object confirmSave, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage question) => System.Windows.MessageBox.Show(System.Convert.ToString(customFields), System.Convert.ToString(confirmSave), yesNo, question);   // UCCustomFields.xaml.cs:74, UCCustomFields.xaml.cs:77
 }
 // AppMessages   sites: PurchaseOrder.xaml.cs:44, PurchaseOrder.xaml.cs:157, PurchaseOrder.xaml.cs:157
 public static partial class AppMessages {
@@ -337,6 +337,8 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     // the helper works on the provider's shared connection: nothing of its own to close
     public void CloseDb(int arg0) { }   // RepositoryService.cs:263, RepositoryService.cs:276, RepositoryService.cs:289
     public void CloseSqlConnection() { }   // GeneralLedgerViewModel.cs:346
+    // the helper keeps no per-company cache of its own: nothing to clear
+    public void ClearCache(long companyId) { }   // MainViewModel.7.cs:37
     public void Dispose() { }   // RepositoryService.2.cs:166, RepositoryService.2.cs:181
     public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Items_StockReports>();   // StockbookViewModel.2.cs:35, StockbookViewModel.2.cs:76
     public Business.Data.Items GetFirstLevelItem(long id) => getItem(id);   // StockbookViewModel.3.cs:22, StockbookViewModel.3.cs:68
@@ -522,11 +524,13 @@ public static partial class CentsConverter {
 }
 // CheckStateSetter   sites: MainWindow.cs:30
 public static partial class CheckStateSetter {
-    public static void Apply(dynamic salesDialog, InventoryPlus.Views.SalesEntry salesEntry) { }   // MainWindow.cs:30
+    // the sales dialog holds the sales entry page (as GledgerReport and InvoiceDetailsReport set SalesDlg.Content)
+    public static void Apply(InventoryPlus.Views.Sales.SalesDlg salesDialog, InventoryPlus.Views.SalesEntry salesEntry) => salesDialog.Content = salesEntry;   // MainWindow.cs:30
 }
 // ClassUtils   sites: UserAuthenticator.cs:33
 public static partial class ClassUtils {
-    public static string FilterString(string clearTextPassword) => default;   // UserAuthenticator.cs:33
+    // the password as stored: the users screens store it as typed (frmUsers, UsersViewModel.UpdatePassword)
+    public static string FilterString(string clearTextPassword) => clearTextPassword;   // UserAuthenticator.cs:33
 }
 // ClientHelper   sites: SalesEntry.7.xaml.cs:175, SalesEntry.7.xaml.cs:175, SalesEntry.7.xaml.cs:178
 public static partial class ClientHelper {
@@ -961,7 +965,9 @@ public static partial class CustomFieldType {
     public static dynamic TextBox { get; set; }   // UCCustomFields.xaml.cs:164
 }
 // CustomIdentity   sites: Utility.cs:210, Utility.cs:216, SalesSettingsProxies.cs:25
-public partial class CustomIdentity {
+// the signed-in user (CustomPrincipal.Login fills it; not signed in: IsAuthenticated false)
+public partial class CustomIdentity : System.Security.Principal.IIdentity {
+    public string AuthenticationType => "InventoryPlus";
     public long BranchId { get; set; }   // ItemsCategoryViewModel.cs:125, ItemsCategoryViewModel.cs:143, ItemsCategoryViewModel.cs:170
     public long EmployeeId { get; set; }   // PriceInformationDlg.xaml.cs:66, PriceInformationDlg.xaml.cs:107
     public dynamic Id { get; set; }   // StockVerificationViewModel.cs:191, StockVerificationViewModel.cs:193, StockVerificationViewModel.cs:251
@@ -996,21 +1002,50 @@ public partial class CustomizeLabelPage {
 }
 // CustomMessageBox   sites: Purchase.2.xaml.cs:66, Purchase.2.xaml.cs:199, Purchase.2.xaml.cs:229
 public static partial class CustomMessageBox {
-    public static System.Windows.MessageBoxResult Show(dynamic _errMsgSaveLayoutChanges, dynamic _infoQuestionTitle, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage question, System.Windows.MessageBoxResult no = default) => default;   // Purchase.2.xaml.cs:66, Purchase.2.xaml.cs:199, Purchase.2.xaml.cs:229
+    public static System.Windows.MessageBoxResult Show(object _errMsgSaveLayoutChanges, object _infoQuestionTitle, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage question, System.Windows.MessageBoxResult no = default) => System.Windows.MessageBox.Show(System.Convert.ToString(_errMsgSaveLayoutChanges), System.Convert.ToString(_infoQuestionTitle), yesNo, question, no);   // Purchase.2.xaml.cs:66, Purchase.2.xaml.cs:199, Purchase.2.xaml.cs:229
 }
 // CustomPrincipal   sites: AccessControlService.cs:80, Utility.7.cs:92, Utility.7.cs:92
-public partial class CustomPrincipal {
+// the principal of this run (the app domain's thread principal, set at start in Program.Main): LoginWindow.Login signs the
+// user in with the fields "id; branch; location; user name; email; culture; login time; roles" (roles comma-separated);
+// no role refuses the login (UnauthorizedAccessException, which the login window reports); Logout signs the user out.
+public partial class CustomPrincipal : System.Security.Principal.IPrincipal {
+    private string[] _roles = new string[0];
     public CurrentUserGroup CurrentUser { get; set; } = new CurrentUserGroup();   // MainWindow.6.xaml.cs:79
     public partial class CurrentUserGroup {
-        public long ToLogin() => default;
+        internal long Id;
+        public long ToLogin() => Id;
     }
-    public dynamic Identity { get; set; }   // Utility.cs:216, LoginWindow.xaml.cs:176
-    public bool IsAdmin { get; set; }   // MainWindow.2.xaml.cs:81, MainWindow.2.xaml.cs:189
-    public bool IsInRole(dynamic retailBillViewTotalSales) => default;   // AccessControlService.cs:86, AccessControlService.cs:92, AccessControlService.cs:96
-    public bool IsRolePermitted(string arg0) => default;   // SalesEntry.xaml.cs:147
+    public CustomIdentity Identity { get; private set; } = new CustomIdentity();   // Utility.cs:216, LoginWindow.xaml.cs:176
+    System.Security.Principal.IIdentity System.Security.Principal.IPrincipal.Identity => Identity;
+    public bool IsAdmin => IsInRole(nameof(Business.Data.Constants.AccessRights.Administrator));   // MainWindow.2.xaml.cs:81, MainWindow.2.xaml.cs:189
+    // roles are the AccessRights names the user holds, matched exactly; nobody signed in holds none
+    public bool IsInRole(string role) => Identity.IsAuthenticated && System.Array.IndexOf(_roles, role) >= 0;   // AccessControlService.cs:86, AccessControlService.cs:92, AccessControlService.cs:96
+    public bool IsRolePermitted(string role) => IsInRole(role);   // SalesEntry.xaml.cs:147
     public string Language { get; set; }   // MainWindow.2.xaml.cs:102, MainWindow.2.xaml.cs:104, MainWindow.2.xaml.cs:108
-    public void Login(string arg0) { }   // LoginWindow.xaml.cs:221
-    public void Logout() { }   // LoginWindow.xaml.cs:154
+    public void Login(string userData) {   // LoginWindow.xaml.cs:221
+        var fields = userData.Split(new[] { "; " }, System.StringSplitOptions.None);
+        var roles = System.Linq.Enumerable.ToArray(System.Linq.Enumerable.Where(
+            System.Linq.Enumerable.Select(fields[7].Split(','), r => r.Trim()), r => r.Length > 0));
+        if (roles.Length == 0) throw new System.UnauthorizedAccessException();
+        long id = long.Parse(fields[0]);
+        _roles = roles;
+        Identity = new CustomIdentity { Id = id, ID = id, UserId = id, UserID = id, LoginUserId = id, BranchId = long.Parse(fields[1]),
+            EmployeeId = id, MainLoc_FK = fields[2], Name = fields[3], IsAuthenticated = true };
+        User = new UserGroup { Id = id, Name = fields[3] };
+        Username = new UsernameGroup { Name = fields[3] };
+        CurrentUser = new CurrentUserGroup { Id = id };
+        UserId = id;
+        Language = fields[5];
+    }
+    public void Logout() {   // LoginWindow.xaml.cs:154
+        _roles = new string[0];
+        Identity = new CustomIdentity();
+        User = new UserGroup();
+        Username = new UsernameGroup();
+        CurrentUser = new CurrentUserGroup();
+        UserDetails = new UserDetailsGroup();
+        UserId = 0;
+    }
     public UserGroup User { get; set; } = new UserGroup();   // UsersPassword_Change.xaml.cs:21, UsersPassword_Change.xaml.cs:22
     public partial class UserGroup {
         public long Id { get; set; }
@@ -1023,7 +1058,8 @@ public partial class CustomPrincipal {
     public long UserId { get; set; }   // MainWindow.2.xaml.cs:207, MainWindow.2.xaml.cs:211
     public UsernameGroup Username { get; set; } = new UsernameGroup();   // UsersForgetPassword.xaml.cs:36
     public partial class UsernameGroup {
-        public string ToUid() => default;
+        internal string Name;
+        public string ToUid() => Name;
     }
 }
 // CustomQuery   sites: InventoryService.8.cs:63
@@ -1046,7 +1082,7 @@ public static partial class CustomTooltip {
 // CWMessageBox   sites: SalesViewModel.3.cs:145
 public partial class CWMessageBox {
     public static CWMessageBox Instance { get; set; } = new CWMessageBox();
-    public void Show(dynamic arg0, string arg1, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) { }   // SalesViewModel.3.cs:145
+    public void Show(object arg0, string arg1, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(System.Convert.ToString(arg0), arg1, oK, information);   // SalesViewModel.3.cs:145
 }
 // cyf   sites: 
 public partial class cyf {
@@ -1139,7 +1175,7 @@ public static partial class DatabaseService {
 }
 // DatabaseTypeResolver   sites: MainWindow.cs:223, MainWindow.cs:228
 public static partial class DatabaseTypeResolver {
-    internal static dynamic Resolve(InvPlusDbHelper instance) => default;   // MainWindow.cs:223, MainWindow.cs:228
+    internal static Business.Data.Constants.DataBaseType Resolve(InvPlusDbHelper instance) => instance.DatabaseType;   // MainWindow.cs:223, MainWindow.cs:228
 }
 // DataConverter   sites: NotificationManager.cs:50
 public static partial class DataConverter {
@@ -1268,7 +1304,8 @@ public static partial class DBFieldName {
 }
 // DbLoader   sites: MainWindow.2.xaml.cs:202
 public static partial class DbLoader {
-    public static object GetActiveBranch() => default;   // MainWindow.2.xaml.cs:202
+    // the branch the program works in, among the branches of the open company (none when it is not among them)
+    public static object GetActiveBranch() => System.Linq.Enumerable.FirstOrDefault(global::GlobalProperty.Instance.BranchInfo, b => b.BranchID == InventoryPlus.Library.Utility.Instance.GetSelectedBranchId());   // MainWindow.2.xaml.cs:202
 }
 // DBMatConnection   sites: AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313, SalesItem.xaml.cs:196
 public partial class DBMatConnection {
@@ -1345,7 +1382,7 @@ public partial class DelegateCache {
 }
 // DialogHelper   sites: ItemsUnits.xaml.cs:95, ItemsUnits.xaml.cs:101, ItemsUnits.xaml.cs:110
 public static partial class DialogHelper {
-    public static System.Windows.MessageBoxResult ShowDialog(dynamic accessDeniedMsg, dynamic aCCESS_DENIED_TXT, System.Windows.MessageBoxButton oK = default, System.Windows.MessageBoxImage error = default, System.Windows.MessageBoxResult no = default) => default;   // ItemsUnits.xaml.cs:95, ItemsUnits.xaml.cs:101, ItemsUnits.xaml.cs:110
+    public static System.Windows.MessageBoxResult ShowDialog(object accessDeniedMsg, object aCCESS_DENIED_TXT, System.Windows.MessageBoxButton oK = default, System.Windows.MessageBoxImage error = default, System.Windows.MessageBoxResult no = default) => System.Windows.MessageBox.Show(System.Convert.ToString(accessDeniedMsg), System.Convert.ToString(aCCESS_DENIED_TXT), oK, error, no);   // ItemsUnits.xaml.cs:95, ItemsUnits.xaml.cs:101, ItemsUnits.xaml.cs:110
 }
 // DialogInitializer   sites: MainWindow.cs:33
 public static partial class DialogInitializer {
@@ -1353,7 +1390,8 @@ public static partial class DialogInitializer {
 }
 // DialogSizeSetter   sites: MainWindow.cs:28
 public static partial class DialogSizeSetter {
-    public static void Apply(dynamic salesDialog, double arg1) { }   // MainWindow.cs:28
+    // the dialog's height (its width is set on the next line)
+    public static void Apply(InventoryPlus.Views.Sales.SalesDlg salesDialog, double arg1) => salesDialog.Height = arg1;   // MainWindow.cs:28
 }
 // DiscountCouponType   sites: CouponMasterDlg.xaml.cs:137, CouponMasterDlg.xaml.cs:144, CouponMasterDlg.xaml.cs:151
 public static partial class DiscountCouponType {
@@ -1525,7 +1563,7 @@ public static partial class FastReportHelper {
 }
 // FCMessageBox   sites: UsersPassword_Change.xaml.cs:30, UsersPassword_Change.xaml.cs:37, UsersPassword_Change.xaml.cs:44
 public static partial class FCMessageBox {
-    public static System.Windows.MessageBoxResult Show(dynamic oldPassord_IsWrong, dynamic errorMessage, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage error) => default;   // UsersPassword_Change.xaml.cs:30, UsersPassword_Change.xaml.cs:37, UsersPassword_Change.xaml.cs:44
+    public static System.Windows.MessageBoxResult Show(object oldPassord_IsWrong, object errorMessage, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage error) => System.Windows.MessageBox.Show(System.Convert.ToString(oldPassord_IsWrong), System.Convert.ToString(errorMessage), oK, error);   // UsersPassword_Change.xaml.cs:30, UsersPassword_Change.xaml.cs:37, UsersPassword_Change.xaml.cs:44
 }
 // FetchXML_Constants   sites: DiscountViewModel.cs:335, DiscountViewModel.cs:336, DiscountViewModel.cs:336
 public static partial class FetchXML_Constants {
@@ -1607,7 +1645,7 @@ public static partial class FinancialYearService {
 }
 // FlexiMessageBox   sites: PurchaseViewModel.5.cs:23
 public static partial class FlexiMessageBox {
-    public static void ShowMessageBoxOk(string arg0, dynamic fileIcon) { }   // PurchaseViewModel.5.cs:23
+    public static void ShowMessageBoxOk(string arg0, object fileIcon) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.OK, fileIcon is System.Windows.MessageBoxImage image ? image : System.Windows.MessageBoxImage.None);   // PurchaseViewModel.5.cs:23
 }
 // FormCaption   sites: UCCustomFields.xaml.cs:74, UCCustomFields.xaml.cs:77
 public static partial class FormCaption {
@@ -1903,7 +1941,7 @@ public static partial class InstanceHolder022 {
 }
 // InstanceHolder058   sites: PurchaseViewModel.8.cs:97
 public static partial class InstanceHolder058 {
-    public static dynamic GetId(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.8.cs:97
+    public static long? GetId(Business.Data.Purchase_invoice s) => s.Id;   // PurchaseViewModel.8.cs:97
 }
 // InstanceHolder1272   sites: NumberToWordsConverter.cs:17
 public static partial class InstanceHolder1272 {
@@ -1914,16 +1952,18 @@ public static partial class InstanceHolder138 {
     public static void Apply(System.Data.DataTable table, dynamic arg1) { }   // MainViewModel.6.cs:131
 }
 // InstanceHolder1392   sites: ScheduledJobRegistry.cs:12
+// the schedule of the report job: one run at a time (a run is skipped while the previous one is still going)
 public static partial class InstanceHolder1392 {
-    public static dynamic Configure(FluentScheduler.Schedule arg0) => default;   // ScheduledJobRegistry.cs:12
+    public static FluentScheduler.Schedule Configure(FluentScheduler.Schedule schedule) => schedule.NonReentrant();   // ScheduledJobRegistry.cs:12
 }
 // InstanceHolder1402   sites: ScheduledJobRegistry.cs:12
 public static partial class InstanceHolder1402 {
-    public static dynamic SetInterval(dynamic arg0, int arg1) => default;   // ScheduledJobRegistry.cs:12
+    public static FluentScheduler.TimeUnit SetInterval(FluentScheduler.Schedule schedule, int interval) => schedule.ToRunEvery(interval);   // ScheduledJobRegistry.cs:12
 }
 // InstanceHolder1412   sites: ScheduledJobRegistry.cs:12
+// the interval is in minutes
 public static partial class InstanceHolder1412 {
-    public static void AddSchedule(dynamic arg0) { }   // ScheduledJobRegistry.cs:12
+    public static void AddSchedule(FluentScheduler.TimeUnit interval) => interval.Minutes();   // ScheduledJobRegistry.cs:12
 }
 // InstanceHolder146   sites: MainViewModel.6.cs:131
 public static partial class InstanceHolder146 {
@@ -2440,7 +2480,7 @@ public static partial class InvoiceItemLinker {
 }
 // InvoiceLocationGetter   sites: PurchaseViewModel.8.cs:163
 public static partial class InvoiceLocationGetter {
-    public static dynamic GetLocationId(Business.Data.Purchase_invoice invoice) => default;   // PurchaseViewModel.8.cs:163
+    public static long GetLocationId(Business.Data.Purchase_invoice invoice) => invoice.location_id;   // PurchaseViewModel.8.cs:163
 }
 // InvoiceReferenceWriter   sites: StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
 public static partial class InvoiceReferenceWriter {
@@ -2495,11 +2535,13 @@ public static partial class ItemGroupKind {
 }
 // ItemGroupNameReader   sites: StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
 public static partial class ItemGroupNameReader {
-    public static dynamic GetName(Business.Data.Item_groups itemGroup) => default;   // StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
+    // the group's name
+    public static string GetName(Business.Data.Item_groups itemGroup) => itemGroup?.GroupName;   // StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
 }
 // ItemGroupReader   sites: InventoryService.5.cs:114
 public static partial class ItemGroupReader {
-    public static string GetGroupName(Business.Data.Items i) => default;   // InventoryService.5.cs:114
+    // the name of the item's group, from the inventory service's group cache (as PurchaseViewModel.5 reads it)
+    public static string GetGroupName(Business.Data.Items i) => InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupById(i.ItemsGroupId)?.GroupName;   // InventoryService.5.cs:114
 }
 // ItemGroupTypes   sites: WorkOrderManagement.xaml.cs:173, WorkOrderManagement.xaml.cs:206, WorkOrderManagement.xaml.cs:275
 public enum ItemGroupTypes { Batch, Merchandise, NonStock, Service }
@@ -2747,7 +2789,8 @@ public static partial class LocationIdGetter {
 }
 // LocationNameGetter   sites: PurchaseViewModel.8.cs:153, StockbookViewModel.7.cs:365, StockbookViewModel.7.cs:376
 public static partial class LocationNameGetter {
-    public static string GetName(Business.Data.Locations s) => default;   // PurchaseViewModel.8.cs:153, StockbookViewModel.7.cs:365, StockbookViewModel.7.cs:376
+    // the location's name (the name the locations screen edits)
+    public static string GetName(Business.Data.Locations s) => s?.Name;   // PurchaseViewModel.8.cs:153, StockbookViewModel.7.cs:365, StockbookViewModel.7.cs:376
 }
 // LocationRules   sites: InvoiceDetailsReport.xaml.cs:110, InvoiceDetailsReport.xaml.cs:465
 public static partial class LocationRules {
@@ -2821,7 +2864,8 @@ public partial class Main {
 }
 // Manage   sites: InventoryService.9.cs:134
 public static partial class Manage {
-    public static dynamic GetName(dynamic s) => default;   // InventoryService.9.cs:134
+    // the item's name (the filtered item list is ordered by it)
+    public static string GetName(Business.Data.Items s) => s?.ItemName;   // InventoryService.9.cs:134
 }
 // MasterDataCache   sites: MasterDataService.9.cs:28
 public static partial class MasterDataCache {
@@ -2848,11 +2892,11 @@ public partial class Message {
 }
 // MessageBoxPresenter   sites: MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
 public static partial class MessageBoxPresenter {
-    public static dynamic Show(dynamic arg0, dynamic arg1, System.Windows.MessageBoxButton arg2, System.Windows.MessageBoxImage arg3) => default;   // MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
+    public static System.Windows.MessageBoxResult Show(string arg0, string arg1, System.Windows.MessageBoxButton arg2, System.Windows.MessageBoxImage arg3) => System.Windows.MessageBox.Show(arg0, arg1, arg2, arg3);   // MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
 }
 // MessageBoxService   sites: WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
 public static partial class MessageBoxService {
-    public static System.Windows.MessageBoxResult ShowMessage(string arg0, dynamic databaseName, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning = default) => default;   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
+    public static System.Windows.MessageBoxResult ShowMessage(string arg0, object databaseName, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning = default) => System.Windows.MessageBox.Show(arg0, System.Convert.ToString(databaseName), oK, warning);   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
 }
 // MessageBoxTitle   sites: SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73, SalesEntry.14.xaml.cs:78
 public static partial class MessageBoxTitle {
@@ -2988,7 +3032,7 @@ public static partial class ModelShell {
 }
 // ModernDialog   sites: Purchase.9.xaml.cs:50, Purchase.9.xaml.cs:53, Purchase.9.xaml.cs:56
 public static partial class ModernDialog {
-    public static System.Windows.MessageBoxResult ShowMessage(dynamic statement15, dynamic stidr, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning) => default;   // Purchase.9.xaml.cs:50, Purchase.9.xaml.cs:53, Purchase.9.xaml.cs:56
+    public static System.Windows.MessageBoxResult ShowMessage(object statement15, object stidr, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning) => System.Windows.MessageBox.Show(System.Convert.ToString(statement15), System.Convert.ToString(stidr), oK, warning);   // Purchase.9.xaml.cs:50, Purchase.9.xaml.cs:53, Purchase.9.xaml.cs:56
 }
 // ModuleModel   sites: SettingsEmail.xaml.cs:71, SettingsEmail.xaml.cs:76, SettingsEmail.xaml.cs:93
 public static partial class ModuleModel {
@@ -4287,7 +4331,8 @@ public static partial class UnitTypeDescriptionProvider {
 }
 // UnitTypeNameProvider   sites: InventoryService.3.cs:56, InventoryService.3.cs:61, InventoryService.3.cs:74
 public static partial class UnitTypeNameProvider {
-    public static string GetName(Business.Data.Unit_type unitType) => default;   // InventoryService.3.cs:56, InventoryService.3.cs:61, InventoryService.3.cs:74
+    // the unit type's name (the name the inventory service searches unit types by)
+    public static string GetName(Business.Data.Unit_type unitType) => unitType?.TypeName;   // InventoryService.3.cs:56, InventoryService.3.cs:61, InventoryService.3.cs:74
 }
 // UnLicense   sites: Utility.2.cs:103
 public partial class UnLicense {
@@ -4301,7 +4346,7 @@ public static partial class UomCodeSelector {
 public enum UpdateTypeEnum { Add = 1, Update = 2, Delete = 3 }
 // UploadIdGetter   sites: PurchaseViewModel.8.cs:111, PurchaseViewModel.8.cs:116
 public static partial class UploadIdGetter {
-    public static int GetRowNo(Business.Data.UploadDataContract s) => default;   // PurchaseViewModel.8.cs:111, PurchaseViewModel.8.cs:116
+    public static int GetRowNo(Business.Data.UploadDataContract s) => s.RowNo;   // PurchaseViewModel.8.cs:111, PurchaseViewModel.8.cs:116
 }
 // UploadValueGetter   sites: PurchaseViewModel.8.cs:132, PurchaseViewModel.8.cs:139, PurchaseViewModel.8.cs:146
 public static partial class UploadValueGetter {
@@ -4491,7 +4536,7 @@ public static partial class WindowManager {
 }
 // WindowPresenter   sites: MainWindow.cs:34, MainWindow.cs:37
 public static partial class WindowPresenter {
-    public static void Present(dynamic salesDialog) { }   // MainWindow.cs:34, MainWindow.cs:37
+    public static void Present(System.Windows.Window salesDialog) => salesDialog.Show();   // MainWindow.cs:34, MainWindow.cs:37
 }
 // Windows   sites: SendEmailDlg.xaml.cs:105, SendEmailDlg.xaml.cs:106, SendEmailDlg.xaml.cs:115
 public static partial class Windows {

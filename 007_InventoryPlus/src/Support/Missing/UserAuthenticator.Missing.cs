@@ -5,7 +5,9 @@
 partial class UserAuthenticator {
     // exists? Authenticate
     public void Authenticate() { }   // MainWindow.3.cs:192
-    public void Logout() { }   // UsersPassword_Change.xaml.cs:57
-    public void LogOut() { }   // MainWindow.6.xaml.cs:80
-    public string userWithoutPass() => default;   // UserAuthenticator.cs:17
+    // signs the user out of this run's principal (after a password change; before switching the financial year)
+    public void Logout() => (System.Threading.Thread.CurrentPrincipal as CustomPrincipal)?.Logout();   // UsersPassword_Change.xaml.cs:57
+    public void LogOut() => Logout();   // MainWindow.6.xaml.cs:80
+    // the users query: every user; the password is checked afterwards, in Authenticate
+    public string userWithoutPass() => "SELECT * FROM Users";   // UserAuthenticator.cs:17
 }

@@ -9,5 +9,12 @@ partial class UserSession {
         public long DebtorsGroupId { get; set; }
         public System.DateTime? FinancialYearEnd { get; set; }
         public System.DateTime? FinancialYearStart { get; set; }
+        // the branch chosen for the session (MainViewModel.LoadBranch), the open company, and the branch the program works in now
+        public long BranchId { get; set; }
+        public long CompanyId => SessionState.Current.CompanyId;
+        public BranchGroup Branch => new BranchGroup { Id = InventoryPlus.Library.Utility.Instance.GetSelectedBranchId() };
+        public partial class BranchGroup {
+            public long Id { get; set; }
+        }
     }
 }

@@ -4,7 +4,8 @@
 // OWN:InventoryPlus.Library.Utility   sites: 
 namespace InventoryPlus.Library {
 partial class Utility {
-    public static void AlertMessage(dynamic bRecordDeleted, dynamic bSuccess) { }   // frmUsers.xaml.cs:74, frmUsers.xaml.cs:122, frmUsers.xaml.cs:132
+    // a message (first) under its caption (second)
+    public static void AlertMessage(object bRecordDeleted, object bSuccess) => System.Windows.MessageBox.Show(System.Convert.ToString(bRecordDeleted), System.Convert.ToString(bSuccess));   // frmUsers.xaml.cs:74, frmUsers.xaml.cs:122, frmUsers.xaml.cs:132
     public System.DateTime? AmIUserType() => default;   // ReportConfigViewModel.cs:230
     public string AppendString(string auditStr) => default;   // RepositoryService.9.cs:248
     public static string ApplicationName { get; set; }   // PurchaseOrderOptions.xaml.cs:47, PurchaseOrderOptions.xaml.cs:49, PurchaseOrderOptions.xaml.cs:55
@@ -20,7 +21,8 @@ partial class Utility {
     public static void ChangeCulture(dynamic language) { }   // frmUsers.xaml.cs:152
     public System.Threading.Tasks.Task<bool> CheckForInternetConnection(int arg0) => System.Threading.Tasks.Task.FromResult<bool>(default);   // PurchaseViewModel.3.cs:399
     public static bool CheckIfLastAccessedCompany(Business.Data.company company) => default;   // MainViewModel.cs:465
-    public static bool CheckIfPasswordProtected(Business.Data.company company) => default;   // MainViewModel.cs:445
+    // the open company (whose company row this is) is kept in a database opened with a password
+    public static bool CheckIfPasswordProtected(Business.Data.company company) => company != null && !string.IsNullOrEmpty(InvPlusDbHelper.Instance.SqlitePassword);   // MainViewModel.cs:445
     public bool CheckMembership(int membership) => default;   // SalesViewModel.20.cs:61, SalesViewModel.20.cs:74
     public bool CheckPharmaFlow() => default;   // PurchaseViewModel.3.cs:470
     public static void CleanupGraphicsPaintObjects(InventoryPlus.Views.Sales.BatchStock batchStock) { }   // SalesEntry.9.xaml.cs:234
@@ -64,11 +66,13 @@ partial class Utility {
         public bool Batch_Entry { get; set; }
     }
     public void DisplayControlData(DevExpress.Xpf.Editors.TextEdit txtFld1, Business.Data.Estimation_details selectedEstimationDetails) { }   // EstimationItem.xaml.cs:111, EstimationItem.xaml.cs:112, EstimationItem.xaml.cs:113
-    public System.Windows.MessageBoxResult DisplayMessageBox(dynamic accessDeniedError, dynamic information, System.Windows.MessageBoxImage warning = default) => default;   // LocationsDlg.xaml.cs:120, LocationsDlg.xaml.cs:124, LocationsDlg.xaml.cs:129
+    // the message with a caption, or with the buttons given in its place (LocationsDlg passes YesNo there)
+    public System.Windows.MessageBoxResult DisplayMessageBox(object accessDeniedError, object information, System.Windows.MessageBoxImage warning = default) =>
+        information is System.Windows.MessageBoxButton buttons ? System.Windows.MessageBox.Show(System.Convert.ToString(accessDeniedError), string.Empty, buttons, warning) : System.Windows.MessageBox.Show(System.Convert.ToString(accessDeniedError), System.Convert.ToString(information), System.Windows.MessageBoxButton.OK, warning);   // LocationsDlg.xaml.cs:120, LocationsDlg.xaml.cs:124, LocationsDlg.xaml.cs:129
     public static dynamic DisplayMsgOnActiveWindow(string message) => default;   // BackupManager.cs:401
     public dynamic Division_id { get; set; }   // PurchaseViewModel.2.cs:33, PurchaseViewModel.2.cs:38
     public static string EscapeQuotes(string billNo) => billNo?.Replace("'", "''");   // FinancialYearWizard.xaml.cs:845, FinancialYearWizard.xaml.cs:848, FinancialYearWizard.xaml.cs:865
-    public static dynamic EscapeString(string oldPurchaseNo) => default;   // PurchaseViewModel.11.cs:150
+    public static string EscapeString(string oldPurchaseNo) => EscapeQuotes(oldPurchaseNo);   // PurchaseViewModel.11.cs:150
     public dynamic FinancialYearEnd { get; set; }   // PurchaseOrder.xaml.cs:39
     public System.DateTime FinancialYearFromDate() => default;   // FinancialReportViewModel.cs:160, FinancialReportViewModel.cs:160, FinancialReportViewModel.cs:576
     public static System.DateTime? FinancialYearStartDate { get; set; }   // MaterialOutRegister.xaml.cs:52
@@ -94,23 +98,34 @@ partial class Utility {
     public dynamic getCompanyHeader() => default;   // ReportBuilderDataSource.cs:39
     public static object[] GetCompanyOpenDate(Business.Data.company company) => default;   // MainViewModel.cs:471
     public string GetCreateHeadTables(Business.Data.Heads head, long groupRNo) => default;   // RepositoryService.4.cs:137
-    public static System.Globalization.CultureInfo GetCultureInfo2(string languageCode) => default;   // MainWindow.5.xaml.cs:160
-    public string GetCurrencySymbol(string currency) => default;   // Dashboard.xaml.cs:179
+    public static System.Globalization.CultureInfo GetCultureInfo2(string languageCode) => System.Globalization.CultureInfo.GetCultureInfo(languageCode);   // MainWindow.5.xaml.cs:160
+    // the symbol of a currency named by its ISO code (a region using it gives the symbol); other text is the symbol itself
+    public string GetCurrencySymbol(string currency) {   // Dashboard.xaml.cs:179
+        if (string.IsNullOrEmpty(currency)) return string.Empty;
+        foreach (var culture in System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.SpecificCultures)) {
+            System.Globalization.RegionInfo region;
+            try { region = new System.Globalization.RegionInfo(culture.Name); } catch (System.ArgumentException) { continue; }
+            if (string.Equals(region.ISOCurrencySymbol, currency, System.StringComparison.OrdinalIgnoreCase)) return region.CurrencySymbol;
+        }
+        return currency;
+    }
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetCustomReports(int arg0) => default;   // TaxReport.xaml.cs:122
     public dynamic GetDatabaseType(string connectionString) => default;   // MainViewModel.cs:453
     public dynamic GetDefaultSettingsKey(dynamic save_Options) => default;   // ReportConfigViewModel.cs:186
     public static System.Uri GetEntryPagePlugIns(InventoryPlusPlugIn.IVisualPlugin plugin) => default;   // MainWindow.5.xaml.cs:121
-    public dynamic GetExceptionDetails(System.Exception ex) => default;   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
-    public static string GetExceptionMessage(dynamic ex) => default;   // BackupManager.cs:124, BackupManager.cs:129, BackupManager.cs:134
+    // the exception in full (type, messages, stack), for the log
+    public string GetExceptionDetails(System.Exception ex) => ex?.ToString();   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
+    public static string GetExceptionMessage(System.Exception ex) => ex?.Message;   // BackupManager.cs:124, BackupManager.cs:129, BackupManager.cs:134
     public dynamic GetFinancialYearTitle(System.DateTime dateTime, System.DateTime dateTime2) => default;   // FinancialYearWizard.xaml.cs:124, FinancialYearWizard.xaml.cs:130, FinancialYearWizard.xaml.cs:217
     public string GetFYName(dynamic fYStartDate, dynamic fYEndDate) => default;   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
     public long GetHeadBranchId(Business.Data.Heads item) => default;   // FinancialYearWizard.xaml.cs:582, FinancialYearWizard.xaml.cs:1046
-    public dynamic GetHttpClient() => default;   // MainWindow.2.xaml.cs:282
+    public System.Net.Http.HttpClient GetHttpClient() => new System.Net.Http.HttpClient();   // MainWindow.2.xaml.cs:282
     public System.Collections.Generic.List<Business.Data.Reports_Info> GetInvoices(int reportType) => Get_PrintReport_Info(reportType);   // EstimationViewModel.cs:395
     // the invoice print templates (report type 1)
     public System.Collections.Generic.List<Business.Data.Reports_Info> GetInvoiceTemplates(bool forceReload) => Get_PrintReport_Info(1);   // SalesViewModel.23.cs:52
     public string GetLocationBranchCodeList(long selectedLocation) => default;   // StockbookViewModel.2.cs:23
-    public string GetLocationName(long locationId) => default;   // StockbookViewModel.5.cs:74, ExpiredItemsReport.xaml.cs:60, ExpiredItemsReport.xaml.cs:63
+    // the name of the location with this id, from the master data's locations
+    public string GetLocationName(long locationId) => System.Linq.Enumerable.FirstOrDefault(InventoryPlus.Service.ServiceFactory.MasterData.GetLocations(), l => l.LocationId == locationId)?.Name;   // StockbookViewModel.5.cs:74, ExpiredItemsReport.xaml.cs:60, ExpiredItemsReport.xaml.cs:63
     public string GetLocationTitle(long id) => default;   // Utility.cs:322
     public dynamic GetMainTransModeType(dynamic sales) => default;   // RepositoryService.5.cs:124
     public dynamic GetMainTransType(dynamic workOrder) => default;   // RepositoryService.5.cs:122, RepositoryService.5.cs:124
@@ -139,14 +154,24 @@ partial class Utility {
     public long GetTaxIdByTaxAmt(decimal? tAX_AMT) => default;   // PurchaseViewModel.2.cs:46
     public System.Collections.Generic.Dictionary<string, string> GetThemes() => default;   // MainViewModel.cs:394
     public string GetTitleBarText(dynamic qCLocation) => default;   // GSTExtract.xaml.cs:55
-    public long GetUniqueIntegerId() => default;   // DBSyncObject.3.cs:555
+    // an id no other call of this run gives: the clock's ticks, moved on past the last id given
+    private static long lastUniqueIntegerId;
+    public long GetUniqueIntegerId() {
+        long last, next;
+        do {
+            last = System.Threading.Interlocked.Read(ref lastUniqueIntegerId);
+            next = System.Math.Max(last + 1, System.DateTime.UtcNow.Ticks);
+        } while (System.Threading.Interlocked.CompareExchange(ref lastUniqueIntegerId, next, last) != last);
+        return next;
+    }   // DBSyncObject.3.cs:555
     public static string GetUserNameOrCodeById(string createdby) => default;   // MaterialMovementViewModel.cs:406, MaterialMovementViewModel.cs:446, MaterialMovementViewModel.cs:615
     public static GetUserSettingsGroup GetUserSettings() => new GetUserSettingsGroup();   // MainWindow.5.xaml.cs:216, MainWindow.5.xaml.cs:219
     public partial class GetUserSettingsGroup {
         public string ThemeName { get; set; }
     }
     public static string GetWindowTitle(string name) => default;   // VoucherTransaction.xaml.cs:36
-    public bool GrantAccess(Business.Data.Constants.AccessRights uPDATE_SYSTEM_INFORMATION) => default;   // SyncDataDlg.xaml.cs:36
+    // the signed-in user holds the right (AccessControlService)
+    public bool GrantAccess(Business.Data.Constants.AccessRights uPDATE_SYSTEM_INFORMATION) => AccessControlService.Instance.IsGranted(uPDATE_SYSTEM_INFORMATION);   // SyncDataDlg.xaml.cs:36
     public static GridHelperGroup GridHelper { get; set; } = new GridHelperGroup();   // PersonIncharge.xaml.cs:141, PersonIncharge.xaml.cs:147, PersonIncharge.xaml.cs:253
     public partial class GridHelperGroup {
         public void SetColumns(DevExpress.Xpf.Grid.GridControl p0, dynamic p1, bool p2) { }
@@ -175,16 +200,19 @@ partial class Utility {
     public void LoadThemeforDesignView() { }   // MainViewModel.cs:395
     public static string LocalSettingsPath { get; set; }   // MainViewModel.cs:507
     public static long Location { get; set; }   // SalesViewModel.20.cs:48
-    public void LogAccess(NLog.Logger logger, System.Exception ex, string arg2) { }   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
+    public void LogAccess(NLog.Logger logger, System.Exception ex, string arg2) => logger.Error(ex, arg2);   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
     public string LoggedInUser { get; set; }   // BrokerageViewModel.cs:181, BrokerageViewModel.cs:213, BrokerageViewModel.cs:227
     public long LoginCompany { get; set; }   // GledgerReport.xaml.cs:181, GledgerReport.xaml.cs:189, GledgerReport.xaml.cs:195
     public static dynamic LogMessage(System.Exception ex, string arg1) => default;   // PurchaseViewModel.3.cs:527
     public dynamic MachineName { get; set; }   // RepositoryService.9.cs:271, RepositoryService.9.cs:272
-    public static System.Windows.MessageBoxResult MessageBoxShowWithYesNo(string arg0) => default;   // UCItemDetailsStockOB.xaml.cs:113
+    public static System.Windows.MessageBoxResult MessageBoxShowWithYesNo(string arg0) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // UCItemDetailsStockOB.xaml.cs:113
     public static string MESSAGETITLE { get; set; }   // TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:261, TradersDlg.xaml.cs:302
     public string ModifiedUser { get; set; }   // RepositoryService.10.cs:46, RepositoryService.10.cs:246, RepositoryService.10.cs:340
     public static bool MultipleLocations { get; set; }   // StockMonthlyReport.xaml.cs:57
-    public void NavigateToUrl(dynamic fAQ_URL) { }   // Home.xaml.cs:103, Home.xaml.cs:106
+    // opens the page in the default browser (as Home opens its other links)
+    public void NavigateToUrl(string fAQ_URL) => System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(fAQ_URL));
+    // the home page's update check: the main assembly against the app cast
+    internal System.Threading.Tasks.Task<bool> CheckApplicationUpdateAsync() => CheckForUpdates(typeof(InventoryPlus.App).Assembly);   // Home.xaml.cs:103, Home.xaml.cs:106
     public static dynamic NEW_MESSAGE { get; set; }   // RenewalSubscription.xaml.cs:76
     public string ObjectToJson(Business.Data.Brokerage selectedItem) => default;   // BrokerageViewModel.cs:221, BrokerageViewModel.cs:263
     public void OnPrintDataSource(System.Collections.Generic.List<Business.Data.Discount_Coupon> discountCouponColl) { }   // CouponMasterDlg.xaml.cs:482
@@ -204,11 +232,11 @@ partial class Utility {
     public static dynamic Scrub(dynamic emailMailServer) => default;   // SettingsEmail.xaml.cs:63, SettingsEmail.xaml.cs:64, SettingsEmail.xaml.cs:65
     public static Business.Data.ChoiceList SelectedReportLayout { get; set; }   // Voucher.cs:562
     public dynamic SerialNumber() => default;   // MainWindow.2.xaml.cs:274
-    public void ShowMessageBox(string arg0, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) { }   // EstimationTransaction.xaml.cs:137
-    public static System.Windows.MessageBoxResult ShowMessageBoxConfirmation(dynamic strSaveRecord, dynamic appName, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage warning) => default;   // CouponMasterDlg.xaml.cs:81, CouponMasterDlg.xaml.cs:222, CouponMasterDlg.xaml.cs:240
-    public static void ShowMessageBoxError(dynamic msgSecurityRestricted) { }   // CouponMasterDlg.xaml.cs:105, CouponMasterDlg.xaml.cs:124, CouponMasterDlg.xaml.cs:131
-    public static void ShowMessageBoxSuccess(dynamic strRecordDeleted) { }   // CouponMasterDlg.xaml.cs:116, CouponMasterDlg.xaml.cs:227, CouponMasterDlg.xaml.cs:245
-    public static System.Windows.MessageBoxResult ShowMessageBoxYesNo(dynamic arg0) => default;   // CouponMasterDlg.xaml.cs:109
+    public void ShowMessageBox(string arg0, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(arg0, string.Empty, oK, information);   // EstimationTransaction.xaml.cs:137
+    public static System.Windows.MessageBoxResult ShowMessageBoxConfirmation(object strSaveRecord, object appName, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage warning) => System.Windows.MessageBox.Show(System.Convert.ToString(strSaveRecord), System.Convert.ToString(appName), yesNo, warning);   // CouponMasterDlg.xaml.cs:81, CouponMasterDlg.xaml.cs:222, CouponMasterDlg.xaml.cs:240
+    public static void ShowMessageBoxError(object msgSecurityRestricted) => System.Windows.MessageBox.Show(System.Convert.ToString(msgSecurityRestricted), string.Empty, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Error);   // CouponMasterDlg.xaml.cs:105, CouponMasterDlg.xaml.cs:124, CouponMasterDlg.xaml.cs:131
+    public static void ShowMessageBoxSuccess(object strRecordDeleted) => System.Windows.MessageBox.Show(System.Convert.ToString(strRecordDeleted), string.Empty, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Information);   // CouponMasterDlg.xaml.cs:116, CouponMasterDlg.xaml.cs:227, CouponMasterDlg.xaml.cs:245
+    public static System.Windows.MessageBoxResult ShowMessageBoxYesNo(object arg0) => System.Windows.MessageBox.Show(System.Convert.ToString(arg0), string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // CouponMasterDlg.xaml.cs:109
     public void Throw() { }   // MainViewModel.cs:191
     public int ToInt(string arg0) => int.TryParse(arg0, out int value) ? value : 0;   // PropertySettings.cs:132, PropertySettings.cs:927, PropertySettings.cs:1135
     public static object ToSqlLiteral(System.DateTime dateTime) => default;   // SalesbyCashier.xaml.cs:104, SalesbyCashier.xaml.cs:104
