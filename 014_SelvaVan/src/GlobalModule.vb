@@ -215,22 +215,20 @@ Public Module GlobalModule
     End Function
 
     ''' <summary>
-    ''' The branch id registered for this computer's motherboard in sys_mb (the table MainForm.DoIt
-    ''' checks): -1 when the database cannot be read, 0 when the computer is not registered or not
-    ''' active.
+    ''' The branch id the sync server holds for this computer's motherboard ('Cloud get_whid, SyncUp.DoIt):
+    ''' -1 when the server cannot be reached, 0 when the computer is not registered or not enabled.
     ''' </summary>
     Public Function Get_WHID(pShowMessage As Boolean) As Short
         Try
-            OpenConn()
+            Dim web As New System.Net.WebClient
+            web.Encoding = System.Text.Encoding.UTF8
+            Dim doc As New Xml.XmlDocument
+            doc.XmlResolver = Nothing
+            doc.LoadXml(web.DownloadString(Address_srvr & "get_whid.php" & xmlUserPass & "&mb=" & Uri.EscapeDataString(Chk_MB("mb"))))
             Dim whId As Short = 0
-            Using cmd As New SqlCommand("SELECT wh_id, mb_active FROM sys_mb WHERE mb_num=@mb_num", Conn)
-                cmd.Parameters.AddWithValue("@mb_num", Chk_MB("mb"))
-                Using dr As SqlDataReader = cmd.ExecuteReader()
-                    While dr.Read()
-                        whId = If(Val(dr("mb_active").ToString) = 0, 0S, CShort(Val(dr("wh_id").ToString)))
-                    End While
-                End Using
-            End Using
+            For Each node As Xml.XmlNode In doc.GetElementsByTagName("Data")
+                whId = CShort(Val(node.SelectSingleNode("descendant::wh_id").InnerText))
+            Next
             If whId <= 0 And pShowMessage Then MsgBox(IIf(gLang = "ar", "لم يتم تعيين المعرف لهذا الكمبيوتر", "ID has not been assigned to this computer."), MsgBoxStyle.Critical)
             Return whId
         Catch ex As Exception

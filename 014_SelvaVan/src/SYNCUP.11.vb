@@ -287,7 +287,7 @@ Partial Public Class SyncUp
     ' Selecting the last entry scrolls the list to the newest message.
     ListBox1.SelectedIndex = ListBox1.Items.Count - 1
   End Sub
-  Private Sub SyncUp_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+  Private Sub SyncUp_Resize(sender As Object, e As EventArgs)
   End Sub
   Private Sub Minimize_BTN_Click(sender As Object, e As EventArgs)
     Me.WindowState = FormWindowState.Minimized

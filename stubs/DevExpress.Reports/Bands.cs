@@ -16,7 +16,7 @@ using DevExpress.XtraReports.Parameters;
 
 namespace DevExpress.XtraReports.UI
 {
-    public enum BandKind { TopMargin, ReportHeader, PageHeader, GroupHeader, Detail, DetailReport, GroupFooter, ReportFooter, PageFooter, BottomMargin, SubBand }
+    public enum BandKind { TopMargin, ReportHeader, PageHeader, Detail, DetailReport, ReportFooter, PageFooter, BottomMargin }
 
     public class HierarchyPrintOptions
     {
@@ -28,39 +28,19 @@ namespace DevExpress.XtraReports.UI
         float height;
         public override float HeightF { get => height; set => height = value; }
         public virtual BandKind BandKind => BandKind.Detail;
-        public PageBreak PageBreak { get; set; }
         public HierarchyPrintOptions HierarchyPrintOptions { get; } = new HierarchyPrintOptions();
-        public SubBandCollection SubBands { get; } = new SubBandCollection();
     }
-
-    public class SubBand : Band { public override BandKind BandKind => BandKind.SubBand; }
-    public class SubBandCollection : List<SubBand> { public void AddRange(SubBand[] bands) => base.AddRange(bands); }
 
     public class TopMarginBand : Band { public override BandKind BandKind => BandKind.TopMargin; }
     public class BottomMarginBand : Band { public override BandKind BandKind => BandKind.BottomMargin; }
     public class PageHeaderBand : Band { public override BandKind BandKind => BandKind.PageHeader; }
     public class PageFooterBand : Band { public override BandKind BandKind => BandKind.PageFooter; }
     public class ReportHeaderBand : Band { public override BandKind BandKind => BandKind.ReportHeader; }
-    public class ReportFooterBand : Band { public override BandKind BandKind => BandKind.ReportFooter; public bool PrintAtBottom { get; set; } }
-
-    public class GroupField
-    {
-        public GroupField() { }
-        public GroupField(string fieldName) : this(fieldName, XRColumnSortOrder.Ascending) { }
-        public GroupField(string fieldName, XRColumnSortOrder sortOrder) { FieldName = fieldName; SortOrder = sortOrder; }
-        public string FieldName { get; set; }
-        public XRColumnSortOrder SortOrder { get; set; } = XRColumnSortOrder.Ascending;
-    }
-
-    public class GroupFieldCollection : List<GroupField>
-    {
-        public void AddRange(GroupField[] fields) => base.AddRange(fields);
-    }
+    public class ReportFooterBand : Band { public override BandKind BandKind => BandKind.ReportFooter; }
 
     public class DetailBand : Band
     {
         public override BandKind BandKind => BandKind.Detail;
-        public GroupFieldCollection SortFields { get; } = new GroupFieldCollection();
         /// <summary>The band's multi-column settings (the plain renderer prints one column).</summary>
         public MultiColumn MultiColumn { get; } = new MultiColumn();
     }
@@ -69,21 +49,6 @@ namespace DevExpress.XtraReports.UI
     {
         /// <summary>The gap between columns, in report units.</summary>
         public float ColumnSpacing { get; set; }
-    }
-
-    public class GroupHeaderBand : Band
-    {
-        public override BandKind BandKind => BandKind.GroupHeader;
-        public GroupFieldCollection GroupFields { get; } = new GroupFieldCollection();
-        public int Level { get; set; }
-        public GroupUnion GroupUnion { get; set; }
-    }
-
-    public class GroupFooterBand : Band
-    {
-        public override BandKind BandKind => BandKind.GroupFooter;
-        public int Level { get; set; }
-        public GroupFooterUnion GroupUnion { get; set; }
     }
 
     public class BandCollection : IList<Band>, IList
@@ -124,10 +89,6 @@ namespace DevExpress.XtraReports.UI
         void ICollection.CopyTo(Array array, int index) => ((ICollection)items).CopyTo(array, index);
     }
 
-    public class ReportPrintOptions
-    {
-    }
-
     /// <summary>A report or a detail report band: bands over a data source.</summary>
     public class XtraReportBase : Band
     {
@@ -137,31 +98,11 @@ namespace DevExpress.XtraReports.UI
         public string DataMember { get; set; }
         public object DataAdapter { get; set; }
         public string FilterString { get; set; }
-        public ReportPrintOptions ReportPrintOptions { get; } = new ReportPrintOptions();
-
-        // The row being printed (set by the renderer), for GetCurrentColumnValue in BeforePrint handlers.
-        internal object CurrentRowObject;
-        internal int CurrentIndex = -1;
-        internal int CurrentCount;
-        internal Func<object, string, object> CurrentField;
-
-        public int CurrentRowIndex => CurrentIndex;
-        public int RowCount => CurrentCount;
-        public object GetCurrentColumnValue(string columnName) =>
-            CurrentField == null ? null : ReportExpression.Norm(CurrentField(CurrentRowObject, columnName));
-        public T GetCurrentColumnValue<T>(string columnName)
-        {
-            var v = GetCurrentColumnValue(columnName);
-            if (v == null) return default(T);
-            if (v is T t) return t;
-            return (T)Convert.ChangeType(v, typeof(T), System.Globalization.CultureInfo.CurrentCulture);
-        }
     }
 
     public class DetailReportBand : XtraReportBase
     {
         public override BandKind BandKind => BandKind.DetailReport;
-        public int Level { get; set; }
     }
 
     /// <summary>Page margins of a report; designer code gives them as DXMargins or System.Drawing.Printing.Margins.</summary>
@@ -216,9 +157,6 @@ namespace DevExpress.XtraReports.UI
         public string DisplayName { get; set; }
         public PrintingSystemBase PrintingSystem { get; } = new PrintingSystem();
         public PageList Pages => PrintingSystem.Pages;
-        public ExportOptions ExportOptions => PrintingSystem.ExportOptions;
-
-        public event EventHandler DataSourceDemanded;
 
         public void BeginInit() { }
         public void EndInit() { }
@@ -226,7 +164,6 @@ namespace DevExpress.XtraReports.UI
         /// <summary>Renders the report: fills each bound control from the data rows and parameters.</summary>
         public void CreateDocument()
         {
-            DataSourceDemanded?.Invoke(this, EventArgs.Empty);
             var lines = ReportRenderer.Render(this);
             PrintingSystem.Pages.Clear();
             PrintingSystem.Pages.Add(new Page(lines));
@@ -237,13 +174,10 @@ namespace DevExpress.XtraReports.UI
 
         public void ShowPreview() { EnsureDocument(); new DevExpress.XtraPrinting.Preview.PrintPreviewFormEx { PrintingSystem = PrintingSystem }.Show(); }
         public void ShowPreviewDialog() { EnsureDocument(); using (var f = new DevExpress.XtraPrinting.Preview.PrintPreviewFormEx { PrintingSystem = PrintingSystem }) f.ShowDialog(); }
-        public void ShowRibbonPreview() => ShowPreview();
-        public void ShowRibbonPreviewDialog() => ShowPreviewDialog();
 
         /// <summary>Sends the document to the printer stand-in (see PrinterSpool).</summary>
         public void Print() => Print(PrinterName);
         public void Print(string printerName) { EnsureDocument(); PrinterSpool.Print(PrintingSystem, string.IsNullOrEmpty(printerName) ? PrinterName : printerName); }
-        public bool? PrintDialog() { Print(); return true; }
 
         public void ExportToPdf(string path) { EnsureDocument(); PrintingSystem.ExportToPdf(path); }
         public void ExportToPdf(Stream stream) { EnsureDocument(); PrintingSystem.ExportToPdf(stream); }
@@ -260,15 +194,6 @@ namespace DevExpress.XtraReports.UI
         public void ExportToDocx(Stream stream, DocxExportOptions options) => ExportToDocx(stream);
         public void ExportToCsv(string path) { EnsureDocument(); PrintingSystem.ExportToCsv(path); }
         public void ExportToCsv(Stream stream) { EnsureDocument(); PrintingSystem.ExportToCsv(stream); }
-        public void ExportToText(string path) { EnsureDocument(); PrintingSystem.ExportToText(path); }
-        public void ExportToText(Stream stream) { EnsureDocument(); PrintingSystem.ExportToText(stream); }
-        public void ExportToHtml(string path) { EnsureDocument(); PrintingSystem.ExportToHtml(path); }
-        public void ExportToImage(string path) { EnsureDocument(); PrintingSystem.ExportToImage(path); }
-        public void ExportToImage(Stream stream) { EnsureDocument(); PrintingSystem.ExportToImage(stream); }
-        public void ExportToImage(string path, System.Drawing.Imaging.ImageFormat format) { EnsureDocument(); PrintingSystem.ExportToImage(path, format); }
-        public void ExportToImage(Stream stream, System.Drawing.Imaging.ImageFormat format) { EnsureDocument(); PrintingSystem.ExportToImage(stream, format); }
-        public void ExportToImage(string path, ImageExportOptions options) => ExportToImage(path, options?.Format);
-        public void ExportToImage(Stream stream, ImageExportOptions options) => ExportToImage(stream, options?.Format);
     }
 
     /// <summary>The printer stand-in: a printed document is written as a text file into the spool folder

@@ -1,6 +1,6 @@
 // Stand-in for DevExpress.XtraReports.UI report controls (XRControl, XRLabel, XRTable/Row/Cell, XRPanel,
-// XRPictureBox, XRLine, XRShape, XRBarCode, XRPageInfo, XRSubreport, XRRichText, XRCheckBox, ...): plain
-// holders of the layout the designer code sets, plus their bindings, which the renderer evaluates.
+// XRPictureBox, XRLine, XRBarCode, XRTableOfContents, ...): plain holders of the layout the designer code
+// sets, plus their expression bindings, which the renderer evaluates.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -15,28 +15,11 @@ namespace DevExpress.XtraReports.UI
 {
     public delegate void BeforePrintEventHandler(object sender, CancelEventArgs e);
 
-    public class PrintOnPageEventArgs : EventArgs
-    {
-        public PrintOnPageEventArgs(int pageIndex, int pageCount) { PageIndex = pageIndex; PageCount = pageCount; }
-        public int PageIndex { get; }
-        public int PageCount { get; }
-        public bool Cancel { get; set; }
-    }
-    public delegate void PrintOnPageEventHandler(object sender, PrintOnPageEventArgs e);
-
     public enum VerticalAnchorStyles { None = 0, Top = 1, Bottom = 2, Both = 3 }
     public enum ReportUnit { HundredthsOfAnInch, TenthsOfAMillimeter, Pixels }
     public enum RightToLeft { Inherit, No, Yes }
     public enum RightToLeftLayout { No, Yes }
-    public enum LineDirection { Horizontal, Vertical, Slant, BackSlant }
-    public enum LineStyle { Solid, Dash, Dot, DashDot, DashDotDot }
     public enum SummaryRunning { None, Group, Page, Report }
-    public enum SummaryFunc { Sum, Avg, Count, Max, Min, RecordNumber, Median, Percentage, RunningSum, DCount, DSum, DAvg, Custom }
-    public enum XRColumnSortOrder { None, Ascending, Descending }
-    public enum PageBreak { None, BeforeBand, AfterBand, BeforeBandExceptFirstEntry, AfterBandExceptLastEntry }
-    public enum GroupUnion { None, WholePage, WithFirstDetail }
-    public enum GroupFooterUnion { None, WithLastDetail }
-    public enum TextFitMode { None, GrowOnly, ShrinkOnly, ShrinkAndGrow }
 
     public class StylePriority
     {
@@ -59,7 +42,6 @@ namespace DevExpress.XtraReports.UI
         public Color BorderColor { get; set; }
         public BorderSide Borders { get; set; }
         public float BorderWidth { get; set; }
-        public BorderDashStyle BorderDashStyle { get; set; }
         public DXFont Font { get; set; }
         public PaddingInfo Padding { get; set; }
         public TextAlignment TextAlignment { get; set; }
@@ -70,11 +52,6 @@ namespace DevExpress.XtraReports.UI
     {
         public XRControlStyle this[string name] => this.FirstOrDefault(s => s.Name == name);
         public void AddRange(XRControlStyle[] styles) => base.AddRange(styles);
-    }
-
-    public class XRControlStyles
-    {
-        public string Style { get; set; }
     }
 
     /// <summary>A binding of a control property to an expression, evaluated before the control prints.</summary>
@@ -94,39 +71,9 @@ namespace DevExpress.XtraReports.UI
         public void AddRange(ExpressionBinding[] bindings) => base.AddRange(bindings);
     }
 
-    /// <summary>A classic data binding: a property shown from a data member, with an optional format string.</summary>
-    public class XRBinding
-    {
-        public XRBinding(string propertyName, object dataSource, string dataMember) : this(propertyName, dataSource, dataMember, null) { }
-        public XRBinding(string propertyName, object dataSource, string dataMember, string formatString)
-        { PropertyName = propertyName; DataSource = dataSource; DataMember = dataMember; FormatString = formatString; }
-        public XRBinding(DevExpress.XtraReports.Parameters.Parameter parameter, string propertyName, string formatString)
-        { Parameter = parameter; PropertyName = propertyName; FormatString = formatString; }
-        public string PropertyName { get; }
-        public object DataSource { get; }
-        public string DataMember { get; }
-        public string FormatString { get; set; }
-        public DevExpress.XtraReports.Parameters.Parameter Parameter { get; }
-    }
-
-    public class XRBindingCollection : List<XRBinding>
-    {
-        public XRBinding this[string propertyName] => this.FirstOrDefault(b => b.PropertyName == propertyName);
-        public XRBinding Add(string propertyName, object dataSource, string dataMember)
-        { var b = new XRBinding(propertyName, dataSource, dataMember); Add(b); return b; }
-        public XRBinding Add(string propertyName, object dataSource, string dataMember, string formatString)
-        { var b = new XRBinding(propertyName, dataSource, dataMember, formatString); Add(b); return b; }
-        public void AddRange(XRBinding[] bindings) => base.AddRange(bindings);
-    }
-
     public class XRSummary
     {
-        public XRSummary() { }
-        public XRSummary(SummaryRunning running) { Running = running; }
-        public XRSummary(SummaryRunning running, SummaryFunc func, string formatString) { Running = running; Func = func; FormatString = formatString; }
         public SummaryRunning Running { get; set; }
-        public SummaryFunc Func { get; set; }
-        public string FormatString { get; set; }
     }
 
     public class FormattingRule : Component
@@ -190,7 +137,6 @@ namespace DevExpress.XtraReports.UI
         public XRControl Parent { get; internal set; }
         public XRControlCollection Controls { get; }
         public ExpressionBindingCollection ExpressionBindings { get; } = new ExpressionBindingCollection();
-        public XRBindingCollection DataBindings { get; } = new XRBindingCollection();
 
         public PointFloat LocationFloat { get; set; }
         public SizeF SizeF { get; set; }
@@ -198,7 +144,6 @@ namespace DevExpress.XtraReports.UI
         public float TopF { get => LocationFloat.Y; set => LocationFloat = new PointFloat(LocationFloat.X, value); }
         public virtual float WidthF { get => SizeF.Width; set => SizeF = new SizeF(value, SizeF.Height); }
         public virtual float HeightF { get => SizeF.Height; set => SizeF = new SizeF(SizeF.Width, value); }
-        public RectangleF BoundsF { get => new RectangleF(LeftF, TopF, WidthF, HeightF); set { LocationFloat = new PointFloat(value.X, value.Y); SizeF = value.Size; } }
         public int Width { get => (int)Math.Round(WidthF); set => WidthF = value; }
         public int Height { get => (int)Math.Round(HeightF); set => HeightF = value; }
         public float Dpi { get; set; } = 100f;
@@ -210,22 +155,18 @@ namespace DevExpress.XtraReports.UI
         public Color BorderColor { get; set; }
         public BorderSide Borders { get; set; }
         public float BorderWidth { get; set; }
-        public BorderDashStyle BorderDashStyle { get; set; }
         public PaddingInfo Padding { get; set; }
         public TextAlignment TextAlignment { get; set; }
         public StylePriority StylePriority { get; } = new StylePriority();
         public string StyleName { get; set; }
         public string OddStyleName { get; set; }
         public string EvenStyleName { get; set; }
-        public XRControlStyles Styles { get; } = new XRControlStyles();
         public bool CanGrow { get; set; } = true;
         public bool WordWrap { get; set; } = true;
         public string TextFormatString { get; set; }
         public RightToLeft RightToLeft { get; set; }
 
         public event BeforePrintEventHandler BeforePrint;
-        public event EventHandler AfterPrint;
-        public event PrintOnPageEventHandler PrintOnPage;
 
         /// <summary>Raises BeforePrint; true when a handler cancelled printing of the control.</summary>
         internal bool RaiseBeforePrint()
@@ -236,9 +177,6 @@ namespace DevExpress.XtraReports.UI
             h(this, e);
             return e.Cancel;
         }
-        internal void RaiseAfterPrint() => AfterPrint?.Invoke(this, EventArgs.Empty);
-        internal void RaisePrintOnPage(int index, int count) => PrintOnPage?.Invoke(this, new PrintOnPageEventArgs(index, count));
-
 
         /// <summary>The band this control lies on.</summary>
         public Band Band
@@ -257,16 +195,6 @@ namespace DevExpress.XtraReports.UI
             {
                 for (var c = Parent; c != null; c = c.Parent) if (c is XtraReportBase r) return r;
                 return this as XtraReportBase;
-            }
-        }
-
-        public XtraReport RootReport
-        {
-            get
-            {
-                XtraReport last = null;
-                for (var c = (XRControl)this; c != null; c = c.Parent) if (c is XtraReport r) last = r;
-                return last;
             }
         }
 
@@ -300,16 +228,12 @@ namespace DevExpress.XtraReports.UI
     public class XRLabel : XRControl
     {
         public bool Multiline { get; set; }
-        public bool AutoWidth { get; set; }
         public XRSummary Summary { get; set; }
-        public TextFitMode TextFitMode { get; set; }
-        public string Lines { get; set; }
     }
 
     public class XRTableCell : XRLabel
     {
         public double Weight { get; set; } = 1d;
-        public int RowSpan { get; set; } = 1;
         public XRTableRow Row => Parent as XRTableRow;
     }
 
@@ -336,7 +260,6 @@ namespace DevExpress.XtraReports.UI
         internal XRTableRowCollection(XRTable owner) { this.owner = owner; }
         public new void Add(XRTableRow row) { owner.Controls.Add(row); base.Add(row); }
         public void AddRange(XRTableRow[] rows) { foreach (var r in rows) Add(r); }
-        public XRTableRow LastRow => Count > 0 ? this[Count - 1] : null;
     }
 
     public class XRTable : XRControl, ISupportInitialize
@@ -358,71 +281,16 @@ namespace DevExpress.XtraReports.UI
         public Image Image { get => ImageSource?.Image; set => ImageSource = value == null ? null : new DevExpress.XtraPrinting.Drawing.ImageSource(value); }
         public DevExpress.XtraPrinting.Drawing.ImageSource ImageSource { get; set; }
         public ImageSizeMode Sizing { get; set; }
-        public ImageAlignment ImageAlignment { get; set; }
     }
-
-    public enum ImageAlignment { Default, TopLeft, TopCenter, TopRight, MiddleLeft, MiddleCenter, MiddleRight, BottomLeft, BottomCenter, BottomRight }
 
     public class XRLine : XRControl
     {
-        public LineDirection LineDirection { get; set; }
-        public System.Drawing.Drawing2D.DashStyle LineStyle { get; set; }
-        public float LineWidth { get; set; } = 1f;
-    }
-
-    public class XRShape : XRControl
-    {
-        public float LineWidth { get; set; } = 1f;
-        public Color FillColor { get; set; }
     }
 
     public class XRBarCode : XRControl
     {
         public DevExpress.XtraPrinting.BarCode.BarCodeGeneratorBase Symbology { get; set; }
         public bool AutoModule { get; set; }
-        public float Module { get; set; } = 2f;
-        public string Alignment { get; set; }
-    }
-
-    public class XRPageInfo : XRLabel
-    {
-        public PageInfo PageInfo { get; set; } = PageInfo.NumberOfTotal;
-        public int StartPageNumber { get; set; } = 1;
-        public RunningBand RunningBand { get; set; }
-    }
-
-    public class RunningBand { }
-
-    public class XRCheckBox : XRLabel
-    {
-        public bool Checked { get; set; }
-        public CheckState CheckState { get => Checked ? CheckState.Checked : CheckState.Unchecked; set => Checked = value == CheckState.Checked; }
-    }
-    public enum CheckState { Unchecked, Checked, Indeterminate }
-
-    public class XRRichText : XRLabel
-    {
-        public string Rtf { get; set; }
-        public string Html { get; set; }
-    }
-
-    public class XRPageBreak : XRControl { }
-
-    public class XRParameterBinding
-    {
-        public XRParameterBinding() { }
-        public XRParameterBinding(string parameterName, DevExpress.XtraReports.Parameters.Parameter parameter) { ParameterName = parameterName; Parameter = parameter; }
-        public XRParameterBinding(string parameterName, object dataSource, string dataMember) { ParameterName = parameterName; DataSource = dataSource; DataMember = dataMember; }
-        public string ParameterName { get; set; }
-        public DevExpress.XtraReports.Parameters.Parameter Parameter { get; set; }
-        public object DataSource { get; set; }
-        public string DataMember { get; set; }
-    }
-
-    public class XRSubreport : XRControl
-    {
-        public XtraReport ReportSource { get; set; }
-        public List<XRParameterBinding> ParameterBindings { get; } = new List<XRParameterBinding>();
     }
 
     public class XRTableOfContentsLevel
@@ -430,8 +298,6 @@ namespace DevExpress.XtraReports.UI
         public float Height { get; set; }
         public PaddingInfo Padding { get; set; }
         public string Text { get; set; }
-        public DXFont Font { get; set; }
-        public float Indent { get; set; }
     }
 
     public class XRTableOfContents : XRControl
@@ -457,16 +323,10 @@ namespace DevExpress.XtraReports.UI
 
     public class CalculatedField : Component
     {
-        public CalculatedField() { }
-        public CalculatedField(object dataSource, string dataMember) { DataSource = dataSource; DataMember = dataMember; }
         public string Name { get; set; }
-        public string DisplayName { get; set; }
         public string Expression { get; set; }
         public string DataMember { get; set; }
-        public object DataSource { get; set; }
-        public FieldType FieldType { get; set; }
     }
-    public enum FieldType { None, String, DateTime, TimeSpan, Byte, Int16, Int32, Float, Double, Decimal, Boolean, Guid, Int64 }
 
     public class CalculatedFieldCollection : List<CalculatedField>
     {

@@ -1,7 +1,7 @@
-// Stand-in for DevExpress.DataAccess (Sql data source with custom and stored-procedure queries, connection
-// parameters, expression-valued query parameters). When a connection string can be had (connection
-// parameters, or the named connection in the program's configuration file) Fill runs the queries through
-// System.Data.SqlClient; otherwise the data source stays inert and yields empty tables.
+// Stand-in for DevExpress.DataAccess (Sql data source with custom and stored-procedure queries and
+// expression-valued query parameters, object data source). When the named connection is in the program's
+// configuration file, Fill runs the queries through System.Data.SqlClient; otherwise the data source stays
+// inert and yields empty tables.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -22,37 +22,16 @@ namespace DevExpress.DataAccess
     {
         public Expression() { }
         public Expression(string expressionString) : this(expressionString, typeof(object)) { }
-        public Expression(string expressionString, Type resultType) { ExpressionString = expressionString; ResultType = resultType; }
+        public Expression(string expressionString, Type resultType) { ExpressionString = expressionString; }
         public string ExpressionString { get; set; }
-        public Type ResultType { get; set; }
         public override string ToString() => ExpressionString;
     }
 }
 
+// SelvaVan's MAIN_Reports imports this namespace (its connection parameter types are used nowhere).
 namespace DevExpress.DataAccess.ConnectionParameters
 {
     public abstract class DataConnectionParametersBase { }
-
-    public enum MsSqlAuthorizationType { Windows, SqlServer }
-
-    public class MsSqlConnectionParameters : DataConnectionParametersBase
-    {
-        public MsSqlConnectionParameters() { }
-        public MsSqlConnectionParameters(string serverName, string databaseName, string userName, string password, MsSqlAuthorizationType authorizationType)
-        { ServerName = serverName; DatabaseName = databaseName; UserName = userName; Password = password; AuthorizationType = authorizationType; }
-        public string ServerName { get; set; }
-        public string DatabaseName { get; set; }
-        public string UserName { get; set; }
-        public string Password { get; set; }
-        public MsSqlAuthorizationType AuthorizationType { get; set; }
-    }
-
-    public class CustomStringConnectionParameters : DataConnectionParametersBase
-    {
-        public CustomStringConnectionParameters() { }
-        public CustomStringConnectionParameters(string connectionString) { ConnectionString = connectionString; }
-        public string ConnectionString { get; set; }
-    }
 }
 
 namespace DevExpress.DataAccess.Sql
@@ -107,12 +86,9 @@ namespace DevExpress.DataAccess.Sql
         public SqlDataSource() { }
         public SqlDataSource(IContainer container) { container?.Add(this); }
         public SqlDataSource(string connectionName) { ConnectionName = connectionName; }
-        public SqlDataSource(DataConnectionParametersBase connectionParameters) { ConnectionParameters = connectionParameters; }
-        public SqlDataSource(string connectionName, DataConnectionParametersBase connectionParameters) { ConnectionName = connectionName; ConnectionParameters = connectionParameters; }
 
         public string Name { get; set; }
         public string ConnectionName { get; set; }
-        public DataConnectionParametersBase ConnectionParameters { get; set; }
         public SqlQueryCollection Queries { get; } = new SqlQueryCollection();
         public string ResultSchemaSerializable { get; set; }
         /// <summary>The tables the last Fill produced, one per query, named after it.</summary>
@@ -127,23 +103,11 @@ namespace DevExpress.DataAccess.Sql
             return Result;
         }
 
-        /// <summary>The connection string from the connection parameters or the named connection; null when none.</summary>
-        public string ResolveConnectionString()
+        /// <summary>The connection string of the named connection; null when none.</summary>
+        string ResolveConnectionString()
         {
             string cs = null;
-            switch (ConnectionParameters)
-            {
-                case MsSqlConnectionParameters ms:
-                    var b = new SqlConnectionStringBuilder { DataSource = ms.ServerName ?? "", InitialCatalog = ms.DatabaseName ?? "" };
-                    if (ms.AuthorizationType == MsSqlAuthorizationType.Windows) b.IntegratedSecurity = true;
-                    else { b.UserID = ms.UserName ?? ""; b.Password = ms.Password ?? ""; }
-                    cs = b.ConnectionString;
-                    break;
-                case CustomStringConnectionParameters custom:
-                    cs = custom.ConnectionString;
-                    break;
-            }
-            if (cs == null && !string.IsNullOrEmpty(ConnectionName))
+            if (!string.IsNullOrEmpty(ConnectionName))
                 cs = ConfigurationManager.ConnectionStrings[ConnectionName]?.ConnectionString;
             if (string.IsNullOrWhiteSpace(cs)) return null;
             var builder = new DbConnectionStringBuilder { ConnectionString = cs };
@@ -194,7 +158,6 @@ namespace DevExpress.DataAccess.ObjectBinding
         public string Name { get; set; }
         public object DataSource { get; set; }
         public string DataMember { get; set; }
-        public object Constructor { get; set; }
 
         public void Fill() { }
 

@@ -1,6 +1,6 @@
 // Part of the DevExpress XtraReports stand-in: report layouts (SaveLayout / LoadLayout). The stand-in keeps a
 // layout as its own plain XML: the report's simple settings, parameters, calculated fields and the tree of
-// bands and controls with their simple settings, expression bindings, data bindings and group fields.
+// bands and controls with their simple settings, expression bindings and summaries.
 // Layouts written by the DevExpress designer itself cannot be read (an error names the file's root).
 using System;
 using System.Collections.Generic;
@@ -19,7 +19,7 @@ namespace DevExpress.XtraReports.Native
     internal static class LayoutSerializer
     {
         const string Root = "XtraReportsLayout";
-        static readonly string[] Skipped = { "DataSource", "DataAdapter", "Parent", "Site", "Tag", "RootReport", "Report", "Band", "WidthF", "LeftF", "TopF", "BoundsF", "CurrentRowIndex", "RowCount" };
+        static readonly string[] Skipped = { "DataSource", "DataAdapter", "Parent", "Site", "Tag", "Report", "Band", "WidthF", "LeftF", "TopF" };
 
         public static void Save(XtraReport report, Stream stream)
         {
@@ -43,12 +43,8 @@ namespace DevExpress.XtraReports.Native
                   new XAttribute("W", c.SizeF.Width.ToString(CultureInfo.InvariantCulture)), new XAttribute("H", c.HeightF.ToString(CultureInfo.InvariantCulture)));
             foreach (var b in c.ExpressionBindings)
                 e.Add(new XElement("Binding", new XAttribute("Event", b.EventName ?? "BeforePrint"), new XAttribute("Property", b.PropertyName ?? ""), new XAttribute("Expression", b.Expression ?? "")));
-            foreach (var b in c.DataBindings.Where(b => b.Parameter == null))
-                e.Add(new XElement("DataBinding", new XAttribute("Property", b.PropertyName ?? ""), new XAttribute("Member", b.DataMember ?? ""), new XAttribute("Format", b.FormatString ?? "")));
-            IEnumerable<GroupField> fields = c is GroupHeaderBand g ? g.GroupFields : c is DetailBand d ? d.SortFields : Enumerable.Empty<GroupField>();
-            foreach (var f in fields) e.Add(new XElement("GroupField", new XAttribute("Field", f.FieldName ?? ""), new XAttribute("Order", f.SortOrder)));
             if (c is XRLabel l && l.Summary != null)
-                e.Add(new XElement("Summary", new XAttribute("Running", l.Summary.Running), new XAttribute("Func", l.Summary.Func), new XAttribute("Format", l.Summary.FormatString ?? "")));
+                e.Add(new XElement("Summary", new XAttribute("Running", l.Summary.Running)));
             foreach (XRControl child in c.Controls) e.Add(WriteControl(child));
             return e;
         }
@@ -113,17 +109,9 @@ namespace DevExpress.XtraReports.Native
             c.HeightF = F(e, "H");
             foreach (var b in e.Elements("Binding"))
                 c.ExpressionBindings.Add(new ExpressionBinding((string)b.Attribute("Event"), (string)b.Attribute("Property"), (string)b.Attribute("Expression")));
-            foreach (var b in e.Elements("DataBinding"))
-                c.DataBindings.Add((string)b.Attribute("Property"), null, (string)b.Attribute("Member"), string.IsNullOrEmpty((string)b.Attribute("Format")) ? null : (string)b.Attribute("Format"));
-            foreach (var f in e.Elements("GroupField"))
-            {
-                var gf = new GroupField((string)f.Attribute("Field"), (XRColumnSortOrder)Enum.Parse(typeof(XRColumnSortOrder), (string)f.Attribute("Order")));
-                if (c is GroupHeaderBand g) g.GroupFields.Add(gf); else if (c is DetailBand d) d.SortFields.Add(gf);
-            }
             var s = e.Element("Summary");
             if (s != null && c is XRLabel l)
-                l.Summary = new XRSummary((SummaryRunning)Enum.Parse(typeof(SummaryRunning), (string)s.Attribute("Running")),
-                                          (SummaryFunc)Enum.Parse(typeof(SummaryFunc), (string)s.Attribute("Func")), string.IsNullOrEmpty((string)s.Attribute("Format")) ? null : (string)s.Attribute("Format"));
+                l.Summary = new XRSummary { Running = (SummaryRunning)Enum.Parse(typeof(SummaryRunning), (string)s.Attribute("Running")) };
             foreach (var child in e.Elements("Control")) Attach(c, ReadControl(child));
             return c;
         }

@@ -124,11 +124,9 @@ namespace DevExpress.XtraReports.UI
         public ReportPrintTool(XtraReport report, bool createDocumentIfEmpty)
         {
             Report = report;
-            CreateDocumentIfEmpty = createDocumentIfEmpty;
             PreviewForm = new PrintPreviewFormEx { PrintingSystem = report.PrintingSystem };
         }
         public XtraReport Report { get; }
-        public bool CreateDocumentIfEmpty { get; }
         public PrintPreviewFormEx PreviewForm { get; }
         public PrintingSystemBase PrintingSystem => Report.PrintingSystem;
 
@@ -140,11 +138,8 @@ namespace DevExpress.XtraReports.UI
 
         public void ShowPreview() { Ensure(); PreviewForm.Show(); }
         public void ShowPreviewDialog() { Ensure(); PreviewForm.ShowDialog(); }
-        public void ShowRibbonPreview() => ShowPreview();
-        public void ShowRibbonPreviewDialog() => ShowPreviewDialog();
         public void Print() { Ensure(); Report.Print(); }
         public void Print(string printerName) { Ensure(); Report.Print(printerName); }
-        public bool? PrintDialog() { Print(); return true; }
         public void ClosePreview() => PreviewForm.Close();
         public void Dispose() => PreviewForm.Dispose();
     }

@@ -1,6 +1,6 @@
 // Stand-in for DevExpress.XtraPrinting: the printing system, its document and pages, export options and
 // the layout value types reports use. A document here is plain text: one Page holds the lines a report
-// rendered; exports write that text as a text file, a plain PDF page, a worksheet or an image.
+// rendered; exports write that text as a plain PDF, a worksheet, a Word document or CSV.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -21,13 +21,9 @@ namespace DevExpress.XtraPrinting
     [Flags]
     public enum BorderSide { None = 0, Left = 1, Top = 2, Right = 4, Bottom = 8, All = 15 }
 
-    public enum BorderDashStyle { Solid, Dash, Dot, DashDot, DashDotDot, Double, Inset, Outset }
-
     public enum ImageSizeMode { Normal, StretchImage, AutoSize, CenterImage, ZoomImage, Squeeze, Cover, Tile }
 
     public enum PageViewMode { SinglePage, PageWidth, Wide, Columns, TwoPages }
-
-    public enum PageInfo { None, Number, NumberOfTotal, RomLowNumber, RomHiNumber, DateTime, UserName, Total }
 
     public struct PaddingInfo
     {
@@ -84,7 +80,6 @@ namespace DevExpress.XtraPrinting
         public float ScaleFactor { get; set; } = 1f;
         public int AutoFitToPagesWidth { get; set; }
         public string Name { get; set; }
-        public int PageCount => owner.Pages.Count;
         public bool IsEmpty => owner.Pages.Count == 0;
         /// <summary>The whole rendered text (all pages, one after another).</summary>
         public string Text => string.Join(Environment.NewLine, owner.Pages.Select(p => p.Text));
@@ -99,7 +94,6 @@ namespace DevExpress.XtraPrinting
         public bool ShowMarginsWarning { get; set; } = true;
         public bool ShowPrintStatusDialog { get; set; } = true;
         public bool ContinuousPageNumbering { get; set; }
-        public ExportOptions ExportOptions { get; } = new ExportOptions();
         public DevExpress.XtraPrinting.Drawing.PageWatermark Watermark { get; } = new DevExpress.XtraPrinting.Drawing.PageWatermark();
 
         /// <summary>Raised when printing starts; handlers may change the print document's settings (printer, copies).</summary>
@@ -130,21 +124,14 @@ namespace DevExpress.XtraPrinting
         public void ExportToPdf(Stream stream, PdfExportOptions options) => PlainExport.Pdf(AllLines, stream, options);
         public void ExportToDocx(string path) => PlainExport.Docx(AllLines, path);
         public void ExportToDocx(Stream stream) => PlainExport.Docx(AllLines, stream);
-        public void ExportToXlsx(string path) => PlainExport.Xlsx(AllLines, path, null);
-        public void ExportToXlsx(Stream stream) => PlainExport.Xlsx(AllLines, stream, null);
-        public void ExportToXlsx(string path, XlsxExportOptions options) => PlainExport.Xlsx(AllLines, path, options?.SheetName);
-        public void ExportToXlsx(Stream stream, XlsxExportOptions options) => PlainExport.Xlsx(AllLines, stream, options?.SheetName);
-        public void ExportToXls(string path) => PlainExport.Xlsx(AllLines, path, null);
-        public void ExportToXls(Stream stream) => PlainExport.Xlsx(AllLines, stream, null);
+        public void ExportToXlsx(string path) => PlainExport.Xlsx(AllLines, path);
+        public void ExportToXlsx(Stream stream) => PlainExport.Xlsx(AllLines, stream);
+        public void ExportToXlsx(string path, XlsxExportOptions options) => PlainExport.Xlsx(AllLines, path);
+        public void ExportToXlsx(Stream stream, XlsxExportOptions options) => PlainExport.Xlsx(AllLines, stream);
+        public void ExportToXls(string path) => PlainExport.Xlsx(AllLines, path);
+        public void ExportToXls(Stream stream) => PlainExport.Xlsx(AllLines, stream);
         public void ExportToCsv(string path) => PlainExport.Csv(AllLines, path);
         public void ExportToCsv(Stream stream) => PlainExport.Csv(AllLines, stream);
-        public void ExportToText(string path) => PlainExport.Text(AllLines, path);
-        public void ExportToText(Stream stream) => PlainExport.Text(AllLines, stream);
-        public void ExportToHtml(string path) => PlainExport.Html(AllLines, path);
-        public void ExportToImage(string path) => PlainExport.Image(AllLines, path);
-        public void ExportToImage(Stream stream) => PlainExport.Image(AllLines, stream, System.Drawing.Imaging.ImageFormat.Png);
-        public void ExportToImage(string path, System.Drawing.Imaging.ImageFormat format) => PlainExport.Image(AllLines, path, format);
-        public void ExportToImage(Stream stream, System.Drawing.Imaging.ImageFormat format) => PlainExport.Image(AllLines, stream, format);
     }
 
     public class PrintingSystem : PrintingSystemBase
@@ -158,15 +145,9 @@ namespace DevExpress.XtraPrinting
     public class PdfDocumentOptions
     {
         public string Application { get; set; }
-        public string Author { get; set; }
-        public string Title { get; set; }
-        public string Subject { get; set; }
-        public string Keywords { get; set; }
-        public string Producer { get; set; }
     }
     public class PdfExportOptions : ExportOptionsBase
     {
-        public string PageRange { get; set; }
         public PdfJpegImageQuality ImageQuality { get; set; } = PdfJpegImageQuality.Highest;
         public PdfDocumentOptions DocumentOptions { get; } = new PdfDocumentOptions();
     }
@@ -177,37 +158,13 @@ namespace DevExpress.XtraPrinting
         public System.Drawing.Printing.PrintDocument PrintDocument { get; }
     }
     public delegate void PrintDocumentEventHandler(object sender, PrintDocumentEventArgs e);
-    public enum TextExportMode { Value, Text }
     public class XlsxExportOptions : ExportOptionsBase
     {
-        public XlsxExportOptions() { }
-        public XlsxExportOptions(TextExportMode mode) { TextExportMode = mode; }
-        public string SheetName { get; set; }
-        public TextExportMode TextExportMode { get; set; }
         public bool ShowGridLines { get; set; }
         public bool RawDataMode { get; set; }
     }
     public class DocxExportOptions : ExportOptionsBase
     {
-    }
-    public class CsvExportOptions : ExportOptionsBase
-    {
-        public string Separator { get; set; } = ",";
-        public Encoding Encoding { get; set; } = Encoding.UTF8;
-    }
-    public class ImageExportOptions : ExportOptionsBase
-    {
-        public ImageExportOptions() { }
-        public ImageExportOptions(System.Drawing.Imaging.ImageFormat format) { Format = format; }
-        public System.Drawing.Imaging.ImageFormat Format { get; set; } = System.Drawing.Imaging.ImageFormat.Png;
-        public int Resolution { get; set; } = 96;
-    }
-    public class ExportOptions
-    {
-        public PdfExportOptions Pdf { get; } = new PdfExportOptions();
-        public XlsxExportOptions Xlsx { get; } = new XlsxExportOptions();
-        public CsvExportOptions Csv { get; } = new CsvExportOptions();
-        public ImageExportOptions Image { get; } = new ImageExportOptions();
     }
 
     /// <summary>Writes rendered lines in the plain formats the exports offer.</summary>
@@ -220,14 +177,6 @@ namespace DevExpress.XtraPrinting
             using (var fs = File.Create(path)) write(fs);
         }
 
-        public static void Text(string[] lines, string path) => ToFile(path, s => Text(lines, s));
-        public static void Text(string[] lines, Stream stream)
-        {
-            var bytes = new UTF8Encoding(false).GetBytes(string.Join(Environment.NewLine, lines) + Environment.NewLine);
-            stream.Write(bytes, 0, bytes.Length);
-            stream.Flush();
-        }
-
         public static void Csv(string[] lines, string path) => ToFile(path, s => Csv(lines, s));
         public static void Csv(string[] lines, Stream stream)
         {
@@ -238,19 +187,12 @@ namespace DevExpress.XtraPrinting
             stream.Write(bytes, 0, bytes.Length);
         }
 
-        public static void Html(string[] lines, string path) => ToFile(path, s =>
-        {
-            var body = System.Net.WebUtility.HtmlEncode(string.Join("\n", lines));
-            var bytes = Encoding.UTF8.GetBytes("<!DOCTYPE html><html><head><meta charset=\"utf-8\"></head><body><pre>" + body + "</pre></body></html>");
-            s.Write(bytes, 0, bytes.Length);
-        });
-
-        public static void Xlsx(string[] lines, string path, string sheet) => ToFile(path, s => Xlsx(lines, s, sheet));
-        public static void Xlsx(string[] lines, Stream stream, string sheet)
+        public static void Xlsx(string[] lines, string path) => ToFile(path, s => Xlsx(lines, s));
+        public static void Xlsx(string[] lines, Stream stream)
         {
             using (var wb = new ClosedXML.Excel.XLWorkbook())
             {
-                var ws = wb.Worksheets.Add(string.IsNullOrEmpty(sheet) ? "Sheet1" : sheet);
+                var ws = wb.Worksheets.Add("Sheet1");
                 for (int r = 0; r < lines.Length; r++)
                 {
                     var cells = lines[r].Split('\t');
@@ -277,36 +219,6 @@ namespace DevExpress.XtraPrinting
             ms.CopyTo(stream);
         }
 
-        public static void Image(string[] lines, string path) =>
-            Image(lines, path, ImageFormatFor(path));
-        public static void Image(string[] lines, string path, System.Drawing.Imaging.ImageFormat format) =>
-            ToFile(path, s => Image(lines, s, format));
-        public static void Image(string[] lines, Stream stream, System.Drawing.Imaging.ImageFormat format)
-        {
-            using (var font = new Font(FontFamily.GenericMonospace, 10f))
-            {
-                int lineHeight = 18, width = 800, height = Math.Max(1, lines.Length) * lineHeight + 20;
-                using (var bmp = new Bitmap(width, height))
-                using (var g = Graphics.FromImage(bmp))
-                {
-                    g.Clear(Color.White);
-                    for (int i = 0; i < lines.Length; i++) g.DrawString(lines[i], font, Brushes.Black, 10, 10 + i * lineHeight);
-                    bmp.Save(stream, format ?? System.Drawing.Imaging.ImageFormat.Png);
-                }
-            }
-        }
-        static System.Drawing.Imaging.ImageFormat ImageFormatFor(string path)
-        {
-            switch (Path.GetExtension(path ?? "").ToLowerInvariant())
-            {
-                case ".jpg": case ".jpeg": return System.Drawing.Imaging.ImageFormat.Jpeg;
-                case ".bmp": return System.Drawing.Imaging.ImageFormat.Bmp;
-                case ".gif": return System.Drawing.Imaging.ImageFormat.Gif;
-                case ".tif": case ".tiff": return System.Drawing.Imaging.ImageFormat.Tiff;
-                default: return System.Drawing.Imaging.ImageFormat.Png;
-            }
-        }
-
         /// <summary>A plain PDF: A4 pages of text lines in Helvetica (characters outside Latin-1 become '?').</summary>
         public static void Pdf(string[] lines, string path, PdfExportOptions options) => ToFile(path, s => Pdf(lines, s, options));
         public static void Pdf(string[] lines, Stream stream, PdfExportOptions options)
@@ -321,11 +233,9 @@ namespace DevExpress.XtraPrinting
             var kids = string.Join(" ", pages.Select((p, i) => (4 + 2 * i) + " 0 R"));
             objects.Add("<< /Type /Pages /Kids [" + kids + "] /Count " + pages.Count + " >>");
             objects.Add("<< /Type /Font /Subtype /Type1 /BaseFont /Helvetica /Encoding /WinAnsiEncoding >>");
-            var info = options?.DocumentOptions;
-            var infoEntries = new[] { ("Creator", info?.Application), ("Author", info?.Author), ("Title", info?.Title), ("Subject", info?.Subject), ("Keywords", info?.Keywords), ("Producer", info?.Producer) }
-                .Where(e => !string.IsNullOrEmpty(e.Item2)).Select(e => "/" + e.Item1 + " (" + PdfEscape(e.Item2) + ")").ToList();
+            var creator = options?.DocumentOptions.Application;
             int infoObject = 0;
-            if (infoEntries.Count > 0) { objects.Add("<< " + string.Join(" ", infoEntries) + " >>"); infoObject = objects.Count; }
+            if (!string.IsNullOrEmpty(creator)) { objects.Add("<< /Creator (" + PdfEscape(creator) + ") >>"); infoObject = objects.Count; }
             int firstPage = objects.Count + 1;
             kids = string.Join(" ", pages.Select((p, i) => (firstPage + 2 * i) + " 0 R"));
             objects[1] = "<< /Type /Pages /Kids [" + kids + "] /Count " + pages.Count + " >>";
@@ -379,7 +289,6 @@ namespace DevExpress.XtraPrinting.Drawing
         public int TextTransparency { get; set; } = 50;
         public bool ShowBehind { get; set; } = true;
         public Font Font { get; set; } = new Font(FontFamily.GenericSansSerif, 36f);
-        public string PageRange { get; set; }
     }
 
     public class PageWatermark : Watermark { }
@@ -389,10 +298,8 @@ namespace DevExpress.XtraPrinting.Drawing
     {
         public ImageSource(Image image) { Image = image; }
         public ImageSource(string kind, string base64) { Kind = kind; Data = base64; }
-        public ImageSource(bool useSvg, byte[] data) { Kind = useSvg ? "svg" : "img"; Bytes = data; }
         public string Kind { get; }
         public string Data { get; }
-        public byte[] Bytes { get; }
         Image image;
         public Image Image
         {
@@ -400,14 +307,13 @@ namespace DevExpress.XtraPrinting.Drawing
             {
                 if (image == null && Kind != "svg")
                 {
-                    var bytes = Bytes ?? (string.IsNullOrEmpty(Data) ? null : Convert.FromBase64String(Data));
+                    var bytes = string.IsNullOrEmpty(Data) ? null : Convert.FromBase64String(Data);
                     if (bytes != null) image = System.Drawing.Image.FromStream(new MemoryStream(bytes));
                 }
                 return image;
             }
             private set => image = value;
         }
-        public static ImageSource FromFile(string path) => new ImageSource(System.Drawing.Image.FromFile(path));
     }
 }
 

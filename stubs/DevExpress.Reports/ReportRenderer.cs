@@ -1,7 +1,7 @@
 // Part of the DevExpress XtraReports stand-in: the plain renderer. It walks a report's bands in print order
-// (margins, report header, page header, group headers, one detail band per data row with its detail
-// reports, group footers, report footer, page footer), evaluates every control's bindings against the
-// current row and the parameters, and writes each band as plain text lines (no layout fidelity).
+// (margins, page header, report header, one detail band per data row with its detail reports, report footer,
+// page footer), evaluates every control's expression bindings against the current row and the parameters,
+// and writes each band as plain text lines (no layout fidelity).
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -25,7 +25,6 @@ namespace DevExpress.XtraReports.Native
             if (report.RaiseBeforePrint()) return lines;
             var rows = DataRows.Resolve(report.DataSource, report.DataMember, report.DataAdapter, report);
             new Run(report).RenderReportBase(report, rows, lines);
-            report.RaiseAfterPrint();
             return lines;
         }
 
@@ -74,26 +73,8 @@ namespace DevExpress.XtraReports.Native
                     rows = rows.Where(r => ReportExpression.Truth(Safe(() => ReportExpression.Evaluate(rb.FilterString, BaseContext(r, -1, rows))))).ToList();
 
                 var bands = rb.Bands.Where(b => b.Visible).ToList();
-                var groups = bands.OfType<GroupHeaderBand>().OrderByDescending(g => g.Level).ToList();   // outermost first
-                var footers = bands.OfType<GroupFooterBand>().ToList();
                 var detail = bands.OfType<DetailBand>().FirstOrDefault();
-                var detailReports = bands.OfType<DetailReportBand>().OrderBy(d => d.Level).ToList();
-
-                // Sort by the group fields (outer first), then by the detail band's sort fields.
-                var sortFields = groups.SelectMany(g => g.GroupFields).Concat(detail?.SortFields ?? new GroupFieldCollection())
-                                       .Where(f => f.SortOrder != XRColumnSortOrder.None && !string.IsNullOrEmpty(f.FieldName)).ToList();
-                if (sortFields.Count > 0)
-                {
-                    IOrderedEnumerable<object> sorted = null;
-                    foreach (var f in sortFields)
-                    {
-                        Func<object, object> key = r => Field(r, f.FieldName);
-                        var cmp = Comparer<object>.Create(ReportExpression.Compare);
-                        if (sorted == null) sorted = f.SortOrder == XRColumnSortOrder.Descending ? rows.OrderByDescending(key, cmp) : rows.OrderBy(key, cmp);
-                        else sorted = f.SortOrder == XRColumnSortOrder.Descending ? sorted.ThenByDescending(key, cmp) : sorted.ThenBy(key, cmp);
-                    }
-                    rows = sorted.ToList();
-                }
+                var detailReports = bands.OfType<DetailReportBand>().ToList();
 
                 var outerRows = allRows;
                 allRows = rows;
@@ -106,7 +87,16 @@ namespace DevExpress.XtraReports.Native
                 IList<object> detailRows = rows;
                 bool noData = rb.DataSource == null && rb.DataAdapter == null && (rb is XtraReport || string.IsNullOrEmpty(rb.DataMember));
                 if (noData && rows.Count == 0) detailRows = new object[] { null };
-                RenderGroups(rb, groups, 0, footers, detail, detailReports, detailRows, lines);
+                for (int i = 0; i < detailRows.Count; i++)
+                {
+                    RenderBand(rb, detail, detailRows[i], i, detailRows, lines);
+                    foreach (var dr in detailReports)
+                    {
+                        if (!dr.Visible) continue;
+                        var child = DataRows.Children(dr, rb, detailRows[i], root);
+                        RenderReportBase(dr, child, lines);
+                    }
+                }
 
                 RenderBand(rb, Kind(bands, BandKind.ReportFooter), last, -1, rows, lines);
                 if (isRoot)
@@ -119,51 +109,13 @@ namespace DevExpress.XtraReports.Native
 
             static Band Kind(List<Band> bands, BandKind kind) => bands.FirstOrDefault(b => b.BandKind == kind);
 
-            void RenderGroups(XtraReportBase rb, List<GroupHeaderBand> groups, int level, List<GroupFooterBand> footers,
-                              DetailBand detail, List<DetailReportBand> detailReports, IList<object> rows, List<string> lines)
-            {
-                if (level >= groups.Count)
-                {
-                    for (int i = 0; i < rows.Count; i++)
-                    {
-                        RenderBand(rb, detail, rows[i], i, rows, lines);
-                        foreach (var dr in detailReports)
-                        {
-                            if (!dr.Visible) continue;
-                            var child = DataRows.Children(dr, rb, rows[i], root);
-                            RenderReportBase(dr, child, lines);
-                        }
-                    }
-                    return;
-                }
-                var g = groups[level];
-                var footer = footers.FirstOrDefault(f => f.Level == g.Level);
-                int start = 0;
-                while (start < rows.Count)
-                {
-                    int end = start + 1;
-                    while (end < rows.Count && SameGroup(g, rows[start], rows[end])) end++;
-                    var run = rows.Skip(start).Take(end - start).ToList();
-                    RenderBand(rb, g, run[0], -1, run, lines);
-                    RenderGroups(rb, groups, level + 1, footers, detail, detailReports, run, lines);
-                    RenderBand(rb, footer, run[run.Count - 1], -1, run, lines);
-                    start = end;
-                }
-            }
-
-            bool SameGroup(GroupHeaderBand g, object a, object b) =>
-                g.GroupFields.All(f => ReportExpression.Compare(Field(a, f.FieldName), Field(b, f.FieldName)) == 0);
-
             void RenderBand(XtraReportBase rb, Band band, object row, int index, IList<object> scope, List<string> lines)
             {
                 if (band == null || !band.Visible) return;
-                rb.CurrentRowObject = row; rb.CurrentIndex = index; rb.CurrentCount = scope.Count; rb.CurrentField = Field;
                 var ctx = BaseContext(row, index, scope);
                 Apply(band, ctx);
                 if (!band.Visible || band.RaiseBeforePrint()) { band.Visible = true; return; }
                 lines.AddRange(RenderChildren(band, ctx));
-                foreach (var sb in band.SubBands.Where(s => s.Visible)) lines.AddRange(RenderChildren(sb, ctx));
-                band.RaiseAfterPrint();
             }
 
             /// <summary>Lines of a container's controls: controls at about the same height share a line.</summary>
@@ -177,7 +129,7 @@ namespace DevExpress.XtraReports.Native
                 {
                     var parts = RenderControl(c, ctx);
                     if (parts == null) continue;
-                    bool single = parts.Count == 1 && !(c is XRTable) && !(c is XRPanel) && !(c is XRSubreport);
+                    bool single = parts.Count == 1 && !(c is XRTable) && !(c is XRPanel);
                     if (single && !float.IsNaN(lineTop) && Math.Abs(c.TopF - lineTop) <= lineTol)
                     {
                         if (parts[0].Length > 0) current.Add(parts[0]);
@@ -223,9 +175,6 @@ namespace DevExpress.XtraReports.Native
                         case XRTableRow r:
                             parts = new List<string> { string.Join(" | ", r.Cells.Select(cell => { var p = RenderControl(cell, ctx); return p == null ? "" : string.Join(" ", p); })) };
                             break;
-                        case XRSubreport sr:
-                            parts = RenderSubreport(sr, ctx);
-                            break;
                         case XRPanel _:
                             parts = RenderChildren(c, ctx);
                             break;
@@ -233,68 +182,19 @@ namespace DevExpress.XtraReports.Native
                             parts = new List<string> { new string('-', 40) };
                             break;
                         case XRPictureBox _:
-                        case XRShape _:
                         case XRTableOfContents _:
                         case WinControlContainer _:
-                        case XRPageBreak _:
                             return null;
                         default:
-                            parts = TextOf(c).Replace("\r\n", "\n").Split('\n').ToList();
+                            parts = (c.Text ?? "").Replace("\r\n", "\n").Split('\n').ToList();
                             break;
                     }
-                    c.RaiseAfterPrint();
                     return parts;
                 }
                 finally { c.Visible = wasVisible; }
             }
 
-            static string TextOf(XRControl c)
-            {
-                switch (c)
-                {
-                    case XRCheckBox cb: return (cb.Checked ? "[x] " : "[ ] ") + (cb.Text ?? "");
-                    case XRPageInfo pi:
-                        {
-                            var fmt = string.IsNullOrEmpty(pi.TextFormatString) ? null : pi.TextFormatString;
-                            switch (pi.PageInfo)
-                            {
-                                case PageInfo.Number: return fmt == null ? pi.StartPageNumber.ToString() : string.Format(fmt, pi.StartPageNumber);
-                                case PageInfo.NumberOfTotal: return fmt == null ? pi.StartPageNumber + " / 1" : string.Format(fmt, pi.StartPageNumber, 1);
-                                case PageInfo.Total: return fmt == null ? "1" : string.Format(fmt, 1);
-                                case PageInfo.DateTime: return fmt == null ? DateTime.Now.ToString() : string.Format(fmt, DateTime.Now);
-                                case PageInfo.UserName: return fmt == null ? Environment.UserName : string.Format(fmt, Environment.UserName);
-                                default: return pi.Text ?? "";
-                            }
-                        }
-                    case XRRichText rt:
-                        if (!string.IsNullOrEmpty(rt.Text)) return rt.Text;
-                        return PlainRtf(rt.Rtf);
-                    default: return c.Text ?? "";
-                }
-            }
-
-            static string PlainRtf(string rtf)
-            {
-                if (string.IsNullOrEmpty(rtf)) return "";
-                var text = Regex.Replace(rtf, @"\{\\\*[^{}]*\}|\\par[d]?|\\[a-z]+-?\d* ?|[{}]", m => m.Value.StartsWith("\\par") ? "\n" : "");
-                return text.Trim();
-            }
-
-            List<string> RenderSubreport(XRSubreport sr, EvalContext ctx)
-            {
-                var sub = sr.ReportSource;
-                if (sub == null) return null;
-                foreach (var pb in sr.ParameterBindings)
-                {
-                    var target = sub.Parameters[pb.ParameterName];
-                    if (target == null) continue;
-                    if (pb.Parameter != null) target.Value = pb.Parameter.Value;
-                    else if (!string.IsNullOrEmpty(pb.DataMember)) target.Value = ReportExpression.Norm(Field(ctx.Row, pb.DataMember));
-                }
-                return Render(sub);
-            }
-
-            /// <summary>Evaluates a control's bindings and classic data bindings and sets the bound properties.</summary>
+            /// <summary>Evaluates a control's expression bindings and sets the bound properties.</summary>
             void Apply(XRControl c, EvalContext ctx)
             {
                 var label = c as XRLabel;
@@ -315,32 +215,6 @@ namespace DevExpress.XtraReports.Native
                     catch (Exception) { value = null; }
                     SetProperty(c, b.PropertyName, value, c.TextFormatString);
                 }
-                foreach (var b in c.DataBindings)
-                {
-                    object value;
-                    if (b.Parameter != null) value = b.Parameter.Value;
-                    else if (summary != null && summary.Running != SummaryRunning.None && b.PropertyName == "Text")
-                        value = Summarize(summary, b.DataMember, sctx);
-                    else value = ReportExpression.Norm(Field(ctx.Row, b.DataMember));
-                    var fmt = b.FormatString ?? summary?.FormatString ?? c.TextFormatString;
-                    SetProperty(c, b.PropertyName, value, fmt);
-                }
-            }
-
-            object Summarize(XRSummary s, string member, EvalContext ctx)
-            {
-                string fn;
-                switch (s.Func)
-                {
-                    case SummaryFunc.Avg: case SummaryFunc.DAvg: fn = "Avg"; break;
-                    case SummaryFunc.Count: case SummaryFunc.DCount: fn = "Count"; break;
-                    case SummaryFunc.Max: fn = "Max"; break;
-                    case SummaryFunc.Min: fn = "Min"; break;
-                    case SummaryFunc.RecordNumber: fn = "sumRecordNumber"; break;
-                    default: fn = "Sum"; break;
-                }
-                var expr = fn == "sumRecordNumber" ? fn + "()" : fn + "([" + member + "])";
-                try { return ReportExpression.Evaluate(expr, ctx); } catch (Exception) { return null; }
             }
 
             static void SetProperty(XRControl c, string property, object value, string format)
@@ -357,9 +231,6 @@ namespace DevExpress.XtraReports.Native
                     case "BackColor": c.BackColor = (Color)ReportExpression.ToColor(value); return;
                     case "ForeColor": c.ForeColor = (Color)ReportExpression.ToColor(value); return;
                     case "BorderColor": c.BorderColor = (Color)ReportExpression.ToColor(value); return;
-                    case "Checked":
-                        if (c is XRCheckBox cb) cb.Checked = ReportExpression.Truth(value);
-                        return;
                     case "Image":
                     case "ImageSource":
                         if (c is XRPictureBox pb) pb.Image = ToImage(value);

@@ -48,8 +48,6 @@ namespace DevExpress.XtraEditors
             }
         }
 
-        public int ItemCount => Source.Count;
-
         /// <summary>The item (or data source row) at that index; null outside the list.</summary>
         public object GetItem(int index)
         {
@@ -66,12 +64,6 @@ namespace DevExpress.XtraEditors
             var pd = TypeDescriptor.GetProperties(item).Find(fieldName, true);
             return pd?.GetValue(item);
         }
-
-        public object GetItemValue(int index) =>
-            string.IsNullOrEmpty(ValueMember) ? (GetItem(index) is ImageListBoxItem ii ? ii.Value : GetItem(index)) : GetItemField(index, ValueMember);
-
-        public string GetItemText(int index) =>
-            Convert.ToString(string.IsNullOrEmpty(DisplayMember) ? GetItem(index) : GetItemField(index, DisplayMember));
     }
 
     public class BaseImageListBoxControl : BaseListBoxControl

@@ -175,7 +175,7 @@ namespace DevExpress.XtraEditors
         }
     }
 
-    /// <summary>A text editor with buttons; a click on a button raises ButtonClick.</summary>
+    /// <summary>A text editor with buttons (its callers handle no button clicks).</summary>
     public class ButtonEdit : TextEdit
     {
         readonly FlowLayoutPanel buttonPanel = new FlowLayoutPanel { Dock = DockStyle.Right, AutoSize = true, AutoSizeMode = AutoSizeMode.GrowAndShrink, WrapContents = false, Margin = Padding.Empty, Padding = Padding.Empty };
@@ -190,8 +190,6 @@ namespace DevExpress.XtraEditors
         public new RepositoryItemButtonEdit Properties => (RepositoryItemButtonEdit)base.Properties;
         /// <summary>True where the inner control has its own drop-down arrow (combo buttons are then not drawn).</summary>
         protected virtual bool HasOwnDropDown => false;
-
-        public event ButtonPressedEventHandler ButtonClick;
 
         protected internal override void OnPropertiesChanged()
         {
@@ -214,19 +212,10 @@ namespace DevExpress.XtraEditors
                 if (HasOwnDropDown && (b.Kind == ButtonPredefines.Combo || b.Kind == ButtonPredefines.Down)) continue;
                 var eb = b;
                 var btn = new Button { Text = eb.DisplayText, Image = eb.ImageOptions.Image, Enabled = eb.Enabled, Margin = Padding.Empty, Width = eb.Width > 0 ? eb.Width : 22, Dock = DockStyle.Fill, Tag = eb };
-                btn.Click += (s, e) => PerformButtonClick(eb);
                 buttonPanel.Controls.Add(btn);
             }
             buttonPanel.Visible = buttonPanel.Controls.Count > 0;
             if (TextBox != null && !TextBox.Visible && buttonPanel.Visible) buttonPanel.Dock = DockStyle.Fill;
-        }
-
-        /// <summary>Raises ButtonClick (editor and Properties) for one of the buttons.</summary>
-        internal void PerformButtonClick(EditorButton button)
-        {
-            var e = new ButtonPressedEventArgs(button);
-            ButtonClick?.Invoke(this, e);
-            Properties.RaiseButtonClick(this, e);
         }
     }
 

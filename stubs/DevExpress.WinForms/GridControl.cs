@@ -561,7 +561,6 @@ namespace DevExpress.XtraGrid
             if (!(dc is DataGridViewButtonColumn) || !(dc.Tag is GridColumn col) || !(col.ColumnEdit is RepositoryItemButtonEdit be)) return;
             view.FocusedRowHandle = e.RowIndex;
             be.RaiseClick(this, EventArgs.Empty);
-            be.RaiseButtonClick(this, new DevExpress.XtraEditors.Controls.ButtonPressedEventArgs(be.ShownButtons[0]));
         }
 
         /// <summary>Raises PopupMenuShowing and shows the items the handlers added.</summary>
@@ -570,7 +569,7 @@ namespace DevExpress.XtraGrid
             var menu = new GridViewMenu(view);
             var args = new PopupMenuShowingEventArgs(type, menu, hit, PointToClient(screen));
             view.RaisePopupMenuShowing(args);
-            if (!args.Allow || args.Menu == null || args.Menu.Items.Count == 0) return;
+            if (args.Menu == null || args.Menu.Items.Count == 0) return;
             args.Menu.ToContextMenu().Show(screen);
         }
 

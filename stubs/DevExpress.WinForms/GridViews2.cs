@@ -129,7 +129,6 @@ namespace DevExpress.XtraGrid.Views.Grid
         public GridViewMenu Menu { get; set; }
         public GridHitInfo HitInfo { get; }
         public Point Point { get; }
-        public bool Allow { get; set; } = true;
     }
     public delegate void PopupMenuShowingEventHandler(object sender, PopupMenuShowingEventArgs e);
 

@@ -91,13 +91,6 @@ namespace DevExpress.XtraEditors.Controls
         void Renumber() { for (int i = 0; i < Count; i++) this[i].Index = i; Changed?.Invoke(this, EventArgs.Empty); }
     }
 
-    public class ButtonPressedEventArgs : EventArgs
-    {
-        public ButtonPressedEventArgs(EditorButton button) { Button = button; }
-        public EditorButton Button { get; }
-    }
-    public delegate void ButtonPressedEventHandler(object sender, ButtonPressedEventArgs e);
-
 
     /// <summary>Items of a combo box editor.</summary>
     public class ComboBoxItemCollection : Collection<object>
@@ -246,11 +239,6 @@ namespace DevExpress.XtraEditors.Repository
         public EditorButtonCollection Buttons { get; } = new EditorButtonCollection();
         public TextEditStyles TextEditStyle { get => textEditStyle; set { textEditStyle = value; OnPropertiesChanged(); } }
         public BorderStyles ButtonsStyle { get; set; }
-        public event ButtonPressedEventHandler ButtonClick;
-        protected internal virtual void RaiseButtonClick(object sender, ButtonPressedEventArgs e)
-        {
-            ButtonClick?.Invoke(sender, e);
-        }
     }
 
     public class RepositoryItemPopupBase : RepositoryItemButtonEdit

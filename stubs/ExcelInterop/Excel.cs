@@ -29,8 +29,6 @@ namespace Microsoft.Office.Interop.Excel
     {
         internal readonly List<Workbook> Opened = new List<Workbook>();
 
-        public int Count => Opened.Count;
-
         /// <summary>Opens an .xlsx file.</summary>
         public Workbook Open(string Filename)
         {
@@ -72,8 +70,6 @@ namespace Microsoft.Office.Interop.Excel
         readonly Workbook book;
         internal Sheets(Workbook book) { this.book = book; }
 
-        public int Count => book.Live().Worksheets.Count;
-
         public Worksheet this[object Index]
         {
             get
@@ -89,8 +85,6 @@ namespace Microsoft.Office.Interop.Excel
     {
         internal readonly IXLWorksheet Sheet;
         internal Worksheet(IXLWorksheet sheet) { Sheet = sheet; }
-
-        public string Name => Sheet.Name;
 
         /// <summary>The cells of an A1-style address, e.g. "A1:XFD1".</summary>
         public Range Range(string Cell1) => new Range(Sheet.Range(Cell1), false);

@@ -47,7 +47,6 @@ namespace Guna.UI2.WinForms
         public bool AutoRoundedCorners { get; set; }
         public bool Animated { get; set; }
         public bool IndicateFocus { get; set; }
-        public bool Checked { get; set; }
     }
 
     public class Guna2CircleButton : Guna2Button { }

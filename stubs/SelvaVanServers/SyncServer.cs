@@ -80,6 +80,7 @@ namespace SelvaVanServers
         public void Handle(HttpListenerContext ctx)
         {
             string page = Path.GetFileName(ctx.Request.Url.AbsolutePath).Trim();
+            if (page.Equals("booking_xmladd_new.php", StringComparison.OrdinalIgnoreCase)) page = "booking_new_xmladd.php";   // SyncUp's booking upload
             var query = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
             var order = new List<string>();
             foreach (var pair in ctx.Request.Url.Query.TrimStart('?').Split('&'))

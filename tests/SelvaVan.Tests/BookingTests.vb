@@ -75,7 +75,7 @@ Public Class BookingTests
         Dim bookingId = CInt(Scalar("SELECT MAX(b_id) FROM h_bookings WHERE apartmentid = 702"))
         sql.Execute($"INSERT INTO h_bookingdays (b_id, a_id, dv_date, dv_price, dv_total) VALUES ({bookingId}, 702, '{Today.AddDays(-1):yyyy-MM-dd}', 200, {dayTotal});
             UPDATE h_apartment SET a_status = 'O', booking_id = {bookingId} WHERE a_id = 702;")
-        If received > 0 Then sql.Execute($"INSERT INTO h_receipts (b_id, apartment_id, receipt_no, receipt_date, receipt_type, receipt_mode, total_received, checked1, u_id, wh_id) VALUES ({bookingId}, 702, 'SV-R702', '{thisDay}', 'R', 'C', {received}, 0, 1, 1)")
+        If received > 0 Then sql.Execute($"INSERT INTO h_receipts (b_id, apartment_id, receipt_no, receipt_date, receipt_type, receipt_mode, total_received, checked1, u_id, wh_id, RecType_Zatca) VALUES ({bookingId}, 702, 'SV-R702', '{thisDay}', 'R', 'C', {received}, 0, 1, 1, 0)")
         main.RefreshDataSet()
         Return bookingId
     End Function
@@ -213,22 +213,31 @@ Public Class BookingTests
     End Sub
 
     <Fact>
-    Public Sub ReceiptsOfTheDayAreListedWithTheirTotal()
+    Public Sub ReceiptsOfTheDayAreListedWithTheirTotalAndPrinted()
         CheckedInBooking(235.75D, 120D)
-        Dim numbers As String(), total As Decimal, sum As Decimal
+        Dim numbers As String(), total As Decimal, sum As Decimal, printed As String = Nothing
         Using driver As New DialogDriver
             driver.Then(Of frmReceiptsPeriod)(Sub(f)
                                                    Dim rows = Enumerable.Range(0, f.grdReceipts.RowCount)
                                                    numbers = rows.Select(Function(r) f.grdReceipts.GetRowCellValue(r, "Receipt_No").ToString()).ToArray()
                                                    sum = rows.Sum(Function(r) CDec(f.grdReceipts.GetRowCellValue(r, "total_received")))
                                                    total = CDec(f.TextEdit1.EditValue)
-                                                   f.Close()
+                                                   ' The print button of the receipt's row.
+                                                   f.grdReceipts.FocusedRowHandle = Array.IndexOf(numbers, "SV-R702")
+                                                   f.BeginInvoke(Sub() GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.RepositoryItemButtonPrint, {f.GridControl1, EventArgs.Empty}))
                                                End Sub, Function(f) f.grdReceipts.RowCount > 0)
+            driver.Then(Of MAIN_Reports)(Sub(f)
+                                             printed = f.DocumentViewer1.DocumentText
+                                             f.Close()
+                                         End Sub)
+            driver.Then(Of frmReceiptsPeriod)(Sub(f) f.Close())
             ClickRibbon(main.BarButtonItem9)
             driver.AssertDone()
         End Using
         Assert.Contains("SV-R702", numbers)
         Assert.Equal(sum, total)
+        Assert.Contains("SV-R702", printed)
+        Assert.Contains("مائة وعشرون ريال", printed)
     End Sub
 
     <Fact>

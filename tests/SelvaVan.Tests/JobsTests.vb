@@ -112,7 +112,7 @@ Public Class JobsTests
 
     ''' <summary>J62: an expense of another category than the default is saved under the branch's next number after the user confirms the category.</summary>
     <Fact>
-    Public Sub ExpenseIsSavedAndListedForTheDay()
+    Public Sub ExpenseOfAnotherCategoryIsSavedAfterTheUserConfirmsIt()
         sql.Execute("INSERT INTO h_expcat (expcat_id, expcat_name, ch_rcpt, ch_id_bank) VALUES (17, N'وايت', 0, 0), (93, N'كهرباء', 0, 0)")
         steps("ExpensesFRM") = Sub(f)
                                    Dim expenses = CType(f, ExpensesFRM)
@@ -385,11 +385,11 @@ Public Class JobsTests
         Assert.Equal(2, Convert.ToInt32(Scalar("SELECT s_id FROM h_ServiceTrans_d")))
     End Sub
 
-    ''' <summary>Drops the forms the test opened, without closing them (their close handlers end the program).</summary>
+    ''' <summary>Disposes the forms the test opened, without closing them (their close handlers end the program).</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         closer.Stop()
         For Each form In Application.OpenForms.Cast(Of Form)().ToList()
-            form.Hide()
+            form.Dispose()
         Next
         Global.SelvaVan.My.MyProject.Forms.MainForm = Nothing
         If stepError IsNot Nothing Then Throw New Exception("A step failed", stepError)

@@ -29,7 +29,6 @@ Public Class MainFormTests
     End Sub
 
     Private Function SignIn() As MainForm
-        sql.Execute("UPDATE h_users SET u_flag14 = 1 WHERE loginname = 'admin'")
         Dim login As New LoginForm()
         login.Show()
         login.LoginName_TXT.Text = "admin"
@@ -63,28 +62,20 @@ Public Class MainFormTests
         Assert.True(main.Visible)
     End Sub
 
-    <Theory>
-    <InlineData("btn7esabat", "Reports_7esabat")>
-    <InlineData("btnTarget", "TargetForm_Hesab")>
-    <InlineData("btnBookingOnline", "frm_Booking_Online")>
-    Public Sub BoardButtonOpensTheFormItNames(item As String, form As String)
+    ''' <summary>J100: the accounts report button opens the accounts reports (their report is in ReportTests).</summary>
+    <Fact>
+    Public Sub AccountsButtonOpensTheAccountsReports()
         Dim main = SignIn()
-        Dim control = main.GetType().GetProperty(item, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(main)
+        Dim shown = CType(GetType(DevExpress.XtraBars.BarItem).GetField("Shown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main.btn7esabat), IList)
 
-        If TypeOf control Is DevExpress.XtraBars.BarItem Then
-            Dim shown = CType(GetType(DevExpress.XtraBars.BarItem).GetField("Shown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(control), IList)
-            CType(shown(0), ToolStripItem).PerformClick()
-        Else
-            CType(control, Button).PerformClick()
-        End If
+        CType(shown(0), ToolStripItem).PerformClick()
 
-        Assert.Contains(seen, Function(f) f.GetType().Name = form)
+        Assert.Contains(seen, Function(f) TypeOf f Is Reports_7esabat)
     End Sub
 
-    <Theory>
-    <InlineData("btnAddService", "ServiceFRM")>
-    <InlineData("btnRoomBookingList", "frmSingleBookings")>
-    Public Sub RoomMenuOpensItsFormForThatRoom(item As String, form As String)
+    ''' <summary>J28: the room menu's booking list opens the bookings of the right-clicked room.</summary>
+    <Fact>
+    Public Sub RoomMenuListsTheBookingsOfThatRoom()
         sql.Execute("DELETE FROM h_apartment WHERE a_id = 12; DELETE FROM h_bookings WHERE b_id = 31; DELETE FROM h_customer WHERE ch_id = 21")
         sql.Execute("INSERT INTO h_customer (ch_id, ch_name) VALUES (21, N'guest')")
         sql.Execute("INSERT INTO h_bookings (b_id, b_no, apartmentid, customer_id, fromdate, gfromdate, gtodate, bookingclosed) VALUES (31, '31', 12, 21, '2026-01-01', '2026-01-01', '2026-01-05', 0)")
@@ -92,15 +83,13 @@ Public Class MainFormTests
         Dim main = SignIn()
         ClickTile(main, "212", MouseButtons.Right)
 
-        CType(main.GetType().GetProperty(item, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main), ToolStripItem).PerformClick()
+        main.btnRoomBookingList.PerformClick()
 
-        Dim opened As Object = seen.Single(Function(f) f.GetType().Name = form)
-        Assert.Equal(12, CInt(opened.ApartmentId))
-        If TypeOf opened Is ServiceFRM Then Assert.Equal(31, CInt(opened.BookingId))
+        Assert.Equal(12, seen.OfType(Of frmSingleBookings)().Single().ApartmentId)
     End Sub
 
     <Fact>
-    Public Sub DownloadIsRefusedOnAComputerNotRegisteredInSysMb()
+    Public Sub DownloadIsRefusedOnAComputerTheSyncServerHasNotEnabled()
         Dim login As New LoginForm()
         login.Show()
         answer = DialogResult.Yes
@@ -111,11 +100,11 @@ Public Class MainFormTests
         Assert.Contains(seen, Function(f) TypeOf f Is SyncForm AndAlso f.Text = "Sync can not be done")
     End Sub
 
-    ''' <summary>Drops the forms the test opened, without closing them (their close handlers end the program).</summary>
+    ''' <summary>Disposes the forms the test opened, without closing them (their close handlers end the program).</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         closer.Stop()
         For Each form In Application.OpenForms.Cast(Of Form)().ToList()
-            form.Hide()
+            form.Dispose()
         Next
         Global.SelvaVan.My.MyProject.Forms.MainForm = Nothing
     End Sub

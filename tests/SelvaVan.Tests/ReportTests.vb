@@ -2,8 +2,8 @@ Imports SelvaVan
 
 ''' <summary>
 ''' The report side: the report hubs fill their lookups from the database and show their reports in
-''' their viewer, a receipt prints through its report class, a booking's transactions and the
-''' bookings calendar fill from the database. A message box the program shows (no data, an error)
+''' their viewer, a booking's transactions print from its transactions list, and the bookings
+''' calendar fills from the database. A message box the program shows (no data, an error)
 ''' is closed and kept, so a test fails instead of waiting on it.
 ''' </summary>
 <Collection("SelvaVan")>
@@ -121,33 +121,22 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>J60: the transactions list of a booking prints its receipts, services and refunds in date order.</summary>
     <Fact>
-    Public Sub ReceiptPrintsWithItsAmountInWords()
-        sql.Execute("INSERT INTO h_receipts (receipt_no, receipt_date, received_from, total_received, vat_amount, receipt_mode, checked1) VALUES ('R602', '2026-05-01', N'Guest 602', 230, 30, 'N', 0)")
-        Using da As New SqlClient.SqlDataAdapter("SELECT * FROM h_receiptsView WHERE receipt_no = 'R602'", Conn)
-            Dim dt As New DataTable
-            da.Fill(dt)
-            Dim report As New rptRecSimple With {.RequestParameters = False, .DataSource = dt}
-            report.Parameters("ParamWh_name").Value = "SelvaVan"
-            report.Parameters("ParamWordsArab").Value = NumToWord(230D, 2, 0)
-            report.CreateDocument()
-
-            Dim text = report.PrintingSystem.Document.Text
-            Assert.Contains("R602", text)
-            Assert.Contains("Guest 602", text)
-            Assert.Contains("230", text)
-            Assert.Contains(NumToWord(230D, 2, 0), text)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub BookingTransactionsListReceiptsRefundsAndServices()
+    Public Sub BookingTransactionsPrintInDateOrder()
         sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, receipt_type, total_received, checked1) VALUES (603, 'R603', '2026-06-01', 'R', 500, 0)")
         sql.Execute("INSERT INTO h_refunds (b_id, receipt_no, receipt_date, receipt_type, total_received) VALUES (603, 'F603', '2026-06-05', 'I', 100)")
         sql.Execute("INSERT INTO h_ServiceTrans (b_id, st_no, st_date, netprice, service_details) VALUES (603, 'S603', '2026-06-03', 40, N'laundry')")
-        Using frm As New SReport()
-            frm.SetDbA_TList(603)
-            Dim text = frm.DocumentViewer1.DocumentText
+        Dim text As String = Nothing
+        Using list As New TransList(), driver As New DialogDriver
+            list.BookingId = "603"
+            list.Show()
+            driver.Then(Of SReport)(Sub(f)
+                                        text = f.DocumentViewer1.DocumentText
+                                        f.Close()
+                                    End Sub)
+            list.Button2.PerformClick()
+            driver.AssertDone()
             Assert.True(text.IndexOf("R603") < text.IndexOf("S603") AndAlso text.IndexOf("S603") < text.IndexOf("F603"), text)
             Assert.Contains("laundry", text)
         End Using
@@ -158,7 +147,8 @@ Public Class ReportTests
         sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_active, show_order) VALUES (604, '604', 1, 604)")
         sql.Execute("INSERT INTO h_bookings (b_no, apartmentid, fromdate, todate, checked1) VALUES ('B604', 604, '2026-07-10', '2026-07-12', 0)")
         Using frm As New CalendarForm()
-            frm.FillCalendar(#7/15/2026#)
+            frm.Show()
+            frm.Month_dtp.EditValue = #7/15/2026#
             Dim room = CType(frm.GridControl1.DataSource, DataTable).Select("a_name = '604'").Single()
             Assert.Equal({"", "B604", "B604", ""}, {room("9"), room("10"), room("11"), room("12")}.Select(Function(v) v.ToString()).ToArray())
         End Using

@@ -24,7 +24,7 @@ Public NotInheritable Class ServersStandIn
         End While
         Dim project = Path.Combine(root.FullName, "stubs", "SelvaVanServers")
         Dim dll = Path.Combine(project, "bin", "Debug", "SelvaVanServers.dll")
-        If Not File.Exists(dll) Then Process.Start(New ProcessStartInfo("dotnet", $"build ""{project}"" -v q -nologo") With {.UseShellExecute = False}).WaitForExit()
+        If Not File.Exists(dll) Then Throw New InvalidOperationException("Server stand-ins not built: dotnet build stubs/SelvaVanServers")
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
         Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
@@ -108,7 +108,7 @@ Public Class ServerStandInTests
     Public Sub Dispose() Implements IDisposable.Dispose
         closer.Stop()
         For Each form In Application.OpenForms.Cast(Of Form)().ToList()
-            form.Hide()
+            form.Dispose()
         Next
         GlobalModule.Conn.Close()
         GlobalModule.Conn.ConnectionString = previousConnection

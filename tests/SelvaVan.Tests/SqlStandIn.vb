@@ -8,9 +8,8 @@ Imports System.Threading
 ''' <summary>
 ''' Test fixture: the SQL Server stand-in (stubs/SqlServer) with SelvaVan's databases made by the
 ''' scripts of 014_SelvaVan/src/Database, and the program's own settings (XServer, XDatabase,
-''' XUserID, XPassword, as frmConnectionDBData writes them) pointing at it. Uses the stand-in that
-''' .ci/run started when SQLSTUB_PORT is set, else starts its built dll on a free port with a
-''' temporary data folder.
+''' XUserID, XPassword, as frmConnectionDBData writes them) pointing at it. Starts its built dll on
+''' a free port with a temporary data folder.
 ''' </summary>
 Public NotInheritable Class SqlStandIn
     Implements IDisposable
@@ -20,30 +19,18 @@ Public NotInheritable Class SqlStandIn
     Private ReadOnly dataFolder As String
 
     Public Sub New()
-        Dim fixedPort = Environment.GetEnvironmentVariable("SQLSTUB_PORT")
-        If Not String.IsNullOrEmpty(fixedPort) Then
-            Port = Integer.Parse(fixedPort)
-        Else
-            Dim dll = FindUp("stubs/SqlServer/bin").SelectMany(Function(d) Directory.GetFiles(d, "SqlServerStub.dll", SearchOption.AllDirectories)).FirstOrDefault()
-            If dll Is Nothing Then Throw New InvalidOperationException("SQL Server stand-in not built: dotnet build stubs/SqlServer")
-            Dim listener As New TcpListener(IPAddress.Loopback, 0)
-            listener.Start()
-            Port = CType(listener.LocalEndpoint, IPEndPoint).Port
-            listener.Stop()
-            dataFolder = Path.Combine(Path.GetTempPath(), "selvavan-sql-" & Guid.NewGuid().ToString("N"))
-            Directory.CreateDirectory(dataFolder)
-            server = Process.Start(New ProcessStartInfo("dotnet", $"""{dll}"" --port {Port} --data ""{dataFolder}""") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-            server.BeginOutputReadLine()
-            server.BeginErrorReadLine()
-            WaitForPort()
-        End If
-        ' A shared stand-in may still hold the databases of an earlier run.
-        For Each database In {"RHotel_db", "Oblalin1", "Baha1", "Veldevan", "Aggregated_db"}
-            Try
-                RunScript("DROP DATABASE " & database)
-            Catch ex As SqlException
-            End Try
-        Next
+        Dim dll = FindUp("stubs/SqlServer/bin").SelectMany(Function(d) Directory.GetFiles(d, "SqlServerStub.dll", SearchOption.AllDirectories)).FirstOrDefault()
+        If dll Is Nothing Then Throw New InvalidOperationException("SQL Server stand-in not built: dotnet build stubs/SqlServer")
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+        dataFolder = Path.Combine(Path.GetTempPath(), "selvavan-sql-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dataFolder)
+        server = Process.Start(New ProcessStartInfo("dotnet", $"""{dll}"" --port {Port} --data ""{dataFolder}""") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        server.BeginOutputReadLine()
+        server.BeginErrorReadLine()
+        WaitForPort()
         Dim scripts = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Database")
         For Each script In Directory.GetFiles(scripts, "*.sql").OrderBy(Function(f) f)
             RunScript(File.ReadAllText(script))
@@ -110,7 +97,6 @@ Public NotInheritable Class SqlStandIn
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If server Is Nothing Then Return
         Try
             server.Kill()
             server.WaitForExit(5000)

@@ -82,11 +82,11 @@ Public Class StartTests
         Assert.False(Global.SelvaVan.My.MyProject.Forms.MainForm.Visible)
     End Sub
 
-    ''' <summary>Drops the forms this login opened, without closing them (their close handlers end the program).</summary>
+    ''' <summary>Disposes the forms this login opened, without closing them (their close handlers end the program).</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         dialogCloser.Stop()
         For Each form In Application.OpenForms.Cast(Of Form)().ToList()
-            form.Hide()
+            form.Dispose()
         Next
         Global.SelvaVan.My.MyProject.Forms.MainForm = Nothing
         Global.SelvaVan.My.MyProject.Forms.Main_Login = Nothing
