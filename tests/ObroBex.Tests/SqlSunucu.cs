@@ -1,4 +1,4 @@
-// Test fixture: the SQL Server stand-in (stubs/SqlServer). Uses the one .ci/run started when SQLSTUB_PORT is
+// Test fixture: the SQL Server stand-in (stubs/SqlServer). Uses a running stand-in when SQLSTUB_PORT is
 // set, else starts the stand-in's built dll on a free port with a temporary data folder. Every test gets a
 // fresh shop database and ERP database made by the scripts of 010_ObroBexDAL/src/Database, and the program's
 // settings point at them: MConfigClass (MConfig.cfg) for the shop, the DP_AYARLAR row for the ERP.
