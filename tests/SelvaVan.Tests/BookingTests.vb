@@ -47,22 +47,8 @@ Public Class BookingTests
 
     Private Shared Function SignIn() As MainForm
         Dim main = Global.SelvaVan.My.MyProject.Forms.MainForm
-        If Not main.Visible Then
-            Dim login As New LoginForm()
-            login.Show()
-            login.LoginName_TXT.Text = "admin"
-            login.Password_TXT.Text = "admin"
-            login.LoginButton.PerformClick()
-            Application.DoEvents()
-        End If
+        If Not main.Visible Then SignInAsAdmin()
         Return main
-    End Function
-
-    Private Shared Function Scalar(query As String) As Object
-        OpenConn()
-        Using cmd As New SqlCommand(query, Conn)
-            Return cmd.ExecuteScalar()
-        End Using
     End Function
 
     ''' <summary>A guest in room 702 since yesterday: the booking, its day charge and the occupied room.</summary>
@@ -80,28 +66,8 @@ Public Class BookingTests
         Return bookingId
     End Function
 
-    ''' <summary>Clicks (left) or right-clicks the room's tile on the board.</summary>
-    Private Sub ClickRoom(roomName As String, button As MouseButtons)
-        Dim tile = Descendants(main.GridControl1).First(Function(c) c.GetType().Name = "TilePanel" AndAlso
-            CType(c.GetType().GetProperty("Item", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(c), DevExpress.XtraEditors.TileItem).Elements(0).Text = roomName)
-        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tile, {New MouseEventArgs(button, 1, 5, 5, 0)})
-    End Sub
-
-    Private Shared Iterator Function Descendants(parent As Control) As IEnumerable(Of Control)
-        For Each c As Control In parent.Controls
-            Yield c
-            For Each d In Descendants(c)
-                Yield d
-            Next
-        Next
-    End Function
-
-    Private Shared Sub ClickRibbon(item As DevExpress.XtraBars.BarItem)
-        GetType(DevExpress.XtraBars.BarItem).GetMethod("PerformClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item, {Nothing})
-    End Sub
-
     Private Sub RoomMenu(item As ToolStripMenuItem)
-        ClickRoom("702", MouseButtons.Right)
+        ClickTile(main, "702", MouseButtons.Right)
         main.CMS1.Close()
         item.PerformClick()
     End Sub
@@ -115,7 +81,7 @@ Public Class BookingTests
                                           f.BeginInvoke(Sub() f.SaveButton.PerformClick())
                                       End Sub)
             driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) f.BookingId > 0)
-            ClickRoom("701", MouseButtons.Left)
+            ClickTile(main, "701", MouseButtons.Left)
             driver.AssertDone()
         End Using
         Dim bookingId = Scalar("SELECT b_id FROM h_bookings WHERE apartmentid = 701 AND customer_id = " & guestId)
@@ -184,7 +150,7 @@ Public Class BookingTests
                                                     f.BeginInvoke(Sub() f.Change_BTN.PerformClick())
                                                 End Sub)
             driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) f.ApartmentId = 701 AndAlso Not f.IsApartmentChanged)
-            ClickRoom("702", MouseButtons.Left)
+            ClickTile(main, "702", MouseButtons.Left)
             driver.AssertDone()
         End Using
         Assert.Equal(701, CInt(Scalar("SELECT apartmentid FROM h_bookings WHERE b_id = " & bookingId)))
@@ -231,7 +197,7 @@ Public Class BookingTests
                                              f.Close()
                                          End Sub)
             driver.Then(Of frmReceiptsPeriod)(Sub(f) f.Close())
-            ClickRibbon(main.BarButtonItem9)
+            ClickItem(main.BarButtonItem9)
             driver.AssertDone()
         End Using
         Assert.Contains("SV-R702", numbers)
@@ -251,7 +217,7 @@ Public Class BookingTests
                                           total = CDec(f.TextEdit1.EditValue)
                                           f.Close()
                                       End Sub, Function(f) f.grdRefunds.RowCount > 0)
-            ClickRibbon(main.BarButtonItem10)
+            ClickItem(main.BarButtonItem10)
             driver.AssertDone()
         End Using
         Assert.Equal({"SV-F702"}, numbers)
@@ -282,7 +248,7 @@ Public Class BookingTests
         Using driver As New DialogDriver
             driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() f.CloseBookingButton.PerformClick()))
             driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) driver.Messages.Count = 1)
-            ClickRoom("702", MouseButtons.Left)
+            ClickTile(main, "702", MouseButtons.Left)
             driver.AssertDone()
             Assert.Contains("(150)", driver.Messages(0))
         End Using

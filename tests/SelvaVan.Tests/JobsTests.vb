@@ -62,30 +62,10 @@ Public Class JobsTests
     End Sub
 
     Private Function SignIn() As MainForm
-        Dim login As New LoginForm()
-        login.Show()
-        login.LoginName_TXT.Text = "admin"
-        login.Password_TXT.Text = "admin"
-        login.LoginButton.PerformClick()
-        Application.DoEvents()
+        Dim main = SignInAsAdmin()
         closer.Start()
-        Return Global.SelvaVan.My.MyProject.Forms.MainForm
+        Return main
     End Function
-
-    ''' <summary>Clicks a ribbon item of the main form as shown.</summary>
-    Private Shared Sub ClickItem(item As DevExpress.XtraBars.BarItem)
-        Dim shown = CType(GetType(DevExpress.XtraBars.BarItem).GetField("Shown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(item), IList)
-        CType(shown(0), ToolStripItem).PerformClick()
-    End Sub
-
-    ''' <summary>Clicks the tile of a room on the board (right: the room menu).</summary>
-    Private Shared Sub ClickTile(main As MainForm, roomName As String, button As MouseButtons)
-        Application.DoEvents()
-        Dim rows = CType(main.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList()
-        Dim index = rows.FindIndex(Function(r) r("a_name").ToString() = roomName)
-        Dim tile = Descendants(main.GridControl1).Where(Function(c) c.GetType().Name = "TilePanel").ElementAt(index)
-        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tile, {New MouseEventArgs(button, 1, 2, 2, 0)})
-    End Sub
 
     ''' <summary>Clicks the button cell of a grid row (a repository button column).</summary>
     Private Shared Sub ClickGridButton(grid As DevExpress.XtraGrid.GridControl, row As Integer, buttonColumn As DevExpress.XtraGrid.Columns.GridColumn)
@@ -98,17 +78,6 @@ Public Class JobsTests
     Private Shared Sub Press(control As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {EventArgs.Empty})
     End Sub
-
-    Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
-    End Function
-
-    Private Function Scalar(query As String) As Object
-        OpenConn()
-        Using cmd As New SqlCommand(query, Conn)
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     ''' <summary>J62: an expense of another category than the default is saved under the branch's next number after the user confirms the category.</summary>
     <Fact>

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports SelvaVan
 
 ''' <summary>
@@ -29,27 +28,9 @@ Public Class MainFormTests
     End Sub
 
     Private Function SignIn() As MainForm
-        Dim login As New LoginForm()
-        login.Show()
-        login.LoginName_TXT.Text = "admin"
-        login.Password_TXT.Text = "admin"
-        login.LoginButton.PerformClick()
-        Application.DoEvents()
+        Dim main = SignInAsAdmin()
         closer.Start()
-        Return Global.SelvaVan.My.MyProject.Forms.MainForm
-    End Function
-
-    ''' <summary>Clicks the tile of a room on the board with the given mouse button.</summary>
-    Private Shared Sub ClickTile(main As MainForm, roomName As String, button As MouseButtons)
-        Application.DoEvents()
-        Dim rows = CType(main.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList()
-        Dim index = rows.FindIndex(Function(r) r("a_name").ToString() = roomName)
-        Dim tile = Descendants(main.GridControl1).Where(Function(c) c.GetType().Name = "TilePanel").ElementAt(index)
-        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tile, {New MouseEventArgs(button, 1, 2, 2, 0)})
-    End Sub
-
-    Private Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+        Return main
     End Function
 
     <Fact>
@@ -66,9 +47,8 @@ Public Class MainFormTests
     <Fact>
     Public Sub AccountsButtonOpensTheAccountsReports()
         Dim main = SignIn()
-        Dim shown = CType(GetType(DevExpress.XtraBars.BarItem).GetField("Shown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(main.btn7esabat), IList)
 
-        CType(shown(0), ToolStripItem).PerformClick()
+        ClickItem(main.btn7esabat)
 
         Assert.Contains(seen, Function(f) TypeOf f Is Reports_7esabat)
     End Sub

@@ -1,0 +1,44 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports SelvaVan
+
+''' <summary>The steps a user takes on SelvaVan's forms, shared by the test classes.</summary>
+Friend Module UiSteps
+    ''' <summary>Logs in as the seed user admin/admin through the login form; returns the main form it opens.</summary>
+    Function SignInAsAdmin() As MainForm
+        Dim login As New LoginForm()
+        login.Show()
+        login.LoginName_TXT.Text = "admin"
+        login.Password_TXT.Text = "admin"
+        login.LoginButton.PerformClick()
+        Application.DoEvents()
+        Return Global.SelvaVan.My.MyProject.Forms.MainForm
+    End Function
+
+    ''' <summary>Clicks a ribbon item of the main form as shown.</summary>
+    Sub ClickItem(item As DevExpress.XtraBars.BarItem)
+        Dim shown = CType(GetType(DevExpress.XtraBars.BarItem).GetField("Shown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(item), IList)
+        CType(shown(0), ToolStripItem).PerformClick()
+    End Sub
+
+    ''' <summary>Clicks the tile of a room on the board (right: the room menu).</summary>
+    Sub ClickTile(main As MainForm, roomName As String, button As MouseButtons)
+        Application.DoEvents()
+        Dim rows = CType(main.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList()
+        Dim index = rows.FindIndex(Function(r) r("a_name").ToString() = roomName)
+        Dim tile = Descendants(main.GridControl1).Where(Function(c) c.GetType().Name = "TilePanel").ElementAt(index)
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tile, {New MouseEventArgs(button, 1, 2, 2, 0)})
+    End Sub
+
+    Function Descendants(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
+    ''' <summary>One value read through the program's shared connection.</summary>
+    Function Scalar(query As String) As Object
+        OpenConn()
+        Using cmd As New SqlCommand(query, Conn)
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+End Module
