@@ -24,15 +24,15 @@ CREATE TABLE book (
 GO
 
 CREATE VIEW vCombinedReceipts AS
-    SELECT r.*, cfg.wh_name, cfg.wh_delivery FROM RHotel_db.dbo.h_receipts AS r CROSS JOIN RHotel_db.dbo.config AS cfg;
+    SELECT r.* FROM RHotel_db.dbo.h_receipts AS r;
 GO
 
 CREATE VIEW vCombinedRefunds AS
-    SELECT f.*, cfg.wh_name, cfg.wh_delivery FROM RHotel_db.dbo.h_refunds AS f CROSS JOIN RHotel_db.dbo.config AS cfg;
+    SELECT f.* FROM RHotel_db.dbo.h_refunds AS f;
 GO
 
 CREATE VIEW vCombinedExpense AS
-    SELECT e.*, cfg.wh_name, cfg.wh_delivery FROM RHotel_db.dbo.h_expense AS e CROSS JOIN RHotel_db.dbo.config AS cfg;
+    SELECT e.* FROM RHotel_db.dbo.h_expense AS e;
 GO
 
 CREATE VIEW vCombinedConfig AS
@@ -56,7 +56,7 @@ CREATE VIEW vCombinedBookingSource AS
 GO
 
 CREATE VIEW vCombinedLedgers AS
-    SELECT l.*, cfg.wh_id, cfg.wh_name, cfg.city_id FROM RHotel_db.dbo.ledgerview AS l CROSS JOIN RHotel_db.dbo.config AS cfg;
+    SELECT l.*, cfg.wh_id, cfg.city_id FROM RHotel_db.dbo.ledgerview AS l CROSS JOIN RHotel_db.dbo.config AS cfg;
 GO
 
 CREATE VIEW vCombinedEmployee AS

@@ -24,7 +24,7 @@ CREATE TABLE book (
 GO
 
 CREATE VIEW vCombinedReceipts AS
-    SELECT r.*, cfg.wh_name, cfg.wh_delivery FROM RHotel_db.dbo.h_receipts AS r CROSS JOIN RHotel_db.dbo.config AS cfg;
+    SELECT r.* FROM RHotel_db.dbo.h_receipts AS r;
 GO
 
 CREATE VIEW vCombinedConfig AS
@@ -40,7 +40,7 @@ CREATE VIEW vCombinedBookingSource AS
 GO
 
 CREATE VIEW vCombinedLedgers AS
-    SELECT l.*, cfg.wh_id, cfg.wh_name, cfg.city_id FROM RHotel_db.dbo.ledgerview AS l CROSS JOIN RHotel_db.dbo.config AS cfg;
+    SELECT l.*, cfg.wh_id, cfg.city_id FROM RHotel_db.dbo.ledgerview AS l CROSS JOIN RHotel_db.dbo.config AS cfg;
 GO
 
 CREATE VIEW vCombinedApartments AS

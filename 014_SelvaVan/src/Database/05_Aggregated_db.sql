@@ -232,7 +232,8 @@ CREATE TABLE h_apartment (
     roomcolor NVARCHAR(255) NULL,
     show_order INT NULL,
     a_flat_apart NVARCHAR(255) NULL,
-    kind_of_room NVARCHAR(255) NULL
+    kind_of_room NVARCHAR(255) NULL,
+    wh_id INT NULL
 );
 GO
 
