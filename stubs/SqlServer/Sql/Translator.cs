@@ -1203,7 +1203,14 @@ namespace SqlServerStub.Sql
                 case "DATEDIFF": case "DATEDIFF_BIG":
                     return Call("datediff", new[] { Part(args[0]), args[1], args[2] });
                 case "DATEPART":
-                    return Call("datepart", new[] { Part(args[0]), args[1] });
+                    {
+                        // An int, as in SQL Server: the CAST gives it integer affinity, so a text operand
+                        // (DATEPART(Year, d) = @Year sent as '2026') is converted to a number before comparing.
+                        var o = new List<Tok> { Tok.W("CAST"), Tok.O("(") };
+                        o.AddRange(Call("datepart", new[] { Part(args[0]), args[1] }));
+                        o.AddRange(new[] { Tok.W("AS"), Tok.W("INTEGER"), Tok.O(")") });
+                        return o;
+                    }
                 case "DATENAME":
                     return Call("tds_datename", new[] { Part(args[0]), args[1] });
                 case "EOMONTH": case "DATEFROMPARTS": case "DATETIMEFROMPARTS":
