@@ -156,6 +156,9 @@ Public Module GlobalModule
                     End While
                 End Using
             End Using
+            ' The branch's ZATCA onboarding (InvoiceData): a branch with a certificate makes the e-invoice XML and QR.
+            LoadDataFromDatabase()
+            gIsActiveZatca = Not String.IsNullOrEmpty(Certificate)
         Catch ex As Exception
             WriteLog("LoadConfigSettings: " & ex.Message)
         End Try

@@ -19,6 +19,7 @@ Partial Public Class frmReceiptsPeriod
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents TextEdit2 As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents GridColumn68 As DevExpress.XtraGrid.Columns.GridColumn
     Friend WithEvents CheckedComboBoxEdit1 As DevExpress.XtraEditors.CheckedComboBoxEdit
     Friend WithEvents ToDate_dtp As DevExpress.XtraEditors.DateEdit
     Friend WithEvents SimpleButton2 As DevExpress.XtraEditors.SimpleButton
@@ -142,6 +143,7 @@ Partial Public Class frmReceiptsPeriod
         Me.GridColumn113 = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.RepositoryItemButtonPrint = New DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit()
         Me.GridColumn1 = New DevExpress.XtraGrid.Columns.GridColumn()
+        Me.GridColumn68 = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.RepositoryItemButtonArrange = New DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit()
         Me.ComboBoxEdit1 = New DevExpress.XtraEditors.ComboBoxEdit()
         Me.ComboBoxEdit2 = New DevExpress.XtraEditors.ComboBoxEdit()
@@ -376,7 +378,7 @@ Partial Public Class frmReceiptsPeriod
         'grdReceipts
         '
         Me.grdReceipts.GridControl = Me.GridControl1
-        Me.grdReceipts.Columns.AddRange(New DevExpress.XtraGrid.Columns.GridColumn() {Me.GridColumn2, Me.GridColumn3, Me.GridColumn4, Me.GridColumn5, Me.GridColumn6, Me.GridColumn7, Me.GridColumn8, Me.GridColumn21, Me.GridColumn22, Me.GridColumn23, Me.GridColumn24, Me.GridColumn25, Me.GridColumn26, Me.GridColumn27, Me.GridColumn28, Me.GridColumn29, Me.GridColumn30, Me.GridColumn31, Me.GridColumn32, Me.GridColumn33, Me.GridColumn34, Me.GridColumn35, Me.GridColumn36, Me.GridColumn37, Me.GridColumn38, Me.GridColumn39, Me.GridColumn40, Me.GridColumn41, Me.GridColumn42, Me.GridColumn43, Me.GridColumn44, Me.GridColumn45, Me.GridColumn46, Me.GridColumn47, Me.GridColumn48, Me.GridColumn49, Me.GridColumn50, Me.GridColumn51, Me.GridColumn52, Me.GridColumn53, Me.GridColumn54, Me.GridColumn55, Me.GridColumn56, Me.GridColumn57, Me.GridColumn58, Me.GridColumn59, Me.GridColumn60, Me.GridColumn61, Me.GridColumn62, Me.GridColumn63, Me.GridColumn64, Me.GridColumn65, Me.Receipt_date, Me.GridColumn66, Me.GridColumn67, Me.GridColumn111, Me.GridColumn113, Me.GridColumn1})
+        Me.grdReceipts.Columns.AddRange(New DevExpress.XtraGrid.Columns.GridColumn() {Me.GridColumn2, Me.GridColumn3, Me.GridColumn4, Me.GridColumn5, Me.GridColumn6, Me.GridColumn7, Me.GridColumn8, Me.GridColumn21, Me.GridColumn22, Me.GridColumn23, Me.GridColumn24, Me.GridColumn25, Me.GridColumn26, Me.GridColumn27, Me.GridColumn28, Me.GridColumn29, Me.GridColumn30, Me.GridColumn31, Me.GridColumn32, Me.GridColumn33, Me.GridColumn34, Me.GridColumn35, Me.GridColumn36, Me.GridColumn37, Me.GridColumn38, Me.GridColumn39, Me.GridColumn40, Me.GridColumn41, Me.GridColumn42, Me.GridColumn43, Me.GridColumn44, Me.GridColumn45, Me.GridColumn46, Me.GridColumn47, Me.GridColumn48, Me.GridColumn49, Me.GridColumn50, Me.GridColumn51, Me.GridColumn52, Me.GridColumn53, Me.GridColumn54, Me.GridColumn55, Me.GridColumn56, Me.GridColumn57, Me.GridColumn58, Me.GridColumn59, Me.GridColumn60, Me.GridColumn61, Me.GridColumn62, Me.GridColumn63, Me.GridColumn64, Me.GridColumn65, Me.Receipt_date, Me.GridColumn66, Me.GridColumn67, Me.GridColumn111, Me.GridColumn113, Me.GridColumn1, Me.GridColumn68})
         Me.grdReceipts.OptionsView.ShowGroupPanel = False
         Me.grdReceipts.OptionsView.ShowFooter = True
         Me.grdReceipts.OptionsSelection.MultiSelect = True
@@ -788,6 +790,11 @@ Partial Public Class frmReceiptsPeriod
         Me.GridColumn66.OptionsColumn.AllowEdit = False
         Me.GridColumn66.Name = "GridColumn66"
         Me.GridColumn66.Caption = "wh_id"
+        '
+        'GridColumn68: RecType_Zatca, the receipt's e-invoice type (0 simplified, 1 standard), read by the PDF and print buttons
+        '
+        Me.GridColumn68.FieldName = "RecType_Zatca"
+        Me.GridColumn68.Name = "GridColumn68"
         '
         'GridColumn67
         '
