@@ -327,6 +327,7 @@ Public Class BankForm
 
             ' Attach_PIC.Image must be set here. Save_BTN_Click enforces that only when gFlag2 <>
             ' 1; otherwise the error is shown by the Catch below.
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(imagePath))
             Attach_PIC.Image.Save(imagePath, Imaging.ImageFormat.Jpeg)
 
 

@@ -334,6 +334,7 @@ Public Class ExpensesFRM
                 End If
             End If
             ' Save the image to the specified path
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(newFilePath))
             Attach_PIC.Image.Save(newFilePath, System.Drawing.Imaging.ImageFormat.Jpeg)
 
             ' Store the image filename in the database

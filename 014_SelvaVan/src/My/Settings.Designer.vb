@@ -629,7 +629,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("\\127.0.0.1\SharedFolder\")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("/tmp/selvavan-servers/sync/uploads/")>  _
         Public Property ServerPath() As String
             Get
                 Return CType(Me("ServerPath"),String)
