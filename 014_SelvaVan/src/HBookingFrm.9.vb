@@ -334,4 +334,13 @@ Partial Public Class HBookingFrm
         End Using
     End Sub
 
+    Private Sub CustomerOptions_PNL_Paint(sender As Object, e As PaintEventArgs) Handles CustomerOptions_PNL.Paint
+        ControlPaint.DrawBorder(e.Graphics, CustomerOptions_PNL.ClientRectangle, Color.SteelBlue, ButtonBorderStyle.Solid)
+    End Sub
+
+    Private Sub HBookingFrm_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
+        ' The line between the booking (left) and the guest and payments (right).
+        e.Graphics.DrawLine(Pens.SteelBlue, 557, Panel1.Bottom, 557, Panel3.Top)
+    End Sub
+
 End Class
