@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Stand-in for Microsoft SQL Server: builds the server if needed, starts it in the background on 127.0.0.1,
 # waits until its port answers and writes its process id to PIDFILE.
-# Usage: stubs/SqlServer/start.sh [--port 1433] [--data DIR] [--pidfile FILE] [--log FILE]
+# Usage: stubs/SqlServer/start.sh [--port 1433] [--data DIR] [--pidfile FILE] [--log FILE] [--lcid LCID]
 # Stop:  kill "$(cat FILE)"
 set -euo pipefail
 here="$(cd "$(dirname "${BASH_SOURCE[0]}")" && pwd)"
@@ -9,12 +9,14 @@ port=1433
 data="$here/data"
 pidfile="$here/sqlserver.pid"
 log="$here/sqlserver.log"
+lcid=()
 while [ $# -gt 0 ]; do
   case "$1" in
     --port) port="$2"; shift 2 ;;
     --data) data="$2"; shift 2 ;;
     --pidfile) pidfile="$2"; shift 2 ;;
     --log) log="$2"; shift 2 ;;
+    --lcid) lcid=(--lcid "$2"); shift 2 ;;
     *) echo "unknown argument: $1" >&2; exit 2 ;;
   esac
 done
@@ -24,7 +26,7 @@ if [ -z "$dll" ]; then
   dll="$(find "$here/bin" -name SqlServerStub.dll | head -n 1)"
 fi
 mkdir -p "$data"
-nohup dotnet "$dll" --port "$port" --data "$data" >"$log" 2>&1 &
+nohup dotnet "$dll" --port "$port" --data "$data" ${lcid[@]+"${lcid[@]}"} >"$log" 2>&1 &
 pid=$!
 echo "$pid" >"$pidfile"
 for _ in $(seq 1 150); do

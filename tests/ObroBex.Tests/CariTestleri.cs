@@ -33,6 +33,17 @@ namespace ObroBex.Tests
         }
 
         [Fact]
+        public void TurkceKod_KaydedilipOkunurVeKucukHarfKontroluBulur()
+        {
+            // CODE is varchar (code page 1254 of Turkish_CI_AS); the duplicate check of CariKartTanimlamaPopup.Ekle
+            // compares LOWER(CODE) with the typed code in lower case.
+            new CariKartRepository().Add(new DP_CARILER { CODE = "İÇECEK.ŞĞI", DEFINITION_ = "ÇAĞLAR", ACTIVE = 0, CARDTYPE = 3, LIMITKONTROL = 3 });
+
+            Assert.Equal("İÇECEK.ŞĞI", new CariKartRepository().GetAll(a => a.CODE != "PERAKENDE").Single().CODE);
+            Assert.True(new CariKartRepository().Any(a => a.CODE.ToLower() == "içecek.şğı"));
+        }
+
+        [Fact]
         public void CarileriEsitle_YeniCariLogoyaGiderVeGeriYuklenir()
         {
             CariEkle();

@@ -1,5 +1,6 @@
 // Test fixture: the SQL Server stand-in (stubs/SqlServer). Uses a running stand-in when SQLSTUB_PORT is
-// set, else starts the stand-in's built dll on a free port with a temporary data folder. Every test gets a
+// set, else starts the stand-in's built dll on a free port with a temporary data folder, with ObroBex's
+// Turkish_CI_AS collation (LCID 1055: varchar text travels in code page 1254). Every test gets a
 // fresh shop database and ERP database made by the scripts of 010_ObroBexDAL/src/Database, and the program's
 // settings point at them: MConfigClass (MConfig.cfg) for the shop, the DP_AYARLAR row for the ERP.
 using System;
@@ -41,7 +42,7 @@ namespace ObroBex.Tests
             dinleyici.Stop();
             veriKlasoru = Path.Combine(Path.GetTempPath(), "obrobex-sql-" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(veriKlasoru);
-            sunucu = Process.Start(new ProcessStartInfo("dotnet", $"\"{dll}\" --port {Port} --data \"{veriKlasoru}\"")
+            sunucu = Process.Start(new ProcessStartInfo("dotnet", $"\"{dll}\" --port {Port} --data \"{veriKlasoru}\" --lcid 1055")
             {
                 UseShellExecute = false,
                 RedirectStandardOutput = true,

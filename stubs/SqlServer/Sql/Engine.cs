@@ -123,6 +123,8 @@ namespace SqlServerStub.Sql
             var c = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = path, Mode = SqliteOpenMode.ReadWriteCreate, Pooling = false, DefaultTimeout = 30 }.ToString());
             c.Open();
             Functions.Register(c, () => CurrentDb);
+            c.CreateFunction("lower", (object s) => Functions.Case(s, false, opt.Lcid));
+            c.CreateFunction("upper", (object s) => Functions.Case(s, true, opt.Lcid));
             c.CreateFunction("error_message", () => lastError?.Message);
             c.CreateFunction("error_number", () => (long)(lastError?.Number ?? 0));
             c.CreateFunction("error_severity", () => (long)(lastError?.Class ?? 0));

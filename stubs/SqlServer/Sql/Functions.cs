@@ -91,6 +91,20 @@ namespace SqlServerStub.Sql
             c.CreateFunction("tds_serverproperty", (object name) => ServerProperty(N(name) as string));
         }
 
+        /// <summary>
+        /// LOWER/UPPER as the server collation folds them: every letter, not only ASCII (SQLite's own lower/upper);
+        /// a Turkish or Azeri collation (LCID 0x1F, 0x2C) pairs i with İ and ı with I.
+        /// </summary>
+        public static object Case(object v, bool upper, int lcid)
+        {
+            if (N(v) == null) return null;
+            string s = SqlValues.ToText(N(v));
+            bool turkce = (lcid & 0x3FF) == 0x1F || (lcid & 0x3FF) == 0x2C;
+            // .NET's invariant casing leaves İ and ı as they are.
+            return upper ? s.Replace('i', turkce ? 'İ' : 'I').Replace('ı', 'I').ToUpperInvariant()
+                : s.Replace('I', turkce ? 'ı' : 'i').Replace('İ', 'i').ToLowerInvariant();
+        }
+
         // ------------------------------------------------------------------ collations
 
         public static int CompareDates(string a, string b)
