@@ -318,7 +318,7 @@ namespace ObroBex.BLL
         /// bilgiFisi 1 takes the next number from template 1 (e-invoice type 1) or template 2 (any
         /// other type). All other receipts are numbered from the highest receipt reference.
         /// </summary>
-        private string FaturaBelgeNoOlustur(string FIRMA_FIS_BASLANGIC_NO, short? bilgiFisi, short? cariFaturaTur)
+        public string FaturaBelgeNoOlustur(string FIRMA_FIS_BASLANGIC_NO, short? bilgiFisi, short? cariFaturaTur)
         {
             if(bilgiFisi == 1)
             {

@@ -3,6 +3,7 @@ using System;
 using System.Linq;
 using ObroBex.BLL;
 using ObroBex.DAL.Enums;
+using ObroBex.DAL.Models;
 using Xunit;
 
 namespace ObroBex.Tests
@@ -59,6 +60,53 @@ namespace ObroBex.Tests
             Assert.Equal("EFT" + DateTime.Today.Year + "000000001", efatura.FICHENO);
             Assert.Equal("EAR" + DateTime.Today.Year + "000000001", earsiv.FICHENO);
             Assert.Equal(1, new FisSablonRepository().GetAll(a => a.SABLONID == 1).Single().SONNUMARA);
+        }
+
+        [Fact]
+        public void SaticiSorulanSatis_SecilenSaticiylaKaydedilir()
+        {
+            // SATISTA_SATICI_SOR: SatisDanismaniSecPopup offers the active salespeople, KasaOperasyonu sells with the chosen one.
+            new SaticilarRepository().Add(new DP_SATICILAR { ADI_SOYADI = "AYŞE ÇELİK", DURUM = true, LOGO_SATICI_ID = 7, LOGO_CODE = "AYŞE" });
+            var satici = new SaticilarRepository().GetAll(a => a.DURUM == true).Single();
+            var su = UrunEkle("SU", 5);
+
+            var fis = new OperasyonManager().FisOlustur("OBX", Cari(), Kullanici, satici, new[] { Kalem(su, 1) }.ToList(), 0, 0, false, "", OdemeTipi.Nakit);
+
+            var kayit = new FisRepository().FirstOrDefault(a => a.LOGICALREF == fis.LOGICALREF);
+            Assert.Equal(7, kayit.SALESMANREF);
+            Assert.Equal("AYŞE", kayit.SALESMANCODE);
+        }
+
+        [Fact]
+        public void FaturaGirisi_BelgeNoDugmesininNumarasiylaKaydedilir()
+        {
+            // FaturaGirisiPage: the Belge No button gives the next number, KAYDET saves a purchase invoice under it.
+            var su = UrunEkle("SU", 5);
+            SatisYap(OdemeTipi.Nakit, Cari(), false, Kalem(su, 1));
+            string belgeNo = new OperasyonManager().FaturaBelgeNoOlustur(Ayarlar.FIS_BASLANGIC_NO, null, null);
+
+            new OperasyonManager().FisOlustur(Ayarlar.FIS_BASLANGIC_NO, Cari(), Kullanici, null, new[] { Kalem(su, 10) }.ToList(), 0, 0, false, "Alış faturası",
+                OdemeTipi.Nakit, (short)FisTuru.SatinAlmaFaturasi, belgeNo, DateTime.Today);
+
+            Assert.Equal("OBX0000000000002", belgeNo);
+            var fatura = new FisRepository().FirstOrDefault(a => a.FICHENO == belgeNo);
+            Assert.Equal((short)FisTuru.SatinAlmaFaturasi, fatura.TRCODE);
+            Assert.Equal("Alış faturası", fatura.GENEXP1);
+        }
+
+        [Fact]
+        public void FisSablonu_DuzeltmeVeSilmeTabloyaYazilir()
+        {
+            // FisSablonTanimlaPopup saves an edit of the selected row; Sil (page and settings tab) deletes it.
+            var sablon = new FisSablonRepository().GetAll(a => a.SABLONID == 1).Single();
+            sablon.SABLONADI = "EFS";
+            sablon.SONNUMARA = 41;
+            new FisSablonRepository().Update(sablon);
+            new FisSablonRepository().Delete(new FisSablonRepository().GetAll(a => a.SABLONID == 2).Single());
+
+            var kalan = new FisSablonRepository().GetAll().Single();
+            Assert.Equal("EFS", kalan.SABLONADI);
+            Assert.Equal(41, kalan.SONNUMARA);
         }
 
         [Fact]

@@ -880,9 +880,18 @@ namespace ObroBex.Wpf.Pages
 
         }
 
+        /// <summary>
+        /// Connects to the fiscal register (Inpos login) and says how it answered. The sales screens send their
+        /// receipts to the register only while Genel.YazarKasaBaglandimi is set.
+        /// </summary>
         private void btn_yazarkasa_test_my_Click(object sender, EventArgs e)
         {
-
+            Inpos.InposExtError sonuc = Inpos.InposExt.Login(6000);
+            Genel.YazarKasaBaglandimi = sonuc == Inpos.InposExtError.ERR_NONE;
+            if (Genel.YazarKasaBaglandimi)
+                JalmevexMessageBox.Information("Yazar Kasa Bağlandı");
+            else
+                JalmevexMessageBox.Alert("Yazar Kasa Bağlantı Kurulamadı: " + sonuc);
         }
 
         /// <summary>
@@ -1623,7 +1632,7 @@ namespace ObroBex.Wpf.Pages
         private void btn_duzelt_Click(object sender, RoutedEventArgs e)
         {
             this.Opacity = 0.9;
-            var popup = new JalmevexPopup(new FisSablonTanimlaPopup(null), true);
+            var popup = new JalmevexPopup(new FisSablonTanimlaPopup(AktifSablon), true);
             popup.Baslik = "Fiş Şablon Tanımla";
 
 
@@ -1638,7 +1647,14 @@ namespace ObroBex.Wpf.Pages
 
         private void btn_sil_Click(object sender, RoutedEventArgs e)
         {
-
+            if (AktifSablon != null && JalmevexMessageBox.Confirm("ŞABLON ADI:" + AktifSablon.SABLONADI + " <--> Silmek İstiyormusunuz?"))
+            {
+                new FisSablonRepository().Delete(AktifSablon);
+                AktifSablon = null;
+                btn_sil.IsEnabled = false;
+                btn_duzelt.IsEnabled = false;
+                FisListeDoldur();
+            }
         }
 
         #endregion

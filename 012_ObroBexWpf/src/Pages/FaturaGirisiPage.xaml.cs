@@ -310,10 +310,10 @@ namespace ObroBex.Wpf.Pages
         {
 
         }
+        /// <summary>Fills in the next document number as the program numbers its receipts (prefix FIS_BASLANGIC_NO).</summary>
         private void BelgeNo_DefaultButtonClick(object sender, RoutedEventArgs e)
         {
-
-
+            this.BelgeNo.EditValue = new OperasyonManager().FaturaBelgeNoOlustur(Genel.AYARLAR.FIS_BASLANGIC_NO, null, null);
         }
         /// <summary>
         /// Opens the stock picker modally with the owner window dimmed. The local popup shadows the
@@ -1368,9 +1368,10 @@ namespace ObroBex.Wpf.Pages
         }
 
 
+        /// <summary>A row chosen with the keyboard is recorded for ÜRÜN DÜZENLE as a click records it.</summary>
         private void grid_SelectedItemChanged(object sender, DevExpress.Xpf.Grid.SelectedItemChangedEventArgs e)
         {
-
+            grid_MouseUp(sender, null);
         }
         /// <summary>
         /// Loads a row into the line editors for editing. SeciliStok is set to null first because

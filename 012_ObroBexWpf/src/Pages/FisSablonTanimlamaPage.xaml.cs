@@ -129,6 +129,23 @@ namespace ObroBex.Wpf.Pages
 
         private async void btn_sil_Click(object sender, RoutedEventArgs e)
         {
+            if (AktifSablon != null)
+            {
+                if (JalmevexMessageBox.Confirm("ŞABLON ADI:" + AktifSablon.SABLONADI + " <--> Silmek İstiyormusunuz?"))
+                {
+                    Genel.LoadingPanelOpen();
+                    await Task.Factory.StartNew(() =>
+                    {
+                        new FisSablonRepository().Delete(AktifSablon);
+                    });
+                    AktifSablon = null;
+                    btn_sil.IsEnabled = false;
+                    btn_duzelt.IsEnabled = false;
+                    ListeDoldur();
+                    Genel.LoadingPanelClose();
+                }
+            }
+            btn_sil.Focus();
         }
 
         private void grid_SelectedItemChanged(object sender, DevExpress.Xpf.Grid.SelectedItemChangedEventArgs e)

@@ -101,6 +101,15 @@ namespace ObroBex.Wpf.Popup
                         new FisSablonRepository().Add(model);
                     }
                 }
+                else
+                {
+                    FisSablon.SABLONID = int.Parse(txtSablonID.EditValue.ToString());
+                    FisSablon.ACIKLAMA = txtAciklama.EditValue?.ToString();
+                    FisSablon.BASLANGICNO = int.Parse(txtBaslangicNo.EditValue.ToString());
+                    FisSablon.SABLONADI = txtSablonAdi.EditValue.ToString();
+                    FisSablon.SONNUMARA = int.Parse(txtSonNumara.EditValue.ToString());
+                    new FisSablonRepository().Update(FisSablon);
+                }
 
                 Wpf.Classes.Genel.LoadingPanelClose();
                 JalmevexMessageBox.Information("İşlem Tamamlandı");

@@ -91,8 +91,19 @@ namespace ObroBex.Wpf.Popup
 
         public int ID { get; set; }
 
+        /// <summary>A side sale beside the table: a new sale in the quick sale window, which opens when it is closed.</summary>
         private void btn_arasatis_Click(object sender, RoutedEventArgs e)
         {
+            if (Genel.HizliSatisEkraniAcikMi)
+            {
+                Genel.HizliSatisEkrani.YeniEkranAc();
+                Genel.HizliSatisEkrani.Activate();
+            }
+            else
+            {
+                Genel.HizliSatisEkrani = new SatisAnaEkran();
+                Genel.HizliSatisEkrani.Show();
+            }
         }
 
         public void SepetTemize(bool log)
@@ -146,10 +157,18 @@ namespace ObroBex.Wpf.Popup
             SiparisTemizleVeyaKapat(true);
         }
 
-        
+        /// <summary>
+        /// Brings the stored open order of this table in line with the basket after each change. A new order is
+        /// written first by "SİPARİŞ KAYDET"; a sold order (STATUS 1) and bulk changes (_suspendSiparisSync) are
+        /// left alone.
+        /// </summary>
         private void SiparisKaydetVeyaGuncelle()
         {
-            
+            if (_suspendSiparisSync || aktifSiparis == null || aktifSiparis.STATUS != 0)
+                return;
+            var now = DateTime.Now;
+            ActualizeHareketler(new SiparisHareketRepository(), now);
+            UpdateSiparisTotals(new SiparislerRepository(), now);
         }
 
         private void ActualizeHareketler(SiparisHareketRepository shRepo, DateTime now)
@@ -252,6 +271,8 @@ namespace ObroBex.Wpf.Popup
 
         private void SiparisTemizleVeyaKapat(bool iptal)
         {
+            // The window is done with its order: the basket is cleared after this without touching the order.
+            _suspendSiparisSync = true;
             try
             {
                 // Any exception from Close is swallowed.

@@ -193,11 +193,33 @@ namespace ObroBex.Wpf.Popup
             }
         }
 
+        /// <summary>
+        /// Line and basket discount as in the quick sale (SepetUrunIndirimPopup); TutarHesapla then writes the
+        /// changed lines into the table's open order.
+        /// </summary>
         private void btn_sepet_urun_indirim_my_Click(object sender, EventArgs e)
         {
+            SepetPopupAc(new SepetUrunIndirimPopup(SeciliSepetItem), "İskonto");
+            SeciliSepetItem = null;
         }
         private void btn_sepetliste_indirim_my_Click(object sender, EventArgs e)
         {
+            SepetPopupAc(new SepetUrunIndirimPopup(SepeturunListesi), "İskonto");
+        }
+
+        /// <summary>Shows a popup that changes basket lines; on OK the totals are recalculated (and the order written).</summary>
+        private void SepetPopupAc(UserControl icerik, string baslik)
+        {
+            this.Opacity = 0.9;
+            JalmevexPopup popup = new JalmevexPopup(icerik);
+            popup.Baslik = baslik;
+            popup.ShowDialog();
+            if (popup.DialogResult.GetValueOrDefault())
+            {
+                TutarHesapla();
+            }
+            this.Opacity = 1;
+            UpdateCustomerDisplay();
         }
 
         private void btn_veresiye_iptal_my_Click(object sender, EventArgs e)

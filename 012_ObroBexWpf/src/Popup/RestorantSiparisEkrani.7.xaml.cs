@@ -7,6 +7,7 @@ using System.Threading.Tasks;
 using System.Threading;
 using ObroBex.Wpf.UserControls;
 using ObroBex.BLL;
+using ObroBex.DAL.Dto;
 using ObroBex.DAL.Enums;
 using DevExpress.Xpf.Grid;
 
@@ -167,8 +168,18 @@ namespace ObroBex.Wpf.Popup
             }
         }
 
+        /// <summary>Line price as in the quick sale (SepetUrunFiyatDegistirPopup), for admins only.</summary>
         private void btn_sepet_urun_fiyat_degistir_my_Click(object sender, EventArgs e)
         {
+            if (Classes.Genel.AktifKullanici().KullaniciYetkiGetir().IsAdmin)
+            {
+                SepetPopupAc(new SepetUrunFiyatDegistirPopup(SeciliSepetItem), "Sepet Ürün Fiyat Değiştir");
+                SeciliSepetItem = null;
+            }
+            else
+            {
+                Classes.JalmevexMessageBox.Alert("Bu İşlem İçin Yetkiniz Bulunmamaktadır");
+            }
         }
 
         private void btn_sepet_miktar_degistir_my_Click(object sender, EventArgs e)

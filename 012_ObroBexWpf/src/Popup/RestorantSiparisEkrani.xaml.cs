@@ -60,8 +60,13 @@ namespace ObroBex.Wpf.Popup
                     if (lisansKkontrol != null)
                     {
                         MessageBox.Show(lisansKkontrol);
-                        Application.Current.Shutdown(110);
-                        Environment.Exit(10);
+                        // The registration key can be entered (LisansPopup); the check then runs again.
+                        new JalmevexPopup(new LisansPopup(), true) { Baslik = "Lisans" }.ShowDialog();
+                        if (LisansKontrol.Check(DateTime.Parse(BaseClass.MConfigClass.SonIslemTarihi)) != null)
+                        {
+                            Application.Current.Shutdown(110);
+                            Environment.Exit(10);
+                        }
                     }
                 });
             });
@@ -470,15 +475,17 @@ namespace ObroBex.Wpf.Popup
 
         private void LoadAktifSiparisAsync()
         {
+            // The basket is filled from the stored lines: no line is written back while it fills.
+            _suspendSiparisSync = true;
             try
             {
                 // 1. SİPARİŞ ANA KAYDINI BUL
                 var tumSiparisler = new SiparislerRepository().GetAll(a => a.VARLIKID == _masaID && a.STATUS == 0).FirstOrDefault();
+                // No open order (also after "Masa Aktar" moved it away): the basket follows no stored order.
+                this.aktifSiparis = tumSiparisler;
 
                 if (tumSiparisler != null)
                 {
-
-                    this.aktifSiparis = tumSiparisler;
 
                     // 2. O SİPARİŞE AİT TÜM HAREKETLERİ GETİR
                     var hareketler = new SiparisHareketRepository()
@@ -505,6 +512,7 @@ namespace ObroBex.Wpf.Popup
                 Debug.WriteLine("LoadAktifSiparisAsync Hatası: " + ex.Message);
                 this.aktifSiparis = null;
             }
+            _suspendSiparisSync = false;
         }
 
         private void SepetiSiparistenYukle(DP_SIPARIS siparis)

@@ -11,8 +11,8 @@ namespace ObroBex.Wpf.Popup
     public partial class SepetUrunFiyatDegistirPopup : UserControl
     {
         private JalmevexPopup popup;
-        public SepetItem SepetItem { get; set; }
-        public SepetUrunFiyatDegistirPopup(SepetItem _sepetitem)
+        public ISepetItem SepetItem { get; set; }
+        public SepetUrunFiyatDegistirPopup(ISepetItem _sepetitem)
         {
             InitializeComponent();
             SepetItem = _sepetitem;

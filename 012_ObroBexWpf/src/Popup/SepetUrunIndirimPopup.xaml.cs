@@ -16,11 +16,11 @@ namespace ObroBex.Wpf.Popup
     /// </summary>
     public partial class SepetUrunIndirimPopup : UserControl
     {
-        public SepetItem SepetItem { get; set; }
-        public List<UserControls.SepetItem> SepetItemList { get; set; }
+        public ISepetItem SepetItem { get; set; }
+        public IEnumerable<ISepetItem> SepetItemList { get; set; }
         JalmevexPopup popup;
         private bool Listemi;
-        public SepetUrunIndirimPopup(UserControls.SepetItem _sepetitem)
+        public SepetUrunIndirimPopup(ISepetItem _sepetitem)
         {
             InitializeComponent();
             SepetItem = _sepetitem;
@@ -46,7 +46,7 @@ namespace ObroBex.Wpf.Popup
             popup.DialogResult = false;
             popup.Close();
         }
-        public SepetUrunIndirimPopup(List<UserControls.SepetItem> _sepetitemlist)
+        public SepetUrunIndirimPopup(IEnumerable<ISepetItem> _sepetitemlist)
         {
             InitializeComponent();
             Listemi = true;

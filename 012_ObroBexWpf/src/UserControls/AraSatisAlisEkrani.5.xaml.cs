@@ -50,7 +50,7 @@ namespace ObroBex.Wpf.UserControls
                     this.Opacity = 0.9;
                     JalmevexPopup jalmevexPopup = new JalmevexPopup(new SatisDanismaniSecPopup(Genel.AYARLAR.SATISTA_SATICI_SIFRE_SOR.GetValueOrDefault()), true);
                     jalmevexPopup.Baslik = "Satış Danışmanı Seçiniz";
-                    jalmevexPopup.Show();
+                    jalmevexPopup.ShowDialog();
                     if (jalmevexPopup.DialogResult == true)
                     {
                         this.SeciliSatisiDanismani = jalmevexPopup.SeciliSatisDanismani;
@@ -135,7 +135,7 @@ namespace ObroBex.Wpf.UserControls
                 this.Opacity = 0.9;
                 JalmevexPopup jalmevexPopup = new JalmevexPopup(new SatisDanismaniSecPopup(Genel.AYARLAR.SATISTA_SATICI_SIFRE_SOR.GetValueOrDefault()), true);
                 jalmevexPopup.Baslik = "Satış Danışmanı Seçiniz";
-                jalmevexPopup.Show();
+                jalmevexPopup.ShowDialog();
                 if (jalmevexPopup.DialogResult == true)
                 {
                     this.SeciliSatisiDanismani = jalmevexPopup.SeciliSatisDanismani;

@@ -287,9 +287,16 @@ namespace ObroBex.Wpf.UserControls
         public int ID { get; set; } = 0;
 
 
+        /// <summary>Opens another sale beside this one, as the host's "Yeni Ara Satış" does.</summary>
         private void btn_arasatis_Click(object sender, RoutedEventArgs e)
         {
+            _anaEkran.YeniEkranAc();
+        }
 
+        /// <summary>"Ara Satış Kapat": closes this sale through the host, as ESC does.</summary>
+        private void btn_arasatis_kapat_Click(object sender, RoutedEventArgs e)
+        {
+            _anaEkran.Btn_arasatis_kapat_my_Click(btn_arasatis_kapat, e);
         }
 
         public void SepetTemize(bool log)

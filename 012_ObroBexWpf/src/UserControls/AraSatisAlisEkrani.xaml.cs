@@ -316,8 +316,13 @@ namespace ObroBex.Wpf.UserControls
                     {
 
                         MessageBox.Show(lisansKkontrol);
-                        System.Windows.Application.Current.Shutdown(110);
-                        Environment.Exit(10);
+                        // The registration key can be entered (LisansPopup); the check then runs again.
+                        new JalmevexPopup(new Popup.LisansPopup(), true) { Baslik = "Lisans" }.ShowDialog();
+                        if (LisansKontrol.Check(DateTime.Parse(BaseClass.MConfigClass.SonIslemTarihi)) != null)
+                        {
+                            System.Windows.Application.Current.Shutdown(110);
+                            Environment.Exit(10);
+                        }
                     }
                 });
 

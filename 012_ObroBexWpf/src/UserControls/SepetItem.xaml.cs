@@ -9,7 +9,7 @@ namespace ObroBex.Wpf.UserControls
     /// <summary>
     /// Interaction logic for SepetItem.xaml
     /// </summary>
-    public partial class SepetItem : System.Windows.Controls.UserControl
+    public partial class SepetItem : System.Windows.Controls.UserControl, ISepetItem
     {
         public bool kontrol { get; set; }
         public DP_FIS_HAREKETLERI FisHareketi { get; set; }

@@ -10,7 +10,7 @@ namespace ObroBex.Wpf.UserControls
     /// <summary>
     /// Interaction logic for SepetItemRestoran.xaml
     /// </summary>
-    public partial class SepetItemRestoran : System.Windows.Controls.UserControl
+    public partial class SepetItemRestoran : System.Windows.Controls.UserControl, ISepetItem
     {
         public bool kontrol { get; set; }
         public DP_FIS_HAREKETLERI FisHareketi { get; set; }

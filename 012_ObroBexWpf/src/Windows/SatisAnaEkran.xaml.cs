@@ -47,8 +47,8 @@ namespace ObroBex.Wpf
             YeniEkranAc();
         }
 
-        /// <summary>Opens a new sale and shows it.</summary>
-        private void YeniEkranAc()
+        /// <summary>Opens a new sale and shows it ("Yeni Ara Satış", a sale's "Ara Satış", the restaurant's "Ara Satış").</summary>
+        public void YeniEkranAc()
         {
             ekranSayaci++;
             var ekran = new Ekran
