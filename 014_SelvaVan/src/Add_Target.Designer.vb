@@ -185,7 +185,7 @@ Partial Class Add_Target
         Me.txtMin.Properties.MaskSettings.Set("MaskManagerType", GetType(DevExpress.Data.Mask.NumericMaskManager))
         Me.txtMin.Properties.MaskSettings.Set("MaskManagerSignature", "allowNull=False")
         Me.txtMin.Properties.MaskSettings.Set("mask", "P")
-        Me.txtMin.Size = New System.Drawing.Size(229, 22)
+        Me.txtMin.Size = New System.Drawing.Size(213, 22)
         Me.txtMin.TabIndex = 10
         '
         'txtMax
@@ -200,7 +200,7 @@ Partial Class Add_Target
         Me.txtMax.Properties.MaskSettings.Set("mask", "P")
         Me.txtMax.Properties.MaskSettings.Set("hideInsignificantZeros", False)
         Me.txtMax.Properties.MaskSettings.Set("autoHideDecimalSeparator", False)
-        Me.txtMax.Size = New System.Drawing.Size(229, 22)
+        Me.txtMax.Size = New System.Drawing.Size(213, 22)
         Me.txtMax.TabIndex = 9
         '
         'txtTarget
@@ -213,7 +213,7 @@ Partial Class Add_Target
         Me.txtTarget.Properties.MaskSettings.Set("MaskManagerType", GetType(DevExpress.Data.Mask.NumericMaskManager))
         Me.txtTarget.Properties.MaskSettings.Set("MaskManagerSignature", "allowNull=False")
         Me.txtTarget.Properties.MaskSettings.Set("mask", "n")
-        Me.txtTarget.Size = New System.Drawing.Size(229, 22)
+        Me.txtTarget.Size = New System.Drawing.Size(213, 22)
         Me.txtTarget.TabIndex = 8
         '
         'FromDate_DTP
