@@ -67,6 +67,65 @@ Partial Public Class MainForm
         End Using
     End Sub
 
+    ''' <summary>The numbered ribbon items: each opens its branch screen.</summary>
+    Private Sub BranchScreen_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarButtonItem16.ItemClick, BarButtonItem17.ItemClick,
+            BarButtonItem20.ItemClick, BarButtonItem21.ItemClick, BarButtonItem22.ItemClick, BarButtonItem23.ItemClick, BarButtonItem24.ItemClick,
+            BarButtonItem25.ItemClick, BarButtonItem26.ItemClick, BarButtonItem27.ItemClick, BarButtonItem28.ItemClick, BarButtonItem30.ItemClick, BarButtonItem31.ItemClick
+        If CheckNetConnection_Public() = False Then
+            XtraMessageBox.Show("Please Check your connection.", "Connection was Lost", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
+        End If
+        Dim screens As New Dictionary(Of DevExpress.XtraBars.BarItem, Func(Of Form)) From {
+            {BarButtonItem16, Function() New frmCountAprtmentBooking}, {BarButtonItem17, Function() New frmBookingClosed},
+            {BarButtonItem20, Function() New StasticBranch_Form}, {BarButtonItem21, Function() New Aggregate_Form},
+            {BarButtonItem22, Function() New TourismForm}, {BarButtonItem23, Function() New SalesForm},
+            {BarButtonItem24, Function() New AddGasInvo}, {BarButtonItem25, Function() New NTMP_Form},
+            {BarButtonItem26, Function() New fensatroForm}, {BarButtonItem27, Function() New HideRoomForm},
+            {BarButtonItem28, Function() New frmLogWatch}, {BarButtonItem30, Function() New SyncUp},
+            {BarButtonItem31, Function() New FormConvert}}
+        Using objfrm = screens(e.Item)()
+            objfrm.ShowDialog()
+        End Using
+    End Sub
+
+    ''' <summary>The daily report (rptYawmia) of today, printed by the accounts screen's daily print (its dates start on today).</summary>
+    Private Sub btnYawmia_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnYawmia.ItemClick
+        Using objfrm As New MainForm_7sabat
+            objfrm.Show()
+            objfrm.SimpleButton2.PerformClick()
+        End Using
+    End Sub
+
+    ''' <summary>The clock's date: a click opens the bookings calendar.</summary>
+    Private Sub btnTime_Click(sender As Object, e As EventArgs) Handles btnTime.Click
+        Using objfrm As New CalendarForm
+            objfrm.ShowDialog()
+        End Using
+    End Sub
+
+    ''' <summary>The platforms' pictures: NTMP (shown on its staging), the tourism monitoring platform, Shomoos.</summary>
+    Private Sub PictureEdit_Click(sender As Object, e As EventArgs) Handles PictureEdit1.Click, PictureEdit2.Click, PictureEdit3.Click
+        Using objfrm As Form = If(sender Is PictureEdit1, New NTMP_Form, If(sender Is PictureEdit2, CType(New norritix, Form), New fensatroForm))
+            objfrm.ShowDialog()
+        End Using
+    End Sub
+
+    Private Sub CheckedComboBoxEdit1_Popup(sender As Object, e As EventArgs) Handles CheckedComboBoxEdit1.Popup
+        Dim f As DevExpress.XtraEditors.Popup.CheckedPopupContainerForm = CType(sender, CheckedComboBoxEdit).GetPopupEditForm()
+        RemoveHandler f.OkButton.Click, AddressOf OkButton_Click
+        AddHandler f.OkButton.Click, AddressOf OkButton_Click
+    End Sub
+
+    ''' <summary>The branch filter's OK: the board holds the rooms of this branch (gWh_ID), listed while it is among the checked branches.</summary>
+    Private Sub OkButton_Click(sender As Object, e As EventArgs)
+        Dim ids = CheckedComboBoxEdit1.Properties.Items.Where(Function(item) item.CheckState = CheckState.Checked).Select(Function(item) CInt(item.Value)).ToArray()
+        If ids.Length > 0 Then
+            Dim grdDV As New DataView(gDataset.Tables("Apartments"))
+            grdDV.RowFilter = If(ids.Contains(gWh_ID), "", "a_id IS NULL")
+            GridControl1.DataSource = grdDV
+        End If
+    End Sub
+
     ''' <summary>The bookings of the right-clicked room (frmSingleBookings lists those of its ApartmentId).</summary>
     Private Sub btnRoomBookingList_Click(sender As Object, e As EventArgs) Handles btnRoomBookingList.Click
         Using objfrm As New frmSingleBookings

@@ -25,6 +25,8 @@ Partial Public Class MainForm
         ' text is overwritten on every tick, so how often it updates depends on the timer's
         ' interval.
         btnTime.Text = mTime.ToString("dd/MM/yyyy - hh:mm:ss tt")
+        ' Until the day's closing has run (SetDailyTimer waits for 18:00).
+        If Not CloseDailyDone Then SetDailyTimer()
     End Sub
 
 End Class

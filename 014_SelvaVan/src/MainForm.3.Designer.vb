@@ -44,6 +44,7 @@ Partial Class MainForm
         Me.RibbonPageGroup5 = New DevExpress.XtraBars.Ribbon.RibbonPageGroup()
         Me.RibbonPageGroup6 = New DevExpress.XtraBars.Ribbon.RibbonPageGroup()
         Me.RibbonPageGroup7 = New DevExpress.XtraBars.Ribbon.RibbonPageGroup()
+        Me.RibbonPageGroup8 = New DevExpress.XtraBars.Ribbon.RibbonPageGroup()
         Me.RibbonStatusBar1 = New DevExpress.XtraBars.Ribbon.RibbonStatusBar()
         Me.PictureBox2 = New DevExpress.XtraBars.BarButtonItem()
         Me.CheckInOut_LBL = New DevExpress.XtraBars.BarButtonItem()
@@ -72,6 +73,19 @@ Partial Class MainForm
         Me.btnTarget = New DevExpress.XtraBars.BarButtonItem()
         Me.btnYawmia = New DevExpress.XtraBars.BarButtonItem()
         Me.btn7esabat = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem16 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem17 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem20 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem21 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem22 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem23 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem24 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem25 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem26 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem27 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem28 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem30 = New DevExpress.XtraBars.BarButtonItem()
+        Me.BarButtonItem31 = New DevExpress.XtraBars.BarButtonItem()
         Me.UserName_LBL = New DevExpress.XtraBars.BarStaticItem()
         Me.txtType = New DevExpress.XtraBars.BarStaticItem()
         Me.txtVersion = New DevExpress.XtraBars.BarStaticItem()
@@ -83,6 +97,8 @@ Partial Class MainForm
         Me.CMB_YEAR = New DevExpress.XtraEditors.ComboBoxEdit()
         Me.CheckedComboBoxEdit1 = New DevExpress.XtraEditors.CheckedComboBoxEdit()
         Me.PictureEdit1 = New DevExpress.XtraEditors.PictureEdit()
+        Me.PictureEdit2 = New DevExpress.XtraEditors.PictureEdit()
+        Me.PictureEdit3 = New DevExpress.XtraEditors.PictureEdit()
         Me.Label1 = New DevExpress.XtraEditors.LabelControl()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.cbxAPARTMENTS = New System.Windows.Forms.ComboBox()
@@ -210,6 +226,46 @@ Partial Class MainForm
         Me.btn7esabat.Caption = "تقرير الحسابات"
         Me.btn7esabat.Id = 31
         Me.btn7esabat.Name = "btn7esabat"
+        'the numbered items: the branch screens, captioned with their own titles
+        Me.BarButtonItem16.Caption = "عدد مرات الحجز لكل شقة"
+        Me.BarButtonItem16.Id = 32
+        Me.BarButtonItem16.Name = "BarButtonItem16"
+        Me.BarButtonItem17.Caption = "شاشة المغادرين في فترة"
+        Me.BarButtonItem17.Id = 33
+        Me.BarButtonItem17.Name = "BarButtonItem17"
+        Me.BarButtonItem20.Caption = "إحصائيات خفيفة"
+        Me.BarButtonItem20.Id = 34
+        Me.BarButtonItem20.Name = "BarButtonItem20"
+        Me.BarButtonItem21.Caption = "إجمالى هذا الشهر"
+        Me.BarButtonItem21.Id = 35
+        Me.BarButtonItem21.Name = "BarButtonItem21"
+        Me.BarButtonItem22.Caption = "شاشة الرصد السياحى"
+        Me.BarButtonItem22.Id = 36
+        Me.BarButtonItem22.Name = "BarButtonItem22"
+        Me.BarButtonItem23.Caption = "شاشة المبيعات"
+        Me.BarButtonItem23.Id = 37
+        Me.BarButtonItem23.Name = "BarButtonItem23"
+        Me.BarButtonItem24.Caption = "إضافة فاتورة مشتريات الغاز"
+        Me.BarButtonItem24.Id = 38
+        Me.BarButtonItem24.Name = "BarButtonItem24"
+        Me.BarButtonItem25.Caption = "NTMP_Form"
+        Me.BarButtonItem25.Id = 39
+        Me.BarButtonItem25.Name = "BarButtonItem25"
+        Me.BarButtonItem26.Caption = "fensatro"
+        Me.BarButtonItem26.Id = 40
+        Me.BarButtonItem26.Name = "BarButtonItem26"
+        Me.BarButtonItem27.Caption = "إخفاء الغرفة"
+        Me.BarButtonItem27.Id = 41
+        Me.BarButtonItem27.Name = "BarButtonItem27"
+        Me.BarButtonItem28.Caption = "سجل العمليات"
+        Me.BarButtonItem28.Id = 42
+        Me.BarButtonItem28.Name = "BarButtonItem28"
+        Me.BarButtonItem30.Caption = "SyncUp"
+        Me.BarButtonItem30.Id = 43
+        Me.BarButtonItem30.Name = "BarButtonItem30"
+        Me.BarButtonItem31.Caption = "FormConvert"
+        Me.BarButtonItem31.Id = 44
+        Me.BarButtonItem31.Name = "BarButtonItem31"
         Me.UserName_LBL.Id = 27
         Me.UserName_LBL.Name = "UserName_LBL"
         Me.txtType.Id = 28
@@ -221,9 +277,9 @@ Partial Class MainForm
         '
         'شموس (the ribbon)
         '
-        Me.شموس.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.PictureBox2, Me.CheckInOut_LBL, Me.CheckOut_LBL, Me.CheckIn_LBL, Me.Maintenance_LBL, Me.Cleaning_LBL, Me.TodayCheckOut_LBL, Me.NotPaid_LBL, Me.btnTempRoom, Me.BarButtonItem1, Me.BarButtonItem2, Me.BarButtonItem3, Me.BarButtonItem6, Me.BarButtonItem7, Me.BarButtonItem8, Me.BarButtonItem9, Me.BarButtonItem10, Me.BarButtonItem11, Me.BarButtonItem12, Me.BarButtonItem13, Me.BarButtonItem14, Me.BarButtonItem15, Me.btnOtherLogin, Me.btnRoomArrang, Me.btnTarget, Me.btnYawmia, Me.UserName_LBL, Me.txtType, Me.txtVersion, Me.CheckOutTime_LBL, Me.btn7esabat})
+        Me.شموس.Items.AddRange(New DevExpress.XtraBars.BarItem() {Me.PictureBox2, Me.CheckInOut_LBL, Me.CheckOut_LBL, Me.CheckIn_LBL, Me.Maintenance_LBL, Me.Cleaning_LBL, Me.TodayCheckOut_LBL, Me.NotPaid_LBL, Me.btnTempRoom, Me.BarButtonItem1, Me.BarButtonItem2, Me.BarButtonItem3, Me.BarButtonItem6, Me.BarButtonItem7, Me.BarButtonItem8, Me.BarButtonItem9, Me.BarButtonItem10, Me.BarButtonItem11, Me.BarButtonItem12, Me.BarButtonItem13, Me.BarButtonItem14, Me.BarButtonItem15, Me.btnOtherLogin, Me.btnRoomArrang, Me.btnTarget, Me.btnYawmia, Me.UserName_LBL, Me.txtType, Me.txtVersion, Me.CheckOutTime_LBL, Me.btn7esabat, Me.BarButtonItem16, Me.BarButtonItem17, Me.BarButtonItem20, Me.BarButtonItem21, Me.BarButtonItem22, Me.BarButtonItem23, Me.BarButtonItem24, Me.BarButtonItem25, Me.BarButtonItem26, Me.BarButtonItem27, Me.BarButtonItem28, Me.BarButtonItem30, Me.BarButtonItem31})
         Me.شموس.Location = New System.Drawing.Point(0, 0)
-        Me.شموس.MaxItemId = 32
+        Me.شموس.MaxItemId = 45
         Me.شموس.Name = "شموس"
         Me.شموس.Pages.AddRange(New DevExpress.XtraBars.Ribbon.RibbonPage() {Me.RibbonPage1, Me.RibbonPage2, Me.RibbonPage3, Me.Reports})
         Me.شموس.StatusBar = Me.RibbonStatusBar1
@@ -256,10 +312,14 @@ Partial Class MainForm
         Me.RibbonPageGroup3.ItemLinks.Add(Me.BarButtonItem2)
         Me.RibbonPageGroup3.ItemLinks.Add(Me.BarButtonItem9)
         Me.RibbonPageGroup3.ItemLinks.Add(Me.BarButtonItem10)
+        Me.RibbonPageGroup3.ItemLinks.Add(Me.BarButtonItem23)
+        Me.RibbonPageGroup3.ItemLinks.Add(Me.BarButtonItem24)
         Me.RibbonPageGroup3.Name = "RibbonPageGroup3"
         Me.RibbonPageGroup3.Text = "السندات"
         Me.RibbonPageGroup4.ItemLinks.Add(Me.BarButtonItem11)
         Me.RibbonPageGroup4.ItemLinks.Add(Me.BarButtonItem12)
+        Me.RibbonPageGroup4.ItemLinks.Add(Me.BarButtonItem25)
+        Me.RibbonPageGroup4.ItemLinks.Add(Me.BarButtonItem26)
         Me.RibbonPageGroup4.Name = "RibbonPageGroup4"
         Me.RibbonPageGroup4.Text = "النزلاء"
         '
@@ -270,6 +330,7 @@ Partial Class MainForm
         Me.RibbonPage3.Text = "الإعدادات"
         Me.RibbonPageGroup5.ItemLinks.Add(Me.BarButtonItem8)
         Me.RibbonPageGroup5.ItemLinks.Add(Me.BarButtonItem15)
+        Me.RibbonPageGroup5.ItemLinks.Add(Me.BarButtonItem27)
         Me.RibbonPageGroup5.ItemLinks.Add(Me.BarButtonItem13)
         Me.RibbonPageGroup5.ItemLinks.Add(Me.BarButtonItem14)
         Me.RibbonPageGroup5.ItemLinks.Add(Me.btnTarget)
@@ -277,12 +338,15 @@ Partial Class MainForm
         Me.RibbonPageGroup5.Text = "الفرع"
         Me.RibbonPageGroup6.ItemLinks.Add(Me.BarButtonItem3)
         Me.RibbonPageGroup6.ItemLinks.Add(Me.btnOtherLogin)
+        Me.RibbonPageGroup6.ItemLinks.Add(Me.BarButtonItem28)
+        Me.RibbonPageGroup6.ItemLinks.Add(Me.BarButtonItem30)
+        Me.RibbonPageGroup6.ItemLinks.Add(Me.BarButtonItem31)
         Me.RibbonPageGroup6.Name = "RibbonPageGroup6"
         Me.RibbonPageGroup6.Text = "النظام"
         '
         'Reports
         '
-        Me.Reports.Groups.AddRange(New DevExpress.XtraBars.Ribbon.RibbonPageGroup() {Me.RibbonPageGroup7})
+        Me.Reports.Groups.AddRange(New DevExpress.XtraBars.Ribbon.RibbonPageGroup() {Me.RibbonPageGroup7, Me.RibbonPageGroup8})
         Me.Reports.Name = "Reports"
         Me.Reports.Text = "التقارير"
         Me.RibbonPageGroup7.ItemLinks.Add(Me.BarButtonItem6)
@@ -290,6 +354,15 @@ Partial Class MainForm
         Me.RibbonPageGroup7.ItemLinks.Add(Me.btn7esabat)
         Me.RibbonPageGroup7.Name = "RibbonPageGroup7"
         Me.RibbonPageGroup7.Text = "التقارير"
+        'RibbonPageGroup8: the daily report and the branch's statistics, enabled by gFlag4 as btnYawmia is
+        Me.RibbonPageGroup8.ItemLinks.Add(Me.btnYawmia)
+        Me.RibbonPageGroup8.ItemLinks.Add(Me.BarButtonItem16)
+        Me.RibbonPageGroup8.ItemLinks.Add(Me.BarButtonItem17)
+        Me.RibbonPageGroup8.ItemLinks.Add(Me.BarButtonItem20)
+        Me.RibbonPageGroup8.ItemLinks.Add(Me.BarButtonItem21)
+        Me.RibbonPageGroup8.ItemLinks.Add(Me.BarButtonItem22)
+        Me.RibbonPageGroup8.Name = "RibbonPageGroup8"
+        Me.RibbonPageGroup8.Text = "اليومية"
         '
         'RibbonStatusBar1
         '
@@ -308,6 +381,10 @@ Partial Class MainForm
         Me.TopPanel.Controls.Add(Me.btnTime)
         Me.TopPanel.Controls.Add(Me.chkColor)
         Me.TopPanel.Controls.Add(Me.Label2)
+        Me.TopPanel.Controls.Add(Me.CheckedComboBoxEdit1)
+        Me.TopPanel.Controls.Add(Me.PictureEdit1)
+        Me.TopPanel.Controls.Add(Me.PictureEdit2)
+        Me.TopPanel.Controls.Add(Me.PictureEdit3)
         Me.TopPanel.Dock = System.Windows.Forms.DockStyle.Top
         Me.TopPanel.Height = 34
         Me.TopPanel.Name = "TopPanel"
@@ -329,10 +406,23 @@ Partial Class MainForm
         Me.Label2.Dock = System.Windows.Forms.DockStyle.Right
         Me.Label2.Name = "Label2"
         Me.Label2.Size = New System.Drawing.Size(60, 30)
+        'the branch filter (fillcomboxEdit) and the platforms' pictures: NTMP (shown on its staging), the tourism monitoring platform, Shomoos
+        Me.CheckedComboBoxEdit1.Dock = System.Windows.Forms.DockStyle.Right
         Me.CheckedComboBoxEdit1.Name = "CheckedComboBoxEdit1"
-        Me.CheckedComboBoxEdit1.Visible = False
+        Me.CheckedComboBoxEdit1.Size = New System.Drawing.Size(160, 22)
+        Me.PictureEdit1.Dock = System.Windows.Forms.DockStyle.Right
         Me.PictureEdit1.Name = "PictureEdit1"
+        Me.PictureEdit1.Size = New System.Drawing.Size(34, 30)
         Me.PictureEdit1.Visible = False
+        Me.PictureEdit2.Dock = System.Windows.Forms.DockStyle.Right
+        Me.PictureEdit2.Name = "PictureEdit2"
+        Me.PictureEdit2.Size = New System.Drawing.Size(34, 30)
+        Me.PictureEdit3.Dock = System.Windows.Forms.DockStyle.Right
+        Me.PictureEdit3.Name = "PictureEdit3"
+        Me.PictureEdit3.Size = New System.Drawing.Size(34, 30)
+        Me.PictureEdit1.Properties.Appearance.BackColor = System.Drawing.Color.LightSteelBlue
+        Me.PictureEdit2.Properties.Appearance.BackColor = System.Drawing.Color.LightSteelBlue
+        Me.PictureEdit3.Properties.Appearance.BackColor = System.Drawing.Color.LightSteelBlue
         Me.Label1.Name = "Label1"
         Me.Label1.Visible = False
         Me.cbxAPARTMENTS.Name = "cbxAPARTMENTS"

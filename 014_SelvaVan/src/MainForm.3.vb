@@ -138,6 +138,8 @@ Partial Public Class MainForm
             GridControl1.DataSource = ""
         End If
         btnYawmia.Enabled = (gFlag4 = 1)
+        ' The branch's statistics beside it in the ribbon take the same flag.
+        For Each link As DevExpress.XtraBars.BarItemLink In RibbonPageGroup8.ItemLinks : link.Item.Enabled = btnYawmia.Enabled : Next
 
         fillcomboxEdit()
 

@@ -46,6 +46,9 @@ Partial Public Class MainForm
             CloseDailyDone = True
             'تفعيل الساعة تقبل 24 ساعة   20-6-2020
             Clock_TMR.Enabled = True
+            ' The day's backup and the check-out reminders of the guests leaving today.
+            MakeRemoteBackup()
+            If Not messageSent Then SendScheduledMessage()
         End If
     End Sub
 
@@ -349,6 +352,7 @@ Partial Public Class MainForm
             UserName_LBL.Caption = gU_Name.ToString
             btnTarget.Enabled = (gFlag14 = 1)
             btnYawmia.Enabled = (gFlag4 = 1)
+            For Each link As DevExpress.XtraBars.BarItemLink In RibbonPageGroup8.ItemLinks : link.Item.Enabled = btnYawmia.Enabled : Next
             If gFlag3 = 1 Then
                 btnTempRoom.Caption = "فرع الواحة"
             Else

@@ -298,7 +298,7 @@ Partial Public Class MainForm
         End Using
     End Sub
 
-    Private Sub BarButtonItem14_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem14.ItemClick
+    Private Sub BarButtonItem14_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem14.ItemClick, btnTarget.ItemClick
         If CheckNetConnection_Public() = False Then
             XtraMessageBox.Show("Please Check your connection.", "Connection was Lost", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
