@@ -283,7 +283,7 @@ Partial Public Class frmreceiptPreview
                 If gIsActiveZatca = True Then
                     ' The path is relative, so the folder is created under the process's current
                     ' directory. It must exist before the XML files are written into it.
-                    Dim folderPath As String = "inv\"
+                    Dim folderPath As String = "inv"
                     If Not Directory.Exists(folderPath) Then
                         Directory.CreateDirectory(folderPath)
                     End If
@@ -426,7 +426,7 @@ Partial Public Class frmreceiptPreview
     Private Sub ProcessInvoice_Simplified()
         Dim invResult As VAT.InvoiceResultClass = FillInv2(Now.Date, "0200000", 388, "")
         Dim my7x As UblLarsen.Ubl2.InvoiceType = VAT.PopulateInvoiceWithSampleData_Invoice(invResult)
-        Dim savedfile As String = "inv\" & invResult.ID & "_Simplified.xml"
+        Dim savedfile As String = Path.Combine("inv", invResult.ID & "_Simplified.xml")
         VAT.SaveXML_File(my7x, savedfile)
         SignInvoiceByFilePath(savedfile, True)
 
@@ -458,7 +458,7 @@ Partial Public Class frmreceiptPreview
     Private Sub ProcessInvoice_Standard()
         Dim invResult As VAT.InvoiceResultClass = FillInv2(Now.Date, "0100000", 388, "")
         Dim my7x As UblLarsen.Ubl2.InvoiceType = VAT.PopulateInvoiceWithSampleData_Invoice(invResult)
-        Dim savedfile As String = "inv\" & invResult.ID & "_Standard.xml"
+        Dim savedfile As String = Path.Combine("inv", invResult.ID & "_Standard.xml")
         VAT.SaveXML_File(my7x, savedfile)
         SignInvoiceByFilePath(savedfile, True)
 
