@@ -25,8 +25,16 @@ Partial Public Class MainForm
         ' text is overwritten on every tick, so how often it updates depends on the timer's
         ' interval.
         btnTime.Text = mTime.ToString("dd/MM/yyyy - hh:mm:ss tt")
-        ' Until the day's closing has run (SetDailyTimer waits for 18:00).
-        If Not CloseDailyDone Then SetDailyTimer()
+        ' Until the day's closing has come (SetDailyTimer waits for 18:00); then the day's backup and the
+        ' check-out reminders run in BackgroundWorker1, which turns both timers on again when done.
+        If Not CloseDailyDone Then
+            SetDailyTimer()
+            If CloseDailyDone Then
+                Timer1.Enabled = False
+                Clock_TMR.Enabled = False
+                BackgroundWorker1.RunWorkerAsync()
+            End If
+        End If
     End Sub
 
 End Class

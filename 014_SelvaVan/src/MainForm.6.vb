@@ -21,7 +21,8 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        'Do nothing
+        MakeRemoteBackup()
+        If Not messageSent Then SendScheduledMessage()
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
@@ -46,9 +47,6 @@ Partial Public Class MainForm
             CloseDailyDone = True
             'تفعيل الساعة تقبل 24 ساعة   20-6-2020
             Clock_TMR.Enabled = True
-            ' The day's backup and the check-out reminders of the guests leaving today.
-            MakeRemoteBackup()
-            If Not messageSent Then SendScheduledMessage()
         End If
     End Sub
 
