@@ -354,6 +354,133 @@ Public Class JobsTests
         Assert.Equal(2, Convert.ToInt32(Scalar("SELECT s_id FROM h_ServiceTrans_d")))
     End Sub
 
+    ''' <summary>The numbered ribbon items open the branch screens nothing else opened.</summary>
+    <Fact>
+    Public Sub NumberedRibbonItemsOpenTheBranchScreens()
+        sql.Execute("UPDATE h_users SET u_flag4 = 1 WHERE loginname = 'admin'")
+        ' (Item 31's FormConvert reads an Access database through OleDb, which Mono does not implement.)
+        Dim screens = {"frmCountAprtmentBooking", "frmBookingClosed", "StasticBranch_Form", "Aggregate_Form", "TourismForm", "SalesForm", "AddGasInvo",
+                       "NTMP_Form", "fensatroForm", "HideRoomForm", "frmLogWatch", "SyncUp"}
+        Dim opened As New List(Of String)
+        For Each name In screens
+            steps(name) = Sub(f) opened.Add(f.GetType().Name)
+        Next
+        Dim main = SignIn()
+
+        For Each item In {main.BarButtonItem16, main.BarButtonItem17, main.BarButtonItem20, main.BarButtonItem21, main.BarButtonItem22, main.BarButtonItem23,
+                          main.BarButtonItem24, main.BarButtonItem25, main.BarButtonItem26, main.BarButtonItem27, main.BarButtonItem28, main.BarButtonItem30}
+            ClickItem(item)
+        Next
+
+        Assert.Equal(screens, opened.ToArray())
+    End Sub
+
+    ''' <summary>btnYawmia, enabled by the user's flag 4, shows today's daily report of the buildings.</summary>
+    <Fact>
+    Public Sub DailyReportShowsTodaysTakingsOfTheBuilding()
+        sql.Execute("UPDATE h_users SET u_flag4 = 1 WHERE loginname = 'admin'")
+        sql.Execute($"INSERT INTO h_receipts (receipt_no, receipt_date, receipt_hdate, receipt_type, receipt_mode, total_received, checked1, wh_id, bs_id) VALUES ('Y1', '{Today:yyyy-MM-dd}', '{Today:yyyy-MM-dd}', 'R', 'C', 4321, 0, 1, 1)")
+        Dim report As String = Nothing
+        steps("Sub_Reports") = Sub(f) report = CType(f, Sub_Reports).DocumentViewer1.DocumentText
+        Dim main = SignIn()
+
+        ClickItem(main.btnYawmia)
+
+        ' The building's net of the day: its receipts less its refunds (other tests' rows of today included).
+        Dim net = Convert.ToDecimal(Scalar($"SELECT (SELECT SUM(total_received) FROM h_receipts WHERE checked1 = 0 AND receipt_type IN ('R', 'O', 'I') AND receipt_date = '{Today:yyyy-MM-dd}') - " &
+                                           $"(SELECT ISNULL(SUM(total_received), 0) FROM h_refunds WHERE receipt_type IN ('F', 'I') AND receipt_date = '{Today:yyyy-MM-dd}')"))
+        sql.Execute("DELETE FROM h_receipts WHERE receipt_no = 'Y1'")
+        Assert.True(main.btnYawmia.Enabled)
+        Assert.Contains(report.Split({Environment.NewLine}, StringSplitOptions.None), Function(l) l.Contains("SelvaVan | " & net.ToString("#,##0")))
+    End Sub
+
+    ''' <summary>The top panel: the clock opens the calendar, the platforms' pictures their screens, the branch filter's OK keeps this branch's rooms.</summary>
+    <Fact>
+    Public Sub TopPanelOpensTheCalendarAndThePlatformsAndFiltersByBranch()
+        Dim opened As New List(Of String)
+        For Each name In {"CalendarForm", "NTMP_Form", "norritix", "fensatroForm"}
+            steps(name) = Sub(f) opened.Add(f.GetType().Name)
+        Next
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (301, '3001', '3001', 1, 'V', 1, 0, 301)")
+        Dim main = SignIn()
+
+        For Each control In New Control() {main.btnTime, main.PictureEdit1, main.PictureEdit2, main.PictureEdit3}
+            Press(control)
+        Next
+        Press(Descendants(main.CheckedComboBoxEdit1).OfType(Of TextBox)().First())
+        Dim popup = main.CheckedComboBoxEdit1.GetPopupEditForm()
+        Descendants(popup).OfType(Of CheckedListBox)().Single().SetItemChecked(0, True)
+        popup.OkButton.PerformClick()
+
+        Assert.Equal({"CalendarForm", "NTMP_Form", "norritix", "fensatroForm"}, opened.ToArray())
+        Assert.Contains(CType(main.GridControl1.DataSource, DataView).Cast(Of DataRowView)(), Function(r) r("a_name").ToString() = "3001")
+    End Sub
+
+    ''' <summary>J70: the target's required fields: an empty target is marked beside its box, clear of its label.</summary>
+    <Fact>
+    Public Sub EmptyTargetIsMarkedBesideItsBox()
+        Dim errorText As String = Nothing, iconClear As Boolean
+        steps("Add_Target") = Sub(f)
+                                  Dim target = CType(f, Add_Target)
+                                  target.btnSave.PerformClick()
+                                  errorText = target.Err.GetError(target.txtTarget)
+                                  iconClear = target.txtTarget.Right + target.Err.GetIconPadding(target.txtTarget) + target.Err.Icon.Width <= target.LabelControl1.Left
+                              End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem13)
+
+        Assert.Equal(" المستهدف مطلوب", errorText)
+        Assert.True(iconClear)
+    End Sub
+
+    ''' <summary>J55: a receipt saved again in a branch with a ZATCA certificate gets its e-invoice XML and its QR.</summary>
+    <Fact>
+    Public Sub ReceiptOfAZatcaBranchGetsItsInvoiceXmlAndQr()
+        sql.Execute("INSERT INTO InvoiceData (certificate, privatekey, createddate) VALUES ('MIIB-certificate', 'MHQC-private-key', '2026-01-01')")
+        sql.Execute("INSERT INTO h_customer (ch_name) VALUES (N'Zatca Guest')")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_status, a_active, a_active2) VALUES (651, '651', 'O', 1, 0)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, customer_id, apartmentid, fromdate, todate, bookingclosed, bs_id) SELECT 'Z1', ch_id, 651, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0, 1 FROM h_customer WHERE ch_name = N'Zatca Guest'")
+        sql.Execute($"INSERT INTO h_receipts (b_id, receipt_no, receipt_date, receipt_hdate, receipt_type, receipt_mode, total_received, amount_received, vat_amount, checked1, u_id, wh_id, bs_id, receivedfrom_id, apartment_id, rcpt_taxincluded, receipt_fromdate, receipt_todate, vatenabled, vat_rate, lodgingtaxamount, receipt_time, RecType_Zatca) " &
+                    $"SELECT b_id, 'Z-R1', '{Today:yyyy-MM-dd}', '{Today:yyyy-MM-dd}', 'R', 'C', 115, 115, 15, 0, 1, 1, 1, customer_id, 651, 0, fromdate, todate, 1, 15, 0, '10:00:00', 0 FROM h_bookings WHERE b_no = 'Z1'")
+        If IO.Directory.Exists("inv") Then IO.Directory.Delete("inv", True)
+        Dim zatcaType As Object = Nothing
+        steps("frmReceiptsPeriod") = Sub(f)
+                                         Dim receipts = CType(f, frmReceiptsPeriod)
+                                         receipts.grdReceipts.FocusedRowHandle = Enumerable.Range(0, receipts.grdReceipts.RowCount).First(Function(r) receipts.grdReceipts.GetRowCellValue(r, "Receipt_No").ToString() = "Z-R1")
+                                         ' The PDF and print buttons read the receipt's e-invoice type through its grid column.
+                                         zatcaType = receipts.grdReceipts.GetRowCellValue(receipts.grdReceipts.FocusedRowHandle, receipts.grdReceipts.Columns("RecType_Zatca"))
+                                         GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(receipts.RepositoryItemButtonSearch, {receipts.GridControl1, EventArgs.Empty})
+                                     End Sub
+        steps("frmreceiptPreview") = Sub(f) CType(f, frmreceiptPreview).btnSave.PerformClick()
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem9)
+
+        Dim qr = Scalar("SELECT base64 FROM h_receipts WHERE receipt_no = 'Z-R1'").ToString()
+        sql.Execute("DELETE FROM h_receipts WHERE receipt_no = 'Z-R1'; DELETE FROM InvoiceData")
+        Assert.Equal("0", zatcaType?.ToString())
+        Assert.True(gIsActiveZatca)
+        Assert.NotEmpty(IO.Directory.GetFiles("inv", "*_Simplified.xml"))
+        Assert.False(String.IsNullOrEmpty(qr))
+    End Sub
+
+    ''' <summary>The booking dialog paints the customer options panel's border and the line between the booking and the guest's side.</summary>
+    <Fact>
+    Public Sub BookingDialogPaintsItsBorderAndDividingLine()
+        Dim paint = GetType(Control).GetMethod("OnPaint", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Using booking As New HBookingFrm(), page As New Bitmap(booking.ClientSize.Width, booking.ClientSize.Height), panel As New Bitmap(booking.CustomerOptions_PNL.Width, booking.CustomerOptions_PNL.Height)
+            For Each target In {Tuple.Create(CType(booking, Control), page), Tuple.Create(CType(booking.CustomerOptions_PNL, Control), panel)}
+                Using g = Graphics.FromImage(target.Item2)
+                    paint.Invoke(target.Item1, {New PaintEventArgs(g, New Rectangle(Point.Empty, target.Item2.Size))})
+                End Using
+            Next
+
+            Assert.Equal(Color.SteelBlue.ToArgb(), page.GetPixel(557, booking.Panel1.Bottom + 5).ToArgb())
+            Assert.Equal(Color.SteelBlue.ToArgb(), panel.GetPixel(0, panel.Height \ 2).ToArgb())
+        End Using
+    End Sub
+
     ''' <summary>Disposes the forms the test opened, without closing them (their close handlers end the program).</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         closer.Stop()

@@ -154,6 +154,79 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>J92: the head office's all-branch daily summary counts each branch's takings and rooms from the aggregate database.</summary>
+    <Fact>
+    Public Sub HeadOfficeDailySummaryCountsEachBranchsTakingsAndRooms()
+        sql.Execute("INSERT INTO Aggregated_db.dbo.config (wh_id, wh_name, wh_delivery) VALUES (61, N'Branch 61', 1)")
+        sql.Execute("INSERT INTO Aggregated_db.dbo.h_receipts (receipt_no, receipt_date, receipt_type, receipt_mode, total_received, checked1, wh_id) VALUES ('A61', '2026-11-02', 'R', 'C', 700, 0, 61)")
+        sql.Execute("INSERT INTO Aggregated_db.dbo.h_apartment (a_id, a_name, a_status, a_active, a_flat_apart, wh_id) VALUES (611, '611', 'o', 1, 'f', 61), (612, '612', 'v', 1, 'f', 61)")
+        Using hq As New MainForm_7sabat()
+            hq.Show()
+            hq.From_dtp.EditValue = #11/2/2026#
+            hq.ToDate_dtp.EditValue = #11/2/2026#
+            hq.SimpleButton1.PerformClick()
+
+            Dim row = CType(hq.GridControl1.DataSource, DataTable).Select("wh_name = 'Branch 61'").Single()
+            Assert.Equal("700|700|2|1|1", String.Join("|", CInt(row("cash_amt")), CInt(row("CASH")), row("total_rooms"), row("o_room"), row("v_room")))
+        End Using
+    End Sub
+
+    ''' <summary>J94/J96/J99: the head-office screens that join the branches (vCombinedConfig) list the branch's network, paid-online and transfer receipts, its booking takings and its cash under its name.</summary>
+    <Fact>
+    Public Sub HeadOfficeScreensListTheBranchsTakingsUnderItsName()
+        sql.Execute("INSERT INTO h_city (city_id, city_name) SELECT 1, N'Riyadh' WHERE NOT EXISTS (SELECT 1 FROM h_city WHERE city_id = 1)")
+        sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, receipt_hdate, receipt_type, receipt_mode, total_received, amount_received, checked1, wh_id, city_id, bs_id) VALUES " &
+                    "(62, 'N62', '2026-11-03', '2026-11-03', 'R', 'N', 620, 620, 0, 1, 1, 2), (62, 'O62', '2026-11-03', '2026-11-03', 'R', 'O', 630, 630, 0, 1, 1, 2), (62, 'T62', '2026-11-03', '2026-11-03', 'R', 'T', 640, 640, 0, 1, 1, 2), (62, 'C62', '2026-11-03', '2026-11-03', 'R', 'C', 650, 650, 0, 1, 1, 2)")
+        Dim listed As New List(Of String)
+        Dim list = Sub(screen As Form, fromDate As DevExpress.XtraEditors.DateEdit, toDate As DevExpress.XtraEditors.DateEdit, show As Button, grid As DevExpress.XtraGrid.GridControl, amount As String)
+                       Using screen
+                           screen.Show()
+                           fromDate.EditValue = #11/3/2026#
+                           toDate.EditValue = #11/3/2026#
+                           show.PerformClick()
+                           listed.Add(String.Join(",", CType(grid.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("wh_name") & " " & CInt(r(amount)))))
+                       End Using
+                   End Sub
+        Dim networks As New frm_Networks(), online As New frm_Online(), transfers As New frm_TBank(), bookings As New frm_Bookingg()
+        list(networks, networks.From_dtp, networks.ToDate_dtp, networks.SimpleButton1, networks.GridControl1, "Network")
+        list(online, online.From_dtp, online.ToDate_dtp, online.SimpleButton1, online.GridControl1, "Network")
+        list(transfers, transfers.From_dtp, transfers.ToDate_dtp, transfers.SimpleButton1, transfers.GridControl1, "Network")
+        list(bookings, bookings.From_dtp, bookings.ToDate_dtp, bookings.SimpleButton1, bookings.GridControl1, "received")
+        Using ledger As New frm_Ledger()
+            ledger.Show()
+            listed.Add(String.Join(",", CType(ledger.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("wh_name").ToString())))
+        End Using
+
+        Assert.Empty(messages)
+        Assert.Equal({"SelvaVan 620", "SelvaVan 630", "SelvaVan 640", "SelvaVan 2540", "SelvaVan"}, listed.ToArray())
+    End Sub
+
+    ''' <summary>J97: the annual closing lists the chosen year's months of the branch (the year goes to SQL as text).</summary>
+    <Fact>
+    Public Sub ClosingYearListsTheMonthsOfTheChosenYear()
+        sql.Execute("INSERT INTO h_receipts (receipt_no, receipt_date, receipt_type, total_received, checked1, wh_id) VALUES ('C63', '2026-05-06', 'R', 900, 0, 1)")
+        Using closing As New frmClosingYear()
+            closing.Show()
+            closing.ComboBoxEdit1.Text = "2026"
+            closing.SearchLookUpEdit1.EditValue = 1
+            closing.SimpleButton1.PerformClick()
+
+            Dim may = CType(closing.GridControl1.DataSource, DataTable).Select("Month_ = 5").Single()
+            Assert.Equal(900, CInt(may("REC")))
+        End Using
+    End Sub
+
+    ''' <summary>J102: the booking department's occupancy counts each building's vacant rooms by their kind.</summary>
+    <Fact>
+    Public Sub OccupancyCountsTheVacantRoomsByKind()
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, atype_id, a_status, a_active, kind_of_room) VALUES (641, '641', 1, 'V', 1, 'l'), (642, '642', 1, 'T', 1, 'l'), (643, '643', 1, 'O', 1, 'l'), (644, '644', 1, 'V', 1, 'r')")
+        Using occupancy As New frm_Occupancy()
+            occupancy.Show()
+            Dim row = CType(occupancy.GridControl1.DataSource, DataTable).Rows(0)
+            Assert.Equal("SelvaVan|2|1", String.Join("|", row("wh_name"), row("LANSANOR_ghorfa"), row("ThreeRooms")))
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         dialogCloser.Stop()
     End Sub

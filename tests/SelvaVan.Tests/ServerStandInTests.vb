@@ -15,7 +15,7 @@ Public NotInheritable Class ServersStandIn
     Implements IDisposable
 
     Private ReadOnly server As Process
-    Private ReadOnly dataFolder As String
+    Public ReadOnly DataFolder As String
 
     Public Sub New()
         Dim root = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
@@ -66,8 +66,12 @@ Public Class ServerStandInTests
 
     Private WithEvents closer As New Windows.Forms.Timer With {.Interval = 50}
     Private ReadOnly previousConnection As String = GlobalModule.Conn.ConnectionString
+    Private ReadOnly sql As SqlStandIn
+    Private ReadOnly servers As ServersStandIn
 
     Public Sub New(sql As SqlStandIn, servers As ServersStandIn)
+        Me.sql = sql
+        Me.servers = servers
         ' The shared connection follows the database stand-in of this class (and is given back afterwards).
         Dim builder As New SqlConnectionStringBuilder(GlobalModule.Conn.ConnectionString)
         If builder.DataSource <> Global.SelvaVan.My.MySettings.Default.XServer Then
@@ -88,8 +92,8 @@ Public Class ServerStandInTests
     <Fact>
     Public Sub SavedExpenseIsSentToTheSyncServer()
         gFlag2 = 1
-        ' The program keeps the bill pictures in the image folder beside it.
-        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "image"))
+        ' The program keeps the bill pictures in the image folder beside it, made by the first save.
+        If Directory.Exists(Path.Combine(Application.StartupPath, "image")) Then Directory.Delete(Path.Combine(Application.StartupPath, "image"), True)
         Dim expenses As New ExpensesFRM()
         expenses.Show()
         closer.Start()
@@ -100,9 +104,42 @@ Public Class ServerStandInTests
         expenses.Save_BTN.PerformClick()
 
         OpenConn()
-        Using cmd As New SqlCommand("SELECT b_uploaded FROM h_expense WHERE exp_desc = N'كهرباء الاستقبال'", Conn)
-            Assert.Equal(1, Convert.ToInt32(cmd.ExecuteScalar()))
+        Using cmd As New SqlCommand("SELECT CAST(b_uploaded AS NVARCHAR(5)) + '|' + exp_image FROM h_expense WHERE exp_desc = N'كهرباء الاستقبال'", Conn)
+            Dim row = cmd.ExecuteScalar().ToString().Split("|"c)
+            Assert.Equal("1", row(0))
+            Assert.True(File.Exists(Path.Combine(servers.DataFolder, "sync", "uploads", row(1))), "the photo reached the sync server")
         End Using
+    End Sub
+
+    ''' <summary>The day's closing that the clock's timer starts from 18:00 (BackgroundWorker1): the day's backup is made and the guests leaving today are reminded through UltraMsg.</summary>
+    <Fact>
+    Public Sub DaysClosingBacksUpAndRemindsTheGuestsLeavingToday()
+        OpenConn()
+        For Each statement In {"INSERT INTO h_customer (ch_name, ch_mobileno) VALUES (N'Leaving Guest', '966577777777')",
+                               $"INSERT INTO h_bookings (b_no, customer_id, todate, bookingclosed) SELECT 'B77', ch_id, '{Today:yyyy-MM-dd}', 0 FROM h_customer WHERE ch_mobileno = '966577777777'"}
+            Using cmd As New SqlCommand(statement, Conn)
+                cmd.ExecuteNonQuery()
+            End Using
+        Next
+        Dim main As New MainForm()
+        Dim tick = GetType(Windows.Forms.Timer).GetMethod("OnTick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        tick.Invoke(main.Timer1, {EventArgs.Empty})
+        ' The clock's tick starts the closing from 18:00 only; before, it is started as the tick would.
+        Assert.Equal(Now.Hour >= 18, main.BackgroundWorker1.IsBusy)
+        If Not main.BackgroundWorker1.IsBusy Then main.BackgroundWorker1.RunWorkerAsync()
+
+        ' The reminders end with a pause of 50 seconds before the worker is done.
+        Dim waited = Stopwatch.StartNew()
+        While main.BackgroundWorker1.IsBusy AndAlso waited.Elapsed.TotalSeconds < 90
+            Application.DoEvents()
+            Thread.Sleep(100)
+        End While
+
+        Assert.Equal("Done!", main.Label2.Text)
+        Assert.True(main.Clock_TMR.Enabled)
+        Assert.NotEmpty(Directory.GetFiles(sql.DataFolder, $"backup-{Today:yyyyMMdd}*.zip"))
+        Assert.Contains("966577777777", File.ReadAllText(Directory.GetFiles(servers.DataFolder, "messages.json", SearchOption.AllDirectories).Single()))
+        main.Dispose()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

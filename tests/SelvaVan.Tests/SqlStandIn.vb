@@ -16,7 +16,7 @@ Public NotInheritable Class SqlStandIn
 
     Public ReadOnly Port As Integer
     Private ReadOnly server As Process
-    Private ReadOnly dataFolder As String
+    Public ReadOnly DataFolder As String
 
     Public Sub New()
         Dim dll = FindUp("stubs/SqlServer/bin").SelectMany(Function(d) Directory.GetFiles(d, "SqlServerStub.dll", SearchOption.AllDirectories)).FirstOrDefault()
