@@ -155,7 +155,8 @@ namespace Business.Data
             public static string InstanceDelete { get; set; }
         }
         public enum LayoutScreen { Sales }
-        public enum DbOprType { DELETE, INSERT, UPDATE }
+        // ItemsCategoryViewModel.SaveCategory reads 1 as a new category, 4 as an edit and 7 as a delete.
+        public enum DbOprType { DELETE = 7, INSERT = 1, UPDATE = 4 }
         public static partial class Module
         {
             public static long OnlineReportAppId { get; set; }

@@ -419,8 +419,19 @@ namespace Business.Data
 
         public static bool IsNotNull<T>(this T entity) => entity != null;
 
-        /// <summary>Takes over the values of the properties the source shares with the entity.</summary>
-        public static void CopyPropertiesFrom<T>(this T entity, object source) => PropertyCopier.CopyInto(source, entity);
+        /// <summary>Takes over the values of the properties the source shares with the entity; a number (the id a save
+        /// returns) goes into the entity's key, its [Key] property, else Id.</summary>
+        public static void CopyPropertiesFrom<T>(this T entity, object source)
+        {
+            if (!(source is long id))
+            {
+                PropertyCopier.CopyInto(source, entity);
+                return;
+            }
+            var props = entity.GetType().GetProperties();
+            var key = props.FirstOrDefault(p => p.IsDefined(typeof(Dapper.KeyAttribute), true)) ?? props.FirstOrDefault(p => p.Name == "Id");
+            key?.SetValue(entity, Convert.ChangeType(id, key.PropertyType));
+        }
 
         public static void CopyFrom<T>(this T entity, object source) => PropertyCopier.CopyInto(source, entity);
 

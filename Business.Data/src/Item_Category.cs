@@ -10,7 +10,8 @@ namespace Business.Data
         public DateTime Added_At { get; set; }
         public long AssignedBranchId { get; set; }
         [Dapper.NotMapped] public long CategoryId { get => category_id; set => category_id = value; }
-        public long Id { get; set; }
+        /// <summary>The category's id as the screens know it: its key.</summary>
+        [Dapper.NotMapped] public long Id { get => Item_Category_ID; set => Item_Category_ID = value; }
         public bool IsDeleted { get; set; }
         public string ItemCategory { get; set; }
         [Dapper.Key] public long Item_Category_ID { get; set; }

@@ -213,7 +213,19 @@ namespace InventoryPlus.Service
 
         public IEnumerable<Item_Category> GetItem_Category(string selectQuery)
         {
-            return InvPlusDbHelper.Instance.DBConnection.Query<Item_Category>(selectQuery, commandType: CommandType.Text);
+            return InvPlusDbHelper.Instance.DBConnection.Query<Item_Category>(SelectFrom("Item_Category", selectQuery), commandType: CommandType.Text);
+        }
+
+        /// <summary>The query a getter runs: its callers pass a whole select, a condition ("isdeleted=0",
+        /// "WHERE IsActive=1", "... order by ...") or nothing for all the table's rows.</summary>
+        private static string SelectFrom(string table, string selectQuery)
+        {
+            string query = (selectQuery ?? "").Trim();
+            if (query.StartsWith("select", StringComparison.OrdinalIgnoreCase))
+                return query;
+            if (query.Length == 0 || query.StartsWith("where", StringComparison.OrdinalIgnoreCase))
+                return ("select * from " + table + " " + query).Trim();
+            return "select * from " + table + " where " + query;
         }
 
         public IEnumerable<Branch_Info> GetBranch_Info(string selectQuery)

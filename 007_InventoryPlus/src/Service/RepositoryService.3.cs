@@ -228,12 +228,12 @@ namespace InventoryPlus.Service
 
 		public IEnumerable<BOM_Header> GetBOM_Header(string selectQuery)
 		{
-			return ConnectionFactory.GetInstance(Settings.Default.DBConnectionString).Query<BOM_Header>(selectQuery);
+			return ConnectionFactory.GetInstance(Settings.Default.DBConnectionString).Query<BOM_Header>(SelectFrom("BOM_Header", selectQuery));
 		}
 
 		public IEnumerable<BOM_Details> GetBOM_Details(string selectQuery)
 		{
-			return ConnectionFactory.GetInstance(Settings.Default.DBConnectionString).Query<BOM_Details>(selectQuery);
+			return ConnectionFactory.GetInstance(Settings.Default.DBConnectionString).Query<BOM_Details>(SelectFrom("BOM_Details", selectQuery));
 		}
 
 		/// <summary>

@@ -189,9 +189,9 @@ namespace InventoryPlus.ViewModel
             selectedLocation = GlobalConfig.LocationId;
 
             string sql = @"select * from Item_Category where [CompanyId] = @CompanyId order by Name";
-            sql += "\r\n" + @"select * from Users order by Name";
-            sql += "\r\n" + @"select * from [Price_Informations]";
-            sql += "\r\n" + @"select * from [Brokerage] order by Percentage";
+            sql += ";\r\n" + @"select * from Users order by Name";
+            sql += ";\r\n" + @"select * from [Price_Informations]";
+            sql += ";\r\n" + @"select * from [Brokerage] order by Percentage";
             // The four result sets must be read in the same order as the select statements above,
             // because the grid reader returns them one after another.
             using (SqlMapper.GridReader multi = InvPlusDbHelper.Instance.connection.QueryMultiple(sql, new { CompanyId = GlobalConfig.CompanyId }))
