@@ -23,7 +23,9 @@ internal partial class DatabaseMigrator
             return;
         Version current = Assembly.GetExecutingAssembly().GetName().Version;
         Version installed = ReadInstalledVersion();
-        _DoMigration(installed, current);
+        // _DoMigration's first parameter is the program's version, its second the database's (it applies each step above
+        // the database's version up to the program's, as MigrateDB does).
+        _DoMigration(current, installed);
         if (installed < current)
             WriteInstalledVersion(current);
     });

@@ -224,7 +224,7 @@ namespace InventoryPlus.ViewModel
                         _sbdSql.Append("DELETE FROM BOM_Details WHERE BOM_FK=" + SelectedBOMItem.ID);
                         // Both deletes go out in one Execute call. Details are removed before the
                         // header because they point to it through BOM_FK.
-                        _sbdSql.Append(" DELETE FROM BOM_Header WHERE ID = " + SelectedBOMItem.ID);
+                        _sbdSql.Append("; DELETE FROM BOM_Header WHERE ID = " + SelectedBOMItem.ID);
 
                         RepositoryServiceRouter.Instance.Execute(_sbdSql.ToString());
                         onLoadBOM();

@@ -51,8 +51,8 @@ namespace InventoryPlus
         /// </summary>
         private static string ExtractVersionSection(string templateText, string version)
         {
-            // Match lines like: -- 1.1.6: Nov 1, 2025
-            string pattern = $@"^\s*--\s*{Regex.Escape(version)}\s*:.*$";
+            // Match lines like: -- 1.1.6: Nov 1, 2025; the section is what follows, up to the next such line
+            string pattern = $@"^\s*--\s*{Regex.Escape(version)}\s*:.*$([\s\S]*?)(?=^\s*--\s*\d+(\.\d+)+\s*:|\z)";
             var match = Regex.Match(templateText, pattern, RegexOptions.Multiline);
             if (match.Success)
             {

@@ -4,14 +4,9 @@
 // OWN:InventoryPlus.Views.ItemsUnits   sites: 
 namespace InventoryPlus.Views {
 partial class ItemsUnits {
-    internal ViewModel2Group ViewModel2 { get; set; } = new ViewModel2Group();   // ItemsUnits.xaml.cs:108, ItemsUnits.xaml.cs:137, ItemsUnits.xaml.cs:167
-    public partial class ViewModel2Group {
-        public SaveStatusGroup SaveStatus { get; set; } = new SaveStatusGroup();
-        public partial class SaveStatusGroup {
-            public dynamic CREATE { get; set; }
-            public dynamic DELETE { get; set; }
-            public dynamic UPDATE { get; set; }
-        }
+    // ItemsUnits.xaml.cs:108, ItemsUnits.xaml.cs:137, ItemsUnits.xaml.cs:167: the save kinds UnitViewModel.SaveUnit reads
+    internal static class ViewModel2 {
+        internal enum SaveStatus { CREATE = UpdateTypeEnum.Add, UPDATE = UpdateTypeEnum.Update, DELETE = UpdateTypeEnum.Delete }
     }
 }
 }

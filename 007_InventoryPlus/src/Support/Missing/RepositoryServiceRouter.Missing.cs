@@ -18,5 +18,16 @@ partial class RepositoryServiceRouter {
         using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
             return System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<T>(connection, sql, new { key = System.Convert.ToString(key) }));
     }
-    public void SaveBomDetails(Business.Data.BOM_Header selectedBOMItem, System.Collections.Generic.List<Business.Data.BOM_Details> arg1) { }   // BOMItemsViewModel.cs:178, BOMItemsViewModel.cs:179, BOMItemsViewModel.cs:209
+    // the lines of a bill whose header is saved, under the bill's id, in their order (read back by BOMItemsViewModel)
+    public void SaveBomDetails(Business.Data.BOM_Header selectedBOMItem, System.Collections.Generic.List<Business.Data.BOM_Details> details) {   // BOMItemsViewModel.cs:178, BOMItemsViewModel.cs:179, BOMItemsViewModel.cs:209
+        using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+        using (var transaction = connection.BeginTransaction()) {
+            for (int i = 0; i < details.Count; i++) {
+                details[i].BOM_FK = selectedBOMItem.ID;
+                details[i].LocationOrder = i;
+                Dapper.SimpleCRUD.Insert(connection, details[i], transaction);
+            }
+            transaction.Commit();
+        }
+    }
 }
