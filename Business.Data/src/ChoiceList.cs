@@ -26,7 +26,8 @@ namespace Business.Data
         public decimal? IntValue { get; set; }
         public string itemName { get; set; }
         [Dapper.NotMapped] public string ItemName { get => itemName; set => itemName = value; }
-        public long Key { get; set; }
+        /// <summary>The choice's key: a number (ServiceCalendar's filters) or a text (the schedules' output formats).</summary>
+        public object Key { get; set; }
         public int ListCode { get; set; }
         public string ListName { get; set; }
         public string Name { get; set; }

@@ -192,7 +192,7 @@ namespace InventoryPlus.Library
             if (Output_Format.ToUpper() == "XLS")
                 reportObj.ExportToXls(mem);
 
-            if (Output_Format.ToUpper() == "CVS")
+            if (Output_Format.ToUpper() == "CSV")
                 reportObj.ExportToCsv(mem);
 
             if (Output_Format.ToUpper() == "XLSX")

@@ -4,15 +4,33 @@
 // OWN:InventoryPlus.Views.Others.GSTExtract   sites: 
 namespace InventoryPlus.Views.Others {
 partial class GSTExtract {
+    // the CDNUR and HSN-B2B sections: no file shows their query type or columns
     internal void ExportGstExtract3() { }   // GSTExtract.3.xaml.cs:197
-    internal object GetDisplayValue(dynamic arg0) => default;   // GSTExtract.2.cs:102
-    internal object GetPlaceOfSupply(dynamic vatNo) => default;   // GSTExtract.5.xaml.cs:72
-    internal object GetStateName(dynamic gSTState) => default;   // GSTExtract.3.cs:64
     internal void PrepareGstReport() { }   // GSTExtract.3.xaml.cs:181
-    internal ViewModel2Group ViewModel2 { get; set; } = new ViewModel2Group();   // GSTExtract.4.xaml.cs:15, GstExtract.6.xaml.cs:28, GSTExtract.7.xaml.cs:26
-    public partial class ViewModel2Group {
-        public dynamic GSTExtract(dynamic p0, dynamic p1, string p2) => default;
+    // a value as the extract shows it
+    internal object GetDisplayValue(dynamic arg0) => arg0;   // GSTExtract.2.cs:102
+    internal object GetPlaceOfSupply(dynamic vatNo) => default;   // GSTExtract.5.xaml.cs:72
+    internal object GetStateName(dynamic gSTState) => getState(System.Convert.ToString(gSTState));   // GSTExtract.3.cs:64
+    // the window's view model (GeneralLedgerViewModel.GSTExtract builds each section's rows)
+    internal dynamic ViewModel2 => Vm;   // GSTExtract.4.xaml.cs:15, GstExtract.6.xaml.cs:28, GSTExtract.7.xaml.cs:26
+    // a section as a CSV file of its own in the chosen folder: the headers, then one line a row
+    internal bool WriteReportCSV(string sheetName, string[] headers, System.Collections.Generic.IEnumerable<object> result, System.Func<object, object[]> dataMapper, int[] textColumnIndexes) {   // GSTExtract.3.xaml.cs:96
+        try {
+            using (var writer = new System.IO.StreamWriter(System.IO.Path.Combine(txtLocation.Text, sheetName + ".csv")))
+            using (var csv = new CsvHelper.CsvWriter(writer, System.Globalization.CultureInfo.InvariantCulture)) {
+                foreach (string header in headers) csv.WriteField(header);
+                csv.NextRecord();
+                foreach (object item in result) {
+                    foreach (object value in dataMapper(item)) csv.WriteField(value);
+                    csv.NextRecord();
+                }
+            }
+            return true;
+        }
+        catch (System.Exception ex) {
+            System.Windows.MessageBox.Show($"Error writing data to the file '{sheetName}': {ex}", "Error", System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Error);
+            return false;
+        }
     }
-    internal bool WriteReportCSV(string sheetName, string[] headers, System.Collections.Generic.IEnumerable<object> result, System.Func<object, object[]> dataMapper, int[] textColumnIndexes) => default;   // GSTExtract.3.xaml.cs:96
 }
 }

@@ -5,5 +5,8 @@
 namespace InventoryPlus.ViewModel {
 partial class ReportsViewModel {
     internal int UserAccess { get; set; }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
+    // the cashiers and payment modes SalesbyCashier.xaml lists (its combo boxes bind Users and PaymentModes)
+    public System.Collections.Generic.List<Business.Data.Users> Users => UsersColl;
+    public System.Collections.Generic.List<Business.Data.Payment_mode> PaymentModes => InventoryPlus.Service.ServiceFactory.MasterData.GetPaymentModes(false);
 }
 }

@@ -4,6 +4,10 @@
 // OWN:InventoryPlus.Views.Reports.SalesbyCashier   sites: 
 namespace InventoryPlus.Views.Reports {
 partial class SalesbyCashier {
-    internal void RefreshData() { }   // MainWindow.5.xaml.cs:131
+    // the menu's sales register by cashier: its lists read afresh, then the window shown (MainWindow sets its owner)
+    internal void RefreshData() {   // MainWindow.5.xaml.cs:131
+        Vm.LoadContent();
+        Show();
+    }
 }
 }

@@ -54,9 +54,10 @@ public static partial class ActivateInformation {
 // Activation   sites: AccountInfoViewModel.cs:70, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:157
 public static partial class Activation {
     public static ICompanyGroup ICompany { get; set; } = new ICompanyGroup();   // AccountInfoViewModel.cs:70, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:157
+    // the open company (its id is read when its master data loads) and the signed-in user
     public partial class ICompanyGroup {
-        public dynamic CompanyId { get; set; }
-        public dynamic CompanyUserId { get; set; }
+        public long CompanyId => Business.Data.Common.GlobalProperty.CompanyId;
+        public long CompanyUserId => (System.Threading.Thread.CurrentPrincipal as CustomPrincipal)?.UserId ?? 0;
     }
 }
 // AddEditFlags   sites: FileTemplateDlg.xaml.cs:50, FileTemplateDlg.xaml.cs:110, FileTemplateDlg.xaml.cs:114
@@ -394,11 +395,13 @@ public static partial class Extentions {
 namespace Business.Data {
 public static partial class Helper {
     public static string EscapeSqlString(string compName) => compName?.Replace("'", "''");   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
-    public static GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup();   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
+    // the saved price category's key, the id its sync entry carries
+    public static GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup { surrogate_key = selectedPriceInformations.Id };   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
     public partial class GetSurrogatePriceInformationGroup {
-        public dynamic surrogate_key { get; set; }
+        public long surrogate_key { get; set; }
     }
-    public static dynamic PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => default;   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
+    // the price category as the audit trail names it
+    public static string PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Id + " " + selectedPriceInformations.Name;   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
     public static dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.9.cs:269, RepositoryService.9.cs:270
 }
 }
@@ -912,8 +915,10 @@ public static partial class Core {
 }
 // CoreDBContext   sites: AnalysisViewModel.cs:106, AnalysisViewModel.cs:112, AnalysisViewModel.cs:125
 public static partial class CoreDBContext {
-    public static System.Data.IDbConnection DBConnection { get; set; }   // AnalysisViewModel.cs:125, AnalysisViewModel.cs:130, AnalysisViewModel.cs:137
-    public static System.Collections.Generic.List<Business.Data.ChoiceList> ToChoiceList() => default;   // AnalysisViewModel.cs:106, AnalysisViewModel.cs:112
+    // the company database the analysis reports read
+    public static System.Data.IDbConnection DBConnection => InvPlusDbHelper.Instance.DBConnection;   // AnalysisViewModel.cs:125, AnalysisViewModel.cs:130, AnalysisViewModel.cs:137
+    // a new choice list, which the analysis view model fills with its report types
+    public static System.Collections.Generic.List<Business.Data.ChoiceList> ToChoiceList() => new System.Collections.Generic.List<Business.Data.ChoiceList>();   // AnalysisViewModel.cs:106, AnalysisViewModel.cs:112
 }
 // cos   sites: 
 public static partial class cos {
@@ -1349,15 +1354,16 @@ public static partial class DefaultMessageModel {
     public static object BuildRegistrationData(Business.Data.RegisterationInfo registration) => default;   // SendEmailDlg.xaml.cs:129
 }
 // Defaults   sites: SchedulingViewModel.cs:146, SchedulingViewModel.cs:147, SchedulingViewModel.cs:148
+// a schedule's intervals and output formats (ProcessReportDelivery.GetMemoryStream exports PDF, XLSX, CSV and DOCX; on screen is shown, not exported)
 public static partial class Defaults {
-    public static dynamic CSV { get; set; }   // SchedulingViewModel.cs:169, SchedulingViewModel.cs:169
-    public static string EveryThreeWeeks { get; set; }   // SchedulingViewModel.cs:148
-    public static string EveryTwoWeeks { get; set; }   // SchedulingViewModel.cs:147
-    public static string EveryWeek { get; set; }   // SchedulingViewModel.cs:146
-    public static dynamic Excel { get; set; }   // SchedulingViewModel.cs:166, SchedulingViewModel.cs:166
-    public static dynamic OnScreen { get; set; }   // SchedulingViewModel.cs:165, SchedulingViewModel.cs:165, SchedulingViewModel.cs:185
-    public static dynamic PDF { get; set; }   // SchedulingViewModel.cs:167, SchedulingViewModel.cs:167, SchedulingViewModel.cs:188
-    public static dynamic Word { get; set; }   // SchedulingViewModel.cs:168, SchedulingViewModel.cs:168
+    public const string CSV = "CSV";   // SchedulingViewModel.cs:169, SchedulingViewModel.cs:169
+    public const string EveryThreeWeeks = "Every three weeks";   // SchedulingViewModel.cs:148
+    public const string EveryTwoWeeks = "Every two weeks";   // SchedulingViewModel.cs:147
+    public const string EveryWeek = "Every week";   // SchedulingViewModel.cs:146
+    public const string Excel = "XLSX";   // SchedulingViewModel.cs:166, SchedulingViewModel.cs:166
+    public const string OnScreen = "On screen";   // SchedulingViewModel.cs:165, SchedulingViewModel.cs:165, SchedulingViewModel.cs:185
+    public const string PDF = "PDF";   // SchedulingViewModel.cs:167, SchedulingViewModel.cs:167, SchedulingViewModel.cs:188
+    public const string Word = "DOCX";   // SchedulingViewModel.cs:168, SchedulingViewModel.cs:168
 }
 // DefaultSettings   sites: 
 public partial class DefaultSettings {
@@ -1432,8 +1438,9 @@ public partial class EncodingService {
 }
 // EncryptionHelper   sites: DBSync.cs:201, DBSync.cs:239, DBSyncObject.3.cs:33
 public partial class EncryptionHelper {
-    public static string DecryptSimple(string metaData) => default;   // DBSync.cs:201, DBSyncObject.3.cs:33, DBSyncObject.3.cs:70
-    public static string EncryptSimple(string data) => default;   // DBSync.cs:239, DBSyncObject.cs:41
+    // the database sync's own files (DBSync writes them, another branch reads them): the text as Base64 of its UTF-8 bytes
+    public static string DecryptSimple(string metaData) => System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(metaData));   // DBSync.cs:201, DBSyncObject.3.cs:33, DBSyncObject.3.cs:70
+    public static string EncryptSimple(string data) => System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(data));   // DBSync.cs:239, DBSyncObject.cs:41
 }
 // EndofCalculation   sites: StockbookViewModel.3.cs:39
 public static partial class EndofCalculation {
@@ -1874,8 +1881,9 @@ public partial class Helper {
     }
     public static void ModifyPriceInformation(Business.Data.Price_Informations selectedPriceInformations, dynamic userId) { }   // RepositoryService.9.cs:295
     public dynamic PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => default;   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
-    public static void SetActiveState(Business.Data.Price_Informations selectedPriceInformations) { }   // RepositoryService.9.cs:306
-    public static void SetCreatedDate(Business.Data.Price_Informations selectedPriceInformations, System.DateTime now) { }   // RepositoryService.9.cs:299
+    // a deleted price category is kept, archived (the delete is saved as an update)
+    public static void SetActiveState(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Archived = true;   // RepositoryService.9.cs:306
+    public static void SetCreatedDate(Business.Data.Price_Informations selectedPriceInformations, System.DateTime now) => selectedPriceInformations.Creation_Date = now;   // RepositoryService.9.cs:299
     public dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.9.cs:269, RepositoryService.9.cs:270
 }
 // HelperClasses   sites: ItemDetailsViewModel.cs:75
@@ -2257,7 +2265,8 @@ public static partial class DefaultSettings {
 // InventoryPlus.Library.EncryptionHelper   sites: DBSyncObject.cs:41
 namespace InventoryPlus.Library {
 public static partial class EncryptionHelper {
-    public static string EncryptSimple(string data) => default;   // DBSyncObject.cs:41
+    // the same as the sync files' (DBSyncObject.3.cs decrypts the metadata with global::EncryptionHelper.DecryptSimple)
+    public static string EncryptSimple(string data) => global::EncryptionHelper.EncryptSimple(data);   // DBSyncObject.cs:41
 }
 }
 // InventoryPlus.Library.Extension   sites: SalesViewModel.11.cs:61
@@ -3881,10 +3890,11 @@ public static partial class SpanMillisGetter {
     public static dynamic GetValue(ref System.TimeSpan remaining) => default;   // MainViewModel.6.cs:267
 }
 // Sql   sites: AnalysisViewModel.cs:125, AnalysisViewModel.cs:130, AnalysisViewModel.cs:137
+// the analysis reports' queries, held by the provider's SQL helper (its Analyse*Report texts)
 public static partial class Sql {
-    public static string CustomerOrderReport() => default;   // AnalysisViewModel.cs:130
-    public static string ProductSalesOrderReport() => default;   // AnalysisViewModel.cs:137
-    public static string SalesReport() => default;   // AnalysisViewModel.cs:125
+    public static string CustomerOrderReport() => BranchSqlHelper.Instance.AnalyseOrderReport;   // AnalysisViewModel.cs:130
+    public static string ProductSalesOrderReport() => BranchSqlHelper.Instance.AnalyseProductReport;   // AnalysisViewModel.cs:137
+    public static string SalesReport() => BranchSqlHelper.Instance.AnalyseCustomerReport;   // AnalysisViewModel.cs:125
 }
 // SqlHelpers   sites: VoucherTransaction.xaml.cs:67, VoucherTransaction.xaml.cs:77, VoucherTransaction.xaml.cs:84
 public static partial class SqlHelpers {
@@ -4306,10 +4316,6 @@ public static partial class TweakManager {
 // TypeOfVoucher   sites: AccountInfoViewModel.cs:125
 public static partial class TypeOfVoucher {
     public static dynamic Ledger { get; set; }   // AccountInfoViewModel.cs:125
-}
-// UCCompanySettings   sites: SettingsDlg.xaml.cs:138, SettingsDlg.xaml.cs:179
-// the company-settings pane of the settings dialog (SettingsDlg puts it in plnCompanyDetails); no such pane is in the repository
-public partial class UCCompanySettings : System.Windows.Controls.UserControl {
 }
 // UI   sites: UCBackup.xaml.cs:279, UCBackup.xaml.cs:282, UCBackup.xaml.cs:291
 public partial class UI {

@@ -4,6 +4,7 @@
 // OWN:InventoryPlus.Views.CustomControl.UCBackup   sites: 
 namespace InventoryPlus.Views.CustomControl {
 partial class UCBackup {
-    internal bool IsScheduleSelected(string arg0) => default;   // UCBackup.xaml.cs:428, UCBackup.xaml.cs:434, UCBackup.xaml.cs:440
+    // whether the backup slot (1, 2 or 3) is ticked (its check box ScheduleCheck1..3)
+    internal bool IsScheduleSelected(string slot) => (FindName("ScheduleCheck" + slot) as System.Windows.Controls.CheckBox)?.IsChecked == true;   // UCBackup.xaml.cs:428, UCBackup.xaml.cs:434, UCBackup.xaml.cs:440
 }
 }

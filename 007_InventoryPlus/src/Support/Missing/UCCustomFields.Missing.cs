@@ -4,44 +4,27 @@
 // OWN:InventoryPlus.Views.CustomControl.UCCustomFields   sites: 
 namespace InventoryPlus.Views.CustomControl {
 partial class UCCustomFields {
-    internal enumCustomFieldTypeGroup enumCustomFieldType { get; set; } = new enumCustomFieldTypeGroup();   // UCCustomFields.xaml.cs:48, UCCustomFields.xaml.cs:48, UCCustomFields.xaml.cs:49
-    public partial class enumCustomFieldTypeGroup {
-        public dynamic CompanyMaster { get; set; }
-        public dynamic CompanyMaster_OtherProperties { get; set; }
-        public dynamic Customer_Master_ContactDetails { get; set; }
-        public dynamic Customer_MasterDetails { get; set; }
-        public dynamic EstimationDetails { get; set; }
-        public dynamic EstimationDetails_OtherProperties { get; set; }
-        public dynamic EstimationHeader { get; set; }
-        public dynamic EstimationHeader_OtherProperties { get; set; }
-        public dynamic ItemMaster { get; set; }
-        public dynamic ItemMaster_OtherProperties { get; set; }
-        public dynamic MaterialMovementDetails { get; set; }
-        public dynamic MaterialMovementDetails_OtherProperties { get; set; }
-        public dynamic MaterialMovementMaster { get; set; }
-        public dynamic MaterialMovementMaster_OtherProperties { get; set; }
-        public dynamic PurchaseDetails { get; set; }
-        public dynamic PurchaseDetails_OtherProperties { get; set; }
-        public dynamic PurchaseHeader { get; set; }
-        public dynamic PurchaseHeader_OtherProperties { get; set; }
-        public dynamic SalesDetails { get; set; }
-        public dynamic SalesDetails_OtherProperties { get; set; }
-        public dynamic SalesHeader { get; set; }
-        public dynamic SalesHeader_Extra1 { get; set; }
-        public dynamic SalesHeader_Extra3 { get; set; }
-        public dynamic SalesHeader_OtherProperties { get; set; }
-        public dynamic StockJournalDetails { get; set; }
-        public dynamic StockJournalDetails_OtherProperties { get; set; }
-        public dynamic StockJournalHeader { get; set; }
-        public dynamic StockJournalHeader_OtherProperties { get; set; }
-        public dynamic SuppliersMaster { get; set; }
-        public dynamic SuppliersMaster_OtherProperties { get; set; }
-        public dynamic Voucher { get; set; }
-        public dynamic Voucher_OtherProperties { get; set; }
-        public dynamic WorkOrderDetails { get; set; }
-        public dynamic WorkOrderDetails_OtherProperties { get; set; }
-        public dynamic WorkOrderHeader { get; set; }
-        public dynamic WorkOrderHeader_OtherProperties { get; set; }
+    // the custom fields' object types (Custom_field_master.ObjectType): each list of the screen takes one range, from a
+    // base member to its last (UCCustomFields.xaml.cs:48-69), so a range's members follow each other
+    internal enum enumCustomFieldType {
+        ItemMaster = 1, ItemMaster_OtherProperties,
+        SuppliersMaster, SuppliersMaster_OtherProperties,
+        PurchaseHeader, PurchaseHeader_OtherProperties,
+        PurchaseDetails, PurchaseDetails_OtherProperties,
+        Customer_MasterDetails, Customer_Master_ContactDetails,
+        CompanyMaster, CompanyMaster_OtherProperties,
+        SalesHeader, SalesHeader_OtherProperties,
+        SalesHeader_Extra1, SalesHeader_Extra3,
+        SalesDetails, SalesDetails_OtherProperties,
+        StockJournalHeader, StockJournalHeader_OtherProperties,
+        StockJournalDetails, StockJournalDetails_OtherProperties,
+        EstimationHeader, EstimationHeader_OtherProperties,
+        EstimationDetails, EstimationDetails_OtherProperties,
+        Voucher, Voucher_OtherProperties,
+        WorkOrderHeader, WorkOrderHeader_OtherProperties,
+        WorkOrderDetails, WorkOrderDetails_OtherProperties,
+        MaterialMovementMaster, MaterialMovementMaster_OtherProperties,
+        MaterialMovementDetails, MaterialMovementDetails_OtherProperties,
     }
 }
 }
