@@ -89,8 +89,11 @@ internal partial class InvPlusDbHelper
 
     public string LocalDBConnectionString => serverConnectionString ?? ConnectionString;
 
+    /// <summary>A new, unopened connection to the company database: its callers open and dispose it (or let Dapper
+    /// open and close it).</summary>
+    public DbConnection DBConnection => GetNewConnection();
+
     /// <summary>The shared, open connection.</summary>
-    public DbConnection DBConnection => DbConnection;
     public DbConnection Connection => DbConnection;
     public DbConnection connection => DbConnection;
     public DbConnection invDB => DbConnection;

@@ -150,7 +150,7 @@ namespace InvPlusDBProvider
     // units and system parameters
     internal static class SingletonHolder325 { internal static string cio(Unit_type unit) => unit.UnitName; }
     internal static class SingletonHolder387 { internal static long cni(Unit_type unit) => unit.Unit_Id; }
-    internal static class SingletonHolder329 { internal static int ciw(SystemParameter parameter) => parameter.parm_code; }
+    internal static class SingletonHolder329 { internal static int ciw(SystemParameter parameter) => parameter.param_id; }
     internal static class SingletonHolder330 { internal static string ciy(SystemParameter parameter) => parameter.DefaultValue; }
 
     // tax report rows

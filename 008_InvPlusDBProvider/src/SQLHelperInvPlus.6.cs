@@ -23,8 +23,8 @@ namespace InvPlusDBProvider
             }
             // Rows whose item_id is null or 0 are shared by every item and are loaded alongside
             // the item's own rows.
-            string qry = "select * from item_rates where trim(IfNull(item_id,0)) in (0," + Id + ");"
-                + "select * from item_uom where trim(IfNull(item_id,0)) in (0," + Id + ");";
+            string qry = "select * from item_rates where IfNull(item_id,0) in (0," + Id + ");"
+                + "select * from item_uom where IfNull(item_id,0) in (0," + Id + ");";
             // Concatenates the ids with no separator, so different id sets can give the same key
             // (item 12 in group 3 and item 1 in group 23 both start "123").
             Item.rate_key = string.Concat(Convert.ToString(Item.itm_id), Convert.ToString(Item.itm_groups_id), Convert.ToString(Item.ledger_id), Convert.ToString(Item.proj_id), Convert.ToString(Item.category_id));
@@ -45,8 +45,8 @@ namespace InvPlusDBProvider
             // An empty Id list gives "in ()" for Items and "in (0,)" for rates and units.
             string idStr = string.Join(",", Id);
             string qry = "select * from Items where itm_id in (" + idStr
-                + ");select * from item_rates where trim(IfNull(item_id,0)) in (0," + idStr + ");"
-                + "select * from item_uom where trim(IfNull(item_id,0)) in (0," + idStr + ");";
+                + ");select * from item_rates where IfNull(item_id,0) in (0," + idStr + ");"
+                + "select * from item_uom where IfNull(item_id,0) in (0," + idStr + ");";
             IEnumerable<Items> items = new List<Items>();
             List<Item_rates> Rates = new List<Item_rates>();
             List<Item_uom> Units = new List<Item_uom>();

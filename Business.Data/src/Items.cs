@@ -331,7 +331,8 @@ namespace Business.Data
         public string itm { get; set; }
         public Business.Data.Item_groups itmGrp { get; set; }
         public long itm_groups_id { get; set; }
-        public long itm_id { get; set; }
+        // the item's key under the name 008 reads items and matches their rate rows by
+        [Dapper.NotMapped] public long itm_id { get => ID; set => ID = value; }
         public long itmgrpId { get; set; }
         public string last_purchased_invoice_no { get; set; }
         public long ledger_id { get; set; }

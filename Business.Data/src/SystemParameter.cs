@@ -13,8 +13,9 @@ namespace Business.Data
         public DateTime? ModifiedDate { get; set; }
         public int id { get; set; }
         public string parm_catg { get; set; }
-        public int parm_code { get; set; }
+        public int param_id { get; set; }
+        public string param_value { get; set; }
         public string parm_name { get; set; }
-        public decimal? parm_value { get; set; }
+        [Dapper.NotMapped] public string parm_value { get => param_value; set => param_value = value; }
     }
 }

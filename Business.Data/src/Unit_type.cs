@@ -10,7 +10,7 @@ namespace Business.Data
         public long BranchID { get; set; }
         public decimal? ConversionFactor { get; set; }
         public float Conversion_factor { get; set; }
-        public string CreatedBy { get; set; }
+        public long? CreatedBy { get; set; }
         public DateTime? CreatedDate { get; set; }
         public bool DelMark { get; set; }
         public string Description { get; set; }
@@ -48,7 +48,7 @@ namespace Business.Data
         [Dapper.NotMapped] public long unit_type_id { get => unit_type_ID; set => unit_type_ID = value; }
         [Dapper.NotMapped] public long Unit_type_id { get => unit_type_ID; set => unit_type_ID = value; }
         public string Unit_type_name { get; set; }
-        public DateTime? UpdatedBy { get; set; }
+        public long? UpdatedBy { get; set; }
         public DateTime? UpdatedDate { get; set; }
         public bool Visible { get; set; }
         public long m_RowId { get; set; }

@@ -10,18 +10,19 @@ namespace Business.Data
         public string arad { get; set; }
         public long BranchId { get; set; }
         public long Branch_Id { get; set; }
-        public string CreatedBy { get; set; }
+        public long? CreatedBy { get; set; }
         public DateTime? CreatedDate { get; set; }
         public long Default_Loc_Id { get; set; }
         public string Email { get; set; }
         public int ExpenseApproval { get; set; }
-        public long Id { get; set; }
-        [Dapper.NotMapped] public long ID { get => Id; set => Id = value; }
+        // the user's key (Users_ID) under the names the screens (Id) and the sign-in (oid) use
+        [Dapper.NotMapped] public long Id { get => Users_ID; set => Users_ID = value; }
+        [Dapper.NotMapped] public long ID { get => Users_ID; set => Users_ID = value; }
         public int IsActive { get; set; }
         public string Language { get; set; }
         public string LanguageCode { get; set; }
         public string LocalCulture { get; set; }
-        public string ModifiedBy { get; set; }
+        public long? ModifiedBy { get; set; }
         public DateTime? ModifiedDate { get; set; }
         public int MonthlyExpiry { get; set; }
         public string Nickname { get; set; }
@@ -41,7 +42,7 @@ namespace Business.Data
         public List<Business.Data.UsersRole> UserRoles { get; set; } = new List<Business.Data.UsersRole>();
         public List<Business.Data.UsersRole> UsersRole { get; set; } = new List<Business.Data.UsersRole>();
         [Dapper.Key] public long Users_ID { get; set; }
-        public long oid { get; set; }
+        [Dapper.NotMapped] public long oid { get => Users_ID; set => Users_ID = value; }
         public long user_id { get; set; }
     }
 }

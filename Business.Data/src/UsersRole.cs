@@ -12,9 +12,11 @@ namespace Business.Data
         public bool IsEnabled { get; set; }
         public bool IsSelected { get; set; }
         public string Role { get; set; }
-        public string RoleName { get; set; }
+        // the role is the AccessRights name the user holds (the users screen sets it, the sign-in reads it as RoleName)
+        [Dapper.NotMapped] public string RoleName { get => AccessRights; set => AccessRights = value; }
         public string Roles { get; set; }
-        public long User_Id { get; set; }
+        // the user the role belongs to: SaveUser sets Users_ID, the sign-in groups by User_Id
+        [Dapper.NotMapped] public long User_Id { get => Users_ID; set => Users_ID = value; }
         public long Users_ID { get; set; }
     }
 }

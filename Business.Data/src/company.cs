@@ -20,7 +20,8 @@ namespace Business.Data
         public string FY_DBName { get; set; }
         public DateTime FinancialYear { get; set; }
         public DateTime FinancialYearStart { get; set; }
-        public DateTime FiscalYearStart { get; set; }
+        /// <summary>The start of the financial year, from fiscal_year (yyyyMMdd: a date, and the number 008 reads).</summary>
+        [Dapper.NotMapped] public DateTime FiscalYearStart => DateTime.TryParseExact(fiscal_year, "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, out DateTime start) ? start : default(DateTime);
         public int home_cr { get; set; }
         [Dapper.Key] public long ID { get; set; }
         public bool IsDefault { get; set; }

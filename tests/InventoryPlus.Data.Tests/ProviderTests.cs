@@ -41,7 +41,7 @@ namespace InventoryPlus.Data.Tests
             Assert.Equal(55.5m, rate.actual_rate);
             Assert.Equal(0m, items[1].Item_Rates.Single().wholesale_rate);
             Assert.All(items, i => Assert.Contains(i.Item_uom, u => u.uom_id == 2 && u.uom_conv == 1));
-            Assert.All(items, i => Assert.Equal(2024d, i.FYValue));
+            Assert.All(items, i => Assert.Equal(20240401d, i.FYValue));
         }
 
         [Fact]

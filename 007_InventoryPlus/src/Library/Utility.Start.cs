@@ -64,8 +64,19 @@ namespace InventoryPlus.Library
             }
         }
 
-        /// <summary>The refresh start-up awaits: the master data of the open company (RefreshMasterData).</summary>
-        public Task RefreshAsync() => RefreshMasterData();
+        /// <summary>
+        /// The refresh start-up awaits: the open company's master data read into the cache (the system parameters and
+        /// settings every screen reads from it), its financial year handed to the provider (008 checks financial-year files
+        /// against it), then RefreshMasterData.
+        /// </summary>
+        public async Task RefreshAsync()
+        {
+            await Service.ServiceFactory.MasterData.LoadMasterDataAsync(true);
+            company company = Service.ServiceFactory.MasterData.GetCompanySettings();
+            InvPlusDBProvider.BranchContext.Current.Company.FiscalYearStart = company?.FiscalYearStart ?? default(DateTime);
+            InvPlusDBProvider.BranchContext.Current.Company.fiscal_year = company?.fiscal_year;
+            await RefreshMasterData();
+        }
 
         /// <summary>Reloads every cached list (RefreshAllDatasAsync).</summary>
         public Task ReloadAsync() => RefreshAllDatasAsync();

@@ -121,10 +121,9 @@ namespace InventoryPlus.Service
         /// <returns>Master data set</returns>
         private async Task<MasterDataSet> LoadMasterDataSetAsync(CancellationToken cancellationToken)
         {
-            var masterData = new MasterDataSet();
-
             try
             {
+                var masterData = await RepositoryServiceRouter.Instance.GetMasterDataSetAsync(UserSession.Current.BranchId);
                 masterData.banks = await MasterDataServiceExtension.GetBanksAsync();
 
                 // Update cache statistics

@@ -82,7 +82,7 @@ namespace InventoryPlus.Service
         {
             using (IDbConnection conn = InvPlusDbHelper.Instance.DBConnection)
             {
-                return conn.Query<defaults>(selectQuery, commandType: CommandType.Text);
+                return conn.Query<defaults>(WholeQuery("defaults", selectQuery), commandType: CommandType.Text);
             }
         }
         public IEnumerable<company> Getcompany(string selectQuery)
@@ -213,7 +213,7 @@ namespace InventoryPlus.Service
 
         public IEnumerable<Item_Category> GetItem_Category(string selectQuery)
         {
-            return InvPlusDbHelper.Instance.DBConnection.Query<Item_Category>(selectQuery, commandType: CommandType.Text);
+            return InvPlusDbHelper.Instance.DBConnection.Query<Item_Category>(WholeQuery("Item_Category", selectQuery), commandType: CommandType.Text);
         }
 
         public IEnumerable<Branch_Info> GetBranch_Info(string selectQuery)

@@ -209,7 +209,21 @@ namespace InventoryPlus.Service
         public IEnumerable<UsersRole> GetUsersRole(string query)
         {
             return InvPlusDbHelper.Instance.CreateDbConnection().Query<UsersRole>
-                (query, commandTimeout: null, buffered: true);
+                (WholeQuery("UsersRole", query), commandTimeout: null, buffered: true);
+        }
+
+        /// <summary>
+        /// Most callers of these readers pass only the condition ("WHERE Id = 1", "Id = 1", or nothing for every row);
+        /// a condition is made the whole query over the reader's table, a whole query stays as it is.
+        /// </summary>
+        private static string WholeQuery(string table, string query)
+        {
+            string condition = (query ?? "").Trim();
+            if (condition.StartsWith("SELECT", StringComparison.OrdinalIgnoreCase))
+                return condition;
+            if (condition.Length > 0 && !condition.StartsWith("WHERE", StringComparison.OrdinalIgnoreCase))
+                condition = "WHERE " + condition;
+            return "SELECT * FROM " + table + " " + condition;
         }
 
         public long SaveUser(bool IsEdit, string deleteQuery, Users selectedUsers, string postExecutionQuery)
@@ -265,7 +279,7 @@ namespace InventoryPlus.Service
         public IEnumerable<Branch_Locations> GetBranch_Locations(string selectQuery)
         {
             return InvPlusDbHelper.Instance.CreateDbConnection().Query<Branch_Locations>
-                (selectQuery, commandTimeout: null, buffered: true);
+                (WholeQuery("Branch_Locations", selectQuery), commandTimeout: null, buffered: true);
         }
         #endregion
 
@@ -273,7 +287,7 @@ namespace InventoryPlus.Service
         public IEnumerable<Locations> GetLocations(string selectQuery)
         {
             return InvPlusDbHelper.Instance.CreateDbConnection().Query<Locations>
-                (selectQuery, commandTimeout: null, buffered: true);
+                (WholeQuery("Locations", selectQuery), commandTimeout: null, buffered: true);
         }
 
         public long SaveLocations(bool IsEdit, string deleteQuery, Locations selectedLocation, string postExecutionQuery)

@@ -147,8 +147,8 @@ namespace InventoryPlus.Service
 
         public async Task<MasterDataSet> GetMasterDataSetAsync(long branchId)
         {
-            // Only branchId is set here. No data is loaded.
-            var item = new MasterDataSet { branchId = branchId };
+            var item = await GetMasterdata(branchId);
+            item.branchId = branchId;
             return item;
         }
 

@@ -221,7 +221,7 @@ namespace InventoryPlus.Service
         {
             using (var conn = InvPlusDbHelper.Instance.GetDbConnection())
             {
-                return (SqlMapper.Query<Users>(conn, query));
+                return (SqlMapper.Query<Users>(conn, WholeQuery("Users", query)));
             }
         }
 

@@ -106,7 +106,8 @@ internal static class InventoryPlusExtensions
     public static string ConvertToDbStringDateOnly(this DateTime value) => ToDbDateString(value);
     public static string ConvertToDbStringDateOnly(this DateTime? value) => ToDbDateString(value);
     public static string ConvertToDbString(this DateTime value) => value.ToString(DbDateTime, CultureInfo.InvariantCulture);
-    public static string ToDbString(this DateTime value) => ConvertToDbString(value);
+    // the time as a SQL literal, quoted (its caller puts it into the SQL as it is)
+    public static string ToDbString(this DateTime value) => Quote(value);
     public static string MakeDateTimeSqlReady(this DateTime value) => ConvertToDbString(value);
     public static string MySQLCurrentDateFormat(this DateTime value) => ConvertToDbString(value);
     public static string SqlUTCDateFormatWithDateTime(this DateTime value) => value.ToUniversalTime().ToString(DbDateTime, CultureInfo.InvariantCulture);

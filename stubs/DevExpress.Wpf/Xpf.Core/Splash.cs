@@ -29,9 +29,12 @@ namespace DevExpress.Xpf.Core
         /// <summary>The view model of the splash shown last (DXSplashScreen.Progress updates it).</summary>
         internal static DXSplashScreenViewModel ActiveViewModel { get; private set; }
 
-        public SplashScreenManager(Func<Window> windowFactory, DXSplashScreenViewModel viewModel)
+        // The factory is taken as Func<DependencyObject> (a Func<Window> converts to it): a caller's cached lambda of this
+        // type loads where WPF is absent (WindowsBase has DependencyObject), so the rest of the caller's class runs under Mono.
+        public SplashScreenManager(Func<DependencyObject> windowFactory, DXSplashScreenViewModel viewModel)
         {
-            this.windowFactory = windowFactory ?? throw new ArgumentNullException(nameof(windowFactory));
+            if (windowFactory == null) throw new ArgumentNullException(nameof(windowFactory));
+            this.windowFactory = () => (Window)windowFactory();
             ViewModel = viewModel ?? new DXSplashScreenViewModel();
         }
 

@@ -4,8 +4,10 @@
 // OWN:InventoryPlus.Service.BusinessDataService   sites: 
 namespace InventoryPlus.Service {
 partial class BusinessDataService {
-    public System.Data.IDbConnection Connection { get; set; }   // StockbookViewModel.6.cs:22, StockbookViewModel.6.cs:131, StockbookViewModel.6.cs:139
-    public System.Data.IDbConnection DBHelper() => default;   // TradersViewModel.cs:416
+    // the open company database, shared (the callers query it and leave it open)
+    public System.Data.IDbConnection Connection => InvPlusDbHelper.Instance.Connection;   // StockbookViewModel.6.cs:22, StockbookViewModel.6.cs:131, StockbookViewModel.6.cs:139
+    // a new, unopened connection to the company database, for the caller to open and dispose
+    public System.Data.IDbConnection DBHelper() => InvPlusDbHelper.Instance.GetNewConnection();   // TradersViewModel.cs:416
     internal dynamic ErrorLoadingDiscountCoupon { get; set; }   // BusinessDataService.7.cs:114
     internal dynamic GetBrokersByType(int[] typeIds) => default;   // BusinessDataService.2.cs:77
     public long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor) => default;   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596

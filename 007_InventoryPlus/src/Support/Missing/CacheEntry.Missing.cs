@@ -5,17 +5,23 @@
 namespace InventoryPlus.Service {
 partial class MasterDataService {
 partial class CacheEntry {
-    public dynamic Branch_Info { get; set; }   // MasterDataService.cs:412, MasterDataService.cs:414
+    // the parts of the cached set the getters read (null while nothing is cached)
+    public System.Collections.Generic.List<Business.Data.Branch_Info> Branch_Info => MasterData?.branch_info;   // MasterDataService.cs:412, MasterDataService.cs:414
     public int CacheSize { get; set; }   // MasterDataService.cs:131
-    public Business.Data.company Company { get; set; }   // MasterDataService.cs:240, MasterDataService.cs:242
-    public DatabaseSettingsGroup DatabaseSettings { get; set; } = new DatabaseSettingsGroup();   // MasterDataService.cs:282, MasterDataService.cs:286, MasterDataService.cs:326
+    public Business.Data.company Company => MasterData?.company;   // MasterDataService.cs:240, MasterDataService.cs:242
+    public DatabaseSettingsGroup DatabaseSettings => MasterData == null ? null : new DatabaseSettingsGroup { Config = MasterData.defaults, SystemParameters = MasterData.system_parameter };   // MasterDataService.cs:282, MasterDataService.cs:286, MasterDataService.cs:326
     public partial class DatabaseSettingsGroup {
         public object Config { get; set; }
         public System.Collections.Generic.List<Business.Data.SystemParameter> SystemParameters { get; set; }
     }
-    public dynamic Locations { get; set; }   // MasterDataService.cs:454, MasterDataService.cs:456
-    public dynamic Payment_Modes { get; set; }   // MasterDataService.cs:370, MasterDataService.cs:372
-    public void SetMasterData(Business.Data.MasterDataSet masterData, System.Threading.CancellationToken cancellationToken) { }   // MasterDataService.cs:158
+    public System.Collections.Generic.List<Business.Data.Locations> Locations => MasterData?.locations;   // MasterDataService.cs:454, MasterDataService.cs:456
+    public System.Collections.Generic.List<Business.Data.Payment_mode> Payment_Modes => MasterData?.payment_mode;   // MasterDataService.cs:370, MasterDataService.cs:372
+    // keeps the loaded set as the cache, fresh from now
+    public void SetMasterData(Business.Data.MasterDataSet masterData, System.Threading.CancellationToken cancellationToken) {   // MasterDataService.cs:158
+        cancellationToken.ThrowIfCancellationRequested();
+        MasterData = masterData;
+        CachedAt = System.DateTime.Now;
+    }
 }
 }
 }

@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.Service.IBusinessDataService   sites: 
 namespace InventoryPlus.Service {
 partial interface IBusinessDataService {
-    System.Data.IDbConnection Connection { get; set; }   // StockbookViewModel.6.cs:22, StockbookViewModel.6.cs:131, StockbookViewModel.6.cs:139
+    System.Data.IDbConnection Connection { get; }   // StockbookViewModel.6.cs:22, StockbookViewModel.6.cs:131, StockbookViewModel.6.cs:139
     System.Data.IDbConnection DBHelper();   // TradersViewModel.cs:416
     long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor);   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
     System.Collections.Generic.List<dynamic> GetDiscount_Items(dynamic arg0);   // DiscountViewModel.cs:103

@@ -4,6 +4,7 @@
 // OWN:InvPlusDBProvider.InvDBProvider   sites: 
 namespace InvPlusDBProvider {
 partial class InvDBProvider {
-    internal static System.Data.IDbConnection GetNewConnection(dynamic inventoryPlusDB) => default;   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
+    // a new, unopened connection to the company database (the one database the program has), for the caller to open and dispose
+    internal static System.Data.IDbConnection GetNewConnection(dynamic inventoryPlusDB) => InvPlusDbHelper.Instance.GetNewConnection();   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
 }
 }

@@ -49,7 +49,8 @@ partial class ServiceFactory {
     }
     internal static DBFactoryGroup DBFactory { get; set; } = new DBFactoryGroup();   // CallSiteHolder.2.cs:31, CallSiteHolder.2.cs:41, CallSiteHolder.2.cs:71
     public partial class DBFactoryGroup {
-        public System.Data.IDbConnection Connection { get; set; }
+        // the open company database, shared (the callers query it and leave it open)
+        public System.Data.IDbConnection Connection => InvPlusDbHelper.Instance.Connection;
     }
     internal static DeleteGroup Delete { get; set; } = new DeleteGroup();   // CallSiteHolder.2.cs:36, CallSiteHolder.2.cs:66, CallSiteHolder.2.cs:78
     public partial class DeleteGroup {

@@ -69,7 +69,8 @@ public static partial class AddressText {
 // AppConstants   sites: MainViewModel.cs:61, MainViewModel.cs:69
 public partial class AppConstants {
     public static AppConstants Instance { get; set; } = new AppConstants();
-    public string ModifiedDate { get; set; }   // MainViewModel.cs:61, MainViewModel.cs:69
+    // the time of the change, as the company database keeps times
+    public string ModifiedDate => System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:61, MainViewModel.cs:69
 }
 // AppConfigHelper   sites: Utility.7.cs:73
 // the item OnAllItemsChangedTrigger reports after the whole list was reloaded: none in particular
@@ -480,7 +481,8 @@ public partial class BusinessLogics {
 }
 // BusinessVariables   sites: GeneralLedgerViewModel.cs:437
 public static partial class BusinessVariables {
-    public static string currentBranchId { get; set; }   // GeneralLedgerViewModel.cs:437
+    // the branch of this session (the audit trail lists its rows)
+    public static string currentBranchId => UserSession.Current.BranchId.ToString();   // GeneralLedgerViewModel.cs:437
 }
 // Bussinesstype   sites: SalesDetails.xaml.cs:114, SalesDetails.xaml.cs:120, SalesDetails.xaml.cs:128
 public static partial class Bussinesstype {
@@ -865,7 +867,8 @@ public static partial class ConfirmCaption {
 }
 // ConnectionFactory   sites: RepositoryService.3.cs:21, RepositoryService.3.cs:65, RepositoryService.3.cs:76
 public static partial class ConnectionFactory {
-    public static System.Data.IDbConnection GetInstance(dynamic dBConnectionString) => default;   // RepositoryService.3.cs:21, RepositoryService.3.cs:65, RepositoryService.3.cs:76
+    // an open connection to the company database (the setting names no other database; the callers begin a transaction on it)
+    public static System.Data.IDbConnection GetInstance(dynamic dBConnectionString) => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.3.cs:21, RepositoryService.3.cs:65, RepositoryService.3.cs:76
 }
 // Connstr   sites: Home.xaml.cs:222
 public static partial class Connstr {
@@ -1146,13 +1149,6 @@ public static partial class DataBase {
     public static long CompID { get; set; }   // VoucherViewModel.4.cs:86, VoucherViewModel.4.cs:107, VoucherViewModel.4.cs:165
     public static long GetBranchLedgerHead() => default;   // VoucherViewModel.4.cs:82, VoucherViewModel.4.cs:82, VoucherViewModel.4.cs:159
 }
-// DataBaseHandler   sites: 
-public partial class DataBaseHandler {
-    public InventoryVaultGroup InventoryVault { get; set; } = new InventoryVaultGroup();   // GeneralLedgerViewModel.cs:294, GeneralLedgerViewModel.cs:297, GeneralLedgerViewModel.cs:304
-    public partial class InventoryVaultGroup {
-        public System.Data.IDbConnection db { get; set; }
-    }
-}
 // DataBaseHelper   sites: SalesViewModel.2.cs:160, SalesViewModel.2.cs:179, SalesViewModel.2.cs:186
 public static partial class DataBaseHelper {
     public static System.Threading.Tasks.Task GetMultipleMRPAndMaximumDiscount(System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> salesInvoice) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.2.cs:186
@@ -1324,7 +1320,8 @@ public static partial class DbQueryExpression {
 }
 // DBSqlConnectionFactory   sites: RepositoryService.11.cs:36, RepositoryService.11.cs:87
 public static partial class DBSqlConnectionFactory {
-    public static System.Data.IDbConnection GetSalesConnection() => default;   // RepositoryService.11.cs:36, RepositoryService.11.cs:87
+    // a new connection to the company database (the sales tables are in it), for the caller to dispose
+    public static System.Data.IDbConnection GetSalesConnection() => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.11.cs:36, RepositoryService.11.cs:87
 }
 // DBTableName   sites: AccountInfoViewModel.cs:157, AccountInfoViewModel.cs:164, AccountInfoViewModel.cs:173
 public static partial class DBTableName {
@@ -1664,7 +1661,8 @@ public static partial class FrameUtility {
 // General   sites: SendEmailDlg.6.xaml.cs:64, SendEmailDlg.6.xaml.cs:64, MainViewModel.cs:61
 public static partial class General {
     public static void ExecuteOnParallelThread(System.Action arg0) { }   // MainViewModel.cs:278
-    public static string FyTableNameComputer(System.DateTime fyear) => default;   // MainViewModel.cs:61
+    // the company's fiscal_year: the first day of the financial year as yyyyMMdd (company.FiscalYearStart reads it back)
+    public static string FyTableNameComputer(System.DateTime fyear) => fyear.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:61
     public static dynamic SelectedBranch { get; set; }   // MainViewModel.cs:174, MainViewModel.cs:202
     public static string STR_ERROR { get; set; }   // SendEmailDlg.6.xaml.cs:64
     public static dynamic STR_ERROR_MSG_EMAIL_ERROR { get; set; }   // SendEmailDlg.6.xaml.cs:64
@@ -1771,7 +1769,8 @@ public static partial class GlobalObjects {
 }
 // GlobalProperties   sites: Utility.3.cs:324, Utility.3.cs:329
 public static partial class GlobalProperties {
-    public static System.Collections.Generic.List<dynamic> SystemParameters { get; set; }   // Utility.3.cs:324, Utility.3.cs:329
+    // the open company's system parameters, from the master-data cache (loaded from the database when not cached)
+    public static System.Collections.Generic.List<Business.Data.SystemParameter> SystemParameters => InventoryPlus.Service.ServiceFactory.MasterData.GetSystemParameters();   // Utility.3.cs:324, Utility.3.cs:329
 }
 // GlobalResources   sites: StockbookViewModel.3.cs:30
 public partial class GlobalResources {
@@ -1866,7 +1865,8 @@ public partial class Helper {
         public string ReportsSchedulerLastError { get; set; }
     }
     public dynamic EscapeSqlString(dynamic compName) => default;   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
-    public static string GeParseddDate(string modifiedDate) => default;   // MainViewModel.cs:69
+    // the date of a time text, as the company database keeps dates
+    public static string GeParseddDate(string modifiedDate) => System.DateTime.Parse(modifiedDate, System.Globalization.CultureInfo.InvariantCulture).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:69
     public dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.5.cs:37, RepositoryService.5.cs:162, RepositoryService.5.cs:167
     public GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup();   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
     public partial class GetSurrogatePriceInformationGroup {
@@ -2873,8 +2873,15 @@ public static partial class MasterDataCache {
 }
 // MasterDataServiceExtension   sites: MasterDataService.cs:128
 public static partial class MasterDataServiceExtension {
-    // the bank accounts (account heads) of the open company
-    public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Heads>> GetBanksAsync() => System.Linq.Enumerable.ToList(await InventoryPlus.Service.ServiceFactory.Accounting.GetBankAccountsAsync());   // MasterDataService.cs:128
+    // the bank accounts (account heads) of the open company; none while the account heads cannot be read (their query
+    // is a resource text that is not in the repository), so the rest of the master data still loads
+    public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Heads>> GetBanksAsync() {   // MasterDataService.cs:128
+        try { return System.Linq.Enumerable.ToList(await InventoryPlus.Service.ServiceFactory.Accounting.GetBankAccountsAsync()); }
+        catch (System.Exception ex) {
+            NLog.LogManager.GetCurrentClassLogger().Warn(ex, "bank accounts not loaded");
+            return new System.Collections.Generic.List<Business.Data.Heads>();
+        }
+    }
 }
 // MenuKeyToken   sites: MainViewModel.cs:28, MainViewModel.cs:140, MainViewModel.cs:358
 // page / menu keys (the screen dictionaries and the page switch key on them; a key is its name)
@@ -3376,23 +3383,30 @@ public static partial class QueryConstants {
 public partial class QueryDictionary {
     public static QueryDictionary Instance { get; set; } = new QueryDictionary();
     public DASHBOARDGroup DASHBOARD { get; set; } = new DASHBOARDGroup();   // MainViewModel.cs:61, MainViewModel.cs:67, MainViewModel.cs:69
+    // the set-up of a company file just copied from Initial.idb (MainViewModel.UpdateNewCompanyDetails): the company row
+    // (company_id 1, the one GetMasterdata reads; fiscal_year from General.FyTableNameComputer), the default branch, and the
+    // defaults row with the company's document folder
     public partial class DASHBOARDGroup {
-        public string ALTER_INVALIDATED_MACHINE_INVENTORY { get; set; }
-        public string CREATE_DEFAULT_BRANCH_ON_NEW_COMPANY_CREATION { get; set; }
-        public string INSERT_INTO_APPMASTER { get; set; }
-        public string INSERT_INTO_NAV_STATION_MASTER { get; set; }
-        public string UPDATE__LC_RECEIPT_TERM_NO_SHIPMENT_NO { get; set; }
-        public string UPDATE_AV_CLIENT_SOURCE_TABLE_TYPE { get; set; }
-        public string UPDATE_BROKERAGE { get; set; }
-        public string UPDATE_CANADIAN_DATABASE { get; set; }
-        public string UPDATE_CUSTOMER_MEMBERSHIP_ASSIGN_MEMBERSHIP_ID_TO_MEMBERSHIP_PRODUCT_ID { get; set; }
-        public string UPDATE_EMPLOYEE_COMMISSION_SETTLEMENT_DETAIL_ADD_EMPLOYEE_SETTELMENT_DETAIL_ID_RECEIVABLE_DETAIL { get; set; }
-        public string UPDATE_LOCATION_MASTER_IS_POL_POD { get; set; }
-        public string UPDATE_MEMBER_MASTER { get; set; }
-        public string UPDATE_SALES_AUDIT_TRAIL_TABLE { get; set; }
-        public string UPDATE_SEDRICE_MACHINE_CONTRACT_TABLE_NAME { get; set; }
-        public string UPDATE_SERVICE_MACHINE_SETTLEMENT { get; set; }
-        public string UPDATE_TRANSACTION_ASSIGN_VOUCHER_DINING_TABLE_ID_TO_DININGTABLE_ID { get; set; }
+        public string INSERT_INTO_APPMASTER { get; set; } = "INSERT INTO company (company_id, CompanyName, coname, Database, Country, fiscal_year, application_vershion, LastUpdatedDate) VALUES (1, '%ParamComapany%', '%ParamComapany%', '%ParamFileName%', '%paramCountry%', '%FinancialYearNaming%', '%AppVersion%', '%paramModifiedDate%')";
+        public string CREATE_DEFAULT_BRANCH_ON_NEW_COMPANY_CREATION { get; set; } = "INSERT INTO Branch_Info (BranchName, Name, is_active) VALUES ('%paramBranchName%', '%paramBranchName%', 1)";
+        public string INSERT_INTO_NAV_STATION_MASTER { get; set; } = "INSERT INTO defaults (company_id, image_folder_path) VALUES (1, '%paramNavStationName%')";
+        // The steps below change tables of other trades' company files (brokerage by trade, machines, members, dining
+        // tables, commission settlements, shipments, Canadian taxes); this schema holds no rows or columns for them, so
+        // for a new InventoryPlus company they are statements that do nothing (a comment: Dapper runs it as text).
+        private const string NoStep = "-- no table of this step in an InventoryPlus company file";
+        public string ALTER_INVALIDATED_MACHINE_INVENTORY { get; set; } = NoStep;
+        public string UPDATE__LC_RECEIPT_TERM_NO_SHIPMENT_NO { get; set; } = NoStep;
+        public string UPDATE_AV_CLIENT_SOURCE_TABLE_TYPE { get; set; } = NoStep;
+        public string UPDATE_BROKERAGE { get; set; } = NoStep;
+        public string UPDATE_CANADIAN_DATABASE { get; set; } = NoStep;
+        public string UPDATE_CUSTOMER_MEMBERSHIP_ASSIGN_MEMBERSHIP_ID_TO_MEMBERSHIP_PRODUCT_ID { get; set; } = NoStep;
+        public string UPDATE_EMPLOYEE_COMMISSION_SETTLEMENT_DETAIL_ADD_EMPLOYEE_SETTELMENT_DETAIL_ID_RECEIVABLE_DETAIL { get; set; } = NoStep;
+        public string UPDATE_LOCATION_MASTER_IS_POL_POD { get; set; } = NoStep;
+        public string UPDATE_MEMBER_MASTER { get; set; } = NoStep;
+        public string UPDATE_SALES_AUDIT_TRAIL_TABLE { get; set; } = NoStep;
+        public string UPDATE_SEDRICE_MACHINE_CONTRACT_TABLE_NAME { get; set; } = NoStep;
+        public string UPDATE_SERVICE_MACHINE_SETTLEMENT { get; set; } = NoStep;
+        public string UPDATE_TRANSACTION_ASSIGN_VOUCHER_DINING_TABLE_ID_TO_DININGTABLE_ID { get; set; } = NoStep;
     }
 }
 // QueryHelper   sites: PropertySettings.cs:127, PropertySettings.cs:275, PropertySettings.cs:523
@@ -4182,7 +4196,8 @@ public static partial class StringHelper {
 }
 // StringJoiner   sites: NumberToWordsConverter.cs:27, UserAuthenticator.cs:19
 public static partial class StringJoiner {
-    public static string UsersRoleWhere(string arg0, string arg1, string arg2) => ResourceText.Format("StringJoiner.UsersRoleWhere", arg0, arg1, arg2);   // UserAuthenticator.cs:19
+    // the roles of the listed users (ids of the users' key, arg0, comma-separated), with any further condition after
+    public static string UsersRoleWhere(string arg0, string arg1, string arg2) => "SELECT * FROM UsersRole WHERE UserID IN (" + (string.IsNullOrEmpty(arg1) ? "0" : arg1) + ") " + arg2;   // UserAuthenticator.cs:19
     public static string zey(string arg0, string fractionText, string arg2) => ResourceText.Format("StringJoiner.zey", arg0, fractionText, arg2);   // NumberToWordsConverter.cs:27
 }
 // Strings   sites: SalesViewModel.3.cs:145, SalesViewModel.3.cs:158, SalesViewModel.3.cs:209
