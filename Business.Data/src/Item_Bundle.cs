@@ -11,7 +11,7 @@ namespace Business.Data
         public List<Business.Data.Item_Bundle_Details> BundleDetails { get; set; } = new List<Business.Data.Item_Bundle_Details>();
         public List<Business.Data.Item_Bundle_Details> Bundle_Details { get; set; } = new List<Business.Data.Item_Bundle_Details>();
         public string BundleName { get; set; }
-        public string CreatedBy { get; set; }
+        public long? CreatedBy { get; set; }
         public DateTime? CreatedDate { get; set; }
         public List<Business.Data.Item_Bundle_Details> Details { get; set; } = new List<Business.Data.Item_Bundle_Details>();
         public long Id { get; set; }
@@ -20,7 +20,7 @@ namespace Business.Data
         public List<Business.Data.Item_Bundle_Details> Item_Bundle_Details { get; set; } = new List<Business.Data.Item_Bundle_Details>();
         [Dapper.NotMapped] public List<Business.Data.Item_Bundle_Details> item_bundle_details { get => Item_Bundle_Details; set => Item_Bundle_Details = value; }
         public long Item_Bundle_SysId { get; set; }
-        public string ModifiedBy { get; set; }
+        public long? ModifiedBy { get; set; }
         public DateTime? ModifiedDate { get; set; }
         public string Name { get; set; }
         public long bundle_id { get; set; }

@@ -39,7 +39,7 @@ namespace Business.Data
         public decimal? Cost_Price { get; set; }
         [Dapper.NotMapped] public decimal? cost_price { get => Cost_Price; set => Cost_Price = value; }
         public int? CostingMethod { get; set; }
-        public string CreatedBy { get; set; }
+        public long? CreatedBy { get; set; }
         public DateTime? CreatedDate { get; set; }
         public decimal Current_stock { get; set; }
         [Dapper.NotMapped] public decimal current_stock { get => Current_stock; set => Current_stock = value; }
@@ -188,7 +188,7 @@ namespace Business.Data
         public string Model { get; set; }
         [Dapper.NotMapped] public string model { get => Model; set => Model = value; }
         public string ModelNo { get; set; }
-        public string ModifiedBy { get; set; }
+        public long? ModifiedBy { get; set; }
         public DateTime? ModifiedDate { get; set; }
         public string Name { get; set; }
         [Dapper.NotMapped] public string name { get => Name; set => Name = value; }

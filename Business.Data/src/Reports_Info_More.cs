@@ -7,7 +7,7 @@ namespace Business.Data
 {
     public partial class Reports_Info_More
     {
-        public string Created_By { get; set; }
+        public long? Created_By { get; set; }
         public DateTime? Created_On { get; set; }
         public byte[] Data { get; set; }
         public byte[] ImageEmbedded { get; set; }

@@ -12,7 +12,7 @@ namespace Business.Data
         public long Branch_Id { get; set; }
         public DateTime Created { get; set; }
         public string Createdby { get; set; }
-        public string Entered_By { get; set; }
+        public long? Entered_By { get; set; }
         public long FromRegisterNo { get; set; }
         public long From_Loc_Id { get; set; }
         public long ID { get; set; }
@@ -21,7 +21,7 @@ namespace Business.Data
         public long ItemId { get; set; }
         public DateTime JournalDate { get; set; }
         public DateTime? Lastupdate { get; set; }
-        public DateTime? Lastupdatedby { get; set; }
+        public long? Lastupdatedby { get; set; }
         public long Location_Id { get; set; }
         public long Material_movement_no { get; set; }
         public int Material_movement_type { get; set; }
@@ -48,10 +48,10 @@ namespace Business.Data
         public DateTime? amended_on { get; set; }
         public string company_code { get; set; }
         public DateTime created_at { get; set; }
-        public string created_by { get; set; }
+        public long? created_by { get; set; }
         public long currency_id { get; set; }
         public DateTime edited_at { get; set; }
-        public string edited_by { get; set; }
+        public long? edited_by { get; set; }
         public long login_id { get; set; }
         public DateTime? login_on { get; set; }
         public DateTime? m_Date { get; set; }

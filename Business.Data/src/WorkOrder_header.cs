@@ -10,7 +10,7 @@ namespace Business.Data
         public long BillingCustomerId { get; set; }
         public string Commments { get; set; }
         public long CompanyId { get; set; }
-        public string CreatedBy { get; set; }
+        public long? CreatedBy { get; set; }
         public DateTime CreatedOn { get; set; }
         public long? CustomerID { get; set; }
         [Dapper.NotMapped] public long? CustomerId { get => CustomerID; set => CustomerID = value; }
@@ -38,7 +38,7 @@ namespace Business.Data
         public DateTime? TransDateTime { get; set; }
         public long TransEntryId { get; set; }
         public DateTime? Transaction_Date { get; set; }
-        public DateTime? UpdatedBy { get; set; }
+        public long? UpdatedBy { get; set; }
         public DateTime? UpdatedOn { get; set; }
         [Dapper.NotMapped] public DateTime? WoDate { get => Date; set => Date = value; }
         [Dapper.NotMapped] public long WoID { get => Id; set => Id = value; }

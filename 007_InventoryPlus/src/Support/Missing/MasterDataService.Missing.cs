@@ -4,14 +4,15 @@
 // OWN:InventoryPlus.Service.MasterDataService   sites: 
 namespace InventoryPlus.Service {
 partial class MasterDataService {
-    public System.Threading.Tasks.Task<Business.Data.Backup_details> GetBackupDetailsAsync(bool forceReload = false) { return System.Threading.Tasks.Task.FromResult<Business.Data.Backup_details>(default); }   // implements IMasterDataService
-    public System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Custom_field_master>> GetCustomFieldMasterAsync(bool forceReload = false) { return System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Custom_field_master>>(default); }   // implements IMasterDataService
-    public System.Threading.Tasks.Task<Business.Data.Email_Settings> GetEmailSettingsAsync(bool forceReload = false) { return System.Threading.Tasks.Task.FromResult<Business.Data.Email_Settings>(default); }   // implements IMasterDataService
-    public System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Label_Info>> GetLabelInfoAsync(bool forceReload = false) { return System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Label_Info>>(default); }   // implements IMasterDataService
-    public System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Layout_Info>> GetLayoutInfoAsync(bool forceReload = false) { return System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Layout_Info>>(default); }   // implements IMasterDataService
-    public System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Price_Informations>> GetPriceInformationsAsync(bool forceReload = false) { return System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Price_Informations>>(default); }   // implements IMasterDataService
-    public System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Reports_Info>> GetReportsInfoAsync(bool forceReload = false) { return System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Reports_Info>>(default); }   // implements IMasterDataService
-    public System.Threading.Tasks.Task<Business.Data.SMS_Settings> GetSMSSettingsAsync(bool forceReload = false) { return System.Threading.Tasks.Task.FromResult<Business.Data.SMS_Settings>(default); }   // implements IMasterDataService
+    // the parts of the open company's master data, from the cached set (read again when it is not valid or on forceReload)
+    public async System.Threading.Tasks.Task<Business.Data.Backup_details> GetBackupDetailsAsync(bool forceReload = false) => (await GetMasterDataSetAsync(forceReload)).Backup_details;   // implements IMasterDataService
+    public async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Custom_field_master>> GetCustomFieldMasterAsync(bool forceReload = false) => (await GetMasterDataSetAsync(forceReload)).Custom_field_master;   // implements IMasterDataService
+    public async System.Threading.Tasks.Task<Business.Data.Email_Settings> GetEmailSettingsAsync(bool forceReload = false) => (await GetMasterDataSetAsync(forceReload)).Email_Settings;   // implements IMasterDataService
+    public async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Label_Info>> GetLabelInfoAsync(bool forceReload = false) => (await GetMasterDataSetAsync(forceReload)).Label_Info;   // implements IMasterDataService
+    public async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Layout_Info>> GetLayoutInfoAsync(bool forceReload = false) => (await GetMasterDataSetAsync(forceReload)).Layout_Info;   // implements IMasterDataService
+    public async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Price_Informations>> GetPriceInformationsAsync(bool forceReload = false) => (await GetMasterDataSetAsync(forceReload)).Price_Informations;   // implements IMasterDataService
+    public async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Reports_Info>> GetReportsInfoAsync(bool forceReload = false) => (await GetMasterDataSetAsync(forceReload)).Reports_Info;   // implements IMasterDataService
+    public async System.Threading.Tasks.Task<Business.Data.SMS_Settings> GetSMSSettingsAsync(bool forceReload = false) => (await GetMasterDataSetAsync(forceReload)).SMS_Settings;   // implements IMasterDataService
     public System.Collections.Generic.List<dynamic> GetBranch() => default;   // ItemsImport.xaml.cs:306
     public Business.Data.Heads GetTempHead() => default;   // SalesViewModel.12.cs:27
     public dynamic GetTransactionTitle(dynamic broker) => default;   // TradersViewModel.cs:158

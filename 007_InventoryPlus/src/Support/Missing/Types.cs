@@ -980,7 +980,7 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public long MachineId { get; set; }   // RepositoryService.8.cs:49
     public string MainLoc_FK { get; set; }   // BOMItemsViewModel.cs:150
     public string Name { get; set; }   // PropertySettings.cs:116, PurchaseViewModel.6.cs:21, SalesViewModel.13.cs:26
-    public dynamic UserId { get; set; }   // MainWindow.5.xaml.cs:199, MainWindow.5.xaml.cs:220, EstimationViewModel.cs:417
+    public long UserId { get; set; }   // MainWindow.5.xaml.cs:199, MainWindow.5.xaml.cs:220, EstimationViewModel.cs:417
     public long UserID { get; set; }   // MainViewModel.5.cs:72, SchedulingViewModel.cs:440, FinancialYearWizard.xaml.cs:851
     public string UserInfoKey { get; set; }   // LocationsViewModel.cs:210, LocationsViewModel.cs:233, LocationsViewModel.cs:264
 }
