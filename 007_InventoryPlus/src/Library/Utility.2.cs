@@ -107,7 +107,7 @@ namespace InventoryPlus.Library
         public DevExpress.Xpf.Core.SplashScreenManager ShowBusySplash(string msg)
         {
             var _sPSplashEten = new DevExpress.Xpf.Core.SplashScreenManager(
-                   NewBusyWindow, new global::DevExpress.Mvvm.DXSplashScreenViewModel
+                   () => new InventoryPlus.Views.WindowBusy(), new global::DevExpress.Mvvm.DXSplashScreenViewModel
                    {
                        Status = msg
                    }
@@ -119,10 +119,6 @@ namespace InventoryPlus.Library
                 DevExpress.Xpf.Core.InputBlockMode.None, 50);
             return _sPSplashEten;
         }
-
-        // An instance method, not a lambda: a lambda's delegate would be kept in a WPF-typed field of Utility's one
-        // closure class, which Mono (no WPF) cannot load, and every other lambda of Utility would fail with it.
-        private Window NewBusyWindow() => new InventoryPlus.Views.WindowBusy();
      
 
         public Stream GetReportStream(Int64 Id)
