@@ -96,6 +96,8 @@ namespace Business.Data
         public string dr_cr { get; set; }
         public decimal? dramt { get; set; }
         public string effect { get; set; }
+        /// <summary>The balance's side (FinancialReportViewModel reads it as dc).</summary>
+        [Dapper.NotMapped] public string dc { get => effect; set => effect = value; }
         public string ex2 { get; set; }
         public string ex4 { get; set; }
         public decimal? fic_cre_bal { get; set; }

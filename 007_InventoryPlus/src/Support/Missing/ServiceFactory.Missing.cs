@@ -72,7 +72,14 @@ partial class ServiceFactory {
         public object WorkOrderById(string p0) => default;
     }
     internal static object Environment { get; set; }   // BrokerageViewModel.cs:148, BrokerageViewModel.cs:148
-    internal static dynamic General_Ledger { get; set; }   // FinancialReportViewModel.cs:91, FinancialReportViewModel.cs:97, FinancialReportViewModel.cs:580
+    internal static General_LedgerGroup General_Ledger { get; set; } = new General_LedgerGroup();   // FinancialReportViewModel.cs:91, FinancialReportViewModel.cs:97, FinancialReportViewModel.cs:580
+    // the accounts' ledger: a head's balance over all branches and its transactions in a period (the provider's SQL helper
+    // of the branch), and statements on the company database
+    public partial class General_LedgerGroup {
+        public Business.Data.General_Ledger GetLedgerBalanceForAllBranches(Business.Data.Heads head) => RepositoryServiceRouter.Instance.GetLedgerBalanceForAllBranches(head);
+        public System.Collections.Generic.List<Business.Data.General_Ledger> GetGeneralledger(System.DateTime fromDate, Business.Data.Heads head, long branchId, System.DateTime toDate) => new BranchSqlHelper(branchId).getLedgerTransactions(head, fromDate, toDate);
+        public bool Execute(string query) => RepositoryServiceRouter.Instance.Execute(query);
+    }
     internal static GeneralManagerGroup GeneralManager { get; set; } = new GeneralManagerGroup();   // SalesViewModel.12.cs:208, SalesViewModel.12.cs:208, SalesViewModel.12.cs:209
     public partial class GeneralManagerGroup {
         public UserRightProfileSrvGroup UserRightProfileSrv { get; set; } = new UserRightProfileSrvGroup();

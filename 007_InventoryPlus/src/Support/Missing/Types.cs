@@ -4417,7 +4417,8 @@ public static partial class Utilities {
     public static string GetTitle(dynamic physicalStock) => default;   // PhysicalStock.xaml.cs:29
     public static GlobalGroup Global { get; set; } = new GlobalGroup();   // FinancialReportViewModel.cs:97
     public partial class GlobalGroup {
-        public dynamic CurrentBranchId { get; set; }
+        // the signed-in user's branch
+        public long CurrentBranchId => ((System.Threading.Thread.CurrentPrincipal as CustomPrincipal)?.Identity as CustomIdentity)?.BranchId ?? 0;
     }
     public static GlobalPropertyGroup GlobalProperty { get; set; } = new GlobalPropertyGroup();   // FinancialReportViewModel.cs:153, FinancialReportViewModel.cs:581, FinancialReportViewModel.cs:581
     public partial class GlobalPropertyGroup {
@@ -4425,7 +4426,9 @@ public static partial class Utilities {
         public GetAppSettingGroup GetAppSetting() => appSetting;
         private readonly GetAppSettingGroup appSetting = new GetAppSettingGroup();
         public partial class GetAppSettingGroup {
-            public Business.Data.defaults Defaults { get; set; }
+            // the company's defaults as the master data holds them, unless a report has read them afresh
+            public Business.Data.defaults Defaults { get => defaults ?? InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings(); set => defaults = value; }
+            private Business.Data.defaults defaults;
             public long ID => Dapper.SqlMapper.ExecuteScalar<long>(InvPlusDbHelper.Instance.connection, "select ID from defaults order by ID limit 1");
         }
     }
