@@ -40,7 +40,7 @@ namespace Business.Data
         public string Crdb { get; set; }
         public DateTime? CreateDate { get; set; }
         public DateTime? CreatedTimestamp { get; set; }
-        public string Createdby { get; set; }
+        public long? Createdby { get; set; }
         public long Creator { get; set; }
         public decimal? Credit_Limit { get; set; }
         public int CreditDays { get; set; }
@@ -175,7 +175,7 @@ namespace Business.Data
         public string Title { get; set; }
         public string Trader_Name { get; set; }
         public DateTime? UpdatedTimestamp { get; set; }
-        public DateTime? Updatedby { get; set; }
+        public long? Updatedby { get; set; }
         public string _category { get; set; }
         public long _msId { get; set; }
         public string addressLocation { get; set; }

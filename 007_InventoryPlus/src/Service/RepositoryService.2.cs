@@ -389,6 +389,7 @@ namespace InventoryPlus.Service
                         {
                             foreach (var rate in productDetails.item_bundle_details)
                             {
+                                rate.Item_Bundle_Id = productDetails.Id;
                                 conn.Insert(rate);
                             }
                         }

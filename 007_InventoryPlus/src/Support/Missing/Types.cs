@@ -656,7 +656,7 @@ namespace Common.Utilities {
 public static partial class Global {
     public static long BankAccountGroupId { get; set; }   // SettingsViewModel.cs:289
     public static long CashAccountGroupId { get; set; }   // SettingsViewModel.cs:295
-    public static string CurrentCompanyId { get; set; }   // SettingsViewModel.cs:490, SettingsViewModel.cs:506
+    public static string CurrentCompanyId => GlobalProperty.CompanyId.ToString();   // SettingsViewModel.cs:490, SettingsViewModel.cs:506
     public static long ExpenseGroupId { get; set; }   // SettingsViewModel.cs:291
     public static long IncomeGroupId { get; set; }   // SettingsViewModel.cs:293
     public static long PurchaseGroupId { get; set; }   // SettingsViewModel.cs:296
@@ -1709,9 +1709,10 @@ public partial class Global {
     public long BankAccountGroupId { get; set; }   // SettingsViewModel.cs:289
     public long CashAccountGroupId { get; set; }   // SettingsViewModel.cs:295
     public static long CompanyId { get; set; }   // PhysicalStock.xaml.cs:127, PhysicalStock.xaml.cs:146
-    public static Business.Data.company CurrentCompany { get; set; }   // SettingsViewModel.cs:247
-    public static string CurrentCompanyId { get; set; }   // SettingsViewModel.cs:429, SettingsViewModel.cs:430, SettingsViewModel.cs:490
-    public static dynamic CurrentDefaults { get; set; }   // SettingsViewModel.cs:248, SettingsViewModel.cs:470
+    // the open company, its id and its defaults, as the master data holds them
+    public static Business.Data.company CurrentCompany => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();   // SettingsViewModel.cs:247
+    public static string CurrentCompanyId => Common.Utilities.Global.CurrentCompanyId;   // SettingsViewModel.cs:429, SettingsViewModel.cs:430, SettingsViewModel.cs:490
+    public static dynamic CurrentDefaults => InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings();   // SettingsViewModel.cs:248, SettingsViewModel.cs:470
     public static System.Collections.Generic.List<Business.Data.SystemParameter> CurrentSystemParameter { get; set; }   // SettingsViewModel.cs:547
     public static void DefaultBillingInvoiceDocTypes(Business.Data.defaults defaults) { }   // SettingsViewModel.cs:510, SettingsViewModel.cs:524
     public long ExpenseGroupId { get; set; }   // SettingsViewModel.cs:291
@@ -4472,8 +4473,10 @@ public static partial class Utils {
     public partial class TextUtilsGroup {
         public string GetInterpolatedResource(string p0, string p1) => default;
     }
-    public static string ToInt(bool arg0) => default;   // AccountInfoViewModel.cs:196, AccountInfoViewModel.cs:227
-    public static dynamic ToLong(dynamic creditCard) => default;   // AccountInfoViewModel.cs:96, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:125
+    // a flag as the number text the heads keep (IncludeFC: "1" or "0")
+    public static string ToInt(bool arg0) => arg0 ? "1" : "0";   // AccountInfoViewModel.cs:196, AccountInfoViewModel.cs:227
+    // a value as a number (none: 0)
+    public static long ToLong(object value) => value == null ? 0 : value.ToLong();   // AccountInfoViewModel.cs:96, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:125
 }
 // UtilsManager   sites: RepositoryService.7.cs:206
 public partial class UtilsManager {
