@@ -5,7 +5,8 @@ using System.Collections.ObjectModel;
 
 namespace Business.Data
 {
-    public partial class PurchaseInvoiceImport
+    /// <summary>A purchase line as a row of an import file (PurchaseViewModel.ImportPurchase takes it as a Purchase_invoice).</summary>
+    public partial class PurchaseInvoiceImport : Purchase_invoice
     {
     }
 }

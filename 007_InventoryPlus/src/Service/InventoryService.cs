@@ -262,7 +262,7 @@ namespace InventoryPlus.Service
         /// </summary>
         public async Task<List<sales_quicklink>> GetSalesQuicklinksAsync(bool forceReload = false)
         {
-            if (cache.QuickLinks != null)
+            if (cache.QuickLinks != null && !forceReload)
             {
                 return cache.QuickLinks;
             }

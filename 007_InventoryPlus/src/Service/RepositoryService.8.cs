@@ -133,7 +133,7 @@ namespace InventoryPlus.Service
 
                     var head = POHeader;
                     conn.Insert(head, transaction);
-                    head.PO_journal_no = conn.Query<long>(@"Select @@IDENTITY ").ToArray().First();
+                    head.PO_journal_no = conn.Query<long>(@"Select @@IDENTITY ".ToSqliteQuery(), transaction: transaction).ToArray().First();
                     if (POInvoiceColl.Count > 0)
                     {
                         POInvoiceColl.ToList().ForEach(delegate (PO_invoice s)
@@ -362,7 +362,7 @@ namespace InventoryPlus.Service
                     {
                         if (SelectedSalesQuicklink != null)
                         {
-                            transaction.Connection.Execute(@"delete from sales_quicklink where Account_GUID = " + SelectedSalesQuicklink.Account_GUID + "");
+                            transaction.Connection.Execute(@"delete from sales_quicklink where Account_GUID = @Account_GUID", SelectedSalesQuicklink);
                             conn.Insert(SelectedSalesQuicklink, transaction);  // Insert
                         }
                     }
@@ -370,7 +370,7 @@ namespace InventoryPlus.Service
                     {
                         if (SelectedSalesQuicklink != null)
                         {
-                            transaction.Connection.Execute(@"delete from sales_quicklink where Account_GUID = " + SelectedSalesQuicklink.Account_GUID + "");
+                            transaction.Connection.Execute(@"delete from sales_quicklink where Account_GUID = @Account_GUID", SelectedSalesQuicklink);
                         }
                     }
                     transaction.Commit();

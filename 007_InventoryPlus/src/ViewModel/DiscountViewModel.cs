@@ -291,9 +291,9 @@ namespace InventoryPlus.ViewModel
                     {
 
                         var sb1 = new StringBuilder();
-                        // The builder receives only the statement head; FormatString is given the
-                        // id but the text has no placeholder to take it.
-                        sb1.AppendLine("Update Discount_Coupon Set ".FormatString(SelectedItem.Customer_Id));
+                        // SaveDiscountCoupon runs this first and then writes the coupon's linked
+                        // items again, so the ones stored for it are removed here.
+                        sb1.AppendLine("Delete From Discount_Items Where Customer_Id = {0}".FormatString(SelectedItem.Customer_Id));
 
                         SelectedItem.LastEdit_By_UserID = InventoryPlus.Library.Utility.Instance.CurrentIdentity.LoginUserId;
 

@@ -6,16 +6,21 @@ namespace InventoryPlus.Service {
 partial class BusinessDataService {
     public System.Data.IDbConnection Connection { get; set; }   // StockbookViewModel.6.cs:22, StockbookViewModel.6.cs:131, StockbookViewModel.6.cs:139
     public System.Data.IDbConnection DBHelper() => default;   // TradersViewModel.cs:416
-    internal dynamic ErrorLoadingDiscountCoupon { get; set; }   // BusinessDataService.7.cs:114
+    // the coupon cache's log texts
+    internal string ErrorLoadingDiscountCoupon => ResourceText.Get("BusinessDataService.ErrorLoadingDiscountCoupon");   // BusinessDataService.7.cs:114
     internal dynamic GetBrokersByType(int[] typeIds) => default;   // BusinessDataService.2.cs:77
     public long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor) => default;   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
-    public System.Collections.Generic.List<dynamic> GetDiscount_Items(dynamic arg0) => default;   // DiscountViewModel.cs:103
+    // the items linked to coupons, by a condition on Discount_Items
+    public System.Collections.Generic.List<Business.Data.Discount_Items> GetDiscount_Items(string condition) =>   // DiscountViewModel.cs:103
+        System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetDiscount_Items("select * from Discount_Items where " + condition));
     internal dynamic GetDiscountCouponsByType(int[] couponTypes) => default;   // BusinessDataService.2.cs:90
     public string GetLastCreatedBrokerCode() => default;   // BrokerageViewModel.cs:180
     public Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId) => default;   // RepositoryService.5.cs:78
-    internal dynamic InitCachedDiscountCoupon { get; set; }   // BusinessDataService.7.cs:97, BusinessDataService.7.cs:103
+    internal string InitCachedDiscountCoupon => ResourceText.Get("BusinessDataService.InitCachedDiscountCoupon");   // BusinessDataService.7.cs:97, BusinessDataService.7.cs:103
     public void InsertTablePrefix() { }   // StockbookViewModel.6.cs:130
-    public int SaveDiscountCoupon(bool arg0, dynamic arg1, Business.Data.Discount_Coupon selectedItem, dynamic arg3) => default;   // DiscountViewModel.cs:269, DiscountViewModel.cs:358
+    // saves the coupon (an edit when isEdit) and its linked items through the repository; the coupon's id
+    public int SaveDiscountCoupon(bool isEdit, string deleteQuery, Business.Data.Discount_Coupon selectedItem, string postExecutionQuery) =>   // DiscountViewModel.cs:269, DiscountViewModel.cs:358
+        (int)RepositoryServiceRouter.Instance.SaveDiscountCoupon(isEdit, deleteQuery, selectedItem, postExecutionQuery);
     internal dynamic SearchBrokers(string searchTerm, int maxResults) => default;   // BusinessDataService.2.cs:34
     internal dynamic SearchCustomerMasters(string searchTerm, int maxResults) => default;   // BusinessDataService.2.cs:62
     internal dynamic SearchDiscountCoupons(string searchTerm, int maxResults) => default;   // BusinessDataService.2.cs:49

@@ -46,7 +46,8 @@ internal static partial class MissingExtensions {
     // the company header (company_Info row) of the open company
     public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => RepositoryServiceRouter.Instance.GetCompanyHeader("select * from company_Info");   // Utility.2.cs:175
     public static string fix_any1ReportWhareClause(this string value, string arg0 = default) => default;   // AnalysisViewModel.cs:124, AnalysisViewModel.cs:129, AnalysisViewModel.cs:136
-    public static dynamic FormatString(this string value, int customer_Id) => default;   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
+    // the text with the id in its {0}
+    public static string FormatString(this string value, int customer_Id) => string.Format(System.Globalization.CultureInfo.InvariantCulture, value, customer_Id);   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
     public static dynamic Get(this DevExpress.Xpf.Editors.DateEdit value) => default;   // GstExtract.6.xaml.cs:28, GstExtract.6.xaml.cs:28
     public static dynamic GetAuditDataOnUpate(this System.Text.StringBuilder value, string old, Business.Data.Heads selectedItem) => default;   // AccountInfoViewModel.cs:261, AccountInfoViewModel.cs:308
     public static long GetColumnNameFromFriendlyName(this Business.Data.Custom_field_master value) => default;   // SalesDetails.xaml.cs:205
@@ -96,7 +97,10 @@ internal static partial class MissingExtensions {
     public static System.Collections.Generic.List<Business.Data.Sales_invoice> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.8.cs:244
     public static System.Collections.Generic.List<Business.Data.Stock_register> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger> value) => default;   // StockJournalViewModel.cs:211, StockJournalViewModel.cs:231, StockJournalViewModel.cs:301
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> ToListCustomFieldMaster(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // StockJournalViewModel.cs:150, StockJournalViewModel.cs:151
-    public static string ToSqliteQuery(this string value) => default;   // RepositoryService.2.cs:134, RepositoryService.2.cs:146, RepositoryService.2.cs:248
+    // the query in SQLite's words on a SQLite company (T-SQL's @@IDENTITY is last_insert_rowid()), else as it is
+    public static string ToSqliteQuery(this string value) =>   // RepositoryService.2.cs:134, RepositoryService.2.cs:146, RepositoryService.2.cs:248
+        value == null || InvPlusDbHelper.Instance.DatabaseType != Business.Data.Constants.DataBaseType.SQLite ? value
+            : System.Text.RegularExpressions.Regex.Replace(value, "@@IDENTITY", "last_insert_rowid()", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
     public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.7.cs:114
     public static void UpdateChangeAmount(this Business.Data.Sales_payment value, decimal? total_amount) { }   // SalesEntry.11.xaml.cs:132
     public static string Value(this Business.Data.Constants.StockGroupType value) => GetDescriptionOrValue(value);   // Utility.cs:275

@@ -7,11 +7,11 @@ partial interface IBusinessDataService {
     System.Data.IDbConnection Connection { get; set; }   // StockbookViewModel.6.cs:22, StockbookViewModel.6.cs:131, StockbookViewModel.6.cs:139
     System.Data.IDbConnection DBHelper();   // TradersViewModel.cs:416
     long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor);   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
-    System.Collections.Generic.List<dynamic> GetDiscount_Items(dynamic arg0);   // DiscountViewModel.cs:103
+    System.Collections.Generic.List<Business.Data.Discount_Items> GetDiscount_Items(string condition);   // DiscountViewModel.cs:103
     string GetLastCreatedBrokerCode();   // BrokerageViewModel.cs:180
     Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId);   // RepositoryService.5.cs:78
     void InsertTablePrefix();   // StockbookViewModel.6.cs:130
-    int SaveDiscountCoupon(bool arg0, dynamic arg1, Business.Data.Discount_Coupon selectedItem, dynamic arg3);   // DiscountViewModel.cs:269, DiscountViewModel.cs:358
+    int SaveDiscountCoupon(bool isEdit, string deleteQuery, Business.Data.Discount_Coupon selectedItem, string postExecutionQuery);   // DiscountViewModel.cs:269, DiscountViewModel.cs:358
     string TablePrefix { get; set; }   // StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:132
 }
 }

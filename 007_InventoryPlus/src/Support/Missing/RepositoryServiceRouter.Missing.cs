@@ -11,7 +11,12 @@ partial class RepositoryServiceRouter {
         QueryByKey<Business.Data.Estimation_header>("select * from Estimation_header where Estimate_No = @key", EstimationNumber);
     public System.Collections.Generic.IEnumerable<Business.Data.WorkOrder_header> GetWorkOrder_header(object WONumber) =>   // SalesViewModel.3.cs:165
         QueryByKey<Business.Data.WorkOrder_header>("select * from WorkOrder_header where WONumber = @key", WONumber);
-    public System.Collections.Generic.IEnumerable<Business.Data.Stock_register> GetStock_register(long ServiceID, int ServiceType) => new System.Collections.Generic.List<Business.Data.Stock_register>();   // SalesViewModel.3.cs:170
+    // the stock lines of a work order: those under its header id of the journal type asked for
+    public System.Collections.Generic.IEnumerable<Business.Data.Stock_register> GetStock_register(long ServiceID, int ServiceType) {   // SalesViewModel.3.cs:170
+        using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+            return System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<Business.Data.Stock_register>(connection,
+                "select * from Stock_register where Stock_Register_Header_ID = @ServiceID and JournalTypeId = @ServiceType", new { ServiceID, ServiceType }));
+    }
     public System.Threading.Tasks.Task<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>> GetServiceScheduleAsync(int ServiceType, long ItemID, object EstimateNo = null, object WONumber = null, int Status = 0) =>   // SalesViewModel.3.cs:66, SalesViewModel.3.cs:180
         System.Threading.Tasks.Task.FromResult<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>>(new System.Collections.Generic.List<Business.Data.Service_Schedule>());
     private static System.Collections.Generic.List<T> QueryByKey<T>(string sql, object key) {

@@ -124,7 +124,24 @@ partial class ServiceFactory {
     }
     internal static ItemServicesGroup ItemServices { get; set; } = new ItemServicesGroup();   // PurchaseViewModel.3.cs:461
     public partial class ItemServicesGroup {
-        public System.Threading.Tasks.Task<System.Tuple<bool, string>> insertOrUpdatePurchaseTransactions(Business.Data.Purchase_header p0, System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> p1, int p2, bool p3) => System.Threading.Tasks.Task.FromResult(System.Tuple.Create(false, (string)null));
+        // saves the purchase, its header and lines, through the repository's PurchaseSave: a new purchase (h_id 0) takes
+        // the next h_id, a stored one is written anew in place of its old rows; each line stands under the header's h_id
+        // (PurchaseInvoiceID). (true, null) when saved, else (false, the error).
+        public System.Threading.Tasks.Task<System.Tuple<bool, string>> insertOrUpdatePurchaseTransactions(Business.Data.Purchase_header header, System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> lines, int saveType, bool p3) => System.Threading.Tasks.Task.Run(() => {
+            try {
+                string deleteQuery = "";
+                if (header.h_id == 0)
+                    header.h_id = System.Linq.Enumerable.First(RepositoryServiceRouter.Instance.QueryLong("select coalesce(max(h_id), 0) + 1 from Purchase_header"));
+                else
+                    deleteQuery = $"delete from Purchase_invoice where PurchaseInvoiceID = {header.h_id}; delete from Purchase_header where h_id = {header.h_id}";
+                foreach (var line in lines)
+                    line.PurchaseInvoiceID = header.h_id;
+                header.purchase_invoice = System.Linq.Enumerable.ToList(lines);
+                return System.Tuple.Create(RepositoryServiceRouter.Instance.PurchaseSave(deleteQuery, header, ""), (string)null);
+            } catch (System.Exception ex) {
+                return System.Tuple.Create(false, ex.Message);
+            }
+        });
     }
     internal static QueryShopServiceGroup QueryShopService { get; set; } = new QueryShopServiceGroup();   // SalesViewModel.8.cs:205
     public partial class QueryShopServiceGroup {

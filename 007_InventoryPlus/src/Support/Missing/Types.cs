@@ -356,7 +356,10 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     public System.Collections.Generic.List<Business.Data.Items_StockReports> GetStockReports(Business.Data.Items item, System.DateTime fromDate, System.DateTime toDate, string locationSelected) => getStockValueByItem(item, fromDate, toDate, locationSelected);   // StockbookViewModel.7.cs:438
     public System.Collections.Generic.List<Business.Data.clsTaxReport> GetTaxReports(System.DateTime fromDate, System.DateTime toDate, bool groupByHSNCode) => getTaxReports(fromDate, toDate, groupByHSNCode);   // GeneralLedgerViewModel.2.cs:23
     public bool IsValidCompanyFile(string fileName, bool moveToNextFy, string connectionString) => CheckValidFinancialYearFileSelected(fileName, moveToNextFy, connectionString);   // FinancialYearWizard.xaml.cs:236, FinancialYearWizard.xaml.cs:263, FinancialYearWizard.xaml.cs:291
-    public string ItemTransactionsQuery { get; set; }   // ItemDetailsViewModel.cs:878
+    // the purchase lines of item {0} with the unique batch {1} in invoices other than the one condition {2} names
+    // (a line stands under its header's h_id in PurchaseInvoiceID)
+    public string ItemTransactionsQuery => "select Purchase_invoice.* from Purchase_invoice inner join Purchase_header on h_id = PurchaseInvoiceID"
+        + " where ItemID = {0} and Unique_BatchNo = '{1}' and not ({2})";   // ItemDetailsViewModel.cs:878
     public string MemTenant { get; set; }   // InventoryService.8.cs:63, InventoryService.8.cs:63
     // switches the helper to another branch
     public void Reset(int branchId) => SetBranchId(branchId);   // FinancialYearWizard.xaml.cs:564, FinancialYearWizard.xaml.cs:594, FinancialYearWizard.xaml.cs:627
@@ -755,11 +758,15 @@ public static partial class CommonPhrases {
     public static string sWarningNewGroup => ResourceText.Get("CommonPhrases.sWarningNewGroup");   // ItemsGroups.xaml.cs:214
 }
 // Commons   sites: PurchaseImport.xaml.cs:40, PurchaseImport.xaml.cs:41, PurchaseImport.xaml.cs:137
+// the import grid's columns and rows, the program's message caption, a file opened by its program
 public static partial class Commons {
-    public static void Allocate(DevExpress.Xpf.Grid.GridControl grdPurchaseImport, System.Collections.Generic.List<Business.Data.Purchase_invoice> objPurcahse) { }   // PurchaseImport.xaml.cs:41
-    public static void ClearGridColumns(DevExpress.Xpf.Grid.GridControl grdPurchaseImport) { }   // PurchaseImport.xaml.cs:40
-    public static string GetMessageBoxCaption() => default;   // PurchaseImport.xaml.cs:137, PurchaseImport.xaml.cs:170
-    public static void OpenFile(string fileName) { }   // PurchaseImport.xaml.cs:241
+    public static void Allocate(DevExpress.Xpf.Grid.GridControl grdPurchaseImport, System.Collections.Generic.List<Business.Data.Purchase_invoice> objPurcahse) {   // PurchaseImport.xaml.cs:41
+        grdPurchaseImport.AutoGenerateColumns = DevExpress.Xpf.Grid.AutoGenerateColumnsMode.AddNew;
+        grdPurchaseImport.ItemsSource = objPurcahse;
+    }
+    public static void ClearGridColumns(DevExpress.Xpf.Grid.GridControl grdPurchaseImport) => grdPurchaseImport.Columns.Clear();   // PurchaseImport.xaml.cs:40
+    public static string GetMessageBoxCaption() => "InventoryPlus";   // PurchaseImport.xaml.cs:137, PurchaseImport.xaml.cs:170
+    public static void OpenFile(string fileName) => System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(fileName) { UseShellExecute = true });   // PurchaseImport.xaml.cs:241
 }
 // CommonSetings   sites: RepositoryService.4.cs:356, RepositoryService.4.cs:372
 public partial class CommonSetings {
@@ -983,7 +990,8 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
 }
 // CustomizedFieldsGlobalStatic   sites: AttributeEngineService.cs:110, AttributeEngineService.cs:347
 public static partial class CustomizedFieldsGlobalStatic {
-    public static char CustomizedFieldsD { get; set; }   // AttributeEngineService.cs:110
+    // the mark between the options of a multi-value attribute ("opt1∂opt2", AttributeEngineService.cs:103)
+    public static char CustomizedFieldsD { get; set; } = '∂';   // AttributeEngineService.cs:110
     public static object PlaceholderTag { get; set; }   // AttributeEngineService.cs:347
 }
 // CustomizeLabelPage   sites: ReportMoreDlg.xaml.cs:187, ReportMoreDlg.xaml.cs:187, ReportMoreDlg.xaml.cs:191
@@ -1291,9 +1299,10 @@ public static partial class DateWiseQuery {
     }
 }
 // DBAction   sites: SalesQuickLink.xaml.cs:88, SalesQuickLink.xaml.cs:118
+// the save types SaveSalesQuicklink acts on: 1 writes the link anew, 2 deletes it
 public static partial class DBAction {
-    public static int Del { get; set; }   // SalesQuickLink.xaml.cs:88
-    public static int Upd { get; set; }   // SalesQuickLink.xaml.cs:118
+    public const int Del = 2;   // SalesQuickLink.xaml.cs:88
+    public const int Upd = 1;   // SalesQuickLink.xaml.cs:118
 }
 // DBFieldName   sites: AccountInfoViewModel.cs:157, AccountInfoViewModel.cs:173, AccountInfoViewModel.cs:267
 public static partial class DBFieldName {
@@ -2402,11 +2411,6 @@ public static partial class BaseViewModel {
     public static string AppTitle { get; set; }   // SalesImport.xaml.cs:335
 }
 }
-// InventoryPlus.ViewModel.PurchaseOrderViewModel   sites: ViewModelLocator.cs:629, ViewModelLocator.cs:689
-namespace InventoryPlus.ViewModel {
-public partial class PurchaseOrderViewModel {
-}
-}
 // InventoryPlus.ViewModel.Resources   sites: UsersForgetPassword.xaml.cs:49, UsersForgetPassword.xaml.cs:49, UsersForgetPassword.xaml.cs:57
 namespace InventoryPlus.ViewModel {
 public static partial class Resources {
@@ -3108,7 +3112,7 @@ public static partial class OffsetLabel {
 public static partial class Operations {
     public static OperationSaveGroup OperationSave { get; set; } = new OperationSaveGroup();   // Purchase.8.xaml.cs:39
     public partial class OperationSaveGroup {
-        public int AddNew { get; set; }
+        public int AddNew => 1;   // the save PurchaseViewModel.Save checks as 1
     }
 }
 // OtherGlobal   sites: MaterialMovementViewModel.cs:156, MaterialMovementViewModel.cs:263, MaterialMovementViewModel.cs:288
@@ -3292,63 +3296,14 @@ public static partial class ProviderDB {
     public static dynamic InventoryPlusDB { get; set; }   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
 }
 // PurchaseOrderViewModel   sites: ViewModelFactory.cs:32, ViewModelFactory.cs:156, ViewModelFactory.cs:159
+// (the class is ViewModel/PurchaseOrderViewModel.cs; the order's print, mail, bill layout and next-number option show no
+// logic at their callers, and the purchase's own BuildReportLayoutAsync is empty)
 namespace InventoryPlus.ViewModel {
 public partial class PurchaseOrderViewModel {
-    public void AddNewPurchaseInvoice() { }   // PurchaseOrder.xaml.cs:197, PurchaseOrderAutoGenerate.xaml.cs:94
     public void BuildReportLayout() { }   // PurchaseOrder.xaml.cs:298, PurchaseOrderOptions.xaml.cs:79
-    public void CalculateItemAmount(dynamic selectedItm) { }   // PurchaseOrder.xaml.cs:316, PurchaseOrder.xaml.cs:547, PurchaseOrder.xaml.cs:824
-    public void CalculateTotalAmount() { }   // PurchaseOrder.xaml.cs:232, PurchaseOrder.xaml.cs:318, PurchaseOrder.xaml.cs:363
-    public void ClearScreen() { }   // PurchaseOrder.xaml.cs:306, PurchaseOrderAutoGenerate.xaml.cs:616, PurchaseOrderAutoGenerateOptions.xaml.cs:65
-    public Business.Data.company CompanySettings { get; set; }   // PurchaseOrderOptions.xaml.cs:71
-    public System.Collections.Generic.IEnumerable<Business.Data.Custom_field_master> CustomfieldPurchaseDetailsColl { get; set; }   // PurchaseOrderItem.xaml.cs:107
-    public System.Collections.Generic.IEnumerable<Business.Data.Custom_field_master> CustomfieldPurchaseHeaderColl { get; set; }   // PurchaseOrder.xaml.cs:168
-    public Business.Data.defaults DefaultSettings => CompanyResolver.GetDefaults(SessionProvider.GetCurrent());   // as PurchaseViewModel.DefaultSettings; PurchaseOrder.xaml.cs:68, PurchaseOrder.xaml.cs:71, PurchaseOrder.xaml.cs:76
-    public bool EnableQRCodeScanning { get; set; }   // PurchaseOrder.xaml.cs:568, PurchaseOrderAutoGenerate.xaml.cs:705
-    public dynamic Errors { get; set; }   // PurchaseOrder.xaml.cs:682, PurchaseOrder.xaml.cs:682, PurchaseOrder.xaml.cs:685
-    public void GeneratePurchaseOrder(bool arg0, object editValue, bool arg2, object editValue2, bool arg4, object editValue3, bool arg6, bool arg7, System.DateTime dateTime) { }   // PurchaseOrderAutoGenerateOptions.xaml.cs:53
-    public object getItemPartyTransactions(long itm_Id, dynamic supplier_Id) => default;   // PurchaseOrder.xaml.cs:538, PurchaseOrderAutoGenerate.xaml.cs:675
-    public dynamic GridLayout { get; set; }   // PurchaseOrder.xaml.cs:54, PurchaseOrder.xaml.cs:54, PurchaseOrder.xaml.cs:58
-    public dynamic GridLayoutAutoGenerate { get; set; }   // PurchaseOrderAutoGenerate.xaml.cs:70, PurchaseOrderAutoGenerate.xaml.cs:70, PurchaseOrderAutoGenerate.xaml.cs:76
-    public bool isDeleteBtnEnable { get; set; }   // PurchaseOrder.xaml.cs:229, PurchaseOrderAutoGenerate.xaml.cs:655
-    public bool IsNew { get; set; }   // PurchaseOrder.xaml.cs:262, PurchaseOrder.xaml.cs:722, PurchaseOrder.xaml.cs:737
-    public bool IsSaveButtonEnable { get; set; }   // PurchaseOrder.xaml.cs:206, PurchaseOrder.xaml.cs:230, PurchaseOrder.xaml.cs:692
-    public void loadPurchase() { }   // PurchaseOrder.xaml.cs:744, PurchaseOrder.xaml.cs:814, PurchaseOrderAutoGenerate.xaml.cs:835
-    public void LoadPurchaseCustomFields() { }   // PurchaseOrder.xaml.cs:167
-    public System.Collections.IEnumerable LocationsColl { get; set; }   // PurchaseOrder.xaml.cs:539, PurchaseOrderAutoGenerate.xaml.cs:676
-    public void OnInitialise() { }   // PurchaseOrder.xaml.cs:40, PurchaseOrder.xaml.cs:295, PurchaseOrderAutoGenerate.xaml.cs:59
-    public void OnLoad() { }   // PurchaseOrder.xaml.cs:41, PurchaseOrderAutoGenerateOptions.xaml.cs:36, PurchaseOrderAutoGenerateOptions.xaml.cs:50
-    public System.Collections.Generic.List<dynamic> PriceInformationsColl { get; set; }   // PurchaseOrder.xaml.cs:868, PurchaseOrder.xaml.cs:869
     public void PrintBill() { }   // PurchaseOrder.xaml.cs:860
-    public decimal? ProfitOnLC { get; set; }   // PurchaseOrder.xaml.cs:356, PurchaseOrder.xaml.cs:357, PurchaseOrderAutoGenerate.xaml.cs:369
-    public System.Collections.ObjectModel.ObservableCollection<Business.Data.PO_invoice> PurchaseInvoice { get; set; } = new System.Collections.ObjectModel.ObservableCollection<Business.Data.PO_invoice>();   // PurchaseOrder.xaml.cs:196, PurchaseOrder.xaml.cs:196, PurchaseOrder.xaml.cs:196
-    public bool ReadOnlySeIArea { get; set; }   // PurchaseOrderItem.xaml.cs:43
-    public void Refresh() { }   // PurchaseOrder.xaml.cs:297, PurchaseOrderOptions.xaml.cs:60
-    public void RefreshPurchaseInvoiceItem(dynamic items, dynamic itm_id, bool arg2) { }   // PurchaseOrder.xaml.cs:508, PurchaseOrder.xaml.cs:518, PurchaseOrder.xaml.cs:620
-    public void Save(int arg0) { }   // PurchaseOrder.xaml.cs:279, PurchaseOrder.xaml.cs:712
-    public void SaveAutoGeneratedInvoice() { }   // PurchaseOrderAutoGenerate.xaml.cs:321
     public void SavePurchaseOrderNo(string arg0) { }   // PurchaseOrderOptions.xaml.cs:59
-    public System.Collections.Generic.List<Business.Data.InvoiceSummaryReport> SearchInvoice(string strCriteria, string text) => default;   // PurchaseOrderTransaction.xaml.cs:119
-    public int SelectedIndex { get; set; }   // PurchaseOrder.xaml.cs:143, PurchaseOrder.xaml.cs:202, PurchaseOrder.xaml.cs:204
-    public SelectedPurchaseHeaderGroup SelectedPurchaseHeader { get; set; } = new SelectedPurchaseHeaderGroup();   // Purchase.6.xaml.cs:271, Purchase.6.xaml.cs:271, Purchase.6.xaml.cs:271
-    public partial class SelectedPurchaseHeaderGroup {
-        public System.DateTime HasPurchaseCostInSalesTax() => default;
-        public System.DateTime Inv_Date { get; set; }
-        public long Inv_No { get; set; }
-        public long IsBatchAvailableInPO() => default;
-        public string Particulars { get; set; }
-        public System.DateTime PO_Date { get; set; }
-        public long PO_Number { get; set; }
-        public long PO_Trans_Id { get; set; }
-        public long Price_Info_Id { get; set; }
-        public long Price_List_Id { get; set; }
-        public long Purchase_Order_Id() => default;
-        public long Supplier_Id { get; set; }
-    }
     public void SendEmail() { }   // PurchaseOrder.xaml.cs:853
-    public bool ShowLocationColumn { get; set; }   // PurchaseOrderItem.xaml.cs:47
-    public bool ShowLocationRow { get; set; }   // PurchaseOrderItem.xaml.cs:51
-    public System.Collections.Generic.List<Business.Data.Tax_Informations> TaxInformationsColl { get; set; } = new System.Collections.Generic.List<Business.Data.Tax_Informations>();   // PurchaseOrder.xaml.cs:82, PurchaseOrder.xaml.cs:84, PurchaseOrder.xaml.cs:86
-    public System.Collections.Generic.List<dynamic> TranderColl { get; set; }   // PurchaseOrder.xaml.cs:869
 }
 }
 // PURCHASEVOUCHER   sites: VoucherTransaction.xaml.cs:121, VoucherTransaction.xaml.cs:123
@@ -4498,8 +4453,12 @@ public static partial class ViewModelBinder {
     public static void Bind(InventoryPlus.Views.Reports.MaterialMovementReport arg0, InventoryPlus.ViewModel.MaterialMovementViewModel viewModel2) { }   // MaterialMovementReport.xaml.cs:32
 }
 // ViewNav   sites: Purchase.8.xaml.cs:114
+// a dialog shown over the program's main window until it is closed
 public static partial class ViewNav {
-    public static void OpenDialog(InventoryPlus.Views.PurchaseImport dlg) { }   // Purchase.8.xaml.cs:114
+    public static void OpenDialog(InventoryPlus.Views.PurchaseImport dlg) {   // Purchase.8.xaml.cs:114
+        dlg.Owner = System.Windows.Application.Current?.MainWindow;
+        dlg.ShowDialog();
+    }
 }
 // VocSeries   sites: PurchaseViewModel.3.cs:508
 public partial class VocSeries {
