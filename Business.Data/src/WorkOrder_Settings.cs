@@ -7,7 +7,7 @@ namespace Business.Data
 {
     public partial class WorkOrder_Settings
     {
-        public long BranchID { get; set; }
+        [Dapper.Key] public long BranchID { get; set; }
         public string Default_Payment_type { get; set; }
         public long Invoice_template { get; set; }
         public long NoSeriesNo { get; set; }

@@ -153,13 +153,13 @@ namespace InventoryPlus.ViewModel
 
         public List<FileTemplate> GetAllFileTemplate()
         {
-            return RepositoryServiceRouter.Instance.GetFileTemplate("select * from FileTemplate where moduleName = 'Sales' order by id desc" + 2).ToList();
+            return RepositoryServiceRouter.Instance.GetFileTemplate("select * from FileTemplate where fileType = " + 2 + " order by FileTemplateId desc").ToList();
         }
         public List<FileTemplateDetails> GetFileTemplateDetailsById(long Id)
         {
             // Template details are returned in start-index order, and that order is what callers
             // read fields in.
-            return RepositoryServiceRouter.Instance.GetFileTemplateDetails("select * from filetemplatedetails where Id=" + Id).OrderBy(s => s.startindex).ToList();
+            return RepositoryServiceRouter.Instance.GetFileTemplateDetails("select * from filetemplatedetails where FileTemplateId=" + Id).OrderBy(s => s.startindex).ToList();
         }
 
         public void ImportExceptionLogs(string comment, Constants.ImportLog log)

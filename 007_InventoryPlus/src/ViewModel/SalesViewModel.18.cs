@@ -205,21 +205,5 @@ namespace InventoryPlus.ViewModel
 				await Owner.SelectCustomerAsync(value);
 			}
 		}
-
-		[StructLayout(LayoutKind.Auto)]
-		private partial struct ImportSalesStateMachine : IAsyncStateMachine
-		{
-			public int State;
-
-			public AsyncTaskMethodBuilder<List<Sales_Ledger>> Builder;
-
-			public string filePath;
-
-			public long selectedTemplateId;
-
-			public SalesViewModel ViewModel;
-
-			private TaskAwaiter Awaiter;
-		}
 	}
 }

@@ -1,64 +1,57 @@
 using System;
 using System.Collections.Generic;
-using System.Runtime.CompilerServices;
+using System.Globalization;
+using System.IO;
+using System.Linq;
+using System.Reflection;
 using System.Threading.Tasks;
 using Business.Data;
+using CsvHelper;
 
 namespace InventoryPlus.ViewModel
 {
     public partial class SalesViewModel
     {
         /// <summary>
-        /// Imports sales lines from a file (SalesImport): the rows of the CSV file, read as Sales_Ledger lines; null when
-        /// the file has no rows (as ImportPurchase does for purchases). Runs through ImportSalesStateMachine.
+        /// Imports sales lines from a CSV file (SalesImport) on the template the user picked: the template's columns, in
+        /// their order, are the file's columns, each naming the Sales_Ledger property its values go to; a row of the
+        /// column names (the template's sample file starts with one) is passed over, and a value that does not fit its
+        /// property is logged. Null when the file has no lines (as ImportPurchase does for purchases).
         /// </summary>
-        internal Task<List<Sales_Ledger>> ImportSales(string filePath, long selectedTemplateId)
+        internal async Task<List<Sales_Ledger>> ImportSales(string filePath, long selectedTemplateId)
         {
-            var stateMachine = new ImportSalesStateMachine
+            List<string> columns = GetFileTemplateDetailsById(selectedTemplateId).Select(s => s.ColumnName).ToList();
+            List<string[]> records = await Task.Run(() =>
             {
-                Builder = AsyncTaskMethodBuilder<List<Sales_Ledger>>.Create(),
-                State = -1,
-                filePath = filePath,
-                selectedTemplateId = selectedTemplateId,
-                ViewModel = this,
-            };
-            stateMachine.Builder.Start(ref stateMachine);
-            return stateMachine.Builder.Task;
-        }
+                var rows = new List<string[]>();
+                using (var reader = new StreamReader(filePath))
+                using (var parser = new CsvParser(reader, CultureInfo.InvariantCulture))
+                    while (parser.Read())
+                        rows.Add(parser.Record);
+                return rows;
+            });
 
-        private partial struct ImportSalesStateMachine
-        {
-            private Task<List<Sales_Ledger>> reading;
-
-            public void MoveNext()
+            var lines = new List<Sales_Ledger>();
+            foreach (string[] record in records.Where(r => !r.Take(columns.Count).SequenceEqual(columns, StringComparer.OrdinalIgnoreCase)))
             {
-                try
+                var line = new Sales_Ledger();
+                for (int i = 0; i < columns.Count && i < record.Length; i++)
                 {
-                    if (State != 0)
+                    PropertyInfo property = typeof(Sales_Ledger).GetProperty(columns[i] ?? "", BindingFlags.Public | BindingFlags.Instance | BindingFlags.IgnoreCase);
+                    if (property == null || string.IsNullOrWhiteSpace(record[i]))
+                        continue;
+                    try
                     {
-                        reading = new CsvFileHelper().ReadCsvFile<Sales_Ledger>(filePath, ",");
-                        Awaiter = ((Task)reading).GetAwaiter();
-                        if (!Awaiter.IsCompleted)
-                        {
-                            State = 0;
-                            Builder.AwaitUnsafeOnCompleted(ref Awaiter, ref this);
-                            return;
-                        }
+                        property.SetValue(line, Convert.ChangeType(record[i].Trim(), Nullable.GetUnderlyingType(property.PropertyType) ?? property.PropertyType, CultureInfo.InvariantCulture));
                     }
-                    State = -1;
-                    Awaiter.GetResult();
-                    List<Sales_Ledger> rows = reading.Result;
-                    State = -2;
-                    Builder.SetResult(rows.Count == 0 ? null : rows);
+                    catch (Exception ex) when (ex is FormatException || ex is InvalidCastException || ex is OverflowException)
+                    {
+                        ImportExceptionLogs("Line " + (lines.Count + 1) + ", " + columns[i] + ": " + record[i], Business.Data.Constants.ImportLog.Exception);
+                    }
                 }
-                catch (Exception ex)
-                {
-                    State = -2;
-                    Builder.SetException(ex);
-                }
+                lines.Add(line);
             }
-
-            public void SetStateMachine(IAsyncStateMachine stateMachine) => Builder.SetStateMachine(stateMachine);
+            return lines.Count == 0 ? null : lines;
         }
     }
 }

@@ -324,7 +324,7 @@ namespace InventoryPlus.Views
             }
             // The search boxes are cleared and the grid settings reloaded only after the save call
             // completes.
-            await Vm.Save(2);
+            await Vm.Save(4);
             txtItemSearch.Text = "";
             txtItemSearchCombo.Text = "";
             focusSearch = true;

@@ -90,7 +90,7 @@ public partial class SalesImport : ThemedWindow
         }
 
         // The selected template item is unboxed straight to long. Any other item type throws here.
-        var templateId = (long)cmbTemplates.SelectedItem;
+        var templateId = Convert.ToInt64(cmbTemplates.EditValue);
         UiHelper.BeginBusyCheck();
 
         var fd = new DXSaveFileDialog();
@@ -152,7 +152,7 @@ public partial class SalesImport : ThemedWindow
             return;
         }
 
-        var dueReportId = (long)cmbTemplates.SelectedItem;
+        var dueReportId = Convert.ToInt64(cmbTemplates.EditValue);
         if (txtFileName.Text.Length <= 0)
         {
             return;

@@ -17,7 +17,8 @@ partial class BusinessDataService {
     public string GetLastCreatedBrokerCode() => default;   // BrokerageViewModel.cs:180
     public Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId) => default;   // RepositoryService.5.cs:78
     internal string InitCachedDiscountCoupon => ResourceText.Get("BusinessDataService.InitCachedDiscountCoupon");   // BusinessDataService.7.cs:97, BusinessDataService.7.cs:103
-    public void InsertTablePrefix() { }   // StockbookViewModel.6.cs:130
+    // the company database's table prefix, put before the table names of the report queries
+    public void InsertTablePrefix() => TablePrefix = InvPlusDbHelper.Instance.TablePrefix;   // StockbookViewModel.6.cs:130
     // saves the coupon (an edit when isEdit) and its linked items through the repository; the coupon's id
     public int SaveDiscountCoupon(bool isEdit, string deleteQuery, Business.Data.Discount_Coupon selectedItem, string postExecutionQuery) =>   // DiscountViewModel.cs:269, DiscountViewModel.cs:358
         (int)RepositoryServiceRouter.Instance.SaveDiscountCoupon(isEdit, deleteQuery, selectedItem, postExecutionQuery);

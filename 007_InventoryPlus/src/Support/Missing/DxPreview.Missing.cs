@@ -10,7 +10,8 @@ partial class DxPreview {
     internal bool IsPopupWindow { get; set; }   // GledgerReport.xaml.cs:264
     internal bool Landscape { get; set; }   // UiHelper.cs:226
     internal bool RunDesigner { get; set; }   // StockJournalReport.xaml.cs:112
-    internal void Show(bool arg0) { }   // InvoiceDetailsReport.xaml.cs:514, ServiceReport.xaml.cs:318
+    // shows the window on the report its preview control holds
+    internal void Show(bool contentLoaded) { IsContentLoaded = contentLoaded; Show(); }   // InvoiceDetailsReport.xaml.cs:514, ServiceReport.xaml.cs:318
     internal void Show_DesignTab() { }   // Profit_loss_ac.xaml.cs:143
     internal void Show_PrintTab(bool arg0) { }   // Profit_loss_ac.xaml.cs:142
     internal bool ShowDialogBox { get; set; }   // EstimationViewModel.cs:1222

@@ -78,7 +78,7 @@ internal static partial class MissingExtensions {
     // the amount rounded to the configured number of decimals
     public static decimal? IsRounding(this decimal value, dynamic decimals) => System.Math.Round(value, (int)System.Convert.ToInt32(decimals));   // GeneralLedgerViewModel.3.cs:93
     public static dynamic LanguageString(this long value) => default;   // PurchaseItem.xaml.cs:120
-    public static void LoadLayoutFromStream(this DevExpress.XtraReports.UI.XtraReport value, System.IO.Stream stream) { }   // ServiceReport.xaml.cs:309
+    public static void LoadLayoutFromStream(this DevExpress.XtraReports.UI.XtraReport value, System.IO.Stream stream) => StaticHolder356.LoadLayout(value, stream);   // ServiceReport.xaml.cs:309
     public static dynamic QueryParser(this string value, string arg0) => default;   // MaterialMovementViewModel.cs:863
     public static void RefreshSplFieldsValue(this System.Windows.Controls.ContentControl value, Business.Data.Purchase_invoice selectedPurchaseInvoice) { }   // PurchaseItem.xaml.cs:168, PurchaseItem.xaml.cs:169, PurchaseItem.xaml.cs:170
     public static void ResetSerial(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Heads> value, int arg0, Business.Data.Heads arg1) { }   // BrokerageViewModel.cs:130, BrokerageViewModel.cs:141

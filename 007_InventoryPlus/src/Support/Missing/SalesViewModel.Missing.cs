@@ -4,28 +4,70 @@
 // OWN:InventoryPlus.ViewModel.SalesViewModel   sites: 
 namespace InventoryPlus.ViewModel {
 partial class SalesViewModel {
-    internal void AddInvoiceRow(DevExpress.Xpf.Grid.GridControl grdSales) { }   // SalesEntry.4.xaml.cs:283
+    // a new, empty line of the invoice (its defaults from the header), made the grid's current row
+    internal void AddInvoiceRow(DevExpress.Xpf.Grid.GridControl grdSales) {   // SalesEntry.4.xaml.cs:283
+        var line = new Business.Data.Sales_Ledger { location_id = selectedLocation, company_id = AppSession.Current.CompanyId, sales_type = SalesType };
+        line.DefaultMask(SelectedSalesHeader);
+        SalesInvoice.Add(line);
+        grdSales.CurrentItem = line;
+    }
     internal object AmountBeforeTax { get; set; }   // SalesViewModel.cs:377, SalesViewModel.cs:383
-    internal System.Threading.Tasks.Task BuildReportLayoutAsyc(bool arg0) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.21.cs:31, UCDefaultsSettings.xaml.cs:150, SalesDetails.xaml.cs:405
-    internal void CalculateItemAmount(Business.Data.Sales_Ledger s) { }   // SalesViewModel.14.cs:68, SalesViewModel.14.cs:128, SalesViewModel.14.cs:147
-    internal int CalculateNetAmount(Business.Data.Sales_Ledger arg0) => default;   // SalesEntry.4.xaml.cs:275
+    // loads the bill layout into BillReport through LoadReportStateMachine (the cached report unless a reload is asked for)
+    internal System.Threading.Tasks.Task BuildReportLayoutAsyc(bool needReload) {   // SalesViewModel.21.cs:31, UCDefaultsSettings.xaml.cs:150, SalesDetails.xaml.cs:405
+        var stateMachine = new LoadReportStateMachine { Builder = System.Runtime.CompilerServices.AsyncTaskMethodBuilder.Create(), State = -1, needReload = needReload, ViewModel = this };
+        stateMachine.Builder.Start(ref stateMachine);
+        return stateMachine.Builder.Task;
+    }
+    // A line's amounts from its quantity, rate, discount and tax, each read under the name its entry path sets it (the
+    // grid: ItemQty, ItemRate, ItemDiscount %; a batch pick: Qty, Rate, Discount per unit; the imports: Quantity, Rate,
+    // TaxPerc; a new item's rate: item_rate, discount_percent, VAT_percentage). Written for CalcualteTotalAmount:
+    // Sub_total (quantity x rate), Discount_value (discount per unit, Unit the quantity), Amount and ItemAmount (after
+    // discount), Tax_amount and NetAmount (with tax), rounded to the company's decimals.
+    internal void CalculateItemAmount(Business.Data.Sales_Ledger s) {   // SalesViewModel.14.cs:68, SalesViewModel.14.cs:128, SalesViewModel.14.cs:147
+        decimal quantity = s.ItemQty ?? s.Qty ?? s.Quantity;
+        decimal rate = s.ItemRate ?? (s.Rate != 0 ? s.Rate : s.item_rate);
+        decimal gross = quantity * rate;
+        decimal percent = s.ItemDiscount + (s.itemGroupDiscountRate ?? 0);
+        if (percent == 0)
+            percent = s.discount_percent ?? s.DiscPercentage ?? 0;
+        decimal discount = percent != 0 ? gross * percent / 100 : s.Discount * quantity;
+        s.Quantity = quantity;
+        s.Unit = quantity;
+        s.Rate = rate;
+        s.Gross = gross;
+        s.Sub_total = gross;
+        s.Discount_value = quantity == 0 ? 0 : discount / quantity;
+        s.Amount = ClientHelper.RoundValue(gross - discount).Value;
+        s.ItemAmount = s.Amount;
+        s.Tax_amount = ClientHelper.RoundValue(s.Amount * (s.TaxPerc ?? s.VAT_percentage ?? 0) / 100).Value;
+        s.NetAmount = s.Amount + s.Tax_amount;
+    }
+    // the line's amount with tax, in whole units upwards (0 for no line): above 0 when the line holds a sale
+    internal int CalculateNetAmount(Business.Data.Sales_Ledger line) => line == null ? 0 : (int)System.Math.Ceiling(line.Amount + line.Tax_amount);   // SalesEntry.4.xaml.cs:275
     internal System.Collections.Generic.List<Business.Data.Heads> CustomerColl { get; set; }   // ReportBuilderDataSource.cs:60, SearchCustomer.xaml.cs:34
     internal defFuncGroup defFunc { get; set; } = new defFuncGroup();   // SalesViewModel.cs:640
     public partial class defFuncGroup {
         public string GetBrokerageName(string p0) => default;
     }
-    internal void DeleteInvoice(Business.Data.Sales_header sales) { }   // SalesTransaction.xaml.cs:241
+    // deletes a saved invoice as the sales screen deletes the one it shows (Save 4)
+    internal async void DeleteInvoice(Business.Data.Sales_header sales) {   // SalesTransaction.xaml.cs:241
+        OldSelectedSalesHeader = sales;
+        SelectedSalesHeader = sales;
+        await Save(4);
+    }
     internal dfpGroup dfp { get; set; } = new dfpGroup();   // SalesViewModel.21.cs:33, SalesViewModel.21.cs:33
+    // the bill settings of the defaults: print the bill after a sale, preview it instead, the printer, the copies
     public partial class dfpGroup {
-        public dynamic advs(Business.Data.defaults p0) => default;
+        public bool? advs(Business.Data.defaults p0) => SettingFlag(p0?.Voucher_Print);
+        internal static bool? SettingFlag(string value) => string.IsNullOrEmpty(value) ? (bool?)null : value == "1" || value.Equals("Y", System.StringComparison.OrdinalIgnoreCase) || value.Equals(bool.TrueString, System.StringComparison.OrdinalIgnoreCase);
     }
     internal ejeGroup eje { get; set; } = new ejeGroup();   // SalesViewModel.21.cs:52, SalesViewModel.21.cs:88
     public partial class ejeGroup {
-        public string agcw(Business.Data.defaults p0) => default;
+        public string agcw(Business.Data.defaults p0) => p0?.PrinterName;
     }
     internal ejfGroup ejf { get; set; } = new ejfGroup();   // SalesViewModel.21.cs:39, SalesViewModel.21.cs:39
     public partial class ejfGroup {
-        public dynamic agcy(Business.Data.defaults p0) => default;
+        public bool? agcy(Business.Data.defaults p0) => dfpGroup.SettingFlag(p0?.Voucher_Preview);
     }
     internal object ExchangeRate { get; set; }   // SalesViewModel.cs:377, SalesViewModel.cs:383
     internal dynamic GetCompanyData() => default;   // SalesViewModel.12.cs:51
@@ -37,7 +79,7 @@ partial class SalesViewModel {
     }
     internal hgaGroup hga { get; set; } = new hgaGroup();   // SalesViewModel.21.cs:54, SalesViewModel.21.cs:59
     public partial class hgaGroup {
-        public int alvu(Business.Data.defaults p0) => default;
+        public int alvu(Business.Data.defaults p0) => int.TryParse(p0?.PrintCopies, out int copies) ? copies : 1;
     }
     internal hhuGroup hhu { get; set; } = new hhuGroup();   // SalesViewModel.21.cs:69, SalesViewModel.21.cs:73, SalesViewModel.21.cs:77
     public partial class hhuGroup {
@@ -69,9 +111,13 @@ partial class SalesViewModel {
     internal long selectedTemplateId { get; set; }   // SalesViewModel.19.cs:44
     internal dynamic SetEstimation_history(dynamic item, dynamic headId, long id) => default;   // SalesViewModel.2.cs:90
     internal settingFuncGroup settingFunc { get; set; } = new settingFuncGroup();   // SalesViewModel.cs:216, SalesViewModel.cs:221
+    // the open company's defaults (the session holds them), written back through the repository
     public partial class settingFuncGroup {
-        public Business.Data.defaults GetdefaultValues(string p0) => default;
-        public void UpdateDefaultSettings(string p0, Business.Data.defaults p1) { }
+        public Business.Data.defaults GetdefaultValues(string p0) => CompanyResolver.GetDefaults(SessionProvider.GetCurrent());
+        public void UpdateDefaultSettings(string p0, Business.Data.defaults p1) {
+            SessionProvider.GetCurrent().Settings = p1;
+            RepositoryServiceRouter.Instance.SaveDefaults("", p1, "");
+        }
     }
     internal dynamic Settings { get; set; }   // SalesEntry.11.xaml.cs:283
     internal string strCurrencySymbol { get; set; }   // LoyaltyRedeem.xaml.cs:45, LoyaltyRedeem.xaml.cs:107

@@ -14,7 +14,9 @@ partial class ServiceFactory {
     }
     internal static CommonServiceGroup CommonService { get; set; } = new CommonServiceGroup();   // PurchaseViewModel.5.cs:31
     public partial class CommonServiceGroup {
-        public System.Collections.Generic.List<Business.Data.FileTemplateDetails> GetFileTemplateDetails(string p0) => default;
+        // the columns of import templates, by a condition on FileTemplateDetails
+        public System.Collections.Generic.List<Business.Data.FileTemplateDetails> GetFileTemplateDetails(string condition) =>
+            System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetFileTemplateDetails("select * from FileTemplateDetails " + condition));
     }
     internal static CompaniesGroup Companies { get; set; } = new CompaniesGroup();   // RepositoryService.11.cs:100
     public partial class CompaniesGroup {

@@ -282,7 +282,8 @@ public partial class BaseViewModel {
 public partial class Bill {
     public static Bill Instance { get; set; } = new Bill();
     public string CheckForStringPattern(string cusaddress) => default;   // StockbookViewModel.6.cs:152
-    public static dynamic CheckInclusionZero(string condition) => default;   // StockbookViewModel.6.cs:133, StockbookViewModel.6.cs:142
+    // the report's condition joined to its "where 1 = 1" (nothing when there is none)
+    public static string CheckInclusionZero(string condition) => string.IsNullOrWhiteSpace(condition) ? "" : " and " + condition;   // StockbookViewModel.6.cs:133, StockbookViewModel.6.cs:142
 }
 // BillAmountDetail   sites: WhatsAppUtility.cs:92, WhatsAppUtility.cs:331
 public static partial class BillAmountDetail {
@@ -420,10 +421,8 @@ public static partial class Product {
 // Business.Data.Report   sites: ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
 namespace Business.Data {
 public static partial class Report {
-    public static Report_TypeGroup Report_Type { get; set; } = new Report_TypeGroup();   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
-    public partial class Report_TypeGroup {
-        public dynamic WorkOrders { get; set; }
-    }
+    // the report types of print layouts: work orders are type 10 (the work-order report's default layout)
+    public enum Report_Type { WorkOrders = 10 }   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
 }
 }
 // Business.Data.Resources   sites: ReportSchedulingOptionDlg.xaml.cs:67, ReportSchedulingOptionDlg.xaml.cs:80
@@ -536,11 +535,12 @@ public static partial class ClassUtils {
     public static string FilterString(string clearTextPassword) => clearTextPassword;   // UserAuthenticator.cs:33
 }
 // ClientHelper   sites: SalesEntry.7.xaml.cs:175, SalesEntry.7.xaml.cs:175, SalesEntry.7.xaml.cs:178
+// arithmetic on the nullable amounts of a sales line (a missing amount counts as 0), rounded to the company's decimals
 public static partial class ClientHelper {
-    public static dynamic DivideOperator(decimal? arg0, int arg1) => default;   // SalesEntry.7.xaml.cs:175
-    public static decimal? MultiplyOperator(decimal? gross, dynamic arg1) => default;   // SalesEntry.7.xaml.cs:175
-    public static decimal? RoundValue(decimal? arg0) => default;   // SalesEntry.7.xaml.cs:180
-    public static decimal? SubtractOperator(decimal? gross, decimal? arg1) => default;   // SalesEntry.7.xaml.cs:178
+    public static decimal? DivideOperator(decimal? arg0, int arg1) => (arg0 ?? 0) / arg1;   // SalesEntry.7.xaml.cs:175
+    public static decimal? MultiplyOperator(decimal? gross, decimal? arg1) => (gross ?? 0) * (arg1 ?? 0);   // SalesEntry.7.xaml.cs:175
+    public static decimal? RoundValue(decimal? arg0) => System.Math.Round(arg0 ?? 0, SessionState.Current.Company.Decimal_Places, System.MidpointRounding.AwayFromZero);   // SalesEntry.7.xaml.cs:180
+    public static decimal? SubtractOperator(decimal? gross, decimal? arg1) => (gross ?? 0) - (arg1 ?? 0);   // SalesEntry.7.xaml.cs:178
 }
 // ClientMessageResource   sites: TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:215, TradersDlg.xaml.cs:215
 public static partial class ClientMessageResource {

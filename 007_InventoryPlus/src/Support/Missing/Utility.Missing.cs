@@ -94,7 +94,9 @@ partial class Utility {
     };
     public string GetCaption(dynamic database, string empty, dynamic now, dynamic dateTo) => default;   // UCFinancialYear.xaml.cs:195, UCFinancialYear.xaml.cs:243, UCFinancialYear.xaml.cs:270
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetChoiceListByType(int arg0) => default;   // PersonIncharge.xaml.cs:70, PersonIncharge.xaml.cs:72
-    public System.Collections.Generic.List<Business.Data.ChoiceList> GetChoiceValues(int arg0) => default;   // WorkOrderReport.xaml.cs:104
+    // the print layouts of a report type as a picker's choices (the layout's report id in ChoiceListId and itemId)
+    public System.Collections.Generic.List<Business.Data.ChoiceList> GetChoiceValues(int reportType) =>   // WorkOrderReport.xaml.cs:104
+        System.Linq.Enumerable.ToList(System.Linq.Enumerable.Select(Get_PrintReport_Info(reportType), r => new Business.Data.ChoiceList { ChoiceListId = r.ReportID, itemId = r.ReportID, itemName = r.Name ?? r.Report_Name }));
     public dynamic getCompanyHeader() => default;   // ReportBuilderDataSource.cs:39
     public static object[] GetCompanyOpenDate(Business.Data.company company) => default;   // MainViewModel.cs:471
     public string GetCreateHeadTables(Business.Data.Heads head, long groupRNo) => default;   // RepositoryService.4.cs:137
@@ -135,7 +137,7 @@ partial class Utility {
     public string GetPurchaseInvoiceLayoutString() => default;   // Purchase.5.xaml.cs:384
     public string GetPurchaseReturnLayoutString() => default;   // Purchase.5.xaml.cs:395
     public static long GetReportID(Business.Data.ChoiceList selectedReport) => selectedReport?.ID ?? 0;   // VoucherViewModel.6.cs:75, VoucherViewModel.6.cs:77, VoucherViewModel.6.cs:147
-    public dynamic GetReportNames(int arg0) => default;   // ServiceReport.xaml.cs:60
+    public System.Collections.Generic.List<Business.Data.ChoiceList> GetReportNames(int reportType) => GetChoiceValues(reportType);   // ServiceReport.xaml.cs:60
     public System.Collections.Generic.List<Business.Data.Reports_Info> GetReports(int reportType) => Get_PrintReport_Info(reportType);   // PurchaseViewModel.cs:461
     public System.Collections.Generic.List<dynamic> GetReportsList(int arg0) => default;   // ItemsCategories.xaml.cs:50, ItemsCategories.xaml.cs:51
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetReportTemplates(int arg0) => default;   // GledgerReport.xaml.cs:131, GledgerReport.xaml.cs:133, GledgerReport.xaml.cs:135
