@@ -958,11 +958,6 @@ public static partial class Custom_Field_Page {
 }
 // CustomerID   sites: SalesEntry.14.xaml.cs:47, SalesEntry.14.xaml.cs:56
 public enum CustomerID { Cash }
-// CustomersDlg   sites: MainWindow.2.xaml.cs:363
-public partial class CustomersDlg {
-    public InventoryPlus.MainWindow Owner { get; set; }   // MainWindow.2.xaml.cs:364
-    public void Show() { }   // MainWindow.2.xaml.cs:365
-}
 // CustomersImport   sites: TradersDlg.xaml.cs:402
 public partial class CustomersImport {
     public void ShowDialog() { }   // TradersDlg.xaml.cs:402
@@ -3373,12 +3368,6 @@ public static partial class RegisterInventoryPlus {
 public static partial class RegistrationStatus {
     public static string Blocked { get; set; }   // ServiceManager.cs:42
     public static string Expired { get; set; }   // ServiceManager.cs:41
-}
-// RemoteAssistantDlg   sites: MainWindow.3.xaml.cs:290, SendEmailDlg.4.xaml.cs:129, SendEmailDlg.4.xaml.cs:129
-public partial class RemoteAssistantDlg {
-    public InventoryPlus.MainWindow Owner { get; set; }   // MainWindow.3.xaml.cs:291
-    public void ShowDialog() { }   // MainWindow.3.xaml.cs:292, SendEmailDlg.4.xaml.cs:132
-    public System.Windows.WindowStartupLocation WindowStartupLocation { get; set; }   // SendEmailDlg.4.xaml.cs:131
 }
 // Report   sites: 
 public partial class Report {

@@ -114,7 +114,9 @@ partial class Utility {
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetCustomReports(int arg0) => default;   // TaxReport.xaml.cs:122
     public dynamic GetDatabaseType(string connectionString) => default;   // MainViewModel.cs:453
     public dynamic GetDefaultSettingsKey(dynamic save_Options) => default;   // ReportConfigViewModel.cs:186
-    public static System.Uri GetEntryPagePlugIns(InventoryPlusPlugIn.IVisualPlugin plugin) => default;   // MainWindow.5.xaml.cs:121
+    // the entry page (EntryPage.xaml) of a plug-in's assembly; none without a plug-in
+    public static System.Uri GetEntryPagePlugIns(InventoryPlusPlugIn.IVisualPlugin plugin) =>   // MainWindow.5.xaml.cs:121
+        plugin == null ? null : new System.Uri("pack://application:,,,/" + plugin.GetType().Assembly.GetName().Name + ";component/EntryPage.xaml");
     // the exception in full (type, messages, stack), for the log
     public string GetExceptionDetails(System.Exception ex) => ex?.ToString();   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
     public static string GetExceptionMessage(System.Exception ex) => ex?.Message;   // BackupManager.cs:124, BackupManager.cs:129, BackupManager.cs:134
