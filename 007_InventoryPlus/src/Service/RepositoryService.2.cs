@@ -92,7 +92,7 @@ namespace InventoryPlus.Service
 
         public IEnumerable<FileTemplate> GetFileTemplate(string selectQuery)
         {
-            return InvPlusDbHelper.Instance.DBConnection.Query<FileTemplate>(selectQuery, commandType: CommandType.Text);
+            return InvPlusDbHelper.Instance.DBConnection.Query<FileTemplate>(WholeQuery("FileTemplate", selectQuery), commandType: CommandType.Text);
         }
 
         public IEnumerable<FileTemplateDetails> GetFileTemplateDetails(string selectQuery)

@@ -387,7 +387,7 @@ namespace InventoryPlus.Service
         {
             using (IDbConnection con = Business.Controller.GetConnection(Source.MainDatabase))
             {
-                return await con.QueryAsync<Discount_Coupon>(selectQuery);
+                return await con.QueryAsync<Discount_Coupon>(WholeQuery("Discount_Coupon", selectQuery));
             }
         }
     }

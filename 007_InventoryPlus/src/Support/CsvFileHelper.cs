@@ -16,6 +16,8 @@ public class CsvFileHelper
             Delimiter = delimiter,
             HeaderValidated = null,
             MissingFieldFound = null,
+            // a row holds the line's own columns: the entities it refers to (a line's header, its item) are no columns
+            IgnoreReferences = true,
         };
         using (var reader = new StreamReader(filePath))
         using (var csv = new CsvReader(reader, config))
