@@ -19,7 +19,7 @@ namespace Business.Data
         public string BrokerFullName { get; set; }
         public string BrokerName { get; set; }
         public string BrokerNumber { get; set; }
-        public string BrokerType { get; set; }
+        public int? BrokerType { get; set; }
         public string Broker_name { get; set; }
         public string BrokerageCode { get; set; }
         public long BrokerageID { get; set; }

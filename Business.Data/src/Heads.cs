@@ -178,7 +178,7 @@ namespace Business.Data
         public DateTime? Updatedby { get; set; }
         public string _category { get; set; }
         public long _msId { get; set; }
-        public string addressLocation { get; set; }
+        public Business.Data.AddressLocation addressLocation { get; set; } = new Business.Data.AddressLocation();
         public bool bAutoGenCode { get; set; }
         public bool bIsVisible { get; set; }
         public string cCOANo { get; set; }

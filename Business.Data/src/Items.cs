@@ -26,12 +26,12 @@ namespace Business.Data
         [Dapper.NotMapped] public long Brand_Id { get => brand_id; set => brand_id = value; }
         public decimal? CalcTaxRate { get; set; }
         public long Categories { get; set; }
-        public string Category { get; set; }
+        public Business.Data.Item_Category Category { get; set; } = new Business.Data.Item_Category();
         [Dapper.NotMapped] public long? category { get => category_id; set => category_id = value; }
         [Dapper.NotMapped] public long Category_id { get => CategoryId; set => CategoryId = value; }
         public long CategoryId { get; set; }
         public decimal? Cess { get; set; }
-        public string Class { get; set; }
+        public Business.Data.Item_class Class { get; set; } = new Business.Data.Item_class();
         public string Code { get; set; }
         public long Color_Id { get; set; }
         public string Company { get; set; }
@@ -185,8 +185,8 @@ namespace Business.Data
         public decimal? MRPPrice { get; set; }
         public decimal? MRPRate { get; set; }
         public decimal MinimumStock { get; set; }
-        public string Model { get; set; }
-        [Dapper.NotMapped] public string model { get => Model; set => Model = value; }
+        public Business.Data.Item_model Model { get; set; } = new Business.Data.Item_model();
+        [Dapper.NotMapped] public string model { get => Model.Model_name; set => Model.Model_name = value; }
         public string ModelNo { get; set; }
         public long? ModifiedBy { get; set; }
         public DateTime? ModifiedDate { get; set; }
@@ -249,7 +249,7 @@ namespace Business.Data
         [Dapper.NotMapped] public short short_code { get; set; }
         public long Size_Id { get; set; }
         public decimal? Standard_rate { get; set; }
-        public string State { get; set; }
+        public Business.Data.Item_state State { get; set; } = new Business.Data.Item_state();
         public long StateId { get; set; }
         public string Status { get; set; }
         public decimal Stock { get; set; }
@@ -257,7 +257,7 @@ namespace Business.Data
         public decimal? StockVal { get; set; }
         public IEnumerable<Business.Data.Purchase_invoice> Stock_Information { get; set; }
         public string Stock_item_name { get; set; }
-        public string Style { get; set; }
+        public Business.Data.Item_style Style { get; set; } = new Business.Data.Item_style();
         public long Style_Id { get; set; }
         public decimal? Tax { get; set; }
         public decimal? Tax1 { get; set; }

@@ -114,7 +114,7 @@ namespace Business.Data
         public long Session_id { get; set; }
         public string Special { get; set; }
         public decimal? SubTotalAmount { get; set; }
-        public string Supply_Location { get; set; }
+        public Business.Data.AddressLocation Supply_Location { get; set; }
         public long? Tranasactor_Id { get; set; }
         public DateTime? Transaction_Date { get; set; }
         public string Transaction_No { get; set; }

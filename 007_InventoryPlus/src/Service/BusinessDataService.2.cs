@@ -96,6 +96,74 @@ namespace InventoryPlus.Service
 			}
 		}
 
+		/// <summary>
+		/// Searches brokers in the cache: a case-insensitive ordinal substring match on number, name or city. Null fields
+		/// are skipped rather than throwing; a null, empty or whitespace-only term returns an empty list.
+		/// </summary>
+		internal List<Brokerage> SearchBrokers(string searchTerm, int maxResults)
+		{
+			if (string.IsNullOrWhiteSpace(searchTerm))
+				return new List<Brokerage>();
+			return (cache.BrokerColl ?? new List<Brokerage>())
+				.Where(b =>
+					(b.BrokerNumber != null && b.BrokerNumber.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0) ||
+					(b.BrokerName != null && b.BrokerName.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0) ||
+					(b.City != null && b.City.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0))
+				.Take(maxResults).ToList();
+		}
+
+		/// <summary>
+		/// Gets brokers filtered by broker types from the cache. Brokers with no BrokerType are never returned, whatever
+		/// types are requested.
+		/// </summary>
+		internal List<Brokerage> GetBrokersByType(int[] typeIds)
+		{
+			if (typeIds == null || !typeIds.Any())
+				return new List<Brokerage>();
+			var typeSet = new HashSet<int>(typeIds);
+			return (cache.BrokerColl ?? new List<Brokerage>())
+				.Where(b => b.BrokerType != null && typeSet.Contains(b.BrokerType.Value))
+				.ToList();
+		}
+
+		/// <summary>Searches discount coupons in the cache. Only DealName is searched; coupons with a null DealName never match.</summary>
+		internal List<Discount_Coupon> SearchDiscountCoupons(string searchTerm, int maxResults)
+		{
+			if (string.IsNullOrWhiteSpace(searchTerm))
+				return new List<Discount_Coupon>();
+			return (cache.DiscountCouponColl ?? new List<Discount_Coupon>())
+				.Where(c => c.DealName != null && c.DealName.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0)
+				.Take(maxResults).ToList();
+		}
+
+		/// <summary>Gets discount coupons filtered by types from the cache; DiscountType is compared directly.</summary>
+		internal List<Discount_Coupon> GetDiscountCouponsByType(int[] couponTypes)
+		{
+			if (couponTypes == null || !couponTypes.Any())
+				return new List<Discount_Coupon>();
+			var typeSet = new HashSet<int>(couponTypes);
+			return (cache.DiscountCouponColl ?? new List<Discount_Coupon>())
+				.Where(c => typeSet.Contains(c.DiscountType))
+				.ToList();
+		}
+
+		/// <summary>
+		/// Searches customers in the cache: a match on any one of number, first name, last name or email includes the
+		/// customer. Null fields are skipped.
+		/// </summary>
+		internal List<Customer_Master> SearchCustomerMasters(string searchTerm, int maxResults)
+		{
+			if (string.IsNullOrWhiteSpace(searchTerm))
+				return new List<Customer_Master>();
+			return (cache.CustomerMasterColl ?? new List<Customer_Master>())
+				.Where(m =>
+					(m.CustomerNumber != null && m.CustomerNumber.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0) ||
+					(m.FirstName != null && m.FirstName.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0) ||
+					(m.LastName != null && m.LastName.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0) ||
+					(m.Email != null && m.Email.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0))
+				.Take(maxResults).ToList();
+		}
+
 		public void AddBrokerToCache(Brokerage broker)
 		{
 			try
