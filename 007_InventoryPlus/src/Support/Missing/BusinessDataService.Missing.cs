@@ -10,12 +10,10 @@ partial class BusinessDataService {
     public System.Data.IDbConnection DBHelper() => InvPlusDbHelper.Instance.GetNewConnection();   // TradersViewModel.cs:416
     // the coupon cache's log texts
     internal string ErrorLoadingDiscountCoupon => ResourceText.Get("BusinessDataService.ErrorLoadingDiscountCoupon");   // BusinessDataService.7.cs:114
-    internal dynamic GetBrokersByType(int[] typeIds) => default;   // BusinessDataService.2.cs:77
     public long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor) => default;   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
     // the items linked to coupons, by a condition on Discount_Items
     public System.Collections.Generic.List<Business.Data.Discount_Items> GetDiscount_Items(string condition) =>   // DiscountViewModel.cs:103
         System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetDiscount_Items("select * from Discount_Items where " + condition));
-    internal dynamic GetDiscountCouponsByType(int[] couponTypes) => default;   // BusinessDataService.2.cs:90
     public string GetLastCreatedBrokerCode() => default;   // BrokerageViewModel.cs:180
     public Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId) => default;   // RepositoryService.5.cs:78
     internal string InitCachedDiscountCoupon => ResourceText.Get("BusinessDataService.InitCachedDiscountCoupon");   // BusinessDataService.7.cs:97, BusinessDataService.7.cs:103
@@ -24,9 +22,6 @@ partial class BusinessDataService {
     // saves the coupon (an edit when isEdit) and its linked items through the repository; the coupon's id
     public int SaveDiscountCoupon(bool isEdit, string deleteQuery, Business.Data.Discount_Coupon selectedItem, string postExecutionQuery) =>   // DiscountViewModel.cs:269, DiscountViewModel.cs:358
         (int)RepositoryServiceRouter.Instance.SaveDiscountCoupon(isEdit, deleteQuery, selectedItem, postExecutionQuery);
-    internal dynamic SearchBrokers(string searchTerm, int maxResults) => default;   // BusinessDataService.2.cs:34
-    internal dynamic SearchCustomerMasters(string searchTerm, int maxResults) => default;   // BusinessDataService.2.cs:62
-    internal dynamic SearchDiscountCoupons(string searchTerm, int maxResults) => default;   // BusinessDataService.2.cs:49
     public string TablePrefix { get; set; }   // StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:132
 }
 }
