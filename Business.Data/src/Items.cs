@@ -95,6 +95,7 @@ namespace Business.Data
         [Dapper.NotMapped] public long itemGroup { get; set; }
         public long ItemGroupID { get; set; }
         [Dapper.NotMapped] public long ItemGroupId { get => ItemGroupID; set => ItemGroupID = value; }
+        [Dapper.NotMapped] public long IG_id { get => ItemGroupID; set => ItemGroupID = value; }
         public long ItemGroup_id { get; set; }
         [Dapper.NotMapped] public long itemgroup_id { get => ItemGroup_id; set => ItemGroup_id = value; }
         public long ItemGrp { get; set; }

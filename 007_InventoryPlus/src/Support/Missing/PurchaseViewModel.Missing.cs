@@ -66,7 +66,8 @@ partial class PurchaseViewModel {
     internal string Transporter { get; set; }   // PurchaseViewModel.10.cs:431
     internal System.Threading.Tasks.Task<string> UploadImageDocs(string image_folder_path, dynamic message, string storePath) => System.Threading.Tasks.Task.FromResult<string>(default);   // PurchaseViewModel.3.cs:480
     internal string VAT_Rate { get; set; }   // PurchaseViewModel.10.cs:211
-    internal dynamic ViewDataCollection { get; set; }   // PurchaseViewModel.3.cs:397
+    // the purchase screen's options: a save asks for an internet connection only when "Internet Connectivity" is set
+    internal System.Collections.Generic.Dictionary<string, bool> ViewDataCollection { get; set; } = new System.Collections.Generic.Dictionary<string, bool> { ["Internet Connectivity"] = false };   // PurchaseViewModel.3.cs:397
     internal string WholeDiscountRate { get; set; }   // PurchaseViewModel.10.cs:315
     internal string WithOutVatCost { get; set; }   // PurchaseViewModel.10.cs:165
 }

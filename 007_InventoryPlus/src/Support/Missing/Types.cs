@@ -2319,11 +2319,12 @@ public static partial class Literal {
 }
 // InventoryPlus.Library.LocalDataCollection   sites: PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:451
 namespace InventoryPlus.Library {
+// the company's items and item groups, as the inventory service holds them
 public static partial class LocalDataCollection {
     public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:451
     public partial class InstanceGroup {
-        public System.Collections.Generic.List<dynamic> items { get; set; }
-        public System.Collections.Generic.List<dynamic> ItemsGroups { get; set; }
+        public System.Collections.Generic.List<dynamic> items => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(InventoryPlus.Service.ServiceFactory.Inventory.GetAllItems(false)));
+        public System.Collections.Generic.List<dynamic> ItemsGroups => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroups(false)));
     }
 }
 }
