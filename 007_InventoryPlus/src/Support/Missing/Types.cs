@@ -284,7 +284,8 @@ public partial class BaseViewModel {
 public partial class Bill {
     public static Bill Instance { get; set; } = new Bill();
     public string CheckForStringPattern(string cusaddress) => default;   // StockbookViewModel.6.cs:152
-    public static dynamic CheckInclusionZero(string condition) => default;   // StockbookViewModel.6.cs:133, StockbookViewModel.6.cs:142
+    // the report's condition joined to its "where 1 = 1" (nothing when there is none)
+    public static string CheckInclusionZero(string condition) => string.IsNullOrWhiteSpace(condition) ? "" : " and " + condition;   // StockbookViewModel.6.cs:133, StockbookViewModel.6.cs:142
 }
 // BillAmountDetail   sites: WhatsAppUtility.cs:92, WhatsAppUtility.cs:331
 public static partial class BillAmountDetail {
@@ -358,7 +359,10 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     public System.Collections.Generic.List<Business.Data.Items_StockReports> GetStockReports(Business.Data.Items item, System.DateTime fromDate, System.DateTime toDate, string locationSelected) => getStockValueByItem(item, fromDate, toDate, locationSelected);   // StockbookViewModel.7.cs:438
     public System.Collections.Generic.List<Business.Data.clsTaxReport> GetTaxReports(System.DateTime fromDate, System.DateTime toDate, bool groupByHSNCode) => getTaxReports(fromDate, toDate, groupByHSNCode);   // GeneralLedgerViewModel.2.cs:23
     public bool IsValidCompanyFile(string fileName, bool moveToNextFy, string connectionString) => CheckValidFinancialYearFileSelected(fileName, moveToNextFy, connectionString);   // FinancialYearWizard.xaml.cs:236, FinancialYearWizard.xaml.cs:263, FinancialYearWizard.xaml.cs:291
-    public string ItemTransactionsQuery { get; set; }   // ItemDetailsViewModel.cs:878
+    // the purchase lines of item {0} with the unique batch {1} in invoices other than the one condition {2} names
+    // (a line stands under its header's h_id in PurchaseInvoiceID)
+    public string ItemTransactionsQuery => "select Purchase_invoice.* from Purchase_invoice inner join Purchase_header on h_id = PurchaseInvoiceID"
+        + " where ItemID = {0} and Unique_BatchNo = '{1}' and not ({2})";   // ItemDetailsViewModel.cs:878
     public string MemTenant { get; set; }   // InventoryService.8.cs:63, InventoryService.8.cs:63
     // switches the helper to another branch
     public void Reset(int branchId) => SetBranchId(branchId);   // FinancialYearWizard.xaml.cs:564, FinancialYearWizard.xaml.cs:594, FinancialYearWizard.xaml.cs:627
@@ -421,10 +425,8 @@ public static partial class Product {
 // Business.Data.Report   sites: ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
 namespace Business.Data {
 public static partial class Report {
-    public static Report_TypeGroup Report_Type { get; set; } = new Report_TypeGroup();   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
-    public partial class Report_TypeGroup {
-        public dynamic WorkOrders { get; set; }
-    }
+    // the report types of print layouts: work orders are type 10 (the work-order report's default layout)
+    public enum Report_Type { WorkOrders = 10 }   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
 }
 }
 // Business.Data.Resources   sites: ReportSchedulingOptionDlg.xaml.cs:67, ReportSchedulingOptionDlg.xaml.cs:80
@@ -538,11 +540,12 @@ public static partial class ClassUtils {
     public static string FilterString(string clearTextPassword) => clearTextPassword;   // UserAuthenticator.cs:33
 }
 // ClientHelper   sites: SalesEntry.7.xaml.cs:175, SalesEntry.7.xaml.cs:175, SalesEntry.7.xaml.cs:178
+// arithmetic on the nullable amounts of a sales line (a missing amount counts as 0), rounded to the company's decimals
 public static partial class ClientHelper {
-    public static dynamic DivideOperator(decimal? arg0, int arg1) => default;   // SalesEntry.7.xaml.cs:175
-    public static decimal? MultiplyOperator(decimal? gross, dynamic arg1) => default;   // SalesEntry.7.xaml.cs:175
-    public static decimal? RoundValue(decimal? arg0) => default;   // SalesEntry.7.xaml.cs:180
-    public static decimal? SubtractOperator(decimal? gross, decimal? arg1) => default;   // SalesEntry.7.xaml.cs:178
+    public static decimal? DivideOperator(decimal? arg0, int arg1) => (arg0 ?? 0) / arg1;   // SalesEntry.7.xaml.cs:175
+    public static decimal? MultiplyOperator(decimal? gross, decimal? arg1) => (gross ?? 0) * (arg1 ?? 0);   // SalesEntry.7.xaml.cs:175
+    public static decimal? RoundValue(decimal? arg0) => System.Math.Round(arg0 ?? 0, SessionState.Current.Company.Decimal_Places, System.MidpointRounding.AwayFromZero);   // SalesEntry.7.xaml.cs:180
+    public static decimal? SubtractOperator(decimal? gross, decimal? arg1) => (gross ?? 0) - (arg1 ?? 0);   // SalesEntry.7.xaml.cs:178
 }
 // ClientMessageResource   sites: TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:215, TradersDlg.xaml.cs:215
 public static partial class ClientMessageResource {
@@ -760,11 +763,15 @@ public static partial class CommonPhrases {
     public static string sWarningNewGroup => ResourceText.Get("CommonPhrases.sWarningNewGroup");   // ItemsGroups.xaml.cs:214
 }
 // Commons   sites: PurchaseImport.xaml.cs:40, PurchaseImport.xaml.cs:41, PurchaseImport.xaml.cs:137
+// the import grid's columns and rows, the program's message caption, a file opened by its program
 public static partial class Commons {
-    public static void Allocate(DevExpress.Xpf.Grid.GridControl grdPurchaseImport, System.Collections.Generic.List<Business.Data.Purchase_invoice> objPurcahse) { }   // PurchaseImport.xaml.cs:41
-    public static void ClearGridColumns(DevExpress.Xpf.Grid.GridControl grdPurchaseImport) { }   // PurchaseImport.xaml.cs:40
-    public static string GetMessageBoxCaption() => default;   // PurchaseImport.xaml.cs:137, PurchaseImport.xaml.cs:170
-    public static void OpenFile(string fileName) { }   // PurchaseImport.xaml.cs:241
+    public static void Allocate(DevExpress.Xpf.Grid.GridControl grdPurchaseImport, System.Collections.Generic.List<Business.Data.Purchase_invoice> objPurcahse) {   // PurchaseImport.xaml.cs:41
+        grdPurchaseImport.AutoGenerateColumns = DevExpress.Xpf.Grid.AutoGenerateColumnsMode.AddNew;
+        grdPurchaseImport.ItemsSource = objPurcahse;
+    }
+    public static void ClearGridColumns(DevExpress.Xpf.Grid.GridControl grdPurchaseImport) => grdPurchaseImport.Columns.Clear();   // PurchaseImport.xaml.cs:40
+    public static string GetMessageBoxCaption() => "InventoryPlus";   // PurchaseImport.xaml.cs:137, PurchaseImport.xaml.cs:170
+    public static void OpenFile(string fileName) => System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(fileName) { UseShellExecute = true });   // PurchaseImport.xaml.cs:241
 }
 // CommonSetings   sites: RepositoryService.4.cs:356, RepositoryService.4.cs:372
 public partial class CommonSetings {
@@ -959,11 +966,6 @@ public static partial class Custom_Field_Page {
 }
 // CustomerID   sites: SalesEntry.14.xaml.cs:47, SalesEntry.14.xaml.cs:56
 public enum CustomerID { Cash }
-// CustomersDlg   sites: MainWindow.2.xaml.cs:363
-public partial class CustomersDlg {
-    public InventoryPlus.MainWindow Owner { get; set; }   // MainWindow.2.xaml.cs:364
-    public void Show() { }   // MainWindow.2.xaml.cs:365
-}
 // CustomersImport   sites: TradersDlg.xaml.cs:402
 public partial class CustomersImport {
     public void ShowDialog() { }   // TradersDlg.xaml.cs:402
@@ -991,7 +993,8 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
 }
 // CustomizedFieldsGlobalStatic   sites: AttributeEngineService.cs:110, AttributeEngineService.cs:347
 public static partial class CustomizedFieldsGlobalStatic {
-    public static char CustomizedFieldsD { get; set; }   // AttributeEngineService.cs:110
+    // the mark between the options of a multi-value attribute ("opt1∂opt2", AttributeEngineService.cs:103)
+    public static char CustomizedFieldsD { get; set; } = '∂';   // AttributeEngineService.cs:110
     public static object PlaceholderTag { get; set; }   // AttributeEngineService.cs:347
 }
 // CustomizeLabelPage   sites: ReportMoreDlg.xaml.cs:187, ReportMoreDlg.xaml.cs:187, ReportMoreDlg.xaml.cs:191
@@ -1292,9 +1295,10 @@ public static partial class DateWiseQuery {
     }
 }
 // DBAction   sites: SalesQuickLink.xaml.cs:88, SalesQuickLink.xaml.cs:118
+// the save types SaveSalesQuicklink acts on: 1 writes the link anew, 2 deletes it
 public static partial class DBAction {
-    public static int Del { get; set; }   // SalesQuickLink.xaml.cs:88
-    public static int Upd { get; set; }   // SalesQuickLink.xaml.cs:118
+    public const int Del = 2;   // SalesQuickLink.xaml.cs:88
+    public const int Upd = 1;   // SalesQuickLink.xaml.cs:118
 }
 // DBFieldName   sites: AccountInfoViewModel.cs:157, AccountInfoViewModel.cs:173, AccountInfoViewModel.cs:267
 public static partial class DBFieldName {
@@ -2325,11 +2329,12 @@ public static partial class Literal {
 }
 // InventoryPlus.Library.LocalDataCollection   sites: PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:451
 namespace InventoryPlus.Library {
+// the company's items and item groups, as the inventory service holds them
 public static partial class LocalDataCollection {
     public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:451
     public partial class InstanceGroup {
-        public System.Collections.Generic.List<dynamic> items { get; set; }
-        public System.Collections.Generic.List<dynamic> ItemsGroups { get; set; }
+        public System.Collections.Generic.List<dynamic> items => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(InventoryPlus.Service.ServiceFactory.Inventory.GetAllItems(false)));
+        public System.Collections.Generic.List<dynamic> ItemsGroups => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroups(false)));
     }
 }
 }
@@ -2410,11 +2415,6 @@ public partial class TCPComm {
 namespace InventoryPlus.ViewModel {
 public static partial class BaseViewModel {
     public static string AppTitle { get; set; }   // SalesImport.xaml.cs:335
-}
-}
-// InventoryPlus.ViewModel.PurchaseOrderViewModel   sites: ViewModelLocator.cs:629, ViewModelLocator.cs:689
-namespace InventoryPlus.ViewModel {
-public partial class PurchaseOrderViewModel {
 }
 }
 // InventoryPlus.ViewModel.Resources   sites: UsersForgetPassword.xaml.cs:49, UsersForgetPassword.xaml.cs:49, UsersForgetPassword.xaml.cs:57
@@ -3125,7 +3125,7 @@ public static partial class OffsetLabel {
 public static partial class Operations {
     public static OperationSaveGroup OperationSave { get; set; } = new OperationSaveGroup();   // Purchase.8.xaml.cs:39
     public partial class OperationSaveGroup {
-        public int AddNew { get; set; }
+        public int AddNew => 1;   // the save PurchaseViewModel.Save checks as 1
     }
 }
 // OtherGlobal   sites: MaterialMovementViewModel.cs:156, MaterialMovementViewModel.cs:263, MaterialMovementViewModel.cs:288
@@ -3309,63 +3309,14 @@ public static partial class ProviderDB {
     public static dynamic InventoryPlusDB { get; set; }   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
 }
 // PurchaseOrderViewModel   sites: ViewModelFactory.cs:32, ViewModelFactory.cs:156, ViewModelFactory.cs:159
+// (the class is ViewModel/PurchaseOrderViewModel.cs; the order's print, mail, bill layout and next-number option show no
+// logic at their callers, and the purchase's own BuildReportLayoutAsync is empty)
 namespace InventoryPlus.ViewModel {
 public partial class PurchaseOrderViewModel {
-    public void AddNewPurchaseInvoice() { }   // PurchaseOrder.xaml.cs:197, PurchaseOrderAutoGenerate.xaml.cs:94
     public void BuildReportLayout() { }   // PurchaseOrder.xaml.cs:298, PurchaseOrderOptions.xaml.cs:79
-    public void CalculateItemAmount(dynamic selectedItm) { }   // PurchaseOrder.xaml.cs:316, PurchaseOrder.xaml.cs:547, PurchaseOrder.xaml.cs:824
-    public void CalculateTotalAmount() { }   // PurchaseOrder.xaml.cs:232, PurchaseOrder.xaml.cs:318, PurchaseOrder.xaml.cs:363
-    public void ClearScreen() { }   // PurchaseOrder.xaml.cs:306, PurchaseOrderAutoGenerate.xaml.cs:616, PurchaseOrderAutoGenerateOptions.xaml.cs:65
-    public Business.Data.company CompanySettings { get; set; }   // PurchaseOrderOptions.xaml.cs:71
-    public System.Collections.Generic.IEnumerable<Business.Data.Custom_field_master> CustomfieldPurchaseDetailsColl { get; set; }   // PurchaseOrderItem.xaml.cs:107
-    public System.Collections.Generic.IEnumerable<Business.Data.Custom_field_master> CustomfieldPurchaseHeaderColl { get; set; }   // PurchaseOrder.xaml.cs:168
-    public Business.Data.defaults DefaultSettings => CompanyResolver.GetDefaults(SessionProvider.GetCurrent());   // as PurchaseViewModel.DefaultSettings; PurchaseOrder.xaml.cs:68, PurchaseOrder.xaml.cs:71, PurchaseOrder.xaml.cs:76
-    public bool EnableQRCodeScanning { get; set; }   // PurchaseOrder.xaml.cs:568, PurchaseOrderAutoGenerate.xaml.cs:705
-    public dynamic Errors { get; set; }   // PurchaseOrder.xaml.cs:682, PurchaseOrder.xaml.cs:682, PurchaseOrder.xaml.cs:685
-    public void GeneratePurchaseOrder(bool arg0, object editValue, bool arg2, object editValue2, bool arg4, object editValue3, bool arg6, bool arg7, System.DateTime dateTime) { }   // PurchaseOrderAutoGenerateOptions.xaml.cs:53
-    public object getItemPartyTransactions(long itm_Id, dynamic supplier_Id) => default;   // PurchaseOrder.xaml.cs:538, PurchaseOrderAutoGenerate.xaml.cs:675
-    public dynamic GridLayout { get; set; }   // PurchaseOrder.xaml.cs:54, PurchaseOrder.xaml.cs:54, PurchaseOrder.xaml.cs:58
-    public dynamic GridLayoutAutoGenerate { get; set; }   // PurchaseOrderAutoGenerate.xaml.cs:70, PurchaseOrderAutoGenerate.xaml.cs:70, PurchaseOrderAutoGenerate.xaml.cs:76
-    public bool isDeleteBtnEnable { get; set; }   // PurchaseOrder.xaml.cs:229, PurchaseOrderAutoGenerate.xaml.cs:655
-    public bool IsNew { get; set; }   // PurchaseOrder.xaml.cs:262, PurchaseOrder.xaml.cs:722, PurchaseOrder.xaml.cs:737
-    public bool IsSaveButtonEnable { get; set; }   // PurchaseOrder.xaml.cs:206, PurchaseOrder.xaml.cs:230, PurchaseOrder.xaml.cs:692
-    public void loadPurchase() { }   // PurchaseOrder.xaml.cs:744, PurchaseOrder.xaml.cs:814, PurchaseOrderAutoGenerate.xaml.cs:835
-    public void LoadPurchaseCustomFields() { }   // PurchaseOrder.xaml.cs:167
-    public System.Collections.IEnumerable LocationsColl { get; set; }   // PurchaseOrder.xaml.cs:539, PurchaseOrderAutoGenerate.xaml.cs:676
-    public void OnInitialise() { }   // PurchaseOrder.xaml.cs:40, PurchaseOrder.xaml.cs:295, PurchaseOrderAutoGenerate.xaml.cs:59
-    public void OnLoad() { }   // PurchaseOrder.xaml.cs:41, PurchaseOrderAutoGenerateOptions.xaml.cs:36, PurchaseOrderAutoGenerateOptions.xaml.cs:50
-    public System.Collections.Generic.List<dynamic> PriceInformationsColl { get; set; }   // PurchaseOrder.xaml.cs:868, PurchaseOrder.xaml.cs:869
     public void PrintBill() { }   // PurchaseOrder.xaml.cs:860
-    public decimal? ProfitOnLC { get; set; }   // PurchaseOrder.xaml.cs:356, PurchaseOrder.xaml.cs:357, PurchaseOrderAutoGenerate.xaml.cs:369
-    public System.Collections.ObjectModel.ObservableCollection<Business.Data.PO_invoice> PurchaseInvoice { get; set; } = new System.Collections.ObjectModel.ObservableCollection<Business.Data.PO_invoice>();   // PurchaseOrder.xaml.cs:196, PurchaseOrder.xaml.cs:196, PurchaseOrder.xaml.cs:196
-    public bool ReadOnlySeIArea { get; set; }   // PurchaseOrderItem.xaml.cs:43
-    public void Refresh() { }   // PurchaseOrder.xaml.cs:297, PurchaseOrderOptions.xaml.cs:60
-    public void RefreshPurchaseInvoiceItem(dynamic items, dynamic itm_id, bool arg2) { }   // PurchaseOrder.xaml.cs:508, PurchaseOrder.xaml.cs:518, PurchaseOrder.xaml.cs:620
-    public void Save(int arg0) { }   // PurchaseOrder.xaml.cs:279, PurchaseOrder.xaml.cs:712
-    public void SaveAutoGeneratedInvoice() { }   // PurchaseOrderAutoGenerate.xaml.cs:321
     public void SavePurchaseOrderNo(string arg0) { }   // PurchaseOrderOptions.xaml.cs:59
-    public System.Collections.Generic.List<Business.Data.InvoiceSummaryReport> SearchInvoice(string strCriteria, string text) => default;   // PurchaseOrderTransaction.xaml.cs:119
-    public int SelectedIndex { get; set; }   // PurchaseOrder.xaml.cs:143, PurchaseOrder.xaml.cs:202, PurchaseOrder.xaml.cs:204
-    public SelectedPurchaseHeaderGroup SelectedPurchaseHeader { get; set; } = new SelectedPurchaseHeaderGroup();   // Purchase.6.xaml.cs:271, Purchase.6.xaml.cs:271, Purchase.6.xaml.cs:271
-    public partial class SelectedPurchaseHeaderGroup {
-        public System.DateTime HasPurchaseCostInSalesTax() => default;
-        public System.DateTime Inv_Date { get; set; }
-        public long Inv_No { get; set; }
-        public long IsBatchAvailableInPO() => default;
-        public string Particulars { get; set; }
-        public System.DateTime PO_Date { get; set; }
-        public long PO_Number { get; set; }
-        public long PO_Trans_Id { get; set; }
-        public long Price_Info_Id { get; set; }
-        public long Price_List_Id { get; set; }
-        public long Purchase_Order_Id() => default;
-        public long Supplier_Id { get; set; }
-    }
     public void SendEmail() { }   // PurchaseOrder.xaml.cs:853
-    public bool ShowLocationColumn { get; set; }   // PurchaseOrderItem.xaml.cs:47
-    public bool ShowLocationRow { get; set; }   // PurchaseOrderItem.xaml.cs:51
-    public System.Collections.Generic.List<Business.Data.Tax_Informations> TaxInformationsColl { get; set; } = new System.Collections.Generic.List<Business.Data.Tax_Informations>();   // PurchaseOrder.xaml.cs:82, PurchaseOrder.xaml.cs:84, PurchaseOrder.xaml.cs:86
-    public System.Collections.Generic.List<dynamic> TranderColl { get; set; }   // PurchaseOrder.xaml.cs:869
 }
 }
 // PURCHASEVOUCHER   sites: VoucherTransaction.xaml.cs:121, VoucherTransaction.xaml.cs:123
@@ -3442,12 +3393,6 @@ public static partial class RegisterInventoryPlus {
 public static partial class RegistrationStatus {
     public static string Blocked { get; set; }   // ServiceManager.cs:42
     public static string Expired { get; set; }   // ServiceManager.cs:41
-}
-// RemoteAssistantDlg   sites: MainWindow.3.xaml.cs:290, SendEmailDlg.4.xaml.cs:129, SendEmailDlg.4.xaml.cs:129
-public partial class RemoteAssistantDlg {
-    public InventoryPlus.MainWindow Owner { get; set; }   // MainWindow.3.xaml.cs:291
-    public void ShowDialog() { }   // MainWindow.3.xaml.cs:292, SendEmailDlg.4.xaml.cs:132
-    public System.Windows.WindowStartupLocation WindowStartupLocation { get; set; }   // SendEmailDlg.4.xaml.cs:131
 }
 // Report   sites: 
 public partial class Report {
@@ -4525,8 +4470,12 @@ public static partial class ViewModelBinder {
     public static void Bind(InventoryPlus.Views.Reports.MaterialMovementReport arg0, InventoryPlus.ViewModel.MaterialMovementViewModel viewModel2) { }   // MaterialMovementReport.xaml.cs:32
 }
 // ViewNav   sites: Purchase.8.xaml.cs:114
+// a dialog shown over the program's main window until it is closed
 public static partial class ViewNav {
-    public static void OpenDialog(InventoryPlus.Views.PurchaseImport dlg) { }   // Purchase.8.xaml.cs:114
+    public static void OpenDialog(InventoryPlus.Views.PurchaseImport dlg) {   // Purchase.8.xaml.cs:114
+        dlg.Owner = System.Windows.Application.Current?.MainWindow;
+        dlg.ShowDialog();
+    }
 }
 // VocSeries   sites: PurchaseViewModel.3.cs:508
 public partial class VocSeries {
