@@ -29,10 +29,13 @@ namespace Dapper
             _dialect = dialect;
         }
 
-        /// <summary>Picks the dialect from the kind of connection handed in.</summary>
+        /// <summary>Picks the dialect from the kind of connection handed in (by its commands, so that a connection
+        /// wrapping another, as InventoryPlus's helper hands out, counts as the one it wraps).</summary>
         public static void ConfigureSqlType(IDbConnection connection)
         {
-            var name = connection.GetType().Name;
+            string name;
+            using (var command = connection.CreateCommand())
+                name = command.GetType().Name;
             if (name.IndexOf("SQLite", StringComparison.OrdinalIgnoreCase) >= 0) SetDialect(Dialect.SQLite);
             else if (name.IndexOf("Npgsql", StringComparison.OrdinalIgnoreCase) >= 0) SetDialect(Dialect.PostgreSQL);
             else if (name.IndexOf("MySql", StringComparison.OrdinalIgnoreCase) >= 0) SetDialect(Dialect.MySQL);

@@ -1,0 +1,159 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using Business.Data;
+using Dapper;
+using InventoryPlus.Library;
+using InventoryPlus.Service;
+using InventoryPlus.ViewModel;
+using Xunit;
+
+namespace InventoryPlus.Tests
+{
+    /// <summary>
+    /// A new company as the program makes one: Initial.idb copied, the company set up, its master data loaded; two items
+    /// with a unit.
+    /// </summary>
+    public sealed class NewCompany : IDisposable
+    {
+        public readonly string Path = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "invplus-new-" + Guid.NewGuid().ToString("N") + ".idb");
+        public readonly long Unit, Rice, Salt;
+
+        public NewCompany()
+        {
+            File.Copy(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Initial.idb"), Path);
+            InvPlusDbHelper.Instance.LastDatabasenameUsed = Path;
+            ViewModelFactory.GetMainViewModel().UpdateNewCompanyDetails("Acme Traders", new DateTime(2024, 4, 1), "2.4.7.3", 7, "India");
+            ServiceFactory.MasterData.LoadMasterDataAsync(true).Wait();
+            Unit = RepositoryServiceRouter.Instance.SaveUnitType(false, "", new Unit_type { UnitType = "Kg", Name = "Kg" }, "");
+            // (SaveItems ends in the items' WPF cache, which Mono cannot load: the rows are written as it writes them)
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+            {
+                Rice = connection.Insert<long, Items>(new Items { Name = "Rice", UnitId = Unit });
+                Salt = connection.Insert<long, Items>(new Items { Name = "Salt", UnitId = Unit });
+            }
+        }
+
+        /// <summary>The administrator, signed in as the login window signs a user in.</summary>
+        public static void SignIn()
+        {
+            var principal = new CustomPrincipal();
+            Thread.CurrentPrincipal = principal;
+            principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator,AddNewItem,EditItems,DeleteItems,Inventory,DeleteBOMItem");
+        }
+
+        public void Dispose()
+        {
+            InvPlusDbHelper.Instance.Close();
+            System.Data.SQLite.SQLiteConnection.ClearAllPools();
+            File.Delete(Path);
+        }
+    }
+
+    public class ItemsStockAccountsTests : IClassFixture<NewCompany>
+    {
+        private readonly NewCompany company;
+
+        public ItemsStockAccountsTests(NewCompany company)
+        {
+            this.company = company;
+            InvPlusDbHelper.Instance.LastDatabasenameUsed = company.Path;
+            NewCompany.SignIn();
+        }
+
+        [Fact]
+        public void CategoryKeepsItsIdWhenSavedAndEdited()
+        {
+            var vm = ViewModelFactory.GetItemsCategoryViewModel();
+            vm.onLoadItemsCategory();
+            vm.SelectedItemCategory.Name = "Grains";
+            vm.SaveCategory((int)Constants.DbOprType.INSERT);
+            vm.SelectedItemCategory = vm.ItemsCategories.Single(c => c.Name == "Grains");
+            long id = vm.SelectedItemCategory.Id;
+            vm.SelectedItemCategory.Name = "Cereals";
+            vm.SaveCategory((int)Constants.DbOprType.UPDATE);
+
+            Assert.True(id > 0);
+            Assert.Equal("Cereals", vm.ItemsCategories.Single(c => c.Id == id).Name);
+            Assert.DoesNotContain(vm.ItemsCategories, c => c.Name == "Grains");
+        }
+
+        [Fact]
+        public void BundleKeepsItsItems()
+        {
+            var bundle = new Item_Bundle { Name = "Kitchen pack" };
+            bundle.Item_Bundle_Details.Add(new Item_Bundle_Details { Item_Id = company.Rice, qty = 2 });
+            bundle.Item_Bundle_Details.Add(new Item_Bundle_Details { Item_Id = company.Salt, qty = 1 });
+            RepositoryServiceRouter.Instance.SaveNewItemBundle(bundle, "");
+
+            var items = RepositoryServiceRouter.Instance.GetItem_Bundle_Details("select * from Item_Bundle_Details where Item_Bundle_Id = " + bundle.Id);
+            Assert.Equal(new[] { company.Rice, company.Salt }, items.Select(d => d.Item_Id));
+            Assert.Equal("Rice", BranchSqlHelper.Instance.GetItemById(company.Rice).Name);
+        }
+
+        [Fact]
+        public void BillOfMaterialsIsSavedEditedAndDeleted()
+        {
+            var vm = ViewModelFactory.GetBOMItemsViewModel();
+            vm.onLoadBOM();
+            vm.NewBOM();
+            vm.SelectedBOMItem.Name = "Salted rice";
+            vm.BOMDetailsSource.Add(new BOM_Details { Item_Id = company.Rice, Quantity = 2 });
+            vm.BOMDetailsSource.Add(new BOM_Details { Item_Id = company.Salt, Quantity = 1 });
+            vm.BOMDetailsDestination.Add(new BOM_Details { Item_Id = company.Rice, Quantity = 3 });
+            vm.SaveBOM(Constants._INSERT_);
+
+            vm.SelectedBOMItem = vm.BOMHeaders.Single(b => b.Name == "Salted rice");
+            Assert.Equal(new[] { company.Rice, company.Salt }, vm.BOMDetailsSource.Select(d => d.Item_Id));
+            Assert.Equal(3, vm.BOMDetailsDestination.Single().Quantity);
+
+            vm.BOMDetailsSource.RemoveAt(1);
+            vm.SaveBOM(Constants._UPDATE_);
+            vm.SelectedBOMItem = vm.BOMHeaders.Single(b => b.Name == "Salted rice");
+            Assert.Equal(company.Rice, vm.BOMDetailsSource.Single().Item_Id);
+
+            vm.SaveBOM(Constants._DELETE_);
+            Assert.DoesNotContain(vm.BOMHeaders, b => b.Name == "Salted rice");
+        }
+
+        [Fact]
+        public void PaymentModeAndPriceCategoryAreSaved()
+        {
+            var vm = ViewModelFactory.GetSettingsViewModel();
+            vm.SelectedSalesPaymentMode = new Payment_mode { Name = "Card", Payment_type = "Card" };
+            vm.SavePaymentMode(1);
+            vm.SelectedPriceInformations = new Price_Informations { Name = "Wholesale", PriceName = "Wholesale" };
+            vm.SavePriceInformationMaster(1);
+
+            Assert.Contains(ServiceFactory.MasterData.GetPaymentModes(false), m => m.Name == "Card");
+            Assert.True(vm.SelectedPriceInformations.Id > 0);
+            Assert.Contains(ServiceFactory.MasterData.GetPriceInformations(true), p => p.Name == "Wholesale");
+        }
+
+        [Fact]
+        public void StockJournalSaveReachesTheCompanyDatabase()
+        {
+            // the journal's save is SQL Server's T-SQL (a SQL Server company): on the company file it reaches SQLite
+            var error = Assert.ThrowsAny<Exception>(() => RepositoryServiceRouter.Instance.SaveNewStockJournal(new Stock_register_header { id = 1 }, ""));
+            Assert.Contains("DECLARE", error.Message);
+        }
+
+        [Fact]
+        public void OlderCompanyFileIsMigratedToThisVersion()
+        {
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+            {
+                Assert.Equal(2040703L, connection.ExecuteScalar<long>("PRAGMA user_version"));
+                // a file of the version before: without the columns this version's section adds
+                connection.Execute("ALTER TABLE BOM_Details DROP COLUMN LocationOrder; ALTER TABLE Users DROP COLUMN Name; ALTER TABLE BOM_Header DROP COLUMN IsActive; PRAGMA user_version = 0");
+            }
+            DatabaseMigrator.Instance.MigrateAsync(null).Wait();
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+            {
+                Assert.Equal(2040703L, connection.ExecuteScalar<long>("PRAGMA user_version"));
+                Assert.Contains("LocationOrder", connection.Query<string>("select name from pragma_table_info('BOM_Details')"));
+            }
+        }
+    }
+}
