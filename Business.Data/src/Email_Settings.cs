@@ -8,6 +8,8 @@ namespace Business.Data
     public partial class Email_Settings
     {
         public string EmailHost { get; set; }
+        /// <summary>The settings row (a company keeps one, which its settings screen edits).</summary>
+        public long Id { get; set; }
         public string EmailMailServer { get; set; }
         public string EmailName { get; set; }
         public string EmailPassword { get; set; }

@@ -8,6 +8,8 @@ namespace Business.Data
     public partial class SMS_Settings
     {
         public string CompanyName { get; set; }
+        /// <summary>The settings row (a company keeps one, which its settings screen edits).</summary>
+        public long Id { get; set; }
         public int Notifysms { get; set; }
         public string SMS_From { get; set; }
         public long SMS_Key { get; set; }
