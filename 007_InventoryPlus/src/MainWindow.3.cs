@@ -73,6 +73,12 @@ namespace InventoryPlus
                         AppStartup.RunSplash(null);
                 }
             }
+            // A company file on this machine, none recent: a new company is created (from Initial.idb), or, when that
+            // dialog is cancelled, an existing company file is picked.
+            else if (!await this.InitializeCompanyDB())
+            {
+                await this.OpenCompanyFromFileAsync();
+            }
         }
 
         private async void InitializeMainWindow()

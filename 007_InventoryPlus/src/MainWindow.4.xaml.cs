@@ -31,7 +31,7 @@ namespace InventoryPlus
             mnuProperties.Click += OpenSettingsFromMenu;
             mnuExist.Click += ClearRecentCache;
             mnuCreateNewCompany.ItemClick += HandleAsyncItemClick;
-            mnuOpenCompany.ItemClick += RefreshCurrentView;
+            mnuOpenCompany.ItemClick += OpenCompanyFromFile;
             mnuOpenCompanyFromServer.ItemClick += ProcessPendingAsync;
             mnuLogin.ItemClick += StartBackgroundSync;
             btnNavigateBack.ItemClick += OnFrameStateItemClick;

@@ -30,6 +30,11 @@ namespace InventoryPlus
             await InitializeCompanyDB();
         }
 
+        private async void OpenCompanyFromFile(object sender, ItemClickEventArgs e)
+        {
+            await OpenCompanyFromFileAsync();
+        }
+
         private async void ProcessPendingAsync(object sender, ItemClickEventArgs e)
         {
             await TryOpenCompanyAsync();

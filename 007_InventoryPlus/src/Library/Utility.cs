@@ -81,7 +81,7 @@ namespace InventoryPlus.Library
 
         private static string currency;
         public static string Currency { get { return currency; } set { currency = value; } }
-        private Dictionary<string, string> attributes;
+        private Dictionary<string, string> attributes = new Dictionary<string, string>();
         public Dictionary<string, string> Attributes { get { return attributes; } set { attributes = value; } }
         private bool isActive;
         public bool IsActive { get { return isActive; } set { isActive = value; } }

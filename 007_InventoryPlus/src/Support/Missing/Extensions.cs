@@ -16,7 +16,8 @@ internal static partial class MissingExtensions {
     public static string DefaultIfEmpty(this string value, string defaultValue) => string.IsNullOrEmpty(value) ? defaultValue : value;
     public static void AddDesignerParameters(this DevExpress.XtraReports.UI.XtraReport value, string reportName) { }   // ReportBuilder.xaml.cs:144
     public static void AddItems(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Generic.List<Business.Data.Items_StockReports> arg0) { if (arg0 != null) value.AddRange(arg0); }   // ProcessReportDelivery.cs:86
-    public static void AddItemsAndSetSelectedItem(this DevExpress.Xpf.Editors.ComboBoxEdit value, dynamic langColl) { }   // frmUsers.xaml.cs:53, frmUsers.xaml.cs:54, frmUsers.xaml.cs:55
+    // fills the list and selects its first entry
+    public static void AddItemsAndSetSelectedItem(this DevExpress.Xpf.Editors.ComboBoxEdit value, dynamic langColl) { value.ItemsSource = (System.Collections.IEnumerable)langColl; value.SelectedIndex = 0; }   // frmUsers.xaml.cs:53, frmUsers.xaml.cs:54, frmUsers.xaml.cs:55
     // the table's rows
     public static System.Collections.Generic.List<dynamic> AsEnumerable(this System.Data.DataTable value) => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(value.Rows));   // Dashboard.xaml.cs:242, Dashboard.xaml.cs:305
     // the items in runs of at most size, in order (120 items by 50: 50, 50, 20)   StockbookReport.xaml.cs:297, GledgerReport.xaml.cs:503, FinancialReportViewModel.cs:805
@@ -58,14 +59,17 @@ internal static partial class MissingExtensions {
     public static dynamic GetEnumIndex(this System.Windows.Controls.Button value) => default;   // SalesEntry.4.xaml.cs:30, SalesEntry.4.xaml.cs:176, SalesEntry.4.xaml.cs:194
     public static dynamic GetGridSetting(this DevExpress.Xpf.Grid.GridControl value, dynamic name) => default;   // PersonIncharge.xaml.cs:141, PersonIncharge.xaml.cs:147, PersonIncharge.xaml.cs:253
     public static dynamic GetGuid(this System.Reflection.Assembly value) => default;   // SingleInstanceGuard.cs:15
-    public static object GetIndex(this int value) => default;   // UsersForgetPassword.xaml.cs:99, UsersForgetPassword.xaml.cs:100, UsersForgetPassword.xaml.cs:107
+    // the id of the security question chosen at this list position (the question lists are numbered from 1), as the
+    // user record keeps it
+    public static object GetIndex(this int value) => (value + 1).ToString();   // UsersForgetPassword.xaml.cs:99, UsersForgetPassword.xaml.cs:100, UsersForgetPassword.xaml.cs:107
     public static Business.Data.Purchase_invoice GetItemAt(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> value, int selectedIndex) => default;   // PurchaseViewModel.3.cs:317
     public static dynamic GetItemSearchFieldValue(this Business.Data.Items value, Business.Data.Constants.ItemSearchField fieldValue) => default;   // InventoryService.2.cs:183, InventoryService.2.cs:199, InventoryService.2.cs:200
     public static object GetLoyaltyBalance(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:44, LoyaltyRedeem.xaml.cs:67
     public static dynamic GetLoyaltyRedeemAmount(this Business.Data.Sales_header value) => default;   // LoyaltyRedeem.xaml.cs:67, LoyaltyRedeem.xaml.cs:76
     // a message of the language's table by key; the tables are not in the repository, so the key (as ResourceText gives it)
     public static string GetMessage(this System.Windows.Markup.XmlLanguage value, string arg0) => ResourceText.Get(arg0);   // Home.5.xaml.cs:104
-    public static dynamic GetString(this string value) => default;   // UsersForgetPassword.xaml.cs:41, UsersForgetPassword.xaml.cs:45, UsersForgetPassword.xaml.cs:45
+    // the text itself ("" for none)
+    public static string GetString(this string value) => value ?? string.Empty;   // UsersForgetPassword.xaml.cs:41, UsersForgetPassword.xaml.cs:45, UsersForgetPassword.xaml.cs:45
     // the text trimmed ("" for none)
     public static string GetTrimmedIfNoString(this string value) => value?.Trim() ?? string.Empty;   // Purchase.9.xaml.cs:64
     public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.17.cs:139

@@ -801,7 +801,8 @@ public static partial class CompanyInfoToDateSetter {
 }
 // CompanyManager   sites: SendEmailDlg.xaml.cs:115
 public static partial class CompanyManager {
-    public static Business.Data.company GetCompanyItem(long arg0) => default;   // SendEmailDlg.xaml.cs:115
+    // the company row of that id
+    public static Business.Data.company GetCompanyItem(long arg0) => System.Linq.Enumerable.FirstOrDefault(Dapper.SqlMapper.Query<Business.Data.company>(InvPlusDbHelper.Instance.Connection, "SELECT * FROM company WHERE company_id = @id", new { id = arg0 }));   // SendEmailDlg.xaml.cs:115
 }
 // CompanyServices   sites: StockbookViewModel.3.cs:120, StockbookViewModel.3.cs:154, StockbookViewModel.3.cs:194
 public static partial class CompanyServices {
@@ -2981,7 +2982,8 @@ public partial class Messages {
 }
 // MessagesHelper   sites: UsersForgetPassword.xaml.cs:69
 public static partial class MessagesHelper {
-    public static void ShowSaveMessage() { }   // UsersForgetPassword.xaml.cs:69
+    // tells the user the change is saved
+    public static void ShowSaveMessage() => System.Windows.MessageBox.Show(ResourceText.Get("MessagesHelper.SaveMessage"), ResourceText.Get("MessagesHelper.Caption"), System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Information);   // UsersForgetPassword.xaml.cs:69
 }
 // MessageType   sites: RepositoryService.4.cs:171, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
 public enum MessageType { Authentication, Heads, Information, Validation }
@@ -3284,8 +3286,10 @@ public static partial class ProductNameProvider {
 }
 // ProjectConstant   sites: Program.cs:75, Program.cs:83
 public static partial class ProjectConstant {
-    public static string ASK_BACKUP_FILE { get; set; }   // Program.cs:75
-    public static string IS_FORCE_UPGRADE { get; set; }   // Program.cs:83
+    // the first argument of a run without a window (Program.IsHelperUse): back up the recent company, or process the queued
+    // online-report requests; an argument is its name
+    public const string ASK_BACKUP_FILE = "ASK_BACKUP_FILE";   // Program.cs:75
+    public const string IS_FORCE_UPGRADE = "IS_FORCE_UPGRADE";   // Program.cs:83
 }
 // ProtectedSettings   sites: RepositoryService.9.cs:273, RepositoryService.9.cs:274
 public static partial class ProtectedSettings {
@@ -4330,7 +4334,8 @@ public partial class UCCompanySettings : System.Windows.Controls.UserControl {
 public partial class UI {
     public static UI Instance { get; set; } = new UI();
     public string DoYouWanttoSaveTheBackupDetails { get; set; }   // UCBackup.xaml.cs:282
-    public string DriveBackUp { get; set; }   // UCBackup.xaml.cs:320, UCBackup.xaml.cs:360, UCBackup.xaml.cs:382
+    // the Drive button's caption while it starts the backup tool (UCBackup.xaml shows it at first)
+    public string DriveBackUp => ResourceText.Get("UI.DriveBackUp");   // UCBackup.xaml.cs:320, UCBackup.xaml.cs:360, UCBackup.xaml.cs:382
     public string MessageBackupDetailsSaved { get; set; }   // UCBackup.xaml.cs:291
     public string MessageBackUpPathIsInvalidPleaseSelectVaildPath { get; set; }   // UCBackup.xaml.cs:279
     public string MessageBackUpScheduleCreated { get; set; }   // UCBackup.xaml.cs:448
@@ -4563,8 +4568,9 @@ public static partial class Windows {
             public partial class InstanceGroup {
                 public GlobalPropertyGroup GlobalProperty { get; set; } = new GlobalPropertyGroup();
                 public partial class GlobalPropertyGroup {
-                    public Business.Data.company company { get; set; }
-                    public dynamic company_id { get; set; }
+                    // the open company (its master data) and its id
+                    public Business.Data.company company => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();
+                    public dynamic company_id => Business.Data.Common.GlobalProperty.CompanyId;
                 }
             }
         }

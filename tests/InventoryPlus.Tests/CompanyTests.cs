@@ -1,0 +1,141 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Security;
+using System.Threading;
+using Business.Data;
+using Dapper;
+using InventoryPlus.Service;
+using InventoryPlus.ViewModel;
+using InvPlusDBProvider;
+using Xunit;
+
+namespace InventoryPlus.Tests
+{
+    /// <summary>
+    /// A company made as "New Company" makes it (MainWindow.InitializeCompanyDB): Initial.idb copied beside the program,
+    /// MainViewModel.UpdateNewCompanyDetails, then the master data loaded as start-up's refresh loads it
+    /// (Utility.RefreshAsync → MasterData.LoadMasterDataAsync; Utility's own steps need WPF).
+    /// </summary>
+    public sealed class NewCompany : IDisposable
+    {
+        public readonly string Path = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "invplus-new-" + Guid.NewGuid().ToString("N") + ".idb");
+
+        public NewCompany()
+        {
+            File.Copy(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Initial.idb"), Path);
+            InvPlusDbHelper.Instance.Close();
+            InvPlusDbHelper.Instance.LastDatabasenameUsed = Path;
+            ViewModelFactory.GetMainViewModel().UpdateNewCompanyDetails("Acme Traders", new DateTime(2024, 4, 1), "1.0", (int)software_type.WholeSaleandRetail, "India");
+            ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
+        }
+
+        public void Dispose()
+        {
+            InvPlusDbHelper.Instance.Close();
+            System.Data.SQLite.SQLiteConnection.ClearAllPools();
+            File.Delete(Path);
+        }
+    }
+
+    public class CompanyTests : IClassFixture<NewCompany>
+    {
+        /// <summary>Signs in as the login window does (UserAuthenticator, then the principal's Login).</summary>
+        private static CustomPrincipal SignIn(string user, string password)
+        {
+            var principal = new CustomPrincipal();
+            Thread.CurrentPrincipal = principal;
+            var authenticator = new UserAuthenticator();
+            authenticator.ClearUserCache();
+            var s = authenticator.Authenticate(user, password);
+            principal.Login($"{s.Id}; {s.Branch_Id}; {s.Default_Loc_Id}; {s.Username}; {s.Email}; {s.LocalCulture}; {DateTime.Now}; {string.Join(",", s.Roles ?? new string[0])}");
+            return principal;
+        }
+
+        [Fact]
+        public void NewCompanyHasItsCompanyRowSettingsAndSystemParameters()
+        {
+            var company = ServiceFactory.MasterData.GetCompanySettings();
+            Assert.Equal("Acme Traders", company.CompanyName);
+            Assert.Equal(new DateTime(2024, 4, 1), company.FiscalYearStart);
+            Assert.NotNull(ServiceFactory.MasterData.GetDefaultSettings());
+            Assert.Single(ServiceFactory.MasterData.GetBranchInfo());
+            Assert.NotNull(GlobalProperties.SystemParameters);
+            Assert.False(GeneralSettings.PropertySettings.Instance.EnableMultipleBranch);
+        }
+
+        [Fact]
+        public void AdminSavesAUserWithARoleWhoThenSignsIn()
+        {
+            Assert.True(SignIn("admin", "admin").IsAdmin);
+            var users = new UsersViewModel();
+            users.NewUser();
+            users.SelectedItem.Username = "clerk";
+            users.SelectedItem.Password = "pw";
+            users.RoleColl.First(r => r.AccessRights == "SalesEntry").IsEnabled = true;
+            users.SaveUser(1);
+
+            Assert.True(SignIn("clerk", "pw").IsInRole("SalesEntry"));
+            Assert.Throws<SecurityException>(() => SignIn("clerk", "wrong"));
+        }
+
+        [Fact]
+        public void UnitAndCategoryAreSavedAndReadBack()
+        {
+            SignIn("admin", "admin");
+            var units = new UnitViewModel();
+            units.OnLoadUnitType();
+            units.SelectedUnitItem.UnitType = "Box";
+            // The save is followed by the unit cache's update on the WPF dispatcher, which Mono does not have.
+            Assert.Throws<FileNotFoundException>(() => units.SaveUnit((int)UpdateTypeEnum.Add));
+            Assert.Contains(RepositoryServiceRouter.Instance.GetUnit_typeAsync("select * from Unit_type").Result, u => u.UnitType == "Box");
+
+            var categories = new ItemsCategoryViewModel();
+            categories.onLoadItemsCategory();
+            categories.SelectedItemCategory.Name = "Food";
+            categories.SaveCategory(1);
+            categories.onLoadItemsCategory();
+            Assert.Contains(categories.ItemsCategories, c => c.Name == "Food");
+        }
+
+        [Fact]
+        public void TwoItemsAreSavedWithTheirRatesAndTheConnectionStaysOpen()
+        {
+            SignIn("admin", "admin");
+            var items = new ItemDetailsViewModel();
+            foreach (var name in new[] { "Rice", "Salt" })
+            {
+                items.SelectedItem = new Items { Name = name };
+                items.SelectedItem.Item_rates = new List<Item_rates> { new Item_rates { Rate = 10 }, new Item_rates { Rate = 12 } };
+                // After the save the item cache is updated on the WPF dispatcher, which Mono does not have.
+                Assert.Throws<FileNotFoundException>(() => items.Save(1));
+            }
+            var saved = RepositoryServiceRouter.Instance.QueryItemsAsyc("select * from Items").Result.ToList();
+            Assert.Equal(new[] { "Rice", "Salt" }, saved.Select(i => i.Name));
+            var sql = new SQLHelperInvPlus(InvPlusDbHelper.Instance, 1);
+            Assert.Equal(new decimal?[] { 10, 12 }, sql.getItem(saved[0].ID).Item_Rates.Select(r => r.Rate));
+            Assert.Equal(System.Data.ConnectionState.Open, InvPlusDbHelper.Instance.Connection.State);
+            Assert.Equal(2, RepositoryServiceRouter.Instance.GetItem_BundleAsync("select * from Items").Result.Count());
+        }
+
+        [Fact]
+        public void ReadersGivenAConditionAloneReadTheirTable()
+        {
+            Assert.Single(RepositoryServiceRouter.Instance.Getdefaults("WHERE company_id = 1"));
+            Assert.Empty(RepositoryServiceRouter.Instance.GetLocations(""));
+            Assert.Empty(RepositoryServiceRouter.Instance.GetBranch_Locations("WHERE Branch_Info_Key=1 AND IsActive=1"));
+        }
+
+        [Fact]
+        public void AuditTrailListsTheAuditRowsOfThePeriod()
+        {
+            InvPlusDbHelper.Instance.Connection.Execute("insert into AuditTrial (company_name, shortnote, operation, created_date, created_user, Description) values ('Acme Traders', 'Settings', 2, '2024-05-02 10:00:00', 'admin', 'Tax changed')");
+            var ledger = new GeneralLedgerViewModel();
+            ledger.GetAllAuditDetails(new DateTime(2024, 5, 1), new DateTime(2024, 5, 31));
+            var row = Assert.Single(ledger.AuditTrialColl);
+            Assert.Equal("Tax changed", row.Description);
+            Assert.Equal("admin", row.User_Name);
+        }
+    }
+}
