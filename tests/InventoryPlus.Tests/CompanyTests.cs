@@ -78,6 +78,13 @@ namespace InventoryPlus.Tests
 
             Assert.True(SignIn("clerk", "pw").IsInRole("SalesEntry"));
             Assert.Throws<SecurityException>(() => SignIn("clerk", "wrong"));
+
+            SignIn("admin", "admin");
+            users.SelectedItem = users.UsersColl.Single(u => u.Username == "clerk");
+            users.RoleColl.First(r => r.AccessRights == "Reports").IsEnabled = true;
+            users.SaveUser(2);
+            var clerk = SignIn("clerk", "pw");
+            Assert.True(clerk.IsInRole("Reports") && clerk.IsInRole("SalesEntry"));
         }
 
         [Fact]

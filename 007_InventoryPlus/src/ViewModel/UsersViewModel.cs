@@ -346,7 +346,7 @@ namespace InventoryPlus.ViewModel
             {
                 SelectedItem.ModifiedBy = Utility.Instance.CurrentIdentity.Id;
                 SelectedItem.ModifiedDate = DateTime.Now;
-                query.Append("WHERE Id = " + SelectedItem.Id);
+                query.Append("DELETE FROM UsersRole WHERE UserID = " + SelectedItem.Id);
 
                 SelectedItem.UsersRole = RoleColl.Where(s => s.IsEnabled == true).ToList();
                 SelectedItem.UsersRole.ForEach(s => UserHelper.UpdateUserRole(s, SelectedItem.Id));

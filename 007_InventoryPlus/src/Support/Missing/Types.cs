@@ -4377,7 +4377,8 @@ public static partial class UploadValueGetter {
 public enum UserAccessIds { Approve_Sales_Invoice }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
 // UserHelper   sites: UsersViewModel.cs:352
 public static partial class UserHelper {
-    public static dynamic UpdateUserRole(Business.Data.UsersRole s, long id) => default;   // UsersViewModel.cs:352
+    // gives the role to the user of that id (the save then writes it under the user)
+    public static Business.Data.UsersRole UpdateUserRole(Business.Data.UsersRole s, long id) { s.Users_ID = id; return s; }   // UsersViewModel.cs:352
 }
 // UserMessages   sites: SalesDetails.xaml.cs:260, SalesDetails.xaml.cs:260, SalesDetails.xaml.cs:272
 public static partial class UserMessages {
