@@ -88,6 +88,23 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ForgottenPasswordIsReplaced()
+        {
+            // The login window offers it before anyone is signed in.
+            Thread.CurrentPrincipal = new CustomPrincipal();
+            var users = new UsersViewModel();
+            try
+            {
+                Assert.True(users.UpdatePassword(1, "n3w"));
+                Assert.True(SignIn("admin", "n3w").IsAdmin);
+            }
+            finally
+            {
+                users.UpdatePassword(1, "admin");
+            }
+        }
+
+        [Fact]
         public void UnitAndCategoryAreSavedAndReadBack()
         {
             SignIn("admin", "admin");

@@ -974,7 +974,7 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public string AuthenticationType => "InventoryPlus";
     public long BranchId { get; set; }   // ItemsCategoryViewModel.cs:125, ItemsCategoryViewModel.cs:143, ItemsCategoryViewModel.cs:170
     public long EmployeeId { get; set; }   // PriceInformationDlg.xaml.cs:66, PriceInformationDlg.xaml.cs:107
-    public dynamic Id { get; set; }   // StockVerificationViewModel.cs:191, StockVerificationViewModel.cs:193, StockVerificationViewModel.cs:251
+    public long Id { get; set; }   // StockVerificationViewModel.cs:191, StockVerificationViewModel.cs:193, StockVerificationViewModel.cs:251
     public object ID { get; set; }   // VoucherViewModel.5.cs:38
     public bool IsAuthenticated { get; set; }   // SyncService.cs:88
     public long LoginUserId { get; set; }   // DiscountViewModel.cs:233, DiscountViewModel.cs:237, DiscountViewModel.cs:298
