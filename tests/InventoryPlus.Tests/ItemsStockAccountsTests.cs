@@ -1,5 +1,4 @@
 using System;
-using System.IO;
 using System.Linq;
 using System.Threading;
 using Business.Data;
@@ -11,55 +10,25 @@ using Xunit;
 
 namespace InventoryPlus.Tests
 {
-    /// <summary>
-    /// A new company as the program makes one: Initial.idb copied, the company set up, its master data loaded; two items
-    /// with a unit.
-    /// </summary>
-    public sealed class NewCompany : IDisposable
+    public class ItemsStockAccountsTests : IClassFixture<NewCompany>
     {
-        public readonly string Path = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "invplus-new-" + Guid.NewGuid().ToString("N") + ".idb");
-        public readonly long Unit, Rice, Salt;
+        private readonly long Rice, Salt;
 
-        public NewCompany()
+        /// <summary>On the new company (CompanyTests' NewCompany): the administrator signed in as the login window signs a
+        /// user in, and two items with a unit (SaveItems ends in the items' WPF cache, which Mono cannot load: the rows are
+        /// written as it writes them).</summary>
+        public ItemsStockAccountsTests(NewCompany company)
         {
-            File.Copy(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Initial.idb"), Path);
-            InvPlusDbHelper.Instance.LastDatabasenameUsed = Path;
-            ViewModelFactory.GetMainViewModel().UpdateNewCompanyDetails("Acme Traders", new DateTime(2024, 4, 1), "2.4.7.3", 7, "India");
-            ServiceFactory.MasterData.LoadMasterDataAsync(true).Wait();
-            Unit = RepositoryServiceRouter.Instance.SaveUnitType(false, "", new Unit_type { UnitType = "Kg", Name = "Kg" }, "");
-            // (SaveItems ends in the items' WPF cache, which Mono cannot load: the rows are written as it writes them)
-            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
-            {
-                Rice = connection.Insert<long, Items>(new Items { Name = "Rice", UnitId = Unit });
-                Salt = connection.Insert<long, Items>(new Items { Name = "Salt", UnitId = Unit });
-            }
-        }
-
-        /// <summary>The administrator, signed in as the login window signs a user in.</summary>
-        public static void SignIn()
-        {
+            InvPlusDbHelper.Instance.LastDatabasenameUsed = company.Path;
             var principal = new CustomPrincipal();
             Thread.CurrentPrincipal = principal;
             principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator,AddNewItem,EditItems,DeleteItems,Inventory,DeleteBOMItem");
-        }
-
-        public void Dispose()
-        {
-            InvPlusDbHelper.Instance.Close();
-            System.Data.SQLite.SQLiteConnection.ClearAllPools();
-            File.Delete(Path);
-        }
-    }
-
-    public class ItemsStockAccountsTests : IClassFixture<NewCompany>
-    {
-        private readonly NewCompany company;
-
-        public ItemsStockAccountsTests(NewCompany company)
-        {
-            this.company = company;
-            InvPlusDbHelper.Instance.LastDatabasenameUsed = company.Path;
-            NewCompany.SignIn();
+            long unit = RepositoryServiceRouter.Instance.SaveUnitType(false, "", new Unit_type { UnitType = "Kg", Name = "Kg" }, "");
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+            {
+                Rice = connection.Insert<long, Items>(new Items { Name = "Rice", UnitId = unit });
+                Salt = connection.Insert<long, Items>(new Items { Name = "Salt", UnitId = unit });
+            }
         }
 
         [Fact]
@@ -83,13 +52,13 @@ namespace InventoryPlus.Tests
         public void BundleKeepsItsItems()
         {
             var bundle = new Item_Bundle { Name = "Kitchen pack" };
-            bundle.Item_Bundle_Details.Add(new Item_Bundle_Details { Item_Id = company.Rice, qty = 2 });
-            bundle.Item_Bundle_Details.Add(new Item_Bundle_Details { Item_Id = company.Salt, qty = 1 });
+            bundle.Item_Bundle_Details.Add(new Item_Bundle_Details { Item_Id = Rice, qty = 2 });
+            bundle.Item_Bundle_Details.Add(new Item_Bundle_Details { Item_Id = Salt, qty = 1 });
             RepositoryServiceRouter.Instance.SaveNewItemBundle(bundle, "");
 
             var items = RepositoryServiceRouter.Instance.GetItem_Bundle_Details("select * from Item_Bundle_Details where Item_Bundle_Id = " + bundle.Id);
-            Assert.Equal(new[] { company.Rice, company.Salt }, items.Select(d => d.Item_Id));
-            Assert.Equal("Rice", BranchSqlHelper.Instance.GetItemById(company.Rice).Name);
+            Assert.Equal(new[] { Rice, Salt }, items.Select(d => d.Item_Id));
+            Assert.Equal("Rice", BranchSqlHelper.Instance.GetItemById(Rice).Name);
         }
 
         [Fact]
@@ -99,19 +68,19 @@ namespace InventoryPlus.Tests
             vm.onLoadBOM();
             vm.NewBOM();
             vm.SelectedBOMItem.Name = "Salted rice";
-            vm.BOMDetailsSource.Add(new BOM_Details { Item_Id = company.Rice, Quantity = 2 });
-            vm.BOMDetailsSource.Add(new BOM_Details { Item_Id = company.Salt, Quantity = 1 });
-            vm.BOMDetailsDestination.Add(new BOM_Details { Item_Id = company.Rice, Quantity = 3 });
+            vm.BOMDetailsSource.Add(new BOM_Details { Item_Id = Rice, Quantity = 2 });
+            vm.BOMDetailsSource.Add(new BOM_Details { Item_Id = Salt, Quantity = 1 });
+            vm.BOMDetailsDestination.Add(new BOM_Details { Item_Id = Rice, Quantity = 3 });
             vm.SaveBOM(Constants._INSERT_);
 
             vm.SelectedBOMItem = vm.BOMHeaders.Single(b => b.Name == "Salted rice");
-            Assert.Equal(new[] { company.Rice, company.Salt }, vm.BOMDetailsSource.Select(d => d.Item_Id));
+            Assert.Equal(new[] { Rice, Salt }, vm.BOMDetailsSource.Select(d => d.Item_Id));
             Assert.Equal(3, vm.BOMDetailsDestination.Single().Quantity);
 
             vm.BOMDetailsSource.RemoveAt(1);
             vm.SaveBOM(Constants._UPDATE_);
             vm.SelectedBOMItem = vm.BOMHeaders.Single(b => b.Name == "Salted rice");
-            Assert.Equal(company.Rice, vm.BOMDetailsSource.Single().Item_Id);
+            Assert.Equal(Rice, vm.BOMDetailsSource.Single().Item_Id);
 
             vm.SaveBOM(Constants._DELETE_);
             Assert.DoesNotContain(vm.BOMHeaders, b => b.Name == "Salted rice");
@@ -143,16 +112,31 @@ namespace InventoryPlus.Tests
         public void OlderCompanyFileIsMigratedToThisVersion()
         {
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
-            {
                 Assert.Equal(2040703L, connection.ExecuteScalar<long>("PRAGMA user_version"));
-                // a file of the version before: without the columns this version's section adds
-                connection.Execute("ALTER TABLE BOM_Details DROP COLUMN LocationOrder; ALTER TABLE Users DROP COLUMN Name; ALTER TABLE BOM_Header DROP COLUMN IsActive; PRAGMA user_version = 0");
+
+            // a file of the version before: the schema script without this version's section
+            string script = SqlTemplateReader.ReadEmbeddedSqlTemplate("InventoryPlusTable.sqlite");
+            string older = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "invplus-old-" + Guid.NewGuid().ToString("N") + ".idb");
+            string current = InvPlusDbHelper.Instance.LastDatabasenameUsed;
+            InvPlusDbHelper.Instance.Close();
+            InvPlusDbHelper.Instance.LastDatabasenameUsed = older;
+            try
+            {
+                using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                    connection.Execute(script.Substring(0, script.IndexOf("-- 2.4.7.3:")));
+                DatabaseMigrator.Instance.MigrateAsync(null).Wait();
+                using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                {
+                    Assert.Equal(2040703L, connection.ExecuteScalar<long>("PRAGMA user_version"));
+                    Assert.Contains("LocationOrder", connection.Query<string>("select name from pragma_table_info('BOM_Details')"));
+                }
             }
-            DatabaseMigrator.Instance.MigrateAsync(null).Wait();
-            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+            finally
             {
-                Assert.Equal(2040703L, connection.ExecuteScalar<long>("PRAGMA user_version"));
-                Assert.Contains("LocationOrder", connection.Query<string>("select name from pragma_table_info('BOM_Details')"));
+                InvPlusDbHelper.Instance.Close();
+                System.Data.SQLite.SQLiteConnection.ClearAllPools();
+                InvPlusDbHelper.Instance.LastDatabasenameUsed = current;
+                System.IO.File.Delete(older);
             }
         }
     }

@@ -811,7 +811,8 @@ public static partial class CompanyInfoToDateSetter {
 }
 // CompanyManager   sites: SendEmailDlg.xaml.cs:115
 public static partial class CompanyManager {
-    public static Business.Data.company GetCompanyItem(long arg0) => default;   // SendEmailDlg.xaml.cs:115
+    // the company row of that id
+    public static Business.Data.company GetCompanyItem(long arg0) => System.Linq.Enumerable.FirstOrDefault(Dapper.SqlMapper.Query<Business.Data.company>(InvPlusDbHelper.Instance.Connection, "SELECT * FROM company WHERE company_id = @id", new { id = arg0 }));   // SendEmailDlg.xaml.cs:115
 }
 // CompanyServices   sites: StockbookViewModel.3.cs:120, StockbookViewModel.3.cs:154, StockbookViewModel.3.cs:194
 public static partial class CompanyServices {
@@ -980,7 +981,7 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public string AuthenticationType => "InventoryPlus";
     public long BranchId { get; set; }   // ItemsCategoryViewModel.cs:125, ItemsCategoryViewModel.cs:143, ItemsCategoryViewModel.cs:170
     public long EmployeeId { get; set; }   // PriceInformationDlg.xaml.cs:66, PriceInformationDlg.xaml.cs:107
-    public dynamic Id { get; set; }   // StockVerificationViewModel.cs:191, StockVerificationViewModel.cs:193, StockVerificationViewModel.cs:251
+    public long Id { get; set; }   // StockVerificationViewModel.cs:191, StockVerificationViewModel.cs:193, StockVerificationViewModel.cs:251
     public object ID { get; set; }   // VoucherViewModel.5.cs:38
     public bool IsAuthenticated { get; set; }   // SyncService.cs:88
     public long LoginUserId { get; set; }   // DiscountViewModel.cs:233, DiscountViewModel.cs:237, DiscountViewModel.cs:298
@@ -2991,7 +2992,8 @@ public partial class Messages {
 }
 // MessagesHelper   sites: UsersForgetPassword.xaml.cs:69
 public static partial class MessagesHelper {
-    public static void ShowSaveMessage() { }   // UsersForgetPassword.xaml.cs:69
+    // tells the user the change is saved
+    public static void ShowSaveMessage() => System.Windows.MessageBox.Show(ResourceText.Get("MessagesHelper.SaveMessage"), ResourceText.Get("MessagesHelper.Caption"), System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Information);   // UsersForgetPassword.xaml.cs:69
 }
 // MessageType   sites: RepositoryService.4.cs:171, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
 public enum MessageType { Authentication, Heads, Information, Validation }
@@ -3294,8 +3296,10 @@ public static partial class ProductNameProvider {
 }
 // ProjectConstant   sites: Program.cs:75, Program.cs:83
 public static partial class ProjectConstant {
-    public static string ASK_BACKUP_FILE { get; set; }   // Program.cs:75
-    public static string IS_FORCE_UPGRADE { get; set; }   // Program.cs:83
+    // the first argument of a run without a window (Program.IsHelperUse): back up the recent company, or process the queued
+    // online-report requests; an argument is its name
+    public const string ASK_BACKUP_FILE = "ASK_BACKUP_FILE";   // Program.cs:75
+    public const string IS_FORCE_UPGRADE = "IS_FORCE_UPGRADE";   // Program.cs:83
 }
 // ProtectedSettings   sites: RepositoryService.9.cs:273, RepositoryService.9.cs:274
 public static partial class ProtectedSettings {
@@ -4282,7 +4286,8 @@ public static partial class TypeOfVoucher {
 public partial class UI {
     public static UI Instance { get; set; } = new UI();
     public string DoYouWanttoSaveTheBackupDetails { get; set; }   // UCBackup.xaml.cs:282
-    public string DriveBackUp { get; set; }   // UCBackup.xaml.cs:320, UCBackup.xaml.cs:360, UCBackup.xaml.cs:382
+    // the Drive button's caption while it starts the backup tool (UCBackup.xaml shows it at first)
+    public string DriveBackUp => ResourceText.Get("UI.DriveBackUp");   // UCBackup.xaml.cs:320, UCBackup.xaml.cs:360, UCBackup.xaml.cs:382
     public string MessageBackupDetailsSaved { get; set; }   // UCBackup.xaml.cs:291
     public string MessageBackUpPathIsInvalidPleaseSelectVaildPath { get; set; }   // UCBackup.xaml.cs:279
     public string MessageBackUpScheduleCreated { get; set; }   // UCBackup.xaml.cs:448
@@ -4324,7 +4329,8 @@ public static partial class UploadValueGetter {
 public enum UserAccessIds { Approve_Sales_Invoice }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
 // UserHelper   sites: UsersViewModel.cs:352
 public static partial class UserHelper {
-    public static dynamic UpdateUserRole(Business.Data.UsersRole s, long id) => default;   // UsersViewModel.cs:352
+    // gives the role to the user of that id (the save then writes it under the user)
+    public static Business.Data.UsersRole UpdateUserRole(Business.Data.UsersRole s, long id) { s.Users_ID = id; return s; }   // UsersViewModel.cs:352
 }
 // UserMessages   sites: SalesDetails.xaml.cs:260, SalesDetails.xaml.cs:260, SalesDetails.xaml.cs:272
 public static partial class UserMessages {
@@ -4524,8 +4530,9 @@ public static partial class Windows {
             public partial class InstanceGroup {
                 public GlobalPropertyGroup GlobalProperty { get; set; } = new GlobalPropertyGroup();
                 public partial class GlobalPropertyGroup {
-                    public Business.Data.company company { get; set; }
-                    public dynamic company_id { get; set; }
+                    // the open company (its master data) and its id
+                    public Business.Data.company company => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();
+                    public dynamic company_id => Business.Data.Common.GlobalProperty.CompanyId;
                 }
             }
         }
