@@ -54,9 +54,10 @@ public static partial class ActivateInformation {
 // Activation   sites: AccountInfoViewModel.cs:70, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:157
 public static partial class Activation {
     public static ICompanyGroup ICompany { get; set; } = new ICompanyGroup();   // AccountInfoViewModel.cs:70, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:157
+    // the open company (its id is read when its master data loads) and the signed-in user
     public partial class ICompanyGroup {
-        public dynamic CompanyId { get; set; }
-        public dynamic CompanyUserId { get; set; }
+        public long CompanyId => Business.Data.Common.GlobalProperty.CompanyId;
+        public long CompanyUserId => (System.Threading.Thread.CurrentPrincipal as CustomPrincipal)?.UserId ?? 0;
     }
 }
 // AddEditFlags   sites: FileTemplateDlg.xaml.cs:50, FileTemplateDlg.xaml.cs:110, FileTemplateDlg.xaml.cs:114
@@ -69,7 +70,8 @@ public static partial class AddressText {
 // AppConstants   sites: MainViewModel.cs:61, MainViewModel.cs:69
 public partial class AppConstants {
     public static AppConstants Instance { get; set; } = new AppConstants();
-    public string ModifiedDate { get; set; }   // MainViewModel.cs:61, MainViewModel.cs:69
+    // the time of the change, as the company database keeps times
+    public string ModifiedDate => System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:61, MainViewModel.cs:69
 }
 // AppConfigHelper   sites: Utility.7.cs:73
 // the item OnAllItemsChangedTrigger reports after the whole list was reloaded: none in particular
@@ -282,7 +284,8 @@ public partial class BaseViewModel {
 public partial class Bill {
     public static Bill Instance { get; set; } = new Bill();
     public string CheckForStringPattern(string cusaddress) => default;   // StockbookViewModel.6.cs:152
-    public static dynamic CheckInclusionZero(string condition) => default;   // StockbookViewModel.6.cs:133, StockbookViewModel.6.cs:142
+    // the report's condition joined to its "where 1 = 1" (nothing when there is none)
+    public static string CheckInclusionZero(string condition) => string.IsNullOrWhiteSpace(condition) ? "" : " and " + condition;   // StockbookViewModel.6.cs:133, StockbookViewModel.6.cs:142
 }
 // BillAmountDetail   sites: WhatsAppUtility.cs:92, WhatsAppUtility.cs:331
 public static partial class BillAmountDetail {
@@ -356,7 +359,10 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     public System.Collections.Generic.List<Business.Data.Items_StockReports> GetStockReports(Business.Data.Items item, System.DateTime fromDate, System.DateTime toDate, string locationSelected) => getStockValueByItem(item, fromDate, toDate, locationSelected);   // StockbookViewModel.7.cs:438
     public System.Collections.Generic.List<Business.Data.clsTaxReport> GetTaxReports(System.DateTime fromDate, System.DateTime toDate, bool groupByHSNCode) => getTaxReports(fromDate, toDate, groupByHSNCode);   // GeneralLedgerViewModel.2.cs:23
     public bool IsValidCompanyFile(string fileName, bool moveToNextFy, string connectionString) => CheckValidFinancialYearFileSelected(fileName, moveToNextFy, connectionString);   // FinancialYearWizard.xaml.cs:236, FinancialYearWizard.xaml.cs:263, FinancialYearWizard.xaml.cs:291
-    public string ItemTransactionsQuery { get; set; }   // ItemDetailsViewModel.cs:878
+    // the purchase lines of item {0} with the unique batch {1} in invoices other than the one condition {2} names
+    // (a line stands under its header's h_id in PurchaseInvoiceID)
+    public string ItemTransactionsQuery => "select Purchase_invoice.* from Purchase_invoice inner join Purchase_header on h_id = PurchaseInvoiceID"
+        + " where ItemID = {0} and Unique_BatchNo = '{1}' and not ({2})";   // ItemDetailsViewModel.cs:878
     public string MemTenant { get; set; }   // InventoryService.8.cs:63, InventoryService.8.cs:63
     // switches the helper to another branch
     public void Reset(int branchId) => SetBranchId(branchId);   // FinancialYearWizard.xaml.cs:564, FinancialYearWizard.xaml.cs:594, FinancialYearWizard.xaml.cs:627
@@ -394,11 +400,13 @@ public static partial class Extentions {
 namespace Business.Data {
 public static partial class Helper {
     public static string EscapeSqlString(string compName) => compName?.Replace("'", "''");   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
-    public static GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup();   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
+    // the saved price category's key, the id its sync entry carries
+    public static GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup { surrogate_key = selectedPriceInformations.Id };   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
     public partial class GetSurrogatePriceInformationGroup {
-        public dynamic surrogate_key { get; set; }
+        public long surrogate_key { get; set; }
     }
-    public static dynamic PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => default;   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
+    // the price category as the audit trail names it
+    public static string PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Id + " " + selectedPriceInformations.Name;   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
     public static dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.9.cs:269, RepositoryService.9.cs:270
 }
 }
@@ -417,10 +425,8 @@ public static partial class Product {
 // Business.Data.Report   sites: ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
 namespace Business.Data {
 public static partial class Report {
-    public static Report_TypeGroup Report_Type { get; set; } = new Report_TypeGroup();   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
-    public partial class Report_TypeGroup {
-        public dynamic WorkOrders { get; set; }
-    }
+    // the report types of print layouts: work orders are type 10 (the work-order report's default layout)
+    public enum Report_Type { WorkOrders = 10 }   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
 }
 }
 // Business.Data.Resources   sites: ReportSchedulingOptionDlg.xaml.cs:67, ReportSchedulingOptionDlg.xaml.cs:80
@@ -480,7 +486,8 @@ public partial class BusinessLogics {
 }
 // BusinessVariables   sites: GeneralLedgerViewModel.cs:437
 public static partial class BusinessVariables {
-    public static string currentBranchId { get; set; }   // GeneralLedgerViewModel.cs:437
+    // the branch of this session (the audit trail lists its rows)
+    public static string currentBranchId => UserSession.Current.BranchId.ToString();   // GeneralLedgerViewModel.cs:437
 }
 // Bussinesstype   sites: SalesDetails.xaml.cs:114, SalesDetails.xaml.cs:120, SalesDetails.xaml.cs:128
 public static partial class Bussinesstype {
@@ -533,11 +540,12 @@ public static partial class ClassUtils {
     public static string FilterString(string clearTextPassword) => clearTextPassword;   // UserAuthenticator.cs:33
 }
 // ClientHelper   sites: SalesEntry.7.xaml.cs:175, SalesEntry.7.xaml.cs:175, SalesEntry.7.xaml.cs:178
+// arithmetic on the nullable amounts of a sales line (a missing amount counts as 0), rounded to the company's decimals
 public static partial class ClientHelper {
-    public static dynamic DivideOperator(decimal? arg0, int arg1) => default;   // SalesEntry.7.xaml.cs:175
-    public static decimal? MultiplyOperator(decimal? gross, dynamic arg1) => default;   // SalesEntry.7.xaml.cs:175
-    public static decimal? RoundValue(decimal? arg0) => default;   // SalesEntry.7.xaml.cs:180
-    public static decimal? SubtractOperator(decimal? gross, decimal? arg1) => default;   // SalesEntry.7.xaml.cs:178
+    public static decimal? DivideOperator(decimal? arg0, int arg1) => (arg0 ?? 0) / arg1;   // SalesEntry.7.xaml.cs:175
+    public static decimal? MultiplyOperator(decimal? gross, decimal? arg1) => (gross ?? 0) * (arg1 ?? 0);   // SalesEntry.7.xaml.cs:175
+    public static decimal? RoundValue(decimal? arg0) => System.Math.Round(arg0 ?? 0, SessionState.Current.Company.Decimal_Places, System.MidpointRounding.AwayFromZero);   // SalesEntry.7.xaml.cs:180
+    public static decimal? SubtractOperator(decimal? gross, decimal? arg1) => (gross ?? 0) - (arg1 ?? 0);   // SalesEntry.7.xaml.cs:178
 }
 // ClientMessageResource   sites: TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:215, TradersDlg.xaml.cs:215
 public static partial class ClientMessageResource {
@@ -651,7 +659,7 @@ namespace Common.Utilities {
 public static partial class Global {
     public static long BankAccountGroupId { get; set; }   // SettingsViewModel.cs:289
     public static long CashAccountGroupId { get; set; }   // SettingsViewModel.cs:295
-    public static string CurrentCompanyId { get; set; }   // SettingsViewModel.cs:490, SettingsViewModel.cs:506
+    public static string CurrentCompanyId => GlobalProperty.CompanyId.ToString();   // SettingsViewModel.cs:490, SettingsViewModel.cs:506
     public static long ExpenseGroupId { get; set; }   // SettingsViewModel.cs:291
     public static long IncomeGroupId { get; set; }   // SettingsViewModel.cs:293
     public static long PurchaseGroupId { get; set; }   // SettingsViewModel.cs:296
@@ -755,11 +763,15 @@ public static partial class CommonPhrases {
     public static string sWarningNewGroup => ResourceText.Get("CommonPhrases.sWarningNewGroup");   // ItemsGroups.xaml.cs:214
 }
 // Commons   sites: PurchaseImport.xaml.cs:40, PurchaseImport.xaml.cs:41, PurchaseImport.xaml.cs:137
+// the import grid's columns and rows, the program's message caption, a file opened by its program
 public static partial class Commons {
-    public static void Allocate(DevExpress.Xpf.Grid.GridControl grdPurchaseImport, System.Collections.Generic.List<Business.Data.Purchase_invoice> objPurcahse) { }   // PurchaseImport.xaml.cs:41
-    public static void ClearGridColumns(DevExpress.Xpf.Grid.GridControl grdPurchaseImport) { }   // PurchaseImport.xaml.cs:40
-    public static string GetMessageBoxCaption() => default;   // PurchaseImport.xaml.cs:137, PurchaseImport.xaml.cs:170
-    public static void OpenFile(string fileName) { }   // PurchaseImport.xaml.cs:241
+    public static void Allocate(DevExpress.Xpf.Grid.GridControl grdPurchaseImport, System.Collections.Generic.List<Business.Data.Purchase_invoice> objPurcahse) {   // PurchaseImport.xaml.cs:41
+        grdPurchaseImport.AutoGenerateColumns = DevExpress.Xpf.Grid.AutoGenerateColumnsMode.AddNew;
+        grdPurchaseImport.ItemsSource = objPurcahse;
+    }
+    public static void ClearGridColumns(DevExpress.Xpf.Grid.GridControl grdPurchaseImport) => grdPurchaseImport.Columns.Clear();   // PurchaseImport.xaml.cs:40
+    public static string GetMessageBoxCaption() => "InventoryPlus";   // PurchaseImport.xaml.cs:137, PurchaseImport.xaml.cs:170
+    public static void OpenFile(string fileName) => System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(fileName) { UseShellExecute = true });   // PurchaseImport.xaml.cs:241
 }
 // CommonSetings   sites: RepositoryService.4.cs:356, RepositoryService.4.cs:372
 public partial class CommonSetings {
@@ -799,7 +811,8 @@ public static partial class CompanyInfoToDateSetter {
 }
 // CompanyManager   sites: SendEmailDlg.xaml.cs:115
 public static partial class CompanyManager {
-    public static Business.Data.company GetCompanyItem(long arg0) => default;   // SendEmailDlg.xaml.cs:115
+    // the company row of that id
+    public static Business.Data.company GetCompanyItem(long arg0) => System.Linq.Enumerable.FirstOrDefault(Dapper.SqlMapper.Query<Business.Data.company>(InvPlusDbHelper.Instance.Connection, "SELECT * FROM company WHERE company_id = @id", new { id = arg0 }));   // SendEmailDlg.xaml.cs:115
 }
 // CompanyServices   sites: StockbookViewModel.3.cs:120, StockbookViewModel.3.cs:154, StockbookViewModel.3.cs:194
 public static partial class CompanyServices {
@@ -865,7 +878,8 @@ public static partial class ConfirmCaption {
 }
 // ConnectionFactory   sites: RepositoryService.3.cs:21, RepositoryService.3.cs:65, RepositoryService.3.cs:76
 public static partial class ConnectionFactory {
-    public static System.Data.IDbConnection GetInstance(dynamic dBConnectionString) => default;   // RepositoryService.3.cs:21, RepositoryService.3.cs:65, RepositoryService.3.cs:76
+    // an open connection to the company database (the setting names no other database; the callers begin a transaction on it)
+    public static System.Data.IDbConnection GetInstance(dynamic dBConnectionString) => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.3.cs:21, RepositoryService.3.cs:65, RepositoryService.3.cs:76
 }
 // Connstr   sites: Home.xaml.cs:222
 public static partial class Connstr {
@@ -912,8 +926,10 @@ public static partial class Core {
 }
 // CoreDBContext   sites: AnalysisViewModel.cs:106, AnalysisViewModel.cs:112, AnalysisViewModel.cs:125
 public static partial class CoreDBContext {
-    public static System.Data.IDbConnection DBConnection { get; set; }   // AnalysisViewModel.cs:125, AnalysisViewModel.cs:130, AnalysisViewModel.cs:137
-    public static System.Collections.Generic.List<Business.Data.ChoiceList> ToChoiceList() => default;   // AnalysisViewModel.cs:106, AnalysisViewModel.cs:112
+    // the company database the analysis reports read
+    public static System.Data.IDbConnection DBConnection => InvPlusDbHelper.Instance.DBConnection;   // AnalysisViewModel.cs:125, AnalysisViewModel.cs:130, AnalysisViewModel.cs:137
+    // a new choice list, which the analysis view model fills with its report types
+    public static System.Collections.Generic.List<Business.Data.ChoiceList> ToChoiceList() => new System.Collections.Generic.List<Business.Data.ChoiceList>();   // AnalysisViewModel.cs:106, AnalysisViewModel.cs:112
 }
 // cos   sites: 
 public static partial class cos {
@@ -951,11 +967,6 @@ public static partial class Custom_Field_Page {
 }
 // CustomerID   sites: SalesEntry.14.xaml.cs:47, SalesEntry.14.xaml.cs:56
 public enum CustomerID { Cash }
-// CustomersDlg   sites: MainWindow.2.xaml.cs:363
-public partial class CustomersDlg {
-    public InventoryPlus.MainWindow Owner { get; set; }   // MainWindow.2.xaml.cs:364
-    public void Show() { }   // MainWindow.2.xaml.cs:365
-}
 // CustomersImport   sites: TradersDlg.xaml.cs:402
 public partial class CustomersImport {
     public void ShowDialog() { }   // TradersDlg.xaml.cs:402
@@ -970,20 +981,21 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public string AuthenticationType => "InventoryPlus";
     public long BranchId { get; set; }   // ItemsCategoryViewModel.cs:125, ItemsCategoryViewModel.cs:143, ItemsCategoryViewModel.cs:170
     public long EmployeeId { get; set; }   // PriceInformationDlg.xaml.cs:66, PriceInformationDlg.xaml.cs:107
-    public dynamic Id { get; set; }   // StockVerificationViewModel.cs:191, StockVerificationViewModel.cs:193, StockVerificationViewModel.cs:251
+    public long Id { get; set; }   // StockVerificationViewModel.cs:191, StockVerificationViewModel.cs:193, StockVerificationViewModel.cs:251
     public object ID { get; set; }   // VoucherViewModel.5.cs:38
     public bool IsAuthenticated { get; set; }   // SyncService.cs:88
     public long LoginUserId { get; set; }   // DiscountViewModel.cs:233, DiscountViewModel.cs:237, DiscountViewModel.cs:298
     public long MachineId { get; set; }   // RepositoryService.8.cs:49
     public string MainLoc_FK { get; set; }   // BOMItemsViewModel.cs:150
     public string Name { get; set; }   // PropertySettings.cs:116, PurchaseViewModel.6.cs:21, SalesViewModel.13.cs:26
-    public dynamic UserId { get; set; }   // MainWindow.5.xaml.cs:199, MainWindow.5.xaml.cs:220, EstimationViewModel.cs:417
+    public long UserId { get; set; }   // MainWindow.5.xaml.cs:199, MainWindow.5.xaml.cs:220, EstimationViewModel.cs:417
     public long UserID { get; set; }   // MainViewModel.5.cs:72, SchedulingViewModel.cs:440, FinancialYearWizard.xaml.cs:851
     public string UserInfoKey { get; set; }   // LocationsViewModel.cs:210, LocationsViewModel.cs:233, LocationsViewModel.cs:264
 }
 // CustomizedFieldsGlobalStatic   sites: AttributeEngineService.cs:110, AttributeEngineService.cs:347
 public static partial class CustomizedFieldsGlobalStatic {
-    public static char CustomizedFieldsD { get; set; }   // AttributeEngineService.cs:110
+    // the mark between the options of a multi-value attribute ("opt1∂opt2", AttributeEngineService.cs:103)
+    public static char CustomizedFieldsD { get; set; } = '∂';   // AttributeEngineService.cs:110
     public static object PlaceholderTag { get; set; }   // AttributeEngineService.cs:347
 }
 // CustomizeLabelPage   sites: ReportMoreDlg.xaml.cs:187, ReportMoreDlg.xaml.cs:187, ReportMoreDlg.xaml.cs:191
@@ -1146,13 +1158,6 @@ public static partial class DataBase {
     public static long CompID { get; set; }   // VoucherViewModel.4.cs:86, VoucherViewModel.4.cs:107, VoucherViewModel.4.cs:165
     public static long GetBranchLedgerHead() => default;   // VoucherViewModel.4.cs:82, VoucherViewModel.4.cs:82, VoucherViewModel.4.cs:159
 }
-// DataBaseHandler   sites: 
-public partial class DataBaseHandler {
-    public InventoryVaultGroup InventoryVault { get; set; } = new InventoryVaultGroup();   // GeneralLedgerViewModel.cs:294, GeneralLedgerViewModel.cs:297, GeneralLedgerViewModel.cs:304
-    public partial class InventoryVaultGroup {
-        public System.Data.IDbConnection db { get; set; }
-    }
-}
 // DataBaseHelper   sites: SalesViewModel.2.cs:160, SalesViewModel.2.cs:179, SalesViewModel.2.cs:186
 public static partial class DataBaseHelper {
     public static System.Threading.Tasks.Task GetMultipleMRPAndMaximumDiscount(System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> salesInvoice) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.2.cs:186
@@ -1291,9 +1296,10 @@ public static partial class DateWiseQuery {
     }
 }
 // DBAction   sites: SalesQuickLink.xaml.cs:88, SalesQuickLink.xaml.cs:118
+// the save types SaveSalesQuicklink acts on: 1 writes the link anew, 2 deletes it
 public static partial class DBAction {
-    public static int Del { get; set; }   // SalesQuickLink.xaml.cs:88
-    public static int Upd { get; set; }   // SalesQuickLink.xaml.cs:118
+    public const int Del = 2;   // SalesQuickLink.xaml.cs:88
+    public const int Upd = 1;   // SalesQuickLink.xaml.cs:118
 }
 // DBFieldName   sites: AccountInfoViewModel.cs:157, AccountInfoViewModel.cs:173, AccountInfoViewModel.cs:267
 public static partial class DBFieldName {
@@ -1324,7 +1330,8 @@ public static partial class DbQueryExpression {
 }
 // DBSqlConnectionFactory   sites: RepositoryService.11.cs:36, RepositoryService.11.cs:87
 public static partial class DBSqlConnectionFactory {
-    public static System.Data.IDbConnection GetSalesConnection() => default;   // RepositoryService.11.cs:36, RepositoryService.11.cs:87
+    // a new connection to the company database (the sales tables are in it), for the caller to dispose
+    public static System.Data.IDbConnection GetSalesConnection() => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.11.cs:36, RepositoryService.11.cs:87
 }
 // DBTableName   sites: AccountInfoViewModel.cs:157, AccountInfoViewModel.cs:164, AccountInfoViewModel.cs:173
 public static partial class DBTableName {
@@ -1349,15 +1356,16 @@ public static partial class DefaultMessageModel {
     public static object BuildRegistrationData(Business.Data.RegisterationInfo registration) => default;   // SendEmailDlg.xaml.cs:129
 }
 // Defaults   sites: SchedulingViewModel.cs:146, SchedulingViewModel.cs:147, SchedulingViewModel.cs:148
+// a schedule's intervals and output formats (ProcessReportDelivery.GetMemoryStream exports PDF, XLSX, CSV and DOCX; on screen is shown, not exported)
 public static partial class Defaults {
-    public static dynamic CSV { get; set; }   // SchedulingViewModel.cs:169, SchedulingViewModel.cs:169
-    public static string EveryThreeWeeks { get; set; }   // SchedulingViewModel.cs:148
-    public static string EveryTwoWeeks { get; set; }   // SchedulingViewModel.cs:147
-    public static string EveryWeek { get; set; }   // SchedulingViewModel.cs:146
-    public static dynamic Excel { get; set; }   // SchedulingViewModel.cs:166, SchedulingViewModel.cs:166
-    public static dynamic OnScreen { get; set; }   // SchedulingViewModel.cs:165, SchedulingViewModel.cs:165, SchedulingViewModel.cs:185
-    public static dynamic PDF { get; set; }   // SchedulingViewModel.cs:167, SchedulingViewModel.cs:167, SchedulingViewModel.cs:188
-    public static dynamic Word { get; set; }   // SchedulingViewModel.cs:168, SchedulingViewModel.cs:168
+    public const string CSV = "CSV";   // SchedulingViewModel.cs:169, SchedulingViewModel.cs:169
+    public const string EveryThreeWeeks = "Every three weeks";   // SchedulingViewModel.cs:148
+    public const string EveryTwoWeeks = "Every two weeks";   // SchedulingViewModel.cs:147
+    public const string EveryWeek = "Every week";   // SchedulingViewModel.cs:146
+    public const string Excel = "XLSX";   // SchedulingViewModel.cs:166, SchedulingViewModel.cs:166
+    public const string OnScreen = "On screen";   // SchedulingViewModel.cs:165, SchedulingViewModel.cs:165, SchedulingViewModel.cs:185
+    public const string PDF = "PDF";   // SchedulingViewModel.cs:167, SchedulingViewModel.cs:167, SchedulingViewModel.cs:188
+    public const string Word = "DOCX";   // SchedulingViewModel.cs:168, SchedulingViewModel.cs:168
 }
 // DefaultSettings   sites: 
 public partial class DefaultSettings {
@@ -1432,8 +1440,9 @@ public partial class EncodingService {
 }
 // EncryptionHelper   sites: DBSync.cs:201, DBSync.cs:239, DBSyncObject.3.cs:33
 public partial class EncryptionHelper {
-    public static string DecryptSimple(string metaData) => default;   // DBSync.cs:201, DBSyncObject.3.cs:33, DBSyncObject.3.cs:70
-    public static string EncryptSimple(string data) => default;   // DBSync.cs:239, DBSyncObject.cs:41
+    // the database sync's own files (DBSync writes them, another branch reads them): the text as Base64 of its UTF-8 bytes
+    public static string DecryptSimple(string metaData) => System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(metaData));   // DBSync.cs:201, DBSyncObject.3.cs:33, DBSyncObject.3.cs:70
+    public static string EncryptSimple(string data) => System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(data));   // DBSync.cs:239, DBSyncObject.cs:41
 }
 // EndofCalculation   sites: StockbookViewModel.3.cs:39
 public static partial class EndofCalculation {
@@ -1664,7 +1673,8 @@ public static partial class FrameUtility {
 // General   sites: SendEmailDlg.6.xaml.cs:64, SendEmailDlg.6.xaml.cs:64, MainViewModel.cs:61
 public static partial class General {
     public static void ExecuteOnParallelThread(System.Action arg0) { }   // MainViewModel.cs:278
-    public static string FyTableNameComputer(System.DateTime fyear) => default;   // MainViewModel.cs:61
+    // the company's fiscal_year: the first day of the financial year as yyyyMMdd (company.FiscalYearStart reads it back)
+    public static string FyTableNameComputer(System.DateTime fyear) => fyear.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:61
     public static dynamic SelectedBranch { get; set; }   // MainViewModel.cs:174, MainViewModel.cs:202
     public static string STR_ERROR { get; set; }   // SendEmailDlg.6.xaml.cs:64
     public static dynamic STR_ERROR_MSG_EMAIL_ERROR { get; set; }   // SendEmailDlg.6.xaml.cs:64
@@ -1704,9 +1714,10 @@ public partial class Global {
     public long BankAccountGroupId { get; set; }   // SettingsViewModel.cs:289
     public long CashAccountGroupId { get; set; }   // SettingsViewModel.cs:295
     public static long CompanyId { get; set; }   // PhysicalStock.xaml.cs:127, PhysicalStock.xaml.cs:146
-    public static Business.Data.company CurrentCompany { get; set; }   // SettingsViewModel.cs:247
-    public static string CurrentCompanyId { get; set; }   // SettingsViewModel.cs:429, SettingsViewModel.cs:430, SettingsViewModel.cs:490
-    public static dynamic CurrentDefaults { get; set; }   // SettingsViewModel.cs:248, SettingsViewModel.cs:470
+    // the open company, its id and its defaults, as the master data holds them
+    public static Business.Data.company CurrentCompany => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();   // SettingsViewModel.cs:247
+    public static string CurrentCompanyId => Common.Utilities.Global.CurrentCompanyId;   // SettingsViewModel.cs:429, SettingsViewModel.cs:430, SettingsViewModel.cs:490
+    public static dynamic CurrentDefaults => InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings();   // SettingsViewModel.cs:248, SettingsViewModel.cs:470
     public static System.Collections.Generic.List<Business.Data.SystemParameter> CurrentSystemParameter { get; set; }   // SettingsViewModel.cs:547
     public static void DefaultBillingInvoiceDocTypes(Business.Data.defaults defaults) { }   // SettingsViewModel.cs:510, SettingsViewModel.cs:524
     public long ExpenseGroupId { get; set; }   // SettingsViewModel.cs:291
@@ -1771,7 +1782,8 @@ public static partial class GlobalObjects {
 }
 // GlobalProperties   sites: Utility.3.cs:324, Utility.3.cs:329
 public static partial class GlobalProperties {
-    public static System.Collections.Generic.List<dynamic> SystemParameters { get; set; }   // Utility.3.cs:324, Utility.3.cs:329
+    // the open company's system parameters, from the master-data cache (loaded from the database when not cached)
+    public static System.Collections.Generic.List<Business.Data.SystemParameter> SystemParameters => InventoryPlus.Service.ServiceFactory.MasterData.GetSystemParameters();   // Utility.3.cs:324, Utility.3.cs:329
 }
 // GlobalResources   sites: StockbookViewModel.3.cs:30
 public partial class GlobalResources {
@@ -1866,7 +1878,8 @@ public partial class Helper {
         public string ReportsSchedulerLastError { get; set; }
     }
     public dynamic EscapeSqlString(dynamic compName) => default;   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
-    public static string GeParseddDate(string modifiedDate) => default;   // MainViewModel.cs:69
+    // the date of a time text, as the company database keeps dates
+    public static string GeParseddDate(string modifiedDate) => System.DateTime.Parse(modifiedDate, System.Globalization.CultureInfo.InvariantCulture).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:69
     public dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.5.cs:37, RepositoryService.5.cs:162, RepositoryService.5.cs:167
     public GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup();   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
     public partial class GetSurrogatePriceInformationGroup {
@@ -1874,8 +1887,9 @@ public partial class Helper {
     }
     public static void ModifyPriceInformation(Business.Data.Price_Informations selectedPriceInformations, dynamic userId) { }   // RepositoryService.9.cs:295
     public dynamic PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => default;   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
-    public static void SetActiveState(Business.Data.Price_Informations selectedPriceInformations) { }   // RepositoryService.9.cs:306
-    public static void SetCreatedDate(Business.Data.Price_Informations selectedPriceInformations, System.DateTime now) { }   // RepositoryService.9.cs:299
+    // a deleted price category is kept, archived (the delete is saved as an update)
+    public static void SetActiveState(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Archived = true;   // RepositoryService.9.cs:306
+    public static void SetCreatedDate(Business.Data.Price_Informations selectedPriceInformations, System.DateTime now) => selectedPriceInformations.Creation_Date = now;   // RepositoryService.9.cs:299
     public dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.9.cs:269, RepositoryService.9.cs:270
 }
 // HelperClasses   sites: ItemDetailsViewModel.cs:75
@@ -2257,7 +2271,8 @@ public static partial class DefaultSettings {
 // InventoryPlus.Library.EncryptionHelper   sites: DBSyncObject.cs:41
 namespace InventoryPlus.Library {
 public static partial class EncryptionHelper {
-    public static string EncryptSimple(string data) => default;   // DBSyncObject.cs:41
+    // the same as the sync files' (DBSyncObject.3.cs decrypts the metadata with global::EncryptionHelper.DecryptSimple)
+    public static string EncryptSimple(string data) => global::EncryptionHelper.EncryptSimple(data);   // DBSyncObject.cs:41
 }
 }
 // InventoryPlus.Library.Extension   sites: SalesViewModel.11.cs:61
@@ -2315,11 +2330,12 @@ public static partial class Literal {
 }
 // InventoryPlus.Library.LocalDataCollection   sites: PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:451
 namespace InventoryPlus.Library {
+// the company's items and item groups, as the inventory service holds them
 public static partial class LocalDataCollection {
     public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:451
     public partial class InstanceGroup {
-        public System.Collections.Generic.List<dynamic> items { get; set; }
-        public System.Collections.Generic.List<dynamic> ItemsGroups { get; set; }
+        public System.Collections.Generic.List<dynamic> items => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(InventoryPlus.Service.ServiceFactory.Inventory.GetAllItems(false)));
+        public System.Collections.Generic.List<dynamic> ItemsGroups => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroups(false)));
     }
 }
 }
@@ -2400,11 +2416,6 @@ public partial class TCPComm {
 namespace InventoryPlus.ViewModel {
 public static partial class BaseViewModel {
     public static string AppTitle { get; set; }   // SalesImport.xaml.cs:335
-}
-}
-// InventoryPlus.ViewModel.PurchaseOrderViewModel   sites: ViewModelLocator.cs:629, ViewModelLocator.cs:689
-namespace InventoryPlus.ViewModel {
-public partial class PurchaseOrderViewModel {
 }
 }
 // InventoryPlus.ViewModel.Resources   sites: UsersForgetPassword.xaml.cs:49, UsersForgetPassword.xaml.cs:49, UsersForgetPassword.xaml.cs:57
@@ -2873,8 +2884,15 @@ public static partial class MasterDataCache {
 }
 // MasterDataServiceExtension   sites: MasterDataService.cs:128
 public static partial class MasterDataServiceExtension {
-    // the bank accounts (account heads) of the open company
-    public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Heads>> GetBanksAsync() => System.Linq.Enumerable.ToList(await InventoryPlus.Service.ServiceFactory.Accounting.GetBankAccountsAsync());   // MasterDataService.cs:128
+    // the bank accounts (account heads) of the open company; none while the account heads cannot be read (their query
+    // is a resource text that is not in the repository), so the rest of the master data still loads
+    public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Heads>> GetBanksAsync() {   // MasterDataService.cs:128
+        try { return System.Linq.Enumerable.ToList(await InventoryPlus.Service.ServiceFactory.Accounting.GetBankAccountsAsync()); }
+        catch (System.Exception ex) {
+            NLog.LogManager.GetCurrentClassLogger().Warn(ex, "bank accounts not loaded");
+            return new System.Collections.Generic.List<Business.Data.Heads>();
+        }
+    }
 }
 // MenuKeyToken   sites: MainViewModel.cs:28, MainViewModel.cs:140, MainViewModel.cs:358
 // page / menu keys (the screen dictionaries and the page switch key on them; a key is its name)
@@ -2974,7 +2992,8 @@ public partial class Messages {
 }
 // MessagesHelper   sites: UsersForgetPassword.xaml.cs:69
 public static partial class MessagesHelper {
-    public static void ShowSaveMessage() { }   // UsersForgetPassword.xaml.cs:69
+    // tells the user the change is saved
+    public static void ShowSaveMessage() => System.Windows.MessageBox.Show(ResourceText.Get("MessagesHelper.SaveMessage"), ResourceText.Get("MessagesHelper.Caption"), System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Information);   // UsersForgetPassword.xaml.cs:69
 }
 // MessageType   sites: RepositoryService.4.cs:171, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
 public enum MessageType { Authentication, Heads, Information, Validation }
@@ -3108,7 +3127,7 @@ public static partial class OffsetLabel {
 public static partial class Operations {
     public static OperationSaveGroup OperationSave { get; set; } = new OperationSaveGroup();   // Purchase.8.xaml.cs:39
     public partial class OperationSaveGroup {
-        public int AddNew { get; set; }
+        public int AddNew => 1;   // the save PurchaseViewModel.Save checks as 1
     }
 }
 // OtherGlobal   sites: MaterialMovementViewModel.cs:156, MaterialMovementViewModel.cs:263, MaterialMovementViewModel.cs:288
@@ -3277,8 +3296,10 @@ public static partial class ProductNameProvider {
 }
 // ProjectConstant   sites: Program.cs:75, Program.cs:83
 public static partial class ProjectConstant {
-    public static string ASK_BACKUP_FILE { get; set; }   // Program.cs:75
-    public static string IS_FORCE_UPGRADE { get; set; }   // Program.cs:83
+    // the first argument of a run without a window (Program.IsHelperUse): back up the recent company, or process the queued
+    // online-report requests; an argument is its name
+    public const string ASK_BACKUP_FILE = "ASK_BACKUP_FILE";   // Program.cs:75
+    public const string IS_FORCE_UPGRADE = "IS_FORCE_UPGRADE";   // Program.cs:83
 }
 // ProtectedSettings   sites: RepositoryService.9.cs:273, RepositoryService.9.cs:274
 public static partial class ProtectedSettings {
@@ -3292,63 +3313,14 @@ public static partial class ProviderDB {
     public static dynamic InventoryPlusDB { get; set; }   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
 }
 // PurchaseOrderViewModel   sites: ViewModelFactory.cs:32, ViewModelFactory.cs:156, ViewModelFactory.cs:159
+// (the class is ViewModel/PurchaseOrderViewModel.cs; the order's print, mail, bill layout and next-number option show no
+// logic at their callers, and the purchase's own BuildReportLayoutAsync is empty)
 namespace InventoryPlus.ViewModel {
 public partial class PurchaseOrderViewModel {
-    public void AddNewPurchaseInvoice() { }   // PurchaseOrder.xaml.cs:197, PurchaseOrderAutoGenerate.xaml.cs:94
     public void BuildReportLayout() { }   // PurchaseOrder.xaml.cs:298, PurchaseOrderOptions.xaml.cs:79
-    public void CalculateItemAmount(dynamic selectedItm) { }   // PurchaseOrder.xaml.cs:316, PurchaseOrder.xaml.cs:547, PurchaseOrder.xaml.cs:824
-    public void CalculateTotalAmount() { }   // PurchaseOrder.xaml.cs:232, PurchaseOrder.xaml.cs:318, PurchaseOrder.xaml.cs:363
-    public void ClearScreen() { }   // PurchaseOrder.xaml.cs:306, PurchaseOrderAutoGenerate.xaml.cs:616, PurchaseOrderAutoGenerateOptions.xaml.cs:65
-    public Business.Data.company CompanySettings { get; set; }   // PurchaseOrderOptions.xaml.cs:71
-    public System.Collections.Generic.IEnumerable<Business.Data.Custom_field_master> CustomfieldPurchaseDetailsColl { get; set; }   // PurchaseOrderItem.xaml.cs:107
-    public System.Collections.Generic.IEnumerable<Business.Data.Custom_field_master> CustomfieldPurchaseHeaderColl { get; set; }   // PurchaseOrder.xaml.cs:168
-    public Business.Data.defaults DefaultSettings => CompanyResolver.GetDefaults(SessionProvider.GetCurrent());   // as PurchaseViewModel.DefaultSettings; PurchaseOrder.xaml.cs:68, PurchaseOrder.xaml.cs:71, PurchaseOrder.xaml.cs:76
-    public bool EnableQRCodeScanning { get; set; }   // PurchaseOrder.xaml.cs:568, PurchaseOrderAutoGenerate.xaml.cs:705
-    public dynamic Errors { get; set; }   // PurchaseOrder.xaml.cs:682, PurchaseOrder.xaml.cs:682, PurchaseOrder.xaml.cs:685
-    public void GeneratePurchaseOrder(bool arg0, object editValue, bool arg2, object editValue2, bool arg4, object editValue3, bool arg6, bool arg7, System.DateTime dateTime) { }   // PurchaseOrderAutoGenerateOptions.xaml.cs:53
-    public object getItemPartyTransactions(long itm_Id, dynamic supplier_Id) => default;   // PurchaseOrder.xaml.cs:538, PurchaseOrderAutoGenerate.xaml.cs:675
-    public dynamic GridLayout { get; set; }   // PurchaseOrder.xaml.cs:54, PurchaseOrder.xaml.cs:54, PurchaseOrder.xaml.cs:58
-    public dynamic GridLayoutAutoGenerate { get; set; }   // PurchaseOrderAutoGenerate.xaml.cs:70, PurchaseOrderAutoGenerate.xaml.cs:70, PurchaseOrderAutoGenerate.xaml.cs:76
-    public bool isDeleteBtnEnable { get; set; }   // PurchaseOrder.xaml.cs:229, PurchaseOrderAutoGenerate.xaml.cs:655
-    public bool IsNew { get; set; }   // PurchaseOrder.xaml.cs:262, PurchaseOrder.xaml.cs:722, PurchaseOrder.xaml.cs:737
-    public bool IsSaveButtonEnable { get; set; }   // PurchaseOrder.xaml.cs:206, PurchaseOrder.xaml.cs:230, PurchaseOrder.xaml.cs:692
-    public void loadPurchase() { }   // PurchaseOrder.xaml.cs:744, PurchaseOrder.xaml.cs:814, PurchaseOrderAutoGenerate.xaml.cs:835
-    public void LoadPurchaseCustomFields() { }   // PurchaseOrder.xaml.cs:167
-    public System.Collections.IEnumerable LocationsColl { get; set; }   // PurchaseOrder.xaml.cs:539, PurchaseOrderAutoGenerate.xaml.cs:676
-    public void OnInitialise() { }   // PurchaseOrder.xaml.cs:40, PurchaseOrder.xaml.cs:295, PurchaseOrderAutoGenerate.xaml.cs:59
-    public void OnLoad() { }   // PurchaseOrder.xaml.cs:41, PurchaseOrderAutoGenerateOptions.xaml.cs:36, PurchaseOrderAutoGenerateOptions.xaml.cs:50
-    public System.Collections.Generic.List<dynamic> PriceInformationsColl { get; set; }   // PurchaseOrder.xaml.cs:868, PurchaseOrder.xaml.cs:869
     public void PrintBill() { }   // PurchaseOrder.xaml.cs:860
-    public decimal? ProfitOnLC { get; set; }   // PurchaseOrder.xaml.cs:356, PurchaseOrder.xaml.cs:357, PurchaseOrderAutoGenerate.xaml.cs:369
-    public System.Collections.ObjectModel.ObservableCollection<Business.Data.PO_invoice> PurchaseInvoice { get; set; } = new System.Collections.ObjectModel.ObservableCollection<Business.Data.PO_invoice>();   // PurchaseOrder.xaml.cs:196, PurchaseOrder.xaml.cs:196, PurchaseOrder.xaml.cs:196
-    public bool ReadOnlySeIArea { get; set; }   // PurchaseOrderItem.xaml.cs:43
-    public void Refresh() { }   // PurchaseOrder.xaml.cs:297, PurchaseOrderOptions.xaml.cs:60
-    public void RefreshPurchaseInvoiceItem(dynamic items, dynamic itm_id, bool arg2) { }   // PurchaseOrder.xaml.cs:508, PurchaseOrder.xaml.cs:518, PurchaseOrder.xaml.cs:620
-    public void Save(int arg0) { }   // PurchaseOrder.xaml.cs:279, PurchaseOrder.xaml.cs:712
-    public void SaveAutoGeneratedInvoice() { }   // PurchaseOrderAutoGenerate.xaml.cs:321
     public void SavePurchaseOrderNo(string arg0) { }   // PurchaseOrderOptions.xaml.cs:59
-    public System.Collections.Generic.List<Business.Data.InvoiceSummaryReport> SearchInvoice(string strCriteria, string text) => default;   // PurchaseOrderTransaction.xaml.cs:119
-    public int SelectedIndex { get; set; }   // PurchaseOrder.xaml.cs:143, PurchaseOrder.xaml.cs:202, PurchaseOrder.xaml.cs:204
-    public SelectedPurchaseHeaderGroup SelectedPurchaseHeader { get; set; } = new SelectedPurchaseHeaderGroup();   // Purchase.6.xaml.cs:271, Purchase.6.xaml.cs:271, Purchase.6.xaml.cs:271
-    public partial class SelectedPurchaseHeaderGroup {
-        public System.DateTime HasPurchaseCostInSalesTax() => default;
-        public System.DateTime Inv_Date { get; set; }
-        public long Inv_No { get; set; }
-        public long IsBatchAvailableInPO() => default;
-        public string Particulars { get; set; }
-        public System.DateTime PO_Date { get; set; }
-        public long PO_Number { get; set; }
-        public long PO_Trans_Id { get; set; }
-        public long Price_Info_Id { get; set; }
-        public long Price_List_Id { get; set; }
-        public long Purchase_Order_Id() => default;
-        public long Supplier_Id { get; set; }
-    }
     public void SendEmail() { }   // PurchaseOrder.xaml.cs:853
-    public bool ShowLocationColumn { get; set; }   // PurchaseOrderItem.xaml.cs:47
-    public bool ShowLocationRow { get; set; }   // PurchaseOrderItem.xaml.cs:51
-    public System.Collections.Generic.List<Business.Data.Tax_Informations> TaxInformationsColl { get; set; } = new System.Collections.Generic.List<Business.Data.Tax_Informations>();   // PurchaseOrder.xaml.cs:82, PurchaseOrder.xaml.cs:84, PurchaseOrder.xaml.cs:86
-    public System.Collections.Generic.List<dynamic> TranderColl { get; set; }   // PurchaseOrder.xaml.cs:869
 }
 }
 // PURCHASEVOUCHER   sites: VoucherTransaction.xaml.cs:121, VoucherTransaction.xaml.cs:123
@@ -3376,23 +3348,30 @@ public static partial class QueryConstants {
 public partial class QueryDictionary {
     public static QueryDictionary Instance { get; set; } = new QueryDictionary();
     public DASHBOARDGroup DASHBOARD { get; set; } = new DASHBOARDGroup();   // MainViewModel.cs:61, MainViewModel.cs:67, MainViewModel.cs:69
+    // the set-up of a company file just copied from Initial.idb (MainViewModel.UpdateNewCompanyDetails): the company row
+    // (company_id 1, the one GetMasterdata reads; fiscal_year from General.FyTableNameComputer), the default branch, and the
+    // defaults row with the company's document folder
     public partial class DASHBOARDGroup {
-        public string ALTER_INVALIDATED_MACHINE_INVENTORY { get; set; }
-        public string CREATE_DEFAULT_BRANCH_ON_NEW_COMPANY_CREATION { get; set; }
-        public string INSERT_INTO_APPMASTER { get; set; }
-        public string INSERT_INTO_NAV_STATION_MASTER { get; set; }
-        public string UPDATE__LC_RECEIPT_TERM_NO_SHIPMENT_NO { get; set; }
-        public string UPDATE_AV_CLIENT_SOURCE_TABLE_TYPE { get; set; }
-        public string UPDATE_BROKERAGE { get; set; }
-        public string UPDATE_CANADIAN_DATABASE { get; set; }
-        public string UPDATE_CUSTOMER_MEMBERSHIP_ASSIGN_MEMBERSHIP_ID_TO_MEMBERSHIP_PRODUCT_ID { get; set; }
-        public string UPDATE_EMPLOYEE_COMMISSION_SETTLEMENT_DETAIL_ADD_EMPLOYEE_SETTELMENT_DETAIL_ID_RECEIVABLE_DETAIL { get; set; }
-        public string UPDATE_LOCATION_MASTER_IS_POL_POD { get; set; }
-        public string UPDATE_MEMBER_MASTER { get; set; }
-        public string UPDATE_SALES_AUDIT_TRAIL_TABLE { get; set; }
-        public string UPDATE_SEDRICE_MACHINE_CONTRACT_TABLE_NAME { get; set; }
-        public string UPDATE_SERVICE_MACHINE_SETTLEMENT { get; set; }
-        public string UPDATE_TRANSACTION_ASSIGN_VOUCHER_DINING_TABLE_ID_TO_DININGTABLE_ID { get; set; }
+        public string INSERT_INTO_APPMASTER { get; set; } = "INSERT INTO company (company_id, CompanyName, coname, Database, Country, fiscal_year, application_vershion, LastUpdatedDate) VALUES (1, '%ParamComapany%', '%ParamComapany%', '%ParamFileName%', '%paramCountry%', '%FinancialYearNaming%', '%AppVersion%', '%paramModifiedDate%')";
+        public string CREATE_DEFAULT_BRANCH_ON_NEW_COMPANY_CREATION { get; set; } = "INSERT INTO Branch_Info (BranchName, Name, is_active) VALUES ('%paramBranchName%', '%paramBranchName%', 1)";
+        public string INSERT_INTO_NAV_STATION_MASTER { get; set; } = "INSERT INTO defaults (company_id, image_folder_path) VALUES (1, '%paramNavStationName%')";
+        // The steps below change tables of other trades' company files (brokerage by trade, machines, members, dining
+        // tables, commission settlements, shipments, Canadian taxes); this schema holds no rows or columns for them, so
+        // for a new InventoryPlus company they are statements that do nothing (a comment: Dapper runs it as text).
+        private const string NoStep = "-- no table of this step in an InventoryPlus company file";
+        public string ALTER_INVALIDATED_MACHINE_INVENTORY { get; set; } = NoStep;
+        public string UPDATE__LC_RECEIPT_TERM_NO_SHIPMENT_NO { get; set; } = NoStep;
+        public string UPDATE_AV_CLIENT_SOURCE_TABLE_TYPE { get; set; } = NoStep;
+        public string UPDATE_BROKERAGE { get; set; } = NoStep;
+        public string UPDATE_CANADIAN_DATABASE { get; set; } = NoStep;
+        public string UPDATE_CUSTOMER_MEMBERSHIP_ASSIGN_MEMBERSHIP_ID_TO_MEMBERSHIP_PRODUCT_ID { get; set; } = NoStep;
+        public string UPDATE_EMPLOYEE_COMMISSION_SETTLEMENT_DETAIL_ADD_EMPLOYEE_SETTELMENT_DETAIL_ID_RECEIVABLE_DETAIL { get; set; } = NoStep;
+        public string UPDATE_LOCATION_MASTER_IS_POL_POD { get; set; } = NoStep;
+        public string UPDATE_MEMBER_MASTER { get; set; } = NoStep;
+        public string UPDATE_SALES_AUDIT_TRAIL_TABLE { get; set; } = NoStep;
+        public string UPDATE_SEDRICE_MACHINE_CONTRACT_TABLE_NAME { get; set; } = NoStep;
+        public string UPDATE_SERVICE_MACHINE_SETTLEMENT { get; set; } = NoStep;
+        public string UPDATE_TRANSACTION_ASSIGN_VOUCHER_DINING_TABLE_ID_TO_DININGTABLE_ID { get; set; } = NoStep;
     }
 }
 // QueryHelper   sites: PropertySettings.cs:127, PropertySettings.cs:275, PropertySettings.cs:523
@@ -3418,12 +3397,6 @@ public static partial class RegisterInventoryPlus {
 public static partial class RegistrationStatus {
     public static string Blocked { get; set; }   // ServiceManager.cs:42
     public static string Expired { get; set; }   // ServiceManager.cs:41
-}
-// RemoteAssistantDlg   sites: MainWindow.3.xaml.cs:290, SendEmailDlg.4.xaml.cs:129, SendEmailDlg.4.xaml.cs:129
-public partial class RemoteAssistantDlg {
-    public InventoryPlus.MainWindow Owner { get; set; }   // MainWindow.3.xaml.cs:291
-    public void ShowDialog() { }   // MainWindow.3.xaml.cs:292, SendEmailDlg.4.xaml.cs:132
-    public System.Windows.WindowStartupLocation WindowStartupLocation { get; set; }   // SendEmailDlg.4.xaml.cs:131
 }
 // Report   sites: 
 public partial class Report {
@@ -3881,10 +3854,11 @@ public static partial class SpanMillisGetter {
     public static dynamic GetValue(ref System.TimeSpan remaining) => default;   // MainViewModel.6.cs:267
 }
 // Sql   sites: AnalysisViewModel.cs:125, AnalysisViewModel.cs:130, AnalysisViewModel.cs:137
+// the analysis reports' queries, held by the provider's SQL helper (its Analyse*Report texts)
 public static partial class Sql {
-    public static string CustomerOrderReport() => default;   // AnalysisViewModel.cs:130
-    public static string ProductSalesOrderReport() => default;   // AnalysisViewModel.cs:137
-    public static string SalesReport() => default;   // AnalysisViewModel.cs:125
+    public static string CustomerOrderReport() => BranchSqlHelper.Instance.AnalyseOrderReport;   // AnalysisViewModel.cs:130
+    public static string ProductSalesOrderReport() => BranchSqlHelper.Instance.AnalyseProductReport;   // AnalysisViewModel.cs:137
+    public static string SalesReport() => BranchSqlHelper.Instance.AnalyseCustomerReport;   // AnalysisViewModel.cs:125
 }
 // SqlHelpers   sites: VoucherTransaction.xaml.cs:67, VoucherTransaction.xaml.cs:77, VoucherTransaction.xaml.cs:84
 public static partial class SqlHelpers {
@@ -4182,7 +4156,8 @@ public static partial class StringHelper {
 }
 // StringJoiner   sites: NumberToWordsConverter.cs:27, UserAuthenticator.cs:19
 public static partial class StringJoiner {
-    public static string UsersRoleWhere(string arg0, string arg1, string arg2) => ResourceText.Format("StringJoiner.UsersRoleWhere", arg0, arg1, arg2);   // UserAuthenticator.cs:19
+    // the roles of the listed users (ids of the users' key, arg0, comma-separated), with any further condition after
+    public static string UsersRoleWhere(string arg0, string arg1, string arg2) => "SELECT * FROM UsersRole WHERE UserID IN (" + (string.IsNullOrEmpty(arg1) ? "0" : arg1) + ") " + arg2;   // UserAuthenticator.cs:19
     public static string zey(string arg0, string fractionText, string arg2) => ResourceText.Format("StringJoiner.zey", arg0, fractionText, arg2);   // NumberToWordsConverter.cs:27
 }
 // Strings   sites: SalesViewModel.3.cs:145, SalesViewModel.3.cs:158, SalesViewModel.3.cs:209
@@ -4307,15 +4282,12 @@ public static partial class TweakManager {
 public static partial class TypeOfVoucher {
     public static dynamic Ledger { get; set; }   // AccountInfoViewModel.cs:125
 }
-// UCCompanySettings   sites: SettingsDlg.xaml.cs:138, SettingsDlg.xaml.cs:179
-// the company-settings pane of the settings dialog (SettingsDlg puts it in plnCompanyDetails); no such pane is in the repository
-public partial class UCCompanySettings : System.Windows.Controls.UserControl {
-}
 // UI   sites: UCBackup.xaml.cs:279, UCBackup.xaml.cs:282, UCBackup.xaml.cs:291
 public partial class UI {
     public static UI Instance { get; set; } = new UI();
     public string DoYouWanttoSaveTheBackupDetails { get; set; }   // UCBackup.xaml.cs:282
-    public string DriveBackUp { get; set; }   // UCBackup.xaml.cs:320, UCBackup.xaml.cs:360, UCBackup.xaml.cs:382
+    // the Drive button's caption while it starts the backup tool (UCBackup.xaml shows it at first)
+    public string DriveBackUp => ResourceText.Get("UI.DriveBackUp");   // UCBackup.xaml.cs:320, UCBackup.xaml.cs:360, UCBackup.xaml.cs:382
     public string MessageBackupDetailsSaved { get; set; }   // UCBackup.xaml.cs:291
     public string MessageBackUpPathIsInvalidPleaseSelectVaildPath { get; set; }   // UCBackup.xaml.cs:279
     public string MessageBackUpScheduleCreated { get; set; }   // UCBackup.xaml.cs:448
@@ -4357,7 +4329,8 @@ public static partial class UploadValueGetter {
 public enum UserAccessIds { Approve_Sales_Invoice }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
 // UserHelper   sites: UsersViewModel.cs:352
 public static partial class UserHelper {
-    public static dynamic UpdateUserRole(Business.Data.UsersRole s, long id) => default;   // UsersViewModel.cs:352
+    // gives the role to the user of that id (the save then writes it under the user)
+    public static Business.Data.UsersRole UpdateUserRole(Business.Data.UsersRole s, long id) { s.Users_ID = id; return s; }   // UsersViewModel.cs:352
 }
 // UserMessages   sites: SalesDetails.xaml.cs:260, SalesDetails.xaml.cs:260, SalesDetails.xaml.cs:272
 public static partial class UserMessages {
@@ -4396,7 +4369,8 @@ public static partial class Utilities {
     public static string GetTitle(dynamic physicalStock) => default;   // PhysicalStock.xaml.cs:29
     public static GlobalGroup Global { get; set; } = new GlobalGroup();   // FinancialReportViewModel.cs:97
     public partial class GlobalGroup {
-        public dynamic CurrentBranchId { get; set; }
+        // the signed-in user's branch
+        public long CurrentBranchId => ((System.Threading.Thread.CurrentPrincipal as CustomPrincipal)?.Identity as CustomIdentity)?.BranchId ?? 0;
     }
     public static GlobalPropertyGroup GlobalProperty { get; set; } = new GlobalPropertyGroup();   // FinancialReportViewModel.cs:153, FinancialReportViewModel.cs:581, FinancialReportViewModel.cs:581
     public partial class GlobalPropertyGroup {
@@ -4404,7 +4378,9 @@ public static partial class Utilities {
         public GetAppSettingGroup GetAppSetting() => appSetting;
         private readonly GetAppSettingGroup appSetting = new GetAppSettingGroup();
         public partial class GetAppSettingGroup {
-            public Business.Data.defaults Defaults { get; set; }
+            // the company's defaults as the master data holds them, unless a report has read them afresh
+            public Business.Data.defaults Defaults { get => defaults ?? InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings(); set => defaults = value; }
+            private Business.Data.defaults defaults;
             public long ID => Dapper.SqlMapper.ExecuteScalar<long>(InvPlusDbHelper.Instance.connection, "select ID from defaults order by ID limit 1");
         }
     }
@@ -4448,8 +4424,10 @@ public static partial class Utils {
     public partial class TextUtilsGroup {
         public string GetInterpolatedResource(string p0, string p1) => default;
     }
-    public static string ToInt(bool arg0) => default;   // AccountInfoViewModel.cs:196, AccountInfoViewModel.cs:227
-    public static dynamic ToLong(dynamic creditCard) => default;   // AccountInfoViewModel.cs:96, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:125
+    // a flag as the number text the heads keep (IncludeFC: "1" or "0")
+    public static string ToInt(bool arg0) => arg0 ? "1" : "0";   // AccountInfoViewModel.cs:196, AccountInfoViewModel.cs:227
+    // a value as a number (none: 0)
+    public static long ToLong(object value) => value == null ? 0 : value.ToLong();   // AccountInfoViewModel.cs:96, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:125
 }
 // UtilsManager   sites: RepositoryService.7.cs:206
 public partial class UtilsManager {
@@ -4498,8 +4476,12 @@ public static partial class ViewModelBinder {
     public static void Bind(InventoryPlus.Views.Reports.MaterialMovementReport arg0, InventoryPlus.ViewModel.MaterialMovementViewModel viewModel2) { }   // MaterialMovementReport.xaml.cs:32
 }
 // ViewNav   sites: Purchase.8.xaml.cs:114
+// a dialog shown over the program's main window until it is closed
 public static partial class ViewNav {
-    public static void OpenDialog(InventoryPlus.Views.PurchaseImport dlg) { }   // Purchase.8.xaml.cs:114
+    public static void OpenDialog(InventoryPlus.Views.PurchaseImport dlg) {   // Purchase.8.xaml.cs:114
+        dlg.Owner = System.Windows.Application.Current?.MainWindow;
+        dlg.ShowDialog();
+    }
 }
 // VocSeries   sites: PurchaseViewModel.3.cs:508
 public partial class VocSeries {
@@ -4548,8 +4530,9 @@ public static partial class Windows {
             public partial class InstanceGroup {
                 public GlobalPropertyGroup GlobalProperty { get; set; } = new GlobalPropertyGroup();
                 public partial class GlobalPropertyGroup {
-                    public Business.Data.company company { get; set; }
-                    public dynamic company_id { get; set; }
+                    // the open company (its master data) and its id
+                    public Business.Data.company company => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();
+                    public dynamic company_id => Business.Data.Common.GlobalProperty.CompanyId;
                 }
             }
         }
