@@ -270,7 +270,7 @@ Partial Public Class MainForm
             Return
         End If
 
-        Using objfrm As New frmSingleBookings
+        Using objfrm As New frmNewday_OldDay
             objfrm.ShowDialog()
         End Using
     End Sub
@@ -305,7 +305,7 @@ Partial Public Class MainForm
         End If
 
         SplashScreenManager2.ShowWaitForm()
-        Using objfrm As New TargetForm_Hesab
+        Using objfrm As New Target_Form2
             objfrm.ShowDialog()
         End Using
     End Sub
