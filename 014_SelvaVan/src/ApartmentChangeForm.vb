@@ -162,7 +162,7 @@ Public Class ApartmentChangeForm
             ' CInt rounds half to even, so 12.5 becomes 12 and 13.5 becomes 14.
             CustomPrice = CInt(Val(CustomPrice_TXT.Text))
             ChangeReason = Reason_TXT.Text
-            OldRateD_LBL.Text = My.Forms.XtraForm1.RentalAmount_TXT.Text
+            OldRateD_LBL.Text = CType(Owner, HBookingFrm).RentalAmount_TXT.Text
 
             Me.Close()
         Catch ex As Exception

@@ -289,7 +289,8 @@ Public Module GlobalModule
 
     ''' <summary>
     ''' Spreads what was paid on a booking over its days in date order, each day up to its
-    ''' dv_total, into h_bookingdays.dv_received; later days get 0.
+    ''' dv_total, into h_bookingdays.dv_received; later days get 0. What a day still lacks is its
+    ''' dv_pending.
     ''' </summary>
     Public Sub SetDayValuePayment(pBookingId As Long)
         Try
@@ -304,8 +305,9 @@ Public Module GlobalModule
                 Dim total As Decimal = If(IsDBNull(day("dv_total")), 0D, CDec(day("dv_total")))
                 Dim received As Decimal = Math.Max(0D, Math.Min(rest, total))
                 rest -= received
-                Using cmd As New SqlCommand("UPDATE h_bookingdays SET dv_received=@received WHERE dv_id=@dv_id", Conn)
+                Using cmd As New SqlCommand("UPDATE h_bookingdays SET dv_received=@received, dv_pending=@pending WHERE dv_id=@dv_id", Conn)
                     cmd.Parameters.AddWithValue("@received", received)
+                    cmd.Parameters.AddWithValue("@pending", total - received)
                     cmd.Parameters.AddWithValue("@dv_id", day("dv_id"))
                     cmd.ExecuteNonQuery()
                 End Using

@@ -439,7 +439,7 @@ Partial Public Class HBookingFrm
     End Sub
 
     Private Sub DependantSearchPictureBox_Click(sender As Object, e As EventArgs) Handles DependantSearch_PIC.Click
-        Using search As PersonSearchForm = New PersonSearchForm()
+        Using search As PersomSearchForm2 = New PersomSearchForm2()
             search.ShowDialog()
             If search.Selected Then
                 ' There is no check for a dependant already in the panel, so picking the same

@@ -255,7 +255,7 @@ Partial Public Class HBookingFrm
         If GToDate_DTP.Value < GFromDate_DTP.Value Then
             MsgBox(IIf(gLang = "ar", "يجب أن يكون التاريخ الثاني أكبر من التاريخ الأول", "Second date must be greater than first date"))
         End If
-        Days_TXT.Text = GetDays(GFromDate_DTP.Text, GToDate_DTP.Text)
+        Days_TXT.Text = GetDays(GFromDate_DTP.Value.Date, GToDate_DTP.Value.Date)
         Calc()
     End Sub
 
@@ -531,7 +531,7 @@ Partial Public Class HBookingFrm
 
                 frm.ApartmentIdOld = ApartmentId
                 frm.ApartmentNameOld = ApartmentName_LBL.Text
-                frm.ShowDialog()
+                frm.ShowDialog(Me)
 
                 If frm.IsChanged Then
                     AidOld = ApartmentId
@@ -664,7 +664,7 @@ Partial Public Class HBookingFrm
         ' Convert.ToDateTime throws if the FromTime text cannot be parsed. Non-numeric hours add
         ' 0, so the end time equals the start time.
         Dim f As Date = Convert.ToDateTime(FromTime.Text)
-        ToTime.Text = f.AddHours(Val(HoursTextBox.Text.ToString))
+        ToTime.Value = f.AddHours(Val(HoursTextBox.Text.ToString))
 
     End Sub
 

@@ -13,7 +13,7 @@ Partial Public Class HBookingFrm
         If Monthly_RB.Checked Then
             ' Monthly bookings run 30 days from the start date, for example 1 March gives 31
             ' March.
-            GToDate_DTP.Text = GFromDate_DTP.Value.AddDays(30)
+            GToDate_DTP.Value = GFromDate_DTP.Value.AddDays(30)
         Else
             ' For daily bookings, changing the start resets the stay to one day and prices it
             ' again.
@@ -201,7 +201,7 @@ Partial Public Class HBookingFrm
     Private Sub GregorianFromDateTimePicker_ValueChanged(sender As System.Object, e As System.EventArgs) Handles GFromDate_DTP.ValueChanged
 
         If Monthly_RB.Checked Then
-            GToDate_DTP.Text = GFromDate_DTP.Value.AddDays(30)
+            GToDate_DTP.Value = GFromDate_DTP.Value.AddDays(30)
         Else
             Days_TXT.Text = "1"
             GetPrice()

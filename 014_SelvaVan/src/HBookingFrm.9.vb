@@ -297,9 +297,10 @@ Partial Public Class HBookingFrm
         Calc()
     End Sub
 
-    ''' <summary>The booking's day charges, day by day.</summary>
+    ''' <summary>The booking's day charges, day by day, with what each received and still lacks.</summary>
     Private Sub DayByDay_BTN_Click(sender As Object, e As EventArgs) Handles DayByDay_BTN.Click
         If BookingId <= 0 Then Exit Sub
+        SetDayValuePayment(BookingId)
         Using frm As New BookingDaysFRM
             frm.TaxIncluded = TaxIncluded_CHK.Checked
             frm.BookingID = BookingId

@@ -1580,7 +1580,7 @@ Partial Class HBookingFrm
         Me.Dependants_PNL.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Dependants_PNL.Location = New System.Drawing.Point(3, 109)
         Me.Dependants_PNL.Name = "Dependants_PNL"
-        Me.Dependants_PNL.Size = New System.Drawing.Size(528, 85)
+        Me.Dependants_PNL.Size = New System.Drawing.Size(528, 100)
         Me.Dependants_PNL.TabIndex = 1
         '
         'DependsLabel
@@ -1626,7 +1626,7 @@ Partial Class HBookingFrm
         Me.DependantsFlowLayoutPanel.AutoScroll = True
         Me.DependantsFlowLayoutPanel.Location = New System.Drawing.Point(5, 30)
         Me.DependantsFlowLayoutPanel.Name = "DependantsFlowLayoutPanel"
-        Me.DependantsFlowLayoutPanel.Size = New System.Drawing.Size(516, 50)
+        Me.DependantsFlowLayoutPanel.Size = New System.Drawing.Size(516, 66)
         Me.DependantsFlowLayoutPanel.TabIndex = 4
         '
         'Panel14
@@ -2778,7 +2778,7 @@ Partial Class HBookingFrm
         'Form
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(1100, 760)
         Me.Controls.Add(Me.Panel3)
         Me.Controls.Add(Me.BPayment_GB)

@@ -116,6 +116,7 @@ Public Class LoginForm
             gLoginName = Me.LoginName_TXT.Text
             gLogin_id = 1
             Me.Hide()
+            DialogResult = DialogResult.OK
             If grole_id = 1 Then
                 MainForm.Show()
             Else

@@ -75,6 +75,31 @@ Partial Public Class MainForm
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The right-clicked room's account moves to another occupied room (frmChangeBooking closes this
+    ''' booking and frees the room); the form is filled from the room's tile and booking.
+    ''' </summary>
+    Private Sub btnChangeRoom_Click(sender As Object, e As EventArgs) Handles btnChangeRoom.Click
+        Dim tile As DataRow = gDataset.Tables("Apartments").Select("a_id = " & ApartmentId).FirstOrDefault()
+        Using objfrm As New frmChangeBooking
+            objfrm.txtOldApp.Text = ApartmentName
+            objfrm.txtB_ID.Text = bookingId.ToString
+            objfrm.txtApartmentId.Text = ApartmentId.ToString
+            objfrm.GFromDate_DTP.Value = CDate(_FromDate)
+            objfrm.GToDate_DTP.Value = CDate(_ToDate)
+            Using cmd As New SqlCommand("SELECT RentalAmount FROM h_bookings WHERE b_id = @b_id", Conn)
+                cmd.Parameters.AddWithValue("@b_id", bookingId)
+                objfrm.RentalAmount_TXT.Text = Val(If(cmd.ExecuteScalar(), 0).ToString).ToString
+            End Using
+            If tile IsNot Nothing Then
+                objfrm.txtPaied.Text = Val(tile("TOT").ToString).ToString
+                objfrm.txtNet.Text = Val(tile("NET").ToString).ToString
+            End If
+            objfrm.ShowDialog()
+        End Using
+        RefreshDataSet()
+    End Sub
+
     ''' <summary>A service (ServiceFRM) posted to the right-clicked room's booking.</summary>
     Private Sub btnAddService_Click(sender As Object, e As EventArgs) Handles btnAddService.Click
         Using objfrm As New ServiceFRM
@@ -121,6 +146,7 @@ Partial Public Class MainForm
         btnAddRec.Enabled = occupied
         btnAddRefund.Enabled = occupied
         btnCancelRoom.Enabled = occupied
+        btnChangeRoom.Enabled = occupied
         btnAddService.Enabled = occupied
     End Sub
 

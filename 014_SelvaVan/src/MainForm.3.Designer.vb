@@ -112,6 +112,7 @@ Partial Class MainForm
         Me.btnCancelRoom = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnDefaultColor = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnRoomColor = New System.Windows.Forms.ToolStripMenuItem()
+        Me.btnChangeRoom = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnTourism = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnRoomBookingList = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnAddService = New System.Windows.Forms.ToolStripMenuItem()
@@ -399,7 +400,7 @@ Partial Class MainForm
         '
         'CMS1: the room menu (right-click on a tile)
         '
-        Me.CMS1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.V, Me.C, Me.M, Me.btn, Me.btnAddRec, Me.btnAddRefund, Me.btnRebooking, Me.btnCancelRoom, Me.btnDefaultColor, Me.btnRoomColor, Me.btnTourism, Me.btnRoomBookingList, Me.btnAddService})
+        Me.CMS1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.V, Me.C, Me.M, Me.btn, Me.btnAddRec, Me.btnAddRefund, Me.btnRebooking, Me.btnChangeRoom, Me.btnCancelRoom, Me.btnDefaultColor, Me.btnRoomColor, Me.btnTourism, Me.btnRoomBookingList, Me.btnAddService})
         Me.CMS1.Name = "CMS1"
         Me.CMS1.RightToLeft = System.Windows.Forms.RightToLeft.Yes
         Me.V.Name = "V"
@@ -416,6 +417,8 @@ Partial Class MainForm
         Me.btnAddRefund.Text = "سند صرف"
         Me.btnRebooking.Name = "btnRebooking"
         Me.btnRebooking.Text = "نقل النزيل"
+        Me.btnChangeRoom.Name = "btnChangeRoom"
+        Me.btnChangeRoom.Text = "تحويل حساب غرفة"
         Me.btnCancelRoom.Name = "btnCancelRoom"
         Me.btnCancelRoom.Text = "تسجيل المغادرة"
         Me.btnDefaultColor.Name = "btnDefaultColor"

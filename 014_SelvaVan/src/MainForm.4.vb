@@ -148,8 +148,25 @@ Partial Public Class MainForm
         MessageBox.Show(ApartmentId)
     End Sub
 
+    ''' <summary>
+    ''' The colour picked in ColorDialog1 becomes the right-clicked room's RoomColor (as HTML text,
+    ''' a name or #RRGGBB), stored and shown on its tile; the default-colour item clears it.
+    ''' </summary>
     Private Sub btnRoomColor_Click(sender As Object, e As EventArgs) Handles btnRoomColor.Click
-
+        If ColorDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
+        Dim roomColor As String = ColorTranslator.ToHtml(ColorDialog1.Color)
+        Try
+            If Conn.State <> ConnectionState.Open Then OpenConn()
+            Using command As New SqlClient.SqlCommand("UPDATE h_apartment SET RoomColor = @RoomColor WHERE a_id = @a_id", Conn)
+                command.Parameters.AddWithValue("@RoomColor", roomColor)
+                command.Parameters.AddWithValue("@a_id", ApartmentId)
+                command.ExecuteNonQuery()
+            End Using
+            If FindBypk(ApartmentId) Then gDataset.Tables("Apartments").Rows.Find(ApartmentId)("RoomColor") = roomColor
+            TileView1.RefreshData()
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, ApartmentId)
+        End Try
     End Sub
 
     ''' <summary>

@@ -68,6 +68,9 @@ Partial Public Class MainForm
                 Case Else
                     e.Item.AppearanceItem.Normal.BackColor = Color.WhiteSmoke
             End Select
+            ' A colour the user gave the room (RoomColor) is shown instead of its status colour.
+            Dim roomColor As String = view.GetRowCellValue(e.Item.RowHandle, "Roomcolor").ToString()
+            If roomColor <> "" Then e.Item.AppearanceItem.Normal.BackColor = ColorTranslator.FromHtml(roomColor)
 
         Catch ex As Exception
             ' Handle exceptions if necessary
@@ -138,6 +141,11 @@ Partial Public Class MainForm
 
             ' Show XtraForm1
             XtraForm1.ShowDialog()
+            ' A cancel or check-out in the dialog changed the room: the board is read again.
+            If XtraForm1.RefershRoomTiles Then
+                RefreshDataSet()
+                SetLang_Apartments(gLang)
+            End If
         Catch ex As SqlException
             ' Handle SQL exceptions
             XtraMessageBox.Show("SQL Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)

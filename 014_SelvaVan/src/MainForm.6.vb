@@ -330,6 +330,14 @@ Partial Public Class MainForm
 
     End Sub
 
+    ''' <summary>
+    ''' Each minute while it runs (BackgroundWorker1's completion and SetDailyTimer start it): the
+    ''' day charges of open bookings past the branch's check-out hour are posted (AddBookingDate).
+    ''' </summary>
+    Private Sub Clock_TMR_Tick(sender As Object, e As EventArgs) Handles Clock_TMR.Tick
+        AddBookingDate()
+    End Sub
+
     Private Sub btnOtherLogin_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnOtherLogin.ItemClick
         If Not CheckNetConnection_Public() Then
             XtraMessageBox.Show("Please Check your connection.", "Connection was Lost", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -416,6 +424,7 @@ Partial Public Class MainForm
         ' Only a positive balance blocks checkout. Zero or a negative balance goes on to
         ' confirmation.
         balance = 0
+        FCalcRoomBalance(bookingId)
         Try
             Using sqlCMD2 As New SqlClient.SqlCommand("select b_calcbalance from h_bookings where b_id = " & bookingId.ToString, Conn)
                 balance = sqlCMD2.ExecuteScalar
@@ -463,6 +472,7 @@ Partial Public Class MainForm
             RefreshDataSet()
             SetLang_Apartments(gLang)
             isNewCancelOutside = False
+            SplashScreenManager2.CloseWaitForm()
             Me.Enabled = True
         Catch ex As Exception
 

@@ -97,7 +97,7 @@ Partial Class XtraForm1
         Me.XtraTabControl2.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {Me.XtraTabPage4})
         Me.XtraTabControl2.Location = New System.Drawing.Point(560, 62)
         Me.XtraTabControl2.Name = "XtraTabControl2"
-        Me.XtraTabControl2.Size = New System.Drawing.Size(535, 295)
+        Me.XtraTabControl2.Size = New System.Drawing.Size(535, 335)
         Me.XtraTabControl2.TabIndex = 0
         '
         'XtraTabPage4
@@ -105,23 +105,23 @@ Partial Class XtraForm1
         Me.XtraTabPage4.Controls.Add(Me.Panel4)
         Me.XtraTabPage4.Controls.Add(Me.Panel14)
         Me.XtraTabPage4.Name = "XtraTabPage4"
-        Me.XtraTabPage4.Size = New System.Drawing.Size(527, 269)
+        Me.XtraTabPage4.Size = New System.Drawing.Size(527, 309)
         Me.XtraTabPage4.Text = "النزيل"
         '
         'Panel4
         '
         Me.Panel4.Location = New System.Drawing.Point(0, 0)
-        Me.Panel4.Size = New System.Drawing.Size(527, 172)
+        Me.Panel4.Size = New System.Drawing.Size(527, 212)
         '
         'Panel14
         '
-        Me.Panel14.Location = New System.Drawing.Point(0, 174)
+        Me.Panel14.Location = New System.Drawing.Point(0, 214)
         Me.Panel14.Size = New System.Drawing.Size(527, 95)
         '
         'XtraTabControl1
         '
         Me.XtraTabControl1.TabPages.AddRange(New DevExpress.XtraTab.XtraTabPage() {Me.XtraTabPage1, Me.XtraTabPage2, Me.XtraTabPage3})
-        Me.XtraTabControl1.Location = New System.Drawing.Point(560, 360)
+        Me.XtraTabControl1.Location = New System.Drawing.Point(560, 400)
         Me.XtraTabControl1.Name = "XtraTabControl1"
         Me.XtraTabControl1.Size = New System.Drawing.Size(535, 345)
         Me.XtraTabControl1.TabIndex = 1
@@ -408,6 +408,7 @@ Partial Class XtraForm1
         '
         'Form
         '
+        Me.ClientSize = New System.Drawing.Size(1100, 800)
         Me.Controls.Add(Me.XtraTabControl1)
         Me.Controls.Add(Me.XtraTabControl2)
         CType(Me.XtraTabControl1, System.ComponentModel.ISupportInitialize).EndInit()

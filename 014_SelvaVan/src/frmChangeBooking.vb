@@ -25,9 +25,9 @@ Public Class frmChangeBooking
         da = New SqlDataAdapter("SELECT a_id, a_name FROM h_apartment WHERE a_name<>@a_name AND a_status='O'", Conn)
         da.SelectCommand.Parameters.AddWithValue("@a_name", txtOldApp.Text)
         da.Fill(dt)
-        NewRoom_CMB.DataSource = dt
         NewRoom_CMB.ValueMember = "a_id"
         NewRoom_CMB.DisplayMember = "a_name"
+        NewRoom_CMB.DataSource = dt
     End Sub
 
     Private Sub btnChange_Click(sender As Object, e As EventArgs) Handles btnChange.Click
@@ -93,8 +93,8 @@ Public Class frmChangeBooking
     End Sub
 
     Private Sub NewRoom_CMB_SelectedIndexChanged(sender As Object, e As EventArgs) Handles NewRoom_CMB.SelectedIndexChanged
-        ' Setting DataSource raises this event before ValueMember is set, when SelectedValue is
-        ' still a row object rather than an id.
+        ' FillCombo sets ValueMember before DataSource, so the room the binding selects first
+        ' already gives its id here.
         If NewRoom_CMB.ValueMember <> "" Then
             If NewRoom_CMB.SelectedValue > -1 Then
                 da = New SqlDataAdapter("SELECT B_Id FROM h_bookings WHERE ApartmentId = @ApartmentId AND BookingClosed=0", Conn)
