@@ -22,10 +22,11 @@ Public Class BookingTests
         sql.Execute("INSERT INTO h_apartmenttype (atype_id, atype_name, atype_name_ar) VALUES (701, 'Suite', N'جناح');
             INSERT INTO h_bookingsource (bs_id, bs_name, bs_name_ar, show_order) VALUES (701, 'Walk-in', N'مباشر', 1);
             INSERT INTO h_discounttype (dt_id, dt_name) VALUES (701, 'None');
-            INSERT INTO h_customer (ch_name, ch_block, ch_mobileno) VALUES ('Guest 701', 0, '0500000701');")
+            INSERT INTO h_customer (ch_name, ch_block, ch_mobileno) VALUES ('Guest 701', 0, '0500000701');
+            UPDATE config SET wh_checkouttime = 1439;")
         For Each room In {701, 702}
-            sql.Execute($"INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, atype_id, a_price_d, a_price_dm, a_price_m, show_order)
-                VALUES ({room}, '{room}', '{room}', 1, 'V', 1, 0, 701, 200, 0, 3000, {room})")
+            sql.Execute($"INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, atype_id, a_price_d, a_price_dm, a_price_m, a_price_h, show_order)
+                VALUES ({room}, '{room}', '{room}', 1, 'V', 1, 0, 701, 200, 0, 3000, 50, {room})")
         Next
         main = SignIn()
         guestId = CInt(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = 'Guest 701'"))
@@ -42,7 +43,7 @@ Public Class BookingTests
             DELETE FROM h_bookingdays WHERE a_id IN (701, 702); DELETE FROM h_bookings WHERE apartmentid IN (701, 702);
             DELETE FROM h_apartment WHERE a_id IN (701, 702); DELETE FROM h_apartmenttype WHERE atype_id = 701;
             DELETE FROM h_bookingsource WHERE bs_id = 701; DELETE FROM h_discounttype WHERE dt_id = 701;
-            DELETE FROM h_customer WHERE ch_name = 'Guest 701';")
+            DELETE FROM h_customer WHERE ch_name = 'Guest 701'; DELETE FROM tblMerge; DELETE FROM h_bookingsDependant; DELETE FROM h_target; DELETE FROM h_custrelation WHERE cr_id = 701;")
     End Sub
 
     Private Shared Function SignIn() As MainForm
@@ -54,12 +55,12 @@ Public Class BookingTests
     ''' <summary>A guest in room 702 since yesterday: the booking, its day charge and the occupied room.</summary>
     Private Function CheckedInBooking(dayTotal As Decimal, Optional received As Decimal = 0) As Integer
         Dim yesterday = Today.AddDays(-1).ToString("yyyy-MM-dd"), thisDay = Today.ToString("yyyy-MM-dd")
-        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, normalprice, rentalamount, days, peakdays, hours, months, ispeakprice, peakprice, company_id,
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, normalprice, rentalamount, amountpaid, days, peakdays, hours, months, ispeakprice, peakprice, company_id,
             discount, discount_r_amt, dt_id, taxincluded, vatrate, lodgingtaxrate, gfromdate, gtodate, fromdate, todate, bs_id, bookingclosed, b_calcbalance, s1, s2, s3, s4, s5, s6, hdate, comments, wh_id)
-            VALUES ('SV-702', '{yesterday}', {guestId}, 702, 'd', 'Gregorian', 200, 200, 1, 0, 0, 0, 0, 0, 0, 0, 0, 701, 0, 15, 2.5, '{yesterday}', '{thisDay}', '{yesterday}', '{thisDay}', 701, 0,
+            VALUES ('SV-702', '{yesterday}', {guestId}, 702, 'd', 'Gregorian', 200, 200, 0, 1, 0, 0, 0, 0, 0, 0, 0, 0, 701, 0, 15, 2.5, '{yesterday}', '{thisDay}', '{yesterday}', '{thisDay}', 701, 0,
             {dayTotal - received}, 0, 0, 0, 0, 0, 0, '', '', 1)")
         Dim bookingId = CInt(Scalar("SELECT MAX(b_id) FROM h_bookings WHERE apartmentid = 702"))
-        sql.Execute($"INSERT INTO h_bookingdays (b_id, a_id, dv_date, dv_price, dv_total) VALUES ({bookingId}, 702, '{Today.AddDays(-1):yyyy-MM-dd}', 200, {dayTotal});
+        sql.Execute($"INSERT INTO h_bookingdays (b_id, a_id, dv_date, dv_price, dv_lodgingtax, dv_vat, dv_total) VALUES ({bookingId}, 702, '{Today.AddDays(-1):yyyy-MM-dd}', 200, 0, 0, {dayTotal});
             UPDATE h_apartment SET a_status = 'O', booking_id = {bookingId} WHERE a_id = 702;")
         If received > 0 Then sql.Execute($"INSERT INTO h_receipts (b_id, apartment_id, receipt_no, receipt_date, receipt_type, receipt_mode, total_received, checked1, u_id, wh_id, RecType_Zatca) VALUES ({bookingId}, 702, 'SV-R702', '{thisDay}', 'R', 'C', {received}, 0, 1, 1, 0)")
         main.RefreshDataSet()
@@ -75,15 +76,20 @@ Public Class BookingTests
     <Fact>
     Public Sub ClickOnVacantRoomBooksAndChecksTheGuestIn()
         main.RefreshDataSet()
+        Dim days As String = Nothing
         Using driver As New DialogDriver
             driver.Then(Of XtraForm1)(Sub(f)
                                           f.PersonId = guestId
+                                          f.GToDate_DTP.Value = Today.AddDays(2)
+                                          Raise(f.GToDate_DTP, "OnLostFocus")
+                                          days = f.Days_TXT.Text
                                           f.BeginInvoke(Sub() f.SaveButton.PerformClick())
                                       End Sub)
             driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) f.BookingId > 0)
             ClickTile(main, "701", MouseButtons.Left)
             driver.AssertDone()
         End Using
+        Assert.Equal("2", days)
         Dim bookingId = Scalar("SELECT b_id FROM h_bookings WHERE apartmentid = 701 AND customer_id = " & guestId)
         Assert.NotNull(bookingId)
         Assert.Equal(235.75D, CDec(Scalar("SELECT SUM(dv_total) FROM h_bookingdays WHERE b_id = " & bookingId)))
@@ -142,7 +148,7 @@ Public Class BookingTests
     Public Sub RoomChangeMovesTheGuestAndSetsBothRooms()
         Dim bookingId = CheckedInBooking(235.75D)
         Using driver As New DialogDriver
-            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.ApartmentChange_PIC, {EventArgs.Empty})))
+            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() ClickAsUser(f.ApartmentChange_PIC)))
             driver.Then(Of ApartmentChangeForm)(Sub(f)
                                                     f.NewRoom_CMB.EditValue = 701
                                                     f.CustomPrice_TXT.Text = "250"
@@ -240,6 +246,7 @@ Public Class BookingTests
         Assert.NotNull(Scalar("SELECT checkoutdatetime FROM h_bookings WHERE b_id = " & bookingId))
         Assert.Equal("C", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
         Assert.True(IsDBNull(Scalar("SELECT booking_id FROM h_apartment WHERE a_id = 702")))
+        Assert.False(main.SplashScreenManager2.IsSplashFormVisible)
     End Sub
 
     <Fact>
@@ -254,6 +261,229 @@ Public Class BookingTests
         End Using
         Assert.Equal(0, CInt(Scalar("SELECT bookingclosed FROM h_bookings WHERE b_id = " & bookingId)))
         Assert.Equal("O", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
+    End Sub
+
+    ''' <summary>A private invoker for a control's protected event raiser (OnLeave, OnLostFocus).</summary>
+    Private Shared Sub Raise(target As Control, raiser As String)
+        GetType(Control).GetMethod(raiser, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub CheckOutFromRoomMenuRefusesABookingThatPaidNothing()
+        Dim bookingId = CheckedInBooking(247.54D)
+        sql.Execute($"UPDATE h_bookings SET b_calcbalance = NULL WHERE b_id = {bookingId}")
+        Using driver As New DialogDriver
+            RoomMenu(main.btnCancelRoom)
+            driver.AssertDone()
+            Assert.Contains("(248)", Assert.Single(driver.Messages))
+        End Using
+        Assert.Equal(0, CInt(Scalar("SELECT bookingclosed FROM h_bookings WHERE b_id = " & bookingId)))
+    End Sub
+
+    <Fact>
+    Public Sub HourlyBookingOfThreeHoursSavesItsEndTime()
+        main.RefreshDataSet()
+        Using driver As New DialogDriver
+            driver.Then(Of XtraForm1)(Sub(f)
+                                          f.PersonId = guestId
+                                          f.Hourly_RB.Checked = True
+                                          f.HoursTextBox.Text = "3"
+                                          Raise(f.HoursTextBox, "OnLeave")
+                                          f.BeginInvoke(Sub() f.SaveButton.PerformClick())
+                                      End Sub)
+            driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) f.BookingId > 0)
+            ClickTile(main, "701", MouseButtons.Left)
+            driver.AssertDone()
+        End Using
+        Dim fromTime = CDate(Scalar("SELECT fromtime FROM h_bookings WHERE apartmentid = 701")), toTime = CDate(Scalar("SELECT totime FROM h_bookings WHERE apartmentid = 701"))
+        Assert.Equal(3.0, ((toTime.TimeOfDay - fromTime.TimeOfDay).TotalHours + 24) Mod 24, 3)
+        Assert.Equal("h", Scalar("SELECT rental FROM h_bookings WHERE apartmentid = 701"))
+    End Sub
+
+    <Fact>
+    Public Sub DayRowsOfABookingShowWhatEachStillLacks()
+        CheckedInBooking(235.75D, 100D)
+        Dim pending As String = Nothing
+        Using driver As New DialogDriver
+            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() f.DayByDay_BTN.PerformClick()))
+            driver.Then(Of BookingDaysFRM)(Sub(f)
+                                               pending = f.BDays_DGV.Rows(0).Cells("dv_pending").Value.ToString()
+                                               f.Close()
+                                           End Sub, Function(f) f.BDays_DGV.Rows.Count = 1)
+            driver.Then(Of XtraForm1)(Sub(f) f.Close())
+            ClickTile(main, "702", MouseButtons.Left)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(135.75D, CDec(pending))
+    End Sub
+
+    <Fact>
+    Public Sub BookingOpenPastTheCheckOutHourGetsItsDayRowFromTheClock()
+        Dim bookingId = CheckedInBooking(235.75D)
+        sql.Execute("UPDATE config SET wh_checkouttime = 1")
+        Dim waited = Diagnostics.Stopwatch.StartNew()
+        While Not main.Clock_TMR.Enabled AndAlso waited.Elapsed.TotalSeconds < 10
+            Application.DoEvents()
+        End While
+        main.Clock_TMR.Interval = 100
+        While CInt(Scalar("SELECT COUNT(*) FROM h_bookingdays WHERE b_id = " & bookingId)) < 2 AndAlso waited.Elapsed.TotalSeconds < 20
+            Application.DoEvents()
+        End While
+        Assert.Equal(1, CInt(Scalar($"SELECT COUNT(*) FROM h_bookingdays WHERE b_id = {bookingId} AND dv_date = '{Today:yyyy-MM-dd}'")))
+        Assert.Equal(2, CInt(Scalar("SELECT days FROM h_bookings WHERE b_id = " & bookingId)))
+    End Sub
+
+    <Fact>
+    Public Sub RoomBookingListShowsTheRoomsBookingsAndTheirReceipts()
+        Dim bookingId = CheckedInBooking(235.75D, 120D)
+        sql.Execute($"UPDATE h_bookings SET bookingclosed = 1 WHERE b_id = {bookingId}")
+        Dim bookings, receipts As Integer
+        Using driver As New DialogDriver
+            driver.Then(Of frmSingleBookings)(Sub(f)
+                                                  bookings = f.grdBookings.RowCount
+                                                  f.grdBookings.FocusedRowHandle = 0
+                                                  f.BeginInvoke(Sub() GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.RepositoryItemButtonViewReceipt, {f.GridControl1, EventArgs.Empty}))
+                                              End Sub)
+            driver.Then(Of frmRelatedDailyReceipts)(Sub(f)
+                                                        receipts = f.grdReceipts.RowCount
+                                                        f.Close()
+                                                    End Sub)
+            driver.Then(Of frmSingleBookings)(Sub(f) f.Close())
+            RoomMenu(main.btnRoomBookingList)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(1, bookings)
+        Assert.Equal(1, receipts)
+    End Sub
+
+    <Fact>
+    Public Sub CompanionIsChosenWithItsRelation()
+        Dim bookingId = CheckedInBooking(235.75D)
+        sql.Execute($"INSERT INTO h_custrelation (cr_id, cr_name, cr_name_ar) VALUES (701, 'Son', N'ابن');
+            UPDATE h_customer SET ch_enteredat = GETDATE() WHERE ch_id = {guestId}")
+        Using driver As New DialogDriver
+            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() ClickAsUser(f.DependantSearch_PIC)))
+            driver.Then(Of PersomSearchForm2)(Sub(f)
+                                                  f.DGV1.FocusedRowHandle = Enumerable.Range(0, f.DGV1.RowCount).First(Function(r) CInt(f.DGV1.GetRowCellValue(r, "ch_id")) = guestId)
+                                                  f.BeginInvoke(Sub() GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.RepositoryItemButtonSearch, {f.GridControl1, EventArgs.Empty}))
+                                              End Sub, Function(f) f.DGV1.RowCount > 0)
+            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() ClickAsUser(f.DependantsFlowLayoutPanel.Controls.OfType(Of DependantTile)().Single().CrossPictureBox)),
+                                      Function(f) f.DependantsFlowLayoutPanel.Controls.Count = 1)
+            driver.Then(Of RelationFRM)(Sub(f)
+                                            f.DGV1.CurrentCell = f.DGV1.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("rel_id").Value) = "701").Cells(1)
+                                            f.BeginInvoke(Sub() f.Select_BTN.PerformClick())
+                                        End Sub)
+            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() f.SaveButton.PerformClick()), Function(f) f.DependantsFlowLayoutPanel.Controls.OfType(Of DependantTile)().Single().RelationId = 701)
+            driver.Then(Of XtraForm1)(Sub(f) f.Close(), Function(f) CInt(Scalar("SELECT COUNT(*) FROM h_bookingsDependant WHERE b_id = " & bookingId)) = 1)
+            ClickTile(main, "702", MouseButtons.Left)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(701, CInt(Scalar($"SELECT rel_id FROM h_bookingsDependant WHERE b_id = {bookingId} AND ch_id = {guestId}")))
+    End Sub
+
+    <Fact>
+    Public Sub RoomColourIsSetAndShownOnTheTile()
+        main.RefreshDataSet()
+        main.ColorDialog1.Color = Drawing.Color.Gold
+        Using driver As New DialogDriver
+            driver.Then(Of Form)(Sub(f) f.BeginInvoke(Sub() Descendants(f).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()))
+            RoomMenu(main.btnRoomColor)
+            driver.AssertDone()
+        End Using
+        Assert.Equal("Gold", Scalar("SELECT roomcolor FROM h_apartment WHERE a_id = 702"))
+        Dim index = CType(main.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList().FindIndex(Function(r) r("a_name").ToString() = "702")
+        Dim tile = Descendants(main.GridControl1).Where(Function(c) c.GetType().Name = "TilePanel").ElementAt(index)
+        Dim item = CType(tile.GetType().GetProperty("Item", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(tile), DevExpress.XtraEditors.TileItem)
+        Assert.Equal(Drawing.Color.Gold.ToArgb(), item.AppearanceItem.Normal.BackColor.ToArgb())
+    End Sub
+
+    <Fact>
+    Public Sub BoardShowsTheRoomCheckedOutInTheBookingDialog()
+        CheckedInBooking(200D, 200D)
+        Using driver As New DialogDriver
+            driver.Then(Of XtraForm1)(Sub(f) f.BeginInvoke(Sub() f.CloseBookingButton.PerformClick()))
+            ClickTile(main, "702", MouseButtons.Left)
+            driver.AssertDone()
+        End Using
+        Assert.Equal("C", gDataset.Tables("Apartments").Select("a_id = 702").Single()("a_status"))
+    End Sub
+
+    <Fact>
+    Public Sub RoomMenuMovesTheRoomsAccountToAnotherOccupiedRoom()
+        Dim target = CheckedInBooking(235.75D)
+        sql.Execute($"UPDATE h_bookings SET apartmentid = 701 WHERE b_id = {target}; UPDATE h_apartment SET a_status = 'O', booking_id = {target} WHERE a_id = 701")
+        Dim moved = CheckedInBooking(235.75D)
+        Using driver As New DialogDriver
+            driver.Then(Of frmChangeBooking)(Sub(f)
+                                                 f.NewRoom_CMB.SelectedValue = 701
+                                                 f.BeginInvoke(Sub() f.btnChange.PerformClick())
+                                             End Sub)
+            RoomMenu(main.btnChangeRoom)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(target, CInt(Scalar($"SELECT tocontract FROM tblMerge WHERE mergedcontract = {moved}")))
+        Assert.Equal("C", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
+        Assert.Equal("C", gDataset.Tables("Apartments").Select("a_id = 702").Single()("a_status"))
+    End Sub
+
+    <Fact>
+    Public Sub SwitchedUserWorksOnTheBoard()
+        sql.Execute("DELETE FROM h_users WHERE u_id = 701; INSERT INTO h_users (u_id, wh_id, loginname, fname, lname, u_disabled, u_password, role_id, city_id)
+            VALUES (701, 1, N'clerk', N'Clerk', N'701', 0, N'f38de2358e07b0c3d99164b3494ce57bff75ee70', 1, 0)")
+        Try
+            Using driver As New DialogDriver
+                driver.Then(Of LoginForm)(Sub(f)
+                                              f.LoginName_TXT.Text = "clerk"
+                                              f.Password_TXT.Text = "clerk"
+                                              f.BeginInvoke(Sub() f.LoginButton.PerformClick())
+                                          End Sub)
+                ClickItem(main.btnOtherLogin)
+                driver.AssertDone()
+            End Using
+            Assert.True(main.Enabled)
+            Assert.Equal("Clerk 701", main.UserName_LBL.Caption)
+        Finally
+            main.Enabled = True
+            sql.Execute("DELETE FROM h_users WHERE u_id = 701")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DailyBookingsItemListsTheDaysNewBookings()
+        Dim bookingId = CheckedInBooking(235.75D, 235.75D)
+        sql.Execute($"UPDATE h_bookings SET b_date = '{Today:yyyy-MM-dd}' WHERE b_id = {bookingId}; UPDATE h_receipts SET receipt_fromdate = '{Today:yyyy-MM-dd}' WHERE b_id = {bookingId}")
+        Dim numbers As String() = Nothing
+        Using driver As New DialogDriver
+            driver.Then(Of frmNewday_OldDay)(Sub(f) f.BeginInvoke(Sub() f.Button4.PerformClick()))
+            driver.Then(Of frmNewday_OldDay)(Sub(f)
+                                                 numbers = f.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("B_No").Value.ToString()).ToArray()
+                                                 f.Close()
+                                             End Sub, Function(f) f.DataGridView1.Rows.Count > 0)
+            ClickItem(main.BarButtonItem11)
+            driver.AssertDone()
+        End Using
+        Assert.Equal({"SV-702"}, numbers)
+    End Sub
+
+    <Fact>
+    Public Sub TargetItemShowsTheBranchsMonthTargetAndWhatItEarned()
+        CheckedInBooking(235.75D, 235.75D)
+        Dim month = New Date(Today.Year, Today.Month, 1)
+        sql.Execute($"DELETE FROM h_target; INSERT INTO h_target (target_num, target_date, min_percent, max_percent, wh_id) VALUES (1000, '{month:yyyy-MM-dd}', 1, 2, 1);
+            UPDATE h_receipts SET vat_amount = 30.75, lodgingtaxamount = 5 WHERE receipt_no = 'SV-R702'")
+        Dim got As Decimal, share As Decimal
+        Using driver As New DialogDriver
+            driver.Then(Of Target_Form2)(Sub(f)
+                                             got = CDec(f.GridView1.GetRowCellValue(0, "target_got"))
+                                             share = CDec(f.GridView1.GetRowCellValue(0, "got_percent"))
+                                             f.Close()
+                                         End Sub, Function(f) f.GridView1.RowCount = 1)
+            ClickItem(main.BarButtonItem14)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(200D, got)
+        Assert.Equal(20D, share)
+        Assert.False(main.SplashScreenManager2.IsSplashFormVisible)
     End Sub
 End Class
 

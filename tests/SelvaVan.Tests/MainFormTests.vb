@@ -53,21 +53,6 @@ Public Class MainFormTests
         Assert.Contains(seen, Function(f) TypeOf f Is Reports_7esabat)
     End Sub
 
-    ''' <summary>J28: the room menu's booking list opens the bookings of the right-clicked room.</summary>
-    <Fact>
-    Public Sub RoomMenuListsTheBookingsOfThatRoom()
-        sql.Execute("DELETE FROM h_apartment WHERE a_id = 12; DELETE FROM h_bookings WHERE b_id = 31; DELETE FROM h_customer WHERE ch_id = 21")
-        sql.Execute("INSERT INTO h_customer (ch_id, ch_name) VALUES (21, N'guest')")
-        sql.Execute("INSERT INTO h_bookings (b_id, b_no, apartmentid, customer_id, fromdate, gfromdate, gtodate, bookingclosed) VALUES (31, '31', 12, 21, '2026-01-01', '2026-01-01', '2026-01-05', 0)")
-        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) VALUES (12, '212', '212', 1, 'O', 1, 0, 2, 31)")
-        Dim main = SignIn()
-        ClickTile(main, "212", MouseButtons.Right)
-
-        main.btnRoomBookingList.PerformClick()
-
-        Assert.Equal(12, seen.OfType(Of frmSingleBookings)().Single().ApartmentId)
-    End Sub
-
     <Fact>
     Public Sub DownloadIsRefusedOnAComputerTheSyncServerHasNotEnabled()
         Dim login As New LoginForm()

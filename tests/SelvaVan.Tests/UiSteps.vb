@@ -30,6 +30,22 @@ Friend Module UiSteps
         GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tile, {New MouseEventArgs(button, 1, 2, 2, 0)})
     End Sub
 
+    ''' <summary>
+    ''' Clicks the control a user hits at the middle of target: the topmost visible child there, so
+    ''' a control that another one covers, or that its parent cuts off, is not reached.
+    ''' </summary>
+    Sub ClickAsUser(target As Control)
+        Dim hit As Control = target.FindForm()
+        Dim screenPoint = target.PointToScreen(New Drawing.Point(target.Width \ 2, target.Height \ 2))
+        Do
+            Dim child = hit.GetChildAtPoint(hit.PointToClient(screenPoint), GetChildAtPointSkip.Invisible)
+            If child Is Nothing Then Exit Do
+            hit = child
+        Loop
+        Assert.Same(target, hit)
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(hit, {EventArgs.Empty})
+    End Sub
+
     Function Descendants(parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
     End Function
