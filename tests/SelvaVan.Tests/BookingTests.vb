@@ -491,7 +491,7 @@ End Class
 ''' Plays the user on the program's modal dialogs: a timer takes the top modal form, answers a
 ''' message box ("Yes"/"OK", noting its text) or hands the form to the next step when the step's
 ''' condition holds. Steps post their clicks, so the dialogs a click opens run in their own loop.
-''' A run that is not done in 60 s closes its dialogs and fails.
+''' A run that is not done in 60 s, or whose step throws, closes its dialogs and fails.
 ''' </summary>
 Friend NotInheritable Class DialogDriver
     Implements IDisposable
@@ -529,7 +529,14 @@ Friend NotInheritable Class DialogDriver
         ElseIf steps.Count > 0 AndAlso steps(0).Item1.Invoke(top) Then
             Dim [step] = steps(0)
             steps.RemoveAt(0)
-            [step].Item2.Invoke(top)
+            Try
+                [step].Item2.Invoke(top)
+            Catch ex As Exception
+                ' A step the program throws in fails the run instead of leaving its dialog open.
+                timedOut = True
+                Messages.Add(ex.ToString())
+                top.Close()
+            End Try
         End If
     End Sub
 
