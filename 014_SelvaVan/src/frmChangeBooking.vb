@@ -39,7 +39,7 @@ Public Class frmChangeBooking
                     Using cmmdUPD As New SqlCommand(SqlStr, Conn)
 
                         cmmdUPD.CommandText = SqlStr
-                        cmmdUPD.Parameters.AddWithValue("@bookingClosed", MsgBoxResult.Yes)
+                        cmmdUPD.Parameters.AddWithValue("@bookingClosed", 1)
                         cmmdUPD.Parameters.AddWithValue("@B_Id", txtB_ID.Text)
 
                         cmmdUPD.ExecuteNonQuery()

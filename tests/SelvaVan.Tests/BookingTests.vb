@@ -95,6 +95,7 @@ Public Class BookingTests
         Assert.Equal(235.75D, CDec(Scalar("SELECT SUM(dv_total) FROM h_bookingdays WHERE b_id = " & bookingId)))
         Assert.Equal("O", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 701"))
         Assert.Equal(CInt(bookingId), CInt(Scalar("SELECT booking_id FROM h_apartment WHERE a_id = 701")))
+        Assert.Equal(0, CInt(Scalar("SELECT bookingclosed FROM h_bookings WHERE b_id = " & bookingId)))
     End Sub
 
     <Fact>
@@ -422,6 +423,7 @@ Public Class BookingTests
             driver.AssertDone()
         End Using
         Assert.Equal(target, CInt(Scalar($"SELECT tocontract FROM tblMerge WHERE mergedcontract = {moved}")))
+        Assert.Equal(1, CInt(Scalar("SELECT bookingclosed FROM h_bookings WHERE b_id = " & moved)))
         Assert.Equal("C", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
         Assert.Equal("C", gDataset.Tables("Apartments").Select("a_id = 702").Single()("a_status"))
     End Sub

@@ -96,7 +96,7 @@ CREATE TABLE h_bookings (
     balanceamount DECIMAL(18,4) NULL,
     bdusername NVARCHAR(255) NULL,
     bookingcanceldate DATETIME NULL,
-    bookingclosed INT NULL,
+    bookingclosed INT NULL DEFAULT 0,
     bs_id INT NULL,
     building_no NVARCHAR(255) NULL,
     calendar NVARCHAR(50) NULL,
