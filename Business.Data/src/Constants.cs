@@ -59,7 +59,9 @@ namespace Business.Data
         public enum SyncOperations { Add, C, Create, D, DELETE, Delete, EDIT, Edit, INSERT, Insert, Modify, NEW, New, Save, U, UPDATE, Update, Upsert }
         public enum StockType { AdditionalCost }
         public enum ServiceScheduleType { RECURRING }
-        public enum MembershipType { BarCode, Basic, Community, Free, Full, Month, MultiTenant, NonBlades, None, Premium, Pro, Quavelor, ServiceCalendarAndSmartClient, Standard, Trial, User }
+        // LicenseManager.GetMembershipType gives 0 for an unregistered copy and 1…3 for the tiers CanUseFeature ranks
+        // upwards (Basic, Standard, Premium); the other names its callers compare with follow.
+        public enum MembershipType { None, Basic, Standard, Premium, BarCode, Community, Free, Full, Month, MultiTenant, NonBlades, Pro, Quavelor, ServiceCalendarAndSmartClient, Trial, User }
         public enum AccessRights { ADD_ESTIMATION, ADMIN, AccessRight, AccountDetails, AccountEdit, Accounting, Add, AddInventory, AddNewEdit, AddNewItem, AddReport, AddTransaction, Admin, Administrator, AllowEditSellingPriceInSalesWithoutRole, BackUp, BranchInfo, CanAdd, CanAdminEntity, CanAdminEntityOnly, CanCancelAuditLog, CanCancelCountryOriginLog, CanCompleteAuditLog, CanCompleteCountryOriginLog, CanConfigure, CanCreateVoucher, CanDownload, CanEditAcceptedStatus, CanImportInventory, CanImportInventoryCounts, CanImportOrderProducts, CanInventoryCounts, CanModify, CanModifySetting, CanModifyVoucher, CanReportLate, CanTakePicturesFromCamera, CanTransferDocument, CanTransferOut, CanUpload, CanView3PLExchange, CanViewAdministration, CanViewAllEntities, CanViewAuditLog, CanViewCheckInOuts, CanViewCountryOriginLog, CanViewMissingPO, CanViewProductQuantity, CanViewPurchaseTransferInventory, CanViewVoucher, CashCustomerRestricted, CheckAll, CheckLocal, ClearTransaction, CreateBOM, CurrentUser, CustomerAndSupplier, DELETE, DESIGN_A4_REPORT, Dashboard, Delete, DeleteBOMItem, DeleteItems, DesignerFunction, EDIT, EDIT_ESTIMATION, ENABLE_SALEPRICE_FIELDS, Edit, EditInventory, EditItems, EnableBatchSelection, Estimations, ForceLocation, Full, HeadCreation, Insert, Inventory, InventoryConfirm, InventoryUpdate, InvoiceDelete, InvoiceReport, IsAdmin, IssueItems, ItemBulkDelete, ItemGroupsAdd, ItemGroupsEdit, Items, ItemsDelete, ItemsQuickLinkAccess, ItemsSave, LimitedStockValueView, LimitedStockbookView, ManageCashCustomer, ManageCashCustomerAdd, ManageCashCustomerDelete, ManageCashCustomerEdit, ManageDatabase, ManagePurchase, MaterialIn, MaterialIssue, Modify, ModifyJournal, NoAcceess, Notes, OrderManagement, PRICE_INFORMATION, PRINT, Payments, Print, PrintSales, PrintWorkOrder, Purchase, PurchaseControlAll, PurchaseControlLocal, PurchaseOrderAdd, PurchaseOrderList, PurchaseOrderModify, PurchaseOrderView, PurchaseOrder_AllowAdd, PurchaseOrder_AllowEdit, PurchaseOrder_AllowView, Purchase_EditExistingRecord, Purchase_NewRecord, ReportGroups, Reports, Restore, SALESPRICE_UPDATE, SALES_COMMISSION, SALE_ADMIN, Sales, SalesContributorUpdateAccess, SalesEntry, SalesViewAccess, SaveApproved, SaveJournal, Scheduler, Servicing, SetStockVerified, Settings, StockAdjustments, StockJournal, StockManagement, TableManagement, Traders, TransferItems, TransferPlusAdd, TransferPlusEdit, UPDATE_SYSTEM_INFORMATION, USERS_ADMIN, Update, UpdateInventory, UserModule, Users, VIEW_ESTIMATION, VIEW_SALES, View, ViewAllLocations, ViewStockVerified, WorkOrders, YouCantCheckOutIfNoApplicabilityAvailable }
         public enum AuditOperations { Add, Delete, Insert, Update, UpdateRecord }
         public enum TransactionType { Settings }
@@ -155,7 +157,8 @@ namespace Business.Data
             public static string InstanceDelete { get; set; }
         }
         public enum LayoutScreen { Sales }
-        public enum DbOprType { DELETE, INSERT, UPDATE }
+        // ItemsCategoryViewModel.SaveCategory reads 1 as a new category, 4 as an edit and 7 as a delete.
+        public enum DbOprType { DELETE = 7, INSERT = 1, UPDATE = 4 }
         public static partial class Module
         {
             public static long OnlineReportAppId { get; set; }

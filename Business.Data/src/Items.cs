@@ -26,12 +26,12 @@ namespace Business.Data
         [Dapper.NotMapped] public long Brand_Id { get => brand_id; set => brand_id = value; }
         public decimal? CalcTaxRate { get; set; }
         public long Categories { get; set; }
-        public string Category { get; set; }
+        public Business.Data.Item_Category Category { get; set; } = new Business.Data.Item_Category();
         [Dapper.NotMapped] public long? category { get => category_id; set => category_id = value; }
         [Dapper.NotMapped] public long Category_id { get => CategoryId; set => CategoryId = value; }
         public long CategoryId { get; set; }
         public decimal? Cess { get; set; }
-        public string Class { get; set; }
+        public Business.Data.Item_class Class { get; set; } = new Business.Data.Item_class();
         public string Code { get; set; }
         public long Color_Id { get; set; }
         public string Company { get; set; }
@@ -39,7 +39,7 @@ namespace Business.Data
         public decimal? Cost_Price { get; set; }
         [Dapper.NotMapped] public decimal? cost_price { get => Cost_Price; set => Cost_Price = value; }
         public int? CostingMethod { get; set; }
-        public string CreatedBy { get; set; }
+        public long? CreatedBy { get; set; }
         public DateTime? CreatedDate { get; set; }
         public decimal Current_stock { get; set; }
         [Dapper.NotMapped] public decimal current_stock { get => Current_stock; set => Current_stock = value; }
@@ -95,6 +95,7 @@ namespace Business.Data
         [Dapper.NotMapped] public long itemGroup { get; set; }
         public long ItemGroupID { get; set; }
         [Dapper.NotMapped] public long ItemGroupId { get => ItemGroupID; set => ItemGroupID = value; }
+        [Dapper.NotMapped] public long IG_id { get => ItemGroupID; set => ItemGroupID = value; }
         public long ItemGroup_id { get; set; }
         [Dapper.NotMapped] public long itemgroup_id { get => ItemGroup_id; set => ItemGroup_id = value; }
         public long ItemGrp { get; set; }
@@ -185,10 +186,10 @@ namespace Business.Data
         public decimal? MRPPrice { get; set; }
         public decimal? MRPRate { get; set; }
         public decimal MinimumStock { get; set; }
-        public string Model { get; set; }
-        [Dapper.NotMapped] public string model { get => Model; set => Model = value; }
+        public Business.Data.Item_model Model { get; set; } = new Business.Data.Item_model();
+        [Dapper.NotMapped] public string model { get => Model.Model_name; set => Model.Model_name = value; }
         public string ModelNo { get; set; }
-        public string ModifiedBy { get; set; }
+        public long? ModifiedBy { get; set; }
         public DateTime? ModifiedDate { get; set; }
         public string Name { get; set; }
         [Dapper.NotMapped] public string name { get => Name; set => Name = value; }
@@ -249,7 +250,7 @@ namespace Business.Data
         [Dapper.NotMapped] public short short_code { get; set; }
         public long Size_Id { get; set; }
         public decimal? Standard_rate { get; set; }
-        public string State { get; set; }
+        public Business.Data.Item_state State { get; set; } = new Business.Data.Item_state();
         public long StateId { get; set; }
         public string Status { get; set; }
         public decimal Stock { get; set; }
@@ -257,7 +258,7 @@ namespace Business.Data
         public decimal? StockVal { get; set; }
         public IEnumerable<Business.Data.Purchase_invoice> Stock_Information { get; set; }
         public string Stock_item_name { get; set; }
-        public string Style { get; set; }
+        public Business.Data.Item_style Style { get; set; } = new Business.Data.Item_style();
         public long Style_Id { get; set; }
         public decimal? Tax { get; set; }
         public decimal? Tax1 { get; set; }
@@ -331,7 +332,8 @@ namespace Business.Data
         public string itm { get; set; }
         public Business.Data.Item_groups itmGrp { get; set; }
         public long itm_groups_id { get; set; }
-        public long itm_id { get; set; }
+        // the item's key under the name 008 reads items and matches their rate rows by
+        [Dapper.NotMapped] public long itm_id { get => ID; set => ID = value; }
         public long itmgrpId { get; set; }
         public string last_purchased_invoice_no { get; set; }
         public long ledger_id { get; set; }

@@ -16,7 +16,8 @@ internal static partial class MissingExtensions {
     public static string DefaultIfEmpty(this string value, string defaultValue) => string.IsNullOrEmpty(value) ? defaultValue : value;
     public static void AddDesignerParameters(this DevExpress.XtraReports.UI.XtraReport value, string reportName) { }   // ReportBuilder.xaml.cs:144
     public static void AddItems(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Generic.List<Business.Data.Items_StockReports> arg0) { if (arg0 != null) value.AddRange(arg0); }   // ProcessReportDelivery.cs:86
-    public static void AddItemsAndSetSelectedItem(this DevExpress.Xpf.Editors.ComboBoxEdit value, dynamic langColl) { }   // frmUsers.xaml.cs:53, frmUsers.xaml.cs:54, frmUsers.xaml.cs:55
+    // fills the list and selects its first entry
+    public static void AddItemsAndSetSelectedItem(this DevExpress.Xpf.Editors.ComboBoxEdit value, dynamic langColl) { value.ItemsSource = (System.Collections.IEnumerable)langColl; value.SelectedIndex = 0; }   // frmUsers.xaml.cs:53, frmUsers.xaml.cs:54, frmUsers.xaml.cs:55
     // the table's rows
     public static System.Collections.Generic.List<dynamic> AsEnumerable(this System.Data.DataTable value) => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(value.Rows));   // Dashboard.xaml.cs:242, Dashboard.xaml.cs:305
     // the items in runs of at most size, in order (120 items by 50: 50, 50, 20)   StockbookReport.xaml.cs:297, GledgerReport.xaml.cs:503, FinancialReportViewModel.cs:805
@@ -46,7 +47,8 @@ internal static partial class MissingExtensions {
     // the company header (company_Info row) of the open company
     public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => RepositoryServiceRouter.Instance.GetCompanyHeader("select * from company_Info");   // Utility.2.cs:175
     public static string fix_any1ReportWhareClause(this string value, string arg0 = default) => default;   // AnalysisViewModel.cs:124, AnalysisViewModel.cs:129, AnalysisViewModel.cs:136
-    public static dynamic FormatString(this string value, int customer_Id) => default;   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
+    // the text with the id in its {0}
+    public static string FormatString(this string value, int customer_Id) => string.Format(System.Globalization.CultureInfo.InvariantCulture, value, customer_Id);   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
     public static dynamic Get(this DevExpress.Xpf.Editors.DateEdit value) => default;   // GstExtract.6.xaml.cs:28, GstExtract.6.xaml.cs:28
     public static dynamic GetAuditDataOnUpate(this System.Text.StringBuilder value, string old, Business.Data.Heads selectedItem) => default;   // AccountInfoViewModel.cs:261, AccountInfoViewModel.cs:308
     public static long GetColumnNameFromFriendlyName(this Business.Data.Custom_field_master value) => default;   // SalesDetails.xaml.cs:205
@@ -58,14 +60,17 @@ internal static partial class MissingExtensions {
     public static dynamic GetEnumIndex(this System.Windows.Controls.Button value) => default;   // SalesEntry.4.xaml.cs:30, SalesEntry.4.xaml.cs:176, SalesEntry.4.xaml.cs:194
     public static dynamic GetGridSetting(this DevExpress.Xpf.Grid.GridControl value, dynamic name) => default;   // PersonIncharge.xaml.cs:141, PersonIncharge.xaml.cs:147, PersonIncharge.xaml.cs:253
     public static dynamic GetGuid(this System.Reflection.Assembly value) => default;   // SingleInstanceGuard.cs:15
-    public static object GetIndex(this int value) => default;   // UsersForgetPassword.xaml.cs:99, UsersForgetPassword.xaml.cs:100, UsersForgetPassword.xaml.cs:107
+    // the id of the security question chosen at this list position (the question lists are numbered from 1), as the
+    // user record keeps it
+    public static object GetIndex(this int value) => (value + 1).ToString();   // UsersForgetPassword.xaml.cs:99, UsersForgetPassword.xaml.cs:100, UsersForgetPassword.xaml.cs:107
     public static Business.Data.Purchase_invoice GetItemAt(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> value, int selectedIndex) => default;   // PurchaseViewModel.3.cs:317
     public static dynamic GetItemSearchFieldValue(this Business.Data.Items value, Business.Data.Constants.ItemSearchField fieldValue) => default;   // InventoryService.2.cs:183, InventoryService.2.cs:199, InventoryService.2.cs:200
     public static object GetLoyaltyBalance(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:44, LoyaltyRedeem.xaml.cs:67
     public static dynamic GetLoyaltyRedeemAmount(this Business.Data.Sales_header value) => default;   // LoyaltyRedeem.xaml.cs:67, LoyaltyRedeem.xaml.cs:76
     // a message of the language's table by key; the tables are not in the repository, so the key (as ResourceText gives it)
     public static string GetMessage(this System.Windows.Markup.XmlLanguage value, string arg0) => ResourceText.Get(arg0);   // Home.5.xaml.cs:104
-    public static dynamic GetString(this string value) => default;   // UsersForgetPassword.xaml.cs:41, UsersForgetPassword.xaml.cs:45, UsersForgetPassword.xaml.cs:45
+    // the text itself ("" for none)
+    public static string GetString(this string value) => value ?? string.Empty;   // UsersForgetPassword.xaml.cs:41, UsersForgetPassword.xaml.cs:45, UsersForgetPassword.xaml.cs:45
     // the text trimmed ("" for none)
     public static string GetTrimmedIfNoString(this string value) => value?.Trim() ?? string.Empty;   // Purchase.9.xaml.cs:64
     public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.17.cs:139
@@ -77,7 +82,7 @@ internal static partial class MissingExtensions {
     // the amount rounded to the configured number of decimals
     public static decimal? IsRounding(this decimal value, dynamic decimals) => System.Math.Round(value, (int)System.Convert.ToInt32(decimals));   // GeneralLedgerViewModel.3.cs:93
     public static dynamic LanguageString(this long value) => default;   // PurchaseItem.xaml.cs:120
-    public static void LoadLayoutFromStream(this DevExpress.XtraReports.UI.XtraReport value, System.IO.Stream stream) { }   // ServiceReport.xaml.cs:309
+    public static void LoadLayoutFromStream(this DevExpress.XtraReports.UI.XtraReport value, System.IO.Stream stream) => StaticHolder356.LoadLayout(value, stream);   // ServiceReport.xaml.cs:309
     public static dynamic QueryParser(this string value, string arg0) => default;   // MaterialMovementViewModel.cs:863
     public static void RefreshSplFieldsValue(this System.Windows.Controls.ContentControl value, Business.Data.Purchase_invoice selectedPurchaseInvoice) { }   // PurchaseItem.xaml.cs:168, PurchaseItem.xaml.cs:169, PurchaseItem.xaml.cs:170
     public static void ResetSerial(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Heads> value, int arg0, Business.Data.Heads arg1) { }   // BrokerageViewModel.cs:130, BrokerageViewModel.cs:141
@@ -96,7 +101,10 @@ internal static partial class MissingExtensions {
     public static System.Collections.Generic.List<Business.Data.Sales_invoice> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.8.cs:244
     public static System.Collections.Generic.List<Business.Data.Stock_register> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger> value) => default;   // StockJournalViewModel.cs:211, StockJournalViewModel.cs:231, StockJournalViewModel.cs:301
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> ToListCustomFieldMaster(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // StockJournalViewModel.cs:150, StockJournalViewModel.cs:151
-    public static string ToSqliteQuery(this string value) => default;   // RepositoryService.2.cs:134, RepositoryService.2.cs:146, RepositoryService.2.cs:248
+    // the query in SQLite's words on a SQLite company (T-SQL's @@IDENTITY is last_insert_rowid()), else as it is
+    public static string ToSqliteQuery(this string value) =>   // RepositoryService.2.cs:134, RepositoryService.2.cs:146, RepositoryService.2.cs:248
+        value == null || InvPlusDbHelper.Instance.DatabaseType != Business.Data.Constants.DataBaseType.SQLite ? value
+            : System.Text.RegularExpressions.Regex.Replace(value, "@@IDENTITY", "last_insert_rowid()", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
     public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.7.cs:114
     public static void UpdateChangeAmount(this Business.Data.Sales_payment value, decimal? total_amount) { }   // SalesEntry.11.xaml.cs:132
     public static string Value(this Business.Data.Constants.StockGroupType value) => GetDescriptionOrValue(value);   // Utility.cs:275
