@@ -162,7 +162,6 @@ Partial Public Class MainForm
         SetLang_Apartments(gLang)
         fillcombo_financial()
         SplashScreenManager2.CloseWaitForm()
-        BackgroundWorker1.RunWorkerAsync()
     End Sub
 
     Sub fillcombo_financial()

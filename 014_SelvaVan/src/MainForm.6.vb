@@ -331,8 +331,9 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Each minute while it runs (BackgroundWorker1's completion and SetDailyTimer start it): the
-    ''' day charges of open bookings past the branch's check-out hour are posted (AddBookingDate).
+    ''' Each minute while it runs (from the day's closing on: SetDailyTimer and BackgroundWorker1's
+    ''' completion start it), the day charges of open bookings past the branch's check-out hour are
+    ''' posted (AddBookingDate).
     ''' </summary>
     Private Sub Clock_TMR_Tick(sender As Object, e As EventArgs) Handles Clock_TMR.Tick
         AddBookingDate()

@@ -322,14 +322,14 @@ Public Class BookingTests
     Public Sub BookingOpenPastTheCheckOutHourGetsItsDayRowFromTheClock()
         Dim bookingId = CheckedInBooking(235.75D)
         sql.Execute("UPDATE config SET wh_checkouttime = 1")
-        Dim waited = Diagnostics.Stopwatch.StartNew()
-        While Not main.Clock_TMR.Enabled AndAlso waited.Elapsed.TotalSeconds < 10
-            Application.DoEvents()
-        End While
+        ' The day's closing starts the timer (18:00); here it runs at once and ticks quickly.
         main.Clock_TMR.Interval = 100
+        main.Clock_TMR.Start()
+        Dim waited = Diagnostics.Stopwatch.StartNew()
         While CInt(Scalar("SELECT COUNT(*) FROM h_bookingdays WHERE b_id = " & bookingId)) < 2 AndAlso waited.Elapsed.TotalSeconds < 20
             Application.DoEvents()
         End While
+        main.Clock_TMR.Stop()
         Assert.Equal(1, CInt(Scalar($"SELECT COUNT(*) FROM h_bookingdays WHERE b_id = {bookingId} AND dv_date = '{Today:yyyy-MM-dd}'")))
         Assert.Equal(2, CInt(Scalar("SELECT days FROM h_bookings WHERE b_id = " & bookingId)))
     End Sub

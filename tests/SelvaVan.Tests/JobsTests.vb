@@ -96,7 +96,7 @@ Public Class JobsTests
         ClickItem(main.BarButtonItem2)
 
         Assert.Contains("هل نوع المصروف مطابق فعلا عما تم تسجيله في صندوق الوصف؟", messages)
-        Assert.Equal("150|فاتورة الاستقبال|exp_SV1.jpeg", Scalar("SELECT CAST(CAST(exp_amt AS INT) AS NVARCHAR(10)) + '|' + exp_desc + '|' + exp_image FROM h_expense WHERE expcat_id = 93 AND exp_no = 'SV1' AND u_id = 1").ToString())
+        Assert.Equal("150|فاتورة الاستقبال|exp_SV-1.jpeg", Scalar("SELECT CAST(CAST(exp_amt AS INT) AS NVARCHAR(10)) + '|' + exp_desc + '|' + exp_image FROM h_expense WHERE expcat_id = 93 AND exp_no = 'SV-1' AND u_id = 1").ToString())
     End Sub
 
     ''' <summary>J63: ticking a bank and typing the amount writes the deposit's description; the deposit is saved under that bank.</summary>

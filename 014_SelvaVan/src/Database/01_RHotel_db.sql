@@ -888,7 +888,7 @@ GO
 -- Seed: what a first login needs and nothing more.
 -- The branch itself (LoginForm's WhareHouse_Active ends the program when config.wh_active is not 1).
 INSERT INTO config (wh_id, wh_name, wh_active, city_id, wh_docprefix, cfg_vatrate, cfg_lodgingtaxrate, wh_checkouttime, wh_oclock, wh_screen, wh_delivery)
-VALUES (1, N'SelvaVan', 1, 1, N'SV', 15, 2.5, 960, 0, 0, 0);
+VALUES (1, N'SelvaVan', 1, 1, N'SV-', 15, 2.5, 960, 0, 0, 0);
 GO
 -- The financial year the login form lists (LoginForm.fillcombo_financial, LoadFinancial_Year).
 INSERT INTO h_financial (period_id, period_name, period_shortname, period_fromdate, period_todate)
