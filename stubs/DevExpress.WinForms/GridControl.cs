@@ -237,6 +237,8 @@ namespace DevExpress.XtraGrid
                 var cols = view.VisibleColumnsInOrder.ToList();
                 bool editable = view.OptionsBehavior.Editable && !view.OptionsBehavior.ReadOnly;
                 foreach (var col in cols) table.Columns.Add(MakeColumn(view, col, editable));
+                // A right-to-left grid starts at the right edge, as DevExpress draws it (Mono's DataGridView does not mirror).
+                if (RightToLeft == RightToLeft.Yes) for (int p = 0; p < cols.Count; p++) table.Columns[cols.Count - 1 - p].DisplayIndex = p;
                 table.ReadOnly = !editable;
                 table.MultiSelect = view.OptionsSelection.MultiSelect;
                 if (gv != null)

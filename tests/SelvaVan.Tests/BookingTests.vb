@@ -342,8 +342,7 @@ Public Class BookingTests
         Using driver As New DialogDriver
             driver.Then(Of frmSingleBookings)(Sub(f)
                                                   bookings = f.grdBookings.RowCount
-                                                  f.grdBookings.FocusedRowHandle = 0
-                                                  f.BeginInvoke(Sub() GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.RepositoryItemButtonViewReceipt, {f.GridControl1, EventArgs.Empty}))
+                                                  f.BeginInvoke(Sub() ClickGridButton(f.GridControl1, f.GridColumn10, 0))
                                               End Sub)
             driver.Then(Of frmRelatedDailyReceipts)(Sub(f)
                                                         receipts = f.grdReceipts.RowCount

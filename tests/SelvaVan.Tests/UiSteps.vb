@@ -35,16 +35,28 @@ Friend Module UiSteps
     ''' a control that another one covers, or that its parent cuts off, is not reached.
     ''' </summary>
     Sub ClickAsUser(target As Control)
-        Dim hit As Control = target.FindForm()
-        Dim screenPoint = target.PointToScreen(New Drawing.Point(target.Width \ 2, target.Height \ 2))
+        Assert.Same(target, ControlAt(target.FindForm(), target.PointToScreen(New Drawing.Point(target.Width \ 2, target.Height \ 2))))
+        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Clicks, as a user does, the button a grid column shows in a row (it must be in sight and not covered).</summary>
+    Sub ClickGridButton(grid As DevExpress.XtraGrid.GridControl, column As DevExpress.XtraGrid.Columns.GridColumn, row As Integer)
+        Dim table = Descendants(grid).OfType(Of DataGridView)().First()
+        Dim index = table.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Tag Is column).Index
+        Dim cell = table.GetCellDisplayRectangle(index, row, False)
+        Assert.False(cell.IsEmpty)
+        Assert.Same(table, ControlAt(grid.FindForm(), table.PointToScreen(New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2))))
+        GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(table, {New DataGridViewCellEventArgs(index, row)})
+    End Sub
+
+    Private Function ControlAt(form As Form, screenPoint As Drawing.Point) As Control
+        Dim hit As Control = form
         Do
             Dim child = hit.GetChildAtPoint(hit.PointToClient(screenPoint), GetChildAtPointSkip.Invisible)
-            If child Is Nothing Then Exit Do
+            If child Is Nothing Then Return hit
             hit = child
         Loop
-        Assert.Same(target, hit)
-        GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(hit, {EventArgs.Empty})
-    End Sub
+    End Function
 
     Function Descendants(parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
