@@ -129,7 +129,8 @@ namespace DevExpress.XtraSplashScreen
         {
             var f = waitForm;
             waitForm = null;
-            if (f != null && !f.IsDisposed) f.Close();
+            // Disposed, not closed: Mono ignores Close on a form that a modal dialog has disabled (a dialog's Load closes the wait form).
+            if (f != null && !f.IsDisposed) f.Dispose();
         }
 
         public void SetWaitFormCaption(string caption) { if (waitForm is XtraWaitForm.WaitForm w) { w.SetCaption(caption); w.Refresh(); } }

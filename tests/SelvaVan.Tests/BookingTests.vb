@@ -247,7 +247,7 @@ Public Class BookingTests
         Assert.NotNull(Scalar("SELECT checkoutdatetime FROM h_bookings WHERE b_id = " & bookingId))
         Assert.Equal("C", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
         Assert.True(IsDBNull(Scalar("SELECT booking_id FROM h_apartment WHERE a_id = 702")))
-        Assert.False(main.SplashScreenManager2.IsSplashFormVisible)
+        Assert.Empty(Application.OpenForms.OfType(Of MyWaitForm)())
     End Sub
 
     <Fact>
@@ -472,11 +472,12 @@ Public Class BookingTests
         Dim month = New Date(Today.Year, Today.Month, 1)
         sql.Execute($"DELETE FROM h_target; INSERT INTO h_target (target_num, target_date, min_percent, max_percent, wh_id) VALUES (1000, '{month:yyyy-MM-dd}', 1, 2, 1);
             UPDATE h_receipts SET vat_amount = 30.75, lodgingtaxamount = 5 WHERE receipt_no = 'SV-R702'")
-        Dim got As Decimal, share As Decimal
+        Dim got As Decimal, share As Decimal, waiting As Boolean = True
         Using driver As New DialogDriver
             driver.Then(Of Target_Form2)(Sub(f)
                                              got = CDec(f.GridView1.GetRowCellValue(0, "target_got"))
                                              share = CDec(f.GridView1.GetRowCellValue(0, "got_percent"))
+                                             waiting = Application.OpenForms.OfType(Of MyWaitForm)().Any()
                                              f.Close()
                                          End Sub, Function(f) f.GridView1.RowCount = 1)
             ClickItem(main.BarButtonItem14)
@@ -484,7 +485,7 @@ Public Class BookingTests
         End Using
         Assert.Equal(200D, got)
         Assert.Equal(20D, share)
-        Assert.False(main.SplashScreenManager2.IsSplashFormVisible)
+        Assert.False(waiting)
     End Sub
 End Class
 
