@@ -96,6 +96,7 @@ Public Class BookingTests
         Assert.Equal("O", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 701"))
         Assert.Equal(CInt(bookingId), CInt(Scalar("SELECT booking_id FROM h_apartment WHERE a_id = 701")))
         Assert.Equal(0, CInt(Scalar("SELECT bookingclosed FROM h_bookings WHERE b_id = " & bookingId)))
+        Assert.Equal(Today, CDate(Scalar("SELECT b_date FROM h_bookings WHERE b_id = " & bookingId)))
     End Sub
 
     <Fact>

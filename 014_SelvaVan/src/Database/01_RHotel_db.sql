@@ -86,7 +86,7 @@ CREATE TABLE h_bookings (
     amountpaid DECIMAL(18,4) NULL,
     apartmentid INT NULL,
     b_calcbalance DECIMAL(18,4) NULL,
-    b_date DATETIME NULL,
+    b_date DATE NULL,
     b_datetime DATETIME NULL,
     b_datetime2 DATETIME NULL,
     b_key INT NULL,
