@@ -2778,6 +2778,7 @@ Partial Class HBookingFrm
         'Form
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        ' No font scaling: XtraForm1 lays its tab controls out after this layout, in the same unscaled units.
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(1100, 760)
         Me.Controls.Add(Me.Panel3)
