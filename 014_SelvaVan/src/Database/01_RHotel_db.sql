@@ -86,8 +86,9 @@ CREATE TABLE h_bookings (
     amountpaid DECIMAL(18,4) NULL,
     apartmentid INT NULL,
     b_calcbalance DECIMAL(18,4) NULL,
-    b_date DATETIME NULL,
+    b_date DATE NULL,
     b_datetime DATETIME NULL,
+    b_datetime2 DATETIME NULL,
     b_key INT NULL,
     b_no NVARCHAR(255) NULL,
     b_non NVARCHAR(255) NULL,
@@ -95,7 +96,7 @@ CREATE TABLE h_bookings (
     balanceamount DECIMAL(18,4) NULL,
     bdusername NVARCHAR(255) NULL,
     bookingcanceldate DATETIME NULL,
-    bookingclosed INT NULL,
+    bookingclosed INT NULL DEFAULT 0,
     bs_id INT NULL,
     building_no NVARCHAR(255) NULL,
     calendar NVARCHAR(50) NULL,
@@ -144,7 +145,7 @@ CREATE TABLE h_bookings (
     peakprice DECIMAL(18,4) NULL,
     postal_code NVARCHAR(255) NULL,
     rental NVARCHAR(50) NULL,
-    rental_n NVARCHAR(50) NULL,
+    rental_n AS rental,
     rentalamount DECIMAL(18,4) NULL,
     s1 NVARCHAR(MAX) NULL,
     s2 NVARCHAR(MAX) NULL,
@@ -887,7 +888,7 @@ GO
 -- Seed: what a first login needs and nothing more.
 -- The branch itself (LoginForm's WhareHouse_Active ends the program when config.wh_active is not 1).
 INSERT INTO config (wh_id, wh_name, wh_active, city_id, wh_docprefix, cfg_vatrate, cfg_lodgingtaxrate, wh_checkouttime, wh_oclock, wh_screen, wh_delivery)
-VALUES (1, N'SelvaVan', 1, 1, N'SV', 15, 2.5, 960, 0, 0, 0);
+VALUES (1, N'SelvaVan', 1, 1, N'SV-', 15, 2.5, 960, 0, 0, 0);
 GO
 -- The financial year the login form lists (LoginForm.fillcombo_financial, LoadFinancial_Year).
 INSERT INTO h_financial (period_id, period_name, period_shortname, period_fromdate, period_todate)
