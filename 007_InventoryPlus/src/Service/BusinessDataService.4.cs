@@ -298,6 +298,61 @@ namespace InventoryPlus.Service
             }
         }
 
+        /// <summary>
+        /// Searches brokers from cache. Thread-safe read.
+        /// </summary>
+        public List<Brokerage> SearchBrokerage(string searchTerm)
+        {
+            // A null, empty or whitespace-only term returns an empty list rather than every
+            // broker.
+            if (string.IsNullOrWhiteSpace(searchTerm))
+                return new List<Brokerage>();
+
+            cacheLock.EnterReadLock();
+            try
+            {
+                // This is a case-insensitive ordinal substring match on number, name or city. Null
+                // fields are skipped rather than throwing. For example, "ton" matches a city named
+                // "Boston".
+                return brokersCache
+                    .Where(b =>
+                        (b.BrokerNumber != null && b.BrokerNumber.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0) ||
+                        (b.BrokerName != null && b.BrokerName.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0) ||
+                        (b.City != null && b.City.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0))
+                    .ToList();
+            }
+            finally
+            {
+                cacheLock.ExitReadLock();
+            }
+        }
+
+        /// <summary>
+        /// Gets brokers filtered by broker types from cache. Thread-safe read.
+        /// </summary>
+        public List<Brokerage> GetBrokersByType(List<int> brokerTypes)
+        {
+            if (brokerTypes == null || !brokerTypes.Any())
+                return new List<Brokerage>();
+
+            // The HashSet collapses duplicate types and makes each membership test constant time.
+            // The set is built before the lock is taken, to keep the time under the lock short.
+            var typeSet = new HashSet<int>(brokerTypes);
+
+            cacheLock.EnterReadLock();
+            try
+            {
+                // Brokers with no BrokerType are never returned, whatever types are requested.
+                return brokersCache
+                    .Where(b => b.BrokerType != null && typeSet.Contains(b.BrokerType.Value))
+                    .ToList();
+            }
+            finally
+            {
+                cacheLock.ExitReadLock();
+            }
+        }
+
         #endregion
 
         #region Discount Coupon GET Methods
@@ -323,6 +378,54 @@ namespace InventoryPlus.Service
             }
         }
 
+        /// <summary>
+        /// Searches discount coupons from cache. Thread-safe read.
+        /// </summary>
+        public List<Discount_Coupon> SearchDiscountCoupons(string searchTerm)
+        {
+            if (string.IsNullOrWhiteSpace(searchTerm))
+                return new List<Discount_Coupon>();
+
+            cacheLock.EnterReadLock();
+            try
+            {
+                // Only DealName is searched. Coupons with a null DealName never match.
+                return discountCouponsCache
+                    .Where(c =>
+                        (c.DealName != null && c.DealName.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0))
+                    .ToList();
+            }
+            finally
+            {
+                cacheLock.ExitReadLock();
+            }
+        }
+
+        /// <summary>
+        /// Gets discount coupons filtered by types from cache. Thread-safe read.
+        /// </summary>
+        public List<Discount_Coupon> GetDiscountCouponsByType(List<int> discountTypes)
+        {
+            if (discountTypes == null || !discountTypes.Any())
+                return new List<Discount_Coupon>();
+
+            var typeSet = new HashSet<int>(discountTypes);
+
+            cacheLock.EnterReadLock();
+            try
+            {
+                // DiscountType is compared directly, so every coupon has a type to test against
+                // the set.
+                return discountCouponsCache
+                    .Where(c => typeSet.Contains(c.DiscountType))
+                    .ToList();
+            }
+            finally
+            {
+                cacheLock.ExitReadLock();
+            }
+        }
+
         #endregion
 
         #region Customer GET Methods
@@ -341,6 +444,33 @@ namespace InventoryPlus.Service
                 // The returned list is a copy, so later cache writes do not change what the caller
                 // is enumerating.
                 return customerMastersCache.ToList();
+            }
+            finally
+            {
+                cacheLock.ExitReadLock();
+            }
+        }
+
+        /// <summary>
+        /// Searches customers from cache. Thread-safe read.
+        /// </summary>
+        public List<Customer_Master> SearchCustomers(string searchTerm)
+        {
+            if (string.IsNullOrWhiteSpace(searchTerm))
+                return new List<Customer_Master>();
+
+            cacheLock.EnterReadLock();
+            try
+            {
+                // A match on any one of number, first name, last name or email includes the
+                // customer. Null fields are skipped.
+                return customerMastersCache
+                    .Where(m =>
+                        (m.CustomerNumber != null && m.CustomerNumber.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0) ||
+                        (m.FirstName != null && m.FirstName.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0) ||
+                        (m.LastName != null && m.LastName.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0) ||
+                        (m.Email != null && m.Email.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0))
+                    .ToList();
             }
             finally
             {
