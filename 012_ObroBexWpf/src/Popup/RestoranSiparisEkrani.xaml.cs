@@ -271,11 +271,20 @@ namespace ObroBex.Wpf.Popup
 
         private void SiparisTemizleVeyaKapat(bool iptal)
         {
-            // The window is done with its order: the basket is cleared after this without touching the order.
+            // The window is done with its order: the basket is cleared after this. "Tümü İptal" (iptal) marks a still
+            // open order cancelled (STATUS 2), which frees the table; a sold (STATUS 1) or saved order is left as it is.
             _suspendSiparisSync = true;
             try
             {
-                // Any exception from Close is swallowed.
+                if (iptal && aktifSiparis?.STATUS == 0)
+                {
+                    aktifSiparis.STATUS = 2;
+                    aktifSiparis.CANCELLED = true;
+                    aktifSiparis.ENDDATE = DateTime.Now;
+                    aktifSiparis.TOTALTIME = aktifSiparis.ENDDATE.Value - (aktifSiparis.DATE_ ?? aktifSiparis.ENDDATE.Value);
+                    new SiparislerRepository().Update(aktifSiparis);
+                }
+                // Any exception from the update or from Close is swallowed.
                 Close();
             }
             catch { }
