@@ -476,7 +476,7 @@ namespace ObroBex.Wpf.UserControls
             decimal urunFiyat = fiyatGetir(Urun);
 
             // Base ürün ekleme işlemini önce yap
-            var baseResult = await AddProductToSepetAsync(Urun, urunFiyat);
+            var baseResult = await AddProductToSepetAsync(Urun, urunFiyat, miktar);
 
             // Ekleme yapıldıysa müşteri ekranını güncelle
             if (baseResult.Added && Genel.AYARLAR.MUSTERI_EKRANI_AKTIF == true)

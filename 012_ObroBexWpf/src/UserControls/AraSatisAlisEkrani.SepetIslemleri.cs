@@ -15,8 +15,11 @@ namespace ObroBex.Wpf.UserControls
     /// </summary>
     public partial class AraSatisAlisEkrani : UserControl
     {
-        /// <summary>Adds the product at the given unit price; Added is false when an existing line was raised by one.</summary>
-        private Task<(bool Added, SepetItem Item)> AddProductToSepetAsync(DPV_STOKLAR urun, decimal fiyat)
+        /// <summary>
+        /// Adds the product at the given unit price with the typed quantity ("3*barcode", a scale barcode), else 1;
+        /// Added is false when an existing line was raised by that quantity.
+        /// </summary>
+        private Task<(bool Added, SepetItem Item)> AddProductToSepetAsync(DPV_STOKLAR urun, decimal fiyat, decimal? miktar)
         {
             ayar = Genel.AYARLAR;
             if (!urun.ACTIVE)
@@ -30,7 +33,7 @@ namespace ObroBex.Wpf.UserControls
                 : null;
             if (mevcut != null)
             {
-                mevcut.Miktar += 1;
+                mevcut.Miktar += miktar ?? 1;
                 mevcut.TutarHesapla();
                 TutarHesapla();
                 Genel.SweetBeepPlay();
@@ -42,7 +45,7 @@ namespace ObroBex.Wpf.UserControls
                 Barcode1 = urun.Barcode,
                 UrunAdi = urun.Name,
                 UrunId = urun.Logicalref,
-                Miktar = 1,
+                Miktar = miktar ?? 1,
                 Tag = urun,
                 BirimFiyati = fiyat,
                 BirimTuru = urun.Unitname,
