@@ -28,11 +28,6 @@ namespace Business.Data
 
     public partial class Constants
     {
-        private static readonly List<SystemParameter> systemParameters = new List<SystemParameter>();
-
-        /// <summary>The system parameters loaded for the open company (empty until loaded).</summary>
-        public static List<SystemParameter> SystemParameter() => systemParameters;
-
         /// <summary>The company a single-company database carries.</summary>
         public static long DefaultCompanyId() => 1L;
 

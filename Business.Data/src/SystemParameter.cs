@@ -7,8 +7,6 @@ namespace Business.Data
 {
     public partial class SystemParameter
     {
-        public DateTime? DateModified { get; set; }
-        public string DefaultValue { get; set; }
         public string ModifiedBy { get; set; }
         public DateTime? ModifiedDate { get; set; }
         public int id { get; set; }
@@ -17,5 +15,7 @@ namespace Business.Data
         public string param_value { get; set; }
         public string parm_name { get; set; }
         [Dapper.NotMapped] public string parm_value { get => param_value; set => param_value = value; }
+        [Dapper.NotMapped] public string DefaultValue { get => param_value; set => param_value = value; }
+        [Dapper.NotMapped] public DateTime? DateModified { get => ModifiedDate; set => ModifiedDate = value; }
     }
 }

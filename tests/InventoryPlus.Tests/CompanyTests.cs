@@ -144,6 +144,22 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ChangedSettingIsReadBackAfterAReload()
+        {
+            // a company that holds the parameter (a new one holds none; a parameter's id is a hidden constant)
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into SystemParameter (param_id, parm_name, param_value) values (@id, 'ServiceLabel', 'Service')", new { id = ConstantProvider.DecodeInt(108) });
+            ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
+            SignIn("admin", "admin");
+            // as the note dialog (EditNoteDlg) sets it and saves
+            GeneralSettings.PropertySettings.Instance.ServiceLabel = "Repair";
+            ViewModelFactory.GetSettingsViewModel().SaveSystemParameter();
+
+            ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
+            Assert.Equal("Repair", GeneralSettings.PropertySettings.Instance.ServiceLabel);
+        }
+
+        [Fact]
         public void ReadersGivenAConditionAloneReadTheirTable()
         {
             Assert.Single(RepositoryServiceRouter.Instance.Getdefaults("WHERE company_id = 1"));

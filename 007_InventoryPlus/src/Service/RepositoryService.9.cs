@@ -208,7 +208,7 @@ namespace InventoryPlus.Service
                     try
                     {
                         var SystemParameters = Dapper.SqlMapper.Query<SystemParameter>(db, $"SELECT * FROM SystemParameter", buffered: true).ToList();
-                        var editedItems = Constants.SystemParameter().Where(s => s.DateModified.ToShortDateString() == DateTime.Now.ToShortDateString()).ToList();
+                        var editedItems = SystemParameter.Where(s => s.DateModified.ToShortDateString() == DateTime.Now.ToShortDateString()).ToList();
 
                         foreach (var itm in editedItems)
                         {

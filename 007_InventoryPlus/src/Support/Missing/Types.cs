@@ -1718,7 +1718,7 @@ public partial class Global {
     public static Business.Data.company CurrentCompany => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();   // SettingsViewModel.cs:247
     public static string CurrentCompanyId => Common.Utilities.Global.CurrentCompanyId;   // SettingsViewModel.cs:429, SettingsViewModel.cs:430, SettingsViewModel.cs:490
     public static dynamic CurrentDefaults => InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings();   // SettingsViewModel.cs:248, SettingsViewModel.cs:470
-    public static System.Collections.Generic.List<Business.Data.SystemParameter> CurrentSystemParameter { get; set; }   // SettingsViewModel.cs:547
+    public static System.Collections.Generic.List<Business.Data.SystemParameter> CurrentSystemParameter => InventoryPlus.Service.ServiceFactory.MasterData.GetSystemParameters();   // SettingsViewModel.cs:547
     public static void DefaultBillingInvoiceDocTypes(Business.Data.defaults defaults) { }   // SettingsViewModel.cs:510, SettingsViewModel.cs:524
     public long ExpenseGroupId { get; set; }   // SettingsViewModel.cs:291
     public static System.DateTime? FinancialYearStartDate { get; set; }   // PhysicalStock.xaml.cs:30
