@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Runtime.Serialization;
 using System.Security;
 using System.Threading;
 using Business.Data;
@@ -157,6 +158,22 @@ namespace InventoryPlus.Tests
 
             ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
             Assert.Equal("Repair", GeneralSettings.PropertySettings.Instance.ServiceLabel);
+        }
+
+        [Fact]
+        public void WorkOrderSettingsAreSavedAndReadBack()
+        {
+            // as the work-order options window loads and saves them (the view model's constructor first reads the
+            // accounting heads, issue 25's point 1, so its load runs here on its own)
+            var vm = (WorkOrderViewModel)FormatterServices.GetUninitializedObject(typeof(WorkOrderViewModel));
+            vm.onLoad();
+            vm.WorkOrderSettings.NoSeriesNo = 40;
+            vm.WorkOrderSettings.Printer_name = "Counter";
+            vm.UpdateWorkOrderSettings();
+
+            vm.onLoad();
+            Assert.Equal(40, vm.WorkOrderSettings.NoSeriesNo);
+            Assert.Equal("Counter", vm.WorkOrderSettings.Printer_name);
         }
 
         [Fact]

@@ -380,7 +380,7 @@ namespace InventoryPlus.Service
 		{
 			using (var conn = ConnectionFactory.GetInstance(Settings.Default.DBConnectionString))
 			{
-				return conn.Query<WorkOrder_Settings>(selectQuery);
+				return conn.Query<WorkOrder_Settings>(WholeQuery("WorkOrder_Settings", selectQuery));
 			}
 		}
 

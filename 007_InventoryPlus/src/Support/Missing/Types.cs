@@ -144,7 +144,7 @@ public partial class ApplicationSettings {
         }
         public System.Collections.Generic.List<Business.Data.Unit_type> UnitTypes { get; set; }
     }
-    public static dynamic Terminal_CompanySelect { get; set; }   // WorkOrderViewModel.cs:304, WorkOrderViewModel.cs:326, WorkOrderViewModel.cs:365
+    public static long Terminal_CompanySelect { get; set; } = Business.Data.Constants.DefaultCompanyId();   // WorkOrderViewModel.cs:304, WorkOrderViewModel.cs:326, WorkOrderViewModel.cs:365
     public static long Terminal_LocationId { get; set; }   // WorkOrderViewModel.cs:306
     public static dynamic UserName { get; set; }   // ProcessReportDelivery.cs:122, ProcessReportDelivery.cs:143
 }
