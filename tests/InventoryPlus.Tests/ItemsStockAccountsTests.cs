@@ -1,5 +1,6 @@
 using System;
 using System.Linq;
+using System.Runtime.Serialization;
 using System.Threading;
 using Business.Data;
 using Dapper;
@@ -98,6 +99,24 @@ namespace InventoryPlus.Tests
             Assert.Contains(ServiceFactory.MasterData.GetPaymentModes(false), m => m.Name == "Card");
             Assert.True(vm.SelectedPriceInformations.Id > 0);
             Assert.Contains(ServiceFactory.MasterData.GetPriceInformations(true), p => p.Name == "Wholesale");
+        }
+
+        [Fact]
+        public void EstimationSummaryListsTheEstimationOfAnItem()
+        {
+            // an estimation of both items as the estimation screen writes it (its save takes its number from hidden strings)
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into Estimation_header (Estimation_header_id, Customer_id, Estimation_date, Net_Amount) values (4, 9, '2024-05-02', 30); "
+                    + "insert into Estimation_details (Estimation_header_id, Item_Id, Qty) values (4, @Rice, 2), (4, @Salt, 1)", new { Rice, Salt });
+            // the report's view model first reads the accounting heads (issue 25's point 1): its summary runs here on its own;
+            // each row's customer is then looked up in the customer masters, read with a hidden string, which stops it there
+            var vm = (StockbookViewModel)FormatterServices.GetUninitializedObject(typeof(StockbookViewModel));
+            Assert.Throws<AggregateException>(() => vm.GetAllEstimationSummary("estimation_details.item_Id = " + Salt));
+
+            var row = Assert.Single(vm.InvoiceSummaryColl);
+            Assert.Equal(4, row.Inv_No);
+            Assert.Equal(9, row.custid);
+            Assert.Equal(30m, row.TotalAmount);
         }
 
         [Fact]
