@@ -45,7 +45,7 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
-        public void GeneratedPurchaseOrderGetsItsIdAndItsLinesTakeIt()
+        public void GeneratedPurchaseOrderGetsItsIdItsLinesTakeItAndItIsListed()
         {
             var vm = new PurchaseOrderViewModel();
             vm.ClearScreen();
@@ -58,6 +58,8 @@ namespace InventoryPlus.Tests
             Assert.True(vm.SelectedPurchaseHeader.PO_journal_no > 0);
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 Assert.Equal(5L, connection.QuerySingle<long>("select Item_Id from PO_invoice where PO_journal_no = @PO_journal_no", vm.SelectedPurchaseHeader));
+            // the order list (PurchaseOrderTransaction) searched by vendor
+            Assert.Contains(vm.SearchInvoice(" Purchase_Order.Vendor_Id  = 3", ""), o => o.InvoiceId == vm.SelectedPurchaseHeader.PO_journal_no);
         }
 
         [Fact]
