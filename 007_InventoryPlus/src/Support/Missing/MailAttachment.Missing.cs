@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Library.MailAttachment   sites: 
 namespace InventoryPlus.Library {
 partial class MailAttachment {
-    internal dynamic FileName { get; set; }   // SendEmailDlg.3.xaml.cs:338, SendEmailDlg.3.xaml.cs:349
+    internal string FileName => Filename;   // SendEmailDlg.3.xaml.cs:338, SendEmailDlg.3.xaml.cs:349
 }
 }

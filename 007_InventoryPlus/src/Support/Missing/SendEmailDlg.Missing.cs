@@ -6,6 +6,12 @@ namespace InventoryPlus.View {
 partial class SendEmailDlg {
     internal System.Threading.Tasks.Task<bool> CheckRegistrationAsync() => System.Threading.Tasks.Task.FromResult<bool>(default);   // SendEmailDlg.6.xaml.cs:84
     internal System.Threading.Tasks.Task<string> CreateEnhancedMessageWithDataAsync(dynamic messageData) => System.Threading.Tasks.Task.FromResult<string>(default);   // SendEmailDlg.5.xaml.cs:74
-    internal System.Threading.Tasks.Task ExportAttachmentsAsync() => System.Threading.Tasks.Task.CompletedTask;   // SendEmailDlg.6.xaml.cs:54
+    // the package the send mails (the attachments and the recent logs, zipped), saved where the user picks
+    internal async System.Threading.Tasks.Task ExportAttachmentsAsync() {   // SendEmailDlg.6.xaml.cs:54
+        var dialog = new Microsoft.Win32.SaveFileDialog { Filter = "Zip files (*.zip)|*.zip", FileName = string.Concat("Support_", SystemInfo, ".zip") };
+        if (dialog.ShowDialog(this) != true) return;
+        this.AddRecentFileAttachments();
+        await this.ZipAttachmentsAsync(dialog.FileName);
+    }
 }
 }
