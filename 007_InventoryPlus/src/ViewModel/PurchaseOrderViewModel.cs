@@ -237,6 +237,65 @@ namespace InventoryPlus.ViewModel
                     new { itemId = itm_Id, supplierId = (long)supplier_Id }).ToList();
         }
 
+        private DevExpress.XtraReports.UI.XtraReport reportDocument;
+
+        /// <summary>The order's bill format (a Reports_Info id; the first when none is chosen, as for a purchase).</summary>
+        public long PurchaseOrderBill_Format { get; set; }
+
+        /// <summary>Loads the order's bill layout, as the purchase loads its bill's (PurchaseViewModel.BuildReportLayout).</summary>
+        public void BuildReportLayout()
+        {
+            try
+            {
+                if (PurchaseOrderBill_Format == 0) PurchaseOrderBill_Format = 1;
+                using (var layout = Library.Utility.Instance.GetReportStream(PurchaseOrderBill_Format))
+                {
+                    reportDocument = Library.Utility.Instance.CreateReportForPrint(PurchaseOrderBill_Format);
+                    reportDocument.LoadLayout(layout);
+                }
+            }
+            catch (Exception ex)
+            {
+                logger.Error(ex);
+            }
+        }
+
+        /// <summary>The order's bill with its lines, as it is printed and mailed.</summary>
+        private DevExpress.XtraReports.UI.XtraReport OrderReport()
+        {
+            if (reportDocument == null) BuildReportLayout();
+            reportDocument.DataSource = PurchaseInvoice.ToList();
+            reportDocument.CreateDocument();
+            return reportDocument;
+        }
+
+        /// <summary>Prints the order when purchase-order printing is on: a preview, or straight to the purchase-order printer.</summary>
+        public void PrintBill()
+        {
+            if (!GeneralSettings.PropertySettings.Instance.PurchaseOrderPrint) return;
+            var report = OrderReport();
+            if (GeneralSettings.PropertySettings.Instance.PurchaseOrderPrintPreview)
+            {
+                var preview = Views.DxPreview.GetInstance();
+                preview.PreviewControl.DocumentSource = report;
+                preview.Show();
+            }
+            else
+                report.Print(Library.Utility.Instance.GetDefaultPrinter(GeneralSettings.PropertySettings.Instance.PurchaseOrderPrinterName));
+        }
+
+        /// <summary>Mails the order as a PDF to its supplier's address (nothing when the supplier has none).</summary>
+        public void SendEmail()
+        {
+            Heads supplier = ServiceFactory.Accounting.GetTraders(false).FirstOrDefault(s => s.Id == SelectedPurchaseHeader.Supplier_Id);
+            if (string.IsNullOrEmpty(supplier?.EmailAddress)) return;
+            var pdf = new System.IO.MemoryStream();
+            OrderReport().ExportToPdf(pdf, null);
+            pdf.Seek(0, System.IO.SeekOrigin.Begin);
+            Library.EmailUtility.SendEmail(supplier.EmailAddress, "", "Purchase order " + SelectedPurchaseHeader.PO_Number + " of " + SelectedPurchaseHeader.PO_Date.ToShortDateString(),
+                "Purchase order " + SelectedPurchaseHeader.PO_Number, new System.Net.Mail.Attachment(pdf, "PurchaseOrder.pdf", "application/pdf"));
+        }
+
         /// <summary>The order list: orders that meet the criteria, at most the number asked for.</summary>
         public List<InvoiceSummaryReport> SearchInvoice(string strCriteria, string text)
         {

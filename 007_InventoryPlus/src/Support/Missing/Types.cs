@@ -3313,14 +3313,11 @@ public static partial class ProviderDB {
     public static dynamic InventoryPlusDB { get; set; }   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
 }
 // PurchaseOrderViewModel   sites: ViewModelFactory.cs:32, ViewModelFactory.cs:156, ViewModelFactory.cs:159
-// (the class is ViewModel/PurchaseOrderViewModel.cs; the order's print, mail, bill layout and next-number option show no
-// logic at their callers, and the purchase's own BuildReportLayoutAsync is empty)
+// (the class is ViewModel/PurchaseOrderViewModel.cs; the next order number is read and advanced only by SavePurchaseOrder's
+// hidden SQL, ResourceTable 163563 and 163115, so the number the options save has no place here)
 namespace InventoryPlus.ViewModel {
 public partial class PurchaseOrderViewModel {
-    public void BuildReportLayout() { }   // PurchaseOrder.xaml.cs:298, PurchaseOrderOptions.xaml.cs:79
-    public void PrintBill() { }   // PurchaseOrder.xaml.cs:860
     public void SavePurchaseOrderNo(string arg0) { }   // PurchaseOrderOptions.xaml.cs:59
-    public void SendEmail() { }   // PurchaseOrder.xaml.cs:853
 }
 }
 // PURCHASEVOUCHER   sites: VoucherTransaction.xaml.cs:121, VoucherTransaction.xaml.cs:123
