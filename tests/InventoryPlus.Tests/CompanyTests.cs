@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Runtime.Serialization;
 using System.Security;
 using System.Threading;
 using Business.Data;
@@ -141,6 +142,38 @@ namespace InventoryPlus.Tests
             Assert.Equal(new decimal?[] { 10, 12 }, sql.getItem(saved[0].ID).Item_Rates.Select(r => r.Rate));
             Assert.Equal(System.Data.ConnectionState.Open, InvPlusDbHelper.Instance.Connection.State);
             Assert.Equal(2, RepositoryServiceRouter.Instance.GetItem_BundleAsync("select * from Items").Result.Count());
+        }
+
+        [Fact]
+        public void ChangedSettingIsReadBackAfterAReload()
+        {
+            // a company that holds the parameter (a new one holds none; a parameter's id is a hidden constant)
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into SystemParameter (param_id, parm_name, param_value) values (@id, 'ServiceLabel', 'Service')", new { id = ConstantProvider.DecodeInt(108) });
+            ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
+            SignIn("admin", "admin");
+            // as the note dialog (EditNoteDlg) sets it and saves
+            GeneralSettings.PropertySettings.Instance.ServiceLabel = "Repair";
+            ViewModelFactory.GetSettingsViewModel().SaveSystemParameter();
+
+            ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
+            Assert.Equal("Repair", GeneralSettings.PropertySettings.Instance.ServiceLabel);
+        }
+
+        [Fact]
+        public void WorkOrderSettingsAreSavedAndReadBack()
+        {
+            // as the work-order options window loads and saves them (the view model's constructor first reads the
+            // accounting heads, issue 25's point 1, so its load runs here on its own)
+            var vm = (WorkOrderViewModel)FormatterServices.GetUninitializedObject(typeof(WorkOrderViewModel));
+            vm.onLoad();
+            vm.WorkOrderSettings.NoSeriesNo = 40;
+            vm.WorkOrderSettings.Printer_name = "Counter";
+            vm.UpdateWorkOrderSettings();
+
+            vm.onLoad();
+            Assert.Equal(40, vm.WorkOrderSettings.NoSeriesNo);
+            Assert.Equal("Counter", vm.WorkOrderSettings.Printer_name);
         }
 
         [Fact]

@@ -144,7 +144,7 @@ public partial class ApplicationSettings {
         }
         public System.Collections.Generic.List<Business.Data.Unit_type> UnitTypes { get; set; }
     }
-    public static dynamic Terminal_CompanySelect { get; set; }   // WorkOrderViewModel.cs:304, WorkOrderViewModel.cs:326, WorkOrderViewModel.cs:365
+    public static long Terminal_CompanySelect { get; set; } = Business.Data.Constants.DefaultCompanyId();   // WorkOrderViewModel.cs:304, WorkOrderViewModel.cs:326, WorkOrderViewModel.cs:365
     public static long Terminal_LocationId { get; set; }   // WorkOrderViewModel.cs:306
     public static dynamic UserName { get; set; }   // ProcessReportDelivery.cs:122, ProcessReportDelivery.cs:143
 }
@@ -1718,7 +1718,7 @@ public partial class Global {
     public static Business.Data.company CurrentCompany => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();   // SettingsViewModel.cs:247
     public static string CurrentCompanyId => Common.Utilities.Global.CurrentCompanyId;   // SettingsViewModel.cs:429, SettingsViewModel.cs:430, SettingsViewModel.cs:490
     public static dynamic CurrentDefaults => InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings();   // SettingsViewModel.cs:248, SettingsViewModel.cs:470
-    public static System.Collections.Generic.List<Business.Data.SystemParameter> CurrentSystemParameter { get; set; }   // SettingsViewModel.cs:547
+    public static System.Collections.Generic.List<Business.Data.SystemParameter> CurrentSystemParameter => InventoryPlus.Service.ServiceFactory.MasterData.GetSystemParameters();   // SettingsViewModel.cs:547
     public static void DefaultBillingInvoiceDocTypes(Business.Data.defaults defaults) { }   // SettingsViewModel.cs:510, SettingsViewModel.cs:524
     public long ExpenseGroupId { get; set; }   // SettingsViewModel.cs:291
     public static System.DateTime? FinancialYearStartDate { get; set; }   // PhysicalStock.xaml.cs:30
@@ -3313,14 +3313,11 @@ public static partial class ProviderDB {
     public static dynamic InventoryPlusDB { get; set; }   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
 }
 // PurchaseOrderViewModel   sites: ViewModelFactory.cs:32, ViewModelFactory.cs:156, ViewModelFactory.cs:159
-// (the class is ViewModel/PurchaseOrderViewModel.cs; the order's print, mail, bill layout and next-number option show no
-// logic at their callers, and the purchase's own BuildReportLayoutAsync is empty)
+// (the class is ViewModel/PurchaseOrderViewModel.cs; the next order number is read and advanced only by SavePurchaseOrder's
+// hidden SQL, ResourceTable 163563 and 163115, so the number the options save has no place here)
 namespace InventoryPlus.ViewModel {
 public partial class PurchaseOrderViewModel {
-    public void BuildReportLayout() { }   // PurchaseOrder.xaml.cs:298, PurchaseOrderOptions.xaml.cs:79
-    public void PrintBill() { }   // PurchaseOrder.xaml.cs:860
     public void SavePurchaseOrderNo(string arg0) { }   // PurchaseOrderOptions.xaml.cs:59
-    public void SendEmail() { }   // PurchaseOrder.xaml.cs:853
 }
 }
 // PURCHASEVOUCHER   sites: VoucherTransaction.xaml.cs:121, VoucherTransaction.xaml.cs:123
