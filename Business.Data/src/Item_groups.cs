@@ -46,7 +46,8 @@ namespace Business.Data
         public bool Has_Attributes { get; set; }
         public bool? Has_Expirables { get; set; }
         public bool Has_Serial_Numbers { get; set; }
-        public long Id { get; set; }
+        /// <summary>The group's id as the screens and their statements know it: its key.</summary>
+        [Dapper.NotMapped] public long Id { get => Item_groups_ID; set => Item_groups_ID = value; }
         [Dapper.NotMapped] public long id { get => Id; set => Id = value; }
         [Dapper.NotMapped] public long ID { get => Id; set => Id = value; }
         public bool is_hidden { get; set; }

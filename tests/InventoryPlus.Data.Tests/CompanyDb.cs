@@ -23,7 +23,7 @@ namespace InventoryPlus.Data.Tests
                 cnn.Open();
                 SqlTemplateReader.ExecuteSqlTemplate(cnn, "InventoryPlusTable.sqlite");
                 cnn.Execute(@"insert into company (CompanyName, fiscal_year) values ('Acme Traders', '20240401');
-insert into Item_groups (Id, itm_group_id, group_name) values (1, 3, 'Grocery');
+insert into Item_groups (Item_groups_ID, itm_group_id, group_name) values (1, 3, 'Grocery');
 insert into Items (ID, Item_Id, Item_Name, itm_groups_id, ledger_id, proj_id, category_id, sales_unit, actual_rate, wholesale_rate, CostingMethod, purchase_rate)
   values (5, 5, 'Rice', 3, 40, 7, 9, 2, 55.5, 50, 2, 4.5), (6, 6, 'Salt', 3, 41, null, null, 2, 12, null, 0, 1);
 insert into Item_rates (Id, Item_Id, rate_id, link_inv_id, actual_rate) values (1, 5, 11, 3, 60), (2, 5, 12, 1, 58);

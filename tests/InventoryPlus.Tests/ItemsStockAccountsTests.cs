@@ -101,6 +101,28 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void GroupBulkUpdateChangesThatGroupOnly()
+        {
+            var groups = new ItemsGroupsViewModel();
+            foreach (var name in new[] { "Spices", "Oils" })
+            {
+                groups.SelectedGroupItem = new Item_groups { GroupName = name, group_name = name };
+                // after the save the group cache is updated on the WPF dispatcher, which Mono does not have
+                Assert.ThrowsAny<Exception>(() => groups.SaveGroup(1));
+            }
+            // the chosen group's id, as ItemsBulkUpdate passes it
+            long spices = RepositoryServiceRouter.Instance.GetItem_groupsAsync("select * from Item_groups").Result.Single(g => g.GroupName == "Spices").ID;
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            vm.UpdateTax(spices, 40);
+            vm.UpdateDiscount(spices, 5, 0);
+            vm.UpdateSellingPrice(spices, 12.5m);
+
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                Assert.Equal(new[] { ("Oils", (long?)null, (decimal?)null, (decimal?)null), ("Spices", 40, 5m, 12.5m) },
+                    connection.Query<(string, long?, decimal?, decimal?)>("select GroupName, Tax_LedgerId, Discount_Per, Selling_Price from Item_groups where GroupName in ('Spices', 'Oils') order by GroupName"));
+        }
+
+        [Fact]
         public void StockJournalSaveReachesTheCompanyDatabase()
         {
             // the journal's save is SQL Server's T-SQL (a SQL Server company): on the company file it reaches SQLite
