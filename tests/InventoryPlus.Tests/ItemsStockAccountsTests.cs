@@ -123,6 +123,19 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void StockJournalPageLoadsTheCompanyDefaults()
+        {
+            GlobalProperty.CompanyId = 1;   // as start-up's RefreshMasterData sets it (its other steps need WPF)
+            // as the page's Loaded runs it: OnLoad, RefreshScreen's RefreshJournal, LoadCustomFields
+            var vm = ViewModelFactory.GetStockJournalViewModel();
+            vm.OnLoad();
+            vm.RefreshJournal();
+            vm.LoadCustomFields();
+            Assert.Equal(1, vm.SelectedStockheader.id);
+            Assert.Equal("1", vm.SelectedStockheader.company_code);
+        }
+
+        [Fact]
         public void StockJournalSaveReachesTheCompanyDatabase()
         {
             // the journal's save is SQL Server's T-SQL (a SQL Server company): on the company file it reaches SQLite

@@ -31,7 +31,8 @@ public partial class GlobalProperty
     public string Theme { get; set; }
     public long BranchId { get; set; }
     public List<Branch_Info> BranchInfo { get; set; } = new List<Branch_Info>();
-    public string CompanyCode { get; set; }
+    /// <summary>The open company's code as its statements compare it (a number, unquoted): the company's id.</summary>
+    public string CompanyCode => CompanyId.ToString();
     public long DefaultLocation { get; set; }
     public defaults DefaultSettings { get; set; }
     public defaults Defaults { get => DefaultSettings; set => DefaultSettings = value; }
