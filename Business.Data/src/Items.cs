@@ -129,7 +129,8 @@ namespace Business.Data
         public Business.Data.Item_groups Item_Groups { get; set; }
         [Dapper.NotMapped] public Business.Data.Item_groups Item_groups { get => Item_Groups; set => Item_Groups = value; }
         public long Item_GroupsId { get; set; }
-        public long Item_Id { get; set; }
+        /// <summary>The item's id as the stock ledger and the order lines know it: its key (Item_Name is its Name).</summary>
+        [Dapper.NotMapped] public long Item_Id { get => ID; set => ID = value; }
         [Dapper.NotMapped] public long Item_id { get => Item_Id; set => Item_Id = value; }
         [Dapper.NotMapped] public long item_id { get => Item_Id; set => Item_Id = value; }
         [Dapper.NotMapped] public long Item_ID { get => Item_Id; set => Item_Id = value; }
@@ -139,7 +140,7 @@ namespace Business.Data
         public string Item_Masterbarcode { get; set; }
         public DateTime? Item_Mfd_Date { get; set; }
         public string Item_Model { get; set; }
-        public string Item_Name { get; set; }
+        [Dapper.NotMapped] public string Item_Name { get => Name; set => Name = value; }
         [Dapper.NotMapped] public string Item_name { get => Item_Name; set => Item_Name = value; }
         [Dapper.NotMapped] public string item_name { get => Item_Name; set => Item_Name = value; }
         public string Item_Name_Local { get; set; }

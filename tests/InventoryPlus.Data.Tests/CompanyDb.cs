@@ -24,8 +24,8 @@ namespace InventoryPlus.Data.Tests
                 SqlTemplateReader.ExecuteSqlTemplate(cnn, "InventoryPlusTable.sqlite");
                 cnn.Execute(@"insert into company (CompanyName, fiscal_year) values ('Acme Traders', '20240401');
 insert into Item_groups (Item_groups_ID, itm_group_id, group_name) values (1, 3, 'Grocery');
-insert into Items (ID, Item_Id, Item_Name, itm_groups_id, ledger_id, proj_id, category_id, sales_unit, actual_rate, wholesale_rate, CostingMethod, purchase_rate)
-  values (5, 5, 'Rice', 3, 40, 7, 9, 2, 55.5, 50, 2, 4.5), (6, 6, 'Salt', 3, 41, null, null, 2, 12, null, 0, 1);
+insert into Items (ID, Name, itm_groups_id, ledger_id, proj_id, category_id, sales_unit, actual_rate, wholesale_rate, CostingMethod, purchase_rate)
+  values (5, 'Rice', 3, 40, 7, 9, 2, 55.5, 50, 2, 4.5), (6, 'Salt', 3, 41, null, null, 2, 12, null, 0, 1);
 insert into Item_rates (Id, Item_Id, rate_id, link_inv_id, actual_rate) values (1, 5, 11, 3, 60), (2, 5, 12, 1, 58);
 insert into Stock_Register_Ledger (Item_Id, BatchNo, ref_date, IN_Quantity, OUT_Quantity, Purchase_Rate) values
   (5, 'B1', '2024-04-02 00:00:00', 10, 0, 4), (5, 'B1', '2024-04-10 00:00:00', 10, 0, 6), (5, 'B1', '2024-05-03 00:00:00', 0, 5, 0),

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Threading;
 using Business.Data;
@@ -120,6 +121,21 @@ namespace InventoryPlus.Tests
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 Assert.Equal(new[] { ("Oils", (long?)null, (decimal?)null, (decimal?)null), ("Spices", 40, 5m, 12.5m) },
                     connection.Query<(string, long?, decimal?, decimal?)>("select GroupName, Tax_LedgerId, Discount_Per, Selling_Price from Item_groups where GroupName in ('Spices', 'Oils') order by GroupName"));
+        }
+
+        [Fact]
+        public void StockSummaryGivesEachItemsClosingQuantityAndValue()
+        {
+            // the stock ledger's rows of two purchases and a sale of each item
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into Stock_Register_Ledger (Item_Id, ref_date, IN_Quantity, OUT_Quantity, Purchase_Rate) values (@Rice, '2024-04-05', 10, 0, 50), (@Rice, '2024-04-20', 10, 0, 60), (@Rice, '2024-05-02', 0, 4, 0), (@Salt, '2024-04-05', 5, 0, 10), (@Salt, '2024-04-20', 5, 0, 12), (@Salt, '2024-05-02', 0, 2, 0)", new { Rice, Salt });
+            // each item's stock as StockbookViewModel.GetStockSummaryReportAllItems asks for it (the item read back from the
+            // company; the view model's GetItem reads the items cache, which a WPF step refreshes after a save)
+            var rows = new[] { Rice, Salt }.Select(id => ((List<Items_StockReports>)ServiceFactory.Transaction.StockReport(null, BranchSqlHelper.Instance.GetItem(id), new DateTime(2024, 4, 1), new DateTime(2025, 3, 31), "ALL")).Single());
+            Assert.Equal(new[] { ("Rice", 16m, 880m), ("Salt", 8m, 88m) }, rows.Select(r => (r.Name, r.ClosingStockQty.Value, r.ClosingValue.Value)));
+            // the stock book's week (GetItemWiseStock)
+            var week = BranchSqlHelper.Instance.GetBasicStockInfo(BranchSqlHelper.Instance.GetItem(Rice), new DateTime(2024, 5, 1), new DateTime(2024, 5, 7), null).Single();
+            Assert.Equal((20m, 4m, 16m), (week.OpeningQty.Value, week.IssuedQty.Value, week.ClosingStockQty.Value));
         }
 
         [Fact]

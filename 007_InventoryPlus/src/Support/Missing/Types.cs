@@ -343,13 +343,14 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     // the helper keeps no per-company cache of its own: nothing to clear
     public void ClearCache(long companyId) { }   // MainViewModel.7.cs:37
     public void Dispose() { }   // RepositoryService.2.cs:166, RepositoryService.2.cs:181
-    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Items_StockReports>();   // StockbookViewModel.2.cs:35, StockbookViewModel.2.cs:76
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => getStockValueByItem(itm, currDt, currDt2, includeStockForLocations);   // StockbookViewModel.2.cs:35, StockbookViewModel.2.cs:76
     public Business.Data.Items GetFirstLevelItem(long id) => getItem(id);   // StockbookViewModel.3.cs:22, StockbookViewModel.3.cs:68
     public Business.Data.General_Ledger GetHeadBalance(Business.Data.Heads head) => getLedgerBalance(head);   // RepositoryService.2.cs:164, RepositoryService.2.cs:178
     public System.Collections.Generic.List<Business.Data.Sales_Ledger> GetInvoiceLedger_Size(Business.Data.Items itm, object arg1, string arg2, string arg3, string arg4, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Sales_Ledger>();   // StockbookViewModel.2.cs:44
     public Business.Data.Items GetItem(long item_Id) => getItem(item_Id);   // StockbookViewModel.7.cs:427, StockSummaryReport.xaml.cs:305
     public Business.Data.Items GetItemById(long id) => getItem(id);   // ItemDetailsViewModel.cs:187, ItemDetailsViewModel.cs:930, PurchaseOrderAutoGenerate.xaml.cs:672
-    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime arg2, string fil) => new System.Collections.Generic.List<Business.Data.Items_StockReports>();   // StockbookViewModel.3.cs:41
+    // the period ends on the first date and begins on the second
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime arg2, string fil) => getStockValueByItem(itm, arg2, dtCurrentDate, fil);   // StockbookViewModel.3.cs:41
     public System.Collections.Generic.List<dynamic> GetMonthlySale(Business.Data.Items itm, object arg1, object arg2, string arg3, string arg4, string arg5) => new System.Collections.Generic.List<dynamic>();   // StockbookViewModel.3.cs:73, StockbookViewModel.3.cs:75
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseBillPayments(Business.Data.Heads head, string type, string filter) => getVendorTranBalance(head, type, filter);   // FinancialYearWizard.xaml.cs:685, FinancialYearWizard.xaml.cs:1141
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseDueBills(Business.Data.Heads selectedCustomer, string type, string filter) => getVendorTranBalance(selectedCustomer, type, filter);   // Voucher.cs:710
