@@ -19,9 +19,10 @@ namespace Business.Data
         public static int DELETE { get; set; }
         public static string DELETE_CONFIRM_MSG { get; set; }
         public static decimal? Dbdefaultnull { get; set; }
-        public static int FORM_DELETE { get; set; }
-        public static int FORM_EDIT { get; set; }
-        public static int FORM_NEW { get; set; }
+        // the save kinds LocationsDlg and BranchInfoDlg pass: new 1, edit 2, delete 3
+        public static int FORM_DELETE { get; set; } = 3;
+        public static int FORM_EDIT { get; set; } = 2;
+        public static int FORM_NEW { get; set; } = 1;
         public static string INVALID_ITEM_MSG { get; set; }
         public static string INVALID_QTY_MSG { get; set; }
         public static string INVALID_UNIT_MSG { get; set; }
@@ -47,7 +48,7 @@ namespace Business.Data
         public static string TABLE_LOG_AUDIT_TRIAL { get; set; }
         public static string TAB_LOCATIONS { get; set; }
         public static string TRANSACTION_TYPE_LOCATION { get; set; }
-        public static bool TRANS_UPDATE { get; set; }
+        public static bool TRANS_UPDATE { get; set; } = true;
         // BOM save kinds: ItemsBOM passes CHAR_D / CHAR_S / CHAR_E ('D', 'S', 'E') and BOMItemsViewModel.SaveBOM compares them with these.
         public const int _DELETE_ = 'D';
         public const int _INSERT_ = 'S';

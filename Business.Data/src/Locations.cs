@@ -21,8 +21,9 @@ namespace Business.Data
         [Dapper.NotMapped] public long LocationID { get => LocationId; set => LocationId = value; }
         public long Location_id { get; set; }
         public string Location_name { get; set; }
-        public long LocationsID { get; set; }
-        public long LocationsKey { get; set; }
+        /// <summary>The location's id as the screens know it: its key.</summary>
+        [Dapper.NotMapped] public long LocationsID { get => Locations_ID; set => Locations_ID = value; }
+        [Dapper.NotMapped] public long LocationsKey { get => Locations_ID; set => Locations_ID = value; }
         [Dapper.Key] public long Locations_ID { get; set; }
         public string ModifyBy { get; set; }
         public DateTime? ModifyDate { get; set; }

@@ -139,6 +139,20 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void TwoLocationsAreSavedAndReadBack()
+        {
+            var vm = new LocationsViewModel();
+            vm.onLoad();
+            foreach (var name in new[] { "Store", "Shop" })
+            {
+                // as LocationsDlg saves a new location; the save reloads the list
+                vm.SelectedLocations = new Locations { Name = name };
+                vm.Save((int)Actions.Insert);
+            }
+            Assert.Equal(new[] { ("Store", 1L), ("Shop", 2L) }, vm.LocationsColl.Select(l => (l.Name, l.LocationsID)));
+        }
+
+        [Fact]
         public void StockJournalPageLoadsTheCompanyDefaults()
         {
             GlobalProperty.CompanyId = 1;   // as start-up's RefreshMasterData sets it (its other steps need WPF)

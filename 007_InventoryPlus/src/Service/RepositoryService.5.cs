@@ -298,7 +298,7 @@ namespace InventoryPlus.Service
         {
             using (IDbConnection con = Business.Controller.GetConnection(Source.MainDatabase))
             {
-                return await con.QueryAsync<Brokerage>(selectQuery);
+                return await con.QueryAsync<Brokerage>(WholeQuery("Brokerage", selectQuery));
             }
         }
 

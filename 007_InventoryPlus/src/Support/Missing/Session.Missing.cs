@@ -34,7 +34,8 @@ partial class Session {
     internal System.Collections.IEnumerable Departments { get; set; }   // CouponMasterDlg.xaml.cs:356
     internal System.DateTime FinancialPeriodFrom { get; set; }   // SyncService.cs:191
     internal System.DateTime FinancialPeriodTo { get; set; }   // SyncService.cs:94, SyncService.cs:192, SyncService.cs:236
-    internal static dynamic LoginCompany { get; set; }   // LocationsViewModel.cs:184, LocationsViewModel.cs:260, LocationsViewModel.cs:312
+    // the company signed in to: the open company
+    internal static dynamic LoginCompany => global::GlobalProperty.CompanyId;   // LocationsViewModel.cs:184, LocationsViewModel.cs:260, LocationsViewModel.cs:312
     internal static dynamic SelectedCompany { get; set; }   // LocationsViewModel.cs:139
     internal ServerGroup Server { get; set; } = new ServerGroup();   // ReportingServiceClient.cs:70, ReportingServiceClient.cs:70
     public partial class ServerGroup {

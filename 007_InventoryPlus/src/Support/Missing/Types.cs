@@ -46,7 +46,7 @@ public static partial class AccountingGroups {
 // ActionEvent   sites: MaterialInRegister.xaml.cs:355, MaterialInRegister.xaml.cs:378, MaterialInRegister.xaml.cs:408
 public enum ActionEvent { Save = 1, Update = 2, Delete = 3 }
 // Actions   sites: LocationsDlg.xaml.cs:127, LocationsDlg.xaml.cs:151, LocationsDlg.xaml.cs:169
-public enum Actions { Insert = 1, Save = 1, Delete = 3 }
+public enum Actions { Insert = 1, Save = 2, Delete = 3 }
 // ActivateInformation   sites: SendEmailDlg.2.xaml.cs:44
 public static partial class ActivateInformation {
     public static dynamic GetActivateFileName(Business.Data.RegisterationInfo registration) => default;   // SendEmailDlg.2.xaml.cs:44
