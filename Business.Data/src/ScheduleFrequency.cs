@@ -5,7 +5,10 @@ using System.Collections.ObjectModel;
 
 namespace Business.Data
 {
+    /// <summary>A frequency a report schedule can run at (SchedulingViewModel.FrequencyColl).</summary>
     public partial class ScheduleFrequency
     {
+        public int Id { get; set; }
+        public string Name { get; set; }
     }
 }

@@ -11,7 +11,8 @@ namespace Business.Data
         public long AddedByUserID { get; set; }
         public static class ColNames { public const string CompanyID = nameof(CompanyID), EndDateTime = nameof(EndDateTime), Frequency = nameof(Frequency), IsDeleted = nameof(IsDeleted), LastRunDatetime = nameof(LastRunDatetime), NextRunDatetime = nameof(NextRunDatetime), ReportID = nameof(ReportID), ScheduleID = nameof(ScheduleID), StatusID = nameof(StatusID), ValidDocument = nameof(ValidDocument); }
         public long CompanyID { get; set; }
-        public string DayOfWeekToRun { get; set; }
+        /// <summary>The days to run as DayOfWeek numbers (0 is Sunday), from the day names the schedule dialog keeps in Days.</summary>
+        [Dapper.NotMapped] public string DayOfWeekToRun => string.Join(",", System.Linq.Enumerable.Select(Days.Split(','), d => (int)Enum.Parse(typeof(DayOfWeek), d)));
         public string Days { get; set; }
         public bool DoNotRepeat { get; set; }
         public DateTime? EndDate { get; set; }

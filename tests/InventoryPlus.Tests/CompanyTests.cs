@@ -152,6 +152,22 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ReportScheduleIsSavedWithItsNextRun()
+        {
+            SignIn("admin", "admin");
+            RepositoryServiceRouter.Instance.SaveReportInfo(1, "", new Reports_Info { ReportName = "Stock Book Summary" }, "");
+            // as the scheduling page loads and its new-schedule dialog saves: today only, at 00:00 (already past)
+            var vm = new SchedulingViewModel();
+            Assert.Equal(new[] { "Stock Book Summary" }, vm.ReportsColl.Concat(vm.ReportsIncludingOnlineReportColl).Select(r => r.ReportName).Distinct());
+            vm.OnLoadCreateNewReport();
+            vm.SelectedScheduledReport.ReportId = 3;
+            vm.SelectedScheduledReport.Days = DateTime.Today.DayOfWeek.ToString();
+            vm.Save(1);
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                Assert.Equal(DateTime.Today.AddDays(7), connection.QuerySingle<DateTime>("select NextRunDatetime from ScheduledReports where ReportID = 3"));
+        }
+
+        [Fact]
         public void AuditTrailListsTheAuditRowsOfThePeriod()
         {
             InvPlusDbHelper.Instance.Connection.Execute("insert into AuditTrial (company_name, shortnote, operation, created_date, created_user, Description) values ('Acme Traders', 'Settings', 2, '2024-05-02 10:00:00', 'admin', 'Tax changed')");

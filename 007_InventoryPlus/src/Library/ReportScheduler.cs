@@ -71,14 +71,14 @@ namespace InventoryPlus.Library
                 }
                 else
                 {
-                    dayToSched = (days.Select(s => s).DefaultIfEmpty(0).First()) + 1;
+                    dayToSched = days.Select(s => s).DefaultIfEmpty(0).First();
                 }
 
                 // calculate the difference in days
                 dayToSched = dayToSched - (int)startDate.DayOfWeek;
 
-                // A negative gap wraps into the following week by adding 7.
-                if (dayToSched < 0)
+                // A gap of zero or less (today's time has passed) wraps into the following week.
+                if (dayToSched <= 0)
                 {
                     dayToSched = 7 + dayToSched;
                 }

@@ -251,7 +251,8 @@ namespace InventoryPlus.Service
         {
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
             {
-                return connection.Query<Reports_Info>(selectQuery, commandType: CommandType.Text, buffered: true);
+                // "All" (every report) and "" (the reports but the online ones, which no company row marks) read the table
+                return connection.Query<Reports_Info>(WholeQuery("Reports_Info", selectQuery == "All" ? "" : selectQuery), commandType: CommandType.Text, buffered: true);
             }
         }
         public List<FieldList> GetFieldList(string selectQuery)
