@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Linq;
 using System.Runtime.Serialization;
 using System.Threading;
@@ -117,6 +118,70 @@ namespace InventoryPlus.Tests
             Assert.Equal(4, row.Inv_No);
             Assert.Equal(9, row.custid);
             Assert.Equal(30m, row.TotalAmount);
+        }
+
+        [Fact]
+        public void GroupBulkUpdateChangesThatGroupOnly()
+        {
+            var groups = new ItemsGroupsViewModel();
+            foreach (var name in new[] { "Spices", "Oils" })
+            {
+                groups.SelectedGroupItem = new Item_groups { GroupName = name, group_name = name };
+                // after the save the group cache is updated on the WPF dispatcher, which Mono does not have
+                Assert.ThrowsAny<Exception>(() => groups.SaveGroup(1));
+            }
+            // the chosen group's id, as ItemsBulkUpdate passes it
+            long spices = RepositoryServiceRouter.Instance.GetItem_groupsAsync("select * from Item_groups").Result.Single(g => g.GroupName == "Spices").ID;
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            vm.UpdateTax(spices, 40);
+            vm.UpdateDiscount(spices, 5, 0);
+            vm.UpdateSellingPrice(spices, 12.5m);
+
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                Assert.Equal(new[] { ("Oils", (long?)null, (decimal?)null, (decimal?)null), ("Spices", 40, 5m, 12.5m) },
+                    connection.Query<(string, long?, decimal?, decimal?)>("select GroupName, Tax_LedgerId, Discount_Per, Selling_Price from Item_groups where GroupName in ('Spices', 'Oils') order by GroupName"));
+        }
+
+        [Fact]
+        public void StockSummaryGivesEachItemsClosingQuantityAndValue()
+        {
+            // the stock ledger's rows of two purchases and a sale of each item
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into Stock_Register_Ledger (Item_Id, ref_date, IN_Quantity, OUT_Quantity, Purchase_Rate) values (@Rice, '2024-04-05', 10, 0, 50), (@Rice, '2024-04-20', 10, 0, 60), (@Rice, '2024-05-02', 0, 4, 0), (@Salt, '2024-04-05', 5, 0, 10), (@Salt, '2024-04-20', 5, 0, 12), (@Salt, '2024-05-02', 0, 2, 0)", new { Rice, Salt });
+            // each item's stock as StockbookViewModel.GetStockSummaryReportAllItems asks for it (the item read back from the
+            // company; the view model's GetItem reads the items cache, which a WPF step refreshes after a save)
+            var rows = new[] { Rice, Salt }.Select(id => ((List<Items_StockReports>)ServiceFactory.Transaction.StockReport(null, BranchSqlHelper.Instance.GetItem(id), new DateTime(2024, 4, 1), new DateTime(2025, 3, 31), "ALL")).Single());
+            Assert.Equal(new[] { ("Rice", 16m, 880m), ("Salt", 8m, 88m) }, rows.Select(r => (r.Name, r.ClosingStockQty.Value, r.ClosingValue.Value)));
+            // the stock book's week (GetItemWiseStock)
+            var week = BranchSqlHelper.Instance.GetBasicStockInfo(BranchSqlHelper.Instance.GetItem(Rice), new DateTime(2024, 5, 1), new DateTime(2024, 5, 7), null).Single();
+            Assert.Equal((20m, 4m, 16m), (week.OpeningQty.Value, week.IssuedQty.Value, week.ClosingStockQty.Value));
+        }
+
+        [Fact]
+        public void TwoLocationsAreSavedAndReadBack()
+        {
+            var vm = new LocationsViewModel();
+            vm.onLoad();
+            foreach (var name in new[] { "Store", "Shop" })
+            {
+                // as LocationsDlg saves a new location; the save reloads the list
+                vm.SelectedLocations = new Locations { Name = name };
+                vm.Save((int)Actions.Insert);
+            }
+            Assert.Equal(new[] { ("Store", 1L), ("Shop", 2L) }, vm.LocationsColl.Select(l => (l.Name, l.LocationsID)));
+        }
+
+        [Fact]
+        public void StockJournalPageLoadsTheCompanyDefaults()
+        {
+            GlobalProperty.CompanyId = 1;   // as start-up's RefreshMasterData sets it (its other steps need WPF)
+            // as the page's Loaded runs it: OnLoad, RefreshScreen's RefreshJournal, LoadCustomFields
+            var vm = ViewModelFactory.GetStockJournalViewModel();
+            vm.OnLoad();
+            vm.RefreshJournal();
+            vm.LoadCustomFields();
+            Assert.Equal(1, vm.SelectedStockheader.id);
+            Assert.Equal("1", vm.SelectedStockheader.company_code);
         }
 
         [Fact]
