@@ -151,7 +151,6 @@ Public Class RebookingForm
             MainForm.SplashScreenManager2.CloseWaitForm()
             Sleep(5)
             XtraMessageBox.Show("تمت عملية إعادة تسكين الغرفة بنجاح")
-            Me.Dispose()
 
             'refresh apartments Screen
             MainForm.SplashScreenManager2.ShowWaitForm()

@@ -206,7 +206,7 @@ Public Class JobsTests
         Assert.Equal("M", rows.Single(Function(r) r("a_name").ToString() = "401")("a_status").ToString())
     End Sub
 
-    ''' <summary>J22: a closed booking of a vacant room is opened again on that room from the room menu.</summary>
+    ''' <summary>J22: a closed booking of a vacant room is opened again on that room from the room menu; the board stays usable.</summary>
     <Fact>
     Public Sub ClosedBookingIsOpenedAgainOnItsRoom()
         sql.Execute("INSERT INTO h_customer (ch_name) VALUES (N'Rebooked')")
@@ -221,6 +221,7 @@ Public Class JobsTests
 
         Assert.Equal($"O|{bookingId}", Scalar("SELECT a_status + '|' + CAST(booking_id AS NVARCHAR(10)) FROM h_apartment WHERE a_id = 51").ToString())
         Assert.Equal(0, Convert.ToInt32(Scalar($"SELECT bookingclosed FROM h_bookings WHERE b_id = {bookingId}")))
+        Assert.True(main.Enabled)
     End Sub
 
     ''' <summary>J66: the display order of a floor's rooms, changed in the room cards, is written back and the board is told to keep it.</summary>
