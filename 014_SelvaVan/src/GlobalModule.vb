@@ -269,14 +269,15 @@ Public Module GlobalModule
     End Function
 
     ''' <summary>
-    ''' Recalculates a booking's balance: its day charges less what was received (receipts minus
-    ''' refunds), stored in h_bookings.b_calcbalance.
+    ''' Recalculates a booking's balance: its day charges, plus the balances of accounts moved onto
+    ''' it (tblMerge, frmChangeBooking) less its own balance moved away, less what was received
+    ''' (receipts minus refunds), stored in h_bookings.b_calcbalance.
     ''' </summary>
     Public Sub FCalcRoomBalance(pBookingId As Long)
         Try
             OpenConn()
             Dim charged As Decimal
-            Using cmd As New SqlCommand("SELECT COALESCE(SUM(dv_total), 0) FROM h_bookingdays WHERE b_id=@b_id", Conn)
+            Using cmd As New SqlCommand("SELECT COALESCE(SUM(dv_total), 0) + (SELECT COALESCE(SUM(totbalance), 0) FROM tblMerge WHERE tocontract=@b_id) - (SELECT COALESCE(SUM(totbalance), 0) FROM tblMerge WHERE mergedcontract=@b_id) FROM h_bookingdays WHERE b_id=@b_id", Conn)
                 cmd.Parameters.AddWithValue("@b_id", pBookingId)
                 charged = CDec(cmd.ExecuteScalar())
             End Using

@@ -146,14 +146,18 @@ Partial Public Class MainForm
             objfrm.txtApartmentId.Text = ApartmentId.ToString
             objfrm.GFromDate_DTP.Value = CDate(_FromDate)
             objfrm.GToDate_DTP.Value = CDate(_ToDate)
-            Using cmd As New SqlCommand("SELECT RentalAmount FROM h_bookings WHERE b_id = @b_id", Conn)
+            ' The net moved is what the booking owes (b_calcbalance, with taxes), as the check-out reads it.
+            FCalcRoomBalance(bookingId)
+            Using cmd As New SqlCommand("SELECT RentalAmount, b_calcbalance FROM h_bookings WHERE b_id = @b_id", Conn)
                 cmd.Parameters.AddWithValue("@b_id", bookingId)
-                objfrm.RentalAmount_TXT.Text = Val(If(cmd.ExecuteScalar(), 0).ToString).ToString
+                Using reader = cmd.ExecuteReader()
+                    If reader.Read() Then
+                        objfrm.RentalAmount_TXT.Text = Val(reader(0).ToString).ToString
+                        objfrm.txtNet.Text = Val(reader(1).ToString).ToString
+                    End If
+                End Using
             End Using
-            If tile IsNot Nothing Then
-                objfrm.txtPaied.Text = Val(tile("TOT").ToString).ToString
-                objfrm.txtNet.Text = Val(tile("NET").ToString).ToString
-            End If
+            If tile IsNot Nothing Then objfrm.txtPaied.Text = Val(tile("TOT").ToString).ToString
             objfrm.ShowDialog()
         End Using
         RefreshDataSet()

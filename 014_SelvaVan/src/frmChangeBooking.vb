@@ -80,6 +80,9 @@ Public Class frmChangeBooking
                 ' leaves it closed afterwards.
                 If Conn.State = ConnectionState.Closed Then Conn.Open()
                 cmd.ExecuteNonQuery()
+                ' The moved balance leaves this booking and counts on the target's (FCalcRoomBalance reads tblMerge).
+                FCalcRoomBalance(txtB_ID.Text)
+                FCalcRoomBalance(txtToB_ID.Text)
                 Conn.Close()
 
                 MyLog.AddLogWatch("  شاشة تحويل حساب غرفة", "تحويل حساب", "من غرفة : " & txtOldApp.Text & " / إلى غرفة : " & NewRoom_CMB.Text, "", My.Settings.ConfirmFName, gWh_ID.ToString)

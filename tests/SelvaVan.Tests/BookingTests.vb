@@ -423,6 +423,7 @@ Public Class BookingTests
             driver.AssertDone()
         End Using
         Assert.Equal(target, CInt(Scalar($"SELECT tocontract FROM tblMerge WHERE mergedcontract = {moved}")))
+        Assert.Equal(471.5D, CDec(Scalar("SELECT b_calcbalance FROM h_bookings WHERE b_id = " & target)))
         Assert.Equal(1, CInt(Scalar("SELECT bookingclosed FROM h_bookings WHERE b_id = " & moved)))
         Assert.Equal("C", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
         Assert.Equal("C", gDataset.Tables("Apartments").Select("a_id = 702").Single()("a_status"))
