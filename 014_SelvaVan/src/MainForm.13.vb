@@ -83,9 +83,13 @@ Partial Public Class MainForm
             {BarButtonItem26, Function() New fensatroForm}, {BarButtonItem27, Function() New HideRoomForm},
             {BarButtonItem28, Function() New frmLogWatch}, {BarButtonItem30, Function() New SyncUp},
             {BarButtonItem31, Function() New FormConvert}}
-        Using objfrm = screens(e.Item)()
-            objfrm.ShowDialog()
-        End Using
+        Try
+            Using objfrm = screens(e.Item)()
+                objfrm.ShowDialog()
+            End Using
+        Catch ex As Exception
+            WriteLog("BranchScreen: " & ex.Message)
+        End Try
     End Sub
 
     ''' <summary>The daily report (rptYawmia) of today, printed by the accounts screen's daily print (its dates start on today).</summary>

@@ -53,6 +53,16 @@ Public Class MainFormTests
         Assert.Contains(seen, Function(f) TypeOf f Is Reports_7esabat)
     End Sub
 
+    ''' <summary>FormConvert reads Access through OLE DB, which Mono lacks: its item fails and the board stays usable.</summary>
+    <Fact>
+    Public Sub FormConvertFailureLeavesTheBoardWorking()
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem31)
+
+        Assert.True(main.Enabled)
+    End Sub
+
     <Fact>
     Public Sub DownloadIsRefusedOnAComputerTheSyncServerHasNotEnabled()
         Dim login As New LoginForm()
