@@ -70,8 +70,8 @@ Partial Public Class HBookingFrm
     ''' Works out the booking's figures the way the save writes its day rows: the day rent (a month's
     ''' rent over 30 days), the discount (an amount, or a percent of the day rent), lodging tax and
     ''' VAT added on top or taken out of a tax-included rent, times the days of the period. A saved
-    ''' booking's charge and payments come from its day rows, receipts and refunds; the balance is
-    ''' the charge less the rent paid (insurance is shown apart).
+    ''' booking's charge and payments come from its day rows, the accounts moved onto it, receipts
+    ''' and refunds; the balance is the charge less the rent paid (insurance is shown apart).
     ''' </summary>
     Public Sub Calc()
         Try
@@ -110,7 +110,9 @@ Partial Public Class HBookingFrm
             Dim insurance As Decimal = 0
             If BookingId > 0 Then
                 If Conn.State <> ConnectionState.Open Then OpenConn()
-                Using cmd As New SqlCommand("SELECT (SELECT COALESCE(SUM(dv_total), 0) FROM h_bookingdays WHERE b_id = @b_id), " &
+                ' The charge counts the balances of accounts moved onto the booking, less its own moved away (tblMerge).
+                Using cmd As New SqlCommand("SELECT (SELECT COALESCE(SUM(dv_total), 0) FROM h_bookingdays WHERE b_id = @b_id) + " &
+                        "(SELECT COALESCE(SUM(totbalance), 0) FROM tblMerge WHERE tocontract = @b_id) - (SELECT COALESCE(SUM(totbalance), 0) FROM tblMerge WHERE mergedcontract = @b_id), " &
                         "(SELECT COALESCE(SUM(total_received), 0) FROM h_receipts WHERE b_id = @b_id AND Receipt_Type <> 'I'), " &
                         "(SELECT COALESCE(SUM(total_received), 0) FROM h_refunds WHERE b_id = @b_id AND Receipt_Type <> 'I'), " &
                         "(SELECT COALESCE(SUM(total_received), 0) FROM h_receipts WHERE b_id = @b_id AND Receipt_Type = 'I'), " &
