@@ -77,9 +77,24 @@ namespace DevExpress.XtraEditors
         }
     }
 
-    /// <summary>A push button; ImageOptions.Image and Appearance colours reach the button.</summary>
+    /// <summary>
+    /// A push button; ImageOptions.Image and Appearance colours reach the button. A caption without an image is
+    /// drawn here, centred and clipped as DevExpress draws it: Mono's Button leaves out a caption line that does not
+    /// fit whole, and a 23-pixel button of a form designed at 7x15 is scaled to 21 pixels by Mono's font (7x14).
+    /// </summary>
     public class SimpleButton : Button
     {
+        bool painting;
+        public override string Text { get => painting ? "" : base.Text; set => base.Text = value; }
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            painting = Image == null;
+            try { base.OnPaint(e); } finally { painting = false; }
+            if (Image == null)
+                TextRenderer.DrawText(e.Graphics, Text, Font, Rectangle.Inflate(ClientRectangle, -2, -2), Enabled ? ForeColor : SystemColors.GrayText,
+                    TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter | TextFormatFlags.SingleLine | TextFormatFlags.EndEllipsis);
+        }
+
         public SimpleButton()
         {
             Appearance.Changed += (s, e) =>
