@@ -144,6 +144,19 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void HeadsScreensOpenWithTheNewCompanysEmptyHeadsList()
+        {
+            SignIn("admin", "admin");
+            Assert.Empty(ServiceFactory.Accounting.GetAllHeads(true));
+            Assert.Empty(new PurchaseViewModel().TranderColl);
+            Assert.Empty(new VoucherViewModel().HeadsColl);
+            Assert.Empty(new ReportsViewModel().HeaderColl);
+            var settings = new SettingsViewModel();
+            settings.LoadContent();   // as SettingsDlg loads it
+            Assert.Empty(settings.SalesLedgerColl);
+        }
+
+        [Fact]
         public void ReadersGivenAConditionAloneReadTheirTable()
         {
             Assert.Single(RepositoryServiceRouter.Instance.Getdefaults("WHERE company_id = 1"));

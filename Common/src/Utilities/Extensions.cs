@@ -15,10 +15,12 @@ namespace Common.Utilities
         public static T DeepClone<T>(this T source)
         {
             if (source == null) return default(T);
-            var serializer = new XmlSerializer(typeof(T));
+            // a sequence typed as an interface (a Where result) is copied as a list of its items
+            var type = typeof(T).IsInterface && typeof(T).IsGenericType ? typeof(List<>).MakeGenericType(typeof(T).GetGenericArguments()) : typeof(T);
+            var serializer = new XmlSerializer(type);
             using (var stream = new MemoryStream())
             {
-                serializer.Serialize(stream, source);
+                serializer.Serialize(stream, type == typeof(T) ? source : Activator.CreateInstance(type, source));
                 stream.Position = 0;
                 return (T)serializer.Deserialize(stream);
             }

@@ -112,7 +112,8 @@ partial class Resources {
     internal static string Info_MasterDataUpdateInCache => ResourceText.Get("Resources.Info_MasterDataUpdateInCache");   // MasterDataService.6.cs:281
     internal static string Info_ReportsInformationFromCacheDeleted => ResourceText.Get("Resources.Info_ReportsInformationFromCacheDeleted");   // MasterDataService.6.cs:212
     internal static string Info_TaxInformationFromCache => ResourceText.Get("Resources.Info_TaxInformationFromCache");   // MasterDataService.6.cs:134
-    internal static string LoadAccountingHeadsQuery => ResourceText.Get("Resources.LoadAccountingHeadsQuery");   // AccountingService.cs:479
+    // a text of the .resx the repository lacks (not hidden): the heads as GetHeadsAsync maps them onto Heads
+    internal static string LoadAccountingHeadsQuery => "select * from Heads";   // AccountingService.cs:479
     internal static string LoadingAccounts => ResourceText.Get("Resources.LoadingAccounts");   // AccountingService.cs:470
     internal static string MustSelectFile => ResourceText.Get("Resources.MustSelectFile");   // RestoreBackup.xaml.cs:247
     internal static string RestoreError => ResourceText.Get("Resources.RestoreError");   // RestoreBackup.xaml.cs:159, RestoreBackup.xaml.cs:178, RestoreBackup.xaml.cs:257

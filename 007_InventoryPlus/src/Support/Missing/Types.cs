@@ -992,6 +992,27 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public long UserID { get; set; }   // MainViewModel.5.cs:72, SchedulingViewModel.cs:440, FinancialYearWizard.xaml.cs:851
     public string UserInfoKey { get; set; }   // LocationsViewModel.cs:210, LocationsViewModel.cs:233, LocationsViewModel.cs:264
 }
+// Convert.ToInt64(identity) is the signed-in user's id (PurchaseViewModel.2.cs:100, TradersViewModel.cs:293); no other conversion
+public partial class CustomIdentity : System.IConvertible {
+    long System.IConvertible.ToInt64(System.IFormatProvider p) => Id;
+    System.TypeCode System.IConvertible.GetTypeCode() => System.TypeCode.Object;
+    private static T NoConversion<T>() => throw new System.InvalidCastException();
+    bool System.IConvertible.ToBoolean(System.IFormatProvider p) => NoConversion<bool>();
+    byte System.IConvertible.ToByte(System.IFormatProvider p) => NoConversion<byte>();
+    char System.IConvertible.ToChar(System.IFormatProvider p) => NoConversion<char>();
+    System.DateTime System.IConvertible.ToDateTime(System.IFormatProvider p) => NoConversion<System.DateTime>();
+    decimal System.IConvertible.ToDecimal(System.IFormatProvider p) => NoConversion<decimal>();
+    double System.IConvertible.ToDouble(System.IFormatProvider p) => NoConversion<double>();
+    short System.IConvertible.ToInt16(System.IFormatProvider p) => NoConversion<short>();
+    int System.IConvertible.ToInt32(System.IFormatProvider p) => NoConversion<int>();
+    sbyte System.IConvertible.ToSByte(System.IFormatProvider p) => NoConversion<sbyte>();
+    float System.IConvertible.ToSingle(System.IFormatProvider p) => NoConversion<float>();
+    string System.IConvertible.ToString(System.IFormatProvider p) => NoConversion<string>();
+    object System.IConvertible.ToType(System.Type t, System.IFormatProvider p) => NoConversion<object>();
+    ushort System.IConvertible.ToUInt16(System.IFormatProvider p) => NoConversion<ushort>();
+    uint System.IConvertible.ToUInt32(System.IFormatProvider p) => NoConversion<uint>();
+    ulong System.IConvertible.ToUInt64(System.IFormatProvider p) => NoConversion<ulong>();
+}
 // CustomizedFieldsGlobalStatic   sites: AttributeEngineService.cs:110, AttributeEngineService.cs:347
 public static partial class CustomizedFieldsGlobalStatic {
     // the mark between the options of a multi-value attribute ("opt1∂opt2", AttributeEngineService.cs:103)

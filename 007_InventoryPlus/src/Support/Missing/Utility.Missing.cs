@@ -41,7 +41,10 @@ partial class Utility {
     public partial class CountryGroup {
         public object Symbol { get; set; }
     }
-    public dynamic CountryList() => default;   // CompanyCreate.xaml.cs:52, SettingsViewModel.cs:264
+    // the countries to pick a company's region from, by English name (CompanyCreate selects the culture's RegionInfo.EnglishName)
+    public System.Collections.Generic.List<Business.Data.ChoiceList> CountryList() => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Select(
+        System.Linq.Enumerable.OrderBy(System.Linq.Enumerable.Distinct(System.Linq.Enumerable.Select(System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.SpecificCultures), c => new System.Globalization.RegionInfo(c.Name).EnglishName)), n => n),
+        n => new Business.Data.ChoiceList { Name = n, Value = n }));   // CompanyCreate.xaml.cs:52, SettingsViewModel.cs:264
     public static void CreateFolderIfNotExists(System.Type arg0) { }   // VoucherViewModel.6.cs:153
     public static Business.Data.VRA_Print CreateVRAObject() => default;   // VoucherViewModel.6.cs:60, VoucherViewModel.6.cs:124
     public dynamic CreditSalesBillId { get; set; }   // SalesSettingsProxies.cs:90, ReportConfigViewModel.cs:183
