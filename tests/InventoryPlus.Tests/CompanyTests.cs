@@ -74,6 +74,7 @@ namespace InventoryPlus.Tests
             users.SelectedItem.Username = "clerk";
             users.SelectedItem.Password = "pw";
             users.RoleColl.First(r => r.AccessRights == "SalesEntry").IsEnabled = true;
+            users.RoleColl.First(r => r.AccessRights == "CheckLocal").IsEnabled = true;
             users.SaveUser(1);
 
             Assert.True(SignIn("clerk", "pw").IsInRole("SalesEntry"));
@@ -81,10 +82,11 @@ namespace InventoryPlus.Tests
 
             SignIn("admin", "admin");
             users.SelectedItem = users.UsersColl.Single(u => u.Username == "clerk");
-            users.RoleColl.First(r => r.AccessRights == "Reports").IsEnabled = true;
-            users.SaveUser(2);
+            users.RoleColl.First(r => r.AccessRights == "Reports").IsEnabled = true;   // frmUsers' role list binds IsEnabled
+            users.RoleColl.First(r => r.AccessRights == "SalesEntry").IsEnabled = false;
+            users.SaveUser(2);   // frmUsers' save of an existing user
             var clerk = SignIn("clerk", "pw");
-            Assert.True(clerk.IsInRole("Reports") && clerk.IsInRole("SalesEntry"));
+            Assert.True(clerk.IsInRole("Reports") && clerk.IsInRole("CheckLocal") && !clerk.IsInRole("SalesEntry"));
         }
 
         [Fact]

@@ -92,7 +92,7 @@ namespace InventoryPlus.Views
                 MessageBox.Show(Resources.NeedToFillPassword, Resources.AppTitle, MessageBoxButton.OK, MessageBoxImage.Warning); return;
             }
             var _RoleColl = Vm.RoleColl;
-            if ((_RoleColl.Where(s => s.IsSelected)).Count() == 0)
+            if ((_RoleColl.Where(s => s.IsEnabled)).Count() == 0)
             {
                 MessageBox.Show(Resources.Pleaseselectatleast1Rolefortheuser, Resources.AppTitle, MessageBoxButton.OK, MessageBoxImage.Warning);return;
             }
@@ -118,7 +118,7 @@ namespace InventoryPlus.Views
                     {
                         case MessageBoxResult.No: return;
                         default:
-                             Vm.SaveUser(4);
+                             Vm.SaveUser(2);
                             Library.Utility.AlertMessage(Resources.bRecordUpdated, Resources.bSuccess);
                             break;
                     }
