@@ -13,7 +13,8 @@ namespace Business.Data
         public int CHP_Applicable_Months { get; set; }
         public string Code { get; set; }
         [Dapper.NotMapped] public string Coupon_Title { get => Title; set => Title = value; }
-        public string CouponCode { get; set; }
+        // the code a sale looks the coupon up by is the name the coupon screen fills (dc_name)
+        [Dapper.NotMapped] public string CouponCode { get => dc_name; set => dc_name = value; }
         public long CouponId { get; set; }
         public Business.Data.Coupon_Type CouponType { get; set; }
         public string Coupon_Code { get; set; }
@@ -57,7 +58,8 @@ namespace Business.Data
         public int coupon_can_be_used { get; set; }
         public int coupon_can_be_used_by_user { get; set; }
         public decimal coupon_value { get; set; }
-        public long dc_id { get; set; }
+        // the coupon screen tells a saved coupon by dc_id: its key
+        [Dapper.NotMapped] public long dc_id { get => Discount_Coupon_ID; set => Discount_Coupon_ID = value; }
         public string dc_name { get; set; }
         public decimal? discount_amount_on { get; set; }
         public decimal? discount_type_on { get; set; }

@@ -1,4 +1,6 @@
 using System;
+using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using System.Threading;
 using Business.Data;
@@ -84,6 +86,37 @@ namespace InventoryPlus.Tests
 
             vm.SaveBOM(Constants._DELETE_);
             Assert.DoesNotContain(vm.BOMHeaders, b => b.Name == "Salted rice");
+        }
+
+        [Fact]
+        public void CouponsKeepTheirOwnItemsThroughAnEditAndASaleFindsOneByItsCode()
+        {
+            // as CouponMasterDlg saves: a new coupon with Save(1), a saved one (dc_id > 0) with Save(2); each save
+            // ends in the coupon cache's update on the WPF dispatcher, which Mono cannot load: the screen's reload follows
+            var vm = ViewModelFactory.GetDiscountViewModel();
+            vm.onLoad();
+            foreach (var (code, item) in new[] { ("SUMMER10", Rice), ("WINTER5", Salt) })
+            {
+                vm.SelectedItem.dc_name = code;
+                vm.SelectedItem.CouponType = Coupon_Type.PromotionCoupon;
+                vm.DiscountItemId = new List<object> { item };
+                Assert.Throws<FileNotFoundException>(() => vm.Save(1));
+                vm.onLoad();
+            }
+            vm.SelectedItem = vm.DiscountCouponColl.Single(c => c.dc_name == "SUMMER10");
+            Assert.True(vm.SelectedItem.dc_id > 0 && vm.isDeleteBtnEnable);
+            Assert.Equal(Rice, vm.DiscountItemsColl.Single().Item_Id);
+            vm.SelectedItem.total_discount = 10;
+            Assert.Throws<FileNotFoundException>(() => vm.Save(2));
+            vm.onLoad();
+
+            vm.SelectedItem = vm.DiscountCouponColl.Single(c => c.dc_name == "WINTER5");
+            Assert.Equal(Salt, vm.DiscountItemsColl.Single().Item_Id);
+            vm.SelectedItem = vm.DiscountCouponColl.Single(c => c.dc_name == "SUMMER10");
+            Assert.Equal(Rice, vm.DiscountItemsColl.Single().Item_Id);
+            // the sale's coupons (SalesViewModel.23.cs) looked up by code as ApplayCoupon does
+            var sale = ServiceFactory.BusinessData.GetBusinessMasterDataSetAsync(true).Result.Discount_Coupon;
+            Assert.Equal(10, sale.Single(c => c.CouponCode == "SUMMER10").total_discount);
         }
 
         [Fact]

@@ -67,7 +67,7 @@ namespace InventoryPlus.Tests
             var coupon = new Discount_Coupon { dc_name = "TEN", Title = "Ten off", coupon_value = 10 };
             coupon.Discount_Coupon_ID = ServiceFactory.BusinessData.SaveDiscountCoupon(false, "", coupon, "");
             coupon.IsDeleted = true;
-            ServiceFactory.BusinessData.SaveDiscountCoupon(true, "Delete From Discount_Items Where Customer_Id = 0", coupon, "");
+            ServiceFactory.BusinessData.SaveDiscountCoupon(true, "Delete From Discount_Items Where Discount_Coupon_ID = " + coupon.Discount_Coupon_ID, coupon, "");
 
             Assert.True(ServiceFactory.BusinessData.GetDiscountCoupons(false).Single(c => c.Discount_Coupon_ID == coupon.Discount_Coupon_ID).IsDeleted);
         }

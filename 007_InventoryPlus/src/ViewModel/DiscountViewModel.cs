@@ -67,9 +67,9 @@ namespace InventoryPlus.ViewModel
                     // The setter stores a deep clone, so edits on the form never touch the
                     // instance held in DiscountCouponColl until Save succeeds.
                     _SelectedItem = value.DeepClone();
-                    // A positive Customer_Id marks a coupon that has been saved; the new-coupon
-                    // template from onLoad uses -1, which keeps delete disabled.
-                    if (SelectedItem.Customer_Id > 0)
+                    // A positive id marks a coupon that has been saved; the new-coupon template
+                    // from onLoad has none, which keeps delete disabled.
+                    if (SelectedItem.Discount_Coupon_ID > 0)
                         isDeleteBtnEnable = true;
                     else
                         isDeleteBtnEnable = false;
@@ -98,9 +98,9 @@ namespace InventoryPlus.ViewModel
                             }
                         }
                     }
-                    // Linked items are loaded by Customer_Id, so for the -1 template this query is
-                    // expected to return nothing and the item list starts empty.
-                    DiscountItemsColl = Service.ServiceFactory.BusinessData.GetDiscount_Items("Customer_Id = {0}".FormatString(SelectedItem.Customer_Id)).ToList();
+                    // Linked items are loaded by the coupon's id, so for the unsaved template this
+                    // query returns nothing and the item list starts empty.
+                    DiscountItemsColl = Service.ServiceFactory.BusinessData.GetDiscount_Items("Discount_Coupon_ID = {0}".FormatString(SelectedItem.Discount_Coupon_ID)).ToList();
                     if (DiscountItemsColl.Count > 0)
                     {
                         DiscountItemId = DiscountItemsColl.Select(s => (object)s.Item_Id).ToList();
@@ -293,7 +293,7 @@ namespace InventoryPlus.ViewModel
                         var sb1 = new StringBuilder();
                         // SaveDiscountCoupon runs this first and then writes the coupon's linked
                         // items again, so the ones stored for it are removed here.
-                        sb1.AppendLine("Delete From Discount_Items Where Customer_Id = {0}".FormatString(SelectedItem.Customer_Id));
+                        sb1.AppendLine("Delete From Discount_Items Where Discount_Coupon_ID = {0}".FormatString(SelectedItem.Discount_Coupon_ID));
 
                         SelectedItem.LastEdit_By_UserID = InventoryPlus.Library.Utility.Instance.CurrentIdentity.LoginUserId;
 

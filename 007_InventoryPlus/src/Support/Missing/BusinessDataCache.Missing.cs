@@ -17,7 +17,10 @@ partial class BusinessDataCache {
     public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscCouponColl { get => DiscountCoupons; set => DiscountCoupons = value; }   // BusinessDataService.2.cs:291, BusinessDataService.2.cs:294, BusinessDataService.2.cs:298
     public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscountColl { get => DiscountCoupons; set => DiscountCoupons = value; }   // BusinessDataService.6.cs:124, BusinessDataService.6.cs:128, BusinessDataService.6.cs:140
     public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscountCouponColl { get => DiscountCoupons; set => DiscountCoupons = value; }   // BusinessDataService.5.cs:70, BusinessDataService.cs:83, BusinessDataService.cs:264
-    public System.Collections.ObjectModel.ObservableCollection<Business.Data.Discount_Coupon> DiscountCouponCollection { get; set; }   // BusinessDataService.cs:265, BusinessDataService.cs:390, BusinessDataService.cs:394
+    // the bindable form of DiscountCoupons, which either loader fills (BusinessDataService.7.cs fills only the list); empty while none is loaded
+    public System.Collections.ObjectModel.ObservableCollection<Business.Data.Discount_Coupon> DiscountCouponCollection {
+        get => new System.Collections.ObjectModel.ObservableCollection<Business.Data.Discount_Coupon>(DiscountCoupons ?? new System.Collections.Generic.List<Business.Data.Discount_Coupon>());
+        set => DiscountCoupons = value == null ? null : System.Linq.Enumerable.ToList(value); }   // BusinessDataService.cs:265, BusinessDataService.cs:390, BusinessDataService.cs:394
     // a list is valid while it is loaded and the cache has not expired
     public bool HasValidBrokers() => BrokerColl != null && !IsExpired;   // BusinessDataService.cs:336, BusinessDataService.cs:356
     public bool HasValidCustomerMasters() => CustomerMasters != null && !IsExpired;   // BusinessDataService.cs:404, BusinessDataService.cs:420

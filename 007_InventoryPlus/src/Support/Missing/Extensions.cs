@@ -48,7 +48,7 @@ internal static partial class MissingExtensions {
     public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => RepositoryServiceRouter.Instance.GetCompanyHeader("select * from company_Info");   // Utility.2.cs:175
     public static string fix_any1ReportWhareClause(this string value, string arg0 = default) => default;   // AnalysisViewModel.cs:124, AnalysisViewModel.cs:129, AnalysisViewModel.cs:136
     // the text with the id in its {0}
-    public static string FormatString(this string value, int customer_Id) => string.Format(System.Globalization.CultureInfo.InvariantCulture, value, customer_Id);   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
+    public static string FormatString(this string value, long id) => string.Format(System.Globalization.CultureInfo.InvariantCulture, value, id);   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
     public static dynamic Get(this DevExpress.Xpf.Editors.DateEdit value) => default;   // GstExtract.6.xaml.cs:28, GstExtract.6.xaml.cs:28
     public static dynamic GetAuditDataOnUpate(this System.Text.StringBuilder value, string old, Business.Data.Heads selectedItem) => default;   // AccountInfoViewModel.cs:261, AccountInfoViewModel.cs:308
     public static long GetColumnNameFromFriendlyName(this Business.Data.Custom_field_master value) => default;   // SalesDetails.xaml.cs:205
