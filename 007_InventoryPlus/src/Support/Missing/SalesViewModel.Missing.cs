@@ -20,22 +20,24 @@ partial class SalesViewModel {
     }
     // A line's amounts from its quantity, rate, discount and tax, each read under the name its entry path sets it (the
     // grid: ItemQty, ItemRate, ItemDiscount %; a batch pick: Qty, Rate, Discount per unit; the imports: Quantity, Rate,
-    // TaxPerc; a new item's rate: item_rate, discount_percent, VAT_percentage). Written for CalcualteTotalAmount:
-    // Sub_total (quantity x rate), Discount_value (discount per unit, Unit the quantity), Amount and ItemAmount (after
-    // discount), Tax_amount and NetAmount (with tax), rounded to the company's decimals.
+    // TaxPerc; a new item's rate: item_rate, discount_percent, VAT_percentage; the bill discount, which sets every line's:
+    // quantity, item_rate, discount_per with discount_amount per unit). Written for CalcualteTotalAmount:
+    // Sub_total and total_amount (quantity x rate), Discount_value (discount per unit, Unit the quantity), Amount and
+    // ItemAmount (after discount), Tax_amount and NetAmount (with tax), rounded to the company's decimals.
     internal void CalculateItemAmount(Business.Data.Sales_Ledger s) {   // SalesViewModel.14.cs:68, SalesViewModel.14.cs:128, SalesViewModel.14.cs:147
-        decimal quantity = s.ItemQty ?? s.Qty ?? s.Quantity;
+        decimal quantity = s.ItemQty ?? s.Qty ?? (s.Quantity != 0 ? s.Quantity : s.quantity);
         decimal rate = s.ItemRate ?? (s.Rate != 0 ? s.Rate : s.item_rate);
         decimal gross = quantity * rate;
         decimal percent = s.ItemDiscount + (s.itemGroupDiscountRate ?? 0);
         if (percent == 0)
             percent = s.discount_percent ?? s.DiscPercentage ?? 0;
-        decimal discount = percent != 0 ? gross * percent / 100 : s.Discount * quantity;
-        s.Quantity = quantity;
+        decimal discount = s.discount_per != 0 ? s.discount_amount * quantity : percent != 0 ? gross * percent / 100 : s.Discount * quantity;
+        s.Quantity = s.quantity = quantity;
         s.Unit = quantity;
         s.Rate = rate;
         s.Gross = gross;
         s.Sub_total = gross;
+        s.total_amount = gross;
         s.Discount_value = quantity == 0 ? 0 : discount / quantity;
         s.Amount = ClientHelper.RoundValue(gross - discount).Value;
         s.ItemAmount = s.Amount;
