@@ -323,7 +323,8 @@ internal static class Holder338
 
 internal static class Holder339
 {
-    public static void aine(XtraReport report, string printerName) { report.PrinterName = printerName; }
+    // prints the bill on the printer (the direct print of a sale: one sheet a call, SalesViewModel.21.cs:52)
+    public static void aine(XtraReport report, string printerName) { report.Print(printerName); }
 }
 
 internal static class Holder341
