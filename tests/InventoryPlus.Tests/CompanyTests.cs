@@ -75,6 +75,7 @@ namespace InventoryPlus.Tests
             users.SelectedItem.Username = "clerk";
             users.SelectedItem.Password = "pw";
             users.RoleColl.First(r => r.AccessRights == "SalesEntry").IsEnabled = true;
+            users.RoleColl.First(r => r.AccessRights == "CheckLocal").IsEnabled = true;
             users.SaveUser(1);
 
             Assert.True(SignIn("clerk", "pw").IsInRole("SalesEntry"));
@@ -82,10 +83,11 @@ namespace InventoryPlus.Tests
 
             SignIn("admin", "admin");
             users.SelectedItem = users.UsersColl.Single(u => u.Username == "clerk");
-            users.RoleColl.First(r => r.AccessRights == "Reports").IsEnabled = true;
-            users.SaveUser(2);
+            users.RoleColl.First(r => r.AccessRights == "Reports").IsEnabled = true;   // frmUsers' role list binds IsEnabled
+            users.RoleColl.First(r => r.AccessRights == "SalesEntry").IsEnabled = false;
+            users.SaveUser(2);   // frmUsers' save of an existing user
             var clerk = SignIn("clerk", "pw");
-            Assert.True(clerk.IsInRole("Reports") && clerk.IsInRole("SalesEntry"));
+            Assert.True(clerk.IsInRole("Reports") && clerk.IsInRole("CheckLocal") && !clerk.IsInRole("SalesEntry"));
         }
 
         [Fact]
@@ -174,6 +176,19 @@ namespace InventoryPlus.Tests
             vm.onLoad();
             Assert.Equal(40, vm.WorkOrderSettings.NoSeriesNo);
             Assert.Equal("Counter", vm.WorkOrderSettings.Printer_name);
+        }
+
+        [Fact]
+        public void HeadsScreensOpenWithTheNewCompanysEmptyHeadsList()
+        {
+            SignIn("admin", "admin");
+            Assert.Empty(ServiceFactory.Accounting.GetAllHeads(true));
+            Assert.Empty(new PurchaseViewModel().TranderColl);
+            Assert.Empty(new VoucherViewModel().HeadsColl);
+            Assert.Empty(new ReportsViewModel().HeaderColl);
+            var settings = new SettingsViewModel();
+            settings.LoadContent();   // as SettingsDlg loads it
+            Assert.Empty(settings.SalesLedgerColl);
         }
 
         [Fact]
