@@ -96,7 +96,7 @@ namespace SqlServerStub.Sql
             "yyyy-MM-ddTHH:mm:ss", "yyyy-MM-ddTHH:mm", "yyyy-MM-ddTHH:mm:ss.FFFFFFFK", "yyyy-MM-ddTHH:mm:ssK",
             "yyyy/MM/dd HH:mm:ss.FFFFFFF", "yyyy/M/d HH:mm:ss", "yyyy/M/d H:mm:ss", "yyyy/M/d HH:mm", "yyyy/M/d", "yyyy/M/d h:mm:ss tt", "yyyy/M/d hh:mm:ss tt",
             "M/d/yyyy", "M/d/yyyy H:mm:ss", "M/d/yyyy HH:mm:ss", "M/d/yyyy h:mm:ss tt", "M/d/yyyy hh:mm:ss tt", "M/d/yyyy h:mm tt", "M/d/yyyy H:mm",
-            "M/d/yyyy HH:mm:ss.FFFFFFF", "yyyyMMdd", "yyyyMMdd HH:mm:ss", "yyyy-M-d", "yyyy-M-d H:mm:ss", "M-d-yyyy", "d MMM yyyy", "MMM d yyyy",
+            "M/d/yyyy HH:mm:ss.FFFFFFF", "yyyyMMdd", "yyyyMMdd HH:mm:ss", "yyyyMMdd HH:mm:ss.FFFFFFF", "yyyy-M-d", "yyyy-M-d H:mm:ss", "M-d-yyyy", "d MMM yyyy", "MMM d yyyy",
             "MMM d yyyy h:mmtt", "MMM  d yyyy h:mmtt", "dd MMM yyyy HH:mm:ss", "yyyy.MM.dd", "M.d.yyyy"
         };
         static readonly string[] TimeFormats = { "H:mm", "H:mm:ss", "H:mm:ss.FFFFFFF", "h:mm tt", "h:mm:ss tt", "htt", "h tt" };
