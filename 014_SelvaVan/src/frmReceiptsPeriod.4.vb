@@ -178,6 +178,7 @@ Partial Public Class frmReceiptsPeriod
                             ' console.
                             sr = New StreamReader(request.GetResponse().GetResponseStream())
                             Console.WriteLine(sr.ReadToEnd())
+                            sr.Close()
                         End Using
                     End Using
 
@@ -321,6 +322,7 @@ Partial Public Class frmReceiptsPeriod
                             request.GetRequestStream().Write(bytes, 0, bytes.Length)
                             sr = New StreamReader(request.GetResponse().GetResponseStream())
                             Console.WriteLine(sr.ReadToEnd())
+                            sr.Close()
                         End Using
                     End Using
 
