@@ -37,7 +37,9 @@ Partial Public Class MainForm
                             postReqStream.Write(byteData, 0, byteData.Length)
                         End Using
 
-                        y = New StreamReader(request.GetResponse().GetResponseStream()).ReadToEnd()
+                        Using sr As New StreamReader(request.GetResponse().GetResponseStream())
+                            y = sr.ReadToEnd()
+                        End Using
                         Console.WriteLine(y)
                     Catch ex As Exception
                         Console.WriteLine(ex.ToString())
@@ -57,6 +59,7 @@ Partial Public Class MainForm
 
     Sub MakeRemoteBackup()
         Try
+            If Not Conn.State = ConnectionState.Open Then OpenConn()
             Dim myret As Boolean = False
             Using cmd As SqlCommand = New SqlCommand("select top 1 * from config", Conn)
                 Using reader As SqlDataReader = cmd.ExecuteReader()
@@ -91,6 +94,11 @@ Partial Public Class MainForm
                 cmd.Parameters.AddWithValue("@db", My.Settings.XDatabase)
                 ' SQL Server resolves this path on its own host, not on the client machine.
                 cmd.Parameters.AddWithValue("@disk", mZipFileName & ".zip")
+                cmd.ExecuteNonQuery()
+            End Using
+            ' The day of the backup, which MakeRemoteBackup compares with today.
+            Using cmd As SqlCommand = New SqlCommand("update config set cfg_lastbackupdate = @date", Conn)
+                cmd.Parameters.AddWithValue("@date", Now.Date)
                 cmd.ExecuteNonQuery()
             End Using
 
