@@ -97,6 +97,11 @@ Public Class BookingTests
         Assert.Equal(CInt(bookingId), CInt(Scalar("SELECT booking_id FROM h_apartment WHERE a_id = 701")))
         Assert.Equal(0, CInt(Scalar("SELECT bookingclosed FROM h_bookings WHERE b_id = " & bookingId)))
         Assert.Equal(Today, CDate(Scalar("SELECT b_date FROM h_bookings WHERE b_id = " & bookingId)))
+        ' The NTMP screen lists the new booking for sending.
+        Using ntmp As New NTMP_Form()
+            ntmp.Show()
+            Assert.Single(CType(ntmp.GridControl1.DataSource, DataTable).Select("B_Id = " & bookingId.ToString()))
+        End Using
     End Sub
 
     <Fact>
@@ -165,6 +170,14 @@ Public Class BookingTests
         Assert.Equal("O", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 701"))
         Assert.Equal("C", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
         Assert.Equal("AC broken", Scalar("SELECT reason FROM h_abhistory WHERE a_id = 702 AND b_id = " & bookingId))
+        ' The branch reports' room transfers of today list the move.
+        Using driver As New DialogDriver, reports As New MAIN_Reports()
+            reports.Show()
+            reports.From_dtp.EditValue = Today
+            reports.ToDate_dtp.EditValue = Today
+            reports.SimpleButton2.PerformClick()
+            Assert.Contains("AC broken", reports.DocumentViewer1.DocumentText)
+        End Using
     End Sub
 
     <Fact>
@@ -339,10 +352,11 @@ Public Class BookingTests
     Public Sub RoomBookingListShowsTheRoomsBookingsAndTheirReceipts()
         Dim bookingId = CheckedInBooking(235.75D, 120D)
         sql.Execute($"UPDATE h_bookings SET bookingclosed = 1 WHERE b_id = {bookingId}")
-        Dim bookings, receipts As Integer
+        Dim bookings, receipts As Integer, days As Object = Nothing
         Using driver As New DialogDriver
             driver.Then(Of frmSingleBookings)(Sub(f)
                                                   bookings = f.grdBookings.RowCount
+                                                  days = f.grdBookings.GetRowCellValue(0, "Days_")
                                                   f.BeginInvoke(Sub() ClickGridButton(f.GridControl1, f.GridColumn10, 0))
                                               End Sub)
             driver.Then(Of frmRelatedDailyReceipts)(Sub(f)
@@ -354,6 +368,7 @@ Public Class BookingTests
             driver.AssertDone()
         End Using
         Assert.Equal(1, bookings)
+        Assert.Equal("1", days?.ToString())
         Assert.Equal(1, receipts)
     End Sub
 

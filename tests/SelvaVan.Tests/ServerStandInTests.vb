@@ -121,6 +121,8 @@ Public Class ServerStandInTests
                 cmd.ExecuteNonQuery()
             End Using
         Next
+        ' The closing finds the shared connection as the board left it, closed.
+        Conn.Close()
         Dim main As New MainForm()
         Dim tick = GetType(Windows.Forms.Timer).GetMethod("OnTick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
         tick.Invoke(main.Timer1, {EventArgs.Empty})
@@ -139,7 +141,37 @@ Public Class ServerStandInTests
         Assert.True(main.Clock_TMR.Enabled)
         Assert.NotEmpty(Directory.GetFiles(sql.DataFolder, $"backup-{Today:yyyyMMdd}*.zip"))
         Assert.Contains("966577777777", File.ReadAllText(Directory.GetFiles(servers.DataFolder, "messages.json", SearchOption.AllDirectories).Single()))
+        ' The day of the backup is kept: a second closing on the same day (a start after 18:00 again) makes none.
+        Assert.Equal(Today, CDate(Scalar("SELECT cfg_lastbackupdate FROM config")))
+        Array.ForEach(Directory.GetFiles(sql.DataFolder, "backup-*.zip"), AddressOf File.Delete)
+        main.BackgroundWorker1.RunWorkerAsync()
+        While main.BackgroundWorker1.IsBusy
+            Application.DoEvents()
+            Thread.Sleep(100)
+        End While
+        Assert.Empty(Directory.GetFiles(sql.DataFolder, "backup-*.zip"))
         main.Dispose()
+    End Sub
+
+    ''' <summary>A receipt sent by WhatsApp three times in one session (the receipts of a period, its WhatsApp button) reaches UltraMsg each time.</summary>
+    <Fact>
+    Public Sub ReceiptSentByWhatsAppThreeTimesReachesUltraMsgEachTime()
+        For Each statement In {"INSERT INTO h_apartment (a_id, a_name, a_status, a_active, a_active2) VALUES (661, '661', 'O', 1, 0)",
+                               "INSERT INTO h_customer (ch_name, ch_mobileno) VALUES (N'WhatsApp Guest', '966588888888')",
+                               "INSERT INTO h_bookings (b_no, customer_id, apartmentid, bookingclosed) SELECT 'W1', ch_id, 661, 0 FROM h_customer WHERE ch_mobileno = '966588888888'",
+                               $"INSERT INTO h_receipts (b_id, receipt_no, receipt_date, receipt_type, receipt_mode, total_received, checked1, receivedfrom_id, apartment_id, RecType_Zatca, wh_id) SELECT b_id, 'W-R1', '{Today:yyyy-MM-dd}', 'R', 'C', 300, 0, customer_id, 661, 0, 1 FROM h_bookings WHERE b_no = 'W1'"}
+            sql.Execute(statement)
+        Next
+        SignInAsAdmin()
+        Dim receipts As New frmReceiptsPeriod()
+        receipts.Show()
+        closer.Start()
+        receipts.grdReceipts.FocusedRowHandle = Enumerable.Range(0, receipts.grdReceipts.RowCount).First(Function(r) receipts.grdReceipts.GetRowCellValue(r, "Receipt_No").ToString() = "W-R1")
+        For i = 1 To 3
+            GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(receipts.RepositoryItemButtonPDF, {receipts.GridControl1, EventArgs.Empty})
+        Next
+        Dim sent = File.ReadAllText(Directory.GetFiles(servers.DataFolder, "messages.json", SearchOption.AllDirectories).Single())
+        Assert.Equal(3, System.Text.RegularExpressions.Regex.Matches(sent, "966588888888").Count)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
