@@ -13,14 +13,19 @@ namespace InvPlusDBProvider
         /// Stock of one item per batch for a period: the quantity before fromDate, received and
         /// issued within it, the closing quantity, and its value by the item's costing method
         /// (RateType: FIFO, LIFO, weighted average of purchases, or the item's purchase rate).
-        /// The options text is appended to the where-clause as given (e.g. a location filter).
+        /// Receipts and issues are the stock ledger's rows and the purchases' lines (received on
+        /// their invoice's date at their rate). The options text is appended to the stock
+        /// ledger's where-clause as given (e.g. a location filter). Each row carries its batch's
+        /// figures in Batches (and BatchRetail), as the stock summary reads them.
         /// </summary>
         public List<Items_StockReports> getStockValueByItem(Items selectedItem, DateTime fromDate, DateTime toDate, string options = "")
         {
             var moves = DbInstnace.DbConnection.Query<StockMove>(
                 "select BatchNo, ref_date as RefDate, coalesce(IN_Quantity, 0) as InQty, coalesce(OUT_Quantity, 0) as OutQty, coalesce(Purchase_Rate, 0) as Rate"
                 + " from Stock_Register_Ledger where Item_Id = @ItemId and date(ref_date) <= date(@ToDate) " + (options ?? "")
-                + " order by ref_date",
+                + " union all select l.BatchNo, h.InvoiceDate, coalesce(l.Quantity, 0), 0, coalesce(l.Rate, 0) from Purchase_invoice l"
+                + " join Purchase_header h on h.h_id = l.PurchaseInvoiceID where l.ItemID = @ItemId and date(h.InvoiceDate) <= date(@ToDate)"
+                + " order by RefDate",
                 new { ItemId = selectedItem.Item_Id, ToDate = toDate.ToString("yyyy-MM-dd") }).ToList();
 
             int rateType = (int)(selectedItem.CostingMethod ?? (int)RateType.Purchase);
@@ -35,6 +40,7 @@ namespace InvPlusDBProvider
                 report.IssuedQty = batch.Where(m => m.RefDate.Date >= fromDate.Date).Sum(m => m.OutQty);
                 decimal closing = report.OpeningQty.Value + report.ReceivedQty.Value - report.IssuedQty.Value;
                 report.ClosingStockQty = closing;
+                report.BalanceQty = (double)closing;
 
                 // Each receipt is a costing layer: its quantity and its purchase rate, oldest first.
                 var layers = batch.Where(m => m.InQty > 0).Select(m => new Items_StockReports
@@ -46,6 +52,14 @@ namespace InvPlusDBProvider
                 }).ToList();
                 report.ClosingValue = CalculateStockCost(rateType, selectedItem, layers, selectedItem.Item_Id, closing,
                     BranchContext.Current.Company.CompanyId.ToString(), true);
+                report.Batches.Add(report.BatchRetail = new Sales_Ledger
+                {
+                    BatchNo = report.BatchNo,
+                    InwardsQty = (double)report.ReceivedQty.Value,
+                    OutwardsQty = (double)report.IssuedQty.Value,
+                    ClosingQty = (double)closing,
+                    PurchaseRate = closing == 0 ? 0 : report.ClosingValue / closing
+                });
                 result.Add(report);
             }
             return result;

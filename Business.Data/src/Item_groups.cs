@@ -29,7 +29,7 @@ namespace Business.Data
         public bool? DisplayExpireDate { get; set; }
         public bool Generate_Batch_Label { get; set; }
         [Dapper.NotMapped] public long Group_ID { get => Item_groups_ID; set => Item_groups_ID = value; }
-        public long GroupId { get; set; }
+        [Dapper.NotMapped] public long GroupId { get => Item_groups_ID; set => Item_groups_ID = value; }
         public string GroupName { get; set; }
         public long GroupState { get; set; }
         public long GroupType { get; set; }

@@ -58,7 +58,9 @@ namespace Business.Data
         public decimal? Cess_amount { get; set; }
         public decimal? Cess_percentage { get; set; }
         public double ClosingFreeQty { get; set; }
+        [Dapper.NotMapped] public double BatchClosingFreeQty { get => ClosingFreeQty; set => ClosingFreeQty = value; }
         public double ClosingQty { get; set; }
+        [Dapper.NotMapped] public double BatchClosingQty { get => ClosingQty; set => ClosingQty = value; }
         public string Color_Code { get; set; }
         public long Come_from_area { get; set; }
         public decimal? CostRate { get; set; }
@@ -136,7 +138,9 @@ namespace Business.Data
         public long Invoice_ID { get; set; }
         public string Invoice_Type { get; set; }
         public double InwardsFreeQty { get; set; }
+        [Dapper.NotMapped] public double InfreeQty { get => InwardsFreeQty; set => InwardsFreeQty = value; }
         public double InwardsQty { get; set; }
+        [Dapper.NotMapped] public double Inwards { get => InwardsQty; set => InwardsQty = value; }
         public bool IsFreeItem { get; set; }
         public bool IsFreeQty { get; set; }
         public bool IsIndent { get; set; }
@@ -220,7 +224,9 @@ namespace Business.Data
         public decimal? OrgPrice { get; set; }
         public DateTime? Outdate { get; set; }
         public double OutwardsFreeQty { get; set; }
+        [Dapper.NotMapped] public double OutfreeQty { get => OutwardsFreeQty; set => OutwardsFreeQty = value; }
         public double OutwardsQty { get; set; }
+        [Dapper.NotMapped] public double Outwards { get => OutwardsQty; set => OutwardsQty = value; }
         public decimal? PaidAmount { get; set; }
         public string PartNo { get; set; }
         public Business.Data.Heads Party { get; set; }

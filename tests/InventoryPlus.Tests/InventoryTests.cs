@@ -26,6 +26,8 @@ namespace InventoryPlus.Tests
                 SqlTemplateReader.ExecuteSqlTemplate(cnn, "InventoryPlusTable.sqlite");
                 cnn.Execute("insert into Item_groups (GroupName, group_name) values ('Grocery', 'Grocery'), ('Hardware', 'Hardware'), ('Groceries bulk', 'Groceries bulk')");
             }
+            // the program's item-group cache is shared by the tests' companies: loaded anew for this one
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
         }
 
         public void Dispose()

@@ -177,13 +177,37 @@ namespace InventoryPlus.Tests
         [Fact]
         public void StockSummaryGivesEachItemsClosingQuantityAndValue()
         {
-            // the stock ledger's rows of two purchases and a sale of each item
+            // two purchases as the purchase screen saves them (PurchaseViewModel.Save)
+            foreach (var (no, date, rice, salt) in new[] { ("P-1", new DateTime(2024, 4, 5), 50m, 10m), ("P-2", new DateTime(2024, 4, 20), 60m, 12m) })
+                Assert.True(ServiceFactory.ItemServices.insertOrUpdatePurchaseTransactions(new Purchase_header { InvoiceNumber = no, InvoiceDate = date, TraderId = 3 },
+                    new System.Collections.ObjectModel.ObservableCollection<Purchase_invoice> { new Purchase_invoice { ItemID = Rice, Quantity = 10, Rate = rice }, new Purchase_invoice { ItemID = Salt, Quantity = 5, Rate = salt } }, 1, false).Result.Item1);
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
-                connection.Execute("insert into Stock_Register_Ledger (Item_Id, ref_date, IN_Quantity, OUT_Quantity, Purchase_Rate) values (@Rice, '2024-04-05', 10, 0, 50), (@Rice, '2024-04-20', 10, 0, 60), (@Rice, '2024-05-02', 0, 4, 0), (@Salt, '2024-04-05', 5, 0, 10), (@Salt, '2024-04-20', 5, 0, 12), (@Salt, '2024-05-02', 0, 2, 0)", new { Rice, Salt });
-            // each item's stock as StockbookViewModel.GetStockSummaryReportAllItems asks for it (the item read back from the
-            // company; the view model's GetItem reads the items cache, which a WPF step refreshes after a save)
-            var rows = new[] { Rice, Salt }.Select(id => ((List<Items_StockReports>)ServiceFactory.Transaction.StockReport(null, BranchSqlHelper.Instance.GetItem(id), new DateTime(2024, 4, 1), new DateTime(2025, 3, 31), "ALL")).Single());
-            Assert.Equal(new[] { ("Rice", 16m, 880m), ("Salt", 8m, 88m) }, rows.Select(r => (r.Name, r.ClosingStockQty.Value, r.ClosingValue.Value)));
+            {
+                // a sale: its save is hidden SQL (SalesViewModel.Save sends ResourceTable texts), so its issues are written
+                // where the stock ledger keeps issues
+                connection.Execute("insert into Stock_Register_Ledger (Item_Id, ref_date, IN_Quantity, OUT_Quantity) values (@Rice, '2024-05-02', 0, 4), (@Salt, '2024-05-02', 0, 2)", new { Rice, Salt });
+                // the items' group
+                long grains = connection.Insert<long, Item_groups>(new Item_groups { GroupName = "Grains", group_name = "Grains" });
+                connection.Execute("update Items set Group_id = @grains where ID in (@Rice, @Salt)", new { grains, Rice, Salt });
+            }
+            // the saves' cache updates run on the WPF dispatcher (Mono has none): the items cached as AddItemToCache leaves
+            // them, the groups reloaded (LoadItemGroupsDataAsync)
+            var items = ServiceFactory.Inventory.GetAllItems();
+            foreach (var id in new[] { Rice, Salt })
+            {
+                items.Remove(items.FirstOrDefault(i => i.ID == id));
+                items.Add(BranchSqlHelper.Instance.GetItem(id));
+            }
+            ServiceFactory.Inventory.InvalidateItemsByIdCache();
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+            // Reports, Stock Summary: the page's Loaded (location -2: every location, with its column), then Extract Data
+            // with All Products (UpdateUI: each group's items)
+            var vm = ViewModelFactory.GetStockbookViewModel();
+            vm.StockSummaryColl = new List<Sales_Ledger>();
+            vm.selectedLocation = -2;
+            foreach (Item_groups gp in vm.ItemGroupsColl)
+                vm.GetStockSummaryReportAllItems(vm.ItemsColl.Where(s => s.item_group == gp.GroupId).ToList(), new Progress<string>());
+            Assert.Equal(new[] { ("Rice", 16m, 880m), ("Salt", 8m, 88m) }, vm.StockSummaryColl.OrderBy(c => c.itemName).Select(r => (r.itemName, r.quantity, r.value.Value)));
             // the stock book's week (GetItemWiseStock)
             var week = BranchSqlHelper.Instance.GetBasicStockInfo(BranchSqlHelper.Instance.GetItem(Rice), new DateTime(2024, 5, 1), new DateTime(2024, 5, 7), null).Single();
             Assert.Equal((20m, 4m, 16m), (week.OpeningQty.Value, week.IssuedQty.Value, week.ClosingStockQty.Value));

@@ -33,8 +33,8 @@ namespace InventoryPlus.ViewModel
 
             List<Locations> locsToProcess = new List<Locations>();
 
-            // A selection of 0 means every location whose Status is null.
-            if (selectedLocation == 0)
+            // A selection of 0, or the page's -2 (every location, with its column), means every location whose Status is null.
+            if (selectedLocation == 0 || selectedLocation == -2)
             {
                 locsToProcess = LocationsColl.Where(loc => loc.Status == null).ToList();
             }
@@ -238,6 +238,9 @@ namespace InventoryPlus.ViewModel
             // Free quantity is valued only when the paid balance is zero. For example, balance 0
             // with 4 free at rate 25 gives 100.
             Sl.ValueQty = Sl.BalanceQty == 0 ? Sl.BalanceFreeQty * (double)Sl.BatchPurchaseRate : Sl.BalanceQty * (double)Sl.BatchPurchaseRate;
+            // the quantity and value the page lists, filters and totals
+            Sl.quantity = (decimal)Sl.BalanceQty;
+            Sl.value = (decimal)Sl.ValueQty;
             Sl.HSNCode = Itm.HsnCode;
             Sl.LocationId = selectedLocId;
             // If the location is not in LocationsColl, the global location name is used, or an

@@ -1744,7 +1744,8 @@ public partial class Global {
     public static void DefaultBillingInvoiceDocTypes(Business.Data.defaults defaults) { }   // SettingsViewModel.cs:510, SettingsViewModel.cs:524
     public long ExpenseGroupId { get; set; }   // SettingsViewModel.cs:291
     public static System.DateTime? FinancialYearStartDate { get; set; }   // PhysicalStock.xaml.cs:30
-    public static string FY_StartYear { get; set; }   // StockbookViewModel.5.cs:84
+    // the year the open company's financial year starts in (a company file holds one financial year)
+    public static string FY_StartYear => CurrentCompany?.FiscalYearStart.Year.ToString();   // StockbookViewModel.5.cs:84
     public static long GetBatchDefaultValue() => default;   // PhysicalStock.xaml.cs:172
     public static object GetDefaultDataStoragePath() => default;   // FinancialYearWizard.xaml.cs:525
     public static decimal GetDefaultValue(string arg0) => default;   // GeneralLedgerViewModel.2.cs:88, GeneralLedgerViewModel.2.cs:89, GeneralLedgerViewModel.2.cs:233
@@ -1760,7 +1761,7 @@ public partial class Global {
     public static string LocationName { get; set; }   // StockbookViewModel.5.cs:245
     public static dynamic LoginDate { get; set; }   // PhysicalStock.xaml.cs:31
     public static string MsgCaption { get; set; }   // PhysicalStock.xaml.cs:246, PhysicalStock.xaml.cs:277, PhysicalStock.xaml.cs:290
-    public static dynamic OwnerLocationID { get; set; }   // StockbookViewModel.5.cs:46
+    public static long? OwnerLocationID { get; set; }   // StockbookViewModel.5.cs:46
     public long PurchaseGroupId { get; set; }   // SettingsViewModel.cs:296
     public static decimal RoundTo { get; set; }   // GeneralLedgerViewModel.2.cs:188, GeneralLedgerViewModel.2.cs:190, GeneralLedgerViewModel.2.cs:198
     public long SalesGroupId { get; set; }   // SettingsViewModel.cs:297
@@ -3098,7 +3099,8 @@ public static partial class MsgBoxHelper {
 }
 // Mtx   sites: StockbookViewModel.5.cs:85
 public static partial class Mtx {
-    public static System.DateTime getLastFyDate() => default;   // StockbookViewModel.5.cs:85
+    // the last day of the open company's financial year
+    public static System.DateTime getLastFyDate() => Global.CurrentCompany.FiscalYearStart.AddYears(1).AddDays(-1);   // StockbookViewModel.5.cs:85
 }
 // Mvx   sites: ReportBuilder.xaml.cs:125
 public static partial class Mvx {
@@ -3894,7 +3896,8 @@ public static partial class SqlServerSqlHelper {
 }
 // SQLUtility   sites: StockbookViewModel.cs:53
 public static partial class SQLUtility {
-    public static System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> GetItems_GroupAfterLoadingForAccessLocation(dynamic stockBookUser) => default;   // StockbookViewModel.cs:53
+    // the item groups the stock book lists (groups are not kept per location in this build: all of them)
+    public static System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> GetItems_GroupAfterLoadingForAccessLocation(dynamic stockBookUser) => new System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups>(InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroups());   // StockbookViewModel.cs:53
 }
 // StartupModeSwitch   sites: MainWindow.3.cs:83
 public static partial class StartupModeSwitch {
