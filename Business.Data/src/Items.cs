@@ -64,7 +64,7 @@ namespace Business.Data
         [Dapper.NotMapped] public long Group { get => Group_id; set => Group_id = value; }
         public long GroupCode { get; set; }
         public string GroupHead { get; set; }
-        public long GroupId { get; set; }
+        [Dapper.NotMapped] public long GroupId { get => Group_id; set => Group_id = value; }
         public bool GroupIsBulk { get; set; }
         public long GroupType { get; set; }
         public long Group_id { get; set; }
@@ -93,7 +93,8 @@ namespace Business.Data
         public string ItemEnglishName { get; set; }
         public Business.Data.Item_groups ItemGroup { get; set; }
         [Dapper.NotMapped] public long itemGroup { get; set; }
-        public long ItemGroupID { get; set; }
+        /// <summary>The item's group as the items screen sets it (ItemGroupId) and its view model reads it (GroupId): Group_id.</summary>
+        [Dapper.NotMapped] public long ItemGroupID { get => Group_id; set => Group_id = value; }
         [Dapper.NotMapped] public long ItemGroupId { get => ItemGroupID; set => ItemGroupID = value; }
         [Dapper.NotMapped] public long IG_id { get => ItemGroupID; set => ItemGroupID = value; }
         public long ItemGroup_id { get; set; }

@@ -186,9 +186,13 @@ namespace InventoryPlus.Tests
                 // a sale: its save is hidden SQL (SalesViewModel.Save sends ResourceTable texts), so its issues are written
                 // where the stock ledger keeps issues
                 connection.Execute("insert into Stock_Register_Ledger (Item_Id, ref_date, IN_Quantity, OUT_Quantity) values (@Rice, '2024-05-02', 0, 4), (@Salt, '2024-05-02', 0, 2)", new { Rice, Salt });
-                // the items' group
+                // the items' group, as the items screen sets it (ItemGroupId) and saves the item
                 long grains = connection.Insert<long, Item_groups>(new Item_groups { GroupName = "Grains", group_name = "Grains" });
-                connection.Execute("update Items set Group_id = @grains where ID in (@Rice, @Salt)", new { grains, Rice, Salt });
+                foreach (var item in new[] { Rice, Salt }.Select(id => connection.Get<Items>(id)))
+                {
+                    item.ItemGroupId = grains;
+                    connection.Update(item);
+                }
             }
             // the saves' cache updates run on the WPF dispatcher (Mono has none): the items cached as AddItemToCache leaves
             // them, the groups reloaded (LoadItemGroupsDataAsync)
