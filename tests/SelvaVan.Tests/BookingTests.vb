@@ -272,7 +272,6 @@ Public Class BookingTests
         Using picture As New Drawing.Bitmap(button.Width, button.Height), g = Drawing.Graphics.FromImage(picture)
             g.Clear(Drawing.Color.White)
             GetType(Control).GetMethod("OnPaint", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button, {New PaintEventArgs(g, button.ClientRectangle)})
-            picture.Save("/tmp/h28a-dbg-" & button.Name & ".png") : IO.File.WriteAllText("/tmp/h28a-dbg-" & button.Name & ".txt", button.Size.ToString() & button.Font.ToString())
             Return Enumerable.Range(4, button.Width - 8).Any(Function(x) Enumerable.Range(4, button.Height - 8).Any(Function(y) picture.GetPixel(x, y).GetBrightness() < 0.3))
         End Using
     End Function
