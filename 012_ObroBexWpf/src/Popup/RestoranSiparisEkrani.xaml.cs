@@ -134,7 +134,7 @@ namespace ObroBex.Wpf.Popup
 
             if (SepeturunListesi.Count == 0)
             {
-                SiparisTemizleVeyaKapat(true);
+                SiparisTemizleVeyaKapat(log);
             }
         }
         private void btn_tumu_iptal_Click(object sender, RoutedEventArgs e)
