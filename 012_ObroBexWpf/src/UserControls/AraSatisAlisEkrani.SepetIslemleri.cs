@@ -62,12 +62,12 @@ namespace ObroBex.Wpf.UserControls
         }
 
         /// <summary>
-        /// Sets (changeMiktar) or raises the quantity of the product's last line and, when given, its unit price.
-        /// Updated is false when the product has no line.
+        /// Sets (changeMiktar) or raises the quantity of the product's newest line (the first: SepetLayoutEkle inserts
+        /// at index 0) and, when given, its unit price. Updated is false when the product has no line.
         /// </summary>
         private Task<(bool Updated, SepetItem Item)> UpdateProductAsync(DPV_STOKLAR urun, decimal miktar, decimal? fiyat, bool changeMiktar)
         {
-            var item = SepeturunListesi.LastOrDefault(a => a.UrunId == urun.Logicalref);
+            var item = SepeturunListesi.FirstOrDefault(a => a.UrunId == urun.Logicalref);
             if (item == null) return Task.FromResult((false, (SepetItem)null));
             item.Miktar = changeMiktar ? miktar : item.Miktar + miktar;
             if (fiyat.HasValue) item.BirimFiyatAyarla(fiyat.Value);
