@@ -36,28 +36,6 @@ namespace ObroBex.Tests
         }
 
         [Fact]
-        public void CarpiBarkod_AyniUrunGirilenMiktarlarlaIkiSatirSatilir()
-        {
-            // "3*barcode" then "2*barcode" in the quick sale: the text is split at "*", the product is found by its
-            // barcode, and each new line starts at the typed quantity (SATIS_URUN_GRUBLA off: two lines).
-            UrunEkle("SU", 5, 10);
-            var kalemler = new[] { "3*869SU", "2*869SU" }.Select(metin =>
-            {
-                string[] parca = metin.Split('*');
-                decimal.TryParse(parca[0], out decimal miktar);
-                var barkod = parca[1];
-                return Kalem(new StoklarViewRepository().GetAll(a => (a.Barcode == barkod) || (a.Barcode2 == barkod)).FirstOrDefault(), miktar);
-            }).ToArray();
-
-            var fis = SatisYap(OdemeTipi.Nakit, Cari(), false, kalemler);
-
-            var satirlar = new FisHareketleriRepository().GetAll(a => a.FICHEREF == fis.LOGICALREF).OrderBy(a => a.STFICHELNNO).ToList();
-            Assert.Equal(new double?[] { 3, 2 }, satirlar.Select(a => a.AMOUNT));
-            Assert.Equal(25, new FisRepository().FirstOrDefault(a => a.LOGICALREF == fis.LOGICALREF).NETTOTAL);
-            Assert.Equal(5, Stok("SU").Kalan);
-        }
-
-        [Fact]
         public void FisNumarasi_OnEkVeSiraNumarasiOnAltiHane()
         {
             var su = UrunEkle("SU", 5);

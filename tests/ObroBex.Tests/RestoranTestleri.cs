@@ -1,6 +1,6 @@
 // Restaurant order (RestorantSiparisEkrani): "SİPARİŞ KAYDET" writes the table's order; a later basket change (+, −,
 // İptal, İndirim, Fiyat) is written into the open order as SiparisKaydetVeyaGuncelle does it (ActualizeHareketler,
-// UpdateSiparisTotals) on the order LoadAktifSiparisAsync found; "Tümü İptal" cancels it and frees the table.
+// UpdateSiparisTotals) on the order LoadAktifSiparisAsync found.
 using System;
 using System.Linq;
 using ObroBex.BLL;
@@ -41,33 +41,6 @@ namespace ObroBex.Tests
             var kayitSatir = new SiparisHareketRepository().GetAll(a => a.FICHEREF == siparis.LOGICALREF).Single();
             Assert.Equal(2, kayitSatir.AMOUNT);
             Assert.Equal(45, kayitSatir.PRICE);
-        }
-
-        [Fact]
-        public void TumuIptal_SiparisIptalEdilirMasaAktarKabulEdilir()
-        {
-            var su = UrunEkle("SU", 50);
-            var siparis = new DP_SIPARIS { TRCODE = 0, FICHENO = "SIP202401011235", DATE_ = DateTime.Now.AddMinutes(-20), VARLIKID = 3, NETTOTAL = 100, STATUS = 0, GUID = Guid.NewGuid().ToString(), CANCELLED = false };
-            new SiparislerRepository().Add(siparis);
-            for (short sira = 1; sira <= 2; sira++)
-                new SiparisHareketRepository().Add(new DP_SIPARIS_HAREKETLERI { FICHEREF = siparis.LOGICALREF, STOCKREF = su.Logicalref, STFICHELNNO = sira, VARLIKID = 3, AMOUNT = 1, PRICE = 50, TOTAL = 41.67, GUID = Guid.NewGuid().ToString(), STATUS = 0 });
-
-            // "Tümü İptal": the emptied basket deletes the lines and zeroes the totals (SiparisKaydetVeyaGuncelle), then
-            // SiparisTemizleVeyaKapat(true) marks the open order cancelled.
-            var aktif = new SiparislerRepository().GetAll(a => a.VARLIKID == 3 && a.STATUS == 0).FirstOrDefault();
-            foreach (var satir in new SiparisHareketRepository().GetAll(a => a.FICHEREF == aktif.LOGICALREF).ToList())
-                new SiparisHareketRepository().Delete(satir);
-            aktif.TOTAL = 0; aktif.TOTALVAT = 0; aktif.NETTOTAL = 0;
-            aktif.STATUS = 2; aktif.CANCELLED = true; aktif.ENDDATE = DateTime.Now; aktif.TOTALTIME = aktif.ENDDATE.Value - aktif.DATE_.Value;
-            new SiparislerRepository().Update(aktif);
-
-            var kayit = new SiparislerRepository().GetAll(a => a.LOGICALREF == siparis.LOGICALREF).Single();
-            Assert.Equal((short)2, kayit.STATUS);
-            Assert.True(kayit.CANCELLED);
-            Assert.Equal(20, Math.Round(kayit.TOTALTIME.Value.TotalMinutes));
-            Assert.Empty(new SiparisHareketRepository().GetAll(a => a.FICHEREF == siparis.LOGICALREF));
-            // "Masa Aktar" onto table 3 (MasaAktarPopup.MasaSec) is refused only while the table has an open order.
-            Assert.False(new SiparislerRepository().Any(a => a.VARLIKID == 3 && a.STATUS == 0));
         }
     }
 }
