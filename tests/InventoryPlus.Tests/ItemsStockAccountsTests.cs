@@ -121,6 +121,24 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ItemsArePickedWithTheirRates()
+        {
+            // a rate of each item, as the items screen's save writes the item's rates (SaveItems)
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                foreach (var (item, rate) in new[] { (Rice, 100m), (Salt, 50m) })
+                    connection.Insert<long, Item_rates>(new Item_rates { Item_Id = item, selling_rate = rate });
+            // a pick on the sale, the work order or a purchase line reads the item by its id; the sale's line its rate
+            // (SalesViewModel.RefreshSellingRate)
+            foreach (var (id, name, rate) in new[] { (Rice, "Rice", 100m), (Salt, "Salt", 50m) })
+            {
+                var item = RepositoryServiceRouter.Instance.GetItemById(id);
+                Assert.Equal(name, item.Name);
+                Assert.Equal(rate, RepositoryServiceRouter.Instance.GetItemRate(item, 0).selling_rate);
+            }
+            Assert.Equal(new[] { "Rice", "Salt" }, RepositoryServiceRouter.Instance.GetItemByIds(new[] { Rice, Salt }).Select(i => i.Name));
+        }
+
+        [Fact]
         public void PaymentModeAndPriceCategoryAreSaved()
         {
             var vm = ViewModelFactory.GetSettingsViewModel();

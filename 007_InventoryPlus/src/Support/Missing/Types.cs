@@ -1198,7 +1198,10 @@ public static partial class DatabaseProvider {
 }
 // DatabaseService   sites: RepositoryService.cs:230, RepositoryService.cs:234, RepositoryService.cs:238
 public static partial class DatabaseService {
-    public static dynamic ReadItems(dynamic instance, dynamic id, long priceId = default) => default;   // RepositoryService.cs:230, RepositoryService.cs:234, RepositoryService.cs:238
+    // the items and a rate as the company's provider (the branch's ISqlHelper) reads them
+    public static Business.Data.Items ReadItems(IDBProvider.ISqlHelper instance, long id) => instance.getItem(id);   // RepositoryService.cs:230
+    public static System.Collections.Generic.IEnumerable<Business.Data.Items> ReadItems(IDBProvider.ISqlHelper instance, System.Collections.Generic.IEnumerable<long> id) => instance.GetItemByIds(id);   // RepositoryService.cs:234
+    public static Business.Data.Item_rates ReadItems(IDBProvider.ISqlHelper instance, Business.Data.Items itm, long priceId) => instance.getItemRate(itm, priceId);   // RepositoryService.cs:238
 }
 // DatabaseTypeResolver   sites: MainWindow.cs:223, MainWindow.cs:228
 public static partial class DatabaseTypeResolver {
@@ -1213,8 +1216,9 @@ public static partial class DataEntryUtils {
     public static ItemTypeGroup ItemType { get; set; } = new ItemTypeGroup();   // SalesEntry.5.xaml.cs:67, SalesEntry.5.xaml.cs:139, SalesEntry.5.xaml.cs:139
     public partial class ItemTypeGroup {
         public dynamic NON_STOCK { get; set; }
-        public dynamic PRODUCT { get; set; }
-        public dynamic SERVICES { get; set; }
+        // a group's item type, as Item_Type numbers it
+        public int PRODUCT => Item_Type.Product;
+        public int SERVICES => Item_Type.Service;
     }
 }
 // DataGenerator   sites: PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:454
@@ -4110,7 +4114,7 @@ public static partial class StockFigureReaderF {
 }
 // StockManager   sites: RepositoryService.cs:257, RepositoryService.cs:275, RepositoryService.cs:288
 public static partial class StockManager {
-    public static dynamic GetBatchInSalesInvoice(dynamic _classInstance, Business.Data.Items selectedItem) => default;   // RepositoryService.cs:288
+    public static System.Collections.Generic.List<Business.Data.Sales_Ledger> GetBatchInSalesInvoice(IDBProvider.ISqlHelper _classInstance, Business.Data.Items selectedItem) => _classInstance.getBatchInSalesInvoice(selectedItem);   // RepositoryService.cs:288
     public static dynamic GetStockByBatch(dynamic _classInstance, Business.Data.Items selectedItem, System.Collections.Generic.List<Business.Data.Sales_Ledger> selectedSalesItems, string purchaseWhere, string salesWhere, string limit, string options) => default;   // RepositoryService.cs:257
     public static dynamic GetStockByQty(dynamic _classInstance, Business.Data.Items selectedItem, string options) => default;   // RepositoryService.cs:275
 }
