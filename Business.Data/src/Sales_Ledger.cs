@@ -252,7 +252,8 @@ namespace Business.Data
         public decimal? QtyClosing { get; set; }
         public decimal? QtyOut { get; set; }
         public decimal Quantity { get; set; }
-        [Dapper.NotMapped] public decimal quantity { get; set; }
+        /// <summary>The line's quantity as the bill discount reads it: the grid's ItemQty.</summary>
+        [Dapper.NotMapped] public decimal quantity { get => ItemQty ?? 0; set => ItemQty = value; }
         public string RackLocation { get; set; }
         public decimal? RackStockQty { get; set; }
         public long Rack_id { get; set; }

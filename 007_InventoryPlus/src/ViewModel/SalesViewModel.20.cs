@@ -116,6 +116,8 @@
                 // Awaited here so that the other lists are loaded before the bundles, quick links
                 // and settings below are applied.
                 await onLoadOthersAsync();
+                // templates, brokers and the discount coupons the coupon code box looks codes up in
+                await GetMasterDataAsync();
     
                 ItemBundleCollection = (InventoryPlus.Service.ServiceFactory.Inventory.GetItemBundleCollection()).ToObservableCollection();
                 SalesQuicklink = (InventoryPlus.Service.ServiceFactory.Inventory.GetSalesQuicklinks()).ToObservableCollection();

@@ -29,8 +29,9 @@ partial class BusinessDataCache {
     public System.DateTime LastDiscountCouponsRefresh { get; set; }   // BusinessDataService.7.cs:109
     public System.DateTime? LastLoadTime { get => lastUpdated?.ToLocalTime(); set => lastUpdated = value?.ToUniversalTime(); }   // BusinessDataService.2.cs:126, BusinessDataService.2.cs:176, BusinessDataService.2.cs:186
     public System.DateTime? LoadTime { get => LastLoadTime; set => LastLoadTime = value; }   // BusinessDataService.cs:73, BusinessDataService.cs:223, BusinessDataService.cs:266
+    // a company with no broker yet (the loader keeps no empty list) has an empty broker list, which the sale reads
     public Business.Data.BusinessDataSet ToBusinessMasterDataSet() => new Business.Data.BusinessDataSet {   // BusinessDataService.cs:440
-        BrokerColl = BrokerColl, Brokerage = BrokerColl, Brokers = BrokerColl,
+        BrokerColl = BrokerColl, Brokerage = BrokerColl, Brokers = BrokerColl ?? new System.Collections.Generic.List<Business.Data.Brokerage>(),
         DiscountCouponColl = DiscountCoupons, Discount_Coupon = DiscountCoupons, CustomerMasterColl = CustomerMasters
     };
 }

@@ -105,10 +105,12 @@ partial class SalesViewModel {
     }
     internal void InitializeVM() { }   // ReportBuilderDataSource.cs:61
     internal int LastActiveGrid { get; set; }   // SalesEntry.3.xaml.cs:31
-    internal dynamic NetAmount { get; set; }   // SalesViewModel.cs:338
+    // the bill's net amount, as CalcualteTotalAmount leaves it on the header
+    internal decimal NetAmount => SelectedSalesHeader?.Net_amount ?? 0;   // SalesViewModel.cs:338
     // raises PropertyChanged for the property (BindableBase)
     internal void OnPropertyChanged(string name) => RaisePropertyChanged(name);   // SalesViewModel.cs:157, SalesViewModel.cs:170, SalesViewModel.cs:185
-    internal System.Threading.Tasks.Task Refresh() => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.22.cs:94, SalesViewModel.22.cs:343, UCDefaultsSettings.xaml.cs:151
+    // the screen's load and a saved bill's reset: every list the sale binds to, then a blank sale
+    internal System.Threading.Tasks.Task Refresh() => OnLoadAsync();   // SalesViewModel.22.cs:94, SalesViewModel.22.cs:343, UCDefaultsSettings.xaml.cs:151
     internal dynamic SelectedPaymentType { get; set; }   // SalesDetails.xaml.cs:60
     internal long selectedTemplateId { get; set; }   // SalesViewModel.19.cs:44
     internal dynamic SetEstimation_history(dynamic item, dynamic headId, long id) => default;   // SalesViewModel.2.cs:90

@@ -1522,7 +1522,8 @@ public static partial class Enums {
     }
     public static SalesTypeGroup SalesType { get; set; } = new SalesTypeGroup();   // SalesViewModel.6.cs:190
     public partial class SalesTypeGroup {
-        public dynamic Retail { get; set; }
+        // the retail sale type, by its name
+        public dynamic Retail => "Retail";
     }
 }
 // EnumUtils   sites: BrokerageViewModel.cs:117, BrokerageViewModel.cs:121
