@@ -43,8 +43,9 @@ namespace Business.Data
         public int choice_code { get; set; }
         public string choice_desc { get; set; }
         public long itemId { get; set; }
-        public string pd_description { get; set; }
-        public long pd_id { get; set; }
+        // a choice's text and key as the coupon screen shows its lists (the discount view model's ID and Value)
+        [Dapper.NotMapped] public string pd_description { get => Value; set => Value = value; }
+        [Dapper.NotMapped] public long pd_id { get => ID; set => ID = (int)value; }
         public int ValueID { get; set; }
     }
 }

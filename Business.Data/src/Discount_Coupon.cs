@@ -16,7 +16,8 @@ namespace Business.Data
         // the code a sale looks the coupon up by is the name the coupon screen fills (dc_name)
         [Dapper.NotMapped] public string CouponCode { get => dc_name; set => dc_name = value; }
         public long CouponId { get; set; }
-        public Business.Data.Coupon_Type CouponType { get; set; }
+        // the coupon's type as its save reads it: the Coupon_Type the coupon screen's type list sets and the sale reads
+        [Dapper.NotMapped] public Business.Data.Coupon_Type CouponType { get => (Business.Data.Coupon_Type)Coupon_Type; set => Coupon_Type = (int)value; }
         public string Coupon_Code { get; set; }
         public int Coupon_Type { get; set; }
         [Dapper.NotMapped] public int coupon_type { get => Coupon_Type; set => Coupon_Type = value; }
@@ -33,7 +34,8 @@ namespace Business.Data
         public int DiscountType { get; set; }
         public decimal DiscountValue { get; set; }
         [Dapper.Key] public long Discount_Coupon_ID { get; set; }
-        public string Discount_Coupon_Name { get; set; }
+        // the coupon's name, as the coupon screen fills it (dc_name)
+        [Dapper.NotMapped] public string Discount_Coupon_Name { get => dc_name; set => dc_name = value; }
         public Business.Data.Discount_ItemsCollection Discount_Items { get; set; } = new Business.Data.Discount_ItemsCollection();
         public static Business.Data.Discount_Coupon Empty { get; set; }
         public DateTime? EndDate { get; set; }
@@ -45,8 +47,9 @@ namespace Business.Data
         public long Location_Id { get; set; }
         public bool Loyalty_Programs { get; set; }
         public decimal? MaxDiscount { get; set; }
-        public int MaxUsage { get; set; }
-        public int MaxUsageByCustomer { get; set; }
+        // the uses a sale allows (-1: no limit), in all and per customer: the coupon screen's Times and Times per user
+        [Dapper.NotMapped] public int MaxUsage { get => coupon_can_be_used; set => coupon_can_be_used = value; }
+        [Dapper.NotMapped] public int MaxUsageByCustomer { get => coupon_can_be_used_by_user; set => coupon_can_be_used_by_user = value; }
         public decimal? MinPurchase { get; set; }
         public DateTime? Post_Date_Time { get; set; }
         public bool Post_Status { get; set; }

@@ -99,7 +99,8 @@ namespace InventoryPlus.Tests
             foreach (var (code, item) in new[] { ("SUMMER10", Rice), ("WINTER5", Salt) })
             {
                 vm.SelectedItem.dc_name = code;
-                vm.SelectedItem.CouponType = Coupon_Type.PromotionCoupon;
+                // the type list's choice (the dialog's list is CouponType, its value goes to SelectedItem.Coupon_Type)
+                vm.SelectedItem.Coupon_Type = (int)vm.CouponType.Single(t => t.pd_description == "PromotionCoupon").pd_id;
                 vm.DiscountItemId = new List<object> { item };
                 Assert.Throws<FileNotFoundException>(() => vm.Save(1));
                 vm.onLoad();

@@ -1500,7 +1500,7 @@ public static partial class EntryInitializer {
 }
 // Enumerations   sites: DiscountViewModel.cs:189, DiscountViewModel.cs:190, DiscountViewModel.cs:191
 public static partial class Enumerations {
-    public static string GetEnumDescription(dynamic _Discount_Type) => default;   // DiscountViewModel.cs:189, DiscountViewModel.cs:190, DiscountViewModel.cs:191
+    public static string GetEnumDescription(System.Enum _Discount_Type) => _Discount_Type.GetDescriptionOrValue();   // DiscountViewModel.cs:189, DiscountViewModel.cs:190, DiscountViewModel.cs:191
 }
 // EnumHelper   sites: TradersViewModel.cs:198
 public static partial class EnumHelper {
@@ -3007,7 +3007,7 @@ public partial class Messages {
     public string msgSelectBatch { get; set; }   // WorkOrderManagement.xaml.cs:382
     public dynamic msgStockBalance { get; set; }   // WorkOrderManagement.xaml.cs:249
     public static string NoNextItemsDefined { get; set; }   // SalesViewModel.5.cs:222, SalesViewModel.5.cs:317
-    public static string NoSuchCouponCode { get; set; }   // SalesViewModel.5.cs:38, SalesViewModel.5.cs:61, SalesViewModel.5.cs:72
+    public static string NoSuchCouponCode => ResourceText.Get("Messages.NoSuchCouponCode");   // SalesViewModel.5.cs:38, SalesViewModel.5.cs:61, SalesViewModel.5.cs:72
     public static string OnlyNewSaleCoupon { get; set; }   // SalesViewModel.5.cs:49
     public string SaveConfirm { get; set; }   // WorkOrderManagement.xaml.cs:538
     public dynamic StkBalanceValidationWOrder { get; set; }   // WorkOrderManagement.xaml.cs:243
