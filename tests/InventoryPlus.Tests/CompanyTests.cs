@@ -165,17 +165,29 @@ namespace InventoryPlus.Tests
         [Fact]
         public void WorkOrderSettingsAreSavedAndReadBack()
         {
-            // as the work-order options window loads and saves them (the view model's constructor first reads the
-            // accounting heads, issue 25's point 1, so its load runs here on its own)
-            var vm = (WorkOrderViewModel)FormatterServices.GetUninitializedObject(typeof(WorkOrderViewModel));
+            // the work-order screen's load, then the options window's fields and its Save
+            var vm = ViewModelFactory.GetWorkOrderViewModel();
             vm.onLoad();
             vm.WorkOrderSettings.NoSeriesNo = 40;
-            vm.WorkOrderSettings.Printer_name = "Counter";
+            vm.WorkOrderSettings.PrinterName = "Counter";
             vm.UpdateWorkOrderSettings();
+            vm.RefreshJournal();
 
             vm.onLoad();
             Assert.Equal(40, vm.WorkOrderSettings.NoSeriesNo);
-            Assert.Equal("Counter", vm.WorkOrderSettings.Printer_name);
+            Assert.Equal("Counter", vm.WorkOrderSettings.PrinterName);
+            vm.RefreshJournal();
+            Assert.Equal(40, vm.SelectedWorkOrderheader.RefNo);
+        }
+
+        [Fact]
+        public void ServiceCalendarSavesAScheduleWithItsDates()
+        {
+            SignIn("admin", "admin");
+            // as the calendar's Save Changes saves the selected schedule
+            ViewModelFactory.GetWorkOrderViewModel().SaveServiceCalendar(new Service_Schedule { Item_Id = 1, Job_No = 7, Job_Date = new DateTime(2026, 12, 15), WorkFlowStage = "Polish", PreScanDetails2 = "0", ScheduleDate = new DateTime(2026, 12, 16), CreatedOn = DateTime.Now });
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                Assert.Equal(1, connection.ExecuteScalar<int>("select count(*) from Ser_Schedule where Job_No = 7 and WorkFlowStage = 'Polish' and Job_Date is not null and Schedule_Date is not null"));
         }
 
         [Fact]

@@ -934,21 +934,21 @@ namespace InventoryPlus.ViewModel
                 StringBuilder sbSqlQuery = new StringBuilder();
 
                 sbSqlQuery.Append("DELETE FROM Ser_Schedule WHERE WorkFlowStage = '" + SqlText(Convert.ToString(schedule.WorkFlowStage)) + "' AND Job_No = " + schedule.Job_No +
-                    " AND " + InvPlusDbHelper.Instance.DateFunction + "(Job_Date) = '" + InventoryPlus.Library.DateTimeExtensions.DBDateString(schedule.Job_Date) + "'" +
-                    " AND " + InvPlusDbHelper.Instance.CurrentDateFunction + " >= '" + InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.CreatedOn) + "' AND CompanyId = @CompanyId;");
+                    " AND " + InvPlusDbHelper.Instance.DateFunction + "(Job_Date) = " + InventoryPlus.Library.DateTimeExtensions.DBDateString(schedule.Job_Date) +
+                    " AND " + InvPlusDbHelper.Instance.CurrentDateFunction + " >= " + InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.CreatedOn) + " AND CompanyId = @CompanyId;");
 
                 sbSqlQuery.Append("INSERT INTO Ser_Schedule (Item_Id, Job_No, Job_Date, WorkFlowStage, WorkOrder_Completed, Schedule_Date, StoneShape, ManProcess, Customer_Id, CustomerType, " +
                     "CreatedOn, Comments, Process_Name, Colour, Stone_Color, PrescanDetail1, Estimated_Return, Emp_Id, PreScanDetails2, Mfg_Scheduled, LastUpdate, UpdatedBy) VALUES (" +
-                    schedule.Item_Id + ", " + schedule.Job_No + ", '" + InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.Job_Date) + "', '" +
-                    SqlText(schedule.WorkFlowStage) + "', '" + InventoryPlus.Library.DateTimeExtensions.DBBooleanString(schedule.WorkOrderCompleted) + "', '" +
-                    InventoryPlus.Library.DateTimeExtensions.DBDateString(schedule.ScheduleDate) + "', '" + SqlText(schedule.StoneShape) + "', '" +
-                    SqlText(schedule.ManProcess) + "', " + schedule.Customer_Id + ", '" + SqlText(schedule.CustomerType) + "', '" +
-                    InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.CreatedOn) + "', '" + SqlText(schedule.Comments) + "', '" +
-                    SqlText(schedule.ManProcess) + "', '" + SqlText(schedule.Colour) + "', '" + SqlText(schedule.Stone_Color) + "', '" +
-                    InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.PrescanDetail1) + "', '" +
-                    InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.EstimatedReturnDate) + "', " + schedule.Emp_Id + ", " +
-                    schedule.PreScanDetails2 + ", '" + InventoryPlus.Library.DateTimeExtensions.DBBooleanString(schedule.Mfg_Scheduled) + "', '" +
-                    InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(DateTime.Now) + "', " + Utility.Instance.CurrentIdentity.UserId + ");");
+                    schedule.Item_Id + ", " + schedule.Job_No + ", " + InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.Job_Date) + ", '" +
+                    SqlText(schedule.WorkFlowStage) + "', '" + InventoryPlus.Library.DateTimeExtensions.DBBooleanString(schedule.WorkOrderCompleted) + "', " +
+                    InventoryPlus.Library.DateTimeExtensions.DBDateString(schedule.ScheduleDate) + ", '" + SqlText(schedule.StoneShape) + "', '" +
+                    SqlText(schedule.ManProcess) + "', " + schedule.Customer_Id + ", '" + SqlText(schedule.CustomerType) + "', " +
+                    InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.CreatedOn) + ", '" + SqlText(schedule.Comments) + "', '" +
+                    SqlText(schedule.ManProcess) + "', '" + SqlText(schedule.Colour) + "', '" + SqlText(schedule.Stone_Color) + "', " +
+                    InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.PrescanDetail1) + ", " +
+                    InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.EstimatedReturnDate) + ", " + schedule.Emp_Id + ", " +
+                    schedule.PreScanDetails2 + ", '" + InventoryPlus.Library.DateTimeExtensions.DBBooleanString(schedule.Mfg_Scheduled) + "', " +
+                    InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(DateTime.Now) + ", " + Utility.Instance.CurrentIdentity.UserId + ");");
 
                 if (workOrderCompleted && string.Equals(schedule.ManProcess, "Return", StringComparison.OrdinalIgnoreCase))
                 {
@@ -959,11 +959,11 @@ namespace InventoryPlus.ViewModel
                     schedule.EstimatedReturnDate = schedule.ScheduleDate.Value.AddDays(schedule.LeadDays);
 
                     sbSqlQuery.Append("INSERT INTO Ser_Schedule (Item_Id, Job_No, Job_Date, WorkFlowStage, WorkOrder_Completed, Schedule_Date, StoneShape, ItemGroupCode, Customer_Id, CustomerType, PreScanDetails2, LastUpdate) VALUES (" +
-                        schedule.Item_Id + ", " + schedule.Job_No + ", '" + InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.Job_Date) + "', '" +
-                        SqlText(schedule.WorkFlowStage) + "', '" + InventoryPlus.Library.DateTimeExtensions.DBBooleanString(workOrderCompleted) + "', '" +
-                        InventoryPlus.Library.DateTimeExtensions.DBDateString(schedule.ScheduleDate) + "', '" + SqlText(schedule.StoneShape) + "', '" +
+                        schedule.Item_Id + ", " + schedule.Job_No + ", " + InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(schedule.Job_Date) + ", '" +
+                        SqlText(schedule.WorkFlowStage) + "', '" + InventoryPlus.Library.DateTimeExtensions.DBBooleanString(workOrderCompleted) + "', " +
+                        InventoryPlus.Library.DateTimeExtensions.DBDateString(schedule.ScheduleDate) + ", '" + SqlText(schedule.StoneShape) + "', '" +
                         SqlText(ItemGroupCode) + "', " + schedule.Customer_Id + ", '" + SqlText(schedule.CustomerType) + "', " +
-                        schedule.PreScanDetails2 + ", '" + InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(DateTime.Now) + "');");
+                        schedule.PreScanDetails2 + ", " + InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(DateTime.Now) + ");");
                 }
 
                 RepositoryServiceRouter.Instance.ExecuteScalar(sbSqlQuery.ToString().Replace("@CompanyId", ApplicationSettings.Terminal_CompanySelect.ToString()));

@@ -17,8 +17,13 @@ partial class RepositoryServiceRouter {
             return System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<Business.Data.Stock_register>(connection,
                 "select * from Stock_register where Stock_Register_Header_ID = @ServiceID and JournalTypeId = @ServiceType", new { ServiceID, ServiceType }));
     }
-    public System.Threading.Tasks.Task<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>> GetServiceScheduleAsync(int ServiceType, long ItemID, object EstimateNo = null, object WONumber = null, int Status = 0) =>   // SalesViewModel.3.cs:66, SalesViewModel.3.cs:180
-        System.Threading.Tasks.Task.FromResult<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>>(new System.Collections.Generic.List<Business.Data.Service_Schedule>());
+    // the service schedules of an estimate or a work order (by its number) for the service item, in the state asked for (0: any)
+    public System.Threading.Tasks.Task<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>> GetServiceScheduleAsync(int ServiceType, long ItemID, object EstimateNo = null, object WONumber = null, int Status = 0) {   // SalesViewModel.3.cs:66, SalesViewModel.3.cs:180
+        using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+            return System.Threading.Tasks.Task.FromResult<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>>(System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<Business.Data.Service_Schedule>(connection,
+                "select * from Service_Schedule where Service_Type = @ServiceType and RefItemID = @ItemID and (Estimation_RNo = @EstimateNo or WorkOrder_RNo = @WONumber) and (@Status = 0 or Status = @Status)",
+                new { ServiceType, ItemID, EstimateNo = System.Convert.ToString(EstimateNo), WONumber = System.Convert.ToString(WONumber), Status })));
+    }
     private static System.Collections.Generic.List<T> QueryByKey<T>(string sql, object key) {
         using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
             return System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<T>(connection, sql, new { key = System.Convert.ToString(key) }));

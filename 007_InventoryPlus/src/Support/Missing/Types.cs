@@ -4258,7 +4258,8 @@ public enum TaxvaluationType { }   // SettingsViewModel.cs:304 lists its members
 public enum TCPMessageType { DataChanged }
 // TextResources   sites: DateTimeExtensions.cs:15, DateTimeExtensions.cs:26
 public static partial class TextResources {
-    public static string NullString => ResourceText.Get("TextResources.NullString");   // DateTimeExtensions.cs:15, DateTimeExtensions.cs:26
+    // the statements' null, as the date texts (DBDateString, DBDateTimeString) put it in place of a missing date
+    public static string NullString => "NULL";   // DateTimeExtensions.cs:15, DateTimeExtensions.cs:26
 }
 // Texts   sites: UCInvoiceParameters.xaml.cs:30, UCInvoiceParameters.xaml.cs:38, UCInvoiceParameters.xaml.cs:51
 public static partial class Texts {
