@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
-using System.Runtime.Serialization;
 using System.Threading;
 using Business.Data;
 using Dapper;
@@ -160,9 +159,9 @@ namespace InventoryPlus.Tests
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 connection.Execute("insert into Estimation_header (Estimation_header_id, Customer_id, Estimation_date, Net_Amount) values (4, 9, '2024-05-02', 30); "
                     + "insert into Estimation_details (Estimation_header_id, Item_Id, Qty) values (4, @Rice, 2), (4, @Salt, 1)", new { Rice, Salt });
-            // the report's view model first reads the accounting heads (issue 25's point 1): its summary runs here on its own;
-            // each row's customer is then looked up in the customer masters, read with a hidden string, which stops it there
-            var vm = (StockbookViewModel)FormatterServices.GetUninitializedObject(typeof(StockbookViewModel));
+            // the report's view model as EstimationReport takes it; each row's customer is then looked up in the customer
+            // masters, read with a hidden string, which stops it there
+            var vm = ViewModelFactory.GetStockbookViewModel();
             Assert.Throws<AggregateException>(() => vm.GetAllEstimationSummary("estimation_details.item_Id = " + Salt));
 
             var row = Assert.Single(vm.InvoiceSummaryColl);
