@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
-using System.Runtime.Serialization;
 using System.Threading;
 using Business.Data;
 using Dapper;
@@ -99,7 +98,8 @@ namespace InventoryPlus.Tests
             foreach (var (code, item) in new[] { ("SUMMER10", Rice), ("WINTER5", Salt) })
             {
                 vm.SelectedItem.dc_name = code;
-                vm.SelectedItem.CouponType = Coupon_Type.PromotionCoupon;
+                // the type list's choice (the dialog's list is CouponType, its value goes to SelectedItem.Coupon_Type)
+                vm.SelectedItem.Coupon_Type = (int)vm.CouponType.Single(t => t.pd_description == "PromotionCoupon").pd_id;
                 vm.DiscountItemId = new List<object> { item };
                 Assert.Throws<FileNotFoundException>(() => vm.Save(1));
                 vm.onLoad();
@@ -118,6 +118,24 @@ namespace InventoryPlus.Tests
             // the sale's coupons (SalesViewModel.23.cs) looked up by code as ApplayCoupon does
             var sale = ServiceFactory.BusinessData.GetBusinessMasterDataSetAsync(true).Result.Discount_Coupon;
             Assert.Equal(10, sale.Single(c => c.CouponCode == "SUMMER10").total_discount);
+        }
+
+        [Fact]
+        public void ItemsArePickedWithTheirRates()
+        {
+            // a rate of each item, as the items screen's save writes the item's rates (SaveItems)
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                foreach (var (item, rate) in new[] { (Rice, 100m), (Salt, 50m) })
+                    connection.Insert<long, Item_rates>(new Item_rates { Item_Id = item, selling_rate = rate });
+            // a pick on the sale, the work order or a purchase line reads the item by its id; the sale's line its rate
+            // (SalesViewModel.RefreshSellingRate)
+            foreach (var (id, name, rate) in new[] { (Rice, "Rice", 100m), (Salt, "Salt", 50m) })
+            {
+                var item = RepositoryServiceRouter.Instance.GetItemById(id);
+                Assert.Equal(name, item.Name);
+                Assert.Equal(rate, RepositoryServiceRouter.Instance.GetItemRate(item, 0).selling_rate);
+            }
+            Assert.Equal(new[] { "Rice", "Salt" }, RepositoryServiceRouter.Instance.GetItemByIds(new[] { Rice, Salt }).Select(i => i.Name));
         }
 
         [Fact]
@@ -141,9 +159,9 @@ namespace InventoryPlus.Tests
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 connection.Execute("insert into Estimation_header (Estimation_header_id, Customer_id, Estimation_date, Net_Amount) values (4, 9, '2024-05-02', 30); "
                     + "insert into Estimation_details (Estimation_header_id, Item_Id, Qty) values (4, @Rice, 2), (4, @Salt, 1)", new { Rice, Salt });
-            // the report's view model first reads the accounting heads (issue 25's point 1): its summary runs here on its own;
-            // each row's customer is then looked up in the customer masters, read with a hidden string, which stops it there
-            var vm = (StockbookViewModel)FormatterServices.GetUninitializedObject(typeof(StockbookViewModel));
+            // the report's view model as EstimationReport takes it; each row's customer is then looked up in the customer
+            // masters, read with a hidden string, which stops it there
+            var vm = ViewModelFactory.GetStockbookViewModel();
             Assert.Throws<AggregateException>(() => vm.GetAllEstimationSummary("estimation_details.item_Id = " + Salt));
 
             var row = Assert.Single(vm.InvoiceSummaryColl);

@@ -1198,7 +1198,10 @@ public static partial class DatabaseProvider {
 }
 // DatabaseService   sites: RepositoryService.cs:230, RepositoryService.cs:234, RepositoryService.cs:238
 public static partial class DatabaseService {
-    public static dynamic ReadItems(dynamic instance, dynamic id, long priceId = default) => default;   // RepositoryService.cs:230, RepositoryService.cs:234, RepositoryService.cs:238
+    // the items and a rate as the company's provider (the branch's ISqlHelper) reads them
+    public static Business.Data.Items ReadItems(IDBProvider.ISqlHelper instance, long id) => instance.getItem(id);   // RepositoryService.cs:230
+    public static System.Collections.Generic.IEnumerable<Business.Data.Items> ReadItems(IDBProvider.ISqlHelper instance, System.Collections.Generic.IEnumerable<long> id) => instance.GetItemByIds(id);   // RepositoryService.cs:234
+    public static Business.Data.Item_rates ReadItems(IDBProvider.ISqlHelper instance, Business.Data.Items itm, long priceId) => instance.getItemRate(itm, priceId);   // RepositoryService.cs:238
 }
 // DatabaseTypeResolver   sites: MainWindow.cs:223, MainWindow.cs:228
 public static partial class DatabaseTypeResolver {
@@ -1213,8 +1216,9 @@ public static partial class DataEntryUtils {
     public static ItemTypeGroup ItemType { get; set; } = new ItemTypeGroup();   // SalesEntry.5.xaml.cs:67, SalesEntry.5.xaml.cs:139, SalesEntry.5.xaml.cs:139
     public partial class ItemTypeGroup {
         public dynamic NON_STOCK { get; set; }
-        public dynamic PRODUCT { get; set; }
-        public dynamic SERVICES { get; set; }
+        // a group's item type, as Item_Type numbers it
+        public int PRODUCT => Item_Type.Product;
+        public int SERVICES => Item_Type.Service;
     }
 }
 // DataGenerator   sites: PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:454
@@ -1496,7 +1500,7 @@ public static partial class EntryInitializer {
 }
 // Enumerations   sites: DiscountViewModel.cs:189, DiscountViewModel.cs:190, DiscountViewModel.cs:191
 public static partial class Enumerations {
-    public static string GetEnumDescription(dynamic _Discount_Type) => default;   // DiscountViewModel.cs:189, DiscountViewModel.cs:190, DiscountViewModel.cs:191
+    public static string GetEnumDescription(System.Enum _Discount_Type) => _Discount_Type.GetDescriptionOrValue();   // DiscountViewModel.cs:189, DiscountViewModel.cs:190, DiscountViewModel.cs:191
 }
 // EnumHelper   sites: TradersViewModel.cs:198
 public static partial class EnumHelper {
@@ -1518,7 +1522,8 @@ public static partial class Enums {
     }
     public static SalesTypeGroup SalesType { get; set; } = new SalesTypeGroup();   // SalesViewModel.6.cs:190
     public partial class SalesTypeGroup {
-        public dynamic Retail { get; set; }
+        // the retail sale type, by its name
+        public dynamic Retail => "Retail";
     }
 }
 // EnumUtils   sites: BrokerageViewModel.cs:117, BrokerageViewModel.cs:121
@@ -3002,7 +3007,7 @@ public partial class Messages {
     public string msgSelectBatch { get; set; }   // WorkOrderManagement.xaml.cs:382
     public dynamic msgStockBalance { get; set; }   // WorkOrderManagement.xaml.cs:249
     public static string NoNextItemsDefined { get; set; }   // SalesViewModel.5.cs:222, SalesViewModel.5.cs:317
-    public static string NoSuchCouponCode { get; set; }   // SalesViewModel.5.cs:38, SalesViewModel.5.cs:61, SalesViewModel.5.cs:72
+    public static string NoSuchCouponCode => ResourceText.Get("Messages.NoSuchCouponCode");   // SalesViewModel.5.cs:38, SalesViewModel.5.cs:61, SalesViewModel.5.cs:72
     public static string OnlyNewSaleCoupon { get; set; }   // SalesViewModel.5.cs:49
     public string SaveConfirm { get; set; }   // WorkOrderManagement.xaml.cs:538
     public dynamic StkBalanceValidationWOrder { get; set; }   // WorkOrderManagement.xaml.cs:243
@@ -4110,7 +4115,7 @@ public static partial class StockFigureReaderF {
 }
 // StockManager   sites: RepositoryService.cs:257, RepositoryService.cs:275, RepositoryService.cs:288
 public static partial class StockManager {
-    public static dynamic GetBatchInSalesInvoice(dynamic _classInstance, Business.Data.Items selectedItem) => default;   // RepositoryService.cs:288
+    public static System.Collections.Generic.List<Business.Data.Sales_Ledger> GetBatchInSalesInvoice(IDBProvider.ISqlHelper _classInstance, Business.Data.Items selectedItem) => _classInstance.getBatchInSalesInvoice(selectedItem);   // RepositoryService.cs:288
     public static dynamic GetStockByBatch(dynamic _classInstance, Business.Data.Items selectedItem, System.Collections.Generic.List<Business.Data.Sales_Ledger> selectedSalesItems, string purchaseWhere, string salesWhere, string limit, string options) => default;   // RepositoryService.cs:257
     public static dynamic GetStockByQty(dynamic _classInstance, Business.Data.Items selectedItem, string options) => default;   // RepositoryService.cs:275
 }
@@ -4253,7 +4258,8 @@ public enum TaxvaluationType { }   // SettingsViewModel.cs:304 lists its members
 public enum TCPMessageType { DataChanged }
 // TextResources   sites: DateTimeExtensions.cs:15, DateTimeExtensions.cs:26
 public static partial class TextResources {
-    public static string NullString => ResourceText.Get("TextResources.NullString");   // DateTimeExtensions.cs:15, DateTimeExtensions.cs:26
+    // the statements' null, as the date texts (DBDateString, DBDateTimeString) put it in place of a missing date
+    public static string NullString => "NULL";   // DateTimeExtensions.cs:15, DateTimeExtensions.cs:26
 }
 // Texts   sites: UCInvoiceParameters.xaml.cs:30, UCInvoiceParameters.xaml.cs:38, UCInvoiceParameters.xaml.cs:51
 public static partial class Texts {
