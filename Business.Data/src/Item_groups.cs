@@ -61,7 +61,8 @@ namespace Business.Data
         [Dapper.NotMapped] public long item_groups_id { get => Item_groups_ID; set => Item_groups_ID = value; }
         public string ItemGroupFields7 { get; set; }
         public long ItemGroupID { get; set; }
-        public long ItemGroupsId { get; set; }
+        /// <summary>The group's key as the stock book's all-items extract looks groups up by it.</summary>
+        [Dapper.NotMapped] public long ItemGroupsId { get => Item_groups_ID; set => Item_groups_ID = value; }
         public int ItemType { get; set; }
         public string Item_Group_Code { get; set; }
         public long Item_Group_Id { get; set; }
@@ -80,7 +81,9 @@ namespace Business.Data
         public int Precision { get; set; }
         public int PricingType { get; set; }
         public bool RootId { get; set; }
-        public decimal? SellingPrice { get; set; }
+        /// <summary>The group's selling price as the bulk update writes it (Selling_Price) and its dialog shows it (SellingPrice).</summary>
+        [Dapper.NotMapped] public decimal? SellingPrice { get => Selling_Price; set => Selling_Price = value; }
+        public decimal? Selling_Price { get; set; }
         public string Serial_No { get; set; }
         public string service_policy { get; set; }
         public string ServiceInterval { get; set; }
@@ -108,7 +111,8 @@ namespace Business.Data
         public long company_id { get; set; }
         public string default_Status { get; set; }
         public bool? expiry_flag { get; set; }
-        public long group_id { get; set; }
+        /// <summary>The group's key as the group cache finds, adds and updates groups by it (GetItemsGroupById).</summary>
+        [Dapper.NotMapped] public long group_id { get => Item_groups_ID; set => Item_groups_ID = value; }
         public bool? has_expiry_date { get; set; }
         public bool has_serial_no { get; set; }
         public long ig_id { get; set; }

@@ -103,7 +103,8 @@ namespace Business.Data
         public long ItemID { get; set; }
         [Dapper.NotMapped] public long ItemId { get => ItemID; set => ItemID = value; }
         public string ItemInfo { get; set; }
-        public string ItemName { get; set; }
+        /// <summary>The item's name as the items screen binds and checks it (ItemName): Name, which the view model, the provider and the stock pages read.</summary>
+        [Dapper.NotMapped] public string ItemName { get => Name; set => Name = value; }
         [Dapper.NotMapped] public string itemname { get => ItemName; set => ItemName = value; }
         public List<Business.Data.Item_rates> itemRates { get; set; } = new List<Business.Data.Item_rates>();
         [Dapper.NotMapped] public List<Business.Data.Item_rates> ItemRates { get => itemRates; set => itemRates = value; }
@@ -129,7 +130,8 @@ namespace Business.Data
         [Dapper.NotMapped] public long item_group_id { get => Item_Group_Id; set => Item_Group_Id = value; }
         public Business.Data.Item_groups Item_Groups { get; set; }
         [Dapper.NotMapped] public Business.Data.Item_groups Item_groups { get => Item_Groups; set => Item_Groups = value; }
-        public long Item_GroupsId { get; set; }
+        /// <summary>The item's group as the stock book's all-items extract reads it: Group_id.</summary>
+        [Dapper.NotMapped] public long Item_GroupsId { get => Group_id; set => Group_id = value; }
         /// <summary>The item's id as the stock ledger and the order lines know it: its key (Item_Name is its Name).</summary>
         [Dapper.NotMapped] public long Item_Id { get => ID; set => ID = value; }
         [Dapper.NotMapped] public long Item_id { get => Item_Id; set => Item_Id = value; }
@@ -275,7 +277,8 @@ namespace Business.Data
         public long UnitId { get; set; }
         [Dapper.NotMapped] public long UnitID { get => UnitId; set => UnitId = value; }
         public string UnitOfMeasureMain { get; set; }
-        public long UnitTypeId { get; set; }
+        /// <summary>The item's unit as the items screen binds it (UnitTypeId): UnitId, which its view model and the provider read.</summary>
+        [Dapper.NotMapped] public long UnitTypeId { get => UnitId; set => UnitId = value; }
         public long UnitType_Id { get; set; }
         public string Unit_Code { get; set; }
         public long Unit_id { get; set; }

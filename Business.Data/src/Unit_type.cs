@@ -32,7 +32,8 @@ namespace Business.Data
         public string UnitPlural { get; set; }
         public string UnitSingle { get; set; }
         public string UnitType { get; set; }
-        public long UnitTypeID { get; set; }
+        /// <summary>The unit's key as the unit screen's save, the unit cache and the stock book look units up by it.</summary>
+        [Dapper.NotMapped] public long UnitTypeID { get => unit_type_ID; set => unit_type_ID = value; }
         [Dapper.NotMapped] public long UnitTypeId { get => UnitTypeID; set => UnitTypeID = value; }
         public string UnitType_English { get; set; }
         public long UnitType_Id { get; set; }

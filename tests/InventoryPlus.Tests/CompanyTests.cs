@@ -27,6 +27,7 @@ namespace InventoryPlus.Tests
         {
             File.Copy(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Initial.idb"), Path);
             InvPlusDbHelper.Instance.Close();
+            BranchSqlHelper.Instance.DbInstnace.Close();   // the provider's shared connection, still on the company before
             InvPlusDbHelper.Instance.LastDatabasenameUsed = Path;
             ViewModelFactory.GetMainViewModel().UpdateNewCompanyDetails("Acme Traders", new DateTime(2024, 4, 1), "1.0", (int)software_type.WholeSaleandRetail, "India");
             ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();

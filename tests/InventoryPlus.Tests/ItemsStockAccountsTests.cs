@@ -162,9 +162,11 @@ namespace InventoryPlus.Tests
                 // after the save the group cache is updated on the WPF dispatcher, which Mono does not have
                 Assert.ThrowsAny<Exception>(() => groups.SaveGroup(1));
             }
-            // the chosen group's id, as ItemsBulkUpdate passes it
-            long spices = RepositoryServiceRouter.Instance.GetItem_groupsAsync("select * from Item_groups").Result.Single(g => g.GroupName == "Spices").ID;
+            // the group cache reloaded, then the group chosen in ItemsBulkUpdate's lists (its view model's ItemsGroups, by ID)
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+            ServiceFactory.Inventory.GetItemsGroups();
             var vm = ViewModelFactory.GetItemDetailsViewModel();
+            long spices = vm.ItemsGroups.Single(g => g.GroupName == "Spices").ID;
             vm.UpdateTax(spices, 40);
             vm.UpdateDiscount(spices, 5, 0);
             vm.UpdateSellingPrice(spices, 12.5m);
@@ -172,6 +174,9 @@ namespace InventoryPlus.Tests
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 Assert.Equal(new[] { ("Oils", (long?)null, (decimal?)null, (decimal?)null), ("Spices", 40, 5m, 12.5m) },
                     connection.Query<(string, long?, decimal?, decimal?)>("select GroupName, Tax_LedgerId, Discount_Per, Selling_Price from Item_groups where GroupName in ('Spices', 'Oils') order by GroupName"));
+            // the dialog (the groups reloaded after it) shows the group's price when the group is chosen again
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+            Assert.Equal(12.5m, ServiceFactory.Inventory.GetItemsGroupById(spices).SellingPrice);
         }
 
         [Fact]

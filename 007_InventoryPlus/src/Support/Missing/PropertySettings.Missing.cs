@@ -36,14 +36,16 @@ partial class PropertySettings {
         public bool EnableStockJournal { get; set; }
     }
     public static bool IsClientInfoActive(Business.Data.InvPlusClientsInfo s) => s.IsActive;   // AppStartup.2.cs:162, AppStartup.2.cs:301
-    // the item groups the item screens offer (the inventory service's list)
-    public System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> ItemsGroups { get => itemsGroups ?? (itemsGroups = InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupsCollection()); set => itemsGroups = value; }
+    // the item groups the item screens offer (the inventory service's list), unless a list was set
+    public System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> ItemsGroups { get => itemsGroups ?? InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupsCollection(); set => itemsGroups = value; }
     private System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> itemsGroups;   // ItemDetailsViewModel.cs:47, ItemDetailsViewModel.cs:71
     public bool Parse_enableMRP(dynamic enableMRP) => default;   // ItemDetailsViewModel.cs:41
     public object PriceFromStockLevel { get; set; }   // ItemDetailsViewModel.cs:705, ItemDetailsViewModel.cs:709
     public long RefItemId { get; set; }   // SalesViewModel.3.cs:66, SalesViewModel.3.cs:180
     public long RefLocationID { get; set; }   // SalesViewModel.3.cs:87
-    public System.Collections.Generic.List<Business.Data.Unit_type> UnitType { get; set; }   // ItemDetailsViewModel.cs:84, ItemDetailsViewModel.cs:87
+    // the units the item screens offer (the inventory service's list), unless a list was set
+    public System.Collections.Generic.List<Business.Data.Unit_type> UnitType { get => unitType ?? InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(); set => unitType = value; }
+    private System.Collections.Generic.List<Business.Data.Unit_type> unitType;   // ItemDetailsViewModel.cs:84, ItemDetailsViewModel.cs:87
     public UserInformationGroup UserInformation { get; set; } = new UserInformationGroup();   // TradersViewModel.cs:338, TradersViewModel.cs:386, TradersViewModel.cs:433
     public partial class UserInformationGroup {
         public string EntName { get; set; }

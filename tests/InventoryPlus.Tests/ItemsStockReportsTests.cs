@@ -1,0 +1,77 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using Business.Data;
+using Dapper;
+using InventoryPlus.Library;
+using InventoryPlus.Service;
+using InventoryPlus.ViewModel;
+using Xunit;
+
+namespace InventoryPlus.Tests
+{
+    /// <summary>The items screen's save, the stock book's all-items extract and a one-location stock report, on a new
+    /// company (CompanyTests' NewCompany) with two groups and two units (their saves end in the WPF dispatcher's cache
+    /// updates, which Mono cannot load: the rows are written as they write them and the caches reloaded).</summary>
+    public class ItemsStockReportsTests : IClassFixture<NewCompany>
+    {
+        private readonly Item_groups Spices, Oils;
+        private readonly Unit_type Kg, Litre;
+
+        public ItemsStockReportsTests(NewCompany company)
+        {
+            InvPlusDbHelper.Instance.LastDatabasenameUsed = company.Path;
+            var principal = new CustomPrincipal();
+            Thread.CurrentPrincipal = principal;
+            principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator,AddNewItem,EditItems,DeleteItems,Inventory");
+            string tag = Guid.NewGuid().ToString("N").Substring(0, 6);
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+            {
+                foreach (var group in new[] { Spices = new Item_groups { GroupName = "Spices " + tag }, Oils = new Item_groups { GroupName = "Oils " + tag } })
+                    connection.Insert<long, Item_groups>(group);
+                foreach (var unit in new[] { Kg = new Unit_type { Name = "Kg " + tag }, Litre = new Unit_type { Name = "Litre " + tag } })
+                    unit.UnitTypeID = RepositoryServiceRouter.Instance.SaveUnitType(false, "", unit, "");
+            }
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+            ServiceFactory.Inventory.GetItemsGroups();
+        }
+
+        private long SaveItem(string name, Item_groups group, Unit_type unit)
+        {
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                return connection.Insert<long, Items>(new Items { Name = name, Group_id = group.Item_groups_ID, UnitId = unit.unit_type_ID });
+        }
+
+        [Fact]
+        public void ItemSavedWithTheScreensFieldsIsReadBackWithItsNameGroupAndUnit()
+        {
+            // the lists ItemsDetail.xaml binds (the page's LoadPageLoad reaches the WPF dispatcher), then New and the
+            // fields as it binds them: the name box, the group list (ItemsGroups by GroupId), the unit list (UnitType by UnitTypeId)
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            Assert.Contains(vm.ItemsGroups, g => g.GroupId == Oils.Item_groups_ID);
+            Assert.Contains(vm.UnitType, u => u.UnitTypeId == Litre.unit_type_ID);
+            vm.SelectedItem = new Items { TaxationType = 1, UnitTypeId = Kg.UnitTypeId };
+            vm.SelectedItem.ItemName = "Olive oil";
+            vm.SelectedItem.ItemGroupId = vm.ItemsGroups.Single(g => g.GroupName == Oils.GroupName).GroupId;
+            vm.SelectedItem.UnitTypeId = vm.UnitType.Single(u => u.Name == Litre.Name).UnitTypeId;
+            // after the save the item cache is updated on the WPF dispatcher, which Mono does not have
+            Assert.Throws<FileNotFoundException>(() => vm.Save(1));
+
+            var saved = RepositoryServiceRouter.Instance.QueryItemsAsyc("select * from Items where Name = 'Olive oil'").Result.Single();
+            Assert.Equal((Oils.Item_groups_ID, Litre.unit_type_ID), (saved.Group_id, saved.UnitId));
+            Assert.Equal("Olive oil", saved.ItemName);
+        }
+
+        [Fact]
+        public void StockBooksAllItemsExtractListsEachItemsGroupAndUnit()
+        {
+            // as the scheduled "Stock Book Summary" and the stock book page run it, over the company's items
+            var items = new[] { SaveItem("Pepper", Spices, Kg), SaveItem("Mustard oil", Oils, Litre) }.Select(BranchSqlHelper.Instance.GetItem).ToList();
+            var rows = ViewModelFactory.GetStockbookViewModel().GetAllItemsStock(items, new DateTime(2024, 4, 1), new DateTime(2025, 3, 31));
+            Assert.Equal(new[] { ("Mustard oil", Oils.GroupName, Litre.Name), ("Pepper", Spices.GroupName, Kg.Name) },
+                rows.Select(r => (r.Name, r.ItemGroupName, r.UnitType)));
+        }
+    }
+}
