@@ -237,9 +237,14 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
-        public void StockJournalPageLoadsTheCompanyDefaults()
+        public void StockJournalPageLoadsTheCompanyDefaultsAfterTheStockVerificationPage()
         {
             GlobalProperty.CompanyId = 1;   // as start-up's RefreshMasterData sets it (its other steps need WPF)
+            // the stock verification page's Loaded (OnLoad, RefreshJournal) first: it reads the shared defaults anew
+            var verification = ViewModelFactory.GetStockVerificationViewModel();
+            verification.OnLoad();
+            verification.RefreshJournal();
+            Assert.Equal(1, verification.SelectedStockheader.currency_id);
             // as the page's Loaded runs it: OnLoad, RefreshScreen's RefreshJournal, LoadCustomFields
             var vm = ViewModelFactory.GetStockJournalViewModel();
             vm.OnLoad();

@@ -10,7 +10,8 @@ partial class GlobalProperty {
         public string phone { get; set; }
         public dynamic TrialFromDate { get; set; }
     }
-    internal long CurrencyID { get; set; }   // StockVerificationViewModel.cs:113, StockVerificationViewModel.cs:126, StockVerificationViewModel.cs:147
+    // the open company's key under the name stock verification's statements and the company's defaults row (currency_id) give it, as CompanyCode
+    internal long CurrencyID => CompanyId;   // StockVerificationViewModel.cs:113, StockVerificationViewModel.cs:126, StockVerificationViewModel.cs:147
     internal dynamic CurrentCompany { get; set; }   // CrashReporter.cs:117
     internal dynamic ListStockValueTypes { get; set; }   // ItemsOptions.xaml.cs:45, ItemsOptions.xaml.cs:47
 }

@@ -3064,8 +3064,9 @@ public static partial class Configurations {
 }
 // ModelDataFactory   sites: StockVerificationViewModel.cs:84, StockVerificationViewModel.cs:111, StockVerificationViewModel.cs:122
 public static partial class ModelDataFactory {
-    public static Business.Data.Stock_register_header GetStock_register_header() => default;   // StockVerificationViewModel.cs:111, StockVerificationViewModel.cs:122, StockVerificationViewModel.cs:145
-    public static System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger> GetStock_Register_LedgerEntry() => default;   // StockVerificationViewModel.cs:130
+    // a new verification header and its empty lines, as the page's new verification starts from
+    public static Business.Data.Stock_register_header GetStock_register_header() => new Business.Data.Stock_register_header();   // StockVerificationViewModel.cs:111, StockVerificationViewModel.cs:122, StockVerificationViewModel.cs:145
+    public static System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger> GetStock_Register_LedgerEntry() => new System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger>();   // StockVerificationViewModel.cs:130
     public static System.Collections.Generic.List<Business.Data.Unit_type> GetUnitType(GlobalProperty arg0) => default;   // StockVerificationViewModel.cs:84
 }
 // ModelShell   sites: SalesEntry.6.xaml.cs:129
