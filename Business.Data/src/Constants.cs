@@ -145,10 +145,8 @@ namespace Business.Data
         public enum Reference_Type { Product }
         public enum ScheduleFrequency { Hourly }
         public enum ScheduleStatus { Active }
-        public static partial class TableNames
-        {
-            public static string ScheduledReports { get; set; }
-        }
+        // the tables the scheduling statements name by a member's own name (TableNames.ScheduledReports.ToString())
+        public enum TableNames { ScheduledReports }
         public enum ReportStatus { Running }
         public static partial class BusinessSettings
         {

@@ -24,7 +24,7 @@ namespace Business.Data
         public string Name { get; set; }
         public byte[] OriginalData { get; set; }
         public string Path { get; set; }
-        public int ReportID { get; set; }
+        [Dapper.Key] public int ReportID { get; set; }
         [Dapper.NotMapped] public long ReportId { get; set; }
         public string ReportName { get; set; }
         public int ReportType { get; set; }

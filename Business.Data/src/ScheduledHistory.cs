@@ -14,7 +14,7 @@ namespace Business.Data
         public string ErrorDetails { get; set; }
         public string ErrorMessage { get; set; }
         public string FileServer { get; set; }
-        public long HistoryID { get; set; }
+        [Dapper.Key] public long HistoryID { get; set; }
         public DateTime? LastRunDate { get; set; }
         public long ProfileID { get; set; }
         public string ReportFileFormat { get; set; }

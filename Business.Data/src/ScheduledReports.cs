@@ -45,7 +45,7 @@ namespace Business.Data
         public string ReportName { get; set; }
         public enum ScheduleFrequency { OneTime, Hourly, Daily, Weekly, Monthly }
         public string ScheduleFrequencyDesc { get; set; }
-        public long ScheduleID { get; set; }
+        [Dapper.Key] public long ScheduleID { get; set; }
         public Business.Data.ScheduledHistory ScheduledHistory { get; set; }
         public string SendToEmailAddresses { get; set; }
         public DateTime? StartDate { get; set; }

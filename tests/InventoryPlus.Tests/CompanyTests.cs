@@ -201,19 +201,35 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
-        public void ReportScheduleIsSavedWithItsNextRun()
+        public void ReportSchedulesAreSavedWithTheirOwnIdsAndNextRunsAndAStatusChangeTouchesOne()
         {
             SignIn("admin", "admin");
-            RepositoryServiceRouter.Instance.SaveReportInfo(1, "", new Reports_Info { ReportName = "Stock Book Summary" }, "");
-            // as the scheduling page loads and its new-schedule dialog saves: today only, at 00:00 (already past)
+            // two reports, as a company that holds them (a new one holds none)
+            foreach (var name in new[] { "Stock Book Summary", "Stock Book Detail" })
+                RepositoryServiceRouter.Instance.SaveReportInfo(1, "", new Reports_Info { ReportName = name }, "");
+            // as the scheduling page loads and its new-schedule dialog saves each: the report chosen in its list (name and
+            // id), one day, at 00:00 (today's already past)
             var vm = new SchedulingViewModel();
-            Assert.Equal(new[] { "Stock Book Summary" }, vm.ReportsColl.Concat(vm.ReportsIncludingOnlineReportColl).Select(r => r.ReportName).Distinct());
-            vm.OnLoadCreateNewReport();
-            vm.SelectedScheduledReport.ReportId = 3;
-            vm.SelectedScheduledReport.Days = DateTime.Today.DayOfWeek.ToString();
-            vm.Save(1);
+            foreach (var (name, day) in new[] { ("Stock Book Summary", DateTime.Today), ("Stock Book Detail", DateTime.Today.AddDays(1)) })
+            {
+                vm.OnLoadCreateNewReport();
+                var report = vm.ReportsColl.Single(r => r.ReportName == name);
+                vm.SelectedScheduledReport.ReportName = report.ReportName;
+                vm.SelectedScheduledReport.ReportId = report.ReportID;
+                vm.SelectedScheduledReport.Days = day.DayOfWeek.ToString();
+                vm.Save(1);
+            }
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
-                Assert.Equal(DateTime.Today.AddDays(7), connection.QuerySingle<DateTime>("select NextRunDatetime from ScheduledReports where ReportID = 3"));
+            {
+                var saved = connection.Query<ScheduledReports>("select * from ScheduledReports order by ScheduleID").ToList();
+                Assert.Equal(new[] { ("Stock Book Summary", DateTime.Today.AddDays(7)), ("Stock Book Detail", DateTime.Today.AddDays(1)) },
+                    saved.Select(s => (s.ReportName, s.NextRunDatetime.Value)));
+                Assert.True(saved[0].ScheduleID > 0 && saved[1].ScheduleID > saved[0].ScheduleID && saved[1].ReportID > saved[0].ReportID);
+                // the page's Enabled box on the first schedule
+                saved[0].IsEnable = false;
+                vm.UpdateReportJobStatus(saved[0]);
+                Assert.Equal(new[] { saved[0].ScheduleID }, connection.Query<long>("select ScheduleID from ScheduledReports where IsDeleted = 'False'"));
+            }
         }
 
         [Fact]

@@ -65,6 +65,24 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ReportLayoutSavedFromTheReportBuilderIsReadBack()
+        {
+            // a report the company holds; the report builder's storage (InventoryPlusReportStorage) sets the layout and saves
+            string name = "Invoice " + Guid.NewGuid().ToString("N");
+            RepositoryServiceRouter.Instance.SaveReportInfo(1, "", new Reports_Info { ReportName = name }, "");
+            ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
+            var vm = new ReportConfigViewModel();
+            var report = vm.ReportsInfo.Single(r => r.ReportName == name);
+            report.report_data = new byte[] { 60, 88, 47, 62 };
+            report.Layout_Data_Is_Null = true;
+            // after the save the reports' cache is updated on the WPF dispatcher, which Mono does not have
+            Assert.Throws<FileNotFoundException>(() => vm.SaveReport(report));
+
+            var read = RepositoryServiceRouter.Instance.GetReportsInfo("All").Single(r => r.ReportName == name);
+            Assert.Equal(new byte[] { 60, 88, 47, 62 }, read.report_data);
+        }
+
+        [Fact]
         public void StockBooksAllItemsExtractListsEachItemsGroupAndUnit()
         {
             // as the scheduled "Stock Book Summary" and the stock book page run it, over the company's items

@@ -198,7 +198,8 @@ namespace InventoryPlus.ViewModel
         }
         public void SaveReport(Reports_Info rpt)
         {
-            RepositoryServiceRouter.Instance.SaveReportInfo(4, "", rpt, "");
+            // the report builder saves a layout of a listed report: SaveReportInfo's update (2)
+            RepositoryServiceRouter.Instance.SaveReportInfo(2, "", rpt, "");
 
             // if not yet in the list then create a new entry
             var reportLookupIndex = ReportsInfo.FindIndex(x => x.Report_Key == rpt.Report_Key);

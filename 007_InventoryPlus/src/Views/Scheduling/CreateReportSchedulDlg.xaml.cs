@@ -118,6 +118,10 @@ namespace InventoryPlus.Views.Scheduling
 
 		private void cmbReportsColl_EditValueChanged(object sender, EditValueChangedEventArgs e)
 		{
+			// The combo's value is the report's name, which the parameters below go by; the save
+			// needs the chosen report's id as well.
+			if (Vm.SelectedScheduledReport != null)
+				Vm.SelectedScheduledReport.ReportId = (cmbReportsColl.SelectedItem as Reports_Info)?.ReportID ?? 0;
 			// The height is reset to 100 on every change. Reports that set no height of their own,
 			// such as Stock Book and the SO reports, keep 100.
 			grpParameters.Height = 100;
