@@ -14,19 +14,22 @@ namespace InvPlusDBProvider
         /// issued within it, the closing quantity, and its value by the item's costing method
         /// (RateType: FIFO, LIFO, weighted average of purchases, or the item's purchase rate).
         /// Receipts and issues are the stock ledger's rows and the purchases' lines (received on
-        /// their invoice's date at their rate). The options text is appended to the stock
-        /// ledger's where-clause as given (e.g. a location filter). Each row carries its batch's
-        /// figures in Batches (and BatchRetail), as the stock summary reads them.
+        /// their invoice's date at their rate). The options name the location counted (its
+        /// name: the ledger row's location, the purchase's location_id); empty or "ALL" counts
+        /// every location. Each row carries its batch's figures in Batches (and BatchRetail), as
+        /// the stock summary reads them.
         /// </summary>
         public List<Items_StockReports> getStockValueByItem(Items selectedItem, DateTime fromDate, DateTime toDate, string options = "")
         {
             var moves = DbInstnace.DbConnection.Query<StockMove>(
                 "select BatchNo, ref_date as RefDate, coalesce(IN_Quantity, 0) as InQty, coalesce(OUT_Quantity, 0) as OutQty, coalesce(Purchase_Rate, 0) as Rate"
-                + " from Stock_Register_Ledger where Item_Id = @ItemId and date(ref_date) <= date(@ToDate) " + (options ?? "")
+                + " from Stock_Register_Ledger where Item_Id = @ItemId and date(ref_date) <= date(@ToDate)"
+                + " and (@Location in ('', 'ALL') or location in (select Locations_ID from Locations where Name = @Location))"
                 + " union all select l.BatchNo, h.InvoiceDate, coalesce(l.Quantity, 0), 0, coalesce(l.Rate, 0) from Purchase_invoice l"
                 + " join Purchase_header h on h.h_id = l.PurchaseInvoiceID where l.ItemID = @ItemId and date(h.InvoiceDate) <= date(@ToDate)"
+                + " and (@Location in ('', 'ALL') or h.location_id in (select Locations_ID from Locations where Name = @Location))"
                 + " order by RefDate",
-                new { ItemId = selectedItem.Item_Id, ToDate = toDate.ToString("yyyy-MM-dd") }).ToList();
+                new { ItemId = selectedItem.Item_Id, ToDate = toDate.ToString("yyyy-MM-dd"), Location = options ?? "" }).ToList();
 
             int rateType = (int)(selectedItem.CostingMethod ?? (int)RateType.Purchase);
             var filter = new StockReportFilter { Item = selectedItem, AsOfDate = toDate };

@@ -17,7 +17,8 @@ namespace Business.Data
         public long Lid { get; set; }
         public long LocId { get; set; }
         public string Location { get; set; }
-        public long LocationId { get; set; }
+        /// <summary>The location's key as the stock pages and the location-name lookup read it.</summary>
+        [Dapper.NotMapped] public long LocationId { get => Locations_ID; set => Locations_ID = value; }
         [Dapper.NotMapped] public long LocationID { get => LocationId; set => LocationId = value; }
         public long Location_id { get; set; }
         public string Location_name { get; set; }

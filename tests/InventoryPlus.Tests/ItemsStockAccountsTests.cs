@@ -209,11 +209,11 @@ namespace InventoryPlus.Tests
             }
             ServiceFactory.Inventory.InvalidateItemsByIdCache();
             InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
-            // Reports, Stock Summary: the page's Loaded (location -2: every location, with its column), then Extract Data
-            // with All Products (UpdateUI: each group's items)
+            // Reports, Stock Summary: the page's Loaded, All in the location box (-1: every location; the page's own -2 takes
+            // the first saved location when no owner location is set), then Extract Data with All Products (each group's items)
             var vm = ViewModelFactory.GetStockbookViewModel();
             vm.StockSummaryColl = new List<Sales_Ledger>();
-            vm.selectedLocation = -2;
+            vm.selectedLocation = -1;
             foreach (Item_groups gp in vm.ItemGroupsColl)
                 vm.GetStockSummaryReportAllItems(vm.ItemsColl.Where(s => s.item_group == gp.GroupId).ToList(), new Progress<string>());
             Assert.Equal(new[] { ("Rice", 16m, 880m), ("Salt", 8m, 88m) }, vm.StockSummaryColl.OrderBy(c => c.itemName).Select(r => (r.itemName, r.quantity, r.value.Value)));

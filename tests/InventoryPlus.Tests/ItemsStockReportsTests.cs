@@ -91,5 +91,38 @@ namespace InventoryPlus.Tests
             Assert.Equal(new[] { ("Mustard oil", Oils.GroupName, Litre.Name), ("Pepper", Spices.GroupName, Kg.Name) },
                 rows.Select(r => (r.Name, r.ItemGroupName, r.UnitType)));
         }
+
+        [Fact]
+        public void StockReportOfOneLocationCountsThatLocationOnly()
+        {
+            long rice = SaveItem("Basmati", Spices, Kg);
+            var locations = new LocationsViewModel();
+            locations.onLoad();
+            foreach (var name in new[] { "North", "South" })
+            {
+                locations.SelectedLocations = new Locations { Name = name };
+                locations.Save((int)Actions.Insert);
+            }
+            long north = locations.LocationsColl.Single(l => l.Name == "North").LocationsID, south = locations.LocationsColl.Single(l => l.Name == "South").LocationsID;
+            // a purchase at each location, as the purchase screen saves it with its location, and an issue at the other one
+            foreach (var (no, location, quantity) in new[] { ("N-1", north, 10m), ("S-1", south, 4m) })
+                Assert.True(ServiceFactory.ItemServices.insertOrUpdatePurchaseTransactions(new Purchase_header { InvoiceNumber = no, InvoiceDate = new DateTime(2024, 4, 5), TraderId = 3, location_id = location },
+                    new System.Collections.ObjectModel.ObservableCollection<Purchase_invoice> { new Purchase_invoice { ItemID = rice, Quantity = quantity, Rate = 50 } }, 1, false).Result.Item1);
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into Stock_Register_Ledger (Item_Id, ref_date, IN_Quantity, OUT_Quantity, location) values (@rice, '2024-05-02', 0, 1, @south)", new { rice, south });
+            // the saves' cache updates (WPF dispatcher): the item cached as AddItemToCache leaves it, the locations reloaded
+            var cached = ServiceFactory.Inventory.GetAllItems();
+            cached.Remove(cached.FirstOrDefault(i => i.ID == rice));
+            cached.Add(BranchSqlHelper.Instance.GetItem(rice));
+            ServiceFactory.Inventory.InvalidateItemsByIdCache();
+            ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
+
+            // Reports, Stock Summary with North chosen in the location box, then Extract Data
+            var vm = ViewModelFactory.GetStockbookViewModel();
+            vm.StockSummaryColl = new List<Sales_Ledger>();
+            vm.selectedLocation = north;
+            vm.GetStockSummaryReportAllItems(new List<Items> { BranchSqlHelper.Instance.GetItem(rice) }, new Progress<string>());
+            Assert.Equal(10m, vm.StockSummaryColl.Single().quantity);
+        }
     }
 }

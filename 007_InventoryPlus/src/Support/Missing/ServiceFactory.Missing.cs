@@ -175,8 +175,8 @@ partial class ServiceFactory {
     internal static TransactionGroup Transaction { get; set; } = new TransactionGroup();   // PurchaseViewModel.3.cs:223, PurchaseViewModel.3.cs:226, StockbookViewModel.5.cs:95
     public partial class TransactionGroup {
         public System.Collections.Generic.IEnumerable<Business.Data.stUnits> GetIssueVoucher_issue(long p0, dynamic p1, dynamic p2, int p3, int p4) => default;
-        // the item's stock per batch for the period, from the branch's stock ledger (p4 is the location's name, "ALL" for all; no filter)
-        public dynamic StockReport(dynamic p0, dynamic p1, System.DateTime p2, System.DateTime p3, string p4) => BranchSqlHelper.Instance.GetStockReports(p1, p2, p3, "");
+        // the item's stock per batch for the period at the location of that name (p4; "ALL" for every location)
+        public dynamic StockReport(dynamic p0, dynamic p1, System.DateTime p2, System.DateTime p3, string p4) => BranchSqlHelper.Instance.GetStockReports(p1, p2, p3, p4);
     }
     internal static WcfClientGroup WcfClient { get; set; } = new WcfClientGroup();   // SalesViewModel.2.cs:94, SalesViewModel.2.cs:174, SalesViewModel.2.cs:190
     public partial class WcfClientGroup {
