@@ -180,9 +180,11 @@ namespace InventoryPlus.Tests
                 // after the save the group cache is updated on the WPF dispatcher, which Mono does not have
                 Assert.ThrowsAny<Exception>(() => groups.SaveGroup(1));
             }
-            // the chosen group's id, as ItemsBulkUpdate passes it
-            long spices = RepositoryServiceRouter.Instance.GetItem_groupsAsync("select * from Item_groups").Result.Single(g => g.GroupName == "Spices").ID;
+            // the group cache reloaded, then the group chosen in ItemsBulkUpdate's lists (its view model's ItemsGroups, by ID)
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+            ServiceFactory.Inventory.GetItemsGroups();
             var vm = ViewModelFactory.GetItemDetailsViewModel();
+            long spices = vm.ItemsGroups.Single(g => g.GroupName == "Spices").ID;
             vm.UpdateTax(spices, 40);
             vm.UpdateDiscount(spices, 5, 0);
             vm.UpdateSellingPrice(spices, 12.5m);
@@ -190,6 +192,9 @@ namespace InventoryPlus.Tests
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 Assert.Equal(new[] { ("Oils", (long?)null, (decimal?)null, (decimal?)null), ("Spices", 40, 5m, 12.5m) },
                     connection.Query<(string, long?, decimal?, decimal?)>("select GroupName, Tax_LedgerId, Discount_Per, Selling_Price from Item_groups where GroupName in ('Spices', 'Oils') order by GroupName"));
+            // the dialog (the groups reloaded after it) shows the group's price when the group is chosen again
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+            Assert.Equal(12.5m, ServiceFactory.Inventory.GetItemsGroupById(spices).SellingPrice);
         }
 
         [Fact]
@@ -222,11 +227,11 @@ namespace InventoryPlus.Tests
             }
             ServiceFactory.Inventory.InvalidateItemsByIdCache();
             InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
-            // Reports, Stock Summary: the page's Loaded (location -2: every location, with its column), then Extract Data
-            // with All Products (UpdateUI: each group's items)
+            // Reports, Stock Summary: the page's Loaded, All in the location box (-1: every location; the page's own -2 takes
+            // the first saved location when no owner location is set), then Extract Data with All Products (each group's items)
             var vm = ViewModelFactory.GetStockbookViewModel();
             vm.StockSummaryColl = new List<Sales_Ledger>();
-            vm.selectedLocation = -2;
+            vm.selectedLocation = -1;
             foreach (Item_groups gp in vm.ItemGroupsColl)
                 vm.GetStockSummaryReportAllItems(vm.ItemsColl.Where(s => s.item_group == gp.GroupId).ToList(), new Progress<string>());
             Assert.Equal(new[] { ("Rice", 16m, 880m), ("Salt", 8m, 88m) }, vm.StockSummaryColl.OrderBy(c => c.itemName).Select(r => (r.itemName, r.quantity, r.value.Value)));
@@ -250,9 +255,14 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
-        public void StockJournalPageLoadsTheCompanyDefaults()
+        public void StockJournalPageLoadsTheCompanyDefaultsAfterTheStockVerificationPage()
         {
             GlobalProperty.CompanyId = 1;   // as start-up's RefreshMasterData sets it (its other steps need WPF)
+            // the stock verification page's Loaded (OnLoad, RefreshJournal) first: it reads the shared defaults anew
+            var verification = ViewModelFactory.GetStockVerificationViewModel();
+            verification.OnLoad();
+            verification.RefreshJournal();
+            Assert.Equal(1, verification.SelectedStockheader.currency_id);
             // as the page's Loaded runs it: OnLoad, RefreshScreen's RefreshJournal, LoadCustomFields
             var vm = ViewModelFactory.GetStockJournalViewModel();
             vm.OnLoad();
