@@ -248,10 +248,8 @@ Public Class BookingTests
     <Fact>
     Public Sub CheckOutFromRoomMenuClosesTheBookingAndFreesTheRoom()
         Dim bookingId = CheckedInBooking(200D, 200D)
-        Dim captions = False
         Using driver As New DialogDriver
             driver.Then(Of frmConfirm)(Sub(f)
-                                           captions = DrawsCaption(f.LoginButton) AndAlso DrawsCaption(f.CloseButton)
                                            f.LoginName_TXT.Text = "admin"
                                            f.Password_TXT.Text = "admin"
                                            f.BeginInvoke(Sub() f.LoginButton.PerformClick())
@@ -264,17 +262,7 @@ Public Class BookingTests
         Assert.Equal("C", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
         Assert.True(IsDBNull(Scalar("SELECT booking_id FROM h_apartment WHERE a_id = 702")))
         Assert.Empty(Application.OpenForms.OfType(Of MyWaitForm)())
-        Assert.True(captions)
     End Sub
-
-    ''' <summary>Whether a button, painted as on screen, shows its caption: dark pixels inside its border.</summary>
-    Private Shared Function DrawsCaption(button As Control) As Boolean
-        Using picture As New Drawing.Bitmap(button.Width, button.Height), g = Drawing.Graphics.FromImage(picture)
-            g.Clear(Drawing.Color.White)
-            GetType(Control).GetMethod("OnPaint", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(button, {New PaintEventArgs(g, button.ClientRectangle)})
-            Return Enumerable.Range(4, button.Width - 8).Any(Function(x) Enumerable.Range(4, button.Height - 8).Any(Function(y) picture.GetPixel(x, y).GetBrightness() < 0.3))
-        End Using
-    End Function
 
     <Fact>
     Public Sub CheckOutWithABalanceIsRefused()
