@@ -617,8 +617,9 @@ Partial Public Class HBookingFrm
                         RentalAmount_TXT.Text = frm.CustomPrice
                         TotalAmt = frm.CustomPrice
                     End If
-                    ' Saves the booking so it holds the new room id and amounts.
+                    ' Saves the booking so it holds the new room id and amounts; the caller redraws the room tiles.
                     DoSave()
+                    RefershRoomTiles = True
 
                 End If
             End Using

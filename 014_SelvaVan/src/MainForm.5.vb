@@ -141,7 +141,7 @@ Partial Public Class MainForm
 
             ' Show XtraForm1
             XtraForm1.ShowDialog()
-            ' A cancel or check-out in the dialog changed the room: the board is read again.
+            ' A cancel, check-out or room change in the dialog changed the rooms: the board is read again.
             If XtraForm1.RefershRoomTiles Then
                 RefreshDataSet()
                 SetLang_Apartments(gLang)

@@ -170,6 +170,8 @@ Public Class BookingTests
         Assert.Equal("O", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 701"))
         Assert.Equal("C", Scalar("SELECT a_status FROM h_apartment WHERE a_id = 702"))
         Assert.Equal("AC broken", Scalar("SELECT reason FROM h_abhistory WHERE a_id = 702 AND b_id = " & bookingId))
+        ' The board shows both rooms' new state as the dialog closes.
+        Assert.Equal({"O", "C"}, {701, 702}.Select(Function(a) gDataset.Tables("Apartments").Select("a_id = " & a).Single()("a_status")).ToArray())
         ' The branch reports' room transfers of today list the move.
         Using driver As New DialogDriver, reports As New MAIN_Reports()
             reports.Show()
