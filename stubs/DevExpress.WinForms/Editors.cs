@@ -315,7 +315,15 @@ namespace DevExpress.XtraEditors
         protected internal override void OnPropertiesChanged()
         {
             base.OnPropertiesChanged();
-            if (InnerControl is DateTimePicker p) { p.Enabled = !Properties.ReadOnly; if (EditValue is DateTime) p.CustomFormat = DisplayPattern; }
+            if (InnerControl is DateTimePicker p)
+            {
+                p.Enabled = !Properties.ReadOnly;
+                if (EditValue is DateTime) p.CustomFormat = DisplayPattern;
+                // The picker draws its field and calendar in the window colour whatever its BackColor, so an
+                // appearance's fore colour meant for its back colour (white on green) would not show: the date
+                // keeps the window's text colour.
+                p.ForeColor = SystemColors.WindowText;
+            }
         }
 
         public override string Text

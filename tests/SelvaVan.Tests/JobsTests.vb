@@ -417,6 +417,34 @@ Public Class JobsTests
         Assert.Contains(CType(main.GridControl1.DataSource, DataView).Cast(Of DataRowView)(), Function(r) r("a_name").ToString() = "3001")
     End Sub
 
+    ''' <summary>J48: the tourism monitoring platform lists the NTMP log rows of the bookings of the dates chosen; its preview shows them.</summary>
+    <Fact>
+    Public Sub TourismMonitorListsTheLogRowsOfTheChosenDates()
+        Dim first = New Date(Today.Year, Today.Month, 1)
+        sql.Execute($"INSERT INTO h_bookings (b_id, b_no, b_date, apartmentid, fromdate, todate, days, totalwithtax, bookingclosed, wh_id) VALUES
+            (481, 'NT-481', '{first:yyyy-MM-dd}', 0, '{first:yyyy-MM-dd}', '{first.AddDays(2):yyyy-MM-dd}', 2, 471.5, 1, 1), (482, 'NT-482', '{Today:yyyy-MM-dd}', 0, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 1, 235.75, 1, 1),
+            (483, 'NT-483', '{first.AddDays(-3):yyyy-MM-dd}', 0, '{first.AddDays(-3):yyyy-MM-dd}', '{first.AddDays(-2):yyyy-MM-dd}', 1, 235.75, 1, 1);
+            INSERT INTO nmtp_log (table_id, table_name, log_errorcodes) VALUES (481, 'h_bookings', '0'), (482, 'h_bookings', '1'), (483, 'h_bookings', '0');
+            INSERT INTO h_ntmp_errorcode (error_code, description) VALUES (0, N'Success'), (1, N'Invalid data')")
+        Dim listed As String() = Nothing, preview As String = Nothing
+        steps("norritix") = Sub(f)
+                                Dim monitor = CType(f, norritix)
+                                monitor.From_data.EditValue = first
+                                monitor.ToDate_data.EditValue = Today
+                                listed = Enumerable.Range(0, monitor.kimoo.RowCount).Select(Function(r) monitor.kimoo.GetRowCellValue(r, "B_No").ToString()).ToArray()
+                                monitor.ShowReportButton.PerformClick()
+                            End Sub
+        steps("PrintPreviewFormEx") = Sub(f) preview = CType(f, DevExpress.XtraPrinting.Preview.PrintPreviewFormEx).PrintingSystem.Document.Text
+        Dim main = SignIn()
+
+        Press(main.PictureEdit2)
+        sql.Execute("DELETE FROM nmtp_log WHERE table_id IN (481, 482, 483); DELETE FROM h_bookings WHERE b_id IN (481, 482, 483); DELETE FROM h_ntmp_errorcode")
+
+        Assert.Equal({"NT-481", "NT-482"}, listed)
+        Assert.Contains("NT-482", preview)
+        Assert.DoesNotContain("NT-483", preview)
+    End Sub
+
     ''' <summary>J70: the target's required fields: an empty target is marked beside its box, clear of its label.</summary>
     <Fact>
     Public Sub EmptyTargetIsMarkedBesideItsBox()
