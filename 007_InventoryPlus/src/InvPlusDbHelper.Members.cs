@@ -20,12 +20,23 @@ internal partial class InvPlusDbHelper
     public string ConfigPath
     {
         get => DBCompanyNamePath;
-        set => DBCompanyNamePath = value;
+        set => OpenCompanyFile(value);
     }
 
-    public string CompanyName { get => DBCompanyNamePath; set => DBCompanyNamePath = value; }
-    public string LastDatabasenameUsed { get => DBCompanyNamePath; set => DBCompanyNamePath = value; }
-    public string DatabasePath { get => DBCompanyNamePath; set => DBCompanyNamePath = value; }
+    public string CompanyName { get => DBCompanyNamePath; set => OpenCompanyFile(value); }
+    public string LastDatabasenameUsed { get => DBCompanyNamePath; set => OpenCompanyFile(value); }
+    public string DatabasePath { get => DBCompanyNamePath; set => OpenCompanyFile(value); }
+
+    /// <summary>
+    /// Another company file: the shared connections still open on the one before (this helper's and the provider's,
+    /// DBHelper) are closed, so the next statement of either opens the new file.
+    /// </summary>
+    private void OpenCompanyFile(string value)
+    {
+        Close();
+        InventoryPlus.DBHelper.Instance.Close();
+        DBCompanyNamePath = value;
+    }
     public string DbPath => DBCompanyNamePath;
     public string CompanyFilePath => DBCompanyNamePath;
     public string CompanyFile => DBCompanyNamePath;

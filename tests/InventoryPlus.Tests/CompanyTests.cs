@@ -26,8 +26,6 @@ namespace InventoryPlus.Tests
         public NewCompany()
         {
             File.Copy(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Initial.idb"), Path);
-            InvPlusDbHelper.Instance.Close();
-            BranchSqlHelper.Instance.DbInstnace.Close();   // the provider's shared connection, still on the company before
             InvPlusDbHelper.Instance.LastDatabasenameUsed = Path;
             ViewModelFactory.GetMainViewModel().UpdateNewCompanyDetails("Acme Traders", new DateTime(2024, 4, 1), "1.0", (int)software_type.WholeSaleandRetail, "India");
             ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
@@ -220,7 +218,7 @@ namespace InventoryPlus.Tests
             foreach (var name in new[] { "Stock Book Summary", "Stock Book Detail" })
                 RepositoryServiceRouter.Instance.SaveReportInfo(1, "", new Reports_Info { ReportName = name }, "");
             // as the scheduling page loads and its new-schedule dialog saves each: the report chosen in its list (name and
-            // id), one day, at 00:00 (today's already past)
+            // id), weekly on one day, at 00:00 (today's already past)
             var vm = new SchedulingViewModel();
             foreach (var (name, day) in new[] { ("Stock Book Summary", DateTime.Today), ("Stock Book Detail", DateTime.Today.AddDays(1)) })
             {
@@ -228,6 +226,7 @@ namespace InventoryPlus.Tests
                 var report = vm.ReportsColl.Single(r => r.ReportName == name);
                 vm.SelectedScheduledReport.ReportName = report.ReportName;
                 vm.SelectedScheduledReport.ReportId = report.ReportID;
+                vm.SelectedScheduledReport.Frequency = vm.FrequencyColl.Single(f => f.Name == "Weekly").Id;
                 vm.SelectedScheduledReport.Days = day.DayOfWeek.ToString();
                 vm.Save(1);
             }
