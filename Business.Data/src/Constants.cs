@@ -143,7 +143,8 @@ namespace Business.Data
         public enum ItemGroupType { ITEM }
         public enum InventoryType { Goods, Inventory, NonBlades, NonBladesService, Quantity, Service }
         public enum Reference_Type { Product }
-        public enum ScheduleFrequency { Hourly }
+        // a schedule's frequency, numbered as ScheduledReports.ScheduleFrequency and the ScheduleFrequency rows
+        public enum ScheduleFrequency { OneTime, Hourly, Daily, Weekly, Monthly }
         public enum ScheduleStatus { Active }
         // the tables the scheduling statements name by a member's own name (TableNames.ScheduledReports.ToString())
         public enum TableNames { ScheduledReports }
