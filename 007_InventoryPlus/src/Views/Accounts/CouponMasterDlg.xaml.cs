@@ -82,12 +82,11 @@ namespace InventoryPlus.Views.Accounts
                     MessageBoxButton.YesNo, MessageBoxImage.Warning) == MessageBoxResult.No)
                 return;
 
-            // Vm.onLoad runs before SelectedItem is cleared. GenerateCode then writes to
-            // Vm.SelectedItem, so this order assumes SelectedItem is non-null again after the grid
-            // selection is cleared.
-            Vm.onLoad();
+            // The selection is cleared first (the grid's SelectedItem is bound two-way to
+            // Vm.SelectedItem); Vm.onLoad then makes the fresh coupon that GenerateCode writes to.
             Vm.SelectedItem = null;
             grdCoupon.SelectedItem = null;
+            Vm.onLoad();
             cmbCoupon_can_be_used.SelectedIndex = 0;
             cmbCoupon_can_be_used_by_user.SelectedIndex = 0;
             cmbSelectItems.Visibility = Visibility.Collapsed;
