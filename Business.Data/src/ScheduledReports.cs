@@ -27,7 +27,8 @@ namespace Business.Data
         public double HourToRun { get; set; }
         public double Hours { get; set; }
         public bool IsDeleted { get; set; }
-        public bool IsEnable { get; set; }
+        /// <summary>The page's Enabled box: a schedule is enabled while it is not deleted (IsDeleted is the stored flag).</summary>
+        [Dapper.NotMapped] public bool IsEnable { get => !IsDeleted; set => IsDeleted = !value; }
         public string JobID { get; set; }
         public DateTime? LastRunDatetime { get; set; }
         public string LastStatusDesc { get; set; }

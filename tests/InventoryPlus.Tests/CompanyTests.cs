@@ -239,7 +239,7 @@ namespace InventoryPlus.Tests
                 // the page's Enabled box on the first schedule
                 saved[0].IsEnable = false;
                 vm.UpdateReportJobStatus(saved[0]);
-                Assert.Equal(new[] { saved[0].ScheduleID }, connection.Query<long>("select ScheduleID from ScheduledReports where IsDeleted = 'False'"));
+                Assert.Equal(new[] { false, true }, connection.Query<ScheduledReports>("select * from ScheduledReports order by ScheduleID").Select(s => s.IsEnable));
             }
         }
 
