@@ -65,7 +65,8 @@ namespace Business.Data
         [Dapper.NotMapped] public long ItemGroupsId { get => Item_groups_ID; set => Item_groups_ID = value; }
         public int ItemType { get; set; }
         public string Item_Group_Code { get; set; }
-        public long Item_Group_Id { get; set; }
+        /// <summary>The group's key as the service calendar finds an item's group by it.</summary>
+        [Dapper.NotMapped] public long Item_Group_Id { get => Item_groups_ID; set => Item_groups_ID = value; }
         public string Item_Group_Name { get; set; }
         public int Item_Name { get; set; }
         public int Item_type { get; set; }

@@ -99,7 +99,8 @@ namespace Business.Data
         [Dapper.NotMapped] public long IG_id { get => ItemGroupID; set => ItemGroupID = value; }
         public long ItemGroup_id { get; set; }
         [Dapper.NotMapped] public long itemgroup_id { get => ItemGroup_id; set => ItemGroup_id = value; }
-        public long ItemGrp { get; set; }
+        /// <summary>The item's group as a sale's pick (ItemGrp) and a work order's (Item_Group_Id) look it up: Group_id.</summary>
+        [Dapper.NotMapped] public long ItemGrp { get => Group_id; set => Group_id = value; }
         public long ItemID { get; set; }
         [Dapper.NotMapped] public long ItemId { get => ItemID; set => ItemID = value; }
         public string ItemInfo { get; set; }
@@ -125,7 +126,7 @@ namespace Business.Data
         [Dapper.NotMapped] public Business.Data.Item_groups Item_Group { get; set; }
         [Dapper.NotMapped] public Business.Data.Item_groups Item_group { get; set; }
         [Dapper.NotMapped] public long item_group { get => Group_id; set => Group_id = value; }
-        public long Item_Group_Id { get; set; }
+        [Dapper.NotMapped] public long Item_Group_Id { get => Group_id; set => Group_id = value; }
         [Dapper.NotMapped] public long Item_group_id { get => Item_Group_Id; set => Item_Group_Id = value; }
         [Dapper.NotMapped] public long item_group_id { get => Item_Group_Id; set => Item_Group_Id = value; }
         public Business.Data.Item_groups Item_Groups { get; set; }

@@ -64,6 +64,30 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void PickedItemsGroupGivesTheBatchPathToAProductAndTheServicePathToAService()
+        {
+            // a product group and a service group with their types (the sale's ItemType, the work order's Group_Type);
+            // each item's group set as the items screen sets it (ItemGroupId) and saved
+            var picks = new[] { (Rice, "Grains", DataEntryUtils.ItemType.PRODUCT, ItemGroupTypes.Batch), (Salt, "Repairs", DataEntryUtils.ItemType.SERVICES, ItemGroupTypes.Service) };
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                foreach (var (id, name, itemType, groupType) in picks)
+                {
+                    var item = connection.Get<Items>(id);
+                    item.ItemGroupId = connection.Insert<long, Item_groups>(new Item_groups { GroupName = name, group_name = name, ItemType = itemType, Group_Type = (int)groupType });
+                    connection.Update(item);
+                }
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+            // a pick reads the item by its id and looks up its group: the sale by ItemGrp (SalesEntry.AddItemToInvoice), the
+            // work order by Item_Group_Id (WorkOrderManagement.IsItemSelected)
+            foreach (var (id, _, itemType, groupType) in picks)
+            {
+                var item = RepositoryServiceRouter.Instance.GetItemById(id);
+                Assert.Equal(itemType, ServiceFactory.Inventory.GetItemsGroupById(item.ItemGrp).ItemType);
+                Assert.Equal(groupType, (ItemGroupTypes)ServiceFactory.Inventory.GetItemsGroupById(item.Item_Group_Id).Group_Type);
+            }
+        }
+
+        [Fact]
         public void BillOfMaterialsIsSavedEditedAndDeleted()
         {
             var vm = ViewModelFactory.GetBOMItemsViewModel();
