@@ -152,6 +152,7 @@ namespace ObroBex.Tests
         {
             if (sunucu == null)
                 return;
+            SqlConnection.ClearAllPools();
             try
             {
                 if (!sunucu.HasExited)
