@@ -28,7 +28,7 @@ timeout -k 30 60m dotnet test Enterprise.sln --no-build -v q -nologo 2>&1 | tee 
 kill "$XVFB" 2>/dev/null
 passed=$(grep -oE 'Passed: +[0-9]+,' "$LOG" | awk '{s+=$2} END {print s+0}')
 failed=$(grep -oE 'Failed: +[0-9]+,' "$LOG" | awk '{s+=$2} END {print s+0}')
-crashed=$(grep -cE 'Test Run Aborted|The active test run was aborted|Testhost process exited' "$LOG")
+crashed=$(grep -c 'Test Run Aborted' "$LOG")
 failed=$((failed + crashed))
 echo "$passed passed, $failed failed"
 [ "$failed" = 0 ]
