@@ -260,7 +260,8 @@ namespace Business.Data
         public decimal Stock { get; set; }
         public decimal? StockQty { get; set; }
         public decimal? StockVal { get; set; }
-        public IEnumerable<Business.Data.Purchase_invoice> Stock_Information { get; set; }
+        /// <summary>The opening-stock lines as the items screen sets them (Stock_Information): the purchase_invoice lines its save writes.</summary>
+        [Dapper.NotMapped] public IEnumerable<Business.Data.Purchase_invoice> Stock_Information { get => purchase_invoice; set => purchase_invoice = new List<Business.Data.Purchase_invoice>(value); }
         public string Stock_item_name { get; set; }
         public Business.Data.Item_style Style { get; set; } = new Business.Data.Item_style();
         public long Style_Id { get; set; }

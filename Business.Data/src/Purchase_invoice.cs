@@ -60,7 +60,8 @@ namespace Business.Data
         public string Guid { get; set; }
         public long HeadsOwnerDocId { get; set; }
         public Business.Data.Items Item_ID { get; set; }
-        [Dapper.NotMapped] public long Item_Id { get; set; }
+        /// <summary>The item's id as the items screen sets it on the opening-stock lines (Item_Id): ItemID.</summary>
+        [Dapper.NotMapped] public long Item_Id { get => ItemID; set => ItemID = value; }
         [Dapper.NotMapped] public long Item_id { get; set; }
         [Dapper.NotMapped] public long item_id { get; set; }
         [Dapper.NotMapped] public long ITEM_ID { get; set; }

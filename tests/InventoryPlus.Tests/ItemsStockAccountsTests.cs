@@ -139,6 +139,27 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ItemEditedOnTheItemsScreenIsReadBackWithItsOpeningStock()
+        {
+            long grains;
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                grains = connection.Insert<long, Item_groups>(new Item_groups { GroupName = "Grains", Behavior = 1 });
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+            // Rice picked in the screen's list (its row as the items' cache holds a saved item), renamed, put in a group that
+            // keeps opening stock, a line entered in the opening-stock grid (UCItemDetailsStockOB's quantity and rate) and the
+            // item updated; the save ends in the items' WPF cache
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            vm.SelectedItem = BranchSqlHelper.Instance.GetItem(Rice);
+            vm.SelectedItem.ItemName = "Basmati rice";
+            vm.SelectedItem.ItemGroupId = grains;
+            vm.BatchWiseStock.Add(new Purchase_invoice { quantity = 10, rate = 80 });
+            Assert.Throws<FileNotFoundException>(() => vm.Save(2));
+
+            Assert.Equal("Basmati rice", BranchSqlHelper.Instance.GetItemById(Rice).Name);
+            Assert.Equal(10m, RepositoryServiceRouter.Instance.GetPurchase_invoice("select * from Purchase_invoice where ItemID = " + Rice).Single().Quantity);
+        }
+
+        [Fact]
         public void PaymentModeAndPriceCategoryAreSaved()
         {
             var vm = ViewModelFactory.GetSettingsViewModel();
