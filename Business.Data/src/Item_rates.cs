@@ -49,7 +49,8 @@ namespace Business.Data
         public string rate_name { get; set; }
         public decimal? retail_price { get; set; }
         public decimal? selling_price { get; set; }
-        public decimal selling_rate { get; set; }
+        /// <summary>The rate as the sale reads it (selling_rate): the Rate the items screen and the bulk update write.</summary>
+        [Dapper.NotMapped] public decimal selling_rate { get => Rate ?? 0; set => Rate = value; }
         public decimal? selling_rate_with_tax { get; set; }
         public decimal? srate { get; set; }
         public long t_id { get; set; }

@@ -107,7 +107,8 @@ namespace Business.Data
         [Dapper.NotMapped] public string ItemName { get => Name; set => Name = value; }
         [Dapper.NotMapped] public string itemname { get => ItemName; set => ItemName = value; }
         public List<Business.Data.Item_rates> itemRates { get; set; } = new List<Business.Data.Item_rates>();
-        [Dapper.NotMapped] public List<Business.Data.Item_rates> ItemRates { get => itemRates; set => itemRates = value; }
+        /// <summary>The rates as the items screen lists them (ItemRates): the Item_Rates its view model fills and saves.</summary>
+        [Dapper.NotMapped] public List<Business.Data.Item_rates> ItemRates { get => Item_Rates; set => Item_Rates = value; }
         public string ItemSearchCode { get; set; }
         public string ItemSearchName { get; set; }
         public int ItemType { get; set; }

@@ -123,10 +123,20 @@ namespace InventoryPlus.Tests
         [Fact]
         public void ItemsArePickedWithTheirRates()
         {
-            // a rate of each item, as the items screen's save writes the item's rates (SaveItems)
-            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
-                foreach (var (item, rate) in new[] { (Rice, 100m), (Salt, 50m) })
-                    connection.Insert<long, Item_rates>(new Item_rates { Item_Id = item, selling_rate = rate });
+            // a price category (as the settings' price screen saves one), the items screen refreshed (RefreshData's onLoad), then
+            // each item picked, its rate entered in the screen's rate list (ItemRates; its first row is the rate a sale takes)
+            // and the item updated (Save(2)); the save ends in the items' WPF cache, which Mono cannot load
+            var settings = ViewModelFactory.GetSettingsViewModel();
+            settings.SelectedPriceInformations = new Price_Informations { Name = "Retail", PriceName = "Retail" };
+            settings.SavePriceInformationMaster(1);
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            vm.onLoad();
+            foreach (var (item, rate) in new[] { (Rice, 100m), (Salt, 50m) })
+            {
+                vm.SelectedItem = BranchSqlHelper.Instance.GetItem(item);
+                vm.SelectedItem.ItemRates.First().Rate = rate;
+                Assert.Throws<FileNotFoundException>(() => vm.Save(2));
+            }
             // a pick on the sale, the work order or a purchase line reads the item by its id; the sale's line its rate
             // (SalesViewModel.RefreshSellingRate)
             foreach (var (id, name, rate) in new[] { (Rice, "Rice", 100m), (Salt, "Salt", 50m) })
