@@ -108,7 +108,8 @@ namespace Business.Data
         [Dapper.NotMapped] public string ItemName { get => Name; set => Name = value; }
         [Dapper.NotMapped] public string itemname { get => ItemName; set => ItemName = value; }
         public List<Business.Data.Item_rates> itemRates { get; set; } = new List<Business.Data.Item_rates>();
-        [Dapper.NotMapped] public List<Business.Data.Item_rates> ItemRates { get => itemRates; set => itemRates = value; }
+        /// <summary>The rates as the items screen lists them (ItemRates): the Item_Rates its view model fills and saves.</summary>
+        [Dapper.NotMapped] public List<Business.Data.Item_rates> ItemRates { get => Item_Rates; set => Item_Rates = value; }
         public string ItemSearchCode { get; set; }
         public string ItemSearchName { get; set; }
         public int ItemType { get; set; }
@@ -261,7 +262,8 @@ namespace Business.Data
         public decimal Stock { get; set; }
         public decimal? StockQty { get; set; }
         public decimal? StockVal { get; set; }
-        public IEnumerable<Business.Data.Purchase_invoice> Stock_Information { get; set; }
+        /// <summary>The opening-stock lines as the items screen sets them (Stock_Information): the purchase_invoice lines its save writes.</summary>
+        [Dapper.NotMapped] public IEnumerable<Business.Data.Purchase_invoice> Stock_Information { get => purchase_invoice; set => purchase_invoice = new List<Business.Data.Purchase_invoice>(value); }
         public string Stock_item_name { get; set; }
         public Business.Data.Item_style Style { get; set; } = new Business.Data.Item_style();
         public long Style_Id { get; set; }
