@@ -63,7 +63,7 @@ namespace Business.Data
         /// <summary>The item's id as the items screen sets it on the opening-stock lines (Item_Id): ItemID.</summary>
         [Dapper.NotMapped] public long Item_Id { get => ItemID; set => ItemID = value; }
         [Dapper.NotMapped] public long Item_id { get; set; }
-        [Dapper.NotMapped] public long item_id { get; set; }
+        [Dapper.NotMapped] public long item_id { get => Item_Id; set => Item_Id = value; }
         [Dapper.NotMapped] public long ITEM_ID { get; set; }
         public long Id { get; set; }
         public DateTime? InvoiceDate { get; set; }

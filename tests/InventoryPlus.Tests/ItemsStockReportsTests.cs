@@ -65,6 +65,24 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void NewItemsOpeningStockIsStoredUnderItsNewId()
+        {
+            long grains;
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                grains = connection.Insert<long, Item_groups>(new Item_groups { GroupName = "Grains", Behavior = 1 });
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+            // New, the fields, a group that keeps opening stock and a line in the opening-stock grid; the save (SaveItems)
+            // gives the line the new item's id
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            vm.SelectedItem = new Items { TaxationType = 1, UnitTypeId = Kg.UnitTypeId, ItemName = "Wheat", ItemGroupId = grains };
+            vm.BatchWiseStock.Add(new Purchase_invoice { quantity = 7, rate = 80 });
+            Assert.Throws<FileNotFoundException>(() => vm.Save(1));
+
+            var saved = RepositoryServiceRouter.Instance.QueryItemsAsyc("select * from Items where Name = 'Wheat'").Result.Single();
+            Assert.Equal(7m, RepositoryServiceRouter.Instance.GetPurchase_invoice("select * from Purchase_invoice where ItemID = " + saved.ID).Single().Quantity);
+        }
+
+        [Fact]
         public void ReportLayoutSavedFromTheReportBuilderIsReadBack()
         {
             // a report the company holds; the report builder's storage (InventoryPlusReportStorage) sets the layout and saves
