@@ -107,8 +107,8 @@ namespace Business.Data
         /// <summary>The item's name as the items screen binds and checks it (ItemName): Name, which the view model, the provider and the stock pages read.</summary>
         [Dapper.NotMapped] public string ItemName { get => Name; set => Name = value; }
         [Dapper.NotMapped] public string itemname { get => ItemName; set => ItemName = value; }
-        public List<Business.Data.Item_rates> itemRates { get; set; } = new List<Business.Data.Item_rates>();
-        /// <summary>The rates as the items screen lists them (ItemRates): the Item_Rates its view model fills and saves.</summary>
+        /// <summary>The rates as the items screen lists them (ItemRates) and the sync carries them (itemRates): the Item_Rates its view model fills and saves.</summary>
+        [Dapper.NotMapped] public List<Business.Data.Item_rates> itemRates { get => Item_Rates; set => Item_Rates = value; }
         [Dapper.NotMapped] public List<Business.Data.Item_rates> ItemRates { get => Item_Rates; set => Item_Rates = value; }
         public string ItemSearchCode { get; set; }
         public string ItemSearchName { get; set; }
