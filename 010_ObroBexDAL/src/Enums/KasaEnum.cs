@@ -2,6 +2,7 @@ namespace ObroBex.DAL.Enums
 {
     using System;
     using System.Collections.Generic;
+    using System.Linq;
     using System.Reflection;
 
     /// <summary>
@@ -358,10 +359,10 @@ namespace ObroBex.DAL.Enums
 
             // Casting each value to int throws for enums whose underlying type is not int, such as
             // byte or long.
-            foreach (int val in enumValArray)
+            foreach (int val in enumValArray.Cast<int>().Distinct())
             {
-                // Parsing the number again yields the member itself. With duplicate values,
-                // Enum.GetValues lists each one.
+                // Parsing the number again yields the member itself. Enum.GetValues lists a value
+                // once per name, so a value with other spellings is taken once.
                 enumValList.Add((T)Enum.Parse(enumType, val.ToString()));
             }
             return enumValList;
