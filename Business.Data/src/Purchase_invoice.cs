@@ -149,7 +149,8 @@ namespace Business.Data
         public decimal? Purchase_invoice_igst_percent { get; set; }
         public decimal? Purchase_invoice_taxable_value { get; set; }
         public decimal? Purchase_invoice_total { get; set; }
-        public decimal? Qty { get; set; }
+        /// <summary>A line's quantity as the purchase screen's sums and the items screen's opening-stock save read it (Qty): Quantity.</summary>
+        [Dapper.NotMapped] public decimal? Qty { get => Quantity; set => Quantity = value; }
         [Dapper.NotMapped] public decimal? qty { get => Qty; set => Qty = value; }
         public decimal? Quantity { get; set; }
         [Dapper.NotMapped] public decimal? quantity { get => Quantity; set => Quantity = value; }

@@ -83,6 +83,24 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void BatchGroupItemsOpeningStockIsStored()
+        {
+            long batches;
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                batches = connection.Insert<long, Item_groups>(new Item_groups { GroupName = "Batches", Behavior = 2 });
+            InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+            // a batch group's save keeps the grid's lines that have a quantity (Qty > 0); the grid sets quantity
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            vm.SelectedItem = new Items { TaxationType = 1, UnitTypeId = Kg.UnitTypeId, ItemName = "Barley", ItemGroupId = batches };
+            vm.BatchWiseStock.Add(new Purchase_invoice { quantity = 10, rate = 30 });
+            Assert.Throws<FileNotFoundException>(() => vm.Save(1));
+
+            var saved = RepositoryServiceRouter.Instance.QueryItemsAsyc("select * from Items where Name = 'Barley'").Result.Single();
+            var line = RepositoryServiceRouter.Instance.GetPurchase_invoice("select * from Purchase_invoice where ItemID = " + saved.ID).Single();
+            Assert.Equal((10m, 30m), (line.Quantity, line.Rate));
+        }
+
+        [Fact]
         public void ReportLayoutSavedFromTheReportBuilderIsReadBack()
         {
             // a report the company holds; the report builder's storage (InventoryPlusReportStorage) sets the layout and saves
