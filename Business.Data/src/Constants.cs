@@ -141,7 +141,8 @@ namespace Business.Data
         public enum ModuleTypes { Enquiry, Estimation, SaleEntry, Sales, SalesOrder, _WorkOrder }
         public enum ImportLog { Error, Exception, Exceptions, Info, Information, Informations, NotValid, Warnigs, Warning }
         public enum ItemGroupType { ITEM }
-        public enum InventoryType { Goods, Inventory, NonBlades, NonBladesService, Quantity, Service }
+        // a group's stock type: the groups window's Stock Type list (Item_groups.sgi_stock_type), numbered from 1, 0 being none chosen
+        public enum InventoryType { Goods = 1, Inventory, NonBlades, NonBladesService, Quantity, Service }
         public enum Reference_Type { Product }
         // a schedule's frequency, numbered as ScheduledReports.ScheduleFrequency and the ScheduleFrequency rows
         public enum ScheduleFrequency { OneTime, Hourly, Daily, Weekly, Monthly }
@@ -170,7 +171,6 @@ namespace Business.Data
         {
             public static string OperationSuccessfull { get; set; }
         }
-        public enum StockGroupType {  }
         public enum GroupType { DIRECT_INCOME, FIXED_ASSET, PURCHASE }
         public enum ProductBatchAutoGenerateFormat { UserDefinedType }
         public enum WorkOrderStatus {  }

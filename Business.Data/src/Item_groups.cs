@@ -39,7 +39,8 @@ namespace Business.Data
         public int Group_Type { get; set; }
         [Dapper.NotMapped] public int group_type { get => Group_Type; set => Group_Type = value; }
         public string Grouping { get; set; }
-        public long GrpId { get; set; }
+        /// <summary>The group's key as the groups window keys a group (GrpId, sgi: edit or add, delete).</summary>
+        [Dapper.NotMapped] public long GrpId { get => Item_groups_ID; set => Item_groups_ID = value; }
         public string HSNCode { get; set; }
         public bool HasAttributes { get; set; }
         public bool HasExpiry { get; set; }
@@ -136,9 +137,10 @@ namespace Business.Data
         public int separate_inventory_flag { get; set; }
         public string services { get; set; }
         public bool sg_auto_generation { get; set; }
-        public string sg_name { get; set; }
+        /// <summary>The group's name as the groups window writes it: GroupName, which the items screen lists.</summary>
+        [Dapper.NotMapped] public string sg_name { get => GroupName; set => GroupName = value; }
         public string sg_owner { get; set; }
-        public long sgi { get; set; }
+        [Dapper.NotMapped] public long sgi { get => Item_groups_ID; set => Item_groups_ID = value; }
         public bool sgi_allow_backorders { get; set; }
         public bool sgi_allow_membership { get; set; }
         public short sgi_stock_type { get; set; }

@@ -253,6 +253,43 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void GroupAddedInTheGroupsWindowIsListedByNameOnTheItemsScreenAndItsEditAndDeleteTouchThatRow()
+        {
+            // as ItemsGroups saves: a new group (sgi 0) with SaveGroup(Add), a listed one (sgi above 0) with Edit, then
+            // Delete; each save ends in the group cache's update on the WPF dispatcher, which Mono does not have: the
+            // window's reload (onLoadItemsGroups, which lists the groups for a user with the inventory rights) follows
+            var principal = new CustomPrincipal();
+            Thread.CurrentPrincipal = principal;
+            principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator,ItemGroupsEdit,AddInventory");
+            var groups = new ItemsGroupsViewModel();
+            Func<string, Item_groups> listed = name =>
+            {
+                InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
+                groups.onLoadItemsGroups();
+                return ViewModelFactory.GetItemDetailsViewModel().ItemsGroups.SingleOrDefault(g => g.GroupName == name);
+            };
+            groups.onLoadItemsGroups();
+            groups.SelectedGroupItem.sg_name = "Tools";
+            // the Stock Type combo's list (ListCode) as the load builds it
+            groups.SelectedGroupItem.sgi_stock_type = (short)GlobalProperty.Instance.StockTypes.Single(t => t.ListName == "Quantity").ListCode;
+            Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Add));
+            var tools = listed("Tools");
+            long id = tools.Item_groups_ID;
+            Assert.Equal(Constants.InventoryType.Quantity, (Constants.InventoryType)tools.sgi_stock_type);
+
+            groups.SelectedGroupItem = groups.ItemsGroups.Single(g => g.sg_name == "Tools");
+            Assert.Equal(id, groups.SelectedGroupItem.sgi);
+            groups.SelectedGroupItem.sg_name = "Hand tools";
+            Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Edit));
+            Assert.Null(listed("Tools"));
+            Assert.Equal(id, listed("Hand tools").Item_groups_ID);
+
+            groups.SelectedGroupItem = groups.ItemsGroups.Single(g => g.sgi == id);
+            Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Delete));
+            Assert.Null(listed("Hand tools"));
+        }
+
+        [Fact]
         public void StockSummaryGivesEachItemsClosingQuantityAndValue()
         {
             // two purchases as the purchase screen saves them (PurchaseViewModel.Save)

@@ -265,10 +265,10 @@ namespace InventoryPlus.Library
                 try
                 {
                     logger.Info("Execution : GlobalProperty = Global.globalProperty ");
-                    // One ChoiceList is built per StockGroupType member, with its numeric value as
+                    // One ChoiceList is built per InventoryType member, with its numeric value as
                     // Id and the result of Value() as its text.
-                    Global.globalProperty.GlobalPropertySettingCollection = new System.Collections.ObjectModel.ObservableCollection<global::Business.Data.ChoiceList>(Enum.GetValues(typeof(global::Business.Data.Constants.StockGroupType))
-                                                                                                                                                                                                        .Cast<global::Business.Data.Constants.StockGroupType>()
+                    Global.globalProperty.GlobalPropertySettingCollection = new System.Collections.ObjectModel.ObservableCollection<global::Business.Data.ChoiceList>(Enum.GetValues(typeof(global::Business.Data.Constants.InventoryType))
+                                                                                                                                                                                                        .Cast<global::Business.Data.Constants.InventoryType>()
                                                                                                                                                                                                         .Select(_stockType => new global::Business.Data.ChoiceList()
                                                                                                                                                                                                         {
                                                                                                                                                                                                             Id = (int)_stockType,

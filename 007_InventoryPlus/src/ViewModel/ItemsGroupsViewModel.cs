@@ -145,11 +145,11 @@ namespace InventoryPlus.ViewModel
             // Stock types are rebuilt from the enum on every load, so the removals below apply to
             // a fresh list each time.
             GlobalProperty.Instance.StockTypes = new ObservableCollection<ChoiceList>(
-                from int item in Enum.GetValues(typeof(StockGroupType)).Cast
+                from int item in Enum.GetValues(typeof(InventoryType)).Cast
                 <int>() select new ChoiceList()
                 { 
                     ListCode = (int)item,
-                    ListName = ((StockGroupType)item).ToString()
+                    ListName = ((InventoryType)item).ToString()
                 });
 
             MembershipType? enumValue = LicenseManager.GetMembershipType();

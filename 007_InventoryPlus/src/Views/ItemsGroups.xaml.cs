@@ -76,6 +76,8 @@ namespace InventoryPlus.Views
                 AccessControlService.Instance.IsGranted(Constants.AccessRights.ItemGroupsAdd))
             {
                 Vm.onLoadItemsGroups();
+                // the stock types the load has just built (a new list each load)
+                cmbStock_type.ItemsSource = GlobalProperty.Instance.StockTypes;
                 cmbStock_type.SelectedIndex = 0;
             }
 

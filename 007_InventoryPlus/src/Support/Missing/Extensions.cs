@@ -107,7 +107,7 @@ internal static partial class MissingExtensions {
             : System.Text.RegularExpressions.Regex.Replace(value, "@@IDENTITY", "last_insert_rowid()", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
     public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.7.cs:114
     public static void UpdateChangeAmount(this Business.Data.Sales_payment value, decimal? total_amount) { }   // SalesEntry.11.xaml.cs:132
-    public static string Value(this Business.Data.Constants.StockGroupType value) => GetDescriptionOrValue(value);   // Utility.cs:275
+    public static string Value(this Business.Data.Constants.InventoryType value) => GetDescriptionOrValue(value);   // Utility.cs:275
     public static System.Collections.Generic.List<dynamic> Where(this Business.Data.MasterDataSet value, System.Func<dynamic,dynamic> arg0) => default;   // Utility.2.cs:134
     public static string WorkOrderConsumption(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:165
     public static string WorkOrderProduction(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:172
