@@ -31,7 +31,8 @@ namespace Business.Data
         public string Category { get; set; }
         public decimal? Cess_percent { get; set; }
         public string Color_Code { get; set; }
-        public long CompanyId { get; set; }
+        /// <summary>The line's company as the items screen sets it on the opening-stock lines (CompanyId): company_id.</summary>
+        [Dapper.NotMapped] public long CompanyId { get => company_id; set => company_id = value; }
         public long company_id { get; set; }
         [Dapper.NotMapped] public long Company_id { get => company_id; set => company_id = value; }
         public DateTime? Consignment_Date { get; set; }

@@ -179,18 +179,23 @@ namespace InventoryPlus.Tests
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 grains = connection.Insert<long, Item_groups>(new Item_groups { GroupName = "Grains", Behavior = 1 });
             InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
-            // Rice picked in the screen's list (its row as the items' cache holds a saved item), renamed, put in a group that
-            // keeps opening stock, a line entered in the opening-stock grid (UCItemDetailsStockOB's quantity and rate) and the
-            // item updated; the save ends in the items' WPF cache
+            GlobalProperty.CompanyId = 1;   // as start-up's RefreshMasterData sets it
+            // Rice bought on the purchase screen (PurchaseViewModel.Save): two lines
+            Assert.True(ServiceFactory.ItemServices.insertOrUpdatePurchaseTransactions(new Purchase_header { InvoiceNumber = "INV-8", TraderId = 3 },
+                new System.Collections.ObjectModel.ObservableCollection<Purchase_invoice> { new Purchase_invoice { ItemID = Rice, Quantity = 5, Rate = 70 }, new Purchase_invoice { ItemID = Rice, Quantity = 7, Rate = 75 } }, 1, false).Result.Item1);
+            // Rice picked in the screen's list (its row as the items' cache holds a saved item), put in a group that keeps
+            // opening stock, a line entered in the opening-stock grid (UCItemDetailsStockOB's quantity and rate) and the item
+            // updated; then renamed and updated again; each save ends in the items' WPF cache
             var vm = ViewModelFactory.GetItemDetailsViewModel();
             vm.SelectedItem = BranchSqlHelper.Instance.GetItem(Rice);
-            vm.SelectedItem.ItemName = "Basmati rice";
             vm.SelectedItem.ItemGroupId = grains;
             vm.BatchWiseStock.Add(new Purchase_invoice { quantity = 10, rate = 80 });
             Assert.Throws<FileNotFoundException>(() => vm.Save(2));
+            vm.SelectedItem.ItemName = "Basmati rice";
+            Assert.Throws<FileNotFoundException>(() => vm.Save(2));
 
             Assert.Equal("Basmati rice", BranchSqlHelper.Instance.GetItemById(Rice).Name);
-            Assert.Equal(10m, RepositoryServiceRouter.Instance.GetPurchase_invoice("select * from Purchase_invoice where ItemID = " + Rice).Single().Quantity);
+            Assert.Equal(new[] { 5m, 7m, 10m }, RepositoryServiceRouter.Instance.GetPurchase_invoice("select * from Purchase_invoice where ItemID = " + Rice).Select(l => l.Quantity.Value).OrderBy(q => q));
         }
 
         [Fact]
