@@ -335,7 +335,8 @@ namespace Business.Data
         public long item_groups_id { get; set; }
         public long item_iden { get; set; }
         public long item_uom_iden { get; set; }
-        public long items_id { get; set; }
+        // the item's key under the name the items' cache (AddItemToCache) keys and lists them by
+        [Dapper.NotMapped] public long items_id { get => ID; set => ID = value; }
         public bool items_partsale { get; set; }
         public string itm { get; set; }
         public Business.Data.Item_groups itmGrp { get; set; }
