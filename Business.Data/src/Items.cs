@@ -335,7 +335,7 @@ namespace Business.Data
         public long item_groups_id { get; set; }
         public long item_iden { get; set; }
         public long item_uom_iden { get; set; }
-        // the item's key under the name the items' cache (AddItemToCache) keys and lists them by
+        /// <summary>The item's key under the name the items' cache (AddItemToCache) keys and lists them by.</summary>
         [Dapper.NotMapped] public long items_id { get => ID; set => ID = value; }
         public bool items_partsale { get; set; }
         public string itm { get; set; }
