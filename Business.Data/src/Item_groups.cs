@@ -69,7 +69,8 @@ namespace Business.Data
         /// <summary>The group's key as the service calendar finds an item's group by it.</summary>
         [Dapper.NotMapped] public long Item_Group_Id { get => Item_groups_ID; set => Item_groups_ID = value; }
         public string Item_Group_Name { get; set; }
-        public int Item_Name { get; set; }
+        /// <summary>The group's inventory type as the stock verification page reads it: sgi_stock_type, which the groups window writes.</summary>
+        [Dapper.NotMapped] public int Item_Name { get => sgi_stock_type; set => sgi_stock_type = (short)value; }
         public int Item_type { get; set; }
         [Dapper.NotMapped] public int Item_Type { get; set; }
         [Dapper.Key] public long Item_groups_ID { get; set; }
