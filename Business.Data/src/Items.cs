@@ -97,7 +97,8 @@ namespace Business.Data
         [Dapper.NotMapped] public long ItemGroupID { get => Group_id; set => Group_id = value; }
         [Dapper.NotMapped] public long ItemGroupId { get => ItemGroupID; set => ItemGroupID = value; }
         [Dapper.NotMapped] public long IG_id { get => ItemGroupID; set => ItemGroupID = value; }
-        public long ItemGroup_id { get; set; }
+        /// <summary>The item's group as the stock verification page and a sale's line read it (ItemGroup_id): Group_id.</summary>
+        [Dapper.NotMapped] public long ItemGroup_id { get => Group_id; set => Group_id = value; }
         [Dapper.NotMapped] public long itemgroup_id { get => ItemGroup_id; set => ItemGroup_id = value; }
         /// <summary>The item's group as a sale's pick (ItemGrp) and a work order's (Item_Group_Id) look it up: Group_id.</summary>
         [Dapper.NotMapped] public long ItemGrp { get => Group_id; set => Group_id = value; }

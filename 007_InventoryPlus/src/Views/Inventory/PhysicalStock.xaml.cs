@@ -84,7 +84,7 @@ namespace InventoryPlus.Views.Inventory
                 return false;
 
             selectedItem.Location_Id = Vm.selectedLocation;
-            Item_groups itemGroup = ServiceFactory.Inventory.GetItemsGroupById(Convert.ToInt64(selectedItem.Group_id));
+            Item_groups itemGroup = ServiceFactory.Inventory.GetItemsGroupById(Convert.ToInt64(selectedItem.ItemGroup_id));
             selectedItem.ItemGroup = itemGroup;
             // The group's Item_Name holds the inventory type, and it decides which of the three
             // branches builds the line. If it matches none of them, no line is added, but the
