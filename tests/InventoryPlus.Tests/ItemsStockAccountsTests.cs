@@ -260,38 +260,32 @@ namespace InventoryPlus.Tests
         [Fact]
         public void GroupAddedInTheGroupsWindowIsListedByNameOnTheItemsScreenAndItsEditAndDeleteTouchThatRow()
         {
-            // as ItemsGroups saves: a new group (sgi 0) with SaveGroup(Add), a listed one (sgi above 0) with Edit, then
-            // Delete; each save ends in the group cache's update on the WPF dispatcher, which Mono does not have: the
-            // window's reload (onLoadItemsGroups, which lists the groups for a user with the inventory rights) follows
+            // as ItemsGroups saves: a new group (sgi 0) with SaveGroup(Add), then, after a new start, Edit and Delete; each
+            // save ends in the group cache's update (UpdateItemsGroupInCache, RemoveItemsGroupFromCache: nothing while the
+            // cache is not loaded; else the screens' lists are read again) on the WPF dispatcher, which Mono does not have,
+            // so the save's reload is not reached and the window keeps the saved group selected
             var principal = new CustomPrincipal();
             Thread.CurrentPrincipal = principal;
             principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator,ItemGroupsEdit,AddInventory");
             var groups = new ItemsGroupsViewModel();
-            Func<string, Item_groups> listed = name =>
-            {
-                InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
-                groups.onLoadItemsGroups();
-                return ViewModelFactory.GetItemDetailsViewModel().ItemsGroups.SingleOrDefault(g => g.GroupName == name);
-            };
             groups.onLoadItemsGroups();
             groups.SelectedGroupItem.sg_name = "Tools";
             // the Stock Type combo's list (ListCode) as the load builds it
             groups.SelectedGroupItem.sgi_stock_type = (short)GlobalProperty.Instance.StockTypes.Single(t => t.ListName == "Quantity").ListCode;
             Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Add));
-            var tools = listed("Tools");
-            long id = tools.Item_groups_ID;
-            Assert.Equal(Constants.InventoryType.Quantity, (Constants.InventoryType)tools.sgi_stock_type);
+            long id = groups.SelectedGroupItem.sgi;
 
-            groups.SelectedGroupItem = groups.ItemsGroups.Single(g => g.sg_name == "Tools");
-            Assert.Equal(id, groups.SelectedGroupItem.sgi);
+            // a new start's loads (Utility.LoadInitialData, which start-up's RefreshMasterData runs after steps that need
+            // WPF); the items screen reads an item's group from the group cache (GetItemsGroupById)
+            typeof(Utility).GetMethod("LoadInitialData", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(Utility.Instance, null);
+            var tools = ServiceFactory.Inventory.GetItemsGroupById(id);
+            Assert.Equal(("Tools", Constants.InventoryType.Quantity), (tools.sg_name, (Constants.InventoryType)tools.sgi_stock_type));
+
             groups.SelectedGroupItem.sg_name = "Hand tools";
             Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Edit));
-            Assert.Null(listed("Tools"));
-            Assert.Equal(id, listed("Hand tools").Item_groups_ID);
-
-            groups.SelectedGroupItem = groups.ItemsGroups.Single(g => g.sgi == id);
             Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Delete));
-            Assert.Null(listed("Hand tools"));
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                Assert.Equal(("Hand tools", true), connection.QuerySingle<(string, bool)>("select GroupName, IsDeleted from Item_groups where Item_groups_ID = @id", new { id }));
         }
 
         [Fact]

@@ -222,6 +222,7 @@ namespace InventoryPlus.Library
             // These loads are started and not awaited, so startup continues while they run.
             ServiceFactory.Accounting.LoadAllAccountsAsync();
             ServiceFactory.Inventory.LoadAllItemsAsync();
+            ServiceFactory.Inventory.LoadItemsGroupsAsync();
 
             // The property is read only for its getter's side effect. The value is discarded.
             _ = ItemSearchColl;

@@ -61,8 +61,9 @@ namespace InventoryPlus.Library
                 UiHelper.BeginBusyCheck();
                 logger.Info(ResourceTable.GetString(260723));
                 // Each load runs only after the previous one finishes, and the refresh events
-                // below fire only after all four loads succeed.
+                // below fire only after all five loads succeed.
                 await ServiceFactory.Inventory.LoadAllItemsAsync(true);
+                await ServiceFactory.Inventory.LoadItemsGroupsAsync(true);
                 await ServiceFactory.Accounting.LoadAllAccountsAsync(true);
                 logger.Info(ResourceTable.GetString(260690));
                 await ServiceFactory.MasterData.LoadMasterDataAsync(true);
