@@ -289,6 +289,30 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ItemOfAServiceGroupPickedOnTheStockVerificationPageTakesTheServiceBranch()
+        {
+            // a Service group as the groups window saves it (its save ends in the group cache's WPF dispatcher), an item of
+            // it as the items screen writes it, then a new start's loads (LoadInitialData)
+            var principal = new CustomPrincipal();
+            Thread.CurrentPrincipal = principal;
+            principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator,ItemGroupsEdit,AddInventory");
+            var groups = new ItemsGroupsViewModel();
+            groups.onLoadItemsGroups();
+            groups.SelectedGroupItem.sg_name = "Repairs";
+            groups.SelectedGroupItem.sgi_stock_type = (short)GlobalProperty.Instance.StockTypes.Single(t => t.ListName == "Service").ListCode;
+            Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Add));
+            long item;
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                item = connection.Insert<long, Items>(new Items { Name = "Oil change", ItemGroupId = groups.SelectedGroupItem.sgi });
+            typeof(Utility).GetMethod("LoadInitialData", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(Utility.Instance, null);
+
+            // the page's pick (PhysicalStock.UpdateItemStock): the item read by its view model, its group from the group
+            // cache by ItemGroup_id, the branch by the group's Item_Name
+            var picked = ViewModelFactory.GetStockVerificationViewModel().getItem(item);
+            Assert.Equal((int)Constants.InventoryType.Service, ServiceFactory.Inventory.GetItemsGroupById(picked.ItemGroup_id).Item_Name);
+        }
+
+        [Fact]
         public void StockSummaryGivesEachItemsClosingQuantityAndValue()
         {
             // two purchases as the purchase screen saves them (PurchaseViewModel.Save)
