@@ -20,14 +20,21 @@ namespace GoogleDriveBackup.Tests
             var dir = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory);
             while (!Directory.Exists(Path.Combine(dir.FullName, "stubs", "GoogleDrive"))) dir = dir.Parent;
             var dll = Directory.GetFiles(Path.Combine(dir.FullName, "stubs", "GoogleDrive", "bin"), "GoogleDriveStandIn.dll", SearchOption.AllDirectories).First();
-            var probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            var port = ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
-            BaseUri = "http://127.0.0.1:" + port + "/drive/v3/";
-            server = Process.Start(new ProcessStartInfo("dotnet", $"\"{dll}\" --urls http://127.0.0.1:{port} --data \"{DataDir}\"")
-            { UseShellExecute = false, RedirectStandardOutput = true });
-            Assert.StartsWith("Drive stand-in listening", server.StandardOutput.ReadLine());
+            // a port found free can be taken by another process before the stand-in binds it: then another is tried
+            for (var tries = 1; ; tries++)
+            {
+                var probe = new TcpListener(IPAddress.Loopback, 0);
+                probe.Start();
+                var port = ((IPEndPoint)probe.LocalEndpoint).Port;
+                probe.Stop();
+                BaseUri = "http://127.0.0.1:" + port + "/drive/v3/";
+                server = Process.Start(new ProcessStartInfo("dotnet", $"\"{dll}\" --urls http://127.0.0.1:{port} --data \"{DataDir}\"")
+                { UseShellExecute = false, RedirectStandardOutput = true });
+                var first = server.StandardOutput.ReadLine();
+                if (first != null && first.StartsWith("Drive stand-in listening")) break;
+                server.WaitForExit();
+                Assert.True(tries < 3, "the Drive stand-in did not start: " + first);
+            }
             System.Threading.Tasks.Task.Run(() => server.StandardOutput.ReadToEnd());
         }
 
