@@ -257,6 +257,26 @@ namespace InventoryPlus.Tests
             Assert.Equal(12.5m, ServiceFactory.Inventory.GetItemsGroupById(spices).SellingPrice);
         }
 
+        /// <summary>A group added in the groups window (ItemsGroups: New, Name, the Stock Type combo's ListCode as the load
+        /// builds it, SaveGroup(Add)) by a user with the window's rights; the window keeps it selected.</summary>
+        static ItemsGroupsViewModel GroupAddedInTheGroupsWindow(string name, string stockType)
+        {
+            var principal = new CustomPrincipal();
+            Thread.CurrentPrincipal = principal;
+            principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator,ItemGroupsEdit,AddInventory");
+            var groups = new ItemsGroupsViewModel();
+            groups.onLoadItemsGroups();
+            groups.SelectedGroupItem.sg_name = name;
+            groups.SelectedGroupItem.sgi_stock_type = (short)GlobalProperty.Instance.StockTypes.Single(t => t.ListName == stockType).ListCode;
+            Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Add));
+            return groups;
+        }
+
+        /// <summary>A new start's loads: Utility.LoadInitialData, which start-up's RefreshMasterData runs after steps that
+        /// need WPF.</summary>
+        static void NewStartsLoads() =>
+            typeof(Utility).GetMethod("LoadInitialData", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(Utility.Instance, null);
+
         [Fact]
         public void GroupAddedInTheGroupsWindowIsListedByNameOnTheItemsScreenAndItsEditAndDeleteTouchThatRow()
         {
@@ -264,20 +284,11 @@ namespace InventoryPlus.Tests
             // save ends in the group cache's update (UpdateItemsGroupInCache, RemoveItemsGroupFromCache: nothing while the
             // cache is not loaded; else the screens' lists are read again) on the WPF dispatcher, which Mono does not have,
             // so the save's reload is not reached and the window keeps the saved group selected
-            var principal = new CustomPrincipal();
-            Thread.CurrentPrincipal = principal;
-            principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator,ItemGroupsEdit,AddInventory");
-            var groups = new ItemsGroupsViewModel();
-            groups.onLoadItemsGroups();
-            groups.SelectedGroupItem.sg_name = "Tools";
-            // the Stock Type combo's list (ListCode) as the load builds it
-            groups.SelectedGroupItem.sgi_stock_type = (short)GlobalProperty.Instance.StockTypes.Single(t => t.ListName == "Quantity").ListCode;
-            Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Add));
+            var groups = GroupAddedInTheGroupsWindow("Tools", "Quantity");
             long id = groups.SelectedGroupItem.sgi;
 
-            // a new start's loads (Utility.LoadInitialData, which start-up's RefreshMasterData runs after steps that need
-            // WPF); the items screen reads an item's group from the group cache (GetItemsGroupById)
-            typeof(Utility).GetMethod("LoadInitialData", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(Utility.Instance, null);
+            // a new start's loads; the items screen reads an item's group from the group cache (GetItemsGroupById)
+            NewStartsLoads();
             var tools = ServiceFactory.Inventory.GetItemsGroupById(id);
             Assert.Equal(("Tools", Constants.InventoryType.Quantity), (tools.sg_name, (Constants.InventoryType)tools.sgi_stock_type));
 
@@ -293,18 +304,11 @@ namespace InventoryPlus.Tests
         {
             // a Service group as the groups window saves it (its save ends in the group cache's WPF dispatcher), an item of
             // it as the items screen writes it, then a new start's loads (LoadInitialData)
-            var principal = new CustomPrincipal();
-            Thread.CurrentPrincipal = principal;
-            principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator,ItemGroupsEdit,AddInventory");
-            var groups = new ItemsGroupsViewModel();
-            groups.onLoadItemsGroups();
-            groups.SelectedGroupItem.sg_name = "Repairs";
-            groups.SelectedGroupItem.sgi_stock_type = (short)GlobalProperty.Instance.StockTypes.Single(t => t.ListName == "Service").ListCode;
-            Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Add));
+            var groups = GroupAddedInTheGroupsWindow("Repairs", "Service");
             long item;
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 item = connection.Insert<long, Items>(new Items { Name = "Oil change", ItemGroupId = groups.SelectedGroupItem.sgi });
-            typeof(Utility).GetMethod("LoadInitialData", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(Utility.Instance, null);
+            NewStartsLoads();
 
             // the page's pick (PhysicalStock.UpdateItemStock): the item read by its view model, its group from the group
             // cache by ItemGroup_id, the branch by the group's Item_Name
