@@ -102,7 +102,8 @@ namespace Business.Data
         [Dapper.NotMapped] public long itemgroup_id { get => ItemGroup_id; set => ItemGroup_id = value; }
         /// <summary>The item's group as a sale's pick (ItemGrp) and a work order's (Item_Group_Id) look it up: Group_id.</summary>
         [Dapper.NotMapped] public long ItemGrp { get => Group_id; set => Group_id = value; }
-        public long ItemID { get; set; }
+        /// <summary>The item's key as the items screen tells a saved item by it (ItemId) and the estimation and the stock book read it: ID.</summary>
+        [Dapper.NotMapped] public long ItemID { get => ID; set => ID = value; }
         [Dapper.NotMapped] public long ItemId { get => ItemID; set => ItemID = value; }
         public string ItemInfo { get; set; }
         /// <summary>The item's name as the items screen binds and checks it (ItemName): Name, which the view model, the provider and the stock pages read.</summary>

@@ -199,6 +199,22 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ItemPickedOnTheItemsScreenAndRenamedIsSavedAsThatItem()
+        {
+            // New, a name and the screen's save (Save(1)); then the item picked in the list (its row as the items' cache
+            // holds a saved item), renamed and saved as btnSave_Click saves it: Save(2) when its ItemId is above zero;
+            // each save ends in the items' WPF cache
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            vm.SelectedItem = new Items { TaxationType = 1, ItemName = "Hammer" };
+            Assert.Throws<FileNotFoundException>(() => vm.Save(1));
+            vm.SelectedItem = BranchSqlHelper.Instance.GetItem(vm.SelectedItem.ID);
+            vm.SelectedItem.ItemName = "Claw hammer";
+            Assert.Throws<FileNotFoundException>(() => vm.Save(vm.SelectedItem.ItemId > 0 ? 2 : 1));
+
+            Assert.Equal(new[] { "Claw hammer" }, RepositoryServiceRouter.Instance.QueryItemsAsyc("select * from Items where Name in ('Hammer', 'Claw hammer')").Result.Select(i => i.Name));
+        }
+
+        [Fact]
         public void PaymentModeAndPriceCategoryAreSaved()
         {
             var vm = ViewModelFactory.GetSettingsViewModel();
