@@ -319,11 +319,12 @@ namespace InventoryPlus.Tests
         public void ItemOfAServiceGroupPickedOnTheStockVerificationPageTakesTheServiceBranch()
         {
             // a Service group as the groups window saves it (its save ends in the group cache's WPF dispatcher), an item of
-            // it as the items screen writes it, then a new start's loads (LoadInitialData)
+            // it added with the items screen's save (it ends in the items' WPF cache), then a new start's loads (LoadInitialData)
             var groups = GroupAddedInTheGroupsWindow("Repairs", "Service");
-            long item;
-            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
-                item = connection.Insert<long, Items>(new Items { Name = "Oil change", ItemGroupId = groups.SelectedGroupItem.sgi });
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            vm.SelectedItem = new Items { TaxationType = 1, ItemName = "Oil change", ItemGroupId = groups.SelectedGroupItem.sgi };
+            Assert.Throws<FileNotFoundException>(() => vm.Save(1));
+            long item = vm.SelectedItem.ID;
             NewStartsLoads();
 
             // the page's pick (PhysicalStock.UpdateItemStock): the item read by its view model, its group from the group
