@@ -63,6 +63,8 @@ namespace InventoryPlus.Tests
             Assert.Single(ServiceFactory.MasterData.GetBranchInfo());
             Assert.NotNull(GlobalProperties.SystemParameters);
             Assert.False(GeneralSettings.PropertySettings.Instance.EnableMultipleBranch);
+            // the unit the items screen's new item takes (ItemsDetail.NewItem)
+            Assert.Equal("Nos", ServiceFactory.Inventory.GetUnitType(false).Single(u => u.UnitTypeId == 1).Name);
         }
 
         [Fact]
