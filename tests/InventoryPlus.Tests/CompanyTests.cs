@@ -128,6 +128,29 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void UnitsAddedInTheUnitsWindowAreStoredAndOneIsRenamedInPlace()
+        {
+            SignIn("admin", "admin");
+            Func<List<Unit_type>> stored = () => RepositoryServiceRouter.Instance.GetUnit_typeAsync("select * from Unit_type").Result.ToList();
+            var units = new UnitViewModel();
+            units.OnLoadUnitType();
+            foreach (var name in new[] { "Kg", "Pcs" })
+            {
+                // as ItemsUnits' New (a blank unit of key 0, which its Save creates), the name box and Save
+                units.SelectedUnitItem = new Unit_type { Conversion_factor = 0.0f, Name = "", Symble = "", Visible = false };
+                units.SelectedUnitItem.Name = name;
+                // The save ends in the unit cache's update on the WPF dispatcher, which Mono does not have.
+                Assert.Throws<FileNotFoundException>(() => units.SaveUnit((int)UpdateTypeEnum.Add));
+            }
+            // a stored unit picked in the grid (its key set, so Save updates it) and renamed
+            units.SelectedUnitItem = stored().Single(u => u.Name == "Kg");
+            units.SelectedUnitItem.Name = "Kilogram";
+            Assert.Throws<FileNotFoundException>(() => units.SaveUnit((int)UpdateTypeEnum.Update));
+
+            Assert.Equal(new[] { "Kilogram", "Pcs" }, stored().Select(u => u.Name).Where(n => n == "Kg" || n == "Kilogram" || n == "Pcs"));
+        }
+
+        [Fact]
         public void TwoItemsAreSavedWithTheirRatesAndTheConnectionStaysOpen()
         {
             SignIn("admin", "admin");

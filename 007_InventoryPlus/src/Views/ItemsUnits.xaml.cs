@@ -126,7 +126,7 @@ namespace InventoryPlus.Views
             }
 
             // create
-            if (Vm.SelectedUnitType != null && Vm.SelectedUnitType.Length > 0)
+            if (item.UnitTypeID == 0)
             {
                 if (DialogHelper.ShowDialog(Properties.Resources.NoUnitItemsMsg + ResourceTable.GetString(63216) + Vm.SelectedUnitItem.Name,
                     Properties.Resources.AppTitle, MessageBoxButton.YesNo, MessageBoxImage.Information) == MessageBoxResult.No)
