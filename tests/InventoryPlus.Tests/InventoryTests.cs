@@ -56,6 +56,14 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public async Task ItemsLoadRunsPastItsProgressBar()
+        {
+            // the items' forced load, the first load of the refresh (RefreshAllDatasAsync, whose wait cursor needs WPF) and of
+            // the work order screen's refresh: its progress bar puts up no window without WPF, and the load runs to its end
+            Assert.Null(await Record.ExceptionAsync(() => ServiceFactory.Inventory.LoadAllItemsAsync(true)));
+        }
+
+        [Fact]
         public void ScheduledReportRunsOnTheNextListedWeekday()
         {
             int tomorrow = ((int)DateTime.Today.DayOfWeek + 1) % 7;

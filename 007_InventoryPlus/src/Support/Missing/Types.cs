@@ -96,7 +96,22 @@ public static partial class ApplicationExtensions {
 }
 // ApplicationHelper   sites: InventoryService.cs:101
 public static partial class ApplicationHelper {
-    public static dynamic GetProgressBar() => default;   // InventoryService.cs:101
+    public static ProgressBar GetProgressBar() => new ProgressBar();   // InventoryService.cs:101
+    // the busy window (Utility.ShowBusySplash) showing the text from Show until Dispose, put up and closed on the WPF
+    // application's dispatcher from whichever thread the load runs on; with no application (or no WPF: Mono) none
+    public sealed class ProgressBar : System.IDisposable {
+        private System.Action close;
+        public void Show(string text, string caption) {
+            try { close = ShowOnDispatcher(text); } catch (System.IO.FileNotFoundException) { }
+        }
+        public void Dispose() => close?.Invoke();
+        private static System.Action ShowOnDispatcher(string text) {
+            var dispatcher = System.Windows.Application.Current?.Dispatcher;
+            if (dispatcher == null) return null;
+            var splash = dispatcher.Invoke(() => InventoryPlus.Library.Utility.Instance.ShowBusySplash(text));
+            return () => dispatcher.BeginInvoke(new System.Action(splash.Close));
+        }
+    }
 }
 // ApplicationMessage   sites: 
 public partial class ApplicationMessage {
