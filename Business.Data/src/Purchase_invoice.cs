@@ -263,7 +263,8 @@ namespace Business.Data
         public string reference_details { get; set; }
         public decimal rodper { get; set; }
         public long row_id { get; set; }
-        public long rtl_item_cd { get; set; }
+        /// <summary>The line's item as the purchase screen's F7 pick writes and reads it (rtl_item_cd): ItemID.</summary>
+        [Dapper.NotMapped] public long rtl_item_cd { get => ItemID; set => ItemID = value; }
         public decimal? sale_price { get; set; }
         public decimal? sale_price_with_tax { get; set; }
         public decimal? sale_rate { get; set; }

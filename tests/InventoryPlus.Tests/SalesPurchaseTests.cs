@@ -45,6 +45,23 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ItemPickedWithF7OnAPurchaseLineIsFoundByTheLinesItem()
+        {
+            long nails;
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                nails = connection.Insert<long, Items>(new Items { Name = "Nails" });
+            // an item's save updates the items' cache on the WPF dispatcher (Mono has none): the item cached as AddItemToCache leaves it
+            var cached = ServiceFactory.Inventory.GetAllItems();
+            cached.Remove(cached.FirstOrDefault(i => i.ID == nails));
+            cached.Add(RepositoryServiceRouter.Instance.GetItemById(nails));
+            ServiceFactory.Inventory.InvalidateItemsByIdCache();
+
+            // F7 (Purchase.4.xaml.cs): the pick written to the line, then FindItemForInvoice's lookup of a line with no barcode
+            var line = new Purchase_invoice { rtl_item_cd = nails };
+            Assert.Equal("Nails", ServiceFactory.Inventory.GetItemById(line.item_id)?.Name);
+        }
+
+        [Fact]
         public void GeneratedPurchaseOrderGetsItsIdItsLinesTakeItAndItIsListed()
         {
             var vm = new PurchaseOrderViewModel();
