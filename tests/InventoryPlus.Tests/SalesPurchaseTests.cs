@@ -47,17 +47,19 @@ namespace InventoryPlus.Tests
         [Fact]
         public void ItemPickedWithF7OnAPurchaseLineIsFoundByTheLinesItem()
         {
-            long nails;
+            var nails = new Items { Name = "Nails" };
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
-                nails = connection.Insert<long, Items>(new Items { Name = "Nails" });
-            // an item's save updates the items' cache on the WPF dispatcher (Mono has none): the item cached as AddItemToCache leaves it
+                nails.ID = connection.Insert<long, Items>(nails);
+            // an item's save adds the saved item to the items' cache on the WPF dispatcher (Mono has none), as AddItemToCache
+            // does; the tests' companies share one cache
             var cached = ServiceFactory.Inventory.GetAllItems();
-            cached.Remove(cached.FirstOrDefault(i => i.ID == nails));
-            cached.Add(RepositoryServiceRouter.Instance.GetItemById(nails));
+            foreach (var stale in cached.Where(i => i.ID == nails.ID).ToList())
+                cached.Remove(stale);
+            cached.Add(nails);
             ServiceFactory.Inventory.InvalidateItemsByIdCache();
 
             // F7 (Purchase.4.xaml.cs): the pick written to the line, then FindItemForInvoice's lookup of a line with no barcode
-            var line = new Purchase_invoice { rtl_item_cd = nails };
+            var line = new Purchase_invoice { rtl_item_cd = nails.ID };
             Assert.Equal("Nails", ServiceFactory.Inventory.GetItemById(line.item_id)?.Name);
         }
 
