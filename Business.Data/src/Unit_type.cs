@@ -12,7 +12,8 @@ namespace Business.Data
         public float Conversion_factor { get; set; }
         public long? CreatedBy { get; set; }
         public DateTime? CreatedDate { get; set; }
-        public bool DelMark { get; set; }
+        // the unit's deleted mark (IsDeleted, which the unit cache and the units' load go by) under the name the units window's Delete sets
+        [Dapper.NotMapped] public bool DelMark { get => IsDeleted; set => IsDeleted = value; }
         public string Description { get; set; }
         public float Factor { get; set; }
         public long Id { get; set; }

@@ -128,26 +128,32 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
-        public void UnitsAddedInTheUnitsWindowAreStoredAndOneIsRenamedInPlace()
+        public void AUnitIsRenamedInPlaceAndADeletedUnitLeavesTheUnitLists()
         {
             SignIn("admin", "admin");
-            Func<List<Unit_type>> stored = () => RepositoryServiceRouter.Instance.GetUnit_typeAsync("select * from Unit_type").Result.ToList();
             var units = new UnitViewModel();
             units.OnLoadUnitType();
             foreach (var name in new[] { "Kg", "Pcs" })
             {
-                // as ItemsUnits' New (a blank unit of key 0, which its Save creates), the name box and Save
-                units.SelectedUnitItem = new Unit_type { Conversion_factor = 0.0f, Name = "", Symble = "", Visible = false };
-                units.SelectedUnitItem.Name = name;
-                // The save ends in the unit cache's update on the WPF dispatcher, which Mono does not have.
+                // as ItemsUnits' New (a blank unit of key 0), the name box and Save; each save ends in the unit cache's
+                // update on the WPF dispatcher, which Mono does not have, so the window's reload after it is run here
+                units.SelectedUnitItem = new Unit_type { Conversion_factor = 0.0f, Name = name, Symble = "", Visible = false };
                 Assert.Throws<FileNotFoundException>(() => units.SaveUnit((int)UpdateTypeEnum.Add));
+                units.OnLoadUnitType();
             }
-            // a stored unit picked in the grid (its key set, so Save updates it) and renamed
-            units.SelectedUnitItem = stored().Single(u => u.Name == "Kg");
-            units.SelectedUnitItem.Name = "Kilogram";
+            // Pcs picked in the grid (its key set, so Save updates it) and renamed
+            units.SelectedUnitItem = units.UnitType.Single(u => u.Name == "Pcs");
+            units.SelectedUnitItem.Name = "Pieces";
             Assert.Throws<FileNotFoundException>(() => units.SaveUnit((int)UpdateTypeEnum.Update));
+            // Kg picked in the grid and deleted (btnDelete_Click's SaveUnit(DELETE)), then the window's reload
+            units.SelectedUnitItem = units.UnitType.Single(u => u.Name == "Kg");
+            Assert.Throws<FileNotFoundException>(() => units.SaveUnit((int)UpdateTypeEnum.Delete));
+            units.OnLoadUnitType();
 
-            Assert.Equal(new[] { "Kilogram", "Pcs" }, stored().Select(u => u.Name).Where(n => n == "Kg" || n == "Kilogram" || n == "Pcs"));
+            Func<IEnumerable<Unit_type>, IEnumerable<string>> listed = list => list.Select(u => u.Name).Where(n => n == "Nos" || n == "Kg" || n == "Pcs" || n == "Pieces");
+            Assert.Equal(new[] { "Nos", "Pieces" }, listed(units.UnitType));
+            // the items screen's unit list
+            Assert.Equal(new[] { "Nos", "Pieces" }, listed(new ItemDetailsViewModel().UnitType));
         }
 
         [Fact]

@@ -66,8 +66,9 @@ namespace InventoryPlus.Service
             return await Utilities.ExecuteLockedOperationAsync(_lockObject, async () =>
             {
                 var cache = _dbCache;
+                // a forced reload (the units window's OnLoadUnitType after each save) reads the units anew
                 return cache.GetOrCreate(nameof(GetUnitTypeAsync), () =>
-                    itemService.GetUnitType(), GetCacheTimeStamp());
+                    itemService.GetUnitType(), forceReload ? DateTime.Now : GetCacheTimeStamp());
             }, nameof(GetUnitTypeAsync));
         }
 

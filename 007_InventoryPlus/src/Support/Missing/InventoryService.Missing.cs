@@ -41,11 +41,12 @@ partial class InventoryService {
     public bool IsAccountLocked(System.DateTime? voc_date) => default;   // PurchaseViewModel.3.cs:392
     internal itemServiceGroup itemService { get; set; } = new itemServiceGroup();   // InventoryService.2.cs:44, InventoryService.2.cs:70
     public partial class itemServiceGroup {
-        // the company's item groups (not those the groups window's delete flags IsDeleted) and unit types, read from the database
+        // the company's item groups (not those the groups window's delete flags IsDeleted) and unit types (not those the units
+        // window's Delete marks IsDeleted), read from the database
         public System.Collections.Generic.List<Business.Data.Item_groups> GetItemGroups() =>
             System.Linq.Enumerable.ToList(System.Linq.Enumerable.Where(RepositoryServiceRouter.Instance.GetItem_groupsAsync("select * from Item_groups").GetAwaiter().GetResult(), g => !g.IsDeleted));
         public System.Collections.Generic.List<Business.Data.Unit_type> GetUnitType() =>
-            System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetUnit_typeAsync("select * from Unit_type").GetAwaiter().GetResult());
+            System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetUnit_typeAsync("select * from Unit_type where ifnull(IsDeleted, 0) = 0").GetAwaiter().GetResult());
     }
     public int RecordCount(dynamic arg0) => default;   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:284, PurchaseViewModel.3.cs:369
     internal System.Threading.Tasks.Task SaveItemsAsync(dynamic items, System.Threading.CancellationToken cancellationToken) => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.8.cs:209, InventoryService.cs:106, InventoryService.cs:111
