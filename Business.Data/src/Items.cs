@@ -82,7 +82,8 @@ namespace Business.Data
         public long IdInvItem { get; set; }
         public byte[] Image { get; set; }
         public bool IsCombineItem { get; set; }
-        public bool IsDeleted { get; set; }
+        /// <summary>The item's delete mark as the items screen's Delete sets it (IsDeleted): is_deleted, which the items' cache (UpdateItemInCache) and the sync read and write.</summary>
+        [Dapper.NotMapped] public bool IsDeleted { get => is_deleted; set => is_deleted = value; }
         public bool IsModified { get; set; }
         public bool IsProduction { get; set; }
         public bool IsSelected { get; set; }

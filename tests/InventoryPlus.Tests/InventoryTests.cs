@@ -2,6 +2,7 @@ using System;
 using System.Data.SQLite;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Threading.Tasks;
 using Business.Data;
 using Dapper;
@@ -53,6 +54,14 @@ namespace InventoryPlus.Tests
             var found = await InventoryService.Instance.SearchItemsGroupsAsync("GROC", 10);
             Assert.Equal(new[] { "Grocery", "Groceries bulk" }, found.Select(g => g.GroupName));
             Assert.Equal(2, (await InventoryService.Instance.SearchItemsGroupsAsync(" ", 2)).Count);
+        }
+
+        /// <summary>The items' cache as a new start has it, none loaded, so the items' load reads the open company's items
+        /// (the tests' companies share the program's one inventory service).</summary>
+        internal static void NewStartsItemsCache()
+        {
+            var cache = typeof(InventoryService).GetField("cache", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(InventoryService.Instance);
+            cache.GetType().GetProperty("Items").SetValue(cache, null);
         }
 
         [Fact]

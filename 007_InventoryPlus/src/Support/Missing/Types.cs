@@ -2559,7 +2559,7 @@ public static partial class InvService {
     public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_Bundle>> GetItemBundlesAsync() =>   // InventoryService.cs:237, InventoryService.cs:256
         System.Linq.Enumerable.ToList(await RepositoryServiceRouter.Instance.GetItem_BundleAsync("select * from Item_Bundle"));
     public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Items>> GetItems() =>   // InventoryService.cs:202
-        System.Linq.Enumerable.ToList(await RepositoryServiceRouter.Instance.GetItemsAsyc("select * from Items"));
+        System.Linq.Enumerable.ToList(await RepositoryServiceRouter.Instance.GetItemsAsyc("select * from Items where coalesce(is_deleted, 0) = 0"));
     public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.sales_quicklink>> GetSalesQuickLinksAsync() =>   // InventoryService.cs:272
         System.Linq.Enumerable.ToList(await RepositoryServiceRouter.Instance.Getsales_quicklinkAsync("select * from sales_quicklink"));
     public static async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Unit_type>> GetUnitTypesAsync() =>   // InventoryService.cs:174
