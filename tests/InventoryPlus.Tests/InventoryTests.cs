@@ -68,8 +68,13 @@ namespace InventoryPlus.Tests
         public async Task ItemsLoadRunsPastItsProgressBar()
         {
             // the items' forced load, the first load of the refresh (RefreshAllDatasAsync, whose wait cursor needs WPF) and of
-            // the work order screen's refresh: its progress bar puts up no window without WPF, and the load runs to its end
-            Assert.Null(await Record.ExceptionAsync(() => ServiceFactory.Inventory.LoadAllItemsAsync(true)));
+            // the work order screen's refresh: its progress bar puts up no window without WPF, and the load runs to its end and
+            // lists the company's items (rows written with no delete mark: is_deleted null)
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into Items (Name) values ('Rice'), ('Salt')");
+            NewStartsItemsCache();
+            await ServiceFactory.Inventory.LoadAllItemsAsync(true);
+            Assert.Equal(new[] { "Rice", "Salt" }, ServiceFactory.Inventory.GetAllItems().Select(i => i.Name));
         }
 
         [Fact]
