@@ -2,6 +2,7 @@ using System;
 using System.Data.SQLite;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Threading.Tasks;
 using Business.Data;
 using Dapper;
@@ -55,12 +56,25 @@ namespace InventoryPlus.Tests
             Assert.Equal(2, (await InventoryService.Instance.SearchItemsGroupsAsync(" ", 2)).Count);
         }
 
+        /// <summary>The items' cache as a new start has it, none loaded, so the items' load reads the open company's items
+        /// (the tests' companies share the program's one inventory service).</summary>
+        internal static void NewStartsItemsCache()
+        {
+            var cache = typeof(InventoryService).GetField("cache", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(InventoryService.Instance);
+            cache.GetType().GetProperty("Items").SetValue(cache, null);
+        }
+
         [Fact]
         public async Task ItemsLoadRunsPastItsProgressBar()
         {
             // the items' forced load, the first load of the refresh (RefreshAllDatasAsync, whose wait cursor needs WPF) and of
-            // the work order screen's refresh: its progress bar puts up no window without WPF, and the load runs to its end
-            Assert.Null(await Record.ExceptionAsync(() => ServiceFactory.Inventory.LoadAllItemsAsync(true)));
+            // the work order screen's refresh: its progress bar puts up no window without WPF, and the load runs to its end and
+            // lists the company's items (rows written with no delete mark: is_deleted null)
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into Items (Name) values ('Rice'), ('Salt')");
+            NewStartsItemsCache();
+            await ServiceFactory.Inventory.LoadAllItemsAsync(true);
+            Assert.Equal(new[] { "Rice", "Salt" }, ServiceFactory.Inventory.GetAllItems().Select(i => i.Name));
         }
 
         [Fact]
