@@ -217,15 +217,15 @@ namespace InventoryPlus.Tests
         [Fact]
         public void ItemDeletedOnTheItemsScreenIsDroppedByTheCacheAndLeftOutOfTheNextLoad()
         {
-            // Hammer and Cement added with the screen's save (Save(1)); Hammer picked in the list and deleted as
+            // Spade and Cement added with the screen's save (Save(1)); Spade picked in the list and deleted as
             // btnDelete_Click does: its in-use check (no invoice line), then Save(3); each save ends in the items' WPF cache
             var vm = ViewModelFactory.GetItemDetailsViewModel();
-            vm.SelectedItem = new Items { TaxationType = 1, ItemName = "Hammer" };
+            vm.SelectedItem = new Items { TaxationType = 1, ItemName = "Spade" };
             Assert.Throws<FileNotFoundException>(() => vm.Save(1));
-            long hammer = vm.SelectedItem.ID;
+            long spade = vm.SelectedItem.ID;
             vm.SelectedItem = new Items { TaxationType = 1, ItemName = "Cement" };
             Assert.Throws<FileNotFoundException>(() => vm.Save(1));
-            vm.SelectedItem = BranchSqlHelper.Instance.GetItem(hammer);
+            vm.SelectedItem = BranchSqlHelper.Instance.GetItem(spade);
             vm.IsItemExistInInvoice(vm.SelectedItem.ItemId, out long purchase, out long sales, out long workOrder);
             Assert.Equal((0L, 0L, 0L), (purchase, sales, workOrder));
             Assert.Throws<FileNotFoundException>(() => vm.Save((int)StatusTypes.Delete));
@@ -237,7 +237,7 @@ namespace InventoryPlus.Tests
             ServiceFactory.Inventory.LoadAllItemsAsync().Wait();
             var listed = ServiceFactory.Inventory.GetAllItems().Select(i => i.Name).ToList();
             Assert.Contains("Cement", listed);
-            Assert.DoesNotContain("Hammer", listed);
+            Assert.DoesNotContain("Spade", listed);
         }
 
         [Fact]
