@@ -1,5 +1,8 @@
+using System;
 using System.Collections.ObjectModel;
+using System.IO;
 using System.Linq;
+using System.Threading;
 using Business.Data;
 using Dapper;
 using InventoryPlus.Library;
@@ -47,19 +50,20 @@ namespace InventoryPlus.Tests
         [Fact]
         public void ItemPickedWithF7OnAPurchaseLineIsFoundByTheLinesItem()
         {
-            var nails = new Items { Name = "Nails" };
-            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
-                nails.ID = connection.Insert<long, Items>(nails);
-            // an item's save adds the saved item to the items' cache on the WPF dispatcher (Mono has none), as AddItemToCache
-            // does; the tests' companies share one cache
-            var cached = ServiceFactory.Inventory.GetAllItems();
-            foreach (var stale in cached.Where(i => i.ID == nails.ID).ToList())
-                cached.Remove(stale);
-            cached.Add(nails);
-            ServiceFactory.Inventory.InvalidateItemsByIdCache();
+            var principal = new CustomPrincipal();
+            Thread.CurrentPrincipal = principal;
+            principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator,AddNewItem");
+            // New, a name and the items screen's save (Save(1)), which ends in the items' WPF cache
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            vm.SelectedItem = new Items { TaxationType = 1, ItemName = "Nails" };
+            Assert.Throws<FileNotFoundException>(() => vm.Save(1));
+            // the items' cache released as the company switch releases it (ClearAllCaches), then the items' load of start-up
+            // (LoadInitialData)
+            ServiceFactory.Inventory.ClearCache();
+            ServiceFactory.Inventory.LoadAllItemsAsync().Wait();
 
             // F7 (Purchase.4.xaml.cs): the pick written to the line, then FindItemForInvoice's lookup of a line with no barcode
-            var line = new Purchase_invoice { rtl_item_cd = nails.ID };
+            var line = new Purchase_invoice { rtl_item_cd = vm.SelectedItem.ID };
             Assert.Equal("Nails", ServiceFactory.Inventory.GetItemById(line.item_id)?.Name);
         }
 

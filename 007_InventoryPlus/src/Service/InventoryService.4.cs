@@ -300,7 +300,8 @@ namespace InventoryPlus.Service
 
             public void ReleaseCollections()
             {
-                Items?.Clear();
+                // Items is dropped, so the next load reads the items of the company then open.
+                Items = null;
                 FilteredItems?.Clear();
                 ItemBundleCollection?.Clear();
                 QuickLinks?.Clear();
