@@ -2,7 +2,6 @@ using System;
 using System.Data.SQLite;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Threading.Tasks;
 using Business.Data;
 using Dapper;
@@ -56,14 +55,6 @@ namespace InventoryPlus.Tests
             Assert.Equal(2, (await InventoryService.Instance.SearchItemsGroupsAsync(" ", 2)).Count);
         }
 
-        /// <summary>The items' cache as a new start has it, none loaded, so the items' load reads the open company's items
-        /// (the tests' companies share the program's one inventory service).</summary>
-        internal static void NewStartsItemsCache()
-        {
-            var cache = typeof(InventoryService).GetField("cache", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(InventoryService.Instance);
-            cache.GetType().GetProperty("Items").SetValue(cache, null);
-        }
-
         [Fact]
         public async Task ItemsLoadRunsPastItsProgressBar()
         {
@@ -72,7 +63,7 @@ namespace InventoryPlus.Tests
             // lists the company's items (rows written with no delete mark: is_deleted null)
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 connection.Execute("insert into Items (Name) values ('Rice'), ('Salt')");
-            NewStartsItemsCache();
+            ServiceFactory.Inventory.ClearCache();
             await ServiceFactory.Inventory.LoadAllItemsAsync(true);
             Assert.Equal(new[] { "Rice", "Salt" }, ServiceFactory.Inventory.GetAllItems().Select(i => i.Name));
         }

@@ -232,8 +232,9 @@ namespace InventoryPlus.Tests
             // the delete's cache step (UpdateItemInCache) drops an item it reads as deleted (is_deleted)
             Assert.True(vm.SelectedItem.is_deleted);
 
-            // a new start's items' load (LoadAllItemsAsync, which reads InvService.GetItems into the empty cache)
-            InventoryTests.NewStartsItemsCache();
+            // the items' cache released as the company switch releases it (ClearAllCaches), then start-up's items' load
+            // (LoadAllItemsAsync, which reads InvService.GetItems into the empty cache)
+            ServiceFactory.Inventory.ClearCache();
             ServiceFactory.Inventory.LoadAllItemsAsync().Wait();
             var listed = ServiceFactory.Inventory.GetAllItems().Select(i => i.Name).ToList();
             Assert.Contains("Cement", listed);
