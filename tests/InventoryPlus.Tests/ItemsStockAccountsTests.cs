@@ -147,26 +147,25 @@ namespace InventoryPlus.Tests
         [Fact]
         public void ItemsArePickedWithTheirRates()
         {
-            // a price category (as the settings' price screen saves one), the items screen refreshed (RefreshData's onLoad), then
-            // each item picked, its rate entered in the screen's rate list (ItemRates; its first row is the rate a sale takes)
+            // the items screen refreshed (RefreshData's onLoad), then each item picked, its rate entered in the screen's rate
+            // list (ItemRates, a row per price list: its first row, a new company's price list 1, is the rate a sale takes)
             // and the item updated (Save(2)); the save ends in the items' WPF cache, which Mono cannot load
-            var settings = ViewModelFactory.GetSettingsViewModel();
-            settings.SelectedPriceInformations = new Price_Informations { Name = "Retail", PriceName = "Retail" };
-            settings.SavePriceInformationMaster(1);
             var vm = ViewModelFactory.GetItemDetailsViewModel();
             vm.onLoad();
+            Assert.Equal("Retail", vm.PriceInformationsColl.First().Name);
             foreach (var (item, rate) in new[] { (Rice, 100m), (Salt, 50m) })
             {
                 vm.SelectedItem = BranchSqlHelper.Instance.GetItem(item);
                 vm.SelectedItem.ItemRates.First().Rate = rate;
                 Assert.Throws<FileNotFoundException>(() => vm.Save(2));
             }
-            // a pick on the sale, the work order or a purchase line reads the item by its id; the sale's line its rate
-            // (SalesViewModel.RefreshSellingRate)
+            // a pick on the sale, the work order or a purchase line reads the item by its id, its rate stored under price
+            // list 1; the sale's line its rate (SalesViewModel.RefreshSellingRate)
             foreach (var (id, name, rate) in new[] { (Rice, "Rice", 100m), (Salt, "Salt", 50m) })
             {
                 var item = RepositoryServiceRouter.Instance.GetItemById(id);
                 Assert.Equal(name, item.Name);
+                Assert.Equal(1, item.Item_Rates.Single(r => r.Rate == rate).PriceId);
                 Assert.Equal(rate, RepositoryServiceRouter.Instance.GetItemRate(item, 0).selling_rate);
             }
             Assert.Equal(new[] { "Rice", "Salt" }, RepositoryServiceRouter.Instance.GetItemByIds(new[] { Rice, Salt }).Select(i => i.Name));
