@@ -12,7 +12,7 @@ namespace Business.Data
         public float Conversion_factor { get; set; }
         public long? CreatedBy { get; set; }
         public DateTime? CreatedDate { get; set; }
-        // the unit's deleted mark (IsDeleted, which the unit cache and the units' load go by) under the name the units window's Delete sets
+        /// <summary>The unit's delete mark as the units window's Delete sets it (DelMark): IsDeleted, which the unit cache and the units' load go by.</summary>
         [Dapper.NotMapped] public bool DelMark { get => IsDeleted; set => IsDeleted = value; }
         public string Description { get; set; }
         public float Factor { get; set; }
