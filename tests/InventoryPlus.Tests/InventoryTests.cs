@@ -60,7 +60,8 @@ namespace InventoryPlus.Tests
         {
             // the items' forced load, the first load of the refresh (RefreshAllDatasAsync, whose wait cursor needs WPF) and of
             // the work order screen's refresh: its progress bar puts up no window without WPF, and the load runs to its end and
-            // lists the company's items (rows written with no delete mark: is_deleted null)
+            // lists the company's items (rows written with no delete mark: is_deleted null) once the items' cache is released
+            // as a company switch releases it (ClearAllCaches)
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 connection.Execute("insert into Items (Name) values ('Rice'), ('Salt')");
             ServiceFactory.Inventory.ClearCache();
