@@ -15,8 +15,9 @@ partial class Globals {
         public string BROKERAGE_LABEL { get; set; }
         public string company_name { get; set; }
     }
-    public static dynamic FYEndDate { get; set; }   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
-    public static dynamic FYStartDate { get; set; }   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
+    // the open company's financial year: its first day (the company's fiscal_year) and its last
+    public static System.DateTime FYEndDate => Mtx.getLastFyDate();   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
+    public static System.DateTime FYStartDate => Global.CurrentCompany.FiscalYearStart;   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
     public static string SelectedBranch { get; set; }   // MainViewModel.cs:180, MainViewModel.cs:208
     public static dynamic SelectedDbLibrary { get; set; }   // MainViewModel.cs:180, MainViewModel.cs:180
     public static dynamic StockBookUser { get; set; }   // StockbookViewModel.cs:53

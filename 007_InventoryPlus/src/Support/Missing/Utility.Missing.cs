@@ -124,7 +124,8 @@ partial class Utility {
     public string GetExceptionDetails(System.Exception ex) => ex?.ToString();   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
     public static string GetExceptionMessage(System.Exception ex) => ex?.Message;   // BackupManager.cs:124, BackupManager.cs:129, BackupManager.cs:134
     public dynamic GetFinancialYearTitle(System.DateTime dateTime, System.DateTime dateTime2) => default;   // FinancialYearWizard.xaml.cs:124, FinancialYearWizard.xaml.cs:130, FinancialYearWizard.xaml.cs:217
-    public string GetFYName(dynamic fYStartDate, dynamic fYEndDate) => default;   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
+    // a financial year's name: the years it starts and ends in, e.g. "2024-2025"
+    public string GetFYName(System.DateTime fYStartDate, System.DateTime fYEndDate) => fYStartDate.Year + "-" + fYEndDate.Year;   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
     public long GetHeadBranchId(Business.Data.Heads item) => default;   // FinancialYearWizard.xaml.cs:582, FinancialYearWizard.xaml.cs:1046
     public System.Net.Http.HttpClient GetHttpClient() => new System.Net.Http.HttpClient();   // MainWindow.2.xaml.cs:282
     public System.Collections.Generic.List<Business.Data.Reports_Info> GetInvoices(int reportType) => Get_PrintReport_Info(reportType);   // EstimationViewModel.cs:395
