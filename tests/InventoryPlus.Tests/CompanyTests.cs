@@ -68,6 +68,15 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void TheFinancialYearListNamesTheCompanysYear()
+        {
+            // as the main window fills its year switcher after the sign-in (LoginWindow_Closed)
+            var main = ViewModelFactory.GetMainViewModel();
+            main.LoadAllFyColection();
+            Assert.Equal("2024-2025", main.FinancialYearColl.Single().FYName);
+        }
+
+        [Fact]
         public void AdminSavesAUserWithARoleWhoThenSignsIn()
         {
             Assert.True(SignIn("admin", "admin").IsAdmin);
