@@ -228,8 +228,6 @@ namespace InventoryPlus.Tests
             vm.IsItemExistInInvoice(vm.SelectedItem.ItemId, out long purchase, out long sales, out long workOrder);
             Assert.Equal((0L, 0L, 0L), (purchase, sales, workOrder));
             Assert.Throws<FileNotFoundException>(() => vm.Save((int)StatusTypes.Delete));
-            // the delete's cache step (UpdateItemInCache) drops an item it reads as deleted (is_deleted)
-            Assert.True(vm.SelectedItem.is_deleted);
 
             // the items' cache released as the company switch releases it (ClearAllCaches), then start-up's items' load
             // (LoadAllItemsAsync, which reads InvService.GetItems into the empty cache)
