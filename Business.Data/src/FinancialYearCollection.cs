@@ -8,7 +8,8 @@ namespace Business.Data
     public partial class FinancialYearCollection
     {
         public string FYName { get; set; }
-        public string FYPeriod { get; set; }
+        // the year switcher shows and the year switch reads its name as FYPeriod
+        public string FYPeriod { get => FYName; set => FYName = value; }
         public string FileName { get; set; }
         public bool IsCurrent { get; set; }
         public bool IsFyClosed { get; set; }

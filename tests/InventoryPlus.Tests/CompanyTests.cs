@@ -68,12 +68,15 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
-        public void TheFinancialYearListNamesTheCompanysYear()
+        public void TheFinancialYearListAndTheTitleNameTheCompanysYear()
         {
             // as the main window fills its year switcher after the sign-in (LoginWindow_Closed)
             var main = ViewModelFactory.GetMainViewModel();
             main.LoadAllFyColection();
-            Assert.Equal("2024-2025", main.FinancialYearColl.Single().FYName);
+            Assert.Equal("2024-2025", main.FinancialYearColl.Single().FYPeriod);
+            main.RefreshCompanyDetails();
+            Assert.StartsWith("Acme Traders", main.CompanyName);
+            Assert.EndsWith("2024-2025", main.CompanyName);
         }
 
         [Fact]

@@ -5,7 +5,8 @@
 partial class Globals {
     public static CompanyDetailsGroup CompanyDetails { get; set; } = new CompanyDetailsGroup();   // MainViewModel.cs:193, MainViewModel.cs:229, MainViewModel.cs:238
     public partial class CompanyDetailsGroup {
-        public string CompanyName { get; set; }
+        // the open company's name, which the main window's title starts with
+        public string CompanyName => Global.CurrentCompany.CompanyName;
         public string NextFYFile { get; set; }
         public string PreviousFYFile { get; set; }
     }
