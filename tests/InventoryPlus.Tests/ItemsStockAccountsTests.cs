@@ -284,7 +284,6 @@ namespace InventoryPlus.Tests
             }
             // the group cache reloaded, then the group chosen in ItemsBulkUpdate's lists (its view model's ItemsGroups, by ID)
             InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
-            ServiceFactory.Inventory.GetItemsGroups();
             var vm = ViewModelFactory.GetItemDetailsViewModel();
             long spices = vm.ItemsGroups.Single(g => g.GroupName == "Spices").ID;
             vm.UpdateTax(spices, 40);
@@ -339,6 +338,34 @@ namespace InventoryPlus.Tests
             Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Delete));
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 Assert.Equal(("Hand tools", true), connection.QuerySingle<(string, bool)>("select GroupName, IsDeleted from Item_groups where Item_groups_ID = @id", new { id }));
+        }
+
+        [Fact]
+        public void GroupsSavedAreListedOnTheItemsScreenAfterANewStartAndAnItemIsSavedWithOneOfThem()
+        {
+            // two groups saved, then a new start with the groups window not opened: the caches empty as a new process has
+            // them (the company switch's ClearCache; the lists the service caches by name, which ClearCache leaves, new) and
+            // start-up's loads
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                foreach (var name in new[] { "Pulses", "Flours" })
+                    connection.Insert<long, Item_groups>(new Item_groups { GroupName = name, group_name = name });
+            ServiceFactory.Inventory.ClearCache();
+            typeof(InventoryService).GetFields(System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                .Single(f => f.FieldType == typeof(InventoryService.DbCache)).SetValue(InventoryService.Instance, new InventoryService.DbCache());
+            NewStartsLoads();
+
+            // the items screen's group box (ItemsGroups by GroupId); btnSave_Click reads the picked group (GetItemsGroupById)
+            // from the group cache that start-up's group load fills once the items' load is done (LoadInitialData does not
+            // wait for it)
+            var vm = ViewModelFactory.GetItemDetailsViewModel();
+            long pulses = vm.ItemsGroups.Single(g => g.GroupName == "Pulses").GroupId;
+            Assert.Contains(vm.ItemsGroups, g => g.GroupName == "Flours");
+            Assert.True(SpinWait.SpinUntil(() => ServiceFactory.Inventory.TotalItemsGroupsCount > 0, TimeSpan.FromSeconds(10)));
+            Assert.Equal("Pulses", ServiceFactory.Inventory.GetItemsGroupById(pulses).GroupName);
+            // the save (it ends in the items' WPF cache, which Mono cannot load) stores the picked group
+            vm.SelectedItem = new Items { TaxationType = 1, ItemName = "Lentils", ItemGroupId = pulses };
+            Assert.Throws<FileNotFoundException>(() => vm.Save(1));
+            Assert.Equal(pulses, RepositoryServiceRouter.Instance.QueryItemsAsyc("select * from Items where Name = 'Lentils'").Result.Single().Group_id);
         }
 
         [Fact]

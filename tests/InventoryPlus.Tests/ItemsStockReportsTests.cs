@@ -35,7 +35,6 @@ namespace InventoryPlus.Tests
                     unit.UnitTypeID = RepositoryServiceRouter.Instance.SaveUnitType(false, "", unit, "");
             }
             InventoryService.Instance.LoadItemGroupsDataAsync(true, default).Wait();
-            ServiceFactory.Inventory.GetItemsGroups();
         }
 
         private long SaveItem(string name, Item_groups group, Unit_type unit)

@@ -37,8 +37,11 @@ partial class PropertySettings {
         public bool EnableStockJournal { get; set; }
     }
     public static bool IsClientInfoActive(Business.Data.InvPlusClientsInfo s) => s.IsActive;   // AppStartup.2.cs:162, AppStartup.2.cs:301
-    // the item groups the item screens offer (the inventory service's list), unless a list was set
-    public System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> ItemsGroups { get => itemsGroups ?? InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupsCollection(); set => itemsGroups = value; }
+    // the item groups the item screens offer (the inventory service's collection, a copy of its list: the list is read
+    // first, as the groups window reads it, so it is there after a new start), unless a list was set
+    public System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> ItemsGroups {
+        get { if (itemsGroups != null) return itemsGroups; InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroups(); return InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupsCollection(); }
+        set => itemsGroups = value; }
     private System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> itemsGroups;   // ItemDetailsViewModel.cs:47, ItemDetailsViewModel.cs:71
     public bool Parse_enableMRP(dynamic enableMRP) => default;   // ItemDetailsViewModel.cs:41
     public object PriceFromStockLevel { get; set; }   // ItemDetailsViewModel.cs:705, ItemDetailsViewModel.cs:709
