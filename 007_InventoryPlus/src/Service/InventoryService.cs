@@ -80,6 +80,8 @@ namespace InventoryPlus.Service
             // keep serving items from the cleared collections.
             InvalidateItemsByIdCache();
             cache.ReleaseCollections();
+            // The lists cached by name go too, so the next read is of the company then open.
+            _dbCache.Clear();
 
             logger.Debug("InventoryService cache cleared");
         }

@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.Service.InventoryService   sites: 
 namespace InventoryPlus.Service {
 partial class InventoryService {
-    internal DbCache _dbCache { get; } = new DbCache();   // InventoryService.2.cs:27, InventoryService.2.cs:42, InventoryService.2.cs:53
+    internal DbCache _dbCache { get; } = new DbCache();   // InventoryService.2.cs:27, InventoryService.2.cs:42, InventoryService.2.cs:53, InventoryService.cs:83
     // lists cached by name; an entry made before the given time stamp (the last refresh of the store) is made again
     internal sealed class DbCache {
         private readonly System.Collections.Concurrent.ConcurrentDictionary<string, System.Tuple<object, System.DateTime>> entries =
@@ -17,6 +17,7 @@ partial class InventoryService {
             return value;
         }
         public T Get<T>(string key) => entries.TryGetValue(key, out var entry) && entry.Item1 is T value ? value : default;
+        public void Clear() => entries.Clear();
     }
     internal System.Threading.SemaphoreSlim _lockObject { get; } = new System.Threading.SemaphoreSlim(1, 1);   // InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
     public dynamic CreateStockRegisterLedger() => default;   // MaterialInRegister.xaml.cs:212
