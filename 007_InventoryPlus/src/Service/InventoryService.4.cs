@@ -300,11 +300,11 @@ namespace InventoryPlus.Service
 
             public void ReleaseCollections()
             {
-                // Items is dropped, so the next load reads the items of the company then open.
+                // Items and QuickLinks are dropped, so the next load reads those of the company then open.
                 Items = null;
                 FilteredItems?.Clear();
                 ItemBundleCollection?.Clear();
-                QuickLinks?.Clear();
+                QuickLinks = null;
                 ItemsGroups?.Clear();
                 UnitType?.Clear();
                 // UomItems is an IEnumerable with no Clear, so it is dropped instead.
