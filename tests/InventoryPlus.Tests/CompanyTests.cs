@@ -157,6 +157,50 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void AnotherCompanyOpenedListsItsOwnUnitsGroupsAndQuickLinksAndThisOnesAgainWhenReopened()
+        {
+            SignIn("admin", "admin");
+            // this company: a unit and a group saved as their windows save them (each save ends in its cache's update on
+            // the WPF dispatcher, which Mono does not have), a quick link written by the quick-link window's save (a new
+            // link has no window of its own), then the lists read, so they are cached; Litre, as another test adds Kg
+            var units = new UnitViewModel();
+            units.OnLoadUnitType();
+            units.SelectedUnitItem = new Unit_type { Conversion_factor = 0.0f, Name = "Litre", Symble = "", Visible = false };
+            Assert.Throws<FileNotFoundException>(() => units.SaveUnit((int)UpdateTypeEnum.Add));
+            units.OnLoadUnitType();
+            var groups = new ItemsGroupsViewModel { SelectedGroupItem = new Item_groups { GroupName = "Tools" } };
+            Assert.ThrowsAny<Exception>(() => groups.SaveGroup((int)DataState.Add));
+            new SalesQuickLinkModel { SelectedSalesQuicklink = new sales_quicklink { Account_GUID = "a-1", Name = "Rice", QuicklinkId = 1 } }.Save(DBAction.Upd);
+            // the units of the items screen and the sale, the groups, the sale's quick links
+            Func<(string, string, string)> lists = () => (string.Join(", ", ServiceFactory.Inventory.GetUnitType(false).Select(u => u.Name)),
+                string.Join(", ", ServiceFactory.Inventory.GetItemsGroups().Select(g => g.GroupName)),
+                string.Join(", ", ServiceFactory.Inventory.GetSalesQuicklinks().Select(q => q.Name)));
+            lists();
+
+            // another company opened as Open Company and New Company open it: the inventory cache released as their
+            // ViewModelFactory.Cleanup releases it (ClearAllCaches; the rest needs WPF), the file, the master data load;
+            // it gets a quick link of its own; then this company opened again the same way
+            string a = InvPlusDbHelper.Instance.LastDatabasenameUsed;
+            ServiceFactory.Inventory.ClearCache();
+            var b = new NewCompany();
+            try
+            {
+                new SalesQuickLinkModel { SelectedSalesQuicklink = new sales_quicklink { Account_GUID = "b-1", Name = "Salt", QuicklinkId = 1 } }.Save(DBAction.Upd);
+                Assert.Equal(("Nos", "", "Salt"), lists());
+            }
+            finally
+            {
+                ServiceFactory.Inventory.ClearCache();
+                InvPlusDbHelper.Instance.LastDatabasenameUsed = a;
+                ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
+                b.Dispose();
+            }
+            var (unitsOfA, groupsOfA, quickLinksOfA) = lists();
+            Assert.Contains("Litre", unitsOfA);
+            Assert.Equal(("Tools", "Rice"), (groupsOfA, quickLinksOfA));
+        }
+
+        [Fact]
         public void TwoItemsAreSavedWithTheirRatesAndTheConnectionStaysOpen()
         {
             SignIn("admin", "admin");
