@@ -342,14 +342,11 @@ namespace InventoryPlus.Tests
         public void GroupsSavedAreListedOnTheItemsScreenAfterANewStartAndAnItemIsSavedWithOneOfThem()
         {
             // two groups saved, then a new start with the groups window not opened: the caches empty as a new process has
-            // them (the company switch's ClearCache; the lists the service caches by name, which ClearCache leaves, new) and
-            // start-up's loads
+            // them (the company switch's ClearCache) and start-up's loads
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
                 foreach (var name in new[] { "Pulses", "Flours" })
                     connection.Insert<long, Item_groups>(new Item_groups { GroupName = name, group_name = name });
             ServiceFactory.Inventory.ClearCache();
-            typeof(InventoryService).GetFields(System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
-                .Single(f => f.FieldType == typeof(InventoryService.DbCache)).SetValue(InventoryService.Instance, new InventoryService.DbCache());
             NewStartsLoads();
 
             // the items screen's group box (ItemsGroups by GroupId); btnSave_Click reads the picked group (GetItemsGroupById)
