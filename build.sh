@@ -20,9 +20,10 @@ fi
 # 3. Test, on a display of our own. xvfb-run -a starts Xvfb on a free display and runs the tests once the server
 #    has signalled that it is ready; Xvfb's messages go to $XERR. Its -a runs the command even when no try started a
 #    server, so the tests begin only where the display's lock file shows a server; else Xvfb's last message is shown
-#    and counted as a failure. The tests start the stand-in servers they need themselves.
+#    and counted as a failure. The tests start the stand-in servers they need themselves. -noreset keeps the server
+#    from resetting each time its last client leaves, which refuses a program that connects meanwhile.
 LOG=$(mktemp); XERR=$(mktemp)
-timeout -k 30 60m xvfb-run -a -e "$XERR" -s "-screen 0 1280x1024x24 -nolisten tcp" bash -c \
+timeout -k 30 60m xvfb-run -a -e "$XERR" -s "-screen 0 1280x1024x24 -nolisten tcp -noreset" bash -c \
   '[ -e "/tmp/.X${DISPLAY#:}-lock" ] || { tail -n 5 "$1"; echo "Xvfb failed to start"; exit 1; }
    dotnet test Enterprise.sln --no-build -v q -nologo' _ "$XERR" 2>&1 | tee "$LOG"
 passed=$(grep -oE 'Passed: +[0-9]+,' "$LOG" | awk '{s+=$2} END {print s+0}')
