@@ -19,9 +19,9 @@ namespace InventoryPlus.Library
     {
         public string LoadFileContent(string filename)
         {
-            filename = Path.Combine(@"D:\WelteNia\documents\TelmeVo\Auto Backup\Source Code\InventoryPlus_New\Properties\Reports", 
+            filename = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Properties", "Reports", 
                                              filename.Split('\\').Last()).Replace("Reports/", "");
-            return File.ReadAllText(Path.Combine(@"D:\WelteNia\documents\TelmeVo\Auto Backup\Source Code\InventoryPlus_New\Properties\Reports", 
+            return File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Properties", "Reports", 
                                               filename + ".txt"));
         }
 
