@@ -12,11 +12,11 @@ namespace InventoryPlus.Service
     {
         #region Public Methods
 
-        public Task<IEnumerable<Payment_mode>> GetPaymentModeAsync(string selectQuery)
+        public async Task<IEnumerable<Payment_mode>> GetPaymentModeAsync(string selectQuery)
         {
             using (var db = DataAccess.INVENTORYPLUS_DBDataAccess.GetOpenConnection())
             {
-                return Dapper.SqlMapper.QueryAsync<Payment_mode>(db, selectQuery);
+                return await Dapper.SqlMapper.QueryAsync<Payment_mode>(db, selectQuery);
             }
         }
 
@@ -267,8 +267,8 @@ namespace InventoryPlus.Service
                                $" '{Business.Data.Helper.EscapeSqlString(ProtectedSettings.Settings.HostUser)}'," +
                                 $" '{Business.Data.Helper.EscapeSqlString(ProtectedSettings.Settings.HostUser)}' ," +
                                 $" '{(int)Constants.Active.Yes}'," +
-                                $" '{Business.Data.Helper.EscapeSqlString(descrition)}'," +
-                                $" {(int)Constants.TransactionAdditional.None}" +
+                                $" {(int)Constants.TransactionAdditional.None}," +
+                                $" '{Business.Data.Helper.EscapeSqlString(descrition)}'" +
                             $" ); SELECT last_insert_rowid();;"
                         );
                     }
