@@ -16,6 +16,7 @@ namespace InventoryPlus.Views.Accounts
     {
        private static Logger log = LogManager.GetCurrentClassLogger();
        public string UnpackFileLocation;
+       private Business.Data.BackupRestoreDetails verifiedRow;
         public InventoryPlus.ViewModel.SettingsViewModel Vm { get; private set; }
 
         public RestoreBackup()
@@ -139,6 +140,7 @@ namespace InventoryPlus.Views.Accounts
                 // Restore stays disabled until the chosen backup passes its check, so a failed or
                 // thrown check leaves it off.
                 btnRestore.IsEnabled = false;
+                verifiedRow = rowData;
                 if (InvPlusDbHelper.Instance.TypeOfBackup == DataBaseType.CSV)
                 {
                     backup = string.Empty;
@@ -243,7 +245,7 @@ namespace InventoryPlus.Views.Accounts
                 dbHelper.ClearLoadedReport();
                 Business.Data.BackupRestoreDetails rw = grdCompany.GetFocusedRow() as Business.Data.BackupRestoreDetails;
 
-                if (rw == null)
+                if (rw == null || rw != verifiedRow)
                 {
                     MessageBox.Show(InventoryPlus.Resources.Resources.MustSelectFile, InventoryPlus.Resources.Resources.FileSelectionRequired, MessageBoxButton.OK, MessageBoxImage.Information);
                     return;
