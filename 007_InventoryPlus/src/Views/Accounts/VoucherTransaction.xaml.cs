@@ -61,12 +61,19 @@ namespace InventoryPlus.Views.Accounts
 
             searchDesc += VoucherType;
             // The date clause is appended straight after a PATTERN separator with no AND, unlike
-            // the head and bill-number clauses below. It dereferences both dates with .Value, so
-            // both pickers need a date when By Date is checked.
+            // the head and bill-number clauses below. It reads both dates, so By Date with an empty
+            // picker warns and loads nothing.
             if (chkByDate.IsChecked())
+            {
+                if (txtFromDate.GetDate() == null || txtToDate.GetDate() == null)
+                {
+                    MsgBoxHelper.MsgBoxWarn("No Dates selected");
+                    return;
+                }
                 searchDesc += Constants.PATTERN +
                               SqlHelpers.BetweenClause("vm.vchrDate", txtFromDate.GetDate().Value,
                                   txtToDate.GetDate().Value);
+            }
 
 
             if (chkByHeads.IsChecked())
