@@ -83,6 +83,7 @@ namespace InventoryPlus.Views
             Vm.SaveSystemParameter();
 
             System.Windows.MessageBox.Show(ShowMessage("Thanks for applying new settings. Application will be closed now."), QuestionMessage, MessageBoxButton.OK, MessageBoxImage.Information);
+            System.Windows.Application.Current.Shutdown();
         }
 
         private void btnClose_Click(object sender, RoutedEventArgs e)
