@@ -51,8 +51,8 @@ namespace InventoryPlus.Views
             moreinfo = StaticHolder453.aceu(StaticHolder452.aces(AppDirectoryProvider.zkg(), ResourceTable.GetString(53924)));
             moreinfo = CommandBuilder.znw(moreinfo, ResourceTable.GetString(53919), FormatValue(txtLabelWidth.Value));
             moreinfo = CommandBuilder.znw(moreinfo, ResourceTable.GetString(53836), FormatValue(txtLabelHeight.Value));
-            moreinfo = CommandBuilder.znw(moreinfo, ResourceTable.GetString(53836), FormatValue(txtVerticalPitch.Value));
-            moreinfo = CommandBuilder.znw(moreinfo, ResourceTable.GetString(53920), FormatValue(txtLabelHeight.Value));
+            moreinfo = CommandBuilder.znw(moreinfo, ResourceTable.GetString(53836), FormatValue(txtLabelHeight.Value));
+            moreinfo = CommandBuilder.znw(moreinfo, ResourceTable.GetString(53920), FormatValue(txtVerticalPitch.Value));
             // This value is the product of the horizontal pitch and the label width, not the pitch
             // alone.
             moreinfo = CommandBuilder.znw(moreinfo, ResourceTable.GetString(53914), FormatValue((txtHorizontalPitch.Value * txtLabelWidth.Value)));
