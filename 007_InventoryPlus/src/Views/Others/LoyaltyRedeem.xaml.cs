@@ -97,6 +97,10 @@ namespace InventoryPlus.Views.Others
                     {
                         this.txtRedeemAmount.Value = loyaltyBalance * this.txtValue.Value;
                     }
+                    else
+                    {
+                        this.txtRedeemAmount.Value = this.Vm.SelectedSalesHeader.GetLoyaltyRedeemAmount().GetValueOrDefault();
+                    }
 
                     txtRedeemAmount.IsEnabled = true;
 
