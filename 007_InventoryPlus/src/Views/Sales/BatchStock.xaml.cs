@@ -181,7 +181,7 @@ namespace InventoryPlus.Views.Sales
 
             // Converting through a string turns an empty quantity into 0, but text that is not a
             // number throws here.
-            SelectedRow.QtyOut = Convert.ToDecimal(Convert.ToString(txtQty.EditValue));
+            SelectedRow.QtyOut = string.IsNullOrEmpty(Convert.ToString(txtQty.EditValue)) ? 0 : Convert.ToDecimal(Convert.ToString(txtQty.EditValue));
             SelectedRow.PurchaseBatch = txtBatchNo.Text;
             SelectedRow.ExpireDate = txtExpireDate.DateTime;
             SelectedRow.SalesDate = txtBatchDate.DateTime;
