@@ -73,7 +73,7 @@ namespace InventoryPlus.Views.Sales
             string strCriteria = "";
             if (chkByDate.IsChecked == true)
             {
-                strCriteria = " Received_Date between '" + txtFromDate.DateTime + "' and '" + txtToDate.DateTime + "' ";
+                strCriteria = " Received_Date between '" + txtFromDate.DateTime.ConvertToDbString() + "' and '" + txtToDate.DateTime.ConvertToDbString() + "' ";
             }
             if (chkByVendor.IsChecked == true)
             {
