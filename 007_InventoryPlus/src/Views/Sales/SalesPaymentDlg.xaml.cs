@@ -88,7 +88,8 @@ namespace InventoryPlus.Views.Sales
         {
             // Blocks leaving the cell on a new cash sale until the summed payment amounts equal
             // the sale amount; an edit of an existing sale skips this check.
-            if (!Vm.IsEdit && Vm.PaymentType == "Cash" && Vm.SelectedSalesHeader.SalesPaymentDetails.Sum(s => s.Amount ?? 0) != (Vm.SelectedSalesHeader.Amount ?? 0))
+            bool isAmountCell = e.Column != null && e.Column.FieldName == "Amount";
+            if (!Vm.IsEdit && Vm.PaymentType == "Cash" && Vm.SelectedSalesHeader.SalesPaymentDetails.Sum(s => (isAmountCell && ReferenceEquals(s, e.Row)) ? Convert.ToDecimal(e.Value) : (s.Amount ?? 0)) != (Vm.SelectedSalesHeader.Amount ?? 0))
             {
                 e.ErrorContent = "Payment Amount must be equal to Total Vm.Amount.";
                 e.IsValid = false;
