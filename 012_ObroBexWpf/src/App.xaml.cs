@@ -226,6 +226,9 @@ namespace ObroBex.Wpf
 
         private void App_DispatcherUnhandledException(object sender, DispatcherUnhandledExceptionEventArgs e)
         {
+            // An error thrown while a page loads its list would leave the topmost loading window
+            // shown over the alert, so it is hidden first.
+            Genel.LoadingPanelClose();
             string message = $"{e.Exception?.Message}\n\nInner Exception:\n{e.Exception?.InnerException?.Message}";
             JalmevexMessageBox.Alert(message);
 
