@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Sync.SyncObject   sites: 
 namespace InventoryPlus.Sync {
 partial class SyncObject {
-    internal dynamic data { get; set; }   // DBSync.cs:175, DBSyncObject.3.cs:103, DBSyncObject.3.cs:151
+    internal dynamic data { get; set; }   // DBSync.cs:175, DBSyncObject.Upload.cs:103, DBSyncObject.Upload.cs:151
 }
 }

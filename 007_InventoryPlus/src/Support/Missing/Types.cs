@@ -1479,10 +1479,10 @@ public partial class EncodingService {
     public static EncodingService Instance { get; set; } = new EncodingService();
     public string Encode(dynamic arg0) => default;   // AboutUSDlg.xaml.cs:335
 }
-// EncryptionHelper   sites: DBSync.cs:201, DBSync.cs:239, DBSyncObject.3.cs:33
+// EncryptionHelper   sites: DBSync.cs:201, DBSync.cs:239, DBSyncObject.Upload.cs:33
 public partial class EncryptionHelper {
     // the database sync's own files (DBSync writes them, another branch reads them): the text as Base64 of its UTF-8 bytes
-    public static string DecryptSimple(string metaData) => System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(metaData));   // DBSync.cs:201, DBSyncObject.3.cs:33, DBSyncObject.3.cs:70
+    public static string DecryptSimple(string metaData) => System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(metaData));   // DBSync.cs:201, DBSyncObject.Upload.cs:33, DBSyncObject.Upload.cs:70
     public static string EncryptSimple(string data) => System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(data));   // DBSync.cs:239, DBSyncObject.cs:41
 }
 // EndofCalculation   sites: StockbookViewModel.3.cs:39
@@ -2314,7 +2314,7 @@ public static partial class DefaultSettings {
 // InventoryPlus.Library.EncryptionHelper   sites: DBSyncObject.cs:41
 namespace InventoryPlus.Library {
 public static partial class EncryptionHelper {
-    // the same as the sync files' (DBSyncObject.3.cs decrypts the metadata with global::EncryptionHelper.DecryptSimple)
+    // the same as the sync files' (DBSyncObject.Upload.cs decrypts the metadata with global::EncryptionHelper.DecryptSimple)
     public static string EncryptSimple(string data) => global::EncryptionHelper.EncryptSimple(data);   // DBSyncObject.cs:41
 }
 }

@@ -171,7 +171,7 @@ partial class Utility {
             next = System.Math.Max(last + 1, System.DateTime.UtcNow.Ticks);
         } while (System.Threading.Interlocked.CompareExchange(ref lastUniqueIntegerId, next, last) != last);
         return next;
-    }   // DBSyncObject.3.cs:555
+    }   // DBSyncObject.Upload.cs:555
     public static string GetUserNameOrCodeById(string createdby) => default;   // MaterialMovementViewModel.cs:406, MaterialMovementViewModel.cs:446, MaterialMovementViewModel.cs:615
     public static GetUserSettingsGroup GetUserSettings() => new GetUserSettingsGroup();   // MainWindow.5.xaml.cs:216, MainWindow.5.xaml.cs:219
     public partial class GetUserSettingsGroup {
