@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.Library.AccessControlService   sites: 
 namespace InventoryPlus.Library {
 partial class AccessControlService {
-    internal string CompanyId { get; set; }   // Utility.2.cs:32, Utility.2.cs:34
+    internal string CompanyId { get; set; }   // Utility.Reports.cs:32, Utility.Reports.cs:34
     // the signed-in user (this run's principal)
     internal LoggedUserGroup LoggedUser => new LoggedUserGroup { Id = (System.Threading.Thread.CurrentPrincipal as CustomPrincipal)?.UserId ?? 0 };   // HeadsDlg.xaml.cs:153
     public partial class LoggedUserGroup {

@@ -21,6 +21,6 @@ partial interface IInventoryService {
     dynamic GetUnitRow(long arg0);   // PurchaseViewModel.3.cs:53
     bool IsAccountLocked(System.DateTime? voc_date);   // PurchaseViewModel.3.cs:392
     int RecordCount(dynamic arg0);   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:284, PurchaseViewModel.3.cs:369
-    void SaveLayoutInfo(Business.Data.Layout_Info layoutInfo, bool arg1 = default);   // Utility.3.cs:308, Utility.3.cs:319
+    void SaveLayoutInfo(Business.Data.Layout_Info layoutInfo, bool arg1 = default);   // Utility.CustomFields.cs:308, Utility.CustomFields.cs:319
 }
 }

@@ -51,7 +51,7 @@ partial class InventoryService {
     }
     public int RecordCount(dynamic arg0) => default;   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:284, PurchaseViewModel.3.cs:369
     internal System.Threading.Tasks.Task SaveItemsAsync(dynamic items, System.Threading.CancellationToken cancellationToken) => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.8.cs:209, InventoryService.cs:106, InventoryService.cs:111
-    public void SaveLayoutInfo(Business.Data.Layout_Info layoutInfo, bool arg1 = default) { }   // Utility.3.cs:308, Utility.3.cs:319
+    public void SaveLayoutInfo(Business.Data.Layout_Info layoutInfo, bool arg1 = default) { }   // Utility.CustomFields.cs:308, Utility.CustomFields.cs:319
     internal System.Threading.Tasks.Task UpdateItemsUomAsync(System.Collections.ObjectModel.ObservableCollection<Business.Data.Items> items) => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.cs:195, InventoryService.cs:203
 }
 }

@@ -5,7 +5,7 @@
 namespace InventoryPlus {
 partial class LocalResources {
 partial class LabelResources {
-    public static string UserAlertsRenamed => ResourceText.Get("LabelResources.UserAlertsRenamed");   // Utility.6.cs:111
+    public static string UserAlertsRenamed => ResourceText.Get("LabelResources.UserAlertsRenamed");   // Utility.UpdateCheck.cs:111
 }
 }
 }

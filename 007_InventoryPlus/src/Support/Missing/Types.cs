@@ -1,9 +1,9 @@
 // Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
 // and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
-// AccessControlSP   sites: Utility.7.cs:95
+// AccessControlSP   sites: Utility.Refresh.cs:95
 public static partial class AccessControlSP {
-    public static dynamic AccessControl_GetUserTotalSales(int arg0) => default;   // Utility.7.cs:95
+    public static dynamic AccessControl_GetUserTotalSales(int arg0) => default;   // Utility.Refresh.cs:95
 }
 // AccessDataClass   sites: BusinessDataService.cs:210, BusinessDataService.cs:260, BusinessDataService.cs:300
 // the business master lists of the open company database
@@ -73,10 +73,10 @@ public partial class AppConstants {
     // the time of the change, as the company database keeps times
     public string ModifiedDate => System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:61, MainViewModel.cs:69
 }
-// AppConfigHelper   sites: Utility.7.cs:73
+// AppConfigHelper   sites: Utility.Refresh.cs:73
 // the item OnAllItemsChangedTrigger reports after the whole list was reloaded: none in particular
 public static partial class AppConfigHelper {
-    public static Business.Data.Items Instance => null;   // Utility.7.cs:73
+    public static Business.Data.Items Instance => null;   // Utility.Refresh.cs:73
 }
 // AppDB   sites: PurchaseViewModel.11.cs:150
 public static partial class AppDB {
@@ -253,9 +253,9 @@ internal partial class AuthenticatorBase {
     // the parameterless check the users form runs on reset (cast to the base there); its logic is not visible from the caller
     public void Authenticate() { }   // frmUsers.xaml.cs:52
 }
-// AuthorisationPoint   sites: Utility.7.cs:93
+// AuthorisationPoint   sites: Utility.Refresh.cs:93
 public static partial class AuthorisationPoint {
-    public static dynamic RetailBillViewTotalSales { get; set; }   // Utility.7.cs:93
+    public static dynamic RetailBillViewTotalSales { get; set; }   // Utility.Refresh.cs:93
 }
 // BackgroundRunner   sites: MainViewModel.8.cs:155
 public static partial class BackgroundRunner {
@@ -332,9 +332,9 @@ public static partial class BizLogicUtils {
 }
 // BOMType   sites: StockJournal.xaml.cs:458, StockJournal.xaml.cs:470
 public enum BOMType { Produced, Required }
-// Branch   sites: Utility.3.cs:299, Utility.3.cs:335
+// Branch   sites: Utility.CustomFields.cs:299, Utility.CustomFields.cs:335
 public static partial class Branch {
-    public static long ReadFromFile() => default;   // Utility.3.cs:299, Utility.3.cs:335
+    public static long ReadFromFile() => default;   // Utility.CustomFields.cs:299, Utility.CustomFields.cs:335
 }
 // BranchNormalizer   sites: WhatsAppUtility.cs:117, WhatsAppUtility.cs:122, WhatsAppUtility.cs:127
 public static partial class BranchNormalizer {
@@ -871,10 +871,10 @@ public static partial class ConfigurationSetting {
         public dynamic company_id { get; set; }
     }
 }
-// ConfigurationVM   sites: Utility.4.cs:368, Utility.4.cs:368
+// ConfigurationVM   sites: Utility.ItemCodesAndServerTime.cs:368, Utility.ItemCodesAndServerTime.cs:368
 public partial class ConfigurationVM {
     public partial class Config_Js {
-        public void UpdateTimeZone() { }   // Utility.4.cs:369
+        public void UpdateTimeZone() { }   // Utility.ItemCodesAndServerTime.cs:369
     }
 }
 // ConfirmationResources   sites: PhysicalStock.xaml.cs:246, PhysicalStock.xaml.cs:277, PhysicalStock.xaml.cs:280
@@ -1053,7 +1053,7 @@ public partial class CustomizeLabelPage {
 public static partial class CustomMessageBox {
     public static System.Windows.MessageBoxResult Show(object _errMsgSaveLayoutChanges, object _infoQuestionTitle, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage question, System.Windows.MessageBoxResult no = default) => System.Windows.MessageBox.Show(System.Convert.ToString(_errMsgSaveLayoutChanges), System.Convert.ToString(_infoQuestionTitle), yesNo, question, no);   // Purchase.2.xaml.cs:66, Purchase.2.xaml.cs:199, Purchase.2.xaml.cs:229
 }
-// CustomPrincipal   sites: AccessControlService.cs:80, Utility.7.cs:92, Utility.7.cs:92
+// CustomPrincipal   sites: AccessControlService.cs:80, Utility.Refresh.cs:92, Utility.Refresh.cs:92
 // the principal of this run (the app domain's thread principal, set at start in Program.Main): LoginWindow.Login signs the
 // user in with the fields "id; branch; location; user name; email; culture; login time; roles" (roles comma-separated);
 // no role refuses the login (UnauthorizedAccessException, which the login window reports); Logout signs the user out.
@@ -1100,7 +1100,7 @@ public partial class CustomPrincipal : System.Security.Principal.IPrincipal {
         public long Id { get; set; }
         public string Name { get; set; }
     }
-    public UserDetailsGroup UserDetails { get; set; } = new UserDetailsGroup();   // Utility.7.cs:95
+    public UserDetailsGroup UserDetails { get; set; } = new UserDetailsGroup();   // Utility.Refresh.cs:95
     public partial class UserDetailsGroup {
         public dynamic TotalSales { get; set; }
     }
@@ -1115,14 +1115,14 @@ public partial class CustomPrincipal : System.Security.Principal.IPrincipal {
 public static partial class CustomQuery {
     public static dynamic QueryEnd { get; set; }   // InventoryService.8.cs:63
 }
-// CustomToastViewModel   sites: Utility.6.cs:108
+// CustomToastViewModel   sites: Utility.UpdateCheck.cs:108
 public partial class CustomToastViewModel {
-    public System.Windows.Media.SolidColorBrush Background { get; set; }   // Utility.6.cs:114
-    public string Content { get; set; }   // Utility.6.cs:112
-    public dynamic Header { get; set; }   // Utility.6.cs:111
-    public int Height { get; set; }   // Utility.6.cs:110
-    public System.Windows.Media.ImageSource ImageSource { get; set; }   // Utility.6.cs:113
-    public int Width { get; set; }   // Utility.6.cs:109
+    public System.Windows.Media.SolidColorBrush Background { get; set; }   // Utility.UpdateCheck.cs:114
+    public string Content { get; set; }   // Utility.UpdateCheck.cs:112
+    public dynamic Header { get; set; }   // Utility.UpdateCheck.cs:111
+    public int Height { get; set; }   // Utility.UpdateCheck.cs:110
+    public System.Windows.Media.ImageSource ImageSource { get; set; }   // Utility.UpdateCheck.cs:113
+    public int Width { get; set; }   // Utility.UpdateCheck.cs:109
 }
 // CustomTooltip   sites: Home.3.xaml.cs:347, Home.3.xaml.cs:359, Home.3.xaml.cs:394
 public static partial class CustomTooltip {
@@ -1554,11 +1554,11 @@ public partial class epr {
 public partial class ept {
     public static string agpw(Business.Data.Email_Settings settings) => default;   // WhatsAppUtility.cs:206
 }
-// ERPConst   sites: Utility.4.cs:143, Utility.4.cs:144, Utility.4.cs:410
+// ERPConst   sites: Utility.ItemCodesAndServerTime.cs:143, Utility.ItemCodesAndServerTime.cs:144, Utility.ItemCodesAndServerTime.cs:410
 public static partial class ERPConst {
-    public static string autonumQuery { get; set; }   // Utility.4.cs:144
-    public static string autonumUpdateQuery { get; set; }   // Utility.4.cs:143
-    public static dynamic UserDefinedErrMsg { get; set; }   // Utility.4.cs:410
+    public static string autonumQuery { get; set; }   // Utility.ItemCodesAndServerTime.cs:144
+    public static string autonumUpdateQuery { get; set; }   // Utility.ItemCodesAndServerTime.cs:143
+    public static dynamic UserDefinedErrMsg { get; set; }   // Utility.ItemCodesAndServerTime.cs:410
 }
 // ErrorIcon   sites: InventoryService.10.cs:44, InventoryService.10.cs:83, InventoryService.10.cs:118
 public static partial class ErrorIcon {
@@ -1812,9 +1812,9 @@ public static partial class GlobalConfig {
     public static dynamic CompanyId { get; set; }   // StockbookViewModel.cs:197
     public static long LocationId { get; set; }   // StockbookViewModel.cs:189
 }
-// GlobalDataConstants   sites: Utility.3.cs:361, Utility.3.cs:367, Utility.3.cs:367
+// GlobalDataConstants   sites: Utility.CustomFields.cs:361, Utility.CustomFields.cs:367, Utility.CustomFields.cs:367
 public static partial class GlobalDataConstants {
-    public static dynamic VBLINE { get; set; }   // Utility.3.cs:361, Utility.3.cs:367, Utility.3.cs:367
+    public static dynamic VBLINE { get; set; }   // Utility.CustomFields.cs:361, Utility.CustomFields.cs:367, Utility.CustomFields.cs:367
 }
 // GlobalObjects   sites: WorkOrderViewModel.cs:82
 public static partial class GlobalObjects {
@@ -1823,10 +1823,10 @@ public static partial class GlobalObjects {
         public System.Collections.Generic.List<Business.Data.Unit_type> GetUnitType() => default;
     }
 }
-// GlobalProperties   sites: Utility.3.cs:324, Utility.3.cs:329
+// GlobalProperties   sites: Utility.CustomFields.cs:324, Utility.CustomFields.cs:329
 public static partial class GlobalProperties {
     // the open company's system parameters, from the master-data cache (loaded from the database when not cached)
-    public static System.Collections.Generic.List<Business.Data.SystemParameter> SystemParameters => InventoryPlus.Service.ServiceFactory.MasterData.GetSystemParameters();   // Utility.3.cs:324, Utility.3.cs:329
+    public static System.Collections.Generic.List<Business.Data.SystemParameter> SystemParameters => InventoryPlus.Service.ServiceFactory.MasterData.GetSystemParameters();   // Utility.CustomFields.cs:324, Utility.CustomFields.cs:329
 }
 // GlobalResources   sites: StockbookViewModel.3.cs:30
 public partial class GlobalResources {
@@ -2118,10 +2118,10 @@ public static partial class InstanceHolder2652 {
 public static partial class InstanceHolder516 {
     public static string GetTag(Business.Data.Items i) => default;   // InventoryService.5.cs:129
 }
-// InstanceVM   sites: Utility.4.cs:359
+// InstanceVM   sites: Utility.ItemCodesAndServerTime.cs:359
 public partial class InstanceVM {
     public static InstanceVM Instance { get; set; } = new InstanceVM();
-    public vsbGroup vsb { get; set; } = new vsbGroup();   // Utility.4.cs:359
+    public vsbGroup vsb { get; set; } = new vsbGroup();   // Utility.ItemCodesAndServerTime.cs:359
     public partial class vsbGroup {
         public dynamic ConfData { get; set; }
     }
@@ -2651,12 +2651,12 @@ public static partial class LabelProductRepositoryFactory {
         public System.Collections.Generic.Dictionary<long, Business.Data.PaperKindData> PaperKinds { get; set; } = new System.Collections.Generic.Dictionary<long, Business.Data.PaperKindData>();
     }
 }
-// LabelResources   sites: Utility.6.cs:32, Utility.6.cs:74, Utility.6.cs:78
+// LabelResources   sites: Utility.UpdateCheck.cs:32, Utility.UpdateCheck.cs:74, Utility.UpdateCheck.cs:78
 public static partial class LabelResources {
-    public static string AutoUpdateNotificationMessage => ResourceText.Get("LabelResources.AutoUpdateNotificationMessage");   // Utility.6.cs:112
-    public static string ErrorInArchival => ResourceText.Get("LabelResources.ErrorInArchival");   // Utility.6.cs:32
-    public static string ErrorInHttp => ResourceText.Get("LabelResources.ErrorInHttp");   // Utility.6.cs:74
-    public static string ErrorInHttpSendingReceiving => ResourceText.Get("LabelResources.ErrorInHttpSendingReceiving");   // Utility.6.cs:78
+    public static string AutoUpdateNotificationMessage => ResourceText.Get("LabelResources.AutoUpdateNotificationMessage");   // Utility.UpdateCheck.cs:112
+    public static string ErrorInArchival => ResourceText.Get("LabelResources.ErrorInArchival");   // Utility.UpdateCheck.cs:32
+    public static string ErrorInHttp => ResourceText.Get("LabelResources.ErrorInHttp");   // Utility.UpdateCheck.cs:74
+    public static string ErrorInHttpSendingReceiving => ResourceText.Get("LabelResources.ErrorInHttpSendingReceiving");   // Utility.UpdateCheck.cs:78
 }
 // Labels   sites: SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
 public static partial class Labels {
@@ -4177,9 +4177,9 @@ public static partial class StringAppender {
 public static partial class StringBuilderFactory {
     internal static System.Text.StringBuilder aamq() => default;   // NumberToWordsConverter.cs:40
 }
-// StringCipher   sites: Utility.3.cs:367, Utility.3.cs:368
+// StringCipher   sites: Utility.CustomFields.cs:367, Utility.CustomFields.cs:368
 public static partial class StringCipher {
-    public static GetInstanceGroup GetInstance() => new GetInstanceGroup();   // Utility.3.cs:367, Utility.3.cs:368
+    public static GetInstanceGroup GetInstance() => new GetInstanceGroup();   // Utility.CustomFields.cs:367, Utility.CustomFields.cs:368
     public partial class GetInstanceGroup {
         public dynamic ConvertToLocalUSCulture(decimal p0) => default;
         public string StringHash(string p0, string p1) => ResourceText.Get("GetInstanceGroup.StringHash");
@@ -4350,9 +4350,9 @@ public static partial class UnitTypeNameProvider {
     // the unit type's name (the name the inventory service searches unit types by)
     public static string GetName(Business.Data.Unit_type unitType) => unitType?.TypeName;   // InventoryService.3.cs:56, InventoryService.3.cs:61, InventoryService.3.cs:74
 }
-// UnLicense   sites: Utility.2.cs:103
+// UnLicense   sites: Utility.Reports.cs:103
 public partial class UnLicense {
-    public dynamic ShowDialog() => default;   // Utility.2.cs:104
+    public dynamic ShowDialog() => default;   // Utility.Reports.cs:104
 }
 // UomCodeSelector   sites: StockbookViewModel.7.cs:525, StockbookViewModel.7.cs:530, StockbookViewModel.7.cs:535
 public static partial class UomCodeSelector {

@@ -258,7 +258,7 @@ partial class Utility {
     public dynamic UserUUID { get; set; }   // PurchaseViewModel.11.cs:150
     public static dynamic UTCDateTime { get; set; }   // SMSUtility.cs:71, SMSUtility.cs:72
     public bool ValidateCloudUser(dynamic inventoryPlusID) => default;   // MaterialInRegister.xaml.cs:38, MaterialInRegister.xaml.cs:221
-    public void WindowBusy() { }   // Utility.5.cs:255, Utility.5.cs:267
+    public void WindowBusy() { }   // Utility.TrialAndSettings.cs:255, Utility.TrialAndSettings.cs:267
     public static string WorkOrderLabel { get; set; }   // MainViewModel.cs:206
     public string yjb(Business.Data.Heads itmImport, dynamic currentIdentity) => default;   // TradersViewModel.cs:467
     public dynamic yjc(Business.Data.Heads selectedItem) => default;   // TradersViewModel.cs:97, TradersViewModel.cs:283, TradersViewModel.cs:334
