@@ -15,7 +15,7 @@ partial class BusinessDataService {
     public System.Collections.Generic.List<Business.Data.Discount_Items> GetDiscount_Items(string condition) =>   // DiscountViewModel.cs:103
         System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetDiscount_Items("select * from Discount_Items where " + condition));
     public string GetLastCreatedBrokerCode() => default;   // BrokerageViewModel.cs:180
-    public Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId) => default;   // RepositoryService.5.cs:78
+    public Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:78
     internal string InitCachedDiscountCoupon => ResourceText.Get("BusinessDataService.InitCachedDiscountCoupon");   // BusinessDataService.7.cs:97, BusinessDataService.7.cs:103
     // the company database's table prefix, put before the table names of the report queries
     public void InsertTablePrefix() => TablePrefix = InvPlusDbHelper.Instance.TablePrefix;   // StockbookViewModel.6.cs:130

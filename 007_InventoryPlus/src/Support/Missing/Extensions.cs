@@ -32,7 +32,7 @@ internal static partial class MissingExtensions {
     public static decimal ConvertStringToDecimal_Type(this decimal? value) => value ?? 0m;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
     public static decimal ConvertStringToDecimal_Type(this long value) => value;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
     public static string ConvertToString(this System.Text.StringBuilder value) => value?.ToString() ?? string.Empty;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
-    public static int Count(this long value) => default;   // RepositoryService.2.cs:295
+    public static int Count(this long value) => default;   // RepositoryService.ItemsAndPurchases.cs:295
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.3.cs:57, SalesViewModel.3.cs:134, SalesViewModel.3.cs:178
     public static void DebugThis(this NLog.Logger value, string arg0) => value.Debug(arg0);   // AppStartup.3.cs:139, AppStartup.3.cs:149, AppStartup.3.cs:150
     public static string Description(this Business.Data.Constants.SyncModule value) => GetDescriptionOrValue(value);   // LocationsViewModel.cs:455
@@ -90,22 +90,22 @@ internal static partial class MissingExtensions {
     public static void SetIsActive(this Business.Data.SMS_Settings value, bool arg0) { }   // SettingsSMS.xaml.cs:44
     public static void SetPrinterDistanceLeftToRight(this DevExpress.Xpf.PivotGrid.PivotGridControl value, System.Windows.Window arg0) { }   // Dashboard.xaml.cs:403, Dashboard.xaml.cs:408, Dashboard.xaml.cs:413
     public static void SetReportLayoutType(this DevExpress.Xpf.PivotGrid.PivotGridControl value, bool arg0, bool arg1) { }   // Dashboard.xaml.cs:402, Dashboard.xaml.cs:407, Dashboard.xaml.cs:412
-    public static void SqliteTableFix(this System.Data.IDbConnection value) { }   // RepositoryService.4.cs:20, RepositoryService.4.cs:107, RepositoryService.4.cs:184
+    public static void SqliteTableFix(this System.Data.IDbConnection value) { }   // RepositoryService.EstimationsHeadsOrders.cs:20, RepositoryService.EstimationsHeadsOrders.cs:107, RepositoryService.EstimationsHeadsOrders.cs:184
     // the text of an enum value: its [Description], else its name (SettingsViewModel.cs:301, 305, 397)
     public static string StringValueOf(this System.Enum value) => GetDescriptionOrValue(value);
     // the text as a field inside a quoted SQL literal (quotes doubled), as Utility.EscapeQuotes writes it
     public static string ToDbField(this string value) => value?.Replace("'", "''");   // WorkOrderViewModel.cs:660, WorkOrderViewModel.cs:702, WorkOrderViewModel.cs:706
     public static System.Collections.Generic.List<dynamic> ToList(this Business.Data.Item_Bundle value) => default;   // PurchaseOrderAutoGenerate.xaml.cs:550
-    public static System.Collections.Generic.List<dynamic> ToList(this long value) => default;   // RepositoryService.2.cs:262
+    public static System.Collections.Generic.List<dynamic> ToList(this long value) => default;   // RepositoryService.ItemsAndPurchases.cs:262
     public static dynamic ToList<T0>(this System.Collections.Generic.IEnumerable<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.9.cs:47, SalesViewModel.9.cs:74
     public static System.Collections.Generic.List<Business.Data.Sales_invoice> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.8.cs:244
     public static System.Collections.Generic.List<Business.Data.Stock_register> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger> value) => default;   // StockJournalViewModel.cs:211, StockJournalViewModel.cs:231, StockJournalViewModel.cs:301
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> ToListCustomFieldMaster(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // StockJournalViewModel.cs:150, StockJournalViewModel.cs:151
     // the query in SQLite's words on a SQLite company (T-SQL's @@IDENTITY is last_insert_rowid()), else as it is
-    public static string ToSqliteQuery(this string value) =>   // RepositoryService.2.cs:134, RepositoryService.2.cs:146, RepositoryService.2.cs:248
+    public static string ToSqliteQuery(this string value) =>   // RepositoryService.ItemsAndPurchases.cs:134, RepositoryService.ItemsAndPurchases.cs:146, RepositoryService.ItemsAndPurchases.cs:248
         value == null || InvPlusDbHelper.Instance.DatabaseType != Business.Data.Constants.DataBaseType.SQLite ? value
             : System.Text.RegularExpressions.Regex.Replace(value, "@@IDENTITY", "last_insert_rowid()", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
-    public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.7.cs:114
+    public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.BranchesAndReports.cs:114
     public static void UpdateChangeAmount(this Business.Data.Sales_payment value, decimal? total_amount) { }   // SalesEntry.11.xaml.cs:132
     public static string Value(this Business.Data.Constants.InventoryType value) => GetDescriptionOrValue(value);   // Utility.cs:275
     public static System.Collections.Generic.List<dynamic> Where(this Business.Data.MasterDataSet value, System.Func<dynamic,dynamic> arg0) => default;   // Utility.Reports.cs:134

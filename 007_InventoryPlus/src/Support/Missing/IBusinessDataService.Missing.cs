@@ -9,7 +9,7 @@ partial interface IBusinessDataService {
     long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor);   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
     System.Collections.Generic.List<Business.Data.Discount_Items> GetDiscount_Items(string condition);   // DiscountViewModel.cs:103
     string GetLastCreatedBrokerCode();   // BrokerageViewModel.cs:180
-    Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId);   // RepositoryService.5.cs:78
+    Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId);   // RepositoryService.WorkOrdersAndBrokerage.cs:78
     void InsertTablePrefix();   // StockbookViewModel.6.cs:130
     int SaveDiscountCoupon(bool isEdit, string deleteQuery, Business.Data.Discount_Coupon selectedItem, string postExecutionQuery);   // DiscountViewModel.cs:269, DiscountViewModel.cs:358
     string TablePrefix { get; set; }   // StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:132

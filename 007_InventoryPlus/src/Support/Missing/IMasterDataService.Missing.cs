@@ -12,8 +12,8 @@ partial interface IMasterDataService {
     System.Collections.Generic.IEnumerable<string> JobWork_WorkOrder { get; set; }   // SettingsViewModel.cs:447
     System.Collections.Generic.IEnumerable<string> Logistics_ServiceBooking { get; set; }   // SettingsViewModel.cs:439
     System.Collections.Generic.IEnumerable<string> Logistics_WorkOrder { get; set; }   // SettingsViewModel.cs:446
-    dynamic lstSystemParameter { get; set; }   // RepositoryService.9.cs:236, RepositoryService.9.cs:247
-    string PriceInformations { get; set; }   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
+    dynamic lstSystemParameter { get; set; }   // RepositoryService.CompanySettings.cs:236, RepositoryService.CompanySettings.cs:247
+    string PriceInformations { get; set; }   // RepositoryService.CompanySettings.cs:323, RepositoryService.CompanySettings.cs:328, RepositoryService.CompanySettings.cs:333
     System.Collections.Generic.IEnumerable<string> PurchaseReturn_ServiceBooking { get; set; }   // SettingsViewModel.cs:442
     System.Collections.Generic.IEnumerable<string> SalesReturn_ServiceBooking { get; set; }   // SettingsViewModel.cs:441
     System.Collections.Generic.IEnumerable<string> SalesReturn_WorkOrder { get; set; }   // SettingsViewModel.cs:445

@@ -5,7 +5,7 @@
 namespace InventoryPlus.Library {
 partial class Literal {
 partial class InstanceGroup {
-    internal dynamic Open { get; set; }   // RepositoryService.5.cs:124
+    internal dynamic Open { get; set; }   // RepositoryService.WorkOrdersAndBrokerage.cs:124
 }
 }
 }
@@ -14,7 +14,7 @@ namespace InventoryPlus.Service {
 partial class TCPComm {
 partial class InstanceGroup {
     internal void SaveConnectedClients(System.Collections.Generic.List<Business.Data.InvPlusClientsInfo> arg0) { }   // RepositoryService.cs:91, RepositoryService.cs:123, RepositoryService.cs:153
-    internal void SendMessage(Business.Data.TCPMessage message, string iPaddress) { }   // RepositoryService.2.cs:364
+    internal void SendMessage(Business.Data.TCPMessage message, string iPaddress) { }   // RepositoryService.ItemsAndPurchases.cs:364
 }
 }
 }

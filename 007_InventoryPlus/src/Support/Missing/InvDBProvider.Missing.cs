@@ -5,6 +5,6 @@
 namespace InvPlusDBProvider {
 partial class InvDBProvider {
     // a new, unopened connection to the company database (the one database the program has), for the caller to open and dispose
-    internal static System.Data.IDbConnection GetNewConnection(dynamic inventoryPlusDB) => InvPlusDbHelper.Instance.GetNewConnection();   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
+    internal static System.Data.IDbConnection GetNewConnection(dynamic inventoryPlusDB) => InvPlusDbHelper.Instance.GetNewConnection();   // RepositoryService.TaxEmailSmsPayment.cs:35, RepositoryService.TaxEmailSmsPayment.cs:140, RepositoryService.TaxEmailSmsPayment.cs:189
 }
 }

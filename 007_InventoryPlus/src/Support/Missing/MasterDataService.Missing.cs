@@ -21,8 +21,8 @@ partial class MasterDataService {
     public System.Collections.Generic.IEnumerable<string> JobWork_WorkOrder { get; set; }   // SettingsViewModel.cs:447
     public System.Collections.Generic.IEnumerable<string> Logistics_ServiceBooking { get; set; }   // SettingsViewModel.cs:439
     public System.Collections.Generic.IEnumerable<string> Logistics_WorkOrder { get; set; }   // SettingsViewModel.cs:446
-    public dynamic lstSystemParameter { get; set; }   // RepositoryService.9.cs:236, RepositoryService.9.cs:247
-    public string PriceInformations { get; set; }   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
+    public dynamic lstSystemParameter { get; set; }   // RepositoryService.CompanySettings.cs:236, RepositoryService.CompanySettings.cs:247
+    public string PriceInformations { get; set; }   // RepositoryService.CompanySettings.cs:323, RepositoryService.CompanySettings.cs:328, RepositoryService.CompanySettings.cs:333
     public System.Collections.Generic.IEnumerable<string> PurchaseReturn_ServiceBooking { get; set; }   // SettingsViewModel.cs:442
     public System.Collections.Generic.IEnumerable<string> SalesReturn_ServiceBooking { get; set; }   // SettingsViewModel.cs:441
     public System.Collections.Generic.IEnumerable<string> SalesReturn_WorkOrder { get; set; }   // SettingsViewModel.cs:445

@@ -8,7 +8,7 @@ partial class PropertySettings {
     public bool AllowUpdatingPurchaseRate { get; set; }   // Purchase.5.xaml.cs:161
     // the open company's id (as Activation.ICompany reads it)
     public long CompanyId => Business.Data.Common.GlobalProperty.CompanyId;   // ItemDetailsViewModel.cs:208, ItemDetailsViewModel.cs:276, ItemDetailsViewModel.cs:357
-    public long CurrentBranchID { get; set; }   // RepositoryService.5.cs:43, RepositoryService.5.cs:44, RepositoryService.5.cs:51
+    public long CurrentBranchID { get; set; }   // RepositoryService.WorkOrdersAndBrokerage.cs:43, RepositoryService.WorkOrdersAndBrokerage.cs:44, RepositoryService.WorkOrdersAndBrokerage.cs:51
     public dynamic DefaultDiscountType { get; set; }   // SalesItem.xaml.cs:57
     public Employee_Master_UserGroup Employee_Master_User { get; set; } = new Employee_Master_UserGroup();   // TradersViewModel.cs:333, TradersViewModel.cs:381
     public partial class Employee_Master_UserGroup {

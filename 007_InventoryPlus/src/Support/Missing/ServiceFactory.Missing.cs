@@ -18,7 +18,7 @@ partial class ServiceFactory {
         public System.Collections.Generic.List<Business.Data.FileTemplateDetails> GetFileTemplateDetails(string condition) =>
             System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetFileTemplateDetails("select * from FileTemplateDetails " + condition));
     }
-    internal static CompaniesGroup Companies { get; set; } = new CompaniesGroup();   // RepositoryService.11.cs:100
+    internal static CompaniesGroup Companies { get; set; } = new CompaniesGroup();   // RepositoryService.LabelsAndFinancialYear.cs:100
     public partial class CompaniesGroup {
         public System.Collections.Generic.List<dynamic> Getcompany(long p0) => default;
     }
@@ -96,9 +96,9 @@ partial class ServiceFactory {
             }
         }
     }
-    internal static dynamic GetHealthStatus() => default;   // RepositoryService.12.cs:310
+    internal static dynamic GetHealthStatus() => default;   // RepositoryService.MasterDataAndFactory.cs:310
     internal static object GetWindowViewPointSettings(InventoryPlus.Views.Inventory.StockJournal arg0, object dataContext) => default;   // StockJournal.xaml.cs:43
-    internal static GlobalServiceGroup GlobalService { get; set; } = new GlobalServiceGroup();   // RepositoryService.9.cs:248, RepositoryService.9.cs:262
+    internal static GlobalServiceGroup GlobalService { get; set; } = new GlobalServiceGroup();   // RepositoryService.CompanySettings.cs:248, RepositoryService.CompanySettings.cs:262
     public partial class GlobalServiceGroup {
         public string CompName { get; set; }
     }

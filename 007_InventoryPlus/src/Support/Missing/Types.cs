@@ -86,9 +86,9 @@ public static partial class AppDB {
 public static partial class AppDirectoryProvider {
     public static dynamic zkg() => default;   // LabelWizards.xaml.cs:51
 }
-// ApplicationAccess   sites: RepositoryService.7.cs:206
+// ApplicationAccess   sites: RepositoryService.BranchesAndReports.cs:206
 public static partial class ApplicationAccess {
-    public static dynamic Saas { get; set; }   // RepositoryService.7.cs:206
+    public static dynamic Saas { get; set; }   // RepositoryService.BranchesAndReports.cs:206
 }
 // ApplicationExtensions   sites: LabelInfoDlg.xaml.cs:62
 public static partial class ApplicationExtensions {
@@ -340,7 +340,7 @@ public static partial class Branch {
 public static partial class BranchNormalizer {
     public static string aakw(string format) => default;   // WhatsAppUtility.cs:117, WhatsAppUtility.cs:122, WhatsAppUtility.cs:127
 }
-// BranchSqlHelper   sites: InventoryService.8.cs:63, InventoryService.8.cs:63, RepositoryService.2.cs:163
+// BranchSqlHelper   sites: InventoryService.8.cs:63, InventoryService.8.cs:63, RepositoryService.ItemsAndPurchases.cs:163
 // the provider's SQL helper (008 SQLHelperInvPlus) for one branch; Instance is the one of the selected branch, made again
 // after it is cleared (FinancialYearWizard, SettingsViewModel, ViewModelFactory set it to null when the branch or file changes;
 // branch 0 is the provider's current branch)
@@ -357,10 +357,10 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     public void CloseSqlConnection() { }   // GeneralLedgerViewModel.cs:346
     // the helper keeps no per-company cache of its own: nothing to clear
     public void ClearCache(long companyId) { }   // MainViewModel.7.cs:37
-    public void Dispose() { }   // RepositoryService.2.cs:166, RepositoryService.2.cs:181
+    public void Dispose() { }   // RepositoryService.ItemsAndPurchases.cs:166, RepositoryService.ItemsAndPurchases.cs:181
     public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => getStockValueByItem(itm, currDt, currDt2, includeStockForLocations);   // StockbookViewModel.2.cs:35, StockbookViewModel.2.cs:76
     public Business.Data.Items GetFirstLevelItem(long id) => getItem(id);   // StockbookViewModel.3.cs:22, StockbookViewModel.3.cs:68
-    public Business.Data.General_Ledger GetHeadBalance(Business.Data.Heads head) => getLedgerBalance(head);   // RepositoryService.2.cs:164, RepositoryService.2.cs:178
+    public Business.Data.General_Ledger GetHeadBalance(Business.Data.Heads head) => getLedgerBalance(head);   // RepositoryService.ItemsAndPurchases.cs:164, RepositoryService.ItemsAndPurchases.cs:178
     public System.Collections.Generic.List<Business.Data.Sales_Ledger> GetInvoiceLedger_Size(Business.Data.Items itm, object arg1, string arg2, string arg3, string arg4, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Sales_Ledger>();   // StockbookViewModel.2.cs:44
     public Business.Data.Items GetItem(long item_Id) => getItem(item_Id);   // StockbookViewModel.7.cs:427, StockSummaryReport.xaml.cs:305
     public Business.Data.Items GetItemById(long id) => getItem(id);   // ItemDetailsViewModel.cs:187, ItemDetailsViewModel.cs:930, PurchaseOrderAutoGenerate.xaml.cs:672
@@ -398,12 +398,12 @@ public static partial class ApplicationState {
     public static Business.Data.company CompanySelected { get; set; }   // RestoreBackup.xaml.cs:34
 }
 }
-// Business.Controller   sites: RepositoryService.5.cs:23, RepositoryService.5.cs:26, RepositoryService.5.cs:146
+// Business.Controller   sites: RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:146
 namespace Business {
 public static partial class Controller {
     // a new connection to the company database (the callers open it), and a transaction on an open one
-    public static System.Data.IDbConnection GetConnection(object mainDatabase) => InvPlusDbHelper.Instance.GetNewConnection();   // RepositoryService.5.cs:23, RepositoryService.5.cs:146, RepositoryService.5.cs:223
-    public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => con.BeginTransaction();   // RepositoryService.5.cs:26, RepositoryService.5.cs:149, RepositoryService.5.cs:237
+    public static System.Data.IDbConnection GetConnection(object mainDatabase) => InvPlusDbHelper.Instance.GetNewConnection();   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:146, RepositoryService.WorkOrdersAndBrokerage.cs:223
+    public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => con.BeginTransaction();   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:237
 }
 }
 // Business.Data.Extentions   sites: TradersDlg.xaml.cs:243
@@ -412,18 +412,18 @@ public static partial class Extentions {
     public static dynamic GetTradersTypeName(Business.Data.Heads selectedItem) => default;   // TradersDlg.xaml.cs:243
 }
 }
-// Business.Data.Helper   sites: RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:269
+// Business.Data.Helper   sites: RepositoryService.CompanySettings.cs:262, RepositoryService.CompanySettings.cs:267, RepositoryService.CompanySettings.cs:269
 namespace Business.Data {
 public static partial class Helper {
-    public static string EscapeSqlString(string compName) => compName?.Replace("'", "''");   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
+    public static string EscapeSqlString(string compName) => compName?.Replace("'", "''");   // RepositoryService.CompanySettings.cs:262, RepositoryService.CompanySettings.cs:267, RepositoryService.CompanySettings.cs:271
     // the saved price category's key, the id its sync entry carries
-    public static GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup { surrogate_key = selectedPriceInformations.Id };   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
+    public static GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup { surrogate_key = selectedPriceInformations.Id };   // RepositoryService.CompanySettings.cs:322, RepositoryService.CompanySettings.cs:327, RepositoryService.CompanySettings.cs:332
     public partial class GetSurrogatePriceInformationGroup {
         public long surrogate_key { get; set; }
     }
     // the price category as the audit trail names it
-    public static string PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Id + " " + selectedPriceInformations.Name;   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
-    public static dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.9.cs:269, RepositoryService.9.cs:270
+    public static string PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Id + " " + selectedPriceInformations.Name;   // RepositoryService.CompanySettings.cs:323, RepositoryService.CompanySettings.cs:328, RepositoryService.CompanySettings.cs:333
+    public static dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.CompanySettings.cs:269, RepositoryService.CompanySettings.cs:270
 }
 }
 // Business.Data.PaymentMethod   sites: SalesViewModel.2.cs:200
@@ -464,7 +464,7 @@ public static partial class Helper {
         public string ModulesPath { get; set; }
         public string ReportsSchedulerLastError { get; set; }
     }
-    public static dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.5.cs:37, RepositoryService.5.cs:162, RepositoryService.5.cs:167
+    public static dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:37, RepositoryService.WorkOrdersAndBrokerage.cs:162, RepositoryService.WorkOrdersAndBrokerage.cs:167
 }
 }
 // Business.Main   sites: NetworkShare.cs:180
@@ -702,12 +702,12 @@ public static partial class WPF {
     public static dynamic MessageBoxWindow { get; set; }   // ServiceCalendar.xaml.cs:76, ServiceCalendar.xaml.cs:100, ServiceCalendar.xaml.cs:244
 }
 }
-// CommonCache   sites: RepositoryService.7.cs:47, RepositoryService.7.cs:55
+// CommonCache   sites: RepositoryService.BranchesAndReports.cs:47, RepositoryService.BranchesAndReports.cs:55
 // the cached company record and default settings of the open company
 public partial class CommonCache {
     public static CommonCache Instance { get; set; } = new CommonCache();
-    public Business.Data.company Company_Info() => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();   // RepositoryService.7.cs:47
-    public Business.Data.defaults Default_Configuration() => InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings();   // RepositoryService.7.cs:55
+    public Business.Data.company Company_Info() => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();   // RepositoryService.BranchesAndReports.cs:47
+    public Business.Data.defaults Default_Configuration() => InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings();   // RepositoryService.BranchesAndReports.cs:55
 }
 // CommonClass   sites: SalesTransaction.xaml.cs:165, SalesTransaction.xaml.cs:173, SalesTransaction.xaml.cs:221
 public static partial class CommonClass {
@@ -789,10 +789,10 @@ public static partial class Commons {
     public static string GetMessageBoxCaption() => "InventoryPlus";   // PurchaseImport.xaml.cs:137, PurchaseImport.xaml.cs:170
     public static void OpenFile(string fileName) => System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(fileName) { UseShellExecute = true });   // PurchaseImport.xaml.cs:241
 }
-// CommonSetings   sites: RepositoryService.4.cs:356, RepositoryService.4.cs:372
+// CommonSetings   sites: RepositoryService.EstimationsHeadsOrders.cs:356, RepositoryService.EstimationsHeadsOrders.cs:372
 public partial class CommonSetings {
     public static CommonSetings Instance { get; set; } = new CommonSetings();
-    public long branchid => InventoryPlus.Library.Utility.Instance.GetSelectedBranchId();   // the selected branch; RepositoryService.4.cs:356, RepositoryService.4.cs:372
+    public long branchid => InventoryPlus.Library.Utility.Instance.GetSelectedBranchId();   // the selected branch; RepositoryService.EstimationsHeadsOrders.cs:356, RepositoryService.EstimationsHeadsOrders.cs:372
 }
 // CommonSort   sites: VoucherViewModel.cs:372, VoucherViewModel.cs:376, VoucherViewModel.cs:381
 public static partial class CommonSort {
@@ -864,9 +864,9 @@ public partial class Config {
 public static partial class ConfigMaster {
     public static dynamic Encrypt(string password) => default;   // SettingsEmail.xaml.cs:69
 }
-// ConfigurationSetting   sites: RepositoryService.11.cs:100, RepositoryService.11.cs:100
+// ConfigurationSetting   sites: RepositoryService.LabelsAndFinancialYear.cs:100, RepositoryService.LabelsAndFinancialYear.cs:100
 public static partial class ConfigurationSetting {
-    public static GlobalPropertyGroup GlobalProperty { get; set; } = new GlobalPropertyGroup();   // RepositoryService.11.cs:100, RepositoryService.11.cs:100
+    public static GlobalPropertyGroup GlobalProperty { get; set; } = new GlobalPropertyGroup();   // RepositoryService.LabelsAndFinancialYear.cs:100, RepositoryService.LabelsAndFinancialYear.cs:100
     public partial class GlobalPropertyGroup {
         public dynamic company_id { get; set; }
     }
@@ -892,10 +892,10 @@ public static partial class ConfirmationResources {
 public static partial class ConfirmCaption {
     public static string zfy() => ResourceText.Format("ConfirmCaption.zfy");   // Estimation.xaml.cs:1116, Estimation.xaml.cs:1152
 }
-// ConnectionFactory   sites: RepositoryService.3.cs:21, RepositoryService.3.cs:65, RepositoryService.3.cs:76
+// ConnectionFactory   sites: RepositoryService.Stock.cs:21, RepositoryService.Stock.cs:65, RepositoryService.Stock.cs:76
 public static partial class ConnectionFactory {
     // an open connection to the company database (the setting names no other database; the callers begin a transaction on it)
-    public static System.Data.IDbConnection GetInstance(dynamic dBConnectionString) => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.3.cs:21, RepositoryService.3.cs:65, RepositoryService.3.cs:76
+    public static System.Data.IDbConnection GetInstance(dynamic dBConnectionString) => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.Stock.cs:21, RepositoryService.Stock.cs:65, RepositoryService.Stock.cs:76
 }
 // Connstr   sites: Home.xaml.cs:222
 public static partial class Connstr {
@@ -922,8 +922,8 @@ public static partial class ControlFinder {
 }
 // Controller   sites: 
 public partial class Controller {
-    public System.Data.IDbConnection GetConnection(dynamic mainDatabase) => default;   // RepositoryService.5.cs:23, RepositoryService.5.cs:146, RepositoryService.5.cs:223
-    public System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => default;   // RepositoryService.5.cs:26, RepositoryService.5.cs:149, RepositoryService.5.cs:237
+    public System.Data.IDbConnection GetConnection(dynamic mainDatabase) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:146, RepositoryService.WorkOrdersAndBrokerage.cs:223
+    public System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:237
 }
 // ControlReader   sites: GSTExtract.2.cs:50, GSTExtract.2.cs:50, GSTExtract.7.xaml.cs:26
 public static partial class ControlReader {
@@ -1001,7 +1001,7 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public object ID { get; set; }   // VoucherViewModel.5.cs:38
     public bool IsAuthenticated { get; set; }   // SyncService.cs:88
     public long LoginUserId { get; set; }   // DiscountViewModel.cs:233, DiscountViewModel.cs:237, DiscountViewModel.cs:298
-    public long MachineId { get; set; }   // RepositoryService.8.cs:49
+    public long MachineId { get; set; }   // RepositoryService.ReportsAndLayouts.cs:49
     public string MainLoc_FK { get; set; }   // BOMItemsViewModel.cs:150
     public string Name { get; set; }   // PropertySettings.cs:116, PurchaseViewModel.6.cs:21, SalesViewModel.13.cs:26
     public long UserId { get; set; }   // MainWindow.5.xaml.cs:199, MainWindow.5.xaml.cs:220, EstimationViewModel.cs:417
@@ -1168,9 +1168,9 @@ public static partial class Data {
         }
     }
 }
-// DataAccess   sites: ProcessReportDelivery.cs:104, ProcessReportDelivery.cs:154, RepositoryService.9.cs:17
+// DataAccess   sites: ProcessReportDelivery.cs:104, ProcessReportDelivery.cs:154, RepositoryService.CompanySettings.cs:17
 public static partial class DataAccess {
-    public static INVENTORYPLUS_DBDataAccessGroup INVENTORYPLUS_DBDataAccess { get; set; } = new INVENTORYPLUS_DBDataAccessGroup();   // RepositoryService.9.cs:17, RepositoryService.9.cs:28, RepositoryService.9.cs:57
+    public static INVENTORYPLUS_DBDataAccessGroup INVENTORYPLUS_DBDataAccess { get; set; } = new INVENTORYPLUS_DBDataAccessGroup();   // RepositoryService.CompanySettings.cs:17, RepositoryService.CompanySettings.cs:28, RepositoryService.CompanySettings.cs:57
     public partial class INVENTORYPLUS_DBDataAccessGroup {
         // an open connection to the company database, for the caller to dispose
         public System.Data.Common.DbConnection GetOpenConnection() => InvPlusDbHelper.Instance.CreateDbConnection();
@@ -1321,9 +1321,9 @@ public static partial class DateTimeHelper {
 public static partial class DateTimeManager {
     public static System.DateTime GetCurrentDate() => default;   // SendEmailDlg.xaml.cs:62
 }
-// DateTimeUtil   sites: RepositoryService.10.cs:53, RepositoryService.10.cs:339, RepositoryService.10.cs:399
+// DateTimeUtil   sites: RepositoryService.TaxEmailSmsPayment.cs:53, RepositoryService.TaxEmailSmsPayment.cs:339, RepositoryService.TaxEmailSmsPayment.cs:399
 public static partial class DateTimeUtil {
-    public static dynamic GetSystemDate() => default;   // RepositoryService.10.cs:53, RepositoryService.10.cs:339, RepositoryService.10.cs:399
+    public static dynamic GetSystemDate() => default;   // RepositoryService.TaxEmailSmsPayment.cs:53, RepositoryService.TaxEmailSmsPayment.cs:339, RepositoryService.TaxEmailSmsPayment.cs:399
 }
 // DateUtils   sites: ReportScheduler.cs:111, ReportScheduler.cs:136
 public static partial class DateUtils {
@@ -1369,10 +1369,10 @@ public static partial class DbQueryExpression {
         }
     }
 }
-// DBSqlConnectionFactory   sites: RepositoryService.11.cs:36, RepositoryService.11.cs:87
+// DBSqlConnectionFactory   sites: RepositoryService.LabelsAndFinancialYear.cs:36, RepositoryService.LabelsAndFinancialYear.cs:87
 public static partial class DBSqlConnectionFactory {
     // a new connection to the company database (the sales tables are in it), for the caller to dispose
-    public static System.Data.IDbConnection GetSalesConnection() => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.11.cs:36, RepositoryService.11.cs:87
+    public static System.Data.IDbConnection GetSalesConnection() => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.LabelsAndFinancialYear.cs:36, RepositoryService.LabelsAndFinancialYear.cs:87
 }
 // DBTableName   sites: AccountInfoViewModel.cs:157, AccountInfoViewModel.cs:164, AccountInfoViewModel.cs:173
 public static partial class DBTableName {
@@ -1912,7 +1912,7 @@ public static partial class HeadType {
 }
 // HeadTypes   sites: GeneralLedgerViewModel.cs:300, GeneralLedgerViewModel.cs:300
 public enum HeadTypes { Customers, Suppliers }
-// Helper   sites: RepositoryService.9.cs:295, RepositoryService.9.cs:299, RepositoryService.9.cs:306
+// Helper   sites: RepositoryService.CompanySettings.cs:295, RepositoryService.CompanySettings.cs:299, RepositoryService.CompanySettings.cs:306
 public partial class Helper {
     public ApplicationSettingsGroup ApplicationSettings { get; set; } = new ApplicationSettingsGroup();   // ProcessReportDelivery.cs:88, ProcessReportDelivery.cs:89, ProcessReportDelivery.cs:103
     public partial class ApplicationSettingsGroup {
@@ -1920,20 +1920,20 @@ public partial class Helper {
         public string ModulesPath { get; set; }
         public string ReportsSchedulerLastError { get; set; }
     }
-    public dynamic EscapeSqlString(dynamic compName) => default;   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
+    public dynamic EscapeSqlString(dynamic compName) => default;   // RepositoryService.CompanySettings.cs:262, RepositoryService.CompanySettings.cs:267, RepositoryService.CompanySettings.cs:271
     // the date of a time text, as the company database keeps dates
     public static string GeParseddDate(string modifiedDate) => System.DateTime.Parse(modifiedDate, System.Globalization.CultureInfo.InvariantCulture).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:69
-    public dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.5.cs:37, RepositoryService.5.cs:162, RepositoryService.5.cs:167
-    public GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup();   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
+    public dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:37, RepositoryService.WorkOrdersAndBrokerage.cs:162, RepositoryService.WorkOrdersAndBrokerage.cs:167
+    public GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup();   // RepositoryService.CompanySettings.cs:322, RepositoryService.CompanySettings.cs:327, RepositoryService.CompanySettings.cs:332
     public partial class GetSurrogatePriceInformationGroup {
         public dynamic surrogate_key { get; set; }
     }
-    public static void ModifyPriceInformation(Business.Data.Price_Informations selectedPriceInformations, dynamic userId) { }   // RepositoryService.9.cs:295
-    public dynamic PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => default;   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
+    public static void ModifyPriceInformation(Business.Data.Price_Informations selectedPriceInformations, dynamic userId) { }   // RepositoryService.CompanySettings.cs:295
+    public dynamic PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => default;   // RepositoryService.CompanySettings.cs:323, RepositoryService.CompanySettings.cs:328, RepositoryService.CompanySettings.cs:333
     // a deleted price category is kept, archived (the delete is saved as an update)
-    public static void SetActiveState(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Archived = true;   // RepositoryService.9.cs:306
-    public static void SetCreatedDate(Business.Data.Price_Informations selectedPriceInformations, System.DateTime now) => selectedPriceInformations.Creation_Date = now;   // RepositoryService.9.cs:299
-    public dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.9.cs:269, RepositoryService.9.cs:270
+    public static void SetActiveState(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Archived = true;   // RepositoryService.CompanySettings.cs:306
+    public static void SetCreatedDate(Business.Data.Price_Informations selectedPriceInformations, System.DateTime now) => selectedPriceInformations.Creation_Date = now;   // RepositoryService.CompanySettings.cs:299
+    public dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.CompanySettings.cs:269, RepositoryService.CompanySettings.cs:270
 }
 // HelperClasses   sites: ItemDetailsViewModel.cs:75
 public static partial class HelperClasses {
@@ -1972,9 +1972,9 @@ public static partial class InformationMessage {
     public static bool ConfirmationMessage(string arg0) => default;   // MaterialMovement_Options.xaml.cs:60
     public static void ErrorMessage(string arg0) { }   // StockRegisterTransaction.xaml.cs:104
 }
-// InfoService   sites: RepositoryService.2.cs:175
+// InfoService   sites: RepositoryService.ItemsAndPurchases.cs:175
 public static partial class InfoService {
-    public static System.Collections.Generic.List<dynamic> GetAllBranches() => default;   // RepositoryService.2.cs:175
+    public static System.Collections.Generic.List<dynamic> GetAllBranches() => default;   // RepositoryService.ItemsAndPurchases.cs:175
 }
 // InstanceHolder011   sites: PurchaseViewModel.8.cs:191, PurchaseViewModel.8.cs:200, PurchaseViewModel.8.cs:209
 public static partial class InstanceHolder011 {
@@ -2356,10 +2356,10 @@ public static partial class ItemBundleQueries {
     public static void SetQty(Business.Data.Item_Bundle_Details newBundle, int arg1) { }   // ItemBundleDlg.xaml.cs:157
 }
 }
-// InventoryPlus.Library.Literal   sites: RepositoryService.5.cs:81, RepositoryService.5.cs:90, RepositoryService.5.cs:90
+// InventoryPlus.Library.Literal   sites: RepositoryService.WorkOrdersAndBrokerage.cs:81, RepositoryService.WorkOrdersAndBrokerage.cs:90, RepositoryService.WorkOrdersAndBrokerage.cs:90
 namespace InventoryPlus.Library {
 public static partial class Literal {
-    public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // RepositoryService.5.cs:81, RepositoryService.5.cs:90, RepositoryService.5.cs:90
+    public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // RepositoryService.WorkOrdersAndBrokerage.cs:81, RepositoryService.WorkOrdersAndBrokerage.cs:90, RepositoryService.WorkOrdersAndBrokerage.cs:90
     public partial class InstanceGroup {
         public string Closed => ResourceText.Get("InstanceGroup.Closed");
         public string Confirmed => ResourceText.Get("InstanceGroup.Confirmed");
@@ -2451,7 +2451,7 @@ public partial class TCPComm {
     public void SendMessageToServer(Business.Data.TCPMessage p0) { }   // ServiceManager.cs:131
     public void Dispose() { }   // AppStartup.8.cs:140
     public void SaveConnectedClients(System.Collections.Generic.List<Business.Data.InvPlusClientsInfo> arg0) { }   // RepositoryService.cs:91, RepositoryService.cs:123, RepositoryService.cs:153
-    public void SendMessage(Business.Data.TCPMessage message, string iPaddress) { }   // RepositoryService.4.cs:173
+    public void SendMessage(Business.Data.TCPMessage message, string iPaddress) { }   // RepositoryService.EstimationsHeadsOrders.cs:173
     public void StopTCPService() { }   // AppStartup.8.cs:135
 }
 }
@@ -2546,10 +2546,10 @@ public static partial class InvoiceSummaryStatusReader {
 }
 // InvoiceType   sites: PhysicalStock.xaml.cs:279, PhysicalStock.xaml.cs:292, PhysicalStock.xaml.cs:310
 public enum InvoiceType { Approved, Delete, Unapproved }
-// InvPlusInfo   sites: RepositoryService.11.cs:96
+// InvPlusInfo   sites: RepositoryService.LabelsAndFinancialYear.cs:96
 public partial class InvPlusInfo {
     public static InvPlusInfo Instance { get; set; } = new InvPlusInfo();
-    public dynamic CompanyID { get; set; }   // RepositoryService.11.cs:96
+    public dynamic CompanyID { get; set; }   // RepositoryService.LabelsAndFinancialYear.cs:96
 }
 // InvService   sites: InventoryService.cs:161, InventoryService.cs:174, InventoryService.cs:202
 // the lists of the open company database the inventory service caches
@@ -2621,7 +2621,7 @@ public static partial class ItemSupplierReader {
 // ItemsView   sites: ItemsBOM.xaml.cs:152
 public partial class ItemsView {
 }
-// ItemType   sites: RepositoryService.4.cs:50, Purchase.2.xaml.cs:98, Purchase.2.xaml.cs:184
+// ItemType   sites: RepositoryService.EstimationsHeadsOrders.cs:50, Purchase.2.xaml.cs:98, Purchase.2.xaml.cs:184
 public enum ItemType { PRODUCT, Service, Services }
 // ItemUomCloneProvider   sites: BatchStock.xaml.cs:94
 public static partial class ItemUomCloneProvider {
@@ -2736,7 +2736,7 @@ public static partial class LicenseType {
 }
 // Literal   sites: 
 public partial class Literal {
-    public InstanceGroup Instance { get; set; } = new InstanceGroup();   // RepositoryService.5.cs:81, RepositoryService.5.cs:90, RepositoryService.5.cs:90
+    public InstanceGroup Instance { get; set; } = new InstanceGroup();   // RepositoryService.WorkOrdersAndBrokerage.cs:81, RepositoryService.WorkOrdersAndBrokerage.cs:90, RepositoryService.WorkOrdersAndBrokerage.cs:90
     public partial class InstanceGroup {
         public dynamic Closed { get; set; }
         public string Confirmed { get; set; }
@@ -3038,7 +3038,7 @@ public static partial class MessagesHelper {
     // tells the user the change is saved
     public static void ShowSaveMessage() => System.Windows.MessageBox.Show(ResourceText.Get("MessagesHelper.SaveMessage"), ResourceText.Get("MessagesHelper.Caption"), System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Information);   // UsersForgetPassword.xaml.cs:69
 }
-// MessageType   sites: RepositoryService.4.cs:171, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
+// MessageType   sites: RepositoryService.EstimationsHeadsOrders.cs:171, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
 public enum MessageType { Authentication, Heads, Information, Validation }
 // MetaData   sites: PersonIncharge.xaml.cs:253, PersonIncharge.xaml.cs:259
 public static partial class MetaData {
@@ -3275,9 +3275,9 @@ public static partial class Plans {
     public static string PREMIUM { get; set; }   // MainViewModel.2.cs:102, MainViewModel.2.cs:107, MainViewModel.2.cs:133
     public static dynamic SUBSCRIPTION { get; set; }   // MainViewModel.2.cs:133, MainViewModel.2.cs:133
 }
-// PlatformUtils   sites: RepositoryService.7.cs:34, RepositoryService.7.cs:100
+// PlatformUtils   sites: RepositoryService.BranchesAndReports.cs:34, RepositoryService.BranchesAndReports.cs:100
 public static partial class PlatformUtils {
-    public static bool IsNullOrEmpty(string deleteQuery) => string.IsNullOrEmpty(deleteQuery);   // RepositoryService.7.cs:34, RepositoryService.7.cs:100
+    public static bool IsNullOrEmpty(string deleteQuery) => string.IsNullOrEmpty(deleteQuery);   // RepositoryService.BranchesAndReports.cs:34, RepositoryService.BranchesAndReports.cs:100
 }
 // PlugInBase   sites: PurchaseViewModel.7.cs:35, PurchaseViewModel.7.cs:46
 public static partial class PlugInBase {
@@ -3346,16 +3346,16 @@ public static partial class ProjectConstant {
     public const string ASK_BACKUP_FILE = "ASK_BACKUP_FILE";   // Program.cs:75
     public const string IS_FORCE_UPGRADE = "IS_FORCE_UPGRADE";   // Program.cs:83
 }
-// ProtectedSettings   sites: RepositoryService.9.cs:273, RepositoryService.9.cs:274
+// ProtectedSettings   sites: RepositoryService.CompanySettings.cs:273, RepositoryService.CompanySettings.cs:274
 public static partial class ProtectedSettings {
-    public static SettingsGroup Settings { get; set; } = new SettingsGroup();   // RepositoryService.9.cs:273, RepositoryService.9.cs:274
+    public static SettingsGroup Settings { get; set; } = new SettingsGroup();   // RepositoryService.CompanySettings.cs:273, RepositoryService.CompanySettings.cs:274
     public partial class SettingsGroup {
         public dynamic HostUser { get; set; }
     }
 }
-// ProviderDB   sites: RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
+// ProviderDB   sites: RepositoryService.TaxEmailSmsPayment.cs:35, RepositoryService.TaxEmailSmsPayment.cs:140, RepositoryService.TaxEmailSmsPayment.cs:189
 public static partial class ProviderDB {
-    public static dynamic InventoryPlusDB { get; set; }   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
+    public static dynamic InventoryPlusDB { get; set; }   // RepositoryService.TaxEmailSmsPayment.cs:35, RepositoryService.TaxEmailSmsPayment.cs:140, RepositoryService.TaxEmailSmsPayment.cs:189
 }
 // PurchaseOrderViewModel   sites: ViewModelFactory.cs:32, ViewModelFactory.cs:156, ViewModelFactory.cs:159
 // (the class is ViewModel/PurchaseOrderViewModel.cs; the next order number is read and advanced only by SavePurchaseOrder's
@@ -3672,17 +3672,17 @@ public static partial class ScreenKeyToken {
 }
 // ScreenMenues   sites: PersonIncharge.xaml.cs:70, PersonIncharge.xaml.cs:72, PersonIncharge.xaml.cs:318
 public enum ScreenMenues { DueDateReport, DueDateReportDetailed }
-// ScreensList   sites: RepositoryService.5.cs:37, RepositoryService.5.cs:162, RepositoryService.5.cs:167
+// ScreensList   sites: RepositoryService.WorkOrdersAndBrokerage.cs:37, RepositoryService.WorkOrdersAndBrokerage.cs:162, RepositoryService.WorkOrdersAndBrokerage.cs:167
 public static partial class ScreensList {
-    public static Material_In_MainGroup Material_In_Main { get; set; } = new Material_In_MainGroup();   // RepositoryService.5.cs:162
+    public static Material_In_MainGroup Material_In_Main { get; set; } = new Material_In_MainGroup();   // RepositoryService.WorkOrdersAndBrokerage.cs:162
     public partial class Material_In_MainGroup {
         public dynamic ID { get; set; }
     }
-    public static Material_Out_MainGroup Material_Out_Main { get; set; } = new Material_Out_MainGroup();   // RepositoryService.5.cs:167, RepositoryService.5.cs:195
+    public static Material_Out_MainGroup Material_Out_Main { get; set; } = new Material_Out_MainGroup();   // RepositoryService.WorkOrdersAndBrokerage.cs:167, RepositoryService.WorkOrdersAndBrokerage.cs:195
     public partial class Material_Out_MainGroup {
         public dynamic ID { get; set; }
     }
-    public static WorkOrders_Material_ProductionGroup WorkOrders_Material_Production { get; set; } = new WorkOrders_Material_ProductionGroup();   // RepositoryService.5.cs:37
+    public static WorkOrders_Material_ProductionGroup WorkOrders_Material_Production { get; set; } = new WorkOrders_Material_ProductionGroup();   // RepositoryService.WorkOrdersAndBrokerage.cs:37
     public partial class WorkOrders_Material_ProductionGroup {
         public dynamic ID { get; set; }
     }
@@ -3887,9 +3887,9 @@ public static partial class SoftwareSpecificConstant {
     public static string MaterialMovementCost { get; set; }   // MaterialInRegister.xaml.cs:457
     public static string Quantity { get; set; }   // MaterialInRegister.xaml.cs:457
 }
-// Source   sites: RepositoryService.5.cs:23, RepositoryService.5.cs:37, RepositoryService.5.cs:146
+// Source   sites: RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:37, RepositoryService.WorkOrdersAndBrokerage.cs:146
 public static partial class Source {
-    public static dynamic MainDatabase { get; set; }   // RepositoryService.5.cs:23, RepositoryService.5.cs:37, RepositoryService.5.cs:146
+    public static dynamic MainDatabase { get; set; }   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:37, RepositoryService.WorkOrdersAndBrokerage.cs:146
 }
 // SpanMillisGetter   sites: MainViewModel.6.cs:267
 public static partial class SpanMillisGetter {
@@ -3909,11 +3909,11 @@ public static partial class SqlHelpers {
     public static string BetweenClause(string field, System.DateTime from, System.DateTime to) => field + " BETWEEN " + from.SqlValue() + AND + to.SqlValue();   // VoucherTransaction.xaml.cs:67
     public const string EQUAL_TO = " = ";   // VoucherTransaction.xaml.cs:85
 }
-// SqlServerSqlHelper   sites: RepositoryService.3.cs:84, RepositoryService.3.cs:116, RepositoryService.3.cs:144
+// SqlServerSqlHelper   sites: RepositoryService.Stock.cs:84, RepositoryService.Stock.cs:116, RepositoryService.Stock.cs:144
 public static partial class SqlServerSqlHelper {
-    public static dynamic ConfigureSqlServerGetDateFunction() => default;   // RepositoryService.3.cs:144, RepositoryService.3.cs:307
-    public static dynamic ConfigureSQlServerIdentityInsert() => default;   // RepositoryService.3.cs:84, RepositoryService.3.cs:252
-    public static dynamic ConfigureSQlServerIdentityInsertEnd() => default;   // RepositoryService.3.cs:116, RepositoryService.3.cs:284
+    public static dynamic ConfigureSqlServerGetDateFunction() => default;   // RepositoryService.Stock.cs:144, RepositoryService.Stock.cs:307
+    public static dynamic ConfigureSQlServerIdentityInsert() => default;   // RepositoryService.Stock.cs:84, RepositoryService.Stock.cs:252
+    public static dynamic ConfigureSQlServerIdentityInsertEnd() => default;   // RepositoryService.Stock.cs:116, RepositoryService.Stock.cs:284
 }
 // SQLUtility   sites: StockbookViewModel.cs:53
 public static partial class SQLUtility {
@@ -4257,9 +4257,9 @@ public static partial class TableName {
 public partial class TaggedText<T0,T1> {
     public TaggedText(object name, int count) { }
 }
-// TaskHelper   sites: RepositoryService.2.cs:353
+// TaskHelper   sites: RepositoryService.ItemsAndPurchases.cs:353
 public static partial class TaskHelper {
-    public static void RunTaskWithoutWait(System.Action arg0) { }   // RepositoryService.2.cs:353
+    public static void RunTaskWithoutWait(System.Action arg0) { }   // RepositoryService.ItemsAndPurchases.cs:353
 }
 // TaxCategory   sites: Purchase.xaml.cs:148, Purchase.xaml.cs:150, Purchase.xaml.cs:155
 public static partial class TaxCategory {
@@ -4270,7 +4270,7 @@ public static partial class TaxCategory {
 }
 // TaxvaluationType   sites: SettingsViewModel.cs:304, SettingsViewModel.cs:304
 public enum TaxvaluationType { }   // SettingsViewModel.cs:304 lists its members (none is named in the code)
-// TCPMessageType   sites: RepositoryService.4.cs:170
+// TCPMessageType   sites: RepositoryService.EstimationsHeadsOrders.cs:170
 public enum TCPMessageType { DataChanged }
 // TextResources   sites: DateTimeExtensions.cs:15, DateTimeExtensions.cs:26
 public static partial class TextResources {
@@ -4473,10 +4473,10 @@ public static partial class Utils {
     // a value as a number (none: 0)
     public static long ToLong(object value) => value == null ? 0 : value.ToLong();   // AccountInfoViewModel.cs:96, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:125
 }
-// UtilsManager   sites: RepositoryService.7.cs:206
+// UtilsManager   sites: RepositoryService.BranchesAndReports.cs:206
 public partial class UtilsManager {
     public static UtilsManager Instance { get; set; } = new UtilsManager();
-    public dynamic ApplicationAccessLevel { get; set; }   // RepositoryService.7.cs:206
+    public dynamic ApplicationAccessLevel { get; set; }   // RepositoryService.BranchesAndReports.cs:206
 }
 // V1Crypto   sites: VoucherViewModel.5.cs:35
 public partial class V1Crypto {
@@ -4489,10 +4489,10 @@ public static partial class Validations {
 }
 // ValueLabel   sites: SalesEntry.14.xaml.cs:76
 public enum ValueLabel { YES }
-// Variables   sites: RepositoryService.7.cs:77, RepositoryService.7.cs:177, RepositoryService.7.cs:187
+// Variables   sites: RepositoryService.BranchesAndReports.cs:77, RepositoryService.BranchesAndReports.cs:177, RepositoryService.BranchesAndReports.cs:187
 public static partial class Variables {
-    public static dynamic TBL_defaults { get; set; }   // RepositoryService.7.cs:77
-    public static string TBL_Reports { get; set; }   // RepositoryService.7.cs:177, RepositoryService.7.cs:187, RepositoryService.7.cs:208
+    public static dynamic TBL_defaults { get; set; }   // RepositoryService.BranchesAndReports.cs:77
+    public static string TBL_Reports { get; set; }   // RepositoryService.BranchesAndReports.cs:177, RepositoryService.BranchesAndReports.cs:187, RepositoryService.BranchesAndReports.cs:208
 }
 // VarSession   sites: GeneralLedgerViewModel.2.cs:27, GeneralLedgerViewModel.2.cs:29, GeneralLedgerViewModel.2.cs:33
 public static partial class VarSession {

@@ -7,7 +7,7 @@ partial class Utility {
     // a message (first) under its caption (second)
     public static void AlertMessage(object bRecordDeleted, object bSuccess) => System.Windows.MessageBox.Show(System.Convert.ToString(bRecordDeleted), System.Convert.ToString(bSuccess));   // frmUsers.xaml.cs:74, frmUsers.xaml.cs:122, frmUsers.xaml.cs:132
     public System.DateTime? AmIUserType() => default;   // ReportConfigViewModel.cs:230
-    public string AppendString(string auditStr) => default;   // RepositoryService.9.cs:248
+    public string AppendString(string auditStr) => default;   // RepositoryService.CompanySettings.cs:248
     public static string ApplicationName { get; set; }   // PurchaseOrderOptions.xaml.cs:47, PurchaseOrderOptions.xaml.cs:49, PurchaseOrderOptions.xaml.cs:55
     public aradGroup arad { get; set; } = new aradGroup();   // VoucherViewModel.7.cs:23
     public partial class aradGroup {
@@ -26,7 +26,7 @@ partial class Utility {
     public bool CheckMembership(int membership) => default;   // SalesViewModel.20.cs:61, SalesViewModel.20.cs:74
     public bool CheckPharmaFlow() => default;   // PurchaseViewModel.3.cs:470
     public static void CleanupGraphicsPaintObjects(InventoryPlus.Views.Sales.BatchStock batchStock) { }   // SalesEntry.9.xaml.cs:234
-    public static long CommonCast<T0>(long workOrderNo) => default;   // RepositoryService.5.cs:40, RepositoryService.5.cs:48, RepositoryService.5.cs:161
+    public static long CommonCast<T0>(long workOrderNo) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:40, RepositoryService.WorkOrdersAndBrokerage.cs:48, RepositoryService.WorkOrdersAndBrokerage.cs:161
     public long CompanyId { get; set; }   // PurchaseViewModel.2.cs:33, PurchaseViewModel.2.cs:38, PurchaseViewModel.2.cs:104
     public dynamic CompanyID { get; set; }   // MainViewModel.5.cs:66, MainViewModel.5.cs:70
     public dynamic CompanyInfo { get; set; }   // SalesSettingsProxies.cs:173, SalesSettingsProxies.cs:174, SalesSettingsProxies.cs:175
@@ -102,7 +102,7 @@ partial class Utility {
         System.Linq.Enumerable.ToList(System.Linq.Enumerable.Select(Get_PrintReport_Info(reportType), r => new Business.Data.ChoiceList { ChoiceListId = r.ReportID, itemId = r.ReportID, itemName = r.Name ?? r.Report_Name }));
     public dynamic getCompanyHeader() => default;   // ReportBuilderDataSource.cs:39
     public static object[] GetCompanyOpenDate(Business.Data.company company) => default;   // MainViewModel.cs:471
-    public string GetCreateHeadTables(Business.Data.Heads head, long groupRNo) => default;   // RepositoryService.4.cs:137
+    public string GetCreateHeadTables(Business.Data.Heads head, long groupRNo) => default;   // RepositoryService.EstimationsHeadsOrders.cs:137
     public static System.Globalization.CultureInfo GetCultureInfo2(string languageCode) => System.Globalization.CultureInfo.GetCultureInfo(languageCode);   // MainWindow.5.xaml.cs:160
     // the symbol of a currency named by its ISO code (a region using it gives the symbol); other text is the symbol itself
     public string GetCurrencySymbol(string currency) {   // Dashboard.xaml.cs:179
@@ -135,8 +135,8 @@ partial class Utility {
     // the name of the location with this id, from the master data's locations
     public string GetLocationName(long locationId) => System.Linq.Enumerable.FirstOrDefault(InventoryPlus.Service.ServiceFactory.MasterData.GetLocations(), l => l.LocationId == locationId)?.Name;   // StockbookViewModel.5.cs:74, ExpiredItemsReport.xaml.cs:60, ExpiredItemsReport.xaml.cs:63
     public string GetLocationTitle(long id) => default;   // Utility.cs:322
-    public dynamic GetMainTransModeType(dynamic sales) => default;   // RepositoryService.5.cs:124
-    public dynamic GetMainTransType(dynamic workOrder) => default;   // RepositoryService.5.cs:122, RepositoryService.5.cs:124
+    public dynamic GetMainTransModeType(dynamic sales) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:124
+    public dynamic GetMainTransType(dynamic workOrder) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:122, RepositoryService.WorkOrdersAndBrokerage.cs:124
     public string GetOpeningBalanceQuery(Business.Data.Heads heads, long ledgerID) => default;   // FinancialYearWizard.xaml.cs:802, FinancialYearWizard.xaml.cs:1221
     public static dynamic GetPermissionStatus(dynamic permissionStatus) => default;   // UCFinancialYear.xaml.cs:51, UCFinancialYear.xaml.cs:75, UCFinancialYear.xaml.cs:227
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetPrintChoices(int arg0) => default;   // InvoiceDetailsReport.xaml.cs:607, InvoiceDetailsReport.xaml.cs:608
@@ -154,7 +154,7 @@ partial class Utility {
     public dynamic GetSqlDate(System.DateTime? estimation_date) => default;   // EstimationViewModel.cs:468, EstimationViewModel.cs:486, EstimationViewModel.cs:508
     public dynamic GetStockbookReportDynamicColumns(int arg0) => default;   // StockbookReport.xaml.cs:176
     // a value as text ("" for none), and a stored layout (UTF-8 bytes) as its text
-    public static string GetString(string value) => value ?? string.Empty;   // RepositoryService.5.cs:75
+    public static string GetString(string value) => value ?? string.Empty;   // RepositoryService.WorkOrdersAndBrokerage.cs:75
     public static string ToString(object value) => System.Convert.ToString(value);   // NotificationCustomer.xaml.cs:184, 209, 248, 261
     public string GetString(byte[] content) => content == null ? string.Empty : System.Text.Encoding.UTF8.GetString(content);   // SalesEntry.2.xaml.cs:273, SalesEntry.2.xaml.cs:311
     public static dynamic GetStringForPrinting(string remarks) => default;   // VoucherViewModel.6.cs:48, VoucherViewModel.6.cs:97, VoucherViewModel.6.cs:98
@@ -212,10 +212,10 @@ partial class Utility {
     public string LoggedInUser { get; set; }   // BrokerageViewModel.cs:181, BrokerageViewModel.cs:213, BrokerageViewModel.cs:227
     public long LoginCompany { get; set; }   // GledgerReport.xaml.cs:181, GledgerReport.xaml.cs:189, GledgerReport.xaml.cs:195
     public static dynamic LogMessage(System.Exception ex, string arg1) => default;   // PurchaseViewModel.3.cs:527
-    public dynamic MachineName { get; set; }   // RepositoryService.9.cs:271, RepositoryService.9.cs:272
+    public dynamic MachineName { get; set; }   // RepositoryService.CompanySettings.cs:271, RepositoryService.CompanySettings.cs:272
     public static System.Windows.MessageBoxResult MessageBoxShowWithYesNo(string arg0) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // UCItemDetailsStockOB.xaml.cs:113
     public static string MESSAGETITLE { get; set; }   // TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:261, TradersDlg.xaml.cs:302
-    public string ModifiedUser { get; set; }   // RepositoryService.10.cs:46, RepositoryService.10.cs:246, RepositoryService.10.cs:340
+    public string ModifiedUser { get; set; }   // RepositoryService.TaxEmailSmsPayment.cs:46, RepositoryService.TaxEmailSmsPayment.cs:246, RepositoryService.TaxEmailSmsPayment.cs:340
     public static bool MultipleLocations { get; set; }   // StockMonthlyReport.xaml.cs:57
     // opens the page in the default browser (as Home opens its other links)
     public void NavigateToUrl(string fAQ_URL) => System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(fAQ_URL));
@@ -254,7 +254,7 @@ partial class Utility {
     public System.Collections.Generic.List<Business.Data.Unit_type> UnitTypes { get; set; }   // UnitViewModel.cs:113, UnitViewModel.cs:114
     public static System.Threading.Tasks.Task upd_af_PurchaseNo(long head_Id, string oldPurchaseNo, string newPurchaseNo, string type) => System.Threading.Tasks.Task.CompletedTask;   // PurchaseViewModel.4.cs:139
     public void UpdateConnectionString(string connectionString) { }   // FinancialYearWizard.xaml.cs:536
-    public dynamic UserId { get; set; }   // RepositoryService.9.cs:295
+    public dynamic UserId { get; set; }   // RepositoryService.CompanySettings.cs:295
     public dynamic UserUUID { get; set; }   // PurchaseViewModel.11.cs:150
     public static dynamic UTCDateTime { get; set; }   // SMSUtility.cs:71, SMSUtility.cs:72
     public bool ValidateCloudUser(dynamic inventoryPlusID) => default;   // MaterialInRegister.xaml.cs:38, MaterialInRegister.xaml.cs:221
