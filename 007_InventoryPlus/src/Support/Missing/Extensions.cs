@@ -64,7 +64,7 @@ internal static partial class MissingExtensions {
     // user record keeps it
     public static object GetIndex(this int value) => (value + 1).ToString();   // UsersForgetPassword.xaml.cs:99, UsersForgetPassword.xaml.cs:100, UsersForgetPassword.xaml.cs:107
     public static Business.Data.Purchase_invoice GetItemAt(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> value, int selectedIndex) => default;   // PurchaseViewModel.3.cs:317
-    public static dynamic GetItemSearchFieldValue(this Business.Data.Items value, Business.Data.Constants.ItemSearchField fieldValue) => default;   // InventoryService.2.cs:183, InventoryService.2.cs:199, InventoryService.2.cs:200
+    public static dynamic GetItemSearchFieldValue(this Business.Data.Items value, Business.Data.Constants.ItemSearchField fieldValue) => default;   // InventoryService.GettersAndSearch.cs:183, InventoryService.GettersAndSearch.cs:199, InventoryService.GettersAndSearch.cs:200
     public static object GetLoyaltyBalance(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:44, LoyaltyRedeem.xaml.cs:67
     public static dynamic GetLoyaltyRedeemAmount(this Business.Data.Sales_header value) => default;   // LoyaltyRedeem.xaml.cs:67, LoyaltyRedeem.xaml.cs:76
     // a message of the language's table by key; the tables are not in the repository, so the key (as ResourceText gives it)

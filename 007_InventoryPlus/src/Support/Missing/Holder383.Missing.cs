@@ -3,5 +3,5 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:Holder383   sites: 
 partial class Holder383 {
-    public static string GetUnit(Business.Data.Items i) => default;   // InventoryService.5.cs:119
+    public static string GetUnit(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:119
 }

@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.Service.InventoryService   sites: 
 namespace InventoryPlus.Service {
 partial class InventoryService {
-    internal DbCache _dbCache { get; } = new DbCache();   // InventoryService.2.cs:27, InventoryService.2.cs:42, InventoryService.2.cs:53, InventoryService.cs:83
+    internal DbCache _dbCache { get; } = new DbCache();   // InventoryService.GettersAndSearch.cs:27, InventoryService.GettersAndSearch.cs:42, InventoryService.GettersAndSearch.cs:53, InventoryService.cs:83
     // lists cached by name; an entry made before the given time stamp (the last refresh of the store) is made again
     internal sealed class DbCache {
         private readonly System.Collections.Concurrent.ConcurrentDictionary<string, System.Tuple<object, System.DateTime>> entries =
@@ -19,15 +19,15 @@ partial class InventoryService {
         public T Get<T>(string key) => entries.TryGetValue(key, out var entry) && entry.Item1 is T value ? value : default;
         public void Clear() => entries.Clear();
     }
-    internal System.Threading.SemaphoreSlim _lockObject { get; } = new System.Threading.SemaphoreSlim(1, 1);   // InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
+    internal System.Threading.SemaphoreSlim _lockObject { get; } = new System.Threading.SemaphoreSlim(1, 1);   // InventoryService.GettersAndSearch.cs:25, InventoryService.GettersAndSearch.cs:40, InventoryService.GettersAndSearch.cs:51
     public dynamic CreateStockRegisterLedger() => default;   // MaterialInRegister.xaml.cs:212
     public Business.Data.cashbook GetAccountOB(long accountId, System.DateTime fromDate) => default;   // CallSiteHolder.2.cs:44
     // the item groups: the cached list, or read again from the database
-    internal async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_groups>> GetAllItemGroupsAsync(bool useCache) => useCache ? await GetItemsGroupsAsync() : await InvService.GetAllItemGroupsAsync();   // InventoryService.9.cs:230
+    internal async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_groups>> GetAllItemGroupsAsync(bool useCache) => useCache ? await GetItemsGroupsAsync() : await InvService.GetAllItemGroupsAsync();   // InventoryService.LoadAndSearch.cs:230
     public dynamic GetAverageItemTransactions(long item_id, long arg1, bool is_tax_inclusive, int arg3, int arg4, dynamic arg5, dynamic supplier_date) => default;   // PurchaseViewModel.3.cs:75
     public System.Collections.Generic.List<dynamic> GetBranches() => default;   // CallSiteHolder.2.cs:206, CallSiteHolder.2.cs:214, CallSiteHolder.2.cs:254
     // the time the store was last loaded: cached lists older than it are read again
-    internal System.DateTime GetCacheTimeStamp() => cache.LastRefreshed ?? System.DateTime.MinValue;   // InventoryService.2.cs:33, InventoryService.2.cs:44, InventoryService.2.cs:59
+    internal System.DateTime GetCacheTimeStamp() => cache.LastRefreshed ?? System.DateTime.MinValue;   // InventoryService.GettersAndSearch.cs:33, InventoryService.GettersAndSearch.cs:44, InventoryService.GettersAndSearch.cs:59
     public Business.Data.Items GetItem(object loginCredentials, long id) => GetItemById(id);   // StockbookViewModel.5.cs:87
     public dynamic GetItemBrandById(long brand) => default;   // PurchaseViewModel.5.cs:149
     public dynamic GetItemCategoryById(string category) => default;   // PurchaseViewModel.5.cs:148
@@ -40,7 +40,7 @@ partial class InventoryService {
     public dynamic GetStock_Register_Ledger(dynamic arg0, bool arg1, dynamic locationId) => default;   // MaterialMovementViewModel.cs:264, MaterialMovementViewModel.cs:289
     public dynamic GetUnitRow(long arg0) => default;   // PurchaseViewModel.3.cs:53
     public bool IsAccountLocked(System.DateTime? voc_date) => default;   // PurchaseViewModel.3.cs:392
-    internal itemServiceGroup itemService { get; set; } = new itemServiceGroup();   // InventoryService.2.cs:44, InventoryService.2.cs:70
+    internal itemServiceGroup itemService { get; set; } = new itemServiceGroup();   // InventoryService.GettersAndSearch.cs:44, InventoryService.GettersAndSearch.cs:70
     public partial class itemServiceGroup {
         // the company's item groups (not those the groups window's delete flags IsDeleted) and unit types (not those the units
         // window's Delete marks IsDeleted), read from the database
@@ -50,7 +50,7 @@ partial class InventoryService {
             System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetUnit_typeAsync("select * from Unit_type where ifnull(IsDeleted, 0) = 0").GetAwaiter().GetResult());
     }
     public int RecordCount(dynamic arg0) => default;   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:284, PurchaseViewModel.3.cs:369
-    internal System.Threading.Tasks.Task SaveItemsAsync(dynamic items, System.Threading.CancellationToken cancellationToken) => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.8.cs:209, InventoryService.cs:106, InventoryService.cs:111
+    internal System.Threading.Tasks.Task SaveItemsAsync(dynamic items, System.Threading.CancellationToken cancellationToken) => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.Reload.cs:209, InventoryService.cs:106, InventoryService.cs:111
     public void SaveLayoutInfo(Business.Data.Layout_Info layoutInfo, bool arg1 = default) { }   // Utility.CustomFields.cs:308, Utility.CustomFields.cs:319
     internal System.Threading.Tasks.Task UpdateItemsUomAsync(System.Collections.ObjectModel.ObservableCollection<Business.Data.Items> items) => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.cs:195, InventoryService.cs:203
 }

@@ -340,7 +340,7 @@ public static partial class Branch {
 public static partial class BranchNormalizer {
     public static string aakw(string format) => default;   // WhatsAppUtility.cs:117, WhatsAppUtility.cs:122, WhatsAppUtility.cs:127
 }
-// BranchSqlHelper   sites: InventoryService.8.cs:63, InventoryService.8.cs:63, RepositoryService.ItemsAndPurchases.cs:163
+// BranchSqlHelper   sites: InventoryService.Reload.cs:63, InventoryService.Reload.cs:63, RepositoryService.ItemsAndPurchases.cs:163
 // the provider's SQL helper (008 SQLHelperInvPlus) for one branch; Instance is the one of the selected branch, made again
 // after it is cleared (FinancialYearWizard, SettingsViewModel, ViewModelFactory set it to null when the branch or file changes;
 // branch 0 is the provider's current branch)
@@ -379,7 +379,7 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     // (a line stands under its header's h_id in PurchaseInvoiceID)
     public string ItemTransactionsQuery => "select Purchase_invoice.* from Purchase_invoice inner join Purchase_header on h_id = PurchaseInvoiceID"
         + " where ItemID = {0} and Unique_BatchNo = '{1}' and not ({2})";   // ItemDetailsViewModel.cs:878
-    public string MemTenant { get; set; }   // InventoryService.8.cs:63, InventoryService.8.cs:63
+    public string MemTenant { get; set; }   // InventoryService.Reload.cs:63, InventoryService.Reload.cs:63
     // switches the helper to another branch
     public void Reset(int branchId) => SetBranchId(branchId);   // FinancialYearWizard.xaml.cs:564, FinancialYearWizard.xaml.cs:594, FinancialYearWizard.xaml.cs:627
 }
@@ -1111,9 +1111,9 @@ public partial class CustomPrincipal : System.Security.Principal.IPrincipal {
         public string ToUid() => Name;
     }
 }
-// CustomQuery   sites: InventoryService.8.cs:63
+// CustomQuery   sites: InventoryService.Reload.cs:63
 public static partial class CustomQuery {
-    public static dynamic QueryEnd { get; set; }   // InventoryService.8.cs:63
+    public static dynamic QueryEnd { get; set; }   // InventoryService.Reload.cs:63
 }
 // CustomToastViewModel   sites: Utility.UpdateCheck.cs:108
 public partial class CustomToastViewModel {
@@ -1560,9 +1560,9 @@ public static partial class ERPConst {
     public static string autonumUpdateQuery { get; set; }   // Utility.ItemCodesAndServerTime.cs:143
     public static dynamic UserDefinedErrMsg { get; set; }   // Utility.ItemCodesAndServerTime.cs:410
 }
-// ErrorIcon   sites: InventoryService.10.cs:44, InventoryService.10.cs:83, InventoryService.10.cs:118
+// ErrorIcon   sites: InventoryService.TermSearch.cs:44, InventoryService.TermSearch.cs:83, InventoryService.TermSearch.cs:118
 public static partial class ErrorIcon {
-    public static string Search => ResourceText.Get("ErrorIcon.Search");   // InventoryService.10.cs:44, InventoryService.10.cs:83, InventoryService.10.cs:118
+    public static string Search => ResourceText.Get("ErrorIcon.Search");   // InventoryService.TermSearch.cs:44, InventoryService.TermSearch.cs:83, InventoryService.TermSearch.cs:118
 }
 // ErrorResources   sites: PhysicalStock.xaml.cs:273, PhysicalStock.xaml.cs:273, PhysicalStock.xaml.cs:287
 public static partial class ErrorResources {
@@ -2114,9 +2114,9 @@ public static partial class InstanceHolder2642 {
 public static partial class InstanceHolder2652 {
     internal static dynamic aqmo(SessionState arg0) => default;   // NumberToWordsConverter.cs:25
 }
-// InstanceHolder516   sites: InventoryService.5.cs:129
+// InstanceHolder516   sites: InventoryService.LoadersAndMatchers.cs:129
 public static partial class InstanceHolder516 {
-    public static string GetTag(Business.Data.Items i) => default;   // InventoryService.5.cs:129
+    public static string GetTag(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:129
 }
 // InstanceVM   sites: Utility.ItemCodesAndServerTime.cs:359
 public partial class InstanceVM {
@@ -2141,13 +2141,13 @@ public static partial class InvEngine {
 public partial class InventoryCalculation {
     public void TraceTransaction(int arg0) { }   // PurchaseViewModel.2.cs:130
 }
-// InventoryController   sites: InventoryService.8.cs:91, InventoryService.8.cs:104, InventoryService.8.cs:117
+// InventoryController   sites: InventoryService.Reload.cs:91, InventoryService.Reload.cs:104, InventoryService.Reload.cs:117
 public static partial class InventoryController {
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_Bundle>> GetBundleAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Item_Bundle>>(default);   // InventoryService.8.cs:104
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Items>> GetItemsAsync(dynamic sqlQuery, System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Items>>(default);   // InventoryService.8.cs:91
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_groups>> GetItemsGroupsAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Item_groups>>(default);   // InventoryService.8.cs:130
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.sales_quicklink>> GetSalesQuicklinkAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.sales_quicklink>>(default);   // InventoryService.8.cs:117
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Unit_type>> GetUnit_typeAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Unit_type>>(default);   // InventoryService.8.cs:143
+    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_Bundle>> GetBundleAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Item_Bundle>>(default);   // InventoryService.Reload.cs:104
+    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Items>> GetItemsAsync(dynamic sqlQuery, System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Items>>(default);   // InventoryService.Reload.cs:91
+    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_groups>> GetItemsGroupsAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Item_groups>>(default);   // InventoryService.Reload.cs:130
+    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.sales_quicklink>> GetSalesQuicklinkAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.sales_quicklink>>(default);   // InventoryService.Reload.cs:117
+    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Unit_type>> GetUnit_typeAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Unit_type>>(default);   // InventoryService.Reload.cs:143
 }
 // InventoryHelper   sites: StockVerificationViewModel.cs:117
 public static partial class InventoryHelper {
@@ -2575,16 +2575,16 @@ public partial class ItemBundleQueries {
     public void SetDiscountPercentage(Business.Data.Item_Bundle_Details bundleItemSelected, decimal arg1) { }   // ItemBundleDlg.xaml.cs:182
     public void SetQty(Business.Data.Item_Bundle_Details newBundle, int arg1) { }   // ItemBundleDlg.xaml.cs:157
 }
-// ItemCodeReader   sites: InventoryService.5.cs:109
+// ItemCodeReader   sites: InventoryService.LoadersAndMatchers.cs:109
 public static partial class ItemCodeReader {
-    public static string GetCode(Business.Data.Items i) => default;   // InventoryService.5.cs:109
+    public static string GetCode(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:109
 }
 // ItemDiscountType   sites: SalesEntry.2.xaml.cs:88, SalesEntry.2.xaml.cs:94, SalesEntry.2.xaml.cs:98
 // the discount column of a sales line whose editing a setting switches (PropertySettings.EnableEditingDiscountFor)
 public enum ItemDiscountType { Discount1, DiscountRatio, Discount2 }
-// ItemGroupKind   sites: InventoryService.5.cs:142, PurchaseViewModel.8.cs:75, StockbookViewModel.7.cs:430
+// ItemGroupKind   sites: InventoryService.LoadersAndMatchers.cs:142, PurchaseViewModel.8.cs:75, StockbookViewModel.7.cs:430
 public static partial class ItemGroupKind {
-    public static long GetGroupId(dynamic i) => default;   // InventoryService.5.cs:142, PurchaseViewModel.8.cs:75
+    public static long GetGroupId(dynamic i) => default;   // InventoryService.LoadersAndMatchers.cs:142, PurchaseViewModel.8.cs:75
     public static long GetItemGroupId(Business.Data.Items item) => default;   // StockbookViewModel.7.cs:430
 }
 // ItemGroupNameReader   sites: StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
@@ -2592,10 +2592,10 @@ public static partial class ItemGroupNameReader {
     // the group's name
     public static string GetName(Business.Data.Item_groups itemGroup) => itemGroup?.GroupName;   // StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
 }
-// ItemGroupReader   sites: InventoryService.5.cs:114
+// ItemGroupReader   sites: InventoryService.LoadersAndMatchers.cs:114
 public static partial class ItemGroupReader {
     // the name of the item's group, from the inventory service's group cache (as PurchaseViewModel.5 reads it)
-    public static string GetGroupName(Business.Data.Items i) => InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupById(i.ItemsGroupId)?.GroupName;   // InventoryService.5.cs:114
+    public static string GetGroupName(Business.Data.Items i) => InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupById(i.ItemsGroupId)?.GroupName;   // InventoryService.LoadersAndMatchers.cs:114
 }
 // ItemGroupTypes   sites: WorkOrderManagement.xaml.cs:173, WorkOrderManagement.xaml.cs:206, WorkOrderManagement.xaml.cs:275
 public enum ItemGroupTypes { Batch, Merchandise, NonStock, Service }
@@ -2614,9 +2614,9 @@ public static partial class ItemsErrorMessages {
 public static partial class ItemServices {
     public static string GetStockKeepingUnitName(long arg0) => default;   // StockbookViewModel.3.cs:195
 }
-// ItemSupplierReader   sites: InventoryService.5.cs:124
+// ItemSupplierReader   sites: InventoryService.LoadersAndMatchers.cs:124
 public static partial class ItemSupplierReader {
-    public static string GetSupplier(Business.Data.Items i) => default;   // InventoryService.5.cs:124
+    public static string GetSupplier(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:124
 }
 // ItemsView   sites: ItemsBOM.xaml.cs:152
 public partial class ItemsView {
@@ -2916,10 +2916,10 @@ public partial class Main {
         public string parseUNC(string p0) => default;
     }
 }
-// Manage   sites: InventoryService.9.cs:134
+// Manage   sites: InventoryService.LoadAndSearch.cs:134
 public static partial class Manage {
     // the item's name (the filtered item list is ordered by it)
-    public static string GetName(Business.Data.Items s) => s?.ItemName;   // InventoryService.9.cs:134
+    public static string GetName(Business.Data.Items s) => s?.ItemName;   // InventoryService.LoadAndSearch.cs:134
 }
 // MasterDataCache   sites: MasterDataService.9.cs:28
 public static partial class MasterDataCache {
@@ -3249,9 +3249,9 @@ public static partial class PharmacyStore {
         public bool PharmacyStart { get; set; }
     }
 }
-// Placeholders   sites: InventoryService.5.cs:43
+// Placeholders   sites: InventoryService.LoadersAndMatchers.cs:43
 public static partial class Placeholders {
-    public static PlaceHoldersListGroup PlaceHoldersList { get; set; } = new PlaceHoldersListGroup();   // InventoryService.5.cs:43
+    public static PlaceHoldersListGroup PlaceHoldersList { get; set; } = new PlaceHoldersListGroup();   // InventoryService.LoadersAndMatchers.cs:43
     public partial class PlaceHoldersListGroup {
         public CurrentCompanyGroup CurrentCompany { get; set; } = new CurrentCompanyGroup();
         public partial class CurrentCompanyGroup {
@@ -3259,9 +3259,9 @@ public static partial class Placeholders {
         }
     }
 }
-// PlaceHoldersList   sites: InventoryService.5.cs:61, InventoryService.5.cs:79
+// PlaceHoldersList   sites: InventoryService.LoadersAndMatchers.cs:61, InventoryService.LoadersAndMatchers.cs:79
 public static partial class PlaceHoldersList {
-    public static CurrentCompanyGroup CurrentCompany { get; set; } = new CurrentCompanyGroup();   // InventoryService.5.cs:61, InventoryService.5.cs:79
+    public static CurrentCompanyGroup CurrentCompany { get; set; } = new CurrentCompanyGroup();   // InventoryService.LoadersAndMatchers.cs:61, InventoryService.LoadersAndMatchers.cs:79
     public partial class CurrentCompanyGroup {
         public string Text { get; set; }
     }
@@ -3692,9 +3692,9 @@ public partial class ScriptPermissionManager {
     public ScriptPermissionManager(dynamic deny) { }
     public static dynamic GlobalInstance { get; set; }   // App.xaml.cs:301
 }
-// SearchHelper   sites: InventoryService.10.cs:52, InventoryService.10.cs:91, InventoryService.10.cs:126
+// SearchHelper   sites: InventoryService.TermSearch.cs:52, InventoryService.TermSearch.cs:91, InventoryService.TermSearch.cs:126
 public static partial class SearchHelper {
-    public static dynamic MatchesSearchTerm(dynamic item, string searchTerm) => default;   // InventoryService.10.cs:52, InventoryService.10.cs:91, InventoryService.10.cs:126
+    public static dynamic MatchesSearchTerm(dynamic item, string searchTerm) => default;   // InventoryService.TermSearch.cs:52, InventoryService.TermSearch.cs:91, InventoryService.TermSearch.cs:126
 }
 // Security   sites: LoginWindow.xaml.cs:72, LoginWindow.xaml.cs:72, LoginWindow.xaml.cs:223
 public partial class Security {
@@ -4236,9 +4236,9 @@ public static partial class StringUtils {
 }
 // SubscriptionType   sites: MainWindow.2.xaml.cs:144
 public enum SubscriptionType { Laundry }
-// SuperIcon   sites: InventoryService.10.cs:62, InventoryService.10.cs:101, InventoryService.10.cs:136
+// SuperIcon   sites: InventoryService.TermSearch.cs:62, InventoryService.TermSearch.cs:101, InventoryService.TermSearch.cs:136
 public static partial class SuperIcon {
-    public static string SearchProblem { get; set; }   // InventoryService.10.cs:62, InventoryService.10.cs:101, InventoryService.10.cs:136
+    public static string SearchProblem { get; set; }   // InventoryService.TermSearch.cs:62, InventoryService.TermSearch.cs:101, InventoryService.TermSearch.cs:136
 }
 // TableConstants   sites: WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
 public static partial class TableConstants {
@@ -4345,10 +4345,10 @@ public static partial class UIHelper {
 public static partial class UnitTypeDescriptionProvider {
     public static string GetDescription(dynamic s) => default;   // StockbookViewModel.7.cs:133, StockbookViewModel.7.cs:143, StockbookViewModel.7.cs:153
 }
-// UnitTypeNameProvider   sites: InventoryService.3.cs:56, InventoryService.3.cs:61, InventoryService.3.cs:74
+// UnitTypeNameProvider   sites: InventoryService.UnitAndQuicklinkCache.cs:56, InventoryService.UnitAndQuicklinkCache.cs:61, InventoryService.UnitAndQuicklinkCache.cs:74
 public static partial class UnitTypeNameProvider {
     // the unit type's name (the name the inventory service searches unit types by)
-    public static string GetName(Business.Data.Unit_type unitType) => unitType?.TypeName;   // InventoryService.3.cs:56, InventoryService.3.cs:61, InventoryService.3.cs:74
+    public static string GetName(Business.Data.Unit_type unitType) => unitType?.TypeName;   // InventoryService.UnitAndQuicklinkCache.cs:56, InventoryService.UnitAndQuicklinkCache.cs:61, InventoryService.UnitAndQuicklinkCache.cs:74
 }
 // UnLicense   sites: Utility.Reports.cs:103
 public partial class UnLicense {
@@ -4395,11 +4395,11 @@ public static partial class UserRights {
 public static partial class UserRightsParent {
     public static bool RolePermission(dynamic uSR__REPORT_STOCK_SUMMARY, dynamic uSR_ADDITIONAL_STOCK_SUMMARY__HIDE_VALUE_IN_REPORT) => default;   // StockSummaryReport.xaml.cs:47, StockSummaryReport.xaml.cs:49, StockSummaryReport.xaml.cs:356
 }
-// Utilities   sites: InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
+// Utilities   sites: InventoryService.GettersAndSearch.cs:25, InventoryService.GettersAndSearch.cs:40, InventoryService.GettersAndSearch.cs:51
 public static partial class Utilities {
     // runs the operation while holding the gate; an operation started inside another one on the same gate (a search that
     // reads the cached list) runs straight away instead of waiting for itself
-    public static async System.Threading.Tasks.Task<T> ExecuteLockedOperationAsync<T>(System.Threading.SemaphoreSlim gate, System.Func<System.Threading.Tasks.Task<T>> operation, string operationName) {   // InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
+    public static async System.Threading.Tasks.Task<T> ExecuteLockedOperationAsync<T>(System.Threading.SemaphoreSlim gate, System.Func<System.Threading.Tasks.Task<T>> operation, string operationName) {   // InventoryService.GettersAndSearch.cs:25, InventoryService.GettersAndSearch.cs:40, InventoryService.GettersAndSearch.cs:51
         for (var held = heldGates.Value; held != null; held = held.Outer)
             if (held.Gate == gate) return await operation();
         await gate.WaitAsync();
