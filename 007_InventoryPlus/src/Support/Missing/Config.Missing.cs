@@ -5,7 +5,7 @@
 namespace InventoryPlus.Service {
 partial class MasterDataService {
 partial class Config {
-    internal const double CacheExpiryHours = 1;   // MasterDataService.6.cs:47 (an hour, as HasValidData tells)
+    internal const double CacheExpiryHours = 1;   // MasterDataService.CacheManagement.cs:47 (an hour, as HasValidData tells)
 }
 }
 }

@@ -75,7 +75,7 @@ internal static partial class MissingExtensions {
     public static string GetTrimmedIfNoString(this string value) => value?.Trim() ?? string.Empty;   // Purchase.9.xaml.cs:64
     public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.17.cs:139
     public static dynamic GetValueOrDefault(this string value, dynamic today = default) => default;   // GeneralLedgerViewModel.3.cs:23, SalesViewModel.11.cs:81, SalesViewModel.11.cs:83
-    public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // MasterDataService.5.cs:55, MasterDataService.5.cs:87, MasterDataService.5.cs:116
+    public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // MasterDataService.ListCacheAddRemove.cs:55, MasterDataService.ListCacheAddRemove.cs:87, MasterDataService.ListCacheAddRemove.cs:116
     public static bool IsCash(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:73
     // a value is still required: the text is empty
     public static bool IsRequired(this string value) => string.IsNullOrWhiteSpace(value);   // SettingsViewModel.cs:336, SettingsViewModel.cs:350, SettingsViewModel.cs:361

@@ -94,12 +94,12 @@ partial class Resources {
     internal static string ConfirmOperation => ResourceText.Get("Resources.ConfirmOperation");   // RestoreBackup.xaml.cs:159, RestoreBackup.xaml.cs:178, RestoreBackup.xaml.cs:234
     internal static string CustomersLoaded => ResourceText.Get("Resources.CustomersLoaded");   // AccountingService.cs:616
     internal static string DBException => ResourceText.Get("Resources.DBException");   // RestoreBackup.xaml.cs:151, RestoreBackup.xaml.cs:174, RestoreBackup.xaml.cs:187
-    internal static string Err_Error => ResourceText.Get("Resources.Err_Error");   // MasterDataService.6.cs:142
-    internal static string Err_Error_4 => ResourceText.Get("Resources.Err_Error_4");   // MasterDataService.6.cs:184
-    internal static string Err_Error_5 => ResourceText.Get("Resources.Err_Error_5");   // MasterDataService.6.cs:220
-    internal static string Err_Error_6 => ResourceText.Get("Resources.Err_Error_6");   // MasterDataService.6.cs:256
-    internal static string Err_Error_7 => ResourceText.Get("Resources.Err_Error_7");   // MasterDataService.6.cs:288
-    internal static string Err_Error_8 => ResourceText.Get("Resources.Err_Error_8");   // MasterDataService.6.cs:317
+    internal static string Err_Error => ResourceText.Get("Resources.Err_Error");   // MasterDataService.CacheManagement.cs:142
+    internal static string Err_Error_4 => ResourceText.Get("Resources.Err_Error_4");   // MasterDataService.CacheManagement.cs:184
+    internal static string Err_Error_5 => ResourceText.Get("Resources.Err_Error_5");   // MasterDataService.CacheManagement.cs:220
+    internal static string Err_Error_6 => ResourceText.Get("Resources.Err_Error_6");   // MasterDataService.CacheManagement.cs:256
+    internal static string Err_Error_7 => ResourceText.Get("Resources.Err_Error_7");   // MasterDataService.CacheManagement.cs:288
+    internal static string Err_Error_8 => ResourceText.Get("Resources.Err_Error_8");   // MasterDataService.CacheManagement.cs:317
     internal static string Error => ResourceText.Get("Resources.Error");   // RestoreBackup.xaml.cs:117
     internal static string ErrorFilteringBankAccounts => ResourceText.Get("Resources.ErrorFilteringBankAccounts");   // AccountingService.cs:680
     internal static string ErrorFilteringCashLedgers => ResourceText.Get("Resources.ErrorFilteringCashLedgers");   // AccountingService.cs:653
@@ -107,11 +107,11 @@ partial class Resources {
     internal static string ErrorFilteringTraders => ResourceText.Get("Resources.ErrorFilteringTraders");   // AccountingService.cs:593
     internal static string ErrorLoadingAccounting => ResourceText.Get("Resources.ErrorLoadingAccounting");   // AccountingService.cs:507
     internal static string FileSelectionRequired => ResourceText.Get("Resources.FileSelectionRequired");   // RestoreBackup.xaml.cs:247
-    internal static string Info_MasterDataAddedToCache => ResourceText.Get("Resources.Info_MasterDataAddedToCache");   // MasterDataService.6.cs:249
-    internal static string Info_MasterDataCacheRemoved => ResourceText.Get("Resources.Info_MasterDataCacheRemoved");   // MasterDataService.6.cs:310
-    internal static string Info_MasterDataUpdateInCache => ResourceText.Get("Resources.Info_MasterDataUpdateInCache");   // MasterDataService.6.cs:281
-    internal static string Info_ReportsInformationFromCacheDeleted => ResourceText.Get("Resources.Info_ReportsInformationFromCacheDeleted");   // MasterDataService.6.cs:212
-    internal static string Info_TaxInformationFromCache => ResourceText.Get("Resources.Info_TaxInformationFromCache");   // MasterDataService.6.cs:134
+    internal static string Info_MasterDataAddedToCache => ResourceText.Get("Resources.Info_MasterDataAddedToCache");   // MasterDataService.CacheManagement.cs:249
+    internal static string Info_MasterDataCacheRemoved => ResourceText.Get("Resources.Info_MasterDataCacheRemoved");   // MasterDataService.CacheManagement.cs:310
+    internal static string Info_MasterDataUpdateInCache => ResourceText.Get("Resources.Info_MasterDataUpdateInCache");   // MasterDataService.CacheManagement.cs:281
+    internal static string Info_ReportsInformationFromCacheDeleted => ResourceText.Get("Resources.Info_ReportsInformationFromCacheDeleted");   // MasterDataService.CacheManagement.cs:212
+    internal static string Info_TaxInformationFromCache => ResourceText.Get("Resources.Info_TaxInformationFromCache");   // MasterDataService.CacheManagement.cs:134
     // a text of the .resx the repository lacks (not hidden): the heads as GetHeadsAsync maps them onto Heads
     internal static string LoadAccountingHeadsQuery => "select * from Heads";   // AccountingService.cs:479
     internal static string LoadingAccounts => ResourceText.Get("Resources.LoadingAccounts");   // AccountingService.cs:470

@@ -2921,9 +2921,9 @@ public static partial class Manage {
     // the item's name (the filtered item list is ordered by it)
     public static string GetName(Business.Data.Items s) => s?.ItemName;   // InventoryService.LoadAndSearch.cs:134
 }
-// MasterDataCache   sites: MasterDataService.9.cs:28
+// MasterDataCache   sites: MasterDataService.Save.cs:28
 public static partial class MasterDataCache {
-    public static dynamic CacheData() => default;   // MasterDataService.9.cs:28
+    public static dynamic CacheData() => default;   // MasterDataService.Save.cs:28
 }
 // MasterDataServiceExtension   sites: MasterDataService.cs:128
 public static partial class MasterDataServiceExtension {
