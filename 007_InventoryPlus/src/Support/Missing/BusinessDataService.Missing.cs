@@ -9,14 +9,14 @@ partial class BusinessDataService {
     // a new, unopened connection to the company database, for the caller to open and dispose
     public System.Data.IDbConnection DBHelper() => InvPlusDbHelper.Instance.GetNewConnection();   // TradersViewModel.cs:416
     // the coupon cache's log texts
-    internal string ErrorLoadingDiscountCoupon => ResourceText.Get("BusinessDataService.ErrorLoadingDiscountCoupon");   // BusinessDataService.7.cs:114
+    internal string ErrorLoadingDiscountCoupon => ResourceText.Get("BusinessDataService.ErrorLoadingDiscountCoupon");   // BusinessDataService.NameSearch.cs:114
     public long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor) => default;   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
     // the items linked to coupons, by a condition on Discount_Items
     public System.Collections.Generic.List<Business.Data.Discount_Items> GetDiscount_Items(string condition) =>   // DiscountViewModel.cs:103
         System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetDiscount_Items("select * from Discount_Items where " + condition));
     public string GetLastCreatedBrokerCode() => default;   // BrokerageViewModel.cs:180
     public Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:78
-    internal string InitCachedDiscountCoupon => ResourceText.Get("BusinessDataService.InitCachedDiscountCoupon");   // BusinessDataService.7.cs:97, BusinessDataService.7.cs:103
+    internal string InitCachedDiscountCoupon => ResourceText.Get("BusinessDataService.InitCachedDiscountCoupon");   // BusinessDataService.NameSearch.cs:97, BusinessDataService.NameSearch.cs:103
     // the company database's table prefix, put before the table names of the report queries
     public void InsertTablePrefix() => TablePrefix = InvPlusDbHelper.Instance.TablePrefix;   // StockbookViewModel.6.cs:130
     // saves the coupon (an edit when isEdit) and its linked items through the repository; the coupon's id

@@ -1240,18 +1240,18 @@ public static partial class DataEntryUtils {
 public static partial class DataGenerator {
     public static Business.Data.Item_group_properties ReferInvoiceAttributes(dynamic arg0) => default;   // PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:454
 }
-// DataLoadResults   sites: BusinessDataService.6.cs:54
+// DataLoadResults   sites: BusinessDataService.Loading.cs:54
 public partial class DataLoadResults {
-    public dynamic brokers { get; set; }   // BusinessDataService.6.cs:59, BusinessDataService.6.cs:105, BusinessDataService.6.cs:107
-    public System.Exception brokersException { get; set; }   // BusinessDataService.6.cs:56, BusinessDataService.6.cs:74, BusinessDataService.6.cs:76
-    public dynamic customerMasters { get; set; }   // BusinessDataService.6.cs:61, BusinessDataService.6.cs:115, BusinessDataService.6.cs:117
-    public System.Exception customerMastersException { get; set; }   // BusinessDataService.6.cs:58, BusinessDataService.6.cs:82, BusinessDataService.6.cs:84
-    public dynamic discountCoupons { get; set; }   // BusinessDataService.6.cs:60, BusinessDataService.6.cs:110, BusinessDataService.6.cs:112
-    public System.Exception discountCouponsException { get; set; }   // BusinessDataService.6.cs:57, BusinessDataService.6.cs:78, BusinessDataService.6.cs:80
-    public dynamic LoadBrokersAsync2 { get; set; }   // BusinessDataService.6.cs:68
-    public dynamic LoadCustomerMastersAsync2 { get; set; }   // BusinessDataService.6.cs:70
-    public dynamic LoadDiscountCouponsAsync2 { get; set; }   // BusinessDataService.6.cs:69
-    public InventoryPlus.Service.BusinessDataService Service { get; set; }   // BusinessDataService.6.cs:55
+    public dynamic brokers { get; set; }   // BusinessDataService.Loading.cs:59, BusinessDataService.Loading.cs:105, BusinessDataService.Loading.cs:107
+    public System.Exception brokersException { get; set; }   // BusinessDataService.Loading.cs:56, BusinessDataService.Loading.cs:74, BusinessDataService.Loading.cs:76
+    public dynamic customerMasters { get; set; }   // BusinessDataService.Loading.cs:61, BusinessDataService.Loading.cs:115, BusinessDataService.Loading.cs:117
+    public System.Exception customerMastersException { get; set; }   // BusinessDataService.Loading.cs:58, BusinessDataService.Loading.cs:82, BusinessDataService.Loading.cs:84
+    public dynamic discountCoupons { get; set; }   // BusinessDataService.Loading.cs:60, BusinessDataService.Loading.cs:110, BusinessDataService.Loading.cs:112
+    public System.Exception discountCouponsException { get; set; }   // BusinessDataService.Loading.cs:57, BusinessDataService.Loading.cs:78, BusinessDataService.Loading.cs:80
+    public dynamic LoadBrokersAsync2 { get; set; }   // BusinessDataService.Loading.cs:68
+    public dynamic LoadCustomerMastersAsync2 { get; set; }   // BusinessDataService.Loading.cs:70
+    public dynamic LoadDiscountCouponsAsync2 { get; set; }   // BusinessDataService.Loading.cs:69
+    public InventoryPlus.Service.BusinessDataService Service { get; set; }   // BusinessDataService.Loading.cs:55
 }
 // DataManager   sites: EstimationViewModel.cs:74, EstimationViewModel.cs:366
 public partial class DataManager {
