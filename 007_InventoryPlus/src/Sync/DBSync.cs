@@ -186,7 +186,7 @@ namespace InventoryPlus.Sync
 
                 // The name is module, operation, Id and sending branch. A later change to the same
                 // record with the same operation overwrites an unread earlier file.
-                var filename = module.GetDescription() + "_" + operations.GetDescription() + "_" + Convert.ToString(Id) + "-" + syncObj.FromBranch + ".sync";
+                var filename = module.GetDescription() + "_" + operations.GetDescription() + "_" + Id + "-" + syncObj.FromBranch + ".sync";
 
                 WriteFile(filename, syncObj);
             }, "StartFileSyncJobProgress");
@@ -199,7 +199,7 @@ namespace InventoryPlus.Sync
             {
                 _logger.Trace("watcher_EventHandler : File started processing " + path);
                 SyncObject obj = JsonConvert.DeserializeObject<SyncObject>(EncryptionHelper.DecryptSimple(File.ReadAllText(path)));
-                DBSyncObject.Instance.UploadData(obj.Id, obj.Date, obj, (int)(Constants.SyncModule)obj.SyncModule, (int)(Constants.SyncOperations)obj.SyncOperations, path);
+                DBSyncObject.Instance.UploadData(obj.Id, obj.Date, obj, obj.SyncModule, obj.SyncOperations, path);
                 _logger.Trace("DownloadSync : File processing done " + path);
                 // The file is deleted only after UploadData returns without throwing. A failed
                 // file stays in the folder and is tried again by the next startup replay.

@@ -45,7 +45,7 @@ namespace InventoryPlus.Sync
                 case SyncModule.Suppliers:
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.User:
@@ -62,7 +62,7 @@ namespace InventoryPlus.Sync
                     }
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.Locations:
@@ -72,7 +72,7 @@ namespace InventoryPlus.Sync
                     }
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.ItemCategory:
@@ -82,7 +82,7 @@ namespace InventoryPlus.Sync
                     }
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.Item_Group:
@@ -92,7 +92,7 @@ namespace InventoryPlus.Sync
                     }
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.Unit_type:
@@ -102,7 +102,7 @@ namespace InventoryPlus.Sync
                     }
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.Brokerage:
@@ -112,7 +112,7 @@ namespace InventoryPlus.Sync
                     }
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.GST:
@@ -122,7 +122,7 @@ namespace InventoryPlus.Sync
                     }
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.Discount_Setup:
@@ -136,7 +136,7 @@ namespace InventoryPlus.Sync
                     }
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.Items:
@@ -163,7 +163,7 @@ namespace InventoryPlus.Sync
                     }
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.Bundle:
@@ -175,7 +175,7 @@ namespace InventoryPlus.Sync
                     }
                     if (operations == SyncOperations.Delete)
                     {
-                        return Convert.ToString(Id);
+                        return Id;
                     }
                     break;
                 case SyncModule.Incoming_StockTransfer:                    
