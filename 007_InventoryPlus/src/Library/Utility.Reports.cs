@@ -106,7 +106,7 @@ namespace InventoryPlus.Library
 
         public DevExpress.Xpf.Core.SplashScreenManager ShowBusySplash(string msg)
         {
-            var _sPSplashEten = new DevExpress.Xpf.Core.SplashScreenManager(
+            var splash = new DevExpress.Xpf.Core.SplashScreenManager(
                    () => new InventoryPlus.Views.WindowBusy(), new global::DevExpress.Mvvm.DXSplashScreenViewModel
                    {
                        Status = msg
@@ -115,9 +115,9 @@ namespace InventoryPlus.Library
 
             // The splash opens centered on its owner without blocking input. The caller owns the
             // returned manager and must close it.
-            _sPSplashEten.Show(null, WindowStartupLocation.CenterOwner, true, 
+            splash.Show(null, WindowStartupLocation.CenterOwner, true, 
                 DevExpress.Xpf.Core.InputBlockMode.None, 50);
-            return _sPSplashEten;
+            return splash;
         }
      
 
@@ -126,13 +126,12 @@ namespace InventoryPlus.Library
             Stream imgStream = null;
             try
             {
-                long _id = Id;
                 // Positive ids look up the master data set; zero and negative ids go to the
                 // repository, using the absolute value.
-                if (_id > 0)
+                if (Id > 0)
                 {
                     var reportMoreColl = InventoryPlus.Service.ServiceFactory.MasterData.GetMasterDataSet(false)
-                        .Where(s => s.Id == _id).FirstOrDefault();
+                        .Where(s => s.Id == Id).FirstOrDefault();
                     // Embedded image bytes are used only when visual plugins are present or the
                     // program is registered; otherwise a positive id falls through to the resource
                     // file.
@@ -154,7 +153,7 @@ namespace InventoryPlus.Library
                 }
                 else
                 {
-                    var reportMore = RepositoryServiceRouter.Instance.GetReportsMoreColl("Id=" + Math.Abs(_id)).FirstOrDefault();
+                    var reportMore = RepositoryServiceRouter.Instance.GetReportsMoreColl("Id=" + Math.Abs(Id)).FirstOrDefault();
 
                     if (reportMore?.ImageEmbedded?.Length > 0)
                     {

@@ -17,7 +17,7 @@ namespace InventoryPlus.Library {
         /// Moves reports older than the configured month count to the archive on a worker thread;
         /// isStartup is not read here.
         /// </summary>
-        static async Task CheckAn (bool isStartup) {
+        static async Task ArchiveOldReportsAsync (bool isStartup) {
             // The month count is read once, on the calling thread, before the work starts; a value
             // of zero makes the cutoff today.
             var reportArchivalInMonths = PropertySettings.Instance.DefaultCurrencyScale;

@@ -45,7 +45,7 @@ internal static partial class MissingExtensions {
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.2.cs:154, PurchaseViewModel.2.cs:155
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> FilterCustomFields(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // EstimationViewModel.cs:616, EstimationViewModel.cs:618
     // the company header (company_Info row) of the open company
-    public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => RepositoryServiceRouter.Instance.GetCompanyHeader("select * from company_Info");   // Utility.Reports.cs:175
+    public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => RepositoryServiceRouter.Instance.GetCompanyHeader("select * from company_Info");   // Utility.Reports.cs:174
     public static string fix_any1ReportWhareClause(this string value, string arg0 = default) => default;   // AnalysisViewModel.cs:124, AnalysisViewModel.cs:129, AnalysisViewModel.cs:136
     // the text with the id in its {0}
     public static string FormatString(this string value, long id) => string.Format(System.Globalization.CultureInfo.InvariantCulture, value, id);   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
@@ -108,7 +108,7 @@ internal static partial class MissingExtensions {
     public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.BranchesAndReports.cs:114
     public static void UpdateChangeAmount(this Business.Data.Sales_payment value, decimal? total_amount) { }   // SalesEntry.11.xaml.cs:132
     public static string Value(this Business.Data.Constants.InventoryType value) => GetDescriptionOrValue(value);   // Utility.cs:275
-    public static System.Collections.Generic.List<dynamic> Where(this Business.Data.MasterDataSet value, System.Func<dynamic,dynamic> arg0) => default;   // Utility.Reports.cs:134
+    public static System.Collections.Generic.List<dynamic> Where(this Business.Data.MasterDataSet value, System.Func<dynamic,dynamic> arg0) => default;   // Utility.Reports.cs:133
     public static string WorkOrderConsumption(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:165
     public static string WorkOrderProduction(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:172
     public static void WriteToCSV(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Concurrent.ConcurrentBag<Business.Data.Items_StockReports> concurrentResults) { }   // StockbookViewModel.cs:308
