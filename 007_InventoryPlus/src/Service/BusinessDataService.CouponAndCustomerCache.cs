@@ -413,11 +413,11 @@ namespace InventoryPlus.Service
             {
                 // Only explicit disposal does cleanup. Finalization is suppressed because the
                 // private dispose ignores the non-disposing path.
-                Dispose2(true);
+                Dispose(true);
                 GC.SuppressFinalize(this);
             }
 
-            private void Dispose2(bool disposing)
+            private void Dispose(bool disposing)
             {
                 // Disposal runs at most once. The flag is set only after every step succeeds, so a
                 // failure part-way leaves it false and a later Dispose tries again.

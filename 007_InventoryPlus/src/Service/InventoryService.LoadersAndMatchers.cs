@@ -126,7 +126,7 @@ namespace InventoryPlus.Service
 
 			internal bool MatchesTagText(Items i)
 			{
-				return matchFunc(InstanceHolder516.GetTag(i), searchTerm);
+				return matchFunc(ItemTagReader.GetTag(i), searchTerm);
 			}
 		}
 

@@ -325,7 +325,7 @@ namespace InventoryPlus.Service
         /// </summary>
         public void Dispose()
         {
-            Dispose3(true);
+            Dispose(true);
             GC.SuppressFinalize(this);
         }
 
@@ -338,7 +338,7 @@ namespace InventoryPlus.Service
         /// This runs only once and only from Dispose. The finalizer path (disposing false) does
         /// nothing.
         /// </summary>
-        private void Dispose3(bool disposing)
+        private void Dispose(bool disposing)
         {
             if (disposed || !disposing) return;
 

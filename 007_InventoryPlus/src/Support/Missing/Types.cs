@@ -2114,8 +2114,8 @@ public static partial class InstanceHolder2642 {
 public static partial class InstanceHolder2652 {
     internal static dynamic aqmo(SessionState arg0) => default;   // NumberToWordsConverter.cs:25
 }
-// InstanceHolder516   sites: InventoryService.LoadersAndMatchers.cs:129
-public static partial class InstanceHolder516 {
+// ItemTagReader   sites: InventoryService.LoadersAndMatchers.cs:129
+public static partial class ItemTagReader {
     public static string GetTag(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:129
 }
 // InstanceVM   sites: Utility.ItemCodesAndServerTime.cs:359
