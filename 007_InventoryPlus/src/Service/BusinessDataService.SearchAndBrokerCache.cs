@@ -178,20 +178,18 @@ namespace InventoryPlus.Service
 					}));
 					return;
 				}
-				bool flag = this.cache.BrokerColl == null;
-				if (flag)
+				if (this.cache.BrokerColl == null)
 				{
 					this.cache.BrokerColl = new List<Brokerage>();
 				}
 				// Broker_ID is the identity. Adding a broker whose ID is already cached changes
 				// nothing, and LastLoadTime is not touched.
-				bool flag2 = this.cache.BrokerColl.Any((Brokerage b) => b.Broker_ID == broker.Broker_ID);
-				if (!flag2)
+				if (!this.cache.BrokerColl.Any((Brokerage b) => b.Broker_ID == broker.Broker_ID))
 				{
 					this.cache.BrokerColl.Add(broker);
 					// LastLoadTime advances on every real change to the cache, not only on a full
 					// load.
-					this.cache.LastLoadTime = new DateTime?(DateTime.Now);
+					this.cache.LastLoadTime = DateTime.Now;
 					this.logger.Debug(string.Format("Added broker to cache: '{0}', ID: {1}", broker.BrokerFullName, broker.Broker_ID));
 				}
 			}
@@ -218,18 +216,15 @@ namespace InventoryPlus.Service
 				}
 				// With no broker list loaded, an update does nothing. Unlike Add, it does not
 				// create the list.
-				bool flag = this.cache.BrokerColl == null;
-				if (!flag)
+				if (this.cache.BrokerColl != null)
 				{
 					Brokerage brokerage = this.cache.BrokerColl.FirstOrDefault((Brokerage b) => b.Broker_ID == broker.Broker_ID);
-					bool flag2 = brokerage != null;
-					if (flag2)
+					if (brokerage != null)
 					{
 						int num = this.cache.BrokerColl.IndexOf(brokerage);
 						// A broker whose first and last names are both null or whitespace counts
 						// as a deletion. The cached entry is removed instead of replaced.
-						bool flag3 = string.IsNullOrWhiteSpace(broker.NameFirst) && string.IsNullOrWhiteSpace(broker.NameLast);
-						if (flag3)
+						if (string.IsNullOrWhiteSpace(broker.NameFirst) && string.IsNullOrWhiteSpace(broker.NameLast))
 						{
 							this.cache.BrokerColl.RemoveAt(num);
 							this.logger.Debug(string.Format("Removed broker with empty first and last name: '{0}', ID: {1}", broker.BrokerFullName, broker.Broker_ID));
@@ -241,17 +236,16 @@ namespace InventoryPlus.Service
 							this.cache.BrokerColl[num] = broker;
 							this.logger.Debug(string.Format("Updated broker in cache: '{0}', ID: {1}", broker.BrokerFullName, broker.Broker_ID));
 						}
-						this.cache.LastLoadTime = new DateTime?(DateTime.Now);
+						this.cache.LastLoadTime = DateTime.Now;
 					}
 					else
 					{
 						// A broker that is not cached is inserted, but only if it has a name. A
 						// nameless unknown broker is ignored.
-						bool flag4 = string.IsNullOrWhiteSpace(broker.NameFirst) && string.IsNullOrWhiteSpace(broker.NameLast);
-						if (!flag4)
+						if (!(string.IsNullOrWhiteSpace(broker.NameFirst) && string.IsNullOrWhiteSpace(broker.NameLast)))
 						{
 							this.cache.BrokerColl.Add(broker);
-							this.cache.LastLoadTime = new DateTime?(DateTime.Now);
+							this.cache.LastLoadTime = DateTime.Now;
 							this.logger.Debug(string.Format("Added new broker to cache during update: '{0}', ID: {1}", broker.BrokerFullName, broker.Broker_ID));
 						}
 					}
@@ -277,17 +271,15 @@ namespace InventoryPlus.Service
 					return;
 				}
 				// Removing from an unloaded cache is a no-op.
-				bool flag = this.cache.BrokerColl == null;
-				if (flag)
+				if (this.cache.BrokerColl == null)
 				{
 					return;
 				}
 				Brokerage brokerage = this.cache.BrokerColl.FirstOrDefault((Brokerage b) => b.Broker_ID == brokerId);
-				bool flag2 = brokerage != null;
-				if (flag2)
+				if (brokerage != null)
 				{
 					this.cache.BrokerColl.Remove(brokerage);
-					this.cache.LastLoadTime = new DateTime?(DateTime.Now);
+					this.cache.LastLoadTime = DateTime.Now;
 					this.logger.Debug(string.Format("Removed broker from cache: '{0}', ID: {1}", brokerage.BrokerFullName, brokerId));
 				}
 			}
@@ -309,8 +301,7 @@ namespace InventoryPlus.Service
 				List<Brokerage> brokerColl = this.cache.BrokerColl;
 				// A null cache list is treated the same as a missing ID.
 				Brokerage brokerage = (brokerColl != null) ? brokerColl.FirstOrDefault((Brokerage b) => b.Broker_ID == brokerId) : null;
-				bool flag = brokerage == null;
-				if (flag)
+				if (brokerage == null)
 				{
 					brokerage = Brokerage.NewBroker();
 				}
@@ -329,8 +320,7 @@ namespace InventoryPlus.Service
 			try
 			{
 				Dictionary<long, Brokerage> brokersByIdCache = this.brokersById;
-				bool flag = brokersByIdCache != null;
-				if (flag)
+				if (brokersByIdCache != null)
 				{
 					this.brokersById.Clear();
 				}
@@ -356,18 +346,16 @@ namespace InventoryPlus.Service
 					}));
 					return;
 				}
-				bool flag = this.cache.DiscCouponColl == null;
-				if (flag)
+				if (this.cache.DiscCouponColl == null)
 				{
 					this.cache.DiscCouponColl = new List<Discount_Coupon>();
 				}
 				// DiscCouponID is the identity. Adding a duplicate ID is ignored, the same as for
 				// brokers.
-				bool flag2 = this.cache.DiscCouponColl.Any((Discount_Coupon dc) => dc.DiscCouponID == coupon.DiscCouponID);
-				if (!flag2)
+				if (!this.cache.DiscCouponColl.Any((Discount_Coupon dc) => dc.DiscCouponID == coupon.DiscCouponID))
 				{
 					this.cache.DiscCouponColl.Add(coupon);
-					this.cache.LastLoadTime = new DateTime?(DateTime.Now);
+					this.cache.LastLoadTime = DateTime.Now;
 					this.logger.Debug(string.Format("Added discount coupon to cache: '{0}', ID: {1}", coupon.DiscCouponIDName, coupon.DiscCouponID));
 				}
 			}

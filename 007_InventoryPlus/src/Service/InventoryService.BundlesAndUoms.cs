@@ -45,7 +45,7 @@ namespace InventoryPlus.Service
                     logger.Debug(ResourceTable.GetString(149354));
                     cache.UomItems = RepositoryServiceRouter.Instance.GetItemUom(ResourceTable.GetString(149372));
                     // Count() walks the whole sequence to log its size; a null result logs 0.
-                    logger.Debug(string.Format(ResourceTable.GetString(149475), (object)(cache.UomItems?.Count() ?? 0)));
+                    logger.Debug(string.Format(ResourceTable.GetString(149475), cache.UomItems?.Count() ?? 0));
                 }
                 catch (Exception ex)
                 {

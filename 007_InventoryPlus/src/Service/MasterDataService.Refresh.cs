@@ -74,7 +74,7 @@ namespace InventoryPlus.Service
                         this.cache.MasterData = masterData;
                         // The timestamp is set before the data is applied, so the cache counts as
                         // fresh even if applying fails or is cancelled.
-                        this.cache.CachedAt = new DateTime?(DateTime.Now);
+                        this.cache.CachedAt = DateTime.Now;
                         await this.ApplyMasterDataAsync(masterData, this.cancellationSource.Token);
                     
                         watch.Stop();
@@ -123,7 +123,7 @@ namespace InventoryPlus.Service
                     {
                         // Refreshing only the tax list also refreshes the timestamp of the whole
                         // cache, which delays the next full reload.
-                        this.cache.CachedAt = new DateTime?(DateTime.Now);
+                        this.cache.CachedAt = DateTime.Now;
                         if (MasterDataService.Config.LogCacheOperations)
                         {
                             this.logger.Trace("MSYS_411");

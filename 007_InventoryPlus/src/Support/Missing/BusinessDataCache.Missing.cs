@@ -14,7 +14,7 @@ partial class BusinessDataCache {
     public System.Collections.Generic.List<Business.Data.Customer_Master> CustomerColl { get => CustomerMasters; set => CustomerMasters = value; }   // BusinessDataService.Loading.cs:125, BusinessDataService.Loading.cs:129, BusinessDataService.Loading.cs:141
     public System.Collections.Generic.List<Business.Data.Customer_Master> CustomerMasterColl { get => CustomerMasters; set => CustomerMasters = value; }   // BusinessDataService.AsyncGetters.cs:71, BusinessDataService.cs:88, BusinessDataService.cs:304
     public System.Collections.ObjectModel.ObservableCollection<Business.Data.Customer_Master> CustomerMasterCollection { get; set; }   // BusinessDataService.cs:305, BusinessDataService.cs:422, BusinessDataService.cs:426
-    public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscCouponColl { get => DiscountCoupons; set => DiscountCoupons = value; }   // BusinessDataService.SearchAndBrokerCache.cs:291, BusinessDataService.SearchAndBrokerCache.cs:294, BusinessDataService.SearchAndBrokerCache.cs:298
+    public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscCouponColl { get => DiscountCoupons; set => DiscountCoupons = value; }   // BusinessDataService.SearchAndBrokerCache.cs:349, BusinessDataService.SearchAndBrokerCache.cs:351, BusinessDataService.SearchAndBrokerCache.cs:355
     public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscountColl { get => DiscountCoupons; set => DiscountCoupons = value; }   // BusinessDataService.Loading.cs:124, BusinessDataService.Loading.cs:128, BusinessDataService.Loading.cs:140
     public System.Collections.Generic.List<Business.Data.Discount_Coupon> DiscountCouponColl { get => DiscountCoupons; set => DiscountCoupons = value; }   // BusinessDataService.AsyncGetters.cs:70, BusinessDataService.cs:83, BusinessDataService.cs:264
     // the bindable form of DiscountCoupons, which either loader fills (BusinessDataService.NameSearch.cs fills only the list); empty while none is loaded
@@ -27,7 +27,7 @@ partial class BusinessDataCache {
     public bool HasValidDiscountCoupons() => DiscountCoupons != null && !IsExpired;   // BusinessDataService.cs:372, BusinessDataService.cs:388
     public bool IsCacheValid => HasValidBrokers() && HasValidDiscountCoupons() && HasValidCustomerMasters();   // BusinessDataService.cs:93
     public System.DateTime LastDiscountCouponsRefresh { get; set; }   // BusinessDataService.NameSearch.cs:109
-    public System.DateTime? LastLoadTime { get => lastUpdated?.ToLocalTime(); set => lastUpdated = value?.ToUniversalTime(); }   // BusinessDataService.SearchAndBrokerCache.cs:126, BusinessDataService.SearchAndBrokerCache.cs:176, BusinessDataService.SearchAndBrokerCache.cs:186
+    public System.DateTime? LastLoadTime { get => lastUpdated?.ToLocalTime(); set => lastUpdated = value?.ToUniversalTime(); }   // BusinessDataService.SearchAndBrokerCache.cs:192, BusinessDataService.SearchAndBrokerCache.cs:239, BusinessDataService.SearchAndBrokerCache.cs:248
     public System.DateTime? LoadTime { get => LastLoadTime; set => LastLoadTime = value; }   // BusinessDataService.cs:73, BusinessDataService.cs:223, BusinessDataService.cs:266
     // a company with no broker yet (the loader keeps no empty list) has an empty broker list, which the sale reads
     public Business.Data.BusinessDataSet ToBusinessMasterDataSet() => new Business.Data.BusinessDataSet {   // BusinessDataService.cs:440
