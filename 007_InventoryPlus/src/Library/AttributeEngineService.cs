@@ -326,7 +326,7 @@ namespace InventoryPlus.Library
             // make ToDictionary throw.
             var fieldNameToId = customFieldMasters
                 .Where(f => !string.IsNullOrEmpty(f.name))
-                .ToDictionary(f => f.name.Trim(), f => (long)f.attribute_id);
+                .ToDictionary(f => f.name.Trim(), f => f.attribute_id);
             
             // Define special attributes from item
             var specialAttributes = new[]

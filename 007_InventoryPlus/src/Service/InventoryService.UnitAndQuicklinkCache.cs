@@ -312,7 +312,7 @@ namespace InventoryPlus.Service
                     // The group is looked up only when group__ is positive and no group is
                     // attached yet. If the lookup returns null the item is still added, with
                     // ItemsGroup left null.
-                    var itemsGroup = GetItemsGroupById((long)item.group__);
+                    var itemsGroup = GetItemsGroupById(item.group__);
                     if (itemsGroup != null)
                     {
                         item.ItemsGroup = itemsGroup;

@@ -267,7 +267,7 @@ namespace InventoryPlus.Service
                                $" '{Business.Data.Helper.EscapeSqlString(ProtectedSettings.Settings.HostUser)}'," +
                                 $" '{Business.Data.Helper.EscapeSqlString(ProtectedSettings.Settings.HostUser)}' ," +
                                 $" '{(int)Constants.Active.Yes}'," +
-                                $" {(int)Constants.TransactionAdditional.None}," +
+                                $" {Constants.TransactionAdditional.None}," +
                                 $" '{Business.Data.Helper.EscapeSqlString(descrition)}'" +
                             $" ); SELECT last_insert_rowid();;"
                         );

@@ -622,8 +622,8 @@ namespace InventoryPlus.Sync
                                     cn.Insert<long, Stock_register_header>(data);
                                     foreach (Stock_Register_Ledger item in data.StockRegisters)
                                     {
-                                        ((Stock_register)item).Branch_Id = branchIdFrom;
-                                        cn.Insert<long, Stock_register>((Stock_register)item);
+                                        item.Branch_Id = branchIdFrom;
+                                        cn.Insert<long, Stock_register>(item);
                                     }
 
                                     var newValue = cn.Query<long>("select max(" + DBHelper.Instance.NullString + "(MaterialIN_No,1)) from WorkOrder_Settings where Branch_Id=" + branchIdFrom).ToArray()[0];
@@ -711,8 +711,8 @@ namespace InventoryPlus.Sync
                                     cn.Insert<long, Stock_register_header>(data);
                                     foreach (Stock_Register_Ledger item in data.StockRegisters)
                                     {
-                                        ((Stock_register)item).Branch_Id = branchIdFrom;
-                                        cn.Insert<long, Stock_register>((Stock_register)item);
+                                        item.Branch_Id = branchIdFrom;
+                                        cn.Insert<long, Stock_register>(item);
                                     }
 
                                     var newValue = cn.Query<long>("select max(" + DBHelper.Instance.NullString + "(MaterialOUT_No,1)) from WorkOrder_Settings where Branch_Id=" + branchIdFrom).ToArray()[0];
@@ -798,8 +798,8 @@ namespace InventoryPlus.Sync
                                     cn.Insert<long, Stock_register_header>(data);
                                     foreach (Stock_Register_Ledger item in data.StockRegisters)
                                     {
-                                        ((Stock_register)item).Branch_Id = branchIdFrom;
-                                        cn.Insert<long, Stock_register>((Stock_register)item);
+                                        item.Branch_Id = branchIdFrom;
+                                        cn.Insert<long, Stock_register>(item);
                                     }
 
                                     var newValue = cn.Query<long>("select max(" + DBHelper.Instance.NullString + "(stockJournal_no,1)) from defaults where Branch_Id=" + branchIdFrom).ToArray()[0];
@@ -888,8 +888,8 @@ namespace InventoryPlus.Sync
                                     cn.Insert<long, Stock_register_header>(data);
                                     foreach (Stock_Register_Ledger item in data.StockRegisters)
                                     {
-                                        ((Stock_register)item).Branch_Id = branchIdFrom;
-                                        cn.Insert<long, Stock_register>((Stock_register)item);
+                                        item.Branch_Id = branchIdFrom;
+                                        cn.Insert<long, Stock_register>(item);
                                     }
 
                                     var newValue = cn.Query<long>("select max(" + DBHelper.Instance.NullString + "(physicalStock_no,1)) from defaults where Branch_Id=" + branchIdFrom).ToArray()[0];
@@ -974,8 +974,8 @@ namespace InventoryPlus.Sync
                                     cn.Insert<long, Stock_register_header>(data);
                                     foreach (Stock_Register_Ledger item in data.StockRegisters)
                                     {
-                                        ((Stock_register)item).Branch_Id = branchIdFrom;
-                                        cn.Insert<long, Stock_register>((Stock_register)item);
+                                        item.Branch_Id = branchIdFrom;
+                                        cn.Insert<long, Stock_register>(item);
                                     }
 
                                     var newValue = cn.Query<long>("select max(" + DBHelper.Instance.NullString + "(WorkOrder_No,1)) from WorkOrder_Settings where Branch_Id=" + branchIdFrom).ToArray()[0];
