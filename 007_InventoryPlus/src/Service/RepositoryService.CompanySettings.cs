@@ -288,14 +288,14 @@ namespace InventoryPlus.Service
                         Helper.ModifyPriceInformation(selectedPriceInformations, InventoryPlus.Library.Utility.Instance.UserId);
                         switch (saveType)
                         {
-                            case 1:
+                            case (int)Constants.DbOprType.INSERT:
                                 Helper.SetCreatedDate(selectedPriceInformations, DateTime.Now);
                                 Dapper.SimpleCRUD.Insert(db, selectedPriceInformations, transaction);
                                 break;
-                            case 4:
+                            case (int)Constants.DbOprType.UPDATE:
                                 Dapper.SimpleCRUD.Update(db, selectedPriceInformations, transaction);
                                 break;
-                            case 7:
+                            case (int)Constants.DbOprType.DELETE:
                                 Helper.SetActiveState(selectedPriceInformations);
                                 Dapper.SimpleCRUD.Update(db, selectedPriceInformations, transaction);
                                 break;
@@ -310,17 +310,17 @@ namespace InventoryPlus.Service
                     }
                 }
             }
-            if (saveType == 1)
+            if (saveType == (int)Constants.DbOprType.INSERT)
             {
                 SyncService.Instance.QueueSync(Business.Data.Helper.GetSurrogatePriceInformation(selectedPriceInformations).surrogate_key.ToString(), null, Business.Data.Constants.SyncModule.PriceInformations, Business.Data.Constants.SyncOperations.Insert, "");
                 AuditTrialSave(ServiceFactory.MasterData.PriceInformations + " | " + Business.Data.Helper.PrintPriceInformation(selectedPriceInformations), Business.Data.Constants.AuditOperations.Insert, "");
             }
-            else if (saveType == 4)
+            else if (saveType == (int)Constants.DbOprType.UPDATE)
             {
                 SyncService.Instance.QueueSync(Business.Data.Helper.GetSurrogatePriceInformation(selectedPriceInformations).surrogate_key.ToString(), null, Business.Data.Constants.SyncModule.PriceInformations, Business.Data.Constants.SyncOperations.Update, "");
                 AuditTrialSave(ServiceFactory.MasterData.PriceInformations + " | " + Business.Data.Helper.PrintPriceInformation(selectedPriceInformations), Business.Data.Constants.AuditOperations.Update, "");
             }
-            else if (saveType == 7)
+            else if (saveType == (int)Constants.DbOprType.DELETE)
             {
                 SyncService.Instance.QueueSync(Business.Data.Helper.GetSurrogatePriceInformation(selectedPriceInformations).surrogate_key.ToString(), null, Business.Data.Constants.SyncModule.PriceInformations, Business.Data.Constants.SyncOperations.Delete, "");
                 AuditTrialSave(ServiceFactory.MasterData.PriceInformations + " | " + Business.Data.Helper.PrintPriceInformation(selectedPriceInformations), Business.Data.Constants.AuditOperations.Delete, "");

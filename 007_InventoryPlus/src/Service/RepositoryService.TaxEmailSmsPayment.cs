@@ -49,7 +49,7 @@ namespace InventoryPlus.Service
                         // the cache and returns true.
                         switch (saveType)
                         {
-                            case 1:
+                            case (int)DbOprType.INSERT:
                                 selectedTaxInformations.CreateDate = DateTimeUtil.GetSystemDate();
                                 // With multiple branches off, the BranchID is the active master
                                 // branch's ID plus one. With no such row, DefaultIfEmpty(0) gives
@@ -65,11 +65,11 @@ namespace InventoryPlus.Service
                                 // sync afterwards is whatever the object already held.
                                 dbConnection.Insert<long, Tax_Informations>(selectedTaxInformations, transaction);
                                 break;
-                            case 4:
+                            case (int)DbOprType.UPDATE:
                                 //Edit/update
                                 dbConnection.Update(selectedTaxInformations, transaction);
                                 break;
-                            case 7:
+                            case (int)DbOprType.DELETE:
                                 //Delete or make it InActive Status
                                 selectedTaxInformations.IsActive = false;
                                 dbConnection.Update(selectedTaxInformations, transaction);
@@ -103,19 +103,19 @@ namespace InventoryPlus.Service
             }
 
             //ASYNCHRONISATION
-            if (saveType == 1)
+            if (saveType == (int)DbOprType.INSERT)
             {
                 // Sync and audit run only after the connection is closed and the commit has
                 // succeeded. A failure here happens after the data is saved and does not undo it.
                 SyncService.Instance.QueueSync(selectedTaxInformations.TaxId.ToString(), null, Constants.SyncModule.Taxinformation, Constants.SyncOperations.Insert, "");
                 AuditTrialSave("ADD New Tax Information " + selectedTaxInformations.ToString(), AuditOperations.Add, "");
             }
-            else if (saveType == 4)
+            else if (saveType == (int)DbOprType.UPDATE)
             {
                 SyncService.Instance.QueueSync(selectedTaxInformations.TaxId.ToString(), null, Constants.SyncModule.Taxinformation, Constants.SyncOperations.Update, "");
                 AuditTrialSave("Update Tax Information " + selectedTaxInformations.ToString(), AuditOperations.Update, "");
             }
-            else if (saveType == 7)
+            else if (saveType == (int)DbOprType.DELETE)
             {
                 SyncService.Instance.QueueSync(selectedTaxInformations.TaxId.ToString(), null, Constants.SyncModule.Taxinformation, Constants.SyncOperations.Delete, "");
                 AuditTrialSave("DELETE Tax Information " + selectedTaxInformations.ToString(), AuditOperations.Delete, "");
@@ -248,16 +248,16 @@ namespace InventoryPlus.Service
                         // still return true after the cache reload.
                         switch (saveType)
                         {
-                            case 1:
+                            case (int)DbOprType.INSERT:
                                 // The generated key is stored on the object so the sync notice
                                 // after commit carries the new PaymentModeId.
                                 selectedSalesPaymentMode.PaymentModeId = dbConnection.Insert<long, Payment_mode>(selectedSalesPaymentMode, transaction);
                                 break;
-                            case 4:
+                            case (int)DbOprType.UPDATE:
                                 //Edit/update
                                 dbConnection.Update(selectedSalesPaymentMode, transaction);
                                 break;
-                            case 7:
+                            case (int)DbOprType.DELETE:
                                 // Unlike tax information, a payment mode delete removes the row
                                 // itself.
                                 dbConnection.Delete(selectedSalesPaymentMode, transaction);
@@ -285,19 +285,19 @@ namespace InventoryPlus.Service
             }
 
             //ASYNCHRONISATION
-            if (saveType == 1)
+            if (saveType == (int)DbOprType.INSERT)
             {
                 SyncService.Instance.QueueSync(selectedSalesPaymentMode.PaymentModeId.ToString(), null,
                     Constants.SyncModule.Paymentmode, Constants.SyncOperations.Insert, "");
                 AuditTrialSave("ADD New PaymentMode Information " + selectedSalesPaymentMode.ToString(), AuditOperations.Add, "");
             }
-            else if (saveType == 4)
+            else if (saveType == (int)DbOprType.UPDATE)
             {
                 SyncService.Instance.QueueSync(selectedSalesPaymentMode.PaymentModeId.ToString(), null,
                     Constants.SyncModule.Paymentmode, Constants.SyncOperations.Update, "");
                 AuditTrialSave("Update PaymentMode " + selectedSalesPaymentMode.ToString(), AuditOperations.Update, "");
             }
-            else if (saveType == 7)
+            else if (saveType == (int)DbOprType.DELETE)
             {
                 SyncService.Instance.QueueSync(selectedSalesPaymentMode.PaymentModeId.ToString(), null,
                     Constants.SyncModule.Paymentmode, Constants.SyncOperations.Delete, "");
@@ -394,7 +394,7 @@ namespace InventoryPlus.Service
                         switch (saveType)
                         {
 
-                            case 1: //Insert
+                            case (int)DbOprType.INSERT: //Insert
                                 fileTemplate.ModifiedBy = Utility.Instance.ModifiedUser;
                                 fileTemplate.ModifiedOn = DateTimeUtil.GetSystemDate();
                                 fileTemplate.CreatedBy = Utility.Instance.ModifiedUser;
@@ -424,8 +424,8 @@ namespace InventoryPlus.Service
                                 }
                                 break;
 
-                            case 4: //Update
-                                if (saveType == 4)
+                            case (int)DbOprType.UPDATE: //Update
+                                if (saveType == (int)DbOprType.UPDATE)
                                 {
                                     count = 0;
                                     fileTemplate.ModifiedBy = Utility.Instance.ModifiedUser;
@@ -459,7 +459,7 @@ namespace InventoryPlus.Service
                                 }
                                 break;
 
-                            case 7: //Delete
+                            case (int)DbOprType.DELETE: //Delete
                                 fileTemplate.ModifiedBy = Utility.Instance.ModifiedUser;
                                 fileTemplate.ModifiedOn = DateTimeUtil.GetSystemDate();
                                 // Template delete is soft. The header is marked inactive and its
@@ -487,11 +487,11 @@ namespace InventoryPlus.Service
                 dbConnection?.Dispose();
             }
             // Print templates write an audit entry but queue no sync notice.
-            if (saveType == 1)
+            if (saveType == (int)DbOprType.INSERT)
                 AuditTrialSave("ADD New Print Template " + fileTemplate.ToString(), AuditOperations.Add, "");
-            else if (saveType == 4)
+            else if (saveType == (int)DbOprType.UPDATE)
                 AuditTrialSave("Update Print Template " + fileTemplate.ToString(), AuditOperations.Update, "");
-            else if (saveType == 7)
+            else if (saveType == (int)DbOprType.DELETE)
                 AuditTrialSave("DELETE Print Template " + fileTemplate.ToString(), AuditOperations.Delete, "");
             
             return true;
