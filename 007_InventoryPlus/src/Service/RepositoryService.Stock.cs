@@ -43,7 +43,7 @@ namespace InventoryPlus.Service
 
 						trans.Commit();
 
-						return 1 == 1 ? true : false;
+						return true;
 					}
 					catch (Exception ex)
 					{
@@ -148,7 +148,7 @@ namespace InventoryPlus.Service
 
 						trans.Commit();
 
-						return 1 == 1 ? true : false;
+						return true;
 					}
 					catch (Exception ex)
 					{
@@ -201,7 +201,7 @@ namespace InventoryPlus.Service
 
 						trans.Commit();
 
-						return 1 == 1 ? true : false;
+						return true;
 					}
 					catch (Exception ex)
 					{
@@ -311,7 +311,7 @@ namespace InventoryPlus.Service
 
 						trans.Commit();
 
-						return 1 == 1 ? true : false;
+						return true;
 					}
 					catch (Exception ex)
 					{
@@ -359,7 +359,7 @@ namespace InventoryPlus.Service
 
 						trans.Commit();
 
-						return 1 == 1 ? true : false;
+						return true;
 					}
 					catch (Exception ex)
 					{
@@ -400,7 +400,7 @@ namespace InventoryPlus.Service
 
 						trans.Commit();
 
-						return 1 == 1 ? true : false;
+						return true;
 					}
 					catch (Exception ex)
 					{
