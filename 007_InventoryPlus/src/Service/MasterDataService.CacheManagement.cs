@@ -57,13 +57,13 @@ namespace InventoryPlus.Service
         /// </summary>
         private partial class CacheEntry
         {
-            private MasterDataSet masterData2;
+            private MasterDataSet masterData;
             private DateTime? cachedAt;
 
             public MasterDataSet MasterData
             {
-                get => masterData2;
-                set => masterData2 = value;
+                get => masterData;
+                set => masterData = value;
             }
 
             public DateTime? CachedAt
@@ -78,7 +78,7 @@ namespace InventoryPlus.Service
             /// data cached 61 minutes ago is not.
             /// </summary>
             public bool HasValidData => 
-                cachedAt.HasValue && DateTime.Now - cachedAt < Config.CacheExpiry && masterData2 != null;
+                cachedAt.HasValue && DateTime.Now - cachedAt < Config.CacheExpiry && masterData != null;
 
             /// <summary>
             /// Clears all cached data and resets timestamps.
@@ -87,7 +87,7 @@ namespace InventoryPlus.Service
             {
                 // After Clear, HasValidData is false until both the data and the timestamp are set
                 // again.
-                masterData2 = null;
+                masterData = null;
                 cachedAt = null;
             }
         }
