@@ -183,18 +183,18 @@ namespace InventoryPlus.Library
 
             // Data starts at row 1 and every value is stored as an object, since the columns are
             // created with no type.
-            int HeaderRowIndex = 1;
-            for (; HeaderRowIndex < rows; HeaderRowIndex++)
+            int rowIndex = 1;
+            for (; rowIndex < rows; rowIndex++)
             {
                 // skipping headers
-                DataRow dr2 = dtGrid.NewRow();
+                DataRow row = dtGrid.NewRow();
                 for (int starting_column = 0; starting_column < columns; starting_column++)
                 {
                     // Cell positions count from the sheet origin, while the row and column counts
                     // come from the used data range. This matches only when the data starts at A1.
-                    dr2[starting_column] = worksheet.Cells[HeaderRowIndex, starting_column].Value;
+                    row[starting_column] = worksheet.Cells[rowIndex, starting_column].Value;
                 }
-                dtGrid.Rows.Add(dr2);
+                dtGrid.Rows.Add(row);
             }
 
             return dtGrid;

@@ -181,13 +181,13 @@ namespace InventoryPlus.Service
                         {
                             if (fieldValue == ItemSearchField.All) continue;
 
-                            var fieldValue2 = item.GetItemSearchFieldValue(fieldValue);
+                            var fieldText = item.GetItemSearchFieldValue(fieldValue);
                             // Null or empty field values never match. Exact mode compares whole
                             // values and otherwise a substring is enough, with case ignored in
                             // both.
-                            if (!string.IsNullOrEmpty(fieldValue2) &&
-                                (exactMatch && fieldValue2.Equals(searchTerm, StringComparison.OrdinalIgnoreCase) ||
-                                !exactMatch && fieldValue2.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0))
+                            if (!string.IsNullOrEmpty(fieldText) &&
+                                (exactMatch && fieldText.Equals(searchTerm, StringComparison.OrdinalIgnoreCase) ||
+                                !exactMatch && fieldText.IndexOf(searchTerm, StringComparison.OrdinalIgnoreCase) >= 0))
                                 return true;
                         }
                         return false;
