@@ -14,6 +14,6 @@ partial class MainViewModel {
     internal void OnPropertyChanged(string arg0) => RaisePropertyChanged(arg0);   // MainViewModel.cs:182, MainViewModel.cs:210, MainViewModel.cs:211
     // the menu's manual sync: the file sync starts now (it imports the files waiting in this branch's folder and watches it)
     internal System.Threading.Tasks.Task SyncData() => System.Threading.Tasks.Task.Run(() => SyncService.Instance.StartSync(false));   // MainWindow.3.xaml.cs:25
-    internal void UpdateDefaultLinetoXml() { }   // MainViewModel.cs:526
+    internal void UpdateDefaultLinetoXml() { }   // MainViewModel.Properties.cs:526
 }
 }

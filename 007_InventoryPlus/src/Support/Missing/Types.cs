@@ -1416,9 +1416,9 @@ public partial class DefaultSettings {
 public static partial class DefaultValuesService {
     public static object GetDefaultCustomer() => default;   // SalesEntry.6.xaml.cs:121
 }
-// Definitions   sites: MainViewModel.cs:453
+// Definitions   sites: MainViewModel.Properties.cs:453
 public static partial class Definitions {
-    public static CommonTokenGroup CommonToken { get; set; } = new CommonTokenGroup();   // MainViewModel.cs:453
+    public static CommonTokenGroup CommonToken { get; set; } = new CommonTokenGroup();   // MainViewModel.Properties.cs:453
     public partial class CommonTokenGroup {
         public dynamic DataBaseType_DevExpress { get; set; }
     }
@@ -1569,9 +1569,9 @@ public static partial class ErrorResources {
     public static string Deny_Caption => ResourceText.Get("ErrorResources.Deny_Caption");   // PhysicalStock.xaml.cs:273, PhysicalStock.xaml.cs:287, PhysicalStock.xaml.cs:303
     public static string Deny_Message => ResourceText.Get("ErrorResources.Deny_Message");   // PhysicalStock.xaml.cs:273, PhysicalStock.xaml.cs:287, PhysicalStock.xaml.cs:303
 }
-// EstimationFeatureCheck   sites: MainViewModel.cs:348
+// EstimationFeatureCheck   sites: MainViewModel.Properties.cs:348
 public static partial class EstimationFeatureCheck {
-    internal static bool IsEnabled(CompanySettings arg0) => default;   // MainViewModel.cs:348
+    internal static bool IsEnabled(CompanySettings arg0) => default;   // MainViewModel.Properties.cs:348
 }
 // EstimationForm   sites: MainViewModel.2.cs:46
 public static partial class EstimationForm {
@@ -2472,10 +2472,10 @@ public static partial class Resources {
     internal static string PasswordMismatch => ResourceText.Get("Resources.PasswordMismatch");   // UsersForgetPassword.xaml.cs:49
 }
 }
-// InventoryPlus.Views.LoadingWindow   sites: MainViewModel.cs:320
+// InventoryPlus.Views.LoadingWindow   sites: MainViewModel.Properties.cs:320
 namespace InventoryPlus.Views {
 public static partial class LoadingWindow {
-    public static void CloseForm() { }   // MainViewModel.cs:320
+    public static void CloseForm() { }   // MainViewModel.Properties.cs:320
 }
 }
 // InventoryPlus.Views.Reports.HubConnectionString   sites: UCDefaultsSettings.xaml.cs:124
@@ -2761,7 +2761,7 @@ public static partial class LMes {
 }
 // LoadingWindow   sites: 
 public partial class LoadingWindow {
-    public void CloseForm() { }   // MainViewModel.cs:320
+    public void CloseForm() { }   // MainViewModel.Properties.cs:320
 }
 // LocalDataCollection   sites: 
 public partial class LocalDataCollection {
@@ -2937,11 +2937,11 @@ public static partial class MasterDataServiceExtension {
         }
     }
 }
-// MenuKeyToken   sites: MainViewModel.cs:28, MainViewModel.cs:140, MainViewModel.cs:358
+// MenuKeyToken   sites: MainViewModel.Properties.cs:28, MainViewModel.Properties.cs:140, MainViewModel.Properties.cs:358
 // page / menu keys (the screen dictionaries and the page switch key on them; a key is its name)
 public static partial class MenuKeyToken {
-    public const string BackupMenu = "BackupMenu";   // MainViewModel.cs:140
-    public const string StartPage = "StartPage";   // MainViewModel.cs:28, MainViewModel.cs:358, MainViewModel.cs:358
+    public const string BackupMenu = "BackupMenu";   // MainViewModel.Properties.cs:140
+    public const string StartPage = "StartPage";   // MainViewModel.Properties.cs:28, MainViewModel.Properties.cs:358, MainViewModel.Properties.cs:358
 }
 // Message   sites: Home.xaml.cs:84, Home.xaml.cs:90, RenewalSubscription.xaml.cs:70
 public partial class Message {
@@ -3156,9 +3156,9 @@ public partial class NotificationHelper {
 public static partial class NullableDateUnwrapper {
     public static System.DateTime Unwrap(ref System.DateTime? period) => default;   // MainViewModel.6.cs:266, MainViewModel.6.cs:275
 }
-// ObjectPlugins   sites: MainViewModel.cs:382, MainViewModel.cs:382
+// ObjectPlugins   sites: MainViewModel.Properties.cs:382, MainViewModel.Properties.cs:382
 public static partial class ObjectPlugins {
-    public static string PluginMenuName { get; set; }   // MainViewModel.cs:382, MainViewModel.cs:382
+    public static string PluginMenuName { get; set; }   // MainViewModel.Properties.cs:382, MainViewModel.Properties.cs:382
 }
 // ObjectType   sites: BrokerageDlg.xaml.cs:221, BrokerageDlg.xaml.cs:262, BrokerageDlg.xaml.cs:268
 public static partial class ObjectType {
@@ -3660,15 +3660,15 @@ public static partial class ScheduleConstantsDiamondType {
 public static partial class ScheduleStatus {
     public static string Failed { get; set; }   // ProcessReportDelivery.cs:56, ProcessReportDelivery.cs:75
 }
-// ScreenKeyToken   sites: MainViewModel.cs:139, MainViewModel.cs:344, MainViewModel.cs:344
+// ScreenKeyToken   sites: MainViewModel.Properties.cs:139, MainViewModel.Properties.cs:344, MainViewModel.Properties.cs:344
 // page / menu keys (the screen dictionaries and the page switch key on them; a key is its name)
 public static partial class ScreenKeyToken {
-    public const string Backup_Startup = "Backup_Startup";   // MainViewModel.cs:139
-    public const string BackupPanelAvailable = "BackupPanelAvailable";   // MainViewModel.cs:378, MainViewModel.cs:378
-    public const string CompanyInfoScreen = "CompanyInfoScreen";   // MainViewModel.cs:344, MainViewModel.cs:344
-    public const string PurchaseDetail = "PurchaseDetail";   // MainViewModel.cs:372, MainViewModel.cs:372
-    public const string SalesInvoices = "SalesInvoices";   // MainViewModel.cs:345, MainViewModel.cs:345, MainViewModel.cs:355
-    public const string SalesReport = "SalesReport";   // MainViewModel.cs:371, MainViewModel.cs:371
+    public const string Backup_Startup = "Backup_Startup";   // MainViewModel.Properties.cs:139
+    public const string BackupPanelAvailable = "BackupPanelAvailable";   // MainViewModel.Properties.cs:378, MainViewModel.Properties.cs:378
+    public const string CompanyInfoScreen = "CompanyInfoScreen";   // MainViewModel.Properties.cs:344, MainViewModel.Properties.cs:344
+    public const string PurchaseDetail = "PurchaseDetail";   // MainViewModel.Properties.cs:372, MainViewModel.Properties.cs:372
+    public const string SalesInvoices = "SalesInvoices";   // MainViewModel.Properties.cs:345, MainViewModel.Properties.cs:345, MainViewModel.Properties.cs:355
+    public const string SalesReport = "SalesReport";   // MainViewModel.Properties.cs:371, MainViewModel.Properties.cs:371
 }
 // ScreenMenues   sites: PersonIncharge.xaml.cs:70, PersonIncharge.xaml.cs:72, PersonIncharge.xaml.cs:318
 public enum ScreenMenues { DueDateReport, DueDateReportDetailed }
@@ -4244,10 +4244,10 @@ public static partial class SuperIcon {
 public static partial class TableConstants {
     public static dynamic ledgerSundryDebtor { get; set; }   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
 }
-// TableKeyToken   sites: MainViewModel.cs:491, MainViewModel.cs:494, MainViewModel.cs:507
+// TableKeyToken   sites: MainViewModel.Properties.cs:491, MainViewModel.Properties.cs:494, MainViewModel.Properties.cs:507
 public static partial class TableKeyToken {
-    public static System.Xml.Linq.XName RecentCompannies { get; set; }   // MainViewModel.cs:491, MainViewModel.cs:494
-    public static string XmlFileRecentComapnies { get; set; }   // MainViewModel.cs:507
+    public static System.Xml.Linq.XName RecentCompannies { get; set; }   // MainViewModel.Properties.cs:491, MainViewModel.Properties.cs:494
+    public static string XmlFileRecentComapnies { get; set; }   // MainViewModel.Properties.cs:507
 }
 // TableName   sites: PurchaseItem.xaml.cs:175
 public static partial class TableName {

@@ -15,14 +15,14 @@ partial class Utility {
     }
     public long BankHeadId { get; set; }   // NotificationCustomer.xaml.cs:63, NotificationCustomer.xaml.cs:105
     public System.Collections.Generic.List<dynamic> Branches { get; set; }   // GledgerReport.xaml.cs:185
-    public static string BrokerageLabel { get; set; }   // MainViewModel.cs:189
+    public static string BrokerageLabel { get; set; }   // MainViewModel.Properties.cs:189
     public dynamic BUSDOMAIN { get; set; }   // EstimationTransaction.xaml.cs:63, EstimationTransaction.xaml.cs:67
     public long CashHeadId { get; set; }   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:85, SalesSettingsProxies.cs:108
     public static void ChangeCulture(dynamic language) { }   // frmUsers.xaml.cs:152
     public System.Threading.Tasks.Task<bool> CheckForInternetConnection(int arg0) => System.Threading.Tasks.Task.FromResult<bool>(default);   // PurchaseViewModel.3.cs:399
-    public static bool CheckIfLastAccessedCompany(Business.Data.company company) => default;   // MainViewModel.cs:465
+    public static bool CheckIfLastAccessedCompany(Business.Data.company company) => default;   // MainViewModel.Properties.cs:465
     // the open company (whose company row this is) is kept in a database opened with a password
-    public static bool CheckIfPasswordProtected(Business.Data.company company) => company != null && !string.IsNullOrEmpty(InvPlusDbHelper.Instance.SqlitePassword);   // MainViewModel.cs:445
+    public static bool CheckIfPasswordProtected(Business.Data.company company) => company != null && !string.IsNullOrEmpty(InvPlusDbHelper.Instance.SqlitePassword);   // MainViewModel.Properties.cs:445
     public bool CheckMembership(int membership) => default;   // SalesViewModel.20.cs:61, SalesViewModel.20.cs:74
     public bool CheckPharmaFlow() => default;   // PurchaseViewModel.3.cs:470
     public static void CleanupGraphicsPaintObjects(InventoryPlus.Views.Sales.BatchStock batchStock) { }   // SalesEntry.9.xaml.cs:234
@@ -101,7 +101,7 @@ partial class Utility {
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetChoiceValues(int reportType) =>   // WorkOrderReport.xaml.cs:104
         System.Linq.Enumerable.ToList(System.Linq.Enumerable.Select(Get_PrintReport_Info(reportType), r => new Business.Data.ChoiceList { ChoiceListId = r.ReportID, itemId = r.ReportID, itemName = r.Name ?? r.Report_Name }));
     public dynamic getCompanyHeader() => default;   // ReportBuilderDataSource.cs:39
-    public static object[] GetCompanyOpenDate(Business.Data.company company) => default;   // MainViewModel.cs:471
+    public static object[] GetCompanyOpenDate(Business.Data.company company) => default;   // MainViewModel.Properties.cs:471
     public string GetCreateHeadTables(Business.Data.Heads head, long groupRNo) => default;   // RepositoryService.EstimationsHeadsOrders.cs:137
     public static System.Globalization.CultureInfo GetCultureInfo2(string languageCode) => System.Globalization.CultureInfo.GetCultureInfo(languageCode);   // MainWindow.5.xaml.cs:160
     // the symbol of a currency named by its ISO code (a region using it gives the symbol); other text is the symbol itself
@@ -115,7 +115,7 @@ partial class Utility {
         return currency;
     }
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetCustomReports(int arg0) => default;   // TaxReport.xaml.cs:122
-    public dynamic GetDatabaseType(string connectionString) => default;   // MainViewModel.cs:453
+    public dynamic GetDatabaseType(string connectionString) => default;   // MainViewModel.Properties.cs:453
     public dynamic GetDefaultSettingsKey(dynamic save_Options) => default;   // ReportConfigViewModel.cs:186
     // the entry page (EntryPage.xaml) of a plug-in's assembly; none without a plug-in
     public static System.Uri GetEntryPagePlugIns(InventoryPlusPlugIn.IVisualPlugin plugin) =>   // MainWindow.5.xaml.cs:121
@@ -160,7 +160,7 @@ partial class Utility {
     public static dynamic GetStringForPrinting(string remarks) => default;   // VoucherViewModel.6.cs:48, VoucherViewModel.6.cs:97, VoucherViewModel.6.cs:98
     public string GetStringLocation(long selectedLocation) => default;   // StockbookViewModel.cs:262
     public long GetTaxIdByTaxAmt(decimal? tAX_AMT) => default;   // PurchaseViewModel.2.cs:46
-    public System.Collections.Generic.Dictionary<string, string> GetThemes() => default;   // MainViewModel.cs:394
+    public System.Collections.Generic.Dictionary<string, string> GetThemes() => default;   // MainViewModel.Properties.cs:394
     public string GetTitleBarText(dynamic qCLocation) => default;   // GSTExtract.xaml.cs:55
     // an id no other call of this run gives: the clock's ticks, moved on past the last id given
     private static long lastUniqueIntegerId;
@@ -205,8 +205,8 @@ partial class Utility {
     public System.Collections.Generic.List<dynamic> ItemsColl { get; set; }   // ReportBuilderDataSource.cs:89, ViewModelLocator.cs:554
     public string LoadConditionValue(long selectedLocation) => default;   // StockbookViewModel.3.cs:27
     public System.Collections.Generic.List<Business.Data.ChoiceList> LoadReportLayouts(int arg0) => default;   // Voucher.cs:84, Voucher.cs:86
-    public void LoadThemeforDesignView() { }   // MainViewModel.cs:395
-    public static string LocalSettingsPath { get; set; }   // MainViewModel.cs:507
+    public void LoadThemeforDesignView() { }   // MainViewModel.Properties.cs:395
+    public static string LocalSettingsPath { get; set; }   // MainViewModel.Properties.cs:507
     public static long Location { get; set; }   // SalesViewModel.20.cs:48
     public void LogAccess(NLog.Logger logger, System.Exception ex, string arg2) => logger.Error(ex, arg2);   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
     public string LoggedInUser { get; set; }   // BrokerageViewModel.cs:181, BrokerageViewModel.cs:213, BrokerageViewModel.cs:227
@@ -259,7 +259,7 @@ partial class Utility {
     public static dynamic UTCDateTime { get; set; }   // SMSUtility.cs:71, SMSUtility.cs:72
     public bool ValidateCloudUser(dynamic inventoryPlusID) => default;   // MaterialInRegister.xaml.cs:38, MaterialInRegister.xaml.cs:221
     public void WindowBusy() { }   // Utility.TrialAndSettings.cs:255, Utility.TrialAndSettings.cs:267
-    public static string WorkOrderLabel { get; set; }   // MainViewModel.cs:206
+    public static string WorkOrderLabel { get; set; }   // MainViewModel.Properties.cs:206
     public string yjb(Business.Data.Heads itmImport, dynamic currentIdentity) => default;   // TradersViewModel.cs:467
     public dynamic yjc(Business.Data.Heads selectedItem) => default;   // TradersViewModel.cs:97, TradersViewModel.cs:283, TradersViewModel.cs:334
     public static dynamic YPrecision { get; set; }   // PurchaseViewModel.3.cs:344, PurchaseViewModel.3.cs:346
