@@ -32,7 +32,7 @@ internal static partial class MissingExtensions {
     public static decimal ConvertStringToDecimal_Type(this decimal? value) => value ?? 0m;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
     public static decimal ConvertStringToDecimal_Type(this long value) => value;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
     public static string ConvertToString(this System.Text.StringBuilder value) => value?.ToString() ?? string.Empty;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
-    public static int Count(this long value) => default;   // RepositoryService.2.cs:295
+    public static int Count(this long value) => default;   // RepositoryService.ItemsAndPurchases.cs:295
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.3.cs:57, SalesViewModel.3.cs:134, SalesViewModel.3.cs:178
     public static void DebugThis(this NLog.Logger value, string arg0) => value.Debug(arg0);   // AppStartup.3.cs:139, AppStartup.3.cs:149, AppStartup.3.cs:150
     public static string Description(this Business.Data.Constants.SyncModule value) => GetDescriptionOrValue(value);   // LocationsViewModel.cs:455
@@ -45,7 +45,7 @@ internal static partial class MissingExtensions {
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.2.cs:154, PurchaseViewModel.2.cs:155
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> FilterCustomFields(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // EstimationViewModel.cs:616, EstimationViewModel.cs:618
     // the company header (company_Info row) of the open company
-    public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => RepositoryServiceRouter.Instance.GetCompanyHeader("select * from company_Info");   // Utility.2.cs:175
+    public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => RepositoryServiceRouter.Instance.GetCompanyHeader("select * from company_Info");   // Utility.Reports.cs:174
     public static string fix_any1ReportWhareClause(this string value, string arg0 = default) => default;   // AnalysisViewModel.cs:124, AnalysisViewModel.cs:129, AnalysisViewModel.cs:136
     // the text with the id in its {0}
     public static string FormatString(this string value, long id) => string.Format(System.Globalization.CultureInfo.InvariantCulture, value, id);   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
@@ -64,7 +64,7 @@ internal static partial class MissingExtensions {
     // user record keeps it
     public static object GetIndex(this int value) => (value + 1).ToString();   // UsersForgetPassword.xaml.cs:99, UsersForgetPassword.xaml.cs:100, UsersForgetPassword.xaml.cs:107
     public static Business.Data.Purchase_invoice GetItemAt(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> value, int selectedIndex) => default;   // PurchaseViewModel.3.cs:317
-    public static dynamic GetItemSearchFieldValue(this Business.Data.Items value, Business.Data.Constants.ItemSearchField fieldValue) => default;   // InventoryService.2.cs:183, InventoryService.2.cs:199, InventoryService.2.cs:200
+    public static dynamic GetItemSearchFieldValue(this Business.Data.Items value, Business.Data.Constants.ItemSearchField fieldValue) => default;   // InventoryService.GettersAndSearch.cs:183, InventoryService.GettersAndSearch.cs:199, InventoryService.GettersAndSearch.cs:200
     public static object GetLoyaltyBalance(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:44, LoyaltyRedeem.xaml.cs:67
     public static dynamic GetLoyaltyRedeemAmount(this Business.Data.Sales_header value) => default;   // LoyaltyRedeem.xaml.cs:67, LoyaltyRedeem.xaml.cs:76
     // a message of the language's table by key; the tables are not in the repository, so the key (as ResourceText gives it)
@@ -75,7 +75,7 @@ internal static partial class MissingExtensions {
     public static string GetTrimmedIfNoString(this string value) => value?.Trim() ?? string.Empty;   // Purchase.9.xaml.cs:64
     public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.17.cs:139
     public static dynamic GetValueOrDefault(this string value, dynamic today = default) => default;   // GeneralLedgerViewModel.3.cs:23, SalesViewModel.11.cs:81, SalesViewModel.11.cs:83
-    public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // MasterDataService.5.cs:55, MasterDataService.5.cs:87, MasterDataService.5.cs:116
+    public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // MasterDataService.ListCacheAddRemove.cs:55, MasterDataService.ListCacheAddRemove.cs:87, MasterDataService.ListCacheAddRemove.cs:116
     public static bool IsCash(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:73
     // a value is still required: the text is empty
     public static bool IsRequired(this string value) => string.IsNullOrWhiteSpace(value);   // SettingsViewModel.cs:336, SettingsViewModel.cs:350, SettingsViewModel.cs:361
@@ -90,25 +90,25 @@ internal static partial class MissingExtensions {
     public static void SetIsActive(this Business.Data.SMS_Settings value, bool arg0) { }   // SettingsSMS.xaml.cs:44
     public static void SetPrinterDistanceLeftToRight(this DevExpress.Xpf.PivotGrid.PivotGridControl value, System.Windows.Window arg0) { }   // Dashboard.xaml.cs:403, Dashboard.xaml.cs:408, Dashboard.xaml.cs:413
     public static void SetReportLayoutType(this DevExpress.Xpf.PivotGrid.PivotGridControl value, bool arg0, bool arg1) { }   // Dashboard.xaml.cs:402, Dashboard.xaml.cs:407, Dashboard.xaml.cs:412
-    public static void SqliteTableFix(this System.Data.IDbConnection value) { }   // RepositoryService.4.cs:20, RepositoryService.4.cs:107, RepositoryService.4.cs:184
+    public static void SqliteTableFix(this System.Data.IDbConnection value) { }   // RepositoryService.EstimationsHeadsOrders.cs:20, RepositoryService.EstimationsHeadsOrders.cs:107, RepositoryService.EstimationsHeadsOrders.cs:184
     // the text of an enum value: its [Description], else its name (SettingsViewModel.cs:301, 305, 397)
     public static string StringValueOf(this System.Enum value) => GetDescriptionOrValue(value);
     // the text as a field inside a quoted SQL literal (quotes doubled), as Utility.EscapeQuotes writes it
     public static string ToDbField(this string value) => value?.Replace("'", "''");   // WorkOrderViewModel.cs:660, WorkOrderViewModel.cs:702, WorkOrderViewModel.cs:706
     public static System.Collections.Generic.List<dynamic> ToList(this Business.Data.Item_Bundle value) => default;   // PurchaseOrderAutoGenerate.xaml.cs:550
-    public static System.Collections.Generic.List<dynamic> ToList(this long value) => default;   // RepositoryService.2.cs:262
+    public static System.Collections.Generic.List<dynamic> ToList(this long value) => default;   // RepositoryService.ItemsAndPurchases.cs:262
     public static dynamic ToList<T0>(this System.Collections.Generic.IEnumerable<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.9.cs:47, SalesViewModel.9.cs:74
     public static System.Collections.Generic.List<Business.Data.Sales_invoice> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.8.cs:244
     public static System.Collections.Generic.List<Business.Data.Stock_register> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger> value) => default;   // StockJournalViewModel.cs:211, StockJournalViewModel.cs:231, StockJournalViewModel.cs:301
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> ToListCustomFieldMaster(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // StockJournalViewModel.cs:150, StockJournalViewModel.cs:151
     // the query in SQLite's words on a SQLite company (T-SQL's @@IDENTITY is last_insert_rowid()), else as it is
-    public static string ToSqliteQuery(this string value) =>   // RepositoryService.2.cs:134, RepositoryService.2.cs:146, RepositoryService.2.cs:248
+    public static string ToSqliteQuery(this string value) =>   // RepositoryService.ItemsAndPurchases.cs:134, RepositoryService.ItemsAndPurchases.cs:146, RepositoryService.ItemsAndPurchases.cs:248
         value == null || InvPlusDbHelper.Instance.DatabaseType != Business.Data.Constants.DataBaseType.SQLite ? value
             : System.Text.RegularExpressions.Regex.Replace(value, "@@IDENTITY", "last_insert_rowid()", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
-    public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.7.cs:114
+    public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.BranchesAndReports.cs:114
     public static void UpdateChangeAmount(this Business.Data.Sales_payment value, decimal? total_amount) { }   // SalesEntry.11.xaml.cs:132
     public static string Value(this Business.Data.Constants.InventoryType value) => GetDescriptionOrValue(value);   // Utility.cs:275
-    public static System.Collections.Generic.List<dynamic> Where(this Business.Data.MasterDataSet value, System.Func<dynamic,dynamic> arg0) => default;   // Utility.2.cs:134
+    public static System.Collections.Generic.List<dynamic> Where(this Business.Data.MasterDataSet value, System.Func<dynamic,dynamic> arg0) => default;   // Utility.Reports.cs:133
     public static string WorkOrderConsumption(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:165
     public static string WorkOrderProduction(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:172
     public static void WriteToCSV(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Concurrent.ConcurrentBag<Business.Data.Items_StockReports> concurrentResults) { }   // StockbookViewModel.cs:308

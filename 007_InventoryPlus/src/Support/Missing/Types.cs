@@ -1,9 +1,9 @@
 // Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
 // and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
-// AccessControlSP   sites: Utility.7.cs:95
+// AccessControlSP   sites: Utility.Refresh.cs:95
 public static partial class AccessControlSP {
-    public static dynamic AccessControl_GetUserTotalSales(int arg0) => default;   // Utility.7.cs:95
+    public static dynamic AccessControl_GetUserTotalSales(int arg0) => default;   // Utility.Refresh.cs:95
 }
 // AccessDataClass   sites: BusinessDataService.cs:210, BusinessDataService.cs:260, BusinessDataService.cs:300
 // the business master lists of the open company database
@@ -73,10 +73,10 @@ public partial class AppConstants {
     // the time of the change, as the company database keeps times
     public string ModifiedDate => System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:61, MainViewModel.cs:69
 }
-// AppConfigHelper   sites: Utility.7.cs:73
+// AppConfigHelper   sites: Utility.Refresh.cs:73
 // the item OnAllItemsChangedTrigger reports after the whole list was reloaded: none in particular
 public static partial class AppConfigHelper {
-    public static Business.Data.Items Instance => null;   // Utility.7.cs:73
+    public static Business.Data.Items Instance => null;   // Utility.Refresh.cs:73
 }
 // AppDB   sites: PurchaseViewModel.11.cs:150
 public static partial class AppDB {
@@ -86,9 +86,9 @@ public static partial class AppDB {
 public static partial class AppDirectoryProvider {
     public static dynamic zkg() => default;   // LabelWizards.xaml.cs:51
 }
-// ApplicationAccess   sites: RepositoryService.7.cs:206
+// ApplicationAccess   sites: RepositoryService.BranchesAndReports.cs:206
 public static partial class ApplicationAccess {
-    public static dynamic Saas { get; set; }   // RepositoryService.7.cs:206
+    public static dynamic Saas { get; set; }   // RepositoryService.BranchesAndReports.cs:206
 }
 // ApplicationExtensions   sites: LabelInfoDlg.xaml.cs:62
 public static partial class ApplicationExtensions {
@@ -253,9 +253,9 @@ internal partial class AuthenticatorBase {
     // the parameterless check the users form runs on reset (cast to the base there); its logic is not visible from the caller
     public void Authenticate() { }   // frmUsers.xaml.cs:52
 }
-// AuthorisationPoint   sites: Utility.7.cs:93
+// AuthorisationPoint   sites: Utility.Refresh.cs:93
 public static partial class AuthorisationPoint {
-    public static dynamic RetailBillViewTotalSales { get; set; }   // Utility.7.cs:93
+    public static dynamic RetailBillViewTotalSales { get; set; }   // Utility.Refresh.cs:93
 }
 // BackgroundRunner   sites: MainViewModel.8.cs:155
 public static partial class BackgroundRunner {
@@ -332,15 +332,15 @@ public static partial class BizLogicUtils {
 }
 // BOMType   sites: StockJournal.xaml.cs:458, StockJournal.xaml.cs:470
 public enum BOMType { Produced, Required }
-// Branch   sites: Utility.3.cs:299, Utility.3.cs:335
+// Branch   sites: Utility.CustomFields.cs:299, Utility.CustomFields.cs:335
 public static partial class Branch {
-    public static long ReadFromFile() => default;   // Utility.3.cs:299, Utility.3.cs:335
+    public static long ReadFromFile() => default;   // Utility.CustomFields.cs:299, Utility.CustomFields.cs:335
 }
 // BranchNormalizer   sites: WhatsAppUtility.cs:117, WhatsAppUtility.cs:122, WhatsAppUtility.cs:127
 public static partial class BranchNormalizer {
     public static string aakw(string format) => default;   // WhatsAppUtility.cs:117, WhatsAppUtility.cs:122, WhatsAppUtility.cs:127
 }
-// BranchSqlHelper   sites: InventoryService.8.cs:63, InventoryService.8.cs:63, RepositoryService.2.cs:163
+// BranchSqlHelper   sites: InventoryService.Reload.cs:63, InventoryService.Reload.cs:63, RepositoryService.ItemsAndPurchases.cs:163
 // the provider's SQL helper (008 SQLHelperInvPlus) for one branch; Instance is the one of the selected branch, made again
 // after it is cleared (FinancialYearWizard, SettingsViewModel, ViewModelFactory set it to null when the branch or file changes;
 // branch 0 is the provider's current branch)
@@ -357,10 +357,10 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     public void CloseSqlConnection() { }   // GeneralLedgerViewModel.cs:346
     // the helper keeps no per-company cache of its own: nothing to clear
     public void ClearCache(long companyId) { }   // MainViewModel.7.cs:37
-    public void Dispose() { }   // RepositoryService.2.cs:166, RepositoryService.2.cs:181
+    public void Dispose() { }   // RepositoryService.ItemsAndPurchases.cs:166, RepositoryService.ItemsAndPurchases.cs:181
     public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => getStockValueByItem(itm, currDt, currDt2, includeStockForLocations);   // StockbookViewModel.2.cs:35, StockbookViewModel.2.cs:76
     public Business.Data.Items GetFirstLevelItem(long id) => getItem(id);   // StockbookViewModel.3.cs:22, StockbookViewModel.3.cs:68
-    public Business.Data.General_Ledger GetHeadBalance(Business.Data.Heads head) => getLedgerBalance(head);   // RepositoryService.2.cs:164, RepositoryService.2.cs:178
+    public Business.Data.General_Ledger GetHeadBalance(Business.Data.Heads head) => getLedgerBalance(head);   // RepositoryService.ItemsAndPurchases.cs:164, RepositoryService.ItemsAndPurchases.cs:178
     public System.Collections.Generic.List<Business.Data.Sales_Ledger> GetInvoiceLedger_Size(Business.Data.Items itm, object arg1, string arg2, string arg3, string arg4, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Sales_Ledger>();   // StockbookViewModel.2.cs:44
     public Business.Data.Items GetItem(long item_Id) => getItem(item_Id);   // StockbookViewModel.7.cs:427, StockSummaryReport.xaml.cs:305
     public Business.Data.Items GetItemById(long id) => getItem(id);   // ItemDetailsViewModel.cs:187, ItemDetailsViewModel.cs:930, PurchaseOrderAutoGenerate.xaml.cs:672
@@ -379,7 +379,7 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     // (a line stands under its header's h_id in PurchaseInvoiceID)
     public string ItemTransactionsQuery => "select Purchase_invoice.* from Purchase_invoice inner join Purchase_header on h_id = PurchaseInvoiceID"
         + " where ItemID = {0} and Unique_BatchNo = '{1}' and not ({2})";   // ItemDetailsViewModel.cs:878
-    public string MemTenant { get; set; }   // InventoryService.8.cs:63, InventoryService.8.cs:63
+    public string MemTenant { get; set; }   // InventoryService.Reload.cs:63, InventoryService.Reload.cs:63
     // switches the helper to another branch
     public void Reset(int branchId) => SetBranchId(branchId);   // FinancialYearWizard.xaml.cs:564, FinancialYearWizard.xaml.cs:594, FinancialYearWizard.xaml.cs:627
 }
@@ -398,12 +398,12 @@ public static partial class ApplicationState {
     public static Business.Data.company CompanySelected { get; set; }   // RestoreBackup.xaml.cs:34
 }
 }
-// Business.Controller   sites: RepositoryService.5.cs:23, RepositoryService.5.cs:26, RepositoryService.5.cs:146
+// Business.Controller   sites: RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:146
 namespace Business {
 public static partial class Controller {
     // a new connection to the company database (the callers open it), and a transaction on an open one
-    public static System.Data.IDbConnection GetConnection(object mainDatabase) => InvPlusDbHelper.Instance.GetNewConnection();   // RepositoryService.5.cs:23, RepositoryService.5.cs:146, RepositoryService.5.cs:223
-    public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => con.BeginTransaction();   // RepositoryService.5.cs:26, RepositoryService.5.cs:149, RepositoryService.5.cs:237
+    public static System.Data.IDbConnection GetConnection(object mainDatabase) => InvPlusDbHelper.Instance.GetNewConnection();   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:146, RepositoryService.WorkOrdersAndBrokerage.cs:223
+    public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => con.BeginTransaction();   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:237
 }
 }
 // Business.Data.Extentions   sites: TradersDlg.xaml.cs:243
@@ -412,18 +412,18 @@ public static partial class Extentions {
     public static dynamic GetTradersTypeName(Business.Data.Heads selectedItem) => default;   // TradersDlg.xaml.cs:243
 }
 }
-// Business.Data.Helper   sites: RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:269
+// Business.Data.Helper   sites: RepositoryService.CompanySettings.cs:262, RepositoryService.CompanySettings.cs:267, RepositoryService.CompanySettings.cs:269
 namespace Business.Data {
 public static partial class Helper {
-    public static string EscapeSqlString(string compName) => compName?.Replace("'", "''");   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
+    public static string EscapeSqlString(string compName) => compName?.Replace("'", "''");   // RepositoryService.CompanySettings.cs:262, RepositoryService.CompanySettings.cs:267, RepositoryService.CompanySettings.cs:271
     // the saved price category's key, the id its sync entry carries
-    public static GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup { surrogate_key = selectedPriceInformations.Id };   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
+    public static GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup { surrogate_key = selectedPriceInformations.Id };   // RepositoryService.CompanySettings.cs:322, RepositoryService.CompanySettings.cs:327, RepositoryService.CompanySettings.cs:332
     public partial class GetSurrogatePriceInformationGroup {
         public long surrogate_key { get; set; }
     }
     // the price category as the audit trail names it
-    public static string PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Id + " " + selectedPriceInformations.Name;   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
-    public static dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.9.cs:269, RepositoryService.9.cs:270
+    public static string PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Id + " " + selectedPriceInformations.Name;   // RepositoryService.CompanySettings.cs:323, RepositoryService.CompanySettings.cs:328, RepositoryService.CompanySettings.cs:333
+    public static dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.CompanySettings.cs:269, RepositoryService.CompanySettings.cs:270
 }
 }
 // Business.Data.PaymentMethod   sites: SalesViewModel.2.cs:200
@@ -464,7 +464,7 @@ public static partial class Helper {
         public string ModulesPath { get; set; }
         public string ReportsSchedulerLastError { get; set; }
     }
-    public static dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.5.cs:37, RepositoryService.5.cs:162, RepositoryService.5.cs:167
+    public static dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:37, RepositoryService.WorkOrdersAndBrokerage.cs:162, RepositoryService.WorkOrdersAndBrokerage.cs:167
 }
 }
 // Business.Main   sites: NetworkShare.cs:180
@@ -702,12 +702,12 @@ public static partial class WPF {
     public static dynamic MessageBoxWindow { get; set; }   // ServiceCalendar.xaml.cs:76, ServiceCalendar.xaml.cs:100, ServiceCalendar.xaml.cs:244
 }
 }
-// CommonCache   sites: RepositoryService.7.cs:47, RepositoryService.7.cs:55
+// CommonCache   sites: RepositoryService.BranchesAndReports.cs:47, RepositoryService.BranchesAndReports.cs:55
 // the cached company record and default settings of the open company
 public partial class CommonCache {
     public static CommonCache Instance { get; set; } = new CommonCache();
-    public Business.Data.company Company_Info() => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();   // RepositoryService.7.cs:47
-    public Business.Data.defaults Default_Configuration() => InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings();   // RepositoryService.7.cs:55
+    public Business.Data.company Company_Info() => InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();   // RepositoryService.BranchesAndReports.cs:47
+    public Business.Data.defaults Default_Configuration() => InventoryPlus.Service.ServiceFactory.MasterData.GetDefaultSettings();   // RepositoryService.BranchesAndReports.cs:55
 }
 // CommonClass   sites: SalesTransaction.xaml.cs:165, SalesTransaction.xaml.cs:173, SalesTransaction.xaml.cs:221
 public static partial class CommonClass {
@@ -789,10 +789,10 @@ public static partial class Commons {
     public static string GetMessageBoxCaption() => "InventoryPlus";   // PurchaseImport.xaml.cs:137, PurchaseImport.xaml.cs:170
     public static void OpenFile(string fileName) => System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(fileName) { UseShellExecute = true });   // PurchaseImport.xaml.cs:241
 }
-// CommonSetings   sites: RepositoryService.4.cs:356, RepositoryService.4.cs:372
+// CommonSetings   sites: RepositoryService.EstimationsHeadsOrders.cs:356, RepositoryService.EstimationsHeadsOrders.cs:372
 public partial class CommonSetings {
     public static CommonSetings Instance { get; set; } = new CommonSetings();
-    public long branchid => InventoryPlus.Library.Utility.Instance.GetSelectedBranchId();   // the selected branch; RepositoryService.4.cs:356, RepositoryService.4.cs:372
+    public long branchid => InventoryPlus.Library.Utility.Instance.GetSelectedBranchId();   // the selected branch; RepositoryService.EstimationsHeadsOrders.cs:356, RepositoryService.EstimationsHeadsOrders.cs:372
 }
 // CommonSort   sites: VoucherViewModel.cs:372, VoucherViewModel.cs:376, VoucherViewModel.cs:381
 public static partial class CommonSort {
@@ -864,17 +864,17 @@ public partial class Config {
 public static partial class ConfigMaster {
     public static dynamic Encrypt(string password) => default;   // SettingsEmail.xaml.cs:69
 }
-// ConfigurationSetting   sites: RepositoryService.11.cs:100, RepositoryService.11.cs:100
+// ConfigurationSetting   sites: RepositoryService.LabelsAndFinancialYear.cs:100, RepositoryService.LabelsAndFinancialYear.cs:100
 public static partial class ConfigurationSetting {
-    public static GlobalPropertyGroup GlobalProperty { get; set; } = new GlobalPropertyGroup();   // RepositoryService.11.cs:100, RepositoryService.11.cs:100
+    public static GlobalPropertyGroup GlobalProperty { get; set; } = new GlobalPropertyGroup();   // RepositoryService.LabelsAndFinancialYear.cs:100, RepositoryService.LabelsAndFinancialYear.cs:100
     public partial class GlobalPropertyGroup {
         public dynamic company_id { get; set; }
     }
 }
-// ConfigurationVM   sites: Utility.4.cs:368, Utility.4.cs:368
+// ConfigurationVM   sites: Utility.ItemCodesAndServerTime.cs:368, Utility.ItemCodesAndServerTime.cs:368
 public partial class ConfigurationVM {
     public partial class Config_Js {
-        public void UpdateTimeZone() { }   // Utility.4.cs:369
+        public void UpdateTimeZone() { }   // Utility.ItemCodesAndServerTime.cs:369
     }
 }
 // ConfirmationResources   sites: PhysicalStock.xaml.cs:246, PhysicalStock.xaml.cs:277, PhysicalStock.xaml.cs:280
@@ -892,10 +892,10 @@ public static partial class ConfirmationResources {
 public static partial class ConfirmCaption {
     public static string zfy() => ResourceText.Format("ConfirmCaption.zfy");   // Estimation.xaml.cs:1116, Estimation.xaml.cs:1152
 }
-// ConnectionFactory   sites: RepositoryService.3.cs:21, RepositoryService.3.cs:65, RepositoryService.3.cs:76
+// ConnectionFactory   sites: RepositoryService.Stock.cs:21, RepositoryService.Stock.cs:65, RepositoryService.Stock.cs:76
 public static partial class ConnectionFactory {
     // an open connection to the company database (the setting names no other database; the callers begin a transaction on it)
-    public static System.Data.IDbConnection GetInstance(dynamic dBConnectionString) => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.3.cs:21, RepositoryService.3.cs:65, RepositoryService.3.cs:76
+    public static System.Data.IDbConnection GetInstance(dynamic dBConnectionString) => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.Stock.cs:21, RepositoryService.Stock.cs:65, RepositoryService.Stock.cs:76
 }
 // Connstr   sites: Home.xaml.cs:222
 public static partial class Connstr {
@@ -922,8 +922,8 @@ public static partial class ControlFinder {
 }
 // Controller   sites: 
 public partial class Controller {
-    public System.Data.IDbConnection GetConnection(dynamic mainDatabase) => default;   // RepositoryService.5.cs:23, RepositoryService.5.cs:146, RepositoryService.5.cs:223
-    public System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => default;   // RepositoryService.5.cs:26, RepositoryService.5.cs:149, RepositoryService.5.cs:237
+    public System.Data.IDbConnection GetConnection(dynamic mainDatabase) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:146, RepositoryService.WorkOrdersAndBrokerage.cs:223
+    public System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:237
 }
 // ControlReader   sites: GSTExtract.2.cs:50, GSTExtract.2.cs:50, GSTExtract.7.xaml.cs:26
 public static partial class ControlReader {
@@ -1001,7 +1001,7 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public object ID { get; set; }   // VoucherViewModel.5.cs:38
     public bool IsAuthenticated { get; set; }   // SyncService.cs:88
     public long LoginUserId { get; set; }   // DiscountViewModel.cs:233, DiscountViewModel.cs:237, DiscountViewModel.cs:298
-    public long MachineId { get; set; }   // RepositoryService.8.cs:49
+    public long MachineId { get; set; }   // RepositoryService.ReportsAndLayouts.cs:49
     public string MainLoc_FK { get; set; }   // BOMItemsViewModel.cs:150
     public string Name { get; set; }   // PropertySettings.cs:116, PurchaseViewModel.6.cs:21, SalesViewModel.13.cs:26
     public long UserId { get; set; }   // MainWindow.5.xaml.cs:199, MainWindow.5.xaml.cs:220, EstimationViewModel.cs:417
@@ -1053,7 +1053,7 @@ public partial class CustomizeLabelPage {
 public static partial class CustomMessageBox {
     public static System.Windows.MessageBoxResult Show(object _errMsgSaveLayoutChanges, object _infoQuestionTitle, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage question, System.Windows.MessageBoxResult no = default) => System.Windows.MessageBox.Show(System.Convert.ToString(_errMsgSaveLayoutChanges), System.Convert.ToString(_infoQuestionTitle), yesNo, question, no);   // Purchase.2.xaml.cs:66, Purchase.2.xaml.cs:199, Purchase.2.xaml.cs:229
 }
-// CustomPrincipal   sites: AccessControlService.cs:80, Utility.7.cs:92, Utility.7.cs:92
+// CustomPrincipal   sites: AccessControlService.cs:80, Utility.Refresh.cs:92, Utility.Refresh.cs:92
 // the principal of this run (the app domain's thread principal, set at start in Program.Main): LoginWindow.Login signs the
 // user in with the fields "id; branch; location; user name; email; culture; login time; roles" (roles comma-separated);
 // no role refuses the login (UnauthorizedAccessException, which the login window reports); Logout signs the user out.
@@ -1100,7 +1100,7 @@ public partial class CustomPrincipal : System.Security.Principal.IPrincipal {
         public long Id { get; set; }
         public string Name { get; set; }
     }
-    public UserDetailsGroup UserDetails { get; set; } = new UserDetailsGroup();   // Utility.7.cs:95
+    public UserDetailsGroup UserDetails { get; set; } = new UserDetailsGroup();   // Utility.Refresh.cs:95
     public partial class UserDetailsGroup {
         public dynamic TotalSales { get; set; }
     }
@@ -1111,18 +1111,18 @@ public partial class CustomPrincipal : System.Security.Principal.IPrincipal {
         public string ToUid() => Name;
     }
 }
-// CustomQuery   sites: InventoryService.8.cs:63
+// CustomQuery   sites: InventoryService.Reload.cs:63
 public static partial class CustomQuery {
-    public static dynamic QueryEnd { get; set; }   // InventoryService.8.cs:63
+    public static dynamic QueryEnd { get; set; }   // InventoryService.Reload.cs:63
 }
-// CustomToastViewModel   sites: Utility.6.cs:108
+// CustomToastViewModel   sites: Utility.UpdateCheck.cs:108
 public partial class CustomToastViewModel {
-    public System.Windows.Media.SolidColorBrush Background { get; set; }   // Utility.6.cs:114
-    public string Content { get; set; }   // Utility.6.cs:112
-    public dynamic Header { get; set; }   // Utility.6.cs:111
-    public int Height { get; set; }   // Utility.6.cs:110
-    public System.Windows.Media.ImageSource ImageSource { get; set; }   // Utility.6.cs:113
-    public int Width { get; set; }   // Utility.6.cs:109
+    public System.Windows.Media.SolidColorBrush Background { get; set; }   // Utility.UpdateCheck.cs:114
+    public string Content { get; set; }   // Utility.UpdateCheck.cs:112
+    public dynamic Header { get; set; }   // Utility.UpdateCheck.cs:111
+    public int Height { get; set; }   // Utility.UpdateCheck.cs:110
+    public System.Windows.Media.ImageSource ImageSource { get; set; }   // Utility.UpdateCheck.cs:113
+    public int Width { get; set; }   // Utility.UpdateCheck.cs:109
 }
 // CustomTooltip   sites: Home.3.xaml.cs:347, Home.3.xaml.cs:359, Home.3.xaml.cs:394
 public static partial class CustomTooltip {
@@ -1168,9 +1168,9 @@ public static partial class Data {
         }
     }
 }
-// DataAccess   sites: ProcessReportDelivery.cs:104, ProcessReportDelivery.cs:154, RepositoryService.9.cs:17
+// DataAccess   sites: ProcessReportDelivery.cs:104, ProcessReportDelivery.cs:154, RepositoryService.CompanySettings.cs:17
 public static partial class DataAccess {
-    public static INVENTORYPLUS_DBDataAccessGroup INVENTORYPLUS_DBDataAccess { get; set; } = new INVENTORYPLUS_DBDataAccessGroup();   // RepositoryService.9.cs:17, RepositoryService.9.cs:28, RepositoryService.9.cs:57
+    public static INVENTORYPLUS_DBDataAccessGroup INVENTORYPLUS_DBDataAccess { get; set; } = new INVENTORYPLUS_DBDataAccessGroup();   // RepositoryService.CompanySettings.cs:17, RepositoryService.CompanySettings.cs:28, RepositoryService.CompanySettings.cs:57
     public partial class INVENTORYPLUS_DBDataAccessGroup {
         // an open connection to the company database, for the caller to dispose
         public System.Data.Common.DbConnection GetOpenConnection() => InvPlusDbHelper.Instance.CreateDbConnection();
@@ -1240,18 +1240,18 @@ public static partial class DataEntryUtils {
 public static partial class DataGenerator {
     public static Business.Data.Item_group_properties ReferInvoiceAttributes(dynamic arg0) => default;   // PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:454
 }
-// DataLoadResults   sites: BusinessDataService.6.cs:54
+// DataLoadResults   sites: BusinessDataService.Loading.cs:54
 public partial class DataLoadResults {
-    public dynamic brokers { get; set; }   // BusinessDataService.6.cs:59, BusinessDataService.6.cs:105, BusinessDataService.6.cs:107
-    public System.Exception brokersException { get; set; }   // BusinessDataService.6.cs:56, BusinessDataService.6.cs:74, BusinessDataService.6.cs:76
-    public dynamic customerMasters { get; set; }   // BusinessDataService.6.cs:61, BusinessDataService.6.cs:115, BusinessDataService.6.cs:117
-    public System.Exception customerMastersException { get; set; }   // BusinessDataService.6.cs:58, BusinessDataService.6.cs:82, BusinessDataService.6.cs:84
-    public dynamic discountCoupons { get; set; }   // BusinessDataService.6.cs:60, BusinessDataService.6.cs:110, BusinessDataService.6.cs:112
-    public System.Exception discountCouponsException { get; set; }   // BusinessDataService.6.cs:57, BusinessDataService.6.cs:78, BusinessDataService.6.cs:80
-    public dynamic LoadBrokersAsync2 { get; set; }   // BusinessDataService.6.cs:68
-    public dynamic LoadCustomerMastersAsync2 { get; set; }   // BusinessDataService.6.cs:70
-    public dynamic LoadDiscountCouponsAsync2 { get; set; }   // BusinessDataService.6.cs:69
-    public InventoryPlus.Service.BusinessDataService Service { get; set; }   // BusinessDataService.6.cs:55
+    public dynamic brokers { get; set; }   // BusinessDataService.Loading.cs:59, BusinessDataService.Loading.cs:105, BusinessDataService.Loading.cs:107
+    public System.Exception brokersException { get; set; }   // BusinessDataService.Loading.cs:56, BusinessDataService.Loading.cs:74, BusinessDataService.Loading.cs:76
+    public dynamic customerMasters { get; set; }   // BusinessDataService.Loading.cs:61, BusinessDataService.Loading.cs:115, BusinessDataService.Loading.cs:117
+    public System.Exception customerMastersException { get; set; }   // BusinessDataService.Loading.cs:58, BusinessDataService.Loading.cs:82, BusinessDataService.Loading.cs:84
+    public dynamic discountCoupons { get; set; }   // BusinessDataService.Loading.cs:60, BusinessDataService.Loading.cs:110, BusinessDataService.Loading.cs:112
+    public System.Exception discountCouponsException { get; set; }   // BusinessDataService.Loading.cs:57, BusinessDataService.Loading.cs:78, BusinessDataService.Loading.cs:80
+    public dynamic LoadBrokersAsync2 { get; set; }   // BusinessDataService.Loading.cs:68
+    public dynamic LoadCustomerMastersAsync2 { get; set; }   // BusinessDataService.Loading.cs:70
+    public dynamic LoadDiscountCouponsAsync2 { get; set; }   // BusinessDataService.Loading.cs:69
+    public InventoryPlus.Service.BusinessDataService Service { get; set; }   // BusinessDataService.Loading.cs:55
 }
 // DataManager   sites: EstimationViewModel.cs:74, EstimationViewModel.cs:366
 public partial class DataManager {
@@ -1321,9 +1321,9 @@ public static partial class DateTimeHelper {
 public static partial class DateTimeManager {
     public static System.DateTime GetCurrentDate() => default;   // SendEmailDlg.xaml.cs:62
 }
-// DateTimeUtil   sites: RepositoryService.10.cs:53, RepositoryService.10.cs:339, RepositoryService.10.cs:399
+// DateTimeUtil   sites: RepositoryService.TaxEmailSmsPayment.cs:53, RepositoryService.TaxEmailSmsPayment.cs:339, RepositoryService.TaxEmailSmsPayment.cs:399
 public static partial class DateTimeUtil {
-    public static dynamic GetSystemDate() => default;   // RepositoryService.10.cs:53, RepositoryService.10.cs:339, RepositoryService.10.cs:399
+    public static dynamic GetSystemDate() => default;   // RepositoryService.TaxEmailSmsPayment.cs:53, RepositoryService.TaxEmailSmsPayment.cs:339, RepositoryService.TaxEmailSmsPayment.cs:399
 }
 // DateUtils   sites: ReportScheduler.cs:111, ReportScheduler.cs:136
 public static partial class DateUtils {
@@ -1369,10 +1369,10 @@ public static partial class DbQueryExpression {
         }
     }
 }
-// DBSqlConnectionFactory   sites: RepositoryService.11.cs:36, RepositoryService.11.cs:87
+// DBSqlConnectionFactory   sites: RepositoryService.LabelsAndFinancialYear.cs:36, RepositoryService.LabelsAndFinancialYear.cs:87
 public static partial class DBSqlConnectionFactory {
     // a new connection to the company database (the sales tables are in it), for the caller to dispose
-    public static System.Data.IDbConnection GetSalesConnection() => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.11.cs:36, RepositoryService.11.cs:87
+    public static System.Data.IDbConnection GetSalesConnection() => InvPlusDbHelper.Instance.CreateDbConnection();   // RepositoryService.LabelsAndFinancialYear.cs:36, RepositoryService.LabelsAndFinancialYear.cs:87
 }
 // DBTableName   sites: AccountInfoViewModel.cs:157, AccountInfoViewModel.cs:164, AccountInfoViewModel.cs:173
 public static partial class DBTableName {
@@ -1416,9 +1416,9 @@ public partial class DefaultSettings {
 public static partial class DefaultValuesService {
     public static object GetDefaultCustomer() => default;   // SalesEntry.6.xaml.cs:121
 }
-// Definitions   sites: MainViewModel.cs:453
+// Definitions   sites: MainViewModel.Properties.cs:453
 public static partial class Definitions {
-    public static CommonTokenGroup CommonToken { get; set; } = new CommonTokenGroup();   // MainViewModel.cs:453
+    public static CommonTokenGroup CommonToken { get; set; } = new CommonTokenGroup();   // MainViewModel.Properties.cs:453
     public partial class CommonTokenGroup {
         public dynamic DataBaseType_DevExpress { get; set; }
     }
@@ -1479,10 +1479,10 @@ public partial class EncodingService {
     public static EncodingService Instance { get; set; } = new EncodingService();
     public string Encode(dynamic arg0) => default;   // AboutUSDlg.xaml.cs:335
 }
-// EncryptionHelper   sites: DBSync.cs:201, DBSync.cs:239, DBSyncObject.3.cs:33
+// EncryptionHelper   sites: DBSync.cs:201, DBSync.cs:239, DBSyncObject.Upload.cs:33
 public partial class EncryptionHelper {
     // the database sync's own files (DBSync writes them, another branch reads them): the text as Base64 of its UTF-8 bytes
-    public static string DecryptSimple(string metaData) => System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(metaData));   // DBSync.cs:201, DBSyncObject.3.cs:33, DBSyncObject.3.cs:70
+    public static string DecryptSimple(string metaData) => System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(metaData));   // DBSync.cs:201, DBSyncObject.Upload.cs:33, DBSyncObject.Upload.cs:70
     public static string EncryptSimple(string data) => System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(data));   // DBSync.cs:239, DBSyncObject.cs:41
 }
 // EndofCalculation   sites: StockbookViewModel.3.cs:39
@@ -1554,24 +1554,24 @@ public partial class epr {
 public partial class ept {
     public static string agpw(Business.Data.Email_Settings settings) => default;   // WhatsAppUtility.cs:206
 }
-// ERPConst   sites: Utility.4.cs:143, Utility.4.cs:144, Utility.4.cs:410
+// ERPConst   sites: Utility.ItemCodesAndServerTime.cs:143, Utility.ItemCodesAndServerTime.cs:144, Utility.ItemCodesAndServerTime.cs:410
 public static partial class ERPConst {
-    public static string autonumQuery { get; set; }   // Utility.4.cs:144
-    public static string autonumUpdateQuery { get; set; }   // Utility.4.cs:143
-    public static dynamic UserDefinedErrMsg { get; set; }   // Utility.4.cs:410
+    public static string autonumQuery { get; set; }   // Utility.ItemCodesAndServerTime.cs:144
+    public static string autonumUpdateQuery { get; set; }   // Utility.ItemCodesAndServerTime.cs:143
+    public static dynamic UserDefinedErrMsg { get; set; }   // Utility.ItemCodesAndServerTime.cs:410
 }
-// ErrorIcon   sites: InventoryService.10.cs:44, InventoryService.10.cs:83, InventoryService.10.cs:118
+// ErrorIcon   sites: InventoryService.TermSearch.cs:44, InventoryService.TermSearch.cs:83, InventoryService.TermSearch.cs:118
 public static partial class ErrorIcon {
-    public static string Search => ResourceText.Get("ErrorIcon.Search");   // InventoryService.10.cs:44, InventoryService.10.cs:83, InventoryService.10.cs:118
+    public static string Search => ResourceText.Get("ErrorIcon.Search");   // InventoryService.TermSearch.cs:44, InventoryService.TermSearch.cs:83, InventoryService.TermSearch.cs:118
 }
 // ErrorResources   sites: PhysicalStock.xaml.cs:273, PhysicalStock.xaml.cs:273, PhysicalStock.xaml.cs:287
 public static partial class ErrorResources {
     public static string Deny_Caption => ResourceText.Get("ErrorResources.Deny_Caption");   // PhysicalStock.xaml.cs:273, PhysicalStock.xaml.cs:287, PhysicalStock.xaml.cs:303
     public static string Deny_Message => ResourceText.Get("ErrorResources.Deny_Message");   // PhysicalStock.xaml.cs:273, PhysicalStock.xaml.cs:287, PhysicalStock.xaml.cs:303
 }
-// EstimationFeatureCheck   sites: MainViewModel.cs:348
+// EstimationFeatureCheck   sites: MainViewModel.Properties.cs:348
 public static partial class EstimationFeatureCheck {
-    internal static bool IsEnabled(CompanySettings arg0) => default;   // MainViewModel.cs:348
+    internal static bool IsEnabled(CompanySettings arg0) => default;   // MainViewModel.Properties.cs:348
 }
 // EstimationForm   sites: MainViewModel.2.cs:46
 public static partial class EstimationForm {
@@ -1812,9 +1812,9 @@ public static partial class GlobalConfig {
     public static dynamic CompanyId { get; set; }   // StockbookViewModel.cs:197
     public static long LocationId { get; set; }   // StockbookViewModel.cs:189
 }
-// GlobalDataConstants   sites: Utility.3.cs:361, Utility.3.cs:367, Utility.3.cs:367
+// GlobalDataConstants   sites: Utility.CustomFields.cs:361, Utility.CustomFields.cs:367, Utility.CustomFields.cs:367
 public static partial class GlobalDataConstants {
-    public static dynamic VBLINE { get; set; }   // Utility.3.cs:361, Utility.3.cs:367, Utility.3.cs:367
+    public static dynamic VBLINE { get; set; }   // Utility.CustomFields.cs:361, Utility.CustomFields.cs:367, Utility.CustomFields.cs:367
 }
 // GlobalObjects   sites: WorkOrderViewModel.cs:82
 public static partial class GlobalObjects {
@@ -1823,10 +1823,10 @@ public static partial class GlobalObjects {
         public System.Collections.Generic.List<Business.Data.Unit_type> GetUnitType() => default;
     }
 }
-// GlobalProperties   sites: Utility.3.cs:324, Utility.3.cs:329
+// GlobalProperties   sites: Utility.CustomFields.cs:324, Utility.CustomFields.cs:329
 public static partial class GlobalProperties {
     // the open company's system parameters, from the master-data cache (loaded from the database when not cached)
-    public static System.Collections.Generic.List<Business.Data.SystemParameter> SystemParameters => InventoryPlus.Service.ServiceFactory.MasterData.GetSystemParameters();   // Utility.3.cs:324, Utility.3.cs:329
+    public static System.Collections.Generic.List<Business.Data.SystemParameter> SystemParameters => InventoryPlus.Service.ServiceFactory.MasterData.GetSystemParameters();   // Utility.CustomFields.cs:324, Utility.CustomFields.cs:329
 }
 // GlobalResources   sites: StockbookViewModel.3.cs:30
 public partial class GlobalResources {
@@ -1912,7 +1912,7 @@ public static partial class HeadType {
 }
 // HeadTypes   sites: GeneralLedgerViewModel.cs:300, GeneralLedgerViewModel.cs:300
 public enum HeadTypes { Customers, Suppliers }
-// Helper   sites: RepositoryService.9.cs:295, RepositoryService.9.cs:299, RepositoryService.9.cs:306
+// Helper   sites: RepositoryService.CompanySettings.cs:295, RepositoryService.CompanySettings.cs:299, RepositoryService.CompanySettings.cs:306
 public partial class Helper {
     public ApplicationSettingsGroup ApplicationSettings { get; set; } = new ApplicationSettingsGroup();   // ProcessReportDelivery.cs:88, ProcessReportDelivery.cs:89, ProcessReportDelivery.cs:103
     public partial class ApplicationSettingsGroup {
@@ -1920,20 +1920,20 @@ public partial class Helper {
         public string ModulesPath { get; set; }
         public string ReportsSchedulerLastError { get; set; }
     }
-    public dynamic EscapeSqlString(dynamic compName) => default;   // RepositoryService.9.cs:262, RepositoryService.9.cs:267, RepositoryService.9.cs:271
+    public dynamic EscapeSqlString(dynamic compName) => default;   // RepositoryService.CompanySettings.cs:262, RepositoryService.CompanySettings.cs:267, RepositoryService.CompanySettings.cs:271
     // the date of a time text, as the company database keeps dates
     public static string GeParseddDate(string modifiedDate) => System.DateTime.Parse(modifiedDate, System.Globalization.CultureInfo.InvariantCulture).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:69
-    public dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.5.cs:37, RepositoryService.5.cs:162, RepositoryService.5.cs:167
-    public GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup();   // RepositoryService.9.cs:322, RepositoryService.9.cs:327, RepositoryService.9.cs:332
+    public dynamic GetParticularScreenLastOrderNo(dynamic iD, dynamic mainDatabase) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:37, RepositoryService.WorkOrdersAndBrokerage.cs:162, RepositoryService.WorkOrdersAndBrokerage.cs:167
+    public GetSurrogatePriceInformationGroup GetSurrogatePriceInformation(Business.Data.Price_Informations selectedPriceInformations) => new GetSurrogatePriceInformationGroup();   // RepositoryService.CompanySettings.cs:322, RepositoryService.CompanySettings.cs:327, RepositoryService.CompanySettings.cs:332
     public partial class GetSurrogatePriceInformationGroup {
         public dynamic surrogate_key { get; set; }
     }
-    public static void ModifyPriceInformation(Business.Data.Price_Informations selectedPriceInformations, dynamic userId) { }   // RepositoryService.9.cs:295
-    public dynamic PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => default;   // RepositoryService.9.cs:323, RepositoryService.9.cs:328, RepositoryService.9.cs:333
+    public static void ModifyPriceInformation(Business.Data.Price_Informations selectedPriceInformations, dynamic userId) { }   // RepositoryService.CompanySettings.cs:295
+    public dynamic PrintPriceInformation(Business.Data.Price_Informations selectedPriceInformations) => default;   // RepositoryService.CompanySettings.cs:323, RepositoryService.CompanySettings.cs:328, RepositoryService.CompanySettings.cs:333
     // a deleted price category is kept, archived (the delete is saved as an update)
-    public static void SetActiveState(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Archived = true;   // RepositoryService.9.cs:306
-    public static void SetCreatedDate(Business.Data.Price_Informations selectedPriceInformations, System.DateTime now) => selectedPriceInformations.Creation_Date = now;   // RepositoryService.9.cs:299
-    public dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.9.cs:269, RepositoryService.9.cs:270
+    public static void SetActiveState(Business.Data.Price_Informations selectedPriceInformations) => selectedPriceInformations.Archived = true;   // RepositoryService.CompanySettings.cs:306
+    public static void SetCreatedDate(Business.Data.Price_Informations selectedPriceInformations, System.DateTime now) => selectedPriceInformations.Creation_Date = now;   // RepositoryService.CompanySettings.cs:299
+    public dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.CompanySettings.cs:269, RepositoryService.CompanySettings.cs:270
 }
 // HelperClasses   sites: ItemDetailsViewModel.cs:75
 public static partial class HelperClasses {
@@ -1972,9 +1972,9 @@ public static partial class InformationMessage {
     public static bool ConfirmationMessage(string arg0) => default;   // MaterialMovement_Options.xaml.cs:60
     public static void ErrorMessage(string arg0) { }   // StockRegisterTransaction.xaml.cs:104
 }
-// InfoService   sites: RepositoryService.2.cs:175
+// InfoService   sites: RepositoryService.ItemsAndPurchases.cs:175
 public static partial class InfoService {
-    public static System.Collections.Generic.List<dynamic> GetAllBranches() => default;   // RepositoryService.2.cs:175
+    public static System.Collections.Generic.List<dynamic> GetAllBranches() => default;   // RepositoryService.ItemsAndPurchases.cs:175
 }
 // InstanceHolder011   sites: PurchaseViewModel.8.cs:191, PurchaseViewModel.8.cs:200, PurchaseViewModel.8.cs:209
 public static partial class InstanceHolder011 {
@@ -2114,14 +2114,14 @@ public static partial class InstanceHolder2642 {
 public static partial class InstanceHolder2652 {
     internal static dynamic aqmo(SessionState arg0) => default;   // NumberToWordsConverter.cs:25
 }
-// InstanceHolder516   sites: InventoryService.5.cs:129
-public static partial class InstanceHolder516 {
-    public static string GetTag(Business.Data.Items i) => default;   // InventoryService.5.cs:129
+// ItemTagReader   sites: InventoryService.LoadersAndMatchers.cs:129
+public static partial class ItemTagReader {
+    public static string GetTag(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:129
 }
-// InstanceVM   sites: Utility.4.cs:359
+// InstanceVM   sites: Utility.ItemCodesAndServerTime.cs:359
 public partial class InstanceVM {
     public static InstanceVM Instance { get; set; } = new InstanceVM();
-    public vsbGroup vsb { get; set; } = new vsbGroup();   // Utility.4.cs:359
+    public vsbGroup vsb { get; set; } = new vsbGroup();   // Utility.ItemCodesAndServerTime.cs:359
     public partial class vsbGroup {
         public dynamic ConfData { get; set; }
     }
@@ -2141,13 +2141,13 @@ public static partial class InvEngine {
 public partial class InventoryCalculation {
     public void TraceTransaction(int arg0) { }   // PurchaseViewModel.2.cs:130
 }
-// InventoryController   sites: InventoryService.8.cs:91, InventoryService.8.cs:104, InventoryService.8.cs:117
+// InventoryController   sites: InventoryService.Reload.cs:91, InventoryService.Reload.cs:104, InventoryService.Reload.cs:117
 public static partial class InventoryController {
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_Bundle>> GetBundleAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Item_Bundle>>(default);   // InventoryService.8.cs:104
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Items>> GetItemsAsync(dynamic sqlQuery, System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Items>>(default);   // InventoryService.8.cs:91
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_groups>> GetItemsGroupsAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Item_groups>>(default);   // InventoryService.8.cs:130
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.sales_quicklink>> GetSalesQuicklinkAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.sales_quicklink>>(default);   // InventoryService.8.cs:117
-    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Unit_type>> GetUnit_typeAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Unit_type>>(default);   // InventoryService.8.cs:143
+    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_Bundle>> GetBundleAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Item_Bundle>>(default);   // InventoryService.Reload.cs:104
+    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Items>> GetItemsAsync(dynamic sqlQuery, System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Items>>(default);   // InventoryService.Reload.cs:91
+    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_groups>> GetItemsGroupsAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Item_groups>>(default);   // InventoryService.Reload.cs:130
+    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.sales_quicklink>> GetSalesQuicklinkAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.sales_quicklink>>(default);   // InventoryService.Reload.cs:117
+    public static System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Unit_type>> GetUnit_typeAsync(System.Threading.CancellationToken token) => System.Threading.Tasks.Task.FromResult<System.Collections.Generic.List<Business.Data.Unit_type>>(default);   // InventoryService.Reload.cs:143
 }
 // InventoryHelper   sites: StockVerificationViewModel.cs:117
 public static partial class InventoryHelper {
@@ -2314,7 +2314,7 @@ public static partial class DefaultSettings {
 // InventoryPlus.Library.EncryptionHelper   sites: DBSyncObject.cs:41
 namespace InventoryPlus.Library {
 public static partial class EncryptionHelper {
-    // the same as the sync files' (DBSyncObject.3.cs decrypts the metadata with global::EncryptionHelper.DecryptSimple)
+    // the same as the sync files' (DBSyncObject.Upload.cs decrypts the metadata with global::EncryptionHelper.DecryptSimple)
     public static string EncryptSimple(string data) => global::EncryptionHelper.EncryptSimple(data);   // DBSyncObject.cs:41
 }
 }
@@ -2356,10 +2356,10 @@ public static partial class ItemBundleQueries {
     public static void SetQty(Business.Data.Item_Bundle_Details newBundle, int arg1) { }   // ItemBundleDlg.xaml.cs:157
 }
 }
-// InventoryPlus.Library.Literal   sites: RepositoryService.5.cs:81, RepositoryService.5.cs:90, RepositoryService.5.cs:90
+// InventoryPlus.Library.Literal   sites: RepositoryService.WorkOrdersAndBrokerage.cs:81, RepositoryService.WorkOrdersAndBrokerage.cs:90, RepositoryService.WorkOrdersAndBrokerage.cs:90
 namespace InventoryPlus.Library {
 public static partial class Literal {
-    public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // RepositoryService.5.cs:81, RepositoryService.5.cs:90, RepositoryService.5.cs:90
+    public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // RepositoryService.WorkOrdersAndBrokerage.cs:81, RepositoryService.WorkOrdersAndBrokerage.cs:90, RepositoryService.WorkOrdersAndBrokerage.cs:90
     public partial class InstanceGroup {
         public string Closed => ResourceText.Get("InstanceGroup.Closed");
         public string Confirmed => ResourceText.Get("InstanceGroup.Confirmed");
@@ -2451,7 +2451,7 @@ public partial class TCPComm {
     public void SendMessageToServer(Business.Data.TCPMessage p0) { }   // ServiceManager.cs:131
     public void Dispose() { }   // AppStartup.8.cs:140
     public void SaveConnectedClients(System.Collections.Generic.List<Business.Data.InvPlusClientsInfo> arg0) { }   // RepositoryService.cs:91, RepositoryService.cs:123, RepositoryService.cs:153
-    public void SendMessage(Business.Data.TCPMessage message, string iPaddress) { }   // RepositoryService.4.cs:173
+    public void SendMessage(Business.Data.TCPMessage message, string iPaddress) { }   // RepositoryService.EstimationsHeadsOrders.cs:173
     public void StopTCPService() { }   // AppStartup.8.cs:135
 }
 }
@@ -2472,10 +2472,10 @@ public static partial class Resources {
     internal static string PasswordMismatch => ResourceText.Get("Resources.PasswordMismatch");   // UsersForgetPassword.xaml.cs:49
 }
 }
-// InventoryPlus.Views.LoadingWindow   sites: MainViewModel.cs:320
+// InventoryPlus.Views.LoadingWindow   sites: MainViewModel.Properties.cs:320
 namespace InventoryPlus.Views {
 public static partial class LoadingWindow {
-    public static void CloseForm() { }   // MainViewModel.cs:320
+    public static void CloseForm() { }   // MainViewModel.Properties.cs:320
 }
 }
 // InventoryPlus.Views.Reports.HubConnectionString   sites: UCDefaultsSettings.xaml.cs:124
@@ -2546,10 +2546,10 @@ public static partial class InvoiceSummaryStatusReader {
 }
 // InvoiceType   sites: PhysicalStock.xaml.cs:279, PhysicalStock.xaml.cs:292, PhysicalStock.xaml.cs:310
 public enum InvoiceType { Approved, Delete, Unapproved }
-// InvPlusInfo   sites: RepositoryService.11.cs:96
+// InvPlusInfo   sites: RepositoryService.LabelsAndFinancialYear.cs:96
 public partial class InvPlusInfo {
     public static InvPlusInfo Instance { get; set; } = new InvPlusInfo();
-    public dynamic CompanyID { get; set; }   // RepositoryService.11.cs:96
+    public dynamic CompanyID { get; set; }   // RepositoryService.LabelsAndFinancialYear.cs:96
 }
 // InvService   sites: InventoryService.cs:161, InventoryService.cs:174, InventoryService.cs:202
 // the lists of the open company database the inventory service caches
@@ -2575,16 +2575,16 @@ public partial class ItemBundleQueries {
     public void SetDiscountPercentage(Business.Data.Item_Bundle_Details bundleItemSelected, decimal arg1) { }   // ItemBundleDlg.xaml.cs:182
     public void SetQty(Business.Data.Item_Bundle_Details newBundle, int arg1) { }   // ItemBundleDlg.xaml.cs:157
 }
-// ItemCodeReader   sites: InventoryService.5.cs:109
+// ItemCodeReader   sites: InventoryService.LoadersAndMatchers.cs:109
 public static partial class ItemCodeReader {
-    public static string GetCode(Business.Data.Items i) => default;   // InventoryService.5.cs:109
+    public static string GetCode(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:109
 }
 // ItemDiscountType   sites: SalesEntry.2.xaml.cs:88, SalesEntry.2.xaml.cs:94, SalesEntry.2.xaml.cs:98
 // the discount column of a sales line whose editing a setting switches (PropertySettings.EnableEditingDiscountFor)
 public enum ItemDiscountType { Discount1, DiscountRatio, Discount2 }
-// ItemGroupKind   sites: InventoryService.5.cs:142, PurchaseViewModel.8.cs:75, StockbookViewModel.7.cs:430
+// ItemGroupKind   sites: InventoryService.LoadersAndMatchers.cs:142, PurchaseViewModel.8.cs:75, StockbookViewModel.7.cs:430
 public static partial class ItemGroupKind {
-    public static long GetGroupId(dynamic i) => default;   // InventoryService.5.cs:142, PurchaseViewModel.8.cs:75
+    public static long GetGroupId(dynamic i) => default;   // InventoryService.LoadersAndMatchers.cs:142, PurchaseViewModel.8.cs:75
     public static long GetItemGroupId(Business.Data.Items item) => default;   // StockbookViewModel.7.cs:430
 }
 // ItemGroupNameReader   sites: StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
@@ -2592,10 +2592,10 @@ public static partial class ItemGroupNameReader {
     // the group's name
     public static string GetName(Business.Data.Item_groups itemGroup) => itemGroup?.GroupName;   // StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
 }
-// ItemGroupReader   sites: InventoryService.5.cs:114
+// ItemGroupReader   sites: InventoryService.LoadersAndMatchers.cs:114
 public static partial class ItemGroupReader {
     // the name of the item's group, from the inventory service's group cache (as PurchaseViewModel.5 reads it)
-    public static string GetGroupName(Business.Data.Items i) => InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupById(i.ItemsGroupId)?.GroupName;   // InventoryService.5.cs:114
+    public static string GetGroupName(Business.Data.Items i) => InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupById(i.ItemsGroupId)?.GroupName;   // InventoryService.LoadersAndMatchers.cs:114
 }
 // ItemGroupTypes   sites: WorkOrderManagement.xaml.cs:173, WorkOrderManagement.xaml.cs:206, WorkOrderManagement.xaml.cs:275
 public enum ItemGroupTypes { Batch, Merchandise, NonStock, Service }
@@ -2614,14 +2614,14 @@ public static partial class ItemsErrorMessages {
 public static partial class ItemServices {
     public static string GetStockKeepingUnitName(long arg0) => default;   // StockbookViewModel.3.cs:195
 }
-// ItemSupplierReader   sites: InventoryService.5.cs:124
+// ItemSupplierReader   sites: InventoryService.LoadersAndMatchers.cs:124
 public static partial class ItemSupplierReader {
-    public static string GetSupplier(Business.Data.Items i) => default;   // InventoryService.5.cs:124
+    public static string GetSupplier(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:124
 }
 // ItemsView   sites: ItemsBOM.xaml.cs:152
 public partial class ItemsView {
 }
-// ItemType   sites: RepositoryService.4.cs:50, Purchase.2.xaml.cs:98, Purchase.2.xaml.cs:184
+// ItemType   sites: RepositoryService.EstimationsHeadsOrders.cs:50, Purchase.2.xaml.cs:98, Purchase.2.xaml.cs:184
 public enum ItemType { PRODUCT, Service, Services }
 // ItemUomCloneProvider   sites: BatchStock.xaml.cs:94
 public static partial class ItemUomCloneProvider {
@@ -2651,12 +2651,12 @@ public static partial class LabelProductRepositoryFactory {
         public System.Collections.Generic.Dictionary<long, Business.Data.PaperKindData> PaperKinds { get; set; } = new System.Collections.Generic.Dictionary<long, Business.Data.PaperKindData>();
     }
 }
-// LabelResources   sites: Utility.6.cs:32, Utility.6.cs:74, Utility.6.cs:78
+// LabelResources   sites: Utility.UpdateCheck.cs:32, Utility.UpdateCheck.cs:74, Utility.UpdateCheck.cs:78
 public static partial class LabelResources {
-    public static string AutoUpdateNotificationMessage => ResourceText.Get("LabelResources.AutoUpdateNotificationMessage");   // Utility.6.cs:112
-    public static string ErrorInArchival => ResourceText.Get("LabelResources.ErrorInArchival");   // Utility.6.cs:32
-    public static string ErrorInHttp => ResourceText.Get("LabelResources.ErrorInHttp");   // Utility.6.cs:74
-    public static string ErrorInHttpSendingReceiving => ResourceText.Get("LabelResources.ErrorInHttpSendingReceiving");   // Utility.6.cs:78
+    public static string AutoUpdateNotificationMessage => ResourceText.Get("LabelResources.AutoUpdateNotificationMessage");   // Utility.UpdateCheck.cs:112
+    public static string ErrorInArchival => ResourceText.Get("LabelResources.ErrorInArchival");   // Utility.UpdateCheck.cs:32
+    public static string ErrorInHttp => ResourceText.Get("LabelResources.ErrorInHttp");   // Utility.UpdateCheck.cs:74
+    public static string ErrorInHttpSendingReceiving => ResourceText.Get("LabelResources.ErrorInHttpSendingReceiving");   // Utility.UpdateCheck.cs:78
 }
 // Labels   sites: SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
 public static partial class Labels {
@@ -2736,7 +2736,7 @@ public static partial class LicenseType {
 }
 // Literal   sites: 
 public partial class Literal {
-    public InstanceGroup Instance { get; set; } = new InstanceGroup();   // RepositoryService.5.cs:81, RepositoryService.5.cs:90, RepositoryService.5.cs:90
+    public InstanceGroup Instance { get; set; } = new InstanceGroup();   // RepositoryService.WorkOrdersAndBrokerage.cs:81, RepositoryService.WorkOrdersAndBrokerage.cs:90, RepositoryService.WorkOrdersAndBrokerage.cs:90
     public partial class InstanceGroup {
         public dynamic Closed { get; set; }
         public string Confirmed { get; set; }
@@ -2761,7 +2761,7 @@ public static partial class LMes {
 }
 // LoadingWindow   sites: 
 public partial class LoadingWindow {
-    public void CloseForm() { }   // MainViewModel.cs:320
+    public void CloseForm() { }   // MainViewModel.Properties.cs:320
 }
 // LocalDataCollection   sites: 
 public partial class LocalDataCollection {
@@ -2916,14 +2916,14 @@ public partial class Main {
         public string parseUNC(string p0) => default;
     }
 }
-// Manage   sites: InventoryService.9.cs:134
+// Manage   sites: InventoryService.LoadAndSearch.cs:134
 public static partial class Manage {
     // the item's name (the filtered item list is ordered by it)
-    public static string GetName(Business.Data.Items s) => s?.ItemName;   // InventoryService.9.cs:134
+    public static string GetName(Business.Data.Items s) => s?.ItemName;   // InventoryService.LoadAndSearch.cs:134
 }
-// MasterDataCache   sites: MasterDataService.9.cs:28
+// MasterDataCache   sites: MasterDataService.Save.cs:28
 public static partial class MasterDataCache {
-    public static dynamic CacheData() => default;   // MasterDataService.9.cs:28
+    public static dynamic CacheData() => default;   // MasterDataService.Save.cs:28
 }
 // MasterDataServiceExtension   sites: MasterDataService.cs:128
 public static partial class MasterDataServiceExtension {
@@ -2937,11 +2937,11 @@ public static partial class MasterDataServiceExtension {
         }
     }
 }
-// MenuKeyToken   sites: MainViewModel.cs:28, MainViewModel.cs:140, MainViewModel.cs:358
+// MenuKeyToken   sites: MainViewModel.Properties.cs:28, MainViewModel.Properties.cs:140, MainViewModel.Properties.cs:358
 // page / menu keys (the screen dictionaries and the page switch key on them; a key is its name)
 public static partial class MenuKeyToken {
-    public const string BackupMenu = "BackupMenu";   // MainViewModel.cs:140
-    public const string StartPage = "StartPage";   // MainViewModel.cs:28, MainViewModel.cs:358, MainViewModel.cs:358
+    public const string BackupMenu = "BackupMenu";   // MainViewModel.Properties.cs:140
+    public const string StartPage = "StartPage";   // MainViewModel.Properties.cs:28, MainViewModel.Properties.cs:358, MainViewModel.Properties.cs:358
 }
 // Message   sites: Home.xaml.cs:84, Home.xaml.cs:90, RenewalSubscription.xaml.cs:70
 public partial class Message {
@@ -3038,7 +3038,7 @@ public static partial class MessagesHelper {
     // tells the user the change is saved
     public static void ShowSaveMessage() => System.Windows.MessageBox.Show(ResourceText.Get("MessagesHelper.SaveMessage"), ResourceText.Get("MessagesHelper.Caption"), System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Information);   // UsersForgetPassword.xaml.cs:69
 }
-// MessageType   sites: RepositoryService.4.cs:171, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
+// MessageType   sites: RepositoryService.EstimationsHeadsOrders.cs:171, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
 public enum MessageType { Authentication, Heads, Information, Validation }
 // MetaData   sites: PersonIncharge.xaml.cs:253, PersonIncharge.xaml.cs:259
 public static partial class MetaData {
@@ -3156,9 +3156,9 @@ public partial class NotificationHelper {
 public static partial class NullableDateUnwrapper {
     public static System.DateTime Unwrap(ref System.DateTime? period) => default;   // MainViewModel.6.cs:266, MainViewModel.6.cs:275
 }
-// ObjectPlugins   sites: MainViewModel.cs:382, MainViewModel.cs:382
+// ObjectPlugins   sites: MainViewModel.Properties.cs:382, MainViewModel.Properties.cs:382
 public static partial class ObjectPlugins {
-    public static string PluginMenuName { get; set; }   // MainViewModel.cs:382, MainViewModel.cs:382
+    public static string PluginMenuName { get; set; }   // MainViewModel.Properties.cs:382, MainViewModel.Properties.cs:382
 }
 // ObjectType   sites: BrokerageDlg.xaml.cs:221, BrokerageDlg.xaml.cs:262, BrokerageDlg.xaml.cs:268
 public static partial class ObjectType {
@@ -3249,9 +3249,9 @@ public static partial class PharmacyStore {
         public bool PharmacyStart { get; set; }
     }
 }
-// Placeholders   sites: InventoryService.5.cs:43
+// Placeholders   sites: InventoryService.LoadersAndMatchers.cs:43
 public static partial class Placeholders {
-    public static PlaceHoldersListGroup PlaceHoldersList { get; set; } = new PlaceHoldersListGroup();   // InventoryService.5.cs:43
+    public static PlaceHoldersListGroup PlaceHoldersList { get; set; } = new PlaceHoldersListGroup();   // InventoryService.LoadersAndMatchers.cs:43
     public partial class PlaceHoldersListGroup {
         public CurrentCompanyGroup CurrentCompany { get; set; } = new CurrentCompanyGroup();
         public partial class CurrentCompanyGroup {
@@ -3259,9 +3259,9 @@ public static partial class Placeholders {
         }
     }
 }
-// PlaceHoldersList   sites: InventoryService.5.cs:61, InventoryService.5.cs:79
+// PlaceHoldersList   sites: InventoryService.LoadersAndMatchers.cs:61, InventoryService.LoadersAndMatchers.cs:79
 public static partial class PlaceHoldersList {
-    public static CurrentCompanyGroup CurrentCompany { get; set; } = new CurrentCompanyGroup();   // InventoryService.5.cs:61, InventoryService.5.cs:79
+    public static CurrentCompanyGroup CurrentCompany { get; set; } = new CurrentCompanyGroup();   // InventoryService.LoadersAndMatchers.cs:61, InventoryService.LoadersAndMatchers.cs:79
     public partial class CurrentCompanyGroup {
         public string Text { get; set; }
     }
@@ -3275,9 +3275,9 @@ public static partial class Plans {
     public static string PREMIUM { get; set; }   // MainViewModel.2.cs:102, MainViewModel.2.cs:107, MainViewModel.2.cs:133
     public static dynamic SUBSCRIPTION { get; set; }   // MainViewModel.2.cs:133, MainViewModel.2.cs:133
 }
-// PlatformUtils   sites: RepositoryService.7.cs:34, RepositoryService.7.cs:100
+// PlatformUtils   sites: RepositoryService.BranchesAndReports.cs:34, RepositoryService.BranchesAndReports.cs:100
 public static partial class PlatformUtils {
-    public static bool IsNullOrEmpty(string deleteQuery) => string.IsNullOrEmpty(deleteQuery);   // RepositoryService.7.cs:34, RepositoryService.7.cs:100
+    public static bool IsNullOrEmpty(string deleteQuery) => string.IsNullOrEmpty(deleteQuery);   // RepositoryService.BranchesAndReports.cs:34, RepositoryService.BranchesAndReports.cs:100
 }
 // PlugInBase   sites: PurchaseViewModel.7.cs:35, PurchaseViewModel.7.cs:46
 public static partial class PlugInBase {
@@ -3346,16 +3346,16 @@ public static partial class ProjectConstant {
     public const string ASK_BACKUP_FILE = "ASK_BACKUP_FILE";   // Program.cs:75
     public const string IS_FORCE_UPGRADE = "IS_FORCE_UPGRADE";   // Program.cs:83
 }
-// ProtectedSettings   sites: RepositoryService.9.cs:273, RepositoryService.9.cs:274
+// ProtectedSettings   sites: RepositoryService.CompanySettings.cs:273, RepositoryService.CompanySettings.cs:274
 public static partial class ProtectedSettings {
-    public static SettingsGroup Settings { get; set; } = new SettingsGroup();   // RepositoryService.9.cs:273, RepositoryService.9.cs:274
+    public static SettingsGroup Settings { get; set; } = new SettingsGroup();   // RepositoryService.CompanySettings.cs:273, RepositoryService.CompanySettings.cs:274
     public partial class SettingsGroup {
         public dynamic HostUser { get; set; }
     }
 }
-// ProviderDB   sites: RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
+// ProviderDB   sites: RepositoryService.TaxEmailSmsPayment.cs:35, RepositoryService.TaxEmailSmsPayment.cs:140, RepositoryService.TaxEmailSmsPayment.cs:189
 public static partial class ProviderDB {
-    public static dynamic InventoryPlusDB { get; set; }   // RepositoryService.10.cs:35, RepositoryService.10.cs:140, RepositoryService.10.cs:189
+    public static dynamic InventoryPlusDB { get; set; }   // RepositoryService.TaxEmailSmsPayment.cs:35, RepositoryService.TaxEmailSmsPayment.cs:140, RepositoryService.TaxEmailSmsPayment.cs:189
 }
 // PurchaseOrderViewModel   sites: ViewModelFactory.cs:32, ViewModelFactory.cs:156, ViewModelFactory.cs:159
 // (the class is ViewModel/PurchaseOrderViewModel.cs; the next order number is read and advanced only by SavePurchaseOrder's
@@ -3660,29 +3660,29 @@ public static partial class ScheduleConstantsDiamondType {
 public static partial class ScheduleStatus {
     public static string Failed { get; set; }   // ProcessReportDelivery.cs:56, ProcessReportDelivery.cs:75
 }
-// ScreenKeyToken   sites: MainViewModel.cs:139, MainViewModel.cs:344, MainViewModel.cs:344
+// ScreenKeyToken   sites: MainViewModel.Properties.cs:139, MainViewModel.Properties.cs:344, MainViewModel.Properties.cs:344
 // page / menu keys (the screen dictionaries and the page switch key on them; a key is its name)
 public static partial class ScreenKeyToken {
-    public const string Backup_Startup = "Backup_Startup";   // MainViewModel.cs:139
-    public const string BackupPanelAvailable = "BackupPanelAvailable";   // MainViewModel.cs:378, MainViewModel.cs:378
-    public const string CompanyInfoScreen = "CompanyInfoScreen";   // MainViewModel.cs:344, MainViewModel.cs:344
-    public const string PurchaseDetail = "PurchaseDetail";   // MainViewModel.cs:372, MainViewModel.cs:372
-    public const string SalesInvoices = "SalesInvoices";   // MainViewModel.cs:345, MainViewModel.cs:345, MainViewModel.cs:355
-    public const string SalesReport = "SalesReport";   // MainViewModel.cs:371, MainViewModel.cs:371
+    public const string Backup_Startup = "Backup_Startup";   // MainViewModel.Properties.cs:139
+    public const string BackupPanelAvailable = "BackupPanelAvailable";   // MainViewModel.Properties.cs:378, MainViewModel.Properties.cs:378
+    public const string CompanyInfoScreen = "CompanyInfoScreen";   // MainViewModel.Properties.cs:344, MainViewModel.Properties.cs:344
+    public const string PurchaseDetail = "PurchaseDetail";   // MainViewModel.Properties.cs:372, MainViewModel.Properties.cs:372
+    public const string SalesInvoices = "SalesInvoices";   // MainViewModel.Properties.cs:345, MainViewModel.Properties.cs:345, MainViewModel.Properties.cs:355
+    public const string SalesReport = "SalesReport";   // MainViewModel.Properties.cs:371, MainViewModel.Properties.cs:371
 }
 // ScreenMenues   sites: PersonIncharge.xaml.cs:70, PersonIncharge.xaml.cs:72, PersonIncharge.xaml.cs:318
 public enum ScreenMenues { DueDateReport, DueDateReportDetailed }
-// ScreensList   sites: RepositoryService.5.cs:37, RepositoryService.5.cs:162, RepositoryService.5.cs:167
+// ScreensList   sites: RepositoryService.WorkOrdersAndBrokerage.cs:37, RepositoryService.WorkOrdersAndBrokerage.cs:162, RepositoryService.WorkOrdersAndBrokerage.cs:167
 public static partial class ScreensList {
-    public static Material_In_MainGroup Material_In_Main { get; set; } = new Material_In_MainGroup();   // RepositoryService.5.cs:162
+    public static Material_In_MainGroup Material_In_Main { get; set; } = new Material_In_MainGroup();   // RepositoryService.WorkOrdersAndBrokerage.cs:162
     public partial class Material_In_MainGroup {
         public dynamic ID { get; set; }
     }
-    public static Material_Out_MainGroup Material_Out_Main { get; set; } = new Material_Out_MainGroup();   // RepositoryService.5.cs:167, RepositoryService.5.cs:195
+    public static Material_Out_MainGroup Material_Out_Main { get; set; } = new Material_Out_MainGroup();   // RepositoryService.WorkOrdersAndBrokerage.cs:167, RepositoryService.WorkOrdersAndBrokerage.cs:195
     public partial class Material_Out_MainGroup {
         public dynamic ID { get; set; }
     }
-    public static WorkOrders_Material_ProductionGroup WorkOrders_Material_Production { get; set; } = new WorkOrders_Material_ProductionGroup();   // RepositoryService.5.cs:37
+    public static WorkOrders_Material_ProductionGroup WorkOrders_Material_Production { get; set; } = new WorkOrders_Material_ProductionGroup();   // RepositoryService.WorkOrdersAndBrokerage.cs:37
     public partial class WorkOrders_Material_ProductionGroup {
         public dynamic ID { get; set; }
     }
@@ -3692,9 +3692,9 @@ public partial class ScriptPermissionManager {
     public ScriptPermissionManager(dynamic deny) { }
     public static dynamic GlobalInstance { get; set; }   // App.xaml.cs:301
 }
-// SearchHelper   sites: InventoryService.10.cs:52, InventoryService.10.cs:91, InventoryService.10.cs:126
+// SearchHelper   sites: InventoryService.TermSearch.cs:52, InventoryService.TermSearch.cs:91, InventoryService.TermSearch.cs:126
 public static partial class SearchHelper {
-    public static dynamic MatchesSearchTerm(dynamic item, string searchTerm) => default;   // InventoryService.10.cs:52, InventoryService.10.cs:91, InventoryService.10.cs:126
+    public static dynamic MatchesSearchTerm(dynamic item, string searchTerm) => default;   // InventoryService.TermSearch.cs:52, InventoryService.TermSearch.cs:91, InventoryService.TermSearch.cs:126
 }
 // Security   sites: LoginWindow.xaml.cs:72, LoginWindow.xaml.cs:72, LoginWindow.xaml.cs:223
 public partial class Security {
@@ -3887,9 +3887,9 @@ public static partial class SoftwareSpecificConstant {
     public static string MaterialMovementCost { get; set; }   // MaterialInRegister.xaml.cs:457
     public static string Quantity { get; set; }   // MaterialInRegister.xaml.cs:457
 }
-// Source   sites: RepositoryService.5.cs:23, RepositoryService.5.cs:37, RepositoryService.5.cs:146
+// Source   sites: RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:37, RepositoryService.WorkOrdersAndBrokerage.cs:146
 public static partial class Source {
-    public static dynamic MainDatabase { get; set; }   // RepositoryService.5.cs:23, RepositoryService.5.cs:37, RepositoryService.5.cs:146
+    public static dynamic MainDatabase { get; set; }   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:37, RepositoryService.WorkOrdersAndBrokerage.cs:146
 }
 // SpanMillisGetter   sites: MainViewModel.6.cs:267
 public static partial class SpanMillisGetter {
@@ -3909,11 +3909,11 @@ public static partial class SqlHelpers {
     public static string BetweenClause(string field, System.DateTime from, System.DateTime to) => field + " BETWEEN " + from.SqlValue() + AND + to.SqlValue();   // VoucherTransaction.xaml.cs:67
     public const string EQUAL_TO = " = ";   // VoucherTransaction.xaml.cs:85
 }
-// SqlServerSqlHelper   sites: RepositoryService.3.cs:84, RepositoryService.3.cs:116, RepositoryService.3.cs:144
+// SqlServerSqlHelper   sites: RepositoryService.Stock.cs:84, RepositoryService.Stock.cs:116, RepositoryService.Stock.cs:144
 public static partial class SqlServerSqlHelper {
-    public static dynamic ConfigureSqlServerGetDateFunction() => default;   // RepositoryService.3.cs:144, RepositoryService.3.cs:307
-    public static dynamic ConfigureSQlServerIdentityInsert() => default;   // RepositoryService.3.cs:84, RepositoryService.3.cs:252
-    public static dynamic ConfigureSQlServerIdentityInsertEnd() => default;   // RepositoryService.3.cs:116, RepositoryService.3.cs:284
+    public static dynamic ConfigureSqlServerGetDateFunction() => default;   // RepositoryService.Stock.cs:144, RepositoryService.Stock.cs:307
+    public static dynamic ConfigureSQlServerIdentityInsert() => default;   // RepositoryService.Stock.cs:84, RepositoryService.Stock.cs:252
+    public static dynamic ConfigureSQlServerIdentityInsertEnd() => default;   // RepositoryService.Stock.cs:116, RepositoryService.Stock.cs:284
 }
 // SQLUtility   sites: StockbookViewModel.cs:53
 public static partial class SQLUtility {
@@ -4177,9 +4177,9 @@ public static partial class StringAppender {
 public static partial class StringBuilderFactory {
     internal static System.Text.StringBuilder aamq() => default;   // NumberToWordsConverter.cs:40
 }
-// StringCipher   sites: Utility.3.cs:367, Utility.3.cs:368
+// StringCipher   sites: Utility.CustomFields.cs:367, Utility.CustomFields.cs:368
 public static partial class StringCipher {
-    public static GetInstanceGroup GetInstance() => new GetInstanceGroup();   // Utility.3.cs:367, Utility.3.cs:368
+    public static GetInstanceGroup GetInstance() => new GetInstanceGroup();   // Utility.CustomFields.cs:367, Utility.CustomFields.cs:368
     public partial class GetInstanceGroup {
         public dynamic ConvertToLocalUSCulture(decimal p0) => default;
         public string StringHash(string p0, string p1) => ResourceText.Get("GetInstanceGroup.StringHash");
@@ -4236,18 +4236,18 @@ public static partial class StringUtils {
 }
 // SubscriptionType   sites: MainWindow.2.xaml.cs:144
 public enum SubscriptionType { Laundry }
-// SuperIcon   sites: InventoryService.10.cs:62, InventoryService.10.cs:101, InventoryService.10.cs:136
+// SuperIcon   sites: InventoryService.TermSearch.cs:62, InventoryService.TermSearch.cs:101, InventoryService.TermSearch.cs:136
 public static partial class SuperIcon {
-    public static string SearchProblem { get; set; }   // InventoryService.10.cs:62, InventoryService.10.cs:101, InventoryService.10.cs:136
+    public static string SearchProblem { get; set; }   // InventoryService.TermSearch.cs:62, InventoryService.TermSearch.cs:101, InventoryService.TermSearch.cs:136
 }
 // TableConstants   sites: WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
 public static partial class TableConstants {
     public static dynamic ledgerSundryDebtor { get; set; }   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
 }
-// TableKeyToken   sites: MainViewModel.cs:491, MainViewModel.cs:494, MainViewModel.cs:507
+// TableKeyToken   sites: MainViewModel.Properties.cs:491, MainViewModel.Properties.cs:494, MainViewModel.Properties.cs:507
 public static partial class TableKeyToken {
-    public static System.Xml.Linq.XName RecentCompannies { get; set; }   // MainViewModel.cs:491, MainViewModel.cs:494
-    public static string XmlFileRecentComapnies { get; set; }   // MainViewModel.cs:507
+    public static System.Xml.Linq.XName RecentCompannies { get; set; }   // MainViewModel.Properties.cs:491, MainViewModel.Properties.cs:494
+    public static string XmlFileRecentComapnies { get; set; }   // MainViewModel.Properties.cs:507
 }
 // TableName   sites: PurchaseItem.xaml.cs:175
 public static partial class TableName {
@@ -4257,9 +4257,9 @@ public static partial class TableName {
 public partial class TaggedText<T0,T1> {
     public TaggedText(object name, int count) { }
 }
-// TaskHelper   sites: RepositoryService.2.cs:353
+// TaskHelper   sites: RepositoryService.ItemsAndPurchases.cs:353
 public static partial class TaskHelper {
-    public static void RunTaskWithoutWait(System.Action arg0) { }   // RepositoryService.2.cs:353
+    public static void RunTaskWithoutWait(System.Action arg0) { }   // RepositoryService.ItemsAndPurchases.cs:353
 }
 // TaxCategory   sites: Purchase.xaml.cs:148, Purchase.xaml.cs:150, Purchase.xaml.cs:155
 public static partial class TaxCategory {
@@ -4270,7 +4270,7 @@ public static partial class TaxCategory {
 }
 // TaxvaluationType   sites: SettingsViewModel.cs:304, SettingsViewModel.cs:304
 public enum TaxvaluationType { }   // SettingsViewModel.cs:304 lists its members (none is named in the code)
-// TCPMessageType   sites: RepositoryService.4.cs:170
+// TCPMessageType   sites: RepositoryService.EstimationsHeadsOrders.cs:170
 public enum TCPMessageType { DataChanged }
 // TextResources   sites: DateTimeExtensions.cs:15, DateTimeExtensions.cs:26
 public static partial class TextResources {
@@ -4345,14 +4345,14 @@ public static partial class UIHelper {
 public static partial class UnitTypeDescriptionProvider {
     public static string GetDescription(dynamic s) => default;   // StockbookViewModel.7.cs:133, StockbookViewModel.7.cs:143, StockbookViewModel.7.cs:153
 }
-// UnitTypeNameProvider   sites: InventoryService.3.cs:56, InventoryService.3.cs:61, InventoryService.3.cs:74
+// UnitTypeNameProvider   sites: InventoryService.UnitAndQuicklinkCache.cs:56, InventoryService.UnitAndQuicklinkCache.cs:61, InventoryService.UnitAndQuicklinkCache.cs:74
 public static partial class UnitTypeNameProvider {
     // the unit type's name (the name the inventory service searches unit types by)
-    public static string GetName(Business.Data.Unit_type unitType) => unitType?.TypeName;   // InventoryService.3.cs:56, InventoryService.3.cs:61, InventoryService.3.cs:74
+    public static string GetName(Business.Data.Unit_type unitType) => unitType?.TypeName;   // InventoryService.UnitAndQuicklinkCache.cs:56, InventoryService.UnitAndQuicklinkCache.cs:61, InventoryService.UnitAndQuicklinkCache.cs:74
 }
-// UnLicense   sites: Utility.2.cs:103
+// UnLicense   sites: Utility.Reports.cs:103
 public partial class UnLicense {
-    public dynamic ShowDialog() => default;   // Utility.2.cs:104
+    public dynamic ShowDialog() => default;   // Utility.Reports.cs:104
 }
 // UomCodeSelector   sites: StockbookViewModel.7.cs:525, StockbookViewModel.7.cs:530, StockbookViewModel.7.cs:535
 public static partial class UomCodeSelector {
@@ -4395,11 +4395,11 @@ public static partial class UserRights {
 public static partial class UserRightsParent {
     public static bool RolePermission(dynamic uSR__REPORT_STOCK_SUMMARY, dynamic uSR_ADDITIONAL_STOCK_SUMMARY__HIDE_VALUE_IN_REPORT) => default;   // StockSummaryReport.xaml.cs:47, StockSummaryReport.xaml.cs:49, StockSummaryReport.xaml.cs:356
 }
-// Utilities   sites: InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
+// Utilities   sites: InventoryService.GettersAndSearch.cs:25, InventoryService.GettersAndSearch.cs:40, InventoryService.GettersAndSearch.cs:51
 public static partial class Utilities {
     // runs the operation while holding the gate; an operation started inside another one on the same gate (a search that
     // reads the cached list) runs straight away instead of waiting for itself
-    public static async System.Threading.Tasks.Task<T> ExecuteLockedOperationAsync<T>(System.Threading.SemaphoreSlim gate, System.Func<System.Threading.Tasks.Task<T>> operation, string operationName) {   // InventoryService.2.cs:25, InventoryService.2.cs:40, InventoryService.2.cs:51
+    public static async System.Threading.Tasks.Task<T> ExecuteLockedOperationAsync<T>(System.Threading.SemaphoreSlim gate, System.Func<System.Threading.Tasks.Task<T>> operation, string operationName) {   // InventoryService.GettersAndSearch.cs:25, InventoryService.GettersAndSearch.cs:40, InventoryService.GettersAndSearch.cs:51
         for (var held = heldGates.Value; held != null; held = held.Outer)
             if (held.Gate == gate) return await operation();
         await gate.WaitAsync();
@@ -4473,10 +4473,10 @@ public static partial class Utils {
     // a value as a number (none: 0)
     public static long ToLong(object value) => value == null ? 0 : value.ToLong();   // AccountInfoViewModel.cs:96, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:125
 }
-// UtilsManager   sites: RepositoryService.7.cs:206
+// UtilsManager   sites: RepositoryService.BranchesAndReports.cs:206
 public partial class UtilsManager {
     public static UtilsManager Instance { get; set; } = new UtilsManager();
-    public dynamic ApplicationAccessLevel { get; set; }   // RepositoryService.7.cs:206
+    public dynamic ApplicationAccessLevel { get; set; }   // RepositoryService.BranchesAndReports.cs:206
 }
 // V1Crypto   sites: VoucherViewModel.5.cs:35
 public partial class V1Crypto {
@@ -4489,10 +4489,10 @@ public static partial class Validations {
 }
 // ValueLabel   sites: SalesEntry.14.xaml.cs:76
 public enum ValueLabel { YES }
-// Variables   sites: RepositoryService.7.cs:77, RepositoryService.7.cs:177, RepositoryService.7.cs:187
+// Variables   sites: RepositoryService.BranchesAndReports.cs:77, RepositoryService.BranchesAndReports.cs:177, RepositoryService.BranchesAndReports.cs:187
 public static partial class Variables {
-    public static dynamic TBL_defaults { get; set; }   // RepositoryService.7.cs:77
-    public static string TBL_Reports { get; set; }   // RepositoryService.7.cs:177, RepositoryService.7.cs:187, RepositoryService.7.cs:208
+    public static dynamic TBL_defaults { get; set; }   // RepositoryService.BranchesAndReports.cs:77
+    public static string TBL_Reports { get; set; }   // RepositoryService.BranchesAndReports.cs:177, RepositoryService.BranchesAndReports.cs:187, RepositoryService.BranchesAndReports.cs:208
 }
 // VarSession   sites: GeneralLedgerViewModel.2.cs:27, GeneralLedgerViewModel.2.cs:29, GeneralLedgerViewModel.2.cs:33
 public static partial class VarSession {

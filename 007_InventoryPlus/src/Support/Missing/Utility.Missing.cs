@@ -7,7 +7,7 @@ partial class Utility {
     // a message (first) under its caption (second)
     public static void AlertMessage(object bRecordDeleted, object bSuccess) => System.Windows.MessageBox.Show(System.Convert.ToString(bRecordDeleted), System.Convert.ToString(bSuccess));   // frmUsers.xaml.cs:74, frmUsers.xaml.cs:122, frmUsers.xaml.cs:132
     public System.DateTime? AmIUserType() => default;   // ReportConfigViewModel.cs:230
-    public string AppendString(string auditStr) => default;   // RepositoryService.9.cs:248
+    public string AppendString(string auditStr) => default;   // RepositoryService.CompanySettings.cs:248
     public static string ApplicationName { get; set; }   // PurchaseOrderOptions.xaml.cs:47, PurchaseOrderOptions.xaml.cs:49, PurchaseOrderOptions.xaml.cs:55
     public aradGroup arad { get; set; } = new aradGroup();   // VoucherViewModel.7.cs:23
     public partial class aradGroup {
@@ -15,18 +15,18 @@ partial class Utility {
     }
     public long BankHeadId { get; set; }   // NotificationCustomer.xaml.cs:63, NotificationCustomer.xaml.cs:105
     public System.Collections.Generic.List<dynamic> Branches { get; set; }   // GledgerReport.xaml.cs:185
-    public static string BrokerageLabel { get; set; }   // MainViewModel.cs:189
+    public static string BrokerageLabel { get; set; }   // MainViewModel.Properties.cs:189
     public dynamic BUSDOMAIN { get; set; }   // EstimationTransaction.xaml.cs:63, EstimationTransaction.xaml.cs:67
     public long CashHeadId { get; set; }   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:85, SalesSettingsProxies.cs:108
     public static void ChangeCulture(dynamic language) { }   // frmUsers.xaml.cs:152
     public System.Threading.Tasks.Task<bool> CheckForInternetConnection(int arg0) => System.Threading.Tasks.Task.FromResult<bool>(default);   // PurchaseViewModel.3.cs:399
-    public static bool CheckIfLastAccessedCompany(Business.Data.company company) => default;   // MainViewModel.cs:465
+    public static bool CheckIfLastAccessedCompany(Business.Data.company company) => default;   // MainViewModel.Properties.cs:465
     // the open company (whose company row this is) is kept in a database opened with a password
-    public static bool CheckIfPasswordProtected(Business.Data.company company) => company != null && !string.IsNullOrEmpty(InvPlusDbHelper.Instance.SqlitePassword);   // MainViewModel.cs:445
+    public static bool CheckIfPasswordProtected(Business.Data.company company) => company != null && !string.IsNullOrEmpty(InvPlusDbHelper.Instance.SqlitePassword);   // MainViewModel.Properties.cs:445
     public bool CheckMembership(int membership) => default;   // SalesViewModel.20.cs:61, SalesViewModel.20.cs:74
     public bool CheckPharmaFlow() => default;   // PurchaseViewModel.3.cs:470
     public static void CleanupGraphicsPaintObjects(InventoryPlus.Views.Sales.BatchStock batchStock) { }   // SalesEntry.9.xaml.cs:234
-    public static long CommonCast<T0>(long workOrderNo) => default;   // RepositoryService.5.cs:40, RepositoryService.5.cs:48, RepositoryService.5.cs:161
+    public static long CommonCast<T0>(long workOrderNo) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:40, RepositoryService.WorkOrdersAndBrokerage.cs:48, RepositoryService.WorkOrdersAndBrokerage.cs:161
     public long CompanyId { get; set; }   // PurchaseViewModel.2.cs:33, PurchaseViewModel.2.cs:38, PurchaseViewModel.2.cs:104
     public dynamic CompanyID { get; set; }   // MainViewModel.5.cs:66, MainViewModel.5.cs:70
     public dynamic CompanyInfo { get; set; }   // SalesSettingsProxies.cs:173, SalesSettingsProxies.cs:174, SalesSettingsProxies.cs:175
@@ -101,8 +101,8 @@ partial class Utility {
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetChoiceValues(int reportType) =>   // WorkOrderReport.xaml.cs:104
         System.Linq.Enumerable.ToList(System.Linq.Enumerable.Select(Get_PrintReport_Info(reportType), r => new Business.Data.ChoiceList { ChoiceListId = r.ReportID, itemId = r.ReportID, itemName = r.Name ?? r.Report_Name }));
     public dynamic getCompanyHeader() => default;   // ReportBuilderDataSource.cs:39
-    public static object[] GetCompanyOpenDate(Business.Data.company company) => default;   // MainViewModel.cs:471
-    public string GetCreateHeadTables(Business.Data.Heads head, long groupRNo) => default;   // RepositoryService.4.cs:137
+    public static object[] GetCompanyOpenDate(Business.Data.company company) => default;   // MainViewModel.Properties.cs:471
+    public string GetCreateHeadTables(Business.Data.Heads head, long groupRNo) => default;   // RepositoryService.EstimationsHeadsOrders.cs:137
     public static System.Globalization.CultureInfo GetCultureInfo2(string languageCode) => System.Globalization.CultureInfo.GetCultureInfo(languageCode);   // MainWindow.5.xaml.cs:160
     // the symbol of a currency named by its ISO code (a region using it gives the symbol); other text is the symbol itself
     public string GetCurrencySymbol(string currency) {   // Dashboard.xaml.cs:179
@@ -115,7 +115,7 @@ partial class Utility {
         return currency;
     }
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetCustomReports(int arg0) => default;   // TaxReport.xaml.cs:122
-    public dynamic GetDatabaseType(string connectionString) => default;   // MainViewModel.cs:453
+    public dynamic GetDatabaseType(string connectionString) => default;   // MainViewModel.Properties.cs:453
     public dynamic GetDefaultSettingsKey(dynamic save_Options) => default;   // ReportConfigViewModel.cs:186
     // the entry page (EntryPage.xaml) of a plug-in's assembly; none without a plug-in
     public static System.Uri GetEntryPagePlugIns(InventoryPlusPlugIn.IVisualPlugin plugin) =>   // MainWindow.5.xaml.cs:121
@@ -135,8 +135,8 @@ partial class Utility {
     // the name of the location with this id, from the master data's locations
     public string GetLocationName(long locationId) => System.Linq.Enumerable.FirstOrDefault(InventoryPlus.Service.ServiceFactory.MasterData.GetLocations(), l => l.LocationId == locationId)?.Name;   // StockbookViewModel.5.cs:74, ExpiredItemsReport.xaml.cs:60, ExpiredItemsReport.xaml.cs:63
     public string GetLocationTitle(long id) => default;   // Utility.cs:322
-    public dynamic GetMainTransModeType(dynamic sales) => default;   // RepositoryService.5.cs:124
-    public dynamic GetMainTransType(dynamic workOrder) => default;   // RepositoryService.5.cs:122, RepositoryService.5.cs:124
+    public dynamic GetMainTransModeType(dynamic sales) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:124
+    public dynamic GetMainTransType(dynamic workOrder) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:122, RepositoryService.WorkOrdersAndBrokerage.cs:124
     public string GetOpeningBalanceQuery(Business.Data.Heads heads, long ledgerID) => default;   // FinancialYearWizard.xaml.cs:802, FinancialYearWizard.xaml.cs:1221
     public static dynamic GetPermissionStatus(dynamic permissionStatus) => default;   // UCFinancialYear.xaml.cs:51, UCFinancialYear.xaml.cs:75, UCFinancialYear.xaml.cs:227
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetPrintChoices(int arg0) => default;   // InvoiceDetailsReport.xaml.cs:607, InvoiceDetailsReport.xaml.cs:608
@@ -154,13 +154,13 @@ partial class Utility {
     public dynamic GetSqlDate(System.DateTime? estimation_date) => default;   // EstimationViewModel.cs:468, EstimationViewModel.cs:486, EstimationViewModel.cs:508
     public dynamic GetStockbookReportDynamicColumns(int arg0) => default;   // StockbookReport.xaml.cs:176
     // a value as text ("" for none), and a stored layout (UTF-8 bytes) as its text
-    public static string GetString(string value) => value ?? string.Empty;   // RepositoryService.5.cs:75
+    public static string GetString(string value) => value ?? string.Empty;   // RepositoryService.WorkOrdersAndBrokerage.cs:75
     public static string ToString(object value) => System.Convert.ToString(value);   // NotificationCustomer.xaml.cs:184, 209, 248, 261
     public string GetString(byte[] content) => content == null ? string.Empty : System.Text.Encoding.UTF8.GetString(content);   // SalesEntry.2.xaml.cs:273, SalesEntry.2.xaml.cs:311
     public static dynamic GetStringForPrinting(string remarks) => default;   // VoucherViewModel.6.cs:48, VoucherViewModel.6.cs:97, VoucherViewModel.6.cs:98
     public string GetStringLocation(long selectedLocation) => default;   // StockbookViewModel.cs:262
     public long GetTaxIdByTaxAmt(decimal? tAX_AMT) => default;   // PurchaseViewModel.2.cs:46
-    public System.Collections.Generic.Dictionary<string, string> GetThemes() => default;   // MainViewModel.cs:394
+    public System.Collections.Generic.Dictionary<string, string> GetThemes() => default;   // MainViewModel.Properties.cs:394
     public string GetTitleBarText(dynamic qCLocation) => default;   // GSTExtract.xaml.cs:55
     // an id no other call of this run gives: the clock's ticks, moved on past the last id given
     private static long lastUniqueIntegerId;
@@ -171,7 +171,7 @@ partial class Utility {
             next = System.Math.Max(last + 1, System.DateTime.UtcNow.Ticks);
         } while (System.Threading.Interlocked.CompareExchange(ref lastUniqueIntegerId, next, last) != last);
         return next;
-    }   // DBSyncObject.3.cs:555
+    }   // DBSyncObject.Upload.cs:555
     public static string GetUserNameOrCodeById(string createdby) => default;   // MaterialMovementViewModel.cs:406, MaterialMovementViewModel.cs:446, MaterialMovementViewModel.cs:615
     public static GetUserSettingsGroup GetUserSettings() => new GetUserSettingsGroup();   // MainWindow.5.xaml.cs:216, MainWindow.5.xaml.cs:219
     public partial class GetUserSettingsGroup {
@@ -205,17 +205,17 @@ partial class Utility {
     public System.Collections.Generic.List<dynamic> ItemsColl { get; set; }   // ReportBuilderDataSource.cs:89, ViewModelLocator.cs:554
     public string LoadConditionValue(long selectedLocation) => default;   // StockbookViewModel.3.cs:27
     public System.Collections.Generic.List<Business.Data.ChoiceList> LoadReportLayouts(int arg0) => default;   // Voucher.cs:84, Voucher.cs:86
-    public void LoadThemeforDesignView() { }   // MainViewModel.cs:395
-    public static string LocalSettingsPath { get; set; }   // MainViewModel.cs:507
+    public void LoadThemeforDesignView() { }   // MainViewModel.Properties.cs:395
+    public static string LocalSettingsPath { get; set; }   // MainViewModel.Properties.cs:507
     public static long Location { get; set; }   // SalesViewModel.20.cs:48
     public void LogAccess(NLog.Logger logger, System.Exception ex, string arg2) => logger.Error(ex, arg2);   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
     public string LoggedInUser { get; set; }   // BrokerageViewModel.cs:181, BrokerageViewModel.cs:213, BrokerageViewModel.cs:227
     public long LoginCompany { get; set; }   // GledgerReport.xaml.cs:181, GledgerReport.xaml.cs:189, GledgerReport.xaml.cs:195
     public static dynamic LogMessage(System.Exception ex, string arg1) => default;   // PurchaseViewModel.3.cs:527
-    public dynamic MachineName { get; set; }   // RepositoryService.9.cs:271, RepositoryService.9.cs:272
+    public dynamic MachineName { get; set; }   // RepositoryService.CompanySettings.cs:271, RepositoryService.CompanySettings.cs:272
     public static System.Windows.MessageBoxResult MessageBoxShowWithYesNo(string arg0) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // UCItemDetailsStockOB.xaml.cs:113
     public static string MESSAGETITLE { get; set; }   // TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:261, TradersDlg.xaml.cs:302
-    public string ModifiedUser { get; set; }   // RepositoryService.10.cs:46, RepositoryService.10.cs:246, RepositoryService.10.cs:340
+    public string ModifiedUser { get; set; }   // RepositoryService.TaxEmailSmsPayment.cs:46, RepositoryService.TaxEmailSmsPayment.cs:246, RepositoryService.TaxEmailSmsPayment.cs:340
     public static bool MultipleLocations { get; set; }   // StockMonthlyReport.xaml.cs:57
     // opens the page in the default browser (as Home opens its other links)
     public void NavigateToUrl(string fAQ_URL) => System.Diagnostics.Process.Start(new System.Diagnostics.ProcessStartInfo(fAQ_URL));
@@ -254,12 +254,12 @@ partial class Utility {
     public System.Collections.Generic.List<Business.Data.Unit_type> UnitTypes { get; set; }   // UnitViewModel.cs:113, UnitViewModel.cs:114
     public static System.Threading.Tasks.Task upd_af_PurchaseNo(long head_Id, string oldPurchaseNo, string newPurchaseNo, string type) => System.Threading.Tasks.Task.CompletedTask;   // PurchaseViewModel.4.cs:139
     public void UpdateConnectionString(string connectionString) { }   // FinancialYearWizard.xaml.cs:536
-    public dynamic UserId { get; set; }   // RepositoryService.9.cs:295
+    public dynamic UserId { get; set; }   // RepositoryService.CompanySettings.cs:295
     public dynamic UserUUID { get; set; }   // PurchaseViewModel.11.cs:150
     public static dynamic UTCDateTime { get; set; }   // SMSUtility.cs:71, SMSUtility.cs:72
     public bool ValidateCloudUser(dynamic inventoryPlusID) => default;   // MaterialInRegister.xaml.cs:38, MaterialInRegister.xaml.cs:221
-    public void WindowBusy() { }   // Utility.5.cs:255, Utility.5.cs:267
-    public static string WorkOrderLabel { get; set; }   // MainViewModel.cs:206
+    public void WindowBusy() { }   // Utility.TrialAndSettings.cs:255, Utility.TrialAndSettings.cs:267
+    public static string WorkOrderLabel { get; set; }   // MainViewModel.Properties.cs:206
     public string yjb(Business.Data.Heads itmImport, dynamic currentIdentity) => default;   // TradersViewModel.cs:467
     public dynamic yjc(Business.Data.Heads selectedItem) => default;   // TradersViewModel.cs:97, TradersViewModel.cs:283, TradersViewModel.cs:334
     public static dynamic YPrecision { get; set; }   // PurchaseViewModel.3.cs:344, PurchaseViewModel.3.cs:346
