@@ -7,7 +7,7 @@ using DevExpress.Xpf.Core;
 
 /// <summary>
 /// The start and shutdown steps of AppStartup whose bodies the other pieces call or hold as state machines
-/// (AppStartup.7.cs): each step starts its state machine or runs the orphan step it stands for.
+/// (AppStartup.StateMachines.cs): each step starts its state machine or runs the orphan step it stands for.
 /// </summary>
 internal static partial class AppStartup
 {
