@@ -23,7 +23,7 @@ namespace InventoryPlus
 {
     // Members of another product's main window (its own company login: ConfigurationSetupServices, CompanyHelpers,
     // FinancialYearHelpers, StartupLoginModel, SecondWindow, Login, UserLogin), kept here out of the build. InventoryPlus has
-    // its own: MainWindow_Closing (MainWindow.3.cs), LoginWindow_Closed (MainWindow.6.xaml.cs) and OpenCompanyAndLoginAsync
+    // its own: MainWindow_Closing (MainWindow.InitialLoading.cs), LoginWindow_Closed (MainWindow.LoginAndYearSwitch.xaml.cs) and OpenCompanyAndLoginAsync
     // (MainWindow.Start.cs).
     public partial class MainWindow : DXRibbonWindow
     {
