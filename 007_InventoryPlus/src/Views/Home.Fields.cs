@@ -1,6 +1,6 @@
 namespace InventoryPlus.Views
 {
-    /// <summary>The named elements of Home.xaml that Home.3.xaml.cs connects (its Connect assigns them).</summary>
+    /// <summary>The named elements of Home.xaml that Home.ConnectAndBackupStatus.xaml.cs connects (its Connect assigns them).</summary>
     public partial class Home
     {
         internal System.Windows.Controls.RowDefinition rowStatusBar;
