@@ -62,7 +62,7 @@ namespace InventoryPlus.Tests
             ServiceFactory.Inventory.ClearCache();
             ServiceFactory.Inventory.LoadAllItemsAsync().Wait();
 
-            // F7 (Purchase.4.xaml.cs): the pick written to the line, then FindItemForInvoice's lookup of a line with no barcode
+            // the F7 key (Purchase.GridKeys.xaml.cs): the pick written to the line, then FindItemForInvoice's lookup of a line with no barcode
             var line = new Purchase_invoice { rtl_item_cd = vm.SelectedItem.ID };
             Assert.Equal("Nails", ServiceFactory.Inventory.GetItemById(line.item_id)?.Name);
         }
