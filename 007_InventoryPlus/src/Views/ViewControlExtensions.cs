@@ -48,10 +48,10 @@ namespace InventoryPlus
         /// (MaterialOutRegister; StockJournal reads the same preference).</summary>
         public static bool AllowNegativeStock(this Business.Data.Branch_Info branch) => PreferenceManager.Instance.AllowNegativeStock;
 
-        /// <summary>True where the text is missing or blank (SalesEntry.9: txtCustPhone.Text.IsNullOrEmptyTrimmed()).</summary>
+        /// <summary>True where the text is missing or blank (SalesEntry.DragDropAndDispose: txtCustPhone.Text.IsNullOrEmptyTrimmed()).</summary>
         public static bool IsNullOrEmptyTrimmed(this string text) => string.IsNullOrWhiteSpace(text);
 
-        /// <summary>The digits of the text, in order (SalesEntry.9: a typed phone number as FindCashnCaryCustomerbyPhone takes it).</summary>
+        /// <summary>The digits of the text, in order (SalesEntry.DragDropAndDispose: a typed phone number as FindCashnCaryCustomerbyPhone takes it).</summary>
         public static string GetInt(this string text) => new string((text ?? "").Where(char.IsDigit).ToArray());
 
         /// <summary>Places the window, before it is shown, centred on the mouse pointer (ReportScheduling: the schedule dialogs).</summary>
@@ -72,7 +72,7 @@ namespace InventoryPlus
             return rowData?.GetType().GetProperty("Row")?.GetValue(rowData) ?? context;
         }
 
-        /// <summary>Gives the element's property the value (SalesEntry.2: a grid caption's TextBlock.TextProperty gets the custom field's name).</summary>
+        /// <summary>Gives the element's property the value (SalesEntry.LayoutAndRoles: a grid caption's TextBlock.TextProperty gets the custom field's name).</summary>
         public static void BindingValue(this FrameworkElement element, DependencyProperty property, object value)
         {
             if (element != null) element.SetValue(property, value);
