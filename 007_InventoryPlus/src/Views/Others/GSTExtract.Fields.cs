@@ -1,6 +1,6 @@
 namespace InventoryPlus.Views.Others
 {
-    /// <summary>The named elements of GSTExtract.xaml that GSTExtract.8.xaml.cs connects (its Connect assigns them).</summary>
+    /// <summary>The named elements of GSTExtract.xaml that GSTExtract.ExemptListsAndConnect.xaml.cs connects (its Connect assigns them).</summary>
     public partial class GSTExtract
     {
         internal DevExpress.Xpf.Editors.DateEdit txtFromDate;
