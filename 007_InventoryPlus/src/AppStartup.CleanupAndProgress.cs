@@ -200,12 +200,12 @@ internal static partial class AppStartup
                 }
             }
 
-            var method8 = type.GetMethod(AppTextKeys.SetupLoadedPageMethodName, (BindingFlags)ConstantProvider.DecodeInt(27));
+            var setupMethod = type.GetMethod(AppTextKeys.SetupLoadedPageMethodName, (BindingFlags)ConstantProvider.DecodeInt(27));
             // The setup step is awaited only when it returns a Task; any other return type means
             // the step is not called at all.
-            if (method8 != null && method8.ReturnType == typeof(Task))
+            if (setupMethod != null && setupMethod.ReturnType == typeof(Task))
             {
-                var task = (Task)method8.Invoke(page, null);
+                var task = (Task)setupMethod.Invoke(page, null);
                 if (task != null)
                 {
                     await task;

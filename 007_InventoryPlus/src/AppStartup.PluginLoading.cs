@@ -41,13 +41,12 @@ internal static partial class AppStartup
             var isRefreshRequested = RepositoryServiceRouter.Instance.IsRefreshRequested;
             var discoveryUrl = Utility.Instance.GetDiscoveryUrl();
             var statusText = clientStatus == NetworkStatus.Offline ? "offline" : "online";
-            var buildString =
+            return
                 string.Concat(new[]
                 {
                     "clientStatus=", statusText, "&url=", discoveryUrl, "&isWIS=",
                     isRemoteServiceAvailable ? "yes" : "no", "&isEzTrans=", isRefreshRequested ? "yes" : "no"
                 });
-            return buildString;
         }
         catch (Exception ex)
         {

@@ -111,13 +111,12 @@ internal static partial class AppStartup
             // The render tier sits in the high word of RenderCapability.Tier, so shifting by 16
             // gives 0, 1 or 2. Below tier 2 the process switches to software rendering.
             int tier = RenderCapability.Tier >> 16;
-            int num = 2;
-            if (tier < num)
+            if (tier < 2)
             {
                 RenderOptions.ProcessRenderMode = RenderMode.SoftwareOnly;
                 // Lowers the default frame rate of every Timeline in the process to 31, which
                 // reduces CPU load while rendering in software.
-                FrameworkPropertyMetadata propertyMetadata = new FrameworkPropertyMetadata((object)31);
+                FrameworkPropertyMetadata propertyMetadata = new FrameworkPropertyMetadata(31);
                 Timeline.DesiredFrameRateProperty.OverrideMetadata(typeof(Timeline), propertyMetadata);
             }
         }
@@ -151,21 +150,21 @@ internal static partial class AppStartup
         NetworkStatus status;
         try
         {
-            bool flag1 = ServiceConnectionManager.Instance.repositoryHost != null;
-            bool flag2 = ServiceConnectionManager.Instance.repositoryClient != null;
-            if (flag1)
+            bool hasHost = ServiceConnectionManager.Instance.repositoryHost != null;
+            bool hasClient = ServiceConnectionManager.Instance.repositoryClient != null;
+            if (hasHost)
             {
                 CommunicationState state = ServiceConnectionManager.Instance.repositoryHost.State;
                 IList<InvPlusClientsInfo> pluginModuleInfos = LicenseManager.ClientList;
-                bool flag3;
+                bool hasActiveClients;
                 if (pluginModuleInfos != null)
-                    flag3 = pluginModuleInfos.Count(s => InventoryPlus.GeneralSettings.PropertySettings.IsClientInfoActive(s)) > 0;
+                    hasActiveClients = pluginModuleInfos.Count(s => InventoryPlus.GeneralSettings.PropertySettings.IsClientInfoActive(s)) > 0;
                 else
-                    flag3 = false;
+                    hasActiveClients = false;
                 switch (state)
                 {
                     case CommunicationState.Opened:
-                        status = flag3 ? NetworkStatus.Active : NetworkStatus.Idle;
+                        status = hasActiveClients ? NetworkStatus.Active : NetworkStatus.Idle;
                         break;
                     case CommunicationState.Faulted:
                         status = NetworkStatus.Faulted;
@@ -175,12 +174,12 @@ internal static partial class AppStartup
                         break;
                 }
             }
-            else if (flag2)
+            else if (hasClient)
             {
                 bool remoteServiceAvailable = RepositoryServiceRouter.Instance.IsRemoteServiceAvailable;
                 bool refreshRequested = RepositoryServiceRouter.Instance.IsRefreshRequested;
                 ServiceProxy<IRepositoryService> repositoryClient = ServiceConnectionManager.Instance.repositoryClient;
-                // Guards against the proxy being cleared after flag2 was read; a missing proxy is
+                // Guards against the proxy being cleared after hasClient was read; a missing proxy is
                 // treated as Closed.
                 CommunicationState clientState = repositoryClient != null ? repositoryClient.State : CommunicationState.Closed;
                 if (clientState == CommunicationState.Faulted)
@@ -259,7 +258,7 @@ internal static partial class AppStartup
                     NetworkStatusView view6 = new NetworkStatusView();
                     view6.status = status;
                     view6.tooltipText = "Checking network status...";
-                    view6.glyph = (ImageSource)null;
+                    view6.glyph = null;
                     view6.shouldShowIndicator = false;
                     Application.Current.Dispatcher.BeginInvoke(new Action(view6.ApplyStatus));
                     break;
@@ -305,23 +304,23 @@ internal static partial class AppStartup
                 clientCountText = "N/A";
 
             ServiceHost repositoryHost = ServiceConnectionManager.Instance.repositoryHost;
-            string text1 = null;
+            string addressText = null;
             if (repositoryHost != null && repositoryHost.BaseAddresses != null)
             {
                 // Only the first base address is shown, and only its path part, so host and port
                 // do not appear.
                 Uri uri = repositoryHost.BaseAddresses.FirstOrDefault();
                 if (uri != null)
-                    text1 = uri.AbsolutePath;
+                    addressText = uri.AbsolutePath;
             }
-            if (text1 == null)
-                text1 = "N/A";
+            if (addressText == null)
+                addressText = "N/A";
 
             // The host's communication state is what is displayed under the "Database Domain"
             // label.
-            string text4 = repositoryHost != null ? repositoryHost.State.ToString() : null;
-            if (text4 == null)
-                text4 = "N/A";
+            string domainText = repositoryHost != null ? repositoryHost.State.ToString() : null;
+            if (domainText == null)
+                domainText = "N/A";
 
             string serverStatusText = hasActiveClients ? ResourceTable.GetString(240102) : "Inactive";
             string[] parts = new string[8]
@@ -329,11 +328,11 @@ internal static partial class AppStartup
                 "Server Status: ",
                 serverStatusText,
                 "\nAddress: ",
-                text1,
+                addressText,
                 "\nPlugin Modules: ",
                 clientCountText,
                 "\nDatabase Domain: ",
-                text4
+                domainText
             };
             return string.Concat(parts);
         }
