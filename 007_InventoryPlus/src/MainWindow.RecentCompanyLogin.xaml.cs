@@ -53,24 +53,24 @@ namespace InventoryPlus
 			{
 				return;
 			}
-			List<RecentCompannies> recentCompannoies = ViewModel.
+			List<RecentCompannies> recentCompanies = ViewModel.
 				RecentCompanniesColl.ToList();
 			// Runs ApplyRecentCompany over a copy, so the entries are changed before the selected
 			// one is searched for.
-			recentCompannoies.ForEach(ApplyRecentCompany);
-			RecentCompannies recentCompannyTobeUsed = this.ViewModel.RecentCompanniesColl.Where(MatchesSelectedCompany).FirstOrDefault();
+			recentCompanies.ForEach(ApplyRecentCompany);
+			RecentCompannies companyToOpen = this.ViewModel.RecentCompanniesColl.Where(MatchesSelectedCompany).FirstOrDefault();
 			// A company on SQL Server opens even when its CompanyPath file is missing, because its
 			// data is on the server and not in that file.
-			if ((recentCompannyTobeUsed != null) && (File.Exists(recentCompannyTobeUsed.CompanyPath) || (InvPlusDbHelper.Instance.DatabaseType == enDatabaseType.SqlServer)))
+			if ((companyToOpen != null) && (File.Exists(companyToOpen.CompanyPath) || (InvPlusDbHelper.Instance.DatabaseType == enDatabaseType.SqlServer)))
 			{
 				// Busy check starts before the company is saved and view models are cleared, and
 				// stays on while startup data loads.
 				UiHelper.BeginBusyCheck();
-				SaveRecentCompany(recentCompannyTobeUsed, true);
+				SaveRecentCompany(companyToOpen, true);
 				ViewModelFactory.Cleanup();
 				await CheckAndOpenDatabase();
 			}
-			else if ((recentCompannyTobeUsed != null) && !File.Exists(recentCompannyTobeUsed.CompanyPath))
+			else if ((companyToOpen != null) && !File.Exists(companyToOpen.CompanyPath))
 			{
 				DXMessageBox.Show(CompanyFileNotFoundMessage, ApplicationTitle, MessageBoxButton.OK, MessageBoxImage.Error);
 			}

@@ -49,9 +49,9 @@ namespace InventoryPlus
             {
                 Log.Debug("closing active dialogs");
 
-                foreach (System.Windows.Window diagog in OwnedWindows)
+                foreach (System.Windows.Window dialog in OwnedWindows)
                 {
-                    diagog.Close();
+                    dialog.Close();
                 }
             }
 

@@ -104,18 +104,18 @@ namespace InventoryPlus.Views
                         if (grdMainContent.Background is ImageBrush)
                             grdMainContent.Background = null;
 
-                        var bi3 = new BitmapImage();
-                        bi3.BeginInit();
+                        var bitmap = new BitmapImage();
+                        bitmap.BeginInit();
                         // OnLoad reads the whole file during EndInit, so the picture file is not
                         // kept open and can be replaced or deleted while shown.
-                        bi3.CacheOption = BitmapCacheOption.OnLoad;
-                        bi3.UriSource = new Uri(selectedFilePath);
-                        bi3.EndInit();
+                        bitmap.CacheOption = BitmapCacheOption.OnLoad;
+                        bitmap.UriSource = new Uri(selectedFilePath);
+                        bitmap.EndInit();
                         // Freezing makes the bitmap read-only and usable from any thread; it must
                         // come after EndInit.
-                        bi3.Freeze();
+                        bitmap.Freeze();
 
-                        var imageBrush = new ImageBrush(bi3);
+                        var imageBrush = new ImageBrush(bitmap);
 
                         grdMainContent.Background = imageBrush;
                     }

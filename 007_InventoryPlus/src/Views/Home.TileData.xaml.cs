@@ -28,29 +28,29 @@ namespace InventoryPlus.Views
                 // The company row is read twice, once for the symbol and once for the decimal
                 // count. If it is missing, no symbol is appended and amounts get two decimals.
                 company Company = InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();
-                var currenyCode = (Company == null ? "" : Company.home_cr_symbol) ?? "";
+                var currencySymbol = (Company == null ? "" : Company.home_cr_symbol) ?? "";
 
-                var homeCr = InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();
-                int companyCr = (homeCr == null ? 2 : homeCr.home_cr);
+                var companySettings = InventoryPlus.Service.ServiceFactory.MasterData.GetCompanySettings();
+                int decimalPlaces = (companySettings == null ? 2 : companySettings.home_cr);
 
                 if (data.UnPaidSaleInvoicesCount != null)
                     txtDueInvoceCount.Text = data.UnPaidSaleInvoicesCount.ToString();
                 if (data.PaidExpense != null)
-                    txtExpensePaid.Text = data.PaidExpense.ToString(String.Format("N{0}", companyCr)) + currenyCode;
+                    txtExpensePaid.Text = data.PaidExpense.ToString(String.Format("N{0}", decimalPlaces)) + currencySymbol;
                 if (data.GrandTotalReceived != null)
-                    txtAmountReceived.Text = data.GrandTotalReceived.ToString(String.Format("N{0}", companyCr)) + currenyCode;
+                    txtAmountReceived.Text = data.GrandTotalReceived.ToString(String.Format("N{0}", decimalPlaces)) + currencySymbol;
                 if (data.SaleInvoicesCount != null)
                     txtSalesInvoceCount.Text = data.SaleInvoicesCount.ToString();
                 if (data.SaleInvoicesThisMonthCount != null)
                     txtSalesThisMonthInvoceCount.Text = data.SaleInvoicesThisMonthCount.ToString();
                 if (data.GrandTotalTodayProfit != null)
-                    txtTodaySalesProfit.Text = data.GrandTotalTodayProfit.ToString(String.Format("N{0}", companyCr)) + currenyCode;
+                    txtTodaySalesProfit.Text = data.GrandTotalTodayProfit.ToString(String.Format("N{0}", decimalPlaces)) + currencySymbol;
                 if (data.GrandTotalMonthlyProfit != null)
-                    txtMonthlyProfit.Text = data.GrandTotalMonthlyProfit.ToString(String.Format("N{0}", companyCr)) + currenyCode;
+                    txtMonthlyProfit.Text = data.GrandTotalMonthlyProfit.ToString(String.Format("N{0}", decimalPlaces)) + currencySymbol;
                 if (data.GrandTotalAmountToday != null)
-                    txtSalesInvioceAmount.Text = data.GrandTotalAmountToday.ToString(String.Format("N{0}", companyCr)) + currenyCode;
+                    txtSalesInvioceAmount.Text = data.GrandTotalAmountToday.ToString(String.Format("N{0}", decimalPlaces)) + currencySymbol;
                 if (data.GrandTotalMonthlySale != null)
-                    txtSalesThisMonthInvoiceAmount.Text = data.GrandTotalMonthlySale.ToString(String.Format("N{0}", companyCr)) + currenyCode;
+                    txtSalesThisMonthInvoiceAmount.Text = data.GrandTotalMonthlySale.ToString(String.Format("N{0}", decimalPlaces)) + currencySymbol;
 
                 if (data.TodayChallans != null)
                     lstDailyCollections.ItemsSource = data.TodayChallans;

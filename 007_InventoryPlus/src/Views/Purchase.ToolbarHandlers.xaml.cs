@@ -187,13 +187,13 @@ namespace InventoryPlus.Views
 
         private void OpenPurchaseTransaction(object sender, RoutedEventArgs e)
         {
-            var z = new InventoryPlus.Views.Sales.PurchaseTransaction();
+            var transactionWindow = new InventoryPlus.Views.Sales.PurchaseTransaction();
             if (Vm.PurchaseType == Constants.PurchaseType.PURCHASE.ToString())
             {
-                z.Background = Brushes.LightPink;
+                transactionWindow.Background = Brushes.LightPink;
             }
 
-            z.ShowDialog();
+            transactionWindow.ShowDialog();
             RefreshButtonStates();
             txtRefNo.Focus();
         }
@@ -259,16 +259,16 @@ namespace InventoryPlus.Views
 
         private void OpenPurchaseOrderTransaction(object sender, RoutedEventArgs e)
         {
-            var poTransFM = new InventoryPlus.Views.Sales.PurchaseOrderTransaction();
-            poTransFM.ChkDisplay_Only_Pending_Orders.IsChecked = true;
-            poTransFM.OpenedForImport = true;
+            var orderTransactionWindow = new InventoryPlus.Views.Sales.PurchaseOrderTransaction();
+            orderTransactionWindow.ChkDisplay_Only_Pending_Orders.IsChecked = true;
+            orderTransactionWindow.OpenedForImport = true;
             // A null or false dialog result means nothing was picked, so no order is loaded.
-            bool? result = poTransFM.ShowDialog();
+            bool? result = orderTransactionWindow.ShowDialog();
             if (!result.GetValueOrDefault(false))
             {
                 return;
             }
-            Vm.loadFromPurchaseOrder(poTransFM.Vm.SelectedPurchaseHeader.IsBatchAvailableInPO(), poTransFM.Vm.SelectedPurchaseHeader.HasPurchaseCostInSalesTax(), poTransFM.Vm.SelectedPurchaseHeader.Purchase_Order_Id());
+            Vm.loadFromPurchaseOrder(orderTransactionWindow.Vm.SelectedPurchaseHeader.IsBatchAvailableInPO(), orderTransactionWindow.Vm.SelectedPurchaseHeader.HasPurchaseCostInSalesTax(), orderTransactionWindow.Vm.SelectedPurchaseHeader.Purchase_Order_Id());
             RefreshButtonStates();
             txtRefNo.Focus();
         }

@@ -235,12 +235,12 @@ namespace InventoryPlus.Views
                             batchStock = null;
                         }
 
-                        var src = dspLinqItemImageSource;
-                        if (src != null) src.Dispose();
+                        var itemImageSource = dspLinqItemImageSource;
+                        if (itemImageSource != null) itemImageSource.Dispose();
                         dspLinqItemImageSource = null;
 
-                        var src2 = dspLinqBundleItemsSource;
-                        if (src2 != null) src2.Dispose();
+                        var bundleItemsSource = dspLinqBundleItemsSource;
+                        if (bundleItemsSource != null) bundleItemsSource.Dispose();
                         dspLinqBundleItemsSource = null;
 
                         var vm = this.DataContext as SalesViewModel;

@@ -137,14 +137,14 @@ namespace InventoryPlus.Views
         }
         public void SetupAccessRights()
         {
-            var wep = Thread.CurrentPrincipal as CustomPrincipal;
+            var principal = Thread.CurrentPrincipal as CustomPrincipal;
             Vm.accessRightAddNew = AccessControlService.Instance.IsGranted(AccessRights.SalesViewAccess);
             Vm.accessRightContributor = AccessControlService.Instance.IsGranted(AccessRights.SalesContributorUpdateAccess);
             if (Vm.accessRightAddNew)
             {
                 // This is read only when view access is granted; otherwise the field keeps its
                 // earlier value.
-                this.EnableSellingPriceValidationRole = wep.IsRolePermitted(AccessRights.AllowEditSellingPriceInSalesWithoutRole.ToString());
+                this.EnableSellingPriceValidationRole = principal.IsRolePermitted(AccessRights.AllowEditSellingPriceInSalesWithoutRole.ToString());
                 // Without contributor rights the page becomes read-only. Selling price can still
                 // be focused and tabbed to only with the selling-price role.
                 if (!Vm.accessRightContributor)
