@@ -39,7 +39,7 @@ namespace InventoryPlus.View
 
                 if (str == "Key++")
                 {
-                    await this.SendEmailAsync2();
+                    await this.SendSupportPackageAsync();
                 }
                 else if (str == "Conso")
                 {
@@ -174,7 +174,7 @@ namespace InventoryPlus.View
             }
         }
 
-        private async Task SendEmailAsync2()
+        private async Task SendSupportPackageAsync()
         {
             // The Support folder sits next to the running executable, so it must be writable.
             string folder = Path.Combine(Path.GetDirectoryName(Process.GetCurrentProcess().MainModule.FileName), "Support");

@@ -10,7 +10,7 @@ namespace InventoryPlus.Views.Others
 {
     public partial class GSTExtract : ThemedWindow
     {
-        private  void ExportGstExtract()
+        private  void ExportB2burSection()
         {
             dynamic result = ViewModel2.GSTExtract(txtFromDate.DateTime, txtToDate.DateTime, "B2BUR");
             // A null result writes no file and shows no message.

@@ -17,7 +17,7 @@ namespace InventoryPlus.Views.Others
         /// Builds the tax extract for the selected date range and hands each row to WriteByFormat;
         /// nothing is written when the view model returns null.
         /// </summary>
-        private void ExportGstReport()
+        private void ExportB2clSection()
         {
             dynamic dt = Vm.GSTExtract(txtFromDate.DateTime, txtToDate.DateTime, "Gst_Extract");
 

@@ -21,7 +21,7 @@ namespace InventoryPlus.Views.Others
     {
         private static readonly Dictionary<string, CallSite> gstDynamicSites = new Dictionary<string, CallSite>();
 
-        void ExportGstRows2()
+        void ExportCdnrSection()
         {
             dynamic data = ViewModel2.GSTExtract(ControlReader.GetValue(txtFromDate), ControlReader.GetValue(txtToDate), ResourceTable.GetString(12805));
 

@@ -16,7 +16,7 @@ namespace InventoryPlus.Views.Others
     /// </summary>
     public partial class GSTExtract : ThemedWindow, System.Windows.Markup.IComponentConnector
     {
-        private void ExportGstReport2()
+        private void ExportExemptSection()
         {
             var result = ViewModel2.GSTExtract(txtFromDate.GetDate(), txtToDate.GetDate(), "");
             if (result != null)

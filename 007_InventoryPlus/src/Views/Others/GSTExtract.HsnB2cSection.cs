@@ -31,7 +31,7 @@ namespace InventoryPlus.Views.Others
         /// <summary>
         /// Writes one sheet row per named tax group for the chosen date range.
         /// </summary>
-        private void ExportGstExtract2()
+        private void ExportHsnB2cSection()
         {
             string[] strArray = new string[11]
       {

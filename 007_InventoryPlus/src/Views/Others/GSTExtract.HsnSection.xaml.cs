@@ -23,7 +23,7 @@ namespace InventoryPlus.Views.Others
 		static readonly ConcurrentDictionary<string, CallSite<Func<CallSite, object, object>>> _memberSites =
 			new ConcurrentDictionary<string, CallSite<Func<CallSite, object, object>>>();
 
-		private void ExportGstRows()
+		private void ExportHsnSection()
 		{
 			dynamic serviceResult = ViewModel2.GSTExtract(txtFromDate.Get(), txtToDate.Get(), ResourceTable.GetString(13378));
 			if (serviceResult == null)

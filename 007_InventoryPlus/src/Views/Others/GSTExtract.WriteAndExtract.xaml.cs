@@ -162,19 +162,19 @@ namespace InventoryPlus.Views.Others
             {
                 radiotype = chkb2b.IsChecked;
                 if (radiotype == true)
-                    ExportGstExtract();
+                    ExportB2burSection();
 
                 radiotype = chkb2cl.IsChecked;
                 if (radiotype == true)
-                    ExportGstReport();
+                    ExportB2clSection();
 
                 radiotype = chkb2cs.IsChecked;
                 if (radiotype == true)
-                    BuildGstRows();
+                    ExportB2csSection();
 
                 radiotype = chkhsn.IsChecked;
                 if (radiotype == true)
-                    ExportGstRows();
+                    ExportHsnSection();
 
                 radiotype = chkhsnB2B.IsChecked;
                 if (radiotype == true)
@@ -182,15 +182,15 @@ namespace InventoryPlus.Views.Others
 
                 radiotype = chkhsnB2C.IsChecked;
                 if (radiotype == true)
-                    ExportGstExtract2();
+                    ExportHsnB2cSection();
 
                 radiotype = chkExemp.IsChecked;
                 if (radiotype == true)
-                    ExportGstReport2();
+                    ExportExemptSection();
 
                 radiotype = chkCDNR.IsChecked;
                 if (radiotype == true)
-                    ExportGstRows2();
+                    ExportCdnrSection();
 
                 radiotype = chkCDNUR.IsChecked;
                 if (radiotype == true)

@@ -23,7 +23,7 @@ namespace InventoryPlus.Views.Others
         /// Builds the "GST" report: one row per distinct state and tax rate, with taxable value and
         /// cess summed over the sales rows in that group.
         /// </summary>
-        private void BuildGstRows()
+        private void ExportB2csSection()
         {
             decimal rate = 0;
             decimal taxableValue = 0;
