@@ -213,54 +213,54 @@ internal static partial class AppStartup
             switch (status)
             {
                 case NetworkStatus.Active:
-                    NetworkStatusView view1 = new NetworkStatusView();
-                    view1.status = status;
-                    view1.shouldShowIndicator = true;
-                    view1.tooltipText = BuildTooltipText(true);
-                    view1.glyph = LoadStatusIcon("12_16x16", Brushes.Green);
+                    NetworkStatusView activeView = new NetworkStatusView();
+                    activeView.status = status;
+                    activeView.shouldShowIndicator = true;
+                    activeView.tooltipText = BuildTooltipText(true);
+                    activeView.glyph = LoadStatusIcon("12_16x16", Brushes.Green);
                     // Application.Current is dereferenced without a check; if it is null, the
                     // exception is caught and logged below and the indicator stays unchanged.
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view1.ApplyStatus));
+                    Application.Current.Dispatcher.BeginInvoke(new Action(activeView.ApplyStatus));
                     break;
                 case NetworkStatus.Idle:
-                    NetworkStatusView view2 = new NetworkStatusView();
-                    view2.status = status;
-                    view2.shouldShowIndicator = true;
-                    view2.tooltipText = BuildTooltipText(false);
-                    view2.glyph = LoadStatusIcon("reset_16x16", Brushes.Gray);
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view2.ApplyStatus));
+                    NetworkStatusView idleView = new NetworkStatusView();
+                    idleView.status = status;
+                    idleView.shouldShowIndicator = true;
+                    idleView.tooltipText = BuildTooltipText(false);
+                    idleView.glyph = LoadStatusIcon("reset_16x16", Brushes.Gray);
+                    Application.Current.Dispatcher.BeginInvoke(new Action(idleView.ApplyStatus));
                     break;
                 case NetworkStatus.Connected:
-                    NetworkStatusView view3 = new NetworkStatusView();
-                    view3.status = status;
-                    view3.shouldShowIndicator = true;
-                    view3.tooltipText = BuildClientStatus(NetworkStatus.Connected);
-                    view3.glyph = LoadStatusIcon("spreadsheet_check_16x16", Brushes.Orange);
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view3.ApplyStatus));
+                    NetworkStatusView connectedView = new NetworkStatusView();
+                    connectedView.status = status;
+                    connectedView.shouldShowIndicator = true;
+                    connectedView.tooltipText = BuildClientStatus(NetworkStatus.Connected);
+                    connectedView.glyph = LoadStatusIcon("spreadsheet_check_16x16", Brushes.Orange);
+                    Application.Current.Dispatcher.BeginInvoke(new Action(connectedView.ApplyStatus));
                     break;
                 case NetworkStatus.Degraded:
-                    NetworkStatusView view4 = new NetworkStatusView();
-                    view4.status = status;
-                    view4.shouldShowIndicator = true;
-                    view4.tooltipText = BuildClientStatus(NetworkStatus.Degraded);
-                    view4.glyph = LoadStatusIcon("stop_16x16", Brushes.Red);
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view4.ApplyStatus));
+                    NetworkStatusView degradedView = new NetworkStatusView();
+                    degradedView.status = status;
+                    degradedView.shouldShowIndicator = true;
+                    degradedView.tooltipText = BuildClientStatus(NetworkStatus.Degraded);
+                    degradedView.glyph = LoadStatusIcon("stop_16x16", Brushes.Red);
+                    Application.Current.Dispatcher.BeginInvoke(new Action(degradedView.ApplyStatus));
                     break;
                 case NetworkStatus.Faulted:
-                    NetworkStatusView view5 = new NetworkStatusView();
-                    view5.status = status;
-                    view5.shouldShowIndicator = true;
-                    view5.tooltipText = "Checking for active clients...";
-                    view5.glyph = LoadStatusIcon("warning_16x16", Brushes.Red);
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view5.ApplyStatus));
+                    NetworkStatusView faultedView = new NetworkStatusView();
+                    faultedView.status = status;
+                    faultedView.shouldShowIndicator = true;
+                    faultedView.tooltipText = "Checking for active clients...";
+                    faultedView.glyph = LoadStatusIcon("warning_16x16", Brushes.Red);
+                    Application.Current.Dispatcher.BeginInvoke(new Action(faultedView.ApplyStatus));
                     break;
                 default:
-                    NetworkStatusView view6 = new NetworkStatusView();
-                    view6.status = status;
-                    view6.tooltipText = "Checking network status...";
-                    view6.glyph = null;
-                    view6.shouldShowIndicator = false;
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view6.ApplyStatus));
+                    NetworkStatusView hiddenView = new NetworkStatusView();
+                    hiddenView.status = status;
+                    hiddenView.tooltipText = "Checking network status...";
+                    hiddenView.glyph = null;
+                    hiddenView.shouldShowIndicator = false;
+                    Application.Current.Dispatcher.BeginInvoke(new Action(hiddenView.ApplyStatus));
                     break;
             }
         }

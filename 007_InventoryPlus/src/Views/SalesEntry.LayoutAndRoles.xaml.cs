@@ -144,26 +144,26 @@ namespace InventoryPlus.Views
                 this.grdSales.FindVisualDescendantByName("LblColDim2Caption").Visibility = Visibility.Visible;
                 this.grdSales.FindVisualDescendantByName("LblColDim2Caption").BindingValue(TextBlock.TextProperty, dim2.dimesion_name);
             }
-            var dim5 = ViewModel2.CustomfieldSalesDetailsColl.Count > 0 ? ViewModel2.CustomfieldSalesDetailsColl
+            var dim3 = ViewModel2.CustomfieldSalesDetailsColl.Count > 0 ? ViewModel2.CustomfieldSalesDetailsColl
                              .FirstOrDefault(x => x.custom_field_no == 7) : null;
-            if (dim5 != null)
+            if (dim3 != null)
             {
                 this.grdSales.FindVisualDescendantByName("LblColDim3Caption").Visibility = Visibility.Visible;
-                this.grdSales.FindVisualDescendantByName("LblColDim3Caption").BindingValue(TextBlock.TextProperty, dim5.dimesion_name);
+                this.grdSales.FindVisualDescendantByName("LblColDim3Caption").BindingValue(TextBlock.TextProperty, dim3.dimesion_name);
             }
-            var dim6 = ViewModel2.CustomfieldSalesDetailsColl.Count > 0 ? ViewModel2.CustomfieldSalesDetailsColl
+            var dim4 = ViewModel2.CustomfieldSalesDetailsColl.Count > 0 ? ViewModel2.CustomfieldSalesDetailsColl
                              .FirstOrDefault(x => x.custom_field_no == 8) : null;
-            if (dim6 != null)
+            if (dim4 != null)
             {
                 this.grdSales.FindVisualDescendantByName("LblColDim4Caption").Visibility = Visibility.Visible;
-                this.grdSales.FindVisualDescendantByName("LblColDim4Caption").BindingValue(TextBlock.TextProperty, dim6.dimesion_name);
+                this.grdSales.FindVisualDescendantByName("LblColDim4Caption").BindingValue(TextBlock.TextProperty, dim4.dimesion_name);
             }
-            var dim7 = ViewModel2.CustomfieldSalesDetailsColl.Count > 0 ? ViewModel2.CustomfieldSalesDetailsColl
+            var dim5 = ViewModel2.CustomfieldSalesDetailsColl.Count > 0 ? ViewModel2.CustomfieldSalesDetailsColl
                              .FirstOrDefault(x => x.custom_field_no == 9) : null;
-            if (dim7 != null)
+            if (dim5 != null)
             {
                 this.grdSales.FindVisualDescendantByName("LblColDim5Caption").Visibility = Visibility.Visible;
-                this.grdSales.FindVisualDescendantByName("LblColDim5Caption").BindingValue(TextBlock.TextProperty, dim7.dimesion_name);
+                this.grdSales.FindVisualDescendantByName("LblColDim5Caption").BindingValue(TextBlock.TextProperty, dim5.dimesion_name);
             }
         }
 

@@ -83,10 +83,10 @@ namespace InventoryPlus.Views
             // The customer dialog exchanges its state through the shared customer master view
             // model. Edit mode and the current customer are copied in before ShowDialog and the
             // result is read back after it, so this order must be kept.
-            ManageCashCustomerDlg d1 = ManageCashCustomerDlg.GetInstance();
+            ManageCashCustomerDlg customerDlg = ManageCashCustomerDlg.GetInstance();
             ViewModelFactory.GetCustomerMasterViewModel().IsEdit = Vm.IsEdit;
             ViewModelFactory.GetCustomerMasterViewModel().SelectedCustomer = Vm.SelectedCustomer;
-            d1.ShowDialog();
+            customerDlg.ShowDialog();
 
             Vm.SelectedCustomer = ViewModelFactory.GetCustomerMasterViewModel().SelectedCustomer;
 
@@ -127,7 +127,7 @@ namespace InventoryPlus.Views
 
             // Loading all items for a customer makes sense only once a customer is selected.
             menuLoadDisplayAllItemsForSelectedCustomer.IsEnabled = Vm.IsCustomerSelected;
-            ModelShell.CloseDialog(d1);
+            ModelShell.CloseDialog(customerDlg);
             focusSearch = true;
         }
 
