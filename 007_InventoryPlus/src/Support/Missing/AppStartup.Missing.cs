@@ -3,5 +3,5 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:AppStartup   sites: 
 partial class AppStartup {
-    public static System.Action<Business.Data.RecentCompannies> SaveRecentCompany { get; set; }   // AppStartup.4.cs:136
+    public static System.Action<Business.Data.RecentCompannies> SaveRecentCompany { get; set; }   // AppStartup.ProgressTipsAndPreload.cs:136
 }

@@ -19,6 +19,6 @@ partial class BarcodeLabelPrintingReport {
         btnPrint.IsEnabled = ObjbarcodeReportList.Count > 0;
     }
     // the label printing window, shown modally from the menu
-    internal void ShowPreviewDialog() => ShowDialog();   // MainWindow.3.xaml.cs:185
+    internal void ShowPreviewDialog() => ShowDialog();   // MainWindow.DialogHandlers.xaml.cs:185
 }
 }

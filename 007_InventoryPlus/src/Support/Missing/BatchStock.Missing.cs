@@ -6,7 +6,7 @@ namespace InventoryPlus.Views.Sales {
 partial class BatchStock {
     // the caption callers give the batch list (MaterialOutRegister sets Title the same way)
     internal string LabelText { get => Title; set => Title = value; }   // StockJournal.xaml.cs:289
-    // the dialog's view model under the name SalesEntry.13 uses (Vm)
-    internal InventoryPlus.ViewModel.SalesViewModel ViewModel { get => Vm; set => Vm = value; }   // SalesEntry.13.xaml.cs:284
+    // the dialog's view model under the name SalesEntry.PageKeysAndLoad uses (Vm)
+    internal InventoryPlus.ViewModel.SalesViewModel ViewModel { get => Vm; set => Vm = value; }   // SalesEntry.PageKeysAndLoad.xaml.cs:284
 }
 }

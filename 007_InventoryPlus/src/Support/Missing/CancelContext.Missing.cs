@@ -5,11 +5,11 @@
 namespace InventoryPlus.Views {
 partial class Home {
 partial class CancelContext {
-    public cancellationTokenGroup cancellationToken { get; set; } = new cancellationTokenGroup();   // Home.4.xaml.cs:151, Home.4.xaml.cs:164, Home.4.xaml.cs:175
+    public cancellationTokenGroup cancellationToken { get; set; } = new cancellationTokenGroup();   // Home.BackgroundImage.xaml.cs:151, Home.BackgroundImage.xaml.cs:164, Home.BackgroundImage.xaml.cs:175
     public partial class cancellationTokenGroup {
         public bool IsCancellationRequested { get; set; }
     }
-    public OwnerGroup Owner { get; set; } = new OwnerGroup();   // Home.4.xaml.cs:141, Home.4.xaml.cs:141, Home.4.xaml.cs:145
+    public OwnerGroup Owner { get; set; } = new OwnerGroup();   // Home.BackgroundImage.xaml.cs:141, Home.BackgroundImage.xaml.cs:141, Home.BackgroundImage.xaml.cs:145
     public partial class OwnerGroup {
         public dynamic CancelPendingWorkAsync(dynamic p0) => default;
         public dxWaitGroup dxWait { get; set; } = new dxWaitGroup();

@@ -4,7 +4,7 @@
 // OWN:CompanySettings   sites: 
 partial class CompanySettings {
     public bool allow_minus_stock_in_sales { get; set; }   // SalesViewModel.6.cs:182
-    public bool EnableMultiLocation { get; set; }   // SalesEntry.6.xaml.cs:218
+    public bool EnableMultiLocation { get; set; }   // SalesEntry.MenuButtons.xaml.cs:218
     public dynamic Name { get; set; }   // SalesViewModel.13.cs:384
     public dynamic TaxNumber { get; set; }   // SalesViewModel.13.cs:385
 }

@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Views.Sales.EditNoteDlg   sites: 
 namespace InventoryPlus.Views.Sales {
 partial class EditNoteDlg {
-    internal void SetResourceValue(dynamic dataContext, dynamic settings) { }   // SalesEntry.11.xaml.cs:283
+    internal void SetResourceValue(dynamic dataContext, dynamic settings) { }   // SalesEntry.Toolbar.xaml.cs:283
 }
 }

@@ -12,7 +12,7 @@ internal static partial class MissingExtensions {
     public static string GetDisplayText(this System.Enum value) => GetDescriptionOrValue(value);   // WorkOrderViewModel.cs:273
     // a text builder starting with the text (MainViewModel.2.cs:202)
     public static System.Text.StringBuilder Sb(this string value) => new System.Text.StringBuilder(value);
-    // a text, or the given default where it is empty (CallSiteHolder.2.cs:320)
+    // a text, or the given default where it is empty (CallSiteHolder.SyncData.cs:320)
     public static string DefaultIfEmpty(this string value, string defaultValue) => string.IsNullOrEmpty(value) ? defaultValue : value;
     public static void AddDesignerParameters(this DevExpress.XtraReports.UI.XtraReport value, string reportName) { }   // ReportBuilder.xaml.cs:144
     public static void AddItems(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Generic.List<Business.Data.Items_StockReports> arg0) { if (arg0 != null) value.AddRange(arg0); }   // ProcessReportDelivery.cs:86
@@ -34,14 +34,14 @@ internal static partial class MissingExtensions {
     public static string ConvertToString(this System.Text.StringBuilder value) => value?.ToString() ?? string.Empty;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
     public static int Count(this long value) => default;   // RepositoryService.ItemsAndPurchases.cs:295
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.3.cs:57, SalesViewModel.3.cs:134, SalesViewModel.3.cs:178
-    public static void DebugThis(this NLog.Logger value, string arg0) => value.Debug(arg0);   // AppStartup.3.cs:139, AppStartup.3.cs:149, AppStartup.3.cs:150
+    public static void DebugThis(this NLog.Logger value, string arg0) => value.Debug(arg0);   // AppStartup.PluginLoading.cs:138, AppStartup.PluginLoading.cs:148, AppStartup.PluginLoading.cs:149
     public static string Description(this Business.Data.Constants.SyncModule value) => GetDescriptionOrValue(value);   // LocationsViewModel.cs:455
     public static string DescriptiveName(this Business.Data.Constants.BrokerageType value) => GetDescriptionOrValue(value);   // SalesViewModel.20.cs:46
     // drops the loaded rates
     public static void Dispose(this System.Collections.Generic.List<Business.Data.Item_rates> value) => value.Clear();   // ViewModelFactory.cs:350
     // the value's text equals the other's, letter case aside   SalesEntry.xaml.cs:69, SalesEntry.xaml.cs:71
     public static bool EqualsEx(this object value, object item) => string.Equals(value?.ToString(), item?.ToString(), System.StringComparison.OrdinalIgnoreCase);
-    public static void ErrorThis(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // AppStartup.3.cs:115, AppStartup.3.cs:127, AppStartup.3.cs:157
+    public static void ErrorThis(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // AppStartup.PluginLoading.cs:114, AppStartup.PluginLoading.cs:126, AppStartup.PluginLoading.cs:156
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.2.cs:154, PurchaseViewModel.2.cs:155
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> FilterCustomFields(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // EstimationViewModel.cs:616, EstimationViewModel.cs:618
     // the company header (company_Info row) of the open company
@@ -49,7 +49,7 @@ internal static partial class MissingExtensions {
     public static string fix_any1ReportWhareClause(this string value, string arg0 = default) => default;   // AnalysisViewModel.cs:124, AnalysisViewModel.cs:129, AnalysisViewModel.cs:136
     // the text with the id in its {0}
     public static string FormatString(this string value, long id) => string.Format(System.Globalization.CultureInfo.InvariantCulture, value, id);   // DiscountViewModel.cs:103, DiscountViewModel.cs:296
-    public static dynamic Get(this DevExpress.Xpf.Editors.DateEdit value) => default;   // GstExtract.6.xaml.cs:28, GstExtract.6.xaml.cs:28
+    public static dynamic Get(this DevExpress.Xpf.Editors.DateEdit value) => default;   // GSTExtract.HsnSection.xaml.cs:28, GSTExtract.HsnSection.xaml.cs:28
     public static dynamic GetAuditDataOnUpate(this System.Text.StringBuilder value, string old, Business.Data.Heads selectedItem) => default;   // AccountInfoViewModel.cs:261, AccountInfoViewModel.cs:308
     public static long GetColumnNameFromFriendlyName(this Business.Data.Custom_field_master value) => default;   // SalesDetails.xaml.cs:205
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> GetCustomFieldMasterHeader(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // WorkOrderViewModel.cs:339, WorkOrderViewModel.cs:342
@@ -57,7 +57,7 @@ internal static partial class MissingExtensions {
     public static string GetDescription(this Business.Data.Constants.SyncModule value) => GetDescriptionOrValue(value);   // DBSync.cs:189
     public static string GetDescription(this Business.Data.Constants.SyncOperations value) => GetDescriptionOrValue(value);   // DBSync.cs:189
     public static dynamic GetDiscountValue(this Business.Data.Discount_Coupon value) => default;   // LoyaltyRedeem.xaml.cs:53, LoyaltyRedeem.xaml.cs:92
-    public static dynamic GetEnumIndex(this System.Windows.Controls.Button value) => default;   // SalesEntry.4.xaml.cs:30, SalesEntry.4.xaml.cs:176, SalesEntry.4.xaml.cs:194
+    public static dynamic GetEnumIndex(this System.Windows.Controls.Button value) => default;   // SalesEntry.SearchKeys.xaml.cs:30, SalesEntry.SearchKeys.xaml.cs:176, SalesEntry.SearchKeys.xaml.cs:194
     public static dynamic GetGridSetting(this DevExpress.Xpf.Grid.GridControl value, dynamic name) => default;   // PersonIncharge.xaml.cs:141, PersonIncharge.xaml.cs:147, PersonIncharge.xaml.cs:253
     public static dynamic GetGuid(this System.Reflection.Assembly value) => default;   // SingleInstanceGuard.cs:15
     // the id of the security question chosen at this list position (the question lists are numbered from 1), as the
@@ -68,11 +68,11 @@ internal static partial class MissingExtensions {
     public static object GetLoyaltyBalance(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:44, LoyaltyRedeem.xaml.cs:67
     public static dynamic GetLoyaltyRedeemAmount(this Business.Data.Sales_header value) => default;   // LoyaltyRedeem.xaml.cs:67, LoyaltyRedeem.xaml.cs:76
     // a message of the language's table by key; the tables are not in the repository, so the key (as ResourceText gives it)
-    public static string GetMessage(this System.Windows.Markup.XmlLanguage value, string arg0) => ResourceText.Get(arg0);   // Home.5.xaml.cs:104
+    public static string GetMessage(this System.Windows.Markup.XmlLanguage value, string arg0) => ResourceText.Get(arg0);   // Home.Loading.xaml.cs:104
     // the text itself ("" for none)
     public static string GetString(this string value) => value ?? string.Empty;   // UsersForgetPassword.xaml.cs:41, UsersForgetPassword.xaml.cs:45, UsersForgetPassword.xaml.cs:45
     // the text trimmed ("" for none)
-    public static string GetTrimmedIfNoString(this string value) => value?.Trim() ?? string.Empty;   // Purchase.9.xaml.cs:64
+    public static string GetTrimmedIfNoString(this string value) => value?.Trim() ?? string.Empty;   // Purchase.Delete.xaml.cs:64
     public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.17.cs:139
     public static dynamic GetValueOrDefault(this string value, dynamic today = default) => default;   // GeneralLedgerViewModel.3.cs:23, SalesViewModel.11.cs:81, SalesViewModel.11.cs:83
     public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // MasterDataService.ListCacheAddRemove.cs:55, MasterDataService.ListCacheAddRemove.cs:87, MasterDataService.ListCacheAddRemove.cs:116
@@ -106,7 +106,7 @@ internal static partial class MissingExtensions {
         value == null || InvPlusDbHelper.Instance.DatabaseType != Business.Data.Constants.DataBaseType.SQLite ? value
             : System.Text.RegularExpressions.Regex.Replace(value, "@@IDENTITY", "last_insert_rowid()", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
     public static System.Exception ToValidationException(this System.Exception value) => default;   // RepositoryService.BranchesAndReports.cs:114
-    public static void UpdateChangeAmount(this Business.Data.Sales_payment value, decimal? total_amount) { }   // SalesEntry.11.xaml.cs:132
+    public static void UpdateChangeAmount(this Business.Data.Sales_payment value, decimal? total_amount) { }   // SalesEntry.Toolbar.xaml.cs:132
     public static string Value(this Business.Data.Constants.InventoryType value) => GetDescriptionOrValue(value);   // Utility.cs:275
     public static System.Collections.Generic.List<dynamic> Where(this Business.Data.MasterDataSet value, System.Func<dynamic,dynamic> arg0) => default;   // Utility.Reports.cs:133
     public static string WorkOrderConsumption(this Business.Data.Constants.AccessRights value) => default;   // SalesDetails.xaml.cs:165

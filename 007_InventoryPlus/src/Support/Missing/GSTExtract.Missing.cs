@@ -5,16 +5,16 @@
 namespace InventoryPlus.Views.Others {
 partial class GSTExtract {
     // the CDNUR and HSN-B2B sections: no file shows their query type or columns
-    internal void ExportGstExtract3() { }   // GSTExtract.3.xaml.cs:197
-    internal void PrepareGstReport() { }   // GSTExtract.3.xaml.cs:181
+    internal void ExportGstExtract3() { }   // GSTExtract.WriteAndExtract.xaml.cs:197
+    internal void PrepareGstReport() { }   // GSTExtract.WriteAndExtract.xaml.cs:181
     // a value as the extract shows it
-    internal object GetDisplayValue(dynamic arg0) => arg0;   // GSTExtract.2.cs:102
-    internal object GetPlaceOfSupply(dynamic vatNo) => default;   // GSTExtract.5.xaml.cs:72
-    internal object GetStateName(dynamic gSTState) => getState(System.Convert.ToString(gSTState));   // GSTExtract.3.cs:64
+    internal object GetDisplayValue(dynamic arg0) => arg0;   // GSTExtract.HsnB2cSection.cs:102
+    internal object GetPlaceOfSupply(dynamic vatNo) => default;   // GSTExtract.B2clSection.xaml.cs:72
+    internal object GetStateName(dynamic gSTState) => getState(System.Convert.ToString(gSTState));   // GSTExtract.ExportRow.cs:64
     // the window's view model (GeneralLedgerViewModel.GSTExtract builds each section's rows)
-    internal dynamic ViewModel2 => Vm;   // GSTExtract.4.xaml.cs:15, GstExtract.6.xaml.cs:28, GSTExtract.7.xaml.cs:26
+    internal dynamic ViewModel2 => Vm;   // GSTExtract.B2burSection.xaml.cs:15, GSTExtract.HsnSection.xaml.cs:28, GSTExtract.CdnrSection.xaml.cs:26
     // a section as a CSV file of its own in the chosen folder: the headers, then one line a row
-    internal bool WriteReportCSV(string sheetName, string[] headers, System.Collections.Generic.IEnumerable<object> result, System.Func<object, object[]> dataMapper, int[] textColumnIndexes) {   // GSTExtract.3.xaml.cs:96
+    internal bool WriteReportCSV(string sheetName, string[] headers, System.Collections.Generic.IEnumerable<object> result, System.Func<object, object[]> dataMapper, int[] textColumnIndexes) {   // GSTExtract.WriteAndExtract.xaml.cs:96
         try {
             using (var writer = new System.IO.StreamWriter(System.IO.Path.Combine(txtLocation.Text, sheetName + ".csv")))
             using (var csv = new CsvHelper.CsvWriter(writer, System.Globalization.CultureInfo.InvariantCulture)) {

@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Views.Others.HostWindowDlg   sites: 
 namespace InventoryPlus.Views.Others {
 partial class HostWindowDlg {
-    internal InventoryPlus.Views.ItemsDetail ItemSource { get; set; }   // MainWindow.3.xaml.cs:223
+    internal InventoryPlus.Views.ItemsDetail ItemSource { get; set; }   // MainWindow.DialogHandlers.xaml.cs:223
 }
 }

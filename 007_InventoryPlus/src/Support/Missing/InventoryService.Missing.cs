@@ -21,11 +21,11 @@ partial class InventoryService {
     }
     internal System.Threading.SemaphoreSlim _lockObject { get; } = new System.Threading.SemaphoreSlim(1, 1);   // InventoryService.GettersAndSearch.cs:25, InventoryService.GettersAndSearch.cs:40, InventoryService.GettersAndSearch.cs:51
     public dynamic CreateStockRegisterLedger() => default;   // MaterialInRegister.xaml.cs:212
-    public Business.Data.cashbook GetAccountOB(long accountId, System.DateTime fromDate) => default;   // CallSiteHolder.2.cs:44
+    public Business.Data.cashbook GetAccountOB(long accountId, System.DateTime fromDate) => default;   // CallSiteHolder.SyncData.cs:44
     // the item groups: the cached list, or read again from the database
     internal async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Item_groups>> GetAllItemGroupsAsync(bool useCache) => useCache ? await GetItemsGroupsAsync() : await InvService.GetAllItemGroupsAsync();   // InventoryService.LoadAndSearch.cs:230
     public dynamic GetAverageItemTransactions(long item_id, long arg1, bool is_tax_inclusive, int arg3, int arg4, dynamic arg5, dynamic supplier_date) => default;   // PurchaseViewModel.3.cs:75
-    public System.Collections.Generic.List<dynamic> GetBranches() => default;   // CallSiteHolder.2.cs:206, CallSiteHolder.2.cs:214, CallSiteHolder.2.cs:254
+    public System.Collections.Generic.List<dynamic> GetBranches() => default;   // CallSiteHolder.SyncData.cs:206, CallSiteHolder.SyncData.cs:214, CallSiteHolder.SyncData.cs:254
     // the time the store was last loaded: cached lists older than it are read again
     internal System.DateTime GetCacheTimeStamp() => cache.LastRefreshed ?? System.DateTime.MinValue;   // InventoryService.GettersAndSearch.cs:33, InventoryService.GettersAndSearch.cs:44, InventoryService.GettersAndSearch.cs:59
     public Business.Data.Items GetItem(object loginCredentials, long id) => GetItemById(id);   // StockbookViewModel.5.cs:87

@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Library.MailAttachment   sites: 
 namespace InventoryPlus.Library {
 partial class MailAttachment {
-    internal string FileName => Filename;   // SendEmailDlg.3.xaml.cs:338, SendEmailDlg.3.xaml.cs:349
+    internal string FileName => Filename;   // SendEmailDlg.DiagnosticsAndSizes.xaml.cs:338, SendEmailDlg.DiagnosticsAndSizes.xaml.cs:349
 }
 }

@@ -13,7 +13,7 @@ partial class MainWindow {
     public partial class LoggedInTypeGroup {
         public dynamic None { get; set; }
     }
-    internal static string mainWindow { get; set; }   // SalesEntry.9.xaml.cs:81
+    internal static string mainWindow { get; set; }   // SalesEntry.DragDropAndDispose.xaml.cs:81
     internal void RefreshAfterResume() { }   // PowerEventManager.cs:184
 }
 }

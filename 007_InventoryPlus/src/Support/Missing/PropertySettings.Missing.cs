@@ -5,7 +5,7 @@
 namespace InventoryPlus.GeneralSettings {
 partial class PropertySettings {
     public bool AllowNegativeStock { get; set; }   // SessionUser.cs:49
-    public bool AllowUpdatingPurchaseRate { get; set; }   // Purchase.5.xaml.cs:161
+    public bool AllowUpdatingPurchaseRate { get; set; }   // Purchase.ItemLookup.xaml.cs:161
     // the open company's id (as Activation.ICompany reads it)
     public long CompanyId => Business.Data.Common.GlobalProperty.CompanyId;   // ItemDetailsViewModel.cs:208, ItemDetailsViewModel.cs:276, ItemDetailsViewModel.cs:357
     public long CurrentBranchID { get; set; }   // RepositoryService.WorkOrdersAndBrokerage.cs:43, RepositoryService.WorkOrdersAndBrokerage.cs:44, RepositoryService.WorkOrdersAndBrokerage.cs:51
@@ -21,13 +21,13 @@ partial class PropertySettings {
     }
     public bool Employee_Single_User_Login { get; set; }   // TradersViewModel.cs:333, TradersViewModel.cs:381
     public dynamic EnableDefaultStore { get; set; }   // PurchaseViewModel.11.cs:150
-    public ItemDiscountType EnableEditingDiscountFor { get; set; }   // SalesEntry.2.xaml.cs:86
+    public ItemDiscountType EnableEditingDiscountFor { get; set; }   // SalesEntry.LayoutAndRoles.xaml.cs:86
     public bool EnableKFCCess { get; set; }   // SalesSettingsProxies.cs:354
     public dynamic EnableMRP { get; set; }   // ItemDetailsViewModel.cs:41
     public bool EnableSchedulingJob { get; set; }   // InventoryPlusJobs.cs:41
     // a date and time as the audit notes write it
     public static string FormatDateTime(System.DateTime now) => now.ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture);   // ItemsGroupsViewModel.cs:251, ItemsGroupsViewModel.cs:299
-    public static GetInstanceGroup GetInstance(dynamic arg0) => new GetInstanceGroup();   // MainWindow.2.xaml.cs:87, MainWindow.2.xaml.cs:113, MainWindow.2.xaml.cs:118
+    public static GetInstanceGroup GetInstance(dynamic arg0) => new GetInstanceGroup();   // MainWindow.MenuValidation.xaml.cs:87, MainWindow.MenuValidation.xaml.cs:113, MainWindow.MenuValidation.xaml.cs:118
     public partial class GetInstanceGroup {
         public bool EnableBranch { get; set; }
         public bool EnableBrokerage { get; set; }
@@ -36,7 +36,7 @@ partial class PropertySettings {
         public bool EnableStockAdjustment { get; set; }
         public bool EnableStockJournal { get; set; }
     }
-    public static bool IsClientInfoActive(Business.Data.InvPlusClientsInfo s) => s.IsActive;   // AppStartup.2.cs:162, AppStartup.2.cs:301
+    public static bool IsClientInfoActive(Business.Data.InvPlusClientsInfo s) => s.IsActive;   // AppStartup.RunSplashAndNetwork.cs:161, AppStartup.RunSplashAndNetwork.cs:300
     // the item groups the item screens offer (the inventory service's collection, a copy of its list: the list is read
     // first, as the groups window reads it, so it is there after a new start), unless a list was set
     public System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> ItemsGroups {

@@ -4,38 +4,38 @@
 // OWN:InventoryPlus.Views.Purchase   sites: 
 namespace InventoryPlus.Views {
 partial class Purchase {
-    internal dynamic _errMsgClear { get; set; }   // Purchase.2.xaml.cs:229
-    internal object _errMsgRemoveInvoice { get; set; }   // Purchase.2.xaml.cs:199
-    internal dynamic _errMsgSaveLayoutChanges { get; set; }   // Purchase.2.xaml.cs:66
-    internal dynamic _infoQuestionTitle { get; set; }   // Purchase.2.xaml.cs:66, Purchase.2.xaml.cs:199, Purchase.2.xaml.cs:229
-    internal void AfterSave() { }   // Purchase.9.xaml.cs:100
-    internal void ApplyControlSettings() { }   // Purchase.8.xaml.cs:65, Purchase.8.xaml.cs:155
-    internal void ApplyItemDetails(Business.Data.Purchase_invoice selectedPurchaseSav) { }   // Purchase.4.xaml.cs:105, Purchase.4.xaml.cs:310, Purchase.4.xaml.cs:321
-    // handlers the hand-written connector (Purchase.7.xaml.cs) names, joined to the page's own pieces:
+    internal dynamic _errMsgClear { get; set; }   // Purchase.NewAndDelete.xaml.cs:229
+    internal object _errMsgRemoveInvoice { get; set; }   // Purchase.NewAndDelete.xaml.cs:199
+    internal dynamic _errMsgSaveLayoutChanges { get; set; }   // Purchase.NewAndDelete.xaml.cs:66
+    internal dynamic _infoQuestionTitle { get; set; }   // Purchase.NewAndDelete.xaml.cs:66, Purchase.NewAndDelete.xaml.cs:199, Purchase.NewAndDelete.xaml.cs:229
+    internal void AfterSave() { }   // Purchase.Delete.xaml.cs:100
+    internal void ApplyControlSettings() { }   // Purchase.SaveLoadImport.xaml.cs:65, Purchase.SaveLoadImport.xaml.cs:155
+    internal void ApplyItemDetails(Business.Data.Purchase_invoice selectedPurchaseSav) { }   // Purchase.GridKeys.xaml.cs:105, Purchase.GridKeys.xaml.cs:310, Purchase.GridKeys.xaml.cs:321
+    // handlers the hand-written connector (Purchase.BatchAndConnect.xaml.cs) names, joined to the page's own pieces:
     // the row template's expiry button opens the line's expiry date cell, the extra-discount button its special discount cell
-    void btnChangeExpDate_Click(object sender, System.Windows.RoutedEventArgs e) => EditRowCell(sender, "DateofExpiry");   // Purchase.7.xaml.cs:344
-    void btnExtraDiscount_Click(object sender, System.Windows.RoutedEventArgs e) => EditRowCell(sender, "Spl_Disc_Rate");   // Purchase.7.xaml.cs:350
+    void btnChangeExpDate_Click(object sender, System.Windows.RoutedEventArgs e) => EditRowCell(sender, "DateofExpiry");   // Purchase.BatchAndConnect.xaml.cs:344
+    void btnExtraDiscount_Click(object sender, System.Windows.RoutedEventArgs e) => EditRowCell(sender, "Spl_Disc_Rate");   // Purchase.BatchAndConnect.xaml.cs:350
     void EditRowCell(object sender, string fieldName) {
         int index = Vm.PurchaseInvoice.IndexOf(sender.RowOf() as Business.Data.Purchase_invoice);
         if (index >= 0) ExecuteGridAction(index, fieldName);
     }
-    // Delete Row removes the focused line (Purchase.2's delete command), Refresh clears the page after asking (ClearPurchase)
-    void btnDelete_Click(object sender, System.Windows.RoutedEventArgs e) => DeletePuchaseCommand_Executed(sender, e);   // Purchase.7.xaml.cs:199
-    void btnRefresh_Click(object sender, System.Windows.RoutedEventArgs e) => ClearPurchase();   // Purchase.7.xaml.cs:215
-    internal void gridControl1_CellValueChange(Business.Data.Purchase_invoice item) { }   // Purchase.6.xaml.cs:178
+    // Delete Row removes the focused line (Purchase.NewAndDelete's delete command), Refresh clears the page after asking (ClearPurchase)
+    void btnDelete_Click(object sender, System.Windows.RoutedEventArgs e) => DeletePuchaseCommand_Executed(sender, e);   // Purchase.BatchAndConnect.xaml.cs:199
+    void btnRefresh_Click(object sender, System.Windows.RoutedEventArgs e) => ClearPurchase();   // Purchase.BatchAndConnect.xaml.cs:215
+    internal void gridControl1_CellValueChange(Business.Data.Purchase_invoice item) { }   // Purchase.ToolbarHandlers.xaml.cs:178
     // a file dropped on the page is imported as on the import button (btnImport_Drop)
     void HandleDropAsync(object sender, System.Windows.DragEventArgs e) => btnImport_Drop(sender, e);   // Purchase.xaml.cs:102, Purchase.xaml.cs:113
     // the page's LoadCompletedEvent, raised when a load has finished
-    internal LoadCompleted loadCompleted => LoadCompletedEvent;   // Purchase.8.xaml.cs:87
+    internal LoadCompleted loadCompleted => LoadCompletedEvent;   // Purchase.SaveLoadImport.xaml.cs:87
     // btnDeletePurchase's handler in the connector: loads the purchase of the entered number (LoadPurchase)
-    void LoadPurchaseAsync(object sender, System.Windows.RoutedEventArgs e) => LoadPurchase();   // Purchase.7.xaml.cs:207
-    // the page's Loaded (Purchase.8's Page_Loaded) and its key handling (Purchase.2's Window_PreviewKeyDown)
+    void LoadPurchaseAsync(object sender, System.Windows.RoutedEventArgs e) => LoadPurchase();   // Purchase.BatchAndConnect.xaml.cs:207
+    // the page's Loaded (Purchase.SaveLoadImport's Page_Loaded) and its key handling (Purchase.NewAndDelete's Window_PreviewKeyDown)
     void OnPageLoaded(object sender, System.Windows.RoutedEventArgs e) => Page_Loaded(sender, e);   // Purchase.xaml.cs:92
     void PageKeyDown(object sender, System.Windows.Input.KeyEventArgs e) => Window_PreviewKeyDown(sender, e);   // Purchase.xaml.cs:101, Purchase.xaml.cs:110
-    internal void PrepareNextEntry() { }   // Purchase.8.xaml.cs:40, Purchase.8.xaml.cs:156
-    internal void RefreshInvoiceRow(Business.Data.Purchase_invoice selectedPurchaseItm) { }   // Purchase.5.xaml.cs:275
-    internal void RefreshPurchaseInvoiceLayout() { }   // Purchase.5.xaml.cs:385, Purchase.5.xaml.cs:396
-    internal void ResetErrorHighlight(DevExpress.Xpf.Grid.GridControl grdPurchase) { }   // Purchase.9.xaml.cs:34
-    internal void UpdateNetAmount(Business.Data.Purchase_invoice selectedInvoice) { }   // Purchase.3.xaml.cs:53, Purchase.3.xaml.cs:70, Purchase.3.xaml.cs:97
+    internal void PrepareNextEntry() { }   // Purchase.SaveLoadImport.xaml.cs:40, Purchase.SaveLoadImport.xaml.cs:156
+    internal void RefreshInvoiceRow(Business.Data.Purchase_invoice selectedPurchaseItm) { }   // Purchase.ItemLookup.xaml.cs:275
+    internal void RefreshPurchaseInvoiceLayout() { }   // Purchase.ItemLookup.xaml.cs:385, Purchase.ItemLookup.xaml.cs:396
+    internal void ResetErrorHighlight(DevExpress.Xpf.Grid.GridControl grdPurchase) { }   // Purchase.Delete.xaml.cs:34
+    internal void UpdateNetAmount(Business.Data.Purchase_invoice selectedInvoice) { }   // Purchase.CellEditing.xaml.cs:53, Purchase.CellEditing.xaml.cs:70, Purchase.CellEditing.xaml.cs:97
 }
 }

@@ -6,9 +6,9 @@ namespace InventoryPlus.Views {
 partial class PurchaseItem {
     // the OK button (PurchaseItem.xaml): the line's edits are already bound to it, the dialog closes
     void Button_Click(object sender, System.Windows.RoutedEventArgs e) => Close();   // PurchaseItem.g.cs:392
-    // whether the dialog edits a purchase line (Purchase.5 sets SelectedPurchaseInvoice before ShowDialog)
+    // whether the dialog edits a purchase line (Purchase.ItemLookup sets SelectedPurchaseInvoice before ShowDialog)
     internal bool IsForm() => SelectedPurchaseInvoice != null;   // PurchaseItem.xaml.cs:159
-    internal ucChallanNoGroup ucChallanNo { get; set; } = new ucChallanNoGroup();   // Purchase.5.xaml.cs:71
+    internal ucChallanNoGroup ucChallanNo { get; set; } = new ucChallanNoGroup();   // Purchase.ItemLookup.xaml.cs:71
     public partial class ucChallanNoGroup {
         public VmGroup Vm { get; set; } = new VmGroup();
         public partial class VmGroup {

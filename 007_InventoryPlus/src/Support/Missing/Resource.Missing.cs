@@ -6,7 +6,7 @@ namespace InventoryPlus {
 partial class LocalResources {
 partial class Resource {
     public static string ErrorMessage => ResourceText.Get("Resource.ErrorMessage");   // UsersPassword_Change.xaml.cs:30, UsersPassword_Change.xaml.cs:37, UsersPassword_Change.xaml.cs:44
-    public static string In_Search_Using => ResourceText.Get("Resource.In_Search_Using");   // SalesEntry.3.xaml.cs:57, SalesEntry.3.xaml.cs:68, SalesEntry.3.xaml.cs:79
+    public static string In_Search_Using => ResourceText.Get("Resource.In_Search_Using");   // SalesEntry.ItemSearch.xaml.cs:57, SalesEntry.ItemSearch.xaml.cs:68, SalesEntry.ItemSearch.xaml.cs:79
 }
 }
 }

@@ -5,7 +5,7 @@
 namespace InventoryPlus.ViewModel {
 partial class SalesViewModel {
     // a new, empty line of the invoice (its defaults from the header), made the grid's current row
-    internal void AddInvoiceRow(DevExpress.Xpf.Grid.GridControl grdSales) {   // SalesEntry.4.xaml.cs:283
+    internal void AddInvoiceRow(DevExpress.Xpf.Grid.GridControl grdSales) {   // SalesEntry.SearchKeys.xaml.cs:283
         var line = new Business.Data.Sales_Ledger { location_id = selectedLocation, company_id = AppSession.Current.CompanyId, sales_type = SalesType };
         line.DefaultMask(SelectedSalesHeader);
         SalesInvoice.Add(line);
@@ -45,7 +45,7 @@ partial class SalesViewModel {
         s.NetAmount = s.Amount + s.Tax_amount;
     }
     // the line's amount with tax, in whole units upwards (0 for no line): above 0 when the line holds a sale
-    internal int CalculateNetAmount(Business.Data.Sales_Ledger line) => line == null ? 0 : (int)System.Math.Ceiling(line.Amount + line.Tax_amount);   // SalesEntry.4.xaml.cs:275
+    internal int CalculateNetAmount(Business.Data.Sales_Ledger line) => line == null ? 0 : (int)System.Math.Ceiling(line.Amount + line.Tax_amount);   // SalesEntry.SearchKeys.xaml.cs:275
     internal System.Collections.Generic.List<Business.Data.Heads> CustomerColl { get; set; }   // ReportBuilderDataSource.cs:60, SearchCustomer.xaml.cs:34
     internal defFuncGroup defFunc { get; set; } = new defFuncGroup();   // SalesViewModel.cs:640
     public partial class defFuncGroup {
@@ -104,7 +104,7 @@ partial class SalesViewModel {
         public void amhw(Business.Data.Sales_header p0, decimal p1) { }
     }
     internal void InitializeVM() { }   // ReportBuilderDataSource.cs:61
-    internal int LastActiveGrid { get; set; }   // SalesEntry.3.xaml.cs:31
+    internal int LastActiveGrid { get; set; }   // SalesEntry.ItemSearch.xaml.cs:31
     // the bill's net amount, as CalcualteTotalAmount leaves it on the header
     internal decimal NetAmount => SelectedSalesHeader?.Net_amount ?? 0;   // SalesViewModel.cs:338
     // raises PropertyChanged for the property (BindableBase)
@@ -123,12 +123,12 @@ partial class SalesViewModel {
             RepositoryServiceRouter.Instance.SaveDefaults("", p1, "");
         }
     }
-    internal dynamic Settings { get; set; }   // SalesEntry.11.xaml.cs:283
+    internal dynamic Settings { get; set; }   // SalesEntry.Toolbar.xaml.cs:283
     internal string strCurrencySymbol { get; set; }   // LoyaltyRedeem.xaml.cs:45, LoyaltyRedeem.xaml.cs:107
-    internal void UpdateCustomFieldDataFromTempModel(Business.Data.Sales_Ledger detailRow, long cf_no, dynamic query) { }   // SalesEntry.4.xaml.cs:226, SalesEntry.4.xaml.cs:239, SalesEntry.4.xaml.cs:252
+    internal void UpdateCustomFieldDataFromTempModel(Business.Data.Sales_Ledger detailRow, long cf_no, dynamic query) { }   // SalesEntry.SearchKeys.xaml.cs:226, SalesEntry.SearchKeys.xaml.cs:239, SalesEntry.SearchKeys.xaml.cs:252
     // the lifetime offer of an item group (minimum quantity, discount rate) and an item's own discount rate (SalesEntry's grid)
-    internal decimal GetLifeTimeOfferMinQty(long itemGroupId) => default;   // SalesEntry.7.xaml.cs:143
-    internal decimal GetLifeTimeOfferDiscountRate(long itemGroupId) => default;   // SalesEntry.7.xaml.cs:145
-    internal decimal GetItemDiscountRate(string itemCode) => default;   // SalesEntry.7.xaml.cs:161, SalesEntry.7.xaml.cs:163
+    internal decimal GetLifeTimeOfferMinQty(long itemGroupId) => default;   // SalesEntry.GridCells.xaml.cs:143
+    internal decimal GetLifeTimeOfferDiscountRate(long itemGroupId) => default;   // SalesEntry.GridCells.xaml.cs:145
+    internal decimal GetItemDiscountRate(string itemCode) => default;   // SalesEntry.GridCells.xaml.cs:161, SalesEntry.GridCells.xaml.cs:163
 }
 }

@@ -5,7 +5,7 @@
 namespace InventoryPlus.Views.Reports {
 partial class SalesbyCashier {
     // the menu's sales register by cashier: its lists read afresh, then the window shown (MainWindow sets its owner)
-    internal void RefreshData() {   // MainWindow.5.xaml.cs:131
+    internal void RefreshData() {   // MainWindow.NewCompanyAndMenuClicks.xaml.cs:131
         Vm.LoadContent();
         Show();
     }

@@ -31,7 +31,7 @@ partial class ServiceFactory {
     public partial class CoreGroup {
         public dynamic GetVoucherNo(int p0, long p1, dynamic p2) => default;
     }
-    internal static CurrentUserInfoGroup CurrentUserInfo { get; set; } = new CurrentUserInfoGroup();   // CallSiteHolder.2.cs:199, CallSiteHolder.2.cs:199, CallSiteHolder.2.cs:202
+    internal static CurrentUserInfoGroup CurrentUserInfo { get; set; } = new CurrentUserInfoGroup();   // CallSiteHolder.SyncData.cs:199, CallSiteHolder.SyncData.cs:199, CallSiteHolder.SyncData.cs:202
     public partial class CurrentUserInfoGroup {
         public dynamic Guid { get; set; }
         public dynamic UserCompanyGuid { get; set; }
@@ -49,12 +49,12 @@ partial class ServiceFactory {
     public partial class DataManagerGroup {
         public dynamic UpdateMasterCollection(dynamic p0) => default;
     }
-    internal static DBFactoryGroup DBFactory { get; set; } = new DBFactoryGroup();   // CallSiteHolder.2.cs:31, CallSiteHolder.2.cs:41, CallSiteHolder.2.cs:71
+    internal static DBFactoryGroup DBFactory { get; set; } = new DBFactoryGroup();   // CallSiteHolder.SyncData.cs:31, CallSiteHolder.SyncData.cs:41, CallSiteHolder.SyncData.cs:71
     public partial class DBFactoryGroup {
         // the open company database, shared (the callers query it and leave it open)
         public System.Data.IDbConnection Connection => InvPlusDbHelper.Instance.Connection;
     }
-    internal static DeleteGroup Delete { get; set; } = new DeleteGroup();   // CallSiteHolder.2.cs:36, CallSiteHolder.2.cs:66, CallSiteHolder.2.cs:78
+    internal static DeleteGroup Delete { get; set; } = new DeleteGroup();   // CallSiteHolder.SyncData.cs:36, CallSiteHolder.SyncData.cs:66, CallSiteHolder.SyncData.cs:78
     public partial class DeleteGroup {
         public object BranchById(string p0) => default;
         public object BrokerageById(string p0) => default;

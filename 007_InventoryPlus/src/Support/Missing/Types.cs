@@ -21,17 +21,17 @@ public static partial class AccessPolicy {
     public static string MESSAGE_ACCESS_DENIED { get; set; }   // StockJournal.xaml.cs:580, StockJournal.xaml.cs:599, StockJournal.xaml.cs:627
     public static string TITLE_ACCESS_DENIED { get; set; }   // StockJournal.xaml.cs:581, StockJournal.xaml.cs:600, StockJournal.xaml.cs:628
 }
-// AccessRightsFormatter   sites: MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
+// AccessRightsFormatter   sites: MainWindow.InitialLoading.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
 public static partial class AccessRightsFormatter {
-    public static object Format(dynamic arg0) => default;   // MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
+    public static object Format(dynamic arg0) => default;   // MainWindow.InitialLoading.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
 }
-// AccessRightsMapper   sites: MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
+// AccessRightsMapper   sites: MainWindow.InitialLoading.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
 public static partial class AccessRightsMapper {
-    public static dynamic Map(dynamic arg0) => default;   // MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
+    public static dynamic Map(dynamic arg0) => default;   // MainWindow.InitialLoading.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
 }
-// AccessRightsSource   sites: MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
+// AccessRightsSource   sites: MainWindow.InitialLoading.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
 public static partial class AccessRightsSource {
-    public static dynamic Get() => default;   // MainWindow.3.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
+    public static dynamic Get() => default;   // MainWindow.InitialLoading.cs:81, frmUsers.xaml.cs:34, ItemsUnits.xaml.cs:44
 }
 // Accounting_Master   sites: MaterialMovementViewModel.cs:162
 public static partial class Accounting_Master {
@@ -47,9 +47,9 @@ public static partial class AccountingGroups {
 public enum ActionEvent { Save = 1, Update = 2, Delete = 3 }
 // Actions   sites: LocationsDlg.xaml.cs:127, LocationsDlg.xaml.cs:151, LocationsDlg.xaml.cs:169
 public enum Actions { Insert = 1, Save = 2, Delete = 3 }
-// ActivateInformation   sites: SendEmailDlg.2.xaml.cs:44
+// ActivateInformation   sites: SendEmailDlg.Body.xaml.cs:44
 public static partial class ActivateInformation {
-    public static dynamic GetActivateFileName(Business.Data.RegisterationInfo registration) => default;   // SendEmailDlg.2.xaml.cs:44
+    public static dynamic GetActivateFileName(Business.Data.RegisterationInfo registration) => default;   // SendEmailDlg.Body.xaml.cs:44
 }
 // Activation   sites: AccountInfoViewModel.cs:70, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:157
 public static partial class Activation {
@@ -269,9 +269,9 @@ public partial class BackupRefreshContext {
     public InventoryPlus.ViewModel.MainViewModel viewModel { get; set; }   // MainViewModel.8.cs:27
     public void RunBackupRefresh() { }   // MainViewModel.8.cs:155
 }
-// BarCodeBillingScreen   sites: SalesEntry.11.xaml.cs:182
+// BarCodeBillingScreen   sites: SalesEntry.Toolbar.xaml.cs:182
 public static partial class BarCodeBillingScreen {
-    public static LibraryGroup Library { get; set; } = new LibraryGroup();   // SalesEntry.11.xaml.cs:182
+    public static LibraryGroup Library { get; set; } = new LibraryGroup();   // SalesEntry.Toolbar.xaml.cs:182
     public partial class LibraryGroup {
         public Windows32ApiUtilityGroup Windows32ApiUtility { get; set; } = new Windows32ApiUtilityGroup();
         public partial class Windows32ApiUtilityGroup {
@@ -326,9 +326,9 @@ public static partial class BillTotalProvider {
 public static partial class Bini {
     public static dynamic SelectItems(dynamic uploadEsthist) => default;   // SalesViewModel.2.cs:94, SalesViewModel.2.cs:191
 }
-// BizLogicUtils   sites: SalesEntry.4.xaml.cs:200, SalesEntry.4.xaml.cs:202
+// BizLogicUtils   sites: SalesEntry.SearchKeys.xaml.cs:200, SalesEntry.SearchKeys.xaml.cs:202
 public static partial class BizLogicUtils {
-    public static decimal IntValue(dynamic itemId) => default;   // SalesEntry.4.xaml.cs:200, SalesEntry.4.xaml.cs:202
+    public static decimal IntValue(dynamic itemId) => default;   // SalesEntry.SearchKeys.xaml.cs:200, SalesEntry.SearchKeys.xaml.cs:202
 }
 // BOMType   sites: StockJournal.xaml.cs:458, StockJournal.xaml.cs:470
 public enum BOMType { Produced, Required }
@@ -485,10 +485,10 @@ public static partial class BusinessDomain {
     public static dynamic gartavik { get; set; }   // EstimationTransaction.xaml.cs:67
     public static dynamic SelviMex { get; set; }   // EstimationTransaction.xaml.cs:63
 }
-// BusinessFactory   sites: AppStartup.4.cs:131
+// BusinessFactory   sites: AppStartup.ProgressTipsAndPreload.cs:131
 public partial class BusinessFactory {
     public static BusinessFactory Instance { get; set; } = new BusinessFactory();
-    public Business.Data.Constants.DataBaseType GetDatabaseType(dynamic companyName) => default;   // AppStartup.4.cs:131
+    public Business.Data.Constants.DataBaseType GetDatabaseType(dynamic companyName) => default;   // AppStartup.ProgressTipsAndPreload.cs:131
 }
 // BusinessLogics   sites: 
 public partial class BusinessLogics {
@@ -518,11 +518,11 @@ public static partial class CancelButtonProvider {
     public static string GetMessage() => default;   // MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
     public static string zvq() => default;   // Estimation.xaml.cs:1114, Estimation.xaml.cs:1150
 }
-// CancelCallbackState   sites: Home.6.xaml.cs:127
+// CancelCallbackState   sites: Home.Dashboard.xaml.cs:127
 public partial class CancelCallbackState {
-    public dynamic cancellationToken { get; set; }   // Home.6.xaml.cs:130, Home.6.xaml.cs:140, Home.6.xaml.cs:142
-    public System.Action ExecuteIfActive { get; set; }   // Home.6.xaml.cs:140
-    public InventoryPlus.Views.Home owner { get; set; }   // Home.6.xaml.cs:129
+    public dynamic cancellationToken { get; set; }   // Home.Dashboard.xaml.cs:130, Home.Dashboard.xaml.cs:140, Home.Dashboard.xaml.cs:142
+    public System.Action ExecuteIfActive { get; set; }   // Home.Dashboard.xaml.cs:140
+    public InventoryPlus.Views.Home owner { get; set; }   // Home.Dashboard.xaml.cs:129
 }
 // Category   sites: VoucherViewModel.cs:294, VoucherViewModel.cs:356, VoucherViewModel.cs:357
 public static partial class Category {
@@ -555,13 +555,13 @@ public static partial class ClassUtils {
     // the password as stored: the users screens store it as typed (frmUsers, UsersViewModel.UpdatePassword)
     public static string FilterString(string clearTextPassword) => clearTextPassword;   // UserAuthenticator.cs:33
 }
-// ClientHelper   sites: SalesEntry.7.xaml.cs:175, SalesEntry.7.xaml.cs:175, SalesEntry.7.xaml.cs:178
+// ClientHelper   sites: SalesEntry.GridCells.xaml.cs:175, SalesEntry.GridCells.xaml.cs:175, SalesEntry.GridCells.xaml.cs:178
 // arithmetic on the nullable amounts of a sales line (a missing amount counts as 0), rounded to the company's decimals
 public static partial class ClientHelper {
-    public static decimal? DivideOperator(decimal? arg0, int arg1) => (arg0 ?? 0) / arg1;   // SalesEntry.7.xaml.cs:175
-    public static decimal? MultiplyOperator(decimal? gross, decimal? arg1) => (gross ?? 0) * (arg1 ?? 0);   // SalesEntry.7.xaml.cs:175
-    public static decimal? RoundValue(decimal? arg0) => System.Math.Round(arg0 ?? 0, SessionState.Current.Company.Decimal_Places, System.MidpointRounding.AwayFromZero);   // SalesEntry.7.xaml.cs:180
-    public static decimal? SubtractOperator(decimal? gross, decimal? arg1) => (gross ?? 0) - (arg1 ?? 0);   // SalesEntry.7.xaml.cs:178
+    public static decimal? DivideOperator(decimal? arg0, int arg1) => (arg0 ?? 0) / arg1;   // SalesEntry.GridCells.xaml.cs:175
+    public static decimal? MultiplyOperator(decimal? gross, decimal? arg1) => (gross ?? 0) * (arg1 ?? 0);   // SalesEntry.GridCells.xaml.cs:175
+    public static decimal? RoundValue(decimal? arg0) => System.Math.Round(arg0 ?? 0, SessionState.Current.Company.Decimal_Places, System.MidpointRounding.AwayFromZero);   // SalesEntry.GridCells.xaml.cs:180
+    public static decimal? SubtractOperator(decimal? gross, decimal? arg1) => (gross ?? 0) - (arg1 ?? 0);   // SalesEntry.GridCells.xaml.cs:178
 }
 // ClientMessageResource   sites: TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:215, TradersDlg.xaml.cs:215
 public static partial class ClientMessageResource {
@@ -802,9 +802,9 @@ public static partial class CommonSort {
 public partial class Company {
     public Business.Data.company_Info ToSafeCompany() => default;   // SalesViewModel.20.cs:94
 }
-// CompanyDetails   sites: Home.6.xaml.cs:93
+// CompanyDetails   sites: Home.Dashboard.xaml.cs:93
 public static partial class CompanyDetails {
-    public static dynamic UserBusiness { get; set; }   // Home.6.xaml.cs:93
+    public static dynamic UserBusiness { get; set; }   // Home.Dashboard.xaml.cs:93
 }
 // CompanyInfoDateSetter   sites: ReportDataBinder.cs:47, StockJournalReport.xaml.cs:96, TrialBalance.xaml.cs:66
 public static partial class CompanyInfoDateSetter {
@@ -854,11 +854,11 @@ public static partial class ComparisionOperator {
     public static dynamic LessEqual { get; set; }   // EstimationTransaction.xaml.cs:105
     public static dynamic MoreEqual { get; set; }   // EstimationTransaction.xaml.cs:104
 }
-// Config   sites: SalesEntry.4.xaml.cs:198, SalesEntry.4.xaml.cs:211
+// Config   sites: SalesEntry.SearchKeys.xaml.cs:198, SalesEntry.SearchKeys.xaml.cs:211
 public partial class Config {
     public string AppName { get; set; }   // LabelInfoDlg.xaml.cs:41, LabelInfoDlg.xaml.cs:45
-    public static dynamic DsnItemId { get; set; }   // SalesEntry.4.xaml.cs:198
-    public static dynamic DsnItemSearch { get; set; }   // SalesEntry.4.xaml.cs:211
+    public static dynamic DsnItemId { get; set; }   // SalesEntry.SearchKeys.xaml.cs:198
+    public static dynamic DsnItemSearch { get; set; }   // SalesEntry.SearchKeys.xaml.cs:211
 }
 // ConfigMaster   sites: SettingsEmail.xaml.cs:69
 public static partial class ConfigMaster {
@@ -916,18 +916,18 @@ public static partial class ControlExtension {
     public static void Print(DevExpress.XtraReports.UI.XtraReport _materialInNote) { }   // MaterialMovementViewModel.cs:733, MaterialMovementViewModel.cs:741, MaterialMovementViewModel.cs:780
     public static void SetPrintDefaultPrinterName(DevExpress.XtraReports.UI.XtraReport _materialOutNote, dynamic defaultPrinterNameForAll) { }   // MaterialMovementViewModel.cs:193, MaterialMovementViewModel.cs:214, MaterialMovementViewModel.cs:742
 }
-// ControlFinder   sites: AppStartup.6.cs:117
+// ControlFinder   sites: AppStartup.Launch.cs:117
 public static partial class ControlFinder {
-    internal static string Find(SessionState arg0) => default;   // AppStartup.6.cs:117
+    internal static string Find(SessionState arg0) => default;   // AppStartup.Launch.cs:117
 }
 // Controller   sites: 
 public partial class Controller {
     public System.Data.IDbConnection GetConnection(dynamic mainDatabase) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:146, RepositoryService.WorkOrdersAndBrokerage.cs:223
     public System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:237
 }
-// ControlReader   sites: GSTExtract.2.cs:50, GSTExtract.2.cs:50, GSTExtract.7.xaml.cs:26
+// ControlReader   sites: GSTExtract.HsnB2cSection.cs:50, GSTExtract.HsnB2cSection.cs:50, GSTExtract.CdnrSection.xaml.cs:26
 public static partial class ControlReader {
-    public static System.DateTime GetValue(DevExpress.Xpf.Editors.DateEdit txtFromDate) => default;   // GSTExtract.2.cs:50, GSTExtract.2.cs:50, GSTExtract.7.xaml.cs:26
+    public static System.DateTime GetValue(DevExpress.Xpf.Editors.DateEdit txtFromDate) => default;   // GSTExtract.HsnB2cSection.cs:50, GSTExtract.HsnB2cSection.cs:50, GSTExtract.CdnrSection.xaml.cs:26
 }
 // Controls   sites: DiscountViewModel.cs:338
 public static partial class Controls {
@@ -981,7 +981,7 @@ public static partial class CurrentUserProvider {
 public static partial class Custom_Field_Page {
     public static object Voucher { get; set; }   // VoucherViewModel.cs:287
 }
-// CustomerID   sites: SalesEntry.14.xaml.cs:47, SalesEntry.14.xaml.cs:56
+// CustomerID   sites: SalesEntry.Save.xaml.cs:47, SalesEntry.Save.xaml.cs:56
 public enum CustomerID { Cash }
 // CustomersImport   sites: TradersDlg.xaml.cs:402
 public partial class CustomersImport {
@@ -1004,7 +1004,7 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public long MachineId { get; set; }   // RepositoryService.ReportsAndLayouts.cs:49
     public string MainLoc_FK { get; set; }   // BOMItemsViewModel.cs:150
     public string Name { get; set; }   // PropertySettings.cs:116, PurchaseViewModel.6.cs:21, SalesViewModel.13.cs:26
-    public long UserId { get; set; }   // MainWindow.5.xaml.cs:199, MainWindow.5.xaml.cs:220, EstimationViewModel.cs:417
+    public long UserId { get; set; }   // MainWindow.NewCompanyAndMenuClicks.xaml.cs:199, MainWindow.NewCompanyAndMenuClicks.xaml.cs:220, EstimationViewModel.cs:417
     public long UserID { get; set; }   // MainViewModel.5.cs:72, SchedulingViewModel.cs:440, FinancialYearWizard.xaml.cs:851
     public string UserInfoKey { get; set; }   // LocationsViewModel.cs:210, LocationsViewModel.cs:233, LocationsViewModel.cs:264
 }
@@ -1049,9 +1049,9 @@ public partial class CustomizeLabelPage {
     public int TopMargin { get; set; }   // ReportMoreDlg.xaml.cs:214, ReportMoreDlg.xaml.cs:298
     public float VerticalPitch { get; set; }   // ReportMoreDlg.xaml.cs:217, ReportMoreDlg.xaml.cs:297
 }
-// CustomMessageBox   sites: Purchase.2.xaml.cs:66, Purchase.2.xaml.cs:199, Purchase.2.xaml.cs:229
+// CustomMessageBox   sites: Purchase.NewAndDelete.xaml.cs:66, Purchase.NewAndDelete.xaml.cs:199, Purchase.NewAndDelete.xaml.cs:229
 public static partial class CustomMessageBox {
-    public static System.Windows.MessageBoxResult Show(object _errMsgSaveLayoutChanges, object _infoQuestionTitle, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage question, System.Windows.MessageBoxResult no = default) => System.Windows.MessageBox.Show(System.Convert.ToString(_errMsgSaveLayoutChanges), System.Convert.ToString(_infoQuestionTitle), yesNo, question, no);   // Purchase.2.xaml.cs:66, Purchase.2.xaml.cs:199, Purchase.2.xaml.cs:229
+    public static System.Windows.MessageBoxResult Show(object _errMsgSaveLayoutChanges, object _infoQuestionTitle, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage question, System.Windows.MessageBoxResult no = default) => System.Windows.MessageBox.Show(System.Convert.ToString(_errMsgSaveLayoutChanges), System.Convert.ToString(_infoQuestionTitle), yesNo, question, no);   // Purchase.NewAndDelete.xaml.cs:66, Purchase.NewAndDelete.xaml.cs:199, Purchase.NewAndDelete.xaml.cs:229
 }
 // CustomPrincipal   sites: AccessControlService.cs:80, Utility.Refresh.cs:92, Utility.Refresh.cs:92
 // the principal of this run (the app domain's thread principal, set at start in Program.Main): LoginWindow.Login signs the
@@ -1059,18 +1059,18 @@ public static partial class CustomMessageBox {
 // no role refuses the login (UnauthorizedAccessException, which the login window reports); Logout signs the user out.
 public partial class CustomPrincipal : System.Security.Principal.IPrincipal {
     private string[] _roles = new string[0];
-    public CurrentUserGroup CurrentUser { get; set; } = new CurrentUserGroup();   // MainWindow.6.xaml.cs:79
+    public CurrentUserGroup CurrentUser { get; set; } = new CurrentUserGroup();   // MainWindow.LoginAndYearSwitch.xaml.cs:79
     public partial class CurrentUserGroup {
         internal long Id;
         public long ToLogin() => Id;
     }
     public CustomIdentity Identity { get; private set; } = new CustomIdentity();   // Utility.cs:216, LoginWindow.xaml.cs:176
     System.Security.Principal.IIdentity System.Security.Principal.IPrincipal.Identity => Identity;
-    public bool IsAdmin => IsInRole(nameof(Business.Data.Constants.AccessRights.Administrator));   // MainWindow.2.xaml.cs:81, MainWindow.2.xaml.cs:189
+    public bool IsAdmin => IsInRole(nameof(Business.Data.Constants.AccessRights.Administrator));   // MainWindow.MenuValidation.xaml.cs:81, MainWindow.MenuValidation.xaml.cs:189
     // roles are the AccessRights names the user holds, matched exactly; nobody signed in holds none
     public bool IsInRole(string role) => Identity.IsAuthenticated && System.Array.IndexOf(_roles, role) >= 0;   // AccessControlService.cs:86, AccessControlService.cs:92, AccessControlService.cs:96
     public bool IsRolePermitted(string role) => IsInRole(role);   // SalesEntry.xaml.cs:147
-    public string Language { get; set; }   // MainWindow.2.xaml.cs:102, MainWindow.2.xaml.cs:104, MainWindow.2.xaml.cs:108
+    public string Language { get; set; }   // MainWindow.MenuValidation.xaml.cs:102, MainWindow.MenuValidation.xaml.cs:104, MainWindow.MenuValidation.xaml.cs:108
     public void Login(string userData) {   // LoginWindow.xaml.cs:221
         var fields = userData.Split(new[] { "; " }, System.StringSplitOptions.None);
         var roles = System.Linq.Enumerable.ToArray(System.Linq.Enumerable.Where(
@@ -1104,7 +1104,7 @@ public partial class CustomPrincipal : System.Security.Principal.IPrincipal {
     public partial class UserDetailsGroup {
         public dynamic TotalSales { get; set; }
     }
-    public long UserId { get; set; }   // MainWindow.2.xaml.cs:207, MainWindow.2.xaml.cs:211
+    public long UserId { get; set; }   // MainWindow.MenuValidation.xaml.cs:207, MainWindow.MenuValidation.xaml.cs:211
     public UsernameGroup Username { get; set; } = new UsernameGroup();   // UsersForgetPassword.xaml.cs:36
     public partial class UsernameGroup {
         internal string Name;
@@ -1124,9 +1124,9 @@ public partial class CustomToastViewModel {
     public System.Windows.Media.ImageSource ImageSource { get; set; }   // Utility.UpdateCheck.cs:113
     public int Width { get; set; }   // Utility.UpdateCheck.cs:109
 }
-// CustomTooltip   sites: Home.3.xaml.cs:347, Home.3.xaml.cs:359, Home.3.xaml.cs:394
+// CustomTooltip   sites: Home.ConnectAndBackupStatus.xaml.cs:347, Home.ConnectAndBackupStatus.xaml.cs:359, Home.ConnectAndBackupStatus.xaml.cs:394
 public static partial class CustomTooltip {
-    public static void SetTooltipText(System.Windows.Controls.TextBlock txtAutoBackupStatus, string backupLocation) { }   // Home.3.xaml.cs:347, Home.3.xaml.cs:359, Home.3.xaml.cs:394
+    public static void SetTooltipText(System.Windows.Controls.TextBlock txtAutoBackupStatus, string backupLocation) { }   // Home.ConnectAndBackupStatus.xaml.cs:347, Home.ConnectAndBackupStatus.xaml.cs:359, Home.ConnectAndBackupStatus.xaml.cs:394
 }
 // CWMessageBox   sites: SalesViewModel.3.cs:145
 public partial class CWMessageBox {
@@ -1226,9 +1226,9 @@ public static partial class DatabaseTypeResolver {
 public static partial class DataConverter {
     public static string Ascii85Decode(string caption) => default;   // NotificationManager.cs:50
 }
-// DataEntryUtils   sites: SalesEntry.5.xaml.cs:67, SalesEntry.5.xaml.cs:139, SalesEntry.5.xaml.cs:139
+// DataEntryUtils   sites: SalesEntry.AddItems.xaml.cs:67, SalesEntry.AddItems.xaml.cs:139, SalesEntry.AddItems.xaml.cs:139
 public static partial class DataEntryUtils {
-    public static ItemTypeGroup ItemType { get; set; } = new ItemTypeGroup();   // SalesEntry.5.xaml.cs:67, SalesEntry.5.xaml.cs:139, SalesEntry.5.xaml.cs:139
+    public static ItemTypeGroup ItemType { get; set; } = new ItemTypeGroup();   // SalesEntry.AddItems.xaml.cs:67, SalesEntry.AddItems.xaml.cs:139, SalesEntry.AddItems.xaml.cs:139
     public partial class ItemTypeGroup {
         public dynamic NON_STOCK { get; set; }
         // a group's item type, as Item_Type numbers it
@@ -1265,8 +1265,8 @@ public static partial class DataProvider {
         // the open company database
         public System.Data.IDbConnection Connection() => InvPlusDbHelper.Instance.connection;
     }
-    public static dynamic MemoryStream() => default;   // Home.4.xaml.cs:210
-    public static SessionGroup Session { get; set; } = new SessionGroup();   // Home.4.xaml.cs:169
+    public static dynamic MemoryStream() => default;   // Home.BackgroundImage.xaml.cs:210
+    public static SessionGroup Session { get; set; } = new SessionGroup();   // Home.BackgroundImage.xaml.cs:169
     public partial class SessionGroup {
         public dynamic Company { get; set; }
     }
@@ -1309,9 +1309,9 @@ public static partial class DateNumberCalculator {
 public static partial class DateReferenceFormatter {
     public static string agvy(ref System.DateTime orderDate) => default;   // WhatsAppUtility.cs:241
 }
-// DateStringFormatter   sites: GSTExtract.3.cs:60, GSTExtract.5.xaml.cs:69, GSTExtract.7.xaml.cs:104
+// DateStringFormatter   sites: GSTExtract.ExportRow.cs:60, GSTExtract.B2clSection.xaml.cs:69, GSTExtract.CdnrSection.xaml.cs:104
 public static partial class DateStringFormatter {
-    internal static dynamic Format(CompanySettings arg0) => default;   // GSTExtract.3.cs:60, GSTExtract.5.xaml.cs:69, GSTExtract.7.xaml.cs:104
+    internal static dynamic Format(CompanySettings arg0) => default;   // GSTExtract.ExportRow.cs:60, GSTExtract.B2clSection.xaml.cs:69, GSTExtract.CdnrSection.xaml.cs:104
 }
 // DateTimeHelper   sites: AttributeEngineService.cs:123
 public static partial class DateTimeHelper {
@@ -1349,10 +1349,10 @@ public static partial class DBFieldName {
     public static string Updatedby { get; set; }   // AccountInfoViewModel.cs:270, AccountInfoViewModel.cs:317
     public static string UpdatedTimestamp { get; set; }   // AccountInfoViewModel.cs:268, AccountInfoViewModel.cs:269, AccountInfoViewModel.cs:315
 }
-// DbLoader   sites: MainWindow.2.xaml.cs:202
+// DbLoader   sites: MainWindow.MenuValidation.xaml.cs:202
 public static partial class DbLoader {
     // the branch the program works in, among the branches of the open company (none when it is not among them)
-    public static object GetActiveBranch() => System.Linq.Enumerable.FirstOrDefault(global::GlobalProperty.Instance.BranchInfo, b => b.BranchID == InventoryPlus.Library.Utility.Instance.GetSelectedBranchId());   // MainWindow.2.xaml.cs:202
+    public static object GetActiveBranch() => System.Linq.Enumerable.FirstOrDefault(global::GlobalProperty.Instance.BranchInfo, b => b.BranchID == InventoryPlus.Library.Utility.Instance.GetSelectedBranchId());   // MainWindow.MenuValidation.xaml.cs:202
 }
 // DBMatConnection   sites: AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313, SalesItem.xaml.cs:196
 public partial class DBMatConnection {
@@ -1412,9 +1412,9 @@ public static partial class Defaults {
 public partial class DefaultSettings {
     public int LocationId { get; set; }   // SalesViewModel.20.cs:89, SalesViewModel.20.cs:89
 }
-// DefaultValuesService   sites: SalesEntry.6.xaml.cs:121
+// DefaultValuesService   sites: SalesEntry.MenuButtons.xaml.cs:121
 public static partial class DefaultValuesService {
-    public static object GetDefaultCustomer() => default;   // SalesEntry.6.xaml.cs:121
+    public static object GetDefaultCustomer() => default;   // SalesEntry.MenuButtons.xaml.cs:121
 }
 // Definitions   sites: MainViewModel.Properties.cs:453
 public static partial class Definitions {
@@ -1460,9 +1460,9 @@ public static partial class DLL {
 public static partial class DocumentPreviewExtension {
     public static void SetDocument(InventoryPlus.Views.DxPreview previewIn) { }   // MaterialMovementViewModel.cs:736, MaterialMovementViewModel.cs:783
 }
-// DomainContext   sites: MainWindow.2.xaml.cs:87, MainWindow.2.xaml.cs:113, MainWindow.2.xaml.cs:118
+// DomainContext   sites: MainWindow.MenuValidation.xaml.cs:87, MainWindow.MenuValidation.xaml.cs:113, MainWindow.MenuValidation.xaml.cs:118
 public static partial class DomainContext {
-    public static dynamic Initialize() => default;   // MainWindow.2.xaml.cs:87, MainWindow.2.xaml.cs:113, MainWindow.2.xaml.cs:118
+    public static dynamic Initialize() => default;   // MainWindow.MenuValidation.xaml.cs:87, MainWindow.MenuValidation.xaml.cs:113, MainWindow.MenuValidation.xaml.cs:118
 }
 // DynamicDataManager   sites: ReportConfigViewModel.cs:186, ReportConfigViewModel.cs:186
 public static partial class DynamicDataManager {
@@ -1712,14 +1712,14 @@ public static partial class ForStrings {
 public static partial class FrameUtility {
     public static System.Windows.DependencyObject GetRootUCFrame(InventoryPlus.Views.CustomControl.UCDefaultsSettings arg0) => default;   // UCDefaultsSettings.xaml.cs:134
 }
-// General   sites: SendEmailDlg.6.xaml.cs:64, SendEmailDlg.6.xaml.cs:64, MainViewModel.cs:61
+// General   sites: SendEmailDlg.Send.xaml.cs:64, SendEmailDlg.Send.xaml.cs:64, MainViewModel.cs:61
 public static partial class General {
     public static void ExecuteOnParallelThread(System.Action arg0) { }   // MainViewModel.cs:278
     // the company's fiscal_year: the first day of the financial year as yyyyMMdd (company.FiscalYearStart reads it back)
     public static string FyTableNameComputer(System.DateTime fyear) => fyear.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture);   // MainViewModel.cs:61
     public static dynamic SelectedBranch { get; set; }   // MainViewModel.cs:174, MainViewModel.cs:202
-    public static string STR_ERROR { get; set; }   // SendEmailDlg.6.xaml.cs:64
-    public static dynamic STR_ERROR_MSG_EMAIL_ERROR { get; set; }   // SendEmailDlg.6.xaml.cs:64
+    public static string STR_ERROR { get; set; }   // SendEmailDlg.Send.xaml.cs:64
+    public static dynamic STR_ERROR_MSG_EMAIL_ERROR { get; set; }   // SendEmailDlg.Send.xaml.cs:64
 }
 // GeneralConstants   sites: AccountInfoViewModel.cs:74, AccountInfoViewModel.cs:82, AccountInfoViewModel.cs:87
 public static partial class GeneralConstants {
@@ -1838,10 +1838,10 @@ public static partial class GlobalStrings {
     public static string NoInstanceFoundOnNetwork => ResourceText.Get("GlobalStrings.NoInstanceFoundOnNetwork");   // CompanyOpenFromServer.xaml.cs:234
     public static string ScanForInstances_Message_ => ResourceText.Get("GlobalStrings.ScanForInstances_Message_");   // CompanyOpenFromServer.xaml.cs:193
 }
-// GlobalUtil   sites: SalesEntry.7.xaml.cs:104, SalesEntry.7.xaml.cs:117, SalesEntry.7.xaml.cs:125
+// GlobalUtil   sites: SalesEntry.GridCells.xaml.cs:104, SalesEntry.GridCells.xaml.cs:117, SalesEntry.GridCells.xaml.cs:125
 public static partial class GlobalUtil {
-    public static decimal? GetItemUOM(Business.Data.Sales_Ledger item, Business.Data.Item_uom itemUom) => default;   // SalesEntry.7.xaml.cs:104
-    public static decimal? GetMarginValue(decimal? arg0, decimal? arg1) => default;   // SalesEntry.7.xaml.cs:117, SalesEntry.7.xaml.cs:125
+    public static decimal? GetItemUOM(Business.Data.Sales_Ledger item, Business.Data.Item_uom itemUom) => default;   // SalesEntry.GridCells.xaml.cs:104
+    public static decimal? GetMarginValue(decimal? arg0, decimal? arg1) => default;   // SalesEntry.GridCells.xaml.cs:117, SalesEntry.GridCells.xaml.cs:125
 }
 // GlobalVariable   sites: 
 public partial class GlobalVariable {
@@ -1850,17 +1850,17 @@ public partial class GlobalVariable {
         public dynamic SAVE_NEW_JOURNAL { get; set; }
     }
 }
-// GlobVars   sites: SendEmailDlg.4.xaml.cs:114, SendEmailDlg.4.xaml.cs:130
+// GlobVars   sites: SendEmailDlg.StatusAndValidation.xaml.cs:114, SendEmailDlg.StatusAndValidation.xaml.cs:130
 public static partial class GlobVars {
-    public static void InjectOwner(dynamic assistant, InventoryPlus.View.SendEmailDlg arg1) { }   // SendEmailDlg.4.xaml.cs:114, SendEmailDlg.4.xaml.cs:130
+    public static void InjectOwner(dynamic assistant, InventoryPlus.View.SendEmailDlg arg1) { }   // SendEmailDlg.StatusAndValidation.xaml.cs:114, SendEmailDlg.StatusAndValidation.xaml.cs:130
 }
 // GridColumnHelper   sites: InvoiceDetailsReport.xaml.cs:102, InvoiceDetailsReport.xaml.cs:104
 public static partial class GridColumnHelper {
     public static void Apply(DevExpress.Xpf.Grid.GridControl grdInvoiceReport, DevExpress.Xpf.Grid.GridColumn arg1) { }   // InvoiceDetailsReport.xaml.cs:102, InvoiceDetailsReport.xaml.cs:104
 }
-// GridControlExtension   sites: SalesEntry.2.xaml.cs:81, SalesEntry.2.xaml.cs:82, SalesEntry.2.xaml.cs:90
+// GridControlExtension   sites: SalesEntry.LayoutAndRoles.xaml.cs:81, SalesEntry.LayoutAndRoles.xaml.cs:82, SalesEntry.LayoutAndRoles.xaml.cs:90
 public static partial class GridControlExtension {
-    public static void SetReadOnlyColumn(DevExpress.Xpf.Grid.GridControl grdSales, string arg1, bool arg2) { }   // SalesEntry.2.xaml.cs:81, SalesEntry.2.xaml.cs:82, SalesEntry.2.xaml.cs:90
+    public static void SetReadOnlyColumn(DevExpress.Xpf.Grid.GridControl grdSales, string arg1, bool arg2) { }   // SalesEntry.LayoutAndRoles.xaml.cs:81, SalesEntry.LayoutAndRoles.xaml.cs:82, SalesEntry.LayoutAndRoles.xaml.cs:90
 }
 // GridViewFlagSetter   sites: MainWindow.cs:23, MainWindow.cs:32
 public static partial class GridViewFlagSetter {
@@ -2126,9 +2126,9 @@ public partial class InstanceVM {
         public dynamic ConfData { get; set; }
     }
 }
-// Intl   sites: Home.2.xaml.cs:72
+// Intl   sites: Home.TileData.xaml.cs:72
 public static partial class Intl {
-    public static string DashboardHome_DashboardTiles { get; set; }   // Home.2.xaml.cs:72
+    public static string DashboardHome_DashboardTiles { get; set; }   // Home.TileData.xaml.cs:72
 }
 // InvEngine   sites: PurchaseViewModel.9.cs:75
 public static partial class InvEngine {
@@ -2449,10 +2449,10 @@ namespace InventoryPlus.Service {
 public partial class TCPComm {
     public static TCPComm Instance { get; set; } = new TCPComm();
     public void SendMessageToServer(Business.Data.TCPMessage p0) { }   // ServiceManager.cs:131
-    public void Dispose() { }   // AppStartup.8.cs:140
+    public void Dispose() { }   // AppStartup.CleanupAndProgress.cs:140
     public void SaveConnectedClients(System.Collections.Generic.List<Business.Data.InvPlusClientsInfo> arg0) { }   // RepositoryService.cs:91, RepositoryService.cs:123, RepositoryService.cs:153
     public void SendMessage(Business.Data.TCPMessage message, string iPaddress) { }   // RepositoryService.EstimationsHeadsOrders.cs:173
-    public void StopTCPService() { }   // AppStartup.8.cs:135
+    public void StopTCPService() { }   // AppStartup.CleanupAndProgress.cs:135
 }
 }
 // InventoryPlus.ViewModel.BaseViewModel   sites: SalesImport.xaml.cs:335
@@ -2579,7 +2579,7 @@ public partial class ItemBundleQueries {
 public static partial class ItemCodeReader {
     public static string GetCode(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:109
 }
-// ItemDiscountType   sites: SalesEntry.2.xaml.cs:88, SalesEntry.2.xaml.cs:94, SalesEntry.2.xaml.cs:98
+// ItemDiscountType   sites: SalesEntry.LayoutAndRoles.xaml.cs:88, SalesEntry.LayoutAndRoles.xaml.cs:94, SalesEntry.LayoutAndRoles.xaml.cs:98
 // the discount column of a sales line whose editing a setting switches (PropertySettings.EnableEditingDiscountFor)
 public enum ItemDiscountType { Discount1, DiscountRatio, Discount2 }
 // ItemGroupKind   sites: InventoryService.LoadersAndMatchers.cs:142, PurchaseViewModel.8.cs:75, StockbookViewModel.7.cs:430
@@ -2604,7 +2604,7 @@ public static partial class ItemIdReader {
     public static dynamic GetId(Business.Data.Items s) => default;   // PurchaseViewModel.8.cs:52, PurchaseViewModel.8.cs:259
     public static long GetItemId(Business.Data.Items itmObj) => default;   // StockbookViewModel.7.cs:427, StockbookViewModel.7.cs:473, StockbookViewModel.7.cs:610
 }
-// ItemOfferEnum   sites: SalesEntry.6.xaml.cs:290
+// ItemOfferEnum   sites: SalesEntry.MenuButtons.xaml.cs:290
 public enum ItemOfferEnum { BundleProduct }
 // ItemsErrorMessages   sites: ItemsBOM.xaml.cs:109
 public static partial class ItemsErrorMessages {
@@ -2621,7 +2621,7 @@ public static partial class ItemSupplierReader {
 // ItemsView   sites: ItemsBOM.xaml.cs:152
 public partial class ItemsView {
 }
-// ItemType   sites: RepositoryService.EstimationsHeadsOrders.cs:50, Purchase.2.xaml.cs:98, Purchase.2.xaml.cs:184
+// ItemType   sites: RepositoryService.EstimationsHeadsOrders.cs:50, Purchase.NewAndDelete.xaml.cs:98, Purchase.NewAndDelete.xaml.cs:184
 public enum ItemType { PRODUCT, Service, Services }
 // ItemUomCloneProvider   sites: BatchStock.xaml.cs:94
 public static partial class ItemUomCloneProvider {
@@ -2635,9 +2635,9 @@ public static partial class ItemValueReader {
 public partial class JsonModel {
     public string expired_date { get; set; }   // RenewalSubscription.xaml.cs:67, RenewalSubscription.xaml.cs:73
 }
-// KeyHandlingToggler   sites: MainWindow.3.cs:80
+// KeyHandlingToggler   sites: MainWindow.InitialLoading.cs:80
 public static partial class KeyHandlingToggler {
-    public static void Toggle(InventoryPlus.MainWindow arg0, bool arg1) { }   // MainWindow.3.cs:80
+    public static void Toggle(InventoryPlus.MainWindow arg0, bool arg1) { }   // MainWindow.InitialLoading.cs:80
 }
 // LabelConstant   sites: MaterialInRegister.xaml.cs:72, MaterialInRegister.xaml.cs:72
 public static partial class LabelConstant {
@@ -2658,9 +2658,9 @@ public static partial class LabelResources {
     public static string ErrorInHttp => ResourceText.Get("LabelResources.ErrorInHttp");   // Utility.UpdateCheck.cs:74
     public static string ErrorInHttpSendingReceiving => ResourceText.Get("LabelResources.ErrorInHttpSendingReceiving");   // Utility.UpdateCheck.cs:78
 }
-// Labels   sites: SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
+// Labels   sites: SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73
 public static partial class Labels {
-    public static string getLabel(int arg0) => ResourceText.Format("Labels.getLabel", arg0);   // SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
+    public static string getLabel(int arg0) => ResourceText.Format("Labels.getLabel", arg0);   // SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73
 }
 // Landlord   sites: LocationsViewModel.cs:139
 public static partial class Landlord {
@@ -2680,27 +2680,27 @@ public static partial class LanguageConstant {
     public static string LANG_SAVE_SUCCESS => ResourceText.Get("LanguageConstant.LANG_SAVE_SUCCESS");   // MaterialInRegister.xaml.cs:379
     public static string LANG_UPDATE_SUCCESS => ResourceText.Get("LanguageConstant.LANG_UPDATE_SUCCESS");   // MaterialInRegister.xaml.cs:356
 }
-// LanguageLocalization   sites: MainWindow.2.xaml.cs:147, MainWindow.2.xaml.cs:300
+// LanguageLocalization   sites: MainWindow.MenuValidation.xaml.cs:147, MainWindow.MenuValidation.xaml.cs:300
 public static partial class LanguageLocalization {
-    public static string Translate(string arg0) => ResourceText.Format("LanguageLocalization.Translate", arg0);   // MainWindow.2.xaml.cs:147, MainWindow.2.xaml.cs:300
+    public static string Translate(string arg0) => ResourceText.Format("LanguageLocalization.Translate", arg0);   // MainWindow.MenuValidation.xaml.cs:147, MainWindow.MenuValidation.xaml.cs:300
 }
-// Languages   sites: Purchase.9.xaml.cs:51, Purchase.9.xaml.cs:54, Purchase.9.xaml.cs:57
+// Languages   sites: Purchase.Delete.xaml.cs:51, Purchase.Delete.xaml.cs:54, Purchase.Delete.xaml.cs:57
 public static partial class Languages {
-    public static string auth => ResourceText.Get("Languages.auth");   // Purchase.9.xaml.cs:80, Purchase.9.xaml.cs:85
-    public static string Dulieuchualuu => ResourceText.Get("Languages.Dulieuchualuu");   // SalesEntry.12.xaml.cs:93
-    public static string Huybo => ResourceText.Get("Languages.Huybo");   // SalesEntry.12.xaml.cs:119
-    public static string Message => ResourceText.Get("Languages.Message");   // SalesEntry.4.xaml.cs:173, SalesEntry.4.xaml.cs:189, SalesEntry.4.xaml.cs:263
-    public static string NoItemFound => ResourceText.Get("Languages.NoItemFound");   // SalesEntry.4.xaml.cs:173, SalesEntry.4.xaml.cs:189, SalesEntry.4.xaml.cs:263
-    public static string statement15 => ResourceText.Get("Languages.statement15");   // Purchase.9.xaml.cs:80, Purchase.9.xaml.cs:85
-    public static string stidb => ResourceText.Get("Languages.stidb");   // Purchase.9.xaml.cs:90
-    public static string stidr => ResourceText.Get("Languages.stidr");   // Purchase.9.xaml.cs:51, Purchase.9.xaml.cs:54, Purchase.9.xaml.cs:57
+    public static string auth => ResourceText.Get("Languages.auth");   // Purchase.Delete.xaml.cs:80, Purchase.Delete.xaml.cs:85
+    public static string Dulieuchualuu => ResourceText.Get("Languages.Dulieuchualuu");   // SalesEntry.Refresh.xaml.cs:93
+    public static string Huybo => ResourceText.Get("Languages.Huybo");   // SalesEntry.Refresh.xaml.cs:119
+    public static string Message => ResourceText.Get("Languages.Message");   // SalesEntry.SearchKeys.xaml.cs:173, SalesEntry.SearchKeys.xaml.cs:189, SalesEntry.SearchKeys.xaml.cs:263
+    public static string NoItemFound => ResourceText.Get("Languages.NoItemFound");   // SalesEntry.SearchKeys.xaml.cs:173, SalesEntry.SearchKeys.xaml.cs:189, SalesEntry.SearchKeys.xaml.cs:263
+    public static string statement15 => ResourceText.Get("Languages.statement15");   // Purchase.Delete.xaml.cs:80, Purchase.Delete.xaml.cs:85
+    public static string stidb => ResourceText.Get("Languages.stidb");   // Purchase.Delete.xaml.cs:90
+    public static string stidr => ResourceText.Get("Languages.stidr");   // Purchase.Delete.xaml.cs:51, Purchase.Delete.xaml.cs:54, Purchase.Delete.xaml.cs:57
     public static TextGroup Text { get; set; } = new TextGroup();   // PurchaseOptions.xaml.cs:56, PurchaseOptions.xaml.cs:56, PurchaseOptions.xaml.cs:59
     public partial class TextGroup {
         public string Msg_SavedSuccessfully => ResourceText.Get("TextGroup.Msg_SavedSuccessfully");
         public string Msg_SavePrintOption => ResourceText.Get("TextGroup.Msg_SavePrintOption");
         public string NLog_Caption => ResourceText.Get("TextGroup.NLog_Caption");
     }
-    public static string Thongbao => ResourceText.Get("Languages.Thongbao");   // SalesEntry.12.xaml.cs:94
+    public static string Thongbao => ResourceText.Get("Languages.Thongbao");   // SalesEntry.Refresh.xaml.cs:94
 }
 // LaserPrintSettings   sites: MaterialMovementViewModel.cs:405, MaterialMovementViewModel.cs:445, MaterialMovementViewModel.cs:614
 public partial class LaserPrintSettings {
@@ -2822,15 +2822,15 @@ public static partial class Localize {
         public string MsgDuplicateConflict => ResourceText.Get("MessageCommonLocalizationGroup.MsgDuplicateConflict");
     }
 }
-// LocalLicenseAccessor   sites: MainWindow.2.xaml.cs:264
+// LocalLicenseAccessor   sites: MainWindow.MenuValidation.xaml.cs:264
 public partial class LocalLicenseAccessor {
     public static LocalLicenseAccessor Instance { get; set; } = new LocalLicenseAccessor();
-    public void Refresh() { }   // MainWindow.2.xaml.cs:264
+    public void Refresh() { }   // MainWindow.MenuValidation.xaml.cs:264
 }
-// LocalResources.Resource   sites: SalesEntry.3.xaml.cs:21
+// LocalResources.Resource   sites: SalesEntry.ItemSearch.xaml.cs:21
 namespace LocalResources {
 public static partial class Resource {
-    public static string Status_New => ResourceText.Get("Resource.Status_New");   // SalesEntry.3.xaml.cs:21
+    public static string Status_New => ResourceText.Get("Resource.Status_New");   // SalesEntry.ItemSearch.xaml.cs:21
 }
 }
 // LocationFlagReader   sites: StockbookViewModel.7.cs:366
@@ -2959,10 +2959,10 @@ public static partial class MessageBoxPresenter {
 public static partial class MessageBoxService {
     public static System.Windows.MessageBoxResult ShowMessage(string arg0, object databaseName, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning = default) => System.Windows.MessageBox.Show(arg0, System.Convert.ToString(databaseName), oK, warning);   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
 }
-// MessageBoxTitle   sites: SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73, SalesEntry.14.xaml.cs:78
+// MessageBoxTitle   sites: SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73, SalesEntry.Save.xaml.cs:78
 public static partial class MessageBoxTitle {
-    public static string ACCESS_RIGHTS => ResourceText.Get("MessageBoxTitle.ACCESS_RIGHTS");   // SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
-    public static string VALIDATION => ResourceText.Get("MessageBoxTitle.VALIDATION");   // SalesEntry.14.xaml.cs:78, SalesEntry.14.xaml.cs:83, SalesEntry.14.xaml.cs:89
+    public static string ACCESS_RIGHTS => ResourceText.Get("MessageBoxTitle.ACCESS_RIGHTS");   // SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73
+    public static string VALIDATION => ResourceText.Get("MessageBoxTitle.VALIDATION");   // SalesEntry.Save.xaml.cs:78, SalesEntry.Save.xaml.cs:83, SalesEntry.Save.xaml.cs:89
 }
 // MessageFormat   sites: RenewalSubscription.xaml.cs:70
 public static partial class MessageFormat {
@@ -2993,7 +2993,7 @@ public partial class Messages {
     public static string CustomerNotAchivedCouponLimit { get; set; }   // SalesViewModel.5.cs:99
     public string DeleteConfirm { get; set; }   // WorkOrderManagement.xaml.cs:558
     public static dynamic ERRGetBackUpInfo { get; set; }   // MainViewModel.7.cs:102
-    public static string getMessage(int arg0, dynamic arg1, dynamic arg2 = default, dynamic arg3 = default) => default;   // SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73, SalesEntry.14.xaml.cs:78
+    public static string getMessage(int arg0, dynamic arg1, dynamic arg2 = default, dynamic arg3 = default) => default;   // SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73, SalesEntry.Save.xaml.cs:78
     public static string GetRecordSaved() => default;   // SettingsEmail.xaml.cs:71, SettingsEmail.xaml.cs:76
     public static string InvalideDiscountcoupon { get; set; }   // SalesViewModel.5.cs:31
     public static string ItemAdded { get; set; }   // ItemsBOM.xaml.cs:131
@@ -3038,7 +3038,7 @@ public static partial class MessagesHelper {
     // tells the user the change is saved
     public static void ShowSaveMessage() => System.Windows.MessageBox.Show(ResourceText.Get("MessagesHelper.SaveMessage"), ResourceText.Get("MessagesHelper.Caption"), System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Information);   // UsersForgetPassword.xaml.cs:69
 }
-// MessageType   sites: RepositoryService.EstimationsHeadsOrders.cs:171, SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73
+// MessageType   sites: RepositoryService.EstimationsHeadsOrders.cs:171, SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73
 public enum MessageType { Authentication, Heads, Information, Validation }
 // MetaData   sites: PersonIncharge.xaml.cs:253, PersonIncharge.xaml.cs:259
 public static partial class MetaData {
@@ -3089,13 +3089,13 @@ public static partial class ModelDataFactory {
     public static System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger> GetStock_Register_LedgerEntry() => new System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger>();   // StockVerificationViewModel.cs:130
     public static System.Collections.Generic.List<Business.Data.Unit_type> GetUnitType(GlobalProperty arg0) => default;   // StockVerificationViewModel.cs:84
 }
-// ModelShell   sites: SalesEntry.6.xaml.cs:129
+// ModelShell   sites: SalesEntry.MenuButtons.xaml.cs:129
 public static partial class ModelShell {
-    public static void CloseDialog(InventoryPlus.Views.Accounts.ManageCashCustomerDlg d1) { }   // SalesEntry.6.xaml.cs:129
+    public static void CloseDialog(InventoryPlus.Views.Accounts.ManageCashCustomerDlg d1) { }   // SalesEntry.MenuButtons.xaml.cs:129
 }
-// ModernDialog   sites: Purchase.9.xaml.cs:50, Purchase.9.xaml.cs:53, Purchase.9.xaml.cs:56
+// ModernDialog   sites: Purchase.Delete.xaml.cs:50, Purchase.Delete.xaml.cs:53, Purchase.Delete.xaml.cs:56
 public static partial class ModernDialog {
-    public static System.Windows.MessageBoxResult ShowMessage(object statement15, object stidr, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning) => System.Windows.MessageBox.Show(System.Convert.ToString(statement15), System.Convert.ToString(stidr), oK, warning);   // Purchase.9.xaml.cs:50, Purchase.9.xaml.cs:53, Purchase.9.xaml.cs:56
+    public static System.Windows.MessageBoxResult ShowMessage(object statement15, object stidr, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning) => System.Windows.MessageBox.Show(System.Convert.ToString(statement15), System.Convert.ToString(stidr), oK, warning);   // Purchase.Delete.xaml.cs:50, Purchase.Delete.xaml.cs:53, Purchase.Delete.xaml.cs:56
 }
 // ModuleModel   sites: SettingsEmail.xaml.cs:71, SettingsEmail.xaml.cs:76, SettingsEmail.xaml.cs:93
 public static partial class ModuleModel {
@@ -3168,9 +3168,9 @@ public static partial class ObjectType {
 public static partial class OffsetLabel {
     internal static dynamic aamk(SessionState arg0) => default;   // WhatsAppUtility.cs:210, WhatsAppUtility.cs:247, WhatsAppUtility.cs:287
 }
-// Operations   sites: Purchase.8.xaml.cs:39
+// Operations   sites: Purchase.SaveLoadImport.xaml.cs:39
 public static partial class Operations {
-    public static OperationSaveGroup OperationSave { get; set; } = new OperationSaveGroup();   // Purchase.8.xaml.cs:39
+    public static OperationSaveGroup OperationSave { get; set; } = new OperationSaveGroup();   // Purchase.SaveLoadImport.xaml.cs:39
     public partial class OperationSaveGroup {
         public int AddNew => 1;   // the save PurchaseViewModel.Save checks as 1
     }
@@ -3204,11 +3204,11 @@ public static partial class Packages {
 public static partial class PageTypes {
     public static dynamic PhysicalStock { get; set; }   // PhysicalStock.xaml.cs:29
 }
-// Param_Values   sites: SalesEntry.8.xaml.cs:155, SalesEntry.8.xaml.cs:157, SalesEntry.8.xaml.cs:167
+// Param_Values   sites: SalesEntry.InputEvents.xaml.cs:155, SalesEntry.InputEvents.xaml.cs:157, SalesEntry.InputEvents.xaml.cs:167
 public static partial class Param_Values {
-    public static string AltCurrencySymbol { get; set; }   // SalesEntry.8.xaml.cs:167
-    public static string CurrencySymbol { get; set; }   // SalesEntry.8.xaml.cs:155
-    public static bool DualCurrency { get; set; }   // SalesEntry.8.xaml.cs:157, SalesEntry.8.xaml.cs:195
+    public static string AltCurrencySymbol { get; set; }   // SalesEntry.InputEvents.xaml.cs:167
+    public static string CurrencySymbol { get; set; }   // SalesEntry.InputEvents.xaml.cs:155
+    public static bool DualCurrency { get; set; }   // SalesEntry.InputEvents.xaml.cs:157, SalesEntry.InputEvents.xaml.cs:195
 }
 // Parameters   sites: RdlcReportHelper.cs:17
 public static partial class Parameters {
@@ -3221,13 +3221,13 @@ public static partial class Parameters {
 public partial class PaymentMethod {
     public dynamic Cash { get; set; }   // SalesViewModel.2.cs:200
 }
-// PaymentType   sites: SalesEntry.14.xaml.cs:76
+// PaymentType   sites: SalesEntry.Save.xaml.cs:76
 public static partial class PaymentType {
-    public static dynamic CASH { get; set; }   // SalesEntry.14.xaml.cs:76
+    public static dynamic CASH { get; set; }   // SalesEntry.Save.xaml.cs:76
 }
-// PaymentTypeEnum   sites: SalesEntry.6.xaml.cs:123
+// PaymentTypeEnum   sites: SalesEntry.MenuButtons.xaml.cs:123
 public static partial class PaymentTypeEnum {
-    public static dynamic Credit { get; set; }   // SalesEntry.6.xaml.cs:123
+    public static dynamic Credit { get; set; }   // SalesEntry.MenuButtons.xaml.cs:123
 }
 // PeriodProvider   sites: MainViewModel.6.cs:263, MainViewModel.6.cs:274
 public static partial class PeriodProvider {
@@ -3468,9 +3468,9 @@ public enum ReportIdItem { DiscountCoupon }
 public static partial class ReportItemConfigurer {
     public static void SetLabel(Business.Data.InvoiceSummaryReport s, string arg1) { }   // StockbookViewModel.7.cs:254, StockbookViewModel.7.cs:260, StockbookViewModel.7.cs:266
 }
-// ReportLoader   sites: AppStartup.5.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.3.cs:235
+// ReportLoader   sites: AppStartup.ShutdownSteps.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.InitialLoading.cs:235
 public static partial class ReportLoader {
-    internal static void ClearLoadedReport(InvPlusDbHelper instance) { }   // AppStartup.5.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.3.cs:235
+    internal static void ClearLoadedReport(InvPlusDbHelper instance) { }   // AppStartup.ShutdownSteps.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.InitialLoading.cs:235
 }
 // ReportPrimaryGetter   sites: GeneralLedgerViewModel.2.cs:40, PurchaseViewModel.4.cs:167, StockbookViewModel.4.cs:100
 public static partial class ReportPrimaryGetter {
@@ -3503,9 +3503,9 @@ public static partial class ReportSecondaryGetter {
     public static string GetValue() => default;   // GeneralLedgerViewModel.2.cs:48
     public static string Value { get; set; }   // PurchaseViewModel.4.cs:168
 }
-// ReportStyle   sites: SalesEntry.11.xaml.cs:283
+// ReportStyle   sites: SalesEntry.Toolbar.xaml.cs:283
 public static partial class ReportStyle {
-    public static dynamic DataContext { get; set; }   // SalesEntry.11.xaml.cs:283
+    public static dynamic DataContext { get; set; }   // SalesEntry.Toolbar.xaml.cs:283
 }
 // ReportSummaryGetter   sites: StockbookViewModel.7.cs:227
 public static partial class ReportSummaryGetter {
@@ -3517,15 +3517,15 @@ public enum ReportTypes { }   // ReportConfigViewModel.cs:138 lists its members 
 public static partial class ReportViewType {
     public static dynamic RetailerInvoice { get; set; }   // StockVerificationViewModel.cs:350
 }
-// Resource   sites: SalesEntry.3.xaml.cs:48, SalesEntry.3.xaml.cs:54, SalesEntry.3.xaml.cs:59
+// Resource   sites: SalesEntry.ItemSearch.xaml.cs:48, SalesEntry.ItemSearch.xaml.cs:54, SalesEntry.ItemSearch.xaml.cs:59
 public partial class Resource {
-    public static string Bundle { get; set; }   // SalesEntry.3.xaml.cs:100, SalesEntry.3.xaml.cs:101, SalesEntry.3.xaml.cs:102
-    public static string Category { get; set; }   // SalesEntry.3.xaml.cs:70, SalesEntry.3.xaml.cs:76, SalesEntry.3.xaml.cs:77
-    public static string Item { get; set; }   // SalesEntry.3.xaml.cs:48, SalesEntry.3.xaml.cs:54
-    public static string ItemCompareToTag { get; set; }   // SalesEntry.3.xaml.cs:59, SalesEntry.3.xaml.cs:65, SalesEntry.3.xaml.cs:196
-    public static string Manufacturer { get; set; }   // SalesEntry.3.xaml.cs:81, SalesEntry.3.xaml.cs:87, SalesEntry.3.xaml.cs:88
-    public static string OfferBundle { get; set; }   // SalesEntry.3.xaml.cs:92, SalesEntry.3.xaml.cs:99, SalesEntry.3.xaml.cs:254
-    public string Status_New { get; set; }   // SalesEntry.3.xaml.cs:21
+    public static string Bundle { get; set; }   // SalesEntry.ItemSearch.xaml.cs:100, SalesEntry.ItemSearch.xaml.cs:101, SalesEntry.ItemSearch.xaml.cs:102
+    public static string Category { get; set; }   // SalesEntry.ItemSearch.xaml.cs:70, SalesEntry.ItemSearch.xaml.cs:76, SalesEntry.ItemSearch.xaml.cs:77
+    public static string Item { get; set; }   // SalesEntry.ItemSearch.xaml.cs:48, SalesEntry.ItemSearch.xaml.cs:54
+    public static string ItemCompareToTag { get; set; }   // SalesEntry.ItemSearch.xaml.cs:59, SalesEntry.ItemSearch.xaml.cs:65, SalesEntry.ItemSearch.xaml.cs:196
+    public static string Manufacturer { get; set; }   // SalesEntry.ItemSearch.xaml.cs:81, SalesEntry.ItemSearch.xaml.cs:87, SalesEntry.ItemSearch.xaml.cs:88
+    public static string OfferBundle { get; set; }   // SalesEntry.ItemSearch.xaml.cs:92, SalesEntry.ItemSearch.xaml.cs:99, SalesEntry.ItemSearch.xaml.cs:254
+    public string Status_New { get; set; }   // SalesEntry.ItemSearch.xaml.cs:21
 }
 // ResourceFactory   sites: ItemsBulkUpdate.xaml.cs:71, ItemsBulkUpdate.xaml.cs:71, ItemsBulkUpdate.xaml.cs:79
 public partial class ResourceFactory {
@@ -3556,9 +3556,9 @@ public static partial class ResultKindReader {
 public partial class ResultPair<T0,T1> {
     public ResultPair(object text, int count) { }
 }
-// RoleKey   sites: SalesEntry.7.xaml.cs:45
+// RoleKey   sites: SalesEntry.GridCells.xaml.cs:45
 public static partial class RoleKey {
-    public static string Developer { get; set; }   // SalesEntry.7.xaml.cs:45
+    public static string Developer { get; set; }   // SalesEntry.GridCells.xaml.cs:45
 }
 // RowState   sites: VoucherViewModel.cs:376, VoucherViewModel.cs:381
 public enum RowState { Normal }
@@ -3566,9 +3566,9 @@ public enum RowState { Normal }
 public partial class RowValues<T0,T1,T2,T3> {
     public RowValues(string name, decimal amount, string remark, string side) { }
 }
-// SalesAgentInvoice   sites: SalesEntry.3.xaml.cs:113
+// SalesAgentInvoice   sites: SalesEntry.ItemSearch.xaml.cs:113
 public static partial class SalesAgentInvoice {
-    public static bool IsSalesAgentInvoice { get; set; }   // SalesEntry.3.xaml.cs:113
+    public static bool IsSalesAgentInvoice { get; set; }   // SalesEntry.ItemSearch.xaml.cs:113
 }
 // SalesBillDateReader   sites: WhatsAppUtility.cs:89
 public static partial class SalesBillDateReader {
@@ -3646,9 +3646,9 @@ public static partial class SAVEACTION {
     public static int SAVED { get; set; }   // BrokerageDlg.xaml.cs:198, BrokerageDlg.xaml.cs:222
     public static int UPDATED { get; set; }   // BrokerageDlg.xaml.cs:177
 }
-// SaveModes   sites: Purchase.9.xaml.cs:98
+// SaveModes   sites: Purchase.Delete.xaml.cs:98
 public static partial class SaveModes {
-    public static int InvoiceView { get; set; }   // Purchase.9.xaml.cs:98
+    public static int InvoiceView { get; set; }   // Purchase.Delete.xaml.cs:98
 }
 // SaveType   sites: DiscountViewModel.cs:225, DiscountViewModel.cs:286
 public enum SaveType { New = 1, Update = 2 }
@@ -3741,7 +3741,7 @@ public enum SeperateInventoryFlag { Batch, Location, None }
 public static partial class SerializeAndDeserializer {
     public static DevExpress.XtraReports.UI.XtraReport GetDeserializeObject(string arg0) => default;   // ProcessReportDelivery.cs:118, ProcessReportDelivery.cs:142
 }
-// SeriesFor   sites: CallSiteHolder.2.cs:199
+// SeriesFor   sites: CallSiteHolder.SyncData.cs:199
 public enum SeriesFor { StockIn }
 // ServerDateTime   sites: LocationsViewModel.cs:211, LocationsViewModel.cs:234, LocationsViewModel.cs:263
 public static partial class ServerDateTime {
@@ -3803,25 +3803,25 @@ public static partial class SingletonHolder221 {
 public static partial class SingletonHolder224 {
     public static object aewa() => default;   // Estimation.xaml.cs:1256
 }
-// SingletonHolder273   sites: SalesEntry.10.xaml.cs:35
+// SingletonHolder273   sites: SalesEntry.DeferredLoad.xaml.cs:35
 public static partial class SingletonHolder273 {
-    public static object aezu() => default;   // SalesEntry.10.xaml.cs:35
+    public static object aezu() => default;   // SalesEntry.DeferredLoad.xaml.cs:35
 }
-// SingletonHolder274   sites: SalesEntry.10.xaml.cs:64
+// SingletonHolder274   sites: SalesEntry.DeferredLoad.xaml.cs:64
 public static partial class SingletonHolder274 {
-    public static object aezw() => default;   // SalesEntry.10.xaml.cs:64
+    public static object aezw() => default;   // SalesEntry.DeferredLoad.xaml.cs:64
 }
-// SingletonHolder275   sites: SalesEntry.10.xaml.cs:67
+// SingletonHolder275   sites: SalesEntry.DeferredLoad.xaml.cs:67
 public static partial class SingletonHolder275 {
-    public static object aezy() => default;   // SalesEntry.10.xaml.cs:67
+    public static object aezy() => default;   // SalesEntry.DeferredLoad.xaml.cs:67
 }
-// SingletonHolder276   sites: SalesEntry.10.xaml.cs:68, SalesEntry.10.xaml.cs:69
+// SingletonHolder276   sites: SalesEntry.DeferredLoad.xaml.cs:68, SalesEntry.DeferredLoad.xaml.cs:69
 public static partial class SingletonHolder276 {
-    public static object afaa(dynamic currentIdentity) => default;   // SalesEntry.10.xaml.cs:68, SalesEntry.10.xaml.cs:69
+    public static object afaa(dynamic currentIdentity) => default;   // SalesEntry.DeferredLoad.xaml.cs:68, SalesEntry.DeferredLoad.xaml.cs:69
 }
-// SingletonHolder278   sites: SalesEntry.10.xaml.cs:82
+// SingletonHolder278   sites: SalesEntry.DeferredLoad.xaml.cs:82
 public static partial class SingletonHolder278 {
-    public static System.Windows.Media.Effects.Effect afae() => default;   // SalesEntry.10.xaml.cs:82
+    public static System.Windows.Media.Effects.Effect afae() => default;   // SalesEntry.DeferredLoad.xaml.cs:82
 }
 // SingletonHolder317   sites: Estimation.xaml.cs:90, Estimation.xaml.cs:95
 public static partial class SingletonHolder317 {
@@ -3868,9 +3868,9 @@ public static partial class SingletonHolder7 {
 public static partial class SingletonHolder8 {
     public static void SetFlag(Business.Data.Items item, bool arg1) { }   // StockbookViewModel.7.cs:436
 }
-// SiteContext   sites: Purchase.5.xaml.cs:340, Purchase.5.xaml.cs:380, Purchase.5.xaml.cs:394
+// SiteContext   sites: Purchase.ItemLookup.xaml.cs:340, Purchase.ItemLookup.xaml.cs:380, Purchase.ItemLookup.xaml.cs:394
 public static partial class SiteContext {
-    public static dynamic CurrentSite { get; set; }   // Purchase.5.xaml.cs:340, Purchase.5.xaml.cs:380, Purchase.5.xaml.cs:394
+    public static dynamic CurrentSite { get; set; }   // Purchase.ItemLookup.xaml.cs:340, Purchase.ItemLookup.xaml.cs:380, Purchase.ItemLookup.xaml.cs:394
 }
 // software_type   sites: CompanyCreate.xaml.cs:38, CompanyCreate.xaml.cs:38, CompanyCreate.xaml.cs:38
 // the kinds of business a new company is made for (CompanyCreate's list); the chosen value is the Business_Type the
@@ -3920,21 +3920,21 @@ public static partial class SQLUtility {
     // the item groups the stock book lists (groups are not kept per location in this build: all of them)
     public static System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> GetItems_GroupAfterLoadingForAccessLocation(dynamic stockBookUser) => new System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups>(InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroups());   // StockbookViewModel.cs:53
 }
-// StartupModeSwitch   sites: MainWindow.3.cs:83
+// StartupModeSwitch   sites: MainWindow.InitialLoading.cs:83
 public static partial class StartupModeSwitch {
-    public static void Set(bool arg0) { }   // MainWindow.3.cs:83
+    public static void Set(bool arg0) { }   // MainWindow.InitialLoading.cs:83
 }
 // StateBankDetails   sites: SalesViewModel.12.cs:74, SalesViewModel.12.cs:74
 public partial class StateBankDetails {
     public string Bank { get; set; }   // SalesViewModel.12.cs:98
     public string BankDetails { get; set; }   // SalesViewModel.12.cs:188
 }
-// StateManager   sites: SalesEntry.5.xaml.cs:69, SalesEntry.5.xaml.cs:85, SalesEntry.5.xaml.cs:94
+// StateManager   sites: SalesEntry.AddItems.xaml.cs:69, SalesEntry.AddItems.xaml.cs:85, SalesEntry.AddItems.xaml.cs:94
 public static partial class StateManager {
-    public static object BatchStockTitle { get; set; }   // SalesEntry.5.xaml.cs:85
-    public static string InventoryPlus { get; set; }   // SalesEntry.5.xaml.cs:94
-    public static string SelectBatch { get; set; }   // SalesEntry.5.xaml.cs:94
-    public static SessionGroup Session { get; set; } = new SessionGroup();   // SalesEntry.5.xaml.cs:69
+    public static object BatchStockTitle { get; set; }   // SalesEntry.AddItems.xaml.cs:85
+    public static string InventoryPlus { get; set; }   // SalesEntry.AddItems.xaml.cs:94
+    public static string SelectBatch { get; set; }   // SalesEntry.AddItems.xaml.cs:94
+    public static SessionGroup Session { get; set; } = new SessionGroup();   // SalesEntry.AddItems.xaml.cs:69
     public partial class SessionGroup {
         public long CompanyID { get; set; }
     }
@@ -4068,9 +4068,9 @@ public static partial class StaticHolder457 {
 public static partial class StaticHolder547 {
     public static void Attach(DevExpress.Xpf.Grid.TableView view, System.Windows.RoutedEventHandler arg1) { }   // InvoiceDetailsReport.xaml.cs:107, InvoiceDetailsReport.xaml.cs:108
 }
-// StaticHolder550   sites: Estimation.xaml.cs:69, SalesEntry.10.xaml.cs:31
+// StaticHolder550   sites: Estimation.xaml.cs:69, SalesEntry.DeferredLoad.xaml.cs:31
 public static partial class StaticHolder550 {
-    public static string acmg() => default;   // Estimation.xaml.cs:69, SalesEntry.10.xaml.cs:31
+    public static string acmg() => default;   // Estimation.xaml.cs:69, SalesEntry.DeferredLoad.xaml.cs:31
 }
 // StaticHolder553   sites: InvoiceDetailsReport.xaml.cs:207, InvoiceDetailsReport.xaml.cs:268
 public static partial class StaticHolder553 {
@@ -4234,7 +4234,7 @@ public static partial class StringUtils {
         return long.TryParse(text.Substring(0, end), System.Globalization.NumberStyles.AllowLeadingSign, System.Globalization.CultureInfo.InvariantCulture, out long value) ? value : 0;
     }
 }
-// SubscriptionType   sites: MainWindow.2.xaml.cs:144
+// SubscriptionType   sites: MainWindow.MenuValidation.xaml.cs:144
 public enum SubscriptionType { Laundry }
 // SuperIcon   sites: InventoryService.TermSearch.cs:62, InventoryService.TermSearch.cs:101, InventoryService.TermSearch.cs:136
 public static partial class SuperIcon {
@@ -4318,9 +4318,9 @@ public static partial class TransactionType {
         public dynamic ToInt() => default;
     }
 }
-// TweakManager   sites: SendEmailDlg.6.xaml.cs:125
+// TweakManager   sites: SendEmailDlg.Send.xaml.cs:125
 public static partial class TweakManager {
-    public static long MAX_ZIPFILE_SIZE { get; set; }   // SendEmailDlg.6.xaml.cs:125
+    public static long MAX_ZIPFILE_SIZE { get; set; }   // SendEmailDlg.Send.xaml.cs:125
 }
 // TypeOfVoucher   sites: AccountInfoViewModel.cs:125
 public static partial class TypeOfVoucher {
@@ -4428,22 +4428,22 @@ public static partial class Utilities {
             public long ID => Dapper.SqlMapper.ExecuteScalar<long>(InvPlusDbHelper.Instance.connection, "select ID from defaults order by ID limit 1");
         }
     }
-    public static MessageBoxGroup MessageBox { get; set; } = new MessageBoxGroup();   // SalesEntry.4.xaml.cs:173, SalesEntry.4.xaml.cs:189, SalesEntry.4.xaml.cs:263
+    public static MessageBoxGroup MessageBox { get; set; } = new MessageBoxGroup();   // SalesEntry.SearchKeys.xaml.cs:173, SalesEntry.SearchKeys.xaml.cs:189, SalesEntry.SearchKeys.xaml.cs:263
     public partial class MessageBoxGroup {
         public void ShowError(dynamic p0, dynamic p1) { }
     }
     public static void SetListBoxSelectedItemByIndex(DevExpress.Xpf.Editors.ListBoxEdit lstAvailableFields, int arg1) { }   // FileTemplateDlg.xaml.cs:170, FileTemplateDlg.xaml.cs:182
 }
-// UtilityFunctions   sites: SendEmailDlg.3.xaml.cs:129, SendEmailDlg.3.xaml.cs:172, SendEmailDlg.3.xaml.cs:173
+// UtilityFunctions   sites: SendEmailDlg.DiagnosticsAndSizes.xaml.cs:129, SendEmailDlg.DiagnosticsAndSizes.xaml.cs:172, SendEmailDlg.DiagnosticsAndSizes.xaml.cs:173
 public static partial class UtilityFunctions {
     // the message of the exception and of its inner exceptions, one a line
-    public static string GetExtendedMessage(System.Exception ex) {   // SendEmailDlg.3.xaml.cs:129, SendEmailDlg.3.xaml.cs:378
+    public static string GetExtendedMessage(System.Exception ex) {   // SendEmailDlg.DiagnosticsAndSizes.xaml.cs:129, SendEmailDlg.DiagnosticsAndSizes.xaml.cs:378
         var text = new System.Text.StringBuilder();
         for (var e = ex; e != null; e = e.InnerException) text.AppendLine(e.Message);
         return text.ToString().TrimEnd();
     }
-    public static byte[] GetFileBytes(string fullName) => System.IO.File.ReadAllBytes(fullName);   // SendEmailDlg.3.xaml.cs:205, SendEmailDlg.3.xaml.cs:358
-    public static System.IO.FileInfo GetFileInfo(string f) => new System.IO.FileInfo(f);   // SendEmailDlg.3.xaml.cs:172, SendEmailDlg.3.xaml.cs:173, SendEmailDlg.3.xaml.cs:305
+    public static byte[] GetFileBytes(string fullName) => System.IO.File.ReadAllBytes(fullName);   // SendEmailDlg.DiagnosticsAndSizes.xaml.cs:205, SendEmailDlg.DiagnosticsAndSizes.xaml.cs:358
+    public static System.IO.FileInfo GetFileInfo(string f) => new System.IO.FileInfo(f);   // SendEmailDlg.DiagnosticsAndSizes.xaml.cs:172, SendEmailDlg.DiagnosticsAndSizes.xaml.cs:173, SendEmailDlg.DiagnosticsAndSizes.xaml.cs:305
 }
 // UtilityMessage   sites: MaterialOutRegister.xaml.cs:189, MaterialOutRegister.xaml.cs:227, MaterialOutRegister.xaml.cs:348
 public static partial class UtilityMessage {
@@ -4483,11 +4483,11 @@ public partial class V1Crypto {
     public static V1Crypto Instance { get; set; } = new V1Crypto();
     public object Encrypt(string jString) => default;   // VoucherViewModel.5.cs:35
 }
-// Validations   sites: Purchase.6.xaml.cs:50
+// Validations   sites: Purchase.ToolbarHandlers.xaml.cs:50
 public static partial class Validations {
-    public static string InvalidPermission { get; set; }   // Purchase.6.xaml.cs:50
+    public static string InvalidPermission { get; set; }   // Purchase.ToolbarHandlers.xaml.cs:50
 }
-// ValueLabel   sites: SalesEntry.14.xaml.cs:76
+// ValueLabel   sites: SalesEntry.Save.xaml.cs:76
 public enum ValueLabel { YES }
 // Variables   sites: RepositoryService.BranchesAndReports.cs:77, RepositoryService.BranchesAndReports.cs:177, RepositoryService.BranchesAndReports.cs:187
 public static partial class Variables {
@@ -4505,11 +4505,11 @@ public static partial class VarSession {
         public long ActiveTenantId { get; set; }
     }
 }
-// Verbiages   sites: Purchase.6.xaml.cs:50, Purchase.6.xaml.cs:214, Purchase.6.xaml.cs:214
+// Verbiages   sites: Purchase.ToolbarHandlers.xaml.cs:50, Purchase.ToolbarHandlers.xaml.cs:214, Purchase.ToolbarHandlers.xaml.cs:214
 public static partial class Verbiages {
-    public static string Calculated => ResourceText.Get("Verbiages.Calculated");   // Purchase.6.xaml.cs:214
-    public static string Discount => ResourceText.Get("Verbiages.Discount");   // Purchase.6.xaml.cs:214
-    public static string InvalidPermission => ResourceText.Get("Verbiages.InvalidPermission");   // Purchase.6.xaml.cs:50
+    public static string Calculated => ResourceText.Get("Verbiages.Calculated");   // Purchase.ToolbarHandlers.xaml.cs:214
+    public static string Discount => ResourceText.Get("Verbiages.Discount");   // Purchase.ToolbarHandlers.xaml.cs:214
+    public static string InvalidPermission => ResourceText.Get("Verbiages.InvalidPermission");   // Purchase.ToolbarHandlers.xaml.cs:50
 }
 // ViewHelper   sites: SalesItem.xaml.cs:160
 public static partial class ViewHelper {
@@ -4519,10 +4519,10 @@ public static partial class ViewHelper {
 public static partial class ViewModelBinder {
     public static void Bind(InventoryPlus.Views.Reports.MaterialMovementReport arg0, InventoryPlus.ViewModel.MaterialMovementViewModel viewModel2) { }   // MaterialMovementReport.xaml.cs:32
 }
-// ViewNav   sites: Purchase.8.xaml.cs:114
+// ViewNav   sites: Purchase.SaveLoadImport.xaml.cs:114
 // a dialog shown over the program's main window until it is closed
 public static partial class ViewNav {
-    public static void OpenDialog(InventoryPlus.Views.PurchaseImport dlg) {   // Purchase.8.xaml.cs:114
+    public static void OpenDialog(InventoryPlus.Views.PurchaseImport dlg) {   // Purchase.SaveLoadImport.xaml.cs:114
         dlg.Owner = System.Windows.Application.Current?.MainWindow;
         dlg.ShowDialog();
     }
@@ -4552,9 +4552,9 @@ public static partial class VoucherSource {
 public static partial class Where {
     public static string ShowCriteria(dynamic moreEqual, string arg1, dynamic dateTime, string iNVENTORY_DATE_FORMAT = default, string arg4 = default, string searchCriteria = default) => default;   // EstimationTransaction.xaml.cs:104, EstimationTransaction.xaml.cs:105, EstimationTransaction.xaml.cs:117
 }
-// WindowActivator   sites: MainWindow.3.cs:85
+// WindowActivator   sites: MainWindow.InitialLoading.cs:85
 public static partial class WindowActivator {
-    public static void Activate(InventoryPlus.MainWindow window) => window?.Activate();   // MainWindow.3.cs:85
+    public static void Activate(InventoryPlus.MainWindow window) => window?.Activate();   // MainWindow.InitialLoading.cs:85
 }
 // WindowManager   sites: GSTExtract.xaml.cs:70
 public static partial class WindowManager {

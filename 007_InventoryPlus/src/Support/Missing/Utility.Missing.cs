@@ -25,7 +25,7 @@ partial class Utility {
     public static bool CheckIfPasswordProtected(Business.Data.company company) => company != null && !string.IsNullOrEmpty(InvPlusDbHelper.Instance.SqlitePassword);   // MainViewModel.Properties.cs:445
     public bool CheckMembership(int membership) => default;   // SalesViewModel.20.cs:61, SalesViewModel.20.cs:74
     public bool CheckPharmaFlow() => default;   // PurchaseViewModel.3.cs:470
-    public static void CleanupGraphicsPaintObjects(InventoryPlus.Views.Sales.BatchStock batchStock) { }   // SalesEntry.9.xaml.cs:234
+    public static void CleanupGraphicsPaintObjects(InventoryPlus.Views.Sales.BatchStock batchStock) { }   // SalesEntry.DragDropAndDispose.xaml.cs:234
     public static long CommonCast<T0>(long workOrderNo) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:40, RepositoryService.WorkOrdersAndBrokerage.cs:48, RepositoryService.WorkOrdersAndBrokerage.cs:161
     public long CompanyId { get; set; }   // PurchaseViewModel.2.cs:33, PurchaseViewModel.2.cs:38, PurchaseViewModel.2.cs:104
     public dynamic CompanyID { get; set; }   // MainViewModel.5.cs:66, MainViewModel.5.cs:70
@@ -103,7 +103,7 @@ partial class Utility {
     public dynamic getCompanyHeader() => default;   // ReportBuilderDataSource.cs:39
     public static object[] GetCompanyOpenDate(Business.Data.company company) => default;   // MainViewModel.Properties.cs:471
     public string GetCreateHeadTables(Business.Data.Heads head, long groupRNo) => default;   // RepositoryService.EstimationsHeadsOrders.cs:137
-    public static System.Globalization.CultureInfo GetCultureInfo2(string languageCode) => System.Globalization.CultureInfo.GetCultureInfo(languageCode);   // MainWindow.5.xaml.cs:160
+    public static System.Globalization.CultureInfo GetCultureInfo2(string languageCode) => System.Globalization.CultureInfo.GetCultureInfo(languageCode);   // MainWindow.NewCompanyAndMenuClicks.xaml.cs:160
     // the symbol of a currency named by its ISO code (a region using it gives the symbol); other text is the symbol itself
     public string GetCurrencySymbol(string currency) {   // Dashboard.xaml.cs:179
         if (string.IsNullOrEmpty(currency)) return string.Empty;
@@ -118,7 +118,7 @@ partial class Utility {
     public dynamic GetDatabaseType(string connectionString) => default;   // MainViewModel.Properties.cs:453
     public dynamic GetDefaultSettingsKey(dynamic save_Options) => default;   // ReportConfigViewModel.cs:186
     // the entry page (EntryPage.xaml) of a plug-in's assembly; none without a plug-in
-    public static System.Uri GetEntryPagePlugIns(InventoryPlusPlugIn.IVisualPlugin plugin) =>   // MainWindow.5.xaml.cs:121
+    public static System.Uri GetEntryPagePlugIns(InventoryPlusPlugIn.IVisualPlugin plugin) =>   // MainWindow.NewCompanyAndMenuClicks.xaml.cs:121
         plugin == null ? null : new System.Uri("pack://application:,,,/" + plugin.GetType().Assembly.GetName().Name + ";component/EntryPage.xaml");
     // the exception in full (type, messages, stack), for the log
     public string GetExceptionDetails(System.Exception ex) => ex?.ToString();   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
@@ -127,7 +127,7 @@ partial class Utility {
     // a financial year's name: the years it starts and ends in, e.g. "2024-2025"
     public string GetFYName(System.DateTime fYStartDate, System.DateTime fYEndDate) => fYStartDate.Year + "-" + fYEndDate.Year;   // MainViewModel.cs:193, MainViewModel.cs:224, MainViewModel.cs:232
     public long GetHeadBranchId(Business.Data.Heads item) => default;   // FinancialYearWizard.xaml.cs:582, FinancialYearWizard.xaml.cs:1046
-    public System.Net.Http.HttpClient GetHttpClient() => new System.Net.Http.HttpClient();   // MainWindow.2.xaml.cs:282
+    public System.Net.Http.HttpClient GetHttpClient() => new System.Net.Http.HttpClient();   // MainWindow.MenuValidation.xaml.cs:282
     public System.Collections.Generic.List<Business.Data.Reports_Info> GetInvoices(int reportType) => Get_PrintReport_Info(reportType);   // EstimationViewModel.cs:395
     // the invoice print templates (report type 1)
     public System.Collections.Generic.List<Business.Data.Reports_Info> GetInvoiceTemplates(bool forceReload) => Get_PrintReport_Info(1);   // SalesViewModel.23.cs:52
@@ -140,8 +140,8 @@ partial class Utility {
     public string GetOpeningBalanceQuery(Business.Data.Heads heads, long ledgerID) => default;   // FinancialYearWizard.xaml.cs:802, FinancialYearWizard.xaml.cs:1221
     public static dynamic GetPermissionStatus(dynamic permissionStatus) => default;   // UCFinancialYear.xaml.cs:51, UCFinancialYear.xaml.cs:75, UCFinancialYear.xaml.cs:227
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetPrintChoices(int arg0) => default;   // InvoiceDetailsReport.xaml.cs:607, InvoiceDetailsReport.xaml.cs:608
-    public string GetPurchaseInvoiceLayoutString() => default;   // Purchase.5.xaml.cs:384
-    public string GetPurchaseReturnLayoutString() => default;   // Purchase.5.xaml.cs:395
+    public string GetPurchaseInvoiceLayoutString() => default;   // Purchase.ItemLookup.xaml.cs:384
+    public string GetPurchaseReturnLayoutString() => default;   // Purchase.ItemLookup.xaml.cs:395
     public static long GetReportID(Business.Data.ChoiceList selectedReport) => selectedReport?.ID ?? 0;   // VoucherViewModel.6.cs:75, VoucherViewModel.6.cs:77, VoucherViewModel.6.cs:147
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetReportNames(int reportType) => GetChoiceValues(reportType);   // ServiceReport.xaml.cs:60
     public System.Collections.Generic.List<Business.Data.Reports_Info> GetReports(int reportType) => Get_PrintReport_Info(reportType);   // PurchaseViewModel.cs:461
@@ -149,14 +149,14 @@ partial class Utility {
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetReportTemplates(int arg0) => default;   // GledgerReport.xaml.cs:131, GledgerReport.xaml.cs:133, GledgerReport.xaml.cs:135
     public string GetResource(string arg0) => default;   // SendEmailDlg.xaml.cs:84
     public string GetSelectedItemId(long selectedLocation) => default;   // WorkOrderManagement.xaml.cs:208, WorkOrderManagement.xaml.cs:371
-    public string GetSelectedLocationId(long selectedLocation) => default;   // Purchase.5.xaml.cs:340
+    public string GetSelectedLocationId(long selectedLocation) => default;   // Purchase.ItemLookup.xaml.cs:340
     public dynamic GetServerDate() => default;   // StockSummaryReport.xaml.cs:43, StockSummaryReport.xaml.cs:44
     public dynamic GetSqlDate(System.DateTime? estimation_date) => default;   // EstimationViewModel.cs:468, EstimationViewModel.cs:486, EstimationViewModel.cs:508
     public dynamic GetStockbookReportDynamicColumns(int arg0) => default;   // StockbookReport.xaml.cs:176
     // a value as text ("" for none), and a stored layout (UTF-8 bytes) as its text
     public static string GetString(string value) => value ?? string.Empty;   // RepositoryService.WorkOrdersAndBrokerage.cs:75
     public static string ToString(object value) => System.Convert.ToString(value);   // NotificationCustomer.xaml.cs:184, 209, 248, 261
-    public string GetString(byte[] content) => content == null ? string.Empty : System.Text.Encoding.UTF8.GetString(content);   // SalesEntry.2.xaml.cs:273, SalesEntry.2.xaml.cs:311
+    public string GetString(byte[] content) => content == null ? string.Empty : System.Text.Encoding.UTF8.GetString(content);   // SalesEntry.LayoutAndRoles.xaml.cs:273, SalesEntry.LayoutAndRoles.xaml.cs:311
     public static dynamic GetStringForPrinting(string remarks) => default;   // VoucherViewModel.6.cs:48, VoucherViewModel.6.cs:97, VoucherViewModel.6.cs:98
     public string GetStringLocation(long selectedLocation) => default;   // StockbookViewModel.cs:262
     public long GetTaxIdByTaxAmt(decimal? tAX_AMT) => default;   // PurchaseViewModel.2.cs:46
@@ -173,7 +173,7 @@ partial class Utility {
         return next;
     }   // DBSyncObject.Upload.cs:555
     public static string GetUserNameOrCodeById(string createdby) => default;   // MaterialMovementViewModel.cs:406, MaterialMovementViewModel.cs:446, MaterialMovementViewModel.cs:615
-    public static GetUserSettingsGroup GetUserSettings() => new GetUserSettingsGroup();   // MainWindow.5.xaml.cs:216, MainWindow.5.xaml.cs:219
+    public static GetUserSettingsGroup GetUserSettings() => new GetUserSettingsGroup();   // MainWindow.NewCompanyAndMenuClicks.xaml.cs:216, MainWindow.NewCompanyAndMenuClicks.xaml.cs:219
     public partial class GetUserSettingsGroup {
         public string ThemeName { get; set; }
     }
@@ -186,7 +186,7 @@ partial class Utility {
     }
     public dynamic GroupsColl { get; set; }   // ViewModelLocator.cs:555
     public dynamic HeadsColl { get; set; }   // ViewModelLocator.cs:556
-    public void InitializeSettings() { }   // MainWindow.6.xaml.cs:179
+    public void InitializeSettings() { }   // MainWindow.LoginAndYearSwitch.xaml.cs:179
     public NLog.Logger InventoryPlusLoggerService() => NLog.LogManager.GetLogger("InventoryPlus");   // MaterialMovementViewModel.cs:37
     public static InventoryPlusUtilityInstanceGroup InventoryPlusUtilityInstance { get; set; } = new InventoryPlusUtilityInstanceGroup();   // UCFinancialYear.xaml.cs:265, UCFinancialYear.xaml.cs:266
     public partial class InventoryPlusUtilityInstanceGroup {
@@ -195,7 +195,7 @@ partial class Utility {
     }
     public static bool IsBrandMode() => default;   // UCItemDetailsStockOB.xaml.cs:36
     public bool IsCompanyTransPresent(Business.Data.company company) => default;   // UCFinancialYear.xaml.cs:112
-    public bool IsDiagnosticsEnabled { get; set; }   // MainWindow.2.cs:239
+    public bool IsDiagnosticsEnabled { get; set; }   // MainWindow.StartupAndLogin.cs:239
     public bool IsEmptyString(object content) => string.IsNullOrEmpty(System.Convert.ToString(content));   // GSTExtract.xaml.cs:77
     public bool IsLocked(Business.Data.Stock_Register_Ledger arg0) => default;   // MaterialInRegister.xaml.cs:419
     public static bool IsPartyMode() => default;   // UCItemDetailsStockOB.xaml.cs:34
@@ -239,7 +239,7 @@ partial class Utility {
     public string RowId(long selectedLocation) => default;   // StockJournal.xaml.cs:199, StockJournal.xaml.cs:276
     public static dynamic Scrub(dynamic emailMailServer) => default;   // SettingsEmail.xaml.cs:63, SettingsEmail.xaml.cs:64, SettingsEmail.xaml.cs:65
     public static Business.Data.ChoiceList SelectedReportLayout { get; set; }   // Voucher.cs:562
-    public dynamic SerialNumber() => default;   // MainWindow.2.xaml.cs:274
+    public dynamic SerialNumber() => default;   // MainWindow.MenuValidation.xaml.cs:274
     public void ShowMessageBox(string arg0, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(arg0, string.Empty, oK, information);   // EstimationTransaction.xaml.cs:137
     public static System.Windows.MessageBoxResult ShowMessageBoxConfirmation(object strSaveRecord, object appName, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage warning) => System.Windows.MessageBox.Show(System.Convert.ToString(strSaveRecord), System.Convert.ToString(appName), yesNo, warning);   // CouponMasterDlg.xaml.cs:81, CouponMasterDlg.xaml.cs:222, CouponMasterDlg.xaml.cs:240
     public static void ShowMessageBoxError(object msgSecurityRestricted) => System.Windows.MessageBox.Show(System.Convert.ToString(msgSecurityRestricted), string.Empty, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Error);   // CouponMasterDlg.xaml.cs:105, CouponMasterDlg.xaml.cs:124, CouponMasterDlg.xaml.cs:131

@@ -5,7 +5,7 @@
 namespace InventoryPlus.Views {
 partial class SalesEntry {
 partial class dspLinqBundleItemsSourceGroup {
-    internal void Dispose() { }   // SalesEntry.9.xaml.cs:243
+    internal void Dispose() { }   // SalesEntry.DragDropAndDispose.xaml.cs:243
 }
 }
 }

@@ -5,7 +5,7 @@
 namespace InventoryPlus.Views {
 partial class SalesEntry {
 partial class dspLinqItemImageSourceGroup {
-    internal void Dispose() { }   // SalesEntry.9.xaml.cs:239
+    internal void Dispose() { }   // SalesEntry.DragDropAndDispose.xaml.cs:239
 }
 }
 }

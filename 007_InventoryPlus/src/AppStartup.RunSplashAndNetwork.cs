@@ -111,13 +111,12 @@ internal static partial class AppStartup
             // The render tier sits in the high word of RenderCapability.Tier, so shifting by 16
             // gives 0, 1 or 2. Below tier 2 the process switches to software rendering.
             int tier = RenderCapability.Tier >> 16;
-            int num = 2;
-            if (tier < num)
+            if (tier < 2)
             {
                 RenderOptions.ProcessRenderMode = RenderMode.SoftwareOnly;
                 // Lowers the default frame rate of every Timeline in the process to 31, which
                 // reduces CPU load while rendering in software.
-                FrameworkPropertyMetadata propertyMetadata = new FrameworkPropertyMetadata((object)31);
+                FrameworkPropertyMetadata propertyMetadata = new FrameworkPropertyMetadata(31);
                 Timeline.DesiredFrameRateProperty.OverrideMetadata(typeof(Timeline), propertyMetadata);
             }
         }
@@ -151,21 +150,21 @@ internal static partial class AppStartup
         NetworkStatus status;
         try
         {
-            bool flag1 = ServiceConnectionManager.Instance.repositoryHost != null;
-            bool flag2 = ServiceConnectionManager.Instance.repositoryClient != null;
-            if (flag1)
+            bool hasHost = ServiceConnectionManager.Instance.repositoryHost != null;
+            bool hasClient = ServiceConnectionManager.Instance.repositoryClient != null;
+            if (hasHost)
             {
                 CommunicationState state = ServiceConnectionManager.Instance.repositoryHost.State;
                 IList<InvPlusClientsInfo> pluginModuleInfos = LicenseManager.ClientList;
-                bool flag3;
+                bool hasActiveClients;
                 if (pluginModuleInfos != null)
-                    flag3 = pluginModuleInfos.Count(s => InventoryPlus.GeneralSettings.PropertySettings.IsClientInfoActive(s)) > 0;
+                    hasActiveClients = pluginModuleInfos.Count(s => InventoryPlus.GeneralSettings.PropertySettings.IsClientInfoActive(s)) > 0;
                 else
-                    flag3 = false;
+                    hasActiveClients = false;
                 switch (state)
                 {
                     case CommunicationState.Opened:
-                        status = flag3 ? NetworkStatus.Active : NetworkStatus.Idle;
+                        status = hasActiveClients ? NetworkStatus.Active : NetworkStatus.Idle;
                         break;
                     case CommunicationState.Faulted:
                         status = NetworkStatus.Faulted;
@@ -175,12 +174,12 @@ internal static partial class AppStartup
                         break;
                 }
             }
-            else if (flag2)
+            else if (hasClient)
             {
                 bool remoteServiceAvailable = RepositoryServiceRouter.Instance.IsRemoteServiceAvailable;
                 bool refreshRequested = RepositoryServiceRouter.Instance.IsRefreshRequested;
                 ServiceProxy<IRepositoryService> repositoryClient = ServiceConnectionManager.Instance.repositoryClient;
-                // Guards against the proxy being cleared after flag2 was read; a missing proxy is
+                // Guards against the proxy being cleared after hasClient was read; a missing proxy is
                 // treated as Closed.
                 CommunicationState clientState = repositoryClient != null ? repositoryClient.State : CommunicationState.Closed;
                 if (clientState == CommunicationState.Faulted)
@@ -214,54 +213,54 @@ internal static partial class AppStartup
             switch (status)
             {
                 case NetworkStatus.Active:
-                    NetworkStatusView view1 = new NetworkStatusView();
-                    view1.status = status;
-                    view1.shouldShowIndicator = true;
-                    view1.tooltipText = BuildTooltipText(true);
-                    view1.glyph = LoadStatusIcon("12_16x16", Brushes.Green);
+                    NetworkStatusView activeView = new NetworkStatusView();
+                    activeView.status = status;
+                    activeView.shouldShowIndicator = true;
+                    activeView.tooltipText = BuildTooltipText(true);
+                    activeView.glyph = LoadStatusIcon("12_16x16", Brushes.Green);
                     // Application.Current is dereferenced without a check; if it is null, the
                     // exception is caught and logged below and the indicator stays unchanged.
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view1.ApplyStatus));
+                    Application.Current.Dispatcher.BeginInvoke(new Action(activeView.ApplyStatus));
                     break;
                 case NetworkStatus.Idle:
-                    NetworkStatusView view2 = new NetworkStatusView();
-                    view2.status = status;
-                    view2.shouldShowIndicator = true;
-                    view2.tooltipText = BuildTooltipText(false);
-                    view2.glyph = LoadStatusIcon("reset_16x16", Brushes.Gray);
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view2.ApplyStatus));
+                    NetworkStatusView idleView = new NetworkStatusView();
+                    idleView.status = status;
+                    idleView.shouldShowIndicator = true;
+                    idleView.tooltipText = BuildTooltipText(false);
+                    idleView.glyph = LoadStatusIcon("reset_16x16", Brushes.Gray);
+                    Application.Current.Dispatcher.BeginInvoke(new Action(idleView.ApplyStatus));
                     break;
                 case NetworkStatus.Connected:
-                    NetworkStatusView view3 = new NetworkStatusView();
-                    view3.status = status;
-                    view3.shouldShowIndicator = true;
-                    view3.tooltipText = BuildClientStatus(NetworkStatus.Connected);
-                    view3.glyph = LoadStatusIcon("spreadsheet_check_16x16", Brushes.Orange);
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view3.ApplyStatus));
+                    NetworkStatusView connectedView = new NetworkStatusView();
+                    connectedView.status = status;
+                    connectedView.shouldShowIndicator = true;
+                    connectedView.tooltipText = BuildClientStatus(NetworkStatus.Connected);
+                    connectedView.glyph = LoadStatusIcon("spreadsheet_check_16x16", Brushes.Orange);
+                    Application.Current.Dispatcher.BeginInvoke(new Action(connectedView.ApplyStatus));
                     break;
                 case NetworkStatus.Degraded:
-                    NetworkStatusView view4 = new NetworkStatusView();
-                    view4.status = status;
-                    view4.shouldShowIndicator = true;
-                    view4.tooltipText = BuildClientStatus(NetworkStatus.Degraded);
-                    view4.glyph = LoadStatusIcon("stop_16x16", Brushes.Red);
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view4.ApplyStatus));
+                    NetworkStatusView degradedView = new NetworkStatusView();
+                    degradedView.status = status;
+                    degradedView.shouldShowIndicator = true;
+                    degradedView.tooltipText = BuildClientStatus(NetworkStatus.Degraded);
+                    degradedView.glyph = LoadStatusIcon("stop_16x16", Brushes.Red);
+                    Application.Current.Dispatcher.BeginInvoke(new Action(degradedView.ApplyStatus));
                     break;
                 case NetworkStatus.Faulted:
-                    NetworkStatusView view5 = new NetworkStatusView();
-                    view5.status = status;
-                    view5.shouldShowIndicator = true;
-                    view5.tooltipText = "Checking for active clients...";
-                    view5.glyph = LoadStatusIcon("warning_16x16", Brushes.Red);
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view5.ApplyStatus));
+                    NetworkStatusView faultedView = new NetworkStatusView();
+                    faultedView.status = status;
+                    faultedView.shouldShowIndicator = true;
+                    faultedView.tooltipText = "Checking for active clients...";
+                    faultedView.glyph = LoadStatusIcon("warning_16x16", Brushes.Red);
+                    Application.Current.Dispatcher.BeginInvoke(new Action(faultedView.ApplyStatus));
                     break;
                 default:
-                    NetworkStatusView view6 = new NetworkStatusView();
-                    view6.status = status;
-                    view6.tooltipText = "Checking network status...";
-                    view6.glyph = (ImageSource)null;
-                    view6.shouldShowIndicator = false;
-                    Application.Current.Dispatcher.BeginInvoke(new Action(view6.ApplyStatus));
+                    NetworkStatusView hiddenView = new NetworkStatusView();
+                    hiddenView.status = status;
+                    hiddenView.tooltipText = "Checking network status...";
+                    hiddenView.glyph = null;
+                    hiddenView.shouldShowIndicator = false;
+                    Application.Current.Dispatcher.BeginInvoke(new Action(hiddenView.ApplyStatus));
                     break;
             }
         }
@@ -305,23 +304,23 @@ internal static partial class AppStartup
                 clientCountText = "N/A";
 
             ServiceHost repositoryHost = ServiceConnectionManager.Instance.repositoryHost;
-            string text1 = null;
+            string addressText = null;
             if (repositoryHost != null && repositoryHost.BaseAddresses != null)
             {
                 // Only the first base address is shown, and only its path part, so host and port
                 // do not appear.
                 Uri uri = repositoryHost.BaseAddresses.FirstOrDefault();
                 if (uri != null)
-                    text1 = uri.AbsolutePath;
+                    addressText = uri.AbsolutePath;
             }
-            if (text1 == null)
-                text1 = "N/A";
+            if (addressText == null)
+                addressText = "N/A";
 
             // The host's communication state is what is displayed under the "Database Domain"
             // label.
-            string text4 = repositoryHost != null ? repositoryHost.State.ToString() : null;
-            if (text4 == null)
-                text4 = "N/A";
+            string domainText = repositoryHost != null ? repositoryHost.State.ToString() : null;
+            if (domainText == null)
+                domainText = "N/A";
 
             string serverStatusText = hasActiveClients ? ResourceTable.GetString(240102) : "Inactive";
             string[] parts = new string[8]
@@ -329,11 +328,11 @@ internal static partial class AppStartup
                 "Server Status: ",
                 serverStatusText,
                 "\nAddress: ",
-                text1,
+                addressText,
                 "\nPlugin Modules: ",
                 clientCountText,
                 "\nDatabase Domain: ",
-                text4
+                domainText
             };
             return string.Concat(parts);
         }
