@@ -139,7 +139,7 @@ namespace InventoryPlus.Tests
             Assert.Equal(Salt, vm.DiscountItemsColl.Single().Item_Id);
             vm.SelectedItem = vm.DiscountCouponColl.Single(c => c.dc_name == "SUMMER10");
             Assert.Equal(Rice, vm.DiscountItemsColl.Single().Item_Id);
-            // the sale's coupons (SalesViewModel.23.cs) looked up by code as ApplayCoupon does
+            // the sale's coupons (SalesViewModel.MasterData.cs) looked up by code as ApplayCoupon does
             var sale = ServiceFactory.BusinessData.GetBusinessMasterDataSetAsync(true).Result.Discount_Coupon;
             Assert.Equal(10, sale.Single(c => c.CouponCode == "SUMMER10").total_discount);
         }

@@ -149,7 +149,7 @@ internal static class EntryType
     public static EntryCode Credit => new EntryCode("C", 2);
 }
 
-/// <summary>A ledger entry side: the code stored in Sales_Ledger.EntryType ("D"/"C") and its number (SalesViewModel.2.cs:154
+/// <summary>A ledger entry side: the code stored in Sales_Ledger.EntryType ("D"/"C") and its number (SalesViewModel.PaymentButtonsAndEstimate.cs:154
 /// stores (long)EntryType.Debit in Come_from_area).</summary>
 internal readonly struct EntryCode
 {
@@ -323,7 +323,7 @@ internal static class Holder338
 
 internal static class Holder339
 {
-    // prints the bill on the printer (the direct print of a sale: one sheet a call, SalesViewModel.21.cs:52)
+    // prints the bill on the printer (the direct print of a sale: one sheet a call, SalesViewModel.PrintAndReset.cs:52)
     public static void aine(XtraReport report, string printerName) { report.Print(printerName); }
 }
 

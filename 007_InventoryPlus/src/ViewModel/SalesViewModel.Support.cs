@@ -3,7 +3,7 @@ using DevExpress.Mvvm;
 
 namespace InventoryPlus.ViewModel
 {
-    /// <summary>What the outlined helpers of SalesViewModel.21.cs need from the view model.</summary>
+    /// <summary>What the outlined helpers of SalesViewModel.PrintAndReset.cs need from the view model.</summary>
     public partial class SalesViewModel : BindableBase
     {
         /// <summary>Raises the change notice of the named property (for the helpers outside the class).</summary>
@@ -12,7 +12,7 @@ namespace InventoryPlus.ViewModel
             RaisePropertyChanged(propertyName);
         }
 
-        /// <summary>The dynamic call sites SalesViewModel.21.cs creates once and reuses.</summary>
+        /// <summary>The dynamic call sites SalesViewModel.PrintAndReset.cs creates once and reuses.</summary>
         private static class DynamicCallSites
         {
             public static CallSite<System.Action<CallSite, SalesViewModel, object, object>> AssignOwnerSite;

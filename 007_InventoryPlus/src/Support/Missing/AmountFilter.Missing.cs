@@ -5,7 +5,7 @@
 namespace InventoryPlus.ViewModel {
 partial class SalesViewModel {
 partial class AmountFilter {
-    public System.Func<Business.Data.Sales_Ledger, bool> MatchesRate { get; set; }   // SalesViewModel.13.cs:84
+    public System.Func<Business.Data.Sales_Ledger, bool> MatchesRate { get; set; }   // SalesViewModel.PrintMaster.cs:84
 }
 }
 }

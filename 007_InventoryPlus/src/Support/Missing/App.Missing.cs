@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.App   sites: 
 namespace InventoryPlus {
 partial class App {
-    internal static CurrentSessionGroup CurrentSession { get; set; } = new CurrentSessionGroup();   // SalesViewModel.17.cs:61, SalesViewModel.17.cs:86, SalesViewModel.17.cs:98
+    internal static CurrentSessionGroup CurrentSession { get; set; } = new CurrentSessionGroup();   // SalesViewModel.ShareInvoice.cs:61, SalesViewModel.ShareInvoice.cs:86, SalesViewModel.ShareInvoice.cs:98
     public partial class CurrentSessionGroup {
         public CompanyGroup Company { get; set; } = new CompanyGroup();
         public partial class CompanyGroup {

@@ -4,5 +4,5 @@
 // OWN:BranchKeyExtractor   sites: 
 partial class BranchKeyExtractor {
     // a name without the spaces around it
-    public static string Normalize(string name) => name?.Trim();   // PurchaseViewModel.8.cs:132, PurchaseViewModel.8.cs:139, PurchaseViewModel.8.cs:146
+    public static string Normalize(string name) => name?.Trim();   // PurchaseViewModel.Predicates.cs:132, PurchaseViewModel.Predicates.cs:139, PurchaseViewModel.Predicates.cs:146
 }

@@ -5,7 +5,7 @@
 namespace InventoryPlus.Service {
 partial class BusinessDataService {
     // the open company database, shared (the callers query it and leave it open)
-    public System.Data.IDbConnection Connection => InvPlusDbHelper.Instance.Connection;   // StockbookViewModel.6.cs:22, StockbookViewModel.6.cs:131, StockbookViewModel.6.cs:139
+    public System.Data.IDbConnection Connection => InvPlusDbHelper.Instance.Connection;   // StockbookViewModel.ExpiredStockAndEstimates.cs:22, StockbookViewModel.ExpiredStockAndEstimates.cs:131, StockbookViewModel.ExpiredStockAndEstimates.cs:139
     // a new, unopened connection to the company database, for the caller to open and dispose
     public System.Data.IDbConnection DBHelper() => InvPlusDbHelper.Instance.GetNewConnection();   // TradersViewModel.cs:416
     // the coupon cache's log texts
@@ -18,10 +18,10 @@ partial class BusinessDataService {
     public Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId) => default;   // RepositoryService.5.cs:78
     internal string InitCachedDiscountCoupon => ResourceText.Get("BusinessDataService.InitCachedDiscountCoupon");   // BusinessDataService.7.cs:97, BusinessDataService.7.cs:103
     // the company database's table prefix, put before the table names of the report queries
-    public void InsertTablePrefix() => TablePrefix = InvPlusDbHelper.Instance.TablePrefix;   // StockbookViewModel.6.cs:130
+    public void InsertTablePrefix() => TablePrefix = InvPlusDbHelper.Instance.TablePrefix;   // StockbookViewModel.ExpiredStockAndEstimates.cs:130
     // saves the coupon (an edit when isEdit) and its linked items through the repository; the coupon's id
     public int SaveDiscountCoupon(bool isEdit, string deleteQuery, Business.Data.Discount_Coupon selectedItem, string postExecutionQuery) =>   // DiscountViewModel.cs:269, DiscountViewModel.cs:358
         (int)RepositoryServiceRouter.Instance.SaveDiscountCoupon(isEdit, deleteQuery, selectedItem, postExecutionQuery);
-    public string TablePrefix { get; set; }   // StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:132
+    public string TablePrefix { get; set; }   // StockbookViewModel.ExpiredStockAndEstimates.cs:23, StockbookViewModel.ExpiredStockAndEstimates.cs:23, StockbookViewModel.ExpiredStockAndEstimates.cs:132
 }
 }

@@ -3,8 +3,8 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:CompanySettings   sites: 
 partial class CompanySettings {
-    public bool allow_minus_stock_in_sales { get; set; }   // SalesViewModel.6.cs:182
+    public bool allow_minus_stock_in_sales { get; set; }   // SalesViewModel.NewLineAndPricing.cs:182
     public bool EnableMultiLocation { get; set; }   // SalesEntry.6.xaml.cs:218
-    public dynamic Name { get; set; }   // SalesViewModel.13.cs:384
-    public dynamic TaxNumber { get; set; }   // SalesViewModel.13.cs:385
+    public dynamic Name { get; set; }   // SalesViewModel.PrintMaster.cs:384
+    public dynamic TaxNumber { get; set; }   // SalesViewModel.PrintMaster.cs:385
 }

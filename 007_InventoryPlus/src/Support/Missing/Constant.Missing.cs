@@ -6,8 +6,8 @@ namespace InventoryPlus {
 partial class LocalResources {
 partial class Constant {
     public static string AppMessageBoxScaption => ResourceText.Get("Constant.AppMessageBoxScaption");   // PriceInformationDlg.xaml.cs:89, PriceInformationDlg.xaml.cs:91
-    public static string FileBrowserFormatErrorWithExcelCsvMessage => ResourceText.Get("Constant.FileBrowserFormatErrorWithExcelCsvMessage");   // PurchaseViewModel.5.cs:23
-    public static string FileIcon => ResourceText.Get("Constant.FileIcon");   // PurchaseViewModel.5.cs:23
+    public static string FileBrowserFormatErrorWithExcelCsvMessage => ResourceText.Get("Constant.FileBrowserFormatErrorWithExcelCsvMessage");   // PurchaseViewModel.CsvImportAndBillRows.cs:23
+    public static string FileIcon => ResourceText.Get("Constant.FileIcon");   // PurchaseViewModel.CsvImportAndBillRows.cs:23
     public static string Item => ResourceText.Get("Constant.Item");   // SalesEntry.3.xaml.cs:55, SalesEntry.3.xaml.cs:56, SalesEntry.3.xaml.cs:57
     public static string NoAccessRight => ResourceText.Get("Constant.NoAccessRight");   // PriceInformationDlg.xaml.cs:81, PriceInformationDlg.xaml.cs:111
     public static string ProductName => ResourceText.Get("Constant.ProductName");   // SalesEntry.11.xaml.cs:221, SalesEntry.11.xaml.cs:244, SalesEntry.11.xaml.cs:256

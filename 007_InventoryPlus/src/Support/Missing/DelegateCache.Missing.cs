@@ -5,12 +5,12 @@
 namespace InventoryPlus.ViewModel {
 partial class StockbookViewModel {
 partial class DelegateCache {
-    public System.Action<Business.Data.InvoiceSummaryReport> InvoiceSummaryFlagAction { get; set; }   // StockbookViewModel.7.cs:271, StockbookViewModel.7.cs:274, StockbookViewModel.7.cs:280
-    public System.Action<Business.Data.InvoiceSummaryReport> InvoiceSummaryResetAction { get; set; }   // StockbookViewModel.7.cs:253, StockbookViewModel.7.cs:254, StockbookViewModel.7.cs:255
-    public System.Action<Business.Data.InvoiceSummaryReport> InvoiceSummaryRowAction { get; set; }   // StockbookViewModel.7.cs:265, StockbookViewModel.7.cs:266, StockbookViewModel.7.cs:267
-    public System.Action<Business.Data.InvoiceSummaryReport> InvoiceSummaryStatusAction { get; set; }   // StockbookViewModel.7.cs:284, StockbookViewModel.7.cs:286, StockbookViewModel.7.cs:296
-    public System.Action<Business.Data.InvoiceSummaryReport> InvoiceSummaryTotalAction { get; set; }   // StockbookViewModel.7.cs:259, StockbookViewModel.7.cs:260, StockbookViewModel.7.cs:261
-    public System.Func<Business.Data.Unit_type, string> UnitTypeDescriptionSelector { get; set; }   // StockbookViewModel.7.cs:198, StockbookViewModel.7.cs:199, StockbookViewModel.7.cs:203
+    public System.Action<Business.Data.InvoiceSummaryReport> InvoiceSummaryFlagAction { get; set; }   // StockbookViewModel.DelegatesAndUomMatchers.cs:271, StockbookViewModel.DelegatesAndUomMatchers.cs:274, StockbookViewModel.DelegatesAndUomMatchers.cs:280
+    public System.Action<Business.Data.InvoiceSummaryReport> InvoiceSummaryResetAction { get; set; }   // StockbookViewModel.DelegatesAndUomMatchers.cs:253, StockbookViewModel.DelegatesAndUomMatchers.cs:254, StockbookViewModel.DelegatesAndUomMatchers.cs:255
+    public System.Action<Business.Data.InvoiceSummaryReport> InvoiceSummaryRowAction { get; set; }   // StockbookViewModel.DelegatesAndUomMatchers.cs:265, StockbookViewModel.DelegatesAndUomMatchers.cs:266, StockbookViewModel.DelegatesAndUomMatchers.cs:267
+    public System.Action<Business.Data.InvoiceSummaryReport> InvoiceSummaryStatusAction { get; set; }   // StockbookViewModel.DelegatesAndUomMatchers.cs:284, StockbookViewModel.DelegatesAndUomMatchers.cs:286, StockbookViewModel.DelegatesAndUomMatchers.cs:296
+    public System.Action<Business.Data.InvoiceSummaryReport> InvoiceSummaryTotalAction { get; set; }   // StockbookViewModel.DelegatesAndUomMatchers.cs:259, StockbookViewModel.DelegatesAndUomMatchers.cs:260, StockbookViewModel.DelegatesAndUomMatchers.cs:261
+    public System.Func<Business.Data.Unit_type, string> UnitTypeDescriptionSelector { get; set; }   // StockbookViewModel.DelegatesAndUomMatchers.cs:198, StockbookViewModel.DelegatesAndUomMatchers.cs:199, StockbookViewModel.DelegatesAndUomMatchers.cs:203
 }
 }
 }

@@ -21,7 +21,7 @@ partial class DxPreview {
     internal bool ShowPreviewActivePage { get; set; }   // WorkOrderViewModel.cs:736
     internal void ShowPreviewDialog() { }   // SalesbyCashier.xaml.cs:222
     internal bool ShowPrintStatusDialog { get; set; }   // StockMonthlyReport.xaml.cs:159
-    internal bool Value { get; set; }   // VoucherViewModel.6.cs:167
+    internal bool Value { get; set; }   // VoucherViewModel.Print.cs:167
     internal bool Visible { get; set; }   // BrokerageReport.xaml.cs:163
 }
 }

@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Library.EmailUtility   sites: 
 namespace InventoryPlus.Library {
 partial class EmailUtility {
-    internal static dynamic GetUnhandledExceptionLogDetails(System.Exception ex) => default;   // SalesViewModel.16.cs:225
+    internal static dynamic GetUnhandledExceptionLogDetails(System.Exception ex) => default;   // SalesViewModel.FiltersAndPrintState.cs:225
 }
 }

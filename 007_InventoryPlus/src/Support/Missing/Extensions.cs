@@ -10,7 +10,7 @@ internal static partial class MissingExtensions {
         return attr?.Description ?? value.ToString();
     }
     public static string GetDisplayText(this System.Enum value) => GetDescriptionOrValue(value);   // WorkOrderViewModel.cs:273
-    // a text builder starting with the text (MainViewModel.2.cs:202)
+    // a text builder starting with the text (MainViewModel.RegistrationAndBackup.cs:202)
     public static System.Text.StringBuilder Sb(this string value) => new System.Text.StringBuilder(value);
     // a text, or the given default where it is empty (CallSiteHolder.2.cs:320)
     public static string DefaultIfEmpty(this string value, string defaultValue) => string.IsNullOrEmpty(value) ? defaultValue : value;
@@ -26,23 +26,23 @@ internal static partial class MissingExtensions {
         foreach (T item in value) { run.Add(item); if (run.Count == size) { yield return run; run = new System.Collections.Generic.List<T>(size); } }
         if (run.Count > 0) yield return run;
     }
-    public static void Clear(this string value) { }   // SalesViewModel.8.cs:139
+    public static void Clear(this string value) { }   // SalesViewModel.FindSale.cs:139
     // whether the theme map names the theme (as key or as value)   LoginWindow.xaml.cs:284
     public static bool Contains(this System.Collections.Generic.Dictionary<string, string> value, string selectedTheme) => value != null && selectedTheme != null && (value.ContainsKey(selectedTheme) || value.ContainsValue(selectedTheme));
-    public static decimal ConvertStringToDecimal_Type(this decimal? value) => value ?? 0m;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
-    public static decimal ConvertStringToDecimal_Type(this long value) => value;   // StockbookViewModel.2.cs:124, StockbookViewModel.2.cs:154, StockbookViewModel.2.cs:185
+    public static decimal ConvertStringToDecimal_Type(this decimal? value) => value ?? 0m;   // StockbookViewModel.ItemWiseStock.cs:124, StockbookViewModel.ItemWiseStock.cs:154, StockbookViewModel.ItemWiseStock.cs:185
+    public static decimal ConvertStringToDecimal_Type(this long value) => value;   // StockbookViewModel.ItemWiseStock.cs:124, StockbookViewModel.ItemWiseStock.cs:154, StockbookViewModel.ItemWiseStock.cs:185
     public static string ConvertToString(this System.Text.StringBuilder value) => value?.ToString() ?? string.Empty;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
     public static int Count(this long value) => default;   // RepositoryService.2.cs:295
-    public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.3.cs:57, SalesViewModel.3.cs:134, SalesViewModel.3.cs:178
+    public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.FromEstimateOrWorkOrder.cs:57, SalesViewModel.FromEstimateOrWorkOrder.cs:134, SalesViewModel.FromEstimateOrWorkOrder.cs:178
     public static void DebugThis(this NLog.Logger value, string arg0) => value.Debug(arg0);   // AppStartup.3.cs:139, AppStartup.3.cs:149, AppStartup.3.cs:150
     public static string Description(this Business.Data.Constants.SyncModule value) => GetDescriptionOrValue(value);   // LocationsViewModel.cs:455
-    public static string DescriptiveName(this Business.Data.Constants.BrokerageType value) => GetDescriptionOrValue(value);   // SalesViewModel.20.cs:46
+    public static string DescriptiveName(this Business.Data.Constants.BrokerageType value) => GetDescriptionOrValue(value);   // SalesViewModel.OnLoad.cs:46
     // drops the loaded rates
     public static void Dispose(this System.Collections.Generic.List<Business.Data.Item_rates> value) => value.Clear();   // ViewModelFactory.cs:350
     // the value's text equals the other's, letter case aside   SalesEntry.xaml.cs:69, SalesEntry.xaml.cs:71
     public static bool EqualsEx(this object value, object item) => string.Equals(value?.ToString(), item?.ToString(), System.StringComparison.OrdinalIgnoreCase);
     public static void ErrorThis(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // AppStartup.3.cs:115, AppStartup.3.cs:127, AppStartup.3.cs:157
-    public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.2.cs:154, PurchaseViewModel.2.cs:155
+    public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.LoadAndClear.cs:154, PurchaseViewModel.LoadAndClear.cs:155
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> FilterCustomFields(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // EstimationViewModel.cs:616, EstimationViewModel.cs:618
     // the company header (company_Info row) of the open company
     public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => RepositoryServiceRouter.Instance.GetCompanyHeader("select * from company_Info");   // Utility.2.cs:175
@@ -63,7 +63,7 @@ internal static partial class MissingExtensions {
     // the id of the security question chosen at this list position (the question lists are numbered from 1), as the
     // user record keeps it
     public static object GetIndex(this int value) => (value + 1).ToString();   // UsersForgetPassword.xaml.cs:99, UsersForgetPassword.xaml.cs:100, UsersForgetPassword.xaml.cs:107
-    public static Business.Data.Purchase_invoice GetItemAt(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> value, int selectedIndex) => default;   // PurchaseViewModel.3.cs:317
+    public static Business.Data.Purchase_invoice GetItemAt(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Purchase_invoice> value, int selectedIndex) => default;   // PurchaseViewModel.LineItemAndSave.cs:317
     public static dynamic GetItemSearchFieldValue(this Business.Data.Items value, Business.Data.Constants.ItemSearchField fieldValue) => default;   // InventoryService.2.cs:183, InventoryService.2.cs:199, InventoryService.2.cs:200
     public static object GetLoyaltyBalance(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:44, LoyaltyRedeem.xaml.cs:67
     public static dynamic GetLoyaltyRedeemAmount(this Business.Data.Sales_header value) => default;   // LoyaltyRedeem.xaml.cs:67, LoyaltyRedeem.xaml.cs:76
@@ -73,14 +73,14 @@ internal static partial class MissingExtensions {
     public static string GetString(this string value) => value ?? string.Empty;   // UsersForgetPassword.xaml.cs:41, UsersForgetPassword.xaml.cs:45, UsersForgetPassword.xaml.cs:45
     // the text trimmed ("" for none)
     public static string GetTrimmedIfNoString(this string value) => value?.Trim() ?? string.Empty;   // Purchase.9.xaml.cs:64
-    public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.17.cs:139
-    public static dynamic GetValueOrDefault(this string value, dynamic today = default) => default;   // GeneralLedgerViewModel.3.cs:23, SalesViewModel.11.cs:81, SalesViewModel.11.cs:83
+    public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.ShareInvoice.cs:139
+    public static dynamic GetValueOrDefault(this string value, dynamic today = default) => default;   // GeneralLedgerViewModel.BrokerLedgerRows.cs:23, SalesViewModel.AddressCheckAndPrintCopies.cs:81, SalesViewModel.AddressCheckAndPrintCopies.cs:83
     public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // MasterDataService.5.cs:55, MasterDataService.5.cs:87, MasterDataService.5.cs:116
     public static bool IsCash(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:73
     // a value is still required: the text is empty
     public static bool IsRequired(this string value) => string.IsNullOrWhiteSpace(value);   // SettingsViewModel.cs:336, SettingsViewModel.cs:350, SettingsViewModel.cs:361
     // the amount rounded to the configured number of decimals
-    public static decimal? IsRounding(this decimal value, dynamic decimals) => System.Math.Round(value, (int)System.Convert.ToInt32(decimals));   // GeneralLedgerViewModel.3.cs:93
+    public static decimal? IsRounding(this decimal value, dynamic decimals) => System.Math.Round(value, (int)System.Convert.ToInt32(decimals));   // GeneralLedgerViewModel.BrokerLedgerRows.cs:93
     public static dynamic LanguageString(this long value) => default;   // PurchaseItem.xaml.cs:120
     public static void LoadLayoutFromStream(this DevExpress.XtraReports.UI.XtraReport value, System.IO.Stream stream) => StaticHolder356.LoadLayout(value, stream);   // ServiceReport.xaml.cs:309
     public static dynamic QueryParser(this string value, string arg0) => default;   // MaterialMovementViewModel.cs:863
@@ -97,8 +97,8 @@ internal static partial class MissingExtensions {
     public static string ToDbField(this string value) => value?.Replace("'", "''");   // WorkOrderViewModel.cs:660, WorkOrderViewModel.cs:702, WorkOrderViewModel.cs:706
     public static System.Collections.Generic.List<dynamic> ToList(this Business.Data.Item_Bundle value) => default;   // PurchaseOrderAutoGenerate.xaml.cs:550
     public static System.Collections.Generic.List<dynamic> ToList(this long value) => default;   // RepositoryService.2.cs:262
-    public static dynamic ToList<T0>(this System.Collections.Generic.IEnumerable<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.9.cs:47, SalesViewModel.9.cs:74
-    public static System.Collections.Generic.List<Business.Data.Sales_invoice> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.8.cs:244
+    public static dynamic ToList<T0>(this System.Collections.Generic.IEnumerable<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.Search.cs:47, SalesViewModel.Search.cs:74
+    public static System.Collections.Generic.List<Business.Data.Sales_invoice> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.FindSale.cs:244
     public static System.Collections.Generic.List<Business.Data.Stock_register> ToList<T0>(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Stock_Register_Ledger> value) => default;   // StockJournalViewModel.cs:211, StockJournalViewModel.cs:231, StockJournalViewModel.cs:301
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> ToListCustomFieldMaster(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // StockJournalViewModel.cs:150, StockJournalViewModel.cs:151
     // the query in SQLite's words on a SQLite company (T-SQL's @@IDENTITY is last_insert_rowid()), else as it is

@@ -5,7 +5,7 @@
 namespace InventoryPlus.ViewModel {
 partial class GeneralLedgerViewModel {
     internal System.Data.IDbConnection CompanyDetails { get; set; }   // GSTExtract.xaml.cs:62
-    internal loggerGroup logger { get; set; } = new loggerGroup();   // GeneralLedgerViewModel.5.cs:212
+    internal loggerGroup logger { get; set; } = new loggerGroup();   // GeneralLedgerViewModel.GstExtract.cs:212
     public partial class loggerGroup {
         public void Error(System.Exception p0) { }
     }

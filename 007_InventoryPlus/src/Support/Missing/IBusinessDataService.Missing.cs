@@ -4,14 +4,14 @@
 // OWN:InventoryPlus.Service.IBusinessDataService   sites: 
 namespace InventoryPlus.Service {
 partial interface IBusinessDataService {
-    System.Data.IDbConnection Connection { get; }   // StockbookViewModel.6.cs:22, StockbookViewModel.6.cs:131, StockbookViewModel.6.cs:139
+    System.Data.IDbConnection Connection { get; }   // StockbookViewModel.ExpiredStockAndEstimates.cs:22, StockbookViewModel.ExpiredStockAndEstimates.cs:131, StockbookViewModel.ExpiredStockAndEstimates.cs:139
     System.Data.IDbConnection DBHelper();   // TradersViewModel.cs:416
     long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor);   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
     System.Collections.Generic.List<Business.Data.Discount_Items> GetDiscount_Items(string condition);   // DiscountViewModel.cs:103
     string GetLastCreatedBrokerCode();   // BrokerageViewModel.cs:180
     Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId);   // RepositoryService.5.cs:78
-    void InsertTablePrefix();   // StockbookViewModel.6.cs:130
+    void InsertTablePrefix();   // StockbookViewModel.ExpiredStockAndEstimates.cs:130
     int SaveDiscountCoupon(bool isEdit, string deleteQuery, Business.Data.Discount_Coupon selectedItem, string postExecutionQuery);   // DiscountViewModel.cs:269, DiscountViewModel.cs:358
-    string TablePrefix { get; set; }   // StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:23, StockbookViewModel.6.cs:132
+    string TablePrefix { get; set; }   // StockbookViewModel.ExpiredStockAndEstimates.cs:23, StockbookViewModel.ExpiredStockAndEstimates.cs:23, StockbookViewModel.ExpiredStockAndEstimates.cs:132
 }
 }

@@ -6,21 +6,21 @@ namespace InventoryPlus.Service {
 partial interface IInventoryService {
     dynamic CreateStockRegisterLedger();   // MaterialInRegister.xaml.cs:212
     Business.Data.cashbook GetAccountOB(long accountId, System.DateTime fromDate);   // CallSiteHolder.2.cs:44
-    dynamic GetAverageItemTransactions(long item_id, long arg1, bool is_tax_inclusive, int arg3, int arg4, dynamic arg5, dynamic supplier_date);   // PurchaseViewModel.3.cs:75
+    dynamic GetAverageItemTransactions(long item_id, long arg1, bool is_tax_inclusive, int arg3, int arg4, dynamic arg5, dynamic supplier_date);   // PurchaseViewModel.LineItemAndSave.cs:75
     System.Collections.Generic.List<dynamic> GetBranches();   // CallSiteHolder.2.cs:206, CallSiteHolder.2.cs:214, CallSiteHolder.2.cs:254
-    Business.Data.Items GetItem(object loginCredentials, long id);   // StockbookViewModel.5.cs:87
-    dynamic GetItemBrandById(long brand);   // PurchaseViewModel.5.cs:149
-    dynamic GetItemCategoryById(string category);   // PurchaseViewModel.5.cs:148
-    dynamic GetItemStockAll(Business.Data.Items tempItem);   // StockbookViewModel.6.cs:32
-    string GetPackingInfo(Business.Data.Sales_header selectedSalesHeader);   // SalesViewModel.12.cs:186
-    Business.Data.Purchase_header GetPurchaseInvoiceHeader(System.DateTime? tdate, int voc_type, long veh_no);   // PurchaseViewModel.3.cs:441
-    Business.Data.Purchase_header GetPurchaseInvoiceHeaderAdditional(long arg0);   // PurchaseViewModel.3.cs:418
+    Business.Data.Items GetItem(object loginCredentials, long id);   // StockbookViewModel.StockSummary.cs:87
+    dynamic GetItemBrandById(long brand);   // PurchaseViewModel.CsvImportAndBillRows.cs:149
+    dynamic GetItemCategoryById(string category);   // PurchaseViewModel.CsvImportAndBillRows.cs:148
+    dynamic GetItemStockAll(Business.Data.Items tempItem);   // StockbookViewModel.ExpiredStockAndEstimates.cs:32
+    string GetPackingInfo(Business.Data.Sales_header selectedSalesHeader);   // SalesViewModel.BillPrintRows.cs:186
+    Business.Data.Purchase_header GetPurchaseInvoiceHeader(System.DateTime? tdate, int voc_type, long veh_no);   // PurchaseViewModel.LineItemAndSave.cs:441
+    Business.Data.Purchase_header GetPurchaseInvoiceHeaderAdditional(long arg0);   // PurchaseViewModel.LineItemAndSave.cs:418
     System.DateTime GetServerDate();   // StockbookReport.xaml.cs:56
     System.Collections.Generic.List<dynamic> GetStock_register_header(dynamic arg0, int arg1 = default, int arg2 = default);   // MaterialMovementViewModel.cs:261, MaterialMovementViewModel.cs:264, MaterialMovementViewModel.cs:286
     dynamic GetStock_Register_Ledger(dynamic arg0, bool arg1, dynamic locationId);   // MaterialMovementViewModel.cs:264, MaterialMovementViewModel.cs:289
-    dynamic GetUnitRow(long arg0);   // PurchaseViewModel.3.cs:53
-    bool IsAccountLocked(System.DateTime? voc_date);   // PurchaseViewModel.3.cs:392
-    int RecordCount(dynamic arg0);   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:284, PurchaseViewModel.3.cs:369
+    dynamic GetUnitRow(long arg0);   // PurchaseViewModel.LineItemAndSave.cs:53
+    bool IsAccountLocked(System.DateTime? voc_date);   // PurchaseViewModel.LineItemAndSave.cs:392
+    int RecordCount(dynamic arg0);   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:284, PurchaseViewModel.LineItemAndSave.cs:369
     void SaveLayoutInfo(Business.Data.Layout_Info layoutInfo, bool arg1 = default);   // Utility.3.cs:308, Utility.3.cs:319
 }
 }

@@ -5,7 +5,7 @@
 namespace InventoryPlus.Service {
 partial interface IMasterDataService {
     System.Collections.Generic.List<dynamic> GetBranch();   // ItemsImport.xaml.cs:306
-    Business.Data.Heads GetTempHead();   // SalesViewModel.12.cs:27
+    Business.Data.Heads GetTempHead();   // SalesViewModel.BillPrintRows.cs:27
     dynamic GetTransactionTitle(dynamic broker);   // TradersViewModel.cs:158
     System.Collections.Generic.List<dynamic> GetWorkOrder_Settings();   // MaterialMovementViewModel.cs:224
     System.Collections.Generic.IEnumerable<string> JobWork_PurchaseOrder { get; set; }   // SettingsViewModel.cs:440
@@ -17,6 +17,6 @@ partial interface IMasterDataService {
     System.Collections.Generic.IEnumerable<string> PurchaseReturn_ServiceBooking { get; set; }   // SettingsViewModel.cs:442
     System.Collections.Generic.IEnumerable<string> SalesReturn_ServiceBooking { get; set; }   // SettingsViewModel.cs:441
     System.Collections.Generic.IEnumerable<string> SalesReturn_WorkOrder { get; set; }   // SettingsViewModel.cs:445
-    Business.Data.General_Ledger UpdateBalance(Business.Data.General_Ledger updateBalance);   // SalesViewModel.12.cs:45
+    Business.Data.General_Ledger UpdateBalance(Business.Data.General_Ledger updateBalance);   // SalesViewModel.BillPrintRows.cs:45
 }
 }

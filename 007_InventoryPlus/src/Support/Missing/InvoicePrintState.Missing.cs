@@ -5,7 +5,7 @@
 namespace InventoryPlus.ViewModel {
 partial class SalesViewModel {
 partial class InvoicePrintState {
-    public System.Threading.ThreadStart PrintByPaperType { get; set; }   // SalesViewModel.21.cs:104
+    public System.Threading.ThreadStart PrintByPaperType { get; set; }   // SalesViewModel.PrintAndReset.cs:104
 }
 }
 }

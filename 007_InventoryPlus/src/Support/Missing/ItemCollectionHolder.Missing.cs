@@ -5,7 +5,7 @@
 namespace InventoryPlus.ViewModel {
 partial class PurchaseViewModel {
 partial class ItemCollectionHolder {
-    public System.Collections.Generic.List<Business.Data.Items> itemColl { get; set; }   // PurchaseViewModel.8.cs:38
+    public System.Collections.Generic.List<Business.Data.Items> itemColl { get; set; }   // PurchaseViewModel.Predicates.cs:38
 }
 }
 }

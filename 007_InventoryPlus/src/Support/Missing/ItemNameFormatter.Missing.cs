@@ -4,5 +4,5 @@
 // OWN:ItemNameFormatter   sites: 
 partial class ItemNameFormatter {
     // the item's name
-    public static string GetName(Business.Data.Items i) => i?.ItemName;   // InventoryService.5.cs:104, PurchaseViewModel.8.cs:132
+    public static string GetName(Business.Data.Items i) => i?.ItemName;   // InventoryService.5.cs:104, PurchaseViewModel.Predicates.cs:132
 }

@@ -3,5 +3,5 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:ItemPartReader   sites: 
 partial class ItemPartReader {
-    public static long GetUnitTypeId(Business.Data.Items selectedItem) => default;   // PurchaseViewModel.8.cs:173
+    public static long GetUnitTypeId(Business.Data.Items selectedItem) => default;   // PurchaseViewModel.Predicates.cs:173
 }

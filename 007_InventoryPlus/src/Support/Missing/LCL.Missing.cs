@@ -5,7 +5,7 @@
 namespace InventoryPlus {
 partial class LocalResources {
 partial class LCL {
-    public static string TransactionNotLocated => ResourceText.Get("LCL.TransactionNotLocated");   // StockbookViewModel.8.cs:49
+    public static string TransactionNotLocated => ResourceText.Get("LCL.TransactionNotLocated");   // StockbookViewModel.LedgerHelpers.cs:49
 }
 }
 }

@@ -5,7 +5,7 @@
 namespace InventoryPlus.ViewModel {
 partial class SalesViewModel {
 partial class LedgerItemFilter {
-    public Business.Data.Sales_Ledger Item { get; set; }   // SalesViewModel.16.cs:32
+    public Business.Data.Sales_Ledger Item { get; set; }   // SalesViewModel.FiltersAndPrintState.cs:32
 }
 }
 }

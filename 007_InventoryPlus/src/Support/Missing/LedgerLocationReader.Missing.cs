@@ -3,5 +3,5 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:LedgerLocationReader   sites: 
 partial class LedgerLocationReader {
-    public static int GetLocationId(Business.Data.Sales_Ledger s) => default;   // StockbookViewModel.7.cs:337
+    public static int GetLocationId(Business.Data.Sales_Ledger s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:337
 }

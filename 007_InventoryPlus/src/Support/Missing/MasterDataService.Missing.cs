@@ -14,7 +14,7 @@ partial class MasterDataService {
     public async System.Threading.Tasks.Task<System.Collections.Generic.List<Business.Data.Reports_Info>> GetReportsInfoAsync(bool forceReload = false) => (await GetMasterDataSetAsync(forceReload)).Reports_Info;   // implements IMasterDataService
     public async System.Threading.Tasks.Task<Business.Data.SMS_Settings> GetSMSSettingsAsync(bool forceReload = false) => (await GetMasterDataSetAsync(forceReload)).SMS_Settings;   // implements IMasterDataService
     public System.Collections.Generic.List<dynamic> GetBranch() => default;   // ItemsImport.xaml.cs:306
-    public Business.Data.Heads GetTempHead() => default;   // SalesViewModel.12.cs:27
+    public Business.Data.Heads GetTempHead() => default;   // SalesViewModel.BillPrintRows.cs:27
     public dynamic GetTransactionTitle(dynamic broker) => default;   // TradersViewModel.cs:158
     public System.Collections.Generic.List<dynamic> GetWorkOrder_Settings() => default;   // MaterialMovementViewModel.cs:224
     public System.Collections.Generic.IEnumerable<string> JobWork_PurchaseOrder { get; set; }   // SettingsViewModel.cs:440
@@ -26,6 +26,6 @@ partial class MasterDataService {
     public System.Collections.Generic.IEnumerable<string> PurchaseReturn_ServiceBooking { get; set; }   // SettingsViewModel.cs:442
     public System.Collections.Generic.IEnumerable<string> SalesReturn_ServiceBooking { get; set; }   // SettingsViewModel.cs:441
     public System.Collections.Generic.IEnumerable<string> SalesReturn_WorkOrder { get; set; }   // SettingsViewModel.cs:445
-    public Business.Data.General_Ledger UpdateBalance(Business.Data.General_Ledger updateBalance) => default;   // SalesViewModel.12.cs:45
+    public Business.Data.General_Ledger UpdateBalance(Business.Data.General_Ledger updateBalance) => default;   // SalesViewModel.BillPrintRows.cs:45
 }
 }

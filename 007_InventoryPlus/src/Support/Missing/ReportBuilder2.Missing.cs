@@ -5,10 +5,10 @@
 namespace InventoryPlus.ViewModel {
 partial class MainViewModel {
 partial class ReportBuilder2 {
-    public string dateString { get; set; }   // MainViewModel.4.cs:106, MainViewModel.8.cs:60, MainViewModel.8.cs:68
-    public System.DateTime loginDate { get; set; }   // MainViewModel.4.cs:106, MainViewModel.4.cs:106, MainViewModel.4.cs:117
-    public BackupRefreshContext Parent { get; set; }   // MainViewModel.4.cs:36, MainViewModel.8.cs:46
-    public System.Text.StringBuilder query { get; set; }   // MainViewModel.4.cs:41, MainViewModel.8.cs:65, MainViewModel.8.cs:67
+    public string dateString { get; set; }   // MainViewModel.DashboardReaders.cs:106, MainViewModel.DashboardSummaries.cs:60, MainViewModel.DashboardSummaries.cs:68
+    public System.DateTime loginDate { get; set; }   // MainViewModel.DashboardReaders.cs:106, MainViewModel.DashboardReaders.cs:106, MainViewModel.DashboardReaders.cs:117
+    public BackupRefreshContext Parent { get; set; }   // MainViewModel.DashboardReaders.cs:36, MainViewModel.DashboardSummaries.cs:46
+    public System.Text.StringBuilder query { get; set; }   // MainViewModel.DashboardReaders.cs:41, MainViewModel.DashboardSummaries.cs:65, MainViewModel.DashboardSummaries.cs:67
 }
 }
 }

@@ -13,7 +13,7 @@ partial class SalesViewModel {
     }
     internal object AmountBeforeTax { get; set; }   // SalesViewModel.cs:377, SalesViewModel.cs:383
     // loads the bill layout into BillReport through LoadReportStateMachine (the cached report unless a reload is asked for)
-    internal System.Threading.Tasks.Task BuildReportLayoutAsyc(bool needReload) {   // SalesViewModel.21.cs:31, UCDefaultsSettings.xaml.cs:150, SalesDetails.xaml.cs:405
+    internal System.Threading.Tasks.Task BuildReportLayoutAsyc(bool needReload) {   // SalesViewModel.PrintAndReset.cs:31, UCDefaultsSettings.xaml.cs:150, SalesDetails.xaml.cs:405
         var stateMachine = new LoadReportStateMachine { Builder = System.Runtime.CompilerServices.AsyncTaskMethodBuilder.Create(), State = -1, needReload = needReload, ViewModel = this };
         stateMachine.Builder.Start(ref stateMachine);
         return stateMachine.Builder.Task;
@@ -24,7 +24,7 @@ partial class SalesViewModel {
     // quantity, item_rate, discount_per with discount_amount per unit). Written for CalcualteTotalAmount:
     // Sub_total and total_amount (quantity x rate), Discount_value (discount per unit, Unit the quantity), Amount and
     // ItemAmount (after discount), Tax_amount and NetAmount (with tax), rounded to the company's decimals.
-    internal void CalculateItemAmount(Business.Data.Sales_Ledger s) {   // SalesViewModel.14.cs:68, SalesViewModel.14.cs:128, SalesViewModel.14.cs:147
+    internal void CalculateItemAmount(Business.Data.Sales_Ledger s) {   // SalesViewModel.DiscountsAndLookups.cs:68, SalesViewModel.DiscountsAndLookups.cs:128, SalesViewModel.DiscountsAndLookups.cs:147
         decimal quantity = s.ItemQty ?? s.Qty ?? (s.Quantity != 0 ? s.Quantity : s.quantity);
         decimal rate = s.ItemRate ?? (s.Rate != 0 ? s.Rate : s.item_rate);
         decimal gross = quantity * rate;
@@ -57,49 +57,49 @@ partial class SalesViewModel {
         SelectedSalesHeader = sales;
         await Save(4);
     }
-    internal dfpGroup dfp { get; set; } = new dfpGroup();   // SalesViewModel.21.cs:33, SalesViewModel.21.cs:33
+    internal dfpGroup dfp { get; set; } = new dfpGroup();   // SalesViewModel.PrintAndReset.cs:33, SalesViewModel.PrintAndReset.cs:33
     // the bill settings of the defaults: print the bill after a sale, preview it instead, the printer, the copies
     public partial class dfpGroup {
         public bool? advs(Business.Data.defaults p0) => SettingFlag(p0?.Voucher_Print);
         internal static bool? SettingFlag(string value) => string.IsNullOrEmpty(value) ? (bool?)null : value == "1" || value.Equals("Y", System.StringComparison.OrdinalIgnoreCase) || value.Equals(bool.TrueString, System.StringComparison.OrdinalIgnoreCase);
     }
-    internal ejeGroup eje { get; set; } = new ejeGroup();   // SalesViewModel.21.cs:52, SalesViewModel.21.cs:88
+    internal ejeGroup eje { get; set; } = new ejeGroup();   // SalesViewModel.PrintAndReset.cs:52, SalesViewModel.PrintAndReset.cs:88
     public partial class ejeGroup {
         public string agcw(Business.Data.defaults p0) => p0?.PrinterName;
     }
-    internal ejfGroup ejf { get; set; } = new ejfGroup();   // SalesViewModel.21.cs:39, SalesViewModel.21.cs:39
+    internal ejfGroup ejf { get; set; } = new ejfGroup();   // SalesViewModel.PrintAndReset.cs:39, SalesViewModel.PrintAndReset.cs:39
     public partial class ejfGroup {
         public bool? agcy(Business.Data.defaults p0) => dfpGroup.SettingFlag(p0?.Voucher_Preview);
     }
     internal object ExchangeRate { get; set; }   // SalesViewModel.cs:377, SalesViewModel.cs:383
-    internal dynamic GetCompanyData() => default;   // SalesViewModel.12.cs:51
-    internal System.Threading.Tasks.Task<System.Collections.Generic.List<dynamic>> GetPhysicalSalesItemStock_new(Business.Data.Heads customer) => System.Threading.Tasks.Task.FromResult(new System.Collections.Generic.List<dynamic>());   // SalesViewModel.2.cs:86
-    internal System.Threading.Tasks.Task<System.Collections.Generic.List<dynamic>> GetPhysicalSalesItemStockFromEstimation(long id) => System.Threading.Tasks.Task.FromResult(new System.Collections.Generic.List<dynamic>());   // SalesViewModel.2.cs:85
-    internal hagGroup hag { get; set; } = new hagGroup();   // SalesViewModel.21.cs:137
+    internal dynamic GetCompanyData() => default;   // SalesViewModel.BillPrintRows.cs:51
+    internal System.Threading.Tasks.Task<System.Collections.Generic.List<dynamic>> GetPhysicalSalesItemStock_new(Business.Data.Heads customer) => System.Threading.Tasks.Task.FromResult(new System.Collections.Generic.List<dynamic>());   // SalesViewModel.PaymentButtonsAndEstimate.cs:86
+    internal System.Threading.Tasks.Task<System.Collections.Generic.List<dynamic>> GetPhysicalSalesItemStockFromEstimation(long id) => System.Threading.Tasks.Task.FromResult(new System.Collections.Generic.List<dynamic>());   // SalesViewModel.PaymentButtonsAndEstimate.cs:85
+    internal hagGroup hag { get; set; } = new hagGroup();   // SalesViewModel.PrintAndReset.cs:137
     public partial class hagGroup {
         public void alki(Business.Data.Sales_header p0, long? p1) { }
     }
-    internal hgaGroup hga { get; set; } = new hgaGroup();   // SalesViewModel.21.cs:54, SalesViewModel.21.cs:59
+    internal hgaGroup hga { get; set; } = new hgaGroup();   // SalesViewModel.PrintAndReset.cs:54, SalesViewModel.PrintAndReset.cs:59
     public partial class hgaGroup {
         public int alvu(Business.Data.defaults p0) => int.TryParse(p0?.PrintCopies, out int copies) ? copies : 1;
     }
-    internal hhuGroup hhu { get; set; } = new hhuGroup();   // SalesViewModel.21.cs:69, SalesViewModel.21.cs:73, SalesViewModel.21.cs:77
+    internal hhuGroup hhu { get; set; } = new hhuGroup();   // SalesViewModel.PrintAndReset.cs:69, SalesViewModel.PrintAndReset.cs:73, SalesViewModel.PrintAndReset.cs:77
     public partial class hhuGroup {
         public void alzi(dynamic p0, string p1) { }
     }
-    internal hlbGroup hlb { get; set; } = new hlbGroup();   // SalesViewModel.21.cs:69, SalesViewModel.21.cs:73, SalesViewModel.21.cs:77
+    internal hlbGroup hlb { get; set; } = new hlbGroup();   // SalesViewModel.PrintAndReset.cs:69, SalesViewModel.PrintAndReset.cs:73, SalesViewModel.PrintAndReset.cs:77
     public partial class hlbGroup {
         public dynamic amfw(Business.Data.PrintSales_Bill p0) => default;
     }
-    internal hluGroup hlu { get; set; } = new hluGroup();   // SalesViewModel.21.cs:135
+    internal hluGroup hlu { get; set; } = new hluGroup();   // SalesViewModel.PrintAndReset.cs:135
     public partial class hluGroup {
         public void amhi(System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> p0) { }
     }
-    internal hmaGroup hma { get; set; } = new hmaGroup();   // SalesViewModel.21.cs:130
+    internal hmaGroup hma { get; set; } = new hmaGroup();   // SalesViewModel.PrintAndReset.cs:130
     public partial class hmaGroup {
         internal decimal? amhu(SessionState p0) => default;
     }
-    internal hmbGroup hmb { get; set; } = new hmbGroup();   // SalesViewModel.21.cs:131
+    internal hmbGroup hmb { get; set; } = new hmbGroup();   // SalesViewModel.PrintAndReset.cs:131
     public partial class hmbGroup {
         public void amhw(Business.Data.Sales_header p0, decimal p1) { }
     }
@@ -110,10 +110,10 @@ partial class SalesViewModel {
     // raises PropertyChanged for the property (BindableBase)
     internal void OnPropertyChanged(string name) => RaisePropertyChanged(name);   // SalesViewModel.cs:157, SalesViewModel.cs:170, SalesViewModel.cs:185
     // the screen's load and a saved bill's reset: every list the sale binds to, then a blank sale
-    internal System.Threading.Tasks.Task Refresh() => OnLoadAsync();   // SalesViewModel.22.cs:94, SalesViewModel.22.cs:343, UCDefaultsSettings.xaml.cs:151
+    internal System.Threading.Tasks.Task Refresh() => OnLoadAsync();   // SalesViewModel.Save.cs:94, SalesViewModel.Save.cs:343, UCDefaultsSettings.xaml.cs:151
     internal dynamic SelectedPaymentType { get; set; }   // SalesDetails.xaml.cs:60
-    internal long selectedTemplateId { get; set; }   // SalesViewModel.19.cs:44
-    internal dynamic SetEstimation_history(dynamic item, dynamic headId, long id) => default;   // SalesViewModel.2.cs:90
+    internal long selectedTemplateId { get; set; }   // SalesViewModel.SpreadsheetImport.cs:44
+    internal dynamic SetEstimation_history(dynamic item, dynamic headId, long id) => default;   // SalesViewModel.PaymentButtonsAndEstimate.cs:90
     internal settingFuncGroup settingFunc { get; set; } = new settingFuncGroup();   // SalesViewModel.cs:216, SalesViewModel.cs:221
     // the open company's defaults (the session holds them), written back through the repository
     public partial class settingFuncGroup {

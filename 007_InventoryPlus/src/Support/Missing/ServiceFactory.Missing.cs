@@ -8,11 +8,11 @@ partial class ServiceFactory {
     public partial class AppSettingsServiceGroup {
         public long CurrentBranchId { get; set; }
     }
-    internal static BatchGroup Batch { get; set; } = new BatchGroup();   // PurchaseViewModel.3.cs:249, PurchaseViewModel.3.cs:263, PurchaseViewModel.3.cs:327
+    internal static BatchGroup Batch { get; set; } = new BatchGroup();   // PurchaseViewModel.LineItemAndSave.cs:249, PurchaseViewModel.LineItemAndSave.cs:263, PurchaseViewModel.LineItemAndSave.cs:327
     public partial class BatchGroup {
         public int Getbrn_no(string p0) => default;
     }
-    internal static CommonServiceGroup CommonService { get; set; } = new CommonServiceGroup();   // PurchaseViewModel.5.cs:31
+    internal static CommonServiceGroup CommonService { get; set; } = new CommonServiceGroup();   // PurchaseViewModel.CsvImportAndBillRows.cs:31
     public partial class CommonServiceGroup {
         // the columns of import templates, by a condition on FileTemplateDetails
         public System.Collections.Generic.List<Business.Data.FileTemplateDetails> GetFileTemplateDetails(string condition) =>
@@ -22,12 +22,12 @@ partial class ServiceFactory {
     public partial class CompaniesGroup {
         public System.Collections.Generic.List<dynamic> Getcompany(long p0) => default;
     }
-    internal static CompanyLocationSrvGroup CompanyLocationSrv { get; set; } = new CompanyLocationSrvGroup();   // SalesViewModel.12.cs:58, SalesViewModel.12.cs:59
+    internal static CompanyLocationSrvGroup CompanyLocationSrv { get; set; } = new CompanyLocationSrvGroup();   // SalesViewModel.BillPrintRows.cs:58, SalesViewModel.BillPrintRows.cs:59
     public partial class CompanyLocationSrvGroup {
         public string GetCompanyGSTByCompanyLocationId(long p0) => default;
         public string GetRetinnoByCompanyLocationId(long p0) => default;
     }
-    internal static CoreGroup Core { get; set; } = new CoreGroup();   // PurchaseViewModel.3.cs:436
+    internal static CoreGroup Core { get; set; } = new CoreGroup();   // PurchaseViewModel.LineItemAndSave.cs:436
     public partial class CoreGroup {
         public dynamic GetVoucherNo(int p0, long p1, dynamic p2) => default;
     }
@@ -45,7 +45,7 @@ partial class ServiceFactory {
         // the open company database
         public System.Data.IDbConnection Conn => InvPlusDbHelper.Instance.connection;
     }
-    internal static DataManagerGroup DataManager { get; set; } = new DataManagerGroup();   // SalesViewModel.2.cs:191
+    internal static DataManagerGroup DataManager { get; set; } = new DataManagerGroup();   // SalesViewModel.PaymentButtonsAndEstimate.cs:191
     public partial class DataManagerGroup {
         public dynamic UpdateMasterCollection(dynamic p0) => default;
     }
@@ -82,7 +82,7 @@ partial class ServiceFactory {
         public System.Collections.Generic.List<Business.Data.General_Ledger> GetGeneralledger(System.DateTime fromDate, Business.Data.Heads head, long branchId, System.DateTime toDate) => new BranchSqlHelper(branchId).getLedgerTransactions(head, fromDate, toDate);
         public bool Execute(string query) => RepositoryServiceRouter.Instance.Execute(query);
     }
-    internal static GeneralManagerGroup GeneralManager { get; set; } = new GeneralManagerGroup();   // SalesViewModel.12.cs:208, SalesViewModel.12.cs:208, SalesViewModel.12.cs:209
+    internal static GeneralManagerGroup GeneralManager { get; set; } = new GeneralManagerGroup();   // SalesViewModel.BillPrintRows.cs:208, SalesViewModel.BillPrintRows.cs:208, SalesViewModel.BillPrintRows.cs:209
     public partial class GeneralManagerGroup {
         public UserRightProfileSrvGroup UserRightProfileSrv { get; set; } = new UserRightProfileSrvGroup();
         public partial class UserRightProfileSrvGroup {
@@ -127,12 +127,12 @@ partial class ServiceFactory {
         public dynamic InventoryPlusID { get; set; }
         public bool IsMultipleLocationApplicable() => default;
     }
-    internal static ItemDataGroup ItemData { get; set; } = new ItemDataGroup();   // SalesViewModel.8.cs:127
+    internal static ItemDataGroup ItemData { get; set; } = new ItemDataGroup();   // SalesViewModel.FindSale.cs:127
     public partial class ItemDataGroup {
         // the items of those ids
         public System.Collections.Generic.List<Business.Data.Items> GetItemByIds(System.Collections.Generic.IEnumerable<long?> ids) => System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetItemByIds(System.Linq.Enumerable.Select(System.Linq.Enumerable.Where(ids, i => i.HasValue), i => i.Value)));
     }
-    internal static ItemServicesGroup ItemServices { get; set; } = new ItemServicesGroup();   // PurchaseViewModel.3.cs:461
+    internal static ItemServicesGroup ItemServices { get; set; } = new ItemServicesGroup();   // PurchaseViewModel.LineItemAndSave.cs:461
     public partial class ItemServicesGroup {
         // saves the purchase, its header and lines, through the repository's PurchaseSave: a new purchase (h_id 0) takes
         // the next h_id, a stored one is written anew in place of its old rows; each line stands under the header's h_id
@@ -153,16 +153,16 @@ partial class ServiceFactory {
             }
         });
     }
-    internal static QueryShopServiceGroup QueryShopService { get; set; } = new QueryShopServiceGroup();   // SalesViewModel.8.cs:205
+    internal static QueryShopServiceGroup QueryShopService { get; set; } = new QueryShopServiceGroup();   // SalesViewModel.FindSale.cs:205
     public partial class QueryShopServiceGroup {
         public dynamic GetServiceScheduleAsync(dynamic p0) => default;
     }
-    internal static SalesGroup Sales { get; set; } = new SalesGroup();   // PurchaseViewModel.3.cs:380, PurchaseViewModel.3.cs:430, PurchaseViewModel.3.cs:483
+    internal static SalesGroup Sales { get; set; } = new SalesGroup();   // PurchaseViewModel.LineItemAndSave.cs:380, PurchaseViewModel.LineItemAndSave.cs:430, PurchaseViewModel.LineItemAndSave.cs:483
     public partial class SalesGroup {
         public dynamic Continue_session() => default;
         public void updateImageFile(dynamic p0, string p1) { }
     }
-    internal static SalesServiceGroup SalesService { get; set; } = new SalesServiceGroup();   // SalesViewModel.8.cs:35, SalesViewModel.8.cs:54, SalesViewModel.8.cs:73
+    internal static SalesServiceGroup SalesService { get; set; } = new SalesServiceGroup();   // SalesViewModel.FindSale.cs:35, SalesViewModel.FindSale.cs:54, SalesViewModel.FindSale.cs:73
     public partial class SalesServiceGroup {
         public System.Collections.Generic.List<dynamic> GetSales_Header(dynamic p0) => default;
         public System.Collections.Generic.List<Business.Data.Sales_Ledger> GetSales_Ledger(object p0) => new System.Collections.Generic.List<Business.Data.Sales_Ledger>();
@@ -172,13 +172,13 @@ partial class ServiceFactory {
     public partial class SettingsGroup {
         public System.Collections.Generic.List<dynamic> Getdefaults(dynamic p0) => default;
     }
-    internal static TransactionGroup Transaction { get; set; } = new TransactionGroup();   // PurchaseViewModel.3.cs:223, PurchaseViewModel.3.cs:226, StockbookViewModel.5.cs:95
+    internal static TransactionGroup Transaction { get; set; } = new TransactionGroup();   // PurchaseViewModel.LineItemAndSave.cs:223, PurchaseViewModel.LineItemAndSave.cs:226, StockbookViewModel.StockSummary.cs:95
     public partial class TransactionGroup {
         public System.Collections.Generic.IEnumerable<Business.Data.stUnits> GetIssueVoucher_issue(long p0, dynamic p1, dynamic p2, int p3, int p4) => default;
         // the item's stock per batch for the period at the location of that name (p4; "ALL" for every location)
         public dynamic StockReport(dynamic p0, dynamic p1, System.DateTime p2, System.DateTime p3, string p4) => BranchSqlHelper.Instance.GetStockReports(p1, p2, p3, p4);
     }
-    internal static WcfClientGroup WcfClient { get; set; } = new WcfClientGroup();   // SalesViewModel.2.cs:94, SalesViewModel.2.cs:174, SalesViewModel.2.cs:190
+    internal static WcfClientGroup WcfClient { get; set; } = new WcfClientGroup();   // SalesViewModel.PaymentButtonsAndEstimate.cs:94, SalesViewModel.PaymentButtonsAndEstimate.cs:174, SalesViewModel.PaymentButtonsAndEstimate.cs:190
     public partial class WcfClientGroup {
         // the account head of that id
         public System.Threading.Tasks.Task<Business.Data.Heads> GetHeadsByIdAsync(long headId) => System.Threading.Tasks.Task.Run(() => RepositoryServiceRouter.Instance.GetHeadById(headId));

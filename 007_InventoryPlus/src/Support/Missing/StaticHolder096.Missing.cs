@@ -4,6 +4,6 @@
 // OWN:StaticHolder096   sites: 
 partial class StaticHolder096 {
     // the head's ledger id (the one SingletonHolder468.SetAccountingHeadId sets), and its id
-    public static long GetAccountingHeadId(Business.Data.Heads h) => h.ledger_id;   // StockbookViewModel.4.cs:72, StockbookViewModel.4.cs:125, StockbookViewModel.4.cs:131
-    public static long GetId(Business.Data.Heads s) => s.ID;   // PurchaseViewModel.8.cs:82, StockbookViewModel.7.cs:168, StockbookViewModel.7.cs:213
+    public static long GetAccountingHeadId(Business.Data.Heads h) => h.ledger_id;   // StockbookViewModel.InvoiceSummary.cs:72, StockbookViewModel.InvoiceSummary.cs:125, StockbookViewModel.InvoiceSummary.cs:131
+    public static long GetId(Business.Data.Heads s) => s.ID;   // PurchaseViewModel.Predicates.cs:82, StockbookViewModel.DelegatesAndUomMatchers.cs:168, StockbookViewModel.DelegatesAndUomMatchers.cs:213
 }

@@ -3,7 +3,7 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:StaticHolder133   sites: 
 partial class StaticHolder133 {
-    internal static string GetDatabaseName(InvPlusDbHelper instance) => default;   // StockbookViewModel.4.cs:21
-    internal static string GetPrefix(InvPlusDbHelper instance) => default;   // MainViewModel.8.cs:59
-    internal static string GetValue(InvPlusDbHelper instance) => default;   // MainViewModel.6.cs:24
+    internal static string GetDatabaseName(InvPlusDbHelper instance) => default;   // StockbookViewModel.InvoiceSummary.cs:21
+    internal static string GetPrefix(InvPlusDbHelper instance) => default;   // MainViewModel.DashboardSummaries.cs:59
+    internal static string GetValue(InvPlusDbHelper instance) => default;   // MainViewModel.DashboardData.cs:24
 }

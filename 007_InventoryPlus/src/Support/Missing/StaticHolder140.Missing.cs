@@ -4,6 +4,6 @@
 // OWN:StaticHolder140   sites: 
 partial class StaticHolder140 {
     internal static string GetDateQualifier(InvPlusDbHelper instance) => default;   // InvoiceDetailsReport.xaml.cs:354, InvoiceDetailsReport.xaml.cs:356, InvoiceDetailsReport.xaml.cs:360
-    internal static dynamic GetDateString(InvPlusDbHelper instance) => default;   // MainViewModel.8.cs:60
-    internal static string GetValue(InvPlusDbHelper instance) => default;   // MainViewModel.6.cs:25
+    internal static dynamic GetDateString(InvPlusDbHelper instance) => default;   // MainViewModel.DashboardSummaries.cs:60
+    internal static string GetValue(InvPlusDbHelper instance) => default;   // MainViewModel.DashboardData.cs:25
 }

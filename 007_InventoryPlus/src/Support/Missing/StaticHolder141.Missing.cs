@@ -3,5 +3,5 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:StaticHolder141   sites: 
 partial class StaticHolder141 {
-    public static string FormatDate(dynamic previousStart) => default;   // MainViewModel.6.cs:37, MainViewModel.6.cs:37, MainViewModel.6.cs:40
+    public static string FormatDate(dynamic previousStart) => default;   // MainViewModel.DashboardData.cs:37, MainViewModel.DashboardData.cs:37, MainViewModel.DashboardData.cs:40
 }

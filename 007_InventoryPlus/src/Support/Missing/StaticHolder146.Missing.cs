@@ -3,5 +3,5 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:StaticHolder146   sites: 
 partial class StaticHolder146 {
-    internal static long GetKey(SessionState arg0) => default;   // MainViewModel.6.cs:245
+    internal static long GetKey(SessionState arg0) => default;   // MainViewModel.DashboardData.cs:245
 }

@@ -3,5 +3,5 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:StaticHolder147   sites: 
 partial class StaticHolder147 {
-    public static dynamic GetValue(Business.Data.General_Ledger ledger) => default;   // MainViewModel.6.cs:230
+    public static dynamic GetValue(Business.Data.General_Ledger ledger) => default;   // MainViewModel.DashboardData.cs:230
 }

@@ -4,5 +4,5 @@
 // OWN:StaticHolder163   sites: 
 partial class StaticHolder163 {
     public static bool abim(decimal fraction, decimal zero) => default;   // NumberToWordsConverter.cs:23
-    public static bool CompareAmount(decimal arg0, decimal zero) => default;   // StockbookViewModel.7.cs:388
+    public static bool CompareAmount(decimal arg0, decimal zero) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:388
 }

@@ -3,5 +3,5 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:StaticHolder174   sites: 
 partial class StaticHolder174 {
-    public static string Sanitize(string narration) => default;   // VoucherViewModel.4.cs:93, VoucherViewModel.4.cs:114, VoucherViewModel.4.cs:172
+    public static string Sanitize(string narration) => default;   // VoucherViewModel.Save.cs:93, VoucherViewModel.Save.cs:114, VoucherViewModel.Save.cs:172
 }

@@ -3,5 +3,5 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:StaticHolder257   sites: 
 partial class StaticHolder257 {
-    public static decimal? GetValue(Business.Data.Heads x) => default;   // MainViewModel.6.cs:240
+    public static decimal? GetValue(Business.Data.Heads x) => default;   // MainViewModel.DashboardData.cs:240
 }

@@ -4,16 +4,16 @@
 // OWN:InventoryPlus.ViewModel.StockbookViewModel   sites: 
 namespace InventoryPlus.ViewModel {
 partial class StockbookViewModel {
-    internal System.Action<Business.Data.Sales_Ledger> AssignUnitTypeNameToLedger { get; set; }   // StockbookViewModel.3.cs:282
+    internal System.Action<Business.Data.Sales_Ledger> AssignUnitTypeNameToLedger { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:282
     internal void Fill_Stockbook_Header(System.DateTime fromDate, System.DateTime toDate, System.Collections.Generic.List<Business.Data.Items> items) { }   // ProcessReportDelivery.cs:134
     internal void GetAllSubGroups() { }   // ProcessReportDelivery.cs:129
-    internal System.Func<Business.Data.InvoiceSummaryReport, bool> IsInvoiceSummaryMatch { get; set; }   // StockbookViewModel.4.cs:80
+    internal System.Func<Business.Data.InvoiceSummaryReport, bool> IsInvoiceSummaryMatch { get; set; }   // StockbookViewModel.InvoiceSummary.cs:80
     internal System.Collections.IEnumerable itemgroupColl { get; set; }   // ExpiredItemsReport.xaml.cs:34
     internal System.Collections.IEnumerable LocationColl { get; set; }   // ExpiredItemsReport.xaml.cs:35
-    internal object loginCredentials { get; set; }   // StockbookViewModel.5.cs:87, StockbookViewModel.5.cs:95
-    internal System.Collections.Generic.Dictionary<long, Business.Data.Heads> partyLookup { get; set; }   // StockbookViewModel.5.cs:64
-    internal dynamic RestockItemBalance(Business.Data.Sales_Ledger stockVal) => default;   // StockbookViewModel.5.cs:183
-    internal void SetUnitType(Business.Data.Items_StockReports stks, System.Collections.Generic.List<Business.Data.Sales_Ledger> iStk_qty) { }   // StockbookViewModel.2.cs:50, StockbookViewModel.2.cs:60
+    internal object loginCredentials { get; set; }   // StockbookViewModel.StockSummary.cs:87, StockbookViewModel.StockSummary.cs:95
+    internal System.Collections.Generic.Dictionary<long, Business.Data.Heads> partyLookup { get; set; }   // StockbookViewModel.StockSummary.cs:64
+    internal dynamic RestockItemBalance(Business.Data.Sales_Ledger stockVal) => default;   // StockbookViewModel.StockSummary.cs:183
+    internal void SetUnitType(Business.Data.Items_StockReports stks, System.Collections.Generic.List<Business.Data.Sales_Ledger> iStk_qty) { }   // StockbookViewModel.ItemWiseStock.cs:50, StockbookViewModel.ItemWiseStock.cs:60
     internal System.Collections.Generic.List<dynamic> StockReports { get; set; }   // ProcessReportDelivery.cs:85
 }
 }

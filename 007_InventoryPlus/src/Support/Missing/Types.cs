@@ -64,7 +64,7 @@ public static partial class Activation {
 public enum AddEditFlags { Add = 1, Edit = 2, Delete = 3 }
 // AddressText   sites: WhatsAppUtility.cs:243, WhatsAppUtility.cs:244, WhatsAppUtility.cs:337
 public static partial class AddressText {
-    public static string GetText(dynamic query) => ResourceText.Format("AddressText.GetText", query);   // MainViewModel.6.cs:94, MainViewModel.6.cs:238, MainViewModel.6.cs:239
+    public static string GetText(dynamic query) => ResourceText.Format("AddressText.GetText", query);   // MainViewModel.DashboardData.cs:94, MainViewModel.DashboardData.cs:238, MainViewModel.DashboardData.cs:239
     public static string zcw(dynamic builder) => ResourceText.Format("AddressText.zcw", builder);   // WhatsAppUtility.cs:243, WhatsAppUtility.cs:244, WhatsAppUtility.cs:337
 }
 // AppConstants   sites: MainViewModel.cs:61, MainViewModel.cs:69
@@ -78,9 +78,9 @@ public partial class AppConstants {
 public static partial class AppConfigHelper {
     public static Business.Data.Items Instance => null;   // Utility.7.cs:73
 }
-// AppDB   sites: PurchaseViewModel.11.cs:150
+// AppDB   sites: PurchaseViewModel.PrintAndRenumber.cs:150
 public static partial class AppDB {
-    public static System.Data.IDbConnection objDBConnection { get; set; }   // PurchaseViewModel.11.cs:150
+    public static System.Data.IDbConnection objDBConnection { get; set; }   // PurchaseViewModel.PrintAndRenumber.cs:150
 }
 // AppDirectoryProvider   sites: LabelWizards.xaml.cs:51
 public static partial class AppDirectoryProvider {
@@ -185,17 +185,17 @@ public static partial class AppMessages {
     public static string SaveLayoutMessage => ResourceText.Get("AppMessages.SaveLayoutMessage");   // PurchaseOrder.xaml.cs:157
     public static string SaveMessage => ResourceText.Get("AppMessages.SaveMessage");   // PurchaseOrder.xaml.cs:275
 }
-// AppSettingsViewModel   sites: GeneralLedgerViewModel.3.cs:30, GeneralLedgerViewModel.3.cs:50, GeneralLedgerViewModel.3.cs:57
+// AppSettingsViewModel   sites: GeneralLedgerViewModel.BrokerLedgerRows.cs:30, GeneralLedgerViewModel.BrokerLedgerRows.cs:50, GeneralLedgerViewModel.BrokerLedgerRows.cs:57
 public partial class AppSettingsViewModel {
     public static AppSettingsViewModel Instance { get; set; } = new AppSettingsViewModel();
-    public string BackDate { get; set; }   // GeneralLedgerViewModel.3.cs:87, GeneralLedgerViewModel.3.cs:114
-    public string CashBook { get; set; }   // GeneralLedgerViewModel.3.cs:50
-    public string CompanyId { get; set; }   // GeneralLedgerViewModel.3.cs:30, GeneralLedgerViewModel.3.cs:62
-    public string Decimals { get; set; }   // GeneralLedgerViewModel.3.cs:57, GeneralLedgerViewModel.3.cs:60, GeneralLedgerViewModel.3.cs:93
-    public string Ex { get; set; }   // GeneralLedgerViewModel.3.cs:138
-    public string FromDate { get; set; }   // GeneralLedgerViewModel.3.cs:104, GeneralLedgerViewModel.3.cs:124
-    public string In { get; set; }   // GeneralLedgerViewModel.3.cs:135
-    public string Today { get; set; }   // GeneralLedgerViewModel.3.cs:95, GeneralLedgerViewModel.3.cs:119
+    public string BackDate { get; set; }   // GeneralLedgerViewModel.BrokerLedgerRows.cs:87, GeneralLedgerViewModel.BrokerLedgerRows.cs:114
+    public string CashBook { get; set; }   // GeneralLedgerViewModel.BrokerLedgerRows.cs:50
+    public string CompanyId { get; set; }   // GeneralLedgerViewModel.BrokerLedgerRows.cs:30, GeneralLedgerViewModel.BrokerLedgerRows.cs:62
+    public string Decimals { get; set; }   // GeneralLedgerViewModel.BrokerLedgerRows.cs:57, GeneralLedgerViewModel.BrokerLedgerRows.cs:60, GeneralLedgerViewModel.BrokerLedgerRows.cs:93
+    public string Ex { get; set; }   // GeneralLedgerViewModel.BrokerLedgerRows.cs:138
+    public string FromDate { get; set; }   // GeneralLedgerViewModel.BrokerLedgerRows.cs:104, GeneralLedgerViewModel.BrokerLedgerRows.cs:124
+    public string In { get; set; }   // GeneralLedgerViewModel.BrokerLedgerRows.cs:135
+    public string Today { get; set; }   // GeneralLedgerViewModel.BrokerLedgerRows.cs:95, GeneralLedgerViewModel.BrokerLedgerRows.cs:119
 }
 // AppState   sites: 
 public partial class AppState {
@@ -220,26 +220,26 @@ public static partial class AuditLogService {
     public static string GetCurrentUser() => default;   // ItemsGroupsViewModel.cs:238, ItemsGroupsViewModel.cs:288
     public static string GetGroupDetails(Business.Data.Item_groups _selectedGroupItem) => default;   // ItemsGroupsViewModel.cs:239, ItemsGroupsViewModel.cs:289
 }
-// AuditModules   sites: VoucherViewModel.4.cs:321, VoucherViewModel.4.cs:324, VoucherViewModel.4.cs:460
+// AuditModules   sites: VoucherViewModel.Save.cs:321, VoucherViewModel.Save.cs:324, VoucherViewModel.Save.cs:460
 public static partial class AuditModules {
-    public static string Adjustment { get; set; }   // VoucherViewModel.4.cs:460
-    public static string Contra { get; set; }   // VoucherViewModel.4.cs:321
-    public static string VoucherEntry { get; set; }   // VoucherViewModel.4.cs:324
+    public static string Adjustment { get; set; }   // VoucherViewModel.Save.cs:460
+    public static string Contra { get; set; }   // VoucherViewModel.Save.cs:321
+    public static string VoucherEntry { get; set; }   // VoucherViewModel.Save.cs:324
 }
 // AuditOperation   sites: UsersViewModel.cs:364, UsersViewModel.cs:384, UsersViewModel.cs:411
 public enum AuditOperation { Modified = 2, Deleted = 3 }
-// AuditTrailPrefixProvider   sites: GeneralLedgerViewModel.2.cs:55, ReportsViewModel.cs:141, ReportsViewModel.cs:170
+// AuditTrailPrefixProvider   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:55, ReportsViewModel.cs:141, ReportsViewModel.cs:170
 public static partial class AuditTrailPrefixProvider {
     public static string Get() => default;   // ReportsViewModel.cs:141, ReportsViewModel.cs:170, ReportsViewModel.cs:171
-    public static decimal? GetHead() => default;   // StockbookViewModel.4.cs:110
-    public static string GetValue() => default;   // GeneralLedgerViewModel.2.cs:55
+    public static decimal? GetHead() => default;   // StockbookViewModel.InvoiceSummary.cs:110
+    public static string GetValue() => default;   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:55
 }
-// AuditTrailSuffixProvider   sites: GeneralLedgerViewModel.2.cs:60, ReportsViewModel.cs:144, ReportsViewModel.cs:175
+// AuditTrailSuffixProvider   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:60, ReportsViewModel.cs:144, ReportsViewModel.cs:175
 public partial class AuditTrailSuffixProvider {
     public static string Get() => default;   // ReportsViewModel.cs:144, ReportsViewModel.cs:175, ReportsViewModel.cs:178
-    public static decimal? GetHead() => default;   // StockbookViewModel.4.cs:118
-    public static string GetSuffix() => default;   // GeneralLedgerViewModel.7.cs:27
-    public static string GetValue() => default;   // GeneralLedgerViewModel.2.cs:60
+    public static decimal? GetHead() => default;   // StockbookViewModel.InvoiceSummary.cs:118
+    public static string GetSuffix() => default;   // GeneralLedgerViewModel.PaymentDelegates.cs:27
+    public static string GetValue() => default;   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:60
 }
 // AuthenticationMessages   sites: ItemsBOM.xaml.cs:78, ItemsBOM.xaml.cs:78, ItemsBOM.xaml.cs:101
 public static partial class AuthenticationMessages {
@@ -257,17 +257,17 @@ internal partial class AuthenticatorBase {
 public static partial class AuthorisationPoint {
     public static dynamic RetailBillViewTotalSales { get; set; }   // Utility.7.cs:93
 }
-// BackgroundRunner   sites: MainViewModel.8.cs:155
+// BackgroundRunner   sites: MainViewModel.DashboardSummaries.cs:155
 public static partial class BackgroundRunner {
-    public static void Run(System.Action arg0) { }   // MainViewModel.8.cs:155
+    public static void Run(System.Action arg0) { }   // MainViewModel.DashboardSummaries.cs:155
 }
-// BackupRefreshContext   sites: MainViewModel.8.cs:25, MainViewModel.8.cs:25
+// BackupRefreshContext   sites: MainViewModel.DashboardSummaries.cs:25, MainViewModel.DashboardSummaries.cs:25
 public partial class BackupRefreshContext {
-    public System.Threading.CancellationToken cancellationToken { get; set; }   // MainViewModel.8.cs:26
-    public dynamic data { get; set; }   // MainViewModel.8.cs:29, MainViewModel.8.cs:30, MainViewModel.8.cs:31
-    public bool onlineReport { get; set; }   // MainViewModel.8.cs:28
-    public InventoryPlus.ViewModel.MainViewModel viewModel { get; set; }   // MainViewModel.8.cs:27
-    public void RunBackupRefresh() { }   // MainViewModel.8.cs:155
+    public System.Threading.CancellationToken cancellationToken { get; set; }   // MainViewModel.DashboardSummaries.cs:26
+    public dynamic data { get; set; }   // MainViewModel.DashboardSummaries.cs:29, MainViewModel.DashboardSummaries.cs:30, MainViewModel.DashboardSummaries.cs:31
+    public bool onlineReport { get; set; }   // MainViewModel.DashboardSummaries.cs:28
+    public InventoryPlus.ViewModel.MainViewModel viewModel { get; set; }   // MainViewModel.DashboardSummaries.cs:27
+    public void RunBackupRefresh() { }   // MainViewModel.DashboardSummaries.cs:155
 }
 // BarCodeBillingScreen   sites: SalesEntry.11.xaml.cs:182
 public static partial class BarCodeBillingScreen {
@@ -295,12 +295,12 @@ public static partial class BaseLibrary {
 public partial class BaseViewModel {
     public string AppTitle { get; set; }   // SalesImport.xaml.cs:335
 }
-// Bill   sites: StockbookViewModel.6.cs:133, StockbookViewModel.6.cs:142, StockbookViewModel.6.cs:152
+// Bill   sites: StockbookViewModel.ExpiredStockAndEstimates.cs:133, StockbookViewModel.ExpiredStockAndEstimates.cs:142, StockbookViewModel.ExpiredStockAndEstimates.cs:152
 public partial class Bill {
     public static Bill Instance { get; set; } = new Bill();
-    public string CheckForStringPattern(string cusaddress) => default;   // StockbookViewModel.6.cs:152
+    public string CheckForStringPattern(string cusaddress) => default;   // StockbookViewModel.ExpiredStockAndEstimates.cs:152
     // the report's condition joined to its "where 1 = 1" (nothing when there is none)
-    public static string CheckInclusionZero(string condition) => string.IsNullOrWhiteSpace(condition) ? "" : " and " + condition;   // StockbookViewModel.6.cs:133, StockbookViewModel.6.cs:142
+    public static string CheckInclusionZero(string condition) => string.IsNullOrWhiteSpace(condition) ? "" : " and " + condition;   // StockbookViewModel.ExpiredStockAndEstimates.cs:133, StockbookViewModel.ExpiredStockAndEstimates.cs:142
 }
 // BillAmountDetail   sites: WhatsAppUtility.cs:92, WhatsAppUtility.cs:331
 public static partial class BillAmountDetail {
@@ -322,9 +322,9 @@ public static partial class BillTicksProvider {
 public static partial class BillTotalProvider {
     public static System.DateTime? amgk(Business.Data.PrintSales_Bill billdetail) => default;   // WhatsAppUtility.cs:328
 }
-// Bini   sites: SalesViewModel.2.cs:94, SalesViewModel.2.cs:191
+// Bini   sites: SalesViewModel.PaymentButtonsAndEstimate.cs:94, SalesViewModel.PaymentButtonsAndEstimate.cs:191
 public static partial class Bini {
-    public static dynamic SelectItems(dynamic uploadEsthist) => default;   // SalesViewModel.2.cs:94, SalesViewModel.2.cs:191
+    public static dynamic SelectItems(dynamic uploadEsthist) => default;   // SalesViewModel.PaymentButtonsAndEstimate.cs:94, SalesViewModel.PaymentButtonsAndEstimate.cs:191
 }
 // BizLogicUtils   sites: SalesEntry.4.xaml.cs:200, SalesEntry.4.xaml.cs:202
 public static partial class BizLogicUtils {
@@ -351,29 +351,29 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
         get => instance ?? (instance = new BranchSqlHelper(0));
         set => instance = value;
     }
-    public string BranchFilter { get; set; }   // SalesViewModel.14.cs:198
+    public string BranchFilter { get; set; }   // SalesViewModel.DiscountsAndLookups.cs:198
     // the helper works on the provider's shared connection: nothing of its own to close
     public void CloseDb(int arg0) { }   // RepositoryService.cs:263, RepositoryService.cs:276, RepositoryService.cs:289
     public void CloseSqlConnection() { }   // GeneralLedgerViewModel.cs:346
     // the helper keeps no per-company cache of its own: nothing to clear
-    public void ClearCache(long companyId) { }   // MainViewModel.7.cs:37
+    public void ClearCache(long companyId) { }   // MainViewModel.BranchAndRecentCompany.cs:37
     public void Dispose() { }   // RepositoryService.2.cs:166, RepositoryService.2.cs:181
-    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => getStockValueByItem(itm, currDt, currDt2, includeStockForLocations);   // StockbookViewModel.2.cs:35, StockbookViewModel.2.cs:76
-    public Business.Data.Items GetFirstLevelItem(long id) => getItem(id);   // StockbookViewModel.3.cs:22, StockbookViewModel.3.cs:68
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => getStockValueByItem(itm, currDt, currDt2, includeStockForLocations);   // StockbookViewModel.ItemWiseStock.cs:35, StockbookViewModel.ItemWiseStock.cs:76
+    public Business.Data.Items GetFirstLevelItem(long id) => getItem(id);   // StockbookViewModel.MonthlyStockAndInvoices.cs:22, StockbookViewModel.MonthlyStockAndInvoices.cs:68
     public Business.Data.General_Ledger GetHeadBalance(Business.Data.Heads head) => getLedgerBalance(head);   // RepositoryService.2.cs:164, RepositoryService.2.cs:178
-    public System.Collections.Generic.List<Business.Data.Sales_Ledger> GetInvoiceLedger_Size(Business.Data.Items itm, object arg1, string arg2, string arg3, string arg4, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Sales_Ledger>();   // StockbookViewModel.2.cs:44
-    public Business.Data.Items GetItem(long item_Id) => getItem(item_Id);   // StockbookViewModel.7.cs:427, StockSummaryReport.xaml.cs:305
+    public System.Collections.Generic.List<Business.Data.Sales_Ledger> GetInvoiceLedger_Size(Business.Data.Items itm, object arg1, string arg2, string arg3, string arg4, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Sales_Ledger>();   // StockbookViewModel.ItemWiseStock.cs:44
+    public Business.Data.Items GetItem(long item_Id) => getItem(item_Id);   // StockbookViewModel.DelegatesAndUomMatchers.cs:427, StockSummaryReport.xaml.cs:305
     public Business.Data.Items GetItemById(long id) => getItem(id);   // ItemDetailsViewModel.cs:187, ItemDetailsViewModel.cs:930, PurchaseOrderAutoGenerate.xaml.cs:672
     // the period ends on the first date and begins on the second
-    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime arg2, string fil) => getStockValueByItem(itm, arg2, dtCurrentDate, fil);   // StockbookViewModel.3.cs:41
-    public System.Collections.Generic.List<dynamic> GetMonthlySale(Business.Data.Items itm, object arg1, object arg2, string arg3, string arg4, string arg5) => new System.Collections.Generic.List<dynamic>();   // StockbookViewModel.3.cs:73, StockbookViewModel.3.cs:75
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime arg2, string fil) => getStockValueByItem(itm, arg2, dtCurrentDate, fil);   // StockbookViewModel.MonthlyStockAndInvoices.cs:41
+    public System.Collections.Generic.List<dynamic> GetMonthlySale(Business.Data.Items itm, object arg1, object arg2, string arg3, string arg4, string arg5) => new System.Collections.Generic.List<dynamic>();   // StockbookViewModel.MonthlyStockAndInvoices.cs:73, StockbookViewModel.MonthlyStockAndInvoices.cs:75
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseBillPayments(Business.Data.Heads head, string type, string filter) => getVendorTranBalance(head, type, filter);   // FinancialYearWizard.xaml.cs:685, FinancialYearWizard.xaml.cs:1141
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseDueBills(Business.Data.Heads selectedCustomer, string type, string filter) => getVendorTranBalance(selectedCustomer, type, filter);   // Voucher.cs:710
-    public System.DateTime? GetRate(Business.Data.Items item, string rate) => default;   // StockbookViewModel.6.cs:118
+    public System.DateTime? GetRate(Business.Data.Items item, string rate) => default;   // StockbookViewModel.ExpiredStockAndEstimates.cs:118
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetSalesBillPayments(Business.Data.Heads head, string type, string filter) => getCustomerTranBalance(head, type, filter);   // FinancialYearWizard.xaml.cs:678, FinancialYearWizard.xaml.cs:1134
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetSalesDueBills(Business.Data.Heads selectedCustomer, string type, string filter) => getCustomerTranBalance(selectedCustomer, type, filter);   // Voucher.cs:704
-    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetStockReports(Business.Data.Items item, System.DateTime fromDate, System.DateTime toDate, string locationSelected) => getStockValueByItem(item, fromDate, toDate, locationSelected);   // StockbookViewModel.7.cs:438
-    public System.Collections.Generic.List<Business.Data.clsTaxReport> GetTaxReports(System.DateTime fromDate, System.DateTime toDate, bool groupByHSNCode) => getTaxReports(fromDate, toDate, groupByHSNCode);   // GeneralLedgerViewModel.2.cs:23
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetStockReports(Business.Data.Items item, System.DateTime fromDate, System.DateTime toDate, string locationSelected) => getStockValueByItem(item, fromDate, toDate, locationSelected);   // StockbookViewModel.DelegatesAndUomMatchers.cs:438
+    public System.Collections.Generic.List<Business.Data.clsTaxReport> GetTaxReports(System.DateTime fromDate, System.DateTime toDate, bool groupByHSNCode) => getTaxReports(fromDate, toDate, groupByHSNCode);   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:23
     public bool IsValidCompanyFile(string fileName, bool moveToNextFy, string connectionString) => CheckValidFinancialYearFileSelected(fileName, moveToNextFy, connectionString);   // FinancialYearWizard.xaml.cs:236, FinancialYearWizard.xaml.cs:263, FinancialYearWizard.xaml.cs:291
     // the purchase lines of item {0} with the unique batch {1} in invoices other than the one condition {2} names
     // (a line stands under its header's h_id in PurchaseInvoiceID)
@@ -426,10 +426,10 @@ public static partial class Helper {
     public static dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.9.cs:269, RepositoryService.9.cs:270
 }
 }
-// Business.Data.PaymentMethod   sites: SalesViewModel.2.cs:200
+// Business.Data.PaymentMethod   sites: SalesViewModel.PaymentButtonsAndEstimate.cs:200
 namespace Business.Data {
 public static partial class PaymentMethod {
-    public static dynamic Cash { get; set; }   // SalesViewModel.2.cs:200
+    public static dynamic Cash { get; set; }   // SalesViewModel.PaymentButtonsAndEstimate.cs:200
 }
 }
 // Business.Data.Product   sites: ItemsDetail.xaml.cs:458, ItemsDetail.xaml.cs:493
@@ -476,9 +476,9 @@ public static partial class Main {
     }
 }
 }
-// BusinessDateTime   sites: VoucherViewModel.4.cs:95, VoucherViewModel.4.cs:116, VoucherViewModel.4.cs:174
+// BusinessDateTime   sites: VoucherViewModel.Save.cs:95, VoucherViewModel.Save.cs:116, VoucherViewModel.Save.cs:174
 public static partial class BusinessDateTime {
-    public static System.DateTime Now => System.DateTime.Now;   // the business clock is this machine's; VoucherViewModel.4.cs:95, VoucherViewModel.4.cs:116, VoucherViewModel.4.cs:174
+    public static System.DateTime Now => System.DateTime.Now;   // the business clock is this machine's; VoucherViewModel.Save.cs:95, VoucherViewModel.Save.cs:116, VoucherViewModel.Save.cs:174
 }
 // BusinessDomain   sites: EstimationTransaction.xaml.cs:63, EstimationTransaction.xaml.cs:67
 public static partial class BusinessDomain {
@@ -529,17 +529,17 @@ public static partial class Category {
     public static string Bank { get; set; }   // VoucherViewModel.cs:294, VoucherViewModel.cs:357
     public static string Cash { get; set; }   // VoucherViewModel.cs:356
 }
-// CategoryCodeOne   sites: StockbookViewModel.7.cs:22
+// CategoryCodeOne   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:22
 public static partial class CategoryCodeOne {
-    internal static long GetCode(SessionState arg0) => default;   // StockbookViewModel.7.cs:22
+    internal static long GetCode(SessionState arg0) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:22
 }
-// CategoryCodeTwo   sites: StockbookViewModel.7.cs:24
+// CategoryCodeTwo   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:24
 public static partial class CategoryCodeTwo {
-    internal static long GetCode(SessionState arg0) => default;   // StockbookViewModel.7.cs:24
+    internal static long GetCode(SessionState arg0) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:24
 }
-// CentralTraderResolver   sites: StockbookViewModel.7.cs:25
+// CentralTraderResolver   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:25
 public static partial class CentralTraderResolver {
-    internal static long GetCode(SessionState arg0) => default;   // StockbookViewModel.7.cs:25
+    internal static long GetCode(SessionState arg0) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:25
 }
 // CentsConverter   sites: NumberToWordsConverter.cs:25
 public static partial class CentsConverter {
@@ -580,17 +580,17 @@ public static partial class ClientMessageResource {
     public static string UpdateConfirmation => ResourceText.Get("ClientMessageResource.UpdateConfirmation");   // TradersDlg.xaml.cs:321
     public static string UpdateMessage => ResourceText.Get("ClientMessageResource.UpdateMessage");   // TradersDlg.xaml.cs:326
 }
-// ClockNow   sites: MainViewModel.6.cs:266, MainViewModel.6.cs:280
+// ClockNow   sites: MainViewModel.DashboardData.cs:266, MainViewModel.DashboardData.cs:280
 public static partial class ClockNow {
-    public static System.DateTime GetNow() => default;   // MainViewModel.6.cs:266, MainViewModel.6.cs:280
+    public static System.DateTime GetNow() => default;   // MainViewModel.DashboardData.cs:266, MainViewModel.DashboardData.cs:280
 }
 // ColumnCaptionProvider   sites: InvoiceDetailsReport.xaml.cs:145
 public static partial class ColumnCaptionProvider {
     public static object GetCaption() => default;   // InvoiceDetailsReport.xaml.cs:145
 }
-// CommanData   sites: VoucherViewModel.2.cs:39
+// CommanData   sites: VoucherViewModel.Load.cs:39
 public static partial class CommanData {
-    public static string statusInActive { get; set; }   // VoucherViewModel.2.cs:39
+    public static string statusInActive { get; set; }   // VoucherViewModel.Load.cs:39
 }
 // CommandBuilder   sites: LabelWizards.xaml.cs:52, LabelWizards.xaml.cs:53, LabelWizards.xaml.cs:54
 public static partial class CommandBuilder {
@@ -633,17 +633,17 @@ public static partial class Common {
     public static string GetDefaultBrokerageLabel() => default;   // EstimationViewModel.cs:369
 }
 }
-// Common.CommonHelper   sites: StockbookViewModel.4.cs:96, StockbookViewModel.4.cs:134
+// Common.CommonHelper   sites: StockbookViewModel.InvoiceSummary.cs:96, StockbookViewModel.InvoiceSummary.cs:134
 namespace Common {
 public static partial class CommonHelper {
-    public static decimal? GetBillTotalHead() => default;   // StockbookViewModel.4.cs:96
-    public static void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, Business.Data.Heads head) { }   // StockbookViewModel.4.cs:134
+    public static decimal? GetBillTotalHead() => default;   // StockbookViewModel.InvoiceSummary.cs:96
+    public static void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, Business.Data.Heads head) { }   // StockbookViewModel.InvoiceSummary.cs:134
 }
 }
-// Common.DatabaseInfo   sites: MainViewModel.2.cs:204, MainViewModel.2.cs:240
+// Common.DatabaseInfo   sites: MainViewModel.RegistrationAndBackup.cs:204, MainViewModel.RegistrationAndBackup.cs:240
 namespace Common {
 public static partial class DatabaseInfo {
-    public static DefaultGroup Default { get; set; } = new DefaultGroup();   // MainViewModel.2.cs:204, MainViewModel.2.cs:240
+    public static DefaultGroup Default { get; set; } = new DefaultGroup();   // MainViewModel.RegistrationAndBackup.cs:204, MainViewModel.RegistrationAndBackup.cs:240
     public partial class DefaultGroup {
         public string EncyptedSerialNumber { get; set; }
     }
@@ -742,8 +742,8 @@ public partial class CommonHelper {
         public string GetValueN(System.Windows.Controls.CheckBox p0) => default;
         public string GetValueYN(System.Windows.Controls.CheckBox p0) => default;
     }
-    public decimal? GetBillTotalHead() => default;   // StockbookViewModel.4.cs:96
-    public void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, byte arg1) { }   // StockbookViewModel.4.cs:134
+    public decimal? GetBillTotalHead() => default;   // StockbookViewModel.InvoiceSummary.cs:96
+    public void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, byte arg1) { }   // StockbookViewModel.InvoiceSummary.cs:134
 }
 // CommonMessages   sites: ItemsBOM.xaml.cs:83, ItemsBOM.xaml.cs:127, ItemsBOM.xaml.cs:137
 public static partial class CommonMessages {
@@ -753,11 +753,11 @@ public static partial class CommonMessages {
 public static partial class CommonMethod {
     public static byte[] StreamToString(System.IO.Stream st) => default;   // Purchase.xaml.cs:222
 }
-// CommonMethodService   sites: PurchaseViewModel.5.cs:119, PurchaseViewModel.5.cs:161, PurchaseViewModel.5.cs:170
+// CommonMethodService   sites: PurchaseViewModel.CsvImportAndBillRows.cs:119, PurchaseViewModel.CsvImportAndBillRows.cs:161, PurchaseViewModel.CsvImportAndBillRows.cs:170
 public static partial class CommonMethodService {
-    public static string GetItemIdByItemCode(long item_code) => default;   // PurchaseViewModel.5.cs:119
-    public static string GetItemRacks(long itemId) => default;   // PurchaseViewModel.5.cs:170
-    public static System.DateTime? GetTime() => default;   // PurchaseViewModel.5.cs:161
+    public static string GetItemIdByItemCode(long item_code) => default;   // PurchaseViewModel.CsvImportAndBillRows.cs:119
+    public static string GetItemRacks(long itemId) => default;   // PurchaseViewModel.CsvImportAndBillRows.cs:170
+    public static System.DateTime? GetTime() => default;   // PurchaseViewModel.CsvImportAndBillRows.cs:161
 }
 // CommonPhrases   sites: ItemsGroups.xaml.cs:123, ItemsGroups.xaml.cs:123, ItemsGroups.xaml.cs:130
 public static partial class CommonPhrases {
@@ -800,7 +800,7 @@ public static partial class CommonSort {
 }
 // Company   sites: 
 public partial class Company {
-    public Business.Data.company_Info ToSafeCompany() => default;   // SalesViewModel.20.cs:94
+    public Business.Data.company_Info ToSafeCompany() => default;   // SalesViewModel.OnLoad.cs:94
 }
 // CompanyDetails   sites: Home.6.xaml.cs:93
 public static partial class CompanyDetails {
@@ -830,16 +830,16 @@ public static partial class CompanyManager {
     // the company row of that id
     public static Business.Data.company GetCompanyItem(long arg0) => System.Linq.Enumerable.FirstOrDefault(Dapper.SqlMapper.Query<Business.Data.company>(InvPlusDbHelper.Instance.Connection, "SELECT * FROM company WHERE company_id = @id", new { id = arg0 }));   // SendEmailDlg.xaml.cs:115
 }
-// CompanyServices   sites: StockbookViewModel.3.cs:120, StockbookViewModel.3.cs:154, StockbookViewModel.3.cs:194
+// CompanyServices   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:120, StockbookViewModel.MonthlyStockAndInvoices.cs:154, StockbookViewModel.MonthlyStockAndInvoices.cs:194
 public static partial class CompanyServices {
-    public static CompanyGroups Company() => new CompanyGroups();   // StockbookViewModel.3.cs:120, StockbookViewModel.3.cs:154
+    public static CompanyGroups Company() => new CompanyGroups();   // StockbookViewModel.MonthlyStockAndInvoices.cs:120, StockbookViewModel.MonthlyStockAndInvoices.cs:154
     public partial class CompanyGroups {
         public NameGroup Name { get; set; } = new NameGroup();
         public partial class NameGroup {
             public string QualifiedName() => default;
         }
     }
-    public static GetByCompany_IdGroup GetByCompany_Id(long arg0) => new GetByCompany_IdGroup();   // StockbookViewModel.3.cs:194, StockbookViewModel.3.cs:197
+    public static GetByCompany_IdGroup GetByCompany_Id(long arg0) => new GetByCompany_IdGroup();   // StockbookViewModel.MonthlyStockAndInvoices.cs:194, StockbookViewModel.MonthlyStockAndInvoices.cs:197
     public partial class GetByCompany_IdGroup {
         public CMP_GSTNGroup CMP_GSTN() => new CMP_GSTNGroup();
         public partial class CMP_GSTNGroup {
@@ -905,11 +905,11 @@ public static partial class Connstr {
 public static partial class Constant {
     public static int LICENCE_NOTIFICATION_DAY_COUNT { get; set; }   // Home.xaml.cs:166
 }
-// ConstantService   sites: StockbookViewModel.3.cs:123, StockbookViewModel.3.cs:124, StockbookViewModel.3.cs:125
+// ConstantService   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:123, StockbookViewModel.MonthlyStockAndInvoices.cs:124, StockbookViewModel.MonthlyStockAndInvoices.cs:125
 public static partial class ConstantService {
-    public static dynamic Custom_field_details { get; set; }   // StockbookViewModel.3.cs:125, StockbookViewModel.3.cs:159
-    public static dynamic Items { get; set; }   // StockbookViewModel.3.cs:124, StockbookViewModel.3.cs:158
-    public static dynamic SalesLedgerComputed { get; set; }   // StockbookViewModel.3.cs:123, StockbookViewModel.3.cs:157
+    public static dynamic Custom_field_details { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:125, StockbookViewModel.MonthlyStockAndInvoices.cs:159
+    public static dynamic Items { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:124, StockbookViewModel.MonthlyStockAndInvoices.cs:158
+    public static dynamic SalesLedgerComputed { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:123, StockbookViewModel.MonthlyStockAndInvoices.cs:157
 }
 // ControlExtension   sites: MaterialMovementViewModel.cs:193, MaterialMovementViewModel.cs:214, MaterialMovementViewModel.cs:733
 public static partial class ControlExtension {
@@ -969,9 +969,9 @@ public static partial class CSQL {
     public static string Eq(string arg0, long id, string arg2 = default, dynamic companyId = default) => default;   // AccountInfoViewModel.cs:70, AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313
     public static string Eq3(object[] namesAndValues, bool arg1) => default;   // AccountInfoViewModel.cs:125
 }
-// CurrentInstance   sites: VoucherViewModel.5.cs:47, VoucherViewModel.5.cs:69, VoucherViewModel.5.cs:75
+// CurrentInstance   sites: VoucherViewModel.DeleteAndLayout.cs:47, VoucherViewModel.DeleteAndLayout.cs:69, VoucherViewModel.DeleteAndLayout.cs:75
 public static partial class CurrentInstance {
-    public static object Millis { get; set; }   // VoucherViewModel.5.cs:47, VoucherViewModel.5.cs:69, VoucherViewModel.5.cs:75
+    public static object Millis { get; set; }   // VoucherViewModel.DeleteAndLayout.cs:47, VoucherViewModel.DeleteAndLayout.cs:69, VoucherViewModel.DeleteAndLayout.cs:75
 }
 // CurrentUserProvider   sites: ItemsGroups.xaml.cs:91, ItemsGroups.xaml.cs:182
 public static partial class CurrentUserProvider {
@@ -998,17 +998,17 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public long BranchId { get; set; }   // ItemsCategoryViewModel.cs:125, ItemsCategoryViewModel.cs:143, ItemsCategoryViewModel.cs:170
     public long EmployeeId { get; set; }   // PriceInformationDlg.xaml.cs:66, PriceInformationDlg.xaml.cs:107
     public long Id { get; set; }   // StockVerificationViewModel.cs:191, StockVerificationViewModel.cs:193, StockVerificationViewModel.cs:251
-    public object ID { get; set; }   // VoucherViewModel.5.cs:38
+    public object ID { get; set; }   // VoucherViewModel.DeleteAndLayout.cs:38
     public bool IsAuthenticated { get; set; }   // SyncService.cs:88
     public long LoginUserId { get; set; }   // DiscountViewModel.cs:233, DiscountViewModel.cs:237, DiscountViewModel.cs:298
     public long MachineId { get; set; }   // RepositoryService.8.cs:49
     public string MainLoc_FK { get; set; }   // BOMItemsViewModel.cs:150
-    public string Name { get; set; }   // PropertySettings.cs:116, PurchaseViewModel.6.cs:21, SalesViewModel.13.cs:26
+    public string Name { get; set; }   // PropertySettings.cs:116, PurchaseViewModel.TaxSummary.cs:21, SalesViewModel.PrintMaster.cs:26
     public long UserId { get; set; }   // MainWindow.5.xaml.cs:199, MainWindow.5.xaml.cs:220, EstimationViewModel.cs:417
-    public long UserID { get; set; }   // MainViewModel.5.cs:72, SchedulingViewModel.cs:440, FinancialYearWizard.xaml.cs:851
+    public long UserID { get; set; }   // MainViewModel.StartupChecks.cs:72, SchedulingViewModel.cs:440, FinancialYearWizard.xaml.cs:851
     public string UserInfoKey { get; set; }   // LocationsViewModel.cs:210, LocationsViewModel.cs:233, LocationsViewModel.cs:264
 }
-// Convert.ToInt64(identity) is the signed-in user's id (PurchaseViewModel.2.cs:100, TradersViewModel.cs:293); no other conversion
+// Convert.ToInt64(identity) is the signed-in user's id (PurchaseViewModel.LoadAndClear.cs:100, TradersViewModel.cs:293); no other conversion
 public partial class CustomIdentity : System.IConvertible {
     long System.IConvertible.ToInt64(System.IFormatProvider p) => Id;
     System.TypeCode System.IConvertible.GetTypeCode() => System.TypeCode.Object;
@@ -1128,10 +1128,10 @@ public partial class CustomToastViewModel {
 public static partial class CustomTooltip {
     public static void SetTooltipText(System.Windows.Controls.TextBlock txtAutoBackupStatus, string backupLocation) { }   // Home.3.xaml.cs:347, Home.3.xaml.cs:359, Home.3.xaml.cs:394
 }
-// CWMessageBox   sites: SalesViewModel.3.cs:145
+// CWMessageBox   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:145
 public partial class CWMessageBox {
     public static CWMessageBox Instance { get; set; } = new CWMessageBox();
-    public void Show(object arg0, string arg1, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(System.Convert.ToString(arg0), arg1, oK, information);   // SalesViewModel.3.cs:145
+    public void Show(object arg0, string arg1, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(System.Convert.ToString(arg0), arg1, oK, information);   // SalesViewModel.FromEstimateOrWorkOrder.cs:145
 }
 // cyf   sites: 
 public partial class cyf {
@@ -1139,7 +1139,7 @@ public partial class cyf {
 }
 // DAL   sites: 
 public partial class DAL {
-    public ProprtyProviderGroup ProprtyProvider { get; set; } = new ProprtyProviderGroup();   // PurchaseViewModel.3.cs:424, PurchaseViewModel.3.cs:437
+    public ProprtyProviderGroup ProprtyProvider { get; set; } = new ProprtyProviderGroup();   // PurchaseViewModel.LineItemAndSave.cs:424, PurchaseViewModel.LineItemAndSave.cs:437
     public partial class ProprtyProviderGroup {
         public InstanceGroup Instance { get; set; } = new InstanceGroup();
         public partial class InstanceGroup {
@@ -1153,10 +1153,10 @@ public static partial class DalForFileLib {
     // the head's ledger rows between the dates, read through the branch's provider
     public static System.Collections.Generic.List<Business.Data.General_Ledger> FindHeads(BranchSqlHelper locaLDataEngine, Business.Data.Heads headItm, System.DateTime fromDate, System.DateTime toDate) => locaLDataEngine.getLedgerTransactions(headItm, fromDate, toDate);   // GeneralLedgerViewModel.cs:345
 }
-// DapperORM   sites: GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64, GeneralLedgerViewModel.5.cs:69
+// DapperORM   sites: GeneralLedgerViewModel.GstExtract.cs:59, GeneralLedgerViewModel.GstExtract.cs:64, GeneralLedgerViewModel.GstExtract.cs:69
 public static partial class DapperORM {
-    public static System.Collections.Generic.List<dynamic> DynamicQuery(string sql, string fromDate, string toDate, object arg3) => new System.Collections.Generic.List<dynamic>();   // GeneralLedgerViewModel.5.cs:76, GeneralLedgerViewModel.5.cs:146
-    public static object DynamicQuerySingle(string sql, string fromDate, string toDate, string arg3 = default) => default;   // GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64, GeneralLedgerViewModel.5.cs:69
+    public static System.Collections.Generic.List<dynamic> DynamicQuery(string sql, string fromDate, string toDate, object arg3) => new System.Collections.Generic.List<dynamic>();   // GeneralLedgerViewModel.GstExtract.cs:76, GeneralLedgerViewModel.GstExtract.cs:146
+    public static object DynamicQuerySingle(string sql, string fromDate, string toDate, string arg3 = default) => default;   // GeneralLedgerViewModel.GstExtract.cs:59, GeneralLedgerViewModel.GstExtract.cs:64, GeneralLedgerViewModel.GstExtract.cs:69
 }
 // Data   sites: AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313
 public static partial class Data {
@@ -1190,26 +1190,26 @@ public static partial class DataAccess {
         }
     }
 }
-// DataBase   sites: VoucherViewModel.4.cs:82, VoucherViewModel.4.cs:82, VoucherViewModel.4.cs:86
+// DataBase   sites: VoucherViewModel.Save.cs:82, VoucherViewModel.Save.cs:82, VoucherViewModel.Save.cs:86
 public static partial class DataBase {
-    public static long CompID { get; set; }   // VoucherViewModel.4.cs:86, VoucherViewModel.4.cs:107, VoucherViewModel.4.cs:165
-    public static long GetBranchLedgerHead() => default;   // VoucherViewModel.4.cs:82, VoucherViewModel.4.cs:82, VoucherViewModel.4.cs:159
+    public static long CompID { get; set; }   // VoucherViewModel.Save.cs:86, VoucherViewModel.Save.cs:107, VoucherViewModel.Save.cs:165
+    public static long GetBranchLedgerHead() => default;   // VoucherViewModel.Save.cs:82, VoucherViewModel.Save.cs:82, VoucherViewModel.Save.cs:159
 }
-// DataBaseHelper   sites: SalesViewModel.2.cs:160, SalesViewModel.2.cs:179, SalesViewModel.2.cs:186
+// DataBaseHelper   sites: SalesViewModel.PaymentButtonsAndEstimate.cs:160, SalesViewModel.PaymentButtonsAndEstimate.cs:179, SalesViewModel.PaymentButtonsAndEstimate.cs:186
 public static partial class DataBaseHelper {
-    public static System.Threading.Tasks.Task GetMultipleMRPAndMaximumDiscount(System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> salesInvoice) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.2.cs:186
-    public static void GetTempRackStockForEstimation(long id, System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> salesInvoice) { }   // SalesViewModel.2.cs:160, SalesViewModel.2.cs:179
+    public static System.Threading.Tasks.Task GetMultipleMRPAndMaximumDiscount(System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> salesInvoice) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.PaymentButtonsAndEstimate.cs:186
+    public static void GetTempRackStockForEstimation(long id, System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> salesInvoice) { }   // SalesViewModel.PaymentButtonsAndEstimate.cs:160, SalesViewModel.PaymentButtonsAndEstimate.cs:179
 }
 // DatabaseInfo   sites: 
 public partial class DatabaseInfo {
-    public DefaultGroup Default { get; set; } = new DefaultGroup();   // MainViewModel.2.cs:204, MainViewModel.2.cs:240
+    public DefaultGroup Default { get; set; } = new DefaultGroup();   // MainViewModel.RegistrationAndBackup.cs:204, MainViewModel.RegistrationAndBackup.cs:240
     public partial class DefaultGroup {
         public string EncyptedSerialNumber { get; set; }
     }
 }
-// DatabaseProvider   sites: PurchaseViewModel.2.cs:128
+// DatabaseProvider   sites: PurchaseViewModel.LoadAndClear.cs:128
 public static partial class DatabaseProvider {
-    public static void ClearDatabaseCache() { }   // PurchaseViewModel.2.cs:128
+    public static void ClearDatabaseCache() { }   // PurchaseViewModel.LoadAndClear.cs:128
 }
 // DatabaseService   sites: RepositoryService.cs:230, RepositoryService.cs:234, RepositoryService.cs:238
 public static partial class DatabaseService {
@@ -1236,9 +1236,9 @@ public static partial class DataEntryUtils {
         public int SERVICES => Item_Type.Service;
     }
 }
-// DataGenerator   sites: PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:454
+// DataGenerator   sites: PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:454
 public static partial class DataGenerator {
-    public static Business.Data.Item_group_properties ReferInvoiceAttributes(dynamic arg0) => default;   // PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:454
+    public static Business.Data.Item_group_properties ReferInvoiceAttributes(dynamic arg0) => default;   // PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:454
 }
 // DataLoadResults   sites: BusinessDataService.6.cs:54
 public partial class DataLoadResults {
@@ -1279,31 +1279,31 @@ public static partial class DataUtility {
     public static string LoginToSaveChangesPromt { get; set; }   // UCDefaultsSettings.xaml.cs:87
     public static string MessageHeading { get; set; }   // UCDefaultsSettings.xaml.cs:87, UCDefaultsSettings.xaml.cs:136
 }
-// DateAdjuster   sites: MainViewModel.6.cs:34
+// DateAdjuster   sites: MainViewModel.DashboardData.cs:34
 public static partial class DateAdjuster {
-    public static System.DateTime Adjust(ref System.DateTime today, double arg1) => default;   // MainViewModel.6.cs:34
+    public static System.DateTime Adjust(ref System.DateTime today, double arg1) => default;   // MainViewModel.DashboardData.cs:34
 }
-// DateAdjuster2   sites: MainViewModel.6.cs:30, MainViewModel.6.cs:32, MainViewModel.6.cs:142
+// DateAdjuster2   sites: MainViewModel.DashboardData.cs:30, MainViewModel.DashboardData.cs:32, MainViewModel.DashboardData.cs:142
 public static partial class DateAdjuster2 {
-    public static System.DateTime Adjust(ref System.DateTime monthStart, int arg1) => default;   // MainViewModel.6.cs:30, MainViewModel.6.cs:32, MainViewModel.6.cs:142
+    public static System.DateTime Adjust(ref System.DateTime monthStart, int arg1) => default;   // MainViewModel.DashboardData.cs:30, MainViewModel.DashboardData.cs:32, MainViewModel.DashboardData.cs:142
 }
 // DateConverter   sites: Estimation.xaml.cs:58
 public static partial class DateConverter {
     internal static System.DateTime aacm(SessionState arg0) => default;   // Estimation.xaml.cs:58
 }
-// DateExtension   sites: GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64
+// DateExtension   sites: GeneralLedgerViewModel.GstExtract.cs:59, GeneralLedgerViewModel.GstExtract.cs:59, GeneralLedgerViewModel.GstExtract.cs:64
 public static partial class DateExtension {
     // the date as the UK writes it (day/month/year)
-    public static string GetUKDateTime(System.DateTime date) => date.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture);   // GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64
+    public static string GetUKDateTime(System.DateTime date) => date.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture);   // GeneralLedgerViewModel.GstExtract.cs:59, GeneralLedgerViewModel.GstExtract.cs:59, GeneralLedgerViewModel.GstExtract.cs:64
 }
 // DateHelper   sites: RegisterSupport.xaml.cs:201, RegisterSupport.xaml.cs:209, RegisterSupport.xaml.cs:218
 public static partial class DateHelper {
     public static System.DateTime? toSamada(System.DateTime now) => default;   // RegisterSupport.xaml.cs:201, RegisterSupport.xaml.cs:209, RegisterSupport.xaml.cs:218
 }
-// DateNumberCalculator   sites: MainViewModel.6.cs:23, MainViewModel.8.cs:58, StockbookViewModel.4.cs:19
+// DateNumberCalculator   sites: MainViewModel.DashboardData.cs:23, MainViewModel.DashboardSummaries.cs:58, StockbookViewModel.InvoiceSummary.cs:19
 public static partial class DateNumberCalculator {
-    public static int Calculate(System.DateTime arg0) => default;   // MainViewModel.6.cs:23, MainViewModel.8.cs:58
-    public static int GetNumber(System.DateTime arg0) => default;   // StockbookViewModel.4.cs:19
+    public static int Calculate(System.DateTime arg0) => default;   // MainViewModel.DashboardData.cs:23, MainViewModel.DashboardSummaries.cs:58
+    public static int GetNumber(System.DateTime arg0) => default;   // StockbookViewModel.InvoiceSummary.cs:19
 }
 // DateReferenceFormatter   sites: WhatsAppUtility.cs:241
 public static partial class DateReferenceFormatter {
@@ -1359,9 +1359,9 @@ public partial class DBMatConnection {
     public static dynamic DefaultRoundingPoint { get; set; }   // SalesItem.xaml.cs:196, SalesItem.xaml.cs:211, SalesItem.xaml.cs:247
     public char GetAuditRecord(dynamic heads, dynamic arg1, dynamic arg2, dynamic arg3, dynamic arg4, dynamic arg5) => default;   // AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313
 }
-// DbQueryExpression   sites: SalesViewModel.8.cs:35, SalesViewModel.8.cs:54, SalesViewModel.8.cs:73
+// DbQueryExpression   sites: SalesViewModel.FindSale.cs:35, SalesViewModel.FindSale.cs:54, SalesViewModel.FindSale.cs:73
 public static partial class DbQueryExpression {
-    public static WhereGroup Where(string arg0, string equal, long billNo) => new WhereGroup();   // SalesViewModel.8.cs:35, SalesViewModel.8.cs:54, SalesViewModel.8.cs:73
+    public static WhereGroup Where(string arg0, string equal, long billNo) => new WhereGroup();   // SalesViewModel.FindSale.cs:35, SalesViewModel.FindSale.cs:54, SalesViewModel.FindSale.cs:73
     public partial class WhereGroup {
         public AndGroup And(string p0, string p1, System.DateTime p2) => new AndGroup();
         public partial class AndGroup {
@@ -1381,7 +1381,7 @@ public static partial class DBTableName {
     public static dynamic ProductMaster { get; set; }   // AccountInfoViewModel.cs:157, AccountInfoViewModel.cs:173
     public static dynamic SalesMaster { get; set; }   // AccountInfoViewModel.cs:173
 }
-// DebuggerHidden   sites: SalesViewModel.18.cs:88
+// DebuggerHidden   sites: SalesViewModel.ReportLoadAndClosures.cs:88
 public partial class DebuggerHidden : System.Attribute {
 }
 // DecimalConverter2   sites: NumberToWordsConverter.cs:11
@@ -1410,7 +1410,7 @@ public static partial class Defaults {
 }
 // DefaultSettings   sites: 
 public partial class DefaultSettings {
-    public int LocationId { get; set; }   // SalesViewModel.20.cs:89, SalesViewModel.20.cs:89
+    public int LocationId { get; set; }   // SalesViewModel.OnLoad.cs:89, SalesViewModel.OnLoad.cs:89
 }
 // DefaultValuesService   sites: SalesEntry.6.xaml.cs:121
 public static partial class DefaultValuesService {
@@ -1423,11 +1423,11 @@ public static partial class Definitions {
         public dynamic DataBaseType_DevExpress { get; set; }
     }
 }
-// DelegateCache   sites: SalesViewModel.10.cs:662, SalesViewModel.10.cs:664
+// DelegateCache   sites: SalesViewModel.SaveStatements.cs:662, SalesViewModel.SaveStatements.cs:664
 public partial class DelegateCache {
     public static DelegateCache Instance { get; set; } = new DelegateCache();
-    public System.Func<Business.Data.Sales_payment, bool> IsPaymentCustomerListed { get; set; }   // SalesViewModel.10.cs:662
-    public System.Func<Business.Data.Sales_payment, bool> IsPaymentCustomerMissing { get; set; }   // SalesViewModel.10.cs:664
+    public System.Func<Business.Data.Sales_payment, bool> IsPaymentCustomerListed { get; set; }   // SalesViewModel.SaveStatements.cs:662
+    public System.Func<Business.Data.Sales_payment, bool> IsPaymentCustomerMissing { get; set; }   // SalesViewModel.SaveStatements.cs:664
 }
 // DialogHelper   sites: ItemsUnits.xaml.cs:95, ItemsUnits.xaml.cs:101, ItemsUnits.xaml.cs:110
 public static partial class DialogHelper {
@@ -1485,9 +1485,9 @@ public partial class EncryptionHelper {
     public static string DecryptSimple(string metaData) => System.Text.Encoding.UTF8.GetString(System.Convert.FromBase64String(metaData));   // DBSync.cs:201, DBSyncObject.3.cs:33, DBSyncObject.3.cs:70
     public static string EncryptSimple(string data) => System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(data));   // DBSync.cs:239, DBSyncObject.cs:41
 }
-// EndofCalculation   sites: StockbookViewModel.3.cs:39
+// EndofCalculation   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:39
 public static partial class EndofCalculation {
-    public static SubtractGroup Subtract(System.DateTime dtCurrentDate) => new SubtractGroup();   // StockbookViewModel.3.cs:39
+    public static SubtractGroup Subtract(System.DateTime dtCurrentDate) => new SubtractGroup();   // StockbookViewModel.MonthlyStockAndInvoices.cs:39
     public partial class SubtractGroup {
         public int Days { get; set; }
     }
@@ -1505,9 +1505,9 @@ public static partial class Entities {
         public dynamic type_of_voucher_id { get; set; }
     }
 }
-// ENTRY_TYPE   sites: StockbookViewModel.5.cs:199
+// ENTRY_TYPE   sites: StockbookViewModel.StockSummary.cs:199
 public static partial class ENTRY_TYPE {
-    public static string OPENING { get; set; }   // StockbookViewModel.5.cs:199
+    public static string OPENING { get; set; }   // StockbookViewModel.StockSummary.cs:199
 }
 // EntryInitializer   sites: Estimation.xaml.cs:318
 public static partial class EntryInitializer {
@@ -1521,9 +1521,9 @@ public static partial class Enumerations {
 public static partial class EnumHelper {
     public static string GetDescription(Business.Data.Constants.BrokerageType _BrokerageType) => default;   // TradersViewModel.cs:198
 }
-// Enums   sites: SalesViewModel.6.cs:190, SalesViewModel.6.cs:289, SalesViewModel.6.cs:294
+// Enums   sites: SalesViewModel.NewLineAndPricing.cs:190, SalesViewModel.NewLineAndPricing.cs:289, SalesViewModel.NewLineAndPricing.cs:294
 public static partial class Enums {
-    public static CustomFieldGroup CustomField { get; set; } = new CustomFieldGroup();   // SalesViewModel.6.cs:289, SalesViewModel.6.cs:294, SalesViewModel.6.cs:299
+    public static CustomFieldGroup CustomField { get; set; } = new CustomFieldGroup();   // SalesViewModel.NewLineAndPricing.cs:289, SalesViewModel.NewLineAndPricing.cs:294, SalesViewModel.NewLineAndPricing.cs:299
     public partial class CustomFieldGroup {
         public dynamic color { get; set; }
         public dynamic master_batch_id { get; set; }
@@ -1535,7 +1535,7 @@ public static partial class Enums {
     public partial class ItemGroupTypeGroup {
         public dynamic Services { get; set; }
     }
-    public static SalesTypeGroup SalesType { get; set; } = new SalesTypeGroup();   // SalesViewModel.6.cs:190
+    public static SalesTypeGroup SalesType { get; set; } = new SalesTypeGroup();   // SalesViewModel.NewLineAndPricing.cs:190
     public partial class SalesTypeGroup {
         // the retail sale type, by its name
         public dynamic Retail => "Retail";
@@ -1573,9 +1573,9 @@ public static partial class ErrorResources {
 public static partial class EstimationFeatureCheck {
     internal static bool IsEnabled(CompanySettings arg0) => default;   // MainViewModel.cs:348
 }
-// EstimationForm   sites: MainViewModel.2.cs:46
+// EstimationForm   sites: MainViewModel.RegistrationAndBackup.cs:46
 public static partial class EstimationForm {
-    public static object GetEstimates(InventoryPlus.ViewModel.EstimationViewModel vm, System.Threading.CancellationToken cancellationToken) => default;   // MainViewModel.2.cs:46
+    public static object GetEstimates(InventoryPlus.ViewModel.EstimationViewModel vm, System.Threading.CancellationToken cancellationToken) => default;   // MainViewModel.RegistrationAndBackup.cs:46
 }
 // EventValidation   sites: UCFinancialYear.xaml.cs:95
 public static partial class EventValidation {
@@ -1593,7 +1593,7 @@ public static partial class ExecutionMode {
 }
 // Extension   sites: 
 public partial class Extension {
-    public long Si(string 指定用戶代碼) => default;   // SalesViewModel.11.cs:61
+    public long Si(string 指定用戶代碼) => default;   // SalesViewModel.AddressCheckAndPrintCopies.cs:61
 }
 // ExtensionMethods   sites: ItemsImport.xaml.cs:146, ItemsImport.xaml.cs:773, ItemsImport.xaml.cs:788
 public static partial class ExtensionMethods {
@@ -1634,13 +1634,13 @@ public static partial class FetchXML_Constants {
     public static System.Xml.Linq.XName TransactionId { get; set; }   // DiscountViewModel.cs:339
     public static System.Xml.Linq.XName UserId { get; set; }   // DiscountViewModel.cs:346
 }
-// FieldCodeWriter   sites: StockbookViewModel.7.cs:47, StockbookViewModel.7.cs:58, StockbookViewModel.7.cs:63
+// FieldCodeWriter   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:47, StockbookViewModel.DelegatesAndUomMatchers.cs:58, StockbookViewModel.DelegatesAndUomMatchers.cs:63
 public static partial class FieldCodeWriter {
-    public static void SetFieldCode(Business.Data.Custom_field_master s, dynamic arg1) { }   // StockbookViewModel.7.cs:47, StockbookViewModel.7.cs:58, StockbookViewModel.7.cs:63
+    public static void SetFieldCode(Business.Data.Custom_field_master s, dynamic arg1) { }   // StockbookViewModel.DelegatesAndUomMatchers.cs:47, StockbookViewModel.DelegatesAndUomMatchers.cs:58, StockbookViewModel.DelegatesAndUomMatchers.cs:63
 }
-// FieldIds   sites: StockbookViewModel.7.cs:38, StockbookViewModel.7.cs:47, StockbookViewModel.7.cs:52
+// FieldIds   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:38, StockbookViewModel.DelegatesAndUomMatchers.cs:47, StockbookViewModel.DelegatesAndUomMatchers.cs:52
 public static partial class FieldIds {
-    public static int GetFieldCode(Business.Data.Custom_field_master s) => default;   // StockbookViewModel.7.cs:38, StockbookViewModel.7.cs:47, StockbookViewModel.7.cs:52
+    public static int GetFieldCode(Business.Data.Custom_field_master s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:38, StockbookViewModel.DelegatesAndUomMatchers.cs:47, StockbookViewModel.DelegatesAndUomMatchers.cs:52
 }
 // FieldNames   sites: StockbookReport.xaml.cs:144, StockbookReport.xaml.cs:145, StockbookReport.xaml.cs:147
 public static partial class FieldNames {
@@ -1672,10 +1672,10 @@ public static partial class FileUtilities {
 public static partial class Filters {
     public static string GetStatus(object[] statuses, bool arg1) => default;   // AccountInfoViewModel.cs:125
 }
-// FinancialYear   sites: PurchaseViewModel.3.cs:436, BalanceSheet.xaml.cs:21, BalanceSheet.xaml.cs:22
+// FinancialYear   sites: PurchaseViewModel.LineItemAndSave.cs:436, BalanceSheet.xaml.cs:21, BalanceSheet.xaml.cs:22
 public partial class FinancialYear {
     public static FinancialYear Current { get; set; } = new FinancialYear();
-    public static CurrentFinancialYearGroup CurrentFinancialYear { get; set; } = new CurrentFinancialYearGroup();   // PurchaseViewModel.3.cs:436
+    public static CurrentFinancialYearGroup CurrentFinancialYear { get; set; } = new CurrentFinancialYearGroup();   // PurchaseViewModel.LineItemAndSave.cs:436
     public partial class CurrentFinancialYearGroup {
         public dynamic Id { get; set; }
     }
@@ -1690,13 +1690,13 @@ public static partial class FinancialYearConstants {
     public static object UpdateFinancialYear { get; set; }   // UCFinancialYear.xaml.cs:209
     public static string UpdateFinancialYearDatabaseTitle { get; set; }   // UCFinancialYear.xaml.cs:236
 }
-// FinancialYearService   sites: StockbookViewModel.3.cs:73
+// FinancialYearService   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:73
 public static partial class FinancialYearService {
-    public static string GetFinancialNumber() => default;   // StockbookViewModel.3.cs:73
+    public static string GetFinancialNumber() => default;   // StockbookViewModel.MonthlyStockAndInvoices.cs:73
 }
-// FlexiMessageBox   sites: PurchaseViewModel.5.cs:23
+// FlexiMessageBox   sites: PurchaseViewModel.CsvImportAndBillRows.cs:23
 public static partial class FlexiMessageBox {
-    public static void ShowMessageBoxOk(string arg0, object fileIcon) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.OK, fileIcon is System.Windows.MessageBoxImage image ? image : System.Windows.MessageBoxImage.None);   // PurchaseViewModel.5.cs:23
+    public static void ShowMessageBoxOk(string arg0, object fileIcon) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.OK, fileIcon is System.Windows.MessageBoxImage image ? image : System.Windows.MessageBoxImage.None);   // PurchaseViewModel.CsvImportAndBillRows.cs:23
 }
 // FormCaption   sites: UCCustomFields.xaml.cs:74, UCCustomFields.xaml.cs:77
 public static partial class FormCaption {
@@ -1765,10 +1765,10 @@ public partial class Global {
     public long ExpenseGroupId { get; set; }   // SettingsViewModel.cs:291
     public static System.DateTime? FinancialYearStartDate { get; set; }   // PhysicalStock.xaml.cs:30
     // the year the open company's financial year starts in (a company file holds one financial year)
-    public static string FY_StartYear => CurrentCompany?.FiscalYearStart.Year.ToString();   // StockbookViewModel.5.cs:84
+    public static string FY_StartYear => CurrentCompany?.FiscalYearStart.Year.ToString();   // StockbookViewModel.StockSummary.cs:84
     public static long GetBatchDefaultValue() => default;   // PhysicalStock.xaml.cs:172
     public static object GetDefaultDataStoragePath() => default;   // FinancialYearWizard.xaml.cs:525
-    public static decimal GetDefaultValue(string arg0) => default;   // GeneralLedgerViewModel.2.cs:88, GeneralLedgerViewModel.2.cs:89, GeneralLedgerViewModel.2.cs:233
+    public static decimal GetDefaultValue(string arg0) => default;   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:88, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:89, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:233
     public static dynamic GetIPAddress() => default;   // AccountInfoViewModel.cs:264, AccountInfoViewModel.cs:311
     public static string GetStagingDirectoryPath() => default;   // FinancialYearWizard.xaml.cs:510, FinancialYearWizard.xaml.cs:512, FinancialYearWizard.xaml.cs:517
     public static string GetTitle() => default;   // FinancialYearWizard.xaml.cs:317, FinancialYearWizard.xaml.cs:323, FinancialYearWizard.xaml.cs:436
@@ -1778,14 +1778,14 @@ public partial class Global {
         public System.DateTime LoginDate { get; set; }
     }
     public long IncomeGroupId { get; set; }   // SettingsViewModel.cs:293
-    public static string LocationName { get; set; }   // StockbookViewModel.5.cs:245
+    public static string LocationName { get; set; }   // StockbookViewModel.StockSummary.cs:245
     public static dynamic LoginDate { get; set; }   // PhysicalStock.xaml.cs:31
     public static string MsgCaption { get; set; }   // PhysicalStock.xaml.cs:246, PhysicalStock.xaml.cs:277, PhysicalStock.xaml.cs:290
-    public static long? OwnerLocationID { get; set; }   // StockbookViewModel.5.cs:46
+    public static long? OwnerLocationID { get; set; }   // StockbookViewModel.StockSummary.cs:46
     public long PurchaseGroupId { get; set; }   // SettingsViewModel.cs:296
-    public static decimal RoundTo { get; set; }   // GeneralLedgerViewModel.2.cs:188, GeneralLedgerViewModel.2.cs:190, GeneralLedgerViewModel.2.cs:198
+    public static decimal RoundTo { get; set; }   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:188, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:190, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:198
     public long SalesGroupId { get; set; }   // SettingsViewModel.cs:297
-    public static SessionGroup Session { get; set; } = new SessionGroup();   // SalesViewModel.n.cs:32, SalesViewModel.n.cs:68, SalesViewModel.n.cs:70
+    public static SessionGroup Session { get; set; } = new SessionGroup();   // SalesViewModel.Totals.cs:32, SalesViewModel.Totals.cs:68, SalesViewModel.Totals.cs:70
     public partial class SessionGroup {
         public CompanyGroup Company { get; set; } = new CompanyGroup();
         public partial class CompanyGroup {
@@ -1828,10 +1828,10 @@ public static partial class GlobalProperties {
     // the open company's system parameters, from the master-data cache (loaded from the database when not cached)
     public static System.Collections.Generic.List<Business.Data.SystemParameter> SystemParameters => InventoryPlus.Service.ServiceFactory.MasterData.GetSystemParameters();   // Utility.3.cs:324, Utility.3.cs:329
 }
-// GlobalResources   sites: StockbookViewModel.3.cs:30
+// GlobalResources   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:30
 public partial class GlobalResources {
     public static GlobalResources Instance { get; set; } = new GlobalResources();
-    public void ClearCurrentMonthStock() { }   // StockbookViewModel.3.cs:30
+    public void ClearCurrentMonthStock() { }   // StockbookViewModel.MonthlyStockAndInvoices.cs:30
 }
 // GlobalStrings   sites: CompanyOpenFromServer.xaml.cs:193, CompanyOpenFromServer.xaml.cs:234
 public static partial class GlobalStrings {
@@ -1878,24 +1878,24 @@ public static partial class GroupIdProvider {
 public enum GroupType { DIRECT_INCOME, FIXED_ASSET, PURCHASE }
 // GstAmountCalculator   sites: 
 public partial class GstAmountCalculator {
-    public static long? akhy(Business.Data.clsGSTExtract extract) => default;   // GeneralLedgerViewModel.9.cs:21
+    public static long? akhy(Business.Data.clsGSTExtract extract) => default;   // GeneralLedgerViewModel.GstAmountFilter.cs:21
 }
-// GSTReportQuery   sites: GeneralLedgerViewModel.5.cs:59, GeneralLedgerViewModel.5.cs:64, GeneralLedgerViewModel.5.cs:69
+// GSTReportQuery   sites: GeneralLedgerViewModel.GstExtract.cs:59, GeneralLedgerViewModel.GstExtract.cs:64, GeneralLedgerViewModel.GstExtract.cs:69
 public static partial class GSTReportQuery {
-    public static string GetGSTExtractNew(string langCode) => default;   // GeneralLedgerViewModel.5.cs:76
-    public static string GetGSTExtractNew_2(string langCode) => default;   // GeneralLedgerViewModel.5.cs:146
-    public static string GSTExtract_5aValue(string langCode) => default;   // GeneralLedgerViewModel.5.cs:204
-    public static string GSTExtract_Input_Tax(string langCode) => default;   // GeneralLedgerViewModel.5.cs:69
-    public static string GSTExtract_Purchase_Tax_2(string langCode) => default;   // GeneralLedgerViewModel.5.cs:64
-    public static string GSTExtract_Sales_Tax(string langCode) => default;   // GeneralLedgerViewModel.5.cs:59
+    public static string GetGSTExtractNew(string langCode) => default;   // GeneralLedgerViewModel.GstExtract.cs:76
+    public static string GetGSTExtractNew_2(string langCode) => default;   // GeneralLedgerViewModel.GstExtract.cs:146
+    public static string GSTExtract_5aValue(string langCode) => default;   // GeneralLedgerViewModel.GstExtract.cs:204
+    public static string GSTExtract_Input_Tax(string langCode) => default;   // GeneralLedgerViewModel.GstExtract.cs:69
+    public static string GSTExtract_Purchase_Tax_2(string langCode) => default;   // GeneralLedgerViewModel.GstExtract.cs:64
+    public static string GSTExtract_Sales_Tax(string langCode) => default;   // GeneralLedgerViewModel.GstExtract.cs:59
 }
 // Head_Constants   sites: DiscountViewModel.cs:194
 public static partial class Head_Constants {
     public static object Expense { get; set; }   // DiscountViewModel.cs:194
 }
-// HeaderAmountReader   sites: PurchaseViewModel.8.cs:82
+// HeaderAmountReader   sites: PurchaseViewModel.Predicates.cs:82
 public static partial class HeaderAmountReader {
-    public static dynamic GetHeadId(Business.Data.Purchase_header selectedPurchaseHeader) => default;   // PurchaseViewModel.8.cs:82
+    public static dynamic GetHeadId(Business.Data.Purchase_header selectedPurchaseHeader) => default;   // PurchaseViewModel.Predicates.cs:82
 }
 // HeadGroups   sites: AccountingService.cs:201, AccountingService.cs:274, AccountingService.cs:535
 public static partial class HeadGroups {
@@ -1950,9 +1950,9 @@ public static partial class Holder109 {
 public static partial class Holder345 {
     public static System.Collections.Generic.List<Business.Data.PrintSales_Bill> ainq() => default;   // ReportDataBinder.cs:67, ReportDataBinder.cs:104
 }
-// Holder536   sites: PurchaseViewModel.8.cs:62
+// Holder536   sites: PurchaseViewModel.Predicates.cs:62
 public static partial class Holder536 {
-    public static dynamic GetTaxId(Business.Data.Item_rates itemRate) => default;   // PurchaseViewModel.8.cs:62
+    public static dynamic GetTaxId(Business.Data.Item_rates itemRate) => default;   // PurchaseViewModel.Predicates.cs:62
 }
 // Hub   sites: TradersDlg.xaml.cs:149, TradersDlg.xaml.cs:156, TradersDlg.xaml.cs:164
 public static partial class Hub {
@@ -1976,37 +1976,37 @@ public static partial class InformationMessage {
 public static partial class InfoService {
     public static System.Collections.Generic.List<dynamic> GetAllBranches() => default;   // RepositoryService.2.cs:175
 }
-// InstanceHolder011   sites: PurchaseViewModel.8.cs:191, PurchaseViewModel.8.cs:200, PurchaseViewModel.8.cs:209
+// InstanceHolder011   sites: PurchaseViewModel.Predicates.cs:191, PurchaseViewModel.Predicates.cs:200, PurchaseViewModel.Predicates.cs:209
 public static partial class InstanceHolder011 {
-    public static decimal GetBaseAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.8.cs:191, PurchaseViewModel.8.cs:200, PurchaseViewModel.8.cs:209
+    public static decimal GetBaseAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.Predicates.cs:191, PurchaseViewModel.Predicates.cs:200, PurchaseViewModel.Predicates.cs:209
 }
-// InstanceHolder012   sites: PurchaseViewModel.8.cs:192, PurchaseViewModel.8.cs:201, PurchaseViewModel.8.cs:219
+// InstanceHolder012   sites: PurchaseViewModel.Predicates.cs:192, PurchaseViewModel.Predicates.cs:201, PurchaseViewModel.Predicates.cs:219
 public static partial class InstanceHolder012 {
-    public static decimal GetTaxAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.8.cs:192, PurchaseViewModel.8.cs:201, PurchaseViewModel.8.cs:219
+    public static decimal GetTaxAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.Predicates.cs:192, PurchaseViewModel.Predicates.cs:201, PurchaseViewModel.Predicates.cs:219
 }
-// InstanceHolder014   sites: PurchaseViewModel.8.cs:193, PurchaseViewModel.8.cs:202, PurchaseViewModel.8.cs:229
+// InstanceHolder014   sites: PurchaseViewModel.Predicates.cs:193, PurchaseViewModel.Predicates.cs:202, PurchaseViewModel.Predicates.cs:229
 public static partial class InstanceHolder014 {
-    public static decimal GetDiscountAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.8.cs:193, PurchaseViewModel.8.cs:202, PurchaseViewModel.8.cs:229
+    public static decimal GetDiscountAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.Predicates.cs:193, PurchaseViewModel.Predicates.cs:202, PurchaseViewModel.Predicates.cs:229
 }
-// InstanceHolder016   sites: PurchaseViewModel.8.cs:194, PurchaseViewModel.8.cs:203, PurchaseViewModel.8.cs:239
+// InstanceHolder016   sites: PurchaseViewModel.Predicates.cs:194, PurchaseViewModel.Predicates.cs:203, PurchaseViewModel.Predicates.cs:239
 public static partial class InstanceHolder016 {
-    public static decimal GetFreightAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.8.cs:194, PurchaseViewModel.8.cs:203, PurchaseViewModel.8.cs:239
+    public static decimal GetFreightAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.Predicates.cs:194, PurchaseViewModel.Predicates.cs:203, PurchaseViewModel.Predicates.cs:239
 }
-// InstanceHolder022   sites: PurchaseViewModel.8.cs:195, PurchaseViewModel.8.cs:204, PurchaseViewModel.8.cs:249
+// InstanceHolder022   sites: PurchaseViewModel.Predicates.cs:195, PurchaseViewModel.Predicates.cs:204, PurchaseViewModel.Predicates.cs:249
 public static partial class InstanceHolder022 {
-    public static decimal GetRoundOffAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.8.cs:195, PurchaseViewModel.8.cs:204, PurchaseViewModel.8.cs:249
+    public static decimal GetRoundOffAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.Predicates.cs:195, PurchaseViewModel.Predicates.cs:204, PurchaseViewModel.Predicates.cs:249
 }
-// InstanceHolder058   sites: PurchaseViewModel.8.cs:97
+// InstanceHolder058   sites: PurchaseViewModel.Predicates.cs:97
 public static partial class InstanceHolder058 {
-    public static long? GetId(Business.Data.Purchase_invoice s) => s.Id;   // PurchaseViewModel.8.cs:97
+    public static long? GetId(Business.Data.Purchase_invoice s) => s.Id;   // PurchaseViewModel.Predicates.cs:97
 }
 // InstanceHolder1272   sites: NumberToWordsConverter.cs:17
 public static partial class InstanceHolder1272 {
     public static double aqby(int arg0, dynamic arg1) => default;   // NumberToWordsConverter.cs:17
 }
-// InstanceHolder138   sites: MainViewModel.6.cs:131
+// InstanceHolder138   sites: MainViewModel.DashboardData.cs:131
 public static partial class InstanceHolder138 {
-    public static void Apply(System.Data.DataTable table, dynamic arg1) { }   // MainViewModel.6.cs:131
+    public static void Apply(System.Data.DataTable table, dynamic arg1) { }   // MainViewModel.DashboardData.cs:131
 }
 // InstanceHolder1392   sites: ScheduledJobRegistry.cs:12
 // the schedule of the report job: one run at a time (a run is skipped while the previous one is still going)
@@ -2022,13 +2022,13 @@ public static partial class InstanceHolder1402 {
 public static partial class InstanceHolder1412 {
     public static void AddSchedule(FluentScheduler.TimeUnit interval) => interval.Minutes();   // ScheduledJobRegistry.cs:12
 }
-// InstanceHolder146   sites: MainViewModel.6.cs:131
+// InstanceHolder146   sites: MainViewModel.DashboardData.cs:131
 public static partial class InstanceHolder146 {
-    public static dynamic Combine(int arg0, int day) => default;   // MainViewModel.6.cs:131
+    public static dynamic Combine(int arg0, int day) => default;   // MainViewModel.DashboardData.cs:131
 }
-// InstanceHolder148   sites: MainViewModel.6.cs:136
+// InstanceHolder148   sites: MainViewModel.DashboardData.cs:136
 public static partial class InstanceHolder148 {
-    public static int GetCount(System.Data.DataTable table) => default;   // MainViewModel.6.cs:136
+    public static int GetCount(System.Data.DataTable table) => default;   // MainViewModel.DashboardData.cs:136
 }
 // InstanceHolder1542   sites: ReportDataBinder.cs:167, ReportDataBinder.cs:171, ReportDataBinder.cs:213
 public static partial class InstanceHolder1542 {
@@ -2130,16 +2130,16 @@ public partial class InstanceVM {
 public static partial class Intl {
     public static string DashboardHome_DashboardTiles { get; set; }   // Home.2.xaml.cs:72
 }
-// InvEngine   sites: PurchaseViewModel.9.cs:75
+// InvEngine   sites: PurchaseViewModel.ReportLayoutAndCsv.cs:75
 public static partial class InvEngine {
-    public static PurchaseInvEngineGroup PurchaseInvEngine { get; set; } = new PurchaseInvEngineGroup();   // PurchaseViewModel.9.cs:75
+    public static PurchaseInvEngineGroup PurchaseInvEngine { get; set; } = new PurchaseInvEngineGroup();   // PurchaseViewModel.ReportLayoutAndCsv.cs:75
     public partial class PurchaseInvEngineGroup {
         public dynamic Process_UploadData(System.Collections.Generic.List<Business.Data.UploadDataContract> p0, dynamic p1, long p2) => default;
     }
 }
-// InventoryCalculation   sites: PurchaseViewModel.2.cs:129, PurchaseViewModel.2.cs:129
+// InventoryCalculation   sites: PurchaseViewModel.LoadAndClear.cs:129, PurchaseViewModel.LoadAndClear.cs:129
 public partial class InventoryCalculation {
-    public void TraceTransaction(int arg0) { }   // PurchaseViewModel.2.cs:130
+    public void TraceTransaction(int arg0) { }   // PurchaseViewModel.LoadAndClear.cs:130
 }
 // InventoryController   sites: InventoryService.8.cs:91, InventoryService.8.cs:104, InventoryService.8.cs:117
 public static partial class InventoryController {
@@ -2180,10 +2180,10 @@ public static partial class BusinessLogics {
     }
 }
 }
-// InventoryPlus.DAL   sites: PurchaseViewModel.3.cs:424, PurchaseViewModel.3.cs:437
+// InventoryPlus.DAL   sites: PurchaseViewModel.LineItemAndSave.cs:424, PurchaseViewModel.LineItemAndSave.cs:437
 namespace InventoryPlus {
 public static partial class DAL {
-    public static ProprtyProviderGroup ProprtyProvider { get; set; } = new ProprtyProviderGroup();   // PurchaseViewModel.3.cs:424, PurchaseViewModel.3.cs:437
+    public static ProprtyProviderGroup ProprtyProvider { get; set; } = new ProprtyProviderGroup();   // PurchaseViewModel.LineItemAndSave.cs:424, PurchaseViewModel.LineItemAndSave.cs:437
     public partial class ProprtyProviderGroup {
         public InstanceGroup Instance { get; set; } = new InstanceGroup();
         public partial class InstanceGroup {
@@ -2282,10 +2282,10 @@ public static partial class CommonData {
     }
 }
 }
-// InventoryPlus.Library.Company   sites: SalesViewModel.20.cs:94
+// InventoryPlus.Library.Company   sites: SalesViewModel.OnLoad.cs:94
 namespace InventoryPlus.Library {
 public static partial class Company {
-    public static Business.Data.company_Info ToSafeCompany() => default;   // SalesViewModel.20.cs:94
+    public static Business.Data.company_Info ToSafeCompany() => default;   // SalesViewModel.OnLoad.cs:94
 }
 }
 // InventoryPlus.Library.Config   sites: LabelInfoDlg.xaml.cs:41, LabelInfoDlg.xaml.cs:45
@@ -2305,10 +2305,10 @@ public partial class CustomToastViewModel {
     public int Width { get; set; }   // App.xaml.cs:197
 }
 }
-// InventoryPlus.Library.DefaultSettings   sites: SalesViewModel.20.cs:89, SalesViewModel.20.cs:89
+// InventoryPlus.Library.DefaultSettings   sites: SalesViewModel.OnLoad.cs:89, SalesViewModel.OnLoad.cs:89
 namespace InventoryPlus.Library {
 public static partial class DefaultSettings {
-    public static int LocationId { get; set; }   // SalesViewModel.20.cs:89, SalesViewModel.20.cs:89
+    public static int LocationId { get; set; }   // SalesViewModel.OnLoad.cs:89, SalesViewModel.OnLoad.cs:89
 }
 }
 // InventoryPlus.Library.EncryptionHelper   sites: DBSyncObject.cs:41
@@ -2318,10 +2318,10 @@ public static partial class EncryptionHelper {
     public static string EncryptSimple(string data) => global::EncryptionHelper.EncryptSimple(data);   // DBSyncObject.cs:41
 }
 }
-// InventoryPlus.Library.Extension   sites: SalesViewModel.11.cs:61
+// InventoryPlus.Library.Extension   sites: SalesViewModel.AddressCheckAndPrintCopies.cs:61
 namespace InventoryPlus.Library {
 public static partial class Extension {
-    public static long Si(string 指定用戶代碼) => default;   // SalesViewModel.11.cs:61
+    public static long Si(string 指定用戶代碼) => default;   // SalesViewModel.AddressCheckAndPrintCopies.cs:61
 }
 }
 // InventoryPlus.Library.ImageUtility   sites: UCItemDetailsExtra.xaml.cs:66, UCItemDetailsExtra.xaml.cs:77
@@ -2371,11 +2371,11 @@ public static partial class Literal {
     }
 }
 }
-// InventoryPlus.Library.LocalDataCollection   sites: PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:451
+// InventoryPlus.Library.LocalDataCollection   sites: PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:451
 namespace InventoryPlus.Library {
 // the company's items and item groups, as the inventory service holds them
 public static partial class LocalDataCollection {
-    public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:451
+    public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:451
     public partial class InstanceGroup {
         public System.Collections.Generic.List<dynamic> items => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(InventoryPlus.Service.ServiceFactory.Inventory.GetAllItems(false)));
         public System.Collections.Generic.List<dynamic> ItemsGroups => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroups(false)));
@@ -2493,10 +2493,10 @@ namespace InventoryPlus.Views.Sales {
 public partial class SalesDlg : DevExpress.Xpf.Core.ThemedWindow {
 }
 }
-// InventoryPlus.VocSeries   sites: PurchaseViewModel.3.cs:421, PurchaseViewModel.3.cs:421, PurchaseViewModel.3.cs:421
+// InventoryPlus.VocSeries   sites: PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421
 namespace InventoryPlus {
 public static partial class VocSeries {
-    public static VocSeriesCollectionGroup VocSeriesCollection { get; set; } = new VocSeriesCollectionGroup();   // PurchaseViewModel.3.cs:421, PurchaseViewModel.3.cs:421, PurchaseViewModel.3.cs:421
+    public static VocSeriesCollectionGroup VocSeriesCollection { get; set; } = new VocSeriesCollectionGroup();   // PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421
     public partial class VocSeriesCollectionGroup {
         public InstanceGroup Instance { get; set; } = new InstanceGroup();
         public partial class InstanceGroup {
@@ -2505,44 +2505,44 @@ public static partial class VocSeries {
     }
 }
 }
-// InvoiceAmountReader   sites: StockbookViewModel.7.cs:292
+// InvoiceAmountReader   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:292
 public static partial class InvoiceAmountReader {
-    public static decimal? GetAmount(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.7.cs:292
+    public static decimal? GetAmount(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:292
 }
-// InvoiceAmountWriter   sites: StockbookViewModel.7.cs:292
+// InvoiceAmountWriter   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:292
 public static partial class InvoiceAmountWriter {
-    public static void SetAmount(Business.Data.InvoiceSummaryReport s, decimal arg1) { }   // StockbookViewModel.7.cs:292
+    public static void SetAmount(Business.Data.InvoiceSummaryReport s, decimal arg1) { }   // StockbookViewModel.DelegatesAndUomMatchers.cs:292
 }
-// InvoiceEstimationForm   sites: MainViewModel.2.cs:38
+// InvoiceEstimationForm   sites: MainViewModel.RegistrationAndBackup.cs:38
 public partial class InvoiceEstimationForm {
 }
-// InvoiceIdReader   sites: StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
+// InvoiceIdReader   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:277, StockbookViewModel.DelegatesAndUomMatchers.cs:293
 public static partial class InvoiceIdReader {
-    public static long GetId(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
+    public static long GetId(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:277, StockbookViewModel.DelegatesAndUomMatchers.cs:293
 }
-// InvoiceItemGetter   sites: PurchaseViewModel.8.cs:75, PurchaseViewModel.8.cs:278, PurchaseViewModel.8.cs:288
+// InvoiceItemGetter   sites: PurchaseViewModel.Predicates.cs:75, PurchaseViewModel.Predicates.cs:278, PurchaseViewModel.Predicates.cs:288
 public static partial class InvoiceItemGetter {
-    public static Business.Data.Items GetItem(Business.Data.Purchase_invoice selectedInv) => default;   // PurchaseViewModel.8.cs:75, PurchaseViewModel.8.cs:278, PurchaseViewModel.8.cs:288
+    public static Business.Data.Items GetItem(Business.Data.Purchase_invoice selectedInv) => default;   // PurchaseViewModel.Predicates.cs:75, PurchaseViewModel.Predicates.cs:278, PurchaseViewModel.Predicates.cs:288
 }
-// InvoiceItemIdGetter   sites: PurchaseViewModel.8.cs:52, PurchaseViewModel.8.cs:259
+// InvoiceItemIdGetter   sites: PurchaseViewModel.Predicates.cs:52, PurchaseViewModel.Predicates.cs:259
 public static partial class InvoiceItemIdGetter {
-    public static dynamic GetItemId(Business.Data.Purchase_invoice invoice) => default;   // PurchaseViewModel.8.cs:52, PurchaseViewModel.8.cs:259
+    public static dynamic GetItemId(Business.Data.Purchase_invoice invoice) => default;   // PurchaseViewModel.Predicates.cs:52, PurchaseViewModel.Predicates.cs:259
 }
-// InvoiceItemLinker   sites: PurchaseViewModel.8.cs:38
+// InvoiceItemLinker   sites: PurchaseViewModel.Predicates.cs:38
 public static partial class InvoiceItemLinker {
-    public static void Link(Business.Data.Purchase_invoice invoice, dynamic arg1) { }   // PurchaseViewModel.8.cs:38
+    public static void Link(Business.Data.Purchase_invoice invoice, dynamic arg1) { }   // PurchaseViewModel.Predicates.cs:38
 }
-// InvoiceLocationGetter   sites: PurchaseViewModel.8.cs:163
+// InvoiceLocationGetter   sites: PurchaseViewModel.Predicates.cs:163
 public static partial class InvoiceLocationGetter {
-    public static long GetLocationId(Business.Data.Purchase_invoice invoice) => invoice.location_id;   // PurchaseViewModel.8.cs:163
+    public static long GetLocationId(Business.Data.Purchase_invoice invoice) => invoice.location_id;   // PurchaseViewModel.Predicates.cs:163
 }
-// InvoiceReferenceWriter   sites: StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
+// InvoiceReferenceWriter   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:277, StockbookViewModel.DelegatesAndUomMatchers.cs:293
 public static partial class InvoiceReferenceWriter {
-    public static void SetReference(Business.Data.InvoiceSummaryReport s, string arg1) { }   // StockbookViewModel.7.cs:277, StockbookViewModel.7.cs:293
+    public static void SetReference(Business.Data.InvoiceSummaryReport s, string arg1) { }   // StockbookViewModel.DelegatesAndUomMatchers.cs:277, StockbookViewModel.DelegatesAndUomMatchers.cs:293
 }
-// InvoiceSummaryStatusReader   sites: StockbookViewModel.7.cs:222
+// InvoiceSummaryStatusReader   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:222
 public static partial class InvoiceSummaryStatusReader {
-    public static string GetStatus(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.7.cs:222
+    public static string GetStatus(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:222
 }
 // InvoiceType   sites: PhysicalStock.xaml.cs:279, PhysicalStock.xaml.cs:292, PhysicalStock.xaml.cs:310
 public enum InvoiceType { Approved, Delete, Unapproved }
@@ -2582,15 +2582,15 @@ public static partial class ItemCodeReader {
 // ItemDiscountType   sites: SalesEntry.2.xaml.cs:88, SalesEntry.2.xaml.cs:94, SalesEntry.2.xaml.cs:98
 // the discount column of a sales line whose editing a setting switches (PropertySettings.EnableEditingDiscountFor)
 public enum ItemDiscountType { Discount1, DiscountRatio, Discount2 }
-// ItemGroupKind   sites: InventoryService.5.cs:142, PurchaseViewModel.8.cs:75, StockbookViewModel.7.cs:430
+// ItemGroupKind   sites: InventoryService.5.cs:142, PurchaseViewModel.Predicates.cs:75, StockbookViewModel.DelegatesAndUomMatchers.cs:430
 public static partial class ItemGroupKind {
-    public static long GetGroupId(dynamic i) => default;   // InventoryService.5.cs:142, PurchaseViewModel.8.cs:75
-    public static long GetItemGroupId(Business.Data.Items item) => default;   // StockbookViewModel.7.cs:430
+    public static long GetGroupId(dynamic i) => default;   // InventoryService.5.cs:142, PurchaseViewModel.Predicates.cs:75
+    public static long GetItemGroupId(Business.Data.Items item) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:430
 }
-// ItemGroupNameReader   sites: StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
+// ItemGroupNameReader   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:447, StockbookViewModel.DelegatesAndUomMatchers.cs:487
 public static partial class ItemGroupNameReader {
     // the group's name
-    public static string GetName(Business.Data.Item_groups itemGroup) => itemGroup?.GroupName;   // StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
+    public static string GetName(Business.Data.Item_groups itemGroup) => itemGroup?.GroupName;   // StockbookViewModel.DelegatesAndUomMatchers.cs:447, StockbookViewModel.DelegatesAndUomMatchers.cs:487
 }
 // ItemGroupReader   sites: InventoryService.5.cs:114
 public static partial class ItemGroupReader {
@@ -2599,10 +2599,10 @@ public static partial class ItemGroupReader {
 }
 // ItemGroupTypes   sites: WorkOrderManagement.xaml.cs:173, WorkOrderManagement.xaml.cs:206, WorkOrderManagement.xaml.cs:275
 public enum ItemGroupTypes { Batch, Merchandise, NonStock, Service }
-// ItemIdReader   sites: PurchaseViewModel.8.cs:52, PurchaseViewModel.8.cs:259, StockbookViewModel.7.cs:427
+// ItemIdReader   sites: PurchaseViewModel.Predicates.cs:52, PurchaseViewModel.Predicates.cs:259, StockbookViewModel.DelegatesAndUomMatchers.cs:427
 public static partial class ItemIdReader {
-    public static dynamic GetId(Business.Data.Items s) => default;   // PurchaseViewModel.8.cs:52, PurchaseViewModel.8.cs:259
-    public static long GetItemId(Business.Data.Items itmObj) => default;   // StockbookViewModel.7.cs:427, StockbookViewModel.7.cs:473, StockbookViewModel.7.cs:610
+    public static dynamic GetId(Business.Data.Items s) => default;   // PurchaseViewModel.Predicates.cs:52, PurchaseViewModel.Predicates.cs:259
+    public static long GetItemId(Business.Data.Items itmObj) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:427, StockbookViewModel.DelegatesAndUomMatchers.cs:473, StockbookViewModel.DelegatesAndUomMatchers.cs:610
 }
 // ItemOfferEnum   sites: SalesEntry.6.xaml.cs:290
 public enum ItemOfferEnum { BundleProduct }
@@ -2610,9 +2610,9 @@ public enum ItemOfferEnum { BundleProduct }
 public static partial class ItemsErrorMessages {
     public static string ItemNameNotBlank => ResourceText.Get("ItemsErrorMessages.ItemNameNotBlank");   // ItemsBOM.xaml.cs:109
 }
-// ItemServices   sites: StockbookViewModel.3.cs:195
+// ItemServices   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:195
 public static partial class ItemServices {
-    public static string GetStockKeepingUnitName(long arg0) => default;   // StockbookViewModel.3.cs:195
+    public static string GetStockKeepingUnitName(long arg0) => default;   // StockbookViewModel.MonthlyStockAndInvoices.cs:195
 }
 // ItemSupplierReader   sites: InventoryService.5.cs:124
 public static partial class ItemSupplierReader {
@@ -2627,9 +2627,9 @@ public enum ItemType { PRODUCT, Service, Services }
 public static partial class ItemUomCloneProvider {
     public static System.Collections.IEnumerable GetItemUoms(Business.Data.Items arg0) => default;   // BatchStock.xaml.cs:94
 }
-// ItemValueReader   sites: StockbookViewModel.7.cs:347
+// ItemValueReader   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:347
 public static partial class ItemValueReader {
-    public static long? GetValue(Business.Data.Items arg0) => default;   // StockbookViewModel.7.cs:347
+    public static long? GetValue(Business.Data.Items arg0) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:347
 }
 // JsonModel   sites: RenewalSubscription.xaml.cs:63
 public partial class JsonModel {
@@ -2709,23 +2709,23 @@ public partial class LaserPrintSettings {
     public string DisplayNameMaterialIn { get; set; }   // MaterialMovementViewModel.cs:405, MaterialMovementViewModel.cs:445
     public string DisplayNameMaterialOut { get; set; }   // MaterialMovementViewModel.cs:614, MaterialMovementViewModel.cs:676
 }
-// LCL   sites: StockbookViewModel.8.cs:72, StockbookViewModel.8.cs:76, StockbookViewModel.8.cs:80
+// LCL   sites: StockbookViewModel.LedgerHelpers.cs:72, StockbookViewModel.LedgerHelpers.cs:76, StockbookViewModel.LedgerHelpers.cs:80
 public static partial class LCL {
-    public static string AdjustedSale => ResourceText.Get("LCL.AdjustedSale");   // StockbookViewModel.8.cs:86
-    public static string AdjustedSaleReturn => ResourceText.Get("LCL.AdjustedSaleReturn");   // StockbookViewModel.8.cs:94
-    public static string Customer => ResourceText.Get("LCL.Customer");   // StockbookViewModel.8.cs:261
-    public static string Opening => ResourceText.Get("LCL.Opening");   // StockbookViewModel.8.cs:80
-    public static string Sale => ResourceText.Get("LCL.Sale");   // StockbookViewModel.8.cs:72
-    public static string SaleReturn => ResourceText.Get("LCL.SaleReturn");   // StockbookViewModel.8.cs:76
-    public static string Supplier => ResourceText.Get("LCL.Supplier");   // StockbookViewModel.8.cs:266
+    public static string AdjustedSale => ResourceText.Get("LCL.AdjustedSale");   // StockbookViewModel.LedgerHelpers.cs:86
+    public static string AdjustedSaleReturn => ResourceText.Get("LCL.AdjustedSaleReturn");   // StockbookViewModel.LedgerHelpers.cs:94
+    public static string Customer => ResourceText.Get("LCL.Customer");   // StockbookViewModel.LedgerHelpers.cs:261
+    public static string Opening => ResourceText.Get("LCL.Opening");   // StockbookViewModel.LedgerHelpers.cs:80
+    public static string Sale => ResourceText.Get("LCL.Sale");   // StockbookViewModel.LedgerHelpers.cs:72
+    public static string SaleReturn => ResourceText.Get("LCL.SaleReturn");   // StockbookViewModel.LedgerHelpers.cs:76
+    public static string Supplier => ResourceText.Get("LCL.Supplier");   // StockbookViewModel.LedgerHelpers.cs:266
 }
 // Ledger2   sites: 
 public partial class Ledger2 {
-    public static void ApplyAuditSuffix(Business.Data.Invoice_BillWise_payment s, string suffix) { }   // GeneralLedgerViewModel.7.cs:27
+    public static void ApplyAuditSuffix(Business.Data.Invoice_BillWise_payment s, string suffix) { }   // GeneralLedgerViewModel.PaymentDelegates.cs:27
 }
-// LedgerCountReader   sites: StockbookViewModel.7.cs:393
+// LedgerCountReader   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:393
 public static partial class LedgerCountReader {
-    public static int GetCount(Business.Data.Sales_Ledger s) => default;   // StockbookViewModel.7.cs:393
+    public static int GetCount(Business.Data.Sales_Ledger s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:393
 }
 // LicenseType   sites: Home.xaml.cs:153, Home.xaml.cs:154, Home.xaml.cs:155
 // the licence kinds RegisterationInfo.LicenseType (text) holds
@@ -2765,7 +2765,7 @@ public partial class LoadingWindow {
 }
 // LocalDataCollection   sites: 
 public partial class LocalDataCollection {
-    public InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:329, PurchaseViewModel.3.cs:451
+    public InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:451
     public partial class InstanceGroup {
         public System.Collections.Generic.List<dynamic> items { get; set; }
         public System.Collections.Generic.List<dynamic> ItemsGroups { get; set; }
@@ -2833,18 +2833,18 @@ public static partial class Resource {
     public static string Status_New => ResourceText.Get("Resource.Status_New");   // SalesEntry.3.xaml.cs:21
 }
 }
-// LocationFlagReader   sites: StockbookViewModel.7.cs:366
+// LocationFlagReader   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:366
 public static partial class LocationFlagReader {
-    public static bool GetFlag(Business.Data.Locations l) => default;   // StockbookViewModel.7.cs:366
+    public static bool GetFlag(Business.Data.Locations l) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:366
 }
-// LocationIdGetter   sites: PurchaseViewModel.8.cs:163, StockbookViewModel.7.cs:308, StockbookViewModel.7.cs:309
+// LocationIdGetter   sites: PurchaseViewModel.Predicates.cs:163, StockbookViewModel.DelegatesAndUomMatchers.cs:308, StockbookViewModel.DelegatesAndUomMatchers.cs:309
 public static partial class LocationIdGetter {
-    public static long GetId(Business.Data.Locations s) => s.LocationId;   // PurchaseViewModel.8.cs:163, StockbookViewModel.7.cs:308, StockbookViewModel.7.cs:309
+    public static long GetId(Business.Data.Locations s) => s.LocationId;   // PurchaseViewModel.Predicates.cs:163, StockbookViewModel.DelegatesAndUomMatchers.cs:308, StockbookViewModel.DelegatesAndUomMatchers.cs:309
 }
-// LocationNameGetter   sites: PurchaseViewModel.8.cs:153, StockbookViewModel.7.cs:365, StockbookViewModel.7.cs:376
+// LocationNameGetter   sites: PurchaseViewModel.Predicates.cs:153, StockbookViewModel.DelegatesAndUomMatchers.cs:365, StockbookViewModel.DelegatesAndUomMatchers.cs:376
 public static partial class LocationNameGetter {
     // the location's name (the name the locations screen edits)
-    public static string GetName(Business.Data.Locations s) => s?.Name;   // PurchaseViewModel.8.cs:153, StockbookViewModel.7.cs:365, StockbookViewModel.7.cs:376
+    public static string GetName(Business.Data.Locations s) => s?.Name;   // PurchaseViewModel.Predicates.cs:153, StockbookViewModel.DelegatesAndUomMatchers.cs:365, StockbookViewModel.DelegatesAndUomMatchers.cs:376
 }
 // LocationRules   sites: InvoiceDetailsReport.xaml.cs:110, InvoiceDetailsReport.xaml.cs:465
 public static partial class LocationRules {
@@ -2885,9 +2885,9 @@ public static partial class LoggerFactory {
 public partial class Logging {
     public void LogException(System.Exception ex) { }   // SalesEntry.xaml.cs:134
 }
-// LogHandler   sites: MainViewModel.6.cs:291
+// LogHandler   sites: MainViewModel.DashboardData.cs:291
 public static partial class LogHandler {
-    public static void LogError(NLog.Logger logger, System.Exception ex, string arg2) { }   // MainViewModel.6.cs:291
+    public static void LogError(NLog.Logger logger, System.Exception ex, string arg2) { }   // MainViewModel.DashboardData.cs:291
 }
 // LogHelper   sites: VoucherTransaction.xaml.cs:134
 public partial class LogHelper {
@@ -2899,10 +2899,10 @@ public static partial class Login {
     // the signed-in user's id
     public static long Id => InventoryPlus.Library.Utility.Instance.CurrentIdentity?.UserID ?? 0;   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
 }
-// Logs   sites: PurchaseViewModel.7.cs:30, PurchaseViewModel.7.cs:103
+// Logs   sites: PurchaseViewModel.OrderImportAndUnits.cs:30, PurchaseViewModel.OrderImportAndUnits.cs:103
 public static partial class Logs {
-    public static dynamic EnterFunction() => default;   // PurchaseViewModel.7.cs:30
-    public static dynamic ExitFunction() => default;   // PurchaseViewModel.7.cs:103
+    public static dynamic EnterFunction() => default;   // PurchaseViewModel.OrderImportAndUnits.cs:30
+    public static dynamic ExitFunction() => default;   // PurchaseViewModel.OrderImportAndUnits.cs:103
 }
 // Lookups   sites: BOMItemsViewModel.cs:114
 public partial class Lookups {
@@ -2982,20 +2982,20 @@ public static partial class MessageResources {
     public static string MessageCaptionLabel => ResourceText.Get("MessageResources.MessageCaptionLabel");   // LoginWindow.xaml.cs:338
     public static string UserLogin => ResourceText.Get("MessageResources.UserLogin");   // LoginWindow.xaml.cs:58
 }
-// Messages   sites: MainViewModel.7.cs:102, SalesViewModel.5.cs:31, SalesViewModel.5.cs:38
+// Messages   sites: MainViewModel.BranchAndRecentCompany.cs:102, SalesViewModel.Coupon.cs:31, SalesViewModel.Coupon.cs:38
 public partial class Messages {
     public static dynamic AccessDeniedError { get; set; }   // LocationsDlg.xaml.cs:120, LocationsDlg.xaml.cs:141
     public static string ConfirmDelete { get; set; }   // ItemsBOM.xaml.cs:83
     public static string ConfirmSave { get; set; }   // ItemsBOM.xaml.cs:127, ItemsBOM.xaml.cs:137
-    public static string CouponAmountLeft { get; set; }   // SalesViewModel.5.cs:160, SalesViewModel.5.cs:211
-    public static string CouponAmountMoreThanTotal { get; set; }   // SalesViewModel.5.cs:233
-    public static string CouponItemsNotInInvoice { get; set; }   // SalesViewModel.5.cs:215, SalesViewModel.5.cs:311
-    public static string CustomerNotAchivedCouponLimit { get; set; }   // SalesViewModel.5.cs:99
+    public static string CouponAmountLeft { get; set; }   // SalesViewModel.Coupon.cs:160, SalesViewModel.Coupon.cs:211
+    public static string CouponAmountMoreThanTotal { get; set; }   // SalesViewModel.Coupon.cs:233
+    public static string CouponItemsNotInInvoice { get; set; }   // SalesViewModel.Coupon.cs:215, SalesViewModel.Coupon.cs:311
+    public static string CustomerNotAchivedCouponLimit { get; set; }   // SalesViewModel.Coupon.cs:99
     public string DeleteConfirm { get; set; }   // WorkOrderManagement.xaml.cs:558
-    public static dynamic ERRGetBackUpInfo { get; set; }   // MainViewModel.7.cs:102
+    public static dynamic ERRGetBackUpInfo { get; set; }   // MainViewModel.BranchAndRecentCompany.cs:102
     public static string getMessage(int arg0, dynamic arg1, dynamic arg2 = default, dynamic arg3 = default) => default;   // SalesEntry.14.xaml.cs:66, SalesEntry.14.xaml.cs:73, SalesEntry.14.xaml.cs:78
     public static string GetRecordSaved() => default;   // SettingsEmail.xaml.cs:71, SettingsEmail.xaml.cs:76
-    public static string InvalideDiscountcoupon { get; set; }   // SalesViewModel.5.cs:31
+    public static string InvalideDiscountcoupon { get; set; }   // SalesViewModel.Coupon.cs:31
     public static string ItemAdded { get; set; }   // ItemsBOM.xaml.cs:131
     public static string ItemDeleted { get; set; }   // ItemsBOM.xaml.cs:91
     public static string ItemDeletedSuccessfully { get; set; }   // ItemsBOM.xaml.cs:91
@@ -3003,7 +3003,7 @@ public partial class Messages {
     public static string ItemEditedSuccessfully { get; set; }   // ItemsBOM.xaml.cs:141
     public static string ItemSaveSuccessfully { get; set; }   // ItemsBOM.xaml.cs:131
     public static string ItemWithNameAlreadyExist { get; set; }   // ItemsBOM.xaml.cs:123
-    public static string LimitExceed => ResourceText.Get("Messages.LimitExceed");   // SalesViewModel.5.cs:83
+    public static string LimitExceed => ResourceText.Get("Messages.LimitExceed");   // SalesViewModel.Coupon.cs:83
     public static dynamic Locations_AlreadyExits { get; set; }   // LocationsDlg.xaml.cs:163
     public static string Locations_Delete { get; set; }   // LocationsDlg.xaml.cs:124
     public static dynamic Locations_Deleted { get; set; }   // LocationsDlg.xaml.cs:129
@@ -3011,7 +3011,7 @@ public partial class Messages {
     public static dynamic Locations_Inserted { get; set; }   // LocationsDlg.xaml.cs:171
     public static string Locations_Update { get; set; }   // LocationsDlg.xaml.cs:148
     public static dynamic Locations_Updated { get; set; }   // LocationsDlg.xaml.cs:153
-    public static string MinimumPurchaseAmount { get; set; }   // SalesViewModel.5.cs:117, SalesViewModel.5.cs:241
+    public static string MinimumPurchaseAmount { get; set; }   // SalesViewModel.Coupon.cs:117, SalesViewModel.Coupon.cs:241
     public string msg221 { get; set; }   // WorkOrderManagement.xaml.cs:216, WorkOrderManagement.xaml.cs:230
     public dynamic msg222 { get; set; }   // WorkOrderManagement.xaml.cs:220
     public string msgCaption1 { get; set; }   // WorkOrderManagement.xaml.cs:526, WorkOrderManagement.xaml.cs:542, WorkOrderManagement.xaml.cs:565
@@ -3021,9 +3021,9 @@ public partial class Messages {
     public dynamic msgReorderLevel { get; set; }   // WorkOrderManagement.xaml.cs:245
     public string msgSelectBatch { get; set; }   // WorkOrderManagement.xaml.cs:382
     public dynamic msgStockBalance { get; set; }   // WorkOrderManagement.xaml.cs:249
-    public static string NoNextItemsDefined { get; set; }   // SalesViewModel.5.cs:222, SalesViewModel.5.cs:317
-    public static string NoSuchCouponCode => ResourceText.Get("Messages.NoSuchCouponCode");   // SalesViewModel.5.cs:38, SalesViewModel.5.cs:61, SalesViewModel.5.cs:72
-    public static string OnlyNewSaleCoupon { get; set; }   // SalesViewModel.5.cs:49
+    public static string NoNextItemsDefined { get; set; }   // SalesViewModel.Coupon.cs:222, SalesViewModel.Coupon.cs:317
+    public static string NoSuchCouponCode => ResourceText.Get("Messages.NoSuchCouponCode");   // SalesViewModel.Coupon.cs:38, SalesViewModel.Coupon.cs:61, SalesViewModel.Coupon.cs:72
+    public static string OnlyNewSaleCoupon { get; set; }   // SalesViewModel.Coupon.cs:49
     public string SaveConfirm { get; set; }   // WorkOrderManagement.xaml.cs:538
     public dynamic StkBalanceValidationWOrder { get; set; }   // WorkOrderManagement.xaml.cs:243
     public string UpdateConfirm { get; set; }   // WorkOrderManagement.xaml.cs:522
@@ -3118,10 +3118,10 @@ public static partial class MsgBoxHelper {
     public static void MsgBoxInfo(string arg0) { }   // VoucherTransaction.xaml.cs:139
     public static void MsgBoxWarn(string arg0) { }   // VoucherTransaction.xaml.cs:92
 }
-// Mtx   sites: StockbookViewModel.5.cs:85
+// Mtx   sites: StockbookViewModel.StockSummary.cs:85
 public static partial class Mtx {
     // the last day of the open company's financial year
-    public static System.DateTime getLastFyDate() => Global.CurrentCompany.FiscalYearStart.AddYears(1).AddDays(-1);   // StockbookViewModel.5.cs:85
+    public static System.DateTime getLastFyDate() => Global.CurrentCompany.FiscalYearStart.AddYears(1).AddDays(-1);   // StockbookViewModel.StockSummary.cs:85
 }
 // Mvx   sites: ReportBuilder.xaml.cs:125
 public static partial class Mvx {
@@ -3139,9 +3139,9 @@ public partial class NetWorkCredentials {
 public static partial class Nlogger {
     public static string Caption { get; set; }   // PurchaseOptions.xaml.cs:59, PurchaseOptions.xaml.cs:79
 }
-// NLogger   sites: MainViewModel.4.cs:131
+// NLogger   sites: MainViewModel.DashboardReaders.cs:131
 public static partial class NLogger {
-    public static void Error(NLog.Logger logger, System.Exception ex, string arg2) { }   // MainViewModel.4.cs:131
+    public static void Error(NLog.Logger logger, System.Exception ex, string arg2) { }   // MainViewModel.DashboardReaders.cs:131
 }
 // NLogLogger   sites: VoucherViewModel.cs:301
 public static partial class NLogLogger {
@@ -3152,9 +3152,9 @@ public partial class NotificationHelper {
     public static NotificationHelper Instance { get; set; } = new NotificationHelper();
     public void CreateNotification(string arg0, string arg1, dynamic dEFAULT, int arg3) { }   // ProcessReportDelivery.cs:154
 }
-// NullableDateUnwrapper   sites: MainViewModel.6.cs:266, MainViewModel.6.cs:275
+// NullableDateUnwrapper   sites: MainViewModel.DashboardData.cs:266, MainViewModel.DashboardData.cs:275
 public static partial class NullableDateUnwrapper {
-    public static System.DateTime Unwrap(ref System.DateTime? period) => default;   // MainViewModel.6.cs:266, MainViewModel.6.cs:275
+    public static System.DateTime Unwrap(ref System.DateTime? period) => default;   // MainViewModel.DashboardData.cs:266, MainViewModel.DashboardData.cs:275
 }
 // ObjectPlugins   sites: MainViewModel.cs:382, MainViewModel.cs:382
 public static partial class ObjectPlugins {
@@ -3219,7 +3219,7 @@ public static partial class Parameters {
 }
 // PaymentMethod   sites: 
 public partial class PaymentMethod {
-    public dynamic Cash { get; set; }   // SalesViewModel.2.cs:200
+    public dynamic Cash { get; set; }   // SalesViewModel.PaymentButtonsAndEstimate.cs:200
 }
 // PaymentType   sites: SalesEntry.14.xaml.cs:76
 public static partial class PaymentType {
@@ -3229,9 +3229,9 @@ public static partial class PaymentType {
 public static partial class PaymentTypeEnum {
     public static dynamic Credit { get; set; }   // SalesEntry.6.xaml.cs:123
 }
-// PeriodProvider   sites: MainViewModel.6.cs:263, MainViewModel.6.cs:274
+// PeriodProvider   sites: MainViewModel.DashboardData.cs:263, MainViewModel.DashboardData.cs:274
 public static partial class PeriodProvider {
-    public static System.DateTime? GetPeriod(Business.Data.RegisterationInfo registration) => default;   // MainViewModel.6.cs:263, MainViewModel.6.cs:274
+    public static System.DateTime? GetPeriod(Business.Data.RegisterationInfo registration) => default;   // MainViewModel.DashboardData.cs:263, MainViewModel.DashboardData.cs:274
 }
 // PermissionStatus   sites: UCFinancialYear.xaml.cs:51, UCFinancialYear.xaml.cs:75, UCFinancialYear.xaml.cs:227
 public static partial class PermissionStatus {
@@ -3242,9 +3242,9 @@ public static partial class PermissionStatus {
 public partial class PersistCompanyRegistry {
     public void Save(System.Collections.Generic.List<Business.Data.RecentCompannies> arg0, string arg1) { }   // MainViewModel.cs:33
 }
-// PharmacyStore   sites: PurchaseViewModel.5.cs:80
+// PharmacyStore   sites: PurchaseViewModel.CsvImportAndBillRows.cs:80
 public static partial class PharmacyStore {
-    public static PharmacySettingGroup PharmacySetting { get; set; } = new PharmacySettingGroup();   // PurchaseViewModel.5.cs:80
+    public static PharmacySettingGroup PharmacySetting { get; set; } = new PharmacySettingGroup();   // PurchaseViewModel.CsvImportAndBillRows.cs:80
     public partial class PharmacySettingGroup {
         public bool PharmacyStart { get; set; }
     }
@@ -3266,22 +3266,22 @@ public static partial class PlaceHoldersList {
         public string Text { get; set; }
     }
 }
-// Plans   sites: MainViewModel.2.cs:102, MainViewModel.2.cs:102, MainViewModel.2.cs:107
+// Plans   sites: MainViewModel.RegistrationAndBackup.cs:102, MainViewModel.RegistrationAndBackup.cs:102, MainViewModel.RegistrationAndBackup.cs:107
 public static partial class Plans {
-    public static string BASIC { get; set; }   // MainViewModel.2.cs:102
-    public static dynamic FREE_USER { get; set; }   // MainViewModel.2.cs:133, MainViewModel.2.cs:133
-    public static dynamic PERPETUAL { get; set; }   // MainViewModel.2.cs:107, MainViewModel.2.cs:107
-    public static dynamic PLUS { get; set; }   // MainViewModel.2.cs:107, MainViewModel.2.cs:133, MainViewModel.2.cs:133
-    public static string PREMIUM { get; set; }   // MainViewModel.2.cs:102, MainViewModel.2.cs:107, MainViewModel.2.cs:133
-    public static dynamic SUBSCRIPTION { get; set; }   // MainViewModel.2.cs:133, MainViewModel.2.cs:133
+    public static string BASIC { get; set; }   // MainViewModel.RegistrationAndBackup.cs:102
+    public static dynamic FREE_USER { get; set; }   // MainViewModel.RegistrationAndBackup.cs:133, MainViewModel.RegistrationAndBackup.cs:133
+    public static dynamic PERPETUAL { get; set; }   // MainViewModel.RegistrationAndBackup.cs:107, MainViewModel.RegistrationAndBackup.cs:107
+    public static dynamic PLUS { get; set; }   // MainViewModel.RegistrationAndBackup.cs:107, MainViewModel.RegistrationAndBackup.cs:133, MainViewModel.RegistrationAndBackup.cs:133
+    public static string PREMIUM { get; set; }   // MainViewModel.RegistrationAndBackup.cs:102, MainViewModel.RegistrationAndBackup.cs:107, MainViewModel.RegistrationAndBackup.cs:133
+    public static dynamic SUBSCRIPTION { get; set; }   // MainViewModel.RegistrationAndBackup.cs:133, MainViewModel.RegistrationAndBackup.cs:133
 }
 // PlatformUtils   sites: RepositoryService.7.cs:34, RepositoryService.7.cs:100
 public static partial class PlatformUtils {
     public static bool IsNullOrEmpty(string deleteQuery) => string.IsNullOrEmpty(deleteQuery);   // RepositoryService.7.cs:34, RepositoryService.7.cs:100
 }
-// PlugInBase   sites: PurchaseViewModel.7.cs:35, PurchaseViewModel.7.cs:46
+// PlugInBase   sites: PurchaseViewModel.OrderImportAndUnits.cs:35, PurchaseViewModel.OrderImportAndUnits.cs:46
 public static partial class PlugInBase {
-    public static SessionGroup Session { get; set; } = new SessionGroup();   // PurchaseViewModel.7.cs:35, PurchaseViewModel.7.cs:46
+    public static SessionGroup Session { get; set; } = new SessionGroup();   // PurchaseViewModel.OrderImportAndUnits.cs:35, PurchaseViewModel.OrderImportAndUnits.cs:46
     public partial class SessionGroup {
         public string Company_Id { get; set; }
     }
@@ -3311,17 +3311,17 @@ public enum PricingType { LiveCachePrice, ProductWise, QtyOrWeightWise }
 public static partial class PrintControlExtension {
     public static void SetIsCurrentViewChanging(InventoryPlus.Views.DxPreview previewIn, bool arg1) { }   // MaterialMovementViewModel.cs:735, MaterialMovementViewModel.cs:782
 }
-// PrintState   sites: VoucherViewModel.6.cs:25, VoucherViewModel.6.cs:25
+// PrintState   sites: VoucherViewModel.Print.cs:25, VoucherViewModel.Print.cs:25
 public partial class PrintState {
-    public string amount { get; set; }   // VoucherViewModel.6.cs:36, VoucherViewModel.6.cs:84, VoucherViewModel.6.cs:157
-    public System.Func<Business.Data.Heads, bool> HasNonZeroVoucherHead { get; set; }   // VoucherViewModel.6.cs:156
-    public Business.Data.Heads head { get; set; }   // VoucherViewModel.6.cs:35, VoucherViewModel.6.cs:83, VoucherViewModel.6.cs:156
-    public System.Func<Business.Data.Heads, bool> IsAdjustmentHead { get; set; }   // VoucherViewModel.6.cs:83
-    public System.Func<Business.Data.Heads, bool> IsHeaderHead { get; set; }   // VoucherViewModel.6.cs:90
-    public InventoryPlus.ViewModel.VoucherViewModel Owner { get; set; }   // VoucherViewModel.6.cs:26
-    public dynamic rptVoucher { get; set; }   // VoucherViewModel.6.cs:29, VoucherViewModel.6.cs:30, VoucherViewModel.6.cs:31
-    public System.Threading.ThreadStart SendReceipts { get; set; }   // VoucherViewModel.6.cs:176
-    public string type { get; set; }   // VoucherViewModel.6.cs:27, VoucherViewModel.6.cs:38, VoucherViewModel.6.cs:105
+    public string amount { get; set; }   // VoucherViewModel.Print.cs:36, VoucherViewModel.Print.cs:84, VoucherViewModel.Print.cs:157
+    public System.Func<Business.Data.Heads, bool> HasNonZeroVoucherHead { get; set; }   // VoucherViewModel.Print.cs:156
+    public Business.Data.Heads head { get; set; }   // VoucherViewModel.Print.cs:35, VoucherViewModel.Print.cs:83, VoucherViewModel.Print.cs:156
+    public System.Func<Business.Data.Heads, bool> IsAdjustmentHead { get; set; }   // VoucherViewModel.Print.cs:83
+    public System.Func<Business.Data.Heads, bool> IsHeaderHead { get; set; }   // VoucherViewModel.Print.cs:90
+    public InventoryPlus.ViewModel.VoucherViewModel Owner { get; set; }   // VoucherViewModel.Print.cs:26
+    public dynamic rptVoucher { get; set; }   // VoucherViewModel.Print.cs:29, VoucherViewModel.Print.cs:30, VoucherViewModel.Print.cs:31
+    public System.Threading.ThreadStart SendReceipts { get; set; }   // VoucherViewModel.Print.cs:176
+    public string type { get; set; }   // VoucherViewModel.Print.cs:27, VoucherViewModel.Print.cs:38, VoucherViewModel.Print.cs:105
 }
 // ProcessCompanies   sites: MaterialMovementViewModel.cs:175, MaterialMovementViewModel.cs:176
 public static partial class ProcessCompanies {
@@ -3374,9 +3374,9 @@ public partial class PurchaseVoucherDelete {
     public PurchaseVoucherDelete(dynamic it) { }
     public void Delete() { }   // VoucherTransaction.xaml.cs:129
 }
-// QBCommonUtilities   sites: MainViewModel.5.cs:119
+// QBCommonUtilities   sites: MainViewModel.StartupChecks.cs:119
 public static partial class QBCommonUtilities {
-    public static void Export(System.Collections.ObjectModel.ObservableCollection<Business.Data.RecentCompannies> recentCompanniesColl, string arg1, string arg2) { }   // MainViewModel.5.cs:119
+    public static void Export(System.Collections.ObjectModel.ObservableCollection<Business.Data.RecentCompannies> recentCompanniesColl, string arg1, string arg2) { }   // MainViewModel.StartupChecks.cs:119
 }
 // QueryConstants   sites: GeneralLedgerViewModel.cs:294, GeneralLedgerViewModel.cs:297, GeneralLedgerViewModel.cs:304
 // the lists the general-ledger report filters on (all rows of each table)
@@ -3425,9 +3425,9 @@ public static partial class QuickHelper {
     public static System.Windows.Input.Key GetCurrentKey(System.Windows.Input.KeyEventArgs e) => default;   // TradersDlg.xaml.cs:58, TradersDlg.xaml.cs:74, TradersDlg.xaml.cs:353
     public static System.Windows.Input.ModifierKeys GetCurrentModifierKeys() => default;   // TradersDlg.xaml.cs:58
 }
-// RegionData   sites: MainViewModel.2.cs:189, MainViewModel.2.cs:189
+// RegionData   sites: MainViewModel.RegistrationAndBackup.cs:189, MainViewModel.RegistrationAndBackup.cs:189
 public static partial class RegionData {
-    public static string productCode { get; set; }   // MainViewModel.2.cs:189, MainViewModel.2.cs:189
+    public static string productCode { get; set; }   // MainViewModel.RegistrationAndBackup.cs:189, MainViewModel.RegistrationAndBackup.cs:189
 }
 // RegisterInventoryPlus   sites: InventoryPlusTheme.cs:35, Telemetry.cs:60, Telemetry.cs:64
 public static partial class RegisterInventoryPlus {
@@ -3447,37 +3447,37 @@ public partial class Report {
         public dynamic WorkOrders { get; set; }
     }
 }
-// ReportCacheCleaner   sites: ReportDataBinder.cs:218, ReportDataBinder.cs:615, PurchaseViewModel.4.cs:164
+// ReportCacheCleaner   sites: ReportDataBinder.cs:218, ReportDataBinder.cs:615, PurchaseViewModel.Calculations.cs:164
 public static partial class ReportCacheCleaner {
     public static dynamic acwc() => default;   // ReportDataBinder.cs:218, ReportDataBinder.cs:615
-    public static void Clear() { }   // PurchaseViewModel.4.cs:164
+    public static void Clear() { }   // PurchaseViewModel.Calculations.cs:164
 }
-// ReportContextFactory   sites: WhatsAppUtility.cs:135, MainViewModel.6.cs:78
+// ReportContextFactory   sites: WhatsAppUtility.cs:135, MainViewModel.DashboardData.cs:78
 public static partial class ReportContextFactory {
     public static object ajwk() => default;   // WhatsAppUtility.cs:135
-    public static dynamic Create() => default;   // MainViewModel.6.cs:78
+    public static dynamic Create() => default;   // MainViewModel.DashboardData.cs:78
 }
-// ReportDefaultGetter   sites: GeneralLedgerViewModel.2.cs:37, StockbookViewModel.7.cs:254
+// ReportDefaultGetter   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:37, StockbookViewModel.DelegatesAndUomMatchers.cs:254
 public static partial class ReportDefaultGetter {
-    public static string Get() => default;   // StockbookViewModel.7.cs:254
-    public static string GetValue() => default;   // GeneralLedgerViewModel.2.cs:37
+    public static string Get() => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:254
+    public static string GetValue() => default;   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:37
 }
 // ReportIdItem   sites: CouponMasterDlg.xaml.cs:437
 public enum ReportIdItem { DiscountCoupon }
-// ReportItemConfigurer   sites: StockbookViewModel.7.cs:254, StockbookViewModel.7.cs:260, StockbookViewModel.7.cs:266
+// ReportItemConfigurer   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:254, StockbookViewModel.DelegatesAndUomMatchers.cs:260, StockbookViewModel.DelegatesAndUomMatchers.cs:266
 public static partial class ReportItemConfigurer {
-    public static void SetLabel(Business.Data.InvoiceSummaryReport s, string arg1) { }   // StockbookViewModel.7.cs:254, StockbookViewModel.7.cs:260, StockbookViewModel.7.cs:266
+    public static void SetLabel(Business.Data.InvoiceSummaryReport s, string arg1) { }   // StockbookViewModel.DelegatesAndUomMatchers.cs:254, StockbookViewModel.DelegatesAndUomMatchers.cs:260, StockbookViewModel.DelegatesAndUomMatchers.cs:266
 }
 // ReportLoader   sites: AppStartup.5.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.3.cs:235
 public static partial class ReportLoader {
     internal static void ClearLoadedReport(InvPlusDbHelper instance) { }   // AppStartup.5.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.3.cs:235
 }
-// ReportPrimaryGetter   sites: GeneralLedgerViewModel.2.cs:40, PurchaseViewModel.4.cs:167, StockbookViewModel.4.cs:100
+// ReportPrimaryGetter   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:40, PurchaseViewModel.Calculations.cs:167, StockbookViewModel.InvoiceSummary.cs:100
 public static partial class ReportPrimaryGetter {
-    public static string Get() => default;   // StockbookViewModel.7.cs:260
-    public static decimal? GetSalesReturnRound() => default;   // StockbookViewModel.4.cs:100
-    public static string GetValue() => default;   // GeneralLedgerViewModel.2.cs:40
-    public static string Value { get; set; }   // PurchaseViewModel.4.cs:167
+    public static string Get() => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:260
+    public static decimal? GetSalesReturnRound() => default;   // StockbookViewModel.InvoiceSummary.cs:100
+    public static string GetValue() => default;   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:40
+    public static string Value { get; set; }   // PurchaseViewModel.Calculations.cs:167
 }
 // ReportPrinterOne   sites: WhatsAppUtility.cs:119, WhatsAppUtility.cs:213, WhatsAppUtility.cs:257
 public static partial class ReportPrinterOne {
@@ -3496,20 +3496,20 @@ public partial class Reports {
     public System.Reflection.Assembly GetReportAssemblyInfo() => default;   // SettingsViewModel.cs:462
     public string GetReportDocument(System.Reflection.Assembly reportAssemmbly, string arg1) => default;   // SettingsViewModel.cs:465
 }
-// ReportSecondaryGetter   sites: GeneralLedgerViewModel.2.cs:48, PurchaseViewModel.4.cs:168, StockbookViewModel.4.cs:104
+// ReportSecondaryGetter   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:48, PurchaseViewModel.Calculations.cs:168, StockbookViewModel.InvoiceSummary.cs:104
 public static partial class ReportSecondaryGetter {
-    public static string Get() => default;   // StockbookViewModel.7.cs:266
-    public static decimal? GetPurchaseReturnRound() => default;   // StockbookViewModel.4.cs:104
-    public static string GetValue() => default;   // GeneralLedgerViewModel.2.cs:48
-    public static string Value { get; set; }   // PurchaseViewModel.4.cs:168
+    public static string Get() => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:266
+    public static decimal? GetPurchaseReturnRound() => default;   // StockbookViewModel.InvoiceSummary.cs:104
+    public static string GetValue() => default;   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:48
+    public static string Value { get; set; }   // PurchaseViewModel.Calculations.cs:168
 }
 // ReportStyle   sites: SalesEntry.11.xaml.cs:283
 public static partial class ReportStyle {
     public static dynamic DataContext { get; set; }   // SalesEntry.11.xaml.cs:283
 }
-// ReportSummaryGetter   sites: StockbookViewModel.7.cs:227
+// ReportSummaryGetter   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:227
 public static partial class ReportSummaryGetter {
-    public static string GetSummary(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.7.cs:227
+    public static string GetSummary(Business.Data.InvoiceSummaryReport s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:227
 }
 // ReportTypes   sites: ReportConfigViewModel.cs:138, ReportConfigViewModel.cs:138
 public enum ReportTypes { }   // ReportConfigViewModel.cs:138 lists its members (none is named in the code)
@@ -3548,11 +3548,11 @@ public partial class ResponseHandler {
     public System.Action ShowHttpError { get; set; }   // SendEmailDlg.cs:121
     public System.Action ShowResponse { get; set; }   // SendEmailDlg.cs:119
 }
-// ResultKindReader   sites: MainViewModel.6.cs:257, MainViewModel.6.cs:257, MainViewModel.6.cs:259
+// ResultKindReader   sites: MainViewModel.DashboardData.cs:257, MainViewModel.DashboardData.cs:257, MainViewModel.DashboardData.cs:259
 public static partial class ResultKindReader {
-    public static int GetKind(Business.Data.RegisterationInfo registration) => default;   // MainViewModel.6.cs:257, MainViewModel.6.cs:257, MainViewModel.6.cs:259
+    public static int GetKind(Business.Data.RegisterationInfo registration) => default;   // MainViewModel.DashboardData.cs:257, MainViewModel.DashboardData.cs:257, MainViewModel.DashboardData.cs:259
 }
-// ResultPair`2   sites: MainViewModel.6.cs:171
+// ResultPair`2   sites: MainViewModel.DashboardData.cs:171
 public partial class ResultPair<T0,T1> {
     public ResultPair(object text, int count) { }
 }
@@ -3562,7 +3562,7 @@ public static partial class RoleKey {
 }
 // RowState   sites: VoucherViewModel.cs:376, VoucherViewModel.cs:381
 public enum RowState { Normal }
-// RowValues`4   sites: MainViewModel.6.cs:248
+// RowValues`4   sites: MainViewModel.DashboardData.cs:248
 public partial class RowValues<T0,T1,T2,T3> {
     public RowValues(string name, decimal amount, string remark, string side) { }
 }
@@ -3580,65 +3580,65 @@ public partial class SalesDialogContext {
     public dynamic SalesDialog { get; set; }   // MainWindow.cs:26, MainWindow.cs:27, MainWindow.cs:28
     public dynamic salesscr { get; set; }   // MainWindow.cs:22, MainWindow.cs:23
 }
-// SalesMaster   sites: PurchaseViewModel.6.cs:14, PurchaseViewModel.6.cs:19, PurchaseViewModel.6.cs:19
+// SalesMaster   sites: PurchaseViewModel.TaxSummary.cs:14, PurchaseViewModel.TaxSummary.cs:19, PurchaseViewModel.TaxSummary.cs:19
 public partial class SalesMaster {
-    public string A_C_No { get; set; }   // SalesViewModel.13.cs:47, SalesViewModel.13.cs:197, SalesViewModel.13.cs:197
-    public decimal AddlTaxAmount { get; set; }   // SalesViewModel.13.cs:313
-    public string BankName { get; set; }   // SalesViewModel.13.cs:46, SalesViewModel.13.cs:196, SalesViewModel.13.cs:196
-    public dynamic BillDiscount { get; set; }   // SalesViewModel.13.cs:27
-    public string Branch { get; set; }   // SalesViewModel.13.cs:48, SalesViewModel.13.cs:200, SalesViewModel.13.cs:200
-    public string Branch1 { get; set; }   // SalesViewModel.13.cs:49, SalesViewModel.13.cs:201, SalesViewModel.13.cs:201
-    public decimal CESSAmount { get; set; }   // SalesViewModel.13.cs:312, SalesViewModel.13.cs:367, SalesViewModel.13.cs:378
-    public string CESSName { get; set; }   // SalesViewModel.13.cs:375, SalesViewModel.13.cs:376, SalesViewModel.13.cs:378
-    public decimal CGSTAmount { get; set; }   // SalesViewModel.13.cs:309, SalesViewModel.13.cs:317, SalesViewModel.13.cs:326
-    public string CGSTName { get; set; }   // SalesViewModel.13.cs:323, SalesViewModel.13.cs:324, SalesViewModel.13.cs:326
-    public Business.Data.company_Info CompanyInfo { get; set; }   // PurchaseViewModel.6.cs:25, SalesViewModel.13.cs:50
-    public dynamic Concession { get; set; }   // SalesViewModel.13.cs:40
-    public decimal? DiscountAmountFromConcession { get; set; }   // SalesViewModel.13.cs:37, SalesViewModel.13.cs:40
-    public string GetHsnTaxInformationsText() => default;   // PurchaseViewModel.6.cs:338
-    public dynamic GetTaxInformationsText() => default;   // PurchaseViewModel.6.cs:175, PurchaseViewModel.6.cs:189, PurchaseViewModel.6.cs:191
-    public GetTaxTypeCessGroup GetTaxTypeCess() => new GetTaxTypeCessGroup();   // PurchaseViewModel.6.cs:223, PurchaseViewModel.6.cs:225
+    public string A_C_No { get; set; }   // SalesViewModel.PrintMaster.cs:47, SalesViewModel.PrintMaster.cs:197, SalesViewModel.PrintMaster.cs:197
+    public decimal AddlTaxAmount { get; set; }   // SalesViewModel.PrintMaster.cs:313
+    public string BankName { get; set; }   // SalesViewModel.PrintMaster.cs:46, SalesViewModel.PrintMaster.cs:196, SalesViewModel.PrintMaster.cs:196
+    public dynamic BillDiscount { get; set; }   // SalesViewModel.PrintMaster.cs:27
+    public string Branch { get; set; }   // SalesViewModel.PrintMaster.cs:48, SalesViewModel.PrintMaster.cs:200, SalesViewModel.PrintMaster.cs:200
+    public string Branch1 { get; set; }   // SalesViewModel.PrintMaster.cs:49, SalesViewModel.PrintMaster.cs:201, SalesViewModel.PrintMaster.cs:201
+    public decimal CESSAmount { get; set; }   // SalesViewModel.PrintMaster.cs:312, SalesViewModel.PrintMaster.cs:367, SalesViewModel.PrintMaster.cs:378
+    public string CESSName { get; set; }   // SalesViewModel.PrintMaster.cs:375, SalesViewModel.PrintMaster.cs:376, SalesViewModel.PrintMaster.cs:378
+    public decimal CGSTAmount { get; set; }   // SalesViewModel.PrintMaster.cs:309, SalesViewModel.PrintMaster.cs:317, SalesViewModel.PrintMaster.cs:326
+    public string CGSTName { get; set; }   // SalesViewModel.PrintMaster.cs:323, SalesViewModel.PrintMaster.cs:324, SalesViewModel.PrintMaster.cs:326
+    public Business.Data.company_Info CompanyInfo { get; set; }   // PurchaseViewModel.TaxSummary.cs:25, SalesViewModel.PrintMaster.cs:50
+    public dynamic Concession { get; set; }   // SalesViewModel.PrintMaster.cs:40
+    public decimal? DiscountAmountFromConcession { get; set; }   // SalesViewModel.PrintMaster.cs:37, SalesViewModel.PrintMaster.cs:40
+    public string GetHsnTaxInformationsText() => default;   // PurchaseViewModel.TaxSummary.cs:338
+    public dynamic GetTaxInformationsText() => default;   // PurchaseViewModel.TaxSummary.cs:175, PurchaseViewModel.TaxSummary.cs:189, PurchaseViewModel.TaxSummary.cs:191
+    public GetTaxTypeCessGroup GetTaxTypeCess() => new GetTaxTypeCessGroup();   // PurchaseViewModel.TaxSummary.cs:223, PurchaseViewModel.TaxSummary.cs:225
     public partial class GetTaxTypeCessGroup {
         public bool IsNullOrEmpty() => default;
     }
-    public GetTaxTypeIGSTGroup GetTaxTypeIGST() => new GetTaxTypeIGSTGroup();   // PurchaseViewModel.6.cs:207, PurchaseViewModel.6.cs:209
+    public GetTaxTypeIGSTGroup GetTaxTypeIGST() => new GetTaxTypeIGSTGroup();   // PurchaseViewModel.TaxSummary.cs:207, PurchaseViewModel.TaxSummary.cs:209
     public partial class GetTaxTypeIGSTGroup {
         public bool IsNullOrEmpty() => default;
     }
-    public GetTaxTypeSTGroup GetTaxTypeST() => new GetTaxTypeSTGroup();   // PurchaseViewModel.6.cs:185, PurchaseViewModel.6.cs:193
+    public GetTaxTypeSTGroup GetTaxTypeST() => new GetTaxTypeSTGroup();   // PurchaseViewModel.TaxSummary.cs:185, PurchaseViewModel.TaxSummary.cs:193
     public partial class GetTaxTypeSTGroup {
         public bool IsNullOrEmpty() => default;
     }
-    public GetTaxTypeVATGroup GetTaxTypeVAT() => new GetTaxTypeVATGroup();   // PurchaseViewModel.6.cs:173, PurchaseViewModel.6.cs:175
+    public GetTaxTypeVATGroup GetTaxTypeVAT() => new GetTaxTypeVATGroup();   // PurchaseViewModel.TaxSummary.cs:173, PurchaseViewModel.TaxSummary.cs:175
     public partial class GetTaxTypeVATGroup {
         public bool IsNullOrEmpty() => default;
     }
-    public string HSNSummary { get; set; }   // SalesViewModel.13.cs:207, SalesViewModel.13.cs:304, SalesViewModel.13.cs:304
-    public decimal IGSTAmount { get; set; }   // SalesViewModel.13.cs:311, SalesViewModel.13.cs:349, SalesViewModel.13.cs:362
-    public string IGSTName { get; set; }   // SalesViewModel.13.cs:359, SalesViewModel.13.cs:360, SalesViewModel.13.cs:362
-    public bool IsEdit { get; set; }   // SalesViewModel.13.cs:24
-    public string QRCodeData { get; set; }   // SalesViewModel.13.cs:391
-    public void SetHsnTaxInformationsText(dynamic arg0) { }   // PurchaseViewModel.6.cs:234, PurchaseViewModel.6.cs:338
-    public void SetTaxInformationsText(dynamic arg0) { }   // PurchaseViewModel.6.cs:163, PurchaseViewModel.6.cs:175, PurchaseViewModel.6.cs:191
-    public void SetTaxSummary(System.Collections.Generic.List<Business.Data.SalesTaxSummary> taxSummaries) { }   // PurchaseViewModel.6.cs:149
-    public void SetTaxTypeCess(dynamic arg0) { }   // PurchaseViewModel.6.cs:222
-    public void SetTaxTypeIGST(dynamic arg0) { }   // PurchaseViewModel.6.cs:206
-    public void SetTaxTypeST(string arg0) { }   // PurchaseViewModel.6.cs:184
-    public void SetTaxTypeVAT(string arg0) { }   // PurchaseViewModel.6.cs:172
-    public decimal SGSTAmount { get; set; }   // SalesViewModel.13.cs:310, SalesViewModel.13.cs:331, SalesViewModel.13.cs:344
-    public string SGSTName { get; set; }   // SalesViewModel.13.cs:335, SalesViewModel.13.cs:336, SalesViewModel.13.cs:344
-    public string TaxDetails { get; set; }   // SalesViewModel.13.cs:315, SalesViewModel.13.cs:326, SalesViewModel.13.cs:326
-    public System.Collections.Generic.List<Business.Data.SalesTaxSummary> TaxSummary { get; set; }   // SalesViewModel.13.cs:202
-    public string TaxSummaryPrintText { get; set; }   // PurchaseViewModel.6.cs:23, PurchaseViewModel.6.cs:147, PurchaseViewModel.6.cs:147
-    public string TaxSummaryShortText { get; set; }   // PurchaseViewModel.6.cs:24, PurchaseViewModel.6.cs:148, PurchaseViewModel.6.cs:148
-    public string TaxSummaryText { get; set; }   // PurchaseViewModel.6.cs:22, PurchaseViewModel.6.cs:146, PurchaseViewModel.6.cs:146
-    public decimal TotalAmountSummaryAdditionalCess { get; set; }   // PurchaseViewModel.6.cs:157
-    public decimal TotalAmountSummaryCess { get; set; }   // PurchaseViewModel.6.cs:156, PurchaseViewModel.6.cs:214, PurchaseViewModel.6.cs:225
-    public decimal TotalAmountSummaryIGST { get; set; }   // PurchaseViewModel.6.cs:155, PurchaseViewModel.6.cs:198, PurchaseViewModel.6.cs:209
-    public decimal TotalAmountSummaryST { get; set; }   // PurchaseViewModel.6.cs:154, PurchaseViewModel.6.cs:180, PurchaseViewModel.6.cs:193
-    public decimal TotalAmountSummaryVAT { get; set; }   // PurchaseViewModel.6.cs:153, PurchaseViewModel.6.cs:165, PurchaseViewModel.6.cs:175
-    public dynamic UserName { get; set; }   // PurchaseViewModel.6.cs:21, SalesViewModel.13.cs:26
-    public string WaterMark { get; set; }   // PurchaseViewModel.6.cs:20, SalesViewModel.13.cs:25
+    public string HSNSummary { get; set; }   // SalesViewModel.PrintMaster.cs:207, SalesViewModel.PrintMaster.cs:304, SalesViewModel.PrintMaster.cs:304
+    public decimal IGSTAmount { get; set; }   // SalesViewModel.PrintMaster.cs:311, SalesViewModel.PrintMaster.cs:349, SalesViewModel.PrintMaster.cs:362
+    public string IGSTName { get; set; }   // SalesViewModel.PrintMaster.cs:359, SalesViewModel.PrintMaster.cs:360, SalesViewModel.PrintMaster.cs:362
+    public bool IsEdit { get; set; }   // SalesViewModel.PrintMaster.cs:24
+    public string QRCodeData { get; set; }   // SalesViewModel.PrintMaster.cs:391
+    public void SetHsnTaxInformationsText(dynamic arg0) { }   // PurchaseViewModel.TaxSummary.cs:234, PurchaseViewModel.TaxSummary.cs:338
+    public void SetTaxInformationsText(dynamic arg0) { }   // PurchaseViewModel.TaxSummary.cs:163, PurchaseViewModel.TaxSummary.cs:175, PurchaseViewModel.TaxSummary.cs:191
+    public void SetTaxSummary(System.Collections.Generic.List<Business.Data.SalesTaxSummary> taxSummaries) { }   // PurchaseViewModel.TaxSummary.cs:149
+    public void SetTaxTypeCess(dynamic arg0) { }   // PurchaseViewModel.TaxSummary.cs:222
+    public void SetTaxTypeIGST(dynamic arg0) { }   // PurchaseViewModel.TaxSummary.cs:206
+    public void SetTaxTypeST(string arg0) { }   // PurchaseViewModel.TaxSummary.cs:184
+    public void SetTaxTypeVAT(string arg0) { }   // PurchaseViewModel.TaxSummary.cs:172
+    public decimal SGSTAmount { get; set; }   // SalesViewModel.PrintMaster.cs:310, SalesViewModel.PrintMaster.cs:331, SalesViewModel.PrintMaster.cs:344
+    public string SGSTName { get; set; }   // SalesViewModel.PrintMaster.cs:335, SalesViewModel.PrintMaster.cs:336, SalesViewModel.PrintMaster.cs:344
+    public string TaxDetails { get; set; }   // SalesViewModel.PrintMaster.cs:315, SalesViewModel.PrintMaster.cs:326, SalesViewModel.PrintMaster.cs:326
+    public System.Collections.Generic.List<Business.Data.SalesTaxSummary> TaxSummary { get; set; }   // SalesViewModel.PrintMaster.cs:202
+    public string TaxSummaryPrintText { get; set; }   // PurchaseViewModel.TaxSummary.cs:23, PurchaseViewModel.TaxSummary.cs:147, PurchaseViewModel.TaxSummary.cs:147
+    public string TaxSummaryShortText { get; set; }   // PurchaseViewModel.TaxSummary.cs:24, PurchaseViewModel.TaxSummary.cs:148, PurchaseViewModel.TaxSummary.cs:148
+    public string TaxSummaryText { get; set; }   // PurchaseViewModel.TaxSummary.cs:22, PurchaseViewModel.TaxSummary.cs:146, PurchaseViewModel.TaxSummary.cs:146
+    public decimal TotalAmountSummaryAdditionalCess { get; set; }   // PurchaseViewModel.TaxSummary.cs:157
+    public decimal TotalAmountSummaryCess { get; set; }   // PurchaseViewModel.TaxSummary.cs:156, PurchaseViewModel.TaxSummary.cs:214, PurchaseViewModel.TaxSummary.cs:225
+    public decimal TotalAmountSummaryIGST { get; set; }   // PurchaseViewModel.TaxSummary.cs:155, PurchaseViewModel.TaxSummary.cs:198, PurchaseViewModel.TaxSummary.cs:209
+    public decimal TotalAmountSummaryST { get; set; }   // PurchaseViewModel.TaxSummary.cs:154, PurchaseViewModel.TaxSummary.cs:180, PurchaseViewModel.TaxSummary.cs:193
+    public decimal TotalAmountSummaryVAT { get; set; }   // PurchaseViewModel.TaxSummary.cs:153, PurchaseViewModel.TaxSummary.cs:165, PurchaseViewModel.TaxSummary.cs:175
+    public dynamic UserName { get; set; }   // PurchaseViewModel.TaxSummary.cs:21, SalesViewModel.PrintMaster.cs:26
+    public string WaterMark { get; set; }   // PurchaseViewModel.TaxSummary.cs:20, SalesViewModel.PrintMaster.cs:25
 }
 // SAVEACTION   sites: BrokerageDlg.xaml.cs:135, BrokerageDlg.xaml.cs:177, BrokerageDlg.xaml.cs:198
 public static partial class SAVEACTION {
@@ -3710,11 +3710,11 @@ public partial class Security {
         public string WalkInCustomerName { get; set; }
     }
 }
-// SecurityStuffs   sites: VoucherViewModel.6.cs:65, VoucherViewModel.6.cs:65, VoucherViewModel.6.cs:128
+// SecurityStuffs   sites: VoucherViewModel.Print.cs:65, VoucherViewModel.Print.cs:65, VoucherViewModel.Print.cs:128
 public static partial class SecurityStuffs {
-    public static long GetCompanyId() => default;   // VoucherViewModel.6.cs:197, VoucherViewModel.6.cs:211, VoucherViewModel.6.cs:229
-    public static dynamic GetUserId() => default;   // VoucherViewModel.6.cs:65, VoucherViewModel.6.cs:128
-    public static string GetUserName(dynamic arg0) => default;   // VoucherViewModel.6.cs:65, VoucherViewModel.6.cs:128
+    public static long GetCompanyId() => default;   // VoucherViewModel.Print.cs:197, VoucherViewModel.Print.cs:211, VoucherViewModel.Print.cs:229
+    public static dynamic GetUserId() => default;   // VoucherViewModel.Print.cs:65, VoucherViewModel.Print.cs:128
+    public static string GetUserName(dynamic arg0) => default;   // VoucherViewModel.Print.cs:65, VoucherViewModel.Print.cs:128
 }
 // SelectItemType   sites: CouponMasterDlg.xaml.cs:167, CouponMasterDlg.xaml.cs:180, CouponMasterDlg.xaml.cs:190
 public static partial class SelectItemType {
@@ -3860,13 +3860,13 @@ public static partial class SingletonHolder62 {
 public static partial class SingletonHolder63 {
     public static object aejq() => default;   // Estimation.xaml.cs:94
 }
-// SingletonHolder7   sites: StockbookViewModel.7.cs:433
+// SingletonHolder7   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:433
 public static partial class SingletonHolder7 {
-    public static bool? GetFlag(Business.Data.Item_groups itemGroup) => default;   // StockbookViewModel.7.cs:433
+    public static bool? GetFlag(Business.Data.Item_groups itemGroup) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:433
 }
-// SingletonHolder8   sites: StockbookViewModel.7.cs:436
+// SingletonHolder8   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:436
 public static partial class SingletonHolder8 {
-    public static void SetFlag(Business.Data.Items item, bool arg1) { }   // StockbookViewModel.7.cs:436
+    public static void SetFlag(Business.Data.Items item, bool arg1) { }   // StockbookViewModel.DelegatesAndUomMatchers.cs:436
 }
 // SiteContext   sites: Purchase.5.xaml.cs:340, Purchase.5.xaml.cs:380, Purchase.5.xaml.cs:394
 public static partial class SiteContext {
@@ -3891,9 +3891,9 @@ public static partial class SoftwareSpecificConstant {
 public static partial class Source {
     public static dynamic MainDatabase { get; set; }   // RepositoryService.5.cs:23, RepositoryService.5.cs:37, RepositoryService.5.cs:146
 }
-// SpanMillisGetter   sites: MainViewModel.6.cs:267
+// SpanMillisGetter   sites: MainViewModel.DashboardData.cs:267
 public static partial class SpanMillisGetter {
-    public static dynamic GetValue(ref System.TimeSpan remaining) => default;   // MainViewModel.6.cs:267
+    public static dynamic GetValue(ref System.TimeSpan remaining) => default;   // MainViewModel.DashboardData.cs:267
 }
 // Sql   sites: AnalysisViewModel.cs:125, AnalysisViewModel.cs:130, AnalysisViewModel.cs:137
 // the analysis reports' queries, held by the provider's SQL helper (its Analyse*Report texts)
@@ -3924,10 +3924,10 @@ public static partial class SQLUtility {
 public static partial class StartupModeSwitch {
     public static void Set(bool arg0) { }   // MainWindow.3.cs:83
 }
-// StateBankDetails   sites: SalesViewModel.12.cs:74, SalesViewModel.12.cs:74
+// StateBankDetails   sites: SalesViewModel.BillPrintRows.cs:74, SalesViewModel.BillPrintRows.cs:74
 public partial class StateBankDetails {
-    public string Bank { get; set; }   // SalesViewModel.12.cs:98
-    public string BankDetails { get; set; }   // SalesViewModel.12.cs:188
+    public string Bank { get; set; }   // SalesViewModel.BillPrintRows.cs:98
+    public string BankDetails { get; set; }   // SalesViewModel.BillPrintRows.cs:188
 }
 // StateManager   sites: SalesEntry.5.xaml.cs:69, SalesEntry.5.xaml.cs:85, SalesEntry.5.xaml.cs:94
 public static partial class StateManager {
@@ -3962,30 +3962,30 @@ public static partial class StaticHolder079 {
 public static partial class StaticHolder088 {
     public static dynamic abcs() => default;   // ReportDataBinder.cs:172, ReportDataBinder.cs:425, ReportDataBinder.cs:653
 }
-// StaticHolder111   sites: GeneralLedgerViewModel.2.cs:152, GeneralLedgerViewModel.2.cs:173, GeneralLedgerViewModel.2.cs:282
+// StaticHolder111   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:152, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:173, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:282
 public static partial class StaticHolder111 {
     // an open connection to the company database
-    internal static System.Data.Common.DbConnection CreateDbConnection(InvPlusDbHelper instance) => instance.CreateDbConnection();   // GeneralLedgerViewModel.2.cs:152, GeneralLedgerViewModel.2.cs:173, GeneralLedgerViewModel.2.cs:282
+    internal static System.Data.Common.DbConnection CreateDbConnection(InvPlusDbHelper instance) => instance.CreateDbConnection();   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:152, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:173, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:282
 }
-// StaticHolder150   sites: MainViewModel.6.cs:229
+// StaticHolder150   sites: MainViewModel.DashboardData.cs:229
 public static partial class StaticHolder150 {
-    public static void SetValue(Business.Data.Heads head, dynamic arg1) { }   // MainViewModel.6.cs:229
+    public static void SetValue(Business.Data.Heads head, dynamic arg1) { }   // MainViewModel.DashboardData.cs:229
 }
-// StaticHolder151   sites: MainViewModel.6.cs:230
+// StaticHolder151   sites: MainViewModel.DashboardData.cs:230
 public static partial class StaticHolder151 {
-    public static void SetValue(Business.Data.Heads head, dynamic arg1) { }   // MainViewModel.6.cs:230
+    public static void SetValue(Business.Data.Heads head, dynamic arg1) { }   // MainViewModel.DashboardData.cs:230
 }
 // StaticHolder152   sites: ReportDataBinder.cs:138
 public static partial class StaticHolder152 {
     public static dynamic abhq(ref decimal? standardRate, int arg1) => default;   // ReportDataBinder.cs:138
 }
-// StaticHolder162   sites: MainViewModel.6.cs:241
+// StaticHolder162   sites: MainViewModel.DashboardData.cs:241
 public static partial class StaticHolder162 {
-    public static decimal GetValue(ref decimal? balance) => default;   // MainViewModel.6.cs:241
+    public static decimal GetValue(ref decimal? balance) => default;   // MainViewModel.DashboardData.cs:241
 }
 // StaticHolder176   sites: 
 public partial class StaticHolder176 {
-    public static string GetPaymentType(Business.Data.Invoice_BillWise_payment s) => default;   // GeneralLedgerViewModel.7.cs:19
+    public static string GetPaymentType(Business.Data.Invoice_BillWise_payment s) => default;   // GeneralLedgerViewModel.PaymentDelegates.cs:19
 }
 // StaticHolder197   sites: Estimation.xaml.cs:386, Estimation.xaml.cs:392, Estimation.xaml.cs:850
 public static partial class StaticHolder197 {
@@ -4007,9 +4007,9 @@ public static partial class StaticHolder212 {
 public static partial class StaticHolder230 {
     public static bool abnq(dynamic arg0, string arg1, System.StringComparison arg2) => default;   // NumberToWordsConverter.cs:50
 }
-// StaticHolder231   sites: MainViewModel.6.cs:239
+// StaticHolder231   sites: MainViewModel.DashboardData.cs:239
 public static partial class StaticHolder231 {
-    public static dynamic GetValue(Business.Data.Heads x) => default;   // MainViewModel.6.cs:239
+    public static dynamic GetValue(Business.Data.Heads x) => default;   // MainViewModel.DashboardData.cs:239
 }
 // StaticHolder234   sites: Estimation.xaml.cs:416
 public static partial class StaticHolder234 {
@@ -4019,26 +4019,26 @@ public static partial class StaticHolder234 {
 public static partial class StaticHolder237 {
     public static void Apply(DevExpress.Xpf.Grid.GridColumn column, bool arg1) { }   // InvoiceDetailsReport.xaml.cs:136, InvoiceDetailsReport.xaml.cs:139, InvoiceDetailsReport.xaml.cs:152
 }
-// StaticHolder254   sites: StockbookViewModel.4.cs:129
+// StaticHolder254   sites: StockbookViewModel.InvoiceSummary.cs:129
 public static partial class StaticHolder254 {
-    public static Business.Data.Heads CreateHead() => default;   // StockbookViewModel.4.cs:129
+    public static Business.Data.Heads CreateHead() => default;   // StockbookViewModel.InvoiceSummary.cs:129
 }
-// StaticHolder306   sites: PurchaseViewModel.8.cs:62
+// StaticHolder306   sites: PurchaseViewModel.Predicates.cs:62
 public static partial class StaticHolder306 {
-    public static dynamic GetId(Business.Data.Tax_Informations s) => default;   // PurchaseViewModel.8.cs:62
+    public static dynamic GetId(Business.Data.Tax_Informations s) => default;   // PurchaseViewModel.Predicates.cs:62
 }
 // StaticHolder341   sites: 
 public partial class StaticHolder341 {
     // compares the amount (none counts as 0) with the given value
-    public static int abwe(ref long? gstAmount, int arg1) => (gstAmount ?? 0L).CompareTo((long)arg1);   // GeneralLedgerViewModel.9.cs:24
+    public static int abwe(ref long? gstAmount, int arg1) => (gstAmount ?? 0L).CompareTo((long)arg1);   // GeneralLedgerViewModel.GstAmountFilter.cs:24
 }
 // StaticHolder354   sites: ReportDataBinder.cs:45
 public static partial class StaticHolder354 {
     public static dynamic abxe() => default;   // ReportDataBinder.cs:45
 }
-// StaticHolder405   sites: PurchaseViewModel.8.cs:75, StockbookViewModel.7.cs:78, StockbookViewModel.7.cs:314
+// StaticHolder405   sites: PurchaseViewModel.Predicates.cs:75, StockbookViewModel.DelegatesAndUomMatchers.cs:78, StockbookViewModel.DelegatesAndUomMatchers.cs:314
 public static partial class StaticHolder405 {
-    public static long GetId(Business.Data.Item_groups s) => default;   // PurchaseViewModel.8.cs:75, StockbookViewModel.7.cs:78, StockbookViewModel.7.cs:314
+    public static long GetId(Business.Data.Item_groups s) => default;   // PurchaseViewModel.Predicates.cs:75, StockbookViewModel.DelegatesAndUomMatchers.cs:78, StockbookViewModel.DelegatesAndUomMatchers.cs:314
 }
 // StaticHolder434   sites: InvoiceDetailsReport.xaml.cs:122, InvoiceDetailsReport.xaml.cs:226
 public static partial class StaticHolder434 {
@@ -4105,29 +4105,29 @@ public enum StatusTypes { Save = 1, Update = 2, Delete = 3 }
 // StockClosingValueType   sites: ItemsOptions.xaml.cs:44, ItemsOptions.xaml.cs:44
 // how the closing stock is valued (ItemsOptions lists every member; defaults.UseLastPurchaseCost picks the second)
 public enum StockClosingValueType { AverageCost, LastPurchaseCost }
-// StockFigureReaderA   sites: StockbookViewModel.7.cs:115
+// StockFigureReaderA   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:115
 public static partial class StockFigureReaderA {
-    public static dynamic GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.7.cs:115
+    public static dynamic GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:115
 }
-// StockFigureReaderB   sites: StockbookViewModel.7.cs:115
+// StockFigureReaderB   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:115
 public static partial class StockFigureReaderB {
-    public static dynamic GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.7.cs:115
+    public static dynamic GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:115
 }
-// StockFigureReaderC   sites: StockbookViewModel.7.cs:120
+// StockFigureReaderC   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:120
 public static partial class StockFigureReaderC {
-    public static decimal GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.7.cs:120
+    public static decimal GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:120
 }
-// StockFigureReaderD   sites: StockbookViewModel.7.cs:121
+// StockFigureReaderD   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:121
 public static partial class StockFigureReaderD {
-    public static decimal GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.7.cs:121
+    public static decimal GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:121
 }
-// StockFigureReaderE   sites: StockbookViewModel.7.cs:122
+// StockFigureReaderE   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:122
 public static partial class StockFigureReaderE {
-    public static decimal GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.7.cs:122
+    public static decimal GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:122
 }
-// StockFigureReaderF   sites: StockbookViewModel.7.cs:123
+// StockFigureReaderF   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:123
 public static partial class StockFigureReaderF {
-    public static decimal GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.7.cs:123
+    public static decimal GetValue(Business.Data.Items_StockReports s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:123
 }
 // StockManager   sites: RepositoryService.cs:257, RepositoryService.cs:275, RepositoryService.cs:288
 public static partial class StockManager {
@@ -4135,25 +4135,25 @@ public static partial class StockManager {
     public static dynamic GetStockByBatch(dynamic _classInstance, Business.Data.Items selectedItem, System.Collections.Generic.List<Business.Data.Sales_Ledger> selectedSalesItems, string purchaseWhere, string salesWhere, string limit, string options) => default;   // RepositoryService.cs:257
     public static dynamic GetStockByQty(dynamic _classInstance, Business.Data.Items selectedItem, string options) => default;   // RepositoryService.cs:275
 }
-// StockReportGroupWriter   sites: StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
+// StockReportGroupWriter   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:447, StockbookViewModel.DelegatesAndUomMatchers.cs:487
 public static partial class StockReportGroupWriter {
-    public static void SetGroupName(Business.Data.Items_StockReports stockReport, dynamic arg1) { }   // StockbookViewModel.7.cs:447, StockbookViewModel.7.cs:487
+    public static void SetGroupName(Business.Data.Items_StockReports stockReport, dynamic arg1) { }   // StockbookViewModel.DelegatesAndUomMatchers.cs:447, StockbookViewModel.DelegatesAndUomMatchers.cs:487
 }
-// StockReportUnitCodeWriter   sites: StockbookViewModel.7.cs:455, StockbookViewModel.7.cs:460
+// StockReportUnitCodeWriter   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:455, StockbookViewModel.DelegatesAndUomMatchers.cs:460
 public static partial class StockReportUnitCodeWriter {
-    public static void SetUnitCode(Business.Data.Items_StockReports stockReport, dynamic arg1) { }   // StockbookViewModel.7.cs:455, StockbookViewModel.7.cs:460
+    public static void SetUnitCode(Business.Data.Items_StockReports stockReport, dynamic arg1) { }   // StockbookViewModel.DelegatesAndUomMatchers.cs:455, StockbookViewModel.DelegatesAndUomMatchers.cs:460
 }
-// StockReportUnitDescriptionWriter   sites: StockbookViewModel.7.cs:456, StockbookViewModel.7.cs:461
+// StockReportUnitDescriptionWriter   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:456, StockbookViewModel.DelegatesAndUomMatchers.cs:461
 public static partial class StockReportUnitDescriptionWriter {
-    public static void SetUnitDescription(Business.Data.Items_StockReports stockReport, dynamic arg1) { }   // StockbookViewModel.7.cs:456, StockbookViewModel.7.cs:461
+    public static void SetUnitDescription(Business.Data.Items_StockReports stockReport, dynamic arg1) { }   // StockbookViewModel.DelegatesAndUomMatchers.cs:456, StockbookViewModel.DelegatesAndUomMatchers.cs:461
 }
-// StockReportUnitNameWriter   sites: StockbookViewModel.7.cs:448
+// StockReportUnitNameWriter   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:448
 public static partial class StockReportUnitNameWriter {
-    public static void SetUnitName(Business.Data.Items_StockReports stockReport, string arg1) { }   // StockbookViewModel.7.cs:448
+    public static void SetUnitName(Business.Data.Items_StockReports stockReport, string arg1) { }   // StockbookViewModel.DelegatesAndUomMatchers.cs:448
 }
-// StockReportUnitReader   sites: StockbookViewModel.7.cs:98, StockbookViewModel.7.cs:108, StockbookViewModel.7.cs:448
+// StockReportUnitReader   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:98, StockbookViewModel.DelegatesAndUomMatchers.cs:108, StockbookViewModel.DelegatesAndUomMatchers.cs:448
 public static partial class StockReportUnitReader {
-    public static long GetUnitId(Business.Data.Items_StockReports s) => s.Unit_Id;   // StockbookViewModel.7.cs:98, StockbookViewModel.7.cs:108, StockbookViewModel.7.cs:448
+    public static long GetUnitId(Business.Data.Items_StockReports s) => s.Unit_Id;   // StockbookViewModel.DelegatesAndUomMatchers.cs:98, StockbookViewModel.DelegatesAndUomMatchers.cs:108, StockbookViewModel.DelegatesAndUomMatchers.cs:448
 }
 // StockVerificationResources   sites: PhysicalStock.xaml.cs:156
 public static partial class StockVerificationResources {
@@ -4203,10 +4203,10 @@ public static partial class StringJoiner {
     public static string UsersRoleWhere(string arg0, string arg1, string arg2) => "SELECT * FROM UsersRole WHERE UserID IN (" + (string.IsNullOrEmpty(arg1) ? "0" : arg1) + ") " + arg2;   // UserAuthenticator.cs:19
     public static string zey(string arg0, string fractionText, string arg2) => ResourceText.Format("StringJoiner.zey", arg0, fractionText, arg2);   // NumberToWordsConverter.cs:27
 }
-// Strings   sites: SalesViewModel.3.cs:145, SalesViewModel.3.cs:158, SalesViewModel.3.cs:209
+// Strings   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:145, SalesViewModel.FromEstimateOrWorkOrder.cs:158, SalesViewModel.FromEstimateOrWorkOrder.cs:209
 public static partial class Strings {
     public static string AlphaNumeric => ResourceText.Get("Strings.AlphaNumeric");   // UCCustomFields.xaml.cs:162
-    public static string CashSales => ResourceText.Get("Strings.CashSales");   // SalesViewModel.3.cs:158, SalesViewModel.3.cs:209, SalesViewModel.3.cs:227
+    public static string CashSales => ResourceText.Get("Strings.CashSales");   // SalesViewModel.FromEstimateOrWorkOrder.cs:158, SalesViewModel.FromEstimateOrWorkOrder.cs:209, SalesViewModel.FromEstimateOrWorkOrder.cs:227
     public const string CommandSeperator = ";";   // UCCustomFields.xaml.cs:136 (a second separator the user may type; turned into commas)
     public const string CommaSeparator = ",";   // UCCustomFields.xaml.cs:106, UCCustomFields.xaml.cs:136, UCCustomFields.xaml.cs:136
     public static string ConfirmSave => ResourceText.Get("Strings.ConfirmSave");   // UCCustomFields.xaml.cs:74
@@ -4214,7 +4214,7 @@ public static partial class Strings {
     public static string EditComboValues => ResourceText.Get("Strings.EditComboValues");   // UCCustomFields.xaml.cs:111
     public static string EditCustomFieldsValues => ResourceText.Get("Strings.EditCustomFieldsValues");   // UCCustomFields.xaml.cs:82
     public static string Empty => ResourceText.Get("Strings.Empty");   // UCCustomFields.xaml.cs:147, UCCustomFields.xaml.cs:157, UCCustomFields.xaml.cs:166
-    public static string NonstockAvailability => ResourceText.Get("Strings.NonstockAvailability");   // SalesViewModel.3.cs:145
+    public static string NonstockAvailability => ResourceText.Get("Strings.NonstockAvailability");   // SalesViewModel.FromEstimateOrWorkOrder.cs:145
     public static string SavedSuccessfully => ResourceText.Get("Strings.SavedSuccessfully");   // UCCustomFields.xaml.cs:77
     public static string VoucherNoText => ResourceText.Get("Strings.VoucherNoText");   // UCCustomFields.xaml.cs:153
 }
@@ -4253,7 +4253,7 @@ public static partial class TableKeyToken {
 public static partial class TableName {
     public static dynamic Items { get; set; }   // PurchaseItem.xaml.cs:175
 }
-// TaggedText`2   sites: MainViewModel.6.cs:208, MainViewModel.6.cs:267, MainViewModel.6.cs:281
+// TaggedText`2   sites: MainViewModel.DashboardData.cs:208, MainViewModel.DashboardData.cs:267, MainViewModel.DashboardData.cs:281
 public partial class TaggedText<T0,T1> {
     public TaggedText(object name, int count) { }
 }
@@ -4299,9 +4299,9 @@ public static partial class Tools {
         }
     }
 }
-// TraderBranchResolver   sites: StockbookViewModel.7.cs:23
+// TraderBranchResolver   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:23
 public static partial class TraderBranchResolver {
-    internal static long GetCode(SessionState arg0) => default;   // StockbookViewModel.7.cs:23
+    internal static long GetCode(SessionState arg0) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:23
 }
 // Transaction_Head   sites: VoucherViewModel.cs:287
 public static partial class Transaction_Head {
@@ -4341,9 +4341,9 @@ public partial class UI {
 public static partial class UIHelper {
     public static Business.Data.Layout_Info GetNewLayout() => default;   // StockbookReport.xaml.cs:104, StockbookReport.xaml.cs:484
 }
-// UnitTypeDescriptionProvider   sites: StockbookViewModel.7.cs:133, StockbookViewModel.7.cs:143, StockbookViewModel.7.cs:153
+// UnitTypeDescriptionProvider   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:133, StockbookViewModel.DelegatesAndUomMatchers.cs:143, StockbookViewModel.DelegatesAndUomMatchers.cs:153
 public static partial class UnitTypeDescriptionProvider {
-    public static string GetDescription(dynamic s) => default;   // StockbookViewModel.7.cs:133, StockbookViewModel.7.cs:143, StockbookViewModel.7.cs:153
+    public static string GetDescription(dynamic s) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:133, StockbookViewModel.DelegatesAndUomMatchers.cs:143, StockbookViewModel.DelegatesAndUomMatchers.cs:153
 }
 // UnitTypeNameProvider   sites: InventoryService.3.cs:56, InventoryService.3.cs:61, InventoryService.3.cs:74
 public static partial class UnitTypeNameProvider {
@@ -4354,20 +4354,20 @@ public static partial class UnitTypeNameProvider {
 public partial class UnLicense {
     public dynamic ShowDialog() => default;   // Utility.2.cs:104
 }
-// UomCodeSelector   sites: StockbookViewModel.7.cs:525, StockbookViewModel.7.cs:530, StockbookViewModel.7.cs:535
+// UomCodeSelector   sites: StockbookViewModel.DelegatesAndUomMatchers.cs:525, StockbookViewModel.DelegatesAndUomMatchers.cs:530, StockbookViewModel.DelegatesAndUomMatchers.cs:535
 public static partial class UomCodeSelector {
-    public static long GetUomCode(Business.Data.Item_uom altUnitMatch) => default;   // StockbookViewModel.7.cs:525, StockbookViewModel.7.cs:530, StockbookViewModel.7.cs:535
+    public static long GetUomCode(Business.Data.Item_uom altUnitMatch) => default;   // StockbookViewModel.DelegatesAndUomMatchers.cs:525, StockbookViewModel.DelegatesAndUomMatchers.cs:530, StockbookViewModel.DelegatesAndUomMatchers.cs:535
 }
 // UpdateTypeEnum   sites: UnitViewModel.cs:133, UnitViewModel.cs:164, UnitViewModel.cs:186
 public enum UpdateTypeEnum { Add = 1, Update = 2, Delete = 3 }
-// UploadIdGetter   sites: PurchaseViewModel.8.cs:111, PurchaseViewModel.8.cs:116
+// UploadIdGetter   sites: PurchaseViewModel.Predicates.cs:111, PurchaseViewModel.Predicates.cs:116
 public static partial class UploadIdGetter {
-    public static int GetRowNo(Business.Data.UploadDataContract s) => s.RowNo;   // PurchaseViewModel.8.cs:111, PurchaseViewModel.8.cs:116
+    public static int GetRowNo(Business.Data.UploadDataContract s) => s.RowNo;   // PurchaseViewModel.Predicates.cs:111, PurchaseViewModel.Predicates.cs:116
 }
-// UploadValueGetter   sites: PurchaseViewModel.8.cs:132, PurchaseViewModel.8.cs:139, PurchaseViewModel.8.cs:146
+// UploadValueGetter   sites: PurchaseViewModel.Predicates.cs:132, PurchaseViewModel.Predicates.cs:139, PurchaseViewModel.Predicates.cs:146
 public static partial class UploadValueGetter {
     // the value the uploaded sheet holds in that column
-    public static string GetValue(Business.Data.UploadDataContract columnSelected) => columnSelected?.ColumnValue;   // PurchaseViewModel.8.cs:132, PurchaseViewModel.8.cs:139, PurchaseViewModel.8.cs:146
+    public static string GetValue(Business.Data.UploadDataContract columnSelected) => columnSelected?.ColumnValue;   // PurchaseViewModel.Predicates.cs:132, PurchaseViewModel.Predicates.cs:139, PurchaseViewModel.Predicates.cs:146
 }
 // UserAccessIds   sites: ReportsViewModel.cs:81, ReportsViewModel.cs:164
 public enum UserAccessIds { Approve_Sales_Invoice }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
@@ -4478,10 +4478,10 @@ public partial class UtilsManager {
     public static UtilsManager Instance { get; set; } = new UtilsManager();
     public dynamic ApplicationAccessLevel { get; set; }   // RepositoryService.7.cs:206
 }
-// V1Crypto   sites: VoucherViewModel.5.cs:35
+// V1Crypto   sites: VoucherViewModel.DeleteAndLayout.cs:35
 public partial class V1Crypto {
     public static V1Crypto Instance { get; set; } = new V1Crypto();
-    public object Encrypt(string jString) => default;   // VoucherViewModel.5.cs:35
+    public object Encrypt(string jString) => default;   // VoucherViewModel.DeleteAndLayout.cs:35
 }
 // Validations   sites: Purchase.6.xaml.cs:50
 public static partial class Validations {
@@ -4494,13 +4494,13 @@ public static partial class Variables {
     public static dynamic TBL_defaults { get; set; }   // RepositoryService.7.cs:77
     public static string TBL_Reports { get; set; }   // RepositoryService.7.cs:177, RepositoryService.7.cs:187, RepositoryService.7.cs:208
 }
-// VarSession   sites: GeneralLedgerViewModel.2.cs:27, GeneralLedgerViewModel.2.cs:29, GeneralLedgerViewModel.2.cs:33
+// VarSession   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:27, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:29, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:33
 public static partial class VarSession {
-    public static DefaultsGroup Defaults { get; set; } = new DefaultsGroup();   // GeneralLedgerViewModel.2.cs:27, GeneralLedgerViewModel.2.cs:29, GeneralLedgerViewModel.2.cs:33
+    public static DefaultsGroup Defaults { get; set; } = new DefaultsGroup();   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:27, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:29, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:33
     public partial class DefaultsGroup {
         public string HSNCodePrefix { get; set; }
     }
-    public static UserGroup User { get; set; } = new UserGroup();   // GeneralLedgerViewModel.2.cs:98, GeneralLedgerViewModel.2.cs:241, GeneralLedgerViewModel.2.cs:357
+    public static UserGroup User { get; set; } = new UserGroup();   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:98, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:241, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:357
     public partial class UserGroup {
         public long ActiveTenantId { get; set; }
     }
@@ -4527,9 +4527,9 @@ public static partial class ViewNav {
         dlg.ShowDialog();
     }
 }
-// VocSeries   sites: PurchaseViewModel.3.cs:508
+// VocSeries   sites: PurchaseViewModel.LineItemAndSave.cs:508
 public partial class VocSeries {
-    public static VocSeriesCollectionGroup VocSeriesCollection { get; set; } = new VocSeriesCollectionGroup();   // PurchaseViewModel.3.cs:421, PurchaseViewModel.3.cs:421, PurchaseViewModel.3.cs:421
+    public static VocSeriesCollectionGroup VocSeriesCollection { get; set; } = new VocSeriesCollectionGroup();   // PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421
     public partial class VocSeriesCollectionGroup {
         public InstanceGroup Instance { get; set; } = new InstanceGroup();
         public partial class InstanceGroup {

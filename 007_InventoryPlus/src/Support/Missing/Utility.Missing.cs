@@ -9,7 +9,7 @@ partial class Utility {
     public System.DateTime? AmIUserType() => default;   // ReportConfigViewModel.cs:230
     public string AppendString(string auditStr) => default;   // RepositoryService.9.cs:248
     public static string ApplicationName { get; set; }   // PurchaseOrderOptions.xaml.cs:47, PurchaseOrderOptions.xaml.cs:49, PurchaseOrderOptions.xaml.cs:55
-    public aradGroup arad { get; set; } = new aradGroup();   // VoucherViewModel.7.cs:23
+    public aradGroup arad { get; set; } = new aradGroup();   // VoucherViewModel.CompanyHeadFilter.cs:23
     public partial class aradGroup {
         public dynamic kBankHeadId { get; set; }
     }
@@ -19,24 +19,24 @@ partial class Utility {
     public dynamic BUSDOMAIN { get; set; }   // EstimationTransaction.xaml.cs:63, EstimationTransaction.xaml.cs:67
     public long CashHeadId { get; set; }   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:85, SalesSettingsProxies.cs:108
     public static void ChangeCulture(dynamic language) { }   // frmUsers.xaml.cs:152
-    public System.Threading.Tasks.Task<bool> CheckForInternetConnection(int arg0) => System.Threading.Tasks.Task.FromResult<bool>(default);   // PurchaseViewModel.3.cs:399
+    public System.Threading.Tasks.Task<bool> CheckForInternetConnection(int arg0) => System.Threading.Tasks.Task.FromResult<bool>(default);   // PurchaseViewModel.LineItemAndSave.cs:399
     public static bool CheckIfLastAccessedCompany(Business.Data.company company) => default;   // MainViewModel.cs:465
     // the open company (whose company row this is) is kept in a database opened with a password
     public static bool CheckIfPasswordProtected(Business.Data.company company) => company != null && !string.IsNullOrEmpty(InvPlusDbHelper.Instance.SqlitePassword);   // MainViewModel.cs:445
-    public bool CheckMembership(int membership) => default;   // SalesViewModel.20.cs:61, SalesViewModel.20.cs:74
-    public bool CheckPharmaFlow() => default;   // PurchaseViewModel.3.cs:470
+    public bool CheckMembership(int membership) => default;   // SalesViewModel.OnLoad.cs:61, SalesViewModel.OnLoad.cs:74
+    public bool CheckPharmaFlow() => default;   // PurchaseViewModel.LineItemAndSave.cs:470
     public static void CleanupGraphicsPaintObjects(InventoryPlus.Views.Sales.BatchStock batchStock) { }   // SalesEntry.9.xaml.cs:234
     public static long CommonCast<T0>(long workOrderNo) => default;   // RepositoryService.5.cs:40, RepositoryService.5.cs:48, RepositoryService.5.cs:161
-    public long CompanyId { get; set; }   // PurchaseViewModel.2.cs:33, PurchaseViewModel.2.cs:38, PurchaseViewModel.2.cs:104
-    public dynamic CompanyID { get; set; }   // MainViewModel.5.cs:66, MainViewModel.5.cs:70
+    public long CompanyId { get; set; }   // PurchaseViewModel.LoadAndClear.cs:33, PurchaseViewModel.LoadAndClear.cs:38, PurchaseViewModel.LoadAndClear.cs:104
+    public dynamic CompanyID { get; set; }   // MainViewModel.StartupChecks.cs:66, MainViewModel.StartupChecks.cs:70
     public dynamic CompanyInfo { get; set; }   // SalesSettingsProxies.cs:173, SalesSettingsProxies.cs:174, SalesSettingsProxies.cs:175
     public dynamic CompareTwoStrings(string inventoryCompany, string companyName) => default;   // BackupManager.cs:469
-    public static string COMPID { get; set; }   // PurchaseViewModel.3.cs:362, PurchaseViewModel.3.cs:369
+    public static string COMPID { get; set; }   // PurchaseViewModel.LineItemAndSave.cs:362, PurchaseViewModel.LineItemAndSave.cs:369
     public string ConnectionString { get; set; }   // ConfigureSQLServer.xaml.cs:51
     public void ControlCustom(DevExpress.Xpf.Editors.TextEdit txtFld1, Business.Data.Custom_field_master cfield) { }   // SearchCustomer.xaml.cs:67, SearchCustomer.xaml.cs:72, SearchCustomer.xaml.cs:77
     public long ConvertToLong(object editValue) => System.Convert.ToInt64(editValue);   // MaterialInRegister.xaml.cs:80, MaterialInRegister.xaml.cs:256
     // exists? CopyMatchingFieldValues
-    public void CopyMatchingFieldValues(dynamic customfieldmstColl, System.Collections.Generic.List<Business.Data.Custom_field_master> customfieldSalesHeaderColl, dynamic workorderobj, dynamic selectedSalesHeader) { }   // SalesViewModel.3.cs:179, SalesViewModel.3.cs:225
+    public void CopyMatchingFieldValues(dynamic customfieldmstColl, System.Collections.Generic.List<Business.Data.Custom_field_master> customfieldSalesHeaderColl, dynamic workorderobj, dynamic selectedSalesHeader) { }   // SalesViewModel.FromEstimateOrWorkOrder.cs:179, SalesViewModel.FromEstimateOrWorkOrder.cs:225
     public CountryGroup Country { get; set; } = new CountryGroup();   // ItemsBulkUpdate.xaml.cs:39
     public partial class CountryGroup {
         public object Symbol { get; set; }
@@ -45,8 +45,8 @@ partial class Utility {
     public System.Collections.Generic.List<Business.Data.ChoiceList> CountryList() => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Select(
         System.Linq.Enumerable.OrderBy(System.Linq.Enumerable.Distinct(System.Linq.Enumerable.Select(System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.SpecificCultures), c => new System.Globalization.RegionInfo(c.Name).EnglishName)), n => n),
         n => new Business.Data.ChoiceList { Name = n, Value = n }));   // CompanyCreate.xaml.cs:52, SettingsViewModel.cs:264
-    public static void CreateFolderIfNotExists(System.Type arg0) { }   // VoucherViewModel.6.cs:153
-    public static Business.Data.VRA_Print CreateVRAObject() => default;   // VoucherViewModel.6.cs:60, VoucherViewModel.6.cs:124
+    public static void CreateFolderIfNotExists(System.Type arg0) { }   // VoucherViewModel.Print.cs:153
+    public static Business.Data.VRA_Print CreateVRAObject() => default;   // VoucherViewModel.Print.cs:60, VoucherViewModel.Print.cs:124
     public dynamic CreditSalesBillId { get; set; }   // SalesSettingsProxies.cs:90, ReportConfigViewModel.cs:183
     // the branch the program works in (its id is the selected branch), among the branches of the open company
     public Business.Data.Branch_Info CurrentBranch => System.Linq.Enumerable.FirstOrDefault(global::GlobalProperty.Instance.BranchInfo, b => b.BranchID == GetSelectedBranchId()) ?? new Business.Data.Branch_Info { BranchID = GetSelectedBranchId() };   // UsersViewModel.cs:474, MaterialOutRegister.xaml.cs:55, MaterialOutRegister.xaml.cs:59
@@ -61,8 +61,8 @@ partial class Utility {
     public Business.Data.Customer_Master CustomerMaster2Object(Business.Data.Heads selectedCustomer) => default;   // WorkOrderViewModel.cs:602
     public System.Collections.Generic.List<Business.Data.ChoiceList> CustomizableReport(int arg0) => default;   // StockSummaryReport.xaml.cs:341
     public static dynamic DatabaseName { get; set; }   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
-    public static decimal? Decimal2 { get; set; }   // VoucherViewModel.6.cs:111
-    public static decimal? DecimalZero { get; set; }   // VoucherViewModel.6.cs:107
+    public static decimal? Decimal2 { get; set; }   // VoucherViewModel.Print.cs:111
+    public static decimal? DecimalZero { get; set; }   // VoucherViewModel.Print.cs:107
     public DefaultSettingsGroup DefaultSettings { get; set; } = new DefaultSettingsGroup();   // SalesSettingsProxies.cs:95, SalesSettingsProxies.cs:160, PurchaseOrder.xaml.cs:613
     public partial class DefaultSettingsGroup {
         public string AlternativeCurrency { get; set; }   // SalesSettingsProxies.cs:95, SalesSettingsProxies.cs:160
@@ -73,9 +73,9 @@ partial class Utility {
     public System.Windows.MessageBoxResult DisplayMessageBox(object accessDeniedError, object information, System.Windows.MessageBoxImage warning = default) =>
         information is System.Windows.MessageBoxButton buttons ? System.Windows.MessageBox.Show(System.Convert.ToString(accessDeniedError), string.Empty, buttons, warning) : System.Windows.MessageBox.Show(System.Convert.ToString(accessDeniedError), System.Convert.ToString(information), System.Windows.MessageBoxButton.OK, warning);   // LocationsDlg.xaml.cs:120, LocationsDlg.xaml.cs:124, LocationsDlg.xaml.cs:129
     public static dynamic DisplayMsgOnActiveWindow(string message) => default;   // BackupManager.cs:401
-    public dynamic Division_id { get; set; }   // PurchaseViewModel.2.cs:33, PurchaseViewModel.2.cs:38
+    public dynamic Division_id { get; set; }   // PurchaseViewModel.LoadAndClear.cs:33, PurchaseViewModel.LoadAndClear.cs:38
     public static string EscapeQuotes(string billNo) => billNo?.Replace("'", "''");   // FinancialYearWizard.xaml.cs:845, FinancialYearWizard.xaml.cs:848, FinancialYearWizard.xaml.cs:865
-    public static string EscapeString(string oldPurchaseNo) => EscapeQuotes(oldPurchaseNo);   // PurchaseViewModel.11.cs:150
+    public static string EscapeString(string oldPurchaseNo) => EscapeQuotes(oldPurchaseNo);   // PurchaseViewModel.PrintAndRenumber.cs:150
     public dynamic FinancialYearEnd { get; set; }   // PurchaseOrder.xaml.cs:39
     public System.DateTime FinancialYearFromDate() => default;   // FinancialReportViewModel.cs:160, FinancialReportViewModel.cs:160, FinancialReportViewModel.cs:576
     public static System.DateTime? FinancialYearStartDate { get; set; }   // MaterialOutRegister.xaml.cs:52
@@ -86,7 +86,7 @@ partial class Utility {
         System.Linq.Enumerable.ToList(System.Linq.Enumerable.Where(InventoryPlus.Service.ServiceFactory.MasterData.GetMasterDataSet().CReports_InfoColl, s => s.Report_Type == reportType));
     public string GetAppSetting(string arg0) => default;   // ItemsBulkUpdate.xaml.cs:45, ItemsBulkUpdate.xaml.cs:246
     public System.Collections.Generic.Dictionary<string, string> GetAppTheme() => default;   // UsersViewModel.cs:208
-    public GetAttributeGroup GetAttribute(string arg0) => new GetAttributeGroup();   // SalesViewModel.20.cs:128, SalesViewModel.20.cs:129
+    public GetAttributeGroup GetAttribute(string arg0) => new GetAttributeGroup();   // SalesViewModel.OnLoad.cs:128, SalesViewModel.OnLoad.cs:129
     public partial class GetAttributeGroup {
         public int ConvertToInt() => default;
     }
@@ -130,10 +130,10 @@ partial class Utility {
     public System.Net.Http.HttpClient GetHttpClient() => new System.Net.Http.HttpClient();   // MainWindow.2.xaml.cs:282
     public System.Collections.Generic.List<Business.Data.Reports_Info> GetInvoices(int reportType) => Get_PrintReport_Info(reportType);   // EstimationViewModel.cs:395
     // the invoice print templates (report type 1)
-    public System.Collections.Generic.List<Business.Data.Reports_Info> GetInvoiceTemplates(bool forceReload) => Get_PrintReport_Info(1);   // SalesViewModel.23.cs:52
-    public string GetLocationBranchCodeList(long selectedLocation) => default;   // StockbookViewModel.2.cs:23
+    public System.Collections.Generic.List<Business.Data.Reports_Info> GetInvoiceTemplates(bool forceReload) => Get_PrintReport_Info(1);   // SalesViewModel.MasterData.cs:52
+    public string GetLocationBranchCodeList(long selectedLocation) => default;   // StockbookViewModel.ItemWiseStock.cs:23
     // the name of the location with this id, from the master data's locations
-    public string GetLocationName(long locationId) => System.Linq.Enumerable.FirstOrDefault(InventoryPlus.Service.ServiceFactory.MasterData.GetLocations(), l => l.LocationId == locationId)?.Name;   // StockbookViewModel.5.cs:74, ExpiredItemsReport.xaml.cs:60, ExpiredItemsReport.xaml.cs:63
+    public string GetLocationName(long locationId) => System.Linq.Enumerable.FirstOrDefault(InventoryPlus.Service.ServiceFactory.MasterData.GetLocations(), l => l.LocationId == locationId)?.Name;   // StockbookViewModel.StockSummary.cs:74, ExpiredItemsReport.xaml.cs:60, ExpiredItemsReport.xaml.cs:63
     public string GetLocationTitle(long id) => default;   // Utility.cs:322
     public dynamic GetMainTransModeType(dynamic sales) => default;   // RepositoryService.5.cs:124
     public dynamic GetMainTransType(dynamic workOrder) => default;   // RepositoryService.5.cs:122, RepositoryService.5.cs:124
@@ -142,7 +142,7 @@ partial class Utility {
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetPrintChoices(int arg0) => default;   // InvoiceDetailsReport.xaml.cs:607, InvoiceDetailsReport.xaml.cs:608
     public string GetPurchaseInvoiceLayoutString() => default;   // Purchase.5.xaml.cs:384
     public string GetPurchaseReturnLayoutString() => default;   // Purchase.5.xaml.cs:395
-    public static long GetReportID(Business.Data.ChoiceList selectedReport) => selectedReport?.ID ?? 0;   // VoucherViewModel.6.cs:75, VoucherViewModel.6.cs:77, VoucherViewModel.6.cs:147
+    public static long GetReportID(Business.Data.ChoiceList selectedReport) => selectedReport?.ID ?? 0;   // VoucherViewModel.Print.cs:75, VoucherViewModel.Print.cs:77, VoucherViewModel.Print.cs:147
     public System.Collections.Generic.List<Business.Data.ChoiceList> GetReportNames(int reportType) => GetChoiceValues(reportType);   // ServiceReport.xaml.cs:60
     public System.Collections.Generic.List<Business.Data.Reports_Info> GetReports(int reportType) => Get_PrintReport_Info(reportType);   // PurchaseViewModel.cs:461
     public System.Collections.Generic.List<dynamic> GetReportsList(int arg0) => default;   // ItemsCategories.xaml.cs:50, ItemsCategories.xaml.cs:51
@@ -157,9 +157,9 @@ partial class Utility {
     public static string GetString(string value) => value ?? string.Empty;   // RepositoryService.5.cs:75
     public static string ToString(object value) => System.Convert.ToString(value);   // NotificationCustomer.xaml.cs:184, 209, 248, 261
     public string GetString(byte[] content) => content == null ? string.Empty : System.Text.Encoding.UTF8.GetString(content);   // SalesEntry.2.xaml.cs:273, SalesEntry.2.xaml.cs:311
-    public static dynamic GetStringForPrinting(string remarks) => default;   // VoucherViewModel.6.cs:48, VoucherViewModel.6.cs:97, VoucherViewModel.6.cs:98
+    public static dynamic GetStringForPrinting(string remarks) => default;   // VoucherViewModel.Print.cs:48, VoucherViewModel.Print.cs:97, VoucherViewModel.Print.cs:98
     public string GetStringLocation(long selectedLocation) => default;   // StockbookViewModel.cs:262
-    public long GetTaxIdByTaxAmt(decimal? tAX_AMT) => default;   // PurchaseViewModel.2.cs:46
+    public long GetTaxIdByTaxAmt(decimal? tAX_AMT) => default;   // PurchaseViewModel.LoadAndClear.cs:46
     public System.Collections.Generic.Dictionary<string, string> GetThemes() => default;   // MainViewModel.cs:394
     public string GetTitleBarText(dynamic qCLocation) => default;   // GSTExtract.xaml.cs:55
     // an id no other call of this run gives: the clock's ticks, moved on past the last id given
@@ -203,15 +203,15 @@ partial class Utility {
     public bool IsUomBlank(Business.Data.Item_uom uom) => default;   // Utility.cs:161
     public bool IsUomEmpty(Business.Data.Item_uom uom) => default;   // Utility.cs:138
     public System.Collections.Generic.List<dynamic> ItemsColl { get; set; }   // ReportBuilderDataSource.cs:89, ViewModelLocator.cs:554
-    public string LoadConditionValue(long selectedLocation) => default;   // StockbookViewModel.3.cs:27
+    public string LoadConditionValue(long selectedLocation) => default;   // StockbookViewModel.MonthlyStockAndInvoices.cs:27
     public System.Collections.Generic.List<Business.Data.ChoiceList> LoadReportLayouts(int arg0) => default;   // Voucher.cs:84, Voucher.cs:86
     public void LoadThemeforDesignView() { }   // MainViewModel.cs:395
     public static string LocalSettingsPath { get; set; }   // MainViewModel.cs:507
-    public static long Location { get; set; }   // SalesViewModel.20.cs:48
+    public static long Location { get; set; }   // SalesViewModel.OnLoad.cs:48
     public void LogAccess(NLog.Logger logger, System.Exception ex, string arg2) => logger.Error(ex, arg2);   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
     public string LoggedInUser { get; set; }   // BrokerageViewModel.cs:181, BrokerageViewModel.cs:213, BrokerageViewModel.cs:227
     public long LoginCompany { get; set; }   // GledgerReport.xaml.cs:181, GledgerReport.xaml.cs:189, GledgerReport.xaml.cs:195
-    public static dynamic LogMessage(System.Exception ex, string arg1) => default;   // PurchaseViewModel.3.cs:527
+    public static dynamic LogMessage(System.Exception ex, string arg1) => default;   // PurchaseViewModel.LineItemAndSave.cs:527
     public dynamic MachineName { get; set; }   // RepositoryService.9.cs:271, RepositoryService.9.cs:272
     public static System.Windows.MessageBoxResult MessageBoxShowWithYesNo(string arg0) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // UCItemDetailsStockOB.xaml.cs:113
     public static string MESSAGETITLE { get; set; }   // TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:261, TradersDlg.xaml.cs:302
@@ -227,10 +227,10 @@ partial class Utility {
     public System.Collections.Generic.List<Business.Data.ChoiceList> PageSizes(int arg0) => default;   // BarcodeLabelPrintingReport.xaml.cs:45
     public string ParseToLong(long selectedLocation) => default;   // PhysicalStock.xaml.cs:127, PhysicalStock.xaml.cs:146
     public long PeriodID { get; set; }   // NotificationCustomer.xaml.cs:99, NotificationCustomer.xaml.cs:108
-    public string PriceCategoryName(long selectedLocation) => default;   // StockbookViewModel.6.cs:112
+    public string PriceCategoryName(long selectedLocation) => default;   // StockbookViewModel.ExpiredStockAndEstimates.cs:112
     public long? PurchaseHeadId { get; set; }   // GledgerReport.xaml.cs:334
     public void RefreshRegistration() { }   // RegisterSupport.xaml.cs:235, RegisterSupport.xaml.cs:365, RegisterSupport.xaml.cs:401
-    public static void RegeneratePageNumbers(dynamic rptVoucher) { }   // VoucherViewModel.6.cs:165, VoucherViewModel.6.cs:172
+    public static void RegeneratePageNumbers(dynamic rptVoucher) { }   // VoucherViewModel.Print.cs:165, VoucherViewModel.Print.cs:172
     public RegisterSupportGroup RegisterSupport { get; set; } = new RegisterSupportGroup();   // Telemetry.cs:30, Telemetry.cs:32
     public partial class RegisterSupportGroup {
         public string RegistrationId { get; set; }
@@ -252,16 +252,16 @@ partial class Utility {
     public dynamic TranderColl { get; set; }   // ViewModelLocator.cs:557
     public dynamic UnitsColl { get; set; }   // ViewModelLocator.cs:559
     public System.Collections.Generic.List<Business.Data.Unit_type> UnitTypes { get; set; }   // UnitViewModel.cs:113, UnitViewModel.cs:114
-    public static System.Threading.Tasks.Task upd_af_PurchaseNo(long head_Id, string oldPurchaseNo, string newPurchaseNo, string type) => System.Threading.Tasks.Task.CompletedTask;   // PurchaseViewModel.4.cs:139
+    public static System.Threading.Tasks.Task upd_af_PurchaseNo(long head_Id, string oldPurchaseNo, string newPurchaseNo, string type) => System.Threading.Tasks.Task.CompletedTask;   // PurchaseViewModel.Calculations.cs:139
     public void UpdateConnectionString(string connectionString) { }   // FinancialYearWizard.xaml.cs:536
     public dynamic UserId { get; set; }   // RepositoryService.9.cs:295
-    public dynamic UserUUID { get; set; }   // PurchaseViewModel.11.cs:150
+    public dynamic UserUUID { get; set; }   // PurchaseViewModel.PrintAndRenumber.cs:150
     public static dynamic UTCDateTime { get; set; }   // SMSUtility.cs:71, SMSUtility.cs:72
     public bool ValidateCloudUser(dynamic inventoryPlusID) => default;   // MaterialInRegister.xaml.cs:38, MaterialInRegister.xaml.cs:221
     public void WindowBusy() { }   // Utility.5.cs:255, Utility.5.cs:267
     public static string WorkOrderLabel { get; set; }   // MainViewModel.cs:206
     public string yjb(Business.Data.Heads itmImport, dynamic currentIdentity) => default;   // TradersViewModel.cs:467
     public dynamic yjc(Business.Data.Heads selectedItem) => default;   // TradersViewModel.cs:97, TradersViewModel.cs:283, TradersViewModel.cs:334
-    public static dynamic YPrecision { get; set; }   // PurchaseViewModel.3.cs:344, PurchaseViewModel.3.cs:346
+    public static dynamic YPrecision { get; set; }   // PurchaseViewModel.LineItemAndSave.cs:344, PurchaseViewModel.LineItemAndSave.cs:346
 }
 }
