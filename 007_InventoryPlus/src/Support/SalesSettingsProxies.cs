@@ -149,7 +149,7 @@ internal static class EntryType
     public static EntryCode Credit => new EntryCode("C", 2);
 }
 
-/// <summary>A ledger entry side: the code stored in Sales_Ledger.EntryType ("D"/"C") and its number (SalesViewModel.PaymentButtonsAndEstimate.cs:154
+/// <summary>A ledger entry side: the code stored in Sales_Ledger.EntryType ("D"/"C") and its number (SalesViewModel.PaymentButtonsAndEstimate.cs:153
 /// stores (long)EntryType.Debit in Come_from_area).</summary>
 internal readonly struct EntryCode
 {

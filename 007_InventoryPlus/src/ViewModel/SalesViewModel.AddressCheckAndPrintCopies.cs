@@ -44,25 +44,24 @@ namespace InventoryPlus.ViewModel
     /// </summary>
     public partial class SalesViewModel : BindableBase, IDisposable
     {
-        #region 變數宣告與建構
+        #region Customer address check
 
         public bool IsCustomerAddressChangedVerify(Business.Data.Heads NewData)
         {
-            Business.Data.Heads old = NewData;
             // Returns false, meaning no change, when the customer list is not loaded, the data is
             // null, or it has no customer guid.
-            if (ViewModelFactory.GetCustomerMasterViewModel().CustomerColl == null || old == null ||
-               string.IsNullOrEmpty(old.customerguid) )
+            if (ViewModelFactory.GetCustomerMasterViewModel().CustomerColl == null || NewData == null ||
+               string.IsNullOrEmpty(NewData.customerguid) )
                 return false;
 
             // The stored record must match both the customer guid and the current user's assigned
             // customer code. If neither matches, cust is null and is passed on as it is.
             Business.Data.Heads cust = ViewModelFactory.GetCustomerMasterViewModel().CustomerColl
-                .Where(s => s.customerguid == old.customerguid && s.CustomerID == InventoryPlus.Library.Extension.Si(User.Current.指定用戶代碼))
+                .Where(s => s.customerguid == NewData.customerguid && s.CustomerID == InventoryPlus.Library.Extension.Si(User.Current.指定用戶代碼))
                 .FirstOrDefault();
-            return InventoryPlus.Library.Utility.Instance.IsHeadDataChanged(cust, (old) );
+            return InventoryPlus.Library.Utility.Instance.IsHeadDataChanged(cust, NewData);
         }
-        #endregion 變數宣告與建構
+        #endregion Customer address check
 
         #region 列印銷貨單與發票
 

@@ -22,24 +22,24 @@ namespace InventoryPlus.ViewModel
         {
             List<PrintSales_Bill> alBillData = new List<PrintSales_Bill>();
             Items item = null;
-            decimal Amount = 0, Mrp = 0;
+            decimal balanceAmount = 0, Mrp = 0;
 
-            bool TempCust = customerHead == ServiceFactory.MasterData.GetTempHead();
+            bool isTempCustomer = customerHead == ServiceFactory.MasterData.GetTempHead();
 
             decimal total = SalesInvoice.Where(x => !x.IsFreeQty).Sum(y => y.Net_amt);
-            decimal payds = SelectedSalesHeader.Sales_payment.Sum(x => x.paidamount);
+            decimal paidTotal = SelectedSalesHeader.Sales_payment.Sum(x => x.paidamount);
 
-            if (!TempCust && payds < SelectedSalesHeader.Net_amt && !IsEdit)
+            if (!isTempCustomer && paidTotal < SelectedSalesHeader.Net_amt && !IsEdit)
             {
                 General_Ledger UpdateBalance = new General_Ledger();
                 if (string.Equals(customerHead.Contact_type, "Re Warehouse") && customerHead.Balance_amt > 0)
                 {
-                    UpdateBalance.Credit = customerHead.Balance_amt - payds;
+                    UpdateBalance.Credit = customerHead.Balance_amt - paidTotal;
                     UpdateBalance.Debit = SelectedSalesHeader.Net_amt ?? 0;
                 }
                 else
                 {
-                    UpdateBalance.Credit = payds;
+                    UpdateBalance.Credit = paidTotal;
                     UpdateBalance.Debit = customerHead.Balance_amt - (SelectedSalesHeader.Net_amt ?? 0);
                 }
                 UpdateBalance = ServiceFactory.MasterData.UpdateBalance(UpdateBalance);
@@ -65,14 +65,13 @@ namespace InventoryPlus.ViewModel
 
                 float? Tax_Per = 5;
                 string Slmancode = "";
-                var TaxColl = ServiceFactory.Inventory.GetUnitType(false).Where(x => x.Id == SelectedSalesHeader.UId).FirstOrDefault();
-                if (TaxColl != null)
+                var unitType = ServiceFactory.Inventory.GetUnitType(false).Where(x => x.Id == SelectedSalesHeader.UId).FirstOrDefault();
+                if (unitType != null)
                 {
-                    Slmancode = TaxColl.StateCode();
-                    Tax_Per = TaxColl.TaxPertype();
+                    Slmancode = unitType.StateCode();
+                    Tax_Per = unitType.TaxPertype();
                 }
-                StateBankDetails StateBank = new StateBankDetails();
-                StateBank = company.StateBankPrint();
+                StateBankDetails StateBank = company.StateBankPrint();
                 string PanNo = company.Pan_number;
                 string ECCNo = null;
 
@@ -85,7 +84,7 @@ namespace InventoryPlus.ViewModel
                 PayType = ServiceFactory.MasterData.GetPaymentModes(false).Where(HasPaymentForMode).Select(x => x.Payment_type).DefaultIfEmpty(PayType).FirstOrDefault();
 
                 Mrp = 0;
-                Amount = (SelectedSalesHeader.Net_amt ?? 0) - payds;
+                balanceAmount = (SelectedSalesHeader.Net_amt ?? 0) - paidTotal;
                 if (item.Item_rates.Count > 1)
                 {
                     Mrp = item.Item_rates.LastOrDefault().Value;
@@ -191,9 +190,9 @@ namespace InventoryPlus.ViewModel
                     saleparty = PayType,
                     BrokerCommissionType = vBroker.CommissionType,
                     BrokerCommission = vBroker.Commission,
-                    PaidAmount = payds,
-                    BalanceAmount = Amount,
-                    IsRegularCustomer = !TempCust,
+                    PaidAmount = paidTotal,
+                    BalanceAmount = balanceAmount,
+                    IsRegularCustomer = !isTempCustomer,
                     SalesType = this.SalesType,
                     LocalLocation = SalesType == "VAN Sales",
                     IsIndent = pts.IsIndent,

@@ -32,8 +32,8 @@ namespace InventoryPlus.ViewModel
                 return false;
             }
 
-            Discount_Coupon DC = DiscountColl.Where(a => a.CouponCode == coupon).FirstOrDefault();
-            if (DC == null)
+            Discount_Coupon discountCoupon = DiscountColl.Where(a => a.CouponCode == coupon).FirstOrDefault();
+            if (discountCoupon == null)
             {
                 message = Messages.NoSuchCouponCode;
                 return false;
@@ -41,10 +41,10 @@ namespace InventoryPlus.ViewModel
 
             // Coupons not marked ByOther apply only to a new sale. Any invoice line with a
             // positive amount rejects them.
-            if (!DC.ByOther)
+            if (!discountCoupon.ByOther)
             {
-                decimal tempTotalAmount = this.SalesInvoice.Sum(a => a.Amount);
-                if (tempTotalAmount > 0)
+                decimal invoiceAmount = this.SalesInvoice.Sum(a => a.Amount);
+                if (invoiceAmount > 0)
                 {
                     message = Messages.OnlyNewSaleCoupon;
                     return false;
@@ -53,9 +53,9 @@ namespace InventoryPlus.ViewModel
 
             // Start and end dates are compared by calendar day only, so the coupon is valid on
             // both boundary days.
-            if (DC.StartDate != null)
+            if (discountCoupon.StartDate != null)
             {
-                DateTime sDate = DC.StartDate.Value;
+                DateTime sDate = discountCoupon.StartDate.Value;
                 if (sDate.Date > DateTime.Now.Date)
                 {
                     message = Messages.NoSuchCouponCode;
@@ -64,9 +64,9 @@ namespace InventoryPlus.ViewModel
 
             }
 
-            if (DC.EndDate != null)
+            if (discountCoupon.EndDate != null)
             {
-                DateTime eDate = DC.EndDate.Value;
+                DateTime eDate = discountCoupon.EndDate.Value;
                 if (eDate.Date < DateTime.Now.Date)
                 {
                     message = Messages.NoSuchCouponCode;
@@ -77,10 +77,10 @@ namespace InventoryPlus.ViewModel
 
             // A MaxUsage of -1 means no overall limit. Otherwise the coupon is refused once
             // UsageCount reaches it.
-            if (DC.MaxUsage != -1 && DC.UsageCount >= DC.MaxUsage)
+            if (discountCoupon.MaxUsage != -1 && discountCoupon.UsageCount >= discountCoupon.MaxUsage)
             {
 
-                message = Messages.LimitExceed + DC.UsageCount;
+                message = Messages.LimitExceed + discountCoupon.UsageCount;
                 return false;
 
             }
@@ -88,33 +88,33 @@ namespace InventoryPlus.ViewModel
             // The per-customer limit is checked only for pay-now sales and skipped when
             // MaxUsageByCustomer is -1. It counts earlier invoices for this customer with the same
             // coupon code.
-            if (PaymentType == DefaultService.PayNow() && DC.MaxUsageByCustomer != -1)
+            if (PaymentType == DefaultService.PayNow() && discountCoupon.MaxUsageByCustomer != -1)
             {
                 // Single quotes in the code are doubled so the value stays a single SQL string
                 // literal.
-                long prev_sale = RepositoryServiceRouter.Instance.RecordCount("where  couponsCode = '" + (coupon ?? string.Empty).Replace("'", "''") + "' and  Customer=" + SelectedCustomer.Id);
-                if (prev_sale >= DC.MaxUsageByCustomer)
+                long customerUses = RepositoryServiceRouter.Instance.RecordCount("where  couponsCode = '" + (coupon ?? string.Empty).Replace("'", "''") + "' and  Customer=" + SelectedCustomer.Id);
+                if (customerUses >= discountCoupon.MaxUsageByCustomer)
                 {
 
-                    message = string.Format(Messages.CustomerNotAchivedCouponLimit, DC.UsageCount, prev_sale);
+                    message = string.Format(Messages.CustomerNotAchivedCouponLimit, discountCoupon.UsageCount, customerUses);
                     return false;
 
                 }
 
             }
 
-            if (DC.DiscountType == DiscountType.Percentage)
+            if (discountCoupon.DiscountType == DiscountType.Percentage)
             {
-                decimal discountPercent = DC.DiscountValue;
+                decimal discountPercent = discountCoupon.DiscountValue;
                 // A null MaxDiscount becomes 0. Then the total check below never passes and the
                 // coupon is rejected.
-                decimal leftamt = DC.MaxDiscount ?? 0m;
+                decimal remainingDiscount = discountCoupon.MaxDiscount ?? 0m;
 
-                if (DC.DiscountOn == DiscountOn.AllItems || DC.DiscountOn == DiscountOn.MinimumPurchase)
+                if (discountCoupon.DiscountOn == DiscountOn.AllItems || discountCoupon.DiscountOn == DiscountOn.MinimumPurchase)
                 {
-                    if (DC.DiscountOn == DiscountOn.MinimumPurchase && SubTotal < (DC.MinPurchase ?? 0m))
+                    if (discountCoupon.DiscountOn == DiscountOn.MinimumPurchase && SubTotal < (discountCoupon.MinPurchase ?? 0m))
                     {
-                        message = Messages.MinimumPurchaseAmount + DC.MinPurchase;
+                        message = Messages.MinimumPurchaseAmount + discountCoupon.MinPurchase;
                         return false;
                     }
 
@@ -122,33 +122,33 @@ namespace InventoryPlus.ViewModel
                     decimal totalDiscount = 0m;
                     // This first pass only sums the would-be discount so it can be compared with
                     // MaxDiscount before any line is changed.
-                    foreach (var details_summary in allLedgers.OrderByDescending(a => a.UnitPrice))
+                    foreach (var line in allLedgers.OrderByDescending(a => a.UnitPrice))
                     {
-                        decimal temp = details_summary.UnitPrice * discountPercent / 100;
-                        if (temp > 0)
+                        decimal lineDiscount = line.UnitPrice * discountPercent / 100;
+                        if (lineDiscount > 0)
                         {
-                            totalDiscount = totalDiscount + temp;
+                            totalDiscount = totalDiscount + lineDiscount;
                         }
                     }
 
                     // Lines are discounted only when the summed discount is below MaxDiscount.
                     // Example: 10% on unit prices 50 and 30 with MaxDiscount 20 gives 5 + 3 = 8,
                     // which is below 20. Both lines are then discounted and 12 remains.
-                    if (totalDiscount < (DC.MaxDiscount ?? 0m))
+                    if (totalDiscount < (discountCoupon.MaxDiscount ?? 0m))
                     {
                         // Lines go from highest to lowest unit price. A line whose discount is not
                         // strictly below the remaining allowance is skipped, and cheaper lines may
                         // still fit.
-                        foreach (var details_summary in allLedgers.OrderByDescending(a => a.UnitPrice))
+                        foreach (var line in allLedgers.OrderByDescending(a => a.UnitPrice))
                         {
-                            decimal temp = details_summary.UnitPrice * discountPercent / 100;
-                            if (temp > 0 && temp < leftamt)
+                            decimal lineDiscount = line.UnitPrice * discountPercent / 100;
+                            if (lineDiscount > 0 && lineDiscount < remainingDiscount)
                             {
                                 // The percentage discount replaces the line's Discount. Unlike the
                                 // fixed-amount path, ItemDiscount is not added to it.
-                                details_summary.Discount = temp;
-                                leftamt = leftamt - temp;
-                                CalculateItemAmount(details_summary);
+                                line.Discount = lineDiscount;
+                                remainingDiscount = remainingDiscount - lineDiscount;
+                                CalculateItemAmount(line);
                                 applied = true;
                             }
                         }
@@ -157,19 +157,19 @@ namespace InventoryPlus.ViewModel
                     // The coupon is refused if no line received a discount.
                     if (!applied)
                     {
-                        message = string.Format(Messages.CouponAmountLeft, totalDiscount, DC.MaxDiscount ?? 0m);
+                        message = string.Format(Messages.CouponAmountLeft, totalDiscount, discountCoupon.MaxDiscount ?? 0m);
                         return false;
                     }
                 }
 
                 // Coupon items are stored against the coupon's Id, not its code text.
-                if (DC.DiscountOn == DiscountOn.Category || DC.DiscountOn == DiscountOn.Items)
+                if (discountCoupon.DiscountOn == DiscountOn.Category || discountCoupon.DiscountOn == DiscountOn.Items)
                 {
-                    var discount_items = RepositoryServiceRouter.Instance.GetDiscount_Items(" WHERE CouponsCode = " + DC.Id).ToList();
+                    var discount_items = RepositoryServiceRouter.Instance.GetDiscount_Items(" WHERE CouponsCode = " + discountCoupon.Id).ToList();
                     if (discount_items != null && discount_items.Count() > 0)
                     {
                         var itmColl = discount_items.Select(a => a.ItemId).ToList();
-                        if (DC.DiscountOn == DiscountOn.Category)
+                        if (discountCoupon.DiscountOn == DiscountOn.Category)
                         {
                             // For category coupons the stored ItemIds hold category ids, so they
                             // are replaced by the ids of all items in those categories.
@@ -178,25 +178,25 @@ namespace InventoryPlus.ViewModel
 
                         bool applied = false;
                         decimal totalDiscount = 0m;
-                        foreach (var details_summary in allLedgers.OrderByDescending(a => a.UnitPrice).Where(a => itmColl.Contains(a.Item.Id)))
+                        foreach (var line in allLedgers.OrderByDescending(a => a.UnitPrice).Where(a => itmColl.Contains(a.Item.Id)))
                         {
-                            decimal temp = details_summary.UnitPrice * discountPercent / 100;
-                            if (temp > 0)
+                            decimal lineDiscount = line.UnitPrice * discountPercent / 100;
+                            if (lineDiscount > 0)
                             {
-                                totalDiscount = totalDiscount + temp;
+                                totalDiscount = totalDiscount + lineDiscount;
                             }
                         }
 
-                        if (totalDiscount < (DC.MaxDiscount ?? 0m))
+                        if (totalDiscount < (discountCoupon.MaxDiscount ?? 0m))
                         {
-                            foreach (var details_summary in allLedgers.OrderByDescending(a => a.UnitPrice).Where(a => itmColl.Contains(a.Item.Id)))
+                            foreach (var line in allLedgers.OrderByDescending(a => a.UnitPrice).Where(a => itmColl.Contains(a.Item.Id)))
                             {
-                                decimal temp = details_summary.UnitPrice * discountPercent / 100;
-                                if (temp > 0 && temp < leftamt)
+                                decimal lineDiscount = line.UnitPrice * discountPercent / 100;
+                                if (lineDiscount > 0 && lineDiscount < remainingDiscount)
                                 {
-                                    details_summary.Discount = temp;
-                                    leftamt = leftamt - temp;
-                                    CalculateItemAmount(details_summary);
+                                    line.Discount = lineDiscount;
+                                    remainingDiscount = remainingDiscount - lineDiscount;
+                                    CalculateItemAmount(line);
                                     applied = true;
                                 }
                             }
@@ -208,7 +208,7 @@ namespace InventoryPlus.ViewModel
                             // blocked them. Zero means none of them are on the invoice.
                             if (totalDiscount > 0)
                             {
-                                message = string.Format(Messages.CouponAmountLeft, totalDiscount, DC.MaxDiscount ?? 0m);
+                                message = string.Format(Messages.CouponAmountLeft, totalDiscount, discountCoupon.MaxDiscount ?? 0m);
                             }
                             else
                             {
@@ -226,7 +226,7 @@ namespace InventoryPlus.ViewModel
             }
             else
             {
-                decimal couponAmount = DC.DiscountValue;
+                decimal couponAmount = discountCoupon.DiscountValue;
                 // A fixed coupon larger than the invoice subtotal is refused outright.
                 if (couponAmount > SubTotal)
                 {
@@ -234,11 +234,11 @@ namespace InventoryPlus.ViewModel
                     return false;
                 }
 
-                if (DC.DiscountOn == DiscountOn.AllItems || DC.DiscountOn == DiscountOn.MinimumPurchase)
+                if (discountCoupon.DiscountOn == DiscountOn.AllItems || discountCoupon.DiscountOn == DiscountOn.MinimumPurchase)
                 {
-                    if (DC.DiscountOn == DiscountOn.MinimumPurchase && SubTotal < (DC.MinPurchase ?? 0m))
+                    if (discountCoupon.DiscountOn == DiscountOn.MinimumPurchase && SubTotal < (discountCoupon.MinPurchase ?? 0m))
                     {
-                        message = Messages.MinimumPurchaseAmount + DC.MinPurchase;
+                        message = Messages.MinimumPurchaseAmount + discountCoupon.MinPurchase;
                         return false;
                     }
 
@@ -246,37 +246,37 @@ namespace InventoryPlus.ViewModel
                     // coupon of 40 over line amounts 30 and 25 takes 30 from the first line and
                     // leaves 10. The second line then gets 10 and the remainder goes to -15, so
                     // the loop stops.
-                    foreach (var details_summary in allLedgers.OrderByDescending(a => a.UnitPrice))
+                    foreach (var line in allLedgers.OrderByDescending(a => a.UnitPrice))
                     {
                         if (couponAmount > 0)
                         {
-                            if (couponAmount < details_summary.Amount)
+                            if (couponAmount < line.Amount)
                             {
                                 // The coupon share is added on top of the line's own ItemDiscount
                                 // and rounded to 4 decimals.
-                                details_summary.Discount = Math.Round(couponAmount + details_summary.ItemDiscount, 4);
+                                line.Discount = Math.Round(couponAmount + line.ItemDiscount, 4);
                                 // The full line amount is subtracted even when only part of the
                                 // coupon was used. The remainder goes to zero or below, which ends
                                 // the distribution.
-                                couponAmount = couponAmount - details_summary.Amount;
+                                couponAmount = couponAmount - line.Amount;
                             }
                             else
                             {
-                                details_summary.Discount = Math.Round(details_summary.Amount + details_summary.ItemDiscount, 4);
-                                couponAmount = couponAmount - details_summary.Amount;
+                                line.Discount = Math.Round(line.Amount + line.ItemDiscount, 4);
+                                couponAmount = couponAmount - line.Amount;
                             }
-                            CalculateItemAmount(details_summary);
+                            CalculateItemAmount(line);
                         }
                     }
                 }
 
-                if (DC.DiscountOn == DiscountOn.Category || DC.DiscountOn == DiscountOn.Items)
+                if (discountCoupon.DiscountOn == DiscountOn.Category || discountCoupon.DiscountOn == DiscountOn.Items)
                 {
-                    var discount_items = RepositoryServiceRouter.Instance.GetDiscount_Items(" WHERE CouponsCode = " + DC.Id).ToList();
+                    var discount_items = RepositoryServiceRouter.Instance.GetDiscount_Items(" WHERE CouponsCode = " + discountCoupon.Id).ToList();
                     if (discount_items != null && discount_items.Count() > 0)
                     {
                         var itmColl = discount_items.Select(a => a.ItemId).ToList();
-                        if (DC.DiscountOn == DiscountOn.Category)
+                        if (discountCoupon.DiscountOn == DiscountOn.Category)
                         {
                             itmColl = ServiceFactory.Inventory.GetAllItems(false).Where(a => itmColl.Contains(a.CategoryId)).Select(a => a.Id).ToList();
                         }
@@ -284,21 +284,21 @@ namespace InventoryPlus.ViewModel
                         bool applied = false;
                         // Only invoice lines whose item is in the coupon's item set take part, in
                         // descending unit price order.
-                        foreach (var details_summary in allLedgers.OrderByDescending(a => a.UnitPrice).Where(a => itmColl.Contains(a.Item.Id)))
+                        foreach (var line in allLedgers.OrderByDescending(a => a.UnitPrice).Where(a => itmColl.Contains(a.Item.Id)))
                         {
                             if (couponAmount > 0)
                             {
-                                if (couponAmount < details_summary.Amount)
+                                if (couponAmount < line.Amount)
                                 {
-                                    details_summary.Discount = Math.Round(couponAmount + details_summary.ItemDiscount, 4);
-                                    couponAmount = couponAmount - details_summary.Amount;
+                                    line.Discount = Math.Round(couponAmount + line.ItemDiscount, 4);
+                                    couponAmount = couponAmount - line.Amount;
                                 }
                                 else
                                 {
-                                    details_summary.Discount = Math.Round(details_summary.Amount + details_summary.ItemDiscount, 4);
-                                    couponAmount = couponAmount - details_summary.Amount;
+                                    line.Discount = Math.Round(line.Amount + line.ItemDiscount, 4);
+                                    couponAmount = couponAmount - line.Amount;
                                 }
-                                CalculateItemAmount(details_summary);
+                                CalculateItemAmount(line);
                                 applied = true;
                             }
                         }

@@ -242,11 +242,11 @@ namespace InventoryPlus.ViewModel
 
             internal void PrintWithWatermark(object sender, PrintDocumentEventArgs e)
             {
-                bool GetDisplayTextAsSetting = PropertySettings.Instance.DisplayTextAsWaterMark;
+                bool showIdAsWatermark = PropertySettings.Instance.DisplayTextAsWaterMark;
                 // With the setting on, the watermark text is the bill's transaction id. Otherwise
                 // a fixed resource string is used, but only when StringChecker accepts the id
                 // text.
-                if (GetDisplayTextAsSetting)
+                if (showIdAsWatermark)
                 {
                     // FirstOrDefault returns null on an empty list, so billdetails must hold at
                     // least one bill before printing.
@@ -282,9 +282,9 @@ namespace InventoryPlus.ViewModel
                     {
                         Library.SMSUtility.SendSalesSMS(billdetails.FirstOrDefault());
                     }
-                    // WhatsApp depends on isLoadingData and on a plugin being present. It does not
-                    // depend on the SendEmail or SendSMS flags.
-                    if (Owner.isLoadingData && Owner.SecondaryPlugin != null)
+                    // WhatsApp goes out through the invoice-cancel add-on (SecondaryPlugin) when it
+                    // is present and enabled; it does not depend on the SendEmail or SendSMS flags.
+                    if (Owner.isSecondaryPluginEnabled && Owner.SecondaryPlugin != null)
                         Library.WhatsAppUtility.SendSales(Owner.SecondaryPlugin, Owner.BillReport, billdetails.FirstOrDefault());
                 }
                 catch (Exception exe)

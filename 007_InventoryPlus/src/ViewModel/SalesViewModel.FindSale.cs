@@ -51,19 +51,19 @@ namespace InventoryPlus.ViewModel
 			// The header's price list wins; DefaultPriceId applies only when the bill has none.
 			// Every line is forced to this price id below.
 			priceId = SelectedSalesHeader.Price_Id.GetValueOrDefault(DefaultPriceId);
-            var lst =ServiceFactory.SalesService.GetSales_Ledger(DbQueryExpression.Where("B_No", FilterOperator.Equal, BillNo).And("B_Dt", FilterOperator.Equal, BillDt.Date).And("Type", FilterOperator.Equal, Type).And("Sales_Id", FilterOperator.Equal, SelectedSalesHeader.Id).And("Tenant_Id", FilterOperator.Equal, CacheService.CurrentUser.Tenant_Id)).ToList();
-			if (lst.Count > 0)
-				SalesInvoice = new ObservableCollection<Sales_Ledger>(lst);
+            var savedLines =ServiceFactory.SalesService.GetSales_Ledger(DbQueryExpression.Where("B_No", FilterOperator.Equal, BillNo).And("B_Dt", FilterOperator.Equal, BillDt.Date).And("Type", FilterOperator.Equal, Type).And("Sales_Id", FilterOperator.Equal, SelectedSalesHeader.Id).And("Tenant_Id", FilterOperator.Equal, CacheService.CurrentUser.Tenant_Id)).ToList();
+			if (savedLines.Count > 0)
+				SalesInvoice = new ObservableCollection<Sales_Ledger>(savedLines);
 			else
 				SalesInvoice = new ObservableCollection<Sales_Ledger>();
 			IsEdit = true;
 
             if (SelectedSalesHeader.Account_Id.GetValueOrDefault() > 0)
 			{
-				var itm2 = ServiceFactory.BusinessData.GetCustomerMasterById(SelectedSalesHeader.Account_Id.GetValueOrDefault());
-				if (itm2 != null)
+				var customerMaster = ServiceFactory.BusinessData.GetCustomerMasterById(SelectedSalesHeader.Account_Id.GetValueOrDefault());
+				if (customerMaster != null)
 				{
-					SelectedCustomer = MasterData.CloneCustomerObject(itm2);
+					SelectedCustomer = MasterData.CloneCustomerObject(customerMaster);
 					MasterData.MapCustomerFromAccT(SelectedCustomer, SelectedSalesHeader.Tranasactor_Id.GetValueOrDefault());
                 }
 			}
@@ -78,9 +78,9 @@ namespace InventoryPlus.ViewModel
 			// Net_Amt.
 			if (SelectedCustomer.Id != ACC_ID.VALUE.Id)
 			{
-				var PaymentModesColl = ServiceFactory.MasterData.GetPaymentModes(false).Select(s => s.Id);
-				var mode = SelectedSalesHeader.Sales_Payment.Select(s => s.Pay_Mode_Id);
-				foreach (var id in PaymentModesColl.Except(mode))
+				var paymentModeIds = ServiceFactory.MasterData.GetPaymentModes(false).Select(s => s.Id);
+				var paidModeIds = SelectedSalesHeader.Sales_Payment.Select(s => s.Pay_Mode_Id);
+				foreach (var id in paymentModeIds.Except(paidModeIds))
 				{
 					SelectedSalesHeader.Sales_Payment.Add(new Sales_payment { Pay_Mode_Id = id });
 				}
@@ -95,8 +95,8 @@ namespace InventoryPlus.ViewModel
 				PaymentType = PAYMENT_TYPE.CREDIT;
 				// For ACC_ID.VALUE the bill is always credit and cheque is never offered as a
 				// mode.
-				var PaymentModesColl = ServiceFactory.MasterData.GetPaymentModes(false).Where(s => s.Id != ACC_ID.CHEQUE).Select(s => s.Id);
-				foreach (var id in PaymentModesColl.Except(SelectedSalesHeader.Sales_Payment.Select(s => s.Pay_Mode_Id)))
+				var paymentModeIds = ServiceFactory.MasterData.GetPaymentModes(false).Where(s => s.Id != ACC_ID.CHEQUE).Select(s => s.Id);
+				foreach (var id in paymentModeIds.Except(SelectedSalesHeader.Sales_Payment.Select(s => s.Pay_Mode_Id)))
 				{
 					SelectedSalesHeader.Sales_Payment.Add(new Sales_payment { Pay_Mode_Id = id });
 				}

@@ -25,8 +25,7 @@ namespace InventoryPlus.ViewModel
 
         public List<Estimation_details>? ImportEstimation(string estimateNo)
         {
-            var estdetails = RepositoryServiceRouter.Instance.GetEstimation_details(EstimationNumber: estimateNo).ToList();
-            List<Estimation_details>? estDetailsColl = estdetails;
+            List<Estimation_details>? estDetailsColl = RepositoryServiceRouter.Instance.GetEstimation_details(EstimationNumber: estimateNo).ToList();
             List<Custom_field_master>? customfieldmstColl = null;
             Estimation_header? estHeader = new Estimation_header();
             if (estDetailsColl != null && estDetailsColl.Count > 0)
@@ -150,16 +149,16 @@ namespace InventoryPlus.ViewModel
         }
         public bool ImportWorkOrder(string workorderNo, int ImportType)
         {
-            string strCashAccount = "";
+            string takenBatchName = "";
             // ImportType 1 takes stock lines whose SerialBatchName equals Strings.CashSales. Any
             // other type takes lines named "Cash".
             if (ImportType == 1)
             {
-                strCashAccount = Strings.CashSales;
+                takenBatchName = Strings.CashSales;
             }
             else
             {
-                strCashAccount = "Cash";
+                takenBatchName = "Cash";
             }
             string strWONote = "";
             var workorderobj = RepositoryServiceRouter.Instance.GetWorkOrder_header(WONumber: workorderNo).FirstOrDefault();
@@ -167,8 +166,8 @@ namespace InventoryPlus.ViewModel
             // service stock lines still returns true and leaves the invoice unchanged.
             if (workorderobj == null)
                 return false;
-            var lstWorkOrder = RepositoryServiceRouter.Instance.GetStock_register(ServiceID: workorderobj.ID, ServiceType: (int)Item_Type.Service).ToList();
-            if (lstWorkOrder != null && lstWorkOrder.Count() > 0)
+            var workOrderLines = RepositoryServiceRouter.Instance.GetStock_register(ServiceID: workorderobj.ID, ServiceType: (int)Item_Type.Service).ToList();
+            if (workOrderLines != null && workOrderLines.Count() > 0)
             {
                 SelectedSalesHeader.RefHeadID = workorderobj.RefHeadID;
                 // When the work order has no head account, the first cash ledger is used instead.
@@ -178,12 +177,12 @@ namespace InventoryPlus.ViewModel
                 var customfieldmstColl = InventoryPlus.Service.ServiceFactory.MasterData.GetCustomFieldMaster(false).CustomQuerySingle("Ref_module_key=2 and Ref_doc_type = 1");
                 Library.Utility.Instance.CopyMatchingFieldValues(customfieldmstColl, CustomfieldSalesHeaderColl, workorderobj, SelectedSalesHeader);
                 var lstServiceSchedule = RepositoryServiceRouter.Instance.GetServiceScheduleAsync(ServiceType: 4, ItemID: GeneralSettings.PropertySettings.Instance.RefItemId, WONumber: workorderobj.WONumber, Status: (int)ServiceSchedule_Status.Scheduled).Result.ToList();
-                foreach (var itm in lstWorkOrder)
+                foreach (var itm in workOrderLines)
                 {
                     Items itemobj = RepositoryServiceRouter.Instance.GetItemById(itm.RefProductID);
                     if (itemobj != null)
                     {
-                        if (itm.SerialBatchName == strCashAccount)
+                        if (itm.SerialBatchName == takenBatchName)
                         {
                             Sales_Ledger billItm = addItem(itemobj);
                             //setting Item Information 
@@ -224,7 +223,7 @@ namespace InventoryPlus.ViewModel
                             customfieldmstColl = InventoryPlus.Service.ServiceFactory.MasterData.GetCustomFieldMaster(false).CustomQuerySingle("Ref_module_key=2 and Ref_doc_type = 2");
                             Library.Utility.Instance.CopyMatchingFieldValues(customfieldmstColl, CustomfieldSalesDetailsColl, itm, billItm);
                         }
-                        else if (strCashAccount == Strings.CashSales && itm.SerialBatchName == "Cash")
+                        else if (takenBatchName == Strings.CashSales && itm.SerialBatchName == "Cash")
                         {
                             string? strnarration = GeneralSettings.PropertySettings.Instance.WOSalesImportNoteFormat;
                             // The placeholders {WONum}, {WOQty}, {WORate} and {WODesc} are

@@ -50,13 +50,13 @@ namespace InventoryPlus.ViewModel {
                 // Template loading runs on a worker thread so the screen stays responsive; the
                 // awaited result is assigned back on the calling context.
                 InvoiceTemplateColl = await Task.Run(() => InventoryPlus.Library.Utility.Instance.GetInvoiceTemplates(false).ToObservableCollection());
-                var tDataSet = await Service.ServiceFactory.BusinessData.GetBusinessMasterDataSetAsync(false);
+                var businessMasterData = await Service.ServiceFactory.BusinessData.GetBusinessMasterDataSetAsync(false);
 
-                BrokerColl = tDataSet.Brokers.ToList();
+                BrokerColl = businessMasterData.Brokers.ToList();
 
                  // A null coupon table becomes an empty list, so later coupon lookups never see
                  // null.
-                 DiscountColl = tDataSet.Discount_Coupon == null ? new List<Discount_Coupon>() : tDataSet.Discount_Coupon.ToList();
+                 DiscountColl = businessMasterData.Discount_Coupon == null ? new List<Discount_Coupon>() : businessMasterData.Discount_Coupon.ToList();
                 if(DiscountColl!=null)
                 {
                     // Takes the first coupon whose name contains the given text; with no match the

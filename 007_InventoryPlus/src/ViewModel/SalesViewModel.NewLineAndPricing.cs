@@ -158,50 +158,50 @@ namespace InventoryPlus.ViewModel
         /// </summary>
         public Sales_Ledger addItem(Items selectedItem)
         {
-            Sales_Ledger temp = new Sales_Ledger();
+            Sales_Ledger line = new Sales_Ledger();
             {
-                temp.company_id = AppSession.Current.CompanyId;
-                temp.location_id = selectedLocation;
-                temp.item_id = selectedItem.item_id;
-                temp.item_name = selectedItem.item_name;
-                temp.itemCode = selectedItem.DisplayCode;
-                temp.OrgPrice = selectedItem.listed_price ?? 0;
-                temp.item_type = selectedItem.item_type;
-                temp.item_group_id = selectedItem.itemgroup_id;
-                temp.is_new = true;
-                temp.sales_type = SalesType;
-                temp.unit = selectedItem.uom;
-                temp.base_uom_id = selectedItem.uom;
-                temp.price_list_id = SelectedSalesHeader.price_list_id ?? DefaultPriceId;
-                temp.mrp = selectedItem.mrp ?? 0;
-                temp.ItemProp = selectedItem;
-                temp.uomStr = Utility.Instance.GetUnitTypeName(temp.unit);
+                line.company_id = AppSession.Current.CompanyId;
+                line.location_id = selectedLocation;
+                line.item_id = selectedItem.item_id;
+                line.item_name = selectedItem.item_name;
+                line.itemCode = selectedItem.DisplayCode;
+                line.OrgPrice = selectedItem.listed_price ?? 0;
+                line.item_type = selectedItem.item_type;
+                line.item_group_id = selectedItem.itemgroup_id;
+                line.is_new = true;
+                line.sales_type = SalesType;
+                line.unit = selectedItem.uom;
+                line.base_uom_id = selectedItem.uom;
+                line.price_list_id = SelectedSalesHeader.price_list_id ?? DefaultPriceId;
+                line.mrp = selectedItem.mrp ?? 0;
+                line.ItemProp = selectedItem;
+                line.uomStr = Utility.Instance.GetUnitTypeName(line.unit);
 
                 // Stock is checked on a dry run only when the company forbids selling into
                 // negative stock, and retail sales never take that check.
-                temp.dry_run = !AppSession.Current.Company.allow_minus_stock_in_sales;
+                line.dry_run = !AppSession.Current.Company.allow_minus_stock_in_sales;
 
                 // A unit of 0 is replaced by 1 after uomStr has already been resolved from the 0
                 // value.
-                if (temp.unit == 0)
+                if (line.unit == 0)
                 {
-                    temp.unit = 1;
+                    line.unit = 1;
                 }
                 if (SalesType == Enums.SalesType.Retail.ToString())
                 {
-                    temp.dry_run = false;
+                    line.dry_run = false;
                 }
 
                 // Makes sure the item carries its base unit before the line takes its unit list.
-                temp.Item_Uoms = GetUOM(selectedItem).item_uoms;
-                RefreshSellingRate(temp, selectedItem);
+                line.Item_Uoms = GetUOM(selectedItem).item_uoms;
+                RefreshSellingRate(line, selectedItem);
                 // Copies values only for sales-detail custom fields whose column name is also an
                 // item custom field; the first matching item field supplies the id.
                 foreach (var itm in CustomfieldSalesDetailsColl)
                 {
                     if (CustomfieldItemsColl.Count(i => i.clm_name == itm.clm_name) > 0)
                     {
-                        setSalesDetailsFromItemCustomField(temp, CustomfieldItemsColl.FirstOrDefault(i => i.clm_name == itm.clm_name).custom_field_id);
+                        setSalesDetailsFromItemCustomField(line, CustomfieldItemsColl.FirstOrDefault(i => i.clm_name == itm.clm_name).custom_field_id);
                     }
                 }
                 
@@ -209,32 +209,32 @@ namespace InventoryPlus.ViewModel
                 // put in these properties.
                 if (!string.IsNullOrEmpty(selectedItem.custom_field10))
                 {
-                    temp.s_ref_no = selectedItem.custom_field10;
+                    line.s_ref_no = selectedItem.custom_field10;
                 }
                 
                 if (!string.IsNullOrEmpty(selectedItem.custom_field14))
                 {
-                    temp.material = selectedItem.custom_field14;
+                    line.material = selectedItem.custom_field14;
                 }
                 
                 if (!string.IsNullOrEmpty(selectedItem.custom_field15))
                 {
-                    temp.master_batch_id = selectedItem.custom_field15;
+                    line.master_batch_id = selectedItem.custom_field15;
                 }
                 
                 if (!string.IsNullOrEmpty(selectedItem.custom_field17))
                 {
-                    temp.RackLocation = selectedItem.custom_field17;
+                    line.RackLocation = selectedItem.custom_field17;
                 }
                 
                 if (!string.IsNullOrEmpty(selectedItem.custom_field18))
                 {
-                    temp.color = selectedItem.custom_field18;
+                    line.color = selectedItem.custom_field18;
                 }
 
             }
 
-            SalesInvoice.Add(temp);
+            SalesInvoice.Add(line);
             return SalesInvoice.LastOrDefault();
         }
 
@@ -254,8 +254,8 @@ namespace InventoryPlus.ViewModel
                         {
                             uom_id = selectedItem.uom,
                             base_unit_uom_id = selectedItem.uom,
-                            factor = (System.Decimal)1.0,
-                            conversion_factor = (System.Decimal)1.0,
+                            factor = 1m,
+                            conversion_factor = 1m,
                             item_cost = selectedItem.standard_cost ?? 0
                         }
                     };
@@ -267,8 +267,8 @@ namespace InventoryPlus.ViewModel
                     {
                         uom_id = selectedItem.uom,
                         base_unit_uom_id = selectedItem.uom,
-                        factor = (System.Decimal)1.0,
-                        conversion_factor = (System.Decimal)1.0,
+                        factor = 1m,
+                        conversion_factor = 1m,
                         item_cost = selectedItem.standard_cost ?? 0
                     });
                 }

@@ -73,7 +73,7 @@
                     {
                         if (InventoryPlus.Library.Utility.Instance.CheckMembership(this.SecondaryPlugin.Membership))
                         {
-                            this.isLoadingData = Convert.ToBoolean(this.SecondaryPlugin.GetType().GetProperty("Instance").GetValue(this.SecondaryPlugin));
+                            this.isSecondaryPluginEnabled = Convert.ToBoolean(this.SecondaryPlugin.GetType().GetProperty("Instance").GetValue(this.SecondaryPlugin));
                         }
                         else this.SecondaryPlugin = null;
                     }

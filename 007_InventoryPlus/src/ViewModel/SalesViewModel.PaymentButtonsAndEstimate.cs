@@ -97,9 +97,8 @@ namespace InventoryPlus.ViewModel
             // The debit and credit totals are taken before the invoice is cleared, because Clear
             // drops the rows they come from; they are added back as the two summary rows at the
             // end.
-            decimal constantDebitAmt = SalesInvoice.Where(s => s.EntryType == EntryType.Debit).Sum(s => s.DebitAmnt);
-            decimal constantCreditAmt = SalesInvoice.Where(s => s.EntryType == EntryType.Credit).Sum(s => s.CreditAmnt);
-            decimal constantQty = SalesInvoice.Where(s => s.EntryType == EntryType.Debit).Sum(s => s.Quantity * s.Stock_conversion);
+            decimal debitTotal = SalesInvoice.Where(s => s.EntryType == EntryType.Debit).Sum(s => s.DebitAmnt);
+            decimal creditTotal = SalesInvoice.Where(s => s.EntryType == EntryType.Credit).Sum(s => s.CreditAmnt);
 
             SalesInvoice.Clear();
 
@@ -150,8 +149,8 @@ namespace InventoryPlus.ViewModel
             // These two summary rows always come after the item lines. Each Serial_no is read
             // after the previous Add, so with three item lines the debit row gets 4 and the credit
             // row gets 5.
-            SalesInvoice.Add(new Sales_Ledger() { Serial_no = SalesInvoice.Count + 1, EntryType = EntryType.Debit, DebitAmnt = constantDebitAmt, Deleted = DeletedType.No });
-            SalesInvoice.Add(new Sales_Ledger() { Serial_no = SalesInvoice.Count + 1, EntryType = EntryType.Credit, CreditAmnt = constantCreditAmt, Come_from_area = (long)EntryType.Debit, Deleted = DeletedType.No });
+            SalesInvoice.Add(new Sales_Ledger() { Serial_no = SalesInvoice.Count + 1, EntryType = EntryType.Debit, DebitAmnt = debitTotal, Deleted = DeletedType.No });
+            SalesInvoice.Add(new Sales_Ledger() { Serial_no = SalesInvoice.Count + 1, EntryType = EntryType.Credit, CreditAmnt = creditTotal, Come_from_area = (long)EntryType.Debit, Deleted = DeletedType.No });
 
             CalcualteTotalAmount();
 
@@ -281,9 +280,9 @@ namespace InventoryPlus.ViewModel
             if (selectCashAccountAsDefault)
             {
                 // The cash account is selected only when at least one customer exists.
-                var customersColl = ViewModelFactory.GetCustomerMasterViewModel().CustomerColl.Count();
+                var customerCount = ViewModelFactory.GetCustomerMasterViewModel().CustomerColl.Count();
 
-                if (customersColl > 0)
+                if (customerCount > 0)
                 {
                     // The payment buttons must be loaded before SelectCashAccount runs; they are
                     // loaded here only when the list was never set.
@@ -300,8 +299,6 @@ namespace InventoryPlus.ViewModel
 
         public string GetEstimationRefNoFromLocation(string locId)
         {
-            RepositoryServiceRouter aw = RepositoryServiceRouter.Instance;
-
             long locationId;
             // A location id that is not numeric returns null, and so does a location with no
             // estimate.
@@ -310,7 +307,7 @@ namespace InventoryPlus.ViewModel
 
             string query = $" select Serial from {InvPlusDbHelper.Instance.TablePrefix}Estimation_header where isnull(Deleted,0) = 0 And location_id = {locationId} And Ref_no= {ViewModelFactory.CompanyId}";
 
-            return aw.GetEstimation_header(query).Select(s=> s.Serial.ToString()).FirstOrDefault();
+            return RepositoryServiceRouter.Instance.GetEstimation_header(query).Select(s=> s.Serial.ToString()).FirstOrDefault();
         }
     }
 }

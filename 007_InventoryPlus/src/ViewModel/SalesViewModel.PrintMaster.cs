@@ -73,10 +73,10 @@ namespace InventoryPlus.ViewModel
             // Each rate builds one SalesTaxSummary; the filter methods on AmountFilter decide
             // which lines feed each total, so the totals for a rate can come from different
             // subsets of lines.
-            foreach (decimal itm in lstTaxPercents)
+            foreach (decimal taxRate in lstTaxPercents)
             {
                 AmountFilter amountFilter = new AmountFilter();
-                amountFilter.Amount = itm;
+                amountFilter.Amount = taxRate;
 
                 SalesTaxSummary sts = new SalesTaxSummary();
                 sts.TAXPer = amountFilter.Amount.ToString(currency);
@@ -217,11 +217,11 @@ namespace InventoryPlus.ViewModel
 
                     // The full rate list from the earlier pass is reused, so each commodity code
                     // is checked against every rate on the invoice, not only its own.
-                    foreach (decimal itm in lstTaxPercents)
+                    foreach (decimal taxRate in lstTaxPercents)
                     {
                         HsnAmountMatcher hsnMatcher = new HsnAmountMatcher();
                         hsnMatcher.Filter = hsnFilter;
-                        hsnMatcher.Amount = itm;
+                        hsnMatcher.Amount = taxRate;
 
                         SalesTaxSummary hsnSummary = new SalesTaxSummary();
                         hsnSummary.TAXPer = hsnMatcher.Amount.ToString(currency);

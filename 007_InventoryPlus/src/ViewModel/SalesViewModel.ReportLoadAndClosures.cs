@@ -25,11 +25,11 @@ namespace InventoryPlus.ViewModel
 
 			void IAsyncStateMachine.MoveNext()
 			{
-				int num = this.State;
+				int state = this.State;
 				try
 				{
 					TaskAwaiter taskAwaiter;
-					if (num != 0)
+					if (state != 0)
 					{
 						ReportState reportState = new ReportState();
 						reportState.Owner = this.ViewModel;
@@ -52,8 +52,7 @@ namespace InventoryPlus.ViewModel
 							{
 								// State 0 marks a pending load, so the next MoveNext takes the
 								// resume branch.
-								num = 0;
-								this.State = num;
+								this.State = 0;
 								this.Awaiter = taskAwaiter;
 								this.Builder.AwaitUnsafeOnCompleted<TaskAwaiter, SalesViewModel.LoadReportStateMachine>(ref taskAwaiter, ref this);
 								return;
@@ -67,9 +66,7 @@ namespace InventoryPlus.ViewModel
 						// The awaiter is cleared before GetResult so the struct holds no finished
 						// task.
 						this.Awaiter = default(TaskAwaiter);
-						int num2 = -1;
-						num = num2;
-						this.State = num2;
+						this.State = -1;
 						taskAwaiter.GetResult();
 					}
 				}

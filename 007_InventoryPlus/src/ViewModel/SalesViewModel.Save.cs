@@ -29,7 +29,7 @@ namespace InventoryPlus.ViewModel
                 long id = SelectedSalesHeader.Sales_Header_PKey;
                 StringBuilder trans = new StringBuilder();
                 bool printBill = false;
-                trans = BuildSalesReport(trans);
+                trans = BuildSaveStatements(trans);
                 try
                 {
                     id = RepositoryServiceRouter.Instance.ExecuteScalar(trans.ToString() + ResourceTable.GetString(90190) + SessionManager.Current.CompanyId.ToString());
@@ -75,13 +75,11 @@ namespace InventoryPlus.ViewModel
 
                 if (String.Equals(SalesType, ResourceTable.GetString(90203)))
                 {
-                    var sync = SyncService.Instance;
-                    sync.QueueSync(SelectedSalesHeader.Sales_Header_PKey.ToString(), SelectedSalesHeader.Transaction_Date, SyncModule.Sales, SyncOperations.Create, trans.ToString());
+                    SyncService.Instance.QueueSync(SelectedSalesHeader.Sales_Header_PKey.ToString(), SelectedSalesHeader.Transaction_Date, SyncModule.Sales, SyncOperations.Create, trans.ToString());
                 }
                 else
                 {
-                    var sync = SyncService.Instance;
-                    sync.QueueSync(SelectedSalesHeader.Sales_Header_PKey.ToString(), SelectedSalesHeader.Transaction_Date, SyncModule.SalesReturn, SyncOperations.Create, trans.ToString());
+                    SyncService.Instance.QueueSync(SelectedSalesHeader.Sales_Header_PKey.ToString(), SelectedSalesHeader.Transaction_Date, SyncModule.SalesReturn, SyncOperations.Create, trans.ToString());
                 }
 
                 if (printBill)
@@ -329,13 +327,11 @@ namespace InventoryPlus.ViewModel
 
                 if (String.Equals(SalesType, ResourceTable.GetString(90203)))
                 {
-                    var sync = SyncService.Instance;
-                    sync.QueueSync(SelectedSalesHeader.Sales_Header_PKey.ToString(), SelectedSalesHeader.Transaction_Date, SyncModule.Sales, SyncOperations.Update, trans.ToString());
+                    SyncService.Instance.QueueSync(SelectedSalesHeader.Sales_Header_PKey.ToString(), SelectedSalesHeader.Transaction_Date, SyncModule.Sales, SyncOperations.Update, trans.ToString());
                 }
                 else
                 {
-                    var sync = SyncService.Instance;
-                    sync.QueueSync(SelectedSalesHeader.Sales_Header_PKey.ToString(), SelectedSalesHeader.Transaction_Date, SyncModule.SalesReturn, SyncOperations.Update, trans.ToString());
+                    SyncService.Instance.QueueSync(SelectedSalesHeader.Sales_Header_PKey.ToString(), SelectedSalesHeader.Transaction_Date, SyncModule.SalesReturn, SyncOperations.Update, trans.ToString());
                 }
 
                 SalesType = ResourceTable.GetString(90203);

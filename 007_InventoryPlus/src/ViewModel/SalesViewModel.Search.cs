@@ -30,7 +30,7 @@ namespace InventoryPlus.ViewModel
                 if (itm.customer_id.GetValueOrDefault(0) <= 0)
                 {
                     var companyHead = CurrentAppSettings.GetCompanyHead();
-                    companyHead.customer_display_name = ((IEnumerable<Heads>)ViewModelFactory.GetCustomerMasterViewModel().CustomerColl).Where(x => x.head_id == itm.customer_id).Select(x => x.head_name).DefaultIfEmpty("").First();
+                    companyHead.customer_display_name = ViewModelFactory.GetCustomerMasterViewModel().CustomerColl.Where(x => x.head_id == itm.customer_id).Select(x => x.head_name).DefaultIfEmpty("").First();
                     itm.customer_master = new Customer_Master().FromHeads(companyHead);
                 }
                 else
@@ -70,8 +70,8 @@ namespace InventoryPlus.ViewModel
         public List<Sales_invoice> SearchItemsInSales(string item_Id, string head_Id)
         {
             logger.Debug("Initializing Search items in sales");
-            string transaction_date = IsEdit == true ? "AND sinv_sh_id != '" + SelectedSalesHeader.sh_id + "'" : "";
-            var lstResult = RepositoryServiceRouter.Instance.GetSales_Ledger("SP_SALES_LEDGER "+ AppSettings.SelectedOrganizationId + ",'SEARCIHITEMSBYIDS' , '" + item_Id + "', '" + head_Id+"','', '"+ transaction_date + "',0").Take(108).ToList<Sales_invoice>();
+            string excludeCurrentSale = IsEdit == true ? "AND sinv_sh_id != '" + SelectedSalesHeader.sh_id + "'" : "";
+            var lstResult = RepositoryServiceRouter.Instance.GetSales_Ledger("SP_SALES_LEDGER "+ AppSettings.SelectedOrganizationId + ",'SEARCIHITEMSBYIDS' , '" + item_Id + "', '" + head_Id+"','', '"+ excludeCurrentSale + "',0").Take(108).ToList<Sales_invoice>();
             logger.Debug("Ending Search items in sales");
             return lstResult;
         }

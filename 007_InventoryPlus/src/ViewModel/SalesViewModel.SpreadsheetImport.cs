@@ -38,16 +38,15 @@ namespace InventoryPlus.ViewModel
             // The item list is loaded before GetAllItems reads it below, so name matching works on
             // the loaded set rather than whatever was there before.
             await ServiceFactory.Inventory.LoadAllItemsAsync(false);
-            List<UploadDataContract> records = null;
             // Each record is one cell: a spreadsheet row number, the template column it maps to,
             // and its text. The cells of one row are grouped back together below by RowNo.
-            records = FileUploadUtil.Instance.PopulateDataIntoEntities(selectedTemplateId, FileUploadUtil.Instance.GetUploadRecordsFromExcel(filePath));
-            List<Sales_Ledger> ddataColl = new List<Sales_Ledger>();
+            List<UploadDataContract> records = FileUploadUtil.Instance.PopulateDataIntoEntities(selectedTemplateId, FileUploadUtil.Instance.GetUploadRecordsFromExcel(filePath));
+            List<Sales_Ledger> importedLines = new List<Sales_Ledger>();
             // Starts at 1 and goes up before each row is read, so the first data row is reported
             // as row 2 in the log messages. It counts distinct rows in the order they come, so it
             // can differ from the RowNo held in the records.
             int rowNo = 1;
-            List<Items> locitemsColl = ServiceFactory.Inventory.GetAllItems(false).ToList();
+            List<Items> allItems = ServiceFactory.Inventory.GetAllItems(false).ToList();
             if (records?.Count > 0)
             {
                 // Distinct keeps the order in which row numbers first appear, so rows are imported
@@ -90,7 +89,7 @@ namespace InventoryPlus.ViewModel
                                     // all its cells are reached.
                                     continue;// if no item name is not provided then not required to add row in grid
                                 }
-                                item = locitemsColl.Where(x => x.ItemEnglishName.ToUpper().Trim() == columnSelected.ExcelColumnValue.ToUpper().Trim()).FirstOrDefault();
+                                item = allItems.Where(x => x.ItemEnglishName.ToUpper().Trim() == columnSelected.ExcelColumnValue.ToUpper().Trim()).FirstOrDefault();
                                 if (item != null)
                                 {
                                     // The match from the list only supplies the id. The full item
@@ -180,13 +179,11 @@ namespace InventoryPlus.ViewModel
                                     if (decimal.TryParse(columnSelected.ExcelColumnValue, out parsedValue))
                                     {
                                         sl.ExRate = parsedValue;
-                                        decimal? currentExRate = sl.ExRate;
-                                        decimal zero = 0M;
                                         // An explicit zero means "use the item's rate". For
                                         // example, "0" with an item ExRate of 1.5 stores 1.5, and
                                         // with no item rate it stores 0. Any non-zero value is
                                         // kept as typed.
-                                        if (currentExRate.GetValueOrDefault() == zero & currentExRate != null)
+                                        if (sl.ExRate == 0M)
                                         {
                                             sl.ExRate = item.ExRate ?? 0M;
                                         }
@@ -669,14 +666,14 @@ namespace InventoryPlus.ViewModel
                     // unknown-item break drops a row.
                     if (records.Count(x => x.RowNo == uniqueRowNo) == uploadedCol)
                     {
-                        ddataColl.Add(sl);
+                        importedLines.Add(sl);
                     }
                 }
             }
             // The invoice is reset after the lines are built, so the caller gets a fresh invoice
             // for the imported lines.
             SalesInvoice = new Sales_Invoice();
-            return ddataColl;
+            return importedLines;
         }
     }
 }

@@ -36,9 +36,8 @@ namespace InventoryPlus.ViewModel
                 // instead.
                 Discount = SalesInvoice.Where(s => (s.Discount_item ?? 0m) == 0)
                                     .Sum(s => s.Unit * s.Discount_value);
-                decimal discountValue = Discount;
-                Discount = discountValue + SalesInvoice.Where(s => (s.Discount_item ?? 0m) > 0)
-                                                        .Sum(s => s.Unit * (s.Discount_item ?? 0m));
+                Discount += SalesInvoice.Where(s => (s.Discount_item ?? 0m) > 0)
+                                     .Sum(s => s.Unit * (s.Discount_item ?? 0m));
             }
             else
             {
@@ -180,8 +179,8 @@ namespace InventoryPlus.ViewModel
                     // Each payment mode with a positive amount is listed once, paired with the sum
                     // of all its payments. A mode that has no matching description gets an empty
                     // name.
-                    var paymentDistinctLists = SelectedSalesHeader.Sales_payments_collection.Where(s => s.Amount_payment > 0).Select(s => s.Payment_id).Distinct().ToList();
-                    foreach (var paymentId in paymentDistinctLists)
+                    var paidModeIds = SelectedSalesHeader.Sales_payments_collection.Where(s => s.Amount_payment > 0).Select(s => s.Payment_id).Distinct().ToList();
+                    foreach (var paymentId in paidModeIds)
                     {
                         // The text already holds the header lines at this point, so every entry,
                         // including the first, is preceded by ", ".

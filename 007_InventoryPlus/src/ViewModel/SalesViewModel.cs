@@ -21,7 +21,7 @@ namespace InventoryPlus.ViewModel
         private IVisualPlugin visualPlugin;
         private bool isPluginEnabled;
         private IVisualPlugin SecondaryPlugin;
-        private bool isLoadingData;
+        private bool isSecondaryPluginEnabled;
         private decimal? counterCashReceivedValue;
         private decimal? counterCashReturnedValue;
         public bool accessRightContributor;

@@ -33,7 +33,7 @@ internal static partial class MissingExtensions {
     public static decimal ConvertStringToDecimal_Type(this long value) => value;   // StockbookViewModel.ItemWiseStock.cs:124, StockbookViewModel.ItemWiseStock.cs:154, StockbookViewModel.ItemWiseStock.cs:185
     public static string ConvertToString(this System.Text.StringBuilder value) => value?.ToString() ?? string.Empty;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
     public static int Count(this long value) => default;   // RepositoryService.2.cs:295
-    public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.FromEstimateOrWorkOrder.cs:57, SalesViewModel.FromEstimateOrWorkOrder.cs:134, SalesViewModel.FromEstimateOrWorkOrder.cs:178
+    public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.FromEstimateOrWorkOrder.cs:56, SalesViewModel.FromEstimateOrWorkOrder.cs:133, SalesViewModel.FromEstimateOrWorkOrder.cs:177
     public static void DebugThis(this NLog.Logger value, string arg0) => value.Debug(arg0);   // AppStartup.3.cs:139, AppStartup.3.cs:149, AppStartup.3.cs:150
     public static string Description(this Business.Data.Constants.SyncModule value) => GetDescriptionOrValue(value);   // LocationsViewModel.cs:455
     public static string DescriptiveName(this Business.Data.Constants.BrokerageType value) => GetDescriptionOrValue(value);   // SalesViewModel.OnLoad.cs:46
@@ -74,7 +74,7 @@ internal static partial class MissingExtensions {
     // the text trimmed ("" for none)
     public static string GetTrimmedIfNoString(this string value) => value?.Trim() ?? string.Empty;   // Purchase.9.xaml.cs:64
     public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.ShareInvoice.cs:139
-    public static dynamic GetValueOrDefault(this string value, dynamic today = default) => default;   // GeneralLedgerViewModel.BrokerLedgerRows.cs:23, SalesViewModel.AddressCheckAndPrintCopies.cs:81, SalesViewModel.AddressCheckAndPrintCopies.cs:83
+    public static dynamic GetValueOrDefault(this string value, dynamic today = default) => default;   // GeneralLedgerViewModel.BrokerLedgerRows.cs:23, SalesViewModel.AddressCheckAndPrintCopies.cs:80, SalesViewModel.AddressCheckAndPrintCopies.cs:82
     public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // MasterDataService.5.cs:55, MasterDataService.5.cs:87, MasterDataService.5.cs:116
     public static bool IsCash(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:73
     // a value is still required: the text is empty

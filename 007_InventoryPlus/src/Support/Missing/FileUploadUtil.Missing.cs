@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Library.FileUploadUtil   sites: 
 namespace InventoryPlus.Library {
 partial class FileUploadUtil {
-    internal bool StringSplit(string excelColumnValue) => default;   // SalesViewModel.SpreadsheetImport.cs:155, SalesViewModel.SpreadsheetImport.cs:166
+    internal bool StringSplit(string excelColumnValue) => default;   // SalesViewModel.SpreadsheetImport.cs:154, SalesViewModel.SpreadsheetImport.cs:165
 }
 }

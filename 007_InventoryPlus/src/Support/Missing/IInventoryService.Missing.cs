@@ -12,7 +12,7 @@ partial interface IInventoryService {
     dynamic GetItemBrandById(long brand);   // PurchaseViewModel.CsvImportAndBillRows.cs:149
     dynamic GetItemCategoryById(string category);   // PurchaseViewModel.CsvImportAndBillRows.cs:148
     dynamic GetItemStockAll(Business.Data.Items tempItem);   // StockbookViewModel.ExpiredStockAndEstimates.cs:32
-    string GetPackingInfo(Business.Data.Sales_header selectedSalesHeader);   // SalesViewModel.BillPrintRows.cs:186
+    string GetPackingInfo(Business.Data.Sales_header selectedSalesHeader);   // SalesViewModel.BillPrintRows.cs:185
     Business.Data.Purchase_header GetPurchaseInvoiceHeader(System.DateTime? tdate, int voc_type, long veh_no);   // PurchaseViewModel.LineItemAndSave.cs:441
     Business.Data.Purchase_header GetPurchaseInvoiceHeaderAdditional(long arg0);   // PurchaseViewModel.LineItemAndSave.cs:418
     System.DateTime GetServerDate();   // StockbookReport.xaml.cs:56

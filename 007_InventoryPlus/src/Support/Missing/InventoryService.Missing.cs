@@ -32,7 +32,7 @@ partial class InventoryService {
     public dynamic GetItemBrandById(long brand) => default;   // PurchaseViewModel.CsvImportAndBillRows.cs:149
     public dynamic GetItemCategoryById(string category) => default;   // PurchaseViewModel.CsvImportAndBillRows.cs:148
     public dynamic GetItemStockAll(Business.Data.Items tempItem) => default;   // StockbookViewModel.ExpiredStockAndEstimates.cs:32
-    public string GetPackingInfo(Business.Data.Sales_header selectedSalesHeader) => default;   // SalesViewModel.BillPrintRows.cs:186
+    public string GetPackingInfo(Business.Data.Sales_header selectedSalesHeader) => default;   // SalesViewModel.BillPrintRows.cs:185
     public Business.Data.Purchase_header GetPurchaseInvoiceHeader(System.DateTime? tdate, int voc_type, long veh_no) => default;   // PurchaseViewModel.LineItemAndSave.cs:441
     public Business.Data.Purchase_header GetPurchaseInvoiceHeaderAdditional(long arg0) => default;   // PurchaseViewModel.LineItemAndSave.cs:418
     public System.DateTime GetServerDate() => default;   // StockbookReport.xaml.cs:56

@@ -4,8 +4,8 @@
 // OWN:LocalResources.LocalizeResources   sites: 
 namespace LocalResources {
 partial class LocalizeResources {
-    public static string NetAmount => ResourceText.Get("LocalizeResources.NetAmount");   // SalesViewModel.Totals.cs:178
-    public static string Payment => ResourceText.Get("LocalizeResources.Payment");   // SalesViewModel.Totals.cs:178
-    public static string Total => ResourceText.Get("LocalizeResources.Total");   // SalesViewModel.Totals.cs:142
+    public static string NetAmount => ResourceText.Get("LocalizeResources.NetAmount");   // SalesViewModel.Totals.cs:177
+    public static string Payment => ResourceText.Get("LocalizeResources.Payment");   // SalesViewModel.Totals.cs:177
+    public static string Total => ResourceText.Get("LocalizeResources.Total");   // SalesViewModel.Totals.cs:141
 }
 }

@@ -45,8 +45,8 @@ partial class PropertySettings {
     private System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> itemsGroups;   // ItemDetailsViewModel.cs:47, ItemDetailsViewModel.cs:71
     public bool Parse_enableMRP(dynamic enableMRP) => default;   // ItemDetailsViewModel.cs:41
     public object PriceFromStockLevel { get; set; }   // ItemDetailsViewModel.cs:705, ItemDetailsViewModel.cs:709
-    public long RefItemId { get; set; }   // SalesViewModel.FromEstimateOrWorkOrder.cs:66, SalesViewModel.FromEstimateOrWorkOrder.cs:180
-    public long RefLocationID { get; set; }   // SalesViewModel.FromEstimateOrWorkOrder.cs:87
+    public long RefItemId { get; set; }   // SalesViewModel.FromEstimateOrWorkOrder.cs:65, SalesViewModel.FromEstimateOrWorkOrder.cs:179
+    public long RefLocationID { get; set; }   // SalesViewModel.FromEstimateOrWorkOrder.cs:86
     // the units the item screens offer (the inventory service's list), unless a list was set
     public System.Collections.Generic.List<Business.Data.Unit_type> UnitType { get => unitType ?? InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(); set => unitType = value; }
     private System.Collections.Generic.List<Business.Data.Unit_type> unitType;   // ItemDetailsViewModel.cs:84, ItemDetailsViewModel.cs:87

@@ -7,18 +7,18 @@ partial class RepositoryServiceRouter {
     // estimates and work orders by their number, read from the company database (SalesViewModel.FromEstimateOrWorkOrder.cs imports them into a sale)
     public System.Collections.Generic.IEnumerable<Business.Data.Estimation_details> GetEstimation_details(object EstimationNumber) =>   // SalesViewModel.FromEstimateOrWorkOrder.cs:28
         QueryByKey<Business.Data.Estimation_details>("select * from Estimation_details where Estimate_No = @key", EstimationNumber);
-    public System.Collections.Generic.IEnumerable<Business.Data.Estimation_header> GetEstimation_header(object EstimationNumber) =>   // SalesViewModel.FromEstimateOrWorkOrder.cs:34
+    public System.Collections.Generic.IEnumerable<Business.Data.Estimation_header> GetEstimation_header(object EstimationNumber) =>   // SalesViewModel.FromEstimateOrWorkOrder.cs:33
         QueryByKey<Business.Data.Estimation_header>("select * from Estimation_header where Estimate_No = @key", EstimationNumber);
-    public System.Collections.Generic.IEnumerable<Business.Data.WorkOrder_header> GetWorkOrder_header(object WONumber) =>   // SalesViewModel.FromEstimateOrWorkOrder.cs:165
+    public System.Collections.Generic.IEnumerable<Business.Data.WorkOrder_header> GetWorkOrder_header(object WONumber) =>   // SalesViewModel.FromEstimateOrWorkOrder.cs:164
         QueryByKey<Business.Data.WorkOrder_header>("select * from WorkOrder_header where WONumber = @key", WONumber);
     // the stock lines of a work order: those under its header id of the journal type asked for
-    public System.Collections.Generic.IEnumerable<Business.Data.Stock_register> GetStock_register(long ServiceID, int ServiceType) {   // SalesViewModel.FromEstimateOrWorkOrder.cs:170
+    public System.Collections.Generic.IEnumerable<Business.Data.Stock_register> GetStock_register(long ServiceID, int ServiceType) {   // SalesViewModel.FromEstimateOrWorkOrder.cs:169
         using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
             return System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<Business.Data.Stock_register>(connection,
                 "select * from Stock_register where Stock_Register_Header_ID = @ServiceID and JournalTypeId = @ServiceType", new { ServiceID, ServiceType }));
     }
     // the service schedules of an estimate or a work order (by its number) for the service item, in the state asked for (0: any)
-    public System.Threading.Tasks.Task<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>> GetServiceScheduleAsync(int ServiceType, long ItemID, object EstimateNo = null, object WONumber = null, int Status = 0) {   // SalesViewModel.FromEstimateOrWorkOrder.cs:66, SalesViewModel.FromEstimateOrWorkOrder.cs:180
+    public System.Threading.Tasks.Task<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>> GetServiceScheduleAsync(int ServiceType, long ItemID, object EstimateNo = null, object WONumber = null, int Status = 0) {   // SalesViewModel.FromEstimateOrWorkOrder.cs:65, SalesViewModel.FromEstimateOrWorkOrder.cs:179
         using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
             return System.Threading.Tasks.Task.FromResult<System.Collections.Generic.IEnumerable<Business.Data.Service_Schedule>>(System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<Business.Data.Service_Schedule>(connection,
                 "select * from Service_Schedule where Service_Type = @ServiceType and RefItemID = @ItemID and (Estimation_RNo = @EstimateNo or WorkOrder_RNo = @WONumber) and (@Status = 0 or Status = @Status)",

@@ -110,9 +110,9 @@ partial class SalesViewModel {
     // raises PropertyChanged for the property (BindableBase)
     internal void OnPropertyChanged(string name) => RaisePropertyChanged(name);   // SalesViewModel.cs:157, SalesViewModel.cs:170, SalesViewModel.cs:185
     // the screen's load and a saved bill's reset: every list the sale binds to, then a blank sale
-    internal System.Threading.Tasks.Task Refresh() => OnLoadAsync();   // SalesViewModel.Save.cs:94, SalesViewModel.Save.cs:343, UCDefaultsSettings.xaml.cs:151
+    internal System.Threading.Tasks.Task Refresh() => OnLoadAsync();   // SalesViewModel.Save.cs:92, SalesViewModel.Save.cs:339, UCDefaultsSettings.xaml.cs:151
     internal dynamic SelectedPaymentType { get; set; }   // SalesDetails.xaml.cs:60
-    internal long selectedTemplateId { get; set; }   // SalesViewModel.SpreadsheetImport.cs:44
+    internal long selectedTemplateId { get; set; }   // SalesViewModel.SpreadsheetImport.cs:43
     internal dynamic SetEstimation_history(dynamic item, dynamic headId, long id) => default;   // SalesViewModel.PaymentButtonsAndEstimate.cs:90
     internal settingFuncGroup settingFunc { get; set; } = new settingFuncGroup();   // SalesViewModel.cs:216, SalesViewModel.cs:221
     // the open company's defaults (the session holds them), written back through the repository

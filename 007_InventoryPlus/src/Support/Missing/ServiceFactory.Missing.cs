@@ -45,7 +45,7 @@ partial class ServiceFactory {
         // the open company database
         public System.Data.IDbConnection Conn => InvPlusDbHelper.Instance.connection;
     }
-    internal static DataManagerGroup DataManager { get; set; } = new DataManagerGroup();   // SalesViewModel.PaymentButtonsAndEstimate.cs:191
+    internal static DataManagerGroup DataManager { get; set; } = new DataManagerGroup();   // SalesViewModel.PaymentButtonsAndEstimate.cs:190
     public partial class DataManagerGroup {
         public dynamic UpdateMasterCollection(dynamic p0) => default;
     }
@@ -82,7 +82,7 @@ partial class ServiceFactory {
         public System.Collections.Generic.List<Business.Data.General_Ledger> GetGeneralledger(System.DateTime fromDate, Business.Data.Heads head, long branchId, System.DateTime toDate) => new BranchSqlHelper(branchId).getLedgerTransactions(head, fromDate, toDate);
         public bool Execute(string query) => RepositoryServiceRouter.Instance.Execute(query);
     }
-    internal static GeneralManagerGroup GeneralManager { get; set; } = new GeneralManagerGroup();   // SalesViewModel.BillPrintRows.cs:208, SalesViewModel.BillPrintRows.cs:208, SalesViewModel.BillPrintRows.cs:209
+    internal static GeneralManagerGroup GeneralManager { get; set; } = new GeneralManagerGroup();   // SalesViewModel.BillPrintRows.cs:207, SalesViewModel.BillPrintRows.cs:207, SalesViewModel.BillPrintRows.cs:208
     public partial class GeneralManagerGroup {
         public UserRightProfileSrvGroup UserRightProfileSrv { get; set; } = new UserRightProfileSrvGroup();
         public partial class UserRightProfileSrvGroup {
@@ -178,7 +178,7 @@ partial class ServiceFactory {
         // the item's stock per batch for the period at the location of that name (p4; "ALL" for every location)
         public dynamic StockReport(dynamic p0, dynamic p1, System.DateTime p2, System.DateTime p3, string p4) => BranchSqlHelper.Instance.GetStockReports(p1, p2, p3, p4);
     }
-    internal static WcfClientGroup WcfClient { get; set; } = new WcfClientGroup();   // SalesViewModel.PaymentButtonsAndEstimate.cs:94, SalesViewModel.PaymentButtonsAndEstimate.cs:174, SalesViewModel.PaymentButtonsAndEstimate.cs:190
+    internal static WcfClientGroup WcfClient { get; set; } = new WcfClientGroup();   // SalesViewModel.PaymentButtonsAndEstimate.cs:94, SalesViewModel.PaymentButtonsAndEstimate.cs:173, SalesViewModel.PaymentButtonsAndEstimate.cs:189
     public partial class WcfClientGroup {
         // the account head of that id
         public System.Threading.Tasks.Task<Business.Data.Heads> GetHeadsByIdAsync(long headId) => System.Threading.Tasks.Task.Run(() => RepositoryServiceRouter.Instance.GetHeadById(headId));

@@ -322,9 +322,9 @@ public static partial class BillTicksProvider {
 public static partial class BillTotalProvider {
     public static System.DateTime? amgk(Business.Data.PrintSales_Bill billdetail) => default;   // WhatsAppUtility.cs:328
 }
-// Bini   sites: SalesViewModel.PaymentButtonsAndEstimate.cs:94, SalesViewModel.PaymentButtonsAndEstimate.cs:191
+// Bini   sites: SalesViewModel.PaymentButtonsAndEstimate.cs:94, SalesViewModel.PaymentButtonsAndEstimate.cs:190
 public static partial class Bini {
-    public static dynamic SelectItems(dynamic uploadEsthist) => default;   // SalesViewModel.PaymentButtonsAndEstimate.cs:94, SalesViewModel.PaymentButtonsAndEstimate.cs:191
+    public static dynamic SelectItems(dynamic uploadEsthist) => default;   // SalesViewModel.PaymentButtonsAndEstimate.cs:94, SalesViewModel.PaymentButtonsAndEstimate.cs:190
 }
 // BizLogicUtils   sites: SalesEntry.4.xaml.cs:200, SalesEntry.4.xaml.cs:202
 public static partial class BizLogicUtils {
@@ -426,10 +426,10 @@ public static partial class Helper {
     public static dynamic SqlDateTime(System.DateTime now) => default;   // RepositoryService.9.cs:269, RepositoryService.9.cs:270
 }
 }
-// Business.Data.PaymentMethod   sites: SalesViewModel.PaymentButtonsAndEstimate.cs:200
+// Business.Data.PaymentMethod   sites: SalesViewModel.PaymentButtonsAndEstimate.cs:199
 namespace Business.Data {
 public static partial class PaymentMethod {
-    public static dynamic Cash { get; set; }   // SalesViewModel.PaymentButtonsAndEstimate.cs:200
+    public static dynamic Cash { get; set; }   // SalesViewModel.PaymentButtonsAndEstimate.cs:199
 }
 }
 // Business.Data.Product   sites: ItemsDetail.xaml.cs:458, ItemsDetail.xaml.cs:493
@@ -1128,10 +1128,10 @@ public partial class CustomToastViewModel {
 public static partial class CustomTooltip {
     public static void SetTooltipText(System.Windows.Controls.TextBlock txtAutoBackupStatus, string backupLocation) { }   // Home.3.xaml.cs:347, Home.3.xaml.cs:359, Home.3.xaml.cs:394
 }
-// CWMessageBox   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:145
+// CWMessageBox   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:144
 public partial class CWMessageBox {
     public static CWMessageBox Instance { get; set; } = new CWMessageBox();
-    public void Show(object arg0, string arg1, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(System.Convert.ToString(arg0), arg1, oK, information);   // SalesViewModel.FromEstimateOrWorkOrder.cs:145
+    public void Show(object arg0, string arg1, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(System.Convert.ToString(arg0), arg1, oK, information);   // SalesViewModel.FromEstimateOrWorkOrder.cs:144
 }
 // cyf   sites: 
 public partial class cyf {
@@ -1195,10 +1195,10 @@ public static partial class DataBase {
     public static long CompID { get; set; }   // VoucherViewModel.Save.cs:86, VoucherViewModel.Save.cs:107, VoucherViewModel.Save.cs:165
     public static long GetBranchLedgerHead() => default;   // VoucherViewModel.Save.cs:82, VoucherViewModel.Save.cs:82, VoucherViewModel.Save.cs:159
 }
-// DataBaseHelper   sites: SalesViewModel.PaymentButtonsAndEstimate.cs:160, SalesViewModel.PaymentButtonsAndEstimate.cs:179, SalesViewModel.PaymentButtonsAndEstimate.cs:186
+// DataBaseHelper   sites: SalesViewModel.PaymentButtonsAndEstimate.cs:159, SalesViewModel.PaymentButtonsAndEstimate.cs:178, SalesViewModel.PaymentButtonsAndEstimate.cs:185
 public static partial class DataBaseHelper {
-    public static System.Threading.Tasks.Task GetMultipleMRPAndMaximumDiscount(System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> salesInvoice) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.PaymentButtonsAndEstimate.cs:186
-    public static void GetTempRackStockForEstimation(long id, System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> salesInvoice) { }   // SalesViewModel.PaymentButtonsAndEstimate.cs:160, SalesViewModel.PaymentButtonsAndEstimate.cs:179
+    public static System.Threading.Tasks.Task GetMultipleMRPAndMaximumDiscount(System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> salesInvoice) => System.Threading.Tasks.Task.CompletedTask;   // SalesViewModel.PaymentButtonsAndEstimate.cs:185
+    public static void GetTempRackStockForEstimation(long id, System.Collections.ObjectModel.ObservableCollection<Business.Data.Sales_Ledger> salesInvoice) { }   // SalesViewModel.PaymentButtonsAndEstimate.cs:159, SalesViewModel.PaymentButtonsAndEstimate.cs:178
 }
 // DatabaseInfo   sites: 
 public partial class DatabaseInfo {
@@ -1381,7 +1381,7 @@ public static partial class DBTableName {
     public static dynamic ProductMaster { get; set; }   // AccountInfoViewModel.cs:157, AccountInfoViewModel.cs:173
     public static dynamic SalesMaster { get; set; }   // AccountInfoViewModel.cs:173
 }
-// DebuggerHidden   sites: SalesViewModel.ReportLoadAndClosures.cs:88
+// DebuggerHidden   sites: SalesViewModel.ReportLoadAndClosures.cs:85
 public partial class DebuggerHidden : System.Attribute {
 }
 // DecimalConverter2   sites: NumberToWordsConverter.cs:11
@@ -1593,7 +1593,7 @@ public static partial class ExecutionMode {
 }
 // Extension   sites: 
 public partial class Extension {
-    public long Si(string 指定用戶代碼) => default;   // SalesViewModel.AddressCheckAndPrintCopies.cs:61
+    public long Si(string 指定用戶代碼) => default;   // SalesViewModel.AddressCheckAndPrintCopies.cs:60
 }
 // ExtensionMethods   sites: ItemsImport.xaml.cs:146, ItemsImport.xaml.cs:773, ItemsImport.xaml.cs:788
 public static partial class ExtensionMethods {
@@ -1785,7 +1785,7 @@ public partial class Global {
     public long PurchaseGroupId { get; set; }   // SettingsViewModel.cs:296
     public static decimal RoundTo { get; set; }   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:188, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:190, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:198
     public long SalesGroupId { get; set; }   // SettingsViewModel.cs:297
-    public static SessionGroup Session { get; set; } = new SessionGroup();   // SalesViewModel.Totals.cs:32, SalesViewModel.Totals.cs:68, SalesViewModel.Totals.cs:70
+    public static SessionGroup Session { get; set; } = new SessionGroup();   // SalesViewModel.Totals.cs:32, SalesViewModel.Totals.cs:67, SalesViewModel.Totals.cs:69
     public partial class SessionGroup {
         public CompanyGroup Company { get; set; } = new CompanyGroup();
         public partial class CompanyGroup {
@@ -2318,10 +2318,10 @@ public static partial class EncryptionHelper {
     public static string EncryptSimple(string data) => global::EncryptionHelper.EncryptSimple(data);   // DBSyncObject.cs:41
 }
 }
-// InventoryPlus.Library.Extension   sites: SalesViewModel.AddressCheckAndPrintCopies.cs:61
+// InventoryPlus.Library.Extension   sites: SalesViewModel.AddressCheckAndPrintCopies.cs:60
 namespace InventoryPlus.Library {
 public static partial class Extension {
-    public static long Si(string 指定用戶代碼) => default;   // SalesViewModel.AddressCheckAndPrintCopies.cs:61
+    public static long Si(string 指定用戶代碼) => default;   // SalesViewModel.AddressCheckAndPrintCopies.cs:60
 }
 }
 // InventoryPlus.Library.ImageUtility   sites: UCItemDetailsExtra.xaml.cs:66, UCItemDetailsExtra.xaml.cs:77
@@ -3219,7 +3219,7 @@ public static partial class Parameters {
 }
 // PaymentMethod   sites: 
 public partial class PaymentMethod {
-    public dynamic Cash { get; set; }   // SalesViewModel.PaymentButtonsAndEstimate.cs:200
+    public dynamic Cash { get; set; }   // SalesViewModel.PaymentButtonsAndEstimate.cs:199
 }
 // PaymentType   sites: SalesEntry.14.xaml.cs:76
 public static partial class PaymentType {
@@ -3926,8 +3926,8 @@ public static partial class StartupModeSwitch {
 }
 // StateBankDetails   sites: SalesViewModel.BillPrintRows.cs:74, SalesViewModel.BillPrintRows.cs:74
 public partial class StateBankDetails {
-    public string Bank { get; set; }   // SalesViewModel.BillPrintRows.cs:98
-    public string BankDetails { get; set; }   // SalesViewModel.BillPrintRows.cs:188
+    public string Bank { get; set; }   // SalesViewModel.BillPrintRows.cs:97
+    public string BankDetails { get; set; }   // SalesViewModel.BillPrintRows.cs:187
 }
 // StateManager   sites: SalesEntry.5.xaml.cs:69, SalesEntry.5.xaml.cs:85, SalesEntry.5.xaml.cs:94
 public static partial class StateManager {
@@ -4203,10 +4203,10 @@ public static partial class StringJoiner {
     public static string UsersRoleWhere(string arg0, string arg1, string arg2) => "SELECT * FROM UsersRole WHERE UserID IN (" + (string.IsNullOrEmpty(arg1) ? "0" : arg1) + ") " + arg2;   // UserAuthenticator.cs:19
     public static string zey(string arg0, string fractionText, string arg2) => ResourceText.Format("StringJoiner.zey", arg0, fractionText, arg2);   // NumberToWordsConverter.cs:27
 }
-// Strings   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:145, SalesViewModel.FromEstimateOrWorkOrder.cs:158, SalesViewModel.FromEstimateOrWorkOrder.cs:209
+// Strings   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:144, SalesViewModel.FromEstimateOrWorkOrder.cs:157, SalesViewModel.FromEstimateOrWorkOrder.cs:208
 public static partial class Strings {
     public static string AlphaNumeric => ResourceText.Get("Strings.AlphaNumeric");   // UCCustomFields.xaml.cs:162
-    public static string CashSales => ResourceText.Get("Strings.CashSales");   // SalesViewModel.FromEstimateOrWorkOrder.cs:158, SalesViewModel.FromEstimateOrWorkOrder.cs:209, SalesViewModel.FromEstimateOrWorkOrder.cs:227
+    public static string CashSales => ResourceText.Get("Strings.CashSales");   // SalesViewModel.FromEstimateOrWorkOrder.cs:157, SalesViewModel.FromEstimateOrWorkOrder.cs:208, SalesViewModel.FromEstimateOrWorkOrder.cs:226
     public const string CommandSeperator = ";";   // UCCustomFields.xaml.cs:136 (a second separator the user may type; turned into commas)
     public const string CommaSeparator = ",";   // UCCustomFields.xaml.cs:106, UCCustomFields.xaml.cs:136, UCCustomFields.xaml.cs:136
     public static string ConfirmSave => ResourceText.Get("Strings.ConfirmSave");   // UCCustomFields.xaml.cs:74
@@ -4214,7 +4214,7 @@ public static partial class Strings {
     public static string EditComboValues => ResourceText.Get("Strings.EditComboValues");   // UCCustomFields.xaml.cs:111
     public static string EditCustomFieldsValues => ResourceText.Get("Strings.EditCustomFieldsValues");   // UCCustomFields.xaml.cs:82
     public static string Empty => ResourceText.Get("Strings.Empty");   // UCCustomFields.xaml.cs:147, UCCustomFields.xaml.cs:157, UCCustomFields.xaml.cs:166
-    public static string NonstockAvailability => ResourceText.Get("Strings.NonstockAvailability");   // SalesViewModel.FromEstimateOrWorkOrder.cs:145
+    public static string NonstockAvailability => ResourceText.Get("Strings.NonstockAvailability");   // SalesViewModel.FromEstimateOrWorkOrder.cs:144
     public static string SavedSuccessfully => ResourceText.Get("Strings.SavedSuccessfully");   // UCCustomFields.xaml.cs:77
     public static string VoucherNoText => ResourceText.Get("Strings.VoucherNoText");   // UCCustomFields.xaml.cs:153
 }

@@ -36,7 +36,7 @@ partial class Utility {
     public void ControlCustom(DevExpress.Xpf.Editors.TextEdit txtFld1, Business.Data.Custom_field_master cfield) { }   // SearchCustomer.xaml.cs:67, SearchCustomer.xaml.cs:72, SearchCustomer.xaml.cs:77
     public long ConvertToLong(object editValue) => System.Convert.ToInt64(editValue);   // MaterialInRegister.xaml.cs:80, MaterialInRegister.xaml.cs:256
     // exists? CopyMatchingFieldValues
-    public void CopyMatchingFieldValues(dynamic customfieldmstColl, System.Collections.Generic.List<Business.Data.Custom_field_master> customfieldSalesHeaderColl, dynamic workorderobj, dynamic selectedSalesHeader) { }   // SalesViewModel.FromEstimateOrWorkOrder.cs:179, SalesViewModel.FromEstimateOrWorkOrder.cs:225
+    public void CopyMatchingFieldValues(dynamic customfieldmstColl, System.Collections.Generic.List<Business.Data.Custom_field_master> customfieldSalesHeaderColl, dynamic workorderobj, dynamic selectedSalesHeader) { }   // SalesViewModel.FromEstimateOrWorkOrder.cs:178, SalesViewModel.FromEstimateOrWorkOrder.cs:224
     public CountryGroup Country { get; set; } = new CountryGroup();   // ItemsBulkUpdate.xaml.cs:39
     public partial class CountryGroup {
         public object Symbol { get; set; }

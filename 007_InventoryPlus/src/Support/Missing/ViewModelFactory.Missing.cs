@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.ViewModel.ViewModelFactory   sites: 
 namespace InventoryPlus.ViewModel {
 partial class ViewModelFactory {
-    internal static dynamic CompanyId { get; set; }   // SalesViewModel.PaymentButtonsAndEstimate.cs:238, SalesViewModel.PaymentButtonsAndEstimate.cs:311
+    internal static dynamic CompanyId { get; set; }   // SalesViewModel.PaymentButtonsAndEstimate.cs:237, SalesViewModel.PaymentButtonsAndEstimate.cs:308
     internal static MenuBarCommandGroup MenuBarCommand { get; set; } = new MenuBarCommandGroup();   // BrokerageViewModel.cs:229, BrokerageViewModel.cs:268
     public partial class MenuBarCommandGroup {
         public dynamic BranchCurrentlyLoggedInAsMessage() => default;
