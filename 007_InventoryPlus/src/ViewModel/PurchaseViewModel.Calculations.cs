@@ -29,10 +29,10 @@ namespace InventoryPlus.ViewModel
             if (Tax_On_Free_Qty)
                 freeValue = (selectedItm.Free ?? 0) * (selectedItm.Rate ?? 0);
 
-            var tran = TranderColl.Where(s => s.Head_Id == SelectedPurchaseHeader.Head_Id).FirstOrDefault();
+            var trader = TranderColl.Where(s => s.Head_Id == SelectedPurchaseHeader.Head_Id).FirstOrDefault();
 
             decimal taxPer = 0M;
-            decimal top = (selectedItm.Cost ?? 0) + freeValue;
+            decimal taxableBase = (selectedItm.Cost ?? 0) + freeValue;
 
             #region Tax inclusive
             if (selectedItm.Is_Tax_Inclusive)
@@ -43,7 +43,7 @@ namespace InventoryPlus.ViewModel
                 if ((selectedItm.Tax_2 ?? 0) > 0)
                     taxPer = taxPer + (selectedItm.Tax_2 ?? 0);
 
-                if (tran != null && tran.Is_Tax_3_Applicable)
+                if (trader != null && trader.Is_Tax_3_Applicable)
                 {
                     if (!selectedItm.Is_Tax_3_On_Tax && (selectedItm.Tax_1 ?? 0) == (selectedItm.Tax_2 ?? 0))
                         taxPer = 0M;
@@ -53,30 +53,30 @@ namespace InventoryPlus.ViewModel
                 if ((selectedItm.Tax_4 ?? 0) > 0)
                     taxPer = taxPer + (selectedItm.Tax_4 ?? 0);
 
-                top = (top / (100 + taxPer)) * 100;
+                taxableBase = (taxableBase / (100 + taxPer)) * 100;
             }
             #endregion
 
             #region Assign Tax Amount
             if ((selectedItm.Tax_1 ?? 0) > 0)
             {
-                selectedItm.Tax_Amount_1 = Math.Round(top * (selectedItm.Tax_1 ?? 0) / 100, SessionProvider.Current.Company.Decimal_Places, MidpointRounding.AwayFromZero);
+                selectedItm.Tax_Amount_1 = Math.Round(taxableBase * (selectedItm.Tax_1 ?? 0) / 100, SessionProvider.Current.Company.Decimal_Places, MidpointRounding.AwayFromZero);
             }
 
             if ((selectedItm.Tax_2 ?? 0) > 0)
             {
-                decimal taxable = top;
+                decimal taxable = taxableBase;
                 if (selectedItm.Is_Tax_2_On_Tax)
                     taxable = taxable + (selectedItm.Tax_Amount_1 ?? 0);
                 selectedItm.Tax_Amount_2 = Math.Round(taxable * (selectedItm.Tax_2 ?? 0) / 100, SessionProvider.Current.Company.Decimal_Places, MidpointRounding.AwayFromZero);
             }
 
-            if (tran != null && tran.Is_Tax_3_Applicable)
+            if (trader != null && trader.Is_Tax_3_Applicable)
             {
-                decimal taxable = top;
+                decimal taxable = taxableBase;
                 if (selectedItm.Is_Tax_3_On_Tax)
                 {
-                    taxable = top + (selectedItm.Tax_Amount_1 ?? 0) + (selectedItm.Tax_Amount_2 ?? 0);
+                    taxable = taxableBase + (selectedItm.Tax_Amount_1 ?? 0) + (selectedItm.Tax_Amount_2 ?? 0);
                 }
                 else
                 {
@@ -97,7 +97,7 @@ namespace InventoryPlus.ViewModel
 
             if ((selectedItm.Tax_4 ?? 0) > 0)
             {
-                decimal taxable = top;
+                decimal taxable = taxableBase;
                 if (selectedItm.Is_Tax_4_On_Tax && !selectedItm.Is_Tax_Inclusive)
                     taxable = taxable + (selectedItm.Tax_Amount_1 ?? 0) + (selectedItm.Tax_Amount_2 ?? 0) + (selectedItm.Tax_Amount_3 ?? 0);
                 selectedItm.Tax_Amount_4 = Math.Round(taxable * (selectedItm.Tax_4 ?? 0) / 100, SessionProvider.Current.Company.Decimal_Places, MidpointRounding.AwayFromZero);
@@ -141,15 +141,15 @@ namespace InventoryPlus.ViewModel
 
         public void UpdateDiscountPercentage(decimal DiscountPercentage)
         {
-            foreach (var b in PurchaseInvoice)
+            foreach (var line in PurchaseInvoice)
             {
-                var discamt = b.Dis_Amt;
+                var discamt = line.Dis_Amt;
                 if (discamt == 0 || discamt == null)
                 {
-                    CalculateDiscountPercentage(DiscountPercentage, b);
-                    b.Dis_Perc = DiscountPercentage;
+                    CalculateDiscountPercentage(DiscountPercentage, line);
+                    line.Dis_Perc = DiscountPercentage;
                 }
-                CalculateItemAmount(b);
+                CalculateItemAmount(line);
             }
             CalculateTotalAmount();
         }

@@ -64,23 +64,23 @@ namespace InventoryPlus.ViewModel
             var pharmacyMasterItems = BuildTaxReport();
 
             List<PrintSales_Bill> printSales_Bills = new List<PrintSales_Bill>();
-            foreach (var pPO in PurchaseInvoice)
+            foreach (var line in PurchaseInvoice)
             {
-                long ItemId = pPO.Item_code;
+                long ItemId = line.Item_code;
 
-                // The row uses items.Name, items.Unit and other members without a null check, so
+                // The row uses item.Name, item.Unit and other members without a null check, so
                 // every Item_code must resolve to an item.
-                Items items = ServiceFactory.Inventory.GetItemById(pPO.Item_code);
+                Items item = ServiceFactory.Inventory.GetItemById(line.Item_code);
 
 
                 float UOMConv = 0;
                 string UnitType = "";
                 // Free quantity is printed only when PharmacyStart is on; otherwise, or when the
                 // value is null or empty, the field is blank.
-                String FreeQuantity = PharmacyStore.PharmacySetting.PharmacyStart ? string.IsNullOrEmpty(pPO.Free_quantity) ? "" : pPO.Free_quantity : "";
-                // A unit type matches if either its name or its Id equals items.Unit; the first
+                String FreeQuantity = PharmacyStore.PharmacySetting.PharmacyStart ? string.IsNullOrEmpty(line.Free_quantity) ? "" : line.Free_quantity : "";
+                // A unit type matches if either its name or its Id equals item.Unit; the first
                 // match wins.
-                Unit_type unitType = ServiceFactory.Inventory.GetUnitType(false).Where(R => (R.Unit_Type == items.Unit || R.Id == items.Unit)).FirstOrDefault();
+                Unit_type unitType = ServiceFactory.Inventory.GetUnitType(false).Where(R => (R.Unit_Type == item.Unit || R.Id == item.Unit)).FirstOrDefault();
                 // With no match the row keeps a blank unit name and a conversion factor of 0.
                 if (unitType != null)
                 {
@@ -100,73 +100,73 @@ namespace InventoryPlus.ViewModel
                     InvoiceNo = SelectedPurchaseHeader.InvoiceNo,
                     InvoiceDate = SelectedPurchaseHeader.InvoiceDate,
                     TranName = SelectedPurchaseHeader.TranName,
-                    ItemName = items.Name,
+                    ItemName = item.Name,
                     ItemCode = ItemId.ToString(),
-                    Quantity = pPO.Quantity,
+                    Quantity = line.Quantity,
                     FreeQuantity = FreeQuantity,
                     UOMConvF = UOMConv,
                     UOMConv = UnitType,
-                    Narration = pPO.Item_code.ToString(),
-                    Mrp = pPO.Mrp,
+                    Narration = line.Item_code.ToString(),
+                    Mrp = line.Mrp,
 
-                    SalesCost = pPO.SaleCost,
-                    ExpiryDate = pPO.ExpiryDate,
-                    AddressLat1 = items.Company,
-                    AddressLat2 = items.ItemTypes1,
-                    AddressLat3 = pPO.Category,
-                    AddressLat4 = items.ModelNo,
-                    AddressLat5 = items.Brand.ToString(),
-                    AddressLat6 = CommonMethodService.GetItemIdByItemCode(pPO.Item_code),
-                    Addresslat7 = (decimal)items.Tax,
-                    Addresslat8 = pPO.ItemCostQTytax,
-                    Addresslat9 = items.Cess,
-                    SalesValue = pPO.ItemCostQTy,
+                    SalesCost = line.SaleCost,
+                    ExpiryDate = line.ExpiryDate,
+                    AddressLat1 = item.Company,
+                    AddressLat2 = item.ItemTypes1,
+                    AddressLat3 = line.Category,
+                    AddressLat4 = item.ModelNo,
+                    AddressLat5 = item.Brand.ToString(),
+                    AddressLat6 = CommonMethodService.GetItemIdByItemCode(line.Item_code),
+                    Addresslat7 = (decimal)item.Tax,
+                    Addresslat8 = line.ItemCostQTytax,
+                    Addresslat9 = item.Cess,
+                    SalesValue = line.ItemCostQTy,
                     Local_Sales = 0,
-                    GlobalSales = pPO.ItemCostQty,
+                    GlobalSales = line.ItemCostQty,
                     Tax = 0,
                     VAT = 0,
                     KERALA_FLOOD_CESS = 0,
-                    Tax1 = items.Tax1,
-                    Less_Dis_Percentage = pPO.Less_Dis_Percentage,
+                    Tax1 = item.Tax1,
+                    Less_Dis_Percentage = line.Less_Dis_Percentage,
                     Colors = "",
                     SIZE = "",
                     siZe = "",
-                    StandardPrice = pPO.StandardPrice,
+                    StandardPrice = line.StandardPrice,
                     AddressLat10 = trader.Trader_Name,
                     Amount = SelectedPurchaseHeader.Total_amt,
-                    KST = items.KST,
+                    KST = item.KST,
                     Discount = SelectedPurchaseHeader.Discount,
                     CompanyPhno = trader.Mobile,
                     Address1 = trader.Address,
                     PimEmail = SelectedPurchaseHeader.Email,
                     Compphone = SelectedPurchaseHeader.PhoneNumber,
-                    AddressLat11 = items.Name,
+                    AddressLat11 = item.Name,
                     CompanyEmail = "",
-                    NetAmount = pPO.NetAmount,
-                    batchName = pPO.batch,
-                    LocationName = LocationsColl.Where(R => R.Id == items.locationid_).Select(P => P.Name).DefaultIfEmpty("").FirstOrDefault(),
-                    CategoryName = ServiceFactory.Inventory.GetItemCategoryById(items.Category).Item_Category,
-                    BrandName = ServiceFactory.Inventory.GetItemBrandById(items.Brand).Item_Brand,
-                    ItemType = items.ItemType,
-                    Category = items.Category,
-                    ItemGroup = ServiceFactory.Inventory.GetItemsGroupById(items.ItemsGroupId).GroupName,
-                    Section = items.Section,
-                    BrandId = items.Brand,
+                    NetAmount = line.NetAmount,
+                    batchName = line.batch,
+                    LocationName = LocationsColl.Where(R => R.Id == item.locationid_).Select(P => P.Name).DefaultIfEmpty("").FirstOrDefault(),
+                    CategoryName = ServiceFactory.Inventory.GetItemCategoryById(item.Category).Item_Category,
+                    BrandName = ServiceFactory.Inventory.GetItemBrandById(item.Brand).Item_Brand,
+                    ItemType = item.ItemType,
+                    Category = item.Category,
+                    ItemGroup = ServiceFactory.Inventory.GetItemsGroupById(item.ItemsGroupId).GroupName,
+                    Section = item.Section,
+                    BrandId = item.Brand,
                     SupplierInvNo = SelectedPurchaseHeader?.SupplierInvNo,
                     ItemCode2 = ItemId.ToString(),
 
-                    AddCess = pPO.AddCess,
-                    Amt_withOut_Tax = pPO.Amt_withOut_Tax,
-                    Barcode = Math.Truncate((items.Barcode ?? "0").ToDecimal()),
+                    AddCess = line.AddCess,
+                    Amt_withOut_Tax = line.Amt_withOut_Tax,
+                    Barcode = Math.Truncate((item.Barcode ?? "0").ToDecimal()),
                     CurrentTime = CommonMethodService.GetTime(),
-                    DispQuantity = pPO.Quantity,
-                    HSNCode = items.HsnCode,
-                    ItemRemark = items.Remarks,
-                    ItemStockId = pPO.ItemStockId,
+                    DispQuantity = line.Quantity,
+                    HSNCode = item.HsnCode,
+                    ItemRemark = item.Remarks,
+                    ItemStockId = line.ItemStockId,
                     tin = trader.TIN,
-                    of_Dis_Amount = pPO.of_Dis_Amount,
+                    of_Dis_Amount = line.of_Dis_Amount,
                     CompanyRegno = trader.TIN,
-                    MinStockQty = items.MinimumStock,
+                    MinStockQty = item.MinimumStock,
                     MachineName = CommonMethodService.GetItemRacks(ItemId)
                 });
 

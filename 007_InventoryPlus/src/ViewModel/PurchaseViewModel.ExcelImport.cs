@@ -35,7 +35,7 @@ namespace InventoryPlus.ViewModel
             OldSelectedPurchaseHeader = new Purchase_header();
             // Starts at 1 and is raised before each row is read, so the first data row is reported
             // as Row No: 2.
-            int stepIndex = 1;
+            int reportedRowNo = 1;
 
             // Loads the item cache that GetAllItems(false) reads below, so it must finish before
             // any row is matched.
@@ -48,7 +48,7 @@ namespace InventoryPlus.ViewModel
                 foreach (long recordRowNo in uploadRecords.Select(x => x.RowNo).Distinct())
                 {
                     int rowNo = (int)recordRowNo;
-                    stepIndex += 1;
+                    reportedRowNo += 1;
                     Purchase_invoice invoice = new Purchase_invoice();
                     invoice.Company_id = Session.Current.Company_id;
                     // Counts the visited cells. The check after the loop compares it with the
@@ -64,7 +64,7 @@ namespace InventoryPlus.ViewModel
 
                         if (itemRecord.IsMandatory && string.IsNullOrWhiteSpace(itemRecord.ColumnValue))
                         {
-                            ImportExceptionLogs(itemRecord.ColumnName + " is required at Row No: " + stepIndex, Constants.ImportLog.Error);
+                            ImportExceptionLogs(itemRecord.ColumnName + " is required at Row No: " + reportedRowNo, Constants.ImportLog.Error);
                             continue;
                         }
 
@@ -78,7 +78,7 @@ namespace InventoryPlus.ViewModel
 
                             if (itemDetail == null)
                             {
-                                ImportExceptionLogs("Product Id not matched at Row No: " + stepIndex, Constants.ImportLog.Error);
+                                ImportExceptionLogs("Product Id not matched at Row No: " + reportedRowNo, Constants.ImportLog.Error);
                                 // Stops reading this row. columnIndex then falls short of the cell
                                 // count, so the row is not added.
                                 break;
@@ -142,7 +142,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Rate was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Rate was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == MRP) // MRP
@@ -159,7 +159,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("MRP was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("MRP was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == WithOutVatCost) // without vat cost
@@ -175,7 +175,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Without Vat Cost was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Without Vat Cost was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == NetWithoutVatCost) // net without vat cost
@@ -192,7 +192,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Without Vat Cost was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Without Vat Cost was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == InvoiceItemQty) // quantity
@@ -205,7 +205,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Quantity was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Quantity was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == VAT_Rate) // vat rate
@@ -218,7 +218,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("VAT Rate was not converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("VAT Rate was not converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == FreeQty) // free qty
@@ -231,7 +231,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Free Qty was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Free Qty was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == DamageQty) // damage qty
@@ -244,7 +244,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Damage Qty was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Damage Qty was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == ReceivedQty) // received qty
@@ -257,7 +257,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Received Qty was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Received Qty was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == LossOrExcessQty) // loss or excess qty
@@ -270,7 +270,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Loss or Excess Qty was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Loss or Excess Qty was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == TableDiscountRate) // table discount rate
@@ -283,7 +283,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Table Discount Rate was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Table Discount Rate was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == ItemDiscountRate) // item discount rate
@@ -296,7 +296,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Item Discount Rate was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Item Discount Rate was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == OfferDiscountRate) // offer discount rate
@@ -309,7 +309,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Offer Discount Rate was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Offer Discount Rate was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == WholeDiscountRate) // whole discount rate
@@ -322,7 +322,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Whole Discount Rate was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Whole Discount Rate was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == AddChargeesRate) // add chargees rate
@@ -335,7 +335,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Add Chargees Rate was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Add Chargees Rate was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == EmployeeDiscountRate) // employee discount rate
@@ -348,7 +348,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Employee Discount Rate was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Employee Discount Rate was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == TotalDiscountAmount) // total discount amount
@@ -361,7 +361,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Total Discount Amount was not Converted at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Total Discount Amount was not Converted at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == ConsignmentType) //consignment type
@@ -389,7 +389,7 @@ namespace InventoryPlus.ViewModel
                             }
                             else
                             {
-                                ImportExceptionLogs("Consignment Date was not converted into DateTime at Row No: " + stepIndex, Constants.ImportLog.Warning);
+                                ImportExceptionLogs("Consignment Date was not converted into DateTime at Row No: " + reportedRowNo, Constants.ImportLog.Warning);
                             }
                         }
                         else if (itemRecord.ExcelColumnNo == TranderId) //trader

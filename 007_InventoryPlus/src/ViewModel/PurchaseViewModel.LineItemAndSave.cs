@@ -220,20 +220,20 @@ namespace InventoryPlus.ViewModel
                 var covFctr = (1 / selectedInv.fk_rate) * (Convert.ToDecimal(selectedInv.Purchase_header.conv_rate));
                 if (covFctr < 0 || covFctr > 0)
                 {
-                    stUnits GetIssueVoucher_issue = System.Linq.Enumerable.FirstOrDefault<stUnits>(ServiceFactory.Transaction.GetIssueVoucher_issue(selectedInv.item_id, selectedInv.Purchase_header.fy_id, selectedInv.Purchase_header.u_id, 1, 0));
-                    if (GetIssueVoucher_issue == null)
+                    stUnits issueUnit = System.Linq.Enumerable.FirstOrDefault<stUnits>(ServiceFactory.Transaction.GetIssueVoucher_issue(selectedInv.item_id, selectedInv.Purchase_header.fy_id, selectedInv.Purchase_header.u_id, 1, 0));
+                    if (issueUnit == null)
                     {
-                        GetIssueVoucher_issue = System.Linq.Enumerable.FirstOrDefault<stUnits>(ServiceFactory.Transaction.GetIssueVoucher_issue(selectedInv.item_id, selectedInv.Purchase_header.fy_id, selectedInv.Purchase_header.u_id, (int)selectedInv.u_id, 0));
+                        issueUnit = System.Linq.Enumerable.FirstOrDefault<stUnits>(ServiceFactory.Transaction.GetIssueVoucher_issue(selectedInv.item_id, selectedInv.Purchase_header.fy_id, selectedInv.Purchase_header.u_id, (int)selectedInv.u_id, 0));
                     }
-                    if (GetIssueVoucher_issue != null)
+                    if (issueUnit != null)
                     {
-                        selectedInv.cnv_fctr = GetIssueVoucher_issue.cnv_fctr;
+                        selectedInv.cnv_fctr = issueUnit.cnv_fctr;
                     }
 
                 }
                 if (selectedInv.qty == 0 || forceRefresh == true || selectedInv.qty == null)
                 {
-                    selectedInv.qty = (decimal?)1;
+                    selectedInv.qty = 1;
                 }
                 if (selectedInv.Is_item_loose_qty == false)
                 {
@@ -314,36 +314,35 @@ namespace InventoryPlus.ViewModel
         public bool ValidateBatchNumberItem()
         {
             logger.Info("start");
-            Purchase_invoice selectedInvColl = PurchaseInvoice.GetItemAt(SelectedIndex);
-            if (selectedInvColl != null)
+            Purchase_invoice selectedLine = PurchaseInvoice.GetItemAt(SelectedIndex);
+            if (selectedLine != null)
             {
-                var matcheditem = PurchaseInvoice.Where(x => x.brn_no == selectedInvColl.brn_no).FirstOrDefault();
+                var matcheditem = PurchaseInvoice.Where(x => x.brn_no == selectedLine.brn_no).FirstOrDefault();
                 if (matcheditem != null)
                 {
                     purchaseInvoiceViewModel.UpdatePurchase_invoice(matcheditem);
                 }
                 else
                 {
-                    long brn_no = (long)InventoryPlus.Service.ServiceFactory.Batch.Getbrn_no(selectedInvColl.brn_no);
-                    Item_group_properties itemProp = new Item_group_properties();
-                    itemProp = DataGenerator.ReferInvoiceAttributes(Library.LocalDataCollection.Instance.ItemsGroups.Where(x => x.IG_id == System.Linq.Enumerable.FirstOrDefault<decimal>(Library.LocalDataCollection.Instance.items.Where(y => y.id == selectedInvColl.item_id).Select(y => (decimal)y.IG_id))).FirstOrDefault());
+                    long brn_no = (long)InventoryPlus.Service.ServiceFactory.Batch.Getbrn_no(selectedLine.brn_no);
+                    Item_group_properties itemProp = DataGenerator.ReferInvoiceAttributes(Library.LocalDataCollection.Instance.ItemsGroups.Where(x => x.IG_id == System.Linq.Enumerable.FirstOrDefault<decimal>(Library.LocalDataCollection.Instance.items.Where(y => y.id == selectedLine.item_id).Select(y => (decimal)y.IG_id))).FirstOrDefault());
                     if (itemProp != null)
                     {
                         if (System.Linq.Enumerable.FirstOrDefault<Heads>(TranderColl.Where((Heads s) => s.h_id == SelectedPurchaseHeader.party_id))?.Is_itmwse_sls_exp == false)
                         {
-                            selectedInvColl.item_lcost = 0;
-                            selectedInvColl.item_fr = 0;
+                            selectedLine.item_lcost = 0;
+                            selectedLine.item_fr = 0;
                             if (itemProp.IP_prompt)
                             {
-                                selectedInvColl.item_lcost = 0;
-                                selectedInvColl.item_fr = 0;
+                                selectedLine.item_lcost = 0;
+                                selectedLine.item_fr = 0;
                             }
                         }
                     }
-                    selectedInvColl.lcost = (((selectedInvColl.srate / ((selectedInvColl.cnv_fctr == 0 ? 1 : selectedInvColl.cnv_fctr)))) * (selectedInvColl.fk_rate)) * ((selectedInvColl.item_lcost == null ? 0 : (decimal)selectedInvColl.item_lcost) + (selectedInvColl.item_fr == null ? 0 : (decimal)selectedInvColl.item_fr));
-                    selectedInvColl.lcost = Math.Round((decimal)selectedInvColl.lcost, (int)InventoryPlus.Library.Utility.YPrecision, MidpointRounding.AwayFromZero);
-                    selectedInvColl.marate = (decimal)Math.Round((((selectedInvColl.srate / ((selectedInvColl.cnv_fctr == 0 ? 1 : selectedInvColl.cnv_fctr))) * (selectedInvColl.fk_rate)) * Convert.ToDecimal(selectedInvColl.Purchase_header.conv_rate)).GetValueOrDefault(), 3, MidpointRounding.AwayFromZero);
-                    selectedInvColl.marate = Math.Round((decimal)selectedInvColl.marate, (int)InventoryPlus.Library.Utility.YPrecision, MidpointRounding.AwayFromZero);
+                    selectedLine.lcost = (((selectedLine.srate / ((selectedLine.cnv_fctr == 0 ? 1 : selectedLine.cnv_fctr)))) * (selectedLine.fk_rate)) * ((selectedLine.item_lcost == null ? 0 : (decimal)selectedLine.item_lcost) + (selectedLine.item_fr == null ? 0 : (decimal)selectedLine.item_fr));
+                    selectedLine.lcost = Math.Round((decimal)selectedLine.lcost, (int)InventoryPlus.Library.Utility.YPrecision, MidpointRounding.AwayFromZero);
+                    selectedLine.marate = (decimal)Math.Round((((selectedLine.srate / ((selectedLine.cnv_fctr == 0 ? 1 : selectedLine.cnv_fctr))) * (selectedLine.fk_rate)) * Convert.ToDecimal(selectedLine.Purchase_header.conv_rate)).GetValueOrDefault(), 3, MidpointRounding.AwayFromZero);
+                    selectedLine.marate = Math.Round((decimal)selectedLine.marate, (int)InventoryPlus.Library.Utility.YPrecision, MidpointRounding.AwayFromZero);
                     RefreshMasterData();
                 }
                 OnPropertyChanged("PurchaseInvoice");
@@ -377,8 +376,7 @@ namespace InventoryPlus.ViewModel
         {
             try
             {
-                var ses = ServiceFactory.Sales.Continue_session();
-                if (ses == false)
+                if (ServiceFactory.Sales.Continue_session() == false)
                 {
                     DevExpress.Xpf.Core.DXMessageBox.Show("Session expired. Please login again", "Login", MessageBoxButton.OK, MessageBoxImage.Information);
                     return;
@@ -427,8 +425,7 @@ namespace InventoryPlus.ViewModel
                         }
                         if ((SelectedPurchaseHeader.voc_type == global_var.Sales_Invoice) && (SelectedPurchaseHeader.gate_outward_no == null || SelectedPurchaseHeader.gate_outward_no == 0))
                         {
-                            var ses = ServiceFactory.Sales.Continue_session();
-                            if (ses == false)
+                            if (ServiceFactory.Sales.Continue_session() == false)
                             {
                                 DevExpress.Xpf.Core.DXMessageBox.Show("Session expired. Please login again", "Login", MessageBoxButton.OK, MessageBoxImage.Information);
                                 return;
@@ -469,18 +466,18 @@ namespace InventoryPlus.ViewModel
                     {
                         if (InventoryPlus.Library.Utility.Instance.CheckPharmaFlow())
                         {
-                            var fileName = Merge(PurchaseInvoice[0].item_id + "_" + PurchaseInvoice[0].u_id);
-                            if (fileName.status == global_var.Not_Exists)
+                            var mergeResult = Merge(PurchaseInvoice[0].item_id + "_" + PurchaseInvoice[0].u_id);
+                            if (mergeResult.status == global_var.Not_Exists)
                             {
                                 return;
                             }
-                            else if (fileName.status == global_var.success || fileName.status == global_var.pending)
+                            else if (mergeResult.status == global_var.success || mergeResult.status == global_var.pending)
                             {
                                 var storePath = PurchaseInvoice[0].item_id + "_" + PurchaseInvoice[0].u_id;
-                                string filePath = await UploadImageDocs(DefaultSettings.image_folder_path, fileName.message, storePath);
-                                if (fileName.status == global_var.success)
+                                string filePath = await UploadImageDocs(DefaultSettings.image_folder_path, mergeResult.message, storePath);
+                                if (mergeResult.status == global_var.success)
                                 {
-                                    ServiceFactory.Sales.updateImageFile(fileName.Id, filePath);
+                                    ServiceFactory.Sales.updateImageFile(mergeResult.Id, filePath);
                                 }
                                 if (SelectedPurchaseHeader.voc_type == 3)
                                 {

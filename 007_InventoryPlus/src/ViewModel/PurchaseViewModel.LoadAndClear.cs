@@ -121,17 +121,17 @@ namespace InventoryPlus.ViewModel
         {
             // The four tasks run at the same time. The item bindings are refreshed only after all
             // of them finish.
-            var Task1 = Task.Factory.StartNew(() => RepositoryServiceRouter.Instance.CheckExistsSDP(PurchaseInvoice));
-            var Task2 = Task.Factory.StartNew(() =>
+            var sdpCheck = Task.Factory.StartNew(() => RepositoryServiceRouter.Instance.CheckExistsSDP(PurchaseInvoice));
+            var stockRetrace = Task.Factory.StartNew(() =>
             {
                 DatabaseProvider.ClearDatabaseCache();
                 InventoryCalculation calInventoryObj = new InventoryCalculation();
                 calInventoryObj.TraceTransaction(1);
             });
 
-            var Task3 = Task.Factory.StartNew(() => { BuildReportLayoutAsync(); });
-            var Task4 = Task.Factory.StartNew(() => { LoadPurchaseCustomFields(); });
-            await Task.WhenAll(Task1, Task2, Task3, Task4);
+            var layoutBuild = Task.Factory.StartNew(() => { BuildReportLayoutAsync(); });
+            var customFieldsLoad = Task.Factory.StartNew(() => { LoadPurchaseCustomFields(); });
+            await Task.WhenAll(sdpCheck, stockRetrace, layoutBuild, customFieldsLoad);
 
             RefreshItemBinding();
         }
@@ -158,8 +158,7 @@ namespace InventoryPlus.ViewModel
         {
             // The new line goes into pendingInvoices, not into PurchaseInvoice, and it takes the
             // currently selected location.
-            var invoices = pendingInvoices;
-            invoices.Add(new Purchase_invoice
+            pendingInvoices.Add(new Purchase_invoice
             {
                 Division_id = 0,
                 transaction_type = PurchaseType,

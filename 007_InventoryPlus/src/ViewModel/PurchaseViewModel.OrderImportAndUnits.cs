@@ -14,11 +14,11 @@ namespace InventoryPlus.ViewModel
     public partial class PurchaseViewModel : BindableBase
     {
 
-        #region """Properties"""
+        #region Bill format
 
         Stream OpenPurchaseBillFormat()
         {
-            return Library.Utility.Instance.GetReportStream(PurchaseBill_Format); ;
+            return Library.Utility.Instance.GetReportStream(PurchaseBill_Format);
         }
 
         #endregion
@@ -76,12 +76,12 @@ namespace InventoryPlus.ViewModel
                 // becomes the item's retail price when retail pricing is on, otherwise 0.
                 foreach (var pInv in PurchaseInvoice)
                 {
-                    Items itemColl = RepositoryServiceRouter.Instance.GetItemById(pInv.Item_Id);
-                    if (itemColl != null)
+                    Items lineItem = RepositoryServiceRouter.Instance.GetItemById(pInv.Item_Id);
+                    if (lineItem != null)
                     {
                         pInv.Amount = 0;
                         if (DefaultSettings.bln_Pricing_RetailPrice)
-                            pInv.Amount = itemColl.RetailPrice ?? 0;
+                            pInv.Amount = lineItem.RetailPrice ?? 0;
                     }
 
                     CalculateItemAmount(pInv);

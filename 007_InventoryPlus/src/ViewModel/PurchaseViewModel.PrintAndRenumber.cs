@@ -52,7 +52,7 @@ namespace InventoryPlus.ViewModel
                         DxPreview dxPreview = DxPreview.GetInstance();
                         reportDocument.CreateDocument(); // Refresh the report.
                         dxPreview.PreviewControl.DocumentSource = reportDocument; // Bind the printing format with the data (datasource) => Enables the preview..
-                        dxPreview.ShowInTaskbar = (true);
+                        dxPreview.ShowInTaskbar = true;
                         dxPreview.Show();
                     }
                     else
@@ -74,12 +74,12 @@ namespace InventoryPlus.ViewModel
                             reportDocument.BeforePrint += (o, i) =>
                             {
                                 XtraReport report = o as XtraReport;
-                                DevExpress.XtraPrinting.PrintingSystemBase pb = report != null ? report.PrintingSystem : o as DevExpress.XtraPrinting.PrintingSystemBase;
+                                DevExpress.XtraPrinting.PrintingSystemBase printingSystem = report != null ? report.PrintingSystem : o as DevExpress.XtraPrinting.PrintingSystemBase;
 
                                 // The stamp is applied through the printing system of either a
                                 // report sender or a printing-system sender. Any other sender type
                                 // passes null.
-                                Utility.Instance.ApplyWatermark(pb, (int)240, PropertySettings.Instance.PurchasePrinterName);
+                                Utility.Instance.ApplyWatermark(printingSystem, 240, PropertySettings.Instance.PurchasePrinterName);
 
                             };
                             reportDocument.ShowPrintMarginsWarning = false;
@@ -127,7 +127,7 @@ namespace InventoryPlus.ViewModel
         /// marker and Sync_Status 0. The master and detail rows still holding oldPurchaseNo take
         /// the new number.
         /// </summary>
-        private async Task updateTransactionLogNoNo(string newPurchaseNo, string oldPurchaseNo, long Head_Id, string type = "Purchase")
+        private async Task ReplacePurchaseNo(string newPurchaseNo, string oldPurchaseNo, long Head_Id, string type = "Purchase")
         {
             // Update the Sync Column
             var sql = $@"

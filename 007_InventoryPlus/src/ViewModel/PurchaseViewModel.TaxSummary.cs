@@ -13,7 +13,7 @@ namespace InventoryPlus.ViewModel
     {
         private SalesMaster BuildTaxReport()
         {
-            string stwise = "", ivwise = "";
+            string longTaxText = "", shortTaxText = "";
             List<SalesTaxSummary> taxSummaries = new List<SalesTaxSummary>();
 
             SalesMaster salesMaster = new SalesMaster();
@@ -31,79 +31,79 @@ namespace InventoryPlus.ViewModel
             string totalSeparator = ResourceTable.GetString(167243);
             string totalClose = ResourceTable.GetString(167299);
 
-            // A null percent is listed as 0, but the later "== itm" filters compare the nullable
+            // A null percent is listed as 0, but the later "== rate" filters compare the nullable
             // field, and null == 0 is false. So lines with a null rate never count toward the 0
             // row or any other row.
-            var distinctIVwise = PurchaseInvoice.Select(s => s.Purchase_invoice_GST_percent ?? 0).Distinct().OrderBy(s => s).ToList();
+            var taxRates = PurchaseInvoice.Select(s => s.Purchase_invoice_GST_percent ?? 0).Distinct().OrderBy(s => s).ToList();
             var distinctSTwise = PurchaseInvoice.Select(s => s.Purchase_invoice_ST_percent ?? 0).Distinct().OrderBy(s => s).ToList();
             var distinctCESSwise = PurchaseInvoice.Select(s => s.Cess_percent ?? 0).Distinct().OrderBy(s => s).ToList();
             var distinctIGSTwise = PurchaseInvoice.Select(s => s.Purchase_invoice_igst_percent ?? 0).Distinct().OrderBy(s => s).ToList();
             var distinctAdditionalCESSwise = PurchaseInvoice.Select(s => s.Additional_Cess_percent ?? 0).Distinct().OrderBy(s => s).ToList();
 
-            distinctIVwise.AddRange(distinctSTwise);
-            distinctIVwise.AddRange(distinctCESSwise);
-            distinctIVwise.AddRange(distinctIGSTwise);
-            distinctIVwise.AddRange(distinctAdditionalCESSwise);
+            taxRates.AddRange(distinctSTwise);
+            taxRates.AddRange(distinctCESSwise);
+            taxRates.AddRange(distinctIGSTwise);
+            taxRates.AddRange(distinctAdditionalCESSwise);
             // Rates from all five tax kinds are merged into one sorted, de-duplicated list, so
             // each rate gets one summary row whatever kind uses it. For example, GST {5, 12}, IGST
             // {18} and cess {0, 12} give [0, 5, 12, 18].
-            distinctIVwise = distinctIVwise.OrderBy(s => s).Distinct().ToList();
+            taxRates = taxRates.OrderBy(s => s).Distinct().ToList();
 
             // Each kind is summed only over lines whose own percent for that kind equals this
             // rate. A line at GST 5 and IGST 0 adds GST to row 5, and its zero IGST falls into row
             // 0.
-            foreach (var itm in distinctIVwise)
+            foreach (var rate in taxRates)
             {
-                SalesTaxSummary summ = new SalesTaxSummary();
-                summ.SalesTaxSummaryRate = itm.ToString(Utility.Currency);
+                SalesTaxSummary rateSummary = new SalesTaxSummary();
+                rateSummary.SalesTaxSummaryRate = rate.ToString(Utility.Currency);
                 // The taxable value and net amount of a row come from lines matched on GST percent
                 // only, so lines taxed only by ST, IGST or cess add nothing here.
-                summ.TaxableValueAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_GST_percent == itm).Sum(s => s.Purchase_invoice_taxable_value);
-                summ.NetAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_GST_percent == itm).Sum(s => s.Purchase_invoice_total);
+                rateSummary.TaxableValueAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_GST_percent == rate).Sum(s => s.Purchase_invoice_taxable_value);
+                rateSummary.NetAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_GST_percent == rate).Sum(s => s.Purchase_invoice_total);
 
                 // The cess value is added to the taxable base only when prices are not
                 // tax-inclusive. For inclusive lines the base is the taxable value alone.
-                summ.VATTaxableAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_GST_percent == itm).Sum(s => (s.Purchase_invoice_taxable_value ?? 0) + (s.Is_Purchase_invoice_inclusive_flag ? 0 : s.Purchase_invoice_cess_value));
-                summ.VATAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_GST_percent == itm).Sum(s => s.Purchase_invoice_GST_total) ?? 0;
-                summ.ServiceTaxTaxableAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_ST_percent == itm).Sum(s => (s.Purchase_invoice_taxable_value ?? 0) + (s.Is_Purchase_invoice_inclusive_flag ? 0 : s.Purchase_invoice_cess_value));
-                summ.ServiceTaxAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_ST_percent == itm).Sum(s => s.Purchase_invoice_ST_total) ?? 0;
-                summ.IGSTTaxableAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_igst_percent == itm).Sum(s => (s.Purchase_invoice_taxable_value ?? 0) + (s.Is_Purchase_invoice_inclusive_flag ? 0 : s.Purchase_invoice_cess_value));
-                summ.IGSTAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_igst_percent == itm).Sum(s => s.Purchase_invoice_IGST_total) ?? 0;
-                summ.CessTaxableAmount = PurchaseInvoice.Where(s => s.Cess_percent == itm).Sum(s => (s.Purchase_invoice_taxable_value ?? 0) + (s.Is_Purchase_invoice_inclusive_flag ? 0 : s.Purchase_invoice_cess_value));
-                summ.CessAmount = PurchaseInvoice.Where(s => s.Cess_percent == itm).Sum(s => s.Cess_Amount) ?? 0;
-                summ.AdditionalCessAmount = PurchaseInvoice.Where(s => s.Additional_Cess_percent == itm).Sum(s => s.Additional_Cess_Amount) ?? 0;
+                rateSummary.VATTaxableAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_GST_percent == rate).Sum(s => (s.Purchase_invoice_taxable_value ?? 0) + (s.Is_Purchase_invoice_inclusive_flag ? 0 : s.Purchase_invoice_cess_value));
+                rateSummary.VATAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_GST_percent == rate).Sum(s => s.Purchase_invoice_GST_total) ?? 0;
+                rateSummary.ServiceTaxTaxableAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_ST_percent == rate).Sum(s => (s.Purchase_invoice_taxable_value ?? 0) + (s.Is_Purchase_invoice_inclusive_flag ? 0 : s.Purchase_invoice_cess_value));
+                rateSummary.ServiceTaxAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_ST_percent == rate).Sum(s => s.Purchase_invoice_ST_total) ?? 0;
+                rateSummary.IGSTTaxableAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_igst_percent == rate).Sum(s => (s.Purchase_invoice_taxable_value ?? 0) + (s.Is_Purchase_invoice_inclusive_flag ? 0 : s.Purchase_invoice_cess_value));
+                rateSummary.IGSTAmount = PurchaseInvoice.Where(s => s.Purchase_invoice_igst_percent == rate).Sum(s => s.Purchase_invoice_IGST_total) ?? 0;
+                rateSummary.CessTaxableAmount = PurchaseInvoice.Where(s => s.Cess_percent == rate).Sum(s => (s.Purchase_invoice_taxable_value ?? 0) + (s.Is_Purchase_invoice_inclusive_flag ? 0 : s.Purchase_invoice_cess_value));
+                rateSummary.CessAmount = PurchaseInvoice.Where(s => s.Cess_percent == rate).Sum(s => s.Cess_Amount) ?? 0;
+                rateSummary.AdditionalCessAmount = PurchaseInvoice.Where(s => s.Additional_Cess_percent == rate).Sum(s => s.Additional_Cess_Amount) ?? 0;
 
                 // A row is kept only if its total and its combined tax are both positive. This
                 // drops the rows created for unused kinds at a rate, such as the 0 row in the
                 // example above.
-                if (summ.TotalAmountSummary > 0)
+                if (rateSummary.TotalAmountSummary > 0)
                 {
-                    decimal vatAmount = summ.TxblVatAmountSummary ?? 0;
-                    decimal stAmount = summ.TxblServiceTaxAmountSummary ?? 0;
-                    decimal igstAmount = summ.TxblIGSTAmountSummary ?? 0;
+                    decimal vatAmount = rateSummary.TxblVatAmountSummary ?? 0;
+                    decimal stAmount = rateSummary.TxblServiceTaxAmountSummary ?? 0;
+                    decimal igstAmount = rateSummary.TxblIGSTAmountSummary ?? 0;
                     // Cess and additional cess are shown as one amount in the text, but they stay
                     // separate in the totals stored below.
-                    decimal cessAmount = (summ.TxblCessAmountSummary ?? 0) + (summ.TxblAdditionalCessAmountSummary ?? 0);
-                    var sstvbl = vatAmount + stAmount + igstAmount + cessAmount;
-                    if (sstvbl > 0)
+                    decimal cessAmount = (rateSummary.TxblCessAmountSummary ?? 0) + (rateSummary.TxblAdditionalCessAmountSummary ?? 0);
+                    var rowTax = vatAmount + stAmount + igstAmount + cessAmount;
+                    if (rowTax > 0)
                     {
-                        taxSummaries.Add(summ);
+                        taxSummaries.Add(rateSummary);
                         // The long text carries the rate, the four tax amounts and their sum. The
                         // short text has the same fields without the sum, so the two must stay in
                         // step when fields are added.
-                        stwise = string.Concat(new[]
+                        longTaxText = string.Concat(new[]
                         {
-                            stwise, rateOpen, summ.SalesTaxSummaryRate,
+                            longTaxText, rateOpen, rateSummary.SalesTaxSummaryRate,
                             separator, vatAmount.ToString(Utility.Currency),
                             separator, stAmount.ToString(Utility.Currency),
                             separator, igstAmount.ToString(Utility.Currency),
                             separator, cessAmount.ToString(Utility.Currency),
-                            separator, sstvbl.ToString(Utility.Currency),
+                            separator, rowTax.ToString(Utility.Currency),
                             rateClose
                         });
-                        ivwise = string.Concat(new[]
+                        shortTaxText = string.Concat(new[]
                         {
-                            ivwise, rateOpen, summ.SalesTaxSummaryRate,
+                            shortTaxText, rateOpen, rateSummary.SalesTaxSummaryRate,
                             separator, vatAmount.ToString(Utility.Currency),
                             separator, stAmount.ToString(Utility.Currency),
                             separator, igstAmount.ToString(Utility.Currency),
@@ -124,18 +124,18 @@ namespace InventoryPlus.ViewModel
                 decimal cessTotal = taxSummaries.Sum(s => (s.TxblCessAmountSummary ?? 0) + (s.TxblAdditionalCessAmountSummary ?? 0));
                 decimal taxTotal = vatTotal + stTotal + igstTotal + cessTotal;
 
-                stwise = string.Concat(new[]
+                longTaxText = string.Concat(new[]
                 {
-                    stwise, totalOpen, vatTotal.ToString(Utility.Currency),
+                    longTaxText, totalOpen, vatTotal.ToString(Utility.Currency),
                     totalSeparator, stTotal.ToString(Utility.Currency),
                     totalSeparator, igstTotal.ToString(Utility.Currency),
                     totalSeparator, cessTotal.ToString(Utility.Currency),
                     totalSeparator, taxTotal.ToString(Utility.Currency),
                     totalClose
                 });
-                ivwise = string.Concat(new[]
+                shortTaxText = string.Concat(new[]
                 {
-                    ivwise, totalOpen, vatTotal.ToString(Utility.Currency),
+                    shortTaxText, totalOpen, vatTotal.ToString(Utility.Currency),
                     totalSeparator, stTotal.ToString(Utility.Currency),
                     totalSeparator, igstTotal.ToString(Utility.Currency),
                     totalSeparator, cessTotal.ToString(Utility.Currency),
@@ -143,9 +143,9 @@ namespace InventoryPlus.ViewModel
                 });
             }
 
-            salesMaster.TaxSummaryText = salesMaster.TaxSummaryText + (stwise + "");
-            salesMaster.TaxSummaryPrintText = salesMaster.TaxSummaryPrintText + (stwise + ResourceTable.GetString(167311));
-            salesMaster.TaxSummaryShortText = salesMaster.TaxSummaryShortText + (ivwise + ResourceTable.GetString(167311));
+            salesMaster.TaxSummaryText = salesMaster.TaxSummaryText + (longTaxText + "");
+            salesMaster.TaxSummaryPrintText = salesMaster.TaxSummaryPrintText + (longTaxText + ResourceTable.GetString(167311));
+            salesMaster.TaxSummaryShortText = salesMaster.TaxSummaryShortText + (shortTaxText + ResourceTable.GetString(167311));
             salesMaster.SetTaxSummary(taxSummaries);
 
             // Cess and additional cess get separate totals here, unlike the combined figure in the
@@ -252,57 +252,57 @@ namespace InventoryPlus.ViewModel
 
                     // The same merged rate list is reused, so every code is checked against every
                     // rate found on the invoice.
-                    foreach (var itm in distinctIVwise)
+                    foreach (var rate in taxRates)
                     {
-                        SalesTaxSummary summ = new SalesTaxSummary();
-                        summ.SalesTaxSummaryRate = itm.ToString(Utility.Currency);
+                        SalesTaxSummary rateSummary = new SalesTaxSummary();
+                        rateSummary.SalesTaxSummaryRate = rate.ToString(Utility.Currency);
 
-                        summ.NetAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_GST_percent == itm).Sum(s => s.Purchase_invoice_total);
-                        summ.TaxableValueAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_GST_percent == itm).Sum(s => s.Purchase_invoice_taxable_value ?? 0);
+                        rateSummary.NetAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_GST_percent == rate).Sum(s => s.Purchase_invoice_total);
+                        rateSummary.TaxableValueAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_GST_percent == rate).Sum(s => s.Purchase_invoice_taxable_value ?? 0);
                         // Unlike the invoice-wide rows, the taxable bases here never include the
                         // cess value, inclusive or not.
-                        summ.VATTaxableAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_GST_percent == itm).Sum(s => s.Purchase_invoice_taxable_value ?? 0);
-                        summ.VATAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_GST_percent == itm).Sum(s => s.Purchase_invoice_GST_total) ?? 0;
-                        summ.ServiceTaxTaxableAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_ST_percent == itm).Sum(s => s.Purchase_invoice_taxable_value ?? 0);
-                        summ.ServiceTaxAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_ST_percent == itm).Sum(s => s.Purchase_invoice_ST_total) ?? 0;
-                        summ.IGSTTaxableAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_igst_percent == itm).Sum(s => s.Purchase_invoice_taxable_value ?? 0);
-                        summ.IGSTAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_igst_percent == itm).Sum(s => s.Purchase_invoice_IGST_total) ?? 0;
-                        summ.CessTaxableAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Cess_percent == itm).Sum(s => s.Purchase_invoice_taxable_value ?? 0);
-                        summ.CessAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Cess_percent == itm).Sum(s => s.Cess_Amount) ?? 0;
-                        summ.AdditionalCessAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Additional_Cess_percent == itm).Sum(s => s.Additional_Cess_Amount) ?? 0;
+                        rateSummary.VATTaxableAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_GST_percent == rate).Sum(s => s.Purchase_invoice_taxable_value ?? 0);
+                        rateSummary.VATAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_GST_percent == rate).Sum(s => s.Purchase_invoice_GST_total) ?? 0;
+                        rateSummary.ServiceTaxTaxableAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_ST_percent == rate).Sum(s => s.Purchase_invoice_taxable_value ?? 0);
+                        rateSummary.ServiceTaxAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_ST_percent == rate).Sum(s => s.Purchase_invoice_ST_total) ?? 0;
+                        rateSummary.IGSTTaxableAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_igst_percent == rate).Sum(s => s.Purchase_invoice_taxable_value ?? 0);
+                        rateSummary.IGSTAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Purchase_invoice_igst_percent == rate).Sum(s => s.Purchase_invoice_IGST_total) ?? 0;
+                        rateSummary.CessTaxableAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Cess_percent == rate).Sum(s => s.Purchase_invoice_taxable_value ?? 0);
+                        rateSummary.CessAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Cess_percent == rate).Sum(s => s.Cess_Amount) ?? 0;
+                        rateSummary.AdditionalCessAmount = PurchaseInvoice.Where(s => isHsn(s) && s.Additional_Cess_percent == rate).Sum(s => s.Additional_Cess_Amount) ?? 0;
 
-                        if (summ.TotalAmountSummary > 0)
+                        if (rateSummary.TotalAmountSummary > 0)
                         {
-                            decimal vatAmount = summ.TxblVatAmountSummary ?? 0;
-                            decimal stAmount = summ.TxblServiceTaxAmountSummary ?? 0;
-                            decimal igstAmount = summ.TxblIGSTAmountSummary ?? 0;
-                            decimal cessAmount = (summ.TxblCessAmountSummary ?? 0) + (summ.TxblAdditionalCessAmountSummary ?? 0);
-                            var sstvbl = vatAmount + stAmount + igstAmount + cessAmount;
-                            if (sstvbl > 0)
+                            decimal vatAmount = rateSummary.TxblVatAmountSummary ?? 0;
+                            decimal stAmount = rateSummary.TxblServiceTaxAmountSummary ?? 0;
+                            decimal igstAmount = rateSummary.TxblIGSTAmountSummary ?? 0;
+                            decimal cessAmount = (rateSummary.TxblCessAmountSummary ?? 0) + (rateSummary.TxblAdditionalCessAmountSummary ?? 0);
+                            var rowTax = vatAmount + stAmount + igstAmount + cessAmount;
+                            if (rowTax > 0)
                             {
                                 // When VAT and service tax are equal and positive, the row shows
                                 // the combined rate. For example, 9 and 9 are printed as 18. A
                                 // null VAT total compares as false and keeps the single rate.
-                                if (summ.TxblVatAmountSummary > 0 && summ.TxblVatAmountSummary == summ.TxblServiceTaxAmountSummary)
+                                if (rateSummary.TxblVatAmountSummary > 0 && rateSummary.TxblVatAmountSummary == rateSummary.TxblServiceTaxAmountSummary)
                                 {
-                                    summ.SalesTaxSummaryRate = (itm * 2).ToString(Utility.Currency);
+                                    rateSummary.SalesTaxSummaryRate = (rate * 2).ToString(Utility.Currency);
                                 }
 
                                 // This row lists the code, net amount, rate and total ahead of the
                                 // tax amounts, so its field order differs from the invoice-wide
                                 // rows.
-                                taxSummariesHsn.Add(summ);
+                                taxSummariesHsn.Add(rateSummary);
                                 hsnwise = string.Concat(new[]
                                 {
                                     hsnwise, rateOpen, hsn,
-                                    separator, summ.NetAmount.ToString(),
-                                    separator, summ.SalesTaxSummaryRate,
-                                    separator, summ.TotalAmountSummary.ToString(),
+                                    separator, rateSummary.NetAmount.ToString(),
+                                    separator, rateSummary.SalesTaxSummaryRate,
+                                    separator, rateSummary.TotalAmountSummary.ToString(),
                                     separator, vatAmount.ToString(Utility.Currency),
                                     separator, stAmount.ToString(Utility.Currency),
                                     separator, igstAmount.ToString(Utility.Currency),
                                     separator, cessAmount.ToString(Utility.Currency),
-                                    separator, sstvbl.ToString(Utility.Currency),
+                                    separator, rowTax.ToString(Utility.Currency),
                                     rateClose
                                 });
                             }

@@ -15,7 +15,7 @@ partial class PurchaseViewModel {
     internal string GateNO { get; set; }   // PurchaseViewModel.ExcelImport.cs:421
     internal dynamic getTaxCategory(long item_id) => default;   // PurchaseViewModel.LineItemAndSave.cs:75
     internal dynamic GETTransactionDate() => default;   // PurchaseViewModel.LineItemAndSave.cs:75
-    internal global_varGroup global_var { get; set; } = new global_varGroup();   // PurchaseViewModel.LineItemAndSave.cs:414, PurchaseViewModel.LineItemAndSave.cs:414, PurchaseViewModel.LineItemAndSave.cs:421
+    internal global_varGroup global_var { get; set; } = new global_varGroup();   // PurchaseViewModel.LineItemAndSave.cs:412, PurchaseViewModel.LineItemAndSave.cs:412, PurchaseViewModel.LineItemAndSave.cs:419
     public partial class global_varGroup {
         public int Credit_Note { get; set; }
         public int Debit_Note { get; set; }
@@ -38,7 +38,7 @@ partial class PurchaseViewModel {
     internal string LocationId { get; set; }   // PurchaseViewModel.ExcelImport.cs:404
     internal string LossOrExcessQty { get; set; }   // PurchaseViewModel.ExcelImport.cs:263
     internal string ManuDate { get; set; }   // PurchaseViewModel.ExcelImport.cs:116
-    internal dynamic Merge(string arg0) => default;   // PurchaseViewModel.LineItemAndSave.cs:472
+    internal dynamic Merge(string arg0) => default;   // PurchaseViewModel.LineItemAndSave.cs:469
     internal modelpurchaseGroup modelpurchase { get; set; } = new modelpurchaseGroup();   // PurchaseViewModel.cs:463, PurchaseViewModel.cs:463
     public partial class modelpurchaseGroup {
         public string _404(string p0) => default;
@@ -47,7 +47,7 @@ partial class PurchaseViewModel {
     internal string NetWithoutVatCost { get; set; }   // PurchaseViewModel.ExcelImport.cs:181
     internal string OfferDiscountRate { get; set; }   // PurchaseViewModel.ExcelImport.cs:302
     // raises PropertyChanged for the property (BindableBase)
-    internal void OnPropertyChanged(string arg0) => RaisePropertyChanged(arg0);   // PurchaseViewModel.LineItemAndSave.cs:349
+    internal void OnPropertyChanged(string arg0) => RaisePropertyChanged(arg0);   // PurchaseViewModel.LineItemAndSave.cs:348
     internal string PalletNo { get; set; }   // PurchaseViewModel.ExcelImport.cs:426
     internal string PaymentType { get; set; }   // PurchaseViewModel.ExcelImport.cs:436
     internal dynamic PlacesOfSupply { get; set; }   // PurchaseViewModel.ReportLayoutAndCsv.cs:75
@@ -58,16 +58,16 @@ partial class PurchaseViewModel {
         public void UpdatePurchase_invoice(Business.Data.Purchase_invoice p0) { }
     }
     internal string ReceivedQty { get; set; }   // PurchaseViewModel.ExcelImport.cs:250
-    internal void RefreshMasterData() { }   // PurchaseViewModel.LineItemAndSave.cs:347, PurchaseViewModel.LineItemAndSave.cs:370, PurchaseViewModel.LineItemAndSave.cs:520
+    internal void RefreshMasterData() { }   // PurchaseViewModel.LineItemAndSave.cs:346, PurchaseViewModel.LineItemAndSave.cs:369, PurchaseViewModel.LineItemAndSave.cs:517
     internal string TableDiscountRate { get; set; }   // PurchaseViewModel.ExcelImport.cs:276
     internal string TotalDiscountAmount { get; set; }   // PurchaseViewModel.ExcelImport.cs:354
     internal string TranderId { get; set; }   // PurchaseViewModel.ExcelImport.cs:395
     internal string TransferNo { get; set; }   // PurchaseViewModel.ExcelImport.cs:416
     internal string Transporter { get; set; }   // PurchaseViewModel.ExcelImport.cs:431
-    internal System.Threading.Tasks.Task<string> UploadImageDocs(string image_folder_path, dynamic message, string storePath) => System.Threading.Tasks.Task.FromResult<string>(default);   // PurchaseViewModel.LineItemAndSave.cs:480
+    internal System.Threading.Tasks.Task<string> UploadImageDocs(string image_folder_path, dynamic message, string storePath) => System.Threading.Tasks.Task.FromResult<string>(default);   // PurchaseViewModel.LineItemAndSave.cs:477
     internal string VAT_Rate { get; set; }   // PurchaseViewModel.ExcelImport.cs:211
     // the purchase screen's options: a save asks for an internet connection only when "Internet Connectivity" is set
-    internal System.Collections.Generic.Dictionary<string, bool> ViewDataCollection { get; set; } = new System.Collections.Generic.Dictionary<string, bool> { ["Internet Connectivity"] = false };   // PurchaseViewModel.LineItemAndSave.cs:397
+    internal System.Collections.Generic.Dictionary<string, bool> ViewDataCollection { get; set; } = new System.Collections.Generic.Dictionary<string, bool> { ["Internet Connectivity"] = false };   // PurchaseViewModel.LineItemAndSave.cs:395
     internal string WholeDiscountRate { get; set; }   // PurchaseViewModel.ExcelImport.cs:315
     internal string WithOutVatCost { get; set; }   // PurchaseViewModel.ExcelImport.cs:165
 }

@@ -27,7 +27,7 @@ partial class ServiceFactory {
         public string GetCompanyGSTByCompanyLocationId(long p0) => default;
         public string GetRetinnoByCompanyLocationId(long p0) => default;
     }
-    internal static CoreGroup Core { get; set; } = new CoreGroup();   // PurchaseViewModel.LineItemAndSave.cs:436
+    internal static CoreGroup Core { get; set; } = new CoreGroup();   // PurchaseViewModel.LineItemAndSave.cs:433
     public partial class CoreGroup {
         public dynamic GetVoucherNo(int p0, long p1, dynamic p2) => default;
     }
@@ -132,7 +132,7 @@ partial class ServiceFactory {
         // the items of those ids
         public System.Collections.Generic.List<Business.Data.Items> GetItemByIds(System.Collections.Generic.IEnumerable<long?> ids) => System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetItemByIds(System.Linq.Enumerable.Select(System.Linq.Enumerable.Where(ids, i => i.HasValue), i => i.Value)));
     }
-    internal static ItemServicesGroup ItemServices { get; set; } = new ItemServicesGroup();   // PurchaseViewModel.LineItemAndSave.cs:461
+    internal static ItemServicesGroup ItemServices { get; set; } = new ItemServicesGroup();   // PurchaseViewModel.LineItemAndSave.cs:458
     public partial class ItemServicesGroup {
         // saves the purchase, its header and lines, through the repository's PurchaseSave: a new purchase (h_id 0) takes
         // the next h_id, a stored one is written anew in place of its old rows; each line stands under the header's h_id
@@ -157,7 +157,7 @@ partial class ServiceFactory {
     public partial class QueryShopServiceGroup {
         public dynamic GetServiceScheduleAsync(dynamic p0) => default;
     }
-    internal static SalesGroup Sales { get; set; } = new SalesGroup();   // PurchaseViewModel.LineItemAndSave.cs:380, PurchaseViewModel.LineItemAndSave.cs:430, PurchaseViewModel.LineItemAndSave.cs:483
+    internal static SalesGroup Sales { get; set; } = new SalesGroup();   // PurchaseViewModel.LineItemAndSave.cs:379, PurchaseViewModel.LineItemAndSave.cs:428, PurchaseViewModel.LineItemAndSave.cs:480
     public partial class SalesGroup {
         public dynamic Continue_session() => default;
         public void updateImageFile(dynamic p0, string p1) { }

@@ -1139,7 +1139,7 @@ public partial class cyf {
 }
 // DAL   sites: 
 public partial class DAL {
-    public ProprtyProviderGroup ProprtyProvider { get; set; } = new ProprtyProviderGroup();   // PurchaseViewModel.LineItemAndSave.cs:424, PurchaseViewModel.LineItemAndSave.cs:437
+    public ProprtyProviderGroup ProprtyProvider { get; set; } = new ProprtyProviderGroup();   // PurchaseViewModel.LineItemAndSave.cs:422, PurchaseViewModel.LineItemAndSave.cs:434
     public partial class ProprtyProviderGroup {
         public InstanceGroup Instance { get; set; } = new InstanceGroup();
         public partial class InstanceGroup {
@@ -1236,9 +1236,9 @@ public static partial class DataEntryUtils {
         public int SERVICES => Item_Type.Service;
     }
 }
-// DataGenerator   sites: PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:454
+// DataGenerator   sites: PurchaseViewModel.LineItemAndSave.cs:328, PurchaseViewModel.LineItemAndSave.cs:451
 public static partial class DataGenerator {
-    public static Business.Data.Item_group_properties ReferInvoiceAttributes(dynamic arg0) => default;   // PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:454
+    public static Business.Data.Item_group_properties ReferInvoiceAttributes(dynamic arg0) => default;   // PurchaseViewModel.LineItemAndSave.cs:328, PurchaseViewModel.LineItemAndSave.cs:451
 }
 // DataLoadResults   sites: BusinessDataService.6.cs:54
 public partial class DataLoadResults {
@@ -1672,10 +1672,10 @@ public static partial class FileUtilities {
 public static partial class Filters {
     public static string GetStatus(object[] statuses, bool arg1) => default;   // AccountInfoViewModel.cs:125
 }
-// FinancialYear   sites: PurchaseViewModel.LineItemAndSave.cs:436, BalanceSheet.xaml.cs:21, BalanceSheet.xaml.cs:22
+// FinancialYear   sites: PurchaseViewModel.LineItemAndSave.cs:433, BalanceSheet.xaml.cs:21, BalanceSheet.xaml.cs:22
 public partial class FinancialYear {
     public static FinancialYear Current { get; set; } = new FinancialYear();
-    public static CurrentFinancialYearGroup CurrentFinancialYear { get; set; } = new CurrentFinancialYearGroup();   // PurchaseViewModel.LineItemAndSave.cs:436
+    public static CurrentFinancialYearGroup CurrentFinancialYear { get; set; } = new CurrentFinancialYearGroup();   // PurchaseViewModel.LineItemAndSave.cs:433
     public partial class CurrentFinancialYearGroup {
         public dynamic Id { get; set; }
     }
@@ -2180,10 +2180,10 @@ public static partial class BusinessLogics {
     }
 }
 }
-// InventoryPlus.DAL   sites: PurchaseViewModel.LineItemAndSave.cs:424, PurchaseViewModel.LineItemAndSave.cs:437
+// InventoryPlus.DAL   sites: PurchaseViewModel.LineItemAndSave.cs:422, PurchaseViewModel.LineItemAndSave.cs:434
 namespace InventoryPlus {
 public static partial class DAL {
-    public static ProprtyProviderGroup ProprtyProvider { get; set; } = new ProprtyProviderGroup();   // PurchaseViewModel.LineItemAndSave.cs:424, PurchaseViewModel.LineItemAndSave.cs:437
+    public static ProprtyProviderGroup ProprtyProvider { get; set; } = new ProprtyProviderGroup();   // PurchaseViewModel.LineItemAndSave.cs:422, PurchaseViewModel.LineItemAndSave.cs:434
     public partial class ProprtyProviderGroup {
         public InstanceGroup Instance { get; set; } = new InstanceGroup();
         public partial class InstanceGroup {
@@ -2371,11 +2371,11 @@ public static partial class Literal {
     }
 }
 }
-// InventoryPlus.Library.LocalDataCollection   sites: PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:451
+// InventoryPlus.Library.LocalDataCollection   sites: PurchaseViewModel.LineItemAndSave.cs:328, PurchaseViewModel.LineItemAndSave.cs:328, PurchaseViewModel.LineItemAndSave.cs:448
 namespace InventoryPlus.Library {
 // the company's items and item groups, as the inventory service holds them
 public static partial class LocalDataCollection {
-    public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:451
+    public static InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.LineItemAndSave.cs:328, PurchaseViewModel.LineItemAndSave.cs:328, PurchaseViewModel.LineItemAndSave.cs:448
     public partial class InstanceGroup {
         public System.Collections.Generic.List<dynamic> items => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(InventoryPlus.Service.ServiceFactory.Inventory.GetAllItems(false)));
         public System.Collections.Generic.List<dynamic> ItemsGroups => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Cast<dynamic>(InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroups(false)));
@@ -2493,10 +2493,10 @@ namespace InventoryPlus.Views.Sales {
 public partial class SalesDlg : DevExpress.Xpf.Core.ThemedWindow {
 }
 }
-// InventoryPlus.VocSeries   sites: PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421
+// InventoryPlus.VocSeries   sites: PurchaseViewModel.LineItemAndSave.cs:419, PurchaseViewModel.LineItemAndSave.cs:419, PurchaseViewModel.LineItemAndSave.cs:419
 namespace InventoryPlus {
 public static partial class VocSeries {
-    public static VocSeriesCollectionGroup VocSeriesCollection { get; set; } = new VocSeriesCollectionGroup();   // PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421
+    public static VocSeriesCollectionGroup VocSeriesCollection { get; set; } = new VocSeriesCollectionGroup();   // PurchaseViewModel.LineItemAndSave.cs:419, PurchaseViewModel.LineItemAndSave.cs:419, PurchaseViewModel.LineItemAndSave.cs:419
     public partial class VocSeriesCollectionGroup {
         public InstanceGroup Instance { get; set; } = new InstanceGroup();
         public partial class InstanceGroup {
@@ -2765,7 +2765,7 @@ public partial class LoadingWindow {
 }
 // LocalDataCollection   sites: 
 public partial class LocalDataCollection {
-    public InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:329, PurchaseViewModel.LineItemAndSave.cs:451
+    public InstanceGroup Instance { get; set; } = new InstanceGroup();   // PurchaseViewModel.LineItemAndSave.cs:328, PurchaseViewModel.LineItemAndSave.cs:328, PurchaseViewModel.LineItemAndSave.cs:448
     public partial class InstanceGroup {
         public System.Collections.Generic.List<dynamic> items { get; set; }
         public System.Collections.Generic.List<dynamic> ItemsGroups { get; set; }
@@ -4527,9 +4527,9 @@ public static partial class ViewNav {
         dlg.ShowDialog();
     }
 }
-// VocSeries   sites: PurchaseViewModel.LineItemAndSave.cs:508
+// VocSeries   sites: PurchaseViewModel.LineItemAndSave.cs:505
 public partial class VocSeries {
-    public static VocSeriesCollectionGroup VocSeriesCollection { get; set; } = new VocSeriesCollectionGroup();   // PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421, PurchaseViewModel.LineItemAndSave.cs:421
+    public static VocSeriesCollectionGroup VocSeriesCollection { get; set; } = new VocSeriesCollectionGroup();   // PurchaseViewModel.LineItemAndSave.cs:419, PurchaseViewModel.LineItemAndSave.cs:419, PurchaseViewModel.LineItemAndSave.cs:419
     public partial class VocSeriesCollectionGroup {
         public InstanceGroup Instance { get; set; } = new InstanceGroup();
         public partial class InstanceGroup {

@@ -19,19 +19,19 @@ partial class Utility {
     public dynamic BUSDOMAIN { get; set; }   // EstimationTransaction.xaml.cs:63, EstimationTransaction.xaml.cs:67
     public long CashHeadId { get; set; }   // SalesSettingsProxies.cs:20, SalesSettingsProxies.cs:85, SalesSettingsProxies.cs:108
     public static void ChangeCulture(dynamic language) { }   // frmUsers.xaml.cs:152
-    public System.Threading.Tasks.Task<bool> CheckForInternetConnection(int arg0) => System.Threading.Tasks.Task.FromResult<bool>(default);   // PurchaseViewModel.LineItemAndSave.cs:399
+    public System.Threading.Tasks.Task<bool> CheckForInternetConnection(int arg0) => System.Threading.Tasks.Task.FromResult<bool>(default);   // PurchaseViewModel.LineItemAndSave.cs:397
     public static bool CheckIfLastAccessedCompany(Business.Data.company company) => default;   // MainViewModel.cs:465
     // the open company (whose company row this is) is kept in a database opened with a password
     public static bool CheckIfPasswordProtected(Business.Data.company company) => company != null && !string.IsNullOrEmpty(InvPlusDbHelper.Instance.SqlitePassword);   // MainViewModel.cs:445
     public bool CheckMembership(int membership) => default;   // SalesViewModel.OnLoad.cs:61, SalesViewModel.OnLoad.cs:74
-    public bool CheckPharmaFlow() => default;   // PurchaseViewModel.LineItemAndSave.cs:470
+    public bool CheckPharmaFlow() => default;   // PurchaseViewModel.LineItemAndSave.cs:467
     public static void CleanupGraphicsPaintObjects(InventoryPlus.Views.Sales.BatchStock batchStock) { }   // SalesEntry.9.xaml.cs:234
     public static long CommonCast<T0>(long workOrderNo) => default;   // RepositoryService.5.cs:40, RepositoryService.5.cs:48, RepositoryService.5.cs:161
     public long CompanyId { get; set; }   // PurchaseViewModel.LoadAndClear.cs:33, PurchaseViewModel.LoadAndClear.cs:38, PurchaseViewModel.LoadAndClear.cs:104
     public dynamic CompanyID { get; set; }   // MainViewModel.StartupChecks.cs:66, MainViewModel.StartupChecks.cs:70
     public dynamic CompanyInfo { get; set; }   // SalesSettingsProxies.cs:173, SalesSettingsProxies.cs:174, SalesSettingsProxies.cs:175
     public dynamic CompareTwoStrings(string inventoryCompany, string companyName) => default;   // BackupManager.cs:469
-    public static string COMPID { get; set; }   // PurchaseViewModel.LineItemAndSave.cs:362, PurchaseViewModel.LineItemAndSave.cs:369
+    public static string COMPID { get; set; }   // PurchaseViewModel.LineItemAndSave.cs:361, PurchaseViewModel.LineItemAndSave.cs:368
     public string ConnectionString { get; set; }   // ConfigureSQLServer.xaml.cs:51
     public void ControlCustom(DevExpress.Xpf.Editors.TextEdit txtFld1, Business.Data.Custom_field_master cfield) { }   // SearchCustomer.xaml.cs:67, SearchCustomer.xaml.cs:72, SearchCustomer.xaml.cs:77
     public long ConvertToLong(object editValue) => System.Convert.ToInt64(editValue);   // MaterialInRegister.xaml.cs:80, MaterialInRegister.xaml.cs:256
@@ -211,7 +211,7 @@ partial class Utility {
     public void LogAccess(NLog.Logger logger, System.Exception ex, string arg2) => logger.Error(ex, arg2);   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
     public string LoggedInUser { get; set; }   // BrokerageViewModel.cs:181, BrokerageViewModel.cs:213, BrokerageViewModel.cs:227
     public long LoginCompany { get; set; }   // GledgerReport.xaml.cs:181, GledgerReport.xaml.cs:189, GledgerReport.xaml.cs:195
-    public static dynamic LogMessage(System.Exception ex, string arg1) => default;   // PurchaseViewModel.LineItemAndSave.cs:527
+    public static dynamic LogMessage(System.Exception ex, string arg1) => default;   // PurchaseViewModel.LineItemAndSave.cs:524
     public dynamic MachineName { get; set; }   // RepositoryService.9.cs:271, RepositoryService.9.cs:272
     public static System.Windows.MessageBoxResult MessageBoxShowWithYesNo(string arg0) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // UCItemDetailsStockOB.xaml.cs:113
     public static string MESSAGETITLE { get; set; }   // TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:261, TradersDlg.xaml.cs:302
@@ -262,6 +262,6 @@ partial class Utility {
     public static string WorkOrderLabel { get; set; }   // MainViewModel.cs:206
     public string yjb(Business.Data.Heads itmImport, dynamic currentIdentity) => default;   // TradersViewModel.cs:467
     public dynamic yjc(Business.Data.Heads selectedItem) => default;   // TradersViewModel.cs:97, TradersViewModel.cs:283, TradersViewModel.cs:334
-    public static dynamic YPrecision { get; set; }   // PurchaseViewModel.LineItemAndSave.cs:344, PurchaseViewModel.LineItemAndSave.cs:346
+    public static dynamic YPrecision { get; set; }   // PurchaseViewModel.LineItemAndSave.cs:343, PurchaseViewModel.LineItemAndSave.cs:345
 }
 }
