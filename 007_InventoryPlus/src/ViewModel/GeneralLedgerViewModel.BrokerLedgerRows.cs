@@ -20,7 +20,7 @@ namespace InventoryPlus.ViewModel
             decimal openingBalance = objBrokerage.OpeningBalance ?? 0;
             // OperationName picks how the opening balance is applied (1, 2 or 3). Any other value
             // leaves the commission rows' Balance, Debit and Period as the query returned them.
-            int firstDate = (objBrokerage.OperationName).GetValueOrDefault();
+            int openingMode = objBrokerage.OperationName.GetValueOrDefault();
 
             DbConnection db = InvPlusDbHelper.Instance.CreateDbConnection();
             // UNION, unlike UNION ALL, merges identical rows from different sources into one. Only
@@ -35,21 +35,21 @@ namespace InventoryPlus.ViewModel
                             )tbl Order by trdDate";
             // Only the date part of fromDate and toDate is passed, so any time of day the caller
             // set has no effect.
-            IEnumerable<cashbook> coll = db.Query<cashbook>(query, new { AccountCode = objBrokerage.AccountCode, FromDate = fromDate.Date, ToDate = toDate.Date });
-            foreach (cashbook objStock in coll)
+            IEnumerable<cashbook> cashbookRows = db.Query<cashbook>(query, new { AccountCode = objBrokerage.AccountCode, FromDate = fromDate.Date, ToDate = toDate.Date });
+            foreach (cashbook cashbookRow in cashbookRows)
             {
-                BrokerageReport repreportitem = new BrokerageReport();
-                repreportitem.ShortName = objBrokerage.ShortName;
-                repreportitem.AccountCode = objBrokerage.AccountCode;
-                repreportitem.BrokerName = objBrokerage.BrokerName;
+                BrokerageReport reportRow = new BrokerageReport();
+                reportRow.ShortName = objBrokerage.ShortName;
+                reportRow.AccountCode = objBrokerage.AccountCode;
+                reportRow.BrokerName = objBrokerage.BrokerName;
                 // Convert.ToString turns a null Particulars into an empty string, not null.
-                repreportitem.Particulars = Convert.ToString(objStock.Particulars);
+                reportRow.Particulars = Convert.ToString(cashbookRow.Particulars);
                 // A row with no trade date shows DateTime.MinValue.
-                repreportitem.TrdDate = objStock.trdDate.GetValueOrDefault();
-                repreportitem.Credit = objStock.creditamount;
-                repreportitem.Type = AppSettingsViewModel.Instance.CashBook;
+                reportRow.TrdDate = cashbookRow.trdDate.GetValueOrDefault();
+                reportRow.Credit = cashbookRow.creditamount;
+                reportRow.Type = AppSettingsViewModel.Instance.CashBook;
 
-                BrokerageRepoColl.Add(repreportitem);
+                BrokerageRepoColl.Add(reportRow);
             }
 
             DbConnection db1 = InvPlusDbHelper.Instance.CreateDbConnection();
@@ -67,8 +67,8 @@ namespace InventoryPlus.ViewModel
 
             // ToList materialises the rows so the changes made below stay on the same objects that
             // are filtered and added later.
-            List<BrokerageReport> coll1 = db1.Query<BrokerageReport>(query1, new { AccountId = objBrokerage.AccountId, FromDate = fromDate.Date, ToDate = toDate.Date, Type = type }).ToList();
-            foreach (BrokerageReport s in coll1)
+            List<BrokerageReport> commissionRows = db1.Query<BrokerageReport>(query1, new { AccountId = objBrokerage.AccountId, FromDate = fromDate.Date, ToDate = toDate.Date, Type = type }).ToList();
+            foreach (BrokerageReport s in commissionRows)
             {
                 s.ShortName = objBrokerage.ShortName;
                 s.AccountCode = objBrokerage.AccountCode;
@@ -80,21 +80,21 @@ namespace InventoryPlus.ViewModel
                 if ((s.Amount ?? 0) > decimal.Zero)
                 {
 
-                    if (firstDate == 2)
+                    if (openingMode == 2)
                     {
                         s.Balance = openingBalance;
                         s.Debit = openingBalance;
                         s.Period = AppSettingsViewModel.Instance.BackDate;
 
                     }
-                    if (firstDate == 1)
+                    if (openingMode == 1)
                     {
                         // The sum is rounded to the configured number of decimals.
                         s.Balance = (((s.Balance ?? 0) + 89) + openingBalance).IsRounding(AppSettingsViewModel.Instance.Decimals);
                         s.Debit = openingBalance;
                         s.Period = AppSettingsViewModel.Instance.Today;
                     }
-                    if (firstDate == 3)
+                    if (openingMode == 3)
                     {
                         // Balance is computed from the row's own Debit before that Debit is
                         // replaced with the opening balance. If Debit is null, the lifted decimal
@@ -108,38 +108,38 @@ namespace InventoryPlus.ViewModel
                 {
                     // Rows without a positive amount keep their Balance. Only Debit and Period are
                     // set.
-                    if (firstDate == 2)
+                    if (openingMode == 2)
                     {
                         s.Debit = openingBalance;
                         s.Period = AppSettingsViewModel.Instance.BackDate;
                     }
-                    if (firstDate == 1)
+                    if (openingMode == 1)
                     {
                         s.Debit = openingBalance;
                         s.Period = AppSettingsViewModel.Instance.Today;
                     }
-                    if (firstDate == 3)
+                    if (openingMode == 3)
                     {
                         s.Debit = openingBalance;
                         s.Period = AppSettingsViewModel.Instance.FromDate;
                     }
                 }
             }
-            if (coll1 != null)
+            if (commissionRows != null)
             {
-                if (coll1.Count > 0)
+                if (commissionRows.Count > 0)
                 {
                     // Only rows whose Type is exactly "Opening" are relabelled. The query's own
                     // types ("Payment ", "JV") carry a trailing space or differ.
-                    List<BrokerageReport> listDeptR = coll1.Where((s) => s.Type == "Opening").ToList();
+                    List<BrokerageReport> listDeptR = commissionRows.Where((s) => s.Type == "Opening").ToList();
                     listDeptR.ForEach(s => s.Type = AppSettingsViewModel.Instance.In);
 
-                    List<BrokerageReport> listDeptRReturn = coll1.Where((s) => s.Type == "Opening").ToList();
+                    List<BrokerageReport> listDeptRReturn = commissionRows.Where((s) => s.Type == "Opening").ToList();
                     listDeptRReturn.ForEach(s => s.Type = AppSettingsViewModel.Instance.Ex);
 
                     // Rows are added after the opening-balance adjustment, so the report shows the
                     // adjusted values.
-                    BrokerageRepoColl.AddRange(coll1);
+                    BrokerageRepoColl.AddRange(commissionRows);
                 }
             }
         }

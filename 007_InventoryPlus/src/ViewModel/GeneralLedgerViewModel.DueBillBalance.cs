@@ -23,29 +23,29 @@ namespace InventoryPlus.ViewModel
             BillWise_PaymentColl = new List<Invoice_BillWise_payment>();
             foreach (long id in objHeads)
             {
-                // When no head has this id, itm is null and is passed on to the bill query as is.
-                Heads itm = HeadsColl.Where(c => c.id == id).FirstOrDefault();
-                List<Invoice_BillWise_payment> invoice_Bil = new List<Invoice_BillWise_payment>();
+                // When no head has this id, head is null and is passed on to the bill query as is.
+                Heads head = HeadsColl.Where(c => c.id == id).FirstOrDefault();
+                List<Invoice_BillWise_payment> headBills = new List<Invoice_BillWise_payment>();
 
                 if (IsSales == true)
                 {
-                    invoice_Bil = Invoice_BillWise_payment.GetAllDueBillBalance(BranchSqlHelper.Instance, itm, TranType, additionalWhareClause).ToList();
+                    headBills = Invoice_BillWise_payment.GetAllDueBillBalance(BranchSqlHelper.Instance, head, TranType, additionalWhareClause).ToList();
                 }
                 else
                 {
-                    invoice_Bil = Invoice_BillWise_payment.getAllDueBillBalance(BranchSqlHelper.Instance, itm, TranType, additionalWhareClause).ToList();
+                    headBills = Invoice_BillWise_payment.getAllDueBillBalance(BranchSqlHelper.Instance, head, TranType, additionalWhareClause).ToList();
                 }
 
-                if (invoice_Bil.Count > 0)
+                if (headBills.Count > 0)
                 {
                     // A head's bills are added only when at least one of them is an opening bill.
                     // "On Account" rows are then left out of the result, but they still get ledger
                     // lines in the loop below.
-                    if (invoice_Bil.Where(c => c.Tran_Type == "Opening bill").Count() > 0)
+                    if (headBills.Where(c => c.Tran_Type == "Opening bill").Count() > 0)
                     {
-                        BillWise_PaymentColl.AddRange(invoice_Bil.Where(c => c.Tran_Type != "On Account").ToList());
+                        BillWise_PaymentColl.AddRange(headBills.Where(c => c.Tran_Type != "On Account").ToList());
 
-                        foreach (var item in invoice_Bil)
+                        foreach (var item in headBills)
                         {
                             #region GetTranBillWiseWithDetails
                             // Ledger lines are matched on company, the bill's iRefId and Pid. Rows

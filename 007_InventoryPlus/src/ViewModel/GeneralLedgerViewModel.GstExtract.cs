@@ -122,16 +122,16 @@ namespace InventoryPlus.ViewModel
                         clsGSTExtract transaction = (clsGSTExtract)rsltEnr.Current;
                         // This makes one lookup per linked row, so the same customer is fetched
                         // again for each of its transactions.
-                        Customer_Master sub = ServiceFactory.BusinessData.GetCustomerMasterById((long)transaction.supplier_id);
+                        Customer_Master customer = ServiceFactory.BusinessData.GetCustomerMasterById((long)transaction.supplier_id);
                         // If no customer is found, the row is kept and just isn't enriched.
-                        if (sub != null)
+                        if (customer != null)
                         {
                             // An empty or null registration number leaves gst_reg_no as it was
                             // from the query mapping. The other two fields are copied even when
                             // they are null.
-                            if (sub.Register_No != null && sub.Register_No != "") transaction.gst_reg_no = sub.Register_No;
-                            transaction.Accessable_Value = sub.Accessable_Value;
-                            transaction.operating_location = sub.operating_location;
+                            if (customer.Register_No != null && customer.Register_No != "") transaction.gst_reg_no = customer.Register_No;
+                            transaction.Accessable_Value = customer.Accessable_Value;
+                            transaction.operating_location = customer.operating_location;
                         }
                     }
                     // The unfiltered list is returned, so unlinked rows are part of the extract
@@ -186,12 +186,12 @@ namespace InventoryPlus.ViewModel
                     while (rsltEnr.MoveNext())
                     {
                         clsGSTExtract transaction = (clsGSTExtract)rsltEnr.Current;
-                        Customer_Master sub = ServiceFactory.BusinessData.GetCustomerMasterById((long)transaction.supplier_id);
-                        if (sub != null)
+                        Customer_Master customer = ServiceFactory.BusinessData.GetCustomerMasterById((long)transaction.supplier_id);
+                        if (customer != null)
                         {
-                            if (sub.Register_No != null && sub.Register_No != "") transaction.gst_reg_no = sub.Register_No;
-                            transaction.Accessable_Value = sub.Accessable_Value;
-                            transaction.operating_location = sub.operating_location;
+                            if (customer.Register_No != null && customer.Register_No != "") transaction.gst_reg_no = customer.Register_No;
+                            transaction.Accessable_Value = customer.Accessable_Value;
+                            transaction.operating_location = customer.operating_location;
                         }
                     }
                     // Returns every row, whether or not it was enriched.

@@ -78,7 +78,7 @@ namespace InventoryPlus.ViewModel
                 {
                     foreach (var s in BrokerColl)
                     {
-                        BrokerageReport VarBrokerrageRep = new BrokerageReport();
+                        BrokerageReport brokerReport = new BrokerageReport();
                         decimal BrokerageReceivable = 0m;
                         int BillType = 0;
 
@@ -94,8 +94,8 @@ namespace InventoryPlus.ViewModel
                             BrokerageReceivable = s.Rate ?? 0;
                             BillType = s?.BillType ?? 0;
                         }
-                        VarBrokerrageRep.BrokerName = null;
-                        VarBrokerrageRep.TenantId = VarSession.User.ActiveTenantId;
+                        brokerReport.BrokerName = null;
+                        brokerReport.TenantId = VarSession.User.ActiveTenantId;
 
                         // Bill type 0 sums agent ledger amounts from the rebuilt brokerage view.
                         // Bill type 1 sums final invoice amounts through the branch's default
@@ -119,12 +119,12 @@ namespace InventoryPlus.ViewModel
                                     FROM    UniqueColumns
 
                             );
-                            DECLARE @NewQryt1 nvarchar(max) = 'DROP VIEW [w_{VarBrokerrageRep.TenantId}].[w_SaleBrokerage] '
+                            DECLARE @NewQryt1 nvarchar(max) = 'DROP VIEW [w_{brokerReport.TenantId}].[w_SaleBrokerage] '
                             Declare @NewQry1 nvarchar(max)
                             Declare @Addqry nvarchar(max)
                             Select @Addqry = 'CATransactionId,CATransactionIds,CBTransactionId,CBTransactionIds,
                                     CCTransactionId,CCTransactionIds,CDTransactionId,CDTransactionIds';
-                            Set @NewQry1 = 'CREATE  VIEW  [w_{VarBrokerrageRep.TenantId}].[w_SaleBrokerage] AS SELECT ' +@Addqry+','+@NewQuery1+' FROM [w_{VarBrokerrageRep.TenantId}].[InvView]'
+                            Set @NewQry1 = 'CREATE  VIEW  [w_{brokerReport.TenantId}].[w_SaleBrokerage] AS SELECT ' +@Addqry+','+@NewQuery1+' FROM [w_{brokerReport.TenantId}].[InvView]'
                             IF EXISTS(select top 1 * from sys.objects where name = 'w_SaleBrokerage')
                             BEGIN
                                 EXEC(@NewQryt1)
@@ -154,40 +154,40 @@ namespace InventoryPlus.ViewModel
                             // and becomes 0 here.
                             decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
                             
-                            VarBrokerrageRep.TotalCharges = Amount1 ;
+                            brokerReport.TotalCharges = Amount1 ;
                             // The rate is stored on the report as it was used in the commission
                             // below, before any Purchase adjustment.
-                            VarBrokerrageRep.TaxRate = BrokerageReceivable;
+                            brokerReport.TaxRate = BrokerageReceivable;
                             }
                         if (BillType == 1)
                         {
-                            string SqlQuery1 = $@"Select Sum(InvoiceFinalAmount)    From [w_{VarBrokerrageRep.TenantId}].[wInvoiceSummary] As InvoiceSummary 
-                                    INNER JOIN  [w_{VarBrokerrageRep.TenantId}].[xGeneratorSummary_Data] As GENERATORSUMMARY ON InvoiceSummary.InvoiceId = GENERATORSUMMARY.InvoiceId 
-                                    INNER JOIN [w_{VarBrokerrageRep.TenantId}].[xBranch_Data] As Branch ON GENERATORSUMMARY.OrgId = Branch.BranchId 
-                                    INNER JOIN [w_{VarBrokerrageRep.TenantId}].[xGeneratorMaster_Data] As GM ON GENERATORSUMMARY.GeneratorId = GM.GeneratorId  
-                                    Inner Join [w_{VarBrokerrageRep.TenantId}].xAccountHead_Data As Acch ON Acch.TenantId= @TenantId And Acch.AccountHeadId = Branch.AccountHeadId 
-                                    Inner Join [w_{VarBrokerrageRep.TenantId}].xAccountLedger_Data As AcLedger ON AcLedger.AccountLedgerId = Acch.DefaultAccountLedgerId 
+                            string SqlQuery1 = $@"Select Sum(InvoiceFinalAmount)    From [w_{brokerReport.TenantId}].[wInvoiceSummary] As InvoiceSummary 
+                                    INNER JOIN  [w_{brokerReport.TenantId}].[xGeneratorSummary_Data] As GENERATORSUMMARY ON InvoiceSummary.InvoiceId = GENERATORSUMMARY.InvoiceId 
+                                    INNER JOIN [w_{brokerReport.TenantId}].[xBranch_Data] As Branch ON GENERATORSUMMARY.OrgId = Branch.BranchId 
+                                    INNER JOIN [w_{brokerReport.TenantId}].[xGeneratorMaster_Data] As GM ON GENERATORSUMMARY.GeneratorId = GM.GeneratorId  
+                                    Inner Join [w_{brokerReport.TenantId}].xAccountHead_Data As Acch ON Acch.TenantId= @TenantId And Acch.AccountHeadId = Branch.AccountHeadId 
+                                    Inner Join [w_{brokerReport.TenantId}].xAccountLedger_Data As AcLedger ON AcLedger.AccountLedgerId = Acch.DefaultAccountLedgerId 
                                     Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  = @AccountLedgerId 
                                     and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate ";
 
                             var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
                             // TenantId is bound both into the schema names and as a parameter,
                             // because the account head join also filters on it.
-                            decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = VarBrokerrageRep.TenantId }).FirstOrDefault() ?? 0m;
+                            decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
 
-                            VarBrokerrageRep.TotalCharges = Amount1;
-                            VarBrokerrageRep.TaxRate = BrokerageReceivable;
+                            brokerReport.TotalCharges = Amount1;
+                            brokerReport.TaxRate = BrokerageReceivable;
                         }
 
                         // A zero or empty total skips the commission step. TaxAmount then stays
                         // null until the defaults at the end set it to zero.
-                        if ((VarBrokerrageRep.TotalCharges ?? 0) != 0)
+                        if ((brokerReport.TotalCharges ?? 0) != 0)
                         {
-                            decimal? Amount = VarBrokerrageRep.TotalCharges;
+                            decimal? Amount = brokerReport.TotalCharges;
                             if ((Amount ?? 0) != 0)
-                                VarBrokerrageRep.TaxAmount = ((Amount ?? 0) * BrokerageReceivable) / Global.RoundTo;
+                                brokerReport.TaxAmount = ((Amount ?? 0) * BrokerageReceivable) / Global.RoundTo;
                             else
-                                VarBrokerrageRep.TaxAmount = Amount ?? 0 / Global.RoundTo;
+                                brokerReport.TaxAmount = Amount ?? 0 / Global.RoundTo;
 
                             if (type == "Purchase")
                             {
@@ -195,32 +195,32 @@ namespace InventoryPlus.ViewModel
                                 // added to the base, and RoundTo times 12 is added before
                                 // dividing. For example, (5000 + 180) * 2 + 100 * 12 = 11560, and
                                 // 11560 / 100 = 115.6. The reported rate rises by 12 to match.
-                                VarBrokerrageRep.TaxAmount = (((Amount ?? 0) + 180) * BrokerageReceivable + Global.RoundTo * 12) / Global.RoundTo;
-                                VarBrokerrageRep.TaxRate += 12;
+                                brokerReport.TaxAmount = (((Amount ?? 0) + 180) * BrokerageReceivable + Global.RoundTo * 12) / Global.RoundTo;
+                                brokerReport.TaxRate += 12;
                             }
                             // Everything other than "Sales", including "Purchase", gets 180 added
                             // to the total. This happens after the commission is computed, so the
                             // commission used the unadjusted total.
                             if (type != "Sales")
                             {
-                                VarBrokerrageRep.TotalCharges += 180;
+                                brokerReport.TotalCharges += 180;
                             }
 
                         }
 
                         // The grid always receives numbers, never nulls, including for brokers
                         // with no matching bill type.
-                        VarBrokerrageRep.TotalCharges ??= 0;
-                        VarBrokerrageRep.TaxAmount ??= 0; 
+                        brokerReport.TotalCharges ??= 0;
+                        brokerReport.TaxAmount ??= 0; 
 
-                        BrokerageRepoColl.Add(VarBrokerrageRep);
+                        BrokerageRepoColl.Add(brokerReport);
                     }
                 }
                 else
                 {
                     foreach (var s in BrokerColl)
                     {
-                        BrokerageReport VarBrokerrageRep = new BrokerageReport();
+                        BrokerageReport brokerReport = new BrokerageReport();
                         // This loop runs with All set, and differs from the one above. The view
                         // query sums Amount where VoucherType is not 'Sale', and the Purchase
                         // adjustments are handled separately below.
@@ -237,8 +237,8 @@ namespace InventoryPlus.ViewModel
                             BrokerageReceivable = s.Rate ?? 0;
                             BillType = s?.BillType ?? 0;
                         }
-                        VarBrokerrageRep.BrokerName = null;
-                        VarBrokerrageRep.TenantId = VarSession.User.ActiveTenantId;
+                        brokerReport.BrokerName = null;
+                        brokerReport.TenantId = VarSession.User.ActiveTenantId;
 
                         if (BillType == 0)
                         {
@@ -254,12 +254,12 @@ namespace InventoryPlus.ViewModel
                                 FROM    UniqueColumns
 
                         );
-                        DECLARE @NewQryt1 nvarchar(max) = 'DROP VIEW [w_{VarBrokerrageRep.TenantId}].[w_SaleBrokerage] '
+                        DECLARE @NewQryt1 nvarchar(max) = 'DROP VIEW [w_{brokerReport.TenantId}].[w_SaleBrokerage] '
                         Declare @NewQry1 nvarchar(max)
                         Declare @Addqry nvarchar(max)
                         Select @Addqry = 'CATransactionId,CATransactionIds,CBTransactionId,CBTransactionIds,
                                 CCTransactionId,CCTransactionIds,CDTransactionId,CDTransactionIds';
-                        Set @NewQry1 = 'CREATE  VIEW  [w_{VarBrokerrageRep.TenantId}].[w_SaleBrokerage] AS SELECT ' +@Addqry+','+@NewQuery1+' FROM [w_{VarBrokerrageRep.TenantId}].[InvView]'
+                        Set @NewQry1 = 'CREATE  VIEW  [w_{brokerReport.TenantId}].[w_SaleBrokerage] AS SELECT ' +@Addqry+','+@NewQuery1+' FROM [w_{brokerReport.TenantId}].[InvView]'
                         IF EXISTS(select top 1 * from sys.objects where name = 'w_SaleBrokerage')
                         BEGIN
                             EXEC(@NewQryt1)
@@ -288,50 +288,50 @@ namespace InventoryPlus.ViewModel
                             // Both extra amounts are always zero here, so the total equals the
                             // queried sum.
                             Amount2 = Amount3 = 0m;
-                            VarBrokerrageRep.TotalCharges = Amount1 + Amount2 + Amount3;
-                            VarBrokerrageRep.TaxRate = BrokerageReceivable;
+                            brokerReport.TotalCharges = Amount1 + Amount2 + Amount3;
+                            brokerReport.TaxRate = BrokerageReceivable;
                         }
                         if (BillType == 1)
                         {
-                            string SqlQuery1 = $@"Select Sum(InvoiceFinalAmount)    From [w_{VarBrokerrageRep.TenantId}].[wInvoiceSummary] As InvoiceSummary 
-                                    INNER JOIN  [w_{VarBrokerrageRep.TenantId}].[xGeneratorSummary_Data] As GENERATORSUMMARY ON InvoiceSummary.InvoiceId = GENERATORSUMMARY.InvoiceId 
-                                    INNER JOIN [w_{VarBrokerrageRep.TenantId}].[xBranch_Data] As Branch ON GENERATORSUMMARY.OrgId = Branch.BranchId 
-                                    INNER JOIN [w_{VarBrokerrageRep.TenantId}].[xGeneratorMaster_Data] As GM ON GENERATORSUMMARY.GeneratorId = GM.GeneratorId  
-                                    Inner Join [w_{VarBrokerrageRep.TenantId}].xAccountHead_Data As Acch ON Acch.TenantId= @TenantId And Acch.AccountHeadId = Branch.AccountHeadId 
-                                    Inner Join [w_{VarBrokerrageRep.TenantId}].xAccountLedger_Data As AcLedger ON AcLedger.AccountLedgerId = Acch.DefaultAccountLedgerId 
+                            string SqlQuery1 = $@"Select Sum(InvoiceFinalAmount)    From [w_{brokerReport.TenantId}].[wInvoiceSummary] As InvoiceSummary 
+                                    INNER JOIN  [w_{brokerReport.TenantId}].[xGeneratorSummary_Data] As GENERATORSUMMARY ON InvoiceSummary.InvoiceId = GENERATORSUMMARY.InvoiceId 
+                                    INNER JOIN [w_{brokerReport.TenantId}].[xBranch_Data] As Branch ON GENERATORSUMMARY.OrgId = Branch.BranchId 
+                                    INNER JOIN [w_{brokerReport.TenantId}].[xGeneratorMaster_Data] As GM ON GENERATORSUMMARY.GeneratorId = GM.GeneratorId  
+                                    Inner Join [w_{brokerReport.TenantId}].xAccountHead_Data As Acch ON Acch.TenantId= @TenantId And Acch.AccountHeadId = Branch.AccountHeadId 
+                                    Inner Join [w_{brokerReport.TenantId}].xAccountLedger_Data As AcLedger ON AcLedger.AccountLedgerId = Acch.DefaultAccountLedgerId 
                                     Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  = @AccountLedgerId 
                                     and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate ";
 
                             var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
-                            decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = VarBrokerrageRep.TenantId }).FirstOrDefault() ?? 0m;
+                            decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
                             decimal Amount2, Amount3;
                             Amount2 = Amount3 = 0m;
 
-                            VarBrokerrageRep.TotalCharges = Amount1 + Amount2 + Amount3;
-                            VarBrokerrageRep.TaxRate = BrokerageReceivable;
+                            brokerReport.TotalCharges = Amount1 + Amount2 + Amount3;
+                            brokerReport.TaxRate = BrokerageReceivable;
                         }
 
                         // Unlike the first loop, there is no 180 surcharge and no Purchase
                         // recomputation of the commission in this branch.
-                        if ((VarBrokerrageRep.TotalCharges ?? 0) != 0)
+                        if ((brokerReport.TotalCharges ?? 0) != 0)
                         {
-                            decimal? Amount = VarBrokerrageRep.TotalCharges;
+                            decimal? Amount = brokerReport.TotalCharges;
                             if ((Amount ?? 0) != 0)
-                                VarBrokerrageRep.TaxAmount = ((Amount ?? 0) * BrokerageReceivable) / Global.RoundTo;
+                                brokerReport.TaxAmount = ((Amount ?? 0) * BrokerageReceivable) / Global.RoundTo;
                             else
-                                VarBrokerrageRep.TaxAmount = Amount ?? 0 / Global.RoundTo;
+                                brokerReport.TaxAmount = Amount ?? 0 / Global.RoundTo;
                         }
                         // This sits outside the non-zero check, so Purchase adds 12 to the rate
                         // even when the total is zero or no query ran. A null rate stays null
                         // after the addition.
                         if (type == "Purchase")
                         {
-                            VarBrokerrageRep.TaxRate += 12;
+                            brokerReport.TaxRate += 12;
                         }
 
-                        VarBrokerrageRep.TotalCharges ??= 0;
-                        VarBrokerrageRep.TaxAmount ??= 0;
-                        BrokerageRepoColl.Add(VarBrokerrageRep);
+                        brokerReport.TotalCharges ??= 0;
+                        brokerReport.TaxAmount ??= 0;
+                        BrokerageRepoColl.Add(brokerReport);
                     }
                 }
 
@@ -342,7 +342,7 @@ namespace InventoryPlus.ViewModel
                 {
                     foreach (var s in BrokerColl)
                     {
-                        BrokerageReport VarBrokerrageRep = new BrokerageReport();
+                        BrokerageReport brokerReport = new BrokerageReport();
                         decimal BrokerageReceivable = 0m;
                         // In the summary loops, 'rate' holds the bill type, not a percentage. The
                         // percentage is in BrokerageReceivable.
@@ -354,8 +354,8 @@ namespace InventoryPlus.ViewModel
                             BrokerageReceivable = s.Rate ?? 0;
                             rate = s?.BillType ?? 0;
                         }
-                        VarBrokerrageRep.TenantId = VarSession.User.ActiveTenantId;
-                        VarBrokerrageRep.BrokerName = null;
+                        brokerReport.TenantId = VarSession.User.ActiveTenantId;
+                        brokerReport.BrokerName = null;
                         if (rate == 0)
                         {
                             // The summary query matches BranchType to the type exactly, without
@@ -373,12 +373,12 @@ namespace InventoryPlus.ViewModel
                                     FROM    UniqueColumns
 
                             );
-                            DECLARE @NewQryt1 nvarchar(max) = 'DROP VIEW [w_{VarBrokerrageRep.TenantId}].[w_SaleBrokerage] '
+                            DECLARE @NewQryt1 nvarchar(max) = 'DROP VIEW [w_{brokerReport.TenantId}].[w_SaleBrokerage] '
                             Declare @NewQry1 nvarchar(max)
                             Declare @Addqry nvarchar(max)
                             Select @Addqry = 'CATransactionId,CATransactionIds,CBTransactionId,CBTransactionIds,
                                     CCTransactionId,CCTransactionIds,CDTransactionId,CDTransactionIds';
-                            Set @NewQry1 = 'CREATE  VIEW  [w_{VarBrokerrageRep.TenantId}].[w_SaleBrokerage] AS SELECT ' +@Addqry+','+@NewQuery1+' FROM [w_{VarBrokerrageRep.TenantId}].[InvView]'
+                            Set @NewQry1 = 'CREATE  VIEW  [w_{brokerReport.TenantId}].[w_SaleBrokerage] AS SELECT ' +@Addqry+','+@NewQuery1+' FROM [w_{brokerReport.TenantId}].[InvView]'
                             IF EXISTS(select top 1 * from sys.objects where name = 'w_SaleBrokerage')
                             BEGIN
                                 EXEC(@NewQryt1)
@@ -397,50 +397,50 @@ namespace InventoryPlus.ViewModel
                             var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
                             // A sum of no rows is stored as 0, not null, so the non-zero check
                             // below decides whether a commission is computed.
-                            VarBrokerrageRep.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
-                            VarBrokerrageRep.TaxRate = BrokerageReceivable;
+                            brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
+                            brokerReport.TaxRate = BrokerageReceivable;
                         }
 
                         if (rate == 1)
                         {
-                            string SqlQuery1 = $@"Select Sum(InvoiceFinalAmount)    From [w_{VarBrokerrageRep.TenantId}].[wInvoiceSummary] As InvoiceSummary 
-                                INNER JOIN  [w_{VarBrokerrageRep.TenantId}].[xGeneratorSummary_Data] As GENERATORSUMMARY ON InvoiceSummary.InvoiceId = GENERATORSUMMARY.InvoiceId 
-                                INNER JOIN [w_{VarBrokerrageRep.TenantId}].[xBranch_Data] As Branch ON GENERATORSUMMARY.OrgId = Branch.BranchId 
-                                INNER JOIN [w_{VarBrokerrageRep.TenantId}].[xGeneratorMaster_Data] As GM ON GENERATORSUMMARY.GeneratorId = GM.GeneratorId  
-                                Inner Join [w_{VarBrokerrageRep.TenantId}].xAccountHead_Data As Acch ON Acch.TenantId= @TenantId And Acch.AccountHeadId = Branch.AccountHeadId 
-                                Inner Join [w_{VarBrokerrageRep.TenantId}].xAccountLedger_Data As AcLedger ON AcLedger.AccountLedgerId = Acch.DefaultAccountLedgerId 
+                            string SqlQuery1 = $@"Select Sum(InvoiceFinalAmount)    From [w_{brokerReport.TenantId}].[wInvoiceSummary] As InvoiceSummary 
+                                INNER JOIN  [w_{brokerReport.TenantId}].[xGeneratorSummary_Data] As GENERATORSUMMARY ON InvoiceSummary.InvoiceId = GENERATORSUMMARY.InvoiceId 
+                                INNER JOIN [w_{brokerReport.TenantId}].[xBranch_Data] As Branch ON GENERATORSUMMARY.OrgId = Branch.BranchId 
+                                INNER JOIN [w_{brokerReport.TenantId}].[xGeneratorMaster_Data] As GM ON GENERATORSUMMARY.GeneratorId = GM.GeneratorId  
+                                Inner Join [w_{brokerReport.TenantId}].xAccountHead_Data As Acch ON Acch.TenantId= @TenantId And Acch.AccountHeadId = Branch.AccountHeadId 
+                                Inner Join [w_{brokerReport.TenantId}].xAccountLedger_Data As AcLedger ON AcLedger.AccountLedgerId = Acch.DefaultAccountLedgerId 
                                 Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  = @AccountLedgerId 
                                 and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate";
                             var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
-                            VarBrokerrageRep.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = VarBrokerrageRep.TenantId }).FirstOrDefault() ?? 0m;
-                            VarBrokerrageRep.TaxRate = BrokerageReceivable;
+                            brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
+                            brokerReport.TaxRate = BrokerageReceivable;
                         }
 
                         // This uses the same commission, Purchase recomputation and 180 surcharge
                         // as the detailed non-All loop. For example, 5000 at rate 2 with RoundTo
                         // 100 gives 100, or 115.6 for Purchase.
-                        if ((VarBrokerrageRep.TotalCharges ?? 0) != 0)
+                        if ((brokerReport.TotalCharges ?? 0) != 0)
                         {
-                            decimal? Amount = VarBrokerrageRep.TotalCharges;
+                            decimal? Amount = brokerReport.TotalCharges;
                             if ((Amount ?? 0) != 0)
-                                VarBrokerrageRep.TaxAmount = ((Amount ?? 0) * BrokerageReceivable) / Global.RoundTo;
+                                brokerReport.TaxAmount = ((Amount ?? 0) * BrokerageReceivable) / Global.RoundTo;
                             else
-                                VarBrokerrageRep.TaxAmount = Amount ?? 0 / Global.RoundTo;
+                                brokerReport.TaxAmount = Amount ?? 0 / Global.RoundTo;
 
                             if (type == "Purchase")
                             {
-                                VarBrokerrageRep.TaxAmount = (((Amount ?? 0) + 180) * BrokerageReceivable + Global.RoundTo * 12) / Global.RoundTo;
-                                VarBrokerrageRep.TaxRate += 12;
+                                brokerReport.TaxAmount = (((Amount ?? 0) + 180) * BrokerageReceivable + Global.RoundTo * 12) / Global.RoundTo;
+                                brokerReport.TaxRate += 12;
                             }
                             if (type != "Sales")
                             {
-                                VarBrokerrageRep.TotalCharges += 180;
+                                brokerReport.TotalCharges += 180;
                             }
                         }
 
-                        VarBrokerrageRep.TotalCharges ??= 0;
-                        VarBrokerrageRep.TaxAmount ??= 0;
-                        BrokerageRepoColl.Add(VarBrokerrageRep);
+                        brokerReport.TotalCharges ??= 0;
+                        brokerReport.TaxAmount ??= 0;
+                        BrokerageRepoColl.Add(brokerReport);
                     }
                 }
                 else
@@ -449,7 +449,7 @@ namespace InventoryPlus.ViewModel
                     // 'Sale' vouchers, like the detailed All loop.
                     foreach (var s in BrokerColl)
                     {
-                        BrokerageReport VarBrokerrageRep = new BrokerageReport();
+                        BrokerageReport brokerReport = new BrokerageReport();
                         decimal BrokerageReceivable = 0m;
                         int rate = 0;
 
@@ -460,8 +460,8 @@ namespace InventoryPlus.ViewModel
                             BrokerageReceivable = s.Rate ?? 0;
                             rate = s?.BillType ?? 0;
                         }
-                        VarBrokerrageRep.TenantId = VarSession.User.ActiveTenantId;
-                        VarBrokerrageRep.BrokerName = null;
+                        brokerReport.TenantId = VarSession.User.ActiveTenantId;
+                        brokerReport.BrokerName = null;
 
                         if (rate == 0)
                         {
@@ -477,12 +477,12 @@ namespace InventoryPlus.ViewModel
                                 FROM    UniqueColumns
 
                         );
-                        DECLARE @NewQryt1 nvarchar(max) = 'DROP VIEW [w_{VarBrokerrageRep.TenantId}].[w_SaleBrokerage] '
+                        DECLARE @NewQryt1 nvarchar(max) = 'DROP VIEW [w_{brokerReport.TenantId}].[w_SaleBrokerage] '
                         Declare @NewQry1 nvarchar(max)
                         Declare @Addqry nvarchar(max)
                         Select @Addqry = 'CATransactionId,CATransactionIds,CBTransactionId,CBTransactionIds,
                                 CCTransactionId,CCTransactionIds,CDTransactionId,CDTransactionIds';
-                        Set @NewQry1 = 'CREATE  VIEW  [w_{VarBrokerrageRep.TenantId}].[w_SaleBrokerage] AS SELECT ' +@Addqry+','+@NewQuery1+' FROM [w_{VarBrokerrageRep.TenantId}].[InvView]'
+                        Set @NewQry1 = 'CREATE  VIEW  [w_{brokerReport.TenantId}].[w_SaleBrokerage] AS SELECT ' +@Addqry+','+@NewQuery1+' FROM [w_{brokerReport.TenantId}].[InvView]'
                         IF EXISTS(select top 1 * from sys.objects where name = 'w_SaleBrokerage')
                         BEGIN
                             EXEC(@NewQryt1)
@@ -502,44 +502,44 @@ namespace InventoryPlus.ViewModel
                             and CAST(w.Date as date) >= @FromDate
                             and CAST(w.Date as date) <= @ToDate AND IfImpactAccount=1";
                             var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
-                            VarBrokerrageRep.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
-                            VarBrokerrageRep.TaxRate = BrokerageReceivable;
+                            brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
+                            brokerReport.TaxRate = BrokerageReceivable;
                         }
                         if (rate == 1)
                         {
-                            string SqlQuery1 = $@"Select Sum(InvoiceFinalAmount)    From [w_{VarBrokerrageRep.TenantId}].[wInvoiceSummary] As InvoiceSummary 
-                                INNER JOIN  [w_{VarBrokerrageRep.TenantId}].[xGeneratorSummary_Data] As GENERATORSUMMARY ON InvoiceSummary.InvoiceId = GENERATORSUMMARY.InvoiceId 
-                                INNER JOIN [w_{VarBrokerrageRep.TenantId}].[xBranch_Data] As Branch ON GENERATORSUMMARY.OrgId = Branch.BranchId 
-                                INNER JOIN [w_{VarBrokerrageRep.TenantId}].[xGeneratorMaster_Data] As GM ON GENERATORSUMMARY.GeneratorId = GM.GeneratorId  
-                                Inner Join [w_{VarBrokerrageRep.TenantId}].xAccountHead_Data As Acch ON Acch.TenantId= @TenantId And Acch.AccountHeadId = Branch.AccountHeadId 
-                                Inner Join [w_{VarBrokerrageRep.TenantId}].xAccountLedger_Data As AcLedger ON AcLedger.AccountLedgerId = Acch.DefaultAccountLedgerId 
+                            string SqlQuery1 = $@"Select Sum(InvoiceFinalAmount)    From [w_{brokerReport.TenantId}].[wInvoiceSummary] As InvoiceSummary 
+                                INNER JOIN  [w_{brokerReport.TenantId}].[xGeneratorSummary_Data] As GENERATORSUMMARY ON InvoiceSummary.InvoiceId = GENERATORSUMMARY.InvoiceId 
+                                INNER JOIN [w_{brokerReport.TenantId}].[xBranch_Data] As Branch ON GENERATORSUMMARY.OrgId = Branch.BranchId 
+                                INNER JOIN [w_{brokerReport.TenantId}].[xGeneratorMaster_Data] As GM ON GENERATORSUMMARY.GeneratorId = GM.GeneratorId  
+                                Inner Join [w_{brokerReport.TenantId}].xAccountHead_Data As Acch ON Acch.TenantId= @TenantId And Acch.AccountHeadId = Branch.AccountHeadId 
+                                Inner Join [w_{brokerReport.TenantId}].xAccountLedger_Data As AcLedger ON AcLedger.AccountLedgerId = Acch.DefaultAccountLedgerId 
                                 Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  =@AccountLedgerId 
                                 and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate";
 
                             var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
-                            VarBrokerrageRep.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = VarBrokerrageRep.TenantId }).FirstOrDefault() ?? 0m;
-                            VarBrokerrageRep.TaxRate = BrokerageReceivable;
+                            brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
+                            brokerReport.TaxRate = BrokerageReceivable;
                         }
 
                         // Only the plain commission is applied here. A zero total leaves TaxAmount
                         // null until it defaults to zero below.
-                        if ((VarBrokerrageRep.TotalCharges ?? 0) != 0)
+                        if ((brokerReport.TotalCharges ?? 0) != 0)
                         {
-                            decimal? Amount = VarBrokerrageRep.TotalCharges;
+                            decimal? Amount = brokerReport.TotalCharges;
                             if ((Amount ?? 0) != 0)
-                                VarBrokerrageRep.TaxAmount = ((Amount ?? 0) * BrokerageReceivable) / Global.RoundTo;
+                                brokerReport.TaxAmount = ((Amount ?? 0) * BrokerageReceivable) / Global.RoundTo;
                             else
-                                VarBrokerrageRep.TaxAmount = Amount ?? 0 / Global.RoundTo;
+                                brokerReport.TaxAmount = Amount ?? 0 / Global.RoundTo;
                         }
                         // As in the other All loop, the Purchase rate bump applies regardless of
                         // the total.
                         if (type == "Purchase")
                         {
-                            VarBrokerrageRep.TaxRate += 12;
+                            brokerReport.TaxRate += 12;
                         }
-                        VarBrokerrageRep.TotalCharges ??= 0;
-                        VarBrokerrageRep.TaxAmount ??= 0;
-                        BrokerageRepoColl.Add(VarBrokerrageRep);
+                        brokerReport.TotalCharges ??= 0;
+                        brokerReport.TaxAmount ??= 0;
+                        BrokerageRepoColl.Add(brokerReport);
                     }
                 }
             }

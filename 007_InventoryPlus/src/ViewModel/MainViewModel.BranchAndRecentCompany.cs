@@ -88,7 +88,7 @@ namespace InventoryPlus.ViewModel
 				{
 					InvPlusDbHelper.Instance.ResetConnection();
 					InvPlusDbHelper.Instance.ConnectionString = recentCompany.CompanyPath;
-					return await Task.FromResult<bool>(true);
+					return true;
 				}
 			}
 			if (InvPlusDbHelper.Instance.DatabaseType == DatabaseType.SqlServer)
@@ -102,12 +102,12 @@ namespace InventoryPlus.ViewModel
 					// For a server database, the active entry's CompanyPath is passed as the
 					// database argument to BuildConnectionString.
 					InvPlusDbHelper.Instance.ConnectionString = InvPlusDbHelper.Instance.BuildConnectionString(InvPlusDbHelper.Instance.ServerName, activeCompany.CompanyPath, InvPlusDbHelper.Instance.UserName, InvPlusDbHelper.Instance.Password);
-					return await Task.FromResult<bool>(true);
+					return true;
 				}
 			}
 			// With no usable active company, false is returned and the connection is left as it
 			// was.
-			return await Task.FromResult<bool>(false);
+			return false;
 		}
 		private async Task GetBackupStatusAsyncCallback(CancellationToken cancellationToken)
 		{
@@ -115,9 +115,9 @@ namespace InventoryPlus.ViewModel
 			{
 				this.BackupStatus = await this.GetBackupStatusAsync(default(CancellationToken));
 			}
-			catch (Exception a)
+			catch (Exception ex)
 			{
-				MainViewModel.logger.Error(a, Messages.ERRGetBackUpInfo);
+				MainViewModel.logger.Error(ex, Messages.ERRGetBackUpInfo);
 			}
 		}
 	}

@@ -46,10 +46,7 @@ namespace InventoryPlus.ViewModel
                     decimal Chk_Balance = rlt.Read<decimal>().Sum();
                     if (Chk_Balance != 0m)
                     {
-                        // This is the same list as Cash_Balance, so the added entry is part of
-                        // what gets stored below.
-                        var data = Cash_Balance;
-                        data.Add(new Sales_payment
+                        Cash_Balance.Add(new Sales_payment
                         {
                             dateAdded = DateTime.Now,
                             paid = Chk_Balance

@@ -43,7 +43,6 @@ namespace InventoryPlus.ViewModel
                 }
 
                 EstimationViewModel vm = new EstimationViewModel(true);
-                InventoryPlusPlugIn.PluginEventArgs args = e;
                 e.Result = EstimationForm.GetEstimates(vm, e.CancellationToken);
                 // The view model is only used for this one request, so it is disposed once the
                 // estimates have been returned.
@@ -158,10 +157,10 @@ namespace InventoryPlus.ViewModel
                     row[0] = "0";
 
                     //*2
-                    TimeSpan t = expiryDate.Date - System.DateTime.Now.Date;
+                    TimeSpan remaining = expiryDate.Date - System.DateTime.Now.Date;
                     // With more than 30 days left, the full top-up is still available.
-                    if (t.TotalDays - 30 > 0) row[1] = topupValue;
-                    else row[1] = topupValue - (topupValue * (Math.Round((30 - t.TotalDays) / 30, 2)));
+                    if (remaining.TotalDays - 30 > 0) row[1] = topupValue;
+                    else row[1] = topupValue - (topupValue * (Math.Round((30 - remaining.TotalDays) / 30, 2)));
                 }
                 else
                 {

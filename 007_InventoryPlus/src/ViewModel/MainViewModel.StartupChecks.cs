@@ -26,30 +26,26 @@ namespace InventoryPlus.ViewModel
         {
             internal void RunStartupChecks()
             {
-                bool flag = Settings.Default.DataBase_Type == Constants.DataBaseType.SQL_Server;
-                if (flag)
+                if (Settings.Default.DataBase_Type == Constants.DataBaseType.SQL_Server)
                 {
                     DateTime? lastLoginDate = Utility.Instance.CompanyInfo.LastLoginDate;
                     DateTime loginDate = lastLoginDate.GetValueOrDefault(DateTime.Now);
                     // A missing LastLoginDate counts as today, so the registration check runs only
                     // when a stored date differs from today's login date, which is at most once a
                     // day per stored date.
-                    bool flag2 = loginDate.Date != Utility.Instance.LoginDate.Date;
-                    if (flag2)
+                    if (loginDate.Date != Utility.Instance.LoginDate.Date)
                     {
                         Utility.Instance.RunStartupRegistrationCheck(this.mainAssembly);
                     }
                 }
                 // Without a signed-in identity nothing is recorded, because the UserID used below
                 // comes from it.
-                bool flag3 = Utility.Instance.CurrentIdentity != null;
-                if (flag3)
+                if (Utility.Instance.CurrentIdentity != null)
                 {
                     try
                     {
                         DateTime loginDate = Utility.Instance.LoginDate;
-                        bool flag4 = Settings.Default.DataBase_Type == Constants.DataBaseType.SQL_Server;
-                        if (flag4)
+                        if (Settings.Default.DataBase_Type == Constants.DataBaseType.SQL_Server)
                         {
                             // Only the date part of LoginDate is kept; the current wall-clock
                             // hour, minute and second are then added, so a LoginDate of 2024-03-05
@@ -75,8 +71,7 @@ namespace InventoryPlus.ViewModel
                             // field, case-sensitive, and the first match wins if there are
                             // duplicates.
                             RecentCompannies recentCompannies = this.OwnerViewModel.RecentCompanniesColl.FirstOrDefault((RecentCompannies s) => string.Equals(Settings.Default.Last_LoggedIn_User, s.Company));
-                            bool flag5 = recentCompannies != null;
-                            if (flag5)
+                            if (recentCompannies != null)
                             {
                                 // Unlike the SQL stamp, LoginDate is not truncated to its date
                                 // first, so any time part it already carries is added to the
@@ -86,14 +81,12 @@ namespace InventoryPlus.ViewModel
                                 openedAt = openedAt.AddHours(DateTime.Now.Hour);
                                 openedAt = openedAt.AddMinutes(DateTime.Now.Minute);
                                 recentCompannies.LastOpened = openedAt.AddSeconds(DateTime.Now.Second);
-                                bool flag6 = ServiceConnectionManager.Instance.repositoryClient != null;
-                                if (flag6)
+                                if (ServiceConnectionManager.Instance.repositoryClient != null)
                                 {
                                     recentCompannies.ServerName = ServiceConnectionManager.Instance.repositoryClient.Endpoint.Address.Uri.Host.Trim();
                                     recentCompannies.Port = ServiceConnectionManager.Instance.repositoryClient.Endpoint.Address.Uri.Port.ToString();
                                 }
-                                bool flag7 = ServiceConnectionManager.Instance.repositoryHost != null;
-                                if (flag7)
+                                if (ServiceConnectionManager.Instance.repositoryHost != null)
                                 {
                                     // When a local host exists its first base address port
                                     // overwrites the client port set above, so this order decides
@@ -101,14 +94,12 @@ namespace InventoryPlus.ViewModel
                                     // list, and the exception that follows is swallowed below.
                                     recentCompannies.Port = ServiceConnectionManager.Instance.repositoryHost.BaseAddresses.FirstOrDefault().Port.ToString();
                                 }
-                                bool flag8 = Utility.Instance.CompanyInfo.IsDemo.GetValueOrDefault(false);
-                                if (!flag8)
+                                if (!Utility.Instance.CompanyInfo.IsDemo.GetValueOrDefault(false))
                                 {
                                     // IsRegistered is only ever set to true here, never cleared,
                                     // so a demo company or the name matched by this comparison
                                     // keeps whatever flag it had before.
-                                    bool flag9 = string.Equals(Settings.Default.Last_LoggedIn_User, ResourceTable.GetString(181908));
-                                    if (!flag9)
+                                    if (!string.Equals(Settings.Default.Last_LoggedIn_User, ResourceTable.GetString(181908)))
                                     {
                                         recentCompannies.IsRegistered = true;
                                     }

@@ -16,8 +16,8 @@ namespace InventoryPlus.ViewModel
         {
             InvoiceSummaryColl = [];
 
-            int id = DateNumberCalculator.GetNumber(ClockService.GetCurrent(SessionProvider.GetSession()));
-            string idText = id.ToString();
+            int periodNumber = DateNumberCalculator.GetNumber(ClockService.GetCurrent(SessionProvider.GetSession()));
+            string periodText = periodNumber.ToString();
             string databaseName = StaticHolder133.GetDatabaseName(InvPlusDbHelper.Instance);
             StringBuilder sb = new();
             string purchaseCustomField = "";
@@ -31,7 +31,7 @@ namespace InventoryPlus.ViewModel
             {
                 sb.Append(string.Concat(
                     ResourceTable.GetString(127390), databaseName,
-                    ResourceTable.GetString(127165), idText,
+                    ResourceTable.GetString(127165), periodText,
                     ResourceTable.GetString(69472), purchaseCustomField,
                     ResourceTable.GetString(69176), condition.Replace(ResourceTable.GetString(69067), ResourceTable.GetString(69067)),
                     ResourceTable.GetString(69071)));
@@ -47,17 +47,17 @@ namespace InventoryPlus.ViewModel
                     ResourceTable.GetString(68705), databaseName,
                     ResourceTable.GetString(68406), databaseName,
                     ResourceTable.GetString(68473), databaseName,
-                    ResourceTable.GetString(68430), idText,
+                    ResourceTable.GetString(68430), periodText,
                     ResourceTable.GetString(68440), databaseName,
                     ResourceTable.GetString(68498), databaseName,
-                    ResourceTable.GetString(68430), idText,
-                    ResourceTable.GetString(68593), idText,
-                    ResourceTable.GetString(68101), idText,
+                    ResourceTable.GetString(68430), periodText,
+                    ResourceTable.GetString(68593), periodText,
+                    ResourceTable.GetString(68101), periodText,
                     ResourceTable.GetString(68180), saleCustomField,
-                    ResourceTable.GetString(67842), idText,
-                    ResourceTable.GetString(67918), idText,
-                    ResourceTable.GetString(67596), idText,
-                    ResourceTable.GetString(67746), idText,
+                    ResourceTable.GetString(67842), periodText,
+                    ResourceTable.GetString(67918), periodText,
+                    ResourceTable.GetString(67596), periodText,
+                    ResourceTable.GetString(67746), periodText,
                     ResourceTable.GetString(67821), condition.Replace(ResourceTable.GetString(67266), ResourceTable.GetString(67266)),
                     ResourceTable.GetString(67270)
                 }));

@@ -64,8 +64,6 @@ namespace InventoryPlus.ViewModel
                 // apart after merging.
                 tempItmStockReports.ForEach(x => x.WK_DATE = currDt);
                 tempStockReports.AddRange(tempItmStockReports);
-                tempItmStockReports = default;
-                continue;
             }
             // A row is removed only when stock, sales and order quantities are all zero.
             tempStockReports.RemoveAll(x => x.stk_qty == 0 && x.sls_qty == 0 && x.ord_qty == 0);
@@ -73,16 +71,13 @@ namespace InventoryPlus.ViewModel
             // returns rows.
             if (tempStockReports.Count == 0)
             {
-                var TempStockRprt = BranchSqlHelper.Instance.GetBasicStockInfo(Itm, fromDate, toDate, includeStockForLocations);
-                tempStockReports.AddRange(TempStockRprt);
-                TempStockRprt = default;
+                tempStockReports.AddRange(BranchSqlHelper.Instance.GetBasicStockInfo(Itm, fromDate, toDate, includeStockForLocations));
             }
             Items_StockReportsColl = new List<Items_StockReports>(tempStockReports);
             foreach (var itmStock in Items_StockReportsColl)
             {
                 ApplyStockUnits(itmStock, Itm);
             }
-            tempStockReports = null;
             return Items_StockReportsColl;
         }
         /// <summary>
@@ -166,38 +161,38 @@ namespace InventoryPlus.ViewModel
         /// Same two-step match as ApplyStockUnits, applied to a sales line's sls_qty; an item with
         /// no units leaves the line unchanged.
         /// </summary>
-        private void ApplySalesUnits(Sales_Ledger itmStock, Items itm)
+        private void ApplySalesUnits(Sales_Ledger salesLine, Items itm)
         {
 
-            var stk_qty = itmStock.sls_qty;
-            if (itmStock == null || itm == null || itm?.Item_UoM?.Count == 0 || itm?.Item_UoM == null)
+            var soldQty = salesLine.sls_qty;
+            if (salesLine == null || itm == null || itm?.Item_UoM?.Count == 0 || itm?.Item_UoM == null)
             {
                 return;
             }
-            if ((itmStock.Uom_id != null ))
+            if ((salesLine.Uom_id != null ))
             {
-                var uom = itm.Item_UoM.Where(s => s.UomId == itmStock.Uom_id).FirstOrDefault();
+                var uom = itm.Item_UoM.Where(s => s.UomId == salesLine.Uom_id).FirstOrDefault();
                 if (uom != null)
                 {
-                    itmStock.Uom = InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(false).Where(s => s.UTypeId == uom.UTypeId).Select(s => s.Qty1).DefaultIfEmpty("").First();
-                    itmStock.Alt_Uom = InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(false).Where(s => s.UTypeId == uom.UTypeId).Select(s => s.Qty2).DefaultIfEmpty("").First();
+                    salesLine.Uom = InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(false).Where(s => s.UTypeId == uom.UTypeId).Select(s => s.Qty1).DefaultIfEmpty("").First();
+                    salesLine.Alt_Uom = InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(false).Where(s => s.UTypeId == uom.UTypeId).Select(s => s.Qty2).DefaultIfEmpty("").First();
                     // Divides by SizeId with no zero check, unlike ApplyStockUnits.
-                    itmStock.Disp_Qty = stk_qty != null ? (stk_qty).ConvertStringToDecimal_Type() / uom.SizeId.ConvertStringToDecimal_Type() : 0;
+                    salesLine.Disp_Qty = soldQty != null ? (soldQty).ConvertStringToDecimal_Type() / uom.SizeId.ConvertStringToDecimal_Type() : 0;
                     // Returning here keeps the UTypeId match below from overwriting a UomId match.
                     return;
                 }
 
             }
 
-            if ( (itmStock.Uom_id != null))
+            if ( (salesLine.Uom_id != null))
             {
 
-                var uom = itm.Item_UoM.Where(s => s.UTypeId == itmStock.Uom_id).FirstOrDefault();
+                var uom = itm.Item_UoM.Where(s => s.UTypeId == salesLine.Uom_id).FirstOrDefault();
                 if (uom != null)
                 {
-                    itmStock.Uom = InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(false).Where(s => s.UTypeId == uom.UomId).Select(s => s.Qty1).DefaultIfEmpty("").First();
-                    itmStock.Alt_Uom = InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(false).Where(s => s.UTypeId == uom.UomId).Select(s => s.Qty2).DefaultIfEmpty("").First();
-                    itmStock.Disp_Qty = stk_qty != null ? (stk_qty).ConvertStringToDecimal_Type() * uom.SizeId.ConvertStringToDecimal_Type() : 0;
+                    salesLine.Uom = InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(false).Where(s => s.UTypeId == uom.UomId).Select(s => s.Qty1).DefaultIfEmpty("").First();
+                    salesLine.Alt_Uom = InventoryPlus.Service.ServiceFactory.Inventory.GetUnitType(false).Where(s => s.UTypeId == uom.UomId).Select(s => s.Qty2).DefaultIfEmpty("").First();
+                    salesLine.Disp_Qty = soldQty != null ? (soldQty).ConvertStringToDecimal_Type() * uom.SizeId.ConvertStringToDecimal_Type() : 0;
                 }
             }
         }

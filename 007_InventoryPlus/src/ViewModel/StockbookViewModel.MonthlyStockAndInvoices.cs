@@ -21,26 +21,26 @@ namespace InventoryPlus.ViewModel
         {
             Itm = BranchSqlHelper.Instance.GetFirstLevelItem(Itm.Id);
                 {
-                string fil = "";
+                string locationCondition = "";
                 if (selectedLocation != -1)
                 {
-                    fil = Utility.Instance.LoadConditionValue(selectedLocation);
+                    locationCondition = Utility.Instance.LoadConditionValue(selectedLocation);
                 }
 
                 GlobalResources.Instance.ClearCurrentMonthStock();
-                int Count = 1;
+                int daysPerStep = 1;
                 if (MonthlyStock == false)
                 {
-                    Count = 7;
+                    daysPerStep = 7;
                 }
                 Items_StockReportsColl = new List<Items_StockReports>();
                 DateTime dtCurrentDate = DateTime.Now.Date;
 
                 while (EndofCalculation.Subtract(dtCurrentDate).Days > 0)
                 {
-                    var StockByDate = BranchSqlHelper.Instance.GetListofStocksByDate(Itm, dtCurrentDate, dtCurrentDate.AddDays(-Count).AddDays(+1), fil);
+                    var StockByDate = BranchSqlHelper.Instance.GetListofStocksByDate(Itm, dtCurrentDate, dtCurrentDate.AddDays(-daysPerStep).AddDays(+1), locationCondition);
                     Items_StockReportsColl.AddRange(StockByDate);
-                    dtCurrentDate = dtCurrentDate.AddDays(-Count);
+                    dtCurrentDate = dtCurrentDate.AddDays(-daysPerStep);
                 }
 
                 foreach (var items_stockReports in Items_StockReportsColl)
@@ -96,27 +96,27 @@ namespace InventoryPlus.ViewModel
 
         public List<Sales_Ledger> GetAllInvoice(string condition, string ReportType)
         {
-            StringBuilder sbItm = new StringBuilder("");
+            StringBuilder query = new StringBuilder("");
 
 
-            string ConditionClauseVar = string.Empty;
+            string customerNameColumns = string.Empty;
 
             if (CustomfieldPurchaseDetailsColl != null && CustomfieldPurchaseDetailsColl.Count > 0 || CustomfieldSalesDetailsColl != null && CustomfieldSalesDetailsColl.Count > 0)
             {
-                ConditionClauseVar = @"&CustomerName       " + "\n";
-                ConditionClauseVar = ConditionClauseVar + "SLC.CustomerName      " + "\n";
+                customerNameColumns = @"&CustomerName       " + "\n";
+                customerNameColumns = customerNameColumns + "SLC.CustomerName      " + "\n";
             }
 
             if (ReportType == "PurchaseReport" || ReportType == "PurchaseReturnReport" || ReportType == "PurchaseOrderReport")
             {
-                sbItm.Append("            SELECT     PurchaseRate                      AS Rate,\n" +
+                query.Append("            SELECT     PurchaseRate                      AS Rate,\n" +
                              "                       Quantity,\n" +
                              "                       SLC.ID,\n" +
                              "                       InventoryVoucherMasterNo          AS Master_ID,\n" +
                              "                       SLC.Created,\n" +
                              "                        SLC.Narration,\n" +
                              "                       PartyInvoiceDate                  AS InvoiceDate,\n" +
-                             ConditionClauseVar +
+                             customerNameColumns +
                              "                       " + CompanyServices.Company().Name.QualifiedName() + @"         AS Particulars,
                                                    0                                 AS Amount,
                                                    PartyInvoiceNo                    AS Remarks
@@ -128,14 +128,14 @@ namespace InventoryPlus.ViewModel
 
                 if (ReportType != "PurchaseReturnReport")
                     {
-                    sbItm.Append(" WHERE PartyInvoiceNo != '' AND VoucherType = 'PINV' ");
+                    query.Append(" WHERE PartyInvoiceNo != '' AND VoucherType = 'PINV' ");
                 }
                 else
                 {
-                    sbItm.Append(" WHERE PartyInvoiceNo != '' AND VoucherType = 'DN' ");
+                    query.Append(" WHERE PartyInvoiceNo != '' AND VoucherType = 'DN' ");
                 }
 
-                sbItm.Append(@"
+                query.Append(@"
                      " + condition + @"
                      AND SLC.LedgerFlag = 1
                      ORDER BY SLC.ID DESC ");
@@ -143,14 +143,14 @@ namespace InventoryPlus.ViewModel
             }
             else if (ReportType == "SalesReport" || ReportType == "CreditNoteReport")
             {
-                sbItm.Append("            SELECT     SaleRate                       AS Rate,\n" +
+                query.Append("            SELECT     SaleRate                       AS Rate,\n" +
                              "                       Quantity,\n" +
                              "                       SLC.ID,\n" +
                              "                       InventoryVoucherMasterNo       AS Master_ID,\n" +
                              "                       SLC.Created,\n" +
                              "                       SLC.Narration,\n" +
                              "                       PartyInvoiceDate               AS InvoiceDate,\n" +
-                             ConditionClauseVar +
+                             customerNameColumns +
                              "                       " + CompanyServices.Company().Name.QualifiedName() + @"       AS Particulars,
                                                    0                              AS Amount,
                                                    PartyInvoiceNo                 AS Remarks
@@ -161,27 +161,27 @@ namespace InventoryPlus.ViewModel
 
                 if (ReportType != "CreditNoteReport")
                 {
-                    sbItm.Append(" WHERE VoucherType               =   'SINV'   AND PartyInvoiceNo != ''");
+                    query.Append(" WHERE VoucherType               =   'SINV'   AND PartyInvoiceNo != ''");
                 }
                 else
                 {
-                    sbItm.Append(" WHERE VoucherType               =   'CN'     AND PartyInvoiceNo = ''");
+                    query.Append(" WHERE VoucherType               =   'CN'     AND PartyInvoiceNo = ''");
                 }
 
-                sbItm.Append(@"
+                query.Append(@"
                      " + condition + @"
                      AND SLC.LedgerFlag = 1
                      ORDER BY SLC.ID DESC ");
             }
 
-            sbItm.Append(" ; ");
+            query.Append(" ; ");
 
             InvoiceColl = new List<Sales_Ledger>();
             var partyDict = ServiceFactory.Accounting.GetAllHeads(false).ToDictionary(h => h.Ledger_Id(), h => h);
 
 
             InvoiceColl = Dapper.SqlMapper.Query<Sales_Ledger, Items, Sales_Ledger>(InvPlusDbHelper.Instance.Connection,
-              sbItm.ToString(),
+              query.ToString(),
               (salesLedger, item) =>
               {
                   if (item != null)

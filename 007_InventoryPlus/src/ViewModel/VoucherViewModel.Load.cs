@@ -85,21 +85,21 @@ namespace InventoryPlus.ViewModel
 
                         // Iterates a copy, because the loop removes from Voucher. Rows with a zero
                         // or null DateStamp are skipped entirely.
-                        foreach (var x in Voucher.Where(s => s.DateStamp > 0).ToList())
+                        foreach (var voucherLine in Voucher.Where(s => s.DateStamp > 0).ToList())
                         {
-                            if (Header.DateStamp == x.DateStamp)
+                            if (Header.DateStamp == voucherLine.DateStamp)
                             {
                                 // The cash or bank row equal to Header.DateStamp is dropped,
                                 // leaving only the contra ledgers on the grid.
-                                Voucher.Remove(x);
+                                Voucher.Remove(voucherLine);
                             }
-                            else if (x.DateStamp.HasValue)
+                            else if (voucherLine.DateStamp.HasValue)
                             {
                                 // FirstOrDefault() gives null when the head is not in HeadsColl,
                                 // and the .has_subLedger access then throws.
-                                if (HeadsColl.Where(s => s.HeadId == x.DateStamp).FirstOrDefault().has_subLedger.GetValueOrDefault(false))
+                                if (HeadsColl.Where(s => s.HeadId == voucherLine.DateStamp).FirstOrDefault().has_subLedger.GetValueOrDefault(false))
                                 {
-                                    getCustomer(x.DateStamp ?? 0);
+                                    getCustomer(voucherLine.DateStamp ?? 0);
 
                                     // The balance covers all branches and is copied onto the
                                     // customer that getCustomer selected.
@@ -110,12 +110,12 @@ namespace InventoryPlus.ViewModel
                                     // Uses Header.ref_date, falling back to today when it is null,
                                     // rather than selectedDT. Only settlements whose invoice has
                                     // isglobal = 1 are loaded.
-                                    x.PaymentCollection = RepositoryServiceRouter.Instance.GetInvoice_payment("select method.ledgerid as LedgerId,method.ledgerhead as LedgerHead,method.longmarketprice as PayAmount,method.strdatastamp as DateStamp,bindata.CommonString as UserName,method.methodid as MethodId from INVOICE_PAYMENT method inner join INVOICEHEADEROP inv on inv.invheaderid = method.invheaderid left join LEDGERS ledger on ledger.LEDGERID = method.LEDGERID left join AAUTHENTICATION bindata on bindata.UserId=ledger.BindUserId where Method.STATUSID != 3 and inv.isglobal = 1 and method.receiptno=" + Number + " and convert(date,ref_date)='" + (Header.ref_date ?? DateTime.Now).ToString("yyyyMMdd") + "' and receipt_type='" + type + "'").ToObservableCollection();
-                                    if (x.PaymentCollection != null && x.PaymentCollection.Count > 0)
+                                    voucherLine.PaymentCollection = RepositoryServiceRouter.Instance.GetInvoice_payment("select method.ledgerid as LedgerId,method.ledgerhead as LedgerHead,method.longmarketprice as PayAmount,method.strdatastamp as DateStamp,bindata.CommonString as UserName,method.methodid as MethodId from INVOICE_PAYMENT method inner join INVOICEHEADEROP inv on inv.invheaderid = method.invheaderid left join LEDGERS ledger on ledger.LEDGERID = method.LEDGERID left join AAUTHENTICATION bindata on bindata.UserId=ledger.BindUserId where Method.STATUSID != 3 and inv.isglobal = 1 and method.receiptno=" + Number + " and convert(date,ref_date)='" + (Header.ref_date ?? DateTime.Now).ToString("yyyyMMdd") + "' and receipt_type='" + type + "'").ToObservableCollection();
+                                    if (voucherLine.PaymentCollection != null && voucherLine.PaymentCollection.Count > 0)
                                     {
                                         // Each settlement points back to Header as its contra
                                         // ledger.
-                                        x.PaymentCollection.ForEachParallel(pay => pay.ContraLedger = Header);
+                                        voucherLine.PaymentCollection.ForEachParallel(pay => pay.ContraLedger = Header);
                                     }
                                 }
                             }
@@ -140,24 +140,24 @@ namespace InventoryPlus.ViewModel
 
                         // Unlike the receipt loop, this one visits every row. A row with a null
                         // DateStamp is therefore removed when Header.DateStamp is also null.
-                        foreach (var x in Voucher.ToList())
+                        foreach (var voucherLine in Voucher.ToList())
                         {
-                            if (Header.DateStamp == x.DateStamp)
+                            if (Header.DateStamp == voucherLine.DateStamp)
                             {
-                                Voucher.Remove(x);
+                                Voucher.Remove(voucherLine);
                             }
-                            else if (x.DateStamp.HasValue)
+                            else if (voucherLine.DateStamp.HasValue)
                             {
                                 // Unlike receipts, no ledger balance is fetched for the selected
                                 // party on payments.
-                                if (HeadsColl.Where(s => s.HeadId == x.DateStamp).FirstOrDefault().has_subLedger.GetValueOrDefault(false))
+                                if (HeadsColl.Where(s => s.HeadId == voucherLine.DateStamp).FirstOrDefault().has_subLedger.GetValueOrDefault(false))
                                 {
-                                    getCustomer(x.DateStamp ?? 0);
+                                    getCustomer(voucherLine.DateStamp ?? 0);
 
-                                    x.PaymentCollection = RepositoryServiceRouter.Instance.GetInvoice_payment("select method.ledgerid as LedgerId,method.ledgerhead as LedgerHead,method.longmarketprice as PayAmount,method.strdatastamp as DateStamp,bindata.CommonString as UserName,method.methodid as MethodId from INVOICE_PAYMENT method inner join INVOICEHEADEROP inv on inv.invheaderid = method.invheaderid left join LEDGERS ledger on ledger.LEDGERID = method.LEDGERID left join AAUTHENTICATION bindata on bindata.UserId=ledger.BindUserId where Method.STATUSID != 3 and inv.isglobal = 1 and method.receiptno=" + Number + " and convert(date,ref_date)='" + (Header.ref_date ?? DateTime.Now).ToString("yyyyMMdd") + "' and receipt_type='" + type + "'").ToObservableCollection();
-                                    if (x.PaymentCollection != null && x.PaymentCollection.Count > 0)
+                                    voucherLine.PaymentCollection = RepositoryServiceRouter.Instance.GetInvoice_payment("select method.ledgerid as LedgerId,method.ledgerhead as LedgerHead,method.longmarketprice as PayAmount,method.strdatastamp as DateStamp,bindata.CommonString as UserName,method.methodid as MethodId from INVOICE_PAYMENT method inner join INVOICEHEADEROP inv on inv.invheaderid = method.invheaderid left join LEDGERS ledger on ledger.LEDGERID = method.LEDGERID left join AAUTHENTICATION bindata on bindata.UserId=ledger.BindUserId where Method.STATUSID != 3 and inv.isglobal = 1 and method.receiptno=" + Number + " and convert(date,ref_date)='" + (Header.ref_date ?? DateTime.Now).ToString("yyyyMMdd") + "' and receipt_type='" + type + "'").ToObservableCollection();
+                                    if (voucherLine.PaymentCollection != null && voucherLine.PaymentCollection.Count > 0)
                                     {
-                                        x.PaymentCollection.ForEachParallel(pay => pay.ContraLedger = Header);
+                                        voucherLine.PaymentCollection.ForEachParallel(pay => pay.ContraLedger = Header);
                                     }
                                 }
                             }

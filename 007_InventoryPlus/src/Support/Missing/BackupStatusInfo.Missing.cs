@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.Models.BackupStatusInfo   sites: 
 namespace InventoryPlus.Models {
 partial class BackupStatusInfo {
-    internal bool Ok { get; set; }   // MainViewModel.RegistrationAndBackup.cs:215, MainViewModel.RegistrationAndBackup.cs:225
-    internal string Value { get; set; }   // MainViewModel.RegistrationAndBackup.cs:216, MainViewModel.RegistrationAndBackup.cs:226
+    internal bool Ok { get; set; }   // MainViewModel.RegistrationAndBackup.cs:214, MainViewModel.RegistrationAndBackup.cs:224
+    internal string Value { get; set; }   // MainViewModel.RegistrationAndBackup.cs:215, MainViewModel.RegistrationAndBackup.cs:225
 }
 }

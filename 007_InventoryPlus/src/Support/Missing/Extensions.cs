@@ -10,7 +10,7 @@ internal static partial class MissingExtensions {
         return attr?.Description ?? value.ToString();
     }
     public static string GetDisplayText(this System.Enum value) => GetDescriptionOrValue(value);   // WorkOrderViewModel.cs:273
-    // a text builder starting with the text (MainViewModel.RegistrationAndBackup.cs:202)
+    // a text builder starting with the text (MainViewModel.RegistrationAndBackup.cs:201)
     public static System.Text.StringBuilder Sb(this string value) => new System.Text.StringBuilder(value);
     // a text, or the given default where it is empty (CallSiteHolder.2.cs:320)
     public static string DefaultIfEmpty(this string value, string defaultValue) => string.IsNullOrEmpty(value) ? defaultValue : value;
@@ -29,8 +29,8 @@ internal static partial class MissingExtensions {
     public static void Clear(this string value) { }   // SalesViewModel.FindSale.cs:139
     // whether the theme map names the theme (as key or as value)   LoginWindow.xaml.cs:284
     public static bool Contains(this System.Collections.Generic.Dictionary<string, string> value, string selectedTheme) => value != null && selectedTheme != null && (value.ContainsKey(selectedTheme) || value.ContainsValue(selectedTheme));
-    public static decimal ConvertStringToDecimal_Type(this decimal? value) => value ?? 0m;   // StockbookViewModel.ItemWiseStock.cs:124, StockbookViewModel.ItemWiseStock.cs:154, StockbookViewModel.ItemWiseStock.cs:185
-    public static decimal ConvertStringToDecimal_Type(this long value) => value;   // StockbookViewModel.ItemWiseStock.cs:124, StockbookViewModel.ItemWiseStock.cs:154, StockbookViewModel.ItemWiseStock.cs:185
+    public static decimal ConvertStringToDecimal_Type(this decimal? value) => value ?? 0m;   // StockbookViewModel.ItemWiseStock.cs:119, StockbookViewModel.ItemWiseStock.cs:149, StockbookViewModel.ItemWiseStock.cs:180
+    public static decimal ConvertStringToDecimal_Type(this long value) => value;   // StockbookViewModel.ItemWiseStock.cs:119, StockbookViewModel.ItemWiseStock.cs:149, StockbookViewModel.ItemWiseStock.cs:180
     public static string ConvertToString(this System.Text.StringBuilder value) => value?.ToString() ?? string.Empty;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
     public static int Count(this long value) => default;   // RepositoryService.2.cs:295
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.FromEstimateOrWorkOrder.cs:56, SalesViewModel.FromEstimateOrWorkOrder.cs:133, SalesViewModel.FromEstimateOrWorkOrder.cs:177

@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.ViewModel.MainViewModel   sites: 
 namespace InventoryPlus.ViewModel {
 partial class MainViewModel {
-    internal _apiGroup _api { get; set; } = new _apiGroup();   // MainViewModel.RegistrationAndBackup.cs:72
+    internal _apiGroup _api { get; set; } = new _apiGroup();   // MainViewModel.RegistrationAndBackup.cs:71
     public partial class _apiGroup {
         public System.Threading.Tasks.Task<object> GetTotalSalesAsync(System.Threading.CancellationToken p0, bool p1) => System.Threading.Tasks.Task.FromResult<object>(null);
     }

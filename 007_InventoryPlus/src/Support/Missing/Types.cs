@@ -358,7 +358,7 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     // the helper keeps no per-company cache of its own: nothing to clear
     public void ClearCache(long companyId) { }   // MainViewModel.BranchAndRecentCompany.cs:37
     public void Dispose() { }   // RepositoryService.2.cs:166, RepositoryService.2.cs:181
-    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => getStockValueByItem(itm, currDt, currDt2, includeStockForLocations);   // StockbookViewModel.ItemWiseStock.cs:35, StockbookViewModel.ItemWiseStock.cs:76
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => getStockValueByItem(itm, currDt, currDt2, includeStockForLocations);   // StockbookViewModel.ItemWiseStock.cs:35, StockbookViewModel.ItemWiseStock.cs:74
     public Business.Data.Items GetFirstLevelItem(long id) => getItem(id);   // StockbookViewModel.MonthlyStockAndInvoices.cs:22, StockbookViewModel.MonthlyStockAndInvoices.cs:68
     public Business.Data.General_Ledger GetHeadBalance(Business.Data.Heads head) => getLedgerBalance(head);   // RepositoryService.2.cs:164, RepositoryService.2.cs:178
     public System.Collections.Generic.List<Business.Data.Sales_Ledger> GetInvoiceLedger_Size(Business.Data.Items itm, object arg1, string arg2, string arg3, string arg4, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Sales_Ledger>();   // StockbookViewModel.ItemWiseStock.cs:44
@@ -640,10 +640,10 @@ public static partial class CommonHelper {
     public static void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, Business.Data.Heads head) { }   // StockbookViewModel.InvoiceSummary.cs:134
 }
 }
-// Common.DatabaseInfo   sites: MainViewModel.RegistrationAndBackup.cs:204, MainViewModel.RegistrationAndBackup.cs:240
+// Common.DatabaseInfo   sites: MainViewModel.RegistrationAndBackup.cs:203, MainViewModel.RegistrationAndBackup.cs:239
 namespace Common {
 public static partial class DatabaseInfo {
-    public static DefaultGroup Default { get; set; } = new DefaultGroup();   // MainViewModel.RegistrationAndBackup.cs:204, MainViewModel.RegistrationAndBackup.cs:240
+    public static DefaultGroup Default { get; set; } = new DefaultGroup();   // MainViewModel.RegistrationAndBackup.cs:203, MainViewModel.RegistrationAndBackup.cs:239
     public partial class DefaultGroup {
         public string EncyptedSerialNumber { get; set; }
     }
@@ -1005,7 +1005,7 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public string MainLoc_FK { get; set; }   // BOMItemsViewModel.cs:150
     public string Name { get; set; }   // PropertySettings.cs:116, PurchaseViewModel.TaxSummary.cs:21, SalesViewModel.PrintMaster.cs:26
     public long UserId { get; set; }   // MainWindow.5.xaml.cs:199, MainWindow.5.xaml.cs:220, EstimationViewModel.cs:417
-    public long UserID { get; set; }   // MainViewModel.StartupChecks.cs:72, SchedulingViewModel.cs:440, FinancialYearWizard.xaml.cs:851
+    public long UserID { get; set; }   // MainViewModel.StartupChecks.cs:68, SchedulingViewModel.cs:440, FinancialYearWizard.xaml.cs:851
     public string UserInfoKey { get; set; }   // LocationsViewModel.cs:210, LocationsViewModel.cs:233, LocationsViewModel.cs:264
 }
 // Convert.ToInt64(identity) is the signed-in user's id (PurchaseViewModel.LoadAndClear.cs:100, TradersViewModel.cs:293); no other conversion
@@ -1202,7 +1202,7 @@ public static partial class DataBaseHelper {
 }
 // DatabaseInfo   sites: 
 public partial class DatabaseInfo {
-    public DefaultGroup Default { get; set; } = new DefaultGroup();   // MainViewModel.RegistrationAndBackup.cs:204, MainViewModel.RegistrationAndBackup.cs:240
+    public DefaultGroup Default { get; set; } = new DefaultGroup();   // MainViewModel.RegistrationAndBackup.cs:203, MainViewModel.RegistrationAndBackup.cs:239
     public partial class DefaultGroup {
         public string EncyptedSerialNumber { get; set; }
     }
@@ -3139,9 +3139,9 @@ public partial class NetWorkCredentials {
 public static partial class Nlogger {
     public static string Caption { get; set; }   // PurchaseOptions.xaml.cs:59, PurchaseOptions.xaml.cs:79
 }
-// NLogger   sites: MainViewModel.DashboardReaders.cs:131
+// NLogger   sites: MainViewModel.DashboardReaders.cs:128
 public static partial class NLogger {
-    public static void Error(NLog.Logger logger, System.Exception ex, string arg2) { }   // MainViewModel.DashboardReaders.cs:131
+    public static void Error(NLog.Logger logger, System.Exception ex, string arg2) { }   // MainViewModel.DashboardReaders.cs:128
 }
 // NLogLogger   sites: VoucherViewModel.cs:301
 public static partial class NLogLogger {
@@ -3266,14 +3266,14 @@ public static partial class PlaceHoldersList {
         public string Text { get; set; }
     }
 }
-// Plans   sites: MainViewModel.RegistrationAndBackup.cs:102, MainViewModel.RegistrationAndBackup.cs:102, MainViewModel.RegistrationAndBackup.cs:107
+// Plans   sites: MainViewModel.RegistrationAndBackup.cs:101, MainViewModel.RegistrationAndBackup.cs:101, MainViewModel.RegistrationAndBackup.cs:106
 public static partial class Plans {
-    public static string BASIC { get; set; }   // MainViewModel.RegistrationAndBackup.cs:102
-    public static dynamic FREE_USER { get; set; }   // MainViewModel.RegistrationAndBackup.cs:133, MainViewModel.RegistrationAndBackup.cs:133
-    public static dynamic PERPETUAL { get; set; }   // MainViewModel.RegistrationAndBackup.cs:107, MainViewModel.RegistrationAndBackup.cs:107
-    public static dynamic PLUS { get; set; }   // MainViewModel.RegistrationAndBackup.cs:107, MainViewModel.RegistrationAndBackup.cs:133, MainViewModel.RegistrationAndBackup.cs:133
-    public static string PREMIUM { get; set; }   // MainViewModel.RegistrationAndBackup.cs:102, MainViewModel.RegistrationAndBackup.cs:107, MainViewModel.RegistrationAndBackup.cs:133
-    public static dynamic SUBSCRIPTION { get; set; }   // MainViewModel.RegistrationAndBackup.cs:133, MainViewModel.RegistrationAndBackup.cs:133
+    public static string BASIC { get; set; }   // MainViewModel.RegistrationAndBackup.cs:101
+    public static dynamic FREE_USER { get; set; }   // MainViewModel.RegistrationAndBackup.cs:132, MainViewModel.RegistrationAndBackup.cs:132
+    public static dynamic PERPETUAL { get; set; }   // MainViewModel.RegistrationAndBackup.cs:106, MainViewModel.RegistrationAndBackup.cs:106
+    public static dynamic PLUS { get; set; }   // MainViewModel.RegistrationAndBackup.cs:106, MainViewModel.RegistrationAndBackup.cs:132, MainViewModel.RegistrationAndBackup.cs:132
+    public static string PREMIUM { get; set; }   // MainViewModel.RegistrationAndBackup.cs:101, MainViewModel.RegistrationAndBackup.cs:106, MainViewModel.RegistrationAndBackup.cs:132
+    public static dynamic SUBSCRIPTION { get; set; }   // MainViewModel.RegistrationAndBackup.cs:132, MainViewModel.RegistrationAndBackup.cs:132
 }
 // PlatformUtils   sites: RepositoryService.7.cs:34, RepositoryService.7.cs:100
 public static partial class PlatformUtils {
@@ -3374,9 +3374,9 @@ public partial class PurchaseVoucherDelete {
     public PurchaseVoucherDelete(dynamic it) { }
     public void Delete() { }   // VoucherTransaction.xaml.cs:129
 }
-// QBCommonUtilities   sites: MainViewModel.StartupChecks.cs:119
+// QBCommonUtilities   sites: MainViewModel.StartupChecks.cs:110
 public static partial class QBCommonUtilities {
-    public static void Export(System.Collections.ObjectModel.ObservableCollection<Business.Data.RecentCompannies> recentCompanniesColl, string arg1, string arg2) { }   // MainViewModel.StartupChecks.cs:119
+    public static void Export(System.Collections.ObjectModel.ObservableCollection<Business.Data.RecentCompannies> recentCompanniesColl, string arg1, string arg2) { }   // MainViewModel.StartupChecks.cs:110
 }
 // QueryConstants   sites: GeneralLedgerViewModel.cs:294, GeneralLedgerViewModel.cs:297, GeneralLedgerViewModel.cs:304
 // the lists the general-ledger report filters on (all rows of each table)
@@ -3425,9 +3425,9 @@ public static partial class QuickHelper {
     public static System.Windows.Input.Key GetCurrentKey(System.Windows.Input.KeyEventArgs e) => default;   // TradersDlg.xaml.cs:58, TradersDlg.xaml.cs:74, TradersDlg.xaml.cs:353
     public static System.Windows.Input.ModifierKeys GetCurrentModifierKeys() => default;   // TradersDlg.xaml.cs:58
 }
-// RegionData   sites: MainViewModel.RegistrationAndBackup.cs:189, MainViewModel.RegistrationAndBackup.cs:189
+// RegionData   sites: MainViewModel.RegistrationAndBackup.cs:188, MainViewModel.RegistrationAndBackup.cs:188
 public static partial class RegionData {
-    public static string productCode { get; set; }   // MainViewModel.RegistrationAndBackup.cs:189, MainViewModel.RegistrationAndBackup.cs:189
+    public static string productCode { get; set; }   // MainViewModel.RegistrationAndBackup.cs:188, MainViewModel.RegistrationAndBackup.cs:188
 }
 // RegisterInventoryPlus   sites: InventoryPlusTheme.cs:35, Telemetry.cs:60, Telemetry.cs:64
 public static partial class RegisterInventoryPlus {

@@ -28,7 +28,7 @@ partial class Utility {
     public static void CleanupGraphicsPaintObjects(InventoryPlus.Views.Sales.BatchStock batchStock) { }   // SalesEntry.9.xaml.cs:234
     public static long CommonCast<T0>(long workOrderNo) => default;   // RepositoryService.5.cs:40, RepositoryService.5.cs:48, RepositoryService.5.cs:161
     public long CompanyId { get; set; }   // PurchaseViewModel.LoadAndClear.cs:33, PurchaseViewModel.LoadAndClear.cs:38, PurchaseViewModel.LoadAndClear.cs:104
-    public dynamic CompanyID { get; set; }   // MainViewModel.StartupChecks.cs:66, MainViewModel.StartupChecks.cs:70
+    public dynamic CompanyID { get; set; }   // MainViewModel.StartupChecks.cs:62, MainViewModel.StartupChecks.cs:66
     public dynamic CompanyInfo { get; set; }   // SalesSettingsProxies.cs:173, SalesSettingsProxies.cs:174, SalesSettingsProxies.cs:175
     public dynamic CompareTwoStrings(string inventoryCompany, string companyName) => default;   // BackupManager.cs:469
     public static string COMPID { get; set; }   // PurchaseViewModel.LineItemAndSave.cs:361, PurchaseViewModel.LineItemAndSave.cs:368
