@@ -2594,7 +2594,7 @@ public static partial class ItemGroupNameReader {
 }
 // ItemGroupReader   sites: InventoryService.5.cs:114
 public static partial class ItemGroupReader {
-    // the name of the item's group, from the inventory service's group cache (as PurchaseViewModel.5 reads it)
+    // the name of the item's group, from the inventory service's group cache (as PurchaseViewModel.CsvImportAndBillRows.cs reads it)
     public static string GetGroupName(Business.Data.Items i) => InventoryPlus.Service.ServiceFactory.Inventory.GetItemsGroupById(i.ItemsGroupId)?.GroupName;   // InventoryService.5.cs:114
 }
 // ItemGroupTypes   sites: WorkOrderManagement.xaml.cs:173, WorkOrderManagement.xaml.cs:206, WorkOrderManagement.xaml.cs:275
