@@ -110,40 +110,40 @@ namespace InventoryPlus.ViewModel
                 if (stockItem == null)
                     continue;
 
-                Sales_Ledger ledg = new Sales_Ledger();
+                Sales_Ledger line = new Sales_Ledger();
                 // Serial_no and id both come from the current count, so they run 1, 2, 3 in the
                 // order lines are added.
-                ledg.Serial_no = SalesInvoice.Count + 1;
-                ledg.EntryType = EntryType.Debit;
-                ledg.Deleted = DeletedType.No;
-                ledg.Item_id = inv.Item_id;
-                ledg.Quantity = inv.Quantity;
-                ledg.Godown_id = inv.Godown_id;
-                ledg.Rack_id = inv.Rack_id;
-                ledg.Batch = inv.Batch;
-                ledg.Batch_nano_id = inv.nano_id;
-                ledg.Tax_id = inv.Tax_id;
-                ledg.Tax_percent = inv.Tax_percent;
-                ledg.Tax_amnt = inv.Tax_amnt;
+                line.Serial_no = SalesInvoice.Count + 1;
+                line.EntryType = EntryType.Debit;
+                line.Deleted = DeletedType.No;
+                line.Item_id = inv.Item_id;
+                line.Quantity = inv.Quantity;
+                line.Godown_id = inv.Godown_id;
+                line.Rack_id = inv.Rack_id;
+                line.Batch = inv.Batch;
+                line.Batch_nano_id = inv.nano_id;
+                line.Tax_id = inv.Tax_id;
+                line.Tax_percent = inv.Tax_percent;
+                line.Tax_amnt = inv.Tax_amnt;
 
-                ledg.itemTransId = inv.id;
-                ledg.estq = inv.Quantity;
-                ledg.Bill_qty = inv.Quantity;
+                line.itemTransId = inv.id;
+                line.estq = inv.Quantity;
+                line.Bill_qty = inv.Quantity;
 
-                ledg.Discount = inv.Discount;
-                ledg.RackStockQty = 0;
-                ledg.MRP = inv.MRP;
+                line.Discount = inv.Discount;
+                line.RackStockQty = 0;
+                line.MRP = inv.MRP;
 
-                ledg.id = SalesInvoice.Count + 1;
-                ledg.Unit_id = inv.Unit_id;
-                ledg.Unit_conversion = inv.Unit_conversion;
-                ledg.Stock_conversion = inv.Stock_conversion;
+                line.id = SalesInvoice.Count + 1;
+                line.Unit_id = inv.Unit_id;
+                line.Unit_conversion = inv.Unit_conversion;
+                line.Stock_conversion = inv.Stock_conversion;
 
-                ledg.itemStock = stockItem.Stock;
-                ledg.CostRate = stockItem.SalesRate;
-                ledg.AddlDiscount = inv.AddlDiscount;
+                line.itemStock = stockItem.Stock;
+                line.CostRate = stockItem.SalesRate;
+                line.AddlDiscount = inv.AddlDiscount;
 
-                SalesInvoice.Add(ledg);
+                SalesInvoice.Add(line);
             }
 
             // These two summary rows always come after the item lines. Each Serial_no is read
