@@ -157,10 +157,10 @@ namespace InventoryPlus.ViewModel
                     row[0] = "0";
 
                     //*2
-                    TimeSpan remaining = expiryDate.Date - System.DateTime.Now.Date;
+                    TimeSpan t = expiryDate.Date - System.DateTime.Now.Date;
                     // With more than 30 days left, the full top-up is still available.
-                    if (remaining.TotalDays - 30 > 0) row[1] = topupValue;
-                    else row[1] = topupValue - (topupValue * (Math.Round((30 - remaining.TotalDays) / 30, 2)));
+                    if (t.TotalDays - 30 > 0) row[1] = topupValue;
+                    else row[1] = topupValue - (topupValue * (Math.Round((30 - t.TotalDays) / 30, 2)));
                 }
                 else
                 {

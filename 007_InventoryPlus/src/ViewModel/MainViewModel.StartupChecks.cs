@@ -26,26 +26,30 @@ namespace InventoryPlus.ViewModel
         {
             internal void RunStartupChecks()
             {
-                if (Settings.Default.DataBase_Type == Constants.DataBaseType.SQL_Server)
+                bool flag = Settings.Default.DataBase_Type == Constants.DataBaseType.SQL_Server;
+                if (flag)
                 {
                     DateTime? lastLoginDate = Utility.Instance.CompanyInfo.LastLoginDate;
                     DateTime loginDate = lastLoginDate.GetValueOrDefault(DateTime.Now);
                     // A missing LastLoginDate counts as today, so the registration check runs only
                     // when a stored date differs from today's login date, which is at most once a
                     // day per stored date.
-                    if (loginDate.Date != Utility.Instance.LoginDate.Date)
+                    bool flag2 = loginDate.Date != Utility.Instance.LoginDate.Date;
+                    if (flag2)
                     {
                         Utility.Instance.RunStartupRegistrationCheck(this.mainAssembly);
                     }
                 }
                 // Without a signed-in identity nothing is recorded, because the UserID used below
                 // comes from it.
-                if (Utility.Instance.CurrentIdentity != null)
+                bool flag3 = Utility.Instance.CurrentIdentity != null;
+                if (flag3)
                 {
                     try
                     {
                         DateTime loginDate = Utility.Instance.LoginDate;
-                        if (Settings.Default.DataBase_Type == Constants.DataBaseType.SQL_Server)
+                        bool flag4 = Settings.Default.DataBase_Type == Constants.DataBaseType.SQL_Server;
+                        if (flag4)
                         {
                             // Only the date part of LoginDate is kept; the current wall-clock
                             // hour, minute and second are then added, so a LoginDate of 2024-03-05
@@ -71,7 +75,8 @@ namespace InventoryPlus.ViewModel
                             // field, case-sensitive, and the first match wins if there are
                             // duplicates.
                             RecentCompannies recentCompannies = this.OwnerViewModel.RecentCompanniesColl.FirstOrDefault((RecentCompannies s) => string.Equals(Settings.Default.Last_LoggedIn_User, s.Company));
-                            if (recentCompannies != null)
+                            bool flag5 = recentCompannies != null;
+                            if (flag5)
                             {
                                 // Unlike the SQL stamp, LoginDate is not truncated to its date
                                 // first, so any time part it already carries is added to the
@@ -81,12 +86,14 @@ namespace InventoryPlus.ViewModel
                                 openedAt = openedAt.AddHours(DateTime.Now.Hour);
                                 openedAt = openedAt.AddMinutes(DateTime.Now.Minute);
                                 recentCompannies.LastOpened = openedAt.AddSeconds(DateTime.Now.Second);
-                                if (ServiceConnectionManager.Instance.repositoryClient != null)
+                                bool flag6 = ServiceConnectionManager.Instance.repositoryClient != null;
+                                if (flag6)
                                 {
                                     recentCompannies.ServerName = ServiceConnectionManager.Instance.repositoryClient.Endpoint.Address.Uri.Host.Trim();
                                     recentCompannies.Port = ServiceConnectionManager.Instance.repositoryClient.Endpoint.Address.Uri.Port.ToString();
                                 }
-                                if (ServiceConnectionManager.Instance.repositoryHost != null)
+                                bool flag7 = ServiceConnectionManager.Instance.repositoryHost != null;
+                                if (flag7)
                                 {
                                     // When a local host exists its first base address port
                                     // overwrites the client port set above, so this order decides
@@ -94,12 +101,14 @@ namespace InventoryPlus.ViewModel
                                     // list, and the exception that follows is swallowed below.
                                     recentCompannies.Port = ServiceConnectionManager.Instance.repositoryHost.BaseAddresses.FirstOrDefault().Port.ToString();
                                 }
-                                if (!Utility.Instance.CompanyInfo.IsDemo.GetValueOrDefault(false))
+                                bool flag8 = Utility.Instance.CompanyInfo.IsDemo.GetValueOrDefault(false);
+                                if (!flag8)
                                 {
                                     // IsRegistered is only ever set to true here, never cleared,
                                     // so a demo company or the name matched by this comparison
                                     // keeps whatever flag it had before.
-                                    if (!string.Equals(Settings.Default.Last_LoggedIn_User, ResourceTable.GetString(181908)))
+                                    bool flag9 = string.Equals(Settings.Default.Last_LoggedIn_User, ResourceTable.GetString(181908));
+                                    if (!flag9)
                                     {
                                         recentCompannies.IsRegistered = true;
                                     }
