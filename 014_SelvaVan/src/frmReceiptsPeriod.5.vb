@@ -4,7 +4,7 @@ Imports DevExpress.XtraReports.UI
 ''' <summary>
 ''' frmReceiptsPeriod members its other pieces call but that no piece held at the first commit, and
 ''' the handlers of its show and print buttons and of the grid's company-print and refund buttons.
-''' Written from their callers and from the same handlers of the booking form (HBookingFrm.8).
+''' Written from their callers and from the same handlers of the booking form (HBookingFrm.PaymentGridButtons.vb).
 ''' </summary>
 Partial Public Class frmReceiptsPeriod
     Inherits DevExpress.XtraEditors.XtraForm
