@@ -1,4 +1,0 @@
-Partial Class frmreceiptPreview
-    Inherits DevExpress.XtraEditors.XtraForm
-
-End Class
