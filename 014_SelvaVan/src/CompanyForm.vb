@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 ''' A company customer (the buyer of a standard tax invoice): name, commercial registration, VAT
 ''' number and national address, kept in h_customerCompany. From the booking form it adds or edits
 ''' a company (CompanyId, IsRecordSaved); from a receipt it collects the buyer data the receipt's
-''' e-invoice carries (PopulateCustomerData, CompanyForm.2.vb). Missing from the first commit;
+''' e-invoice carries (PopulateCustomerData, CompanyForm.ReceiptBuyer.vb). Missing from the first commit;
 ''' written from its callers.
 ''' </summary>
 Public Class CompanyForm
