@@ -389,18 +389,18 @@ Partial Public Class HBookingFrm
         For Each rw As Integer In SRows
             If Not rw < 0 Then
                 frm.PopulateComboboxBS_Receipts()
-                My_Rcpt_Id = CType(CType(grdReceipts.GetRowCellValue(rw, "R_ID"), Object).ToString, Integer)
+                My_Rcpt_Id = CType(grdReceipts.GetRowCellValue(rw, "R_ID").ToString, Integer)
                 frm.txttime_stamp.Value = grdReceipts.GetRowCellValue(rw, "Receipt_date")
                 Dim aa As Date = frm.txttime_stamp.Value
                 frm.Time_DTP_REC.EditValue = grdReceipts.GetRowCellValue(rw, "Receipt_Time")
-                Booking_Id = CType(CType(grdReceipts.GetRowCellValue(rw, "B_Id"), Object).ToString, Integer)
+                Booking_Id = CType(grdReceipts.GetRowCellValue(rw, "B_Id").ToString, Integer)
                 frm.txtBookingId.Text = Booking_Id
                 frm.txtReceiptId.Text = My_Rcpt_Id
 
                 frm.TaxIncluded = IIf(grdReceipts.GetRowCellValue(rw, "rcpt_taxincluded") = 1, True, False)
 
-                frm.BookingSourceComboBox.EditValue = CType(grdReceipts.GetRowCellValue(rw, "BS_Id"), Object).ToString
-                frm.ReceiptNoTextBox.Text = CType(grdReceipts.GetRowCellValue(rw, "Receipt_No"), Object).ToString
+                frm.BookingSourceComboBox.EditValue = grdReceipts.GetRowCellValue(rw, "BS_Id").ToString
+                frm.ReceiptNoTextBox.Text = grdReceipts.GetRowCellValue(rw, "Receipt_No").ToString
                 If grdReceipts.GetRowCellValue(rw, "Receipt_Type") = "R" Then
                     frm.ReceiptType_CMB.SelectedIndex = 0
                 ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Type") = "I" Then
@@ -418,18 +418,18 @@ Partial Public Class HBookingFrm
                 ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "T" Then
                     frm.Mode_CMB.SelectedIndex = 3
                 End If
-                PersonId = CInt(Val((CType(grdReceipts.GetRowCellValue(rw, "ReceivedFrom_id"), Object).ToString)))
+                PersonId = CInt(Val((grdReceipts.GetRowCellValue(rw, "ReceivedFrom_id").ToString)))
                 frm.txtPersonId.Text = PersonId
-                frm.ReceivedFromTextBox.Text = CType(grdReceipts.GetRowCellValue(rw, "Received_From"), Object).ToString
+                frm.ReceivedFromTextBox.Text = grdReceipts.GetRowCellValue(rw, "Received_From").ToString
                 frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rw, "receipt_fromdate")
                 frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rw, "receipt_todate")
-                frm.PurposeTextBox.Text = CType(grdReceipts.GetRowCellValue(rw, "Purpose"), Object).ToString
-                frm.AmtRcvd_TXT.Text = Val((CType(grdReceipts.GetRowCellValue(rw, "total_received"), Object).ToString))
+                frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(rw, "Purpose").ToString
+                frm.AmtRcvd_TXT.Text = Val((grdReceipts.GetRowCellValue(rw, "total_received").ToString))
 
-                frm.CommentsTextBox_1.Text = CType(grdReceipts.GetRowCellValue(rw, "Comments"), Object).ToString
-                frm.txtBookingNo.Text = CType(grdReceipts.GetRowCellValue(rw, "ue_name"), Object).ToString
+                frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(rw, "Comments").ToString
+                frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(rw, "ue_name").ToString
 
-                frm.TransNoTextBox.Text = CType(grdReceipts.GetRowCellValue(rw, "Transaction_no"), Object).ToString
+                frm.TransNoTextBox.Text = grdReceipts.GetRowCellValue(rw, "Transaction_no").ToString
                 ' A null bank id is treated as 0 and leaves the bank box unchanged.
                 If IIf(IsDBNull(grdReceipts.GetRowCellValue(rw, "ch_id_bank")), 0, grdReceipts.GetRowCellValue(rw, "ch_id_bank")) > 0 Then
                     frm.Bank_CMB.EditValue = grdReceipts.GetRowCellValue(rw, "ch_id_bank")
@@ -445,30 +445,30 @@ Partial Public Class HBookingFrm
                     frm.Mode_CMB.SelectedIndex = 3
                 End If
 
-                frm.EnableVat_CHK.Checked = CType(grdReceipts.GetRowCellValue(rw, "VatEnabled"), Object).ToString
-                frm.txtvat_total.Text = Val((CType(grdReceipts.GetRowCellValue(rw, "Vat_Amount"), Object).ToString))
+                frm.EnableVat_CHK.Checked = grdReceipts.GetRowCellValue(rw, "VatEnabled").ToString
+                frm.txtvat_total.Text = Val((grdReceipts.GetRowCellValue(rw, "Vat_Amount").ToString))
 
                 ' The VAT box is checked from a positive amount, not from the VatEnabled column.
-                If Val((CType(grdReceipts.GetRowCellValue(rw, "Vat_Amount"), Object).ToString)) > 0 Then
+                If Val((grdReceipts.GetRowCellValue(rw, "Vat_Amount").ToString)) > 0 Then
                     frm.VAT_CHK.Checked = True
                 Else
                     frm.VAT_CHK.Checked = False
                 End If
 
-                frm.LodgingAmount_TXT.Text = Val((CType(grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount"), Object).ToString))
+                frm.LodgingAmount_TXT.Text = Val((grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount").ToString))
 
-                If Val((CType(grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount"), Object).ToString)) > 0 Then
+                If Val((grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount").ToString)) > 0 Then
                     frm.LodgingTax_CHK.Checked = True
                 Else
                     frm.LodgingTax_CHK.Checked = False
                 End If
-                frm.txtinvoice_total.Text = Val((CType(grdReceipts.GetRowCellValue(rw, "total_received"), Object).ToString))
+                frm.txtinvoice_total.Text = Val((grdReceipts.GetRowCellValue(rw, "total_received").ToString))
 
 
                 ' Position 2 (type "O") is the only case that shows and fills the linked receipt.
                 If frm.ReceiptType_CMB.SelectedIndex = 2 Then
                     frm.ChRcpt_CMB.Visible = True
-                    frm.ChRcpt_CMB.EditValue = CType(grdReceipts.GetRowCellValue(rw, "ch_rcpt"), Object).ToString
+                    frm.ChRcpt_CMB.EditValue = grdReceipts.GetRowCellValue(rw, "ch_rcpt").ToString
                 Else
                     frm.ChRcpt_CMB.Visible = False
                 End If
@@ -489,10 +489,10 @@ Partial Public Class HBookingFrm
                 End If
 
                 frm.txtUserName.Visible = True
-                frm.txtUserName.Text = CType(grdReceipts.GetRowCellValue(rw, "u_name"), Object).ToString
+                frm.txtUserName.Text = grdReceipts.GetRowCellValue(rw, "u_name").ToString
 
                 ' A postal_code of "1" selects Female, and any other value selects Male.
-                If (CType(grdReceipts.GetRowCellValue(rw, "postal_code"), Object).ToString) = "1" Then
+                If (grdReceipts.GetRowCellValue(rw, "postal_code").ToString) = "1" Then
                     frm.Male_RB_1.Checked = False
                     frm.Female_RB_1.Checked = True
                 Else

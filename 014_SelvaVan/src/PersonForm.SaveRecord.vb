@@ -174,7 +174,7 @@ Partial Public Class PersonForm
 
             ' The company id is always 1 for records added here.
             cmd.Parameters.AddWithValue("@cmp_id", 1)
-            cmd.Parameters.AddWithValue("@wh_id", gWh_ID.ToString.ToString)
+            cmd.Parameters.AddWithValue("@wh_id", gWh_ID.ToString)
             cmd.Parameters.AddWithValue("@enteredby", gU_ID.ToString)
             ' The timestamp comes from this machine's local clock, not the server's.
             cmd.Parameters.AddWithValue("@enteredat", Now)

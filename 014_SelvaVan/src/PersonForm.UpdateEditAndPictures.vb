@@ -81,7 +81,7 @@ Partial Public Class PersonForm
                 cmd.Parameters.AddWithValue("@ch_block", IsBlocked)
 
                 cmd.Parameters.AddWithValue("@cmp_id", [My].Settings.CompanyId)
-                cmd.Parameters.AddWithValue("@wh_id", gWh_ID.ToString.ToString)
+                cmd.Parameters.AddWithValue("@wh_id", gWh_ID.ToString)
 
                 cmd.Parameters.AddWithValue("@enteredby", gU_ID.ToString)
                 cmd.Parameters.AddWithValue("@enteredat", Now.ToString)

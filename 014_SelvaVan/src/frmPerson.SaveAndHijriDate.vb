@@ -189,7 +189,7 @@ Partial Public Class frmPerson
                 cms.Parameters.AddWithValue("@ch_comments", CommentsTextBox.Text.ToString)
                 cms.Parameters.AddWithValue("@ch_block", IsBlocked)
                 cms.Parameters.AddWithValue("@cmp_id", My.Settings.CompanyId)
-                cms.Parameters.AddWithValue("@wh_id", gWh_ID.ToString.ToString)
+                cms.Parameters.AddWithValue("@wh_id", gWh_ID.ToString)
                 cms.Parameters.AddWithValue("@enteredby", gU_ID.ToString)
                 cms.Parameters.AddWithValue("@enteredat", Now.ToString)
 
@@ -343,7 +343,7 @@ Partial Public Class frmPerson
 
             End Using
             '===============================================================================================================
-            MyLog.AddLogWatch("شاشة تعديل العملاء", "تعديل عميل", FirstName_TXT.Text, "", My.Settings.UserName, CInt(gWh_ID.ToString.ToString))
+            MyLog.AddLogWatch("شاشة تعديل العملاء", "تعديل عميل", FirstName_TXT.Text, "", My.Settings.UserName, gWh_ID)
 
             ' The Tag is reset together with getPersonId on every exit path.
             PictureBox1.Tag = ""

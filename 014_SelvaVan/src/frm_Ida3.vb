@@ -100,7 +100,7 @@ Public Class frm_Ida3
     Private Sub item_Click(sender As Object, e As EventArgs)
         If sumItem IsNot Nothing Then
             ' Copies the raw summary value, e.g. "1234567.4", not the grouped footer text.
-            Dim total As String = CType(CType(sumItem, DevExpress.XtraGrid.GridSummaryItem).SummaryValue, Object).ToString()
+            Dim total As String = sumItem.SummaryValue.ToString()
             Clipboard.SetText(total)
 
         End If
