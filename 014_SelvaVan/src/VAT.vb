@@ -391,8 +391,7 @@ Module VAT
     End Class
 
     ''' <summary>
-    ''' InvoiceTypeCode name values. PopulateInvoiceWithSampleData_Invoice tests the literal
-    ''' "0100000", so changing Standared here does not change that branch.
+    ''' InvoiceTypeCode name values.
     ''' </summary>
     Public Class InovoiceTypeNameClass
 
@@ -583,9 +582,9 @@ Module VAT
             .IssueDate = "2021-02-25"
             .IssueTime = "17:41:08"
 
-            ' This literal equals InovoiceTypeNameClass.List.Simplified, so the sample takes the
-            ' shorter customer block and gets no delivery date.
-            .InvoiceTypeCode_Name_Simp_02_Or_Stand_01 = "0200000"
+            ' The simplified code, so the sample takes the shorter customer block and gets no
+            ' delivery date.
+            .InvoiceTypeCode_Name_Simp_02_Or_Stand_01 = InovoiceTypeNameClass.List.Simplified
             .InvoiceTypeCode_Value = InovoiceTypeClass.List.InvoiceDoc
             .Note_languageID_AR_Or_EN = "AR"
             .Note_Value = "sample"
@@ -733,9 +732,8 @@ Module VAT
                     .PartyLegalEntity = {New UblLarsen.Ubl2.Cac.PartyLegalEntityType() With {.RegistrationName = InvoiceResultClass_var.SupplierClass_Var.RegistrationName}}}}
 
 
-            ' Compared against the literal "0100000", not InovoiceTypeNameClass.List.Standared.
             ' Any other value, including the simplified code, takes the shorter customer block.
-            If InvoiceResultClass_var.InvoiceTypeCode_Name_Simp_02_Or_Stand_01 = "0100000" Then
+            If InvoiceResultClass_var.InvoiceTypeCode_Name_Simp_02_Or_Stand_01 = InovoiceTypeNameClass.List.Standared Then
 
                 .AccountingCustomerParty = New UblLarsen.Ubl2.Cac.CustomerPartyType() With {
                     .Party = New UblLarsen.Ubl2.Cac.PartyType With {

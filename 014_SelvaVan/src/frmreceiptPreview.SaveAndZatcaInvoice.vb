@@ -424,7 +424,7 @@ Partial Public Class frmreceiptPreview
         End If
     End Sub
     Private Sub ProcessInvoice_Simplified()
-        Dim invResult As VAT.InvoiceResultClass = FillInv2(Now.Date, "0200000", 388, "")
+        Dim invResult As VAT.InvoiceResultClass = FillInv2(Now.Date, VAT.InovoiceTypeNameClass.List.Simplified, VAT.InovoiceTypeClass.List.InvoiceDoc, "")
         Dim my7x As UblLarsen.Ubl2.InvoiceType = VAT.PopulateInvoiceWithSampleData_Invoice(invResult)
         Dim savedfile As String = Path.Combine("inv", invResult.ID & "_Simplified.xml")
         VAT.SaveXML_File(my7x, savedfile)
@@ -456,7 +456,7 @@ Partial Public Class frmreceiptPreview
         End Try
     End Sub
     Private Sub ProcessInvoice_Standard()
-        Dim invResult As VAT.InvoiceResultClass = FillInv2(Now.Date, "0100000", 388, "")
+        Dim invResult As VAT.InvoiceResultClass = FillInv2(Now.Date, VAT.InovoiceTypeNameClass.List.Standared, VAT.InovoiceTypeClass.List.InvoiceDoc, "")
         Dim my7x As UblLarsen.Ubl2.InvoiceType = VAT.PopulateInvoiceWithSampleData_Invoice(invResult)
         Dim savedfile As String = Path.Combine("inv", invResult.ID & "_Standard.xml")
         VAT.SaveXML_File(my7x, savedfile)
