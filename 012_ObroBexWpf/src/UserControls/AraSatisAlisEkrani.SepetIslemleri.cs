@@ -9,7 +9,7 @@ using System.Windows.Controls;
 namespace ObroBex.Wpf.UserControls
 {
     /// <summary>
-    /// The basket steps that SepeteUrunEkle (AraSatisAlisEkrani.5) builds on: add a product, change the line the
+    /// The basket steps that SepeteUrunEkle (AraSatisAlisEkrani.KasaOperasyonuVeUrunListesi) builds on: add a product, change the line the
     /// quantity window was opened for, and sell a single weighed/priced line at once. They follow UrunEklemeFonk's rules:
     /// with SATIS_URUN_GRUBLA on, a product already in the basket raises its line instead of adding one.
     /// </summary>

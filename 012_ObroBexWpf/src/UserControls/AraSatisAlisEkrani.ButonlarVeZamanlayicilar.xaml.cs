@@ -17,7 +17,7 @@ using System.Windows.Controls;
 namespace ObroBex.Wpf.UserControls
 {
     /// <summary>
-    /// Interaction logic for ArasatisAlisEkrani.xaml
+    /// Interaction logic for AraSatisAlisEkrani.xaml
     /// </summary>
     public partial class AraSatisAlisEkrani : UserControl
     {
