@@ -103,8 +103,8 @@ namespace ObroBex.Wpf.Popup
             SiparisKaydetVeyaGuncelle();
         }
 
-        private decimal uc;
-        public decimal ToplamIade { get => uc; set => uc = value; }
+        private decimal toplamIade;
+        public decimal ToplamIade { get => toplamIade; set => toplamIade = value; }
 
         public decimal ToplamTutar
         {

@@ -85,8 +85,8 @@ namespace ObroBex.Wpf.UserControls
 
 
         decimal toplamtutar = 0;
-        private decimal tj = 0;
-        public decimal ToplamIade { get { return tj; } set { tj = value; } }
+        private decimal toplamIade = 0;
+        public decimal ToplamIade { get { return toplamIade; } set { toplamIade = value; } }
         private decimal toplamkdvtutar = 0;
         private decimal toplamaratutar = 0;
 

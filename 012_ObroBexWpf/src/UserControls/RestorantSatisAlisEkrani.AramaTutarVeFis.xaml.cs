@@ -110,7 +110,7 @@ namespace ObroBex.Wpf.UserControls
             SiparisKaydetVeyaGuncelle();
 
         }
-        public decimal ToplamIade { get => tb; set => tb = value; }
+        public decimal ToplamIade { get => toplamIade; set => toplamIade = value; }
 
         /// <summary>
         /// Assigning through these properties keeps the on-screen labels in step with the stored

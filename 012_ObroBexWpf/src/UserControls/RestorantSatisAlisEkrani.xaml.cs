@@ -94,7 +94,7 @@ public partial class RestorantSatisAlisEkrani : UserControl
 	private decimal toplamtutar;
 
 	[DebuggerBrowsable(DebuggerBrowsableState.Never)]
-	private decimal tb;
+	private decimal toplamIade;
 
 	private decimal toplamkdvtutar;
 
