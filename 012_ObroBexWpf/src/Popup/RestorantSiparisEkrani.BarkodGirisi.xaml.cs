@@ -22,7 +22,7 @@ namespace ObroBex.Wpf.Popup
         private void txtBarcode_KeyUp_1(object sender, KeyEventArgs e)
         {
             // Quantity used for a 13-digit code that carries no scale flag.
-            int sembol = 1;
+            int varsayilanMiktar = 1;
             // A single space turns on name search. Search stays on until Back is pressed on an
             // empty box.
             if (txtBarcode.Text == " ")
@@ -246,7 +246,7 @@ namespace ObroBex.Wpf.Popup
                             }
                             if (stokUrun != null)
                             {
-                                SepeteUrunEkle(stokUrun, sembol);
+                                SepeteUrunEkle(stokUrun, varsayilanMiktar);
                             }
                             else
                             {

@@ -45,7 +45,7 @@ namespace ObroBex.Wpf.UserControls
         private void txtBarcode_KeyUp_1(object sender, System.Windows.Input.KeyEventArgs e)
         {
             // Quantity added for a 13-character code that carries no scale flag.
-            int czm = 1;
+            int varsayilanMiktar = 1;
             // A text of exactly one space switches the box into product search mode before any key
             // handling. That key press is then handled by the search branch below.
             if (txtBarcode.Text == " ")
@@ -237,7 +237,7 @@ namespace ObroBex.Wpf.UserControls
                         else
                         {
                             // A 13-character code whose first two characters are not a scale flag
-                            // is handled as an ordinary barcode, with quantity czm.
+                            // is handled as an ordinary barcode, with quantity varsayilanMiktar.
                             string barkodnew = txtBarcode.Text;
                             var urun = new DPV_STOKLAR();
                             var ekBarkod = new StokKartEkBarkodRepository().GetAll(x => x.BARCODE == txtBarcode.Text).FirstOrDefault();
@@ -255,7 +255,7 @@ namespace ObroBex.Wpf.UserControls
                             }
                             if (urun != null)
                             {
-                                SepeteUrunEkle(urun, czm);
+                                SepeteUrunEkle(urun, varsayilanMiktar);
                             }
                             else
                             {
