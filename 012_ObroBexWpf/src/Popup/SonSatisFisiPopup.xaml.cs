@@ -294,7 +294,7 @@ namespace ObroBex.Wpf.Popup
                     a5_Fisi.lbl__iade_fisno.Text = "";
                     // A TRCODE of 2 gets the return-slip banner with the receipt number. Otherwise
                     // the label is left empty.
-                    if (fatura?.TRCODE == 2)
+                    if (fatura?.TRCODE == (int)TRCodeType.IdenInput)
                     {
                         a5_Fisi.lbl__iade_fisno.Text = "*** İade Fişidir (" + fatura?.FICHENO + ") ***";
                     }
