@@ -13,8 +13,7 @@ namespace ObroBex.BLL
         {
             using (ObroBexModel context = GetContext())
             {
-               var asd = context.DP_FIS.Max(x=>(int?)x.LOGICALREF).GetValueOrDefault();
-                return asd;
+                return context.DP_FIS.Max(x=>(int?)x.LOGICALREF).GetValueOrDefault();
             }
         }
         

@@ -50,8 +50,7 @@ namespace ObroBex.BLL
 
             // A stored address ending in '/' would otherwise give '//api' once the path is
             // appended.
-            string baseUrl = ayar.REST_ADRES.TrimEnd('/');
-            return baseUrl;
+            return ayar.REST_ADRES.TrimEnd('/');
         }
 
         /// <summary>
@@ -258,20 +257,16 @@ namespace ObroBex.BLL
         /// </summary>
         public RestSonuc FaturaKaydet(List<EntOrdficheWithDetails> siparisVeDetaylari)
         {
-            var restResult = HttpPost("FaturaKaydet", siparisVeDetaylari);
-            return restResult;
+            return HttpPost("FaturaKaydet", siparisVeDetaylari);
         }
 
         public RestSonuc NakitTahsilatOdemeKaydet(DPV_TAHSILATLAR eklenecekKayit)
         {
-            RestSonuc restResult = HttpPost("NakitTahsilatOdemeKaydet", eklenecekKayit);
-
-            return restResult;
+            return HttpPost("NakitTahsilatOdemeKaydet", eklenecekKayit);
         }
         public RestSonuc KrediKartiTahsilatOdemeKaydet(DPV_TAHSILATLAR eklenecekKayit)
         {
-            RestSonuc restResult = HttpPost("KrediKartiTahsilatOdemeKaydet", eklenecekKayit);
-            return restResult;
+            return HttpPost("KrediKartiTahsilatOdemeKaydet", eklenecekKayit);
         }
 
         public RestSonuc CariListesiLOGO()

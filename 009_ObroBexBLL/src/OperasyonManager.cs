@@ -359,8 +359,7 @@ namespace ObroBex.BLL
                 int length = (16 - baslangicNoLen);
                 // Zero-padding brings the result to 16 characters; for example, prefix "ABC" with
                 // reference 42 gives "ABC0000000000042".
-                string finalState = FIRMA_FIS_BASLANGIC_NO + maxFisRef.ToString("D" + length.ToString());
-                return finalState;
+                return FIRMA_FIS_BASLANGIC_NO + maxFisRef.ToString("D" + length.ToString());
             }
             
         }

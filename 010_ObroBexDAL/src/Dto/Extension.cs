@@ -18,8 +18,7 @@ namespace ObroBex.DAL.Dto
         {
             if (!String.IsNullOrEmpty(kullanici.YETKILER))
             {
-                KullaniciYetkileriDto kullaniciYetkileri = JsonConvert.DeserializeObject<KullaniciYetkileriDto>(kullanici.YETKILER);
-                return kullaniciYetkileri;
+                return JsonConvert.DeserializeObject<KullaniciYetkileriDto>(kullanici.YETKILER);
             }
             return new KullaniciYetkileriDto();
         }

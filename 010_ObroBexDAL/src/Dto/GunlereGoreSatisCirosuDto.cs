@@ -22,8 +22,7 @@ namespace ObroBex.DAL.Dto
             get
             {
                 // Returns null when PAYMENTTYPE is not a defined OdemeTipi value.
-                string PAYMENTTYPEACIKLAMA =  MyEnum.StringValue((OdemeTipi)this.PAYMENTTYPE);
-                return PAYMENTTYPEACIKLAMA;
+                return MyEnum.StringValue((OdemeTipi)this.PAYMENTTYPE);
             }
         }
         public System.DateTime DATE_ { get; set; }
@@ -38,8 +37,7 @@ namespace ObroBex.DAL.Dto
             {
                 // The transaction code is labelled through OdemeTipi, not FisTuru; a code missing
                 // from that enum gives null.
-                string T_TRCODEACIKLAMA = MyEnum.StringValue((OdemeTipi)T_TRCODE);
-                return T_TRCODEACIKLAMA;
+                return MyEnum.StringValue((OdemeTipi)T_TRCODE);
             }
         }
         public short F_TRCODE { get; set; }
@@ -48,8 +46,7 @@ namespace ObroBex.DAL.Dto
             get
             {
                 // Returns null for codes missing from FisTuru, for example 3.
-                string F_TRCODEACIKLAMA = MyEnum.StringValue((FisTuru)this.F_TRCODE);
-                return F_TRCODEACIKLAMA;
+                return MyEnum.StringValue((FisTuru)this.F_TRCODE);
             }
         }
         public string ADI_SOYADI { get; set; }

@@ -155,8 +155,7 @@ namespace ObroBex.Wpf.Classes
         {
             var repoStok = new StoklarViewRepository().FirstOrDefault(a => a.Logicalref == LogicalRef);
             // The stock row must exist, or this throws.
-            var stokMiktar = decimal.Parse(repoStok.AMOUNT.ToString());
-            return stokMiktar;
+            return decimal.Parse(repoStok.AMOUNT.ToString());
         }
 
         private static Random random = new Random();

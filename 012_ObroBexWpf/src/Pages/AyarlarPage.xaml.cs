@@ -1681,8 +1681,7 @@ namespace ObroBex.Wpf.Pages
 
         private Control ContentOlustur(Control control)
         {
-            var yeni = new tabContent(control);
-            return yeni;
+            return new tabContent(control);
         }
 
         private void TabEkle(DevExpress.Xpf.Core.DXTabItem item)
