@@ -123,8 +123,8 @@ namespace GoogleDriveBackup
                 // ResponseBody is null and the next line fails.
                 request.Upload();
             }
-            var backupfile = request.ResponseBody;
-            Console.WriteLine(@"Upload completed with File ID: " + backupfile.Id);
+            var uploadedFile = request.ResponseBody;
+            Console.WriteLine(@"Upload completed with File ID: " + uploadedFile.Id);
             // Hidden here so the icon does not linger in the tray after exit.
             notifyIcon.Visible = false;
         }
