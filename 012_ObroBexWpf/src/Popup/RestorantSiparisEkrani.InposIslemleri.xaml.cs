@@ -325,8 +325,7 @@ namespace ObroBex.Wpf.Popup
 
                             item.unit = Unit.Adet;
                             InposExtError errortest = InposExt.AddSaleItem(timeout, ref item, ref totals);
-                            string xx = "Yazarkasa tek ürün gönderildi";
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, xx, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Yazarkasa tek ürün gönderildi", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         else
                         {

@@ -53,8 +53,7 @@ namespace ObroBex.Wpf.UserControls
 
             if (Genel.YazarKasaBaglandimi)
             {
-                var msg1 = "Yazarkasa bağlandı";
-                new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msg1, Genel.AktifKullanici().ADI_SOYADI);
+                new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "Yazarkasa bağlandı", Genel.AktifKullanici().ADI_SOYADI);
 
                 // This test runs before the limit test, so with the info slip active the receipt
                 // limit is never applied.
@@ -326,8 +325,7 @@ namespace ObroBex.Wpf.UserControls
                     if (_anaEkran.bilgiFisiAktif == 1)
                     {
                         InposExt.StartSaleWithInvoice(timeout);
-                        var msgBaslangic = "b0 Faturalı Satış başladı" + timeout.ToString();
-                        new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msgBaslangic,
+                        new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "b0 Faturalı Satış başladı" + timeout.ToString(),
                             Genel.AktifKullanici().ADI_SOYADI);
                         if (seciliveresiye.EINVOICETYP == 1)
                         {
@@ -413,14 +411,12 @@ namespace ObroBex.Wpf.UserControls
                             }
                             item.unit = (Unit)(byte)Unit.piece;
                             var tekSonuc = InposExt.AddSaleItem(timeout, ref item, ref totals);
-                            var msgTek = "b0 Tek Ürün Eklendi" + tekSonuc.ToString();
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msgTek, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "b0 Tek Ürün Eklendi" + tekSonuc.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
                         else
                         {
                             var cokluSonuc = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref totals);
-                            var msgCoklu = "b0 çoklu Ürün Eklendi" + cokluSonuc.ToString();
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msgCoklu, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "b0 çoklu Ürün Eklendi" + cokluSonuc.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
                         saleItems.count = 0;
                     }
@@ -493,17 +489,14 @@ namespace ObroBex.Wpf.UserControls
                             if (_anaEkran.bilgiFisiAktif == 1)
                             {
                                 var faturaSonucu = InposExt.EndSaleWithInvoice(ref data);
-                                var msgFatura = "b0 Kas ödeme Sonlandırıldı" + faturaSonucu.ToString() + "data: " + data.ToString();
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msgFatura, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "b0 Kas ödeme Sonlandırıldı" + faturaSonucu.ToString() + "data: " + data.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
-                            var msgKasa = "b0 Kas ödeme Sonlandırıldıdata: " + data.ToString();
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msgKasa, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "b0 Kas ödeme Sonlandırıldıdata: " + data.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
                     }
                     else
                     {
-                        var msgPopup = "b0 Popup kapatılmadı" + error.ToString();
-                        new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msgPopup, Genel.AktifKullanici().ADI_SOYADI);
+                        new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "b0 Popup kapatılmadı" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                     }
                     this.Opacity = 1;
                 }

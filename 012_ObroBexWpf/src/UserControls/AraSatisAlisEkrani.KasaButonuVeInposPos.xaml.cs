@@ -79,8 +79,7 @@ namespace ObroBex.Wpf.UserControls
                         else
                         {
                             error = Inpos.InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref salerTotal);
-                            string log = "Satış Satır eklendi pos";
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS, log, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS, "Satış Satır eklendi pos", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         saleItems.count = 0;
                     }
@@ -106,8 +105,7 @@ namespace ObroBex.Wpf.UserControls
                             break;
                     }
                     Inpos.InposExt.EndSale(ppaymenType);
-                    string log1 = "Satis Sonlandı pos";
-                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS, log1, Genel.AktifKullanici().ADI_SOYADI);
+                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS, "Satis Sonlandı pos", Genel.AktifKullanici().ADI_SOYADI);
                     //Pos verme kasa kapatma işlemi                       
                     //butonlar soluluyor.
                     this.Opacity = 0.5;
@@ -134,8 +132,7 @@ namespace ObroBex.Wpf.UserControls
                         // Reads the z number and receipt number that the sale is closed with.
                         Inpos.InposExt.SaleState(timeout, out satisDurumu, ref salerTotal, ref receipt);
                         KasaOperasyonu(OdemeTipi.Nakit, receipt.zNo, receipt.receiptNo);
-                        string log2 = "Satis Sonlandı kasa kapandı pos";
-                        new OperasyonManager().Log_Olustur(LogIslemTuru.POS, log2, Genel.AktifKullanici().ADI_SOYADI);
+                        new OperasyonManager().Log_Olustur(LogIslemTuru.POS, "Satis Sonlandı kasa kapandı pos", Genel.AktifKullanici().ADI_SOYADI);
                     }
                     this.Opacity = 1;
                 }

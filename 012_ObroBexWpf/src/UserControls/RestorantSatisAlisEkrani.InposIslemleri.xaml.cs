@@ -33,9 +33,8 @@ namespace ObroBex.Wpf.UserControls
                 if (ToplamTutar < Genel.TerminalAyar.YAZARKASA_FIS_UST_LIMITI)
                 {
                     odemebutonubasildi = true;
-                    string yap = "Yazarkasa baglı pos";
                     InposExt.Login(timeout);
-                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yap, Genel.AktifKullanici().ADI_SOYADI);
+                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "Yazarkasa baglı pos", Genel.AktifKullanici().ADI_SOYADI);
                     // The count is also reset after each line, so every basket line goes through
                     // the single-item AddSaleItem path.
                     saleItems.count = 0;
@@ -80,8 +79,7 @@ namespace ObroBex.Wpf.UserControls
                         else
                         {
                             error = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref total);
-                            string yaps = "Satış Satır eklendi pos";
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "Satış Satır eklendi pos", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         saleItems.count = 0;
                     }
@@ -89,8 +87,7 @@ namespace ObroBex.Wpf.UserControls
                     // Payment mapping: NAKIT goes to Nakit, KREDI_KARTI to Kart, PARA_PUANI to
                     // Cari, and any other type to AcikHesap.
                     InposExt.EndSale(odemeTipi == OdemeTipi.NAKIT ? PaymentType.Nakit : odemeTipi == OdemeTipi.KREDI_KARTI ? PaymentType.Kart : odemeTipi == OdemeTipi.PARA_PUANI ? PaymentType.Cari : PaymentType.AcikHesap);
-                    string yapss = "Satis Sonlandı pos";
-                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yapss, Genel.AktifKullanici().ADI_SOYADI);
+                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "Satis Sonlandı pos", Genel.AktifKullanici().ADI_SOYADI);
                     // Dims this screen while the modal popup is open. ShowDialog blocks until the
                     // popup closes, and opacity goes back to 1 on both outcomes.
                     this.Opacity = 0.50;
@@ -107,8 +104,7 @@ namespace ObroBex.Wpf.UserControls
                         // the popup, and they are what KasaOperasyonu stores with the till entry.
                         InposExt.SaleState(timeout, out saleState, ref total, ref receipt);
                         KasaOperasyonu(OdemeTipi.PARA_PUANI, receipt.zNo, receipt.receiptNo);
-                        string yapsss = "Satis Sonlandı kasa kapandı pos";
-                        new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yapsss, Genel.AktifKullanici().ADI_SOYADI);
+                        new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "Satis Sonlandı kasa kapandı pos", Genel.AktifKullanici().ADI_SOYADI);
                     }
                     this.Opacity = 1;
                 }
@@ -168,8 +164,7 @@ namespace ObroBex.Wpf.UserControls
             int errorCount = 0;
             if (Genel.YazarKasaBaglandimi)
             {
-                string yapsBaglanti = "Yazarkasa bağlandı";
-                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yapsBaglanti, Genel.AktifKullanici().ADI_SOYADI);
+                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "Yazarkasa bağlandı", Genel.AktifKullanici().ADI_SOYADI);
 
                 InposInvoiceData invoiceData;
 
@@ -214,8 +209,7 @@ namespace ObroBex.Wpf.UserControls
                             sablonson = (fisSablonu.SONNUMARA.Value + 1).ToString("D9");
                             string sablonimiz = fisSablonu.SABLONADI + DateTime.Today.Year.ToString() + sablonson;
                             invoiceData.invoiceNo = sablonimiz;
-                            string kkk = "Bilgi fişi açık işlem devam ediyor";
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, kkk, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "Bilgi fişi açık işlem devam ediyor", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         else
                         {
@@ -237,8 +231,7 @@ namespace ObroBex.Wpf.UserControls
                             sablonson = (fisSablonu.SONNUMARA.Value + 1).ToString("D9");
                             string sablonimiz = fisSablonu.SABLONADI + DateTime.Today.Year.ToString() + sablonson;
                             invoiceData.invoiceNo = sablonimiz;
-                            string kkk = "Bilgi fişi kapalı işlem devam ediyor";
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, kkk, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "Bilgi fişi kapalı işlem devam ediyor", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         invoiceData.slipCount = 1;
                         invoiceData.printDeliveryNote = 1;
@@ -264,8 +257,7 @@ namespace ObroBex.Wpf.UserControls
                             itm.section = itemsepet.KDV == 0 ? (byte)1 : itemsepet.KDV == 1 ? (byte)2 : itemsepet.KDV == 10 ? (byte)3 : (byte)4;
                             itm.unit = Inpos.Unit.Adet;
                             InposExtError errr = InposExt.AddSaleItem(timeout, ref itm, ref total);
-                            string yaps1 = "Yazarkasa tek ürün gönderildi";
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps1, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "Yazarkasa tek ürün gönderildi", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         else
                         {
@@ -287,8 +279,7 @@ namespace ObroBex.Wpf.UserControls
                                 // Resetting errorCount on Busy keeps the poll running for as long
                                 // as the device answers Busy.
                                 errorCount = 0;
-                                string yaps2 = "ödeme esnasında hata" + error.ToString();
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps2, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "ödeme esnasında hata" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                         }
                         InposExt.EndSale(odemeTipi == OdemeTipi.NAKIT ? PaymentType.Nakit : odemeTipi == OdemeTipi.KREDI_KARTI ? PaymentType.Kart : odemeTipi == OdemeTipi.PARA_PUANI ? PaymentType.Cari : PaymentType.AcikHesap);
@@ -304,8 +295,7 @@ namespace ObroBex.Wpf.UserControls
                             // The result is written to the log only. A failed invoice close does
                             // not stop the popup or the till entry.
                             InposExtError errr = InposExt.EndSaleWithInvoice(ref invoiceData);
-                            string yaps2 = "ödeme esnasında hata 2" + errr.ToString();
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps2, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "ödeme esnasında hata 2" + errr.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
                     }
                     this.Opacity = 0.50;
@@ -327,15 +317,13 @@ namespace ObroBex.Wpf.UserControls
                                 // entry already holds the z and receipt numbers, whatever this
                                 // call returns.
                                 InposExtError errr = InposExt.EndSaleWithInvoice(ref invoiceData);
-                                string yaps2 = "kasa ödeme " + errr.ToString() + " data:" + invoiceData.ToString();
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps2, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "kasa ödeme " + errr.ToString() + " data:" + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                         }
                     }
                     else
                     {
-                        string yaps = "ödeme açık";
-                        new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps, Genel.AktifKullanici().ADI_SOYADI);
+                        new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "ödeme açık", Genel.AktifKullanici().ADI_SOYADI);
                     }
                     this.Opacity = 1;
                 }
@@ -359,8 +347,7 @@ namespace ObroBex.Wpf.UserControls
                             // The invoice sale is opened before invoiceData is filled. The data is
                             // sent only later, through EndSaleWithInvoice.
                             InposExt.StartSaleWithInvoice(timeout);
-                            string yaps0 = "b0 Faturalı Satış başladı" + timeout.ToString();
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps0, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 Faturalı Satış başladı" + timeout.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             if (seciliveresiye.EINVOICETYP == 1)
                             {
                                 if (seciliveresiye.TAXNR == "")
@@ -426,14 +413,12 @@ namespace ObroBex.Wpf.UserControls
                                 itm2.section = itemsepet.KDV == 0 ? (byte)1 : itemsepet.KDV == 1 ? (byte)2 : itemsepet.KDV == 10 ? (byte)3 : (byte)4;
                                 itm2.unit = Inpos.Unit.Adet;
                                 InposExtError errr = InposExt.AddSaleItem(timeout, ref itm2, ref total);
-                                string yaps = "b0 Tek Ürün Eklendi" + errr.ToString();
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 Tek Ürün Eklendi" + errr.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                             else
                             {
                                 InposExtError errr = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref total);
-                                string yaps = "b0 çoklu Ürün Eklendi" + errr.ToString();
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 çoklu Ürün Eklendi" + errr.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                             saleItems.count = 0;
                         }
@@ -449,8 +434,7 @@ namespace ObroBex.Wpf.UserControls
                                 if (error == InposExtError.Busy)
                                 {
                                     errorCount = 0;
-                                    string yaps = "b0 Ödeme Sonlandırılıyor" + error.ToString();
-                                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps, Genel.AktifKullanici().ADI_SOYADI);
+                                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 Ödeme Sonlandırılıyor" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                                 }
                             }
                             InposExt.EndSale(odemeTipi == OdemeTipi.NAKIT ? PaymentType.Nakit : odemeTipi == OdemeTipi.KREDI_KARTI ? PaymentType.Kart : odemeTipi == OdemeTipi.PARA_PUANI ? PaymentType.Cari : PaymentType.AcikHesap);
@@ -481,21 +465,18 @@ namespace ObroBex.Wpf.UserControls
                                 if (_anaEkran.bilgiFisiAktif == 1)
                                 {
                                     InposExtError errr = InposExt.EndSaleWithInvoice(ref invoiceData);
-                                    string yaps = "b0 Kas ödeme Sonlandırıldı" + errr.ToString() + "data: " + invoiceData.ToString();
-                                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps, Genel.AktifKullanici().ADI_SOYADI);
+                                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 Kas ödeme Sonlandırıldı" + errr.ToString() + "data: " + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                                 }
                                 // This line is logged for every PARA_PUANI sale, whether or not
                                 // the invoice path ran.
-                                string yaps1 = "b0 Kas ödeme Sonlandırıldıdata: " + invoiceData.ToString();
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps1, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 Kas ödeme Sonlandırıldıdata: " + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                         }
                         else
                         {
                             // error still holds the CancelSale result here unless the polling loop
                             // replaced it.
-                            string yaps = "b0 Popup kapatılmadı" + error.ToString();
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, yaps, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 Popup kapatılmadı" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
                         this.Opacity = 1;
                     }
