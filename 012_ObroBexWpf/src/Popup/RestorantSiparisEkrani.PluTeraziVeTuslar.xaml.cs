@@ -382,8 +382,7 @@ namespace ObroBex.Wpf.Popup
                                         .Replace(" ", "");
                     try
                     {
-                        var dt = Convert.ToDouble(veri);
-                        txt_terazi.Text = dt.ToString() + "Kg";
+                        txt_terazi.Text = Convert.ToDouble(veri).ToString() + "Kg";
                         terazi1flag = false;
                         Terazi1Sabitmi = false;
                     }
@@ -526,8 +525,7 @@ namespace ObroBex.Wpf.Popup
                                         .Replace(" ", "");
                                 try
                                 {
-                                    var dt = Convert.ToDouble(veri);
-                                    txt_terazi.Text = dt.ToString() + "Kg";
+                                    txt_terazi.Text = Convert.ToDouble(veri).ToString() + "Kg";
                                     Terazi1Sabitmi = false;
                                 }
                                 catch (Exception ex)

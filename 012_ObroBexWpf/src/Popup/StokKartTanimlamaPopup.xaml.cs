@@ -744,12 +744,12 @@ namespace ObroBex.Wpf.Popup
 
         private void btn_ekBarkod_sil_click(object sender, RoutedEventArgs e)
         {
-            var abc = lst_ekbarkod.SelectedItem as DP_STOK_EK_BARKOD;
+            var seciliEkBarkod = lst_ekbarkod.SelectedItem as DP_STOK_EK_BARKOD;
 
 
-            if (abc != null)
+            if (seciliEkBarkod != null)
             {
-                new StokKartEkBarkodRepository().Delete(abc);
+                new StokKartEkBarkodRepository().Delete(seciliEkBarkod);
                 EkBarkodListele();
 
             }

@@ -50,8 +50,7 @@ namespace ObroBex.Wpf.UserControls
                 // Starts at 1, so when no bank is defined the card sale goes ahead with
                 // aktifSeciliBankaId unchanged.
                 int PosSatisOk = 1;
-                var sa = new BankaListesiRepository();
-                var list = sa.GetAll();
+                var list = new BankaListesiRepository().GetAll();
                 if (list.Count > 0)
                 {
                     PosSatisOk = 0;
@@ -66,10 +65,10 @@ namespace ObroBex.Wpf.UserControls
                     else
                     {
                         var popup = new BankaSecimEkraniPopup();
-                        var xx = new JalmevexPopup(popup, true);
-                        xx.Baslik = "Banka Seçin";
-                        xx.ShowDialog();
-                        if (xx.DialogResult == true)
+                        var pencere = new JalmevexPopup(popup, true);
+                        pencere.Baslik = "Banka Seçin";
+                        pencere.ShowDialog();
+                        if (pencere.DialogResult == true)
                         {
                             var id = popup.SecilenBankaLogicalref;
                             aktifSeciliBankaId = id;
@@ -103,15 +102,15 @@ namespace ObroBex.Wpf.UserControls
 
         private void btn_veresiye_my_Click(object sender, RoutedEventArgs e)
         {
-            var xx = new JalmevexPopup(new CariKartlariPage(true, ""),true);
-            xx.Baslik = "Cari Kartı Seç";
+            var pencere = new JalmevexPopup(new CariKartlariPage(true, ""),true);
+            pencere.Baslik = "Cari Kartı Seç";
 
-            xx.ShowDialog();
+            pencere.ShowDialog();
 
             // If the popup is cancelled, the previously selected credit customer is kept.
-            if (xx.PopupDialogResult)
+            if (pencere.PopupDialogResult)
             {
-                SeciliVeresiye = xx.SeciliVeresiye;
+                SeciliVeresiye = pencere.SeciliVeresiye;
             }
         }
 
@@ -133,9 +132,9 @@ namespace ObroBex.Wpf.UserControls
         private void btn_tahsilat_Click(object sender, RoutedEventArgs e)
         {
             this.Opacity=0.9;
-            var xx = new JalmevexPopup(new TahsilatIslemiPopup(SeciliSatisiDanismani, true, null),true);
-            xx.Baslik = "Tahsilat İşlemi";
-            xx.ShowDialog();
+            var pencere = new JalmevexPopup(new TahsilatIslemiPopup(SeciliSatisiDanismani, true, null),true);
+            pencere.Baslik = "Tahsilat İşlemi";
+            pencere.ShowDialog();
             this.Opacity = 1;
         }
 
@@ -160,13 +159,13 @@ namespace ObroBex.Wpf.UserControls
                 {
                     this.Opacity = 0.9;
                     var popup = new IadeAlPopup();
-                    var xx = new JalmevexPopup(popup, true);
-                    xx.Baslik = "İade İşlemi";
-                    xx.ShowDialog();
+                    var pencere = new JalmevexPopup(popup, true);
+                    pencere.Baslik = "İade İşlemi";
+                    pencere.ShowDialog();
 
                     // Lines are added only when the popup was confirmed, a receipt was chosen and
                     // at least one line was selected.
-                    if (xx.DialogResult == true && popup.fis != null && popup.SeciliSepetHareketIds.Count > 0)
+                    if (pencere.DialogResult == true && popup.fis != null && popup.SeciliSepetHareketIds.Count > 0)
                     {
                         IadeIslemi = true;
                         IadeFisNo = popup.fis.FICHENO;
@@ -224,9 +223,9 @@ namespace ObroBex.Wpf.UserControls
         {
             this.Opacity = 0.9;
             var popup = new HizliSatisUrunDuzenlePopup(true);
-            var xx = new JalmevexPopup(popup,true);
-            xx.Baslik = "Fiyat Değiştir";
-            xx.ShowDialog();
+            var pencere = new JalmevexPopup(popup,true);
+            pencere.Baslik = "Fiyat Değiştir";
+            pencere.ShowDialog();
             this.Opacity = 1;
             
             // Fiyat değişikliği sonrası müşteri ekranını güncelle
@@ -322,9 +321,9 @@ namespace ObroBex.Wpf.UserControls
         private void btn_Sayim_Click(object sender, RoutedEventArgs e)
         {
             this.Opacity = 0.9;
-            var xx = new JalmevexPopup(new SayimGirisiPopup(), true);
-            xx.Baslik = "Sayım İşlemi";
-            xx.ShowDialog();
+            var pencere = new JalmevexPopup(new SayimGirisiPopup(), true);
+            pencere.Baslik = "Sayım İşlemi";
+            pencere.ShowDialog();
             this.Opacity = 1;
 
         }

@@ -417,8 +417,7 @@ namespace ObroBex.Wpf.UserControls
                     {
                         // An unstable reading is only displayed. TeraziValue keeps its previous
                         // value while both flags are cleared.
-                        double dobbb = Convert.ToDouble(str);
-                        txt_terazi.Text = dobbb.ToString() + "Kg";
+                        txt_terazi.Text = Convert.ToDouble(str).ToString() + "Kg";
                         terazi1flag = false;
 
                         Terazi1Sabitmi = false;
@@ -587,8 +586,7 @@ namespace ObroBex.Wpf.UserControls
 
                                 try
                                 {
-                                    double dobbb = Convert.ToDouble(str);
-                                    txt_terazi.Text = dobbb.ToString() + "Kg";
+                                    txt_terazi.Text = Convert.ToDouble(str).ToString() + "Kg";
                                     Terazi1Sabitmi = false;
                                 }
                                 catch (Exception ex)
