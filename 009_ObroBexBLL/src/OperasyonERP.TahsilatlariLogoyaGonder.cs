@@ -40,7 +40,7 @@ namespace ObroBex.BLL
                             {
                                 try
                                 {
-                                    if ((int?)tahsilat.TRCODE == 1)
+                                    if (tahsilat.TRCODE == 1)
                                     {
                                         // If the ERP already holds an account line with this fiche
                                         // number and code, the collection is only marked as sent
@@ -79,7 +79,7 @@ namespace ObroBex.BLL
                                         new TahsilatRepository().Update(tahsilatTT);
                                     }
 
-                                    if ((int?)tahsilat.TRCODE == 70)
+                                    if (tahsilat.TRCODE == 70)
                                     {
                                         // Set before the duplicate check, so that the code 70
                                         // cleanup set is used even if the failure happens later.
@@ -115,7 +115,7 @@ namespace ObroBex.BLL
                                         new TahsilatRepository().Update(tahsilatTT);
                                     }
 
-                                    if ((int?)tahsilat.TRCODE == 2)
+                                    if (tahsilat.TRCODE == 2)
                                     {
                                         int clflineCount = new LogoClflineViewRepository().GetAll(a => a.TRANNO == tahsilat.FICHENO && a.TRCODE == 2).Count();
                                         if (clflineCount > 0)

@@ -529,7 +529,7 @@ namespace ObroBex.Wpf.Pages
                 if (_fis != null)
                 {
                     // Receipts already sent to Logo (STATUS 1) cannot be edited.
-                    if ((int?)_fis.STATUS==1)
+                    if (_fis.STATUS==1)
                     {
                         MessageBox.Show("Logoya gönderilen fiş düzenlenemez !");
                         return;
