@@ -193,7 +193,7 @@ namespace ObroBex.Wpf.UserControls
                                 item.section = (byte)(urun.KDV == 0 ? 1 : urun.KDV == 1 ? 2 : urun.KDV == 10 ? 3 : 4);
                             }
                             // Every line is sent as a piece, whatever the stock unit is.
-                            item.unit = (Unit)(byte)Unit.piece;
+                            item.unit = Unit.piece;
                             InposExt.AddSaleItem(timeout, ref item, ref totals);
                             var msgba = "Yazarkasa tek ürün gönderildi"; new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msgba, Genel.AktifKullanici().ADI_SOYADI);
 
@@ -409,7 +409,7 @@ namespace ObroBex.Wpf.UserControls
                                 // VAT rate to section: 0 → 1, 1 → 2, 10 → 3, anything else → 4.
                                 item.section = (byte)(urun.KDV == 0 ? 1 : urun.KDV == 1 ? 2 : urun.KDV == 10 ? 3 : 4);
                             }
-                            item.unit = (Unit)(byte)Unit.piece;
+                            item.unit = Unit.piece;
                             var tekSonuc = InposExt.AddSaleItem(timeout, ref item, ref totals);
                             new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "b0 Tek Ürün Eklendi" + tekSonuc.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
