@@ -136,20 +136,12 @@ namespace InvPlusDBProvider
         }
         public Nullable<long> getItemByBatchNo(string batchNo)
         {
-            var Items = DbInstnace.DbConnection.Query<long?>(string.Format(SQL_GetBarcodeByBatchNo, batchNo));
-            var items = Items.FirstOrDefault();
-            if (items != null)
-                return items;
-            return null;
+            return DbInstnace.DbConnection.Query<long?>(string.Format(SQL_GetBarcodeByBatchNo, batchNo)).FirstOrDefault();
         }
 
         public object getItemByBatchNoCustomFields(long Item_Id, string batchNo)
         {
-            var itemBatchNoCustomFields = DbInstnace.DbConnection.Query<dynamic>(string.Format(getItemByBatchNoCustomField, Item_Id, batchNo));
-            var Item_CustomFields = itemBatchNoCustomFields.FirstOrDefault();
-            if (Item_CustomFields != null)
-                return Item_CustomFields;
-            return null;
+            return DbInstnace.DbConnection.Query<dynamic>(string.Format(getItemByBatchNoCustomField, Item_Id, batchNo)).FirstOrDefault();
         }
 
         public List<Sales_Ledger> getBatchInSalesInvoice(Items selectedItem)
