@@ -8,30 +8,8 @@ using Business.Data;
 // an arithmetic step, a field read or write). Each holds exactly the call its callers name.
 namespace InvPlusDBProvider
 {
-    internal static class LongConverter { internal static string bie(ref long value) => value.ToString(); }
     internal static class cj { internal static string bic(Items item) => item.Item_Name; }
     internal static class cp { internal static long bio(Sales_Ledger ledger) => ledger.Item_Id.GetValueOrDefault(); }
-
-    // comparisons and arithmetic
-    internal static class SingletonHolder003 { internal static bool bju(string a, string b) => string.Equals(a, b, StringComparison.Ordinal); }
-    internal static class SingletonHolder108
-    {
-        internal static decimal brw(decimal a, decimal b) => a - b;
-        internal static decimal brw(decimal? a, decimal b) => a.GetValueOrDefault() - b;
-    }
-    internal static class SingletonHolder113 { internal static bool bsg(decimal a, decimal b) => a == b; }
-    internal static class SingletonHolder116 { internal static bool bsm(decimal a, decimal b) => a == b; }
-    internal static class SingletonHolder119 { internal static bool bss(decimal a, decimal b) => a > b; }
-    internal static class SingletonHolder205 { internal static decimal bzi(decimal a, decimal b) => a + b; }
-    internal static class SingletonHolder241 { internal static decimal ccc(decimal a, decimal b) => a * b; }
-    internal static class SingletonHolder245 { internal static decimal cck(decimal a, decimal b) => a / b; }
-    internal static class SingletonHolder246 { internal static decimal ccm(decimal value, int decimals) => Math.Round(value, decimals); }
-    internal static class SingletonHolder259 { internal static bool cdm(decimal a, decimal b) => a >= b; }
-    internal static class SingletonHolder372 { internal static decimal cme(decimal value) => Math.Abs(value); }
-    internal static class SingletonHolder396 { internal static int coa(string value) => value.Length; }
-    internal static class SingletonHolder397 { internal static char coc(string value, int index) => value[index]; }
-    internal static class SingletonHolder041 { internal static string bms(StringBuilder sb) => sb.ToString(); }
-    internal static class SingletonHolder098 { internal static void brc(NLog.Logger logger, string message) => logger.Info(message); }
 
     // nullable and date helpers
     internal static class SingletonHolder020 { internal static decimal blc(ref decimal? value, decimal fallback) => value ?? fallback; }

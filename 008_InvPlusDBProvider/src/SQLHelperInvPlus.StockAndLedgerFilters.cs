@@ -29,7 +29,7 @@ namespace InvPlusDBProvider
                 // A zero comparison result means the as-of date equals the branch date. That
                 // choice picks which of the two status strings the report must carry.
                 bool sameDate = SingletonHolder166.bwi(ref AsOfDate, SingletonHolder104.bro(BranchContext.bji())) == 0;
-                return SingletonHolder003.bju(status, sameDate ? StringTable.bbl(27814) : StringTable.bbl(27835));
+                return status == (sameDate ? StringTable.bbl(27814) : StringTable.bbl(27835));
             }
         }
 
@@ -78,7 +78,7 @@ namespace InvPlusDBProvider
             internal void LoadLedger()
             {
                 // Only the first row is taken. Ledger stays null when the query returns nothing.
-                Ledger = SqlMapper.Query<General_Ledger>(Owner.DbInstnace.DbConnection, SingletonHolder041.bms(Sql), null, null, EmbeddedResources.GetInt(1) != 0, null, null).FirstOrDefault();
+                Ledger = SqlMapper.Query<General_Ledger>(Owner.DbInstnace.DbConnection, Sql.ToString(), null, null, EmbeddedResources.GetInt(1) != 0, null, null).FirstOrDefault();
             }
 
             /// <summary>
@@ -91,7 +91,7 @@ namespace InvPlusDBProvider
                 long headId = SingletonHolder262.cds(Head);
                 // The head id is converted to a string before the lookup, so the special ids from
                 // the branch context are compared as text, not as numbers.
-                bool isSpecialHead = specialHeadIds.Contains(LongConverter.bie(ref headId));
+                bool isSpecialHead = specialHeadIds.Contains(headId.ToString());
                 if (!isSpecialHead)
                 {
                     return;
@@ -142,12 +142,12 @@ namespace InvPlusDBProvider
 
                 if (entryCode != null)
                 {
-                    int length = SingletonHolder396.coa(entryCode);
+                    int length = entryCode.Length;
                     // A one-character code picks the entry kind directly from that character.
                     // Characters with no branch leave the kind unchanged.
                     if (length == EmbeddedResources.GetInt(1))
                     {
-                        char code = SingletonHolder397.coc(entryCode, EmbeddedResources.GetInt(0));
+                        char code = entryCode[EmbeddedResources.GetInt(0)];
                         if (code == EmbeddedResources.GetInt(53))
                         {
                             SingletonHolder399.cog(ledger, SingletonHolder402.com());
@@ -171,17 +171,17 @@ namespace InvPlusDBProvider
                     }
                     else if (length == EmbeddedResources.GetInt(4))
                     {
-                        char code = SingletonHolder397.coc(entryCode, EmbeddedResources.GetInt(1));
+                        char code = entryCode[EmbeddedResources.GetInt(1)];
                         if (code == EmbeddedResources.GetInt(51))
                         {
-                            if (SingletonHolder003.bju(entryCode, StringTable.bbl(27813)))
+                            if (entryCode == StringTable.bbl(27813))
                             {
                                 SingletonHolder399.cog(ledger, SingletonHolder398.coe());
                             }
                         }
                         else if (code == EmbeddedResources.GetInt(52))
                         {
-                            if (SingletonHolder003.bju(entryCode, StringTable.bbl(27808)))
+                            if (entryCode == StringTable.bbl(27808))
                             {
                                 SingletonHolder399.cog(ledger, SingletonHolder400.coi());
                             }
@@ -191,7 +191,7 @@ namespace InvPlusDBProvider
 
                 // This check runs after the code mapping, so when the field matches it overrides
                 // any kind set above and also sets the extra default.
-                if (SingletonHolder003.bju(SingletonHolder406.cou(ledger), StringTable.bbl(27823)))
+                if (SingletonHolder406.cou(ledger) == StringTable.bbl(27823))
                 {
                     SingletonHolder399.cog(ledger, SingletonHolder407.cow());
                     SingletonHolder337.cjm(ledger, SingletonHolder408.coy());

@@ -31,7 +31,7 @@ namespace InvPlusDBProvider
                  itemLst = lst.Where(itemFilter.MatchesItemId).ToList();
                  // The saleable split applies only when this company-level check passes; otherwise
                  // saleable and non-saleable rows are valued together.
-                 if (SingletonHolder003.bju(Company_Id, StringTable.bbl(8163)))
+                 if (Company_Id == StringTable.bbl(8163))
                  {
                      if (Is_Saleable == true)
                          itemLst = itemLst.Where(t => t.is_saleable == true).ToList();
@@ -52,12 +52,12 @@ namespace InvPlusDBProvider
                      itemLst = itemLst.OrderByDescending(p => p.sort_date).ToList();
                  }
 
-                 decimal _Qty = SingletonHolder108.brw(itemLst.Sum(d => d.quantity), _conversionrate);
+                 decimal _Qty = itemLst.Sum(d => d.quantity).GetValueOrDefault() - _conversionrate;
                  foreach (Items_StockReports report in itemLst)
                  {
                      // This check on the conversion rate runs before each row, so the loop may
                      // stop early and return the result built so far.
-                     if (SingletonHolder116.bsm(_conversionrate, decimal.Zero))
+                     if (_conversionrate == decimal.Zero)
                          break;
 
                      value = SingletonHolder257.cdi(report);
@@ -70,26 +70,26 @@ namespace InvPlusDBProvider
                          if (SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
                          {
                              value = SingletonHolder258.cdk(report);
-                             _rate = SingletonHolder205.bzi(_rate, SingletonHolder020.blc(ref value, decimal.Zero));
+                             _rate = _rate + SingletonHolder020.blc(ref value, decimal.Zero);
                          }
                      }
 
                      // While the running quantity passes this check, a row either reduces it and
                      // is skipped, or is costed only on the part computed from the remaining
                      // quantity.
-                     if (SingletonHolder119.bss(_Qty, decimal.Zero))
+                     if (_Qty > decimal.Zero)
                      {
-                         if (SingletonHolder259.cdm(_Qty, _rate))
+                         if (_Qty >= _rate)
                          {
-                             _Qty = SingletonHolder108.brw(_Qty, _rate);
+                             _Qty = _Qty - _rate;
                              // A row consumed here adds nothing to the result, so rows before the
                              // remaining-quantity point carry no cost.
                              continue;
                          }
 
-                         decimal _cal_Qty = SingletonHolder108.brw(_rate, _Qty);
+                         decimal _cal_Qty = _rate - _Qty;
                          value = SingletonHolder136.bua(report);
-                         result = SingletonHolder205.bzi(result, SingletonHolder241.ccc(_cal_Qty, SingletonHolder020.blc(ref value, decimal.Zero)));
+                         result = result + _cal_Qty * SingletonHolder020.blc(ref value, decimal.Zero);
                          _Qty = decimal.Zero;
                          continue;
                      }
@@ -97,7 +97,7 @@ namespace InvPlusDBProvider
                      // Rows reached after the quantity branch no longer applies are costed on
                      // their full computed rate.
                      value = SingletonHolder136.bua(report);
-                     result = SingletonHolder205.bzi(result, SingletonHolder241.ccc(_rate, SingletonHolder020.blc(ref value, decimal.Zero)));
+                     result = result + _rate * SingletonHolder020.blc(ref value, decimal.Zero);
                  }
 
 
@@ -109,7 +109,7 @@ namespace InvPlusDBProvider
 
                  itemLst = lst.Where(itemFilter.MatchesItemIdSecond).ToList();
 
-                 if (SingletonHolder003.bju(Company_Id, StringTable.bbl(8163)))
+                 if (Company_Id == StringTable.bbl(8163))
                  {
                      if (Is_Saleable == true)
                          itemLst = itemLst.Where(t => t.is_saleable == true).ToList();
@@ -129,13 +129,13 @@ namespace InvPlusDBProvider
                          if (SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
                          {
                              value = SingletonHolder258.cdk(report);
-                             Purchase_Rate = SingletonHolder205.bzi(Purchase_Rate, SingletonHolder020.blc(ref value, decimal.Zero));
+                             Purchase_Rate = Purchase_Rate + SingletonHolder020.blc(ref value, decimal.Zero);
                          }
                      }
 
                      value = SingletonHolder136.bua(report);
-                     _wavg = SingletonHolder205.bzi(_wavg, SingletonHolder241.ccc(SingletonHolder020.blc(ref value, decimal.Zero), Purchase_Rate));
-                     _Purchase_Qty = SingletonHolder205.bzi(_Purchase_Qty, Purchase_Rate);
+                     _wavg = _wavg + SingletonHolder020.blc(ref value, decimal.Zero) * Purchase_Rate;
+                     _Purchase_Qty = _Purchase_Qty + Purchase_Rate;
 
 
                  }
@@ -143,16 +143,16 @@ namespace InvPlusDBProvider
                  decimal rateWavg = 0;
                  // Both totals must pass the check before dividing, so an empty filtered list
                  // leaves rateWavg at 0 instead of dividing by zero.
-                 if (SingletonHolder119.bss(_wavg, decimal.Zero) && SingletonHolder119.bss(_Purchase_Qty, decimal.Zero))
+                 if (_wavg > decimal.Zero && _Purchase_Qty > decimal.Zero)
                  {
                      // The quotient is passed together with a branch-level value, so the weighted
                      // average is finished by the branch setting rather than used raw.
-                     rateWavg = SingletonHolder246.ccm(SingletonHolder245.cck(_wavg, _Purchase_Qty), SingletonHolder089.bqk(SingletonHolder004.bjw(BranchContext.bji())));
+                     rateWavg = Math.Round(_wavg / _Purchase_Qty, SingletonHolder089.bqk(SingletonHolder004.bjw(BranchContext.bji())));
                  }
 
                  // The average is taken per base unit and then combined with the conversion rate,
                  // so the same average yields different results per unit of measure.
-                 result = SingletonHolder241.ccc(_conversionrate, rateWavg);
+                 result = _conversionrate * rateWavg;
 
              }
              else if (rate_type == (int)RateType.PurchaseStockInHand)
@@ -160,7 +160,7 @@ namespace InvPlusDBProvider
                  // A null purchase_rate is passed with zero as the fallback, as elsewhere in this
                  // method.
                  value = item.purchase_rate;
-                 result = SingletonHolder241.ccc(_conversionrate, SingletonHolder020.blc(ref value, decimal.Zero));
+                 result = _conversionrate * SingletonHolder020.blc(ref value, decimal.Zero);
              }
 
              // A rate_type outside the three handled modes returns 0.
@@ -249,7 +249,7 @@ namespace InvPlusDBProvider
              }
 
              // The finished SQL text is logged before any task starts.
-             SingletonHolder098.brc(logger, string.Format(SingletonHolder041.bms(sb), new object[0]));
+             logger.Info(string.Format(sb.ToString(), new object[0]));
 
 
              // Both ledgers start at zero so a task that finds no rows still leaves summable
@@ -282,7 +282,7 @@ namespace InvPlusDBProvider
              // otherwise the stored total becomes null.
              if (SingletonHolder194.bym(ref obValue) & SingletonHolder194.bym(ref currentValue))
              {
-                 total = new decimal?(SingletonHolder205.bzi(SingletonHolder193.byk(ref obValue), SingletonHolder193.byk(ref currentValue)));
+                 total = new decimal?(SingletonHolder193.byk(ref obValue) + SingletonHolder193.byk(ref currentValue));
              }
              else
              {
@@ -294,7 +294,7 @@ namespace InvPlusDBProvider
              currentValue = SingletonHolder027.blq(context.CurrentLedger);
              if (SingletonHolder194.bym(ref obValue) & SingletonHolder194.bym(ref currentValue))
              {
-                 total = new decimal?(SingletonHolder205.bzi(SingletonHolder193.byk(ref obValue), SingletonHolder193.byk(ref currentValue)));
+                 total = new decimal?(SingletonHolder193.byk(ref obValue) + SingletonHolder193.byk(ref currentValue));
              }
              else
              {

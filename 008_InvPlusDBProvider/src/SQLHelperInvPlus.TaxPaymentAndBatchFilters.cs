@@ -48,7 +48,7 @@ namespace InvPlusDBProvider
 
             internal bool IsPaymentPosted(Invoice_BillWise_payment payment)
             {
-                return SingletonHolder003.bju(SingletonHolder370.cma(payment), StringTable.bbl(27657));
+                return SingletonHolder370.cma(payment) == StringTable.bbl(27657);
             }
 
             internal void ApplyPaymentAmounts(Invoice_BillWise_payment payment)
@@ -56,16 +56,16 @@ namespace InvPlusDBProvider
                 decimal? amount = SingletonHolder371.cmc(payment);
                 // Each null amount is replaced with zero by blc before cme runs, so the stored
                 // value is never null.
-                SingletonHolder373.cmg(payment, new decimal?(SingletonHolder372.cme(SingletonHolder020.blc(ref amount, decimal.Zero))));
+                SingletonHolder373.cmg(payment, new decimal?(Math.Abs(SingletonHolder020.blc(ref amount, decimal.Zero))));
                 amount = SingletonHolder374.cmi(payment);
-                SingletonHolder375.cmk(payment, new decimal?(SingletonHolder372.cme(SingletonHolder020.blc(ref amount, decimal.Zero))));
+                SingletonHolder375.cmk(payment, new decimal?(Math.Abs(SingletonHolder020.blc(ref amount, decimal.Zero))));
             }
 
             internal bool IsPaymentValid(Invoice_BillWise_payment payment)
             {
                 // Payments whose cma value does not match this string fail immediately without
                 // reading the number.
-                if (!SingletonHolder003.bju(SingletonHolder370.cma(payment), StringTable.bbl(27895)))
+                if (!(SingletonHolder370.cma(payment) == StringTable.bbl(27895)))
                 {
                     return EmbeddedResources.GetInt(0) != 0;
                 }
@@ -103,7 +103,7 @@ namespace InvPlusDBProvider
 
             internal bool IsPaymentSettled(Invoice_BillWise_payment payment)
             {
-                return SingletonHolder003.bju(SingletonHolder370.cma(payment), StringTable.bbl(27893));
+                return SingletonHolder370.cma(payment) == StringTable.bbl(27893);
             }
 
             /// <summary>
@@ -112,14 +112,14 @@ namespace InvPlusDBProvider
             internal void ApplyPaymentBalances(Invoice_BillWise_payment payment)
             {
                 decimal? amount = SingletonHolder371.cmc(payment);
-                SingletonHolder373.cmg(payment, new decimal?(SingletonHolder372.cme(SingletonHolder020.blc(ref amount, decimal.Zero))));
+                SingletonHolder373.cmg(payment, new decimal?(Math.Abs(SingletonHolder020.blc(ref amount, decimal.Zero))));
                 amount = SingletonHolder374.cmi(payment);
-                SingletonHolder375.cmk(payment, new decimal?(SingletonHolder372.cme(SingletonHolder020.blc(ref amount, decimal.Zero))));
+                SingletonHolder375.cmk(payment, new decimal?(Math.Abs(SingletonHolder020.blc(ref amount, decimal.Zero))));
             }
 
             internal bool IsPaymentComplete(Invoice_BillWise_payment payment)
             {
-                if (!SingletonHolder003.bju(SingletonHolder370.cma(payment), StringTable.bbl(27891)))
+                if (!(SingletonHolder370.cma(payment) == StringTable.bbl(27891)))
                 {
                     return EmbeddedResources.GetInt(0) != 0;
                 }
@@ -178,7 +178,7 @@ namespace InvPlusDBProvider
                 // A stock row matches only when its code is allowed and both the value read by buw
                 // and the value read by bsk equal those of CurrentStock.
                 if (Filter.AllowedCodes.Contains(SingletonHolder327.cis(stock))
-                    && SingletonHolder003.bju(SingletonHolder147.buw(stock), SingletonHolder147.buw(CurrentStock)))
+                    && SingletonHolder147.buw(stock) == SingletonHolder147.buw(CurrentStock))
                 {
                     return SingletonHolder115.bsk(stock) == SingletonHolder115.bsk(CurrentStock);
                 }
@@ -188,7 +188,7 @@ namespace InvPlusDBProvider
             internal bool MatchesExcludedStock(Items_StockReports stock)
             {
                 if (Filter.ExcludedCodes.Contains(SingletonHolder327.cis(stock))
-                    && SingletonHolder003.bju(SingletonHolder147.buw(stock), SingletonHolder147.buw(CurrentStock)))
+                    && SingletonHolder147.buw(stock) == SingletonHolder147.buw(CurrentStock))
                 {
                     return SingletonHolder115.bsk(stock) == SingletonHolder115.bsk(CurrentStock);
                 }
@@ -204,7 +204,7 @@ namespace InvPlusDBProvider
             {
                 if (!SingletonHolder383.cna(ledger)
                     || cp.bio(ledger) != SingletonHolder096.bqy(Filter.Item)
-                    || !SingletonHolder003.bju(SingletonHolder384.cnc(ledger), SingletonHolder147.buw(CurrentStock))
+                    || !(SingletonHolder384.cnc(ledger) == SingletonHolder147.buw(CurrentStock))
                     || SingletonHolder385.cne(ledger) != SingletonHolder115.bsk(CurrentStock))
                 {
                     return EmbeddedResources.GetInt(0) != 0;
@@ -215,7 +215,7 @@ namespace InvPlusDBProvider
                 decimal? ledgerQuantity = SingletonHolder386.cng(ledger);
                 decimal? stockQuantity = SingletonHolder127.bti(CurrentStock);
                 // A non-short-circuit & is used, so both sides are always evaluated.
-                return SingletonHolder113.bsg(SingletonHolder193.byk(ref ledgerQuantity), SingletonHolder193.byk(ref stockQuantity))
+                return SingletonHolder193.byk(ref ledgerQuantity) == SingletonHolder193.byk(ref stockQuantity)
                     & SingletonHolder194.bym(ref ledgerQuantity) == SingletonHolder194.bym(ref stockQuantity);
             }
 
