@@ -11,28 +11,6 @@ namespace InvPlusDBProvider
     internal static class cj { internal static string bic(Items item) => item.Item_Name; }
     internal static class cp { internal static long bio(Sales_Ledger ledger) => ledger.Item_Id.GetValueOrDefault(); }
 
-    // nullable and date helpers
-    internal static class SingletonHolder020 { internal static decimal blc(ref decimal? value, decimal fallback) => value ?? fallback; }
-    internal static class SingletonHolder037 { internal static long bmk(ref long? value, long fallback) => value ?? fallback; }
-    internal static class SingletonHolder163 { internal static bool bwc(ref long? value) => value.HasValue; }
-    internal static class SingletonHolder410 { internal static long cpc(ref long? value) => value.GetValueOrDefault(); }
-    internal static class SingletonHolder369 { internal static long cly(ref long? value) => value.GetValueOrDefault(); }
-    internal static class SingletonHolder193 { internal static decimal byk(ref decimal? value) => value.GetValueOrDefault(); }
-    internal static class SingletonHolder194 { internal static bool bym(ref decimal? value) => value.HasValue; }
-    internal static class SingletonHolder377 { internal static int cmo(ref int? value) => value.GetValueOrDefault(); }
-    internal static class SingletonHolder378 { internal static bool cmq(ref int? value) => value.HasValue; }
-    internal static class SingletonHolder379 { internal static int cms(ref int? value, int fallback) => value ?? fallback; }
-    internal static class SingletonHolder085 { internal static bool bqc(ref DateTime? value) => value.HasValue; }
-    internal static class SingletonHolder006 { internal static string bka(DateTime date) => date.ToString("yyyy-MM-dd"); }
-    internal static class SingletonHolder009 { internal static DateTime bkg(ref DateTime date) => date.Date; }
-    internal static class SingletonHolder166 { internal static int bwi(ref DateTime a, DateTime b) => a.CompareTo(b); }
-    internal static class SingletonHolder167 { internal static DateTime bwk(ref DateTime date, int days) => date.AddDays(days); }
-
-    // tasks
-    internal static class SingletonHolder265 { internal static TaskFactory cdy() => Task.Factory; }
-    internal static class SingletonHolder266 { internal static Task cea(TaskFactory factory, Action action) => factory.StartNew(action); }
-    internal static class SingletonHolder267 { internal static void cec(Task[] tasks) => Task.WaitAll(tasks); }
-
     // branch context
     internal static class SingletonHolder004 { internal static CompanyInfo bjw(BranchContext context) => context.Company; }
     internal static class SingletonHolder089 { internal static int bqk(CompanyInfo company) => company.DecimalPlaces; }

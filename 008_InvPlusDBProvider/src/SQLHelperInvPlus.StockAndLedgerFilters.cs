@@ -28,7 +28,7 @@ namespace InvPlusDBProvider
                 string status = SingletonHolder326.ciq(report);
                 // A zero comparison result means the as-of date equals the branch date. That
                 // choice picks which of the two status strings the report must carry.
-                bool sameDate = SingletonHolder166.bwi(ref AsOfDate, SingletonHolder104.bro(BranchContext.bji())) == 0;
+                bool sameDate = AsOfDate.CompareTo(SingletonHolder104.bro(BranchContext.bji())) == 0;
                 return status == (sameDate ? StringTable.bbl(27814) : StringTable.bbl(27835));
             }
         }
@@ -118,9 +118,9 @@ namespace InvPlusDBProvider
                 // Debit and credit are read back and normalised through the same helper, so a null
                 // amount is written back as a non-null decimal.
                 decimal? amount = SingletonHolder029.blu(ledger);
-                SingletonHolder021.ble(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
+                SingletonHolder021.ble(ledger, new decimal?(amount.GetValueOrDefault()));
                 amount = SingletonHolder027.blq(ledger);
-                SingletonHolder022.blg(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
+                SingletonHolder022.blg(ledger, new decimal?(amount.GetValueOrDefault()));
             }
 
             /// <summary>
@@ -133,9 +133,9 @@ namespace InvPlusDBProvider
                 SingletonHolder392.cns(ledger, SingletonHolder395.cny(Head));
                 SingletonHolder393.cnu(ledger, new long?(SingletonHolder262.cds(Head)));
                 decimal? amount = SingletonHolder029.blu(ledger);
-                SingletonHolder021.ble(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
+                SingletonHolder021.ble(ledger, new decimal?(amount.GetValueOrDefault()));
                 amount = SingletonHolder027.blq(ledger);
-                SingletonHolder022.blg(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
+                SingletonHolder022.blg(ledger, new decimal?(amount.GetValueOrDefault()));
                 // A null entry code skips the kind mapping entirely, and the ledger keeps whatever
                 // kind it had.
                 string entryCode = SingletonHolder031.bly(ledger);
@@ -210,7 +210,7 @@ namespace InvPlusDBProvider
                 // Non-short-circuit & evaluates both sides, so the value read from the nullable id
                 // and the HasValue-style check on it both run. A customer matches only when both
                 // hold.
-                return customerId == SingletonHolder410.cpc(ref taxCustomerId) & SingletonHolder163.bwc(ref taxCustomerId);
+                return customerId == taxCustomerId.GetValueOrDefault() & taxCustomerId.HasValue;
             }
         }
 

@@ -61,7 +61,7 @@ namespace InvPlusDBProvider
                          break;
 
                      value = SingletonHolder257.cdi(report);
-                     decimal _rate = SingletonHolder020.blc(ref value, decimal.Zero);
+                     decimal _rate = value ?? decimal.Zero;
 
                      // The second per-row value is added only when both branch-level checks pass;
                      // otherwise the first value alone is used.
@@ -70,7 +70,7 @@ namespace InvPlusDBProvider
                          if (SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
                          {
                              value = SingletonHolder258.cdk(report);
-                             _rate = _rate + SingletonHolder020.blc(ref value, decimal.Zero);
+                             _rate = _rate + (value ?? decimal.Zero);
                          }
                      }
 
@@ -89,7 +89,7 @@ namespace InvPlusDBProvider
 
                          decimal _cal_Qty = _rate - _Qty;
                          value = SingletonHolder136.bua(report);
-                         result = result + _cal_Qty * SingletonHolder020.blc(ref value, decimal.Zero);
+                         result = result + _cal_Qty * (value ?? decimal.Zero);
                          _Qty = decimal.Zero;
                          continue;
                      }
@@ -97,7 +97,7 @@ namespace InvPlusDBProvider
                      // Rows reached after the quantity branch no longer applies are costed on
                      // their full computed rate.
                      value = SingletonHolder136.bua(report);
-                     result = result + _rate * SingletonHolder020.blc(ref value, decimal.Zero);
+                     result = result + _rate * (value ?? decimal.Zero);
                  }
 
 
@@ -121,7 +121,7 @@ namespace InvPlusDBProvider
                  foreach (Items_StockReports report in itemLst)
                  {
                      value = SingletonHolder257.cdi(report);
-                     decimal Purchase_Rate = SingletonHolder020.blc(ref value, decimal.Zero);
+                     decimal Purchase_Rate = value ?? decimal.Zero;
 
 
                      if (SingletonHolder092.bqq(SingletonHolder091.bqo(BranchContext.bji())))
@@ -129,12 +129,12 @@ namespace InvPlusDBProvider
                          if (SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
                          {
                              value = SingletonHolder258.cdk(report);
-                             Purchase_Rate = Purchase_Rate + SingletonHolder020.blc(ref value, decimal.Zero);
+                             Purchase_Rate = Purchase_Rate + (value ?? decimal.Zero);
                          }
                      }
 
                      value = SingletonHolder136.bua(report);
-                     _wavg = _wavg + SingletonHolder020.blc(ref value, decimal.Zero) * Purchase_Rate;
+                     _wavg = _wavg + (value ?? decimal.Zero) * Purchase_Rate;
                      _Purchase_Qty = _Purchase_Qty + Purchase_Rate;
 
 
@@ -160,7 +160,7 @@ namespace InvPlusDBProvider
                  // A null purchase_rate is passed with zero as the fallback, as elsewhere in this
                  // method.
                  value = item.purchase_rate;
-                 result = _conversionrate * SingletonHolder020.blc(ref value, decimal.Zero);
+                 result = _conversionrate * (value ?? decimal.Zero);
              }
 
              // A rate_type outside the three handled modes returns 0.
@@ -212,8 +212,8 @@ namespace InvPlusDBProvider
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[5];
                  obArgs[0] = SingletonHolder026.blo(head);
-                 obArgs[1] = SingletonHolder006.bka(SingletonHolder104.bro(BranchContext.bji()));
-                 obArgs[2] = SingletonHolder006.bka(SingletonHolder105.brq(BranchContext.bji()));
+                 obArgs[1] = SingletonHolder104.bro(BranchContext.bji()).ToString("yyyy-MM-dd");
+                 obArgs[2] = SingletonHolder105.brq(BranchContext.bji()).ToString("yyyy-MM-dd");
                  obArgs[3] = StringTable.bbl(7325);
                  obArgs[4] = companyclause;
                  sb.Append(string.Format(SQLTraderTransaction, obArgs) + StringTable.bbl(7306));
@@ -221,8 +221,8 @@ namespace InvPlusDBProvider
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[4];
                  obArgs[0] = SingletonHolder026.blo(head);
-                 obArgs[1] = SingletonHolder006.bka(SingletonHolder104.bro(BranchContext.bji()));
-                 obArgs[2] = SingletonHolder006.bka(SingletonHolder105.brq(BranchContext.bji()));
+                 obArgs[1] = SingletonHolder104.bro(BranchContext.bji()).ToString("yyyy-MM-dd");
+                 obArgs[2] = SingletonHolder105.brq(BranchContext.bji()).ToString("yyyy-MM-dd");
                  obArgs[3] = companyclause;
                  sb.Append(string.Format(StringTable.bbl(7216), obArgs));
 
@@ -237,8 +237,8 @@ namespace InvPlusDBProvider
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[5];
                  obArgs[0] = SingletonHolder026.blo(head);
-                 obArgs[1] = SingletonHolder006.bka(SingletonHolder104.bro(BranchContext.bji()));
-                 obArgs[2] = SingletonHolder006.bka(SingletonHolder105.brq(BranchContext.bji()));
+                 obArgs[1] = SingletonHolder104.bro(BranchContext.bji()).ToString("yyyy-MM-dd");
+                 obArgs[2] = SingletonHolder105.brq(BranchContext.bji()).ToString("yyyy-MM-dd");
                  obArgs[3] = "";
                  obArgs[4] = companyclause;
                  // This form strips a fragment from the transaction template and passes an empty
@@ -260,17 +260,17 @@ namespace InvPlusDBProvider
 
              // Both tasks share context and its Sql builder, so sb must be complete before either
              // starts.
-             taskOb = SingletonHolder266.cea(SingletonHolder265.cdy(), new Action(context.LoadLedger));
+             taskOb = Task.Factory.StartNew(new Action(context.LoadLedger));
 
              context.CurrentLedger = SingletonHolder264.cdw();
              SingletonHolder021.ble(context.CurrentLedger, new decimal?(decimal.Zero));
              SingletonHolder022.blg(context.CurrentLedger, new decimal?(decimal.Zero));
 
-             task = SingletonHolder266.cea(SingletonHolder265.cdy(), new Action(context.ApplyLedgerTotals));
+             task = Task.Factory.StartNew(new Action(context.ApplyLedgerTotals));
 
 
              // Both tasks must finish before their totals are read below.
-             SingletonHolder267.cec(new Task[]
+             Task.WaitAll(new Task[]
              {
                  taskOb, 
                  task 
@@ -280,9 +280,9 @@ namespace InvPlusDBProvider
              currentValue = SingletonHolder029.blu(context.CurrentLedger);
              // The non-short-circuit & runs both checks; the sum is kept only when both pass,
              // otherwise the stored total becomes null.
-             if (SingletonHolder194.bym(ref obValue) & SingletonHolder194.bym(ref currentValue))
+             if (obValue.HasValue & currentValue.HasValue)
              {
-                 total = new decimal?(SingletonHolder193.byk(ref obValue) + SingletonHolder193.byk(ref currentValue));
+                 total = new decimal?(obValue.GetValueOrDefault() + currentValue.GetValueOrDefault());
              }
              else
              {
@@ -292,9 +292,9 @@ namespace InvPlusDBProvider
 
              obValue = SingletonHolder027.blq(context.Ledger);
              currentValue = SingletonHolder027.blq(context.CurrentLedger);
-             if (SingletonHolder194.bym(ref obValue) & SingletonHolder194.bym(ref currentValue))
+             if (obValue.HasValue & currentValue.HasValue)
              {
-                 total = new decimal?(SingletonHolder193.byk(ref obValue) + SingletonHolder193.byk(ref currentValue));
+                 total = new decimal?(obValue.GetValueOrDefault() + currentValue.GetValueOrDefault());
              }
              else
              {

@@ -30,20 +30,20 @@ namespace InvPlusDBProvider
             {
                 long? value = SingletonHolder368.clw(report);
                 // A null value is treated as GetInt(0) by bmk before comparing.
-                return SingletonHolder037.bmk(ref value, EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
+                return (value ?? EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
             }
 
             internal long GetTaxReportValue(clsTaxReport report)
             {
                 long? value = SingletonHolder368.clw(report);
-                return SingletonHolder369.cly(ref value);
+                return value.GetValueOrDefault();
             }
 
             internal bool HasTaxReportBalance(clsTaxReport report)
             {
                 long? value = SingletonHolder368.clw(report);
                 // Uses the same value and test as HasTaxReportValue.
-                return SingletonHolder037.bmk(ref value, EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
+                return (value ?? EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
             }
 
             internal bool IsPaymentPosted(Invoice_BillWise_payment payment)
@@ -56,9 +56,9 @@ namespace InvPlusDBProvider
                 decimal? amount = SingletonHolder371.cmc(payment);
                 // Each null amount is replaced with zero by blc before cme runs, so the stored
                 // value is never null.
-                SingletonHolder373.cmg(payment, new decimal?(Math.Abs(SingletonHolder020.blc(ref amount, decimal.Zero))));
+                SingletonHolder373.cmg(payment, new decimal?(Math.Abs(amount ?? decimal.Zero)));
                 amount = SingletonHolder374.cmi(payment);
-                SingletonHolder375.cmk(payment, new decimal?(Math.Abs(SingletonHolder020.blc(ref amount, decimal.Zero))));
+                SingletonHolder375.cmk(payment, new decimal?(Math.Abs(amount ?? decimal.Zero)));
             }
 
             internal bool IsPaymentValid(Invoice_BillWise_payment payment)
@@ -73,7 +73,7 @@ namespace InvPlusDBProvider
                 int expected = EmbeddedResources.GetInt(0);
                 // Valid only when the cmo result of the payment number equals expected and cmq
                 // also holds; & evaluates both sides even when the first is false.
-                return SingletonHolder377.cmo(ref number) == expected & SingletonHolder378.cmq(ref number);
+                return number.GetValueOrDefault() == expected & number.HasValue;
             }
 
             internal bool HasPaymentNumber(Invoice_BillWise_payment payment)
@@ -81,7 +81,7 @@ namespace InvPlusDBProvider
                 int? number = SingletonHolder376.cmm(payment);
                 // A missing payment number is treated as GetInt(0) by cms, so a null never counts
                 // as present.
-                return SingletonHolder379.cms(ref number, EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
+                return (number ?? EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
             }
 
             internal void SetPaymentDate(Invoice_BillWise_payment payment)
@@ -90,7 +90,7 @@ namespace InvPlusDBProvider
                 int? days = SingletonHolder376.cmm(payment);
                 // The due date is computed by bwk from the cmu date and the payment number; a
                 // missing number falls back to GetInt(0) through cms.
-                SingletonHolder381.cmw(payment, new DateTime?(SingletonHolder167.bwk(ref date, SingletonHolder379.cms(ref days, EmbeddedResources.GetInt(0)))));
+                SingletonHolder381.cmw(payment, new DateTime?(date.AddDays(days ?? EmbeddedResources.GetInt(0))));
             }
 
             internal bool HasPaymentDateValue(Invoice_BillWise_payment payment)
@@ -98,7 +98,7 @@ namespace InvPlusDBProvider
                 DateTime? date = SingletonHolder382.cmy(payment);
                 // Compares bqc as 1 or 0 against GetInt(0), so the result is true only when bqc is
                 // false and the returned int is zero.
-                return (SingletonHolder085.bqc(ref date) ? 1 : 0) == EmbeddedResources.GetInt(0);
+                return (date.HasValue ? 1 : 0) == EmbeddedResources.GetInt(0);
             }
 
             internal bool IsPaymentSettled(Invoice_BillWise_payment payment)
@@ -112,9 +112,9 @@ namespace InvPlusDBProvider
             internal void ApplyPaymentBalances(Invoice_BillWise_payment payment)
             {
                 decimal? amount = SingletonHolder371.cmc(payment);
-                SingletonHolder373.cmg(payment, new decimal?(Math.Abs(SingletonHolder020.blc(ref amount, decimal.Zero))));
+                SingletonHolder373.cmg(payment, new decimal?(Math.Abs(amount ?? decimal.Zero)));
                 amount = SingletonHolder374.cmi(payment);
-                SingletonHolder375.cmk(payment, new decimal?(Math.Abs(SingletonHolder020.blc(ref amount, decimal.Zero))));
+                SingletonHolder375.cmk(payment, new decimal?(Math.Abs(amount ?? decimal.Zero)));
             }
 
             internal bool IsPaymentComplete(Invoice_BillWise_payment payment)
@@ -127,7 +127,7 @@ namespace InvPlusDBProvider
                 int? number = SingletonHolder376.cmm(payment);
                 // Same number rule as IsPaymentValid, applied only to payments whose cma value
                 // matches a different string.
-                return SingletonHolder377.cmo(ref number) == expected & SingletonHolder378.cmq(ref number);
+                return number.GetValueOrDefault() == expected & number.HasValue;
             }
 
             internal void SetNormalizedPaymentDate(Invoice_BillWise_payment payment)
@@ -135,9 +135,9 @@ namespace InvPlusDBProvider
                 DateTime date = SingletonHolder380.cmu(payment);
                 // The date is passed through bkg before the number is applied, which is the only
                 // difference from SetPaymentDate.
-                date = SingletonHolder009.bkg(ref date);
+                date = date.Date;
                 int? days = SingletonHolder376.cmm(payment);
-                SingletonHolder381.cmw(payment, new DateTime?(SingletonHolder167.bwk(ref date, SingletonHolder379.cms(ref days, EmbeddedResources.GetInt(0)))));
+                SingletonHolder381.cmw(payment, new DateTime?(date.AddDays(days ?? EmbeddedResources.GetInt(0))));
             }
         }
 
@@ -215,8 +215,8 @@ namespace InvPlusDBProvider
                 decimal? ledgerQuantity = SingletonHolder386.cng(ledger);
                 decimal? stockQuantity = SingletonHolder127.bti(CurrentStock);
                 // A non-short-circuit & is used, so both sides are always evaluated.
-                return SingletonHolder193.byk(ref ledgerQuantity) == SingletonHolder193.byk(ref stockQuantity)
-                    & SingletonHolder194.bym(ref ledgerQuantity) == SingletonHolder194.bym(ref stockQuantity);
+                return ledgerQuantity.GetValueOrDefault() == stockQuantity.GetValueOrDefault()
+                    & ledgerQuantity.HasValue == stockQuantity.HasValue;
             }
 
             /// <summary>
