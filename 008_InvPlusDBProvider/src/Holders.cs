@@ -8,30 +8,6 @@ using Business.Data;
 // an arithmetic step, a field read or write). Each holds exactly the call its callers name.
 namespace InvPlusDBProvider
 {
-    internal static class cj { internal static string bic(Items item) => item.Item_Name; }
-    internal static class cp { internal static long bio(Sales_Ledger ledger) => ledger.Item_Id.GetValueOrDefault(); }
-
-    // branch context
-    internal static class SingletonHolder004 { internal static CompanyInfo bjw(BranchContext context) => context.Company; }
-    internal static class SingletonHolder089 { internal static int bqk(CompanyInfo company) => company.DecimalPlaces; }
-    internal static class SingletonHolder091 { internal static BranchSettings bqo(BranchContext context) => context.Settings; }
-    internal static class SingletonHolder092 { internal static bool bqq(BranchSettings settings) => settings.IsEnabled; }
-    internal static class SingletonHolder093 { internal static bool bqs(BranchSettings settings) => settings.IsActive; }
-    internal static class SingletonHolder104 { internal static DateTime bro(BranchContext context) => context.FinancialYear.StartDate; }
-    internal static class SingletonHolder105 { internal static DateTime brq(BranchContext context) => context.FinancialYear.EndDate; }
-    internal static class SingletonHolder261 { internal static IEnumerable<long> cdq(BranchContext context) => context.Branches; }
-    internal static class SingletonHolder263 { internal static long cdu(BranchContext context) => context.LossAndProfitHeadId; }
-    internal static class SingletonHolder272 { internal static string[] cem(BranchContext context) => context.SpecialHeadIds; }
-    internal static class SingletonHolder117 { internal static G bso() => InstanceClass.NewG(); }
-
-    // heads
-    internal static class SingletonHolder026 { internal static long blo(Heads head) => head.Head_Number; }
-    internal static class SingletonHolder262 { internal static long cds(Heads head) => head.HeadId; }
-    internal static class SingletonHolder391 { internal static string cnq(Heads head) => head.Head_Name; }
-    internal static class SingletonHolder395 { internal static string cny(Heads head) => head.PrintName; }
-    internal static class SingletonHolder096 { internal static long bqy(Items item) => item.Item_Id; }
-    internal static class SingletonHolder409 { internal static long cpa(Customer_Master customer) => customer.CustomerID; }
-
     // general ledger rows
     internal static class SingletonHolder264 { internal static General_Ledger cdw() => new General_Ledger(); }
     internal static class SingletonHolder021 { internal static void ble(General_Ledger ledger, decimal? value) => ledger.Debit = value; }

@@ -20,7 +20,7 @@ namespace InvPlusDBProvider
 
             internal void SetReportItem(Items_StockReports report)
             {
-                SingletonHolder181.bxm(report, cj.bic(Item));
+                SingletonHolder181.bxm(report, Item.Item_Name);
             }
 
             internal bool MatchesReportDate(Items_StockReports report)
@@ -28,7 +28,7 @@ namespace InvPlusDBProvider
                 string status = SingletonHolder326.ciq(report);
                 // A zero comparison result means the as-of date equals the branch date. That
                 // choice picks which of the two status strings the report must carry.
-                bool sameDate = AsOfDate.CompareTo(SingletonHolder104.bro(BranchContext.bji())) == 0;
+                bool sameDate = AsOfDate.CompareTo(BranchContext.bji().FinancialYear.StartDate) == 0;
                 return status == (sameDate ? StringTable.bbl(27814) : StringTable.bbl(27835));
             }
         }
@@ -87,8 +87,8 @@ namespace InvPlusDBProvider
             /// </summary>
             internal void ApplyLedgerTotals()
             {
-                string[] specialHeadIds = SingletonHolder272.cem(BranchContext.bji());
-                long headId = SingletonHolder262.cds(Head);
+                string[] specialHeadIds = BranchContext.bji().SpecialHeadIds;
+                long headId = Head.HeadId;
                 // The head id is converted to a string before the lookup, so the special ids from
                 // the branch context are compared as text, not as numbers.
                 bool isSpecialHead = specialHeadIds.Contains(headId.ToString());
@@ -99,7 +99,7 @@ namespace InvPlusDBProvider
 
                 // The special extract is taken between the two branch-context values used as the
                 // period bounds, and its rows are summed into the current ledger.
-                List<General_Ledger> extract = Owner.getSpecialLedgerExtract(Head, SingletonHolder104.bro(BranchContext.bji()), SingletonHolder105.brq(BranchContext.bji()));
+                List<General_Ledger> extract = Owner.getSpecialLedgerExtract(Head, BranchContext.bji().FinancialYear.StartDate, BranchContext.bji().FinancialYear.EndDate);
                 // Debit and credit are both rebuilt from the same extract, so the two totals
                 // always cover the same set of rows.
                 SingletonHolder021.ble(CurrentLedger, extract.Sum(ledger => DelegateCache.Instance.GetLedgerDebit(ledger)));
@@ -113,8 +113,8 @@ namespace InvPlusDBProvider
 
             internal void ApplyLedgerUpdate(General_Ledger ledger)
             {
-                SingletonHolder392.cns(ledger, SingletonHolder391.cnq(Head));
-                SingletonHolder393.cnu(ledger, new long?(SingletonHolder262.cds(Head)));
+                SingletonHolder392.cns(ledger, Head.Head_Name);
+                SingletonHolder393.cnu(ledger, new long?(Head.HeadId));
                 // Debit and credit are read back and normalised through the same helper, so a null
                 // amount is written back as a non-null decimal.
                 decimal? amount = SingletonHolder029.blu(ledger);
@@ -130,8 +130,8 @@ namespace InvPlusDBProvider
             internal void ApplyLedgerFields(General_Ledger ledger)
             {
                 SingletonHolder394.cnw(ledger, Head);
-                SingletonHolder392.cns(ledger, SingletonHolder395.cny(Head));
-                SingletonHolder393.cnu(ledger, new long?(SingletonHolder262.cds(Head)));
+                SingletonHolder392.cns(ledger, Head.PrintName);
+                SingletonHolder393.cnu(ledger, new long?(Head.HeadId));
                 decimal? amount = SingletonHolder029.blu(ledger);
                 SingletonHolder021.ble(ledger, new decimal?(amount.GetValueOrDefault()));
                 amount = SingletonHolder027.blq(ledger);
@@ -205,7 +205,7 @@ namespace InvPlusDBProvider
 
             internal bool MatchesCustomerTax(Customer_Master customer)
             {
-                long customerId = SingletonHolder409.cpa(customer);
+                long customerId = customer.CustomerID;
                 long? taxCustomerId = SingletonHolder368.clw(TaxReport);
                 // Non-short-circuit & evaluates both sides, so the value read from the nullable id
                 // and the HasValue-style check on it both run. A customer matches only when both

@@ -65,9 +65,9 @@ namespace InvPlusDBProvider
 
                      // The second per-row value is added only when both branch-level checks pass;
                      // otherwise the first value alone is used.
-                     if (SingletonHolder092.bqq(SingletonHolder091.bqo(BranchContext.bji())))
+                     if (BranchContext.bji().Settings.IsEnabled)
                      {
-                         if (SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
+                         if (BranchContext.bji().Settings.IsActive)
                          {
                              value = SingletonHolder258.cdk(report);
                              _rate = _rate + (value ?? decimal.Zero);
@@ -124,9 +124,9 @@ namespace InvPlusDBProvider
                      decimal Purchase_Rate = value ?? decimal.Zero;
 
 
-                     if (SingletonHolder092.bqq(SingletonHolder091.bqo(BranchContext.bji())))
+                     if (BranchContext.bji().Settings.IsEnabled)
                      {
-                         if (SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
+                         if (BranchContext.bji().Settings.IsActive)
                          {
                              value = SingletonHolder258.cdk(report);
                              Purchase_Rate = Purchase_Rate + (value ?? decimal.Zero);
@@ -147,7 +147,7 @@ namespace InvPlusDBProvider
                  {
                      // The quotient is passed together with a branch-level value, so the weighted
                      // average is finished by the branch setting rather than used raw.
-                     rateWavg = Math.Round(_wavg / _Purchase_Qty, SingletonHolder089.bqk(SingletonHolder004.bjw(BranchContext.bji())));
+                     rateWavg = Math.Round(_wavg / _Purchase_Qty, BranchContext.bji().Company.DecimalPlaces);
                  }
 
                  // The average is taken per base unit and then combined with the conversion rate,
@@ -193,7 +193,7 @@ namespace InvPlusDBProvider
 
              // The company clause is appended only when more than one entry is returned, so
              // single-company data runs the queries without it.
-             if (SingletonHolder261.cdq(BranchContext.bji()).Count() > 1)
+             if (BranchContext.bji().Branches.Count() > 1)
              {
                  companyclause = StringTable.bbl(8174) + ResolvedBranchId.ToString();
              }
@@ -203,26 +203,26 @@ namespace InvPlusDBProvider
 
              // The head compared here takes the longer query with an extra transaction block;
              // every other head gets the shorter form.
-             if (SingletonHolder262.cds(head) == SingletonHolder263.cdu(BranchContext.bji()))
+             if (head.HeadId == BranchContext.bji().LossAndProfitHeadId)
              {
                  sb.Append(StringTable.bbl(8159));
 
-                 sb.Append(string.Format(SQLTraderTransactionOB, SingletonHolder026.blo(head), companyclause));
+                 sb.Append(string.Format(SQLTraderTransactionOB, head.Head_Number, companyclause));
 
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[5];
-                 obArgs[0] = SingletonHolder026.blo(head);
-                 obArgs[1] = SingletonHolder104.bro(BranchContext.bji()).ToString("yyyy-MM-dd");
-                 obArgs[2] = SingletonHolder105.brq(BranchContext.bji()).ToString("yyyy-MM-dd");
+                 obArgs[0] = head.Head_Number;
+                 obArgs[1] = BranchContext.bji().FinancialYear.StartDate.ToString("yyyy-MM-dd");
+                 obArgs[2] = BranchContext.bji().FinancialYear.EndDate.ToString("yyyy-MM-dd");
                  obArgs[3] = StringTable.bbl(7325);
                  obArgs[4] = companyclause;
                  sb.Append(string.Format(SQLTraderTransaction, obArgs) + StringTable.bbl(7306));
 
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[4];
-                 obArgs[0] = SingletonHolder026.blo(head);
-                 obArgs[1] = SingletonHolder104.bro(BranchContext.bji()).ToString("yyyy-MM-dd");
-                 obArgs[2] = SingletonHolder105.brq(BranchContext.bji()).ToString("yyyy-MM-dd");
+                 obArgs[0] = head.Head_Number;
+                 obArgs[1] = BranchContext.bji().FinancialYear.StartDate.ToString("yyyy-MM-dd");
+                 obArgs[2] = BranchContext.bji().FinancialYear.EndDate.ToString("yyyy-MM-dd");
                  obArgs[3] = companyclause;
                  sb.Append(string.Format(StringTable.bbl(7216), obArgs));
 
@@ -232,13 +232,13 @@ namespace InvPlusDBProvider
              {
                  sb.Append(StringTable.bbl(7534));
 
-                 sb.Append(string.Format(SQLTraderTransactionOB, SingletonHolder026.blo(head), companyclause));
+                 sb.Append(string.Format(SQLTraderTransactionOB, head.Head_Number, companyclause));
 
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[5];
-                 obArgs[0] = SingletonHolder026.blo(head);
-                 obArgs[1] = SingletonHolder104.bro(BranchContext.bji()).ToString("yyyy-MM-dd");
-                 obArgs[2] = SingletonHolder105.brq(BranchContext.bji()).ToString("yyyy-MM-dd");
+                 obArgs[0] = head.Head_Number;
+                 obArgs[1] = BranchContext.bji().FinancialYear.StartDate.ToString("yyyy-MM-dd");
+                 obArgs[2] = BranchContext.bji().FinancialYear.EndDate.ToString("yyyy-MM-dd");
                  obArgs[3] = "";
                  obArgs[4] = companyclause;
                  // This form strips a fragment from the transaction template and passes an empty
@@ -304,18 +304,18 @@ namespace InvPlusDBProvider
 
 
              // The same head comparison chooses how the combined ledger is post-processed.
-             if (SingletonHolder262.cds(head) == SingletonHolder263.cdu(BranchContext.bji()))
+             if (head.HeadId == BranchContext.bji().LossAndProfitHeadId)
              {
-                 context.Ledger = SingletonHolder268.cee(SingletonHolder117.bso(), context.Ledger);
+                 context.Ledger = SingletonHolder268.cee(InstanceClass.NewG(), context.Ledger);
              }
              else
              {
-                 context.Ledger = SingletonHolder269.ceg(SingletonHolder117.bso(), context.Ledger);
+                 context.Ledger = SingletonHolder269.ceg(InstanceClass.NewG(), context.Ledger);
 
              }
 
 
-             SingletonHolder270.cei(context.Ledger, new long?(SingletonHolder026.blo(head)));
+             SingletonHolder270.cei(context.Ledger, new long?(head.Head_Number));
 
              // CurrentLedger is cleared once folded in; only context.Ledger is returned.
              context.CurrentLedger = (null);

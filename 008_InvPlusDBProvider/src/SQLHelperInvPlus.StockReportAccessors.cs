@@ -636,8 +636,8 @@ namespace InvPlusDBProvider
                 // Both settings are read from the same branch context object, and both must be
                 // true. If either is false, sales are left out of the result even when the item
                 // has a sales amount.
-                if (SingletonHolder092.bqq(SingletonHolder091.bqo(BranchContext.bji()))
-                    && SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
+                if (BranchContext.bji().Settings.IsEnabled
+                    && BranchContext.bji().Settings.IsActive)
                 {
                     salesAmount = SingletonHolder258.cdk(item) ?? decimal.Zero;
                 }

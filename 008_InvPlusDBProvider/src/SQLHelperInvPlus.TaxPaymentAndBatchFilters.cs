@@ -203,7 +203,7 @@ namespace InvPlusDBProvider
             internal bool MatchesLedgerEntry(Sales_Ledger ledger)
             {
                 if (!SingletonHolder383.cna(ledger)
-                    || cp.bio(ledger) != SingletonHolder096.bqy(Filter.Item)
+                    || ledger.Item_Id.GetValueOrDefault() != Filter.Item.Item_Id
                     || !(SingletonHolder384.cnc(ledger) == SingletonHolder147.buw(CurrentStock))
                     || SingletonHolder385.cne(ledger) != SingletonHolder115.bsk(CurrentStock))
                 {
