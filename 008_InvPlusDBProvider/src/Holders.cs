@@ -9,26 +9,6 @@ using Business.Data;
 namespace InvPlusDBProvider
 {
     // general ledger rows
-    internal static class SingletonHolder264 { internal static General_Ledger cdw() => new General_Ledger(); }
-    internal static class SingletonHolder021 { internal static void ble(General_Ledger ledger, decimal? value) => ledger.Debit = value; }
-    internal static class SingletonHolder022 { internal static void blg(General_Ledger ledger, decimal? value) => ledger.Credit = value; }
-    internal static class SingletonHolder029 { internal static decimal? blu(General_Ledger ledger) => ledger.Debit; }
-    internal static class SingletonHolder027 { internal static decimal? blq(General_Ledger ledger) => ledger.Credit; }
-    internal static class SingletonHolder023 { internal static void bli(General_Ledger ledger, string value) => ledger.narration = value; }
-    internal static class SingletonHolder024 { internal static void blk(General_Ledger ledger, string value) => ledger.VOUCHER_NO = value; }
-    internal static class SingletonHolder031 { internal static string bly(General_Ledger ledger) => ledger.VOUCHER_TYPE; }
-    internal static class SingletonHolder268 { internal static General_Ledger cee(G g, General_Ledger ledger) => LDHelper.ReverseSignOtherMode(g, new List<General_Ledger> { ledger })[0]; }
-    internal static class SingletonHolder269 { internal static General_Ledger ceg(G g, General_Ledger ledger) => LDHelper.ReverseSignMiscInvsTransfer(g, new List<General_Ledger> { ledger })[0]; }
-    internal static class SingletonHolder270 { internal static void cei(General_Ledger ledger, long? headId) => ledger.head_id = headId; }
-    internal static class SingletonHolder277 { internal static void cew(General_Ledger ledger, DateTime? date) => ledger.Trans_Date = date; }
-    internal static class SingletonHolder337 { internal static void cjm(General_Ledger ledger, string name) => ledger.head_name = name; }
-    internal static class SingletonHolder338 { internal static void cjo(General_Ledger ledger, long ledgerId) => ledger.LedgerID = ledgerId; }
-    internal static class SingletonHolder339 { internal static DateTime? cjq(General_Ledger ledger) => ledger.Date; }
-    internal static class SingletonHolder392 { internal static void cns(General_Ledger ledger, string name) => ledger.Party_Account_Name = name; }
-    internal static class SingletonHolder393 { internal static void cnu(General_Ledger ledger, long? headId) => ledger.head_id = headId; }
-    internal static class SingletonHolder394 { internal static void cnw(General_Ledger ledger, Heads head) => ledger.Head = head; }
-    internal static class SingletonHolder399 { internal static void cog(General_Ledger ledger, string kind) => ledger.BookType = kind; }
-    internal static class SingletonHolder406 { internal static string cou(General_Ledger ledger) => ledger.TableName; }
     internal static class SingletonHolder408 { internal static string coy() => ""; }
     // entry kinds a ledger row can be booked as
     internal static class SingletonHolder398 { internal static string coe() => "Opening"; }

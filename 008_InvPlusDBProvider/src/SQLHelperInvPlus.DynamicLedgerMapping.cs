@@ -40,23 +40,23 @@ namespace InvPlusDBProvider
             /// </summary>
             internal General_Ledger MapLedger(object row)
             {
-                General_Ledger ledger = SingletonHolder264.cdw();
-                SingletonHolder337.cjm(ledger, ConvertTo<string>(GetMember(row, StringTable.bbl(20874))));
-                SingletonHolder021.ble(ledger, ConvertTo<decimal?>(InvokeConvert(StringTable.bbl(28273), GetMember(row, StringTable.bbl(28263)))));
-                SingletonHolder022.blg(ledger, ConvertTo<decimal?>(InvokeConvert(StringTable.bbl(28273), GetMember(row, StringTable.bbl(28270)))));
-                SingletonHolder277.cew(ledger, ConvertTo<DateTime?>(InvokeConvert(StringTable.bbl(28264), GetMember(row, StringTable.bbl(28255)))));
-                SingletonHolder270.cei(ledger, ConvertTo<long?>(InvokeConvert(StringTable.bbl(28248), GetMember(row, StringTable.bbl(28224)))));
+                General_Ledger ledger = new General_Ledger();
+                ledger.head_name = ConvertTo<string>(GetMember(row, StringTable.bbl(20874)));
+                ledger.Debit = ConvertTo<decimal?>(InvokeConvert(StringTable.bbl(28273), GetMember(row, StringTable.bbl(28263))));
+                ledger.Credit = ConvertTo<decimal?>(InvokeConvert(StringTable.bbl(28273), GetMember(row, StringTable.bbl(28270))));
+                ledger.Trans_Date = ConvertTo<DateTime?>(InvokeConvert(StringTable.bbl(28264), GetMember(row, StringTable.bbl(28255))));
+                ledger.head_id = ConvertTo<long?>(InvokeConvert(StringTable.bbl(28248), GetMember(row, StringTable.bbl(28224))));
                 // Unlike the nullable targets above, this conversion to long has no null to fall
                 // back on, so a value the Convert method maps to null makes the row fail here.
-                SingletonHolder338.cjo(ledger, ConvertTo<long>(InvokeConvert(StringTable.bbl(28248), GetMember(row, StringTable.bbl(28232)))));
-                SingletonHolder023.bli(ledger, ConvertTo<string>(GetMember(row, StringTable.bbl(28222))));
-                SingletonHolder024.blk(ledger, ConvertTo<string>(GetMember(row, StringTable.bbl(28216))));
+                ledger.LedgerID = ConvertTo<long>(InvokeConvert(StringTable.bbl(28248), GetMember(row, StringTable.bbl(28232))));
+                ledger.narration = ConvertTo<string>(GetMember(row, StringTable.bbl(28222)));
+                ledger.VOUCHER_NO = ConvertTo<string>(GetMember(row, StringTable.bbl(28216)));
                 return ledger;
             }
 
             internal DateTime? GetEntryDate(General_Ledger entry)
             {
-                return SingletonHolder339.cjq(entry);
+                return entry.Date;
             }
 
             /// <summary>

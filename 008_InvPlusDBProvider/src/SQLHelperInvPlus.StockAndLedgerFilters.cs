@@ -102,8 +102,8 @@ namespace InvPlusDBProvider
                 List<General_Ledger> extract = Owner.getSpecialLedgerExtract(Head, BranchContext.bji().FinancialYear.StartDate, BranchContext.bji().FinancialYear.EndDate);
                 // Debit and credit are both rebuilt from the same extract, so the two totals
                 // always cover the same set of rows.
-                SingletonHolder021.ble(CurrentLedger, extract.Sum(ledger => DelegateCache.Instance.GetLedgerDebit(ledger)));
-                SingletonHolder022.blg(CurrentLedger, extract.Sum(ledger => DelegateCache.Instance.GetLedgerCredit(ledger)));
+                CurrentLedger.Debit = extract.Sum(ledger => DelegateCache.Instance.GetLedgerDebit(ledger));
+                CurrentLedger.Credit = extract.Sum(ledger => DelegateCache.Instance.GetLedgerCredit(ledger));
             }
         }
 
@@ -113,14 +113,14 @@ namespace InvPlusDBProvider
 
             internal void ApplyLedgerUpdate(General_Ledger ledger)
             {
-                SingletonHolder392.cns(ledger, Head.Head_Name);
-                SingletonHolder393.cnu(ledger, new long?(Head.HeadId));
+                ledger.Party_Account_Name = Head.Head_Name;
+                ledger.head_id = new long?(Head.HeadId);
                 // Debit and credit are read back and normalised through the same helper, so a null
                 // amount is written back as a non-null decimal.
-                decimal? amount = SingletonHolder029.blu(ledger);
-                SingletonHolder021.ble(ledger, new decimal?(amount.GetValueOrDefault()));
-                amount = SingletonHolder027.blq(ledger);
-                SingletonHolder022.blg(ledger, new decimal?(amount.GetValueOrDefault()));
+                decimal? amount = ledger.Debit;
+                ledger.Debit = new decimal?(amount.GetValueOrDefault());
+                amount = ledger.Credit;
+                ledger.Credit = new decimal?(amount.GetValueOrDefault());
             }
 
             /// <summary>
@@ -129,16 +129,16 @@ namespace InvPlusDBProvider
             /// </summary>
             internal void ApplyLedgerFields(General_Ledger ledger)
             {
-                SingletonHolder394.cnw(ledger, Head);
-                SingletonHolder392.cns(ledger, Head.PrintName);
-                SingletonHolder393.cnu(ledger, new long?(Head.HeadId));
-                decimal? amount = SingletonHolder029.blu(ledger);
-                SingletonHolder021.ble(ledger, new decimal?(amount.GetValueOrDefault()));
-                amount = SingletonHolder027.blq(ledger);
-                SingletonHolder022.blg(ledger, new decimal?(amount.GetValueOrDefault()));
+                ledger.Head = Head;
+                ledger.Party_Account_Name = Head.PrintName;
+                ledger.head_id = new long?(Head.HeadId);
+                decimal? amount = ledger.Debit;
+                ledger.Debit = new decimal?(amount.GetValueOrDefault());
+                amount = ledger.Credit;
+                ledger.Credit = new decimal?(amount.GetValueOrDefault());
                 // A null entry code skips the kind mapping entirely, and the ledger keeps whatever
                 // kind it had.
-                string entryCode = SingletonHolder031.bly(ledger);
+                string entryCode = ledger.VOUCHER_TYPE;
 
                 if (entryCode != null)
                 {
@@ -150,23 +150,23 @@ namespace InvPlusDBProvider
                         char code = entryCode[EmbeddedResources.GetInt(0)];
                         if (code == EmbeddedResources.GetInt(53))
                         {
-                            SingletonHolder399.cog(ledger, SingletonHolder402.com());
+                            ledger.BookType = SingletonHolder402.com();
                         }
                         else if (code == EmbeddedResources.GetInt(54))
                         {
-                            SingletonHolder399.cog(ledger, SingletonHolder405.cos());
+                            ledger.BookType = SingletonHolder405.cos();
                         }
                         else if (code == EmbeddedResources.GetInt(51))
                         {
-                            SingletonHolder399.cog(ledger, SingletonHolder403.coo());
+                            ledger.BookType = SingletonHolder403.coo();
                         }
                         else if (code == EmbeddedResources.GetInt(51) + 2)
                         {
-                            SingletonHolder399.cog(ledger, SingletonHolder404.coq());
+                            ledger.BookType = SingletonHolder404.coq();
                         }
                         else if (code == EmbeddedResources.GetInt(51) + 3)
                         {
-                            SingletonHolder399.cog(ledger, SingletonHolder401.cok());
+                            ledger.BookType = SingletonHolder401.cok();
                         }
                     }
                     else if (length == EmbeddedResources.GetInt(4))
@@ -176,14 +176,14 @@ namespace InvPlusDBProvider
                         {
                             if (entryCode == StringTable.bbl(27813))
                             {
-                                SingletonHolder399.cog(ledger, SingletonHolder398.coe());
+                                ledger.BookType = SingletonHolder398.coe();
                             }
                         }
                         else if (code == EmbeddedResources.GetInt(52))
                         {
                             if (entryCode == StringTable.bbl(27808))
                             {
-                                SingletonHolder399.cog(ledger, SingletonHolder400.coi());
+                                ledger.BookType = SingletonHolder400.coi();
                             }
                         }
                     }
@@ -191,10 +191,10 @@ namespace InvPlusDBProvider
 
                 // This check runs after the code mapping, so when the field matches it overrides
                 // any kind set above and also sets the extra default.
-                if (SingletonHolder406.cou(ledger) == StringTable.bbl(27823))
+                if (ledger.TableName == StringTable.bbl(27823))
                 {
-                    SingletonHolder399.cog(ledger, SingletonHolder407.cow());
-                    SingletonHolder337.cjm(ledger, SingletonHolder408.coy());
+                    ledger.BookType = SingletonHolder407.cow();
+                    ledger.head_name = SingletonHolder408.coy();
                 }
             }
         }

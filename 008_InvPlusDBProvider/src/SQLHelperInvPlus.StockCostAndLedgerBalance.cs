@@ -254,17 +254,17 @@ namespace InvPlusDBProvider
 
              // Both ledgers start at zero so a task that finds no rows still leaves summable
              // values.
-             context.Ledger = SingletonHolder264.cdw();
-             SingletonHolder021.ble(context.Ledger, new decimal?(decimal.Zero));
-             SingletonHolder022.blg(context.Ledger, new decimal?(decimal.Zero));
+             context.Ledger = new General_Ledger();
+             context.Ledger.Debit = new decimal?(decimal.Zero);
+             context.Ledger.Credit = new decimal?(decimal.Zero);
 
              // Both tasks share context and its Sql builder, so sb must be complete before either
              // starts.
              taskOb = Task.Factory.StartNew(new Action(context.LoadLedger));
 
-             context.CurrentLedger = SingletonHolder264.cdw();
-             SingletonHolder021.ble(context.CurrentLedger, new decimal?(decimal.Zero));
-             SingletonHolder022.blg(context.CurrentLedger, new decimal?(decimal.Zero));
+             context.CurrentLedger = new General_Ledger();
+             context.CurrentLedger.Debit = new decimal?(decimal.Zero);
+             context.CurrentLedger.Credit = new decimal?(decimal.Zero);
 
              task = Task.Factory.StartNew(new Action(context.ApplyLedgerTotals));
 
@@ -276,8 +276,8 @@ namespace InvPlusDBProvider
                  task 
              });
 
-             obValue = SingletonHolder029.blu(context.Ledger);
-             currentValue = SingletonHolder029.blu(context.CurrentLedger);
+             obValue = context.Ledger.Debit;
+             currentValue = context.CurrentLedger.Debit;
              // The non-short-circuit & runs both checks; the sum is kept only when both pass,
              // otherwise the stored total becomes null.
              if (obValue.HasValue & currentValue.HasValue)
@@ -288,10 +288,10 @@ namespace InvPlusDBProvider
              {
                  total = null;
              }
-             SingletonHolder021.ble(context.Ledger, total);
+             context.Ledger.Debit = total;
 
-             obValue = SingletonHolder027.blq(context.Ledger);
-             currentValue = SingletonHolder027.blq(context.CurrentLedger);
+             obValue = context.Ledger.Credit;
+             currentValue = context.CurrentLedger.Credit;
              if (obValue.HasValue & currentValue.HasValue)
              {
                  total = new decimal?(obValue.GetValueOrDefault() + currentValue.GetValueOrDefault());
@@ -300,22 +300,22 @@ namespace InvPlusDBProvider
              {
                  total = null;
              }
-             SingletonHolder022.blg(context.Ledger, total);
+             context.Ledger.Credit = total;
 
 
              // The same head comparison chooses how the combined ledger is post-processed.
              if (head.HeadId == BranchContext.bji().LossAndProfitHeadId)
              {
-                 context.Ledger = SingletonHolder268.cee(InstanceClass.NewG(), context.Ledger);
+                 context.Ledger = LDHelper.ReverseSignOtherMode(InstanceClass.NewG(), new List<General_Ledger> { context.Ledger })[0];
              }
              else
              {
-                 context.Ledger = SingletonHolder269.ceg(InstanceClass.NewG(), context.Ledger);
+                 context.Ledger = LDHelper.ReverseSignMiscInvsTransfer(InstanceClass.NewG(), new List<General_Ledger> { context.Ledger })[0];
 
              }
 
 
-             SingletonHolder270.cei(context.Ledger, new long?(head.Head_Number));
+             context.Ledger.head_id = new long?(head.Head_Number);
 
              // CurrentLedger is cleared once folded in; only context.Ledger is returned.
              context.CurrentLedger = (null);

@@ -689,12 +689,12 @@ namespace InvPlusDBProvider
             /// </summary>
             internal decimal? GetLedgerDebit(General_Ledger ledger)
             {
-                return SingletonHolder029.blu(ledger);
+                return ledger.Debit;
             }
 
             internal decimal? GetLedgerCredit(General_Ledger ledger)
             {
-                return SingletonHolder027.blq(ledger);
+                return ledger.Credit;
             }
         }
     }
