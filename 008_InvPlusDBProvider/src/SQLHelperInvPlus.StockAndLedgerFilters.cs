@@ -20,12 +20,12 @@ namespace InvPlusDBProvider
 
             internal void SetReportItem(Items_StockReports report)
             {
-                SingletonHolder181.bxm(report, Item.Item_Name);
+                report.Name = Item.Item_Name;
             }
 
             internal bool MatchesReportDate(Items_StockReports report)
             {
-                string status = SingletonHolder326.ciq(report);
+                string status = report.ItemGroupName;
                 // A zero comparison result means the as-of date equals the branch date. That
                 // choice picks which of the two status strings the report must carry.
                 bool sameDate = AsOfDate.CompareTo(BranchContext.bji().FinancialYear.StartDate) == 0;
@@ -44,7 +44,7 @@ namespace InvPlusDBProvider
 
             internal bool MatchesUnitType(Unit_type unitType)
             {
-                return SingletonHolder387.cni(unitType) == UnitId;
+                return unitType.Unit_Id == UnitId;
             }
         }
 
@@ -54,7 +54,7 @@ namespace InvPlusDBProvider
 
             internal bool MatchesItemId(Items_StockReports report)
             {
-                return SingletonHolder115.bsk(report) == ItemId;
+                return report.ItemId == ItemId;
             }
 
             /// <summary>
@@ -63,7 +63,7 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool MatchesItemIdSecond(Items_StockReports report)
             {
-                return SingletonHolder115.bsk(report) == ItemId;
+                return report.ItemId == ItemId;
             }
         }
 
@@ -206,7 +206,7 @@ namespace InvPlusDBProvider
             internal bool MatchesCustomerTax(Customer_Master customer)
             {
                 long customerId = customer.CustomerID;
-                long? taxCustomerId = SingletonHolder368.clw(TaxReport);
+                long? taxCustomerId = TaxReport.CustomerId;
                 // Non-short-circuit & evaluates both sides, so the value read from the nullable id
                 // and the HasValue-style check on it both run. A customer matches only when both
                 // hold.

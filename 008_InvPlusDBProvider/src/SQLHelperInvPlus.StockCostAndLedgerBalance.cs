@@ -60,7 +60,7 @@ namespace InvPlusDBProvider
                      if (_conversionrate == decimal.Zero)
                          break;
 
-                     value = SingletonHolder257.cdi(report);
+                     value = report.quantity;
                      decimal _rate = value ?? decimal.Zero;
 
                      // The second per-row value is added only when both branch-level checks pass;
@@ -69,7 +69,7 @@ namespace InvPlusDBProvider
                      {
                          if (BranchContext.bji().Settings.IsActive)
                          {
-                             value = SingletonHolder258.cdk(report);
+                             value = report.FreeQty;
                              _rate = _rate + (value ?? decimal.Zero);
                          }
                      }
@@ -88,7 +88,7 @@ namespace InvPlusDBProvider
                          }
 
                          decimal _cal_Qty = _rate - _Qty;
-                         value = SingletonHolder136.bua(report);
+                         value = report.PurchaseRate;
                          result = result + _cal_Qty * (value ?? decimal.Zero);
                          _Qty = decimal.Zero;
                          continue;
@@ -96,7 +96,7 @@ namespace InvPlusDBProvider
 
                      // Rows reached after the quantity branch no longer applies are costed on
                      // their full computed rate.
-                     value = SingletonHolder136.bua(report);
+                     value = report.PurchaseRate;
                      result = result + _rate * (value ?? decimal.Zero);
                  }
 
@@ -120,7 +120,7 @@ namespace InvPlusDBProvider
 
                  foreach (Items_StockReports report in itemLst)
                  {
-                     value = SingletonHolder257.cdi(report);
+                     value = report.quantity;
                      decimal Purchase_Rate = value ?? decimal.Zero;
 
 
@@ -128,12 +128,12 @@ namespace InvPlusDBProvider
                      {
                          if (BranchContext.bji().Settings.IsActive)
                          {
-                             value = SingletonHolder258.cdk(report);
+                             value = report.FreeQty;
                              Purchase_Rate = Purchase_Rate + (value ?? decimal.Zero);
                          }
                      }
 
-                     value = SingletonHolder136.bua(report);
+                     value = report.PurchaseRate;
                      _wavg = _wavg + (value ?? decimal.Zero) * Purchase_Rate;
                      _Purchase_Qty = _Purchase_Qty + Purchase_Rate;
 

@@ -16,7 +16,7 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsZeroKeyItem(Items_StockReports item)
             {
-                return SingletonHolder115.bsk(item) == EmbeddedResources.GetInt(0);
+                return item.ItemId == EmbeddedResources.GetInt(0);
             }
 
             /// <summary>
@@ -24,7 +24,7 @@ namespace InvPlusDBProvider
             /// </summary>
             internal void ClearItemRemark(Items_StockReports item)
             {
-                SingletonHolder188.bya(item, @"");
+                item.Description = @"";
             }
 
             /// <summary>
@@ -33,7 +33,7 @@ namespace InvPlusDBProvider
             /// </summary>
             internal StockKey<long, string> CreateStockKey(Items_StockReports item)
             {
-                return new StockKey<long, string>(SingletonHolder115.bsk(item), SingletonHolder147.buw(item));
+                return new StockKey<long, string>(item.ItemId, item.BatchNo);
             }
 
             internal StockKey<long, string> GetGroupKey(IGrouping<StockKey<long, string>, Items_StockReports> group)
@@ -52,7 +52,7 @@ namespace InvPlusDBProvider
 
             internal long GetItemId(Items_StockReports item)
             {
-                return SingletonHolder115.bsk(item);
+                return item.ItemId;
             }
 
             /// <summary>
@@ -60,7 +60,7 @@ namespace InvPlusDBProvider
             /// </summary>
             internal string GetUnitTypeName(Unit_type unitType)
             {
-                return SingletonHolder325.cio(unitType);
+                return unitType.UnitName;
             }
 
             /// <summary>
@@ -69,12 +69,12 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsGroupFlag20978(Items_StockReports item)
             {
-                return SingletonHolder326.ciq(item) == StringTable.bbl(20978);
+                return item.ItemGroupName == StringTable.bbl(20978);
             }
 
             internal bool IsCategoryFlag20977(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20977);
+                return item.CategoryName == StringTable.bbl(20977);
             }
 
             /// <summary>
@@ -84,12 +84,12 @@ namespace InvPlusDBProvider
             /// </summary>
             internal decimal GetPurchaseAmountA(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20991(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20991);
+                return item.CategoryName == StringTable.bbl(20991);
             }
 
             /// <summary>
@@ -98,272 +98,272 @@ namespace InvPlusDBProvider
             /// </summary>
             internal decimal GetSalesAmountA(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20989(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20989);
+                return item.CategoryName == StringTable.bbl(20989);
             }
 
             internal decimal GetPurchaseAmountB(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20987(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20987);
+                return item.CategoryName == StringTable.bbl(20987);
             }
 
             internal decimal GetPurchaseAmountC(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20985(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20985);
+                return item.CategoryName == StringTable.bbl(20985);
             }
 
             internal decimal GetPurchaseAmountD(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20967(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20967);
+                return item.CategoryName == StringTable.bbl(20967);
             }
 
             internal decimal GetPurchaseAmountE(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20965(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20965);
+                return item.CategoryName == StringTable.bbl(20965);
             }
 
             internal decimal GetPurchaseAmountF(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20960(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20960);
+                return item.CategoryName == StringTable.bbl(20960);
             }
 
             internal decimal GetPurchaseAmountG(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20972(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20972);
+                return item.CategoryName == StringTable.bbl(20972);
             }
 
             internal decimal GetPurchaseAmountH(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20970(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20970);
+                return item.CategoryName == StringTable.bbl(20970);
             }
 
             internal decimal GetSalesAmountB(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20968(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20968);
+                return item.CategoryName == StringTable.bbl(20968);
             }
 
             internal decimal GetSalesAmountC(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20950(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20950);
+                return item.CategoryName == StringTable.bbl(20950);
             }
 
             internal decimal GetSalesAmountD(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20948(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20948);
+                return item.CategoryName == StringTable.bbl(20948);
             }
 
             internal decimal GetSalesAmountE(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20946(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20946);
+                return item.CategoryName == StringTable.bbl(20946);
             }
 
             internal decimal GetSalesAmountF(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20945(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20945);
+                return item.CategoryName == StringTable.bbl(20945);
             }
 
             internal decimal GetSalesAmountG(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20957(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20957);
+                return item.CategoryName == StringTable.bbl(20957);
             }
 
             internal decimal GetSalesAmountH(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20955(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20955);
+                return item.CategoryName == StringTable.bbl(20955);
             }
 
             internal decimal GetPurchaseAmountI(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20934(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20934);
+                return item.CategoryName == StringTable.bbl(20934);
             }
 
             internal decimal GetPurchaseAmountJ(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20930(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20930);
+                return item.CategoryName == StringTable.bbl(20930);
             }
 
             internal decimal GetPurchaseAmountK(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20928(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20928);
+                return item.CategoryName == StringTable.bbl(20928);
             }
 
             internal decimal GetPurchaseAmountL(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20942(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20942);
+                return item.CategoryName == StringTable.bbl(20942);
             }
 
             internal decimal GetPurchaseAmountM(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20940(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20940);
+                return item.CategoryName == StringTable.bbl(20940);
             }
 
             internal decimal GetPurchaseAmountN(Items_StockReports item)
             {
-                return SingletonHolder257.cdi(item) ?? decimal.Zero;
+                return item.quantity ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20938(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20938);
+                return item.CategoryName == StringTable.bbl(20938);
             }
 
             internal decimal GetSalesAmountI(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20937(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20937);
+                return item.CategoryName == StringTable.bbl(20937);
             }
 
             internal decimal GetSalesAmountJ(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20917(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20917);
+                return item.CategoryName == StringTable.bbl(20917);
             }
 
             internal decimal GetSalesAmountK(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20915(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20915);
+                return item.CategoryName == StringTable.bbl(20915);
             }
 
             internal decimal GetSalesAmountL(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20913(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20913);
+                return item.CategoryName == StringTable.bbl(20913);
             }
 
             internal decimal GetSalesAmountM(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20927(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20927);
+                return item.CategoryName == StringTable.bbl(20927);
             }
 
             internal decimal GetSalesAmountN(Items_StockReports item)
             {
-                return SingletonHolder258.cdk(item) ?? decimal.Zero;
+                return item.FreeQty ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20925(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20925);
+                return item.CategoryName == StringTable.bbl(20925);
             }
 
             /// <summary>
@@ -371,57 +371,57 @@ namespace InvPlusDBProvider
             /// </summary>
             internal decimal GetReturnAmountA(Items_StockReports item)
             {
-                return SingletonHolder328.ciu(item) ?? decimal.Zero;
+                return item.ReturnAmount ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20923(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20923);
+                return item.CategoryName == StringTable.bbl(20923);
             }
 
             internal decimal GetReturnAmountB(Items_StockReports item)
             {
-                return SingletonHolder328.ciu(item) ?? decimal.Zero;
+                return item.ReturnAmount ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20921(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20921);
+                return item.CategoryName == StringTable.bbl(20921);
             }
 
             internal decimal GetReturnAmountC(Items_StockReports item)
             {
-                return SingletonHolder328.ciu(item) ?? decimal.Zero;
+                return item.ReturnAmount ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20903(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20903);
+                return item.CategoryName == StringTable.bbl(20903);
             }
 
             internal decimal GetReturnAmountD(Items_StockReports item)
             {
-                return SingletonHolder328.ciu(item) ?? decimal.Zero;
+                return item.ReturnAmount ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20901(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20901);
+                return item.CategoryName == StringTable.bbl(20901);
             }
 
             internal decimal GetReturnAmountE(Items_StockReports item)
             {
-                return SingletonHolder328.ciu(item) ?? decimal.Zero;
+                return item.ReturnAmount ?? decimal.Zero;
             }
 
             internal bool IsCategoryFlag20896(Items_StockReports item)
             {
-                return SingletonHolder327.cis(item) == StringTable.bbl(20896);
+                return item.CategoryName == StringTable.bbl(20896);
             }
 
             internal decimal GetReturnAmountF(Items_StockReports item)
             {
-                return SingletonHolder328.ciu(item) ?? decimal.Zero;
+                return item.ReturnAmount ?? decimal.Zero;
             }
 
             /// <summary>
@@ -430,12 +430,12 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsSystemParamCode50(SystemParameter parameter)
             {
-                return SingletonHolder329.ciw(parameter) == EmbeddedResources.GetInt(50);
+                return parameter.param_id == EmbeddedResources.GetInt(50);
             }
 
             internal string GetSystemParamText(SystemParameter parameter)
             {
-                return SingletonHolder330.ciy(parameter);
+                return parameter.DefaultValue;
             }
 
             /// <summary>
@@ -445,92 +445,92 @@ namespace InvPlusDBProvider
             /// </summary>
             internal decimal GetOpeningQty(Items_StockReports item)
             {
-                return SingletonHolder212.bzw(item) ?? decimal.Zero;
+                return item.OpeningQty ?? decimal.Zero;
             }
 
             internal decimal GetOpeningValue(Items_StockReports item)
             {
-                return SingletonHolder213.bzy(item) ?? decimal.Zero;
+                return item.OpCost ?? decimal.Zero;
             }
 
             internal decimal GetReceivedQty(Items_StockReports item)
             {
-                return SingletonHolder214.caa(item) ?? decimal.Zero;
+                return item.ReceivedQty ?? decimal.Zero;
             }
 
             internal decimal GetReceivedValue(Items_StockReports item)
             {
-                return SingletonHolder215.cac(item) ?? decimal.Zero;
+                return item.ReceivedValue ?? decimal.Zero;
             }
 
             internal decimal GetIssuedQty(Items_StockReports item)
             {
-                return SingletonHolder216.cae(item) ?? decimal.Zero;
+                return item.IssuedQty ?? decimal.Zero;
             }
 
             internal decimal GetIssuedValue(Items_StockReports item)
             {
-                return SingletonHolder217.cag(item) ?? decimal.Zero;
+                return item.IssuedValue ?? decimal.Zero;
             }
 
             internal decimal GetAdjustmentQty(Items_StockReports item)
             {
-                return SingletonHolder218.cai(item) ?? decimal.Zero;
+                return item.AdjustmentQty ?? decimal.Zero;
             }
 
             internal decimal GetTransferQty(Items_StockReports item)
             {
-                return SingletonHolder233.cbm(item) ?? decimal.Zero;
+                return item.TransferQty ?? decimal.Zero;
             }
 
             internal decimal GetBalanceQty(Items_StockReports item)
             {
-                return SingletonHolder111.bsc(item) ?? decimal.Zero;
+                return item.stk_qty ?? decimal.Zero;
             }
 
             internal decimal GetClosingQty(Items_StockReports item)
             {
-                return SingletonHolder225.caw(item) ?? decimal.Zero;
+                return item.ClosingStockQty ?? decimal.Zero;
             }
 
             internal decimal GetClosingValue(Items_StockReports item)
             {
-                return SingletonHolder226.cay(item) ?? decimal.Zero;
+                return item.ClosingValue ?? decimal.Zero;
             }
 
             internal decimal GetDamagedQty(Items_StockReports item)
             {
-                return SingletonHolder227.cba(item) ?? decimal.Zero;
+                return item.DamagedQty ?? decimal.Zero;
             }
 
             internal decimal GetScrapQty(Items_StockReports item)
             {
-                return SingletonHolder228.cbc(item) ?? decimal.Zero;
+                return item.ScrapQty ?? decimal.Zero;
             }
 
             internal decimal GetReservedQty(Items_StockReports item)
             {
-                return SingletonHolder231.cbi(item) ?? decimal.Zero;
+                return item.ReservedQty ?? decimal.Zero;
             }
 
             internal decimal GetOnOrderQty(Items_StockReports item)
             {
-                return SingletonHolder229.cbe(item) ?? decimal.Zero;
+                return item.ord_qty ?? decimal.Zero;
             }
 
             internal decimal GetInTransitQty(Items_StockReports item)
             {
-                return SingletonHolder230.cbg(item) ?? decimal.Zero;
+                return item.InTransitQty ?? decimal.Zero;
             }
 
             internal decimal GetCommittedQty(Items_StockReports item)
             {
-                return SingletonHolder234.cbo(item) ?? decimal.Zero;
+                return item.CommittedQty ?? decimal.Zero;
             }
 
             internal decimal GetBackorderQty(Items_StockReports item)
             {
-                return SingletonHolder247.cco(item) ?? decimal.Zero;
+                return item.BackorderQty ?? decimal.Zero;
             }
 
             /// <summary>
@@ -549,7 +549,7 @@ namespace InvPlusDBProvider
 
             internal decimal GetReorderQty(Items_StockReports item)
             {
-                return SingletonHolder333.cje(item) ?? decimal.Zero;
+                return item.ReorderQty ?? decimal.Zero;
             }
 
             internal decimal GetLeadTime(Items_StockReports item)
@@ -559,17 +559,17 @@ namespace InvPlusDBProvider
 
             internal decimal GetCostAdjustment(Items_StockReports item)
             {
-                return SingletonHolder335.cji(item) ?? decimal.Zero;
+                return item.CostAdjustment ?? decimal.Zero;
             }
 
             internal decimal GetProfitAdjustment(Items_StockReports item)
             {
-                return SingletonHolder336.cjk(item) ?? decimal.Zero;
+                return item.ProfitAdjustment ?? decimal.Zero;
             }
 
             internal decimal GetTaxAmount(Items_StockReports item)
             {
-                return SingletonHolder244.cci(item) ?? decimal.Zero;
+                return item.TaxAmount ?? decimal.Zero;
             }
 
             /// <summary>
@@ -579,9 +579,9 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsFlag20906Checked(Items_StockReports item)
             {
-                if (SingletonHolder327.cis(item) == StringTable.bbl(20908))
+                if (item.CategoryName == StringTable.bbl(20908))
                 {
-                    return SingletonHolder326.ciq(item) == StringTable.bbl(20906);
+                    return item.ItemGroupName == StringTable.bbl(20906);
                 }
                 // This fallback compares a resource integer with zero, so it returns the same
                 // result for every item whose category does not match.
@@ -590,7 +590,7 @@ namespace InvPlusDBProvider
 
             internal bool IsGroupFlag20905(Items_StockReports item)
             {
-                return SingletonHolder326.ciq(item) == StringTable.bbl(20905);
+                return item.ItemGroupName == StringTable.bbl(20905);
             }
 
             /// <summary>
@@ -600,13 +600,13 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsStockFlagCombo20894(Items_StockReports item)
             {
-                if (SingletonHolder327.cis(item) == StringTable.bbl(20884)
-                    || SingletonHolder327.cis(item) == StringTable.bbl(20882)
-                    || SingletonHolder327.cis(item) == StringTable.bbl(20880))
+                if (item.CategoryName == StringTable.bbl(20884)
+                    || item.CategoryName == StringTable.bbl(20882)
+                    || item.CategoryName == StringTable.bbl(20880))
                 {
                     return EmbeddedResources.GetInt(1) != 0;
                 }
-                return SingletonHolder327.cis(item) == StringTable.bbl(20894);
+                return item.CategoryName == StringTable.bbl(20894);
             }
 
             /// <summary>
@@ -615,12 +615,12 @@ namespace InvPlusDBProvider
             /// </summary>
             internal DateTime? GetDateA(Items_StockReports item)
             {
-                return SingletonHolder190.bye(item);
+                return item.ExpiryDate;
             }
 
             internal DateTime? GetDateB(Items_StockReports item)
             {
-                return SingletonHolder190.bye(item);
+                return item.ExpiryDate;
             }
 
             /// <summary>
@@ -631,7 +631,7 @@ namespace InvPlusDBProvider
             /// </summary>
             internal decimal GetNetAmount(Items_StockReports item)
             {
-                decimal purchaseAmount = SingletonHolder257.cdi(item) ?? decimal.Zero;
+                decimal purchaseAmount = item.quantity ?? decimal.Zero;
                 decimal salesAmount;
                 // Both settings are read from the same branch context object, and both must be
                 // true. If either is false, sales are left out of the result even when the item
@@ -639,7 +639,7 @@ namespace InvPlusDBProvider
                 if (BranchContext.bji().Settings.IsEnabled
                     && BranchContext.bji().Settings.IsActive)
                 {
-                    salesAmount = SingletonHolder258.cdk(item) ?? decimal.Zero;
+                    salesAmount = item.FreeQty ?? decimal.Zero;
                 }
                 else
                 {
@@ -656,16 +656,16 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsFlag20891Checked(Items_StockReports item)
             {
-                if (SingletonHolder327.cis(item) == StringTable.bbl(20893))
+                if (item.CategoryName == StringTable.bbl(20893))
                 {
-                    return SingletonHolder326.ciq(item) == StringTable.bbl(20891);
+                    return item.ItemGroupName == StringTable.bbl(20891);
                 }
                 return EmbeddedResources.GetInt(0) != 0;
             }
 
             internal bool IsGroupFlag20870(Items_StockReports item)
             {
-                return SingletonHolder326.ciq(item) == StringTable.bbl(20870);
+                return item.ItemGroupName == StringTable.bbl(20870);
             }
 
             /// <summary>
@@ -674,13 +674,13 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsStockFlagCombo20879(Items_StockReports item)
             {
-                if (SingletonHolder327.cis(item) == StringTable.bbl(20869)
-                    || SingletonHolder327.cis(item) == StringTable.bbl(20867)
-                    || SingletonHolder327.cis(item) == StringTable.bbl(20865))
+                if (item.CategoryName == StringTable.bbl(20869)
+                    || item.CategoryName == StringTable.bbl(20867)
+                    || item.CategoryName == StringTable.bbl(20865))
                 {
                     return EmbeddedResources.GetInt(1) != 0;
                 }
-                return SingletonHolder327.cis(item) == StringTable.bbl(20879);
+                return item.CategoryName == StringTable.bbl(20879);
             }
 
             /// <summary>

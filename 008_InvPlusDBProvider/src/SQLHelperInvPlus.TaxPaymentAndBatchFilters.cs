@@ -18,58 +18,58 @@ namespace InvPlusDBProvider
         {
             internal bool IsTaxReportMatched(clsTaxReport report)
             {
-                return SingletonHolder366.cls(report) == EmbeddedResources.GetInt(1);
+                return report.RoundUp == EmbeddedResources.GetInt(1);
             }
 
             internal void ApplyTaxReport(clsTaxReport report)
             {
-                SingletonHolder357.cla(report, SingletonHolder367.clu(report));
+                report.VatAmount = report.Tax;
             }
 
             internal bool HasTaxReportValue(clsTaxReport report)
             {
-                long? value = SingletonHolder368.clw(report);
+                long? value = report.CustomerId;
                 // A null value is treated as GetInt(0) by bmk before comparing.
                 return (value ?? EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
             }
 
             internal long GetTaxReportValue(clsTaxReport report)
             {
-                long? value = SingletonHolder368.clw(report);
+                long? value = report.CustomerId;
                 return value.GetValueOrDefault();
             }
 
             internal bool HasTaxReportBalance(clsTaxReport report)
             {
-                long? value = SingletonHolder368.clw(report);
+                long? value = report.CustomerId;
                 // Uses the same value and test as HasTaxReportValue.
                 return (value ?? EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
             }
 
             internal bool IsPaymentPosted(Invoice_BillWise_payment payment)
             {
-                return SingletonHolder370.cma(payment) == StringTable.bbl(27657);
+                return payment.Tran_Type == StringTable.bbl(27657);
             }
 
             internal void ApplyPaymentAmounts(Invoice_BillWise_payment payment)
             {
-                decimal? amount = SingletonHolder371.cmc(payment);
+                decimal? amount = payment.DrAmt;
                 // Each null amount is replaced with zero by blc before cme runs, so the stored
                 // value is never null.
-                SingletonHolder373.cmg(payment, new decimal?(Math.Abs(amount ?? decimal.Zero)));
-                amount = SingletonHolder374.cmi(payment);
-                SingletonHolder375.cmk(payment, new decimal?(Math.Abs(amount ?? decimal.Zero)));
+                payment.DrAmt = new decimal?(Math.Abs(amount ?? decimal.Zero));
+                amount = payment.Cramt;
+                payment.Cramt = new decimal?(Math.Abs(amount ?? decimal.Zero));
             }
 
             internal bool IsPaymentValid(Invoice_BillWise_payment payment)
             {
                 // Payments whose cma value does not match this string fail immediately without
                 // reading the number.
-                if (!(SingletonHolder370.cma(payment) == StringTable.bbl(27895)))
+                if (!(payment.Tran_Type == StringTable.bbl(27895)))
                 {
                     return EmbeddedResources.GetInt(0) != 0;
                 }
-                int? number = SingletonHolder376.cmm(payment);
+                int? number = payment.CreditDays;
                 int expected = EmbeddedResources.GetInt(0);
                 // Valid only when the cmo result of the payment number equals expected and cmq
                 // also holds; & evaluates both sides even when the first is false.
@@ -78,7 +78,7 @@ namespace InvPlusDBProvider
 
             internal bool HasPaymentNumber(Invoice_BillWise_payment payment)
             {
-                int? number = SingletonHolder376.cmm(payment);
+                int? number = payment.CreditDays;
                 // A missing payment number is treated as GetInt(0) by cms, so a null never counts
                 // as present.
                 return (number ?? EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
@@ -86,16 +86,16 @@ namespace InvPlusDBProvider
 
             internal void SetPaymentDate(Invoice_BillWise_payment payment)
             {
-                DateTime date = SingletonHolder380.cmu(payment);
-                int? days = SingletonHolder376.cmm(payment);
+                DateTime date = payment.BillDate;
+                int? days = payment.CreditDays;
                 // The due date is computed by bwk from the cmu date and the payment number; a
                 // missing number falls back to GetInt(0) through cms.
-                SingletonHolder381.cmw(payment, new DateTime?(date.AddDays(days ?? EmbeddedResources.GetInt(0))));
+                payment.DueDate = new DateTime?(date.AddDays(days ?? EmbeddedResources.GetInt(0)));
             }
 
             internal bool HasPaymentDateValue(Invoice_BillWise_payment payment)
             {
-                DateTime? date = SingletonHolder382.cmy(payment);
+                DateTime? date = payment.DueDate;
                 // Compares bqc as 1 or 0 against GetInt(0), so the result is true only when bqc is
                 // false and the returned int is zero.
                 return (date.HasValue ? 1 : 0) == EmbeddedResources.GetInt(0);
@@ -103,7 +103,7 @@ namespace InvPlusDBProvider
 
             internal bool IsPaymentSettled(Invoice_BillWise_payment payment)
             {
-                return SingletonHolder370.cma(payment) == StringTable.bbl(27893);
+                return payment.Tran_Type == StringTable.bbl(27893);
             }
 
             /// <summary>
@@ -111,20 +111,20 @@ namespace InvPlusDBProvider
             /// </summary>
             internal void ApplyPaymentBalances(Invoice_BillWise_payment payment)
             {
-                decimal? amount = SingletonHolder371.cmc(payment);
-                SingletonHolder373.cmg(payment, new decimal?(Math.Abs(amount ?? decimal.Zero)));
-                amount = SingletonHolder374.cmi(payment);
-                SingletonHolder375.cmk(payment, new decimal?(Math.Abs(amount ?? decimal.Zero)));
+                decimal? amount = payment.DrAmt;
+                payment.DrAmt = new decimal?(Math.Abs(amount ?? decimal.Zero));
+                amount = payment.Cramt;
+                payment.Cramt = new decimal?(Math.Abs(amount ?? decimal.Zero));
             }
 
             internal bool IsPaymentComplete(Invoice_BillWise_payment payment)
             {
-                if (!(SingletonHolder370.cma(payment) == StringTable.bbl(27891)))
+                if (!(payment.Tran_Type == StringTable.bbl(27891)))
                 {
                     return EmbeddedResources.GetInt(0) != 0;
                 }
                 int expected = EmbeddedResources.GetInt(0);
-                int? number = SingletonHolder376.cmm(payment);
+                int? number = payment.CreditDays;
                 // Same number rule as IsPaymentValid, applied only to payments whose cma value
                 // matches a different string.
                 return number.GetValueOrDefault() == expected & number.HasValue;
@@ -132,12 +132,12 @@ namespace InvPlusDBProvider
 
             internal void SetNormalizedPaymentDate(Invoice_BillWise_payment payment)
             {
-                DateTime date = SingletonHolder380.cmu(payment);
+                DateTime date = payment.BillDate;
                 // The date is passed through bkg before the number is applied, which is the only
                 // difference from SetPaymentDate.
                 date = date.Date;
-                int? days = SingletonHolder376.cmm(payment);
-                SingletonHolder381.cmw(payment, new DateTime?(date.AddDays(days ?? EmbeddedResources.GetInt(0))));
+                int? days = payment.CreditDays;
+                payment.DueDate = new DateTime?(date.AddDays(days ?? EmbeddedResources.GetInt(0)));
             }
         }
 
@@ -159,9 +159,9 @@ namespace InvPlusDBProvider
             {
                 // A stock code passes when it is in AllowedCodes; otherwise it passes only if it
                 // is in ExcludedCodes, so a code in either list matches.
-                if (!AllowedCodes.Contains(SingletonHolder327.cis(stock)))
+                if (!AllowedCodes.Contains(stock.CategoryName))
                 {
-                    return ExcludedCodes.Contains(SingletonHolder327.cis(stock));
+                    return ExcludedCodes.Contains(stock.CategoryName);
                 }
                 return EmbeddedResources.GetInt(1) != 0;
             }
@@ -177,20 +177,20 @@ namespace InvPlusDBProvider
             {
                 // A stock row matches only when its code is allowed and both the value read by buw
                 // and the value read by bsk equal those of CurrentStock.
-                if (Filter.AllowedCodes.Contains(SingletonHolder327.cis(stock))
-                    && SingletonHolder147.buw(stock) == SingletonHolder147.buw(CurrentStock))
+                if (Filter.AllowedCodes.Contains(stock.CategoryName)
+                    && stock.BatchNo == CurrentStock.BatchNo)
                 {
-                    return SingletonHolder115.bsk(stock) == SingletonHolder115.bsk(CurrentStock);
+                    return stock.ItemId == CurrentStock.ItemId;
                 }
                 return EmbeddedResources.GetInt(0) != 0;
             }
 
             internal bool MatchesExcludedStock(Items_StockReports stock)
             {
-                if (Filter.ExcludedCodes.Contains(SingletonHolder327.cis(stock))
-                    && SingletonHolder147.buw(stock) == SingletonHolder147.buw(CurrentStock))
+                if (Filter.ExcludedCodes.Contains(stock.CategoryName)
+                    && stock.BatchNo == CurrentStock.BatchNo)
                 {
-                    return SingletonHolder115.bsk(stock) == SingletonHolder115.bsk(CurrentStock);
+                    return stock.ItemId == CurrentStock.ItemId;
                 }
                 return EmbeddedResources.GetInt(0) != 0;
             }
@@ -202,18 +202,18 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool MatchesLedgerEntry(Sales_Ledger ledger)
             {
-                if (!SingletonHolder383.cna(ledger)
+                if (!ledger.IsPosted
                     || ledger.Item_Id.GetValueOrDefault() != Filter.Item.Item_Id
-                    || !(SingletonHolder384.cnc(ledger) == SingletonHolder147.buw(CurrentStock))
-                    || SingletonHolder385.cne(ledger) != SingletonHolder115.bsk(CurrentStock))
+                    || !(ledger.BatchNo == CurrentStock.BatchNo)
+                    || ledger.Unit_Id != CurrentStock.ItemId)
                 {
                     return EmbeddedResources.GetInt(0) != 0;
                 }
                 // Both quantities are nullable, so the bsg comparison of their byk results is
                 // combined with equal bym results; two nulls or two values must agree on both
                 // parts.
-                decimal? ledgerQuantity = SingletonHolder386.cng(ledger);
-                decimal? stockQuantity = SingletonHolder127.bti(CurrentStock);
+                decimal? ledgerQuantity = ledger.Balance_Qty;
+                decimal? stockQuantity = CurrentStock.quantity;
                 // A non-short-circuit & is used, so both sides are always evaluated.
                 return ledgerQuantity.GetValueOrDefault() == stockQuantity.GetValueOrDefault()
                     & ledgerQuantity.HasValue == stockQuantity.HasValue;
@@ -225,12 +225,12 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool MatchesUnitType(Unit_type unit)
             {
-                return SingletonHolder387.cni(unit) == SingletonHolder385.cne(CurrentLedger);
+                return unit.Unit_Id == CurrentLedger.Unit_Id;
             }
 
             internal bool IsSameUnitType(Unit_type unit)
             {
-                return SingletonHolder387.cni(unit) == SingletonHolder385.cne(CurrentLedger);
+                return unit.Unit_Id == CurrentLedger.Unit_Id;
             }
         }
 
