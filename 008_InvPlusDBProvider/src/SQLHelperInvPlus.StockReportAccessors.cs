@@ -64,8 +64,8 @@ namespace InvPlusDBProvider
             }
 
             /// <summary>
-            /// Group predicates test the field read by ciq, and category predicates test the field
-            /// read by cis. Each compares that field with one string table entry through bju.
+            /// Group predicates test ItemGroupName, and category predicates test CategoryName.
+            /// Each compares that field with one string table entry through ==.
             /// </summary>
             internal bool IsGroupFlag20978(Items_StockReports item)
             {
@@ -627,7 +627,7 @@ namespace InvPlusDBProvider
             /// Builds the net amount from the item's purchase amount and, only when both branch
             /// settings read from the current branch context hold, its sales amount. A missing
             /// value on either side counts as zero. For example, with purchase 100 and sales 40,
-            /// bzi receives (100, 40) when both settings are on and (100, 0) otherwise.
+            /// the sum is of (100, 40) when both settings are on and of (100, 0) otherwise.
             /// </summary>
             internal decimal GetNetAmount(Items_StockReports item)
             {
@@ -645,8 +645,8 @@ namespace InvPlusDBProvider
                 {
                     salesAmount = decimal.Zero;
                 }
-                // The result depends on how bzi combines its two arguments. This method only
-                // decides which values it receives, never how they are combined.
+                // The result is the sum of the two amounts; the checks above only decide which
+                // sales amount is added.
                 return purchaseAmount + salesAmount;
             }
 

@@ -29,7 +29,7 @@ namespace InvPlusDBProvider
             internal bool HasTaxReportValue(clsTaxReport report)
             {
                 long? value = report.CustomerId;
-                // A null value is treated as GetInt(0) by bmk before comparing.
+                // A null value is treated as GetInt(0) by ?? before comparing.
                 return (value ?? EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
             }
 
@@ -54,7 +54,7 @@ namespace InvPlusDBProvider
             internal void ApplyPaymentAmounts(Invoice_BillWise_payment payment)
             {
                 decimal? amount = payment.DrAmt;
-                // Each null amount is replaced with zero by blc before cme runs, so the stored
+                // Each null amount is replaced with zero before Math.Abs runs, so the stored
                 // value is never null.
                 payment.DrAmt = new decimal?(Math.Abs(amount ?? decimal.Zero));
                 amount = payment.Cramt;
@@ -63,7 +63,7 @@ namespace InvPlusDBProvider
 
             internal bool IsPaymentValid(Invoice_BillWise_payment payment)
             {
-                // Payments whose cma value does not match this string fail immediately without
+                // Payments whose Tran_Type does not match this string fail immediately without
                 // reading the number.
                 if (!(payment.Tran_Type == StringTable.bbl(27895)))
                 {
@@ -71,15 +71,15 @@ namespace InvPlusDBProvider
                 }
                 int? number = payment.CreditDays;
                 int expected = EmbeddedResources.GetInt(0);
-                // Valid only when the cmo result of the payment number equals expected and cmq
-                // also holds; & evaluates both sides even when the first is false.
+                // Valid only when the payment number's GetValueOrDefault() equals expected and
+                // HasValue also holds; & evaluates both sides even when the first is false.
                 return number.GetValueOrDefault() == expected & number.HasValue;
             }
 
             internal bool HasPaymentNumber(Invoice_BillWise_payment payment)
             {
                 int? number = payment.CreditDays;
-                // A missing payment number is treated as GetInt(0) by cms, so a null never counts
+                // A missing payment number is treated as GetInt(0) by ??, so a null never counts
                 // as present.
                 return (number ?? EmbeddedResources.GetInt(0)) > EmbeddedResources.GetInt(0);
             }
@@ -88,15 +88,15 @@ namespace InvPlusDBProvider
             {
                 DateTime date = payment.BillDate;
                 int? days = payment.CreditDays;
-                // The due date is computed by bwk from the cmu date and the payment number; a
-                // missing number falls back to GetInt(0) through cms.
+                // The due date is computed by AddDays from BillDate and the payment number; a
+                // missing number falls back to GetInt(0) through ??.
                 payment.DueDate = new DateTime?(date.AddDays(days ?? EmbeddedResources.GetInt(0)));
             }
 
             internal bool HasPaymentDateValue(Invoice_BillWise_payment payment)
             {
                 DateTime? date = payment.DueDate;
-                // Compares bqc as 1 or 0 against GetInt(0), so the result is true only when bqc is
+                // Compares HasValue as 1 or 0 against GetInt(0), so the result is true only when it is
                 // false and the returned int is zero.
                 return (date.HasValue ? 1 : 0) == EmbeddedResources.GetInt(0);
             }
@@ -125,7 +125,7 @@ namespace InvPlusDBProvider
                 }
                 int expected = EmbeddedResources.GetInt(0);
                 int? number = payment.CreditDays;
-                // Same number rule as IsPaymentValid, applied only to payments whose cma value
+                // Same number rule as IsPaymentValid, applied only to payments whose Tran_Type
                 // matches a different string.
                 return number.GetValueOrDefault() == expected & number.HasValue;
             }
@@ -133,7 +133,7 @@ namespace InvPlusDBProvider
             internal void SetNormalizedPaymentDate(Invoice_BillWise_payment payment)
             {
                 DateTime date = payment.BillDate;
-                // The date is passed through bkg before the number is applied, which is the only
+                // The date is cut to its Date before the number is applied, which is the only
                 // difference from SetPaymentDate.
                 date = date.Date;
                 int? days = payment.CreditDays;
@@ -175,8 +175,8 @@ namespace InvPlusDBProvider
 
             internal bool MatchesAllowedStock(Items_StockReports stock)
             {
-                // A stock row matches only when its code is allowed and both the value read by buw
-                // and the value read by bsk equal those of CurrentStock.
+                // A stock row matches only when its code is allowed and both its BatchNo and its
+                // ItemId equal those of CurrentStock.
                 if (Filter.AllowedCodes.Contains(stock.CategoryName)
                     && stock.BatchNo == CurrentStock.BatchNo)
                 {
@@ -196,8 +196,8 @@ namespace InvPlusDBProvider
             }
 
             /// <summary>
-            /// A ledger line matches CurrentStock only when the cna check holds, its item id equals
-            /// Filter.Item's, and the values compared by bju and by cne both equal those of
+            /// A ledger line matches CurrentStock only when IsPosted holds, its item id equals
+            /// Filter.Item's, and its BatchNo and Unit_Id equal the BatchNo and ItemId of
             /// CurrentStock; any failed check returns false before quantities are read.
             /// </summary>
             internal bool MatchesLedgerEntry(Sales_Ledger ledger)
@@ -209,8 +209,8 @@ namespace InvPlusDBProvider
                 {
                     return EmbeddedResources.GetInt(0) != 0;
                 }
-                // Both quantities are nullable, so the bsg comparison of their byk results is
-                // combined with equal bym results; two nulls or two values must agree on both
+                // Both quantities are nullable, so the comparison of their GetValueOrDefault() results is
+                // combined with equal HasValue results; two nulls or two values must agree on both
                 // parts.
                 decimal? ledgerQuantity = ledger.Balance_Qty;
                 decimal? stockQuantity = CurrentStock.quantity;
@@ -220,7 +220,7 @@ namespace InvPlusDBProvider
             }
 
             /// <summary>
-            /// Both unit methods compare the cni result with the cne value of CurrentLedger, so
+            /// Both unit methods compare the unit's Unit_Id with the Unit_Id of CurrentLedger, so
             /// CurrentLedger must be set first.
             /// </summary>
             internal bool MatchesUnitType(Unit_type unit)
