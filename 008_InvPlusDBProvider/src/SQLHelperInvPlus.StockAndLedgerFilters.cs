@@ -20,16 +20,16 @@ namespace InvPlusDBProvider
 
             internal void SetReportItem(Items_StockReports report)
             {
-                SingletonHolder181.bxm(report, cj.bic(Item));
+                report.Name = Item.Item_Name;
             }
 
             internal bool MatchesReportDate(Items_StockReports report)
             {
-                string status = SingletonHolder326.ciq(report);
+                string status = report.ItemGroupName;
                 // A zero comparison result means the as-of date equals the branch date. That
                 // choice picks which of the two status strings the report must carry.
-                bool sameDate = SingletonHolder166.bwi(ref AsOfDate, SingletonHolder104.bro(BranchContext.bji())) == 0;
-                return SingletonHolder003.bju(status, sameDate ? StringTable.bbl(27814) : StringTable.bbl(27835));
+                bool sameDate = AsOfDate.CompareTo(BranchContext.bji().FinancialYear.StartDate) == 0;
+                return status == (sameDate ? StringTable.bbl(27814) : StringTable.bbl(27835));
             }
         }
 
@@ -44,7 +44,7 @@ namespace InvPlusDBProvider
 
             internal bool MatchesUnitType(Unit_type unitType)
             {
-                return SingletonHolder387.cni(unitType) == UnitId;
+                return unitType.Unit_Id == UnitId;
             }
         }
 
@@ -54,7 +54,7 @@ namespace InvPlusDBProvider
 
             internal bool MatchesItemId(Items_StockReports report)
             {
-                return SingletonHolder115.bsk(report) == ItemId;
+                return report.ItemId == ItemId;
             }
 
             /// <summary>
@@ -63,7 +63,7 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool MatchesItemIdSecond(Items_StockReports report)
             {
-                return SingletonHolder115.bsk(report) == ItemId;
+                return report.ItemId == ItemId;
             }
         }
 
@@ -78,7 +78,7 @@ namespace InvPlusDBProvider
             internal void LoadLedger()
             {
                 // Only the first row is taken. Ledger stays null when the query returns nothing.
-                Ledger = SqlMapper.Query<General_Ledger>(Owner.DbInstnace.DbConnection, SingletonHolder041.bms(Sql), null, null, EmbeddedResources.GetInt(1) != 0, null, null).FirstOrDefault();
+                Ledger = SqlMapper.Query<General_Ledger>(Owner.DbInstnace.DbConnection, Sql.ToString(), null, null, EmbeddedResources.GetInt(1) != 0, null, null).FirstOrDefault();
             }
 
             /// <summary>
@@ -87,11 +87,11 @@ namespace InvPlusDBProvider
             /// </summary>
             internal void ApplyLedgerTotals()
             {
-                string[] specialHeadIds = SingletonHolder272.cem(BranchContext.bji());
-                long headId = SingletonHolder262.cds(Head);
+                string[] specialHeadIds = BranchContext.bji().SpecialHeadIds;
+                long headId = Head.HeadId;
                 // The head id is converted to a string before the lookup, so the special ids from
                 // the branch context are compared as text, not as numbers.
-                bool isSpecialHead = specialHeadIds.Contains(LongConverter.bie(ref headId));
+                bool isSpecialHead = specialHeadIds.Contains(headId.ToString());
                 if (!isSpecialHead)
                 {
                     return;
@@ -99,11 +99,11 @@ namespace InvPlusDBProvider
 
                 // The special extract is taken between the two branch-context values used as the
                 // period bounds, and its rows are summed into the current ledger.
-                List<General_Ledger> extract = Owner.getSpecialLedgerExtract(Head, SingletonHolder104.bro(BranchContext.bji()), SingletonHolder105.brq(BranchContext.bji()));
+                List<General_Ledger> extract = Owner.getSpecialLedgerExtract(Head, BranchContext.bji().FinancialYear.StartDate, BranchContext.bji().FinancialYear.EndDate);
                 // Debit and credit are both rebuilt from the same extract, so the two totals
                 // always cover the same set of rows.
-                SingletonHolder021.ble(CurrentLedger, extract.Sum(ledger => DelegateCache.Instance.GetLedgerDebit(ledger)));
-                SingletonHolder022.blg(CurrentLedger, extract.Sum(ledger => DelegateCache.Instance.GetLedgerCredit(ledger)));
+                CurrentLedger.Debit = extract.Sum(ledger => DelegateCache.Instance.GetLedgerDebit(ledger));
+                CurrentLedger.Credit = extract.Sum(ledger => DelegateCache.Instance.GetLedgerCredit(ledger));
             }
         }
 
@@ -113,14 +113,14 @@ namespace InvPlusDBProvider
 
             internal void ApplyLedgerUpdate(General_Ledger ledger)
             {
-                SingletonHolder392.cns(ledger, SingletonHolder391.cnq(Head));
-                SingletonHolder393.cnu(ledger, new long?(SingletonHolder262.cds(Head)));
+                ledger.Party_Account_Name = Head.Head_Name;
+                ledger.head_id = new long?(Head.HeadId);
                 // Debit and credit are read back and normalised through the same helper, so a null
                 // amount is written back as a non-null decimal.
-                decimal? amount = SingletonHolder029.blu(ledger);
-                SingletonHolder021.ble(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
-                amount = SingletonHolder027.blq(ledger);
-                SingletonHolder022.blg(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
+                decimal? amount = ledger.Debit;
+                ledger.Debit = new decimal?(amount.GetValueOrDefault());
+                amount = ledger.Credit;
+                ledger.Credit = new decimal?(amount.GetValueOrDefault());
             }
 
             /// <summary>
@@ -129,61 +129,61 @@ namespace InvPlusDBProvider
             /// </summary>
             internal void ApplyLedgerFields(General_Ledger ledger)
             {
-                SingletonHolder394.cnw(ledger, Head);
-                SingletonHolder392.cns(ledger, SingletonHolder395.cny(Head));
-                SingletonHolder393.cnu(ledger, new long?(SingletonHolder262.cds(Head)));
-                decimal? amount = SingletonHolder029.blu(ledger);
-                SingletonHolder021.ble(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
-                amount = SingletonHolder027.blq(ledger);
-                SingletonHolder022.blg(ledger, new decimal?(SingletonHolder193.byk(ref amount)));
+                ledger.Head = Head;
+                ledger.Party_Account_Name = Head.PrintName;
+                ledger.head_id = new long?(Head.HeadId);
+                decimal? amount = ledger.Debit;
+                ledger.Debit = new decimal?(amount.GetValueOrDefault());
+                amount = ledger.Credit;
+                ledger.Credit = new decimal?(amount.GetValueOrDefault());
                 // A null entry code skips the kind mapping entirely, and the ledger keeps whatever
                 // kind it had.
-                string entryCode = SingletonHolder031.bly(ledger);
+                string entryCode = ledger.VOUCHER_TYPE;
 
                 if (entryCode != null)
                 {
-                    int length = SingletonHolder396.coa(entryCode);
+                    int length = entryCode.Length;
                     // A one-character code picks the entry kind directly from that character.
                     // Characters with no branch leave the kind unchanged.
                     if (length == EmbeddedResources.GetInt(1))
                     {
-                        char code = SingletonHolder397.coc(entryCode, EmbeddedResources.GetInt(0));
+                        char code = entryCode[EmbeddedResources.GetInt(0)];
                         if (code == EmbeddedResources.GetInt(53))
                         {
-                            SingletonHolder399.cog(ledger, SingletonHolder402.com());
+                            ledger.BookType = SingletonHolder402.com();
                         }
                         else if (code == EmbeddedResources.GetInt(54))
                         {
-                            SingletonHolder399.cog(ledger, SingletonHolder405.cos());
+                            ledger.BookType = SingletonHolder405.cos();
                         }
                         else if (code == EmbeddedResources.GetInt(51))
                         {
-                            SingletonHolder399.cog(ledger, SingletonHolder403.coo());
+                            ledger.BookType = SingletonHolder403.coo();
                         }
                         else if (code == EmbeddedResources.GetInt(51) + 2)
                         {
-                            SingletonHolder399.cog(ledger, SingletonHolder404.coq());
+                            ledger.BookType = SingletonHolder404.coq();
                         }
                         else if (code == EmbeddedResources.GetInt(51) + 3)
                         {
-                            SingletonHolder399.cog(ledger, SingletonHolder401.cok());
+                            ledger.BookType = SingletonHolder401.cok();
                         }
                     }
                     else if (length == EmbeddedResources.GetInt(4))
                     {
-                        char code = SingletonHolder397.coc(entryCode, EmbeddedResources.GetInt(1));
+                        char code = entryCode[EmbeddedResources.GetInt(1)];
                         if (code == EmbeddedResources.GetInt(51))
                         {
-                            if (SingletonHolder003.bju(entryCode, StringTable.bbl(27813)))
+                            if (entryCode == StringTable.bbl(27813))
                             {
-                                SingletonHolder399.cog(ledger, SingletonHolder398.coe());
+                                ledger.BookType = SingletonHolder398.coe();
                             }
                         }
                         else if (code == EmbeddedResources.GetInt(52))
                         {
-                            if (SingletonHolder003.bju(entryCode, StringTable.bbl(27808)))
+                            if (entryCode == StringTable.bbl(27808))
                             {
-                                SingletonHolder399.cog(ledger, SingletonHolder400.coi());
+                                ledger.BookType = SingletonHolder400.coi();
                             }
                         }
                     }
@@ -191,10 +191,10 @@ namespace InvPlusDBProvider
 
                 // This check runs after the code mapping, so when the field matches it overrides
                 // any kind set above and also sets the extra default.
-                if (SingletonHolder003.bju(SingletonHolder406.cou(ledger), StringTable.bbl(27823)))
+                if (ledger.TableName == StringTable.bbl(27823))
                 {
-                    SingletonHolder399.cog(ledger, SingletonHolder407.cow());
-                    SingletonHolder337.cjm(ledger, SingletonHolder408.coy());
+                    ledger.BookType = SingletonHolder407.cow();
+                    ledger.head_name = SingletonHolder408.coy();
                 }
             }
         }
@@ -205,12 +205,12 @@ namespace InvPlusDBProvider
 
             internal bool MatchesCustomerTax(Customer_Master customer)
             {
-                long customerId = SingletonHolder409.cpa(customer);
-                long? taxCustomerId = SingletonHolder368.clw(TaxReport);
+                long customerId = customer.CustomerID;
+                long? taxCustomerId = TaxReport.CustomerId;
                 // Non-short-circuit & evaluates both sides, so the value read from the nullable id
                 // and the HasValue-style check on it both run. A customer matches only when both
                 // hold.
-                return customerId == SingletonHolder410.cpc(ref taxCustomerId) & SingletonHolder163.bwc(ref taxCustomerId);
+                return customerId == taxCustomerId.GetValueOrDefault() & taxCustomerId.HasValue;
             }
         }
 

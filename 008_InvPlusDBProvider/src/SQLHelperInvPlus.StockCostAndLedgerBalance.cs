@@ -31,7 +31,7 @@ namespace InvPlusDBProvider
                  itemLst = lst.Where(itemFilter.MatchesItemId).ToList();
                  // The saleable split applies only when this company-level check passes; otherwise
                  // saleable and non-saleable rows are valued together.
-                 if (SingletonHolder003.bju(Company_Id, StringTable.bbl(8163)))
+                 if (Company_Id == StringTable.bbl(8163))
                  {
                      if (Is_Saleable == true)
                          itemLst = itemLst.Where(t => t.is_saleable == true).ToList();
@@ -52,52 +52,52 @@ namespace InvPlusDBProvider
                      itemLst = itemLst.OrderByDescending(p => p.sort_date).ToList();
                  }
 
-                 decimal _Qty = SingletonHolder108.brw(itemLst.Sum(d => d.quantity), _conversionrate);
+                 decimal _Qty = itemLst.Sum(d => d.quantity).GetValueOrDefault() - _conversionrate;
                  foreach (Items_StockReports report in itemLst)
                  {
                      // This check on the conversion rate runs before each row, so the loop may
                      // stop early and return the result built so far.
-                     if (SingletonHolder116.bsm(_conversionrate, decimal.Zero))
+                     if (_conversionrate == decimal.Zero)
                          break;
 
-                     value = SingletonHolder257.cdi(report);
-                     decimal _rate = SingletonHolder020.blc(ref value, decimal.Zero);
+                     value = report.quantity;
+                     decimal _rate = value ?? decimal.Zero;
 
                      // The second per-row value is added only when both branch-level checks pass;
                      // otherwise the first value alone is used.
-                     if (SingletonHolder092.bqq(SingletonHolder091.bqo(BranchContext.bji())))
+                     if (BranchContext.bji().Settings.IsEnabled)
                      {
-                         if (SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
+                         if (BranchContext.bji().Settings.IsActive)
                          {
-                             value = SingletonHolder258.cdk(report);
-                             _rate = SingletonHolder205.bzi(_rate, SingletonHolder020.blc(ref value, decimal.Zero));
+                             value = report.FreeQty;
+                             _rate = _rate + (value ?? decimal.Zero);
                          }
                      }
 
                      // While the running quantity passes this check, a row either reduces it and
                      // is skipped, or is costed only on the part computed from the remaining
                      // quantity.
-                     if (SingletonHolder119.bss(_Qty, decimal.Zero))
+                     if (_Qty > decimal.Zero)
                      {
-                         if (SingletonHolder259.cdm(_Qty, _rate))
+                         if (_Qty >= _rate)
                          {
-                             _Qty = SingletonHolder108.brw(_Qty, _rate);
+                             _Qty = _Qty - _rate;
                              // A row consumed here adds nothing to the result, so rows before the
                              // remaining-quantity point carry no cost.
                              continue;
                          }
 
-                         decimal _cal_Qty = SingletonHolder108.brw(_rate, _Qty);
-                         value = SingletonHolder136.bua(report);
-                         result = SingletonHolder205.bzi(result, SingletonHolder241.ccc(_cal_Qty, SingletonHolder020.blc(ref value, decimal.Zero)));
+                         decimal _cal_Qty = _rate - _Qty;
+                         value = report.PurchaseRate;
+                         result = result + _cal_Qty * (value ?? decimal.Zero);
                          _Qty = decimal.Zero;
                          continue;
                      }
 
                      // Rows reached after the quantity branch no longer applies are costed on
                      // their full computed rate.
-                     value = SingletonHolder136.bua(report);
-                     result = SingletonHolder205.bzi(result, SingletonHolder241.ccc(_rate, SingletonHolder020.blc(ref value, decimal.Zero)));
+                     value = report.PurchaseRate;
+                     result = result + _rate * (value ?? decimal.Zero);
                  }
 
 
@@ -109,7 +109,7 @@ namespace InvPlusDBProvider
 
                  itemLst = lst.Where(itemFilter.MatchesItemIdSecond).ToList();
 
-                 if (SingletonHolder003.bju(Company_Id, StringTable.bbl(8163)))
+                 if (Company_Id == StringTable.bbl(8163))
                  {
                      if (Is_Saleable == true)
                          itemLst = itemLst.Where(t => t.is_saleable == true).ToList();
@@ -120,22 +120,22 @@ namespace InvPlusDBProvider
 
                  foreach (Items_StockReports report in itemLst)
                  {
-                     value = SingletonHolder257.cdi(report);
-                     decimal Purchase_Rate = SingletonHolder020.blc(ref value, decimal.Zero);
+                     value = report.quantity;
+                     decimal Purchase_Rate = value ?? decimal.Zero;
 
 
-                     if (SingletonHolder092.bqq(SingletonHolder091.bqo(BranchContext.bji())))
+                     if (BranchContext.bji().Settings.IsEnabled)
                      {
-                         if (SingletonHolder093.bqs(SingletonHolder091.bqo(BranchContext.bji())))
+                         if (BranchContext.bji().Settings.IsActive)
                          {
-                             value = SingletonHolder258.cdk(report);
-                             Purchase_Rate = SingletonHolder205.bzi(Purchase_Rate, SingletonHolder020.blc(ref value, decimal.Zero));
+                             value = report.FreeQty;
+                             Purchase_Rate = Purchase_Rate + (value ?? decimal.Zero);
                          }
                      }
 
-                     value = SingletonHolder136.bua(report);
-                     _wavg = SingletonHolder205.bzi(_wavg, SingletonHolder241.ccc(SingletonHolder020.blc(ref value, decimal.Zero), Purchase_Rate));
-                     _Purchase_Qty = SingletonHolder205.bzi(_Purchase_Qty, Purchase_Rate);
+                     value = report.PurchaseRate;
+                     _wavg = _wavg + (value ?? decimal.Zero) * Purchase_Rate;
+                     _Purchase_Qty = _Purchase_Qty + Purchase_Rate;
 
 
                  }
@@ -143,16 +143,16 @@ namespace InvPlusDBProvider
                  decimal rateWavg = 0;
                  // Both totals must pass the check before dividing, so an empty filtered list
                  // leaves rateWavg at 0 instead of dividing by zero.
-                 if (SingletonHolder119.bss(_wavg, decimal.Zero) && SingletonHolder119.bss(_Purchase_Qty, decimal.Zero))
+                 if (_wavg > decimal.Zero && _Purchase_Qty > decimal.Zero)
                  {
                      // The quotient is passed together with a branch-level value, so the weighted
                      // average is finished by the branch setting rather than used raw.
-                     rateWavg = SingletonHolder246.ccm(SingletonHolder245.cck(_wavg, _Purchase_Qty), SingletonHolder089.bqk(SingletonHolder004.bjw(BranchContext.bji())));
+                     rateWavg = Math.Round(_wavg / _Purchase_Qty, BranchContext.bji().Company.DecimalPlaces);
                  }
 
                  // The average is taken per base unit and then combined with the conversion rate,
                  // so the same average yields different results per unit of measure.
-                 result = SingletonHolder241.ccc(_conversionrate, rateWavg);
+                 result = _conversionrate * rateWavg;
 
              }
              else if (rate_type == (int)RateType.PurchaseStockInHand)
@@ -160,7 +160,7 @@ namespace InvPlusDBProvider
                  // A null purchase_rate is passed with zero as the fallback, as elsewhere in this
                  // method.
                  value = item.purchase_rate;
-                 result = SingletonHolder241.ccc(_conversionrate, SingletonHolder020.blc(ref value, decimal.Zero));
+                 result = _conversionrate * (value ?? decimal.Zero);
              }
 
              // A rate_type outside the three handled modes returns 0.
@@ -193,7 +193,7 @@ namespace InvPlusDBProvider
 
              // The company clause is appended only when more than one entry is returned, so
              // single-company data runs the queries without it.
-             if (SingletonHolder261.cdq(BranchContext.bji()).Count() > 1)
+             if (BranchContext.bji().Branches.Count() > 1)
              {
                  companyclause = StringTable.bbl(8174) + ResolvedBranchId.ToString();
              }
@@ -203,26 +203,26 @@ namespace InvPlusDBProvider
 
              // The head compared here takes the longer query with an extra transaction block;
              // every other head gets the shorter form.
-             if (SingletonHolder262.cds(head) == SingletonHolder263.cdu(BranchContext.bji()))
+             if (head.HeadId == BranchContext.bji().LossAndProfitHeadId)
              {
                  sb.Append(StringTable.bbl(8159));
 
-                 sb.Append(string.Format(SQLTraderTransactionOB, SingletonHolder026.blo(head), companyclause));
+                 sb.Append(string.Format(SQLTraderTransactionOB, head.Head_Number, companyclause));
 
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[5];
-                 obArgs[0] = SingletonHolder026.blo(head);
-                 obArgs[1] = SingletonHolder006.bka(SingletonHolder104.bro(BranchContext.bji()));
-                 obArgs[2] = SingletonHolder006.bka(SingletonHolder105.brq(BranchContext.bji()));
+                 obArgs[0] = head.Head_Number;
+                 obArgs[1] = BranchContext.bji().FinancialYear.StartDate.ToString("yyyy-MM-dd");
+                 obArgs[2] = BranchContext.bji().FinancialYear.EndDate.ToString("yyyy-MM-dd");
                  obArgs[3] = StringTable.bbl(7325);
                  obArgs[4] = companyclause;
                  sb.Append(string.Format(SQLTraderTransaction, obArgs) + StringTable.bbl(7306));
 
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[4];
-                 obArgs[0] = SingletonHolder026.blo(head);
-                 obArgs[1] = SingletonHolder006.bka(SingletonHolder104.bro(BranchContext.bji()));
-                 obArgs[2] = SingletonHolder006.bka(SingletonHolder105.brq(BranchContext.bji()));
+                 obArgs[0] = head.Head_Number;
+                 obArgs[1] = BranchContext.bji().FinancialYear.StartDate.ToString("yyyy-MM-dd");
+                 obArgs[2] = BranchContext.bji().FinancialYear.EndDate.ToString("yyyy-MM-dd");
                  obArgs[3] = companyclause;
                  sb.Append(string.Format(StringTable.bbl(7216), obArgs));
 
@@ -232,13 +232,13 @@ namespace InvPlusDBProvider
              {
                  sb.Append(StringTable.bbl(7534));
 
-                 sb.Append(string.Format(SQLTraderTransactionOB, SingletonHolder026.blo(head), companyclause));
+                 sb.Append(string.Format(SQLTraderTransactionOB, head.Head_Number, companyclause));
 
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[5];
-                 obArgs[0] = SingletonHolder026.blo(head);
-                 obArgs[1] = SingletonHolder006.bka(SingletonHolder104.bro(BranchContext.bji()));
-                 obArgs[2] = SingletonHolder006.bka(SingletonHolder105.brq(BranchContext.bji()));
+                 obArgs[0] = head.Head_Number;
+                 obArgs[1] = BranchContext.bji().FinancialYear.StartDate.ToString("yyyy-MM-dd");
+                 obArgs[2] = BranchContext.bji().FinancialYear.EndDate.ToString("yyyy-MM-dd");
                  obArgs[3] = "";
                  obArgs[4] = companyclause;
                  // This form strips a fragment from the transaction template and passes an empty
@@ -249,73 +249,73 @@ namespace InvPlusDBProvider
              }
 
              // The finished SQL text is logged before any task starts.
-             SingletonHolder098.brc(logger, string.Format(SingletonHolder041.bms(sb), new object[0]));
+             logger.Info(string.Format(sb.ToString(), new object[0]));
 
 
              // Both ledgers start at zero so a task that finds no rows still leaves summable
              // values.
-             context.Ledger = SingletonHolder264.cdw();
-             SingletonHolder021.ble(context.Ledger, new decimal?(decimal.Zero));
-             SingletonHolder022.blg(context.Ledger, new decimal?(decimal.Zero));
+             context.Ledger = new General_Ledger();
+             context.Ledger.Debit = new decimal?(decimal.Zero);
+             context.Ledger.Credit = new decimal?(decimal.Zero);
 
              // Both tasks share context and its Sql builder, so sb must be complete before either
              // starts.
-             taskOb = SingletonHolder266.cea(SingletonHolder265.cdy(), new Action(context.LoadLedger));
+             taskOb = Task.Factory.StartNew(new Action(context.LoadLedger));
 
-             context.CurrentLedger = SingletonHolder264.cdw();
-             SingletonHolder021.ble(context.CurrentLedger, new decimal?(decimal.Zero));
-             SingletonHolder022.blg(context.CurrentLedger, new decimal?(decimal.Zero));
+             context.CurrentLedger = new General_Ledger();
+             context.CurrentLedger.Debit = new decimal?(decimal.Zero);
+             context.CurrentLedger.Credit = new decimal?(decimal.Zero);
 
-             task = SingletonHolder266.cea(SingletonHolder265.cdy(), new Action(context.ApplyLedgerTotals));
+             task = Task.Factory.StartNew(new Action(context.ApplyLedgerTotals));
 
 
              // Both tasks must finish before their totals are read below.
-             SingletonHolder267.cec(new Task[]
+             Task.WaitAll(new Task[]
              {
                  taskOb, 
                  task 
              });
 
-             obValue = SingletonHolder029.blu(context.Ledger);
-             currentValue = SingletonHolder029.blu(context.CurrentLedger);
+             obValue = context.Ledger.Debit;
+             currentValue = context.CurrentLedger.Debit;
              // The non-short-circuit & runs both checks; the sum is kept only when both pass,
              // otherwise the stored total becomes null.
-             if (SingletonHolder194.bym(ref obValue) & SingletonHolder194.bym(ref currentValue))
+             if (obValue.HasValue & currentValue.HasValue)
              {
-                 total = new decimal?(SingletonHolder205.bzi(SingletonHolder193.byk(ref obValue), SingletonHolder193.byk(ref currentValue)));
+                 total = new decimal?(obValue.GetValueOrDefault() + currentValue.GetValueOrDefault());
              }
              else
              {
                  total = null;
              }
-             SingletonHolder021.ble(context.Ledger, total);
+             context.Ledger.Debit = total;
 
-             obValue = SingletonHolder027.blq(context.Ledger);
-             currentValue = SingletonHolder027.blq(context.CurrentLedger);
-             if (SingletonHolder194.bym(ref obValue) & SingletonHolder194.bym(ref currentValue))
+             obValue = context.Ledger.Credit;
+             currentValue = context.CurrentLedger.Credit;
+             if (obValue.HasValue & currentValue.HasValue)
              {
-                 total = new decimal?(SingletonHolder205.bzi(SingletonHolder193.byk(ref obValue), SingletonHolder193.byk(ref currentValue)));
+                 total = new decimal?(obValue.GetValueOrDefault() + currentValue.GetValueOrDefault());
              }
              else
              {
                  total = null;
              }
-             SingletonHolder022.blg(context.Ledger, total);
+             context.Ledger.Credit = total;
 
 
              // The same head comparison chooses how the combined ledger is post-processed.
-             if (SingletonHolder262.cds(head) == SingletonHolder263.cdu(BranchContext.bji()))
+             if (head.HeadId == BranchContext.bji().LossAndProfitHeadId)
              {
-                 context.Ledger = SingletonHolder268.cee(SingletonHolder117.bso(), context.Ledger);
+                 context.Ledger = LDHelper.ReverseSignOtherMode(InstanceClass.NewG(), new List<General_Ledger> { context.Ledger })[0];
              }
              else
              {
-                 context.Ledger = SingletonHolder269.ceg(SingletonHolder117.bso(), context.Ledger);
+                 context.Ledger = LDHelper.ReverseSignMiscInvsTransfer(InstanceClass.NewG(), new List<General_Ledger> { context.Ledger })[0];
 
              }
 
 
-             SingletonHolder270.cei(context.Ledger, new long?(SingletonHolder026.blo(head)));
+             context.Ledger.head_id = new long?(head.Head_Number);
 
              // CurrentLedger is cleared once folded in; only context.Ledger is returned.
              context.CurrentLedger = (null);
