@@ -36,10 +36,10 @@ internal static partial class AppStartup
                 Title = "Loading",
                 Subtitle = "Initializing..."
             });
-            SelfInstanceHolder490.Invoke(_splashScreen, true);
+            WindowDisplayer.Display(_splashScreen, true);
             await SetProgressAsync(ConstantProvider.DecodeDouble(7), ResourceTable.GetString(237709));
 
-            SelfInstanceHolder492.Invoke(WindowAccess.Invoke(), SelfInstanceHolder491.Invoke());
+            SelfInstanceHolder492.Invoke(WindowAccess.Invoke(), ShutdownMode.OnExplicitShutdown);
             // Both tasks start before InitializeAsync runs, so its synchronous part overlaps them;
             // it is not awaited, so failures inside it after its first await are not observed
             // here.
@@ -143,8 +143,8 @@ internal static partial class AppStartup
     {
         try
         {
-            // This type goes through a separate provider call instead of ReportRegistry.Register.
-            SelfInstanceHolder497.Invoke(ReportTypeProvider.Get(typeof(Business.Data.VRA_Print)));
+            // This type goes through a separate provider call before ReportRegistry.Register.
+            ReportRegistry.Register(ReportTypeProvider.Get(typeof(Business.Data.VRA_Print)));
             ReportRegistry.Register(typeof(Business.Data.PrintSales_Bill));
             ReportRegistry.Register(typeof(Business.Data.BarcodeReportList));
             ReportRegistry.Register(typeof(Business.Data.Sales_Ledger));

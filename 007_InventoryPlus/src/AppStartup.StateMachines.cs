@@ -42,18 +42,18 @@ internal static partial class AppStartup {
                         } else {
                             // Every page gets the same myTheme. A page added to startup must also
                             // be added here, or it keeps its default theme.
-                            SelfInstanceHolder493.ApplyTheme(SingletonHolder27.GetInstance(), myTheme);
-                            SelfInstanceHolder493.ApplyTheme(SelfInstanceHolder498.GetInstance(), myTheme);
-                            SelfInstanceHolder493.ApplyTheme(SelfInstanceHolder499.GetInstance(), myTheme);
-                            SelfInstanceHolder493.ApplyTheme(SelfInstanceHolder500.GetInstance(), myTheme);
-                            SelfInstanceHolder493.ApplyTheme(SelfInstanceHolder501.GetInstance(), myTheme);
-                            SelfInstanceHolder493.ApplyTheme(SelfInstanceHolder502.GetInstance(), myTheme);
-                            SelfInstanceHolder493.ApplyTheme(SelfInstanceHolder503.GetInstance(), myTheme);
-                            SelfInstanceHolder493.ApplyTheme(SelfInstanceHolder504.GetInstance(), myTheme);
-                            SelfInstanceHolder493.ApplyTheme(StaticHolder484.GetInstance(), myTheme);
+                            global::ApplyTheme.ApplyThemeName(AppStartup.GetPage<InventoryPlus.Views.SalesEntry>(), myTheme);
+                            global::ApplyTheme.ApplyThemeName(AppStartup.GetPage<InventoryPlus.Views.Purchase>(), myTheme);
+                            global::ApplyTheme.ApplyThemeName(AppStartup.GetPage<InventoryPlus.Views.ItemsDetail>(), myTheme);
+                            global::ApplyTheme.ApplyThemeName(AppStartup.GetPage<InventoryPlus.Views.Voucher>(), myTheme);
+                            global::ApplyTheme.ApplyThemeName(AppStartup.GetPage<InventoryPlus.Views.Estimation>(), myTheme);
+                            global::ApplyTheme.ApplyThemeName(AppStartup.GetPage<InventoryPlus.Views.Inventory.StockJournal>(), myTheme);
+                            global::ApplyTheme.ApplyThemeName(AppStartup.GetPage<InventoryPlus.Views.WorkOrder.WorkOrderManagement>(), myTheme);
+                            global::ApplyTheme.ApplyThemeName(AppStartup.GetWindow<InventoryPlus.Views.Accounts.ManageCashCustomerDlg>(), myTheme);
+                            global::ApplyTheme.ApplyThemeName(AppStartup.GetWindow<InventoryPlus.Views.DxPreview>(), myTheme);
                             // Home is created fresh here instead of being fetched from a holder,
                             // so this call themes a new instance and not one already shown.
-                            SelfInstanceHolder493.ApplyTheme(new InventoryPlus.Views.Home(), myTheme);
+                            global::ApplyTheme.ApplyThemeName(new InventoryPlus.Views.Home(), myTheme);
                             awaiter = SetStatusAsync(ConstantProvider.DecodeDouble(19), ResourceTable.GetString(245194)).GetAwaiter();
                             if (!awaiter.IsCompleted) {
                                 State = 1;
@@ -90,7 +90,7 @@ internal static partial class AppStartup {
                     } else {
                         // An empty category array is passed, so this call does not name any
                         // particular control group to preload.
-                        awaiter = SelfInstanceHolder505.PreloadAsync(new DevExpress.Xpf.Core.PreloadCategories[0]).GetAwaiter();
+                        awaiter = DevExpress.Xpf.Core.ApplicationThemeHelper.PreloadAsync(new DevExpress.Xpf.Core.PreloadCategories[0]).GetAwaiter();
                         if (!awaiter.IsCompleted) {
                             State = 3;
                             pendingAwaiter = awaiter;
@@ -386,7 +386,7 @@ internal static partial class AppStartup {
                             started = false;
                         } else {
                             IsActive = true;
-                            _cancellation = SingletonHolder377.CreateSource();
+                            _cancellation = new CancellationTokenSource();
                             // The worker keeps its own reference to the source, so replacing or
                             // clearing _cancellation later does not change the token this run was
                             // given.
@@ -408,7 +408,7 @@ internal static partial class AppStartup {
                         } else {
                             // The token comes from the source held by the worker, so cancelling
                             // _cancellation from CancellationCleanup stops this run.
-                            awaiter = SingletonHolder448.Run(new Func<Task>(worker.RunAsync), SingletonHolder403.GetToken(worker.localCts)).GetAwaiter();
+                            awaiter = Task.Run(new Func<Task>(worker.RunAsync), worker.localCts?.Token ?? CancellationToken.None).GetAwaiter();
                             if (!awaiter.IsCompleted) {
                                 State = 0;
                                 pendingAwaiter = awaiter;
@@ -489,7 +489,7 @@ internal static partial class AppStartup {
                                 // The source is cancelled first, and the wait that follows gives
                                 // running work a chance to observe the cancellation before the
                                 // source is disposed.
-                                SingletonHolder380.CancelSource(cancellationSource);
+                                cancellationSource?.Cancel();
                                 awaiter = ResourceLoader.LoadAsync(ConstantProvider.DecodeInt(89)).GetAwaiter();
                                 if (!awaiter.IsCompleted) {
                                     State = 0;
@@ -510,7 +510,7 @@ internal static partial class AppStartup {
                         // finishes.
                         if (State < 0) {
                             try {
-                                SelfInstanceHolder508.DisposeSource(cancellationSource);
+                                cancellationSource?.Dispose();
                             } catch (Exception ex) {
                                 // A failure while disposing is reported and not rethrown, so
                                 // shutdown still completes.

@@ -9,7 +9,7 @@ namespace InventoryPlus.Library
         public ScheduledJobRegistry()
         {
             // Registered in the constructor, so the schedule exists once this registry is built.
-            InstanceHolder1412.AddSchedule(InstanceHolder1402.SetInterval(InstanceHolder1392.Configure(Schedule<InventoryPlusScheduler>()), ConstantProvider.DecodeInt(9)));
+            Schedule<InventoryPlusScheduler>().NonReentrant().ToRunEvery(ConstantProvider.DecodeInt(9)).Minutes();
         }
     }
 

@@ -195,18 +195,6 @@ internal static class StartupExtensions
 
 // Splash, theme and cache steps of AppStartup.
 
-/// <summary>Shows (true) or closes (false) the splash screen.</summary>
-internal static class SelfInstanceHolder490
-{
-    public static void Invoke(SplashScreenManager splash, bool show) => WindowDisplayer.Display(splash, show);
-}
-
-/// <summary>While the start-up runs, closing a window must not end the application: it ends explicitly.</summary>
-internal static class SelfInstanceHolder491
-{
-    public static ShutdownMode Invoke() => ShutdownMode.OnExplicitShutdown;
-}
-
 internal static class SelfInstanceHolder492
 {
     public static void Invoke(Application application, ShutdownMode mode)
@@ -214,69 +202,6 @@ internal static class SelfInstanceHolder492
         if (application != null)
             application.ShutdownMode = mode;
     }
-}
-
-internal static class SelfInstanceHolder493
-{
-    public static void ApplyTheme(DependencyObject target, Theme theme) => global::ApplyTheme.ApplyThemeName(target, theme);
-}
-
-/// <summary>Registers a report type whose data source is built by its own provider.</summary>
-internal static class SelfInstanceHolder497
-{
-    public static void Invoke(Type reportType) => ReportRegistry.Register(reportType);
-}
-
-/// <summary>The cached pages and windows AppStartup themes (null when not cached yet).</summary>
-internal static class SingletonHolder27
-{
-    public static Page GetInstance() => AppStartup.GetPage<SalesEntry>();
-}
-
-internal static class SelfInstanceHolder498
-{
-    public static Page GetInstance() => AppStartup.GetPage<Purchase>();
-}
-
-internal static class SelfInstanceHolder499
-{
-    public static Page GetInstance() => AppStartup.GetPage<ItemsDetail>();
-}
-
-internal static class SelfInstanceHolder500
-{
-    public static Page GetInstance() => AppStartup.GetPage<Voucher>();
-}
-
-internal static class SelfInstanceHolder501
-{
-    public static Page GetInstance() => AppStartup.GetPage<Estimation>();
-}
-
-internal static class SelfInstanceHolder502
-{
-    public static Page GetInstance() => AppStartup.GetPage<InventoryPlus.Views.Inventory.StockJournal>();
-}
-
-internal static class SelfInstanceHolder503
-{
-    public static Page GetInstance() => AppStartup.GetPage<InventoryPlus.Views.WorkOrder.WorkOrderManagement>();
-}
-
-internal static class SelfInstanceHolder504
-{
-    public static Window GetInstance() => AppStartup.GetWindow<InventoryPlus.Views.Accounts.ManageCashCustomerDlg>();
-}
-
-internal static class StaticHolder484
-{
-    public static Window GetInstance() => AppStartup.GetWindow<DxPreview>();
-}
-
-internal static class SelfInstanceHolder505
-{
-    /// <summary>Loads the theme resources of the given control groups ahead of their first use.</summary>
-    public static Task PreloadAsync(PreloadCategories[] categories) => ApplicationThemeHelper.PreloadAsync(categories);
 }
 
 internal static class SelfInstanceHolder506
@@ -289,29 +214,4 @@ internal static class SelfInstanceHolder507
 {
     public static void Register(ConcurrentDictionary<string, Window> windows, string key, Window window) =>
         windows[string.IsNullOrEmpty(key) ? window.GetType().ToKey() : key] = window;
-}
-
-internal static class SingletonHolder377
-{
-    public static CancellationTokenSource CreateSource() => new CancellationTokenSource();
-}
-
-internal static class SingletonHolder380
-{
-    public static void CancelSource(CancellationTokenSource source) => source?.Cancel();
-}
-
-internal static class SelfInstanceHolder508
-{
-    public static void DisposeSource(CancellationTokenSource source) => source?.Dispose();
-}
-
-internal static class SingletonHolder403
-{
-    public static CancellationToken GetToken(CancellationTokenSource source) => source?.Token ?? CancellationToken.None;
-}
-
-internal static class SingletonHolder448
-{
-    public static Task Run(Func<Task> work, CancellationToken token) => Task.Run(work, token);
 }

@@ -21,7 +21,7 @@ namespace InventoryPlus.ViewModel
                 long? gstAmount = global::GstAmountCalculator.akhy(extract);
                 // The comparison is strictly greater than, so an amount of exactly zero is
                 // rejected.
-                return global::StaticHolder341.abwe(ref gstAmount, global::ConstantProvider.DecodeInt(0)) > global::ConstantProvider.DecodeInt(0);
+                return (gstAmount ?? 0L).CompareTo((long)global::ConstantProvider.DecodeInt(0)) > global::ConstantProvider.DecodeInt(0);
             }
         }
     }

@@ -149,7 +149,7 @@ namespace InventoryPlus.ViewModel
 
                             // Each broker opens its own connection and re-runs the view rebuild,
                             // so the cost grows with the number of brokers.
-                            var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
+                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
                             // SUM over no matching rows returns NULL, which maps to a null decimal
                             // and becomes 0 here.
                             decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
@@ -170,7 +170,7 @@ namespace InventoryPlus.ViewModel
                                     Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  = @AccountLedgerId 
                                     and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate ";
 
-                            var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
+                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
                             // TenantId is bound both into the schema names and as a parameter,
                             // because the account head join also filters on it.
                             decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
@@ -279,7 +279,7 @@ namespace InventoryPlus.ViewModel
                         and CAST(w.Date as date) >= @FromDate
                         and CAST(w.Date as date) <= @ToDate AND IfImpactAccount=1";
                             
-                            var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
+                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
                             // The result is the same null-to-zero mapping as for the other
                             // queries.
                             decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
@@ -302,7 +302,7 @@ namespace InventoryPlus.ViewModel
                                     Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  = @AccountLedgerId 
                                     and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate ";
 
-                            var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
+                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
                             decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
                             decimal Amount2, Amount3;
                             Amount2 = Amount3 = 0m;
@@ -394,7 +394,7 @@ namespace InventoryPlus.ViewModel
                             and CAST(w.Date as date) <= @ToDate 
                             and IIF(w.BranchType='PatientBalancePaymentFinal',1,0)=1 and IfImpactAccount=1";
 
-                            var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
+                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
                             // A sum of no rows is stored as 0, not null, so the non-zero check
                             // below decides whether a commission is computed.
                             brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
@@ -411,7 +411,7 @@ namespace InventoryPlus.ViewModel
                                 Inner Join [w_{brokerReport.TenantId}].xAccountLedger_Data As AcLedger ON AcLedger.AccountLedgerId = Acch.DefaultAccountLedgerId 
                                 Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  = @AccountLedgerId 
                                 and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate";
-                            var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
+                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
                             brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
                             brokerReport.TaxRate = BrokerageReceivable;
                         }
@@ -501,7 +501,7 @@ namespace InventoryPlus.ViewModel
                             and w.AgentLedgerId = @AgentLedgerId and w.VoucherType !='Sale'
                             and CAST(w.Date as date) >= @FromDate
                             and CAST(w.Date as date) <= @ToDate AND IfImpactAccount=1";
-                            var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
+                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
                             brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
                             brokerReport.TaxRate = BrokerageReceivable;
                         }
@@ -516,7 +516,7 @@ namespace InventoryPlus.ViewModel
                                 Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  =@AccountLedgerId 
                                 and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate";
 
-                            var Db = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance);
+                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
                             brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
                             brokerReport.TaxRate = BrokerageReceivable;
                         }

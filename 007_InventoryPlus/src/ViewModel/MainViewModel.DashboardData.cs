@@ -91,7 +91,7 @@ namespace InventoryPlus.ViewModel
                 // appended: daily rows, ranked pairs, the summary figure, then the notice rows.
                 // Reordering the appends without reordering the reads would bind each result to
                 // the wrong figure.
-                using (SqlMapper.GridReader reader = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance).QueryMultiple(AddressText.GetText(query)))
+                using (SqlMapper.GridReader reader = InvPlusDbHelper.Instance.CreateDbConnection().QueryMultiple(AddressText.GetText(query)))
                 {
                     // The first result set feeds per-day totals keyed by calendar date; a row
                     // whose date or quantity cannot be converted is skipped, so one bad row never

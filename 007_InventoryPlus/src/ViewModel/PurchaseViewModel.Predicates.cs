@@ -94,7 +94,7 @@ namespace InventoryPlus.ViewModel
             {
                 // A null id reads as 0, so a deleted-records list that holds 0 also matches every
                 // invoice with no id.
-                return deletedRecords.Any(fnd => fnd == InstanceHolder058.GetId(s).GetValueOrDefault(0));
+                return deletedRecords.Any(fnd => fnd == s.Id);
             }
         }
 

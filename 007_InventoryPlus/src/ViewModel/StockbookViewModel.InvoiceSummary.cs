@@ -63,7 +63,7 @@ namespace InventoryPlus.ViewModel
                 }));
             }
 
-            InvoiceSummaryColl = [.. Dapper.SqlMapper.Query<InvoiceSummaryReport>(StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance), sb.ToString())];
+            InvoiceSummaryColl = [.. Dapper.SqlMapper.Query<InvoiceSummaryReport>(InvPlusDbHelper.Instance.CreateDbConnection(), sb.ToString())];
 
             if (ReportType == ResourceTable.GetString(127382) || ReportType == ResourceTable.GetString(68637) || ReportType == ResourceTable.GetString(68707))
             {

@@ -346,7 +346,7 @@ namespace InventoryPlus.ViewModel
 
         public void getCustomer(long Id)
         {
-            SelectedCustomer = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance).Get<Heads>(Id);
+            SelectedCustomer = InvPlusDbHelper.Instance.CreateDbConnection().Get<Heads>(Id);
         }
 
         public List<General_Ledger> SearchVRA(string condition, string Limit, string type)

@@ -1996,10 +1996,6 @@ public static partial class InstanceHolder016 {
 public static partial class InstanceHolder022 {
     public static decimal GetRoundOffAmount(Business.Data.Purchase_invoice s) => default;   // PurchaseViewModel.Predicates.cs:195, PurchaseViewModel.Predicates.cs:204, PurchaseViewModel.Predicates.cs:249
 }
-// InstanceHolder058   sites: PurchaseViewModel.Predicates.cs:97
-public static partial class InstanceHolder058 {
-    public static long? GetId(Business.Data.Purchase_invoice s) => s.Id;   // PurchaseViewModel.Predicates.cs:97
-}
 // InstanceHolder1272   sites: NumberToWordsConverter.cs:17
 public static partial class InstanceHolder1272 {
     public static double aqby(int arg0, dynamic arg1) => default;   // NumberToWordsConverter.cs:17
@@ -2007,20 +2003,6 @@ public static partial class InstanceHolder1272 {
 // InstanceHolder138   sites: MainViewModel.DashboardData.cs:131
 public static partial class InstanceHolder138 {
     public static void Apply(System.Data.DataTable table, dynamic arg1) { }   // MainViewModel.DashboardData.cs:131
-}
-// InstanceHolder1392   sites: ScheduledJobRegistry.cs:12
-// the schedule of the report job: one run at a time (a run is skipped while the previous one is still going)
-public static partial class InstanceHolder1392 {
-    public static FluentScheduler.Schedule Configure(FluentScheduler.Schedule schedule) => schedule.NonReentrant();   // ScheduledJobRegistry.cs:12
-}
-// InstanceHolder1402   sites: ScheduledJobRegistry.cs:12
-public static partial class InstanceHolder1402 {
-    public static FluentScheduler.TimeUnit SetInterval(FluentScheduler.Schedule schedule, int interval) => schedule.ToRunEvery(interval);   // ScheduledJobRegistry.cs:12
-}
-// InstanceHolder1412   sites: ScheduledJobRegistry.cs:12
-// the interval is in minutes
-public static partial class InstanceHolder1412 {
-    public static void AddSchedule(FluentScheduler.TimeUnit interval) => interval.Minutes();   // ScheduledJobRegistry.cs:12
 }
 // InstanceHolder146   sites: MainViewModel.DashboardData.cs:131
 public static partial class InstanceHolder146 {
@@ -3962,11 +3944,6 @@ public static partial class StaticHolder079 {
 public static partial class StaticHolder088 {
     public static dynamic abcs() => default;   // ReportDataBinder.cs:172, ReportDataBinder.cs:425, ReportDataBinder.cs:653
 }
-// StaticHolder111   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:152, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:173, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:282
-public static partial class StaticHolder111 {
-    // an open connection to the company database
-    internal static System.Data.Common.DbConnection CreateDbConnection(InvPlusDbHelper instance) => instance.CreateDbConnection();   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:152, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:173, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:282
-}
 // StaticHolder150   sites: MainViewModel.DashboardData.cs:229
 public static partial class StaticHolder150 {
     public static void SetValue(Business.Data.Heads head, dynamic arg1) { }   // MainViewModel.DashboardData.cs:229
@@ -4026,11 +4003,6 @@ public static partial class StaticHolder254 {
 // StaticHolder306   sites: PurchaseViewModel.Predicates.cs:62
 public static partial class StaticHolder306 {
     public static dynamic GetId(Business.Data.Tax_Informations s) => default;   // PurchaseViewModel.Predicates.cs:62
-}
-// StaticHolder341   sites: 
-public partial class StaticHolder341 {
-    // compares the amount (none counts as 0) with the given value
-    public static int abwe(ref long? gstAmount, int arg1) => (gstAmount ?? 0L).CompareTo((long)arg1);   // GeneralLedgerViewModel.GstAmountFilter.cs:24
 }
 // StaticHolder354   sites: ReportDataBinder.cs:45
 public static partial class StaticHolder354 {

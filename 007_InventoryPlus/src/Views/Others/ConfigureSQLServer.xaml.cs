@@ -68,7 +68,7 @@ namespace InventoryPlus.Views.Others
                 InvPlusDbHelper.Instance.ConnectionString = InvPlusDbHelper.Instance.CreateConnectionString(this.txtSQLServerName.GetValue(), this.txtDatabaseName.GetValue(), this.txtSQLUserName.GetValue(), this.txtSQLPassword.GetValue());
                 // ToList forces the query to run here; any connection or query error throws into
                 // the catch and Next stays disabled.
-                StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance).Query<Users>(ResourceTable.GetString(8575)).ToList();
+                InvPlusDbHelper.Instance.CreateDbConnection().Query<Users>(ResourceTable.GetString(8575)).ToList();
                 wizard.IsNextButtonEnabled = true;
                 Library.Utility.ShowMessageBar(Localization.WelcomeSmallCaseMsgCaption(), Localization.TestConnectionSucceed(), MessageBoxButton.OK, MessageBoxImage.Information);
             }
