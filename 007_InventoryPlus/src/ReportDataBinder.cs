@@ -88,7 +88,7 @@ internal partial class ReportDataBinder
 
                 }
 
-                StaticHolder359.abxo(reportObj, items);
+                reportObj.DataSource = items;
                 return;
 
             default:
@@ -102,7 +102,7 @@ internal partial class ReportDataBinder
         {
             List<PrintSales_Bill> items = null;
             items = Holder345.ainq();
-            StaticHolder359.abxo(reportObj, items);
+            reportObj.DataSource = items;
             return;
         }
 
@@ -144,7 +144,7 @@ internal partial class ReportDataBinder
                 barList.Add(barRepItem);
 
             }
-            StaticHolder359.abxo(reportObj, barList);
+            reportObj.DataSource = barList;
             return;
         }
 
@@ -686,7 +686,7 @@ internal partial class ReportDataBinder
                 try
                 {
                     List<PrintWorkOrderDetails> details = ggk.ajwu();
-                    StaticHolder359.abxo(reportObj, details);
+                    reportObj.DataSource = details;
                 }
                 catch (Exception ex)
                 {

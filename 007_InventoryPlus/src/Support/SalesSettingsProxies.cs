@@ -316,65 +316,14 @@ internal static class XMLExtraction
     public static string Sales_TabName(string language, string key) => key.Replace("_Label", "").Replace("_", " ");
 }
 
-internal static class Holder338
-{
-    public static void ainc(XtraReport report, bool showPrintMarginsWarning) { report.ShowPrintMarginsWarning = showPrintMarginsWarning; }
-}
-
-internal static class Holder339
-{
-    // prints the bill on the printer (the direct print of a sale: one sheet a call, SalesViewModel.PrintAndReset.cs:52)
-    public static void aine(XtraReport report, string printerName) { report.Print(printerName); }
-}
-
-internal static class Holder341
-{
-    public static PrintingSystemBase aini(XtraReport report) => report.PrintingSystem;
-}
-
-internal static class Holder342
-{
-    public static void aink(PrintingSystemBase printingSystem, PrintDocumentEventHandler handler) { printingSystem.StartPrint += handler; }
-}
-
 internal static class StaticHolder356
 {
     public static void LoadLayout(XtraReport report, System.IO.Stream layout) { layout.Position = 0; report.LoadLayout(layout); }
 }
 
-internal static class StaticHolder359
-{
-    public static void abxo(XtraReport report, System.Collections.IList rows) { report.DataSource = rows; }
-}
-
-internal static class StaticHolder360
-{
-    public static void abxq(XtraReport report) { report.CreateDocument(); }
-}
-
-internal static class SingletonHolder93
-{
-    public static decimal? Read(Sales_header h) => h.DiAmount;
-}
-
-internal static class SingletonHolder94
-{
-    public static void aema(Sales_header h, long priceId) { h.Price_Id = priceId; }
-}
-
 internal static class SingletonHolder84
 {
     public static bool Check(CompanySettings company) => PropertySettings.Instance.EnableKFCCess;
-}
-
-internal static partial class StaticHolder146
-{
-    public static long GetValue(SessionUser user) => user.CustomerKey;
-}
-
-internal static class Holder203
-{
-    public static void aics(InventoryPlus.ViewModel.SalesViewModel viewModel, string propertyName) { viewModel.RaisePropertyChangedByName(propertyName); }
 }
 
 internal static class EnvironmentData

@@ -180,7 +180,7 @@ namespace InventoryPlus.ViewModel
                 // A head matches only when both its id and its customer key agree with the current
                 // environment. Heads with the same id under another customer are not matched.
                 return StaticHolder096.GetHeadId(s) == StaticHolder096.GetHeadId(NewData)
-                    && CustomerKeyReader.GetKey(s) == StaticHolder146.GetValue(EnvironmentData.Instance);
+                    && CustomerKeyReader.GetKey(s) == EnvironmentData.Instance.CustomerKey;
             }
         }
 

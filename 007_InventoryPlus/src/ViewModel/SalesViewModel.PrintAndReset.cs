@@ -35,11 +35,11 @@ namespace InventoryPlus.ViewModel
 					// Bill details are loaded only when this setting is on; otherwise no bill is
 					// printed or previewed and no notifications are sent.
 					state.billdetails = getBillDetails();
-					StaticHolder359.abxo(BillReport, state.billdetails);
+					BillReport.DataSource = state.billdetails;
 					if (ejf.agcy(DefaultSettings).HasValue && ejf.agcy(DefaultSettings).Value)
 					{
 						DxPreview instance = DxPreview.GetInstance();
-						StaticHolder360.abxq(BillReport);
+						BillReport.CreateDocument();
 						PreviewBinder.zju(instance.PreviewControl, BillReport);
 						PreviewShower.zjy(instance, true);
 						WindowOwnerSetter.zsw(instance, ParentWnd);
@@ -47,9 +47,9 @@ namespace InventoryPlus.ViewModel
 					}
 					else
 					{
-						Holder338.ainc(BillReport, false);
-						StaticHolder360.abxq(BillReport);
-						Holder339.aine(BillReport, Utility.Instance.GetDefaultPrinter(eje.agcw(CompanyResolver.zqu(SessionProvider.zok()))));
+						BillReport.ShowPrintMarginsWarning = false;
+						BillReport.CreateDocument();
+						BillReport.Print(Utility.Instance.GetDefaultPrinter(eje.agcw(CompanyResolver.zqu(SessionProvider.zok()))));
 						// A copy count of 0 or 1 prints only the single sheet above.
 						if (hga.alvu(CompanyResolver.zqu(SessionProvider.zok())) > 1)
 						{
@@ -79,13 +79,13 @@ namespace InventoryPlus.ViewModel
 								// Bill details are bound again and the report is rebuilt for each
 								// copy so the watermark just set on the first detail row shows on
 								// that page.
-								StaticHolder359.abxo(BillReport, state.billdetails);
-								StaticHolder360.abxq(BillReport);
-								Holder338.ainc(BillReport, false);
+								BillReport.DataSource = state.billdetails;
+								BillReport.CreateDocument();
+								BillReport.ShowPrintMarginsWarning = false;
 								// The print handler is created once and cached on the state, so
 								// each pass reuses the same delegate.
-								Holder342.aink(Holder341.aini(BillReport), state.PrintHandler ?? (state.PrintHandler = state.PrintWithWatermark));
-								Holder339.aine(BillReport, Utility.Instance.GetDefaultPrinter(eje.agcw(CompanyResolver.zqu(SessionProvider.zok()))));
+								BillReport.PrintingSystem.StartPrint += state.PrintHandler ?? (state.PrintHandler = state.PrintWithWatermark);
+								BillReport.Print(Utility.Instance.GetDefaultPrinter(eje.agcw(CompanyResolver.zqu(SessionProvider.zok()))));
 							}
 						}
 					}
@@ -129,7 +129,7 @@ namespace InventoryPlus.ViewModel
 			header.CounterId = CompanyIdProvider.zpm(SessionProvider.zok());
 			decimal? cashAmount = hma.amhu(ClockService.zom(SessionProvider.zok()));
 			hmb.amhw(header, cashAmount.GetValueOrDefault(decimal.Zero));
-			SingletonHolder94.aema(header, DefaultPriceId);
+			header.Price_Id = DefaultPriceId;
 			SelectedSalesHeader = header;
 			SalesInvoice = EmptyLedgerFactory.aduu();
 			hlu.amhi(SalesInvoice);
@@ -174,15 +174,15 @@ namespace InventoryPlus.ViewModel
 			CalcualteTotalAmount();
 
 			// Raises property change for each bound field so the view redraws the reset values.
-			Holder203.aics(this, ResourceTable.GetString(90622));
-			Holder203.aics(this, ResourceTable.GetString(90542));
-			Holder203.aics(this, ResourceTable.GetString(90506));
-			Holder203.aics(this, ResourceTable.GetString(90531));
-			Holder203.aics(this, ResourceTable.GetString(90149));
-			Holder203.aics(this, ResourceTable.GetString(90573));
-			Holder203.aics(this, ResourceTable.GetString(90526));
-			Holder203.aics(this, ResourceTable.GetString(90603));
-			Holder203.aics(this, ResourceTable.GetString(90164));
+			RaisePropertyChangedByName(ResourceTable.GetString(90622));
+			RaisePropertyChangedByName(ResourceTable.GetString(90542));
+			RaisePropertyChangedByName(ResourceTable.GetString(90506));
+			RaisePropertyChangedByName(ResourceTable.GetString(90531));
+			RaisePropertyChangedByName(ResourceTable.GetString(90149));
+			RaisePropertyChangedByName(ResourceTable.GetString(90573));
+			RaisePropertyChangedByName(ResourceTable.GetString(90526));
+			RaisePropertyChangedByName(ResourceTable.GetString(90603));
+			RaisePropertyChangedByName(ResourceTable.GetString(90164));
 			try
 			{
 				if (visualPlugin != null)
