@@ -106,11 +106,6 @@ internal static class HeaderDecimalWriter
     public static void Write(Sales_header h, decimal value) { h.Returns_amount = value; }
 }
 
-internal static class Holder095
-{
-    public static decimal? Read(Sales_header h) => h.SubTotalAmount;
-}
-
 internal static class HeaderCount1
 {
     public static int? Read(Sales_header h) => h.Extra_charge;
@@ -206,31 +201,6 @@ internal static class HeaderText5
     public static string Read(Sales_header h) => h.place_of_supply;
 }
 
-internal static class SingletonHolder192
-{
-    public static void Write(Sales_header h, long? customerId) { h.CustomerID = customerId; }
-}
-
-internal static class SingletonHolder242
-{
-    public static decimal? Read(Sales_header h) => h.Net_Amount;
-}
-
-internal static class SingletonHolder255
-{
-    public static decimal? Read(Sales_header h) => h.total_amount;
-}
-
-internal static class SingletonHolder289
-{
-    public static List<Sales_payment> Read(Sales_header h) => h.SalesPayment;
-}
-
-internal static class SingletonHolder292
-{
-    public static string Read(Sales_header h) => h.CouponCode;
-}
-
 internal static class InvoiceNumberReader
 {
     public static long? GetValue(Sales_header h) => h.transaction_performed_by;
@@ -245,139 +215,6 @@ internal static class InvoiceSecondaryReader
 internal static class DiscountCouponResolver
 {
     public static string GetCode(Sales_header h) => h.Coupon_Code;
-}
-
-internal static class SingletonHolder9
-{
-    public static string Read(Sales_Ledger l) => l.BatchNo;
-}
-
-internal static class SingletonHolder10
-{
-    public static DateTime? Read(Sales_Ledger l) => l.ExpiryDate;
-}
-
-internal static class SingletonHolder125
-{
-    public static DateTime? Read(Sales_Ledger l) => l.MfgDate;
-}
-
-internal static class SingletonHolder11
-{
-    public static long Read(Sales_Ledger l) => l.Unit_Id;
-    public static long GetUnitId(Sales_Ledger l) => l.Unit_Id;
-    public static long GetValue(Sales_Ledger l) => l.Unit_Id;
-}
-
-internal static class SingletonHolder225
-{
-    public static long Read(Sales_Ledger l) => l.DefaultUnitTypeID;
-}
-
-internal static class SingletonHolder186
-{
-    public static string Read(Sales_Ledger l) => l.SalesType;
-    public static string GetKey(Sales_Ledger l) => l.SalesType;
-}
-
-internal static class SingletonHolder205
-{
-    public static int Read(Sales_Ledger l) => l.ItemType;
-}
-
-internal static class SingletonHolder159
-{
-    public static List<Item_uom> Read(Sales_Ledger l) => l.Item_Uoms ?? new List<Item_uom>();
-}
-
-internal static class SingletonHolder15
-{
-    public static decimal Read(Sales_Ledger l) => l.Quantity;
-}
-
-internal static class SingletonHolder12
-{
-    public static decimal? Read(Sales_Ledger l) => l.ItemRate;
-}
-
-internal static class SingletonHolder13
-{
-    public static decimal Read(Sales_Ledger l) => l.ItemDiscount;
-}
-
-internal static class SingletonHolder104
-{
-    public static decimal Read(Sales_Ledger l) => l.Rate;
-}
-
-internal static class SingletonHolder16
-{
-    public static string Read(Sales_Ledger l) => l.EntryType;
-    public static string GetEntryType(Sales_Ledger l) => l.EntryType;
-}
-
-internal static class SingletonHolder135
-{
-    public static long? Read(Sales_Ledger l) => l.Uom_id;
-}
-
-internal static class SingletonHolder228
-{
-    public static decimal? Read(Sales_Ledger l) => l.MRP;
-}
-
-internal static class SingletonHolder158
-{
-    public static decimal? Read(Sales_Ledger l) => l.TaxPerc;
-}
-
-internal static class SingletonHolder167
-{
-    public static decimal? GetAmount(Sales_Ledger l) => l.Amount;
-}
-
-internal static class SingletonHolder182
-{
-    public static Service_Schedule Read(Sales_Ledger l) => l.ServiceScheduleRow;
-    public static Service_Schedule GetValue(Sales_Ledger l) => l.ServiceScheduleRow;
-}
-
-internal static class SingletonHolder207
-{
-    public static Items Read(Sales_Ledger l) => l.Item;
-    public static Items aeus(Sales_Ledger l) => l.Item;
-    public static Items GetItem(Sales_Ledger l) => l.Item;
-    public static Items GetValue(Sales_Ledger l) => l.Item;
-}
-
-internal static class SingletonHolder212
-{
-    public static bool Check(Sales_Ledger l) => l.IsFreeItem;
-}
-
-internal static class SingletonHolder230
-{
-    public static decimal? Read(Sales_Ledger l) => l.Cess_amount;
-}
-
-internal static class SingletonHolder283
-{
-    public static decimal Read(Sales_Ledger l) => ((decimal?)l.Tax_Amount).GetValueOrDefault();
-}
-
-internal static class SingletonHolder103
-{
-    public static decimal Read(Sales_Ledger l) => ((decimal?)l.Sub_total).GetValueOrDefault();
-}
-
-internal static class SingletonHolder285
-{
-    public static long GetEntryId(Sales_Ledger l) => l.Id;
-}
-
-internal static class SingletonHolder184
-{
-    public static void SetUnitTypeName(Sales_Ledger l, string name) { l.UnitTypeName = name; }
 }
 
 internal static class LedgerAmountReaderOne
@@ -566,11 +403,6 @@ internal static class LedgerText6
     public static string Read(Sales_Ledger l) => l.SerialNo;
 }
 
-internal static class Holder093
-{
-    public static string Read(Sales_Ledger l) => l.Manufacturer;
-}
-
 internal static class LedgerCountProvider
 {
     public static int Count(List<Sales_Ledger> lines) => lines?.Count ?? 0;
@@ -613,20 +445,9 @@ internal static class UnitTypeHelper
     public static long GetUnitTypeKey(Unit_type unitType) => unitType.UnitTypeID;
 }
 
-internal static class SingletonHolder286
-{
-    public static long Read(Sales_payment p) => p.PaymentModeID;
-    public static long GetValue(Sales_payment p) => p.PaymentModeID;
-}
-
 internal static class PaymentModeWriter
 {
     public static void Write(Sales_payment p, long modeId) { p.PaymentModeID = modeId; }
-}
-
-internal static class SingletonHolder287
-{
-    public static long Read(Payment_mode mode) => mode.Payment_mode_id;
 }
 
 internal static class PaymentModeIdReader
@@ -682,12 +503,6 @@ internal static partial class StaticHolder257
     public static long? Read(Heads head) => head.PriceInformationId;
 }
 
-internal static class SingletonHolder309
-{
-    public static string Read(Heads head) => head.Mobile;
-    public static string GetValue(Heads head) => head.Mobile;
-}
-
 internal static class HeadActiveReader
 {
     public static bool? Read(Heads head) => head.IsActive;
@@ -708,22 +523,6 @@ internal static class CustomerBalanceResolver
     public static decimal Read(Heads head) => ((decimal?)head.Loyalty_Balance).GetValueOrDefault();
 }
 
-internal static class StaticHolder272
-{
-    public static void Write(Heads head, decimal balance) { head.Loyalty_Balance = balance; }
-    public static void SetLoyaltyBalance(Heads head, decimal balance) { head.Loyalty_Balance = balance; }
-}
-
-internal static class SingletonHolder468
-{
-    public static void SetAccountingHeadId(Heads head, long ledgerId) { head.ledger_id = ledgerId; }
-}
-
-internal static class Holder136
-{
-    public static Customer_Master Create() => new Customer_Master();
-}
-
 internal static class Holder137
 {
     public static Customer_Master Build(Customer_Master customer, Heads head) { customer.CustomerName = head.Name; customer.CustomerMobile = head.Mobile; customer.Address = head.Address; customer.email = head.Email; customer.head_id = head.ID; return customer; }
@@ -732,36 +531,6 @@ internal static class Holder137
 internal static class CustomerLoyaltyWriter
 {
     public static void SetLoyaltyBalance(Customer_Master customer, decimal balance) { customer.MarketProfendAmt = balance; }
-}
-
-internal static class SingletonHolder492
-{
-    public static long Read(Customer_Master customer) => customer.CustomerID;
-}
-
-internal static class Holder120
-{
-    public static decimal Read(Discount_Coupon coupon) => coupon.DiscountValue;
-}
-
-internal static class StaticHolder346
-{
-    public static int Read(Discount_Coupon coupon) => coupon.Coupon_Type;
-}
-
-internal static class StaticHolder369
-{
-    public static string Read(Discount_Coupon coupon) => coupon.CouponCode;
-}
-
-internal static class SingletonHolder65
-{
-    public static int Count(List<Custom_field_master> fields) => fields?.Count ?? 0;
-}
-
-internal static class SingletonHolder195
-{
-    public static bool Check(defaults settings) => settings.AllowDescriptionEdit;
 }
 
 internal static class DefaultSettingsResolver
@@ -774,29 +543,9 @@ internal static class DefaultSalesLedgerResolver
     public static long alke(defaults settings) => settings.SalesLedgerId;
 }
 
-internal static class Holder083
-{
-    public static void ahtm(defaults settings, int templateId) { settings.InvoiceTemplateId = templateId; }
-}
-
-internal static class Holder084
-{
-    public static void ahto(defaults settings, long salesLedgerId) { settings.SalesLedgerId = salesLedgerId; }
-}
-
 internal static partial class StaticHolder185
 {
     public static List<General_Ledger> Create() => new List<General_Ledger>();
-}
-
-internal static class StaticHolder187
-{
-    public static int Count(List<General_Ledger> lines) => lines?.Count ?? 0;
-}
-
-internal static class Holder218
-{
-    public static General_Ledger ElementAt(List<General_Ledger> lines, int index) => lines[index];
 }
 
 internal static partial class StaticHolder147
@@ -817,22 +566,6 @@ internal static class IdListConverter
 internal static partial class WorkOrderDateProvider
 {
     public static DateTime Read(WorkOrder_header workOrder) => ((DateTime?)workOrder.Date).GetValueOrDefault();
-}
-
-internal static class SingletonHolder484
-{
-    public static DateTime? Read(Service_Schedule schedule) => schedule?.NextServiceDate;
-}
-
-internal static class SingletonHolder485
-{
-    public static string Read(Service_Schedule schedule) => schedule?.Service_Name ?? "";
-}
-
-internal static class SingletonHolder486
-{
-    public static long Read(Service_Schedule schedule) => schedule?.Item_Id ?? 0;
-    public static long GetValue(Service_Schedule schedule) => schedule?.Item_Id ?? 0;
 }
 
 internal static partial class StaticHolder140
@@ -881,11 +614,6 @@ internal static partial class StaticHolder174
     public static string Apply(string value) => (value ?? "").Replace("'", "''");
 }
 
-internal static class Holder225
-{
-    public static string Format(decimal value) => value.ToString(CultureInfo.InvariantCulture);
-}
-
 internal static class NullableDecimalFormatter
 {
     public static string Format(decimal? value) => value.HasValue ? value.Value.ToString(CultureInfo.InvariantCulture) : "NULL";
@@ -912,11 +640,6 @@ internal static class StringEmptyChecker
     public static bool IsEmpty(string value) => string.IsNullOrEmpty(value);
 }
 
-internal static class StaticHolder297
-{
-    public static bool AreEqual(string a, string b, StringComparison comparison) => string.Equals(a, b, comparison);
-}
-
 internal static partial class BranchKeyExtractor
 {
     public static string Extract(string value) => (value ?? "").Trim();
@@ -932,24 +655,9 @@ internal static partial class StaticHolder163
     public static bool Check(decimal a, decimal b) => a != b;
 }
 
-internal static class SingletonHolder291
-{
-    public static bool Check(decimal a, decimal b) => a != b;
-}
-
-internal static class StaticHolder153
-{
-    public static bool Check(decimal a, decimal b) => a == b;
-}
-
 internal static class DecimalComparer
 {
     public static bool Check(decimal a, decimal b) => a == b;
-}
-
-internal static class SingletonHolder174
-{
-    public static bool Check(decimal a, decimal b) => a > b;
 }
 
 internal static class DecimalAdder
@@ -992,44 +700,9 @@ internal static partial class StaticHolder221
     public static decimal Convert(int value) => value;
 }
 
-internal static class StaticHolder259
-{
-    public static decimal Apply(decimal value) => Math.Round(value, 2, MidpointRounding.AwayFromZero);
-}
-
-internal static class SingletonHolder217
-{
-    public static bool Check(DateTime invoiceDate, DateTime loginDate) => invoiceDate.Date < loginDate.Date;
-}
-
 internal static class DateNormalizer
 {
     public static DateTime Normalize(ref DateTime date) => date.Date;
-}
-
-internal static class Holder297
-{
-    public static int Read(ref DateTime now) => now.Hour;
-}
-
-internal static class Holder298
-{
-    public static int Read(ref DateTime now) => now.Minute;
-}
-
-internal static class Holder299
-{
-    public static int Read(ref DateTime now) => now.Second;
-}
-
-internal static class SingletonHolder315
-{
-    public static DateTime Add(ref DateTime date, int hours) => date.AddHours(hours);
-}
-
-internal static class SingletonHolder316
-{
-    public static DateTime Add(ref DateTime date, int minutes) => date.AddMinutes(minutes);
 }
 
 internal static class DateSecondsAdder
@@ -1037,24 +710,9 @@ internal static class DateSecondsAdder
     public static DateTime Add(ref DateTime date, int seconds) => date.AddSeconds(seconds);
 }
 
-internal static class StaticHolder036
-{
-    public static Encoding GetEncoding() => Encoding.UTF8;
-}
-
 internal static partial class StaticHolder464
 {
     public static byte[] ToArray(Stream stream) { using (var copy = new MemoryStream()) { stream.Position = 0; stream.CopyTo(copy); return copy.ToArray(); } }
-}
-
-internal static class SingletonHolder81
-{
-    public static string GetString(Encoding encoding, byte[] bytes) => encoding.GetString(bytes);
-}
-
-internal static class StaticHolder544
-{
-    public static long GetUserId(Users user) => user.Id;
 }
 
 internal static class LedgerValueReader

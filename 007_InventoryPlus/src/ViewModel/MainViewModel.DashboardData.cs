@@ -239,7 +239,7 @@ namespace InventoryPlus.ViewModel
                         : AddressText.GetText(StaticHolder231.GetValue(x));
                     decimal? balance = StaticHolder257.GetValue(x);
                     decimal amount = StaticHolder162.GetValue(ref balance);
-                    string remark = SingletonHolder309.GetValue(x) ?? string.Empty;
+                    string remark = x.Mobile ?? string.Empty;
                     // The side label depends on whether the head's key equals the session's key,
                     // giving one of two fixed texts.
                     string side = CustomerKeyReader.GetKey(x) == StaticHolder146.GetKey(SessionProvider.GetSession())

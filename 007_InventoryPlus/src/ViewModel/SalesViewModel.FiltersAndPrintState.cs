@@ -29,7 +29,7 @@ namespace InventoryPlus.ViewModel
         {
             internal bool MatchesItemUom(Item_uom s)
             {
-                return UomIdSelector.GetUomId(s) == ItemPartReader.GetUomId(SingletonHolder207.GetValue(Item));
+                return UomIdSelector.GetUomId(s) == ItemPartReader.GetUomId(Item.Item);
             }
         }
 
@@ -51,8 +51,8 @@ namespace InventoryPlus.ViewModel
             {
                 // A ledger line matches when it is for the scheduled service item and the value
                 // read from its related object is 0.
-                return LedgerItemIdProvider.GetItemId(s) == SingletonHolder486.GetValue(serviceItm)
-                    && SingletonHolder486.GetValue(SingletonHolder182.GetValue(s)) == 0;
+                return LedgerItemIdProvider.GetItemId(s) == (serviceItm?.Item_Id ?? 0)
+                    && (s.ServiceScheduleRow?.Item_Id ?? 0) == 0;
             }
         }
 
@@ -67,7 +67,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesPrimaryUser(Users s)
             {
-                long userId = StaticHolder544.GetUserId(s);
+                long userId = s.Id;
                 long? invoiceUserId = InvoiceSecondaryReader.GetValue(Header);
                 // The nullable invoice user id is passed by ref to the reader, which turns it into
                 // a plain long for the comparison.
@@ -76,7 +76,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesSecondaryUser(Users s)
             {
-                long userId = StaticHolder544.GetUserId(s);
+                long userId = s.Id;
                 long? invoiceUserId = InvoiceNumberReader.GetValue(Header);
                 return userId == LedgerValueReader.GetValue(ref invoiceUserId);
             }
@@ -92,7 +92,7 @@ namespace InventoryPlus.ViewModel
 
             internal void ApplyLoyaltyToHead(Heads s)
             {
-                StaticHolder272.SetLoyaltyBalance(s, loyalty_balance);
+                s.Loyalty_Balance = loyalty_balance;
             }
         }
 
@@ -102,7 +102,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesPaymentMode(Payment_mode s)
             {
-                return PaymentModeIdReader.GetModeId(s) == SingletonHolder286.GetValue(Payment);
+                return PaymentModeIdReader.GetModeId(s) == Payment.PaymentModeID;
             }
         }
 
@@ -112,7 +112,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesLedgerUom(Item_uom s)
             {
-                return UomIdSelector.GetUomId(s) == SingletonHolder11.GetValue(Ledger);
+                return UomIdSelector.GetUomId(s) == Ledger.Unit_Id;
             }
         }
 
@@ -122,12 +122,12 @@ namespace InventoryPlus.ViewModel
 
             internal void ApplyLoyaltyToHead(Heads s)
             {
-                StaticHolder272.SetLoyaltyBalance(s, loyalty_balance);
+                s.Loyalty_Balance = loyalty_balance;
             }
 
             internal void ApplyLoyaltyToHeadAgain(Heads s)
             {
-                StaticHolder272.SetLoyaltyBalance(s, loyalty_balance);
+                s.Loyalty_Balance = loyalty_balance;
             }
 
             internal void ApplyLoyaltyToCustomer(Customer_Master s)
@@ -142,12 +142,12 @@ namespace InventoryPlus.ViewModel
 
             internal void ApplyLoyaltyToHead(Heads s)
             {
-                StaticHolder272.SetLoyaltyBalance(s, loyalty_balance);
+                s.Loyalty_Balance = loyalty_balance;
             }
 
             internal void ApplyLoyaltyToHeadAgain(Heads s)
             {
-                StaticHolder272.SetLoyaltyBalance(s, loyalty_balance);
+                s.Loyalty_Balance = loyalty_balance;
             }
 
             internal void ApplyLoyaltyToCustomer(Customer_Master s)
@@ -212,7 +212,7 @@ namespace InventoryPlus.ViewModel
                         // The flag holds whenever the raw layout bytes, decoded as text, contain
                         // the given resource string. It is cached next to the report so that cache
                         // hits restore the same value.
-                        bool cacheReady = BranchComparer.Contains(SingletonHolder81.GetString(StaticHolder036.GetEncoding(), StaticHolder464.ToArray(Owner.PrintStream)), ResourceTable.GetString(92402));
+                        bool cacheReady = BranchComparer.Contains(System.Text.Encoding.UTF8.GetString(StaticHolder464.ToArray(Owner.PrintStream)), ResourceTable.GetString(92402));
                         // The cache fields are set only after loading and the check have both
                         // succeeded. A failure leaves any earlier cached report in place.
                         _cachedSalesBillReport = DefaultReport;

@@ -139,8 +139,8 @@ namespace InventoryPlus.ViewModel
 			await ServiceFactory.Inventory.LoadAllItemsAsync(false, default(CancellationToken));
 
 			defaults companyDefaults = RepositoryServiceRouter.Instance.Getdefaults(ResourceTable.GetString(90396) + CompanyIdProvider.zpm(SessionProvider.zok()).ToString()).FirstOrDefault();
-			Holder083.ahtm(DefaultSettings, DefaultSettingsResolver.aduw(companyDefaults));
-			Holder084.ahto(DefaultSettings, DefaultSalesLedgerResolver.alke(companyDefaults));
+			DefaultSettings.InvoiceTemplateId = DefaultSettingsResolver.aduw(companyDefaults);
+			DefaultSettings.SalesLedgerId = DefaultSalesLedgerResolver.alke(companyDefaults);
 			// The sale type decides which default feeds the payment type: one type takes the
 			// settings default, any other the default sales ledger.
 			if (SalesType == ResourceTable.GetString(90398))

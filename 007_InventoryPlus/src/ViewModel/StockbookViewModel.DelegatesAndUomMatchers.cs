@@ -175,7 +175,7 @@ namespace InventoryPlus.ViewModel
 
             internal string GetLedgerKey(Sales_Ledger s)
             {
-                return SingletonHolder186.GetKey(s);
+                return s.SalesType;
             }
 
             internal string GetLedgerGroupKey(IGrouping<string, Sales_Ledger> g)
@@ -193,14 +193,14 @@ namespace InventoryPlus.ViewModel
                 // Looks up unit types through the service on every call; the selector is created
                 // once and reused across later calls.
                 IEnumerable<Unit_type> matches = ServiceFactory.Inventory.GetUnitType(false)
-                    .Where(uid => UnitTypeHelper.GetUnitTypeKey(uid) == SingletonHolder11.GetUnitId(s));
+                    .Where(uid => UnitTypeHelper.GetUnitTypeKey(uid) == s.Unit_Id);
 
                 if (UnitTypeDescriptionSelector == null)
                     UnitTypeDescriptionSelector = uids => UnitTypeDescriptionProvider.GetDescription(uids);
 
                 // A ledger row whose unit id matches no unit type gets an empty string as its unit
                 // name, not null.
-                SingletonHolder184.SetUnitTypeName(s, matches.Select(UnitTypeDescriptionSelector).DefaultIfEmpty("").First());
+                s.UnitTypeName = matches.Select(UnitTypeDescriptionSelector).DefaultIfEmpty("").First();
             }
 
             internal string GetUnitTypeDescriptionValue(Unit_type uids)
@@ -341,10 +341,10 @@ namespace InventoryPlus.ViewModel
             {
                 // A ledger row without an item never counts; an item value of null counts as 0 and
                 // fails the positive check.
-                if (SingletonHolder207.GetItem(s) == null)
+                if (s.Item == null)
                     return false;
 
-                long? value = ItemValueReader.GetValue(SingletonHolder207.GetItem(s));
+                long? value = ItemValueReader.GetValue(s.Item);
                 return value.GetValueOrDefault(0) > 0;
             }
 
@@ -383,7 +383,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool HasZeroLedgerAmount(Sales_Ledger s)
             {
-                decimal? amount = SingletonHolder167.GetAmount(s);
+                decimal? amount = s.Amount;
                 // Null amounts are compared as zero.
                 return StaticHolder163.CompareAmount(amount.GetValueOrDefault(decimal.Zero), decimal.Zero);
             }
@@ -499,7 +499,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesLedgerUom(Sales_Ledger s)
             {
-                return SingletonHolder11.GetUnitId(s) == uom;
+                return s.Unit_Id == uom;
             }
         }
 
@@ -552,22 +552,22 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesLedgerCodeUomA(Item_uom s)
             {
-                return UomIdSelector.GetUomId(s) == SingletonHolder11.GetUnitId(itmStock);
+                return UomIdSelector.GetUomId(s) == itmStock.Unit_Id;
             }
 
             internal bool MatchesLedgerCodeUomB(Item_uom s)
             {
-                return UomIdSelector.GetUomId(s) == SingletonHolder11.GetUnitId(itmStock);
+                return UomIdSelector.GetUomId(s) == itmStock.Unit_Id;
             }
 
             internal bool MatchesLedgerIdUomA(Item_uom s)
             {
-                return UomCodeSelector.GetUomCode(s) == SingletonHolder11.GetUnitId(itmStock);
+                return UomCodeSelector.GetUomCode(s) == itmStock.Unit_Id;
             }
 
             internal bool MatchesLedgerIdUomB(Item_uom s)
             {
-                return UomCodeSelector.GetUomCode(s) == SingletonHolder11.GetUnitId(itmStock);
+                return UomCodeSelector.GetUomCode(s) == itmStock.Unit_Id;
             }
         }
 
@@ -623,9 +623,9 @@ namespace InventoryPlus.ViewModel
             {
                 // With a null snapshot list this throws rather than returning true.
                 return !stockLgerAvailable.Exists(a =>
-                    SingletonHolder285.GetEntryId(a) == SingletonHolder285.GetEntryId(s)
-                    && SingletonHolder16.GetEntryType(a) == SingletonHolder16.GetEntryType(s)
-                    && SingletonHolder11.GetUnitId(a) == SingletonHolder11.GetUnitId(s));
+                    a.Id == s.Id
+                    && a.EntryType == s.EntryType
+                    && a.Unit_Id == s.Unit_Id);
             }
         }
 
@@ -639,9 +639,9 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool IsSameLedgerEntry(Sales_Ledger a)
             {
-                return SingletonHolder285.GetEntryId(a) == SingletonHolder285.GetEntryId(s)
-                    && SingletonHolder16.GetEntryType(a) == SingletonHolder16.GetEntryType(s)
-                    && SingletonHolder11.GetUnitId(a) == SingletonHolder11.GetUnitId(s);
+                return a.Id == s.Id
+                    && a.EntryType == s.EntryType
+                    && a.Unit_Id == s.Unit_Id;
             }
         }
     }

@@ -127,7 +127,7 @@ namespace InventoryPlus.ViewModel
             Parallel.ForEach(InvoiceSummaryColl, currentItem =>
             {
                 Heads searchHead = StaticHolder254.CreateHead();
-                SingletonHolder468.SetAccountingHeadId(searchHead, currentItem.LedgerId);
+                searchHead.ledger_id = currentItem.LedgerId;
                 var index = System.Array.BinarySearch(partyArray, searchHead, Comparer<Heads>.Create((a, b) => StaticHolder096.GetAccountingHeadId(a).CompareTo(StaticHolder096.GetAccountingHeadId(b))));
                 if (index >= 0)
                 {
