@@ -424,12 +424,6 @@ internal static partial class ItemPartReader
     public static long GetUomId(Items item) => (long)(item?.UomId ?? 0);
 }
 
-internal static partial class Holder383
-{
-    public static string aiqo(Items item) => item?.HSNCode ?? "";
-    public static string GetHsn(Items item) => item?.HSNCode ?? "";
-}
-
 internal static class UomIdSelector
 {
     public static long GetUomId(Item_uom uom) => uom?.UomId ?? 0;
@@ -487,22 +481,6 @@ internal static class SalesPaymentCounter
     public static int Count(List<Sales_payment> payments) => payments?.Count ?? 0;
 }
 
-internal static partial class StaticHolder096
-{
-    public static long Read(Heads head) => head.ID;
-    public static long GetHeadId(Heads head) => head.ID;
-}
-
-internal static partial class StaticHolder091
-{
-    public static string Read(Heads head) => head.Name;
-}
-
-internal static partial class StaticHolder257
-{
-    public static long? Read(Heads head) => head.PriceInformationId;
-}
-
 internal static class HeadActiveReader
 {
     public static bool? Read(Heads head) => head.IsActive;
@@ -543,21 +521,6 @@ internal static class DefaultSalesLedgerResolver
     public static long alke(defaults settings) => settings.SalesLedgerId;
 }
 
-internal static partial class StaticHolder185
-{
-    public static List<General_Ledger> Create() => new List<General_Ledger>();
-}
-
-internal static partial class StaticHolder147
-{
-    public static string Read(General_Ledger line) => line.BalanceType;
-}
-
-internal static partial class StaticHolder149
-{
-    public static decimal? Read(General_Ledger line) => line.Balance;
-}
-
 internal static class IdListConverter
 {
     public static IEnumerable<long> Convert(List<long> ids) => ids;
@@ -566,16 +529,6 @@ internal static class IdListConverter
 internal static partial class WorkOrderDateProvider
 {
     public static DateTime Read(WorkOrder_header workOrder) => ((DateTime?)workOrder.Date).GetValueOrDefault();
-}
-
-internal static partial class StaticHolder140
-{
-    public static string Read(InvPlusDbHelper db) => db.SchemaPrefix;
-}
-
-internal static partial class StaticHolder133
-{
-    public static string Read(InvPlusDbHelper db) => db.DateFunction;
 }
 
 internal static class DbTokenReader
@@ -593,11 +546,6 @@ internal static class ConnectionStringLookup
     public static string Read(InvPlusDbHelper db) => db.ConnectionString;
 }
 
-internal static partial class StaticHolder141
-{
-    public static string Format(DateTime date) => "'" + date.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) + "'";
-}
-
 internal static class DateStringFormatter2
 {
     public static string Format(DateTime date) => date.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture);
@@ -607,11 +555,6 @@ internal static class ItemCodeFormatter
 {
     public static string Format(DateTime? date) => date.HasValue ? "'" + date.Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) + "'" : "NULL";
     public static string ToSqlValue(string value) => "'" + (value ?? "").Replace("'", "''") + "'";
-}
-
-internal static partial class StaticHolder174
-{
-    public static string Apply(string value) => (value ?? "").Replace("'", "''");
 }
 
 internal static class NullableDecimalFormatter
@@ -650,11 +593,6 @@ internal static partial class BranchCodeReader
     public static int Read(string value) => int.TryParse(value, out int code) ? code : 0;
 }
 
-internal static partial class StaticHolder163
-{
-    public static bool Check(decimal a, decimal b) => a != b;
-}
-
 internal static class DecimalComparer
 {
     public static bool Check(decimal a, decimal b) => a == b;
@@ -670,11 +608,6 @@ internal static class DecimalRemainder
     public static decimal Apply(decimal quantity, decimal factor) => factor == 0 ? 0 : quantity % factor;
 }
 
-internal static partial class StaticHolder456
-{
-    public static decimal Apply(decimal factor, decimal whole) => factor * whole;
-}
-
 internal static partial class DecimalRounder
 {
     public static decimal Round(decimal value, int decimals) => Math.Round(value, decimals, MidpointRounding.AwayFromZero);
@@ -688,16 +621,6 @@ internal static partial class DecimalTruncator
 internal static class DecimalSubtractor
 {
     public static decimal Subtract(decimal a, decimal b) => a - b;
-}
-
-internal static partial class StaticHolder178
-{
-    public static decimal Combine(decimal a, decimal b) => a + b;
-}
-
-internal static partial class StaticHolder221
-{
-    public static decimal Convert(int value) => value;
 }
 
 internal static class DateNormalizer

@@ -79,7 +79,7 @@ namespace InventoryPlus.ViewModel
             {
                 // Reads the owner's current purchase header each call, so changing the header
                 // between calls changes what matches.
-                return StaticHolder096.GetId(s) == HeaderAmountReader.GetHeadId(Owner.SelectedPurchaseHeader);
+                return s.ID == HeaderAmountReader.GetHeadId(Owner.SelectedPurchaseHeader);
             }
         }
 
@@ -143,7 +143,7 @@ namespace InventoryPlus.ViewModel
             {
                 // Plain == is ordinal and case-sensitive, so a head name that differs only in case
                 // from the sheet cell is not matched, unlike items and units.
-                return StaticHolder091.GetName(s) == BranchKeyExtractor.Normalize(UploadValueGetter.GetValue(columnSelected));
+                return s?.Name == BranchKeyExtractor.Normalize(UploadValueGetter.GetValue(columnSelected));
             }
 
             internal bool MatchesLocationColumn(Locations s)
@@ -275,7 +275,7 @@ namespace InventoryPlus.ViewModel
                 // The product tax code must match exactly and case-sensitively; an invoice whose
                 // item code differs only in case or spacing is skipped even when an amount
                 // matches.
-                return Holder383.GetHsn(InvoiceItemGetter.GetItem(s)) == Filter.selectedHSN
+                return (InvoiceItemGetter.GetItem(s)?.HSNCode ?? "") == Filter.selectedHSN
                     && (InstanceHolder011.GetBaseAmount(s) == Amount
                         || InstanceHolder012.GetTaxAmount(s) == Amount
                         || InstanceHolder014.GetDiscountAmount(s) == Amount
@@ -285,7 +285,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesHsnTotalCopy(Purchase_invoice s)
             {
-                return Holder383.GetHsn(InvoiceItemGetter.GetItem(s)) == Filter.selectedHSN
+                return (InvoiceItemGetter.GetItem(s)?.HSNCode ?? "") == Filter.selectedHSN
                     && (InstanceHolder011.GetBaseAmount(s) == Amount
                         || InstanceHolder012.GetTaxAmount(s) == Amount
                         || InstanceHolder014.GetDiscountAmount(s) == Amount
@@ -295,25 +295,25 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesHsnBase(Purchase_invoice s)
             {
-                return Holder383.GetHsn(InvoiceItemGetter.GetItem(s)) == Filter.selectedHSN
+                return (InvoiceItemGetter.GetItem(s)?.HSNCode ?? "") == Filter.selectedHSN
                     && InstanceHolder011.GetBaseAmount(s) == Amount;
             }
 
             internal bool MatchesHsnBaseCopy(Purchase_invoice s)
             {
-                return Holder383.GetHsn(InvoiceItemGetter.GetItem(s)) == Filter.selectedHSN
+                return (InvoiceItemGetter.GetItem(s)?.HSNCode ?? "") == Filter.selectedHSN
                     && InstanceHolder011.GetBaseAmount(s) == Amount;
             }
 
             internal bool MatchesHsnTax(Purchase_invoice s)
             {
-                return Holder383.GetHsn(InvoiceItemGetter.GetItem(s)) == Filter.selectedHSN
+                return (InvoiceItemGetter.GetItem(s)?.HSNCode ?? "") == Filter.selectedHSN
                     && InstanceHolder012.GetTaxAmount(s) == Amount;
             }
 
             internal bool MatchesHsnTaxCopy(Purchase_invoice s)
             {
-                return Holder383.GetHsn(InvoiceItemGetter.GetItem(s)) == Filter.selectedHSN
+                return (InvoiceItemGetter.GetItem(s)?.HSNCode ?? "") == Filter.selectedHSN
                     && InstanceHolder012.GetTaxAmount(s) == Amount;
             }
         }

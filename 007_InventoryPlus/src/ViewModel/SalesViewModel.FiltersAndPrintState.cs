@@ -62,7 +62,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesHead(Heads s)
             {
-                return StaticHolder096.GetHeadId(s) == HeaderKeyReader.GetHeadId(Header);
+                return s.ID == HeaderKeyReader.GetHeadId(Header);
             }
 
             internal bool MatchesPrimaryUser(Users s)
@@ -179,7 +179,7 @@ namespace InventoryPlus.ViewModel
             {
                 // A head matches only when both its id and its customer key agree with the current
                 // environment. Heads with the same id under another customer are not matched.
-                return StaticHolder096.GetHeadId(s) == StaticHolder096.GetHeadId(NewData)
+                return s.ID == NewData.ID
                     && CustomerKeyReader.GetKey(s) == EnvironmentData.Instance.CustomerKey;
             }
         }

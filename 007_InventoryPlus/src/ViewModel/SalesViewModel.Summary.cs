@@ -111,7 +111,7 @@ namespace InventoryPlus.ViewModel
                 // The code check runs before any amount is read, so an entry of another code is
                 // rejected without comparing amounts. Filter must be assigned before this matcher
                 // is used; a null Filter throws here.
-                if (!StringEqualityChecker.zbs(Holder383.aiqo(s.Item), Filter.selectedHSN))
+                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
                 return NullableAmountReader.alqk(s) == Amount
                     || AmountFromLedgerReader.alqm(s) == Amount
@@ -126,7 +126,7 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool HsnMatchesCreditLimit(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(Holder383.aiqo(s.Item), Filter.selectedHSN))
+                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
                 return NullableAmountReader.alqk(s) == Amount
                     || AmountFromLedgerReader.alqm(s) == Amount
@@ -141,14 +141,14 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool HsnMatchesOpeningBalance(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(Holder383.aiqo(s.Item), Filter.selectedHSN))
+                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
                 return NullableAmountReader.alqk(s) == Amount;
             }
 
             internal bool HsnMatchesClosingBalance(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(Holder383.aiqo(s.Item), Filter.selectedHSN))
+                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
                 return NullableAmountReader.alqk(s) == Amount;
             }
@@ -159,14 +159,14 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool HsnMatchesTaxValue(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(Holder383.aiqo(s.Item), Filter.selectedHSN))
+                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
                 return AmountFromLedgerReader.alqm(s) == Amount;
             }
 
             internal bool HsnMatchesDiscountValue(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(Holder383.aiqo(s.Item), Filter.selectedHSN))
+                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
                 return AmountFromLedgerReader.alqm(s) == Amount;
             }
@@ -177,14 +177,14 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool HsnMatchesFreightValue(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(Holder383.aiqo(s.Item), Filter.selectedHSN))
+                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
                 return LedgerAmountReaderOne.alqq(s) == Amount;
             }
 
             internal bool HsnMatchesRoundOffValue(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(Holder383.aiqo(s.Item), Filter.selectedHSN))
+                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
                 return LedgerAmountReaderOne.alqq(s) == Amount;
             }
@@ -195,14 +195,14 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool HsnMatchesServiceCharge(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(Holder383.aiqo(s.Item), Filter.selectedHSN))
+                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
                 return LedgerAmountReaderTwo.alqs(s) == Amount;
             }
 
             internal bool HsnMatchesNetValue(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(Holder383.aiqo(s.Item), Filter.selectedHSN))
+                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
                 return LedgerAmountReaderTwo.alqs(s) == Amount;
             }

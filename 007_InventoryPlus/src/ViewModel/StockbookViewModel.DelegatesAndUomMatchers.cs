@@ -27,7 +27,7 @@ namespace InventoryPlus.ViewModel
 
             internal string GetHeadName(Heads s)
             {
-                return StaticHolder091.GetName(s);
+                return s?.Name;
             }
 
             /// <summary>
@@ -165,7 +165,7 @@ namespace InventoryPlus.ViewModel
 
             internal long GetHeadId(Heads h)
             {
-                return StaticHolder096.GetId(h);
+                return h.ID;
             }
 
             internal Heads PassHead(Heads h)
@@ -210,7 +210,7 @@ namespace InventoryPlus.ViewModel
 
             internal long GetHeadKey(Heads sc)
             {
-                return StaticHolder096.GetId(sc);
+                return sc.ID;
             }
 
             /// <summary>
@@ -299,7 +299,7 @@ namespace InventoryPlus.ViewModel
 
             internal long GetHeadIdentifier(Heads s)
             {
-                return StaticHolder096.GetId(s);
+                return s.ID;
             }
 
             internal bool IsLocationActive(Locations s)
@@ -321,7 +321,7 @@ namespace InventoryPlus.ViewModel
 
             internal long GetHeadNumber(Heads p)
             {
-                return StaticHolder096.GetId(p);
+                return p.ID;
             }
 
             internal Heads PassHeadValue(Heads p)

@@ -69,7 +69,7 @@ namespace InventoryPlus.ViewModel
             {
                 if (InvoiceSummaryColl.Count > 0)
                 {
-                    var cashLedgerIds = new HashSet<long>(ServiceFactory.Accounting.GetCashLedgers(false).Select(h => StaticHolder096.GetAccountingHeadId(h)));
+                    var cashLedgerIds = new HashSet<long>(ServiceFactory.Accounting.GetCashLedgers(false).Select(h => h.ledger_id));
                     var s1 = InvoiceSummaryColl.Where(s => !string.IsNullOrEmpty(s.RevisionNo)
                         && cashLedgerIds.Contains(s.LedgerId)
                         && s.CompanyId.GetValueOrDefault(0) > 0
@@ -122,13 +122,13 @@ namespace InventoryPlus.ViewModel
                 }
             });
             var cashTempPartyArray = ServiceFactory.Accounting.GetAllHeads(false);
-            var partyArray = cashTempPartyArray.OrderBy(s => StaticHolder096.GetAccountingHeadId(s)).ToArray();
+            var partyArray = cashTempPartyArray.OrderBy(s => s.ledger_id).ToArray();
 
             Parallel.ForEach(InvoiceSummaryColl, currentItem =>
             {
                 Heads searchHead = StaticHolder254.CreateHead();
                 searchHead.ledger_id = currentItem.LedgerId;
-                var index = System.Array.BinarySearch(partyArray, searchHead, Comparer<Heads>.Create((a, b) => StaticHolder096.GetAccountingHeadId(a).CompareTo(StaticHolder096.GetAccountingHeadId(b))));
+                var index = System.Array.BinarySearch(partyArray, searchHead, Comparer<Heads>.Create((a, b) => a.ledger_id.CompareTo(b.ledger_id)));
                 if (index >= 0)
                 {
                     Common.CommonHelper.InvoiceSummaryHeadWise(currentItem, partyArray[index]);

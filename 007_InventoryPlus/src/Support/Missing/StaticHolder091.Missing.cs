@@ -5,7 +5,5 @@
 partial class StaticHolder091 {
     public static dynamic abcy(dynamic head) => default;   // WhatsAppUtility.cs:207, WhatsAppUtility.cs:243
     public static string GetHeadLabel(Business.Data.Heads si) => default;   // GeneralLedgerViewModel.PaymentDelegates.cs:32
-    // the head's (ledger's) name
-    public static string GetName(Business.Data.Heads s) => s?.Name;   // PurchaseViewModel.Predicates.cs:146, StockbookViewModel.DelegatesAndUomMatchers.cs:30
     public static dynamic GetValue(Business.Data.Heads x) => default;   // MainViewModel.DashboardData.cs:237, MainViewModel.DashboardData.cs:238
 }
