@@ -91,7 +91,7 @@ namespace InventoryPlus.ViewModel
                 // appended: daily rows, ranked pairs, the summary figure, then the notice rows.
                 // Reordering the appends without reordering the reads would bind each result to
                 // the wrong figure.
-                using (SqlMapper.GridReader reader = StaticHolder111.CreateDbConnection(InvPlusDbHelper.Instance).QueryMultiple(AddressText.GetText(query)))
+                using (SqlMapper.GridReader reader = InvPlusDbHelper.Instance.CreateDbConnection().QueryMultiple(AddressText.GetText(query)))
                 {
                     // The first result set feeds per-day totals keyed by calendar date; a row
                     // whose date or quantity cannot be converted is skipped, so one bad row never
@@ -239,7 +239,7 @@ namespace InventoryPlus.ViewModel
                         : AddressText.GetText(StaticHolder231.GetValue(x));
                     decimal? balance = StaticHolder257.GetValue(x);
                     decimal amount = StaticHolder162.GetValue(ref balance);
-                    string remark = SingletonHolder309.GetValue(x) ?? string.Empty;
+                    string remark = x.Mobile ?? string.Empty;
                     // The side label depends on whether the head's key equals the session's key,
                     // giving one of two fixed texts.
                     string side = CustomerKeyReader.GetKey(x) == StaticHolder146.GetKey(SessionProvider.GetSession())
