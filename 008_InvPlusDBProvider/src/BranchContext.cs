@@ -15,8 +15,6 @@ namespace InvPlusDBProvider
 
         public static BranchContext Instance => Current;
 
-        internal static BranchContext bji() => Current;
-
         public long BranchId { get; set; }
         public long Branch_Id { get => BranchId; set => BranchId = value; }
         public long Store_Id { get; set; }

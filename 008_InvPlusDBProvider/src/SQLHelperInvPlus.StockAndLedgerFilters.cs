@@ -28,7 +28,7 @@ namespace InvPlusDBProvider
                 string status = report.ItemGroupName;
                 // A zero comparison result means the as-of date equals the branch date. That
                 // choice picks which of the two status strings the report must carry.
-                bool sameDate = AsOfDate.CompareTo(BranchContext.bji().FinancialYear.StartDate) == 0;
+                bool sameDate = AsOfDate.CompareTo(BranchContext.Current.FinancialYear.StartDate) == 0;
                 return status == (sameDate ? StringTable.bbl(27814) : StringTable.bbl(27835));
             }
         }
@@ -87,7 +87,7 @@ namespace InvPlusDBProvider
             /// </summary>
             internal void ApplyLedgerTotals()
             {
-                string[] specialHeadIds = BranchContext.bji().SpecialHeadIds;
+                string[] specialHeadIds = BranchContext.Current.SpecialHeadIds;
                 long headId = Head.HeadId;
                 // The head id is converted to a string before the lookup, so the special ids from
                 // the branch context are compared as text, not as numbers.
@@ -99,7 +99,7 @@ namespace InvPlusDBProvider
 
                 // The special extract is taken between the two branch-context values used as the
                 // period bounds, and its rows are summed into the current ledger.
-                List<General_Ledger> extract = Owner.getSpecialLedgerExtract(Head, BranchContext.bji().FinancialYear.StartDate, BranchContext.bji().FinancialYear.EndDate);
+                List<General_Ledger> extract = Owner.getSpecialLedgerExtract(Head, BranchContext.Current.FinancialYear.StartDate, BranchContext.Current.FinancialYear.EndDate);
                 // Debit and credit are both rebuilt from the same extract, so the two totals
                 // always cover the same set of rows.
                 CurrentLedger.Debit = extract.Sum(ledger => DelegateCache.Instance.GetLedgerDebit(ledger));

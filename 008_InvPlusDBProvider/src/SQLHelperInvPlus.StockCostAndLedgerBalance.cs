@@ -65,9 +65,9 @@ namespace InvPlusDBProvider
 
                      // The second per-row value is added only when both branch-level checks pass;
                      // otherwise the first value alone is used.
-                     if (BranchContext.bji().Settings.IsEnabled)
+                     if (BranchContext.Current.Settings.IsEnabled)
                      {
-                         if (BranchContext.bji().Settings.IsActive)
+                         if (BranchContext.Current.Settings.IsActive)
                          {
                              value = report.FreeQty;
                              _rate = _rate + (value ?? decimal.Zero);
@@ -124,9 +124,9 @@ namespace InvPlusDBProvider
                      decimal Purchase_Rate = value ?? decimal.Zero;
 
 
-                     if (BranchContext.bji().Settings.IsEnabled)
+                     if (BranchContext.Current.Settings.IsEnabled)
                      {
-                         if (BranchContext.bji().Settings.IsActive)
+                         if (BranchContext.Current.Settings.IsActive)
                          {
                              value = report.FreeQty;
                              Purchase_Rate = Purchase_Rate + (value ?? decimal.Zero);
@@ -147,7 +147,7 @@ namespace InvPlusDBProvider
                  {
                      // The quotient is passed together with a branch-level value, so the weighted
                      // average is finished by the branch setting rather than used raw.
-                     rateWavg = Math.Round(_wavg / _Purchase_Qty, BranchContext.bji().Company.DecimalPlaces);
+                     rateWavg = Math.Round(_wavg / _Purchase_Qty, BranchContext.Current.Company.DecimalPlaces);
                  }
 
                  // The average is taken per base unit and then combined with the conversion rate,
@@ -193,7 +193,7 @@ namespace InvPlusDBProvider
 
              // The company clause is appended only when more than one entry is returned, so
              // single-company data runs the queries without it.
-             if (BranchContext.bji().Branches.Count() > 1)
+             if (BranchContext.Current.Branches.Count() > 1)
              {
                  companyclause = StringTable.bbl(8174) + ResolvedBranchId.ToString();
              }
@@ -203,7 +203,7 @@ namespace InvPlusDBProvider
 
              // The head compared here takes the longer query with an extra transaction block;
              // every other head gets the shorter form.
-             if (head.HeadId == BranchContext.bji().LossAndProfitHeadId)
+             if (head.HeadId == BranchContext.Current.LossAndProfitHeadId)
              {
                  sb.Append(StringTable.bbl(8159));
 
@@ -212,8 +212,8 @@ namespace InvPlusDBProvider
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[5];
                  obArgs[0] = head.Head_Number;
-                 obArgs[1] = BranchContext.bji().FinancialYear.StartDate.ToString("yyyy-MM-dd");
-                 obArgs[2] = BranchContext.bji().FinancialYear.EndDate.ToString("yyyy-MM-dd");
+                 obArgs[1] = BranchContext.Current.FinancialYear.StartDate.ToString("yyyy-MM-dd");
+                 obArgs[2] = BranchContext.Current.FinancialYear.EndDate.ToString("yyyy-MM-dd");
                  obArgs[3] = StringTable.bbl(7325);
                  obArgs[4] = companyclause;
                  sb.Append(string.Format(SQLTraderTransaction, obArgs) + StringTable.bbl(7306));
@@ -221,8 +221,8 @@ namespace InvPlusDBProvider
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[4];
                  obArgs[0] = head.Head_Number;
-                 obArgs[1] = BranchContext.bji().FinancialYear.StartDate.ToString("yyyy-MM-dd");
-                 obArgs[2] = BranchContext.bji().FinancialYear.EndDate.ToString("yyyy-MM-dd");
+                 obArgs[1] = BranchContext.Current.FinancialYear.StartDate.ToString("yyyy-MM-dd");
+                 obArgs[2] = BranchContext.Current.FinancialYear.EndDate.ToString("yyyy-MM-dd");
                  obArgs[3] = companyclause;
                  sb.Append(string.Format(StringTable.bbl(7216), obArgs));
 
@@ -237,8 +237,8 @@ namespace InvPlusDBProvider
                  sb.Append(StringTable.bbl(7339));
                  obArgs = new object[5];
                  obArgs[0] = head.Head_Number;
-                 obArgs[1] = BranchContext.bji().FinancialYear.StartDate.ToString("yyyy-MM-dd");
-                 obArgs[2] = BranchContext.bji().FinancialYear.EndDate.ToString("yyyy-MM-dd");
+                 obArgs[1] = BranchContext.Current.FinancialYear.StartDate.ToString("yyyy-MM-dd");
+                 obArgs[2] = BranchContext.Current.FinancialYear.EndDate.ToString("yyyy-MM-dd");
                  obArgs[3] = "";
                  obArgs[4] = companyclause;
                  // This form strips a fragment from the transaction template and passes an empty
@@ -304,7 +304,7 @@ namespace InvPlusDBProvider
 
 
              // The same head comparison chooses how the combined ledger is post-processed.
-             if (head.HeadId == BranchContext.bji().LossAndProfitHeadId)
+             if (head.HeadId == BranchContext.Current.LossAndProfitHeadId)
              {
                  context.Ledger = LDHelper.ReverseSignOtherMode(InstanceClass.NewG(), new List<General_Ledger> { context.Ledger })[0];
              }

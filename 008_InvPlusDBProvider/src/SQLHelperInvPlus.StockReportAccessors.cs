@@ -636,8 +636,8 @@ namespace InvPlusDBProvider
                 // Both settings are read from the same branch context object, and both must be
                 // true. If either is false, sales are left out of the result even when the item
                 // has a sales amount.
-                if (BranchContext.bji().Settings.IsEnabled
-                    && BranchContext.bji().Settings.IsActive)
+                if (BranchContext.Current.Settings.IsEnabled
+                    && BranchContext.Current.Settings.IsActive)
                 {
                     salesAmount = item.FreeQty ?? decimal.Zero;
                 }
