@@ -7,14 +7,14 @@ internal class NumberToWordsConverter
     {
         // The fractional amount and its precision both follow the current session's number
         // settings.
-        decimal fraction = DecimalRounder.adms(inputNumber, InstanceHolder2632.aqmk(ClockService.zom(SessionProvider.zok())));
+        decimal fraction = DecimalRounder.adms(inputNumber, InstanceHolder2632.aqmk(SessionState.Current));
         long wholePart = DecimalConverter2.aham(DecimalTruncator.aluq(inputNumber));
         double precisionFactor = ConstantProvider.yvi(9);
         // A higher session precision replaces the default factor used to turn the fraction into a
         // whole count.
-        if (InstanceHolder2632.aqmk(ClockService.zom(SessionProvider.zok())) >= ConstantProvider.DecodeInt(7))
+        if (InstanceHolder2632.aqmk(SessionState.Current) >= ConstantProvider.DecodeInt(7))
         {
-            precisionFactor = InstanceHolder1272.aqby(ConstantProvider.yvi(41), InstanceHolder2632.aqmk(ClockService.zom(SessionProvider.zok())));
+            precisionFactor = InstanceHolder1272.aqby(ConstantProvider.yvi(41), InstanceHolder2632.aqmk(SessionState.Current));
         }
         fraction = StaticHolder221.abmy(InstanceHolder2642.aqmm(StaticHolder456.acfa(StaticHolder178.abjq(inputNumber, StaticHolder221.abmy(InstanceHolder2642.aqmm(inputNumber))), StaticHolder221.abmy((int)precisionFactor))));
         string fractionText = "";
@@ -22,7 +22,7 @@ internal class NumberToWordsConverter
         // amounts get no currency suffix.
         if (StaticHolder163.abim(fraction, decimal.Zero))
         {
-            fractionText = MessageFormatter2.zla(ResourceTable.GetString(257281), InstanceHolder2652.aqmo(ClockService.zom(SessionProvider.zok())), ResourceTable.GetString(257291), LongToWords(CentsConverter.agoe(fraction)));
+            fractionText = MessageFormatter2.zla(ResourceTable.GetString(257281), InstanceHolder2652.aqmo(SessionState.Current), ResourceTable.GetString(257291), LongToWords(CentsConverter.agoe(fraction)));
         }
         return StringJoiner.zey(LongToWords(wholePart), fractionText, ResourceTable.GetString(257289));
     }
@@ -47,7 +47,7 @@ internal class NumberToWordsConverter
 		string scaleText = ResourceTable.GetString(257311);
 		// The scale word depends on the current session's setting, compared with the given
 		// StringComparison.
-		if (!StaticHolder230.abnq(StaticHolder070.abbi(ClockService.zom(SessionProvider.zok())), ResourceTable.GetString(257377), (StringComparison)ConstantProvider.DecodeInt(1)))
+		if (!StaticHolder230.abnq(StaticHolder070.abbi(SessionState.Current), ResourceTable.GetString(257377), (StringComparison)ConstantProvider.DecodeInt(1)))
 		{
 			scaleText = ResourceTable.GetString(257387);
 		}

@@ -44,8 +44,8 @@ internal partial class ReportDataBinder
     {
         var compSource = StaticHolder354.abxe();
         CompanyInfoSetter.aguq(compSource, InventoryPlus.Library.Utility.Instance.GetCompanyInfo());
-        CompanyInfoDateSetter.agus(compSource.FirstOrDefault(), CurrentDateProvider.aaem());
-        CompanyInfoToDateSetter.aguu(compSource.FirstOrDefault(), CurrentDateProvider.aaem());
+        CompanyInfoDateSetter.agus(compSource.FirstOrDefault(), DateTime.Now);
+        CompanyInfoToDateSetter.aguu(compSource.FirstOrDefault(), DateTime.Now);
         return compSource;
     }
 
@@ -115,12 +115,12 @@ internal partial class ReportDataBinder
             {
                 BarcodeReportList barRepItem = eum.agzi();
 
-                eua.agyk(barRepItem, SingletonHolder393.afja(ClockService.zom(SessionProvider.zok())));
+                eua.agyk(barRepItem, SingletonHolder393.afja(SessionState.Current));
                 // The item list is fetched again on every pass, so one sheet makes 51 calls to
                 // GetAllItems. Only the first item returned is used. When there are no items,
                 // every label keeps just the values set before this check.
                 Items testItem = InventoryPlus.Service.ServiceFactory.Inventory.GetAllItems(false).FirstOrDefault();
-                etz.agyi(barRepItem, StaticHolder078.abby(ClockService.zom(SessionProvider.zok())));
+                etz.agyi(barRepItem, StaticHolder078.abby(SessionState.Current));
                 ety.agyg(barRepItem, "Inv-Plus Test ");
                 if (testItem != null)
                 {

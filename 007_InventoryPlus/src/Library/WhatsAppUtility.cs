@@ -88,7 +88,7 @@ namespace InventoryPlus.Library
                     + ResourceTable.GetString(251222)
                     + SalesBillDateReader.amgg(billdetail) + ResourceTable.GetString(251262) + ResourceTable.GetString(251220)
                     + ResourceTable.GetString(251222)
-                    + IdGenerator.agns(ClockService.zom(SessionProvider.zok()))
+                    + IdGenerator.agns(SessionState.Current)
                     + BillAmountDetail.amgi(billdetail).ToString();
             }
             else
@@ -205,9 +205,9 @@ namespace InventoryPlus.Library
             string subject = global::epr.agps(settings) + ResourceTable.GetString(250940) + amount;
             string body = global::ept.agpw(settings) + ResourceTable.GetString(250940) + amount
                 + ResourceTable.GetString(250891) + StaticHolder091.abcy(head)
-                + ResourceTable.GetString(250892) + StaticHolder078.abby(ClockService.zom(SessionProvider.zok()))
-                + ResourceTable.GetString(250909) + SingletonHolder393.afja(ClockService.zom(SessionProvider.zok()))
-                + ResourceTable.GetString(250981) + OffsetLabel.aamk(ClockService.zom(SessionProvider.zok()));
+                + ResourceTable.GetString(250892) + StaticHolder078.abby(SessionState.Current)
+                + ResourceTable.GetString(250909) + SingletonHolder393.afja(SessionState.Current)
+                + ResourceTable.GetString(250981) + OffsetLabel.aamk(SessionState.Current);
 
             MemoryStream memoryStream = new MemoryStream();
             ReportPrinterOne.ajio(report, memoryStream, null);
@@ -242,9 +242,9 @@ namespace InventoryPlus.Library
                 + ResourceTable.GetString(251064) + orderNumber.ToString()
                 + ResourceTable.GetString(251014) + AddressText.zcw(StaticHolder091.abcy(InstanceHolder1752.aqfq(billdetail)))
                 + ResourceTable.GetString(251023) + AddressText.zcw(InstanceHolder1762.aqfs(billdetail))
-                + ResourceTable.GetString(251030) + StaticHolder078.abby(ClockService.zom(SessionProvider.zok()))
-                + ResourceTable.GetString(251111) + SingletonHolder393.afja(ClockService.zom(SessionProvider.zok()))
-                + ResourceTable.GetString(251119) + OffsetLabel.aamk(ClockService.zom(SessionProvider.zok()));
+                + ResourceTable.GetString(251030) + StaticHolder078.abby(SessionState.Current)
+                + ResourceTable.GetString(251111) + SingletonHolder393.afja(SessionState.Current)
+                + ResourceTable.GetString(251119) + OffsetLabel.aamk(SessionState.Current);
 
             // The order number is read again with the same call, so it should match the value used
             // in the body.
@@ -282,9 +282,9 @@ namespace InventoryPlus.Library
             string body = string.IsNullOrEmpty(InstanceHolder1802.aqga(scheduleDetails)) ? "" : InstanceHolder1802.aqga(scheduleDetails);
 
             body = body
-                + ResourceTable.GetString(251074) + StaticHolder078.abby(ClockService.zom(SessionProvider.zok()))
-                + ResourceTable.GetString(251091) + SingletonHolder393.afja(ClockService.zom(SessionProvider.zok()))
-                + ResourceTable.GetString(251099) + OffsetLabel.aamk(ClockService.zom(SessionProvider.zok()));
+                + ResourceTable.GetString(251074) + StaticHolder078.abby(SessionState.Current)
+                + ResourceTable.GetString(251091) + SingletonHolder393.afja(SessionState.Current)
+                + ResourceTable.GetString(251099) + OffsetLabel.aamk(SessionState.Current);
 
             // A media type is picked from the file name. Checks later in the list override earlier
             // ones, and a name that matches none keeps the default type.
@@ -327,7 +327,7 @@ namespace InventoryPlus.Library
         {
             DateTime? billDate = BillTotalProvider.amgk(billdetail);
             long billNumber = BillTicksProvider.amge(billdetail);
-            string currencyText = global::cyf.adha(ClockService.zom(SessionProvider.zok()));
+            string currencyText = global::cyf.adha(SessionState.Current);
             decimal? netAmount = BillAmountDetail.amgi(billdetail);
             // A missing net amount is shown as zero.
             decimal amount = netAmount.GetValueOrDefault(decimal.Zero);
@@ -337,9 +337,9 @@ namespace InventoryPlus.Library
                 + ResourceTable.GetString(251308) + AddressText.zcw(BillDateReader.ajlc(billdetail))
                 + ResourceTable.GetString(251317) + (currencyText + StaticHolder457.acfc(ref amount, Utility.Currency))
                 + ResourceTable.GetString(251265) + amountText
-                + ResourceTable.GetString(251279) + StaticHolder078.abby(ClockService.zom(SessionProvider.zok()))
-                + ResourceTable.GetString(251288) + SingletonHolder393.afja(ClockService.zom(SessionProvider.zok()))
-                + ResourceTable.GetString(251360) + OffsetLabel.aamk(ClockService.zom(SessionProvider.zok()));
+                + ResourceTable.GetString(251279) + StaticHolder078.abby(SessionState.Current)
+                + ResourceTable.GetString(251288) + SingletonHolder393.afja(SessionState.Current)
+                + ResourceTable.GetString(251360) + OffsetLabel.aamk(SessionState.Current);
         }
 
         private static CallSite<Func<CallSite, object, string>> CreateConvertSite()

@@ -220,31 +220,26 @@ internal static class DiscountCouponResolver
 internal static class LedgerAmountReaderOne
 {
     public static decimal? Read(Sales_Ledger l) => l.CGST_SalesTaxAmount;
-    public static decimal alqq(Sales_Ledger l) => l.CGST_SalesTaxAmount.GetValueOrDefault();
 }
 
 internal static class LedgerAmountReaderTwo
 {
     public static decimal? Read(Sales_Ledger l) => l.SGST_SalesTaxAmount;
-    public static decimal alqs(Sales_Ledger l) => l.SGST_SalesTaxAmount.GetValueOrDefault();
 }
 
 internal static class LedgerAmountReaderThree
 {
     public static decimal? Read(Sales_Ledger l) => l.IGST_SalesTaxAmount;
-    public static decimal alra(Sales_Ledger l) => l.IGST_SalesTaxAmount.GetValueOrDefault();
 }
 
 internal static class NullableAmountReader
 {
     public static decimal? Read(Sales_Ledger l) => l.Amount;
-    public static decimal alqk(Sales_Ledger l) => ((decimal?)l.Amount).GetValueOrDefault();
 }
 
 internal static class AmountFromLedgerReader
 {
     public static decimal? Read(Sales_Ledger l) => l.NetAmount;
-    public static decimal alqm(Sales_Ledger l) => l.NetAmount.GetValueOrDefault();
 }
 
 internal static class LedgerCustomField1
@@ -408,11 +403,6 @@ internal static class LedgerCountProvider
     public static int Count(List<Sales_Ledger> lines) => lines?.Count ?? 0;
 }
 
-internal static class EmptyLedgerFactory
-{
-    public static ObservableCollection<Sales_Ledger> aduu() => new ObservableCollection<Sales_Ledger>();
-}
-
 internal static partial class ItemNameFormatter
 {
     public static string Format(Items item) => item?.ItemName ?? "";
@@ -511,16 +501,6 @@ internal static class CustomerLoyaltyWriter
     public static void SetLoyaltyBalance(Customer_Master customer, decimal balance) { customer.MarketProfendAmt = balance; }
 }
 
-internal static class DefaultSettingsResolver
-{
-    public static int aduw(defaults settings) => settings.InvoiceTemplateId;
-}
-
-internal static class DefaultSalesLedgerResolver
-{
-    public static long alke(defaults settings) => settings.SalesLedgerId;
-}
-
 internal static class IdListConverter
 {
     public static IEnumerable<long> Convert(List<long> ids) => ids;
@@ -570,7 +550,6 @@ internal static class StringBuilderAppender
 internal static class StringEqualityChecker
 {
     public static bool AreEqual(string a, string b) => string.Equals(a, b);
-    public static bool zbs(string a, string b) => string.Equals(a, b);
 }
 
 internal static class SalesTypeComparer

@@ -239,11 +239,6 @@ internal static class MessageTokens
     public static string ReCalculateCreditAmount => "ReCalculateCreditAmount";
 }
 
-internal static class Navigator
-{
-    public static void zka(DxPreview preview) { preview.Show(); }
-}
-
 internal static class PAYMENT_TYPE
 {
     public static string CASH => "CASH";
@@ -304,11 +299,6 @@ internal static class VCH_TYPE
 internal static class VOUCHER_TYPE
 {
     public static string SALES_INVOICE => "SI";
-}
-
-internal static class WindowOwnerSetter
-{
-    public static void zsw(Window window, Window owner) { window.Owner = owner; }
 }
 
 internal static class XMLExtraction

@@ -91,7 +91,6 @@ internal static class SessionProvider
     public static SessionState GetCurrent() => SessionState.Current;
     public static SessionState GetSession() => SessionState.Current;
     public static SessionState GetCurrentSession() => SessionState.Current;
-    public static SessionState zok() => SessionState.Current;
 }
 
 internal static class AppSession
@@ -128,7 +127,6 @@ internal static class GlobalData
 internal static class ClockService
 {
     public static SessionState Get(SessionState session) => session;
-    public static SessionState zom(SessionState session) => session;
     public static CompanySettings Resolve(SessionState session) => session.Company;
     public static DateTime GetClock(SessionState session) => session.SystemDate;
     public static DateTime GetCurrent(SessionState session) => session.SystemDate;
@@ -140,7 +138,6 @@ internal static class CompanyIdProvider
 {
     public static long GetCompanyId(SessionState session) => session.CompanyId;
     public static long Read(SessionState session) => session.CompanyId;
-    public static long zpm(SessionState session) => session.CompanyId;
 }
 
 internal static class CompanyResolver
@@ -148,17 +145,11 @@ internal static class CompanyResolver
     public static CompanySettings Resolve(SessionState session) => session.Company;
     public static CompanySettings GetCompany(SessionState session) => session.Company;
     public static defaults GetDefaults(SessionState session) => session.Settings;
-    public static defaults zqu(SessionState session) => session.Settings;
 }
 
 internal static class CurrentDateProvider
 {
     public static DateTime Now() => DateTime.Now;
     public static DateTime GetDate() => DateTime.Today;
-    public static DateTime aaem() => DateTime.Now;
 }
 
-internal static partial class LocationResolver
-{
-    public static long adti(SessionState session) => session.LocationId;
-}

@@ -18,7 +18,6 @@ internal static class ErrorLogger
     public static void Write(Logger log, Exception exception, string message) => log.Error(exception, message);
     public static void LogError(Logger log, Exception exception, string message) => log.Error(exception, message);
     public static void Log(Logger log, Exception exception, string message) => log.Error(exception, message);
-    public static void zda(Logger log, Exception exception, string message) => log.Error(exception, message);
 }
 
 internal static class ErrorReporter
@@ -29,13 +28,11 @@ internal static class ErrorReporter
 internal static class LogWriter
 {
     public static void Write(Logger log, string message) => log.Debug(message);
-    public static void zoe(Logger log, string message) => log.Debug(message);
 }
 
 internal static class ExceptionDescriber
 {
     public static string Describe(Exception exception) => exception?.ToString() ?? "";
-    public static string zdc(Exception exception) => Describe(exception);
 }
 
 internal static class StringChecker

@@ -20,7 +20,7 @@ namespace InventoryPlus.ViewModel
 		{
 			InvoicePrintState state = new InvoicePrintState();
 			state.Owner = this;
-			LogWriter.zoe(logger, ResourceTable.GetString(90425));
+			logger.Debug(ResourceTable.GetString(90425));
 			try
 			{
 				state.billdetails = null;
@@ -42,21 +42,21 @@ namespace InventoryPlus.ViewModel
 						BillReport.CreateDocument();
 						PreviewBinder.zju(instance.PreviewControl, BillReport);
 						PreviewShower.zjy(instance, true);
-						WindowOwnerSetter.zsw(instance, ParentWnd);
-						Navigator.zka(instance);
+						instance.Owner = ParentWnd;
+						instance.Show();
 					}
 					else
 					{
 						BillReport.ShowPrintMarginsWarning = false;
 						BillReport.CreateDocument();
-						BillReport.Print(Utility.Instance.GetDefaultPrinter(eje.agcw(CompanyResolver.zqu(SessionProvider.zok()))));
+						BillReport.Print(Utility.Instance.GetDefaultPrinter(SessionState.Current.Settings?.PrinterName));
 						// A copy count of 0 or 1 prints only the single sheet above.
-						if (hga.alvu(CompanyResolver.zqu(SessionProvider.zok())) > 1)
+						if (hga.alvu(SessionState.Current.Settings) > 1)
 						{
 							// Copy numbering starts at 1 because the first print above is the
 							// unmarked bill; with a configured count of 3 this loop runs copy 1
 							// and 2, giving three sheets in all.
-							for (int copy = 1; copy <= hga.alvu(CompanyResolver.zqu(SessionProvider.zok())) - 1; copy++)
+							for (int copy = 1; copy <= hga.alvu(SessionState.Current.Settings) - 1; copy++)
 							{
 								// Copy 1 gets the second-copy watermark, copy 2 the third-copy
 								// watermark, and any later copy falls back to the original
@@ -85,7 +85,7 @@ namespace InventoryPlus.ViewModel
 								// The print handler is created once and cached on the state, so
 								// each pass reuses the same delegate.
 								BillReport.PrintingSystem.StartPrint += state.PrintHandler ?? (state.PrintHandler = state.PrintWithWatermark);
-								BillReport.Print(Utility.Instance.GetDefaultPrinter(eje.agcw(CompanyResolver.zqu(SessionProvider.zok()))));
+								BillReport.Print(Utility.Instance.GetDefaultPrinter(SessionState.Current.Settings?.PrinterName));
 							}
 						}
 					}
@@ -107,9 +107,9 @@ namespace InventoryPlus.ViewModel
 			}
 			catch (Exception ex)
 			{
-				ErrorLogger.zda(logger, ex, ExceptionDescriber.zdc(ex));
+				logger.Error(ex, ex?.ToString() ?? "");
 			}
-			LogWriter.zoe(logger, ResourceTable.GetString(90369));
+			logger.Debug(ResourceTable.GetString(90369));
 		}
 
 		/// <summary>
@@ -118,38 +118,38 @@ namespace InventoryPlus.ViewModel
 		/// </summary>
 		private async Task ResetNewSaleAsync()
 		{
-			LogWriter.zoe(logger, ResourceTable.GetString(90383));
+			logger.Debug(ResourceTable.GetString(90383));
 			IsEdit = false;
-			selectedLocation = LocationResolver.adti(SessionProvider.zok());
+			selectedLocation = SessionState.Current.LocationId;
 			Sales_header header = new Sales_header();
 			header.Date_ = Utility.Instance.LoginDate;
 			header.Payment_type = 0;
 			header.Type1 = SalesType;
 			header.Amount = 0m;
-			header.CounterId = CompanyIdProvider.zpm(SessionProvider.zok());
-			decimal? cashAmount = hma.amhu(ClockService.zom(SessionProvider.zok()));
+			header.CounterId = SessionState.Current.CompanyId;
+			decimal? cashAmount = hma.amhu(SessionState.Current);
 			hmb.amhw(header, cashAmount.GetValueOrDefault(decimal.Zero));
 			header.Price_Id = DefaultPriceId;
 			SelectedSalesHeader = header;
-			SalesInvoice = EmptyLedgerFactory.aduu();
+			SalesInvoice = new System.Collections.ObjectModel.ObservableCollection<Sales_Ledger>();
 			hlu.amhi(SalesInvoice);
 			DeletedItemsInAmend = new List<Sales_Ledger>();
 			hag.alki(SelectedSalesHeader, GetBrokerageId());
 			// Items are reloaded before defaults are read, so the new sale sees current stock.
 			await ServiceFactory.Inventory.LoadAllItemsAsync(false, default(CancellationToken));
 
-			defaults companyDefaults = RepositoryServiceRouter.Instance.Getdefaults(ResourceTable.GetString(90396) + CompanyIdProvider.zpm(SessionProvider.zok()).ToString()).FirstOrDefault();
-			DefaultSettings.InvoiceTemplateId = DefaultSettingsResolver.aduw(companyDefaults);
-			DefaultSettings.SalesLedgerId = DefaultSalesLedgerResolver.alke(companyDefaults);
+			defaults companyDefaults = RepositoryServiceRouter.Instance.Getdefaults(ResourceTable.GetString(90396) + SessionState.Current.CompanyId.ToString()).FirstOrDefault();
+			DefaultSettings.InvoiceTemplateId = companyDefaults.InvoiceTemplateId;
+			DefaultSettings.SalesLedgerId = companyDefaults.SalesLedgerId;
 			// The sale type decides which default feeds the payment type: one type takes the
 			// settings default, any other the default sales ledger.
 			if (SalesType == ResourceTable.GetString(90398))
 			{
-				SelectedSalesHeader.Payment_type = DefaultSettingsResolver.aduw(DefaultSettings);
+				SelectedSalesHeader.Payment_type = DefaultSettings.InvoiceTemplateId;
 			}
 			else
 			{
-				SelectedSalesHeader.Payment_type = DefaultSalesLedgerResolver.alke(DefaultSettings);
+				SelectedSalesHeader.Payment_type = DefaultSettings.SalesLedgerId;
 			}
 			OldSelectedSalesHeader = new Sales_header();
 			Counter_cash_received = 0m;
@@ -224,7 +224,7 @@ namespace InventoryPlus.ViewModel
 			catch
 			{
 			}
-			LogWriter.zoe(logger, ResourceTable.GetString(90225));
+			logger.Debug(ResourceTable.GetString(90225));
 		}
 	}
 }

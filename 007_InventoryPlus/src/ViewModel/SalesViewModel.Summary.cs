@@ -17,11 +17,11 @@ namespace InventoryPlus.ViewModel
             {
                 // True when any one of the five readers yields Amount; the || chain stops at the
                 // first match, so later readers are not called for that entry.
-                return NullableAmountReader.alqk(s) == Amount
-                    || AmountFromLedgerReader.alqm(s) == Amount
-                    || LedgerAmountReaderOne.alqq(s) == Amount
-                    || LedgerAmountReaderTwo.alqs(s) == Amount
-                    || LedgerAmountReaderThree.alra(s) == Amount;
+                return s.Amount == Amount
+                    || s.NetAmount.GetValueOrDefault() == Amount
+                    || s.CGST_SalesTaxAmount.GetValueOrDefault() == Amount
+                    || s.SGST_SalesTaxAmount.GetValueOrDefault() == Amount
+                    || s.IGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
 
             /// <summary>
@@ -29,12 +29,12 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool MatchesOpeningAmount(Sales_Ledger s)
             {
-                return NullableAmountReader.alqk(s) == Amount;
+                return s.Amount == Amount;
             }
 
             internal bool MatchesClosingAmount(Sales_Ledger s)
             {
-                return NullableAmountReader.alqk(s) == Amount;
+                return s.Amount == Amount;
             }
 
             /// <summary>
@@ -42,12 +42,12 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool MatchesReturnAmount(Sales_Ledger s)
             {
-                return AmountFromLedgerReader.alqm(s) == Amount;
+                return s.NetAmount.GetValueOrDefault() == Amount;
             }
 
             internal bool MatchesDiscountAmount(Sales_Ledger s)
             {
-                return AmountFromLedgerReader.alqm(s) == Amount;
+                return s.NetAmount.GetValueOrDefault() == Amount;
             }
 
             /// <summary>
@@ -55,12 +55,12 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool MatchesTaxAmount(Sales_Ledger s)
             {
-                return LedgerAmountReaderOne.alqq(s) == Amount;
+                return s.CGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
 
             internal bool MatchesFreightAmount(Sales_Ledger s)
             {
-                return LedgerAmountReaderOne.alqq(s) == Amount;
+                return s.CGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
 
             /// <summary>
@@ -68,17 +68,17 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool MatchesTotalAmount(Sales_Ledger s)
             {
-                return LedgerAmountReaderTwo.alqs(s) == Amount;
+                return s.SGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
 
             internal bool MatchesNetAmount(Sales_Ledger s)
             {
-                return LedgerAmountReaderTwo.alqs(s) == Amount;
+                return s.SGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
 
             internal bool MatchesCreditAmount(Sales_Ledger s)
             {
-                return LedgerAmountReaderThree.alra(s) == Amount;
+                return s.IGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
         }
 
@@ -88,7 +88,7 @@ namespace InventoryPlus.ViewModel
         private sealed class HsnFilter
         {
             /// <summary>
-            /// Compared through StringEqualityChecker.zbs against each entry's code, so every
+            /// Compared through string.Equals against each entry's code, so every
             /// HsnAmountMatcher sharing this instance sees a change at once.
             /// </summary>
             public string selectedHSN;
@@ -111,13 +111,13 @@ namespace InventoryPlus.ViewModel
                 // The code check runs before any amount is read, so an entry of another code is
                 // rejected without comparing amounts. Filter must be assigned before this matcher
                 // is used; a null Filter throws here.
-                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
+                if (!string.Equals(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
-                return NullableAmountReader.alqk(s) == Amount
-                    || AmountFromLedgerReader.alqm(s) == Amount
-                    || LedgerAmountReaderOne.alqq(s) == Amount
-                    || LedgerAmountReaderTwo.alqs(s) == Amount
-                    || LedgerAmountReaderThree.alra(s) == Amount;
+                return s.Amount == Amount
+                    || s.NetAmount.GetValueOrDefault() == Amount
+                    || s.CGST_SalesTaxAmount.GetValueOrDefault() == Amount
+                    || s.SGST_SalesTaxAmount.GetValueOrDefault() == Amount
+                    || s.IGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
 
             /// <summary>
@@ -126,13 +126,13 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool HsnMatchesCreditLimit(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
+                if (!string.Equals(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
-                return NullableAmountReader.alqk(s) == Amount
-                    || AmountFromLedgerReader.alqm(s) == Amount
-                    || LedgerAmountReaderOne.alqq(s) == Amount
-                    || LedgerAmountReaderTwo.alqs(s) == Amount
-                    || LedgerAmountReaderThree.alra(s) == Amount;
+                return s.Amount == Amount
+                    || s.NetAmount.GetValueOrDefault() == Amount
+                    || s.CGST_SalesTaxAmount.GetValueOrDefault() == Amount
+                    || s.SGST_SalesTaxAmount.GetValueOrDefault() == Amount
+                    || s.IGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
 
             /// <summary>
@@ -141,16 +141,16 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool HsnMatchesOpeningBalance(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
+                if (!string.Equals(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
-                return NullableAmountReader.alqk(s) == Amount;
+                return s.Amount == Amount;
             }
 
             internal bool HsnMatchesClosingBalance(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
+                if (!string.Equals(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
-                return NullableAmountReader.alqk(s) == Amount;
+                return s.Amount == Amount;
             }
 
             /// <summary>
@@ -159,16 +159,16 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool HsnMatchesTaxValue(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
+                if (!string.Equals(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
-                return AmountFromLedgerReader.alqm(s) == Amount;
+                return s.NetAmount.GetValueOrDefault() == Amount;
             }
 
             internal bool HsnMatchesDiscountValue(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
+                if (!string.Equals(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
-                return AmountFromLedgerReader.alqm(s) == Amount;
+                return s.NetAmount.GetValueOrDefault() == Amount;
             }
 
             /// <summary>
@@ -177,16 +177,16 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool HsnMatchesFreightValue(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
+                if (!string.Equals(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
-                return LedgerAmountReaderOne.alqq(s) == Amount;
+                return s.CGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
 
             internal bool HsnMatchesRoundOffValue(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
+                if (!string.Equals(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
-                return LedgerAmountReaderOne.alqq(s) == Amount;
+                return s.CGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
 
             /// <summary>
@@ -195,16 +195,16 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool HsnMatchesServiceCharge(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
+                if (!string.Equals(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
-                return LedgerAmountReaderTwo.alqs(s) == Amount;
+                return s.SGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
 
             internal bool HsnMatchesNetValue(Sales_Ledger s)
             {
-                if (!StringEqualityChecker.zbs(s.Item?.HSNCode ?? "", Filter.selectedHSN))
+                if (!string.Equals(s.Item?.HSNCode ?? "", Filter.selectedHSN))
                     return false;
-                return LedgerAmountReaderTwo.alqs(s) == Amount;
+                return s.SGST_SalesTaxAmount.GetValueOrDefault() == Amount;
             }
         }
 

@@ -53,9 +53,9 @@ namespace InventoryPlus.Views
             Language = XmlLanguage.GetLanguage(CultureInfo.CurrentCulture.IetfLanguageTag);
             // The date range runs from the session's start date to the end date plus a fixed hour
             // and minute offset.
-            txtInvDate.MinValue = StaticHolder079.abca(SessionProvider.zok());
+            txtInvDate.MinValue = StaticHolder079.abca(SessionState.Current);
             txtInvDate.EditValue = InventoryPlus.Library.Utility.Instance.LoginDate;
-            DateTime maxDate = DateConverter.aacm(SessionProvider.zok());
+            DateTime maxDate = DateConverter.aacm(SessionState.Current);
             maxDate = maxDate.Date;
             maxDate = maxDate.AddHours(ConstantProvider.yvi(30));
             txtInvDate.MaxValue = maxDate.AddMinutes(ConstantProvider.yvi(31));
@@ -733,7 +733,7 @@ namespace InventoryPlus.Views
                 }
                 if (item.ItemType != 2)
                 {
-                    if (StaticHolder555.acmq(CompanyResolver.zqu(SessionProvider.zok())) && itm.Mrp == 0)
+                    if (StaticHolder555.acmq(SessionState.Current.Settings) && itm.Mrp == 0)
                     {
                         this.grdEstimation.CurrentColumn = this.grdEstimation.Columns[ResourceTable.GetString(509)];
                     }
@@ -1101,7 +1101,7 @@ namespace InventoryPlus.Views
                 }
                 // When this company flag is set, the zero-stock prompt is skipped and the row is
                 // accepted as it stands.
-                if (!SingletonHolder115.aenq(CompanyResolver.zqu(SessionProvider.zok())))
+                if (!SingletonHolder115.aenq(SessionState.Current.Settings))
                 {
                     if (batch == null || sv.Stock <= 0)
                     {
@@ -1133,13 +1133,13 @@ namespace InventoryPlus.Views
 
             if (itemGroup.GroupType == 1)
             {
-                decimal stock = RepositoryServiceRouter.Instance.GetStockByQty(CompanyIdProvider.zpm(SessionProvider.zok()), item, "");
+                decimal stock = RepositoryServiceRouter.Instance.GetStockByQty(SessionState.Current.CompanyId, item, "");
                 item.StockQty = stock;
                 sv.Stock = stock;
                 sv.ItemGroupType = itemGroup.GroupType;
                 if (stock <= decimal.Zero)
                 {
-                    if (!SingletonHolder115.aenq(CompanyResolver.zqu(SessionProvider.zok())))
+                    if (!SingletonHolder115.aenq(SessionState.Current.Settings))
                     {
                         string message = string.Concat(new string[]
                         {
@@ -1162,7 +1162,7 @@ namespace InventoryPlus.Views
                 // This is the same company flag as above. Zero or negative stock is replaced with
                 // a fixed stock figure, so the quantity check in View_ValidateCell does not reject
                 // the row.
-                if (stock <= decimal.Zero && SingletonHolder115.aenq(CompanyResolver.zqu(SessionProvider.zok())))
+                if (stock <= decimal.Zero && SingletonHolder115.aenq(SessionState.Current.Settings))
                 {
                     sv.Stock = Convert.ToDecimal(ConstantProvider.DecodeInt(88));
                 }
@@ -1191,7 +1191,7 @@ namespace InventoryPlus.Views
             sv.pid = selectedItem.ItemId;
             sv.Description = string.Concat(selectedItem.ItemName, ResourceTable.GetString(7936), selectedItem.Description);
             sv.Qty = 1;
-            if (StaticHolder555.acmq(CompanyResolver.zqu(SessionProvider.zok())))
+            if (StaticHolder555.acmq(SessionState.Current.Settings))
             {
                 sv.Rate = selectedItem.WholesaleRate.GetValueOrDefault(decimal.Zero);
             }
@@ -1217,7 +1217,7 @@ namespace InventoryPlus.Views
         private Business.Data.Sales_Ledger SelectBatch(Business.Data.Items selectedItem, bool displayExpireDate)
         {
             selectedItem.DisplayExpireDate = displayExpireDate;
-            List<Business.Data.Sales_Ledger> stockLedgers = RepositoryServiceRouter.Instance.GetStockByBatch(CompanyIdProvider.zpm(SessionProvider.zok()), selectedItem, null, ResourceTable.GetString(7942), "", "", "");
+            List<Business.Data.Sales_Ledger> stockLedgers = RepositoryServiceRouter.Instance.GetStockByBatch(SessionState.Current.CompanyId, selectedItem, null, ResourceTable.GetString(7942), "", "", "");
             if (stockLedgers == null || stockLedgers.Count == 0)
             {
                 return null;

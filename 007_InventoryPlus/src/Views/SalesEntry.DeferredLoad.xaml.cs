@@ -71,10 +71,10 @@ namespace InventoryPlus.Views
             // The date label changes only when today differs from the session date and the login
             // date matches the session date. If either check fails, the label is left as it is.
             var currentDt = DateTime.Now.Date;
-            if (currentDt == bjw.aaeq(SessionProvider.zok()).Date)
+            if (currentDt == bjw.aaeq(SessionState.Current).Date)
                 return;
 
-            if (Utility.Instance.LoginDate.Date != bjw.aaeq(SessionProvider.zok()).Date)
+            if (Utility.Instance.LoginDate.Date != bjw.aaeq(SessionState.Current).Date)
                 return;
 
             // Hides the date label and sets its effect.

@@ -63,10 +63,6 @@ partial class SalesViewModel {
         public bool? advs(Business.Data.defaults p0) => SettingFlag(p0?.Voucher_Print);
         internal static bool? SettingFlag(string value) => string.IsNullOrEmpty(value) ? (bool?)null : value == "1" || value.Equals("Y", System.StringComparison.OrdinalIgnoreCase) || value.Equals(bool.TrueString, System.StringComparison.OrdinalIgnoreCase);
     }
-    internal ejeGroup eje { get; set; } = new ejeGroup();   // SalesViewModel.PrintAndReset.cs:52, SalesViewModel.PrintAndReset.cs:88
-    public partial class ejeGroup {
-        public string agcw(Business.Data.defaults p0) => p0?.PrinterName;
-    }
     internal ejfGroup ejf { get; set; } = new ejfGroup();   // SalesViewModel.PrintAndReset.cs:39, SalesViewModel.PrintAndReset.cs:39
     public partial class ejfGroup {
         public bool? agcy(Business.Data.defaults p0) => dfpGroup.SettingFlag(p0?.Voucher_Preview);
