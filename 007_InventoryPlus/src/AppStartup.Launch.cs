@@ -21,7 +21,7 @@ internal static partial class AppStartup
         }
         catch (Exception ex)
         {
-            ErrorLogger.Write(Log, ex, ResourceTable.GetString(237635));
+            Log.Error(ex, ResourceTable.GetString(237635));
         }
     }
 
@@ -39,7 +39,7 @@ internal static partial class AppStartup
             WindowDisplayer.Display(_splashScreen, true);
             await SetProgressAsync(ConstantProvider.DecodeDouble(7), ResourceTable.GetString(237709));
 
-            SelfInstanceHolder492.Invoke(WindowAccess.Invoke(), ShutdownMode.OnExplicitShutdown);
+            SelfInstanceHolder492.Invoke(Application.Current, ShutdownMode.OnExplicitShutdown);
             // Both tasks start before InitializeAsync runs, so its synchronous part overlaps them;
             // it is not awaited, so failures inside it after its first await are not observed
             // here.
@@ -60,7 +60,7 @@ internal static partial class AppStartup
             }
             catch (Exception ex)
             {
-                ErrorLogger.Write(Log, ex, ResourceTable.GetString(237804));
+                Log.Error(ex, ResourceTable.GetString(237804));
             }
 
             await SetProgressAsync(ConstantProvider.DecodeDouble(18), ResourceTable.GetString(237774));
@@ -74,7 +74,7 @@ internal static partial class AppStartup
         {
             // Any failure in the sequence above lands here. Data is loaded again and the splash
             // screen closed if it was created, so the user is not left on it.
-            ErrorLogger.Write(Log, ex, ResourceTable.GetString(245555));
+            Log.Error(ex, ResourceTable.GetString(245555));
             try
             {
                 await LoadDataAsync();
@@ -87,7 +87,7 @@ internal static partial class AppStartup
             {
             }
             MainWindow = new InventoryPlus.MainWindow();
-            MessageDisplayer2.Show(ResourceTable.GetString(245631), ResourceTable.GetString(245633), MessageBoxButton.OK, MessageBoxImage.Warning);
+            DXMessageBox.Show(ResourceTable.GetString(245631), ResourceTable.GetString(245633), MessageBoxButton.OK, MessageBoxImage.Warning);
         }
     }
 
@@ -105,7 +105,7 @@ internal static partial class AppStartup
         catch (Exception ex)
         {
             // The message names the page type, so a failing page can be identified from the log.
-            ErrorReporter.Report(Log, ex, ResourceTable.GetString(245651) + ControlNameResolver.GetName(context.page.GetType()));
+            Log.Error(ex, ResourceTable.GetString(245651) + (context.page.GetType()?.Name ?? ""));
         }
     }
 
@@ -114,7 +114,7 @@ internal static partial class AppStartup
         try
         {
             // The connection is skipped when the lookup yields an empty string.
-            if (StringChecker.IsEmpty(ControlFinder.Find(ClockService.Get(SessionProvider.Get()))))
+            if (string.IsNullOrEmpty(ControlFinder.Find(SessionState.Current)))
             {
                 return;
             }
@@ -125,17 +125,17 @@ internal static partial class AppStartup
                 try
                 {
                     ServiceConnectionManager.Instance.CreateRepositoryBinding();
-                    LogWriter.Write(Log, ResourceTable.GetString(239615));
+                    Log.Debug(ResourceTable.GetString(239615));
                 }
                 catch (Exception ex)
                 {
-                    ErrorReporter.Report(Log, ex, ResourceTable.GetString(239579));
+                    Log.Error(ex, ResourceTable.GetString(239579));
                 }
             });
         }
         catch (Exception ex)
         {
-            ErrorReporter.Report(Log, ex, ResourceTable.GetString(245749));
+            Log.Error(ex, ResourceTable.GetString(245749));
         }
     }
 
@@ -144,7 +144,7 @@ internal static partial class AppStartup
         try
         {
             // This type goes through a separate provider call before ReportRegistry.Register.
-            ReportRegistry.Register(ReportTypeProvider.Get(typeof(Business.Data.VRA_Print)));
+            ReportRegistry.Register(typeof(Business.Data.VRA_Print));
             ReportRegistry.Register(typeof(Business.Data.PrintSales_Bill));
             ReportRegistry.Register(typeof(Business.Data.BarcodeReportList));
             ReportRegistry.Register(typeof(Business.Data.Sales_Ledger));
@@ -164,7 +164,7 @@ internal static partial class AppStartup
         }
         catch (Exception ex)
         {
-            ErrorLogger.Write(Log, ex, ResourceTable.GetString(245148));
+            Log.Error(ex, ResourceTable.GetString(245148));
         }
     }
 }

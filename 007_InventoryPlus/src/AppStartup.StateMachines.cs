@@ -103,7 +103,7 @@ internal static partial class AppStartup {
                     // Any failure in theming, status updates or preloading is logged and
                     // swallowed, so the returned task still completes normally and startup goes on
                     // with whatever was already applied.
-                    ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244792));
+                    Log.Error(ex, ResourceTable.GetString(244792));
                 }
             } catch (Exception ex) {
                 // Only failures outside the inner handler reach this point, and they fault the
@@ -147,7 +147,7 @@ internal static partial class AppStartup {
                             // because navigation uses the registered instance.
                             SelfInstanceHolder506.Register(Pages, ResourceTable.GetString(244833), new InventoryPlus.Views.SalesEntry());
                         } catch (Exception ex) {
-                            ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244846));
+                            Log.Error(ex, ResourceTable.GetString(244846));
                         }
                     }
                     if (resumeAt <= 0) {
@@ -174,11 +174,11 @@ internal static partial class AppStartup {
                                     // Each step has its own try/catch, so one failing view or
                                     // progress update is logged and the remaining pages and
                                     // dialogs still get registered.
-                                    ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244905));
+                                    Log.Error(ex, ResourceTable.GetString(244905));
                                 }
                             }
                         } catch (Exception ex) {
-                            ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244969));
+                            Log.Error(ex, ResourceTable.GetString(244969));
                         }
                     }
                     if (resumeAt <= 1) {
@@ -198,7 +198,7 @@ internal static partial class AppStartup {
                             }
                             awaiter.GetResult();
                         } catch (Exception ex) {
-                            ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244542));
+                            Log.Error(ex, ResourceTable.GetString(244542));
                         }
                     }
                     // Purchase is registered only when this call has not already passed it
@@ -207,7 +207,7 @@ internal static partial class AppStartup {
                         try {
                             SelfInstanceHolder506.Register(Pages, ResourceTable.GetString(244510), new InventoryPlus.Views.Purchase());
                         } catch (Exception ex) {
-                            ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244581));
+                            Log.Error(ex, ResourceTable.GetString(244581));
                         }
                     }
                     if (resumeAt <= 2) {
@@ -227,14 +227,14 @@ internal static partial class AppStartup {
                             }
                             awaiter.GetResult();
                         } catch (Exception ex) {
-                            ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244642));
+                            Log.Error(ex, ResourceTable.GetString(244642));
                         }
                     }
                     if (resumeAt < 3) {
                         try {
                             SelfInstanceHolder506.Register(Pages, ResourceTable.GetString(244610), new InventoryPlus.Views.ItemsDetail());
                         } catch (Exception ex) {
-                            ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244622));
+                            Log.Error(ex, ResourceTable.GetString(244622));
                         }
                     }
                     try {
@@ -255,19 +255,19 @@ internal static partial class AppStartup {
                         }
                         awaiter.GetResult();
                     } catch (Exception ex) {
-                        ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244680));
+                        Log.Error(ex, ResourceTable.GetString(244680));
                     }
                     try {
                         // Dialogs go into Windows, not Pages, and are registered after every page
                         // has been handled. They are not awaited.
                         SelfInstanceHolder507.Register(Windows, ResourceTable.GetString(244264), new InventoryPlus.Views.Accounts.ManageCashCustomerDlg());
                     } catch (Exception ex) {
-                        ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244226));
+                        Log.Error(ex, ResourceTable.GetString(244226));
                     }
                     try {
                         SelfInstanceHolder507.Register(Windows, ResourceTable.GetString(244296), new InventoryPlus.Views.DxPreview());
                     } catch (Exception ex) {
-                        ErrorLogger.LogError(Log, ex, ResourceTable.GetString(244310));
+                        Log.Error(ex, ResourceTable.GetString(244310));
                     }
                 }
             } catch (Exception ex) {
@@ -300,7 +300,7 @@ internal static partial class AppStartup {
                     object syncRoot = SyncRoot;
                     bool lockTaken = false;
                     try {
-                        LockAcquirer.EnterLock(syncRoot, ref lockTaken);
+                        Monitor.Enter(syncRoot, ref lockTaken);
                         // The check and the set of Enabled happen under SyncRoot, so only the
                         // first caller starts polling. Later callers find Enabled true and finish
                         // without doing anything.
@@ -311,7 +311,7 @@ internal static partial class AppStartup {
                         }
                     } finally {
                         if (lockTaken) {
-                            LockExiter.ExitLock(syncRoot);
+                            Monitor.Exit(syncRoot);
                         }
                     }
                 }
@@ -343,7 +343,7 @@ internal static partial class AppStartup {
                     } catch (Exception ex) {
                         // Other failures are reported and not rethrown, so the task returned to
                         // the caller still completes successfully.
-                        ErrorReporter.Report(Log, ex, ResourceTable.GetString(244368));
+                        Log.Error(ex, ResourceTable.GetString(244368));
                     }
                 }
             } catch (Exception ex) {
@@ -379,7 +379,7 @@ internal static partial class AppStartup {
                     object syncRoot = SyncRoot;
                     bool lockTaken = false;
                     try {
-                        LockAcquirer.EnterLock(syncRoot, ref lockTaken);
+                        Monitor.Enter(syncRoot, ref lockTaken);
                         // IsActive and _cancellation are set together under the lock.
                         // CancellationCleanup reads and clears both of them under the same lock.
                         if (IsActive) {
@@ -394,7 +394,7 @@ internal static partial class AppStartup {
                         }
                     } finally {
                         if (lockTaken) {
-                            LockExiter.ExitLock(syncRoot);
+                            Monitor.Exit(syncRoot);
                         }
                     }
                 }
@@ -419,7 +419,7 @@ internal static partial class AppStartup {
                         awaiter.GetResult();
                     } catch (OperationCanceledException) {
                     } catch (Exception ex) {
-                        ErrorReporter.Report(Log, ex, ResourceTable.GetString(244477));
+                        Log.Error(ex, ResourceTable.GetString(244477));
                     }
                 }
             } catch (Exception ex) {
@@ -454,7 +454,7 @@ internal static partial class AppStartup {
                     object syncRoot = SyncRoot;
                     bool lockTaken = false;
                     try {
-                        LockAcquirer.EnterLock(syncRoot, ref lockTaken);
+                        Monitor.Enter(syncRoot, ref lockTaken);
                         // Both flags are cleared together, so after this call a new start through
                         // either BackgroundTaskRunner or CancellableTaskRunner is possible again.
                         if (IsActive || Enabled) {
@@ -470,7 +470,7 @@ internal static partial class AppStartup {
                         }
                     } finally {
                         if (lockTaken) {
-                            LockExiter.ExitLock(syncRoot);
+                            Monitor.Exit(syncRoot);
                         }
                     }
                     // With no source to cancel, for example when only Enabled was set, the method
@@ -501,7 +501,7 @@ internal static partial class AppStartup {
                             awaiter.GetResult();
                         } catch (ObjectDisposedException) {
                         } catch (Exception ex) {
-                            ErrorReporter.Report(Log, ex, ResourceTable.GetString(244440));
+                            Log.Error(ex, ResourceTable.GetString(244440));
                         }
                     } finally {
                         // The finally block also runs when the method returns early to suspend
@@ -514,7 +514,7 @@ internal static partial class AppStartup {
                             } catch (Exception ex) {
                                 // A failure while disposing is reported and not rethrown, so
                                 // shutdown still completes.
-                                ErrorReporter.Report(Log, ex, ResourceTable.GetString(243975));
+                                Log.Error(ex, ResourceTable.GetString(243975));
                             }
                         }
                     }

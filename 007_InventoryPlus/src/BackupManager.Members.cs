@@ -12,7 +12,7 @@ internal sealed partial class BackupManager
     private BackupInfo GetBackupInfo(Backup_details bkpDetails)
     {
         string company = SanitizeFileName(Path.GetFileNameWithoutExtension(
-            Convert.ToString(ClockService.GetDatabaseName(SessionProvider.GetCurrent())) ?? "InventoryPlus"));
+            Convert.ToString(SessionState.Current.DatabaseName) ?? "InventoryPlus"));
         DateTime from = GlobalProperty.Instance.FyearStart, to = GlobalProperty.Instance.FyearEnd;
         return new BackupInfo
         {

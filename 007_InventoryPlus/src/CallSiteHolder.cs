@@ -27,7 +27,7 @@ internal partial class CallSiteHolder
 
         // Only text that fails the check is encoded; text that already passes is returned
         // unchanged, so encoding is not applied twice.
-        if (StringChecker.IsValidString(data) == false)
+        if ((!string.IsNullOrWhiteSpace(data)) == false)
         {
             return TextCodec.Encode(data);
         }

@@ -241,7 +241,7 @@ namespace InventoryPlus
                 }
                 catch (Exception ex)
                 {
-                    LogWriter.Write(Log, ResourceTable.GetString(33448) + ExceptionDescriber.Describe(ex));
+                    Log.Debug(ResourceTable.GetString(33448) + (ex?.ToString() ?? ""));
                 }
             };
         }

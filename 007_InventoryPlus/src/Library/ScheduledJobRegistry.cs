@@ -21,7 +21,7 @@ namespace InventoryPlus.Library
             vm.ProcessScheduleJob();
             // Set only after ProcessScheduleJob returns, so a run that throws keeps the previous
             // time.
-            ReportScheduler.SystemParameterSaver.LastRunTime = new Nullable<DateTime>(CurrentDateProvider.Now());
+            ReportScheduler.SystemParameterSaver.LastRunTime = new Nullable<DateTime>(DateTime.Now);
 
         }
     }

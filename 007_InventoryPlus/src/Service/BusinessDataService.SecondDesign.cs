@@ -76,7 +76,7 @@ namespace InventoryPlus.Service
                         // Brokers are limited to the current session's company and to rows not
                         // marked deleted. Coupons and customers are loaded without a company
                         // filter.
-                        long companyId = CompanyIdProvider.GetCompanyId(SessionProvider.GetSession());
+                        long companyId = SessionState.Current.CompanyId;
                         brokers = await RepositoryServiceRouter.Instance.GetBrokerageAsync(string.Concat("WHERE Deleted=0 AND CompanyID=", companyId.ToString(), " ORDER BY BrokerName"));
                         logger.Debug($"LoadBrokersAsync - Brokers loaded successfully - Count = {brokers?.Count() ?? 0}");
                     }

@@ -19,7 +19,7 @@ namespace InventoryPlus.Service
 				try
 				{
 					owner.logger.Debug($"Async Task GetItemBundle()...");
-					long companyId = CompanyIdProvider.GetCompanyId(SessionProvider.GetSession());
+					long companyId = SessionState.Current.CompanyId;
 					// The company id is spliced between two fixed SQL fragments, so the query
 					// depends on both parts staying consistent around it.
 					itemBundle = await RepositoryServiceRouter.Instance.GetItem_BundleAsync(strSQL_Item_Bundle + companyId + strSQL_Item_Bundle_End);

@@ -116,7 +116,7 @@ namespace InventoryPlus.Service
                 if (forceReload)
                 {
                     var cachedMasterDataSet = _SqlMasterDataSet;
-                    long companyId = CompanyIdProvider.GetCompanyId(SessionProvider.GetCurrentSession());
+                    long companyId = SessionState.Current.CompanyId;
                     // The company id is appended to the caller label, so each fetch is logged
                     // against the company it was made for.
                     var paymentModes = await RepositoryServiceRouter.Instance.GetPaymentModeAsync(" @CachedData.GetMasterDataPayment_Informations" + companyId.ToString());

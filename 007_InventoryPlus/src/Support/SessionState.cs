@@ -87,10 +87,6 @@ internal static class SessionProvider
 {
     public static SessionState Instance => SessionState.Current;
     public static SessionState Current => SessionState.Current;
-    public static SessionState Get() => SessionState.Current;
-    public static SessionState GetCurrent() => SessionState.Current;
-    public static SessionState GetSession() => SessionState.Current;
-    public static SessionState GetCurrentSession() => SessionState.Current;
 }
 
 internal static class AppSession
@@ -121,35 +117,5 @@ internal static class GlobalVariables
 internal static class GlobalData
 {
     public static SessionState Instance => SessionState.Current;
-}
-
-/// <summary>What the session-reading proxies take from the session.</summary>
-internal static class ClockService
-{
-    public static SessionState Get(SessionState session) => session;
-    public static CompanySettings Resolve(SessionState session) => session.Company;
-    public static DateTime GetClock(SessionState session) => session.SystemDate;
-    public static DateTime GetCurrent(SessionState session) => session.SystemDate;
-    public static DateTime GetDate(SessionState session) => session.SystemDate;
-    public static string GetDatabaseName(SessionState session) => session.DatabaseName;
-}
-
-internal static class CompanyIdProvider
-{
-    public static long GetCompanyId(SessionState session) => session.CompanyId;
-    public static long Read(SessionState session) => session.CompanyId;
-}
-
-internal static class CompanyResolver
-{
-    public static CompanySettings Resolve(SessionState session) => session.Company;
-    public static CompanySettings GetCompany(SessionState session) => session.Company;
-    public static defaults GetDefaults(SessionState session) => session.Settings;
-}
-
-internal static class CurrentDateProvider
-{
-    public static DateTime Now() => DateTime.Now;
-    public static DateTime GetDate() => DateTime.Today;
 }
 

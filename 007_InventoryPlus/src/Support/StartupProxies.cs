@@ -13,36 +13,6 @@ using NLog;
 
 // The one-call helpers the start-up (AppStartup, MainWindow) goes through: each does the single thing its name says.
 
-internal static class ErrorLogger
-{
-    public static void Write(Logger log, Exception exception, string message) => log.Error(exception, message);
-    public static void LogError(Logger log, Exception exception, string message) => log.Error(exception, message);
-    public static void Log(Logger log, Exception exception, string message) => log.Error(exception, message);
-}
-
-internal static class ErrorReporter
-{
-    public static void Report(Logger log, Exception exception, string message) => log.Error(exception, message);
-}
-
-internal static class LogWriter
-{
-    public static void Write(Logger log, string message) => log.Debug(message);
-}
-
-internal static class ExceptionDescriber
-{
-    public static string Describe(Exception exception) => exception?.ToString() ?? "";
-}
-
-internal static class StringChecker
-{
-    public static bool IsEmpty(string value) => string.IsNullOrEmpty(value);
-    public static bool IsBlank(string value) => string.IsNullOrWhiteSpace(value);
-    public static bool Check(string value) => !string.IsNullOrEmpty(value);
-    public static bool IsValidString(string value) => !string.IsNullOrWhiteSpace(value);
-}
-
 /// <summary>Report types the report designer may bind to (the object data sources it offers).</summary>
 internal static class ReportRegistry
 {
@@ -58,16 +28,6 @@ internal static class ReportRegistry
                 registered.Add(type);
         }
     }
-}
-
-internal static class ReportTypeProvider
-{
-    public static Type Get(Type type) => type;
-}
-
-internal static class ControlNameResolver
-{
-    public static string GetName(Type type) => type?.Name ?? "";
 }
 
 /// <summary>Waits the given number of milliseconds (the start-up's pauses between steps).</summary>
@@ -96,28 +56,6 @@ internal static class ApplyTheme
         if (target != null && theme != null)
             ThemeManager.SetThemeName(target, theme.Name);
     }
-}
-
-internal static class MessageDisplayer2
-{
-    public static MessageBoxResult Show(string message, string caption, MessageBoxButton button, MessageBoxImage image) =>
-        DXMessageBox.Show(message, caption, button, image);
-}
-
-/// <summary>The application whose windows the start-up works on.</summary>
-internal static class WindowAccess
-{
-    public static Application Invoke() => Application.Current;
-}
-
-internal static class LockAcquirer
-{
-    public static void EnterLock(object syncRoot, ref bool lockTaken) => Monitor.Enter(syncRoot, ref lockTaken);
-}
-
-internal static class LockExiter
-{
-    public static void ExitLock(object syncRoot) => Monitor.Exit(syncRoot);
 }
 
 internal static class TaskStarter

@@ -19,8 +19,8 @@ namespace InventoryPlus.ViewModel
         private static async Task<dynamic> LoadDashboardDataAsync()
         {
             DateTime loginDate = InventoryPlus.Library.Utility.Instance.LoginDate;
-            long companyId = CompanyIdProvider.GetCompanyId(SessionProvider.GetSession());
-            DateNumberCalculator.Calculate(ClockService.GetClock(SessionProvider.GetSession()));
+            long companyId = SessionState.Current.CompanyId;
+            DateNumberCalculator.Calculate(SessionState.Current.SystemDate);
             string databaseValue = StaticHolder133.GetValue(InvPlusDbHelper.Instance);
             string databasePrefix = StaticHolder140.GetValue(InvPlusDbHelper.Instance);
             DateTime monthStart = new DateTime(loginDate.Year, loginDate.Month, 1);
@@ -30,7 +30,7 @@ namespace InventoryPlus.ViewModel
             DateTime previousStart = DateAdjuster2.Adjust(ref monthStart, -1);
             DateTime currentStart = new DateTime(loginDate.Year, loginDate.Month, 1);
             DateTime earlierStart = DateAdjuster2.Adjust(ref monthStart, -2);
-            DateTime today = CurrentDateProvider.GetDate();
+            DateTime today = DateTime.Today;
             DateTime rangeStart = DateAdjuster.Adjust(ref today, ConstantProvider.DecodeDouble(35));
 
             string firstQuery = string.Format(ResourceTable.GetString(188180), databasePrefix, companyId, databasePrefix, databasePrefix,
@@ -51,7 +51,7 @@ namespace InventoryPlus.ViewModel
                 ResourceTable.GetString(181686), StaticHolder141.FormatDate(loginDate),
                 ResourceTable.GetString(181744), databasePrefix,
                 ResourceTable.GetString(181330), databasePrefix,
-                ResourceTable.GetString(181686), StaticHolder141.FormatDate(CurrentDateProvider.GetDate()),
+                ResourceTable.GetString(181686), StaticHolder141.FormatDate(DateTime.Today),
                 ResourceTable.GetString(181684), databasePrefix,
                 ResourceTable.GetString(181686), StaticHolder141.FormatDate(rangeStart),
                 ResourceTable.GetString(181414), databasePrefix,
@@ -242,7 +242,7 @@ namespace InventoryPlus.ViewModel
                     string remark = x.Mobile ?? string.Empty;
                     // The side label depends on whether the head's key equals the session's key,
                     // giving one of two fixed texts.
-                    string side = CustomerKeyReader.GetKey(x) == StaticHolder146.GetKey(SessionProvider.GetSession())
+                    string side = CustomerKeyReader.GetKey(x) == StaticHolder146.GetKey(SessionState.Current)
                         ? ResourceTable.GetString(183014)
                         : ResourceTable.GetString(183011);
                     return new RowValues<string, decimal, string, string>(name, amount, remark, side);

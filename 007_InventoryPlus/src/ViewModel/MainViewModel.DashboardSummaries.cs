@@ -54,8 +54,8 @@ namespace InventoryPlus.ViewModel
 
                 // Company and period values are read from the session once, so every fragment of
                 // the combined query uses the same values.
-                long companyId = CompanyIdProvider.GetCompanyId(SessionProvider.GetSession());
-                int periodNumber = DateNumberCalculator.Calculate(ClockService.GetDate(SessionProvider.GetSession()));
+                long companyId = SessionState.Current.CompanyId;
+                int periodNumber = DateNumberCalculator.Calculate(SessionState.Current.SystemDate);
                 string prefix = StaticHolder133.GetPrefix(InvPlusDbHelper.Instance);
                 builder.dateString = StaticHolder140.GetDateString(InvPlusDbHelper.Instance);
 
@@ -159,12 +159,12 @@ namespace InventoryPlus.ViewModel
             }
             catch (OperationCanceledException)
             {
-                LogWriter.Write(logger, ResourceTable.GetString(184516));
+                logger.Debug(ResourceTable.GetString(184516));
                 throw;
             }
             catch (Exception ex)
             {
-                ErrorLogger.Log(logger, ex, ResourceTable.GetString(192297));
+                logger.Error(ex, ResourceTable.GetString(192297));
                 // Returns the defaults set at the top, not any partly loaded results.
                 return context.data;
             }

@@ -345,7 +345,7 @@ namespace InventoryPlus.ViewModel
             reportsColl.Add(ScreenKeyToken.SalesInvoices, LocalResources.ResourceManager.GetString(ScreenKeyToken.SalesInvoices));
             ReportsColl = reportsColl;
 
-            bool estimationEnabled = EstimationFeatureCheck.IsEnabled(CompanyResolver.Resolve(SessionProvider.GetCurrent()));
+            bool estimationEnabled = EstimationFeatureCheck.IsEnabled(SessionState.Current.Company);
             if (estimationEnabled)
                 membershipType = LicenseManager.GetMembershipType();
             // Sales invoices stay in the reports list only when estimation is enabled and the tier

@@ -61,7 +61,7 @@ namespace InventoryPlus.ViewModel
             set { deleteEnabled = value; RaisePropertyChanged(nameof(isDeleteBtnEnable)); }
         }
 
-        public defaults DefaultSettings => CompanyResolver.GetDefaults(SessionProvider.GetCurrent());
+        public defaults DefaultSettings => SessionState.Current.Settings;
         public company CompanySettings { get; set; }
         public List<dynamic> TranderColl { get; set; } = new List<dynamic>();
         public List<dynamic> PriceInformationsColl { get; set; } = new List<dynamic>();

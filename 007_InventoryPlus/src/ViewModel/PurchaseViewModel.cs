@@ -109,7 +109,7 @@ namespace InventoryPlus.ViewModel
         {
             get
             {
-                return CompanyResolver.GetDefaults(SessionProvider.GetCurrent());
+                return SessionState.Current.Settings;
             }
         }
         /// <summary>
@@ -142,7 +142,7 @@ namespace InventoryPlus.ViewModel
         {
             get
             {
-                return Holder109.GetItemGroups(SessionProvider.GetCurrent());
+                return Holder109.GetItemGroups(SessionState.Current);
             }
         }
 
@@ -474,7 +474,7 @@ namespace InventoryPlus.ViewModel
                 FileTemplateColl = RepositoryServiceRouter.Instance.GetFileTemplate(ResourceTable.GetString(95814) + 1).ToList();
             }
             // Company details are read for the session's current date context once at start.
-            companyInfo = CompanyInfoReader.Read(ClockService.Get(SessionProvider.GetCurrent()));
+            companyInfo = CompanyInfoReader.Read(SessionState.Current);
             // The trader list is loaded here, and is refreshed later through the AccountRefreshed
             // handler subscribed below.
             TranderColl = ServiceFactory.Accounting.GetTraders(false);
@@ -505,7 +505,7 @@ namespace InventoryPlus.ViewModel
             // Update_Material_MRP_ONSave here.
             updateMaterialMrpOnSave = true;
             // The default location for the current session is set before the screen is cleared.
-            selectedLocation = LocationResolver.GetDefaultLocation(SessionProvider.GetCurrent());
+            selectedLocation = LocationResolver.GetDefaultLocation(SessionState.Current);
             ClearScreen();
             // If no traders came back, the utility data is reloaded once and the list is fetched
             // again. If that also returns nothing, it stays empty.

@@ -244,8 +244,8 @@ namespace InventoryPlus.ViewModel
             {
                 bool showIdAsWatermark = PropertySettings.Instance.DisplayTextAsWaterMark;
                 // With the setting on, the watermark text is the bill's transaction id. Otherwise
-                // a fixed resource string is used, but only when StringChecker accepts the id
-                // text.
+                // a fixed resource string is used, but only when the id
+                // text is not empty.
                 if (showIdAsWatermark)
                 {
                     // FirstOrDefault returns null on an empty list, so billdetails must hold at
@@ -253,7 +253,7 @@ namespace InventoryPlus.ViewModel
                     Library.Utility.Instance.ApplyWatermark((PrintingSystemBase)sender, EnvironmentData.Instance.CurrentUser.spmr_id, Convert.ToString(billdetails.FirstOrDefault().TxnId));
                     return;
                 }
-                if (StringChecker.Check(Convert.ToString(billdetails.FirstOrDefault().TxnId)))
+                if (!string.IsNullOrEmpty(Convert.ToString(billdetails.FirstOrDefault().TxnId)))
                     Library.Utility.Instance.ApplyWatermark((PrintingSystemBase)sender, EnvironmentData.Instance.CurrentUser.spmr_id, ResourceTable.GetString(92363));
             }
 

@@ -19,10 +19,10 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool IsMatchingHead(Heads s)
             {
-                return CustomerKeyReader.GetKey(s) == CategoryCodeOne.GetCode(SessionProvider.GetSession())
-                    || CustomerKeyReader.GetKey(s) == TraderBranchResolver.GetCode(SessionProvider.GetSession())
-                    || CustomerKeyReader.GetKey(s) == CategoryCodeTwo.GetCode(SessionProvider.GetSession())
-                    || CustomerKeyReader.GetKey(s) == CentralTraderResolver.GetCode(SessionProvider.GetSession());
+                return CustomerKeyReader.GetKey(s) == CategoryCodeOne.GetCode(SessionState.Current)
+                    || CustomerKeyReader.GetKey(s) == TraderBranchResolver.GetCode(SessionState.Current)
+                    || CustomerKeyReader.GetKey(s) == CategoryCodeTwo.GetCode(SessionState.Current)
+                    || CustomerKeyReader.GetKey(s) == CentralTraderResolver.GetCode(SessionState.Current);
             }
 
             internal string GetHeadName(Heads s)

@@ -16,7 +16,7 @@ namespace InventoryPlus.ViewModel
         {
             InvoiceSummaryColl = [];
 
-            int periodNumber = DateNumberCalculator.GetNumber(ClockService.GetCurrent(SessionProvider.GetSession()));
+            int periodNumber = DateNumberCalculator.GetNumber(SessionState.Current.SystemDate);
             string periodText = periodNumber.ToString();
             string databaseName = StaticHolder133.GetDatabaseName(InvPlusDbHelper.Instance);
             StringBuilder sb = new();

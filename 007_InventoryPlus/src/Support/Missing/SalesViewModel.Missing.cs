@@ -113,9 +113,9 @@ partial class SalesViewModel {
     internal settingFuncGroup settingFunc { get; set; } = new settingFuncGroup();   // SalesViewModel.cs:216, SalesViewModel.cs:221
     // the open company's defaults (the session holds them), written back through the repository
     public partial class settingFuncGroup {
-        public Business.Data.defaults GetdefaultValues(string p0) => CompanyResolver.GetDefaults(SessionProvider.GetCurrent());
+        public Business.Data.defaults GetdefaultValues(string p0) => SessionState.Current.Settings;
         public void UpdateDefaultSettings(string p0, Business.Data.defaults p1) {
-            SessionProvider.GetCurrent().Settings = p1;
+            SessionState.Current.Settings = p1;
             RepositoryServiceRouter.Instance.SaveDefaults("", p1, "");
         }
     }

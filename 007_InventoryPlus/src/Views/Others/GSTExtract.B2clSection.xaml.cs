@@ -66,7 +66,7 @@ namespace InventoryPlus.Views.Others
                     // The company-derived prefix is resolved again for every row, and the two
                     // empty strings keep the row aligned with the column count.
                     return new object[] {
-                            DateStringFormatter.Format(CompanyResolver.GetCompany(SessionProvider.GetCurrent())) + item.SlNo,
+                            DateStringFormatter.Format(SessionState.Current.Company) + item.SlNo,
                             date.ToShortDateString(),
                             invoiceValue,
                             GetPlaceOfSupply(item.VatNo),

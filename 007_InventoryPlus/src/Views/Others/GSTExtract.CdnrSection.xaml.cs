@@ -101,7 +101,7 @@ namespace InventoryPlus.Views.Others
 
                     // The prefix is resolved for every row from the current session, so all rows
                     // of one export share the company at call time.
-                    string prefix = DateStringFormatter.Format(CompanyResolver.Resolve(SessionProvider.GetCurrent()));
+                    string prefix = DateStringFormatter.Format(SessionState.Current.Company);
                     row[4] = prefix + ReadMember(item, ResourceTable.GetString(18286));
                     row[5] = documentDate.ToString(ResourceTable.GetString(18274));
                     row[6] = ResourceTable.GetString(18294);

@@ -57,7 +57,7 @@ namespace InventoryPlus.Views.Others
             row[1] = item.PartyName;
             // The document number is prefixed with a string formatted from the current session's
             // company.
-            row[4] = DateStringFormatter.Format(CompanyResolver.GetCompany(SessionProvider.GetSession())) + item.DocNumber;
+            row[4] = DateStringFormatter.Format(SessionState.Current.Company) + item.DocNumber;
             // The date is written as text such as 05-Mar-24, not as a date value.
             row[7] = documentDate.ToString("dd-MMM-yy");
             row[8] = grossSalesValue;

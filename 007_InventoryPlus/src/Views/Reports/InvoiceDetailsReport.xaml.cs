@@ -107,7 +107,7 @@ namespace InventoryPlus.Views.Reports
             StaticHolder547.Attach(grdInvoiceSummary.View, new RoutedEventHandler(SaveGridLayouts));
             StaticHolder547.Attach(grdInvoiceReport.View, new RoutedEventHandler(SaveGridLayouts));
 
-            if (!LocationRules.IsLocationEnabled(CompanyResolver.Resolve(SessionProvider.GetSession())))
+            if (!LocationRules.IsLocationEnabled(SessionState.Current.Company))
             {
                 cmbLocations.Visibility = Visibility.Collapsed;
                 seperatorLocations.Visibility = Visibility.Collapsed;
@@ -119,7 +119,7 @@ namespace InventoryPlus.Views.Reports
                 Vm.selectedLocation = -1;
             }
 
-            if (StaticHolder434.IsEnabled(CompanyResolver.Resolve(SessionProvider.GetSession())))
+            if (StaticHolder434.IsEnabled(SessionState.Current.Company))
             {
                 grdInvoiceReport.Columns[ResourceTable.GetString(21052)].Visible = true;
             }
@@ -223,7 +223,7 @@ namespace InventoryPlus.Views.Reports
                 btnPrint.IsEnabled = false;
             }
 
-            if (StaticHolder434.IsEnabled(CompanyResolver.Resolve(SessionProvider.GetSession())))
+            if (StaticHolder434.IsEnabled(SessionState.Current.Company))
             {
                 grdInvoiceReport.Columns[ResourceTable.GetString(21111)].Visible = true;
             }
@@ -349,7 +349,7 @@ namespace InventoryPlus.Views.Reports
             {
                 filter,
                 ResourceTable.GetString(20749),
-                CompanyIdProvider.GetCompanyId(SessionProvider.GetSession()).ToString(),
+                SessionState.Current.CompanyId.ToString(),
                 ResourceTable.GetString(20766),
                 StaticHolder140.GetDateQualifier(InvPlusDbHelper.Instance),
                 ResourceTable.GetString(20852),
@@ -462,7 +462,7 @@ namespace InventoryPlus.Views.Reports
             companyDetails.FirstOrDefault().FromDate = (DateTime?)txtFromDate.EditValue;
             companyDetails.FirstOrDefault().ToDate = (DateTime?)txtToDate.EditValue;
 
-            if (LocationRules.IsLocationEnabled(CompanyResolver.Resolve(SessionProvider.GetSession())))
+            if (LocationRules.IsLocationEnabled(SessionState.Current.Company))
             {
                 companyDetails.FirstOrDefault().Tra_From_ID = Convert.ToInt64(cmbLocations.EditValue);
             }
@@ -564,7 +564,7 @@ namespace InventoryPlus.Views.Reports
                 ResourceTable.GetString(20617),
                 salesType,
                 ResourceTable.GetString(20635),
-                CompanyIdProvider.GetCompanyId(SessionProvider.GetSession()).ToString()
+                SessionState.Current.CompanyId.ToString()
             })).FirstOrDefault();
 
             if (selectedSalesHeader != null)
