@@ -41,10 +41,10 @@ namespace InventoryPlus.Service
                 {
                     return;
                 }
-                // Matching is by UnitTypeHelper.GetUnitTypeKey on both sides, not by reference, so
+                // Matching is by UnitTypeID on both sides, not by reference, so
                 // a fresh instance with the same key finds the cached entry. On a duplicate key,
                 // FirstOrDefault takes the first match and only that one is replaced or removed.
-                var existing = cache.UnitType.FirstOrDefault(u => UnitTypeHelper.GetUnitTypeKey(u) == UnitTypeHelper.GetUnitTypeKey(unitType));
+                var existing = cache.UnitType.FirstOrDefault(u => u.UnitTypeID == unitType.UnitTypeID);
                 if (existing != null)
                 {
                     int index = cache.UnitType.IndexOf(existing);
@@ -53,12 +53,12 @@ namespace InventoryPlus.Service
                     if (!unitType.IsDeleted)
                     {
                         cache.UnitType[index] = unitType;
-                        logger?.Debug(string.Format(ResourceTable.GetString(143685), UnitTypeNameProvider.GetName(unitType), UnitTypeHelper.GetUnitTypeKey(unitType)));
+                        logger?.Debug(string.Format(ResourceTable.GetString(143685), UnitTypeNameProvider.GetName(unitType), unitType.UnitTypeID));
                     }
                     else
                     {
                         cache.UnitType.RemoveAt(index);
-                        logger?.Debug(string.Format(ResourceTable.GetString(143795), UnitTypeNameProvider.GetName(unitType), UnitTypeHelper.GetUnitTypeKey(unitType)));
+                        logger?.Debug(string.Format(ResourceTable.GetString(143795), UnitTypeNameProvider.GetName(unitType), unitType.UnitTypeID));
                     }
                     cache.LastRefreshed = DateTime.Now;
                     return;
@@ -71,7 +71,7 @@ namespace InventoryPlus.Service
                 }
                 cache.UnitType.Add(unitType);
                 cache.LastRefreshed = DateTime.Now;
-                logger?.Debug(string.Format(ResourceTable.GetString(143847), UnitTypeNameProvider.GetName(unitType), UnitTypeHelper.GetUnitTypeKey(unitType)));
+                logger?.Debug(string.Format(ResourceTable.GetString(143847), UnitTypeNameProvider.GetName(unitType), unitType.UnitTypeID));
             }
             catch (Exception ex)
             {
@@ -79,7 +79,7 @@ namespace InventoryPlus.Service
                 // the exception is then rethrown to the caller.
                 logger?.Error(ex, string.Format(ResourceTable.GetString(143827),
                     unitType != null ? UnitTypeNameProvider.GetName(unitType) : null,
-                    unitType != null ? (long?)UnitTypeHelper.GetUnitTypeKey(unitType) : null));
+                    unitType != null ? (long?)unitType.UnitTypeID : null));
                 throw;
             }
         }
@@ -102,7 +102,7 @@ namespace InventoryPlus.Service
                 {
                     return;
                 }
-                var unitType = cache.UnitType.FirstOrDefault(u => UnitTypeHelper.GetUnitTypeKey(u) == unitTypeId);
+                var unitType = cache.UnitType.FirstOrDefault(u => u.UnitTypeID == unitTypeId);
                 if (unitType == null)
                     return;
                 cache.UnitType.Remove(unitType);
@@ -127,7 +127,7 @@ namespace InventoryPlus.Service
             {
                 // Lookups run on the calling thread and do not go through the dispatcher, so this
                 // reads the collection without moving to the UI thread.
-                var unitType = cache.UnitType?.FirstOrDefault(u => UnitTypeHelper.GetUnitTypeKey(u) == unitTypeId);
+                var unitType = cache.UnitType?.FirstOrDefault(u => u.UnitTypeID == unitTypeId);
                 // A missing id never yields null: callers get a new empty Unit_type, both for a
                 // miss and after an exception, so a miss can't be told apart from a failed lookup.
                 return unitType ?? new Unit_type();

@@ -13,7 +13,7 @@ namespace InventoryPlus.Service
         public bool IsItemBundleInCache(long bundleId) => cache.ItemBundleCollection?.Any(b => b.bundle_id == bundleId) ?? false;
         public bool IsSalesQuicklinkInCache(long itemId) => cache.QuickLinks?.Any(q => q.salesquicklink_itemsid == itemId) ?? false;
         public bool IsItemsGroupInCache(long groupId) => cache.ItemsGroups?.Any(g => g.group_id == groupId) ?? false;
-        public bool IsUnitTypeInCache(long unitTypeId) => cache.UnitType?.Any(u => UnitTypeHelper.GetUnitTypeKey(u) == unitTypeId) ?? false;
+        public bool IsUnitTypeInCache(long unitTypeId) => cache.UnitType?.Any(u => u.UnitTypeID == unitTypeId) ?? false;
 
         /// <summary>The quick-link search under the name the interface gives it.</summary>
         public Task<List<sales_quicklink>> SearchSalesQuicklinksAsync(string searchTerm, int maxResults = 100)

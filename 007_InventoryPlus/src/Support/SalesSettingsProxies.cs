@@ -20,49 +20,9 @@ internal static class ACC_ID
     public static Heads VALUE => ServiceFactory.Accounting.GetHeadById(Utility.Instance.CashHeadId) ?? new Heads();
 }
 
-internal static partial class AccessRightsReader
-{
-    public static string Read(CustomIdentity identity) => identity?.Name ?? "";
-}
-
 internal static partial class AppSettings
 {
     public static long SelectedOrganizationId => SessionState.Current.CompanyId;
-}
-
-internal static class ArrayLengthGetter
-{
-    public static int GetLength(string value) => value?.Length ?? 0;
-}
-
-internal static class BatchDate1
-{
-    public static DateTime? Read(Service_Schedule schedule) => schedule?.Start_Date;
-}
-
-internal static class BatchDate2
-{
-    public static DateTime? Read(Service_Schedule schedule) => schedule?.ScheduleDate;
-}
-
-internal static class BatchFlag1
-{
-    public static bool Read(Service_Schedule schedule) => schedule?.Is_Completed ?? false;
-}
-
-internal static class BatchInt1
-{
-    public static int Read(Service_Schedule schedule) => schedule?.Service_Status ?? 0;
-}
-
-internal static class BatchLong1
-{
-    public static long Read(Service_Schedule schedule) => schedule?.Service_Type ?? 0;
-}
-
-internal static class BatchText1
-{
-    public static string Read(Service_Schedule schedule) => schedule?.Remarks ?? "";
 }
 
 internal static class BranchComparer
@@ -106,11 +66,6 @@ internal static class ConstKeys
 internal static class CurrentAppSettings
 {
     public static Heads GetCompanyHead() => ServiceFactory.Accounting.GetHeadById(Utility.Instance.CashHeadId);
-}
-
-internal static class CustomerBalanceWriter
-{
-    public static void Write(Customer_Master customer, decimal balance) { customer.MarketProfendAmt = balance; }
 }
 
 internal static partial class Database

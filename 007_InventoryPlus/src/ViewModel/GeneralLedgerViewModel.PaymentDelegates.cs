@@ -16,7 +16,7 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool IsMatchingPayment(Invoice_BillWise_payment s)
             {
-                return global::StringEqualityChecker.AreEqual(global::StaticHolder176.GetPaymentType(s), global::ResourceTable.GetString(125104));
+                return string.Equals(global::StaticHolder176.GetPaymentType(s), global::ResourceTable.GetString(125104));
             }
 
             /// <summary>

@@ -242,7 +242,7 @@ namespace InventoryPlus.ViewModel
                     string remark = x.Mobile ?? string.Empty;
                     // The side label depends on whether the head's key equals the session's key,
                     // giving one of two fixed texts.
-                    string side = CustomerKeyReader.GetKey(x) == StaticHolder146.GetKey(SessionState.Current)
+                    string side = x.CustomerKey == StaticHolder146.GetKey(SessionState.Current)
                         ? ResourceTable.GetString(183014)
                         : ResourceTable.GetString(183011);
                     return new RowValues<string, decimal, string, string>(name, amount, remark, side);

@@ -170,7 +170,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesSelectedItemUnit(Unit_type s)
             {
-                return UnitTypeHelper.GetUnitTypeKey(s) == ItemPartReader.GetUnitTypeId(selectedItem);
+                return s.UnitTypeID == ItemPartReader.GetUnitTypeId(selectedItem);
             }
         }
 

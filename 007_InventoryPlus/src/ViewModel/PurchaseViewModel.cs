@@ -479,7 +479,7 @@ namespace InventoryPlus.ViewModel
             // handler subscribed below.
             TranderColl = ServiceFactory.Accounting.GetTraders(false);
 
-            if (StringEqualityChecker.AreEqual(InventoryPlus.Library.Utility.Instance.GetSystemParameterValue(ConstantProvider.DecodeInt(27)), ResourceTable.GetString(95927)))
+            if (string.Equals(InventoryPlus.Library.Utility.Instance.GetSystemParameterValue(ConstantProvider.DecodeInt(27)), ResourceTable.GetString(95927)))
             {
 
                 // This only ever sets the flag to true. A later call never clears it, and it

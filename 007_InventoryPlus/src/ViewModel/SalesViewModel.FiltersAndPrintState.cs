@@ -29,7 +29,7 @@ namespace InventoryPlus.ViewModel
         {
             internal bool MatchesItemUom(Item_uom s)
             {
-                return UomIdSelector.GetUomId(s) == ItemPartReader.GetUomId(Item.Item);
+                return (s?.UomId ?? 0) == ((long)(Item.Item?.UomId ?? 0));
             }
         }
 
@@ -39,7 +39,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesUnitType(Unit_type s)
             {
-                return UnitTypeHelper.GetUnitTypeKey(s) == UomIdSelector.GetUomId(Uom);
+                return s.UnitTypeID == (Uom?.UomId ?? 0);
             }
         }
 
@@ -51,7 +51,7 @@ namespace InventoryPlus.ViewModel
             {
                 // A ledger line matches when it is for the scheduled service item and the value
                 // read from its related object is 0.
-                return LedgerItemIdProvider.GetItemId(s) == (serviceItm?.Item_Id ?? 0)
+                return s.ItemID == (serviceItm?.Item_Id ?? 0)
                     && (s.ServiceScheduleRow?.Item_Id ?? 0) == 0;
             }
         }
@@ -62,13 +62,13 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesHead(Heads s)
             {
-                return s.ID == HeaderKeyReader.GetHeadId(Header);
+                return s.ID == Header.Head_id;
             }
 
             internal bool MatchesPrimaryUser(Users s)
             {
                 long userId = s.Id;
-                long? invoiceUserId = InvoiceSecondaryReader.GetValue(Header);
+                long? invoiceUserId = Header.BrokerageID;
                 // The nullable invoice user id is passed by ref to the reader, which turns it into
                 // a plain long for the comparison.
                 return userId == LedgerValueReader.GetValue(ref invoiceUserId);
@@ -77,7 +77,7 @@ namespace InventoryPlus.ViewModel
             internal bool MatchesSecondaryUser(Users s)
             {
                 long userId = s.Id;
-                long? invoiceUserId = InvoiceNumberReader.GetValue(Header);
+                long? invoiceUserId = Header.transaction_performed_by;
                 return userId == LedgerValueReader.GetValue(ref invoiceUserId);
             }
         }
@@ -102,7 +102,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesPaymentMode(Payment_mode s)
             {
-                return PaymentModeIdReader.GetModeId(s) == Payment.PaymentModeID;
+                return s.Payment_mode_id == Payment.PaymentModeID;
             }
         }
 
@@ -112,7 +112,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesLedgerUom(Item_uom s)
             {
-                return UomIdSelector.GetUomId(s) == Ledger.Unit_Id;
+                return (s?.UomId ?? 0) == Ledger.Unit_Id;
             }
         }
 
@@ -132,7 +132,7 @@ namespace InventoryPlus.ViewModel
 
             internal void ApplyLoyaltyToCustomer(Customer_Master s)
             {
-                CustomerLoyaltyWriter.SetLoyaltyBalance(s, loyalty_balance);
+                s.MarketProfendAmt = loyalty_balance;
             }
         }
 
@@ -152,7 +152,7 @@ namespace InventoryPlus.ViewModel
 
             internal void ApplyLoyaltyToCustomer(Customer_Master s)
             {
-                CustomerLoyaltyWriter.SetLoyaltyBalance(s, loyalty_balance);
+                s.MarketProfendAmt = loyalty_balance;
             }
         }
 
@@ -162,7 +162,7 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesPaymentLedger(Sales_payment s)
             {
-                return PaymentLedgerReader.GetLedgerId(s) == ledger;
+                return s.Pay_Mode_Id == ledger;
             }
 
             internal bool MatchesLedgerId(long s)
@@ -180,7 +180,7 @@ namespace InventoryPlus.ViewModel
                 // A head matches only when both its id and its customer key agree with the current
                 // environment. Heads with the same id under another customer are not matched.
                 return s.ID == NewData.ID
-                    && CustomerKeyReader.GetKey(s) == EnvironmentData.Instance.CustomerKey;
+                    && s.CustomerKey == EnvironmentData.Instance.CustomerKey;
             }
         }
 

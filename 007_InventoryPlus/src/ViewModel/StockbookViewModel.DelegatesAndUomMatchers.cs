@@ -19,10 +19,10 @@ namespace InventoryPlus.ViewModel
             /// </summary>
             internal bool IsMatchingHead(Heads s)
             {
-                return CustomerKeyReader.GetKey(s) == CategoryCodeOne.GetCode(SessionState.Current)
-                    || CustomerKeyReader.GetKey(s) == TraderBranchResolver.GetCode(SessionState.Current)
-                    || CustomerKeyReader.GetKey(s) == CategoryCodeTwo.GetCode(SessionState.Current)
-                    || CustomerKeyReader.GetKey(s) == CentralTraderResolver.GetCode(SessionState.Current);
+                return s.CustomerKey == CategoryCodeOne.GetCode(SessionState.Current)
+                    || s.CustomerKey == TraderBranchResolver.GetCode(SessionState.Current)
+                    || s.CustomerKey == CategoryCodeTwo.GetCode(SessionState.Current)
+                    || s.CustomerKey == CentralTraderResolver.GetCode(SessionState.Current);
             }
 
             internal string GetHeadName(Heads s)
@@ -85,7 +85,7 @@ namespace InventoryPlus.ViewModel
 
             internal long GetUnitTypeId(Unit_type u)
             {
-                return UnitTypeHelper.GetUnitTypeKey(u);
+                return u.UnitTypeID;
             }
 
             internal Unit_type PassUnitType(Unit_type u)
@@ -193,7 +193,7 @@ namespace InventoryPlus.ViewModel
                 // Looks up unit types through the service on every call; the selector is created
                 // once and reused across later calls.
                 IEnumerable<Unit_type> matches = ServiceFactory.Inventory.GetUnitType(false)
-                    .Where(uid => UnitTypeHelper.GetUnitTypeKey(uid) == s.Unit_Id);
+                    .Where(uid => uid.UnitTypeID == s.Unit_Id);
 
                 if (UnitTypeDescriptionSelector == null)
                     UnitTypeDescriptionSelector = uids => UnitTypeDescriptionProvider.GetDescription(uids);
@@ -378,7 +378,7 @@ namespace InventoryPlus.ViewModel
 
             internal long GetLedgerAmountId(Sales_Ledger s)
             {
-                return LedgerItemIdProvider.GetItemId(s);
+                return s.ItemID;
             }
 
             internal bool HasZeroLedgerAmount(Sales_Ledger s)
@@ -422,7 +422,7 @@ namespace InventoryPlus.ViewModel
                 try
                 {
                     if (progress != null)
-                        progress.Report(ItemNameFormatter.Format(ItmObj));
+                        progress.Report(ItmObj?.ItemName ?? "");
 
                     Items item = BranchSqlHelper.Instance.GetItem(ItemIdReader.GetItemId(ItmObj));
                     // An item whose group is not in the lookup is skipped entirely, so none of its
@@ -517,17 +517,17 @@ namespace InventoryPlus.ViewModel
             {
                 // Compares the stock row's unit id with the uom id, while the next matcher
                 // compares it with the uom code.
-                return UomIdSelector.GetUomId(s) == StockReportUnitReader.GetUnitId(itmStock);
+                return (s?.UomId ?? 0) == StockReportUnitReader.GetUnitId(itmStock);
             }
 
             internal bool MatchesAltUnitTypeByCode(Unit_type s)
             {
-                return UnitTypeHelper.GetUnitTypeKey(s) == UomCodeSelector.GetUomCode(altUnitMatch);
+                return s.UnitTypeID == UomCodeSelector.GetUomCode(altUnitMatch);
             }
 
             internal bool MatchesAltUnitTypeByName(Unit_type s)
             {
-                return UnitTypeHelper.GetUnitTypeKey(s) == UomCodeSelector.GetUomCode(altUnitMatch);
+                return s.UnitTypeID == UomCodeSelector.GetUomCode(altUnitMatch);
             }
 
             internal bool MatchesStockUomCode(Item_uom s)
@@ -537,12 +537,12 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesBaseUnitType(Unit_type s)
             {
-                return UnitTypeHelper.GetUnitTypeKey(s) == UomIdSelector.GetUomId(baseUnitMatch);
+                return s.UnitTypeID == (baseUnitMatch?.UomId ?? 0);
             }
 
             internal bool MatchesBaseUnitTypeAlt(Unit_type s)
             {
-                return UnitTypeHelper.GetUnitTypeKey(s) == UomIdSelector.GetUomId(baseUnitMatch);
+                return s.UnitTypeID == (baseUnitMatch?.UomId ?? 0);
             }
         }
 
@@ -552,12 +552,12 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesLedgerCodeUomA(Item_uom s)
             {
-                return UomIdSelector.GetUomId(s) == itmStock.Unit_Id;
+                return (s?.UomId ?? 0) == itmStock.Unit_Id;
             }
 
             internal bool MatchesLedgerCodeUomB(Item_uom s)
             {
-                return UomIdSelector.GetUomId(s) == itmStock.Unit_Id;
+                return (s?.UomId ?? 0) == itmStock.Unit_Id;
             }
 
             internal bool MatchesLedgerIdUomA(Item_uom s)
@@ -577,12 +577,12 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesUomCodeA(Unit_type s)
             {
-                return UnitTypeHelper.GetUnitTypeKey(s) == UomCodeSelector.GetUomCode(uom);
+                return s.UnitTypeID == UomCodeSelector.GetUomCode(uom);
             }
 
             internal bool MatchesUomCodeB(Unit_type s)
             {
-                return UnitTypeHelper.GetUnitTypeKey(s) == UomCodeSelector.GetUomCode(uom);
+                return s.UnitTypeID == UomCodeSelector.GetUomCode(uom);
             }
         }
 
@@ -592,12 +592,12 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesUomIdA(Unit_type s)
             {
-                return UnitTypeHelper.GetUnitTypeKey(s) == UomIdSelector.GetUomId(uom);
+                return s.UnitTypeID == (uom?.UomId ?? 0);
             }
 
             internal bool MatchesUomIdB(Unit_type s)
             {
-                return UnitTypeHelper.GetUnitTypeKey(s) == UomIdSelector.GetUomId(uom);
+                return s.UnitTypeID == (uom?.UomId ?? 0);
             }
         }
 
