@@ -63,10 +63,6 @@ partial class SalesViewModel {
         public bool? advs(Business.Data.defaults p0) => SettingFlag(p0?.Voucher_Print);
         internal static bool? SettingFlag(string value) => string.IsNullOrEmpty(value) ? (bool?)null : value == "1" || value.Equals("Y", System.StringComparison.OrdinalIgnoreCase) || value.Equals(bool.TrueString, System.StringComparison.OrdinalIgnoreCase);
     }
-    internal ejeGroup eje { get; set; } = new ejeGroup();   // SalesViewModel.PrintAndReset.cs:52, SalesViewModel.PrintAndReset.cs:88
-    public partial class ejeGroup {
-        public string agcw(Business.Data.defaults p0) => p0?.PrinterName;
-    }
     internal ejfGroup ejf { get; set; } = new ejfGroup();   // SalesViewModel.PrintAndReset.cs:39, SalesViewModel.PrintAndReset.cs:39
     public partial class ejfGroup {
         public bool? agcy(Business.Data.defaults p0) => dfpGroup.SettingFlag(p0?.Voucher_Preview);
@@ -117,9 +113,9 @@ partial class SalesViewModel {
     internal settingFuncGroup settingFunc { get; set; } = new settingFuncGroup();   // SalesViewModel.cs:216, SalesViewModel.cs:221
     // the open company's defaults (the session holds them), written back through the repository
     public partial class settingFuncGroup {
-        public Business.Data.defaults GetdefaultValues(string p0) => CompanyResolver.GetDefaults(SessionProvider.GetCurrent());
+        public Business.Data.defaults GetdefaultValues(string p0) => SessionState.Current.Settings;
         public void UpdateDefaultSettings(string p0, Business.Data.defaults p1) {
-            SessionProvider.GetCurrent().Settings = p1;
+            SessionState.Current.Settings = p1;
             RepositoryServiceRouter.Instance.SaveDefaults("", p1, "");
         }
     }
