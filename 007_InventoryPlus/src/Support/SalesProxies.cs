@@ -19,11 +19,6 @@ internal static class LedgerLong2
     public static long? Read(Sales_Ledger l) => l.Broker_id;
 }
 
-internal static class UnitTypeHelper
-{
-    public static long GetUnitTypeKey(Unit_type unitType) => unitType.UnitTypeID;
-}
-
 internal static class HeadActiveReader
 {
     public static bool? Read(Heads head) => head.IsActive;
