@@ -143,7 +143,7 @@ namespace DevExpress.XtraEditors.Frames {
 		public virtual void Assign(IFormatRule formatRule) {
 			ColumnFieldName = formatRule.ColumnFieldName;
 			if(formatRule.RuleBase != null) RuleBase = formatRule.RuleBase.CreateInstance();
-			RuleBase.Assign(formatRule.RuleBase);
+			if(RuleBase != null) RuleBase.Assign(formatRule.RuleBase);
 			Name = formatRule.Name;
 			RuleName = formatRule.RuleName;
 			RuleType = formatRule.RuleType;
