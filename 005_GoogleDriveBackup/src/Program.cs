@@ -119,9 +119,14 @@ namespace GoogleDriveBackup
 
                 request = service.Files.Create(fileMetadata, stream, "application/octet-stream");
                 request.Fields = "id";
-                // Upload returns a progress object rather than throwing, so on failure
-                // ResponseBody is null and the next line fails.
-                request.Upload();
+                // Upload returns a progress object rather than throwing, so its exception is
+                // raised here before ResponseBody is read.
+                var progress = request.Upload();
+                if (progress.Exception != null)
+                {
+                    notifyIcon.Visible = false;
+                    throw new InvalidOperationException("Upload failed: " + progress.Exception.Message, progress.Exception);
+                }
             }
             var uploadedFile = request.ResponseBody;
             Console.WriteLine(@"Upload completed with File ID: " + uploadedFile.Id);
