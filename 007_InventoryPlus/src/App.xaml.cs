@@ -183,13 +183,16 @@ namespace InventoryPlus
                 NotificationService notificationService = NotificationManager.Instance.NotificationService as NotificationService;
                 if (notificationService != null)
                 {
-                    notificationService.CustomNotificationPosition = NotificationPosition.TopRight;
-
-                    var template = Application.Current.TryFindResource("App.CustomToastTemplate") as DataTemplate;
-                    if (template != null)
+                    Application.Current.Dispatcher.Invoke(() =>
                     {
-                        notificationService.CustomNotificationTemplate = template;
-                    }
+                        notificationService.CustomNotificationPosition = NotificationPosition.TopRight;
+
+                        var template = Application.Current.TryFindResource("App.CustomToastTemplate") as DataTemplate;
+                        if (template != null)
+                        {
+                            notificationService.CustomNotificationTemplate = template;
+                        }
+                    });
                 }
 
                 var viewModel = DevExpress.Mvvm.POCO.ViewModelSource.Create(() => new InventoryPlus.Library.CustomToastViewModel()
@@ -217,7 +220,7 @@ namespace InventoryPlus
                 NotificationService usedNotificationService = NotificationManager.Instance.NotificationService as NotificationService;
                 if (usedNotificationService != null)
                 {
-                    usedNotificationService.CustomNotificationTemplate = null;
+                    Application.Current.Dispatcher.Invoke(() => usedNotificationService.CustomNotificationTemplate = null);
                 }
             }
             else
