@@ -129,9 +129,9 @@ internal static partial class AppStartup
         {
             string companyName = UserSettings.ReadSetting(InventoryPlus.Properties.Resources.LastSavedCompany, InventoryPlus.Properties.Resources.LastSavedCompanyGroup);
             DataBaseType dbType = BusinessFactory.Instance.GetDatabaseType(InventoryPlus.Properties.Settings.Default.CompanyName);
-            // Only PostgreSql is checked against a file path; when that file is gone, the recent
-            // list is saved again and false is returned.
-            if (dbType == DataBaseType.PostgreSql && !File.Exists(companyName))
+            // Only a local company file (SQLite) is checked against a file path; when that file is
+            // gone, the recent list is saved again and false is returned.
+            if (dbType == DataBaseType.SQLite && !File.Exists(companyName))
             {
                 vmMain.RecentCompanniesColl.ForEach(SaveRecentCompany);
                 return false;
