@@ -100,7 +100,7 @@ internal static partial class AppStartup
             // The page loads on the UI thread. InvokeAsync<Task> returns the Task from
             // NavigateAsync, and awaiting it waits for the whole load, so exceptions thrown after
             // its first await also reach the handler below.
-            await Application.Current.Dispatcher.InvokeAsync<Task>(context.NavigateAsync);
+            await await Application.Current.Dispatcher.InvokeAsync<Task>(context.NavigateAsync);
         }
         catch (Exception ex)
         {
