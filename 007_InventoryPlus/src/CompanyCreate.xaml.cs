@@ -165,7 +165,7 @@ namespace InventoryPlus
             }
 
             string full_path = txtFullPath.Text;
-            if (System.IO.File.Exists(full_path))
+            if (System.IO.Directory.Exists(full_path))
             {
                 MessageBox.Show("Database name already exists, please choose different file name/year", AppVariables.toStr, MessageBoxButton.OK, MessageBoxImage.Information);
                 return false;
