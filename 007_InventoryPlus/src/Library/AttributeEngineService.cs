@@ -218,6 +218,7 @@ namespace InventoryPlus.Library
 
             // Refreshing an existing group replaces its attributes and restarts its one-hour
             // lifetime.
+            lock (_attributeCache)
             if (_attributeCache.ContainsKey(cacheKey))
             {
                 _attributeCache[cacheKey].Update(attributes);
@@ -241,6 +242,7 @@ namespace InventoryPlus.Library
         {
             var cacheKey = $"IG_{itemGroupId}";
             // Removing a group that is not cached does nothing.
+            lock (_attributeCache)
             _attributeCache.Remove(cacheKey);
         }
 
@@ -253,6 +255,7 @@ namespace InventoryPlus.Library
         {
             var cacheKey = $"IG_{itemGroupId}";
 
+            lock (_attributeCache)
             if (_attributeCache.ContainsKey(cacheKey))
             {
                 var cachedItem = _attributeCache[cacheKey];
@@ -287,6 +290,15 @@ namespace InventoryPlus.Library
             try
             {
                 // Check for balanced braces
+                int depth = 0;
+                foreach (var c in template)
+                {
+                    if (c == '{') depth++;
+                    else if (c == '}' && --depth < 0) return false;
+                }
+                if (depth != 0)
+                    return false;
+
                 var regex = new Regex(@"\{([^}]+)\}");
                 var matches = regex.Matches(template);
 
