@@ -78,7 +78,7 @@ namespace InventoryPlus.Library
                 }
                 else
                 {
-                    interimDay = arrWeek.Select(s => s).DefaultIfEmpty(0).First() + 1;
+                    interimDay = arrWeek.Select(s => s).DefaultIfEmpty(0).Min() + 7;
                 }
                 interimDay = interimDay - currDay;
                 if (interimDay < 0)
