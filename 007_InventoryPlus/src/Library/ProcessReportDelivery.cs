@@ -64,9 +64,9 @@ namespace InventoryPlus.Library
         {
             try
             {
-                 // The returned Task is not awaited, so a fault raised after its first await is
-                 // never caught here and the history is still updated as if the run finished.
-                 ProcessReports(schedule);
+                 // The returned Task is waited on, so a fault stored in it is rethrown and caught
+                 // here before the history is updated.
+                 ProcessReports(schedule).GetAwaiter().GetResult();
             }
             catch (Exception ex)
             {
@@ -90,8 +90,8 @@ namespace InventoryPlus.Library
             string Report_Name = schedule.ReportName;
             string Report_DireSymbol = System.IO.Path.GetTempPath();
             string Output_Format = schedule.OutputFormat;
-            // fileName stays empty on the module-layout path, so the email attachment and the
-            // file-share path get no generated name.
+            // fileName is set in each branch below, giving the email attachment and the
+            // file-share path a generated name.
             string fileName = "";
 
             XtraReport reportObj = null;
@@ -102,6 +102,7 @@ namespace InventoryPlus.Library
                 string RepName = Report_Name.Replace("PosReportNew", "");
                 string pathFile = System.IO.Path.Combine(Business.Helper.ApplicationSettings.ModulesPath, "Pos", String.Format(@"PosQueryReport\{0}.repx", RepName));
                 reportObj = DataAccess.IO.SerializeAndDeserializer.GetDeserializeObject(pathFile);
+                fileName = $"{Report_Name}_{ApplicationSettings.UserName}_" + DateTime.Now.ToString("yyyy_MM_dd_HH_mm");
               
                 System.Reflection.PropertyInfo[] properties = typeof(company_Info).GetProperties();
                 foreach (System.Reflection.PropertyInfo p in properties)
@@ -153,6 +154,7 @@ namespace InventoryPlus.Library
             {
                 NotificationHelper.Instance.CreateNotification("Reports Scheduler", $"{ex1.Message}", DataAccess.NotificationProvider.NotificationDefaultType.DEFAULT, 30000);
                 Business.Helper.ApplicationSettings.ReportsSchedulerLastError = "Execute schedule entries" + ex1.Message;
+                throw;
   
             }
         }
