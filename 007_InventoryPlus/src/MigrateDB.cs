@@ -61,6 +61,7 @@ namespace InventoryPlus
             if (CurrentVersion.Major < InstalledVersion.Major || CurrentVersion.Minor < InstalledVersion.Minor || CurrentVersion.Build < InstalledVersion.Build)
             {
                 var dlg = Utility.Instance.getBusyDialog("Upgrade in Progress");
+                bool migrationFailed = false;
                 // Migration starts only once the dialog is loaded, so the busy dialog is on screen
                 // first. ShowDialog below blocks until RunWorkerCompleted closes it.
                 dlg.Loaded += (sender, e) =>
@@ -77,8 +78,10 @@ namespace InventoryPlus
                         {
                             DBMigrate(InstalledVersion, CurrentVersion);
                         }
-                        catch
+                        catch (Exception ex)
                         {
+                            _logger.Error(ex.ToString());
+                            migrationFailed = true;
                         }
                     };
                     worker.RunWorkerCompleted += (s, workerArgs) =>
@@ -89,9 +92,12 @@ namespace InventoryPlus
                     worker.RunWorkerAsync();
                 };
                 dlg.ShowDialog();
-                // After an upgrade the database is treated as the newest listed version, so the
+                // After a successful upgrade the database is treated as the newest listed version, so the
                 // warning below is not shown.
-                CurrentVersion = VersionHistory.Last();
+                if (!migrationFailed)
+                {
+                    CurrentVersion = VersionHistory.Last();
+                }
             }
             // The database is still older than the newest listed schema. Answering No, which is
             // the default button, shuts the application down.
