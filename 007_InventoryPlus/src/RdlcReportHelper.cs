@@ -10,12 +10,12 @@ namespace InventoryPlus
         {
             var xdoc = XDocument.Load(reportStream);
 
-            foreach (var element in xdoc.DescendantNodes().OfType<XElement>().Where(element => element.Name.LocalName.Contains("Textbox") || element.Name.LocalName.Contains("Textrun")))
+            foreach (var element in xdoc.DescendantNodes().OfType<XElement>().Where(element => element.Name.LocalName.Contains("Textbox") || element.Name.LocalName.Contains("TextRun")))
             {
-                foreach (var attribute in element.Attributes().Where(attribute => attribute.Name.LocalName.Equals("Value")))
+                foreach (var valueElement in element.Elements().Where(child => child.Name.LocalName.Equals("Value")))
                 {
-                    var value = Parameters.ResourceManager.GetString(attribute.Value);
-                    element.SetValue(string.IsNullOrEmpty(value) ? element.Value : value);
+                    var value = Parameters.ResourceManager.GetString(valueElement.Value);
+                    valueElement.SetValue(string.IsNullOrEmpty(value) ? valueElement.Value : value);
                 }
             }
 
