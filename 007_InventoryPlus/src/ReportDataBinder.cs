@@ -60,8 +60,7 @@ internal partial class ReportDataBinder
         switch (reportType)
         {
             // For the till receipt, items first holds the result of Holder345.ainq(). If any step
-            // of the sale lookup throws, the exception is swallowed and the report is still bound
-            // to that initial list instead of the bill details.
+            // of the sale lookup throws, the error is shown and the report is not bound.
             case 11:
             case 1:
                 List<PrintSales_Bill> items = Holder345.ainq();
@@ -75,7 +74,7 @@ internal partial class ReportDataBinder
                     await salesviewModel.InitializeSalesAsync();
                     salesviewModel.SalesType = "POS";
                     // If getSalesItem returns null, the next access to Sales_no throws. The catch
-                    // then falls back to the initial items list.
+                    // then shows the error and nothing is bound.
                     Sales_header inv = viewModel.getSalesItem();
                     viewModel = null;
 
@@ -85,7 +84,8 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
+                    return;
                 }
 
                 reportObj.DataSource = items;
@@ -155,8 +155,8 @@ internal partial class ReportDataBinder
         // GetCompanyData() and a second source named for that report's data. It then points each
         // data container in the report at one of these sources, chosen by the name of the
         // ObjectDataSource it already has. Finally it refreshes the report. Containers whose
-        // source has any other name keep it. Any exception is swallowed, so a failing report is
-        // left partly bound.
+        // source has any other name keep it. For report id 23 an exception is shown to the user;
+        // elsewhere it is swallowed, so a failing report is left partly bound.
         switch (reportId)
         {
 
@@ -202,7 +202,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
 
