@@ -241,11 +241,11 @@ internal class ReportSyncService
                     {
                         var syncOjb = Newtonsoft.Json.JsonConvert.DeserializeObject<SyncObject>(content);
 
-                        // Remove the copy file after we successfully read it.
-                        File.Delete(dest);
-
                         //-- pass to business class for processing --
                         InventoryPlus.ViewModel.ViewModelFactory.GetSchedulingViewModel().ProcessOnlineReport(syncOjb);
+
+                        // Remove the copy file after we successfully read it.
+                        File.Delete(dest);
                     }
                     else
                     {
@@ -264,8 +264,7 @@ internal class ReportSyncService
 
                     try
                     {
-                        // Best effort only; if the copy was already deleted before processing
-                        // failed, the move throws and is ignored.
+                        // Best effort only; if the move throws, the error is ignored.
                         File.Move(dest, dest + ".failed");
                     }
                     catch { }
@@ -355,7 +354,14 @@ internal class ReportSyncService
                         {
                             logger.Debug($"Proc {exeFullPath} exit.");
                             //-- in case that application is already running, we do nothing and silently exit the timer this round
-                            Task.Delay(2500).ContinueWith(t => this.StartIfNotRunning(exeFullPath));
+                            Task.Delay(2500).ContinueWith(t =>
+                            {
+                                if (PropertySettings.Instance.EnableOnlineReport &&
+                                    !File.Exists(Path.Combine(Path.GetDirectoryName(exeFullPath), "STOP")))
+                                {
+                                    this.StartIfNotRunning(exeFullPath);
+                                }
+                            });
                         }
                         catch (Exception exception)
                         {
