@@ -81,7 +81,7 @@ namespace InventoryPlus.Service
 
                     // Lookup is a linear scan by CouponId. If ids were duplicated, only the first
                     // match is replaced.
-                    var existingCoupon = cache.DiscountCoupons.FirstOrDefault(c => c.CouponId == coupon.CouponId);
+                    var existingCoupon = cache.DiscountCoupons.FirstOrDefault(c => c.CouponId == coupon?.CouponId);
 
                     if (existingCoupon != null)
                     {
