@@ -175,7 +175,8 @@ namespace InventoryPlus.Service
             logger.Info("LoadBrokersAsync - Querying the Inv+ Database");
             try
             {
-                var brokers = await RepositoryServiceRouter.Instance.GetBrokerageAsync("WHERE Deleted=0 ORDER BY BrokerName").ConfigureAwait(false);
+                long companyId = SessionState.Current.CompanyId;
+                var brokers = await RepositoryServiceRouter.Instance.GetBrokerageAsync(string.Concat("WHERE Deleted=0 AND CompanyID=", companyId.ToString(), " ORDER BY BrokerName")).ConfigureAwait(false);
 
                 // As in the full load, the lock is entered only after the await completes, so it
                 // is never held across a thread switch.
@@ -277,8 +278,8 @@ namespace InventoryPlus.Service
         /// </summary>
         public async Task<List<Brokerage>> GetBrokerageAsync(bool forceReload = false)
         {
-            // A forced reload refreshes only brokers, and it uses a query without the company
-            // filter that the full load applies.
+            // A forced reload refreshes only brokers, and it uses the same company filter that
+            // the full load applies.
             if (forceReload)
                 await LoadBrokersAsync();
 
