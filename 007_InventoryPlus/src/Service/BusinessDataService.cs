@@ -338,9 +338,9 @@ namespace InventoryPlus.Service
                 return cache.BrokerColl;
             }
 
-            // Without forceReload the lookup dictionary is kept as it was, even though the list
-            // itself is reloaded.
-            await LoadBrokersAsync(forceReload);
+            // The lookup dictionary is dropped whenever the list itself is reloaded.
+            InvalidateBrokersByIdCache();
+            await LoadBrokersAsync(true);
             // After a load that found no rows or failed earlier, this can still return null or the
             // previous list.
             return cache.BrokerColl;
@@ -434,9 +434,9 @@ namespace InventoryPlus.Service
         public async Task<BusinessDataSet> GetBusinessMasterDataSetAsync(bool forceReload = false)
         {
             // Without forceReload all three lists are still fetched again, because
-            // LoadAllBusinessDataAsync always passes true to each loader. The flag only decides
-            // whether this call waits when another load is already in progress.
-            await LoadAllBusinessDataAsync(forceReload);
+            // LoadAllBusinessDataAsync always passes true to each loader. This call always waits
+            // when another load is already in progress, so the dataset is built from a finished load.
+            await LoadAllBusinessDataAsync(true);
             return cache.ToBusinessMasterDataSet();
         }
        
