@@ -55,7 +55,8 @@ namespace InventoryPlus.Service
                 // collection is a copy of the cached list, so adding to or removing from one does
                 // not change the other.
                 return cache.GetOrCreate(nameof(GetItemsGroupsCollectionAsync) + "Collections",
-                    () => new ObservableCollection<Item_groups>(cache.Get<List<Item_groups>>(nameof(GetItemsGroupsAsync)))
+                    () => new ObservableCollection<Item_groups>(cache.GetOrCreate(nameof(GetItemsGroupsAsync), () =>
+                        itemService.GetItemGroups(), GetCacheTimeStamp()))
                     , GetCacheTimeStamp());
             }, nameof(GetItemsGroupsCollectionAsync));
         }
@@ -81,7 +82,8 @@ namespace InventoryPlus.Service
                 // This key has the same suffix. The source list is read from the entry that
                 // GetUnitTypeAsync stores under its own method name.
                 return cache.GetOrCreate(nameof(GetUnitTypeCollectionAsync) + "Collections",
-                    () => new ObservableCollection<Unit_type>(cache.Get<List<Unit_type>>(nameof(GetUnitTypeAsync))), GetCacheTimeStamp());
+                    () => new ObservableCollection<Unit_type>(cache.GetOrCreate(nameof(GetUnitTypeAsync), () =>
+                        itemService.GetUnitType(), GetCacheTimeStamp())), GetCacheTimeStamp());
             }, nameof(GetUnitTypeCollectionAsync));
         }
 
