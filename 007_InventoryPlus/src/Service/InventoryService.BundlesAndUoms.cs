@@ -50,9 +50,9 @@ namespace InventoryPlus.Service
                 catch (Exception ex)
                 {
                     logger.Error(ex, ResourceTable.GetString(149452));
-                    // Caching an empty set before rethrowing means later calls without forceReload
-                    // skip the load and return no units; only a forced reload retries.
-                    cache.UomItems = Enumerable.Empty<Item_uom>();
+                    // Clearing the cache before rethrowing means the next call retries the load,
+                    // with or without forceReload.
+                    cache.UomItems = null;
                     throw;
                 }
             }
