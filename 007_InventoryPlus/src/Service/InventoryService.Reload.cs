@@ -179,8 +179,8 @@ namespace InventoryPlus.Service
                 // Ensure collections are initialized even if some queries failed
                 if (items == null)
                 {
-                    // Every list is non-null from here on, so a failed query replaces the cached
-                    // list with an empty one rather than keeping the previous contents.
+                    // Every list is non-null from here on; a failed items query keeps the previously
+                    // cached items, while other failed queries replace their cached list with an empty one.
                     items = new List<Items>();
                     logger.Info("No items loaded, using an empty list");
                 }
@@ -206,7 +206,10 @@ namespace InventoryPlus.Service
                 }
 
                 // Update items
-                await SaveItemsAsync(items, cancellationToken);
+                if (itemsException == null)
+                {
+                    await SaveItemsAsync(items, cancellationToken);
+                }
 
                 // Update cache
                 cache.ItemBundleCollection = itemBundle.ToList();
