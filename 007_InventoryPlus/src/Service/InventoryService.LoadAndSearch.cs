@@ -51,9 +51,9 @@ namespace InventoryPlus.Service
             catch (Exception ex)
             {
                 logger.Error(ex, "Unexpected error while loading quicklinks");
-                // After a failure the cache is set to an empty list before rethrowing. This means
-                // later calls without forceReload skip the database and see no quicklinks.
-                cache.QuickLinks = new List<sales_quicklink>();
+                // After a failure the cache is cleared before rethrowing. This means
+                // later calls without forceReload try the database again.
+                cache.QuickLinks = null;
                 throw;
             }
         }
@@ -92,9 +92,9 @@ namespace InventoryPlus.Service
             catch (Exception ex)
             {
                 logger.Error(ex, "Unexpected error while loading unit types");
-                // After a failure the cache is set to an empty list before rethrowing, so later
-                // calls without forceReload treat unit types as loaded and empty.
-                cache.UnitType = new List<Unit_type>();
+                // After a failure the cache is cleared before rethrowing, so later
+                // calls without forceReload try the database again.
+                cache.UnitType = null;
                 throw;
             }
         }
