@@ -87,7 +87,7 @@ namespace InventoryPlus.Service
                     // happens before the lock is taken.
                     lock (syncRoot)
                     {
-                        cache.CachedAt = DateTime.UtcNow;
+                        cache.CachedAt = DateTime.Now;
                         if (Config.LogCacheOperations)
                             logger.Info(":@CachedData.GetPriceListAsync Operation");
                     }
@@ -124,7 +124,7 @@ namespace InventoryPlus.Service
 
                     lock (syncRoot)
                     {
-                        cache.CachedAt = DateTime.UtcNow;
+                        cache.CachedAt = DateTime.Now;
                         if (Config.LogCacheOperations)
                             logger.Info("@CachedData.GetMasterDataPayment_Informations Operation :");
                     }
