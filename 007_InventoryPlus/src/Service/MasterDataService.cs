@@ -64,10 +64,10 @@ namespace InventoryPlus.Service
             // and the cache is cleared on the calling thread.
             if (System.Windows.Application.Current != null && !System.Windows.Application.Current.Dispatcher.CheckAccess())
             {
-                // Invoke blocks until the UI thread has cleared the cache, so the cache is already
-                // empty when this call returns. The re-entered call passes CheckAccess and takes
-                // the lock below.
-                System.Windows.Application.Current.Dispatcher.Invoke(() => ClearCache());
+                // BeginInvoke queues the clear on the UI thread and returns at once, so the cache
+                // may still hold data briefly after this call returns. The re-entered call passes
+                // CheckAccess and takes the lock below.
+                System.Windows.Application.Current.Dispatcher.BeginInvoke(new Action(() => ClearCache()));
                 return;
             }
 
