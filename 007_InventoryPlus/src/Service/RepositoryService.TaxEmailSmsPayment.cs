@@ -52,18 +52,18 @@ namespace InventoryPlus.Service
                             case (int)DbOprType.INSERT:
                                 selectedTaxInformations.CreateDate = DateTimeUtil.GetSystemDate();
                                 // With multiple branches off, the BranchID is the active master
-                                // branch's ID plus one. With no such row, DefaultIfEmpty(0) gives
-                                // 0 + 1 = 1. With a row holding NULL, NULL + 1 stays null and ??
-                                // turns it into 1. With master branch 5, the value is 6.
+                                // branch's ID. With no such row, DefaultIfEmpty(1) gives 1. With a
+                                // row holding NULL, ?? turns it into 1. With master branch 5, the
+                                // value is 5.
                                 if (InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)
                                     selectedTaxInformations.BranchID = Utility.Instance.GetSelectedBranchId();
                                 else
                                     selectedTaxInformations.BranchID = (dbConnection.Query<long?>(
                                         "SELECT BranchID FROM Branches WHERE IsMasterBranch=1 AND IsActive=1", null, transaction)
-                                        .Select(s => s).DefaultIfEmpty(0).FirstOrDefault() + 1) ?? 1;
-                                // The returned key is not assigned here, so the TaxId queued for
-                                // sync afterwards is whatever the object already held.
-                                dbConnection.Insert<long, Tax_Informations>(selectedTaxInformations, transaction);
+                                        .Select(s => s).DefaultIfEmpty(1).FirstOrDefault()) ?? 1;
+                                // The returned key is stored on the object so the TaxId queued for
+                                // sync afterwards is the new row's ID.
+                                selectedTaxInformations.TaxId = dbConnection.Insert<long, Tax_Informations>(selectedTaxInformations, transaction);
                                 break;
                             case (int)DbOprType.UPDATE:
                                 //Edit/update
