@@ -30,7 +30,7 @@ namespace InventoryPlus.Service
                         {
                             if (!InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)
                             {
-                                var maxId = transactionScope.Connection.Query<long?>("SELECT [Discount_Coupon_ID] FROM Discount_Coupon" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).FirstOrDefault();
+                                var maxId = transactionScope.Connection.Query<long?>("SELECT [Discount_Coupon_ID] FROM Discount_Coupon" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).Max();
                                 selectedCoupon.Discount_Coupon_ID = maxId == null ? 1 : Convert.ToInt64(maxId) + 1;
                             }
                             selectedCoupon.Discount_Coupon_ID = transactionScope.Connection.Insert<long, Discount_Coupon>(selectedCoupon);
@@ -68,11 +68,11 @@ namespace InventoryPlus.Service
         #endregion
 
         #region Item_groups
-        public Task<IEnumerable<Item_groups>> GetItem_groupsAsync(string selectQuery)
+        public async Task<IEnumerable<Item_groups>> GetItem_groupsAsync(string selectQuery)
         {
             using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
             {
-                return connection.QueryAsync<Item_groups>(selectQuery);
+                return await connection.QueryAsync<Item_groups>(selectQuery);
             }
         }
 
@@ -93,7 +93,7 @@ namespace InventoryPlus.Service
                             if (!InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)
                             {
                                 var maxId = transactionScope.Connection.Query<long?>
-                                    ("SELECT [Item_groups_ID] FROM Item_groups" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).FirstOrDefault();
+                                    ("SELECT [Item_groups_ID] FROM Item_groups" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).Max();
                                 selectedItemGroups.Item_groups_ID = maxId == null ? 1 : Convert.ToInt64(maxId) + 1;
                             }
                             selectedItemGroups.Item_groups_ID = transactionScope.Connection.Insert<long, Item_groups>(selectedItemGroups);
@@ -135,7 +135,7 @@ namespace InventoryPlus.Service
                             if (!InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)
                             {
                                 var maxId = transactionScope.Connection.Query<long?>
-                                    ("SELECT [Item_Category_ID] FROM Item_Category" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).FirstOrDefault();
+                                    ("SELECT [Item_Category_ID] FROM Item_Category" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).Max();
                                 selectedItemCategory.Item_Category_ID = maxId == null ? 1 : Convert.ToInt64(maxId) + 1;
                             }
                             selectedItemCategory.Item_Category_ID = transactionScope.Connection.Insert<long, Item_Category>(selectedItemCategory);
@@ -181,7 +181,7 @@ namespace InventoryPlus.Service
                             if (!InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)
                             {
                                 var maxId = transactionScope.Connection.Query<long?>
-                                    ("SELECT [unit_type_ID] FROM [unit_type]" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).FirstOrDefault();
+                                    ("SELECT [unit_type_ID] FROM [unit_type]" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).Max();
                                 selectedUnitType.unit_type_ID = maxId == null ? 1 : Convert.ToInt64(maxId) + 1;
                             }
                             selectedUnitType.unit_type_ID = transactionScope.Connection.Insert<long, Unit_type>(selectedUnitType);
@@ -242,7 +242,7 @@ namespace InventoryPlus.Service
                             if (!InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)
                             {
                                 var maxId = transactionScope.Connection.Query<long?>
-                                    ("SELECT [Users_ID] FROM [Users]" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).FirstOrDefault();
+                                    ("SELECT [Users_ID] FROM [Users]" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).Max();
                                 selectedUsers.Users_ID = maxId == null ? 1 : Convert.ToInt64(maxId) + 1;
                             }
                             selectedUsers.Users_ID = transactionScope.Connection.Insert<long, Users>(selectedUsers);
@@ -306,7 +306,7 @@ namespace InventoryPlus.Service
                             if (!InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)
                             {
                                 var maxId = transactionScope.Connection.Query<long?>
-                                    ("SELECT [Locations_ID] FROM Locations" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).FirstOrDefault();
+                                    ("SELECT [Locations_ID] FROM Locations" + InvPlusDbHelper.Instance.ReadPastHint).Select(s => s).DefaultIfEmpty(0).Max();
                                 selectedLocation.Locations_ID = maxId == null ? 1 : Convert.ToInt64(maxId) + 1;
                             }
                             selectedLocation.Locations_ID = transactionScope.Connection.Insert<long, Locations>(selectedLocation);
