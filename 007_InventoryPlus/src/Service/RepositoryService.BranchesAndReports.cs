@@ -72,9 +72,9 @@ namespace InventoryPlus.Service
                         workOrder.Work_early_warning_state = true;
                         connection.Update(workOrder);
 
-                        // This statement has no WHERE clause, so it sets the branch and PAN header
-                        // on every row of the defaults table.
-                        connection.Execute($"UPDATE {Variables.TBL_defaults} SET Rpt_has_BranchID = '{selectedBranchInfo.BranchID}', Rpt_header_BranchPan='{InvPlusDbHelper.Instance.BranchPanNo}'");
+                        // This statement sets the branch and PAN header only on the defaults rows
+                        // of the new branch.
+                        connection.Execute($"UPDATE {Variables.TBL_defaults} SET Rpt_has_BranchID = '{selectedBranchInfo.BranchID}', Rpt_header_BranchPan='{InvPlusDbHelper.Instance.BranchPanNo}' WHERE Rpt_has_BranchID = '{selectedBranchInfo.BranchID}'");
                         connection.Execute(ResourceTable.GetString(162235) + selectedBranchInfo.BranchID + ResourceTable.GetString(162254));
                     }
                     else
@@ -174,7 +174,7 @@ namespace InventoryPlus.Service
             // membership.
             if (Utility.Instance.IsRegistered && LicenseManager.GetMembershipType() != Business.Data.Constants.MembershipType.None)
             {
-                return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>($"SELECT rpt_name as Texts, rpt_id as IDs, rpt_type as AdditionalValue1 FROM {Variables.TBL_Reports} WHERE rpt_type='{reportType}' ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
+                return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>($"SELECT rpt_name, rpt_id, rpt_type, rpt_description FROM {Variables.TBL_Reports} WHERE rpt_type='{reportType}' ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
                 {
                     Texts = s.rpt_name,
                     IDs = s.rpt_id,
@@ -184,7 +184,7 @@ namespace InventoryPlus.Service
             }
             else
             {
-                return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>("SELECT rpt_name as Texts, rpt_id as IDs, rpt_type as AdditionalValue1 FROM " + Variables.TBL_Reports + " WHERE rpt_type='" + reportType + "' ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
+                return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>("SELECT rpt_name, rpt_id, rpt_type, rpt_description FROM " + Variables.TBL_Reports + " WHERE rpt_type='" + reportType + "' ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
                 {
                     Texts = s.rpt_name,
                     IDs = s.rpt_id,
@@ -205,7 +205,7 @@ namespace InventoryPlus.Service
                 {
                     if (UtilsManager.Instance.ApplicationAccessLevel == ApplicationAccess.Saas)
                     {
-                        return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>($"SELECT rpt_name as Texts, rpt_id as IDs, rpt_type as AdditionalValue1 FROM {Variables.TBL_Reports} WHERE rpt_id<>'" + reportId + "' AND rpt_is_for_lite_edition<>'True' ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
+                        return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>($"SELECT rpt_name, rpt_id, rpt_type, rpt_description FROM {Variables.TBL_Reports} WHERE rpt_id<>'" + reportId + "' AND rpt_is_for_lite_edition<>'True' ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
                         {
                             Texts = s.rpt_name,
                             IDs = s.rpt_id,
@@ -216,7 +216,7 @@ namespace InventoryPlus.Service
                     }
                     else
                     {
-                        return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>($"SELECT rpt_name as Texts, rpt_id as IDs, rpt_type as AdditionalValue1 FROM {Variables.TBL_Reports} WHERE rpt_id<>'" + reportId + "'ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
+                        return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>($"SELECT rpt_name, rpt_id, rpt_type, rpt_description FROM {Variables.TBL_Reports} WHERE rpt_id<>'" + reportId + "'ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
                         {
                             Texts = s.rpt_name,
                             IDs = s.rpt_id,
@@ -227,7 +227,7 @@ namespace InventoryPlus.Service
                 }
                 else
                 {
-                    return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>($"SELECT rpt_name as Texts, rpt_id as IDs, rpt_type as AdditionalValue1 FROM {Variables.TBL_Reports} WHERE rpt_id<>'" + reportId + "' ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
+                    return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>($"SELECT rpt_name, rpt_id, rpt_type, rpt_description FROM {Variables.TBL_Reports} WHERE rpt_id<>'" + reportId + "' ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
                     {
                         Texts = s.rpt_name,
                         IDs = s.rpt_id,
@@ -238,7 +238,7 @@ namespace InventoryPlus.Service
             }
             else
             {
-                return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>("SELECT rpt_name as Texts, rpt_id as IDs, rpt_type as AdditionalValue1 FROM " + Variables.TBL_Reports + " WHERE rpt_id<>'" + reportId + "'ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
+                return InvPlusDbHelper.Instance.CreateDbConnection().Query<Reports_Info>("SELECT rpt_name, rpt_id, rpt_type, rpt_description FROM " + Variables.TBL_Reports + " WHERE rpt_id<>'" + reportId + "'ORDER BY rpt_name", commandType: CommandType.Text, buffered: true).Select(s => new ChoiceList
                 {
                     Texts = s.rpt_name,
                     IDs = s.rpt_id,
