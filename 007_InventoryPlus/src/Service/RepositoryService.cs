@@ -80,7 +80,7 @@ namespace InventoryPlus.Service
                 //Update information incase ip address updates
                 InvPlusClientsInfo info = LicenseManager.ClientList
                     .Where(s => s.InvPlusClientId == id).FirstOrDefault();
-                UpdateClient(info.InvPlusClientId, info.ClientIPAddress, info.ClientPort, true);
+                UpdateClient(info.InvPlusClientId, GetRemoteEndpoint().Address, info.ClientPort, true);
                 //Return the token to Client for the reference for further calls.
                 return Convert.ToString(DateTime.Now.Ticks);
             }
@@ -402,7 +402,13 @@ namespace InventoryPlus.Service
                         LIMIT {batch.Size}
                         OFFSET {batch.Offset}";
 
-                    return await Task.Run(() => conn.Query<Items>(paginatedQuery));
+                    return await Task.Run(() =>
+                    {
+                        using (var batchConn = InvPlusDbHelper.Instance.GetDbConnection())
+                        {
+                            return batchConn.Query<Items>(paginatedQuery);
+                        }
+                    });
                 });
                 var results = await Task.WhenAll(tasks);
 
