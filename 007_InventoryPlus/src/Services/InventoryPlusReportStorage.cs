@@ -58,10 +58,10 @@ namespace InventoryPlus.Services
                     return __report;
 
                 byte[] layoutData = null;
-                // Layout_Data is used only when Layout_Data_Is_Null is set and Layout_Data holds
+                // Layout_Data is used only when Layout_Data_Is_Null is not set and Layout_Data holds
                 // bytes; otherwise report_data is used. A record with neither gives a blank report
                 // rather than an error.
-                if (_currentReport.Layout_Data_Is_Null && _currentReport.Layout_Data != null)
+                if (!_currentReport.Layout_Data_Is_Null && _currentReport.Layout_Data != null)
                 {
                     layoutData = _currentReport.Layout_Data;
                 }
@@ -223,7 +223,7 @@ namespace InventoryPlus.Services
                 {
                     var __report = new XtraReport();
                     byte[] layoutData = null;
-                    if (_currentReport.Layout_Data_Is_Null && _currentReport.Layout_Data != null)
+                    if (!_currentReport.Layout_Data_Is_Null && _currentReport.Layout_Data != null)
                     {
                         layoutData = _currentReport.Layout_Data;
                     }
@@ -435,7 +435,7 @@ namespace InventoryPlus.Services
                 {
                     // GetData follows the same precedence as Load, except that it never reads the
                     // layout file under the app folder and returns null when no bytes are stored.
-                    if (_currentReport.Layout_Data_Is_Null)
+                    if (!_currentReport.Layout_Data_Is_Null)
                     {
                         if (_currentReport.Layout_Data != null)
                         {
