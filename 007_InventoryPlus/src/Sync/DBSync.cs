@@ -95,6 +95,13 @@ namespace InventoryPlus.Sync
                             // Files that arrived while the program was not running are applied
                             // first, before the watcher can start delivering newer ones.
                             LoadAllOfflineSyncOnLoad(syncPath + SyncSystemId);
+                            if (watcher != null)
+                            {
+                                watcher.EnableRaisingEvents = false;
+                                watcher.Created -= new FileSystemEventHandler(watcher_Created);
+                                watcher.Changed -= new FileSystemEventHandler(watcher_Created);
+                                watcher.Dispose();
+                            }
                             watcher = new FileSystemWatcher();
                             watcher.Path = syncPath + SyncSystemId;
                             watcher.Filter = "*.sync";
@@ -158,7 +165,14 @@ namespace InventoryPlus.Sync
         public void StopSync()
         {
             SyncEnabled = false;
-            StartSync();
+            if (watcher != null)
+            {
+                watcher.EnableRaisingEvents = false;
+                watcher.Created -= new FileSystemEventHandler(watcher_Created);
+                watcher.Changed -= new FileSystemEventHandler(watcher_Created);
+                watcher.Dispose();
+                watcher = null;
+            }
         }
 
 
@@ -223,10 +237,10 @@ namespace InventoryPlus.Sync
             }
 
             // One file goes to each entry of the comma-separated sync code, in that entry's folder
-            // for the current financial-year end. Entries equal to this branch's own folder id are
-            // skipped, case-insensitively. A failure on one target is logged and the other targets
+            // for the current financial-year end. Entries whose target folder is this branch's own
+            // folder are skipped, case-insensitively. A failure on one target is logged and the other targets
             // are still written.
-            Parallel.ForEach(SyncReportSystemId.Split(',').Where(s => !String.Equals(s, SyncSystemId, StringComparison.CurrentCultureIgnoreCase)).ToArray(), (itm) =>
+            Parallel.ForEach(SyncReportSystemId.Split(',').Where(s => !String.Equals(s + "\\" + GlobalProperty.Instance.FyearEnd.Year.ToString(), SyncSystemId, StringComparison.CurrentCultureIgnoreCase)).ToArray(), (itm) =>
             {
                 try
                 {
