@@ -91,7 +91,7 @@ internal class SyncService
                 {
                     Branch_Info currentBranchInfo = Session.Instance.Branches.Where(s => s.ID == Session.Instance.ActiveBranch.ID).FirstOrDefault();
                     SyncFolders = currentBranchInfo.SyncFolders;
-                    FileNamePattern = currentBranchInfo.FileName + @"\Incoming" + Session.Instance.FinancialPeriodTo.Year.ToString();
+                    FileNamePattern = currentBranchInfo.FileName + @"\" + Session.Instance.FinancialPeriodTo.Year.ToString();
                     if (string.IsNullOrEmpty(SyncFolders))
                     {
                         SyncEnabled = false; return;
