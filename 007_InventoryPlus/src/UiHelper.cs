@@ -255,6 +255,9 @@ internal static class UiHelper
             // the folder C:\Out and the name Stock.
             gridControl.View.ExportToXlsx(filePath + @"\" + fileName + ".xlsx");
         }
-        catch { }
+        catch (Exception ex)
+        {
+            MessageBox.Show(ex.Message, "Export", MessageBoxButton.OK, MessageBoxImage.Error);
+        }
     }
 }
