@@ -168,9 +168,9 @@ namespace InventoryPlus.ViewModel
             #region Checking Sales Transaction
 
 
-            // This counts product-master rows whose own Id matches the given Id and also appears
-            // in the sales master.
-            sales = RepositoryServiceRouter.Instance.RecordCount($"select count(*) from {DBTableName.ProductMaster} where " + DBFieldName.CompanyId + "=" + Activation.ICompany.CompanyId + " and Id=" + Id + " and Id in ( Select Id from " + DBTableName.SalesMaster + " )");
+            // This counts product-master rows whose ledger matches the given Id and whose Id also
+            // appears in the sales master.
+            sales = RepositoryServiceRouter.Instance.RecordCount($"select count(*) from {DBTableName.ProductMaster} where " + DBFieldName.CompanyId + "=" + Activation.ICompany.CompanyId + " and Ledger_Id=" + Id + " and Id in ( Select Id from " + DBTableName.SalesMaster + " )");
 
 
             #endregion
