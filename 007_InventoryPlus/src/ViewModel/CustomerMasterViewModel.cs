@@ -94,8 +94,8 @@ namespace InventoryPlus.ViewModel
                         IsCustomerSelected = true;
                         // The balance load is posted to the dispatcher and not awaited, so the
                         // setter returns before Base_balance is filled; the loaded values are
-                        // written to whatever _SelectedCustomer holds when the load finishes,
-                        // which may already be a later selection.
+                        // written only if _SelectedCustomer still holds the same head when the
+                        // load finishes.
                         System.Windows.Application.Current.Dispatcher.BeginInvoke(new Action(async () => await LoadLedgerBalanceAsync(value)));
                     }
                 }
@@ -149,6 +149,10 @@ namespace InventoryPlus.ViewModel
             try
             {
                 Business.Data.General_Ledger generalLedger = await Task.Run(() => RepositoryServiceRouter.Instance.GetLedgerBalanceForAllBranches(customer));
+                if (_SelectedCustomer == null || _SelectedCustomer.Head_id != customer.Head_id)
+                {
+                    return;
+                }
                 _SelectedCustomer.Base_balance = generalLedger.base_balance;
                 _SelectedCustomer.Base_transaction_type = generalLedger.base_transaction_type;
             }
@@ -285,11 +289,11 @@ namespace InventoryPlus.ViewModel
             {
                 // A blank search becomes an empty string, and an empty string is contained in any
                 // non-null value, so the first customer with a phone1 or email present will match.
-                string normalized = strSearchString == null ? null : NormalizeText(strSearchString);
+                string normalized = NormalizeText(strSearchString);
 
                 var matchedCustomer = ServiceFactory.BusinessData.GetCustomerMasters(false).FirstOrDefault(s =>
-                    (s.phone1 == null ? null : NormalizeText(s.phone1)).Contains(normalized, StringComparison.OrdinalIgnoreCase) ||
-                    (s.email == null ? null : NormalizeText(s.email)).Contains(normalized, StringComparison.OrdinalIgnoreCase));
+                    (s.phone1 != null && NormalizeText(s.phone1).Contains(normalized, StringComparison.OrdinalIgnoreCase)) ||
+                    (s.email != null && NormalizeText(s.email).Contains(normalized, StringComparison.OrdinalIgnoreCase)));
 
                 if (matchedCustomer != null)
                 {
@@ -324,9 +328,9 @@ namespace InventoryPlus.ViewModel
                     return null;
                 }
 
-                string searchName = customerToCheck.object_name == null ? null : NormalizeText(customerToCheck.object_name);
-                string searchPhone = customerToCheck.phone1 == null ? null : NormalizeText(customerToCheck.phone1);
-                string searchEmail = customerToCheck.email == null ? null : NormalizeText(customerToCheck.email);
+                string searchName = NormalizeText(customerToCheck.object_name);
+                string searchPhone = NormalizeText(customerToCheck.phone1);
+                string searchEmail = NormalizeText(customerToCheck.email);
 
                 // With all three inputs blank, every customer with non-null fields would match, so
                 // the method returns no match instead.
@@ -336,9 +340,9 @@ namespace InventoryPlus.ViewModel
                 }
 
                 return customers.FirstOrDefault(customer =>
-                    (customer.object_name == null ? null : NormalizeText(customer.object_name)).Contains(searchName, StringComparison.OrdinalIgnoreCase)
-                    && (customer.phone1 == null ? null : NormalizeText(customer.phone1)).Contains(searchPhone, StringComparison.OrdinalIgnoreCase)
-                    && (customer.email == null ? null : NormalizeText(customer.email)).Contains(searchEmail, StringComparison.OrdinalIgnoreCase));
+                    NormalizeText(customer.object_name).Contains(searchName, StringComparison.OrdinalIgnoreCase)
+                    && NormalizeText(customer.phone1).Contains(searchPhone, StringComparison.OrdinalIgnoreCase)
+                    && NormalizeText(customer.email).Contains(searchEmail, StringComparison.OrdinalIgnoreCase));
             }
             catch (Exception ex)
             {
