@@ -212,7 +212,7 @@ namespace InventoryPlus.ViewModel
 
         public void IsTraderExistInInvoice(long Id, out long sales)
         {
-            sales = RepositoryServiceRouter.Instance.RecordCount("Exists (Select 1 From Sales_Invoice Where Transfer_To=" + Id);
+            sales = RepositoryServiceRouter.Instance.RecordCount("Select Count(*) From Sales_Invoice Where Transfer_To=" + Id);
 
         }
 
