@@ -1230,19 +1230,24 @@ using InventoryPlus.Library;
 
                         if (Library.Utility.Instance.IsRegistered && Print_Copies > 1)
                         {
-                            report.BeforePrint += (o, i) =>
-                            {
-                                Library.Utility.Instance.ApplyWatermark((PrintingSystemBase)o,
-                                    WorkOrderSettings.Invoice_template, ResourceTable.GetString(109093));
-                            };
+                            report.BeforePrint += ApplyCopyWatermark;
                             report.ShowPrintMarginsWarning = false;
-                            report.CreateDocument();
-                            report.ShowPrintMarginsWarning = false;
-                            report.PrintingSystem.StartPrint += (object o, PrintDocumentEventArgs i) =>
+                            PrintDocumentEventHandler setCopies = (object o, PrintDocumentEventArgs i) =>
                             {
                                 i.PrintDocument.PrinterSettings.Copies = Convert.ToInt16(Print_Copies - 1);
                             };
-                            report.Print(Library.Utility.Instance.GetDefaultPrinter(Estimation_printer_name));
+                            try
+                            {
+                                report.CreateDocument();
+                                report.ShowPrintMarginsWarning = false;
+                                report.PrintingSystem.StartPrint += setCopies;
+                                report.Print(Library.Utility.Instance.GetDefaultPrinter(Estimation_printer_name));
+                            }
+                            finally
+                            {
+                                report.BeforePrint -= ApplyCopyWatermark;
+                                report.PrintingSystem.StartPrint -= setCopies;
+                            }
                         }
                     }
                 }
@@ -1253,6 +1258,12 @@ using InventoryPlus.Library;
             }
 
             logger.Info("PrintItems() || END");
+        }
+
+        private void ApplyCopyWatermark(object sender, EventArgs e)
+        {
+            Library.Utility.Instance.ApplyWatermark(((XtraReport)sender).PrintingSystem,
+                WorkOrderSettings.Invoice_template, ResourceTable.GetString(109093));
         }
 
         public List<PrintSales_Bill> getBillDetails()
@@ -1611,10 +1622,10 @@ using InventoryPlus.Library;
 
                     if (!string.IsNullOrEmpty(itm.Template_id))
                     {
-                        if (templateId.ToString() == itm.Template_id)
+                        if (WorkOrderSettings.Invoice_template.ToString() != itm.Template_id)
                         {
-                            var categoryStream = Library.Utility.Instance.GetReportStream(templateId);
-                            categoryReport = Library.Utility.Instance.CreateReportForPrint(templateId);
+                            var categoryStream = Library.Utility.Instance.GetReportStream(Convert.ToInt64(itm.Template_id));
+                            categoryReport = Library.Utility.Instance.CreateReportForPrint(Convert.ToInt64(itm.Template_id));
                             categoryReport.LoadLayout(categoryStream);
                         }
                         templateId = Convert.ToInt64(itm.Template_id);
