@@ -202,11 +202,11 @@ namespace InventoryPlus.ViewModel
             string type = "";
             GetLedgerBalance(fromDate.AddDays(-1), objHead, out ob, out obtype);
             GetLedgerBalance(toDate, objHead, out closing, out type);
-            // If the sides differ, the amounts are subtracted and the closing side is kept. For
-            // example, opening 500 D and closing 200 C give |500 - 200| = 300 on side C.
+            // If the sides differ, the amounts are added and the closing side is kept. For
+            // example, opening 500 D and closing 200 C give 500 + 200 = 700 on side C.
             if (obtype != type)
             {
-                ob = ob - closing;
+                ob = ob + closing;
                 obtype = type;
             }
             else
@@ -802,6 +802,7 @@ namespace InventoryPlus.ViewModel
             StockbookViewModel viewModel = ViewModelFactory.GetStockbookViewModel();
             // The list is replaced before filling, so results from an earlier call are dropped.
             viewModel.Items_StockReportsColl = new List<Items_StockReports>();
+            object syncRoot = new object();
             Parallel.ForEach(InventoryPlus.Service.ServiceFactory.Inventory.GetAllItems(false).Batch(500), (currentItem) =>
             {
                 var Sysdata = viewModel.GetAllItemsStock(currentItem, fromDate, endDate, null);
@@ -809,7 +810,10 @@ namespace InventoryPlus.ViewModel
                 {
                     if (Sysdata.Count > 0)
                     {
-                        viewModel.Items_StockReportsColl.AddRange(Sysdata);
+                        lock (syncRoot)
+                        {
+                            viewModel.Items_StockReportsColl.AddRange(Sysdata);
+                        }
                     }
                 }
             });
