@@ -90,7 +90,7 @@ namespace InventoryPlus.ViewModel
                     if (openingMode == 1)
                     {
                         // The sum is rounded to the configured number of decimals.
-                        s.Balance = (((s.Balance ?? 0) + 89) + openingBalance).IsRounding(AppSettingsViewModel.Instance.Decimals);
+                        s.Balance = ((s.Balance ?? 0) + openingBalance).IsRounding(AppSettingsViewModel.Instance.Decimals);
                         s.Debit = openingBalance;
                         s.Period = AppSettingsViewModel.Instance.Today;
                     }
