@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Data;
+using System.Globalization;
 using System.Linq;
 using System.Text;
 using System.Threading.Tasks;
@@ -200,13 +201,19 @@ namespace InventoryPlus.ViewModel
                             SelectedItem.Item_rates.Add(itm);
                         }
 
+                        Items stockItem = _SelectedItem;
                         new Task(obj =>
                         {
                             logger.Debug("Loading closing stock");
-                            if (ServiceFactory.Inventory.GetItemsGroupById(SelectedItem.GroupId).Behavior == 1)
+                            Item_groups stockGroup = ServiceFactory.Inventory.GetItemsGroupById(stockItem.GroupId);
+                            if (stockGroup != null && stockGroup.Behavior == 1)
                             {
-                                ClosingQty = RepositoryServiceRouter.Instance.GetStockByQty(InventoryPlus.GeneralSettings.PropertySettings.Instance.CompanyId, _SelectedItem, "product selection event");
-                                RaisePropertyChanged("ClosingQty");
+                                var stockQty = RepositoryServiceRouter.Instance.GetStockByQty(InventoryPlus.GeneralSettings.PropertySettings.Instance.CompanyId, stockItem, "product selection event");
+                                if (ReferenceEquals(stockItem, _SelectedItem))
+                                {
+                                    ClosingQty = stockQty;
+                                    RaisePropertyChanged("ClosingQty");
+                                }
                             }
                             logger.Debug("Closing stock loaded");
                         }, "ClosingStock").Start();
@@ -234,7 +241,7 @@ namespace InventoryPlus.ViewModel
 
                 RaisePropertyChanged("LocationsColl");
 
-                RaisePropertyChanged("_SelectedItem");
+                RaisePropertyChanged("SelectedItem");
                 RaisePropertyChanged("ItemsCategories");
                 RaisePropertyChanged("CustomfieldItemsColl");
                 RaisePropertyChanged("BatchWiseStock");
@@ -676,7 +683,7 @@ namespace InventoryPlus.ViewModel
         {
             try
             {
-                RepositoryServiceRouter.Instance.Execute("Update Item_groups Set Discount_Amt=" + discount_Amt.ToString() + ", Discount_Per=" + discount_Per.ToString() + " where Id=" + selectedGroup.ToString() + ";");
+                RepositoryServiceRouter.Instance.Execute("Update Item_groups Set Discount_Amt=" + discount_Amt.ToString(CultureInfo.InvariantCulture) + ", Discount_Per=" + discount_Per.ToString(CultureInfo.InvariantCulture) + " where Id=" + selectedGroup.ToString() + ";");
             }
             catch (Exception ex)
             {
@@ -703,7 +710,7 @@ namespace InventoryPlus.ViewModel
             {
                 RepositoryServiceRouter.Instance.Execute("Update Item_groups Set [Selling_Price]='" + sellingPrice.ToString() + "'," +
                                                                                     " [Price_from_stockLevel]=" + Convert.ToInt32(InventoryPlus.GeneralSettings.PropertySettings.Instance.PriceFromStockLevel).ToString() +
-                                                                                    " where Group_Id=" + selectedGroup.ToString() + ";");
+                                                                                    " where Id=" + selectedGroup.ToString() + ";");
 
                 RepositoryServiceRouter.Instance.Execute("Update Items Set [Selling_Price]='" + sellingPrice.ToString() + "'," +
                                                                                     " [Price_from_stockLevel]=" + Convert.ToInt32(InventoryPlus.GeneralSettings.PropertySettings.Instance.PriceFromStockLevel).ToString() +
@@ -917,15 +924,16 @@ namespace InventoryPlus.ViewModel
                         itmImport.ModifiedDate = entryDate;
 
                         string itemInfo = CommonData.Replace(itmImport.Name);
+                        string itemName = itemInfo;
 
                         if (!string.IsNullOrEmpty(itmImport.Barcode))
                         {
                             itemInfo = CommonData.Replace(itemInfo + "-" + CommonData.Replace(itmImport.Barcode));
                         }
 
-                        if (ServiceFactory.Inventory.GetAllItems(false).Where(s => s.Name.Equals(itemInfo, StringComparison.CurrentCultureIgnoreCase)).Count() > 0)
+                        if (ServiceFactory.Inventory.GetAllItems(false).Where(s => s.Name.Equals(itemName, StringComparison.CurrentCultureIgnoreCase) && (string.IsNullOrEmpty(s.Barcode) || string.IsNullOrEmpty(itmImport.Barcode) || s.Barcode.Equals(itmImport.Barcode, StringComparison.CurrentCultureIgnoreCase))).Count() > 0)
                         {
-                            itmImport.Id = ServiceFactory.Inventory.GetAllItems(false).Where(s => s.Name.Equals(itemInfo, StringComparison.CurrentCultureIgnoreCase)).Select(s => s.Id).FirstOrDefault();
+                            itmImport.Id = ServiceFactory.Inventory.GetAllItems(false).Where(s => s.Name.Equals(itemName, StringComparison.CurrentCultureIgnoreCase) && (string.IsNullOrEmpty(s.Barcode) || string.IsNullOrEmpty(itmImport.Barcode) || s.Barcode.Equals(itmImport.Barcode, StringComparison.CurrentCultureIgnoreCase))).Select(s => s.Id).FirstOrDefault();
 
                             var itmExisting = BranchSqlHelper.Instance.GetItemById(itmImport.Id);
 
