@@ -44,8 +44,7 @@ namespace InventoryPlus.ViewModel
                     // item until saved.
                     selectedItemCategory = value.DeepClone();
                     // Id zero or below marks an unsaved category, which can be neither grouped nor
-                    // deleted. Id 1 falls through both branches, so the flags keep their values
-                    // from before.
+                    // deleted. Id 1 can be grouped but never deleted.
                     if (selectedItemCategory.Id <= 0)
                     {
                         IsDeleteBtnEnable = false;
@@ -55,6 +54,10 @@ namespace InventoryPlus.ViewModel
                     {
                         IsDeleteBtnEnable = true;
                         IsGroupEditEnable = true;
+                    }
+                    else
+                    {
+                        IsDeleteBtnEnable = false;
                     }
                 }
                 // Change notice is raised even for null, and then the old selection is kept.
