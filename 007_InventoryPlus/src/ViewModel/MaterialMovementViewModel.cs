@@ -531,7 +531,7 @@ namespace InventoryPlus.ViewModel
                     }
                     if (GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)
                     {
-                        if (SelectedStockheader.To_Loc_Id.GetValueOrDefault(1) != ApplicationSettings.Session.SessionLocation.LocationId)
+                        if (SelectedStockheader.To_Loc_Id.GetValueOrDefault(ApplicationSettings.Session.SessionLocation.LocationId) != ApplicationSettings.Session.SessionLocation.LocationId)
                         {
                             Logger.Debug("Start Copy to Other Branch ");
                             long currentLocation = ApplicationSettings.Session.SessionLocation.LocationId;
@@ -694,14 +694,23 @@ namespace InventoryPlus.ViewModel
                     throw ex;
                 }
                 SyncService.Instance.QueueSync(SelectedStockheader.Material_movement_no.ToString(), SelectedStockheader.Takendate, Constants.SyncModule.MaterialOut, Constants.SyncOperations.Delete, "");
-                if (GeneralSettings.PropertySettings.Instance.EnableMultipleBranch && SelectedStockheader.To_Loc_Id.GetValueOrDefault(1) != ApplicationSettings.Session.SessionLocation.LocationId)
+                if (GeneralSettings.PropertySettings.Instance.EnableMultipleBranch && SelectedStockheader.To_Loc_Id.GetValueOrDefault(ApplicationSettings.Session.SessionLocation.LocationId) != ApplicationSettings.Session.SessionLocation.LocationId)
                 {
-                    _materialReportHeader = SelectedStockheader.DeepClone();
-                    _materialReportHeader.Location_Id = SelectedStockheader.To_Loc_Id.GetValueOrDefault(1);
-                    _materialReportHeader.Material_movement_no = SelectedStockheader.Material_movement_no;
-                    _materialReportHeader.Takendate = SelectedStockheader.Takendate;
-                    _materialReportHeader.Material_movement_type = MaterialInType;
-                    SaveMaterialIn(SaveOptionDelete);
+                    Stock_register_header inHeader = RepositoryServiceRouter.Instance.GetStock_register_header("SELECT * FROM Stock_register_header WHERE Location_id=" + SelectedStockheader.To_Loc_Id +
+                                                                                                              " AND Reference_movement_no=" + SelectedStockheader.Material_movement_no +
+                                                                                                              " AND Material_movement_type=" + MaterialInType).FirstOrDefault();
+                    if (inHeader != null)
+                    {
+                        long currentLocation = ApplicationSettings.Session.SessionLocation.LocationId;
+                        _materialReportHeader = inHeader.DeepClone();
+                        _materialReportHeader.Location_Id = SelectedStockheader.To_Loc_Id.GetValueOrDefault(1);
+                        _materialReportHeader.Material_movement_no = inHeader.Material_movement_no;
+                        _materialReportHeader.Takendate = inHeader.Takendate;
+                        _materialReportHeader.Material_movement_type = MaterialInType;
+                        ApplicationSettings.Session.SessionLocation.LocationId = SelectedStockheader.To_Loc_Id.GetValueOrDefault();
+                        SaveMaterialIn(SaveOptionDelete);
+                        ApplicationSettings.Session.SessionLocation.LocationId = currentLocation;
+                    }
                 }
             }
             if (saveType != SaveOptionDelete)
