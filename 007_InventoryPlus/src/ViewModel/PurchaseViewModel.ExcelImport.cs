@@ -99,7 +99,8 @@ namespace InventoryPlus.ViewModel
                             if (itemRecord.ColumnValue == null)
                             {
                                 // With no unit given, the item's own unit is kept.
-                                invoice.ItemUnit_idOwnerDocId = itemDetail.Unit_id;
+                                if (itemDetail != null)
+                                    invoice.ItemUnit_idOwnerDocId = itemDetail.Unit_id;
                             }
                             else
                             {
