@@ -156,7 +156,7 @@ namespace InventoryPlus.ViewModel
 
         public void CalculateDiscountPercentage(decimal DiscountPercentage, Purchase_invoice itm)
         {
-            itm.Dis_Amt = Math.Round((itm.Rate ?? 0) * (itm.Qty ?? 0) * DiscountPercentage, SessionProvider.Current.Company.Decimal_Places, MidpointRounding.AwayFromZero);
+            itm.Dis_Amt = Math.Round((itm.Rate ?? 0) * (itm.Qty ?? 0) * DiscountPercentage / 100, SessionProvider.Current.Company.Decimal_Places, MidpointRounding.AwayFromZero);
         }
 
         public List<InvoiceSummaryReport> SearchInvoice(string condition, int Limit)
