@@ -127,14 +127,14 @@ namespace InventoryPlus.ViewModel
 
             internal bool MatchesItemColumn(Items s)
             {
-                // The item name is normalized but the sheet value is not, so extra characters in
-                // the sheet cell stop a match; case is ignored using the current culture.
-                return string.Equals(BranchKeyExtractor.Normalize(ItemNameFormatter.GetName(s)), UploadValueGetter.GetValue(columnSelected), StringComparison.CurrentCultureIgnoreCase);
+                // The sheet value is normalized and the item name is not; case is ignored using
+                // the current culture.
+                return string.Equals(ItemNameFormatter.GetName(s), BranchKeyExtractor.Normalize(UploadValueGetter.GetValue(columnSelected)), StringComparison.CurrentCultureIgnoreCase);
             }
 
             internal bool MatchesUnitColumn(Unit_type s)
             {
-                // Here the sheet value is normalized and the unit name is not, the reverse of the
+                // Here the sheet value is normalized and the unit name is not, as in the
                 // item-name match; case is ignored using the current culture.
                 return string.Equals(UnitTypeNameProvider.GetName(s), BranchKeyExtractor.Normalize(UploadValueGetter.GetValue(columnSelected)), StringComparison.CurrentCultureIgnoreCase);
             }
