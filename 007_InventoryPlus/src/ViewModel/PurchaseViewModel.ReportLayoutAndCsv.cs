@@ -63,7 +63,7 @@ namespace InventoryPlus.ViewModel
             var csvConfig = new CsvConfiguration(System.Globalization.CultureInfo.InvariantCulture)
             {
                 BadDataFound = null,
-                ReadingExceptionOccurred = args => false,
+                ReadingExceptionOccurred = args => true,
             };
             using (var reader = new StreamReader(filePath))
             using (var csv = new CsvHelper.CsvReader(reader, csvConfig))
