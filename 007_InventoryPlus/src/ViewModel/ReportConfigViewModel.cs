@@ -41,8 +41,8 @@ namespace InventoryPlus.ViewModel
             get { return selectedReportsInfo; }
             set
             {
-                // A null selection leaves the previous report in the backing field; it only clears
-                // SelectedReport and disables delete.
+                // A null selection clears the backing field and SelectedReport, and disables
+                // delete.
                 if (value != null)
                 {
                     selectedReportsInfo = value;                   
@@ -56,6 +56,7 @@ namespace InventoryPlus.ViewModel
                 }
                 else
                 {
+                    selectedReportsInfo = null;
                     SelectedReport = "";
                     IsDeleteBtnEnable = false; 
                 }
