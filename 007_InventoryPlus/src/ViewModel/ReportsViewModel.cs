@@ -85,7 +85,7 @@ namespace InventoryPlus.ViewModel
                                {
                                    sales_Header_Ledger.Sales_payments_Ledger.Add(sales_payment);
                                    sales_Header_Ledger.CashReceived = sales_Header_Ledger.Sales_payments_Ledger.Where(s => CashAccountColl.Contains(s.Head.Value)).Sum(s => s.Amount ?? 0);
-                                   sales_Header_Ledger.CardReceived = sales_Header_Ledger.Sales_payments_Ledger.Sum(s => s.Amount ?? 0);
+                                   sales_Header_Ledger.CardReceived = sales_Header_Ledger.Sales_payments_Ledger.Where(s => !CashAccountColl.Contains(s.Head.Value)).Sum(s => s.Amount ?? 0);
                                    sales_Header_Ledger.Payment_Mode = sales_payment.Payment_Mode;
                                }
 
