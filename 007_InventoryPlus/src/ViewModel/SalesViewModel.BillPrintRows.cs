@@ -85,7 +85,7 @@ namespace InventoryPlus.ViewModel
 
                 Mrp = 0;
                 balanceAmount = (SelectedSalesHeader.Net_amt ?? 0) - paidTotal;
-                if (item.Item_rates.Count > 1)
+                if (item.Item_rates.Count > 0)
                 {
                     Mrp = item.Item_rates.LastOrDefault().Value;
                 }
@@ -198,8 +198,8 @@ namespace InventoryPlus.ViewModel
                     IsIndent = pts.IsIndent,
                     INDFrom = pts.From_Date,
                     INDTo = pts.To_Date,
-                    MRP = item.Item_rates.LastOrDefault().LSQty == 0 ? 0 : item.Item_rates.LastOrDefault().LSQty,
-                    WSP = item.Item_rates.LastOrDefault().WSQty == 0 ? 0 : item.Item_rates.LastOrDefault().WSQty,
+                    MRP = (item.Item_rates.LastOrDefault()?.LSQty ?? 0) == 0 ? 0 : item.Item_rates.LastOrDefault().LSQty,
+                    WSP = (item.Item_rates.LastOrDefault()?.WSQty ?? 0) == 0 ? 0 : item.Item_rates.LastOrDefault().WSQty,
                     TxnTagNo = pts.TagNo,
                     GrQty = pts.NoofPacks,
                     IsGst = SelectedSalesHeader.IsGST,
