@@ -43,10 +43,8 @@ namespace InventoryPlus.ViewModel
           if (Owner.PreviewStream == null && !string.IsNullOrEmpty(PaperType) && Owner.InvoiceTemplateColl != null
               && Owner.InvoiceTemplateColl.Count(ReportInfoFilter ?? (ReportInfoFilter = MatchesPaperTypeIgnoreCase)) > 0)
           {
-            // The lookup here compares case-sensitively, so a template that matches only when case
-            // is ignored makes FirstOrDefault return null and the ReportId read throws into the
-            // catch below.
-            Owner.PreviewStream = Utility.Instance.GetReportStream(Owner.InvoiceTemplateColl.Where(ReportInfoFilterAlt ?? (ReportInfoFilterAlt = MatchesPaperType)).FirstOrDefault().ReportId);
+            // The lookup here uses the same case-insensitive match as the count above.
+            Owner.PreviewStream = Utility.Instance.GetReportStream(Owner.InvoiceTemplateColl.Where(ReportInfoFilter ?? (ReportInfoFilter = MatchesPaperTypeIgnoreCase)).FirstOrDefault().ReportId);
             Owner.BillReport = null;
           }
           else if (Owner.PreviewStream == null)
