@@ -305,7 +305,7 @@ namespace InventoryPlus.ViewModel
             if (!long.TryParse(locId, out locationId))
                 return null;
 
-            string query = $" select Serial from {InvPlusDbHelper.Instance.TablePrefix}Estimation_header where isnull(Deleted,0) = 0 And location_id = {locationId} And Ref_no= {ViewModelFactory.CompanyId}";
+            string query = $" select Serial from {InvPlusDbHelper.Instance.TablePrefix}Estimation_header where isnull(Deleted,0) = 0 And location_id = {locationId} And Company_id = {ViewModelFactory.CompanyId}";
 
             return RepositoryServiceRouter.Instance.GetEstimation_header(query).Select(s=> s.Serial.ToString()).FirstOrDefault();
         }
