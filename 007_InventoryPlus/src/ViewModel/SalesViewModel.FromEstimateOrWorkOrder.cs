@@ -62,7 +62,7 @@ namespace InventoryPlus.ViewModel
 
             // This lookup runs even when the estimate has no detail lines. In that case it uses
             // the EstimateNo of the freshly constructed header, not one read from storage.
-            var lstServiceSchedule = RepositoryServiceRouter.Instance.GetServiceScheduleAsync(ServiceType: 4, ItemID: GeneralSettings.PropertySettings.Instance.RefItemId, EstimateNo: estHeader.EstimateNo).Result.ToList();
+            var lstServiceSchedule = RepositoryServiceRouter.Instance.GetServiceScheduleAsync(ServiceType: 4, ItemID: GeneralSettings.PropertySettings.Instance.RefItemId, EstimateNo: estHeader?.EstimateNo).Result.ToList();
             if (estDetailsColl != null && estDetailsColl.Count > 0)
             {
                 StringBuilder? unavailableBatch = new StringBuilder();
