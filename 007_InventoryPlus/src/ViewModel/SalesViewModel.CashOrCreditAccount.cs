@@ -19,10 +19,11 @@ namespace InventoryPlus.ViewModel
                 if (_CustID == null)
                 {
                     // With no default customer head, picks the customer whose Head_id equals the
-                    // lowest Payment_mode_id among the payment mode buttons; FirstOrDefault on the
-                    // buttons throws if the collection is empty or null.
+                    // lowest Payment_mode_id among the payment mode buttons; no customer is chosen
+                    // if the collection is empty or null.
+                    var _ModeID = PaymentModeButtonColl?.OrderBy(o => o.Payment_mode_id).FirstOrDefault()?.Payment_mode_id;
                     SelectedCustomer = ViewModelFactory.GetCustomerMasterViewModel().CustomerColl
-                        .Where(s => s.Head_id == PaymentModeButtonColl.OrderBy(o => o.Payment_mode_id).FirstOrDefault().Payment_mode_id)
+                        .Where(s => s.Head_id == _ModeID)
                         .FirstOrDefault();
                 }
                 else
