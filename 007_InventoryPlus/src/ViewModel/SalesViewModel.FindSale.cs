@@ -76,7 +76,7 @@ namespace InventoryPlus.ViewModel
 			// For any customer other than ACC_ID.VALUE, every payment mode that has no row yet
 			// gets an empty row. The bill counts as credit only when those rows sum exactly to
 			// Net_Amt.
-			if (SelectedCustomer.Id != ACC_ID.VALUE.Id)
+			if (SelectedCustomer?.Id != ACC_ID.VALUE.Id)
 			{
 				var paymentModeIds = ServiceFactory.MasterData.GetPaymentModes(false).Select(s => s.Id);
 				var paidModeIds = SelectedSalesHeader.Sales_Payment.Select(s => s.Pay_Mode_Id);
