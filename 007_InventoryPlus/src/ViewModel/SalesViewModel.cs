@@ -8,7 +8,6 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows;
 
 namespace InventoryPlus.ViewModel
@@ -154,7 +153,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.emailEnabled = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("SendEmail");
             }
         }
 
@@ -167,7 +166,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.smsEnabled = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("SendSMS");
             }
         }
 
@@ -183,7 +182,7 @@ namespace InventoryPlus.ViewModel
                 // The transaction description does not depend on edit mode, but it is refreshed
                 // here too.
                 OnPropertyChanged("SalesTransactionDescription");
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("IsEdit");
                 // Entering edit mode turns off SMS and email sending. Leaving edit mode does not
                 // turn them back on.
                 if (value)
@@ -203,7 +202,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.customerSelected = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("IsCustomerSelected");
             }
         }
 
@@ -219,7 +218,7 @@ namespace InventoryPlus.ViewModel
             {
                 // Assigning here writes the settings straight to the database.
                 settingFunc.UpdateDefaultSettings(Database.InvPlusConnectionString, value);
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("DefaultSettings");
             }
         }
 
@@ -262,7 +261,7 @@ namespace InventoryPlus.ViewModel
                 {
                     this.selectedSalesHeader = value;
                 }
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("SelectedSalesHeader");
             }
         }
 
@@ -275,7 +274,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.allLedgers = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("SalesInvoice");
             }
         }
 
@@ -288,7 +287,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.quicklinks = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("SalesQuicklink");
             }
         }
 
@@ -301,7 +300,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.paymentModes = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("SalesPaymentModeColl");
             }
         }
 
@@ -423,14 +422,10 @@ namespace InventoryPlus.ViewModel
                 OnPropertyChanged("NetAmountString");
                 OnPropertyChanged("SalesNumberhelptext");
 
-                // The font size and alternative amount are refreshed only when the net amount text
-                // is longer than 16 characters. The font size itself changes at 13 characters or
-                // more.
-                if (NetAmountString.Length > 16)
-                {
-                    OnPropertyChanged("NetAmountFontSize");
-                    OnPropertyChanged("AltNetAmountString");
-                }
+                // The font size and alternative amount are refreshed on every change. The font
+                // size itself changes at 13 characters or more.
+                OnPropertyChanged("NetAmountFontSize");
+                OnPropertyChanged("AltNetAmountString");
             }
         }
 
@@ -463,7 +458,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.taxAmount = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("Tax");
                 OnPropertyChanged("TaxString");
                 // The before-tax text is rebuilt from the invoice lines each time tax is set, so
                 // SalesInvoice must be assigned before Tax. Its sum uses the lines' own before-tax
@@ -512,7 +507,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.salesType = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("SalesType");
                 // The description and background colour both depend on the sales type, so they are
                 // refreshed with it.
                 OnPropertyChanged("SalesTransactionDescription");
@@ -572,7 +567,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 backgroundColour = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("BackgroundColour");
             }
         }
 
@@ -601,7 +596,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.paymentTypeDescriptions = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("PaymentTypeDescriptions");
             }
         }
 
@@ -614,7 +609,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.brokerageTypes = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("BrokerageType");
             }
         }
 
@@ -627,7 +622,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.brokers = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("BrokerColl");
             }
         }
 
@@ -701,7 +696,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.deletedItems = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("DeletedItemsInAmend");
             }
         }
 
@@ -742,7 +737,7 @@ namespace InventoryPlus.ViewModel
             set
             {
                 this.cashPaymentMode = value;
-                OnPropertyChanged(MethodBase.GetCurrentMethod().DeclaringType.Name);
+                OnPropertyChanged("CashPaymentModeButton");
             }
         }
     }
