@@ -68,10 +68,10 @@ namespace InventoryPlus.ViewModel
 
             if (Global.Session.Company.RoundUpNearestHalf && Global.Session.Company.NetRound > 0)
             {
-                // With NetRound = 2, multiplying by 4 and taking the ceiling rounds up to the next
-                // 0.25, for example 10.13 * 4 = 40.52, ceiling 41, / 4 = 10.25. The step size
-                // comes from NetRound, not a fixed half.
-                SelectedSalesHeader.Net_amount = Math.Ceiling((SelectedSalesHeader.Net_amount ?? 0m) * (Global.Session.Company.NetRound * 2)) / (Global.Session.Company.NetRound * 2);
+                // Multiplying by 2 and taking the ceiling rounds up to the next 0.5, for example
+                // 10.13 * 2 = 20.26, ceiling 21, / 2 = 10.50. The step is a fixed half whatever
+                // NetRound is.
+                SelectedSalesHeader.Net_amount = Math.Ceiling((SelectedSalesHeader.Net_amount ?? 0m) * 2m) / 2m;
             }
 
             if (Global.Session.Company.NetRound == 4 && EnableRoundNetAmountDecimalNearestQuarter)
@@ -82,7 +82,7 @@ namespace InventoryPlus.ViewModel
             }
 
             // The round-off is taken after every rounding step, so it is the total adjustment, for
-            // example 10.25 - 10.13 = 0.12. It is negative when the amount was rounded down.
+            // example 10.50 - 10.13 = 0.37. It is negative when the amount was rounded down.
             SelectedSalesHeader.Round_off = SelectedSalesHeader.Net_amount - netAmount;
 
             if (SelectedPaymentModeButton != null)
