@@ -178,7 +178,7 @@ namespace InventoryPlus.ViewModel
                 Frequency = (int)Constants.ScheduleFrequency.Hourly, // hourly
                 DoNotRepeat = false,
                 NoEndDateTime = true,
-                EndDateTime = DateTime.Now,
+                EndDateTime = null,
                 StatusID = (int)Constants.ScheduleStatus.Active,
                 NextRunDatetime = null,
                 ValidDocument = null,
