@@ -209,9 +209,9 @@ namespace InventoryPlus.ViewModel
         public Payment_mode SelectedSalesPaymentMode
         {
             get { return _SelectedSalesPaymentMode; }
-            // Unlike the price and tax selections there is no null check, so the setter calls
-            // DeepClone on whatever value the binding passes.
-            set { _SelectedSalesPaymentMode = value.DeepClone(); this.RaisePropertyChanged(x => x.SelectedSalesPaymentMode); }
+            // Same copy-on-select rule as the price and tax selections: null leaves the current
+            // copy in place but still raises the change.
+            set { if (value != null) { _SelectedSalesPaymentMode = value.DeepClone(); } this.RaisePropertyChanged(x => x.SelectedSalesPaymentMode); }
         }
         List<ChoiceList> _AdditionalFieldMaskTypeTypes;
 
