@@ -268,6 +268,8 @@ namespace InventoryPlus.ViewModel
                                 item.ref_date = SelectedStockheader.ref_date;
                                 item.transaction_type = SelectedStockheader.transaction_type;
 
+                                item.difference = 0;
+
                                 if (item.new_qty > (item.old_qty ?? 0m))
                                 {
                                     item.status = 0;
