@@ -326,17 +326,18 @@ namespace InventoryPlus.ViewModel
 
                      try
 							{
+								string sOldName = RepositoryServiceRouter.Instance.GetHeadById(SelectedItem.Id)?.Name;
 								// Employees are recorded by their single-user or master-user name,
 								// depending on the login mode; everyone else is recorded by login.
 								if (UserType == Constants.UserTypes.Employee)
 								{
 									string sUserName = PropertySettings.Instance.Employee_Single_User_Login ? PropertySettings.Instance.Employee_Single_User.UserName : PropertySettings.Instance.Employee_Master_User.UserName;
-                           objData.Append($"{{\"oldData\":{{\"Id\":\"{SelectedItem.Id}\",\"Name\":\"{SelectedItem.Name}\"}},\"newData\":{{\"Name\":\"{sAccname}\",\"EditedBy\":\"{sUserName}\",\"EditedDate\":\"{DateTime.Now}\",\"CompanyName\":\"{InventoryPlus.Library.Utility.Instance.yjc(SelectedItem)}\"}}}}");
+                           objData.Append($"{{\"oldData\":{{\"Id\":\"{SelectedItem.Id}\",\"Name\":\"{sOldName}\"}},\"newData\":{{\"Name\":\"{sAccname}\",\"EditedBy\":\"{sUserName}\",\"EditedDate\":\"{DateTime.Now}\",\"CompanyName\":\"{InventoryPlus.Library.Utility.Instance.yjc(SelectedItem)}\"}}}}");
 								}
 								else
 								{
 									string sUserName = PropertySettings.Instance.UserInformation.Login;
-                           objData.Append($"{{\"oldData\":{{\"Id\":\"{SelectedItem.Id}\",\"Name\":\"{SelectedItem.Name}\"}},\"newData\":{{\"Name\":\"{sAccname}\",\"EditedBy\":\"{sUserName}\",\"EditedDate\":\"{DateTime.Now}\",\"CompanyName\":\"{InventoryPlus.Library.Utility.Instance.yjc(SelectedItem)}\"}}}}");
+                           objData.Append($"{{\"oldData\":{{\"Id\":\"{SelectedItem.Id}\",\"Name\":\"{sOldName}\"}},\"newData\":{{\"Name\":\"{sAccname}\",\"EditedBy\":\"{sUserName}\",\"EditedDate\":\"{DateTime.Now}\",\"CompanyName\":\"{InventoryPlus.Library.Utility.Instance.yjc(SelectedItem)}\"}}}}");
 								}
 							}
 							catch { }
@@ -459,7 +460,7 @@ namespace InventoryPlus.ViewModel
 								itmImport.Id = InventoryPlus.Library.Utility.Instance.GetSelectedBranchId();
 								itmImport.Creator = Convert.ToInt64(InventoryPlus.Library.Utility.Instance.CurrentIdentity);
 								itmImport.CreateDate = DateTime.Now;
-								dbCon.Insert<long, Heads>(itmImport);
+								itmImport.Id = dbCon.Insert<long, Heads>(itmImport);
 							}
 
 							// Runs after both insert and update, so each imported row gets this
