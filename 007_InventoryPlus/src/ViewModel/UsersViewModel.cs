@@ -265,7 +265,9 @@ namespace InventoryPlus.ViewModel
         }
         public Users GetUser(string name, string psw)
         {
-            SelectedItem = RepositoryServiceRouter.Instance.GetUsers("WHERE Username = "+ name.Quote() + " AND Password = " + psw.Quote() + ";").FirstOrDefault();
+            var user = RepositoryServiceRouter.Instance.GetUsers("WHERE Username = "+ name.Quote() + " AND Password = " + psw.Quote() + ";").FirstOrDefault();
+            if (user == null) return null;
+            SelectedItem = user;
             if (SelectedItem != null)
             {
                 SelectedItem.UsersRole = RepositoryServiceRouter.Instance.GetUsersRole("WHERE UserID = " + SelectedItem.Id).ToList();
