@@ -98,18 +98,11 @@ namespace InventoryPlus.ViewModel
                                (Library.Utility.GetStringForPrinting(itm.Remarks).Length > 0
                                    ? (" (" + itm.Remarks)
                                    : "");
-                    // Debit is overwritten here and then used as a filter. On line 109 only lines
-                    // with Debit > 0 reach the report, and line 111 sums the same Debit, so the
-                    // value chosen for each type decides which lines print and what total is
-                    // printed.
-                    if (state.type == "BP")
-                    {
-                        itm.Debit = Utility.DecimalZero;
-                    }
-                    else
-                    {
-                        itm.Debit = Utility.Decimal2;
-                    }
+                    // A missing Debit is set to zero here, and Debit is then used as a filter:
+                    // only lines with Debit > 0 reach the report below, and the printed total sums
+                    // the same Debit, so each line's own Debit decides whether it prints and what
+                    // total is printed.
+                    itm.Debit = itm.Debit ?? Utility.DecimalZero;
 
                     // Ledger figures are taken across all branches, and they replace Head_Rate_1
                     // and Credit on the voucher line itself, not on a copy.
