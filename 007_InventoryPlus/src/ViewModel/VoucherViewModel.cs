@@ -315,21 +315,21 @@ namespace InventoryPlus.ViewModel
             }
             if (string.Equals(type, "Bank Reconciliation"))
             {
-                if (!string.IsNullOrEmpty((DefaultSettings.Filling_Period_From_Date)))
+                if (!string.IsNullOrEmpty((DefaultSettings?.Filling_Period_From_Date)))
                 {
                     Header.From_Date = Convert.ToDateTime(DefaultSettings.Filling_Period_From_Date);
                 }
             }
             if (string.Equals(type, "Monthly Reminder"))
             {
-                if (!string.IsNullOrEmpty((DefaultSettings.Filling_Period_From_Date)))
+                if (!string.IsNullOrEmpty((DefaultSettings?.Filling_Period_From_Date)))
                 {
                     Header.From_Date = Convert.ToDateTime(DefaultSettings.Filling_Period_From_Date);
                 }
             }
             if (string.Equals(type, "Register Wise Reminder"))
             {
-                if (!string.IsNullOrEmpty((DefaultSettings.Filling_Period_From_Date)))
+                if (!string.IsNullOrEmpty((DefaultSettings?.Filling_Period_From_Date)))
                 {
                     Header.From_Date = Convert.ToDateTime(DefaultSettings.Filling_Period_From_Date);
                 }
