@@ -584,8 +584,8 @@ namespace InventoryPlus.ViewModel
                                     try
                                     {
                                         sbSqlQueryLog.Append("INSERT INTO Log_WO_WorkOrder_Header (Billtype, CompanyId, RefNo, RefDate, MachineName, ModifySaveType, UpdatedOn, SystemUpdatedUserId) VALUES ("
-                                            + 1 + ", " + ApplicationSettings.Terminal_CompanySelect + ", " + _OriginalWorkOrderheader.RefNo + ", '" + _OriginalWorkOrderheader.RefDate.ToDbDateString() + "', '"
-                                            + Environment.MachineName + "', " + 2 + ", '" + InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(DateTime.Now) + "', "
+                                            + 1 + ", " + ApplicationSettings.Terminal_CompanySelect + ", " + (saveType == 2 ? _OriginalWorkOrderheader.RefNo : SelectedWorkOrderheader.RefNo) + ", '" + (saveType == 2 ? _OriginalWorkOrderheader.RefDate : SelectedWorkOrderheader.RefDate).ToDbDateString() + "', '"
+                                            + Environment.MachineName + "', " + saveType + ", '" + InventoryPlus.Library.DateTimeExtensions.DBDateTimeString(DateTime.Now) + "', "
                                             + Utility.Instance.CurrentIdentity.UserId + ");");
                                     }
                                     catch
@@ -742,37 +742,42 @@ namespace InventoryPlus.ViewModel
                         _objReport.Print(InventoryPlus.Library.Utility.Instance.GetDefaultPrinter(WorkOrderSettings.PrinterName));
                         if (InventoryPlus.Library.Utility.Instance.IsRegistered && Print_Copies > 1)
                         {
-                            _objReport.BeforePrint += (o, i) =>
-                            {
-                                InventoryPlus.Library.Utility.Instance.ApplyWatermark(((XtraReport)o).PrintingSystem, 35, "COPY");
-                            };
+                            _objReport.BeforePrint += ApplyCopyWatermark;
                             _objReport.ShowPrintStatusDialog = false;
                             _objReport.CreateDocument();
                             _objReport.ShowPrintStatusDialog = false;
-                            _objReport.PrintingSystem.StartPrint += (o, i) =>
+                            _objReport.PrintingSystem.StartPrint += SetCopyCount;
+                            try
                             {
-                                i.PrintDocument.PrinterSettings.Copies = Convert.ToInt16(Print_Copies - 1);
-                            };
-                            _objReport.Print(InventoryPlus.Library.Utility.Instance.GetDefaultPrinter(WorkOrderSettings.PrinterName));
+                                _objReport.Print(InventoryPlus.Library.Utility.Instance.GetDefaultPrinter(WorkOrderSettings.PrinterName));
+                            }
+                            finally
+                            {
+                                _objReport.BeforePrint -= ApplyCopyWatermark;
+                                _objReport.PrintingSystem.StartPrint -= SetCopyCount;
+                            }
                         }
                     }
                 }
 
+                WorkOrder_header notifyHeader = SelectedWorkOrderheader;
+                WorkOrder_Settings notifySettings = WorkOrderSettings;
+                bool notifyIsNew = IsNew;
                 Thread notifyThread = new Thread(() =>
                 {
                     try
                     {
-                        if (SelectedWorkOrderheader.Workorder_status == SelectedWorkOrderheader.LastWorkorder_status)
+                        if (notifyHeader.Workorder_status == notifyHeader.LastWorkorder_status)
                             return;
 
-                        if (WorkOrderSettings.NotifyOnCompletionOnly && SelectedWorkOrderheader.Workorder_status != 4)
+                        if (notifySettings.NotifyOnCompletionOnly && notifyHeader.Workorder_status != 4)
                             return;
 
-                        if (WorkOrderSettings.SendEmail)
-                            InventoryPlus.Library.EmailUtility.SendWOEmail(_objReport, WorkOrderSettings, workOrderDetails.FirstOrDefault());
+                        if (notifySettings.SendEmail)
+                            InventoryPlus.Library.EmailUtility.SendWOEmail(_objReport, notifySettings, workOrderDetails.FirstOrDefault());
 
-                        if (!IsNew && WorkOrderSettings.SendSMS)
-                            InventoryPlus.Library.SMSUtility.SendWOSMS(WorkOrderSettings, workOrderDetails.FirstOrDefault());
+                        if (!notifyIsNew && notifySettings.SendSMS)
+                            InventoryPlus.Library.SMSUtility.SendWOSMS(notifySettings, workOrderDetails.FirstOrDefault());
                     }
                     catch (Exception ex)
                     {
@@ -787,6 +792,16 @@ namespace InventoryPlus.ViewModel
                 logger.Error(ex, ex.Message);
             }
             logger.Info("Work order print and notification completed");
+        }
+
+        private void ApplyCopyWatermark(object sender, EventArgs e)
+        {
+            InventoryPlus.Library.Utility.Instance.ApplyWatermark(((XtraReport)sender).PrintingSystem, 35, "COPY");
+        }
+
+        private void SetCopyCount(object sender, PrintDocumentEventArgs e)
+        {
+            e.PrintDocument.PrinterSettings.Copies = Convert.ToInt16(Print_Copies - 1);
         }
 
         public List<PrintWorkOrderDetails> getWorkOrderDetails()
