@@ -130,10 +130,10 @@ namespace InventoryPlus.Views.Accounts
 
                     string userName = txtUserName.Text.Trim();
 
-                    // With a domain the name becomes domain@user, with the domain first and the
-                    // user name after the @.
+                    // With a domain the name becomes domain\user, with the domain first and the
+                    // user name after the backslash.
                     if (!String.IsNullOrWhiteSpace(txtDomain.Text))
-                        userName = $@"{txtDomain.Text.Trim()}@{userName}";
+                        userName = $@"{txtDomain.Text.Trim()}\{userName}";
 
 
                     NetworkShare.ConnectToShare(txtServer.EditValue.ToString(), userName, txtPassword.Text.Trim());
@@ -229,7 +229,7 @@ namespace InventoryPlus.Views.Accounts
                         found = op.Replace(" ", "").Contains("InvPlus");
                     }
 
-                    if (found == true)
+                    if (found == false)
                     {
                         MessageBox.Show(GlobalStrings.NoInstanceFoundOnNetwork, App.ResourceNameSpace, MessageBoxButton.OK, MessageBoxImage.Information);
                     }
