@@ -212,7 +212,10 @@ namespace InventoryPlus.Views.Accounts
                     RefreshCreditCustomers();
                 }
             }
-            else if (creditIndex > 0)
+            // Row 0 of CustomerColl is the cash ledger whenever one exists, and cash customers
+            // carry its HeadId, so row 0 counts as credit only for a customer missing from the
+            // cash list.
+            else if ((creditIndex > 0) || ((creditIndex == 0) && (cashIndex < 0)))
             {
                 rbAccountCustomer.IsChecked = true;
                 _isCashAndCarry = false;
@@ -477,7 +480,7 @@ namespace InventoryPlus.Views.Accounts
                     Heads cashLedgerHead = InventoryPlus.Service.ServiceFactory.Accounting.GetCashLedgers(false).FirstOrDefault();
                     if (cashLedgerHead != null)
                     {
-                        Vm.SelectedCustomer = selectedCust;
+                        Vm.SelectedCustomer = global::Common.Utilities.Extensions.DeepClone<Heads>(selectedCust);
                         Vm.SelectedCustomer.CustomerMasterId = customerMasterId;
                         Vm.SelectedCustomer.HeadId = cashLedgerHead.HeadId;
                         btnConvertToDebtor.Visibility = Visibility.Visible;
@@ -698,7 +701,7 @@ namespace InventoryPlus.Views.Accounts
                 return;
             }
 
-            if (!AccessControlService.Instance.IsGranted(AccessRights.ManageCashCustomerDelete) && !AccessControlService.Instance.IsGranted(AccessRights.ManageCashCustomerEdit))
+            if (!AccessControlService.Instance.IsGranted(AccessRights.ManageCashCustomerDelete))
             {
                 MessageBox.Show(LocalResources.YouDoNotHaveAccessRightsForThisModule, LocalResources.ACCESS_RIGHTS_ERROR, MessageBoxButton.OK, MessageBoxImage.Error);
                 return;
