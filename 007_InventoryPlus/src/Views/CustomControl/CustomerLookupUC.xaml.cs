@@ -52,17 +52,11 @@ namespace InventoryPlus.Views.CustomControl
         }
 
         /// <summary>
-        /// Detaches handlers and drops subscribers so the control does not keep callers alive once
-        /// removed. Unsubscribing from Loaded means a control loaded again will not rebind on its
-        /// own.
+        /// Keeps handlers and subscribers attached so a control loaded again rebinds and still
+        /// notifies its callers.
         /// </summary>
         private void CustomerLookupUC_Unloaded(object sender, RoutedEventArgs e)
         {
-            Loaded -= CustomerLookupUC_BindOnLoaded;
-            Unloaded -= CustomerLookupUC_Unloaded;
-            CustomerSelectionChanged = null;
-            SelectCustomerButtonClicked = null;
-
             // Clears the shared view model's selection only if it still points to this control's
             // customer, so another screen's choice is kept. Any failure here is swallowed during
             // teardown.
@@ -245,6 +239,7 @@ namespace InventoryPlus.Views.CustomControl
                 // An empty cash list leaves SelectedCustomer null, and EditValue then becomes 0.
                 cmbCustomer.EditValue = SelectedCustomer?.Id ?? 0;
                 isBindingCustomers = false;
+                SyncSelectionAfterBinding();
             }
             else
             {
@@ -255,12 +250,25 @@ namespace InventoryPlus.Views.CustomControl
                 cmbCustomer.ItemsSource = InventoryPlus.ViewModel.ViewModelFactory.GetCustomerMasterViewModel().CustomerColl;
                 cmbCustomer.EndInit();
                 // Falls back to the first regular customer. If CustomerColl is empty,
-                // SelectedCustomer stays null and the next line throws.
+                // SelectedCustomer stays null and EditValue then becomes 0.
                 if (SelectedCustomer == null)
                     SelectedCustomer = InventoryPlus.ViewModel.ViewModelFactory.GetCustomerMasterViewModel().CustomerColl.FirstOrDefault();
-                cmbCustomer.EditValue = SelectedCustomer.Id;
+                cmbCustomer.EditValue = SelectedCustomer?.Id ?? 0;
                 isBindingCustomers = false;
+                SyncSelectionAfterBinding();
             }
+        }
+
+        private void SyncSelectionAfterBinding()
+        {
+            var cId = (long?)cmbCustomer.EditValue;
+            this.SelectedCustomerId = cId;
+            CustomerSelectionChanged?.Invoke(this, new CustomerSelectionChangedEventArgs
+            {
+                SelectedCustomer = this.SelectedCustomer,
+                SelectedCustomerId = cId,
+                PreviousCustomerId = -1
+            });
         }
 
         /// <summary>
