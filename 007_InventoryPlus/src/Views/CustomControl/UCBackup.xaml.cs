@@ -184,11 +184,11 @@ namespace InventoryPlus.Views.CustomControl
                                 DateTime runTime;
                                 if (DateTime.TryParse(value, out runTime))
                                 {
-                                    // "hh" is the 12-hour clock, so a 14:30 run is shown as
-                                    // "02:30". SelectedItem is then only matched if the combo
+                                    // "HH" is the 24-hour clock, so a 14:30 run is shown as
+                                    // "14:30". SelectedItem is then only matched if the combo
                                     // holds an item equal to that string; otherwise the selection
                                     // stays as it was.
-                                    timeHHmm = runTime.ToString("hh:mm");
+                                    timeHHmm = runTime.ToString("HH:mm");
                                     return true;
                                 }
 
@@ -199,7 +199,7 @@ namespace InventoryPlus.Views.CustomControl
                                     DateTime t;
                                     if (DateTime.TryParse(match.Groups[1].Value, out t))
                                     {
-                                        timeHHmm = t.ToString("hh:mm");
+                                        timeHHmm = t.ToString("HH:mm");
                                         return true;
                                     }
                                     else
@@ -242,6 +242,8 @@ namespace InventoryPlus.Views.CustomControl
         private void btnBrowseFolder_Click(object sender, RoutedEventArgs e)
         {
 
+            if (Vm.BackupDetails == null)
+                return;
             UiHelper.BeginBusyCheck();
             // Create folder browser dialog
             using (DevExpress.Xpf.Dialogs.DXFolderBrowserDialog dlg = new DevExpress.Xpf.Dialogs.DXFolderBrowserDialog())
