@@ -85,7 +85,7 @@ namespace InventoryPlus.Views.CustomControl
         {
             if (
                 MessageBox.Show(DataUtility.LoginToSaveChangesPromt, DataUtility.MessageHeading,
-                    MessageBoxButton.YesNo, MessageBoxImage.Question) == MessageBoxResult.Yes)
+                    MessageBoxButton.YesNo, MessageBoxImage.Question) != MessageBoxResult.Yes)
             {
                 return;
             }
