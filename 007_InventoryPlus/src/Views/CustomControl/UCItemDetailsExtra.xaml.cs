@@ -100,8 +100,8 @@ namespace InventoryPlus.Views.CustomControl
             // Check for duplicates
             if (e.Source.GetCellValue(e.Cell.RowHandle, DevExpress.Xpf.Grid.GridControl.IsNewItemRowColumnName).Equals(false) && itemUoms != null)
             {
-                // Any row whose unit code matches counts, including the row being edited.
-                if (null != itemUoms.FirstOrDefault(s => s.Unit_type_Code == obj.Unit_type_Code) && e.Cell.Row is Business.Data.Item_uom x)
+                // Any other row whose unit code matches counts; the row being edited does not.
+                if (null != itemUoms.FirstOrDefault(s => !ReferenceEquals(s, obj) && s.Unit_type_Code == obj.Unit_type_Code) && e.Cell.Row is Business.Data.Item_uom x)
                 {
                     x.Conversion = 0;
                     e.Source.SetCellValue(e.Cell.RowHandle, e.Column, false);
