@@ -84,8 +84,8 @@ namespace InventoryPlus.Views.CustomControl
 		{
 			if (System.ComponentModel.DesignerProperties.GetIsInDesignMode(this))
 				return;
-			// An edit without a column or value, or on an item without an id, is not checked.
-			if (e.Column == null || e.Value == null || Vm.SelectedItem.item_id == 0)
+			// An edit without a column or value, to a column other than buy quantity, or on an item without an id, is not checked.
+			if (e.Column == null || e.Value == null || e.Column.FieldName != "buy_qty" || Vm.SelectedItem.item_id == 0)
 				return;
 			Purchase_invoice lPurchaseInvoice = e.Row as Purchase_invoice;
 			Item_groups lItemGroup = ServiceFactory.Inventory.GetItemsGroupById(Vm.SelectedItem.item_group_id);
@@ -153,9 +153,9 @@ namespace InventoryPlus.Views.CustomControl
 				grdBatch.CurrentColumn = grdBatch.Columns["quantity"];
 			else
 				grdBatch.CurrentColumn = grdBatch.Columns["rate"];
-			// The new row was appended at the end of BatchWiseStock, so its handle is the last
-			// index.
-			grdBatch.View.FocusedRowHandle = Vm.BatchWiseStock.Count - 1;
+			// The new row was appended at the end of BatchWiseStock, so its handle is the one for
+			// the last list index.
+			grdBatch.View.FocusedRowHandle = grdBatch.GetRowHandleByListIndex(Vm.BatchWiseStock.Count - 1);
 			grdBatch.View.ShowEditor(true);
 		}
 
