@@ -47,6 +47,7 @@ namespace InventoryPlus.Views
             {
                 if ((Keyboard.Modifiers & ModifierKeys.Control) == ModifierKeys.Control)
                 {
+                    e.Handled = true;
                     PreviewControl.Print();
                 }
             }
