@@ -39,7 +39,7 @@ namespace InventoryPlus.Views
             ImageEditToolButtonInfo infoButton = new ImageEditToolButtonInfo();
             infoButton.ButtonContent = "Ok";
             infoButton.Text = ResourceHelper.Translate(EditorStringId.OK);
-            infoButton.Command = new DelegateCommand(this.Close);
+            infoButton.Command = new DelegateCommand(() => { this.DialogResult = true; this.Close(); });
             items.Add(infoButton);
 
             items = e.MenuItems;
@@ -52,7 +52,7 @@ namespace InventoryPlus.Views
 
         void HandleCancel()
         {
-            this.DialogResult = true;
+            this.DialogResult = false;
             this.Close();
         }
 
