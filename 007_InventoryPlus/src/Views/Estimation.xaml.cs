@@ -653,7 +653,7 @@ namespace InventoryPlus.Views
                             this.Vm.SelectedEstimationHeader.PriceInformationId = bundleTranction.CategoryId;
                         }
 
-                        if (this.Vm.EstimationDetails[this.Vm.SelectedIndex].pid == 0L)
+                        if (this.Vm.SelectedIndex >= 0 && this.Vm.SelectedIndex < this.Vm.EstimationDetails.Count && this.Vm.EstimationDetails[this.Vm.SelectedIndex].pid == 0L)
                         {
                             this.Vm.EstimationDetails[this.Vm.SelectedIndex].pid = bundleTranction.BundleItemId;
                             this.FocusCell(this.Vm.SelectedIndex, this.grdEstimation.Columns[ResourceTable.GetString(497)].FieldName);
@@ -678,7 +678,10 @@ namespace InventoryPlus.Views
             if (e.Key == (Key)ConstantProvider.DecodeInt(103) && (Keyboard.Modifiers & ModifierKeys.Control) == ModifierKeys.Control)
             {
                 e.Handled = true;
-                this.ShowItemTransactions(this.Vm.EstimationDetails[this.Vm.SelectedIndex]);
+                if (this.Vm.SelectedIndex >= 0 && this.Vm.SelectedIndex < this.Vm.EstimationDetails.Count)
+                {
+                    this.ShowItemTransactions(this.Vm.EstimationDetails[this.Vm.SelectedIndex]);
+                }
             }
         }
 
@@ -1282,7 +1285,7 @@ namespace InventoryPlus.Views
             else
             {
                 this.Vm.SelectedEstimationHeader.LedgerId = null;
-                this.Vm.SelectedEstimationHeader.CustomerId = this.Vm.SelectedCustomer.Id;
+                this.Vm.SelectedEstimationHeader.CustomerId = this.Vm.SelectedCustomer?.Id ?? 0L;
             }
             this.txtRefNo.Focus();
         }
