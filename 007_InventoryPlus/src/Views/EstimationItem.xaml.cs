@@ -83,9 +83,12 @@ namespace InventoryPlus.Views
                     }
 
                     // service_type is a comma-separated list and the first entry becomes the
-                    // default. On an edited line with no schedule, Service_Schedule is still null
-                    // here.
-                    SelectedEstimationDetails.Service_Schedule.service_type_enum = materialGroup.service_type?.Split(',').FirstOrDefault();
+                    // default when no type is stored yet. An edited line with no schedule has
+                    // none to fill.
+                    if (SelectedEstimationDetails.Service_Schedule != null && string.IsNullOrEmpty(SelectedEstimationDetails.Service_Schedule.service_type_enum))
+                    {
+                        SelectedEstimationDetails.Service_Schedule.service_type_enum = materialGroup.service_type?.Split(',').FirstOrDefault();
+                    }
 
                     cmbServiceType.ItemsSource = materialGroup.service_type?.Split(',');
 
