@@ -446,6 +446,7 @@ namespace InventoryPlus.Views
             btnFinish.IsEnabled = false;
             btnBack.IsEnabled = false;
 
+            string currentCulture = Thread.CurrentThread.CurrentCulture.Name;
             try
             {
                 bool dbIsCompressed = false;
@@ -457,7 +458,6 @@ namespace InventoryPlus.Views
 
                 WaitForMessageUpdate(progress, ResourceTable.GetString(51662));
 
-                string currentCulture = Thread.CurrentThread.CurrentCulture.Name;
                 // A fixed culture is applied while dates and numbers are built into SQL text, and
                 // the previous culture is kept so it can be restored afterwards.
                 UiHelper.ApplyCulture(ResourceTable.GetString(51234));
@@ -939,8 +939,8 @@ namespace InventoryPlus.Views
                     mainWindow.ClearNavigationHistory();
                 }
 
-                // The culture saved at the start is restored only on success. On an exception, the
-                // culture applied earlier stays in place.
+                // The culture saved at the start is restored here, and also when an exception is
+                // caught.
                 UiHelper.ApplyCulture(currentCulture);
                 this.DialogResult = true;
                 this.Close();
@@ -948,9 +948,12 @@ namespace InventoryPlus.Views
             catch (Exception ex)
             {
                 MessageBox.Show(ex.Message, LocalResources.ModelResourceManager.GetString("LabelMessageBoxCaption"), MessageBoxButton.OK);
-                // The exception is rethrown from an async void method, so it is raised on the UI
-                // synchronization context rather than to a caller.
-                throw ex;
+                // The exception is logged and not rethrown, because this async void method has no
+                // caller to receive it. The culture and buttons are put back.
+                Log.Error(ex);
+                UiHelper.ApplyCulture(currentCulture);
+                btnFinish.IsEnabled = true;
+                btnBack.IsEnabled = true;
             }
         }//End CreateNewFinancialYear();
 
@@ -1294,7 +1297,7 @@ namespace InventoryPlus.Views
             catch (Exception ex)
             {
                 MessageBox.Show(ex.Message, LocalResources.ModelResourceManager.GetString("LabelMessageBoxCaption"), MessageBoxButton.OK);
-                throw ex;
+                Log.Error(ex);
             }
         }
 
