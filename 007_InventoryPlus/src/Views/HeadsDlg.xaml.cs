@@ -94,9 +94,10 @@ namespace InventoryPlus.Views
                 if (DXMessageBox.Show(Library.Resources.ExitQuestion, Library.Resources.Hint, MessageBoxButton.YesNo, MessageBoxImage.Question) == MessageBoxResult.No)
                     return;
                 UiHelper.BeginBusyCheck();
-                // Esc only reloads the account cache after the user confirms; it does not close
-                // the window here. LoadAllAccountsAsync is passed true.
+                // Esc reloads the account cache after the user confirms and then closes
+                // the window. LoadAllAccountsAsync is passed true.
                 await ServiceFactory.Accounting.LoadAllAccountsAsync(true);
+                this.Close();
             }
         }
 
