@@ -151,6 +151,7 @@ namespace InventoryPlus.Views.Inventory
                     LedgerValuePrior.weight_kgs = BatchValue.weight_kgs;
                     LedgerValuePrior.qty_out_kgs_mtrs_nos = BatchValue.stock_qty;
                     LedgerValuePrior.part_no = BatchValue.part_no;
+                    LedgerValuePrior.amount = (LedgerValuePrior.qty_out_kgs_mtrs_nos ?? 0) * (LedgerValuePrior.rate ?? 0);
                 }
                 LedgerValuePrior.item_type_id = ItemGroups.Item_type;
                 if (Utility.Instance.CurrentBranch.AllowNegativeStock())
