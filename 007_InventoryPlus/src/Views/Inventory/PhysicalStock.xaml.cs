@@ -227,7 +227,7 @@ namespace InventoryPlus.Views.Inventory
             {
                 // A single matching row is enough to show the columns. They stay visible for the
                 // rest of the loop.
-                if (ServiceFactory.Inventory.GetAllItems(false).Any(s => s.Id == itm.Item_Id && Convert.ToInt64(s.ItemGroup_id) == (int)InventoryType.Inventory))
+                if (ServiceFactory.Inventory.GetAllItems(false).Any(s => s.Id == itm.Item_Id && ServiceFactory.Inventory.GetItemsGroupById(Convert.ToInt64(s.ItemGroup_id)).Item_Name == (int)InventoryType.Inventory))
                 {
                     grdSource.Columns["Item_SalesPrice"].Visible = true;
                     grdSource.Columns["Balance"].Visible = true;
