@@ -180,6 +180,7 @@ namespace InventoryPlus.Views.Inventory
                 stk.QtyCBF = salesLedger.ClosingQty;
                 stk.MRP = salesLedger.MRP;
                 stk.UnitRate = salesLedger.UnitRate;
+                stk.Amount = (stk.Qty ?? 0) * (stk.UnitRate ?? 0);
                 stk.m_Value = salesLedger.SalesRate;
                 stk.ExpDate = salesLedger.ExpDate;
                 stk.StockType = itmGrp.GroupState.ToString();
@@ -462,6 +463,7 @@ namespace InventoryPlus.Views.Inventory
                     if (this.AddSourceItem(s1.ItemCode) == true && Vm.StockLedgerSource.Count > 0)
                     {
                         Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].Qty = s1.Quantity * qty;
+                        Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].Amount = (Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].Qty ?? 0) * (Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].UnitRate ?? 0);
 
                         Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].FieldName = s1.BatchCode;
 
@@ -472,6 +474,7 @@ namespace InventoryPlus.Views.Inventory
                     if (this.AddTargetItem(s1.ItemCode) == true && Vm.StockLedgerTarget.Count > 0)
                     {
                         Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1].Qty = s1.Quantity * qty;
+                        Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1].Amount = (Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1].Qty ?? 0) * (Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1].UnitRate ?? 0);
 
                         Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1].FieldName = s1.BatchCode;
 
