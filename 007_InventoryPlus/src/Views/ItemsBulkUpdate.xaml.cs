@@ -241,9 +241,8 @@ namespace InventoryPlus.Views
             }
 
             // This runs after the visibility check, so with AutoSeparateWeight set the box is
-            // checked again even for a group without separate weights. That group then goes
-            // through UpdateSellingPriceForWeight while the box is hidden.
-            if (Utility.Instance.GetAppSetting("AutoSeparateWeight") == "true")
+            // checked again, but only for a group that allows separate weights.
+            if (rowCount > 0 && Utility.Instance.GetAppSetting("AutoSeparateWeight") == "true")
             {
                 this.chkUpdatePriceForAllWeight.IsChecked = true;
             }
