@@ -264,7 +264,7 @@ namespace InventoryPlus.Views
                 // Part numbers are checked only for new items, case-insensitively.
                 if (Vm.SelectedItem != null && Vm.SelectedItem.PartNumber != null)
                 {
-                    if (ServiceFactory.Inventory.GetAllItems(false).Where(s => s.PartNumber != null)
+                    if (ServiceFactory.Inventory.GetAllItems(false).Where(s => s.PartNumber != null && s.PartNumber.Trim().Length > 0)
                         .Where(s => s.PartNumber.Trim().ToLower() == Vm.SelectedItem.PartNumber.Trim().ToLower()).Count() > 0)
                     {
                         DXMessageBox.Show(Common.ApplicationMessage.Instance.PartNumberAlreadyExist, Common.ApplicationMessage.Instance.WarningCaption);
@@ -483,6 +483,8 @@ namespace InventoryPlus.Views
                 tbOpeningQuantityDetails.Visibility = Visibility.Visible;
             }
 
+            lblPacking.Visibility = Visibility.Visible;
+            txtPacking.Visibility = Visibility.Visible;
             if (string.IsNullOrWhiteSpace(itemgroups.PackingType))
             {
                 lblPacking.Visibility = Visibility.Collapsed;
