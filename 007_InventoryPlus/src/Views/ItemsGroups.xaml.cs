@@ -160,7 +160,8 @@ namespace InventoryPlus.Views
             }
 
             /// Conditions to check permission.
-            if (!AccessControlService.Instance.IsGranted(Constants.AccessRights.ItemGroupsEdit))
+            if (!AccessControlService.Instance.IsGranted(Constants.AccessRights.ItemGroupsEdit) &&
+                !(group.sgi <= 0 && AccessControlService.Instance.IsGranted(Constants.AccessRights.ItemGroupsAdd)))
             {
                 DXMessageBox.Show(CommonPhrases.sNotPermitted, CommonPhrases.sAccessDenied, MessageBoxButton.OK, MessageBoxImage.Information);
                 return;
@@ -378,8 +379,9 @@ namespace InventoryPlus.Views
                 cmbBatchSerialGeneration.EditValue.ToString() == ProductBatchAutoGenerateFormat.UserDefinedType.GetHashCode().ToString())
             {
                 lblPrefix.Visibility = Visibility.Visible;
-                // Each switch to UserDefinedType clears any earlier prefix.
-                Vm.SelectedGroupItem.ssg_batch_prefix = "";
+                // Each switch to UserDefinedType made in the combo itself clears any earlier prefix.
+                if (cmbBatchSerialGeneration.IsKeyboardFocusWithin)
+                    Vm.SelectedGroupItem.ssg_batch_prefix = "";
                 lblPrefix.ToolTip = "";
                 lblPrefix.Label = CommonPhrases.sPrefix;
             }
