@@ -239,9 +239,13 @@ namespace InventoryPlus.Views
                     // The current year is combined with the stored start month and day, e.g. a
                     // start of 1 April in 2024 gives 2024-04-01.
                     DateTime financialYear = new DateTime(DateTime.Now.Year, sViewModel.Company.FinancialYearStart.Month, sViewModel.Company.FinancialYearStart.Day);
-                    // The year is stored only when that date has already passed today; otherwise
-                    // it stays empty, and this setup runs again at the next login.
-                    if (financialYear.Date < DateTime.Now.Date)
+                    // A start date still ahead this year means the current year began last year.
+                    if (financialYear.Date > DateTime.Now.Date)
+                    {
+                        financialYear = financialYear.AddYears(-1);
+                    }
+
+                    if (financialYear.Date <= DateTime.Now.Date)
                     {
                         sViewModel.LoadContent();
                         Security.Instance.CompanyInformation.FinancialYear = financialYear;
