@@ -60,11 +60,12 @@ namespace InventoryPlus.Views.Others
             // Next stays disabled until a test succeeds, so a failed or repeated test cannot leave
             // the previous result unlocked.
             wizard.IsNextButtonEnabled = false;
+            var previousConnectionString = InvPlusDbHelper.Instance.ConnectionString;
             try
             {
                 ReportLoader.ClearLoadedReport(InvPlusDbHelper.Instance);
-                // The connection string is replaced on the shared helper before the query runs, so
-                // a failed test still leaves the new, untested string in place.
+                // The connection string is replaced on the shared helper before the query runs; a
+                // failed test puts the previous string back.
                 InvPlusDbHelper.Instance.ConnectionString = InvPlusDbHelper.Instance.CreateConnectionString(this.txtSQLServerName.GetValue(), this.txtDatabaseName.GetValue(), this.txtSQLUserName.GetValue(), this.txtSQLPassword.GetValue());
                 // ToList forces the query to run here; any connection or query error throws into
                 // the catch and Next stays disabled.
@@ -74,6 +75,7 @@ namespace InventoryPlus.Views.Others
             }
             catch (Exception ex)
             {
+                InvPlusDbHelper.Instance.ConnectionString = previousConnectionString;
                 Library.Utility.ShowMessageBar(string.Concat(Localization.ErrMsg, Environment.NewLine, ex.Message), Localization.ErrMsgCaption(), MessageBoxButton.OK, MessageBoxImage.Error);
             }
         }
