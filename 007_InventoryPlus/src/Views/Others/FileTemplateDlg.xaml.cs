@@ -214,9 +214,9 @@ namespace InventoryPlus.Views.Others
                 btnDelete.IsEnabled = true;
                 btnSave.IsEnabled = true;
 
-                // The file template is taken from the grid's current row, not from the button
-                // itself. So every row's Edit button acts on whichever row the grid has selected.
-                selectedTemplate = grdTemplateDetails.SelectedItem as FileTemplate;
+                // The file template is taken from the row that the clicked button belongs to, not
+                // from the grid's current row.
+                selectedTemplate = btn.RowOf() as FileTemplate;
                 if (selectedTemplate == null) return;
 
                 var allocatedFieldColl = Vm.GetAllocatedFieldTemplateById(selectedTemplate.fileTemplateId).ToObservableCollection<FileTemplateDetails>();
