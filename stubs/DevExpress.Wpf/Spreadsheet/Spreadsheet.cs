@@ -197,6 +197,13 @@ namespace DevExpress.Spreadsheet
             set => column.Width = value / 7;
         }
 
+        /// <summary>The width, in characters.</summary>
+        public double WidthInCharacters
+        {
+            get => column.Width;
+            set => column.Width = value;
+        }
+
         public string NumberFormat
         {
             get => column.Style.NumberFormat.Format;

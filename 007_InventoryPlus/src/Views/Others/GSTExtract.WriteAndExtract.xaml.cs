@@ -68,11 +68,11 @@ namespace InventoryPlus.Views.Others
                 {
                     worksheet.Columns[columnIndex].AutoFit();
 
-                    // Column width here is measured in 1/256ths of a character, so 36 * 256
-                    // enforces a minimum of 36 characters after AutoFit.
-                    if (worksheet.Columns[columnIndex].Width < 36 * 256)
+                    // Column width here is measured in characters, so 36 enforces a minimum of 36
+                    // characters after AutoFit.
+                    if (worksheet.Columns[columnIndex].WidthInCharacters < 36)
                     {
-                        worksheet.Columns[columnIndex].Width = 36 * 256;
+                        worksheet.Columns[columnIndex].WidthInCharacters = 36;
                     }
                 }
 
