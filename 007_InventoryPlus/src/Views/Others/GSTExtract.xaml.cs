@@ -114,7 +114,7 @@ namespace InventoryPlus.Views.Others
                 // ends, so another branch or range writes a different file.
                 var exportFileName = "GSTExtract_" + Utility.Instance.CurrentBranch + "_" + txtFromDate.DateTime.ToString("ddMMMyyyy") + "_" + txtToDate.DateTime.ToString("ddMMMyyyy") + ".xlsx";
 
-                filePath = Path.Combine(txtLocation.Text, Utility.Instance.LoadFileContent(exportFileName));
+                filePath = Path.Combine(txtLocation.Text, exportFileName);
 
                 Spreadsheet = new SpreadsheetControl();
 
