@@ -87,6 +87,10 @@ namespace InventoryPlus.Views.Others
 			{
 				return;
 			}
+			if (!string.IsNullOrEmpty(this.emailPassword.Password))
+			{
+				this.Vm.EmailSettings.EmailPassword = Utility.Scrub(ConfigMaster.Encrypt(this.emailPassword.Password));
+			}
 			ServiceFactory.MasterData.UpdateEmailSettingsInCache(this.Vm.EmailSettings);
 			if (EmailUtility.SendEmail(this.txtTestEmail.EditValue.ToString(), "", ResourceTable.GetString(17563), ResourceTable.GetString(17611), null))
 			{
