@@ -114,16 +114,15 @@ namespace InventoryPlus.Views.Others
         {
             var fromButton = sender as Button;
 
-            // Replaces the message text with the placeholder instead of inserting it at the
-            // cursor.
+            // The placeholder is appended to the message text, not inserted at the cursor.
             if (fromButton.Tag.ToString() == "PlaceHolderBill")
             {
-                txtSalesBillMessage.Text = ", @code";
+                txtSalesBillMessage.Text += ", @code";
             }
 
             if (fromButton.Tag.ToString() == "PlaceHolderReceipt")
             {
-                txtReceiptlMessage.Text = ", @code";
+                txtReceiptlMessage.Text += ", @code";
             }
             
         }
