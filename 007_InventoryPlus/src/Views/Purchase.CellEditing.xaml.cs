@@ -72,7 +72,7 @@ namespace InventoryPlus.Views
                 // The Pieces_Qty and ProfitOnLC checks keep the divisions from dividing by zero;
                 // when both are zero, Gross_Dis_Amount keeps its old value. Example: Spl_Disc_Rate
                 // 10 and Pieces_Qty 4 give 10 - 10/4 = 7.5.
-                if (e.Column.FieldName == "Pcs_Per_Carton" && selectedInvoice.Pieces_Qty != 0)
+                if (selectedInvoice.Pieces_Qty != 0)
                 {
                     selectedInvoice.Gross_Dis_Amount = selectedInvoice.Spl_Disc_Rate - (selectedInvoice.Spl_Disc_Rate / selectedInvoice.Pieces_Qty);
                 }
