@@ -204,8 +204,13 @@ namespace InventoryPlus.Views
             // Only a button whose CommandParameter is exactly "Parameter" applies the discount.
             if (Convert.ToString(param) == "Parameter")
             {
-                // Throws FormatException on non-numeric text; an empty box also fails to convert.
-                decimal discpercentage = Convert.ToDecimal(txtDiscountPer.Text);
+                // Non-numeric text or an empty box is reported and nothing is applied.
+                decimal discpercentage;
+                if (!decimal.TryParse(txtDiscountPer.Text, out discpercentage))
+                {
+                    MessageBox.Show("Please enter a valid discount percentage.", Verbiages.Discount, MessageBoxButton.OK, MessageBoxImage.Warning);
+                    return;
+                }
                 Vm.UpdateDiscountPercentage(discpercentage);
 
                 // Lines are changed in the view model, so the grid is refreshed to show the new
