@@ -47,9 +47,9 @@ namespace InventoryPlus.Views
 			Vm.Tax_On_Free_Qty = PropertySettings.Instance.EnableTaxOnFreeQty;
 			DetachEventHandlers();
 			AttachEventHandlers();
-			// This overrides the login date set above, so the invoice date ends up as tomorrow's
-			// date.
-			txtInvDate.EditValue = (DateTime?)DateTime.Today.AddDays(1);
+			// This sets the edit value to the login date set above, so the invoice date stays the
+			// login date.
+			txtInvDate.EditValue = (DateTime?)Utility.Instance.LoginDate;
 			if (grdPurchase.TotalSummary != null)
 			{
 				// Adds the quantity total only when the grid has no summaries, so reloading the
