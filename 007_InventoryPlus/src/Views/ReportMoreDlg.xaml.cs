@@ -96,7 +96,7 @@ namespace InventoryPlus.Views
             UiHelper.BeginBusyCheck();
             // The base report ID comes from the combo's selected item, and its current layout is
             // copied into the new variant.
-            Vm.SelectedReportsMoreInfo.InventoryReports_ID = Convert.ToInt32(cmbReports.SelectedItem);
+            Vm.SelectedReportsMoreInfo.InventoryReports_ID = ((Business.Data.Reports_Info)cmbReports.SelectedItem).InventoryReports_ID;
             Vm.SelectedReportsMoreInfo.Data = Utility.Instance.GetReportStream(Vm.SelectedReportsMoreInfo.InventoryReports_ID).ToArray();
             Vm.SaveReportMoreInfo(1);
             grdReports.RefreshData();
@@ -109,7 +109,7 @@ namespace InventoryPlus.Views
 
             if (cmbReports.SelectedItem != null)
             {
-                Vm.SelectedReportsMoreInfo.InventoryReports_ID = Convert.ToInt32(cmbReports.SelectedItem);
+                Vm.SelectedReportsMoreInfo.InventoryReports_ID = ((Business.Data.Reports_Info)cmbReports.SelectedItem).InventoryReports_ID;
 
                 Vm.LoadReportMoreInfo();
                 // LoadReportMoreInfo runs first, and the name is cleared afterwards, so each new
@@ -209,9 +209,9 @@ namespace InventoryPlus.Views
                 x.ReportUnit = DevExpress.XtraReports.UI.ReportUnit.HundredthsOfAnInch;
             }
 
-            // The margins are truncated to whole numbers by the int cast, so a fractional margin
-            // such as 3.7 becomes 3.
-            x.Margins = new System.Drawing.Printing.Margins((int)vm.LeftMargin, (int)vm.RightMargin, (int)vm.TopMargin, (int)vm.BottomMargin);
+            // The margins are scaled to the report unit and then truncated to whole numbers by
+            // the int cast.
+            x.Margins = new System.Drawing.Printing.Margins((int)this.ConvertSidesToPixels((float)vm.LeftMargin, vm.GraphicsUnit), (int)this.ConvertSidesToPixels((float)vm.RightMargin, vm.GraphicsUnit), (int)this.ConvertSidesToPixels((float)vm.TopMargin, vm.GraphicsUnit), (int)this.ConvertSidesToPixels((float)vm.BottomMargin, vm.GraphicsUnit));
 
             var groupHeader1 = x.FindControl("GroupHeader1", true);
             groupHeader1.HeightF = this.ConvertSidesToPixels(vm.VerticalPitch, vm.GraphicsUnit);
@@ -264,7 +264,7 @@ namespace InventoryPlus.Views
             }
             if (unit == DevExpress.Drawing.DXGraphicsUnit.Inch)
             {
-                valGrapshicUnit = 1;
+                valGrapshicUnit = 100;
             }
             return (float)(val * valGrapshicUnit);
         }
