@@ -52,7 +52,7 @@ namespace InventoryPlus.Views.Reports {
                 itm.AccountName = "";
                 assets.Add(itm);
             }
-            lstAssets.ItemsSource = src;
+            lstAssets.ItemsSource = assets;
             oldName = "";
             var liability = new List<Profit_Loss>();
             // This repeats the grouping for the credit side, using the credit fields. Blanking
@@ -72,7 +72,7 @@ namespace InventoryPlus.Views.Reports {
                 itm.AccountNameCredit = "";
                 liability.Add(itm);
             }
-            lstLiabilities.ItemsSource = src;
+            lstLiabilities.ItemsSource = liability;
             this.ProfitLoss = new List<Profit_Loss>();
 			// The loop runs until the longer side ends, pairing assets and liabilities row by row.
 			// With 5 asset rows and 3 liability rows you get 5 rows, and rows 4 and 5 keep
