@@ -336,7 +336,7 @@ namespace InventoryPlus.Views.Reports
                 DataRow row = rows[i];
                 int rowDay = Convert.ToInt32(row["Day"]);
                 decimal amount = Convert.ToDecimal(row["Profit"]);
-                total -= amount;
+                total += amount;
                 result.Rows.Add(new object[] { rowDay, total });
             }
 
