@@ -106,11 +106,17 @@ namespace InventoryPlus.Views.Reports
                 // Only ids of items already loaded in ItemsColl whose ItemGroup equals the chosen
                 // group are used. For ids 4, 9 and 12 the list becomes "4,9,12".
                 var itemIds = Vm.ItemsColl.Where(s => s.Item_Group_Id == Convert.ToInt64(cmbGroups.EditValue)).Select(s => s.Id.ToString()).ToList();
-                // A group with no loaded items adds no clause, so the query then runs without any
-                // item restriction.
+                // A group with no loaded items lists no rows: the grid is cleared and Print is
+                // disabled without querying.
                 if (itemIds.Count() > 0)
                 {
                     selectCon = string.Concat(selectCon, ResourceTable.GetString(27111), itemIds.Aggregate((i, j) => i + "," + j), ResourceTable.GetString(27124));
+                }
+                else
+                {
+                    grdStockBook.ItemsSource = null;
+                    btnPrint.IsEnabled = false;
+                    return;
                 }
             }
 
@@ -241,8 +247,10 @@ namespace InventoryPlus.Views.Reports
 
         private void TableView_KeyDown(object sender, KeyEventArgs e)
         {
-            // Any key pressed in the grid takes the same path as a double-click on the current
-            // row.
+            // The Enter key pressed in the grid takes the same path as a double-click on the
+            // current row.
+            if (e.Key != Key.Enter)
+                return;
             DoubleClick();
         }
 
