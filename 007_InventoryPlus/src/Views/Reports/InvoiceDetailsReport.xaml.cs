@@ -83,6 +83,8 @@ namespace InventoryPlus.Views.Reports
             Vm.SelectedItemId = arg;
             this.Loaded += InvoiceDetailsReport_Loaded;
             txtFromDate.EditValue = fromDate.GetValueOrDefault(DateTime.Now);
+            if (toDate.HasValue)
+                txtToDate.EditValue = toDate.Value;
         }
 
         void InvoiceDetailsReport_Loaded(object sender, RoutedEventArgs e)
@@ -491,6 +493,7 @@ namespace InventoryPlus.Views.Reports
                 // The report text is read before the layout loads. It decides whether items and
                 // brokers need filling.
                 string rptcontent = await LoadItemsObjectintoSalesAsync(reportStream);
+                reportStream.Seek(0, SeekOrigin.Begin);
                 report.LoadLayout(reportStream);
 
                 var rptSubInvoices = report.Bands[ResourceTable.GetString(20724)] as DetailReportBand;
@@ -693,7 +696,7 @@ namespace InventoryPlus.Views.Reports
 
             if (grdInvoiceReport.SelectedItem == null)
                 return;
-            if (!(grdInvoiceReport.SelectedItem is Sales_invoice))
+            if (!(grdInvoiceReport.SelectedItem is Sales_Ledger))
                 return;
 
             var selectedLedger = grdInvoiceReport.SelectedItem as Sales_Ledger;
