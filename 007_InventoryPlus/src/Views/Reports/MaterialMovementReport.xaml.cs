@@ -67,9 +67,9 @@ namespace InventoryPlus.Views.Reports
             {
                 if (cmbParty.SelectedItem != null)
                 {
-                    // This assigns rather than appends, so a selected party replaces any direction
-                    // filter built above and only the party filter is sent.
-                    sql = ResourceTable.GetString(24211) + Convert.ToInt64(cmbParty.SelectedItem);
+                    // This appends, so a selected party is added to any direction
+                    // filter built above and both filters are sent.
+                    sql = sql + ResourceTable.GetString(24211) + Convert.ToInt64(cmbParty.SelectedItem);
                 }
             }
 
