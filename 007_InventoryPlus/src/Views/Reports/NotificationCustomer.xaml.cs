@@ -86,7 +86,10 @@ namespace InventoryPlus.Views.Reports
             if (chkFilterByParty.IsChecked == true)
             {
                 if (cmbParty.EditValue == null)
+                {
+                    UiHelper.ApplyCulture(strCulture);
                     return;
+                }
 
                 List<long> headIds = new List<long>();
                 headIds.Add(Convert.ToInt64(cmbParty.EditValue));
@@ -102,7 +105,7 @@ namespace InventoryPlus.Views.Reports
             else
             {
                 Vm.TransactionsColl = Vm.GetAllLedgersDetails(
-                                                               Vm.HeadsColl.Where(s => s.Head_Id == Utility.Instance.CashHeadId || s.Head_Id == Utility.Instance.BankHeadId).Select(s => s.Head_Id),
+                                                               Vm.HeadsColl.Where(s => s.Head_Id != Utility.Instance.CashHeadId && s.Head_Id != Utility.Instance.BankHeadId).Select(s => s.Head_Id),
                                                                txtToDate.DateTime,
                                                                txtToDate.DateTime,
                                                                Utility.Instance.PeriodID,
@@ -247,7 +250,7 @@ namespace InventoryPlus.Views.Reports
 
             if (Utility.ToString((sender as RadioButton).Name) == "rbtnEmailBalance")
             {
-                if (tbNotification.SelectedIndex == 0)
+                if (tbNotification.SelectedIndex != 0)
                 {
                     txtSMSMessage.Text = "Dear {CusName}, your outstanding balance is {Bal} as on {Date}. {Firm}";
                 }
@@ -260,7 +263,7 @@ namespace InventoryPlus.Views.Reports
 
             if (Utility.ToString(objRadioButton.Name) == "rbtnEmailBirthDay")
             {
-                if (tbNotification.SelectedIndex == 0)
+                if (tbNotification.SelectedIndex != 0)
                 {
                     txtSMSMessage.Text = "Dear {CusName}, wishing you a very Happy Birthday! {Firm}";
                 }
