@@ -196,7 +196,8 @@ namespace InventoryPlus.Views.Reports
 		}
 		private void grdChild_KeyDown(object sender,KeyEventArgs e)
 		{
-			HandleDoubleClick();
+			if(e.Key==Key.Enter)
+				HandleDoubleClick();
 		}
 		private void HandleDoubleClick()
 		{
