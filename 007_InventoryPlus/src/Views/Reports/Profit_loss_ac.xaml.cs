@@ -21,6 +21,7 @@ namespace InventoryPlus.Views.Reports
         public FinancialReportViewModel Vm { get; private set; }
         IList<Business.Data.company_Info> companyInfo;
         List<Business.Data.Profit_Loss> profitLoss;
+        DateTime extractedFrom, extractedTo;
         public Profit_loss_ac()
         {
             InitializeComponent();
@@ -45,6 +46,8 @@ namespace InventoryPlus.Views.Reports
         {
             UiHelper.BeginBusyCheck();
             List<Business.Data.Profit_Loss> result = Vm.profit_loss(txtFromDate.DateTime, txtToDate.DateTime);
+            extractedFrom = txtFromDate.DateTime;
+            extractedTo = txtToDate.DateTime;
 
             // Builds the left column as a flat list: each account gets a header row followed by
             // its detail rows, with the account text cleared on the details so the name shows only
@@ -127,10 +130,9 @@ namespace InventoryPlus.Views.Reports
             UiHelper.BeginBusyCheck();
             CompanyInfo = new List<Business.Data.company_Info>();
             CompanyInfo.Add(Library.Utility.Instance.GetCompanyInfo());
-            // The report takes the period from the pickers as they are now, even if they were
-            // changed after the last extract.
-            CompanyInfo.FirstOrDefault().DateFrom = txtFromDate.DateTime;
-            CompanyInfo.FirstOrDefault().DateTo = txtToDate.DateTime;
+            // The report takes the period used by the last extract.
+            CompanyInfo.FirstOrDefault().DateFrom = extractedFrom;
+            CompanyInfo.FirstOrDefault().DateTo = extractedTo;
             XtraReport report = Library.Utility.Instance.CreatePrintableReport();
             System.IO.Stream str = Library.Utility.Instance.GetReportStream(ConstantProvider.DecodeInt(21));
             report.LoadLayout(str);
