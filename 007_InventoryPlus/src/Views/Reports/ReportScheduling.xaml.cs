@@ -27,6 +27,7 @@ namespace InventoryPlus.Views.Reports
         {
             InitializeComponent();
             Loaded += OnFormLoad;
+            Unloaded += (s, args) => timer.Stop();
             Vm = ViewModelFactory.GetSchedulingViewModel();
             DataContext = Vm;
         }
@@ -39,6 +40,7 @@ namespace InventoryPlus.Views.Reports
             RefereshGrid();
 
             timer.Interval = TimeSpan.FromSeconds(30);
+            timer.Tick -= OnTimeIntervalTrue;
             timer.Tick += OnTimeIntervalTrue;
             timer.Start();
 
@@ -117,6 +119,7 @@ namespace InventoryPlus.Views.Reports
 
             var optionsDlg = new ReportSchedulingOptionDlg { Owner = Window.GetWindow(this) };
             optionsDlg.CenterWindowOnMouse();
+            optionsDlg.ShowDialog();
         }
 
         private void OnEnableDiableSchedule(object sender, CellValueChangedEventArgs e)
