@@ -71,11 +71,18 @@ namespace InventoryPlus.Views.Reports
             UiHelper.BeginBusyCheck();
             (this.Vm).ResetNextRunDate();
             //Refresh the report scheduling run date
-            ((ReportScheduling)((MainWindow)Window.GetWindow(this))._mainFrame.Content).RefereshGrid();
+            ((ReportScheduling)((MainWindow)Application.Current.MainWindow)._mainFrame.Content).RefereshGrid();
         }
 
         private void btnSave_Click(object sender, RoutedEventArgs e)
         {
+            short archivalPeriod;
+            if (!short.TryParse(this.txtArchivalPeriod.Text, out archivalPeriod))
+            {
+                MessageBox.Show("Please enter a valid archival period.", Constants.MsgboxCaption, MessageBoxButton.OK, MessageBoxImage.Warning);
+                return;
+            }
+
             // Answering No leaves every setting untouched. Only after Yes is any field copied into
             // PropertySettings.
             if (MessageBox.Show(Business.Data.Resources.Dialog.CONFIRM_CHANGE_SYSTEM_SETTINGS, Constants.MsgboxCaption, MessageBoxButton.YesNo, MessageBoxImage.Question) == MessageBoxResult.No)
@@ -85,10 +92,9 @@ namespace InventoryPlus.Views.Reports
 
             //report scheduling / online report
             InventoryPlus.GeneralSettings.PropertySettings.Instance.TaxLabel = this.txtCloudDriveParameters.Text;
-            // Convert.ToInt16 throws on empty or non-numeric text and on values outside
-            // -32768..32767. Because it runs after EnableReportSchedulingJob and TaxLabel are
-            // already set in memory, a failure here leaves those changed but nothing saved.
-            InventoryPlus.GeneralSettings.PropertySettings.Instance.DefaultCurrencyScale = Convert.ToInt16(this.txtArchivalPeriod.Text);
+            // The archival period was parsed before any setting was changed, so empty,
+            // non-numeric or out-of-range text stops the save with nothing modified.
+            InventoryPlus.GeneralSettings.PropertySettings.Instance.DefaultCurrencyScale = archivalPeriod;
             InventoryPlus.GeneralSettings.PropertySettings.Instance.EnableOnlineReport = chkEnableOnDemandReport.IsChecked.GetValueOrDefault(false);
 
             // Both branches save first, so the scheduler reads the new EnableReportSchedulingJob
