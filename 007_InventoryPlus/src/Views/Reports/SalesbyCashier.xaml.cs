@@ -139,7 +139,7 @@ namespace InventoryPlus.Views.Reports
 
 			if (this.chkType.IsChecked.HasValue && this.chkType.IsChecked.Value)
 			{
-				if (@string.Length > 0)
+				if (@string.Length > 0 && (this.cmbType.SelectedIndex == 0 || this.cmbType.SelectedIndex == 1))
 				{
 					@string += " and ";
 				}
