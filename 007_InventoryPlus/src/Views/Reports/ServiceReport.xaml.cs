@@ -212,14 +212,18 @@ namespace InventoryPlus.Views.Reports
 
         private async void btnExtract_Click(object sender, RoutedEventArgs e)
         {
+            if (!(this.txtFromDate.EditValue is DateTime) || !(this.txtToDate.EditValue is DateTime))
+            {
+                MessageBox.Show("Please enter both the from and to dates.");
+                return;
+            }
             await this.LoadDataAsync();
         }
 
         /// <summary>
         /// Builds the WHERE text passed to GetAllAppointments. It always starts with
-        /// Service_Id&gt;0 so each later clause can begin with " And". If either date is empty the
-        /// cast throws and only Service_Id&gt;0 is returned, which drops every filter including the
-        /// date range.
+        /// Service_Id&gt;0 so each later clause can begin with " And". Extract checks both dates
+        /// before calling this.
         /// </summary>
         private string GetProcedureConstraints()
         {
