@@ -116,6 +116,15 @@ namespace InventoryPlus.Views.Reports
                 this.SummaryReport();
 
                 btnPrint.IsEnabled = true;
+                this.grdCustomReports.Visibility = System.Windows.Visibility.Collapsed;
+            }
+            else
+            {
+                this.grdReportSummary.Visibility = System.Windows.Visibility.Collapsed;
+                this.grdReportTax.Visibility = System.Windows.Visibility.Visible;
+                this.DetailedReport();
+
+                btnPrint.IsEnabled = true;
 
                 // The layout picker is shown only when more than one custom layout exists for
                 // report 39. With a single layout or none, printing falls back to report 39.
@@ -127,14 +136,6 @@ namespace InventoryPlus.Views.Reports
 
                 this.grdCustomReports.ItemsSource = customReports;
                 this.grdCustomReports.Visibility = System.Windows.Visibility.Visible;
-            }
-            else
-            {
-                this.grdReportSummary.Visibility = System.Windows.Visibility.Collapsed;
-                this.grdReportTax.Visibility = System.Windows.Visibility.Visible;
-                this.DetailedReport();
-
-                btnPrint.IsEnabled = true;
             }
         }
 
