@@ -52,11 +52,11 @@ namespace InventoryPlus.Views.Reports
             int orderStatus = 1;
             string orderTypeFilter = string.Concat("so.Status = ", orderStatus.ToString());
             List<ChoiceList> customReports = null;
-            // With both material boxes checked the filter is the same as target only, OrderType =
-            // 1; with neither checked no OrderType condition is added and only Status = 1 applies.
+            // With both material boxes checked the filter takes OrderType 0 or 1; with neither
+            // checked no OrderType condition is added and only Status = 1 applies.
             if (chkSourceMaterial.IsChecked == true && chkTargetMaterial.IsChecked == true)
             {
-                orderTypeFilter = string.Concat(orderTypeFilter, " And (so.OrderType = 1) ");
+                orderTypeFilter = string.Concat(orderTypeFilter, " And (so.OrderType = 0 Or so.OrderType = 1) ");
             }
             else
             {
@@ -80,9 +80,9 @@ namespace InventoryPlus.Views.Reports
             {
                 if (cmbParty.EditValue != null)
                 {
-                    // A checked Party with a value replaces any Processed_By filter set above, so
-                    // at most one of the two reaches the query.
-                    reportFilter = string.Concat("so.PartyID = ", Convert.ToString(cmbParty.EditValue).Replace("'", "''"));
+                    // A checked Party with a value is joined to any Processed_By filter set above,
+                    // so both can reach the query.
+                    reportFilter = string.Concat(reportFilter, reportFilter.Length > 0 ? " And " : "", "so.PartyID = ", Convert.ToString(cmbParty.EditValue).Replace("'", "''"));
                 }
             }
             // The filter is prefixed with " (" and no closing parenthesis is added here; an empty
