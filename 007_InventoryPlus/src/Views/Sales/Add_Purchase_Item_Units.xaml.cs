@@ -202,6 +202,8 @@ namespace InventoryPlus.Views.Sales
 
             itm = ServiceFactory.Inventory.GetItemById(Id);
 
+            if (itm == null) return;
+
             //item id
             grdPurchaseUnit.SetCellValue(e.RowHandle, "the_item_iden", itm.item_iden);
 
