@@ -45,7 +45,6 @@ namespace InventoryPlus.Views.Sales
         void Window_Closing(object sender, CancelEventArgs e)
         {
             e.Cancel = false;
-            this.Close();
         }
 
         void Form_Loaded(object sender, RoutedEventArgs e)
