@@ -68,7 +68,7 @@ namespace InventoryPlus.Views.Sales
                 }
                 if (Vm.PaymentType == "Credit" || Vm.SelectedCustomer != null)
                 {
-                    txctCouponCode.Text = Vm.SelectedCustomer.CouponCode;
+                    txctCouponCode.Text = Vm.SelectedCustomer?.CouponCode;
                 }
                 if (Vm.SelectedSalesHeader.CouponCode.IsNotNullOrEmpty())
                 {
