@@ -230,19 +230,24 @@ namespace InventoryPlus.Views.Sales
 
             #region Delete Sales Invoice
 
-            // Only the current row is deleted, even when several rows are selected.
+            // The bulk button deletes every selected row; other delete buttons delete the current row.
             if (flg == true && grdSales.CurrentItem != null)
             {
-                var sales = (Sales_header)grdSales.CurrentItem;
+                var selected = name.Contains("Bulk")
+                    ? grdSales.GetSelectedRowHandles().Select(h => grdSales.GetRow(h)).OfType<Sales_header>().ToList()
+                    : new List<Sales_header> { (Sales_header)grdSales.CurrentItem };
 
-                if (sales == null)
-                    return;
+                foreach (var sales in selected)
+                {
+                    if (sales == null)
+                        continue;
 
-                Vm.DeleteInvoice(sales);
+                    Vm.DeleteInvoice(sales);
 
-                // SalesDetail is a plain List that raises no change notifications, so the grid is
-                // reassigned and refreshed to show the removal.
-                SalesDetail.RemoveAll(c => c.Id == sales.Id);
+                    // SalesDetail is a plain List that raises no change notifications, so the grid is
+                    // reassigned and refreshed to show the removal.
+                    SalesDetail.RemoveAll(c => c.Id == sales.Id);
+                }
 
                 grdSales.ItemsSource = SalesDetail;
 
