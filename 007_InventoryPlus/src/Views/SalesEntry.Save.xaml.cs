@@ -73,7 +73,7 @@ namespace InventoryPlus.Views
                 MessageBox.Show(Messages.getMessage((int)MessageType.Authentication, Labels.getLabel(1010)), MessageBoxTitle.ACCESS_RIGHTS, MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 return;
             }
-            if (ViewModel2.PaymentType.Equals(PaymentType.CASH) && ViewModel2.SelectedCustomer.Is_Blacklisted == (byte)ValueLabel.YES)
+            if (!ViewModel2.PaymentType.Equals(PaymentType.CASH) && ViewModel2.SelectedCustomer.Is_Blacklisted == (byte)ValueLabel.YES)
             {
                 MessageBox.Show(Messages.getMessage((int)MessageType.Validation, Labels.getLabel(1803)), MessageBoxTitle.VALIDATION, MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;
@@ -108,10 +108,10 @@ namespace InventoryPlus.Views
                 // the customer has no deposit.
                 if (ViewModel2.SelectedCustomer.Payment_Type.Equals(Labels.getLabel(1011)) || (ViewModel2.SelectedCustomer.Payment_Type.Equals(Labels.getLabel(1008)) && (ViewModel2.SelectedCustomer.Deposit_amt ?? 0) == 0))
                 {
-                    // This blocks the save when the deposit minus the balance exceeds the credit
-                    // limit. For example, a deposit of 500, a balance of 200 and a limit of 250
+                    // This blocks the save when the balance minus the deposit exceeds the credit
+                    // limit. For example, a balance of 500, a deposit of 200 and a limit of 250
                     // gives 300 > 250, so the save is refused. Null values count as 0.
-                    if ((ViewModel2.SelectedCustomer.Deposit_amt ?? 0) - (ViewModel2.SelectedSalesHeader.BalanceAmount ?? 0) > (ViewModel2.SelectedCustomer.Credit_Limit ?? 0))
+                    if ((ViewModel2.SelectedSalesHeader.BalanceAmount ?? 0) - (ViewModel2.SelectedCustomer.Deposit_amt ?? 0) > (ViewModel2.SelectedCustomer.Credit_Limit ?? 0))
                     {
                         MessageBox.Show(Messages.getMessage((int)MessageType.Validation, Labels.getLabel(824), Labels.getLabel(522), Labels.getLabel(5)), MessageBoxTitle.VALIDATION, MessageBoxButton.OK, MessageBoxImage.Error);
                         return;
