@@ -149,7 +149,8 @@ namespace InventoryPlus.Views
                         InsertNewlineProduct = true;
                         // ProcessSelectedItem runs while this menuId is on the header, so the item
                         // gets that menu's price and not the invoice's list.
-                        Vm.SelectedSalesHeader.Price_List_ID = selectedStoreItem.menuId;
+                        if (Vm.SelectedSalesHeader != null)
+                            Vm.SelectedSalesHeader.Price_List_ID = selectedStoreItem.menuId;
                         var isItemProcessed = ProcessSelectedItem(itemData);
                         InsertNewlineProduct = showMenu;
                         if (isItemProcessed)
@@ -187,7 +188,8 @@ namespace InventoryPlus.Views
                 grdSales.RefreshData();
                 // The saved list is restored before the total is worked out, so the invoice total
                 // uses the header's own list again.
-                Vm.SelectedSalesHeader.Price_List_ID = priceListIdBeforeSelectMenu;
+                if (Vm.SelectedSalesHeader != null)
+                    Vm.SelectedSalesHeader.Price_List_ID = priceListIdBeforeSelectMenu;
                 Vm.CalcualteTotalAmount();
             }
         }
@@ -201,7 +203,7 @@ namespace InventoryPlus.Views
                     {
                         // A value of zero or less means nothing usable is picked, so the handler
                         // returns before any lookup or input reset.
-                        long itemId = Convert.ToInt64(txtItemSearchCombo.EditValue);
+                        long itemId = string.Empty.Equals(txtItemSearchCombo.EditValue) ? 0 : Convert.ToInt64(txtItemSearchCombo.EditValue);
                         if (itemId <= 0)
                         {
                             return;
@@ -219,8 +221,8 @@ namespace InventoryPlus.Views
                                 {
                                     DeleteInvoiceRow();
                                     // Clearing EditValue raises this handler again. That second
-                                    // call gets past the null check with an empty string and goes
-                                    // into Convert.ToInt64.
+                                    // call gets past the null check with an empty string, which
+                                    // is taken as zero.
                                     txtItemSearchCombo.EditValue = String.Empty;
                                     e.Handled = true;
 
