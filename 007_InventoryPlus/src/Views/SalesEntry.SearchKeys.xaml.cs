@@ -43,7 +43,7 @@ namespace InventoryPlus.Views
           decimal inlineUomQty = 0;
           decimal inlineItemQty = 0;
           // Save the caller's new-line setting, because a weighing-scale match forces
-          // InsertNewlineProduct to true; it is restored once the scale quantity has been written.
+          // InsertNewlineProduct to true; it is restored once the selected item has been processed.
           var insertNewlineProductFlag = InsertNewlineProduct;
           selectedItem = Service.ServiceFactory.Inventory.SearchItemsAsync(searchData.ItemName
             , 1
@@ -150,6 +150,7 @@ namespace InventoryPlus.Views
               InsertNewlineProduct = insertNewlineProductFlag;
             }
           }
+          InsertNewlineProduct = insertNewlineProductFlag;
           if (IsValidSearch)
           {
             if(inlineUomQty!=0 && Vm.SalesInvoice.Count()>0)
