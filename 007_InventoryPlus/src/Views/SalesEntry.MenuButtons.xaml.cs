@@ -215,11 +215,11 @@ namespace InventoryPlus.Views
             }
 
             // With one location or multi-location turned off, the location picker is hidden. Index
-            // 1 is selected, which assumes the list has at least two entries.
+            // 0, the first entry, is selected.
             if (AppSession.Current.Company.EnableMultiLocation == false ||
                 (Vm.LocationsColl != null && Vm.LocationsColl.Count() == 1))
             {
-                cmbLocations.SelectedIndex = 1;
+                cmbLocations.SelectedIndex = 0;
                 cmbLocations.Visibility = Visibility.Collapsed;
                 lblLocations.Visibility = Visibility.Collapsed;
             }
