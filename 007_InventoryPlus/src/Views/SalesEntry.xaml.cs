@@ -37,7 +37,8 @@ namespace InventoryPlus.Views
         public SalesEntry()
         {
             InitializeComponent();
-            this.DataContext = AccessRightsFormatter.Format(AccessRightsMapper.Map(AccessRightsSource.Get()));
+            this.VMSales = new InventoryPlus.ViewModel.SalesViewModel();
+            this.DataContext = this.VMSales;
             this.InitializeAsync();
             RegisterEvents();
         }
