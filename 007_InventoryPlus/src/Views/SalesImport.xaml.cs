@@ -169,14 +169,19 @@ public partial class SalesImport : ThemedWindow
         }
         catch (Exception ex)
         {
-            // Only the file-in-use error is reported or logged. Any other failure is swallowed,
-            // and objSales keeps whatever it held before, so earlier lines can still be shown and
-            // saved.
+            // Only the file-in-use error gets a message box. Every failure is logged, and the
+            // earlier lines are cleared so they cannot be shown or saved.
+            logger.Error(ex);
             if (ex.Message.Contains("used by another process"))
             {
                 MessageBox.Show(ex.Message, Global.AppTitle, MessageBoxButton.OK);
-                Vm.ImportExceptionLogs("Error Opening import file " + ex.Message, ImportLog.Exception);
             }
+
+            Vm.ImportExceptionLogs("Error Opening import file " + ex.Message, ImportLog.Exception);
+            objSales = new List<Sales_Ledger>();
+            ImportedItems();
+            btnDelete.IsEnabled = false;
+            btnSave.IsEnabled = false;
         }
 
         if (objSales != null && objSales.Count() > 0)
