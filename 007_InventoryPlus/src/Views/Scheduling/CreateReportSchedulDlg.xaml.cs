@@ -286,7 +286,7 @@ namespace InventoryPlus.Views.Scheduling
 			{
 				foreach (object child in pnlParameters.Children)
 				{
-					CounterSalesParameters userControl = child as CounterSalesParameters;
+					UCGeneralLedgerParameters userControl = child as UCGeneralLedgerParameters;
 					SelectedScheduledReport.ReportFilterParams = userControl.GetParameters();
 					SelectedScheduledReport.FromDate = Convert.ToInt64(userControl.txtFromDate.EditValue);
 					SelectedScheduledReport.ToDate = Convert.ToInt64(userControl.txtToDate.EditValue);
