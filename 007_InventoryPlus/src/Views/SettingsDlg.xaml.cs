@@ -43,8 +43,8 @@ namespace InventoryPlus.Views
 			{
 				KeyDown += SettingsDlg_OnKeyDown;
 				Vm.LoadContent();
-				// Must run after LoadContent and before the location label is filled: the "-" it
-				// writes for users without full rights is overwritten below for file databases.
+				// Must run after LoadContent: the "-" it writes for users without full rights is
+				// kept below, and the location is filled only for users with full rights.
 				CheckVisibilities();
 
 				// Server databases have no local file to describe, so the General tab is hidden
@@ -65,12 +65,14 @@ namespace InventoryPlus.Views
 					// the exception.
 					if (IsNetworkPath(InvPlusDbHelper.Instance.BaseLocation))
 					{
-						lblLocation.Text = InvPlusDbHelper.Instance.BaseLocation.Replace("/", "\\");
+						if (AccessControlService.Instance.IsGranted(AccessRights.Full))
+							lblLocation.Text = InvPlusDbHelper.Instance.BaseLocation.Replace("/", "\\");
 						lblSize.Content = "";
 					}
 					else
 					{
-						lblLocation.Text = InvPlusDbHelper.Instance.BaseLocation;					// set db location
+						if (AccessControlService.Instance.IsGranted(AccessRights.Full))
+							lblLocation.Text = InvPlusDbHelper.Instance.BaseLocation;					// set db location
 						fileInfo = new FileInfo(InvPlusDbHelper.Instance.BaseLocation);
 						lblSize.Content = FormatByteSize(fileInfo.Length);			// set db size
 						lblCreated.Content = string.Format("{0:D}", fileInfo.CreationTime);	// set db created date
@@ -234,10 +236,14 @@ namespace InventoryPlus.Views
 
 		public bool IsNetworkPath(string path)
 		{
-			// Any path not starting with "file" counts as network, so a plain drive path such as
-			// C:\data\inv.db is also reported as network and gets no size or dates. A null path
+			// Paths starting with "file" and paths on a drive letter that is not a network drive
+			// count as local; anything else counts as network. A null path
 			// throws here; inside Loaded that throw is swallowed by the empty catch.
-			return  !path.StartsWith("file");
+			if (path.StartsWith("file"))
+				return false;
+			if (path.Length >= 2 && path[1] == ':')
+				return new DriveInfo(path.Substring(0, 1)).DriveType == DriveType.Network;
+			return true;
 		}
 		private string FormatByteSize(long size)
 		{
