@@ -180,13 +180,13 @@ namespace InventoryPlus.Views
                                 .Select(c =>
                                 {
                                     string digits = new string(c.cCode.Where(char.IsDigit).ToArray());
-                                    return string.IsNullOrEmpty(digits) ? 0 : int.Parse(digits);
+                                    return string.IsNullOrEmpty(digits) ? 0 : long.Parse(digits);
                                 })
                                 .DefaultIfEmpty(0).Max() + 1;
             if (nMaxId > 0)
                 Vm.SelectedItem.cCode = nMaxId.ToString();
 
-            // Clearing focus to -1 keeps gv_FocusInControl, which ignores handles of 0 or less,
+            // Clearing focus to -1 keeps gv_FocusInControl, which ignores negative handles,
             // from loading a grid row over the blank record.
             grdTraders.View.FocusedRowHandle = -1;
             grdTraders.SelectedItem = null;
@@ -362,10 +362,9 @@ namespace InventoryPlus.Views
                 return;
             }
 
-            // Details are looked up for the previously selected trader before SelectedItem is
-            // switched to the focused row.
-            Vm.SelectedItem.FindTraderDetails(Vm.SelectedItem.GetTradersTypeName());
+            // SelectedItem is switched to the focused row before its details are looked up.
             Vm.SelectedItem = grdTraders.GetRow(grdTraders.View.FocusedRowHandle) as Heads;
+            Vm.SelectedItem.FindTraderDetails(Vm.SelectedItem.GetTradersTypeName());
             e.Handled = true;
         }
 
@@ -378,8 +377,8 @@ namespace InventoryPlus.Views
             if (!this.IsLoaded)
                 return;
 
-            // Row handle 0 and negative handles, such as the -1 set for a new record, are skipped.
-            if (grdTraders.View.FocusedRowHandle <= 0)
+            // Negative handles, such as the -1 set for a new record, are skipped.
+            if (grdTraders.View.FocusedRowHandle < 0)
                 return;
 
             if (grdTraders.CurrentItem == null)
