@@ -87,8 +87,9 @@ namespace InventoryPlus.Views
 
             btnSaveExtra.Visibility = Visibility.Collapsed;
             grdCustomReports.Visibility = Visibility.Collapsed;
+            btnSave.Visibility = Visibility.Visible;
             // With one layout or none, both extra controls stay hidden and the plain save button
-            // stays as it was.
+            // is shown.
             if (reports.Count <= 1)
                 return;
 
@@ -236,7 +237,7 @@ namespace InventoryPlus.Views
                 // Rows with zero amount or no ledger are dropped before validation, so blank
                 // trailing rows added by keyboard entry never reach Save. The collection is
                 // replaced, not edited in place, so the grid rebinds to the filtered rows.
-                Vm.Voucher = Vm.Voucher.Except(Vm.Voucher.Where(s => s.Amount == 0 || s.HeadId == 0).ToArray()).ToObservableCollection<General_Ledger>();
+                Vm.Voucher = Vm.Voucher.Except(Vm.Voucher.Where(s => s.Amount.GetValueOrDefault(0) == 0 || s.HeadId == 0).ToArray()).ToObservableCollection<General_Ledger>();
                 if (Vm.Voucher.Count(IsInvalidVoucherRow) > 0 || Vm.Voucher.Count() == 0)
                 {
                     MessageBox.Show(Resources.NoAmountMessage, Resources.VoucherCaption, MessageBoxButton.OK, MessageBoxImage.Information);
