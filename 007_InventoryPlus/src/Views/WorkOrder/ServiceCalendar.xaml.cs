@@ -234,9 +234,18 @@ namespace InventoryPlus.Views.WorkOrder
 
         private async void ApplyButton_Click(object sender, RoutedEventArgs e)
         {
-            await RefreshAppointments();
-            RefreshGridView();
-            UpdateDateRangeFilterText();
+            try
+            {
+                await RefreshAppointments();
+                RefreshGridView();
+                UpdateDateRangeFilterText();
+            }
+            catch (Exception ex)
+            {
+                global::Common.WPF.MessageBoxWindow.Show(
+                    "Refresh appointments error: " + Common.StaticMethods.GetInnerException(ex),
+                    "Refresh Error", MessageBoxButton.OK, MessageBoxImage.Error);
+            }
         }
 
         private void ResetFilterButton_Click(object sender, RoutedEventArgs e)
@@ -473,12 +482,31 @@ MessageBoxImage.Error
 
             // The flag is set on the selected object itself before saving, so the grid row
             // reflects it even before the reload.
-            Vm.SelectedServiceSchedule.Is_Inactive = true;
-            Vm.SaveServiceCalendar(Vm.SelectedServiceSchedule);
+            var schedule = Vm.SelectedServiceSchedule;
+            var wasInactive = schedule.Is_Inactive;
+            try
+            {
+                schedule.Is_Inactive = true;
+                try
+                {
+                    Vm.SaveServiceCalendar(schedule);
+                }
+                catch
+                {
+                    schedule.Is_Inactive = wasInactive;
+                    throw;
+                }
 
-            // Refresh the calendar and UI
-            await RefreshAppointments();
-            SetStatus("Schedule has been deactivated successfully");
+                // Refresh the calendar and UI
+                await RefreshAppointments();
+                SetStatus("Schedule has been deactivated successfully");
+            }
+            catch (Exception ex)
+            {
+                global::Common.WPF.MessageBoxWindow.Show(
+                    "Disable schedule error: " + Common.StaticMethods.GetInnerException(ex),
+                    "Error", MessageBoxButton.OK, MessageBoxImage.Error);
+            }
         }
 
         #region Helper Methods
