@@ -175,7 +175,7 @@ namespace InventoryPlus.Views.WorkOrder
                 // For batch items the user picks one batch row from a dialog, and the new line
                 // takes that batch's quantity, rate and expiry. If no batch has a positive
                 // balance, or the dialog is closed without a choice, no line is added, but the
-                // batch columns are still shown and the method returns true.
+                // batch columns are still shown and the method returns false.
                 Sales_Ledger stockSelected = SelectItemFromStockByBatch(selectedItem, itemGroup.Has_Expirables ?? false);
                 if (stockSelected != null)
                 {
@@ -201,6 +201,8 @@ namespace InventoryPlus.Views.WorkOrder
                 grdSource.Columns["Stock"].Visible = true;
                 if (itemGroup.Has_Expirables ?? false)
                     grdSource.Columns["Expire_Date"].Visible = true;
+                if (stockSelected == null)
+                    return false;
             }
 
             if (itemGroup.Group_Type == (int)ItemGroupTypes.Merchandise)
@@ -825,9 +827,8 @@ namespace InventoryPlus.Views.WorkOrder
                 {
                     if (item.Value_Type == (int)WorkOrderValueTypes.Item_Cost)
                     {
-                        // IsItemSelected can return true for a batch item without adding a row,
-                        // for example when no batch was chosen. In that case the last existing
-                        // source row has its quantity and remarks overwritten.
+                        // IsItemSelected returns false for a batch item when no batch was
+                        // chosen, so no existing source row is changed.
                         if (IsItemSelected(item.Item_Id))
                         {
                             Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].Quantity = item.Quantity * cnt;
