@@ -63,8 +63,8 @@ namespace InventoryPlus.Views
             if (vm_value is null) { return; }
             if (Vm.SelectedItem.Id == 1) { MessageBox.Show(Resources.YouCantDelete, Resources.AppTitle, MessageBoxButton.OK, MessageBoxImage.Information); return; }
 
-            var delrights = AccessControlService.Instance.IsGranted(Business.Data.Constants.AccessRights.CanAdd);
-            if (!delrights) { MessageBox.Show(Resources.sYouAreNotAllowedToAddNewRecords, Resources.AccessDenied, MessageBoxButton.OK, MessageBoxImage.Information); return; }
+            var delrights = AccessControlService.Instance.IsGranted(Business.Data.Constants.AccessRights.Delete);
+            if (!delrights) { MessageBox.Show(Resources.AccessDeniedMessage, Resources.AccessDenied, MessageBoxButton.OK, MessageBoxImage.Information); return; }
 
             switch (MessageBox.Show(string.Concat(Resources.DoYouWantDeleteThisRecords, " ", Vm.SelectedItem.Username), Resources.MessageBox_Question, MessageBoxButton.YesNo, MessageBoxImage.Warning, MessageBoxResult.No))
             {
