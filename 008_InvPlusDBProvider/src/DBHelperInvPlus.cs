@@ -57,18 +57,10 @@ namespace InvPlusDBProvider
             {
                 path = value;
 
-                // A path starting with ":memory:" that has at most eight colons gets ".sqlite3"
-                // put in front of it.
-                if (value.StartsWith(":memory:") && value.Count(c => c == ':') <= 8)
-                {
-                    path = ".sqlite3" + value;
-                }
-
                 try
                 {
-                    // DBName comes from the value as given, not the adjusted path. Path errors
-                    // from invalid characters are swallowed, and DBName then keeps its previous
-                    // value.
+                    // Path errors from invalid characters are swallowed, and DBName then keeps
+                    // its previous value.
                     DBName = System.IO.Path.GetFileNameWithoutExtension(value);
                 }
                 catch { }
