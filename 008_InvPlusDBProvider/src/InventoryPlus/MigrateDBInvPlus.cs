@@ -40,7 +40,7 @@ namespace InventoryPlus
                     try
                     {
                         SqlTemplateReader.ExecuteSqlTemplate(cnn, "InventoryPlus.Resources.SqlTemplates.upScript_400_KFC_in", null);
-                        region = new RegionInfo(cnn.Query<string>("select CompanyName from  company").DefaultIfEmpty(string.Empty).First());
+                        region = GetRegion(cnn.Query<string>("select CompanyName from  company").DefaultIfEmpty(string.Empty).First());
                         cnn.Execute("" + region.CurrencySymbol + "" + region.ISOCurrencySymbol + "");
                         cnn.Execute("" + ver + "");
                         trans.Commit();
@@ -626,6 +626,17 @@ namespace InventoryPlus
         public string GetSafeFilename(string filename)
         {
             return string.Join("_", filename.Split(Path.GetInvalidFileNameChars()));
+        }
+        private static RegionInfo GetRegion(string name)
+        {
+            try
+            {
+                return new RegionInfo(name);
+            }
+            catch (ArgumentException)
+            {
+                return RegionInfo.CurrentRegion;
+            }
         }
     }
 }
