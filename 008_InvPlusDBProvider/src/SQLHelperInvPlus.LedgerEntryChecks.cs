@@ -18,8 +18,8 @@ namespace InvPlusDBProvider
             internal General_Ledger MapLedger2(dynamic row)
             {
                 General_Ledger ledger = new General_Ledger();
-                ledger.Debit = Convert.ToDecimal(row.Cr);
-                ledger.Credit = Convert.ToDecimal(row.Dr);
+                ledger.Debit = Convert.ToDecimal(row.Dr);
+                ledger.Credit = Convert.ToDecimal(row.Cr);
                 ledger.TransDate = Convert.ToDateTime(row.Dt);
                 ledger.ConsignDepositID = row.ID;
                 ledger.AccountID = Convert.ToInt64(row.AID);
