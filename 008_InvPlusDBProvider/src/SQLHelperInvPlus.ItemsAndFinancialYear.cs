@@ -42,7 +42,12 @@ namespace InvPlusDBProvider
         public IEnumerable<Items> GetItemByIds(IEnumerable<long> Id)
         {
             logger.Debug(Properties.Resources.FS_GetItemByIdsStart);
-            // An empty Id list gives "in ()" for Items and "in (0,)" for rates and units.
+            // An empty Id list returns an empty result without querying.
+            if (!Id.Any())
+            {
+                logger.Debug(Properties.Resources.FS_GetItemByIdsEnd);
+                return new List<Items>();
+            }
             string idStr = string.Join(",", Id);
             string qry = "select * from Items where itm_id in (" + idStr
                 + ");select * from item_rates where IfNull(item_id,0) in (0," + idStr + ");"
@@ -161,14 +166,14 @@ namespace InvPlusDBProvider
             using (SQLiteConnection conn = new SQLiteConnection(dbHelper.ConnectionString))
             {
                 conn.Open();
-                // FirstOrDefault returns null when the company table is empty, and the next line
-                // then dereferences it.
+                // FirstOrDefault returns null when the company table is empty, and such a file
+                // is treated as invalid.
                 db = conn.Query<company>("select fiscal_year from company").FirstOrDefault();
                 d = BranchContext.Current.Company.FiscalYearStart;
                 d = d.Date;
                 // Compares dates only, so a start of 1 Apr 2023 matches a current start of 1 Apr
                 // 2022 when moving forward.
-                if (d.AddYears(MoveByYear) != db.FiscalYearStart.Date)
+                if (db == null || d.AddYears(MoveByYear) != db.FiscalYearStart.Date)
                 {
                     retValue = false;
                 }
