@@ -72,9 +72,9 @@ namespace ObroBex.BLL
                 if (_tracking)
                 {
                     _tracking = false;
-                    return context.Set<T>().AsNoTracking<T>().LastOrDefault<T>();
+                    return context.Set<T>().AsNoTracking<T>().AsEnumerable().LastOrDefault<T>();
                 }
-                return context.Set<T>().LastOrDefault<T>();
+                return context.Set<T>().AsEnumerable().LastOrDefault<T>();
             }
         }
         public T LastOrDefault(Expression<Func<T, bool>> predicate)
@@ -84,9 +84,9 @@ namespace ObroBex.BLL
                 if (_tracking)
                 {
                     _tracking = false;
-                    return context.Set<T>().AsNoTracking<T>().LastOrDefault(predicate);
+                    return context.Set<T>().AsNoTracking<T>().Where(predicate).AsEnumerable().LastOrDefault<T>();
                 }
-                return context.Set<T>().LastOrDefault<T>(predicate);
+                return context.Set<T>().Where(predicate).AsEnumerable().LastOrDefault<T>();
             }
         }
         /// <summary>
