@@ -118,8 +118,8 @@ namespace ObroBex.BLL
         }
 
         /// <summary>
-        /// LastOrDefault runs against the database set rather than an in-memory list, so whether it
-        /// succeeds depends on the provider supporting that translation.
+        /// LastOrDefault runs over the rows read from the database rather than in the query, so every
+        /// matching row is loaded before the last one is picked.
         /// </summary>
         public T LastOrDefault()
         {
@@ -128,9 +128,9 @@ namespace ObroBex.BLL
                 if (_tracking)
                 {
                     _tracking = false;
-                    return context.Set<T>().AsNoTracking<T>().LastOrDefault<T>();
+                    return context.Set<T>().AsNoTracking<T>().AsEnumerable().LastOrDefault<T>();
                 }
-                return context.Set<T>().LastOrDefault<T>();
+                return context.Set<T>().AsEnumerable().LastOrDefault<T>();
             }
         }
         public T LastOrDefault(Expression<Func<T, bool>> predicate)
@@ -140,9 +140,9 @@ namespace ObroBex.BLL
                 if (_tracking)
                 {
                     _tracking = false;
-                    return context.Set<T>().AsNoTracking<T>().LastOrDefault(predicate);
+                    return context.Set<T>().AsNoTracking<T>().Where(predicate).AsEnumerable().LastOrDefault();
                 }
-                return context.Set<T>().LastOrDefault(predicate);
+                return context.Set<T>().Where(predicate).AsEnumerable().LastOrDefault();
             }
         }
         /// <summary>
