@@ -45,19 +45,16 @@ namespace ObroBex.BLL
                             // feeds FTIME and SHIPTIME.
                             DateTime duration = fis.DATE_.HasValue ? fis.DATE_.GetValueOrDefault() : DateTime.Now;
 
-                            // If building or adding the header fails here, the receipt is still
-                            // marked as sent (STATUS 1) in the catch, and processing goes on to
-                            // the line items.
+                            // If building or adding the header fails here, the receipt keeps
+                            // STATUS 0 and is skipped, so a later call tries it again.
                             try
 
                             {
                                 logoFis.TRCODE = fis.TRCODE;
                                 logoFis.FICHENO = fis.FICHENO;
-                                // DATE_ goes through a string and is parsed back. A null DATE_
-                                // turns into an empty string, and DateTime.Parse throws on it.
-                                // That exception is caught by the catch below, unlike the
-                                // DateTime.Now fallback in duration, which does not apply here.
-                                logoFis.DATE_ = DateTime.Parse(fis.DATE_.ToString()).Date;
+                                // DATE_ is the date part of duration, so a receipt with no date
+                                // gets the current date.
+                                logoFis.DATE_ = duration.Date;
                                 // FTIME packs the time of day into one integer: hour * 2^24 +
                                 // minute * 2^16 + second * 2^8. For 14:05:09 that gives
                                 // 14*16777216 + 5*65536 + 9*256 = 235208704. The lowest byte is
@@ -256,11 +253,9 @@ namespace ObroBex.BLL
                             }
                             catch (Exception)
                             {
-                                // This catch marks the receipt as sent, and the lines after it do
-                                // the same again. Either way the receipt leaves the pending set,
-                                // even when its header was never written.
-                                fis.STATUS = 1;
-                                new FisRepository().Update(fis);
+                                // The receipt stays pending (STATUS 0) and is skipped here, so it
+                                // is tried again on a later call.
+                                continue;
 
                             }
 
@@ -493,11 +488,10 @@ namespace ObroBex.BLL
                                 stline.CMPGLINEREFS4 = 0;
                                 stline.PRCLISTREF = 0;
                                 stline.PORDSYMOUTLN = 0;
-                                // MONTH_ and YEAR_ come from the moment the line is copied, not
-                                // from the line's DATE_. A receipt sent in a later month is filed
-                                // under that later month.
-                                stline.MONTH_ = short.Parse(DateTime.Now.Month.ToString());
-                                stline.YEAR_ = short.Parse(DateTime.Now.Year.ToString());
+                                // MONTH_ and YEAR_ come from the line's DATE_, so a receipt sent
+                                // in a later month is filed under its own month.
+                                stline.MONTH_ = short.Parse(satirZamani.Month.ToString());
+                                stline.YEAR_ = short.Parse(satirZamani.Year.ToString());
                                 stline.EXADDTAXRATE = 0;
                                 stline.EXADDTAXCONVF = 0;
                                 stline.EXADDTAXAREF = 0;
