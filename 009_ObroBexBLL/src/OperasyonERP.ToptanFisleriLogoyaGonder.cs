@@ -80,12 +80,10 @@ namespace ObroBex.BLL
 
                             logoFis.TRCODE = 8;
                             logoFis.FICHENO = fis.FICHENO;
-                            // fis.DATE_ is turned into a string and parsed back, which keeps only
-                            // the date part. If DATE_ is null the string is empty and
-                            // DateTime.Parse throws, although the next line falls back to
-                            // DateTime.Now for exactly that case.
-                            logoFis.DATE_=(DateTime.Parse(fis.DATE_.ToString())).Date;
+                            // Only the date part of fis.DATE_ is kept. If DATE_ is null,
+                            // DateTime.Now is used instead.
                             DateTime ftime = fis.DATE_ ?? DateTime.Now;
+                            logoFis.DATE_ = ftime.Date;
                             // The time of day is packed into one integer: hour × 2^24, plus minute
                             // × 2^16, plus second × 2^8. For example, 14:30:15 gives 14·16777216 +
                             // 30·65536 + 15·256 = 236.847.104 + 1.966.080 + 3.840 = 238.817.024.
@@ -307,9 +305,9 @@ namespace ObroBex.BLL
                                 satir.STOCKREF = fissatis.STOCK_ERP_ID;
                                 satir.LINETYPE = fissatis.LINETYPE;
                                 satir.TRCODE = 8;
-                                // As with the header, a line with a null DATE_ makes
-                                // DateTime.Parse throw here.
-                                satir.DATE_ = (DateTime.Parse(fissatis.DATE_.ToString())).Date;
+                                // As with the header, a line with a null DATE_ falls back to
+                                // DateTime.Now here.
+                                satir.DATE_ = (fissatis.DATE_ ?? DateTime.Now).Date;
                                 satir.SOURCEINDEX = fissatis.SOURCEINDEX;
                                 satir.FACTORYNR = fissatis.FACTORYNR;
                                 satir.IOCODE = fissatis.IOCODE;
@@ -525,10 +523,10 @@ namespace ObroBex.BLL
                                 satir.CMPGLINEREFS4 = 0;
                                 satir.PRCLISTREF = 0;
                                 satir.PORDSYMOUTLN = (short)0;
-                                // MONTH_ and YEAR_ are taken from when the program runs, not from
-                                // the date of the receipt.
-                                satir.MONTH_ = short.Parse(DateTime.Now.Month.ToString());
-                                satir.YEAR_ = short.Parse(DateTime.Now.Year.ToString());
+                                // MONTH_ and YEAR_ are taken from the date of the receipt line,
+                                // or from when the program runs if the line has no date.
+                                satir.MONTH_ = short.Parse((fissatis.DATE_ ?? DateTime.Now).Month.ToString());
+                                satir.YEAR_ = short.Parse((fissatis.DATE_ ?? DateTime.Now).Year.ToString());
                                 satir.EXADDTAXRATE = 0.0;
                                 satir.EXADDTAXCONVF = 0.0;
                                 satir.EXADDTAXAREF = 0;
