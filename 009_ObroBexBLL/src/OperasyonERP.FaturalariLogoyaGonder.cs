@@ -66,10 +66,11 @@ namespace ObroBex.BLL
                                 List<LOGO_STFICHE> stficheler = new List<LOGO_STFICHE>();
                                 try
                                 {
-                                    // An existing stock slip with the same FICHENO means this
-                                    // receipt was already transferred. The count check below uses
-                                    // this to skip it.
-                                    stficheler = new LogoStficheViewRepository().GetAll(x => x.FICHENO == fis.FICHENO).ToList();
+                                    // An existing stock slip whose INVNO matches this receipt's
+                                    // invoice number means this receipt was already transferred.
+                                    // The count check below uses this to skip it.
+                                    string faturaNo = fis.FICHENO.Length > 16 ? fis.FICHENO.Substring(0, 16) : fis.FICHENO;
+                                    stficheler = new LogoStficheViewRepository().GetAll(x => faturaNo != "" && x.INVNO == faturaNo).ToList();
                                 }
                                 catch (Exception ex)
                                 {
@@ -421,7 +422,7 @@ namespace ObroBex.BLL
                                 // LOGICALREF. The highest LOGICALREF wins when several invoices
                                 // share the number. The stock slip, lines, ledger and payment rows
                                 // all link to this ref.
-                                logoInvoice = new LogoFaturaRepository().GetAll(a => a.FICHENO == fis.FICHENO).OrderByDescending(x => x.LOGICALREF).FirstOrDefault();
+                                logoInvoice = new LogoFaturaRepository().GetAll(a => a.FICHENO == fat.FICHENO).OrderByDescending(x => x.LOGICALREF).FirstOrDefault();
 
                                 LOGO_STFICHE logoFis = new LOGO_STFICHE();
                                 logoFis.TRCODE = fis.TRCODE;
@@ -874,11 +875,10 @@ namespace ObroBex.BLL
                             lg.CMPGLINEREFS4 = 0;
                             lg.PRCLISTREF = 0;
                             lg.PORDSYMOUTLN = 0;
-                            // Month and year are taken from the current clock, not the receipt
-                            // date. A receipt from a previous month is booked under the month of
-                            // the run.
-                            lg.MONTH_ = short.Parse(DateTime.Now.Month.ToString());
-                            lg.YEAR_ = short.Parse(DateTime.Now.Year.ToString());
+                            // Month and year are taken from the line date, so a receipt from a
+                            // previous month is booked under its own month.
+                            lg.MONTH_ = short.Parse(fistime.Month.ToString());
+                            lg.YEAR_ = short.Parse(fistime.Year.ToString());
                             lg.EXADDTAXRATE = 0;
                             lg.EXADDTAXCONVF = 0;
                             lg.EXADDTAXAREF = 0;
