@@ -274,9 +274,9 @@ namespace ObroBex.BLL
 
             newFis.DISCOUNT_TOTAL = Convert.ToDouble(sepetdekiUrun.IskontoTutar);
 
-            // Price times quantity times the discount rate over 100; for example, 10 × 3 at 5
-            // gives 1.5.
-            newFis.LINENET = ((newFis.PRICE * newFis.AMOUNT) * newFis.DISCOUNT) / 100;
+            // Price times quantity less the discount rate over 100; for example, 10 × 3 at 5
+            // gives 28.5.
+            newFis.LINENET = ((newFis.PRICE * newFis.AMOUNT) * (100 - newFis.DISCOUNT)) / 100;
             newFis.VATINC = Convert.ToInt16(1);
             newFis.LINEEXP = fis.GENEXP1;//Fişin açıklaması satırın açıklamasına yazılacak.
             newFis.UOMREF = stok.UOMREF;
