@@ -283,9 +283,8 @@ namespace ObroBex.BLL
                                 stline.STOCKREF = hareket.STOCK_ERP_ID;
                                 stline.LINETYPE = hareket.LINETYPE;
                                 stline.TRCODE = hareket.TRCODE;
-                                // Same string round trip as the header date. A null line date
-                                // throws here.
-                                stline.DATE_ = DateTime.Parse(hareket.DATE_.ToString()).Date;
+                                // As with the header, a line with no date gets the current date.
+                                stline.DATE_ = (hareket.DATE_ ?? DateTime.Now).Date;
                                 stline.SOURCEINDEX = hareket.SOURCEINDEX;
                                 stline.FACTORYNR = hareket.FACTORYNR;
                                 stline.IOCODE = hareket.IOCODE;
@@ -323,9 +322,8 @@ namespace ObroBex.BLL
                                 stline.PREVLINENO = 0;
                                 stline.DETLINE = 0;
                                 DateTime satirZamani = hareket.DATE_.HasValue ? hareket.DATE_.GetValueOrDefault() : DateTime.Now;
-                                // The same packing as the header FTIME. A line with no date would
-                                // use the current time, but the parse above has already thrown by
-                                // then.
+                                // The same packing as the header FTIME. A line with no date uses
+                                // the current time.
                                 stline.FTIME = satirZamani.Hour * 65536 * 256 + satirZamani.Minute * 65536 + satirZamani.Second * 256;
                                 stline.GLOBTRANS = 0;
                                 stline.CALCTYPE = 0;
