@@ -57,6 +57,21 @@ namespace ObroBex.Tests
         }
 
         [Fact]
+        public void Fatura_BekleyenFisTekrarGonderilinceFaturaTekrarYazilmaz()
+        {
+            var fis = SatisYap(OdemeTipi.Nakit, Cari(), false, Kalem(UrunEkle("SU", 5), 4));
+            new OperasyonERP().FaturalariLogoyaGonder();
+            // a run that stopped after the slip leaves the receipt pending
+            var kayit = new FisRepository().FirstOrDefault(a => a.LOGICALREF == fis.LOGICALREF);
+            kayit.STATUS = 0;
+            new FisRepository().Update(kayit);
+
+            new OperasyonERP().FaturalariLogoyaGonder();
+
+            Assert.Equal(1, Erp("SELECT COUNT(*) FROM LG_001_01_INVOICE WHERE FICHENO = @no", fis.FICHENO));
+        }
+
+        [Fact]
         public void NakitTahsilat_CariVeKasaSatirlariBirbirineBaglanir()
         {
             var fis = SatisYap(OdemeTipi.Nakit, Cari(), false, Kalem(UrunEkle("SU", 5), 2));
