@@ -45,6 +45,12 @@ namespace InventoryPlus.Data.Tests
         }
 
         [Fact]
+        public void GetItemByIdsOfNoIdsIsEmpty()
+        {
+            Assert.Empty(db.Sql.GetItemByIds(new long[0]));
+        }
+
+        [Fact]
         public void GetItemRatePrefersALoadedRateElseTheLowestLinkedRow()
         {
             var item = new Items { itm_id = 5 };
