@@ -84,6 +84,17 @@ namespace DevExpressParts.Tests
         }
 
         [Fact]
+        public void AssignOfARuleWithoutConditionCopiesItsName()
+        {
+            var target = new FormatRule();
+
+            target.Assign(new FormatRule(new GridFormatRule { Name = "r" }));
+
+            Assert.Null(target.RuleBase);
+            Assert.Equal("r", target.Name);
+        }
+
+        [Fact]
         public void RulesDifferingOnlyInStopIfTrueAndTagAreEqual()
         {
             var condition = new FormatConditionRuleDataBar();
