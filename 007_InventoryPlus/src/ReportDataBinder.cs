@@ -155,8 +155,7 @@ internal partial class ReportDataBinder
         // GetCompanyData() and a second source named for that report's data. It then points each
         // data container in the report at one of these sources, chosen by the name of the
         // ObjectDataSource it already has. Finally it refreshes the report. Containers whose
-        // source has any other name keep it. For report id 23 an exception is shown to the user;
-        // elsewhere it is swallowed, so a failing report is left partly bound.
+        // source has any other name keep it. Any exception is shown to the user.
         switch (reportId)
         {
 
@@ -242,7 +241,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
 
@@ -283,7 +282,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
 
@@ -322,7 +321,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 6:
@@ -360,7 +359,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 21:
@@ -399,7 +398,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             // Ids 25 to 28 share the SalesManReportData source name. Only the data placed in it
@@ -447,7 +446,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 30:
@@ -486,7 +485,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             // Report ids 137 and 135 bind identical ProfitAndLossData sources.
@@ -525,7 +524,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 135:
@@ -563,7 +562,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 60:
@@ -601,7 +600,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 71:
@@ -639,7 +638,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 29:
@@ -677,7 +676,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             // Work orders are bound straight to the report, with no company source and no explicit
@@ -690,7 +689,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
 
