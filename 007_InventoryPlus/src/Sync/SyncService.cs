@@ -228,7 +228,7 @@ internal class SyncService
             Directory.CreateDirectory(SyncPath);
 
         Parallel.ForEach(SyncFolders.Split(';').Where(s =>
-           string.Equals(s, FileNamePattern, StringComparison.CurrentCultureIgnoreCase) == false)
+           string.Equals(s + @"\" + Session.Instance.FinancialPeriodTo.Year.ToString(), FileNamePattern, StringComparison.CurrentCultureIgnoreCase) == false)
            .ToArray(), itm =>
         {
             try
