@@ -76,5 +76,12 @@ namespace InventoryPlus.Tests
             var schedule = new ScheduledReports { Week = tomorrow.ToString(), Hours = 9, Minute = 30 };
             Assert.Equal(DateTime.Today.AddDays(1).AddHours(9).AddMinutes(30), InventoryPlusJobs.Instance.getNetRunDate(schedule));
         }
+
+        [Fact]
+        public void ScheduledReportOfTodayOnlyWhoseTimeHasPassedRunsNextWeek()
+        {
+            var schedule = new ScheduledReports { Week = ((int)DateTime.Today.DayOfWeek).ToString(), Hours = 0, Minute = 0 };
+            Assert.Equal(DateTime.Today.AddDays(7), InventoryPlusJobs.Instance.getNetRunDate(schedule));
+        }
     }
 }
