@@ -7,6 +7,7 @@ using Business.Data;
 using Dapper;
 using InventoryPlus.Library;
 using InventoryPlus.Service;
+using InventoryPlus.Services;
 using InventoryPlus.ViewModel;
 using Xunit;
 
@@ -115,6 +116,14 @@ namespace InventoryPlus.Tests
 
             var read = RepositoryServiceRouter.Instance.GetReportsInfo("All").Single(r => r.ReportName == name);
             Assert.Equal(new byte[] { 60, 88, 47, 62 }, read.report_data);
+        }
+
+        [Fact]
+        public void ReportBuilderReadsTheSavedLayoutOverTheOldOne()
+        {
+            // a save stores the layout in report_data and marks the old Layout_Data as null
+            var report = new Reports_Info { ReportName = "Invoice", Layout_Data = new byte[] { 1 }, report_data = new byte[] { 60, 88, 47, 62 }, Layout_Data_Is_Null = true };
+            Assert.Equal(report.report_data, new InventoryPlusReportStorage(new ReportConfigViewModel(), report).GetData(report.ReportName));
         }
 
         [Fact]
