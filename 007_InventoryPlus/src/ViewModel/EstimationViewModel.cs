@@ -1659,7 +1659,7 @@ using InventoryPlus.Library;
 
         public void CalculateDiscountPercentage(decimal DiscountPercentage, Estimation_details itm)
         {
-            itm.Discount_Amount = Math.Round((itm.sell_price ?? 0) * (itm.Quantity ?? 0) * DiscountPercentage,
+            itm.Discount_Amount = Math.Round((itm.sell_price ?? 0) * (itm.Quantity ?? 0) * DiscountPercentage / 100,
                 SharedData.Instance.CompanyInfo.Decimal_Places, MidpointRounding.AwayFromZero);
         }
 
