@@ -68,6 +68,20 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void TenPercentDiscountOnAPurchaseLineIsATenthOfItsAmount()
+        {
+            var principal = new CustomPrincipal();
+            Thread.CurrentPrincipal = principal;
+            principal.Login($"1; 1; 1; admin; admin@example.com; en-GB; {DateTime.Now}; Administrator");
+            // the purchase screen's discount button (ApplyDiscountPercentage) on a line of 2 at 50
+            var vm = new PurchaseViewModel();
+            vm.PurchaseInvoice.Add(new Purchase_invoice { Rate = 50, Qty = 2 });
+            vm.UpdateDiscountPercentage(10);
+
+            Assert.Equal(10m, vm.PurchaseInvoice.Last().Dis_Amt);
+        }
+
+        [Fact]
         public void GeneratedPurchaseOrderGetsItsIdItsLinesTakeItAndItIsListed()
         {
             var vm = new PurchaseOrderViewModel();
