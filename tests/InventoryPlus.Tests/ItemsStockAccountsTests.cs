@@ -51,6 +51,16 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void CategoryOnePickedAfterAnotherCategoryCannotBeDeleted()
+        {
+            var vm = ViewModelFactory.GetItemsCategoryViewModel();
+            vm.SelectedItemCategory = new Item_Category { Id = 2, Name = "Pulses" };
+            vm.SelectedItemCategory = new Item_Category { Id = 1, Name = "General" };
+
+            Assert.False(vm.IsDeleteBtnEnable);
+        }
+
+        [Fact]
         public void BundleKeepsItsItems()
         {
             var bundle = new Item_Bundle { Name = "Kitchen pack" };
