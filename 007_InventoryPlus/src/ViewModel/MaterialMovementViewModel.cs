@@ -633,7 +633,7 @@ namespace InventoryPlus.ViewModel
                     }
                     if (GeneralSettings.PropertySettings.Instance.EnableMultipleBranch)
                     {
-                        if (SelectedStockheader.To_Loc_Id.GetValueOrDefault(1) != ApplicationSettings.Session.SessionLocation.LocationId)
+                        if (SelectedStockheader.To_Loc_Id.GetValueOrDefault(ApplicationSettings.Session.SessionLocation.LocationId) != ApplicationSettings.Session.SessionLocation.LocationId)
                         {
                             Stock_register_header reportLocMaterialOutnote = SelectedStockheader.DeepClone();
                             long currentLocation = ApplicationSettings.Session.SessionLocation.LocationId;
