@@ -69,9 +69,9 @@ namespace InventoryPlus.ViewModel
                         // Check the multiple copies...
                         if (Utility.Instance.IsRegistered && Print_Copies > 1)
                         {
-                            // This handler is added on every print that reaches this branch and is
-                            // never removed, so later prints run it again.
-                            reportDocument.BeforePrint += (o, i) =>
+                            // The copy handlers are removed after this print, so later prints of
+                            // the kept report do not run them again.
+                            BeforePrintEventHandler applyWatermark = (o, i) =>
                             {
                                 XtraReport report = o as XtraReport;
                                 DevExpress.XtraPrinting.PrintingSystemBase printingSystem = report != null ? report.PrintingSystem : o as DevExpress.XtraPrinting.PrintingSystemBase;
@@ -82,16 +82,24 @@ namespace InventoryPlus.ViewModel
                                 Utility.Instance.ApplyWatermark(printingSystem, 240, PropertySettings.Instance.PurchasePrinterName);
 
                             };
+                            reportDocument.BeforePrint += applyWatermark;
                             reportDocument.ShowPrintMarginsWarning = false;
                             reportDocument.CreateDocument();
                             reportDocument.ShowPrintMarginsWarning = false;
 
-                            // PrintWithCopies is also added on each print and never detached.
                             reportDocument.PrintingSystem.StartPrint += new PrintDocumentEventHandler(PrintWithCopies);
 
                             printerName =
                                 Utility.Instance.GetDefaultPrinter(PropertySettings.Instance.PurchasePrinterName);
-                            reportDocument.Print(printerName);
+                            try
+                            {
+                                reportDocument.Print(printerName);
+                            }
+                            finally
+                            {
+                                reportDocument.BeforePrint -= applyWatermark;
+                                reportDocument.PrintingSystem.StartPrint -= new PrintDocumentEventHandler(PrintWithCopies);
+                            }
                         }
                     }
 
