@@ -104,6 +104,15 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void PasswordCheckFindsNoUserForAWrongPasswordAfterARightOne()
+        {
+            // the password check window (UsersPasswordCheck) asks the users view model with a right, then a wrong password
+            var users = new UsersViewModel();
+            Assert.Equal("admin", users.GetUser("admin", "admin").Username);
+            Assert.Null(users.GetUser("admin", "wrong"));
+        }
+
+        [Fact]
         public void ForgottenPasswordIsReplaced()
         {
             // The login window offers it before anyone is signed in.
