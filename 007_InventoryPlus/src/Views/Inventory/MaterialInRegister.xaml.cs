@@ -135,6 +135,7 @@ namespace InventoryPlus.Views.Inventory
                     sv.purchase_cost = stockledger.purchase_cost;
                     sv.cost = stockledger.cost;
                     sv.exp_dt = stockledger.exp_dt;
+                    sv.total_amount = (sv.quantity ?? 0) * (sv.cost ?? 0);
                 }
                 else if (obj != null && obj.auto_batch_flag && string.IsNullOrEmpty(sv.batch_no))
                 {
