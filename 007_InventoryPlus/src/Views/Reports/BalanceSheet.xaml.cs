@@ -11,6 +11,7 @@ using System.Windows.Controls;
 namespace InventoryPlus.Views.Reports {
     public partial class BalanceSheet : Page {
         public FinancialReportViewModel ViewModel { get; private set; }
+        DateTime extractedDate;
         public BalanceSheet() {
             InitializeComponent();
             ViewModel = ViewModelFactory.GetFinancialReportViewModel();
@@ -27,6 +28,7 @@ namespace InventoryPlus.Views.Reports {
         private void btnExtract_Click(object sender, System.Windows.RoutedEventArgs e) {
             UiHelper.BeginBusyCheck();
             DateTime date = txtDate.DateTime;
+            extractedDate = date;
             var src = ViewModel.Balance_sheet(date);
             List<Profit_Loss> assets = new List<Profit_Loss>();
             string oldName = "";
@@ -106,7 +108,7 @@ namespace InventoryPlus.Views.Reports {
             UiHelper.BeginBusyCheck();
                 CompanyInfo = new List<company_Info>();
                 CompanyInfo.Add(Utility.Instance.GetCompanyInfo());
-                CompanyInfo.FirstOrDefault().ReportDate = txtDate.DateTime;
+                CompanyInfo.FirstOrDefault().ReportDate = extractedDate;
                 DevExpress.XtraReports.UI.XtraReport report = Utility.Instance.CreatePrintableReport();
                 Stream stream = Utility.Instance.GetReportStream(ConstantProvider.DecodeInt(22));
                 report.LoadLayout(stream);
