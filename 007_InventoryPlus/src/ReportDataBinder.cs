@@ -60,8 +60,7 @@ internal partial class ReportDataBinder
         switch (reportType)
         {
             // For the till receipt, items first holds the result of Holder345.ainq(). If any step
-            // of the sale lookup throws, the exception is swallowed and the report is still bound
-            // to that initial list instead of the bill details.
+            // of the sale lookup throws, the error is shown and the report is not bound.
             case 11:
             case 1:
                 List<PrintSales_Bill> items = Holder345.ainq();
@@ -75,7 +74,7 @@ internal partial class ReportDataBinder
                     await salesviewModel.InitializeSalesAsync();
                     salesviewModel.SalesType = "POS";
                     // If getSalesItem returns null, the next access to Sales_no throws. The catch
-                    // then falls back to the initial items list.
+                    // then shows the error and nothing is bound.
                     Sales_header inv = viewModel.getSalesItem();
                     viewModel = null;
 
@@ -85,7 +84,8 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
+                    return;
                 }
 
                 reportObj.DataSource = items;
@@ -155,8 +155,7 @@ internal partial class ReportDataBinder
         // GetCompanyData() and a second source named for that report's data. It then points each
         // data container in the report at one of these sources, chosen by the name of the
         // ObjectDataSource it already has. Finally it refreshes the report. Containers whose
-        // source has any other name keep it. Any exception is swallowed, so a failing report is
-        // left partly bound.
+        // source has any other name keep it. Any exception is shown to the user.
         switch (reportId)
         {
 
@@ -202,7 +201,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
 
@@ -242,7 +241,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
 
@@ -283,7 +282,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
 
@@ -322,7 +321,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 6:
@@ -360,7 +359,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 21:
@@ -399,7 +398,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             // Ids 25 to 28 share the SalesManReportData source name. Only the data placed in it
@@ -447,7 +446,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 30:
@@ -486,7 +485,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             // Report ids 137 and 135 bind identical ProfitAndLossData sources.
@@ -525,7 +524,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 135:
@@ -563,7 +562,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 60:
@@ -601,7 +600,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 71:
@@ -639,7 +638,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             case 29:
@@ -677,7 +676,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
             // Work orders are bound straight to the report, with no company source and no explicit
@@ -690,7 +689,7 @@ internal partial class ReportDataBinder
                 }
                 catch (Exception ex)
                 {
-
+                    MessageBox.Show(ex.Message);
                 }
                 break;
 
