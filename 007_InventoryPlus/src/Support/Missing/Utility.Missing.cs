@@ -61,8 +61,7 @@ partial class Utility {
     public Business.Data.Customer_Master CustomerMaster2Object(Business.Data.Heads selectedCustomer) => default;   // WorkOrderViewModel.cs:602
     public System.Collections.Generic.List<Business.Data.ChoiceList> CustomizableReport(int arg0) => default;   // StockSummaryReport.xaml.cs:341
     public static dynamic DatabaseName { get; set; }   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
-    public static decimal? Decimal2 { get; set; }   // VoucherViewModel.Print.cs:111
-    public static decimal? DecimalZero { get; set; }   // VoucherViewModel.Print.cs:107
+    public static decimal? DecimalZero => decimal.Zero;   // VoucherViewModel.Print.cs:105
     public DefaultSettingsGroup DefaultSettings { get; set; } = new DefaultSettingsGroup();   // SalesSettingsProxies.cs:95, SalesSettingsProxies.cs:160, PurchaseOrder.xaml.cs:613
     public partial class DefaultSettingsGroup {
         public string AlternativeCurrency { get; set; }   // SalesSettingsProxies.cs:95, SalesSettingsProxies.cs:160
