@@ -1597,8 +1597,6 @@ using InventoryPlus.Library;
                 }
             }
 
-            long templateId = WorkOrderSettings.Invoice_template;
-
             foreach (var itm in Category)
             {
                 if (EstimationDetails.Count() > 0)
@@ -1628,7 +1626,6 @@ using InventoryPlus.Library;
                             categoryReport = Library.Utility.Instance.CreateReportForPrint(Convert.ToInt64(itm.Template_id));
                             categoryReport.LoadLayout(categoryStream);
                         }
-                        templateId = Convert.ToInt64(itm.Template_id);
                     }
 
                     categoryReport.DataSource = bills;

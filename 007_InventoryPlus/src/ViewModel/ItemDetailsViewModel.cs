@@ -923,17 +923,13 @@ namespace InventoryPlus.ViewModel
                         itmImport.ModifiedBy = Utility.Instance.CurrentIdentity.UserId;
                         itmImport.ModifiedDate = entryDate;
 
-                        string itemInfo = CommonData.Replace(itmImport.Name);
-                        string itemName = itemInfo;
+                        string itemName = CommonData.Replace(itmImport.Name);
+                        // An item of the same name is this item, unless both carry barcodes that differ.
+                        Func<Items, bool> isSameItem = s => s.Name.Equals(itemName, StringComparison.CurrentCultureIgnoreCase) && (string.IsNullOrEmpty(s.Barcode) || string.IsNullOrEmpty(itmImport.Barcode) || s.Barcode.Equals(itmImport.Barcode, StringComparison.CurrentCultureIgnoreCase));
 
-                        if (!string.IsNullOrEmpty(itmImport.Barcode))
+                        if (ServiceFactory.Inventory.GetAllItems(false).Where(isSameItem).Count() > 0)
                         {
-                            itemInfo = CommonData.Replace(itemInfo + "-" + CommonData.Replace(itmImport.Barcode));
-                        }
-
-                        if (ServiceFactory.Inventory.GetAllItems(false).Where(s => s.Name.Equals(itemName, StringComparison.CurrentCultureIgnoreCase) && (string.IsNullOrEmpty(s.Barcode) || string.IsNullOrEmpty(itmImport.Barcode) || s.Barcode.Equals(itmImport.Barcode, StringComparison.CurrentCultureIgnoreCase))).Count() > 0)
-                        {
-                            itmImport.Id = ServiceFactory.Inventory.GetAllItems(false).Where(s => s.Name.Equals(itemName, StringComparison.CurrentCultureIgnoreCase) && (string.IsNullOrEmpty(s.Barcode) || string.IsNullOrEmpty(itmImport.Barcode) || s.Barcode.Equals(itmImport.Barcode, StringComparison.CurrentCultureIgnoreCase))).Select(s => s.Id).FirstOrDefault();
+                            itmImport.Id = ServiceFactory.Inventory.GetAllItems(false).Where(isSameItem).Select(s => s.Id).FirstOrDefault();
 
                             var itmExisting = BranchSqlHelper.Instance.GetItemById(itmImport.Id);
 

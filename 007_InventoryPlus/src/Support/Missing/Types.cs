@@ -729,7 +729,7 @@ public partial class CommonData {
     public partial class ProfitInstanceGroup {
         public dynamic PK { get; set; }
     }
-    public static string Replace(dynamic name) => default;   // ItemDetailsViewModel.cs:919, ItemDetailsViewModel.cs:923, ItemDetailsViewModel.cs:923
+    public static string Replace(dynamic name) => default;   // ItemDetailsViewModel.cs:926
 }
 // CommonFun   sites: ExpiredItemsReport.xaml.cs:282
 public static partial class CommonFun {

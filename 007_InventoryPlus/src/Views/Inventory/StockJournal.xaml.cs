@@ -462,10 +462,11 @@ namespace InventoryPlus.Views.Inventory
                     // BOM line is skipped and the remaining lines are still processed.
                     if (this.AddSourceItem(s1.ItemCode) == true && Vm.StockLedgerSource.Count > 0)
                     {
-                        Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].Qty = s1.Quantity * qty;
-                        Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].Amount = (Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].Qty ?? 0) * (Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].UnitRate ?? 0);
+                        var added = Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1];
+                        added.Qty = s1.Quantity * qty;
+                        added.Amount = (added.Qty ?? 0) * (added.UnitRate ?? 0);
 
-                        Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1].FieldName = s1.BatchCode;
+                        added.FieldName = s1.BatchCode;
 
                     }
                 }
@@ -473,10 +474,11 @@ namespace InventoryPlus.Views.Inventory
                 {
                     if (this.AddTargetItem(s1.ItemCode) == true && Vm.StockLedgerTarget.Count > 0)
                     {
-                        Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1].Qty = s1.Quantity * qty;
-                        Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1].Amount = (Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1].Qty ?? 0) * (Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1].UnitRate ?? 0);
+                        var added = Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1];
+                        added.Qty = s1.Quantity * qty;
+                        added.Amount = (added.Qty ?? 0) * (added.UnitRate ?? 0);
 
-                        Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1].FieldName = s1.BatchCode;
+                        added.FieldName = s1.BatchCode;
 
                     }
                 }
