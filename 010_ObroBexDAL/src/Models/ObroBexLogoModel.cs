@@ -1,6 +1,7 @@
 using ObroBex.DAL.Models.LogoView;
 using ObroBex.DAL.Models.LogoModel;
 using System.Data.Entity;
+using System.Data.Entity.Infrastructure;
 
 namespace ObroBex.DAL.Models
 {
@@ -8,8 +9,15 @@ namespace ObroBex.DAL.Models
     /// ERP context. Most table names are built from the company and period numbers, for example
     /// company 1 and period 1 give LG_001_01_STFICHE.
     /// </summary>
-    public class ObroBexLogoModel : DbContext
+    public class ObroBexLogoModel : DbContext, IDbModelCacheKeyProvider
     {
+        /// <summary>
+        /// Keys the cached model by company and period, so each pair gets its own table names.
+        /// </summary>
+        public string CacheKey
+        {
+            get { return firmaNo.ToString("D3") + "_" + donemNo.ToString("D2"); }
+        }
         public ObroBexLogoModel(string fNo, string dNo)
             : base("name=ObroBexLogoModel")
         {
@@ -36,8 +44,8 @@ namespace ObroBex.DAL.Models
         public virtual DbSet<LOGO_EINVOICEDET> LOGO_EINVOICEDET { get; set; }
 
         /// <summary>
-        /// Entity Framework builds and caches the model once per context type, so the names chosen
-        /// on first use hold for every later instance.
+        /// Entity Framework builds and caches the model once per cache key, so the names chosen
+        /// hold for every later instance with the same company and period.
         /// </summary>
         protected override void OnModelCreating(DbModelBuilder modelBuilder)
         {
@@ -74,7 +82,7 @@ namespace ObroBex.DAL.Models
 
         /// <summary>
         /// Applies company and period from settings. Since the model is cached, this affects table
-        /// names only if it runs before the first model build.
+        /// names only if it runs before this context is first used.
         /// </summary>
         public void AyarlariUygula(DP_AYARLAR ayar)
         {
