@@ -33,7 +33,8 @@ namespace ObroBex.Wpf.Classes
                         if (currentmodel != null)
                         {
                             var property = model.GetType().GetProperty(props.Name);
-                            property.SetValue(model, Convert.ChangeType(currentmodel.GetType().GetProperty(props.Name).GetValue(currentmodel, null), property.PropertyType), null);
+                            var propType = Nullable.GetUnderlyingType(property.PropertyType) ?? property.PropertyType;
+                            property.SetValue(model, Convert.ChangeType(currentmodel.GetType().GetProperty(props.Name).GetValue(currentmodel, null), propType), null);
                         }
                     }
                 }
@@ -122,7 +123,8 @@ namespace ObroBex.Wpf.Classes
                         var textrange = new TextRange(_richTextBox.Document.ContentStart, _richTextBox.Document.ContentEnd);
                         var property = model.GetType().GetProperty(props.Name);
                         var propType = Nullable.GetUnderlyingType(property.PropertyType) ?? property.PropertyType;
-                        var _value = textrange.Text == null ? "" : Convert.ChangeType(textrange.Text, propType);
+                        var text = textrange.Text != null && textrange.Text.EndsWith("\r\n") ? textrange.Text.Substring(0, textrange.Text.Length - 2) : textrange.Text;
+                        var _value = textrange.Text == null ? "" : Convert.ChangeType(text, propType);
                         property.SetValue(model, _value, null);
                     }
                 }
