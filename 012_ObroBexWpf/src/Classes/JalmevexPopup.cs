@@ -169,7 +169,7 @@ namespace ObroBex.Wpf.Classes
                 DialogResult = true;
                 Close();
             }
-            else if (e.Key == Key.Escape)
+            else if (e.Key == Key.Escape && escEnabled != false)
             {
                 e.Handled = true;
                 escBasildi = true;
