@@ -136,7 +136,7 @@ namespace ObroBex.Wpf.Localization
                 case GridControlStringId.FilterWindowComparisonEditorTitle:
                     return "Başlangıç:";
                 case GridControlStringId.FilterWindowRangeEditorFromLabel:
-                    return "Bitiş:";
+                    return "Başlangıç:";
                 case GridControlStringId.FilterWindowToken_EnumeratorFilterContainsItemText:
                     return "Ara";
                 case GridControlStringId.FilterWindowToken_EnumeratorFilterContainsItemTextAll:
