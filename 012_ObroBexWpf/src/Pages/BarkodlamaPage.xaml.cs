@@ -361,6 +361,7 @@ namespace ObroBex.Wpf.Pages
         {
             DPV_STOKLAR stok = new DPV_STOKLAR();
             StokListesiTemp seciliStok = this.grid.SelectedItem as StokListesiTemp;
+            if (seciliStok == null) return;
             stok = seciliStok.StokKartiView;
             this.seciliStok = stok;
             btn_Guncelle.IsEnabled = true;
@@ -527,6 +528,7 @@ namespace ObroBex.Wpf.Pages
         {
             DPV_STOKLAR stok = new DPV_STOKLAR();
             StokListesiTemp seciliStok = this.grid.SelectedItem as StokListesiTemp;
+            if (seciliStok == null) return;
             stok = seciliStok.StokKartiView;
             this.seciliStok = stok;
             popup.SeciliStok = this.seciliStok;
@@ -543,6 +545,7 @@ namespace ObroBex.Wpf.Pages
         {
             DPV_STOKLAR stok = new DPV_STOKLAR();
             StokListesiTemp seciliStok = this.grid.SelectedItem as StokListesiTemp;
+            if (seciliStok == null) return;
             stok = seciliStok.StokKartiView;
             this.seciliStok = stok;
             btn_Guncelle.IsEnabled = true;
