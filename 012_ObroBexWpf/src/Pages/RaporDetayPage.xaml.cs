@@ -103,9 +103,9 @@ namespace ObroBex.Wpf.Pages
                     
                     if (bitis.HasValue)
                     {
-                        // The end value is passed as entered. The Loaded default already sits at
-                        // 23:59:59, while getirPivot widens any end date to that time itself.
-                        DateTime bitisTarihi = bitis.Value;
+                        // Any chosen end date is moved to 23:59:59 of its day, as in getirPivot,
+                        // so the whole end day is included.
+                        DateTime bitisTarihi = bitis.Value.Date.AddHours(23).AddMinutes(59).AddSeconds(59);
                         
                         parametreler.Add("@BitisTarihi", bitisTarihi);
                     }
@@ -159,7 +159,7 @@ namespace ObroBex.Wpf.Pages
         /// <summary>
         /// Runs the report for the pivot view. Any saved pivot layout is read before the query, so
         /// at that point the fields come from the previous result in liste. All fields are then
-        /// cleared and rebuilt from the new first row.
+        /// cleared and rebuilt from the new first row, and the saved layout is applied to them.
         /// </summary>
         public async void getirPivot()
         {
@@ -268,6 +268,11 @@ namespace ObroBex.Wpf.Pages
                 {
                     pivotGrid.UpdateLayout();
                 });
+
+                if (File.Exists(layoutFilePath))
+                {
+                    await LoadPivotLayoutAsync();
+                }
             }
 
             Console.WriteLine("=== PIVOT GRID YÜKLEME TAMAMLANDI ===");
@@ -376,9 +381,10 @@ namespace ObroBex.Wpf.Pages
                 int insertPosition = -1;
                 
                 // The filter goes before the earliest GROUP BY, HAVING or ORDER BY that follows
-                // WHERE, so it stays inside the WHERE clause. Example: "SELECT * FROM T WHERE A=1
-                // ORDER BY B" with both bounds becomes "SELECT * FROM T WHERE A=1  AND DATE_ >=
-                // @BaslangicTarihi AND DATE_ <= @BitisTarihi ORDER BY B".
+                // WHERE, so it stays inside the WHERE clause; the existing condition is wrapped in
+                // parentheses. Example: "SELECT * FROM T WHERE A=1 ORDER BY B" with both bounds
+                // becomes "SELECT * FROM T WHERE ( A=1 ) AND DATE_ >= @BaslangicTarihi AND DATE_ <=
+                // @BitisTarihi ORDER BY B".
                 if (groupByIndex >= 0 && groupByIndex > whereIndex)
                 {
                     insertPosition = groupByIndex;
@@ -394,13 +400,14 @@ namespace ObroBex.Wpf.Pages
                 
                 if (insertPosition >= 0 && insertPosition > whereIndex)
                 {
-                    sqlSorgu = sqlSorgu.Insert(insertPosition, " AND " + filtre + " ");
+                    sqlSorgu = sqlSorgu.Insert(insertPosition, ") AND " + filtre + " ");
                 }
                 else
                 {
                     // Son çare olarak SQL sonuna ekle
-                    sqlSorgu = sqlSorgu.TrimEnd() + " AND " + filtre;
+                    sqlSorgu = sqlSorgu.TrimEnd() + ") AND " + filtre;
                 }
+                sqlSorgu = sqlSorgu.Insert(whereIndex + 5, " (");
             }
             else
             {
