@@ -94,7 +94,8 @@ namespace ObroBex.Wpf.Pages
             // The stripped header is the key for finding an open tab. For example, "Satış
             // (Günlük)" becomes "SatışGünlük", so headers that differ only in these characters
             // share one tab.
-            item.Name = item.Header.ToString().Replace(" ", "").Replace("/", "").Replace("_", "").Replace(".", "").Replace("(","").Replace(")","").Replace("&","");
+            string ad = new string(item.Header.ToString().Replace(" ", "").Replace("/", "").Replace("_", "").Replace(".", "").Replace("(","").Replace(")","").Replace("&","").Where(char.IsLetterOrDigit).ToArray());
+            item.Name = (ad.Length == 0 || char.IsDigit(ad[0])) ? "_" + ad : ad;
 
             foreach (DevExpress.Xpf.Core.DXTabItem tab in Genel.TabControl.Items)
             {
