@@ -149,15 +149,15 @@ namespace ObroBex.Wpf.Pages
 
             genelliste = new List<StokListesiTemp>();
 
-            List<DP_RAF_ETIKET_LISTESI> rfListesi = new RafEtiketListesiRepository().GetAll().ToList();
+            List<DP_RESTORAN_URUNLERI> rfListesi = new RestoranUrunleriRepository().GetAll().ToList();
 
             foreach (DPV_STOKLAR item in liste)
             {
                 StokListesiTemp tmp = new StokListesiTemp();
 
-                // A stock is pre-checked when it has at least one shelf-label entry, however many
-                // it has.
-                List<DP_RAF_ETIKET_LISTESI> varmi = rfListesi.Where(x => x.STOCKREF == item.Logicalref).ToList();
+                // A stock is pre-checked when it has at least one restaurant product entry, however
+                // many it has.
+                List<DP_RESTORAN_URUNLERI> varmi = rfListesi.Where(x => x.STOCKREF == item.Logicalref).ToList();
 
                 if (varmi.Count > 0)
                 {
@@ -316,7 +316,7 @@ namespace ObroBex.Wpf.Pages
         private void btn_secim_raf_etiketi_yazdir_Click(object sender, RoutedEventArgs e)
         {
             // This prints the stocks in the shelf-label list, not the grid's checkbox state. Each
-            // entry is then deleted by ID, and the reload clears the checkmarks.
+            // entry is then deleted by ID, and the grid is reloaded.
             var listeEtiket = new RafEtiketListesiRepository().GetAll().ToList();
             List<ObroBex.DAL.Models.DPV_STOKLAR> listeStok = new List<ObroBex.DAL.Models.DPV_STOKLAR>();
             if (listeEtiket.Count > 0)
@@ -346,7 +346,7 @@ namespace ObroBex.Wpf.Pages
                 }
             }
 
-            // The reload re-reads the label list, so rows printed above come back unchecked.
+            // The reload re-reads the restaurant product list to set the checkmarks.
             ListeDoldur();
 
 
