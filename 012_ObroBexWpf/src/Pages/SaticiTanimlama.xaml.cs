@@ -118,6 +118,7 @@ namespace ObroBex.Wpf.Pages
                     // The record is removed from storage before its row leaves the grid. Both
                     // buttons stay disabled until another row is selected.
                     new SaticilarRepository().Delete(AktifKullanici);
+                    AktifKullanici = null;
                     grid.SeciliRowSil();
                     btn_sil.IsEnabled = false;
                     btn_duzelt.IsEnabled = false;
