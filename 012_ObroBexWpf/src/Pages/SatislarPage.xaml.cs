@@ -180,7 +180,10 @@ namespace ObroBex.Wpf.Pages
             List<DPV_FISLER> rows = new List<DPV_FISLER>();
             for (var i = 0; i < grid.VisibleRowCount; i++)
             {
-                DPV_FISLER row = (DPV_FISLER)grid.GetRow(i);
+                int rowHandle = grid.GetRowHandleByVisibleIndex(i);
+                if (grid.IsGroupRowHandle(rowHandle))
+                    continue;
+                DPV_FISLER row = (DPV_FISLER)grid.GetRow(rowHandle);
                 rows.Add(row);
             }
             return rows;
@@ -427,9 +430,9 @@ namespace ObroBex.Wpf.Pages
             }
             catch (Exception ex)
             {
-                // The error is shown to the user and then thrown on again.
+                // The error is shown to the user.
+                Genel.LoadingPanelClose();
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 
@@ -462,7 +465,7 @@ namespace ObroBex.Wpf.Pages
                     Genel.LoadingPanelOpen();
 
                     // Seçilen fişin FISLER tablosundan kaydı bulunuyor.
-                    DP_FIS silinecekFis = new FisRepository().GetAll(a => a.FICHENO == _fis.FICHENO).FirstOrDefault();
+                    DP_FIS silinecekFis = new FisRepository().GetAll(a => a.LOGICALREF == _fis.LOGICALREF).FirstOrDefault();
                     var fishareketleri = new FisHareketleriRepository().GetAll(a => a.FICHEREF == silinecekFis.LOGICALREF).ToList();
                     //önce seçilen faturanın FishareketleriRepository den görevlerini(silme) işlemleri yapalım.
                     if (silinecekFis != null)
@@ -477,10 +480,9 @@ namespace ObroBex.Wpf.Pages
                                 new FisHareketleriRepository().Delete(item);
 
                             }
-
-                            new FisRepository().Delete(silinecekFis);
                         }
 
+                        new FisRepository().Delete(silinecekFis);
                     }
                     Genel.LoadingPanelClose();
                     JalmevexMessageBox.Information("Fiş Kaydı Silindi !");

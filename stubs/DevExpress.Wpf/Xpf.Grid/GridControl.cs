@@ -153,6 +153,9 @@ namespace DevExpress.Xpf.Grid
 
         public int GetRowHandleByVisibleIndex(int visibleIndex) => IsValidRowHandle(visibleIndex) ? visibleIndex : InvalidRowHandle;
 
+        /// <summary>Group rows have negative handles; this grid lists data rows only.</summary>
+        public bool IsGroupRowHandle(int rowHandle) => rowHandle < 0 && rowHandle != InvalidRowHandle;
+
         internal int FindRowHandle(object row)
         {
             int index = rows.IndexOf(row);
