@@ -447,7 +447,6 @@ namespace ObroBex.Wpf.Pages
             {
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
                 Genel.LoadingPanelClose();
-                throw;
             }
         }
 
