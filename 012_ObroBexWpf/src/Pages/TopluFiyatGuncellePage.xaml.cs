@@ -261,9 +261,9 @@ namespace ObroBex.Wpf.Pages
                 .GetAll(a => IdListesi.Contains(a.Logicalref)).ToList();
                 foreach (var mx001Items in GuncellenecekUrunListesi)
                 {
-                    // Every entry with this Logicalref is the same row object, so the first match
-                    // carries the latest values.
-                    var liste = GuncellenenListe.FirstOrDefault(a => a.Logicalref == mx001Items.Logicalref);
+                    // Entries are queued in edit order, and a refresh brings new row objects, so the
+                    // last match carries the latest values.
+                    var liste = GuncellenenListe.LastOrDefault(a => a.Logicalref == mx001Items.Logicalref);
                     mx001Items.Price0 = liste.Price0;
                     mx001Items.Price1 = liste.Price1;
                     mx001Items.Price2 = liste.Price2;
@@ -285,8 +285,8 @@ namespace ObroBex.Wpf.Pages
         }
 
         /// <summary>
-        /// The first edit of a row queues it for saving. Later edits of the same row change the
-        /// queued object itself, since the grid row and the queued entry are one object.
+        /// Every edit queues the current grid row object, so a later edit of the same row is saved
+        /// even after a refresh.
         /// </summary>
         private void table_CellValueChanged(object sender, CellValueChangedEventArgs e)
         {
@@ -295,16 +295,7 @@ namespace ObroBex.Wpf.Pages
             var items = roww as DPV_STOKLAR;
             if (items != null)
             {
-                var item = items;
-                var data = GuncellenenListe.FirstOrDefault(a => a.Logicalref == item.Logicalref);
-                if (data == null)
-                {
-                    GuncellenenListe.Add(item);
-                }
-                else
-                {
-                    data = item;
-                }
+                GuncellenenListe.Add(items);
                 GuncellemeListeKontrol();
             }
         }
@@ -329,9 +320,8 @@ namespace ObroBex.Wpf.Pages
             if (index == 1) dondurulecekfiyat = Math.Round(fiyat, MidpointRounding.AwayFromZero);
             // Id 2 keeps one decimal place, with halves away from zero: 12.25 becomes 12.3.
             if (index == 2) dondurulecekfiyat = Math.Round(fiyat, 1, MidpointRounding.AwayFromZero);
-            // Id 3 rounds to a whole number, with halves to the even neighbour: 2.5 becomes 2 and
-            // 3.5 becomes 4.
-            if (index == 3) dondurulecekfiyat = Math.Round(fiyat, MidpointRounding.ToEven);
+            // Id 3 drops the fraction: 12.70 becomes 12 and 3.5 becomes 3.
+            if (index == 3) dondurulecekfiyat = Math.Truncate(fiyat);
             return dondurulecekfiyat;
         }
         private void btn_guncelle_iptal_my_Click(object sender, System.EventArgs e)
@@ -370,8 +360,8 @@ namespace ObroBex.Wpf.Pages
 
                             // From here item is the row object already in genelliste, so the new
                             // price is written onto that object, and GuncellenenListe holds the
-                            // same reference. Pressing the button again adds the same row again;
-                            // saving tolerates this because every copy is one object.
+                            // same reference. Pressing the button again adds the row again; saving
+                            // takes the last copy.
                             item = items;
                             item.Price0 = yuvarla(newprice);
                             list.Add(item);
