@@ -136,10 +136,9 @@ namespace ObroBex.Wpf.Popup
                     {
                         var ficheNos = salesInvoices.Select(x => x.FICHENO).Distinct().ToList();
                         List<DPV_FISLER> ficheViewRepo = new FislerViewRepository().GetAll(x => ficheNos.Contains(x.FICHENO)).ToList();
-                        // ToDictionary throws if two DPV_FISLER rows share a FICHENO, because the
-                        // lookup is by fiche number only. The outer catch then shows an error, and
-                        // the grid keeps the rows from the previous filter.
-                        ficheNoMapping = ficheViewRepo.ToDictionary(x => x.FICHENO, x => x.LOGICALREF);
+                        // The lookup is by fiche number only. When several DPV_FISLER rows share a
+                        // FICHENO, the first match wins.
+                        ficheNoMapping = ficheViewRepo.GroupBy(x => x.FICHENO).ToDictionary(g => g.Key, g => g.First().LOGICALREF);
                     }
                 }
                 foreach (var transaction in carihareketfreshed)
@@ -238,9 +237,9 @@ namespace ObroBex.Wpf.Popup
 
                 // Totals are taken from the raw query rows for the range, so detail lines never
                 // change them.
-                double totalDebit = carihareketfreshed.Where(x => x.SIGN == "1").Sum(x => x.NETTOTAL) ?? 0;
-                double totalCredit = carihareketfreshed.Where(x => x.SIGN == "0").Sum(x => x.NETTOTAL) ?? 0;
-                double finalBalance = totalCredit - totalDebit;
+                double totalDebit = carihareketfreshed.Where(x => x.SIGN == "0").Sum(x => x.NETTOTAL) ?? 0;
+                double totalCredit = carihareketfreshed.Where(x => x.SIGN == "1").Sum(x => x.NETTOTAL) ?? 0;
+                double finalBalance = totalDebit - totalCredit;
                 TotalDebitText.Text = totalDebit.ToString("N2") + " ₺";
                 TotalCreditText.Text = totalCredit.ToString("N2") + " ₺";
                 FinalBalanceText.Text = finalBalance.ToString("N2") + " ₺";
