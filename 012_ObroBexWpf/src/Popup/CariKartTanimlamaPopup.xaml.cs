@@ -283,9 +283,11 @@ namespace ObroBex.Wpf.Popup
             {
 
 
-                // The duplicate check queries the local account table in both modes, including
-                // when the card is then written to the ERP table.
+                // The duplicate check queries the local account table in both modes, and also the
+                // ERP card table when the card is then written there.
                 bool codeKontrol = new CariKartRepository().Any(a => a.CODE.ToLower() == CODE.Text.ToLower());
+                if (codeKontrol == false && Genel.AYARLAR.BAGIMSIZ_KULLANIM == true)
+                    codeKontrol = new LogoClcardViewRepository().Any(a => a.CODE.ToLower() == CODE.Text.ToLower());
 
                 if (codeKontrol == true)
                 {
@@ -317,8 +319,10 @@ namespace ObroBex.Wpf.Popup
                 popup.DialogResult = true;
                 popup.Close();
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                Genel.LoadingPanelClose();
+                JalmevexMessageBox.Alert(ex.Message);
             }
         }
 
