@@ -10,8 +10,8 @@ namespace ObroBex.Wpf.Popup
     public partial class EtiketTasarimYoneticisiPopup : UserControl
     {
         /// <summary>
-        /// Host window, looked up once at construction. Kaydet and Kapat set its DialogResult and
-        /// close it.
+        /// Host window, looked up again when the control is loaded. Kaydet and Kapat set its
+        /// DialogResult and close it.
         /// </summary>
         private JalmevexPopup popup;
         /// <summary>
@@ -35,6 +35,7 @@ namespace ObroBex.Wpf.Popup
         {
             // Selecting index 0 raises cmbKategori_SelectionChanged, which sets selectedKategori
             // and fills the list. The next call fills it again for the same category.
+            popup = (JalmevexPopup)Window.GetWindow(this);
             cmbKategori.SelectedIndex = 0;
             TasarimlariniYukle();
         }
@@ -373,9 +374,9 @@ namespace ObroBex.Wpf.Popup
         {
             try
             {
-                // Matching is by substring, so any name containing this text gets a fresh instance
-                // of the compiled report instead of a file.
-                if (tasarimAdi.Contains("RestorantSiparisFisiReport"))
+                // Only the built-in list entry gets a fresh instance of the compiled report
+                // instead of a file.
+                if (tasarimAdi == "RestorantSiparisFisiReport (Sistem)")
                 {
                     return new ObroBex.Report.Etiketler.FisEtiketleri.RestorantSiparisFisiReport();
                 }
