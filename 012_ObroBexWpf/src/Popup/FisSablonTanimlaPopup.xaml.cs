@@ -84,6 +84,7 @@ namespace ObroBex.Wpf.Popup
                     {
                         Wpf.Classes.Genel.LoadingPanelClose();
                         JalmevexMessageBox.Alert(txtSablonAdi.EditValue?.ToString() + " Daha Önce Kayıtlı");
+                        return;
                     }
                     else
                     {
