@@ -55,6 +55,7 @@ namespace ObroBex.Wpf.Popup
             // with the new search.
             this.SepetLayout.Children.Clear();
             SepeturunListesi.Clear();
+            SeciliSepetHareketIds.Clear();
             string fisno = this.txt_fisNo.Text;
             Genel.LoadingPanelOpen();
             // The queries run off the UI thread, and fis and fisHareketleri are read only after
@@ -85,6 +86,7 @@ namespace ObroBex.Wpf.Popup
             {
 
                 var urun = stokListesi.FirstOrDefault(a => a.Logicalref == hareket.STOCKREF);
+                if (urun == null) continue;
                 SepetItem item = new SepetItem(urun, ayar);
                 item.Barcode1 = urun.Barcode;
                 item.UrunAdi = urun.Name;
