@@ -23,6 +23,7 @@ namespace ObroBex.Wpf.Popup
         /// RaporCheckBox_CheckedChanged doesn't save those intermediate states.
         /// </summary>
         bool kullaniciRaporlariYukleniyor;
+        readonly System.Threading.SemaphoreSlim kaydetKilidi = new System.Threading.SemaphoreSlim(1, 1);
 
         public KullaniciRaporYetkiUC()
         {
@@ -113,6 +114,7 @@ namespace ObroBex.Wpf.Popup
         /// </summary>
         private async System.Threading.Tasks.Task DirekRaporYetkilendirmeKaydet()
         {
+            await kaydetKilidi.WaitAsync();
             try
             {
                 // The user ID and the ticked reports are read here on the UI thread, because the
@@ -195,6 +197,10 @@ namespace ObroBex.Wpf.Popup
             catch (Exception ex)
             {
                 throw ex;
+            }
+            finally
+            {
+                kaydetKilidi.Release();
             }
         }
 
