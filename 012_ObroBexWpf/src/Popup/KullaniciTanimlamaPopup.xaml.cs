@@ -121,6 +121,10 @@ namespace ObroBex.Wpf.Popup
         {
             DP_KULLANICI model = AutoBind.ModelDoldur<DP_KULLANICI>(null, content);
 
+            KullaniciYetkileriDto kullaniciYetkileriModel = new KullaniciYetkileriDto();
+            kullaniciYetkileriModel.IsAdmin = isAdmin.IsChecked.GetValueOrDefault();
+            model.YETKILER = JsonConvert.SerializeObject(kullaniciYetkileriModel);
+
             model.PROFIL_IMAGE = kullaniciImage;
 
             Genel.LoadingPanelOpen();
