@@ -172,6 +172,9 @@ namespace ObroBex.Wpf.Popup
                 {
                     var tahsil_item = (OdemeTahsilatItem)item;
 
+                    decimal kalan = Bakiye - toplam_odeme;
+                    tahsil_item.TahsilatEdilenTutar = (tahsil_item.GirilenTahsilatTutari > kalan) ? kalan : tahsil_item.GirilenTahsilatTutari;
+
                     toplam_odeme += tahsil_item.GirilenTahsilatTutari;
 
                     ToplamTahsilEdilen += tahsil_item.TahsilatEdilenTutar;
