@@ -696,7 +696,7 @@ namespace ObroBex.Wpf.Popup
         {
             // When a non-default customer is selected and SATIS_ODEMETURU_AKTIF is on, only
             // Veresiye is accepted. Other payment types return silently.
-            if (seciliveresiye.LOGICALREF != Classes.Genel.ONTANIMLICARI.LOGICALREF
+            if (seciliveresiye.LOGICALREF != Classes.Genel.ONTANIMLICARI?.LOGICALREF
                 && Classes.Genel.AYARLAR.SATIS_ODEMETURU_AKTIF == true
                  && odemeTipi.ToString() != "Veresiye")
                 return;
