@@ -131,7 +131,7 @@ namespace ObroBex.Wpf.Popup
                         InposExt.SaleState(timeout, out InposEcrSaleState state, ref totals, ref receipt);
 
 
-                        KasaOperasyonu(OdemeTipi.KREDIKARTI,receipt.zNo,receipt.receiptNo);
+                        KasaOperasyonu(odemeTipi,receipt.zNo,receipt.receiptNo);
 
                         string mesaj10 = "Satis Sonlandı kasa kapandı pos";
 
