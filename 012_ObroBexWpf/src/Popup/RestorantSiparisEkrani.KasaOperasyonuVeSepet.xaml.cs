@@ -73,24 +73,18 @@ namespace ObroBex.Wpf.Popup
                     {
                         // Collections are grouped by payment type and name and run from the
                         // highest OdemeTipi value down. Each group yields one collection, built
-                        // from its first entry.
+                        // from the summed amount of its entries.
                         var tutarlar = Genel.TahsilatListesi.GroupBy(a => new { a.OdemeTipi, a.TahsilatAdi }).OrderByDescending(a => (int)a.Key.OdemeTipi).ToList();
 
                         foreach (var tutar in tutarlar)
                         {
                             // Collections are created only for cash, card and cheque. Any other
                             // type leaves the receipt without collection rows.
-                            new OperasyonManager().TahsilatOlustur(yeniFis, tutar.FirstOrDefault().Cari, Genel.AktifKullanici(), SeciliSatisiDanismani, Convert.ToDouble(tutar.FirstOrDefault().TahsilatEdilenTutar), ZNO, Z_SIRANO, tutar.FirstOrDefault().OdemeTipi, IadeIslemi, 0);
+                            new OperasyonManager().TahsilatOlustur(yeniFis, tutar.FirstOrDefault().Cari, Genel.AktifKullanici(), SeciliSatisiDanismani, Convert.ToDouble(tutar.Sum(a => a.TahsilatEdilenTutar)), ZNO, Z_SIRANO, tutar.FirstOrDefault().OdemeTipi, IadeIslemi, 0);
                         }
                     }
 
                     islembasariliMi = true;
-
-                    SiparisTemizleVeyaKapat(false);
-                    SonOdenenTutar = SepeturunListesi.Sum(p => p.Tutar);
-                    SeciliVeresiye = Genel.ONTANIMLICARI;
-
-                    SepetTemize(false);
                 }
             }
             else
@@ -113,6 +107,7 @@ namespace ObroBex.Wpf.Popup
                 SeciliVeresiye = Genel.ONTANIMLICARI;
 
                 SepetTemize(false);
+                SiparisTemizleVeyaKapat(false);
 
                 if (Genel.PosSatisSonlandirPopup != null)
                 {
@@ -201,7 +196,7 @@ namespace ObroBex.Wpf.Popup
                                 {
                                     name = urun.UrunAdi,
                                     unitPrice = Convert.ToUInt64(urun.BirimFiyati * 100),
-                                    multiplier = Convert.ToUInt32(urun.Miktar) * 1000,
+                                    multiplier = Convert.ToUInt32(urun.Miktar * 1000),
                                     discountRate = 0,
                                     discountAmount = 0,
                                     section = (urun.KDV == 0 ? (byte)1 : (urun.KDV == 1 ? (byte)2 : (urun.KDV == 10 ? (byte)3 : (byte)4))),
@@ -253,7 +248,7 @@ namespace ObroBex.Wpf.Popup
                             OdemeTipi odemeTipi = tutar.FirstOrDefault().OdemeTipi;
                             if (odemeTipi == OdemeTipi.NAKIT || odemeTipi == OdemeTipi.KREDIKARTI || odemeTipi == OdemeTipi.CEK)
                             {
-                                new OperasyonManager().TahsilatOlustur(yeniFis, tutar.FirstOrDefault().Cari, Genel.AktifKullanici(), SeciliSatisiDanismani, Convert.ToDouble(tutar.FirstOrDefault().TahsilatEdilenTutar), 0, 0, odemeTipi, IadeIslemi, 0);
+                                new OperasyonManager().TahsilatOlustur(yeniFis, tutar.FirstOrDefault().Cari, Genel.AktifKullanici(), SeciliSatisiDanismani, Convert.ToDouble(tutar.Sum(a => a.TahsilatEdilenTutar)), 0, 0, odemeTipi, IadeIslemi, 0);
                             }
                         }
                         islembasariliMi = true;
