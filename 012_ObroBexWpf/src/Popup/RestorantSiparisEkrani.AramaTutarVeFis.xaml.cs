@@ -527,6 +527,7 @@ namespace ObroBex.Wpf.Popup
             }
             catch (Exception ex)
             {
+                Genel.LoadingPanelClose();
                 Classes.JalmevexMessageBox.Alert(ex.Message);
 
             }
