@@ -76,6 +76,8 @@ namespace ObroBex.Wpf.Popup
 
         }
 
+        private bool makbuzSor;
+
         private void btn_veresiye_satis_yap_my_Click(object sender, EventArgs e)
         {
             // With the default customer still selected, a real customer card has to be chosen
@@ -92,22 +94,17 @@ namespace ObroBex.Wpf.Popup
 
                     if (sonuc)
                     {
-                        // The receipt prompt below runs before the on-account sale itself, which
-                        // happens on re-entry.
+                        // The on-account sale runs on re-entry; KasaOperasyonu offers the receipt
+                        // only when the sale went through, before the basket is cleared.
                         SeciliVeresiye = popup.SeciliVeresiye;
 
                         
 
-                            var sonuc2 =
-                                Classes.JalmevexMessageBox.Confirm("İşlem Tamamlandı. Makbuz Yazdırmak İstermisiniz?");
-                            if (sonuc2)
-                            {
-                                fisYazdir("", SeciliVeresiye, "");
-                            }
-
                           // Re-enters with the chosen customer so the sale branch runs. Choosing
                           // the default customer again just opens the picker again.
+                          makbuzSor = true;
                           btn_veresiye_satis_yap_my_Click(sender, e);
+                          makbuzSor = false;
 
                     }
                 }
@@ -205,6 +202,9 @@ namespace ObroBex.Wpf.Popup
         private async void btn_hediye_fisi_my_Click(object sender, EventArgs e)
         {
             Report.HediyeDegisimFisiReport fis = new Report.HediyeDegisimFisiReport();
+            var seciliItem = SeciliSepetItem;
+            if (seciliItem == null)
+                return;
 
             Classes.Genel.LoadingPanelOpen();
             // The report is built off the UI thread. After the await, printing or preview runs
@@ -215,8 +215,8 @@ namespace ObroBex.Wpf.Popup
                 fis.Parameters["Tarih"].Value = "Tarih:" + DateTime.Now.ToShortDateString();
                 fis.Parameters["Saat"].Value = "Saat:" + DateTime.Now.ToShortTimeString();
                 fis.Parameters["Kasiyer"].Value = Classes.Genel.AktifKullanici().ADI_SOYADI;
-                fis.Parameters["UrunAdi"].Value = SeciliSepetItem.UrunAdi;
-                fis.Parameters["Barcode1"].Value = SeciliSepetItem.Barcode1;
+                fis.Parameters["UrunAdi"].Value = seciliItem.UrunAdi;
+                fis.Parameters["Barcode1"].Value = seciliItem.Barcode1;
                 fis.CreateDocument();
             });
             Classes.Genel.LoadingPanelClose();

@@ -102,6 +102,10 @@ namespace ObroBex.Wpf.Popup
                 {
                     FisBas(yeniFis.FICHENO, SeciliVeresiye, "");
                 }
+                if (makbuzSor && JalmevexMessageBox.Confirm("İşlem Tamamlandı. Makbuz Yazdırmak İstermisiniz?"))
+                {
+                    fisYazdir("", SeciliVeresiye, "");
+                }
 
                 SonOdenenTutar = SepeturunListesi.Sum(p => p.Tutar);
                 SeciliVeresiye = Genel.ONTANIMLICARI;
