@@ -91,7 +91,7 @@ namespace ObroBex.Wpf.Popup
             btn_sepetliste_indirim.Visibility = Genel.AYARLAR.SATISTA_INDIRIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
             btn_sepet_urun_indirim.Visibility = Genel.AYARLAR.SATISTA_INDIRIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
             btn_sepet_urun_fiyat_degistir.Visibility = Genel.AYARLAR.SATISTA_FIYAT_DEGISIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
-            btn_sepet_urun_terazi.Visibility = Genel.TerminalAyar.TERAZI_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
+            btn_sepet_urun_terazi.Visibility = Genel.TerminalAyar?.TERAZI_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
             btn_KlavyeGoster.Visibility = (Genel.AYARLAR.SATIS_EKRANINDA_KLAVYE == true) ? Visibility.Visible : Visibility.Hidden;
 
 
@@ -457,9 +457,11 @@ namespace ObroBex.Wpf.Popup
                     {
                         JalmevexMessageBox.Alert("Ön Tanımlı Cari Bulunamadı");
                     }
-
-                    // Assigned only after both load tasks have finished.
-                    SeciliVeresiye = Genel.ONTANIMLICARI;
+                    else
+                    {
+                        // Assigned only after both load tasks have finished.
+                        SeciliVeresiye = Genel.ONTANIMLICARI;
+                    }
 
                     Debug.WriteLine("DataDoldur UI güncellemesi tamamlandı");
                 });
@@ -569,7 +571,7 @@ namespace ObroBex.Wpf.Popup
                 gosterilecekItem.UrunId = urun.Logicalref;
                 gosterilecekItem.Miktar = Convert.ToDecimal(item.AMOUNT.GetValueOrDefault());
                 gosterilecekItem.Tag = urun;
-                gosterilecekItem.BirimFiyati = Convert.ToDecimal(item.TOTAL.GetValueOrDefault());
+                gosterilecekItem.BirimFiyati = Convert.ToDecimal(item.PRICE);
                 gosterilecekItem.BirimTuru = urun.Unitname;
                 gosterilecekItem.KDV = Convert.ToDouble(urun.VAT.GetValueOrDefault());
                 gosterilecekItem.hareketLogicalRef = item.LOGICALREF;
