@@ -142,7 +142,7 @@ namespace ObroBex.Wpf.Popup
                     hata.AppendLine("Lütfen Stok Kartı Seçiniz");
 
                 }
-                if (!(txt_sayimmiktari.EditValue != null))
+                if (!(txt_sayimmiktari.EditValue != null) || string.IsNullOrWhiteSpace(txt_sayimmiktari.EditValue.ToString()))
                 {
                     hata.AppendLine("Lütfen Sayım Sonucu Miktari Giriniz");
 
@@ -264,10 +264,10 @@ namespace ObroBex.Wpf.Popup
                 }
 
             }
-            catch
+            catch (Exception ex)
             {
-
-
+                Genel.LoadingPanelClose();
+                JalmevexMessageBox.Alert(ex.Message);
             }
         }
 
