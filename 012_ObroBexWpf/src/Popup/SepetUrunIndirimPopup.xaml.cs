@@ -100,6 +100,7 @@ namespace ObroBex.Wpf.Popup
                     if (Convert.ToDecimal(txt_Fiyat.EditValue) > SepetItem.Tutar)
                     {
                         JalmevexMessageBox.Alert("Iskonto Tutar'ı, " + SepetItem.Tutar.ToPara() + "'dan Büyük Olamaz");
+                        return;
                     }
                     else
                     {
@@ -117,6 +118,7 @@ namespace ObroBex.Wpf.Popup
                     if (Convert.ToDecimal(txt_Fiyat.EditValue) > toplam)
                     {
                         JalmevexMessageBox.Alert("Iskonto Tutar'ı, " + toplam.ToPara() + "'dan Büyük Olamaz");
+                        return;
                     }
                     else
                     {
