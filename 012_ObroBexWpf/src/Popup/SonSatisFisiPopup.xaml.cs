@@ -105,7 +105,7 @@ namespace ObroBex.Wpf.Popup
                     var kasaReferans = new FisRepository().GetAll(a => a.LOGICALREF == _parametreFis.LOGICALREF).OrderByDescending(a => a.DATE_).ToList();
                     FaturaIds.AddRange(kasaReferans);
                 });
-                popup.Baslik = FaturaIds[0].FICHENO.ToString() + " - Fişi";
+                if (FaturaIds.Count > 0) popup.Baslik = FaturaIds[0].FICHENO.ToString() + " - Fişi";
                 Genel.LoadingPanelClose();
                 if (FaturaIds.Count > 0)
                 {
