@@ -285,7 +285,7 @@ namespace ObroBex.Wpf.Popup
             Genel.LoadingPanelOpen();
             await Task.Factory.StartNew(() =>
             {
-                id = new StokKartRepository().GetContext().DP_STOKLAR.Max(a => a.Logicalref);
+                id = new StokKartRepository().GetContext().DP_STOKLAR.Max(a => (int?)a.Logicalref) ?? id;
             });
 
             Code.Text = (id + 1).ToString("D6");
@@ -496,7 +496,7 @@ namespace ObroBex.Wpf.Popup
 
             // VAT must parse as a number and then as a whole number from -1 to 100; for example
             // "18" passes and "101" is rejected before anything is saved.
-            bool isNumeric = decimal.TryParse(VAT.Text, out decimal result);
+            bool isNumeric = int.TryParse(VAT.Text, out int result);
             bool KDVHata = false;
             if (!isNumeric)
             {
