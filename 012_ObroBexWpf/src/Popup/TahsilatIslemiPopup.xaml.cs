@@ -86,7 +86,14 @@ public partial class TahsilatIslemiPopup : UserControl
         var tutar = Convert.ToDouble(Price1.EditValue.ToString().Replace(".", ","));
         // Items are ComboDto objects built in UserControl_Loaded with Id set to the enum value, so
         // this cast gets the OdemeTipi back.
-        var odemetipi = (OdemeTipi)((ComboDto)ComboTahsilatTuru.SelectedItem).Id;
+        var secilenTip = ComboTahsilatTuru.SelectedItem as ComboDto;
+        if (secilenTip == null && aktifTahsilat == null)
+        {
+            JalmevexMessageBox.Alert("Ödeme Tipi Seçiniz");
+            return;
+        }
+
+        var odemetipi = secilenTip == null ? default(OdemeTipi) : (OdemeTipi)secilenTip.Id;
 
         //TahsilatOlustur
         if (aktifTahsilat == null)
@@ -131,9 +138,9 @@ public partial class TahsilatIslemiPopup : UserControl
 
         var sonuc = JalmevexMessageBox.Confirm("İşlem Tamamlandı. Makbuz Yazdırmak İstermisiniz?");
         if (sonuc)
-            if (odemetipi == OdemeTipi.Nakit_Odeme)
+            if (!_tahsilatMi)
             {
-                // For Nakit_Odeme the amount is added to the balance; every other type subtracts
+                // For every payment type the amount is added to the balance; collections subtract
                 // it. With BAKIYE 100 and tutar 30, KalanBakiye is 130 here and 70 in the other
                 // branch. SonBakiye is always the balance read when the account was picked or
                 // loaded.
