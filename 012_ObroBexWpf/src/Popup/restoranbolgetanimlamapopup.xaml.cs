@@ -71,8 +71,8 @@ namespace ObroBex.Wpf.Popup
         }
 
         /// <summary>
-        /// Each valid OK calls BolgeRepository.Add directly, then resets the fields. The dialog
-        /// stays open for further entries.
+        /// Each valid OK on a new area calls BolgeRepository.Add directly, then resets the fields.
+        /// The dialog stays open for further entries. An existing area closes the dialog as true.
         /// </summary>
         private void btn_tmm_my_Click(object sender, EventArgs e)
         {
@@ -86,6 +86,13 @@ namespace ObroBex.Wpf.Popup
 
             Kayit.NAME = txt_name.Text.Trim();
             Kayit.ACTIVE = chk_active.IsChecked;
+
+            if (Kayit.ID > 0)
+            {
+                popup.DialogResult = true;
+                popup.Close();
+                return;
+            }
 
             BolgeRepository bolgeRepository = new BolgeRepository();
             bolgeRepository.Add(Kayit);
