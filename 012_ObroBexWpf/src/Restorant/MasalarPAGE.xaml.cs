@@ -812,9 +812,11 @@ namespace ObroBex.Wpf.Restorant
       int sonuc = 0;
 
       // This re-queries the open order rather than trusting the status stored in the Tag, and it
-      // always filters by AREAID using the region carried in the Tag. Here sonuc ends up 1 when no
+      // filters by AREAID the same way LoadMasalar does. Here sonuc ends up 1 when no
       // open order exists, which opens the person-count path.
-      var aktifSiparis = new SiparislerRepository().GetAll(x => x.AREAID == bolgeID && x.VARLIKID == masaID && x.STATUS == (int)Classes.Enum.SiparisDurumu.Acik).FirstOrDefault();
+      var aktifSiparis = seciliBolgeID == -1
+        ? new SiparislerRepository().GetAll(x => x.VARLIKID == masaID && x.STATUS == (int)Classes.Enum.SiparisDurumu.Acik).FirstOrDefault()
+        : new SiparislerRepository().GetAll(x => x.AREAID == bolgeID && x.VARLIKID == masaID && x.STATUS == (int)Classes.Enum.SiparisDurumu.Acik).FirstOrDefault();
 
       if (aktifSiparis != null)
       {
