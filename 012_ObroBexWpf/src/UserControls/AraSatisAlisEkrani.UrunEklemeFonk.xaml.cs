@@ -77,10 +77,11 @@ namespace ObroBex.Wpf.UserControls
                 {
                     foreach (var item in this.SepeturunListesi)
                     {
-                        // Lines merge only when both the product ref and the unit name match.
-                        // Chosen options are not compared, so the existing line keeps its own
-                        // option text and unit price.
-                        if (item.UrunId == Urun.Logicalref && item.STOK.Unitname == Urun.Unitname)
+                        // Lines merge only when the product ref, the unit name and the chosen
+                        // option text all match, so the existing line keeps its own option text
+                        // and unit price.
+                        if (item.UrunId == Urun.Logicalref && item.STOK.Unitname == Urun.Unitname
+                            && (item.UrunAciklama ?? "") == (_secilenAciklamaListesi != null && _secilenAciklamaListesi.Count > 0 ? string.Join(", ", _secilenAciklamaListesi.Select(x => x.TEXT)) : ""))
                         {
                             if (Urun.PLU == "2")
                             {
@@ -284,14 +285,21 @@ namespace ObroBex.Wpf.UserControls
                                     win.ShowDialog();
                                     if (win.DialogResult == true)
                                     {
-                                        var roundedMiktar = Math.Round(layout.GirilenMiktar, 4);
-                                        itemc.Miktar = Convert.ToDecimal(roundedMiktar);
+                                        if (layout.GirilenMiktar > 0)
+                                        {
+                                            var roundedMiktar = Math.Round(layout.GirilenMiktar, 4);
+                                            itemc.Miktar = Convert.ToDecimal(roundedMiktar);
 
 
 
-                                        itemc.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
-                                        this.SepetLayoutEkle(itemc);
-                                        itemc.TutarHesapla();
+                                            itemc.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
+                                            this.SepetLayoutEkle(itemc);
+                                            itemc.TutarHesapla();
+                                        }
+                                        else
+                                        {
+                                            JalmevexMessageBox.Alert("0 dan Büyük Miktar Girmelisiniz");
+                                        }
 
 
                                     }
