@@ -387,9 +387,9 @@ namespace ObroBex.Wpf.UserControls
                     terazi_border.Background = System.Windows.Media.Brushes.LightGreen;
                     txt_terazi.Foreground = System.Windows.Media.Brushes.Black;
 
-                    // Only S and U letters at the ends are trimmed. For example, "S 35.000KG"
-                    // becomes "35,000", which parses to 35.
-                    string str = message.Trim('S').Trim('U').Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                    // Only S, T, U, I and K letters at the ends are trimmed. For example,
+                    // "STU 35.000KG" becomes "35,000", which parses to 35.
+                    string str = message.Trim('S', 'T', 'U', 'I', 'K').Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
                     try
                     {
                         TeraziValue = Convert.ToDouble(str);
@@ -411,7 +411,7 @@ namespace ObroBex.Wpf.UserControls
                     terazi_border.Background = System.Windows.Media.Brushes.Red;
                     txt_terazi.Foreground = System.Windows.Media.Brushes.White;
 
-                    string str = message.Trim('S').Trim('U').Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                    string str = message.Trim('S', 'T', 'U', 'I', 'K').Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                     try
                     {
