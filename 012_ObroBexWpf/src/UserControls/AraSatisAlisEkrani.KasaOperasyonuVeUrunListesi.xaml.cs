@@ -186,7 +186,7 @@ namespace ObroBex.Wpf.UserControls
                                 // Register prices are in hundredths, e.g. 12.50 becomes 1250.
                                 saleItem.unitPrice = Convert.ToUInt64(item.BirimFiyati * 100);
                                 // Quantity is scaled by 1000, e.g. 3 items becomes 3000.
-                                saleItem.multiplier = Convert.ToUInt32(item.Miktar) * 1000;
+                                saleItem.multiplier = Convert.ToUInt32(item.Miktar * 1000);
                                 saleItem.discountRate = 0;
                                 saleItem.discountAmount = 0;
                                 // VAT rate maps to the register section: 0 to 1, 1 to 2, 10 to 3,
@@ -235,7 +235,7 @@ namespace ObroBex.Wpf.UserControls
                             var tip = odeme.FirstOrDefault().OdemeTipi;
                             if (tip == OdemeTipi.Nakit || tip == OdemeTipi.Serbest || tip == OdemeTipi.KrediKarti)
                             {
-                                new BLL.OperasyonManager().TahsilatOlustur(yeniFis2, odeme.FirstOrDefault().Cari, Genel.AktifKullanici(), SeciliSatisiDanismani, Convert.ToDouble(odeme.FirstOrDefault().TahsilatEdilenTutar), 0, 0, tip, IadeIslemi, aktifSeciliBankaId);
+                                new BLL.OperasyonManager().TahsilatOlustur(yeniFis2, odeme.FirstOrDefault().Cari, Genel.AktifKullanici(), SeciliSatisiDanismani, Convert.ToDouble(odeme.Sum(a => a.TahsilatEdilenTutar)), 0, 0, tip, IadeIslemi, aktifSeciliBankaId);
                             }
                         }
                         basarili = true;
