@@ -345,6 +345,7 @@ namespace ObroBex.Wpf.UserControls
                 odemebutonubasildi = false;
                 saleItems.count = 0;
                 InposExt.CancelSale(timeout);
+                SepetTemize(false);
                 ObroBex.Wpf.Classes.Genel.LoadingPanelClose();
             }
             else
