@@ -166,6 +166,11 @@ namespace ObroBex.Wpf.UserControls
                             // setting text; otherwise the count divisor is used. Example: quantity
                             // field "01250" with divisor 1000 gives 1.25.
                             int? Carpan = TerminalAyar.BARKOD_TERAZI_AGIRLIK_BAYRAK_KODLARI.Contains(bayrak) ? TerminalAyar.BARKOD_TERAZI_AGIRLIK_BAYRAK_KODLARI_BOLEN : TerminalAyar.BARKOD_TERAZI_ADET_BAYRAK_KODLARI_BOLEN;
+                            if (Carpan == null)
+                            {
+                                JalmevexMessageBox.Alert("Barkod Terazi Bölen Ayarlı Değil");
+                                return;
+                            }
                             // The 7-character prefix (the 2-digit flag plus the product part) is
                             // the code looked up on the stock card. Characters 7 to 11 are the
                             // quantity field, and the last character is not read.
@@ -208,18 +213,18 @@ namespace ObroBex.Wpf.UserControls
                                         bool sonuc1 = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
                                         if (sonuc1)
                                         {
-                                            // The new card is prefilled with the full 13-character
-                                            // text, not the 7-character prefix. It is then looked
-                                            // up by Barcode only and added with a null quantity.
-                                            JalmevexPopup popup = new JalmevexPopup(new StokKartTanimlamaPopup(new DP_STOKLAR() { Barcode = txtBarcode.Text }, true), true);
+                                            // The new card is prefilled with the 7-character
+                                            // prefix. It is then looked up by Barcode only and
+                                            // added with the quantity read from the label.
+                                            JalmevexPopup popup = new JalmevexPopup(new StokKartTanimlamaPopup(new DP_STOKLAR() { Barcode = barkod }, true), true);
                                             popup.Baslik = "Stok Karti Ekle";
                                             popup.ShowDialog();
                                             if (popup.DialogResult == true)
                                             {
-                                                var newUrun = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text).FirstOrDefault();
+                                                var newUrun = new StoklarViewRepository().GetAll(a => a.Barcode == barkod).FirstOrDefault();
                                                 if (newUrun != null)
                                                 {
-                                                    SepeteUrunEkle(newUrun, null, true);
+                                                    SepeteUrunEkle(newUrun, miktar, true);
                                                 }
                                             }
                                         }
@@ -350,12 +355,12 @@ namespace ObroBex.Wpf.UserControls
                                             if (popup.DialogResult == true)
                                             {
                                                 // After a card is created, it is found by either
-                                                // Barcode or Barcode2 and added with the default
-                                                // quantity, not the typed multiplier.
+                                                // Barcode or Barcode2 and added with the typed
+                                                // multiplier.
                                                 var newUrun = new StoklarViewRepository().GetAll(a => (a.Barcode == barkod) || (a.Barcode2 == barkod)).FirstOrDefault();
                                                 if (newUrun != null)
                                                 {
-                                                    SepeteUrunEkle(newUrun);
+                                                    SepeteUrunEkle(newUrun, miktar);
                                                 }
                                             }
                                         }
@@ -431,7 +436,7 @@ namespace ObroBex.Wpf.UserControls
                             }
                         }
                     }
-                    // The box is cleared after every Enter path except the two missing-setting
+                    // The box is cleared after every Enter path except the missing-setting
                     // returns above.
                     txtBarcode.Text = null;
                     e.Handled = false;
