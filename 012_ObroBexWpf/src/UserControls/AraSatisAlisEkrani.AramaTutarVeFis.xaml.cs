@@ -453,6 +453,7 @@ namespace ObroBex.Wpf.UserControls
             {
                 // Any failure while building or printing the receipt ends here and is only shown
                 // as a message.
+                Genel.LoadingPanelClose();
                 JalmevexMessageBox.Alert(ex.Message);
             }
 
@@ -627,6 +628,7 @@ namespace ObroBex.Wpf.UserControls
 
         private async void btn_hediye_fisi_my_Click(object sender, EventArgs e)
         {
+            if (SeciliSepetItem == null) return;
             var fis = new ObroBex.Report.HediyeFisiYeniReport();
 
             Genel.LoadingPanelOpen();
