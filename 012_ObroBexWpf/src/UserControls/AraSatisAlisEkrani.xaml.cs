@@ -201,11 +201,12 @@ namespace ObroBex.Wpf.UserControls
                     btn_para_ustu.Visibility = Visibility.Visible;
                     btn_fis_yazdir.Visibility = Visibility.Visible;
                     btn_son_fis_yazdir.Visibility = Visibility.Visible;
-                    btn_sepetliste_indirim.Visibility = Visibility.Visible;
+                    btn_sepetliste_indirim.Visibility = Genel.AYARLAR.SATISTA_INDIRIM_AKTIF.GetValueOrDefault() ? Visibility.Visible : Visibility.Collapsed;
                     btn_arasatis.Visibility = Visibility.Visible;
                     btn_parcali_odeme.Visibility = Visibility.Visible;
-                    btn_sepet_urun_indirim.Visibility = Visibility.Visible;
-                    btn_sepet_urun_fiyat_degistir.Visibility = Visibility.Visible;
+                    btn_sepet_urun_indirim.Visibility = Genel.AYARLAR.SATISTA_INDIRIM_AKTIF.GetValueOrDefault() ? Visibility.Visible : Visibility.Collapsed;
+                    btn_sepet_urun_fiyat_degistir.Visibility = Genel.AYARLAR.SATISTA_FIYAT_DEGISIM_AKTIF.GetValueOrDefault() ? Visibility.Visible : Visibility.Collapsed;
+                    btn_urun_fiyat_degistir.Visibility = (Extension.KullaniciYetkiGetir(Genel.DP_KULLANICI).IsAdmin || Genel.AYARLAR.SATISTA_FIYAT_DEGISIM_AKTIF.GetValueOrDefault()) ? Visibility.Visible : Visibility.Collapsed;
                     btn_sepet_miktar_degistir.Visibility = Visibility.Visible;
                     btn_hediye_fisi.Visibility = Visibility.Visible;
                     btn_POS_satis_yap.Visibility = Visibility.Visible;
@@ -533,10 +534,12 @@ namespace ObroBex.Wpf.UserControls
                     {
                         JalmevexMessageBox.Alert("Ön Tanımlı Cari Bulunamadı");
                     }
-
-                    // This resets the credit customer to the default and recomputes the payment
-                    // buttons and the limit border.
-                    SeciliVeresiye = Genel.ONTANIMLICARI;
+                    else
+                    {
+                        // This resets the credit customer to the default and recomputes the payment
+                        // buttons and the limit border.
+                        SeciliVeresiye = Genel.ONTANIMLICARI;
+                    }
                 });
             }
             finally
