@@ -63,6 +63,12 @@ namespace ObroBex.Wpf.UserControls
                         jalmevexPopup = null;
                     }
                 }
+                // A weighed product with a flagged but unstable scale adds nothing and returns
+                // before the totals, beep and display steps below.
+                if (Urun.PLU == "2" && terazi1flag && !Terazi1Sabitmi)
+                {
+                    return;
+                }
                 bool BulanVarmi = false;
                 // Merging into an existing line happens only when grouping is enabled. Otherwise
                 // every add creates a new line.
@@ -72,9 +78,10 @@ namespace ObroBex.Wpf.UserControls
                     foreach (SepetItemRestoran Hareket in SepeturunListesi)
                     {
                         // The match uses only the product id and unit name, so the same product
-                        // sold in another unit gets its own line. Selected options take no part in
-                        // the match, and on a merge their text and extra price are not applied.
-                        if (Hareket.UrunId == Urun.Logicalref && Hareket.STOK.Unitname == Urun.Unitname)
+                        // sold in another unit gets its own line. A product with selected options
+                        // never merges and gets its own line with their text and extra price.
+                        if (Hareket.UrunId == Urun.Logicalref && Hareket.STOK.Unitname == Urun.Unitname
+                            && (SeciliAciklamaListesi == null || SeciliAciklamaListesi.Count == 0))
                         {
                             // Products whose PLU is "2" take their quantity from the scale or the
                             // quantity popup. All others add miktar, or 1 when it is null.
@@ -129,9 +136,6 @@ namespace ObroBex.Wpf.UserControls
                                         }
                                     }
                                 }
-                                // When the scale is flagged but not stable, neither branch changes
-                                // the matched line. It is still marked found, so no new line is
-                                // added either.
                                 if (!terazi1flag)
                                 {
                                     if (!miktarPencereAcma ?? true)
@@ -196,8 +200,7 @@ namespace ObroBex.Wpf.UserControls
                     if (Urun.PLU == "2")
                     {
                         // A new weighed line is created only with a flagged, stable scale or with
-                        // no scale flag. A flagged but unstable scale adds nothing here, yet the
-                        // totals, beep and display steps below still run.
+                        // no scale flag.
                         if (terazi1flag && Terazi1Sabitmi)
                         {
                             SepetItemRestoran Hareket = new SepetItemRestoran(Urun, ayar);
