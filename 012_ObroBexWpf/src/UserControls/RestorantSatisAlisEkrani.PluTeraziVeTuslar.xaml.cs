@@ -306,7 +306,7 @@ namespace ObroBex.Wpf.UserControls
 
             // Only TERAZI_MODEL is upper-cased, so the enum string values must already be
             // upper-case to match.
-            if (Genel.TerminalAyar != null && Genel.TerminalAyar.TERAZI_MODEL.ToUpper() == MyEnum.StringValue(DAL.Enums.TeraziEnum.ToledoGossen))
+            if (Genel.TerminalAyar != null && Genel.TerminalAyar.TERAZI_MODEL?.ToUpper() == MyEnum.StringValue(DAL.Enums.TeraziEnum.ToledoGossen))
             {
                 terazi_border.Background = Brushes.LightGreen;
                 txt_terazi.Foreground = Brushes.Black;
@@ -329,7 +329,7 @@ namespace ObroBex.Wpf.UserControls
 
                 }
             }
-            else if (Genel.TerminalAyar != null && (Genel.TerminalAyar.TERAZI_MODEL.ToUpper() == MyEnum.StringValue(DAL.Enums.TeraziEnum.A2) || Genel.TerminalAyar.TERAZI_MODEL == null))
+            else if (Genel.TerminalAyar != null && (Genel.TerminalAyar.TERAZI_MODEL?.ToUpper() == MyEnum.StringValue(DAL.Enums.TeraziEnum.A2) || Genel.TerminalAyar.TERAZI_MODEL == null))
             {
                 // The first character is the status: S means a stable weight, U means the weight
                 // is still moving.
@@ -726,7 +726,7 @@ namespace ObroBex.Wpf.UserControls
         {
             // When an account other than the default is selected and payment types are enabled,
             // only Veresiye proceeds. Every other type returns without a message.
-            if (seciliveresiye.LOGICALREF != Genel.ONTANIMLICARI.LOGICALREF && Genel.AYARLAR.SATIS_ODEMETURU_AKTIF == true)
+            if (seciliveresiye.LOGICALREF != Genel.ONTANIMLICARI?.LOGICALREF && Genel.AYARLAR.SATIS_ODEMETURU_AKTIF == true)
             {
                 if (odemeTipi.ToString() != "Veresiye")
                 {
