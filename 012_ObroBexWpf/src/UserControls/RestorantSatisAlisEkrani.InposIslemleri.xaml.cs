@@ -103,7 +103,7 @@ namespace ObroBex.Wpf.UserControls
                         // The receipt's zNo and receiptNo are read only after the user confirms
                         // the popup, and they are what KasaOperasyonu stores with the till entry.
                         InposExt.SaleState(timeout, out saleState, ref total, ref receipt);
-                        KasaOperasyonu(OdemeTipi.PARA_PUANI, receipt.zNo, receipt.receiptNo);
+                        KasaOperasyonu(odemeTipi, receipt.zNo, receipt.receiptNo);
                         new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "Satis Sonlandı kasa kapandı pos", Genel.AktifKullanici().ADI_SOYADI);
                     }
                     this.Opacity = 1;
