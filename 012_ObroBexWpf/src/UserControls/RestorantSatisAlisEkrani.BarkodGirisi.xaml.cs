@@ -6,6 +6,7 @@ namespace ObroBex.Wpf.UserControls
     using ObroBex.Wpf.Popup;
     using System;
     using System.Collections.Generic;
+    using System.Globalization;
     using System.Linq;
     using System.Windows;
     using System.Windows.Controls;
@@ -195,7 +196,7 @@ namespace ObroBex.Wpf.UserControls
                                             // The new stock card is prefilled with the full
                                             // 13-character label, not the 7-character key. The
                                             // re-lookup afterwards matches only Barcode and adds
-                                            // the product with a null quantity.
+                                            // the product with the quantity read from the label.
                                             JalmevexPopup popup = new JalmevexPopup(new StokKartTanimlamaPopup(new DP_STOKLAR { Barcode = txtBarcode.Text }, true), true);
                                             popup.Baslik = "Stok Karti Ekle";
                                             popup.ShowDialog();
@@ -204,7 +205,7 @@ namespace ObroBex.Wpf.UserControls
                                                 var Stokc = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text).FirstOrDefault();
                                                 if (Stokc != null)
                                                 {
-                                                    SepeteUrunEkle(Stokc, null, true);
+                                                    SepeteUrunEkle(Stokc, miktarHesa, true);
                                                 }
                                             }
                                         }
@@ -295,10 +296,12 @@ namespace ObroBex.Wpf.UserControls
                     {
                         // Because the text contains '*', Split yields at least two parts, so index
                         // 1 always exists. The quantity is parsed before the part count is
-                        // checked, using the current culture. For example, "3*8690000000000" adds
+                        // checked; a point or a comma is taken as the decimal separator, and an
+                        // unreadable quantity counts as zero. For example, "3*8690000000000" adds
                         // three of that barcode.
                         var barkodArr = txtBarcode.Text.Split('*');
-                        var m = Convert.ToDecimal(barkodArr[0]);
+                        decimal m;
+                        decimal.TryParse(barkodArr[0].Replace(',', '.'), NumberStyles.Number, CultureInfo.InvariantCulture, out m);
                         var barkod = barkodArr[1];
 
                         // More than one '*' gives more than two parts, and that input is rejected
