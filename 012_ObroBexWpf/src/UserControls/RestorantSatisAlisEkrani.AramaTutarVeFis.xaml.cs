@@ -536,6 +536,7 @@ namespace ObroBex.Wpf.UserControls
             }
             catch (Exception ex)
             {
+                Genel.LoadingPanelClose();
                 JalmevexMessageBox.Alert(ex.Message);
             }
         }
