@@ -31,6 +31,8 @@ namespace ObroBex.Wpf.UserControls
     /// </summary>
     public partial class RestorantSatisAlisEkrani : UserControl
     {
+        private bool makbuzSor;
+
         private void btn_veresiye_satis_yap_my_Click(object sender, EventArgs e)
         {
             // The default account cannot take an account sale, so the user must first pick a real
@@ -49,16 +51,13 @@ namespace ObroBex.Wpf.UserControls
                     {
                         SeciliVeresiye = jalmevexPopup.SeciliVeresiye;
 
-
-
-                        if (JalmevexMessageBox.Confirm("İşlem Tamamlandı. Makbuz Yazdırmak İstermisiniz?"))
-                        {
-                            fisYazdir("", SeciliVeresiye, "");
-                        }
                         // Re-enters with SeciliVeresiye now set to the picked account, so this
                         // call takes the sale branch. If the default account was picked again, the
-                        // picker simply opens again.
+                        // picker simply opens again. KasaOperasyonu offers the receipt only when
+                        // the sale went through, before the basket is cleared.
+                        makbuzSor = true;
                         btn_veresiye_satis_yap_my_Click(sender, e);
+                        makbuzSor = false;
                     }
                 }
             }
@@ -145,6 +144,10 @@ namespace ObroBex.Wpf.UserControls
 
         private async void btn_hediye_fisi_my_Click(object sender, EventArgs e)
         {
+            if (SeciliSepetItem == null)
+            {
+                return;
+            }
             HediyeDegisimFisiReport fis = new HediyeDegisimFisiReport();
             Genel.LoadingPanelOpen();
             // The report is built off the UI thread. Preview and printing happen after the await,

@@ -99,6 +99,10 @@ namespace ObroBex.Wpf.UserControls
                         FisBas(aktifFis.FICHENO, SeciliVeresiye, "");
                     }
                 }
+                if (makbuzSor && JalmevexMessageBox.Confirm("İşlem Tamamlandı. Makbuz Yazdırmak İstermisiniz?"))
+                {
+                    fisYazdir("", SeciliVeresiye, "");
+                }
                 SonOdenenTutar = SepeturunListesi.Sum(p => p.Tutar);
                 SeciliVeresiye = Genel.ONTANIMLICARI;
                 SepetTemize(false);
