@@ -119,7 +119,10 @@ public partial class RestorantSatisAlisEkrani : UserControl
 			// basket buttons.
 			if (value == null)
 			{
-				secilisepet.IsSecilimi = false;
+				if (secilisepet != null)
+				{
+					secilisepet.IsSecilimi = false;
+				}
 				stack_sepet_secili_button.Visibility = Visibility.Collapsed;
 				stack_normal_butonlar.Visibility = Visibility.Visible;
 				secilisepet = value;
@@ -190,11 +193,11 @@ public partial class RestorantSatisAlisEkrani : UserControl
 					lbl_veresiye.Text = seciliveresiye.DEFINITION_ + " <> " + ((seciliveresiye.LIMITKONTROL.GetValueOrDefault() != 3) ? ("Risk Limiti : " + seciliveresiye.RISKLIMITI.ToPara() + " | Bakiye: " + seciliveresiye.BAKIYE.ToPara() + " | Kalan: " + (seciliveresiye.RISKLIMITI - seciliveresiye.BAKIYE).ToPara()) : "");
 					btn_veresiye.IsEnabled = false;
 					double? rISKLIMITI = seciliveresiye.RISKLIMITI;
-					decimal d = decimal.Parse(rISKLIMITI.ToString());
+					decimal d = Convert.ToDecimal(rISKLIMITI.GetValueOrDefault());
 					double bAKIYE = seciliveresiye.BAKIYE;
 					// Remaining credit is the risk limit minus the balance, e.g. limit 1000 and
 					// balance 800 leave 200; a basket of 250 then turns the border red.
-					decimal num = d - decimal.Parse(bAKIYE.ToString());
+					decimal num = d - Convert.ToDecimal(bAKIYE);
 					if (toplamtutar > num)
 					{
 						border_veresiye.Background = Brushes.Red;
@@ -350,7 +353,7 @@ public partial class RestorantSatisAlisEkrani : UserControl
 		btn_sepet_urun_indirim.Visibility = ((Genel.AYARLAR.SATISTA_INDIRIM_AKTIF == true) ? Visibility.Visible : Visibility.Collapsed);
 		btn_sepet_urun_fiyat_degistir.Visibility = ((Genel.AYARLAR.SATISTA_FIYAT_DEGISIM_AKTIF == true) ? Visibility.Visible : Visibility.Collapsed);
 		btn_urun_fiyat_degistir.Visibility = ((Genel.AYARLAR.SATISTA_FIYAT_DEGISIM_AKTIF == true) ? Visibility.Visible : Visibility.Collapsed);
-		btn_sepet_urun_terazi.Visibility = ((Genel.TerminalAyar.TERAZI_AKTIF == true) ? Visibility.Visible : Visibility.Collapsed);
+		btn_sepet_urun_terazi.Visibility = ((Genel.TerminalAyar?.TERAZI_AKTIF == true) ? Visibility.Visible : Visibility.Collapsed);
 		btn_iade_al_item.Visibility = ((Genel.AYARLAR.KASIYER_AIDE_ALABILSIN == true) ? Visibility.Visible : Visibility.Collapsed);
 		btn_KlavyeGoster.Visibility = ((Genel.AYARLAR.SATIS_EKRANINDA_KLAVYE == true) ? Visibility.Visible : Visibility.Hidden);
 		txtblockFiyatDegistir.Text = ((Genel.AYARLAR.BAGIMSIZ_KULLANIM == true) ? "ETİKET YAZDIR" : "FİYAT DEĞİŞTİR");
@@ -481,8 +484,11 @@ public partial class RestorantSatisAlisEkrani : UserControl
 				{
 					JalmevexMessageBox.Alert("Ön Tanımlı Cari Bulunamadı");
 				}
-				// Set even when no default customer was found, after the alert.
-				SeciliVeresiye = Genel.ONTANIMLICARI;
+				else
+				{
+					// Set only when a default customer was found.
+					SeciliVeresiye = Genel.ONTANIMLICARI;
+				}
 				// The open order is loaded into the basket last, once the grid and customer are in
 				// place.
 				if (aktifSiparis != null)
