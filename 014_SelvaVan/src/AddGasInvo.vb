@@ -92,6 +92,7 @@ Public Class AddGasInvo
                 ''' Get next invoice number
                 mQ = "Select max(invo_non) as x from tblGas"
                 cmd.CommandText = mQ
+                cmd.Parameters.Clear()
                 ' cmd is a form field reused across saves, so it still carries the connection set
                 ' above and has no parameters yet at this point.
                 Using sdr As SqlDataReader = cmd.ExecuteReader()
@@ -124,10 +125,14 @@ Public Class AddGasInvo
             
             ''' Get the ID of the inserted/updated record
             Try
-                cmd.CommandText = "Select @@Identity"
-                ' If the scalar cannot be cast to Integer, the catch below swallows the error and
-                ' ReceiptId keeps its previous value.
-                ReceiptId = CInt(cmd.ExecuteScalar)
+                If txtID.Text.Length > 0 Then
+                    ReceiptId = CInt(txtID.Text)
+                Else
+                    cmd.CommandText = "Select @@Identity"
+                    ' If the scalar cannot be cast to Integer, the catch below swallows the error and
+                    ' ReceiptId keeps its previous value.
+                    ReceiptId = CInt(cmd.ExecuteScalar)
+                End If
             Catch ex As Exception
                 ''' Handle exception silently
             End Try
@@ -156,6 +161,7 @@ Public Class AddGasInvo
         Catch ex As Exception
             ''' Log error
             WriteLog("rcpt:save:" & ex.Message)
+            XtraMessageBox.Show(IIf(gLang = "ar", "  فشل في عملية الحفظ", "Could not be Saved"))
         End Try
     End Sub
     
@@ -202,7 +208,8 @@ Public Class AddGasInvo
                 End Using
             End Using
         Catch ex As Exception
-            ''' Handle exception silently
+            ''' Show error message
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
     
@@ -222,7 +229,7 @@ Public Class AddGasInvo
                 If rowHandle >= 0 Then
                     ''' Load record data into form fields
                     txtID.Text = GridView1.GetRowCellValue(rowHandle, "ID").ToString
-                    DateTimePicker1.EditValue = Format(CDate(GridView1.GetRowCellValue(rowHandle, "invo_date")).ToString("dd/MM/yyyy"), "")
+                    DateTimePicker1.EditValue = CDate(GridView1.GetRowCellValue(rowHandle, "invo_date"))
                     ' invo_no is only shown here, because the UPDATE never changes the invoice
                     ' number.
                     txtReceipt.Text = CType(GridView1.GetRowCellValue(rowHandle, "invo_no"), String)
