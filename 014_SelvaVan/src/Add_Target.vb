@@ -191,6 +191,11 @@ Public Class Add_Target
     End Sub
 
     Private Sub FromDate_DTP_EditValueChanged(sender As Object, e As EventArgs) Handles FromDate_DTP.EditValueChanged
+        If IsDate(FromDate_DTP.EditValue) Then
+            Dim d As Date = CDate(FromDate_DTP.EditValue)
+            DateTimePicker1.Value = New DateTime(d.Year, d.Month, 1)
+            DateTimePicker2.Value = New DateTime(d.Year, d.Month, 1).AddMonths(1).AddDays(-1)
+        End If
         Load_TargetGot()
     End Sub
 End Class
