@@ -22,13 +22,14 @@ Public Class Aggregate_Form
         '-----------------------------
 
         MainForm.SplashScreenManager2.ShowWaitForm()
+        Try
         Me.Text = gWH_Name.ToString
-        Dim Arabic As New CultureInfo("ar-SA")
+        Dim Arabic As New CultureInfo("ar-EG")
         ' This appends to the designer text, whose trailing space separates it from the date. The
         ' date comes from the client clock, while the queries use the server's getdate().
         LabelControl1.Text += Date.Today.ToString("MM/dd")
-        ' ar-SA formats with its default Hijri calendar, so this names a Hijri month. The queries
-        ' bound the Gregorian month of the server clock.
+        ' ar-EG formats with the Gregorian calendar, so this names the Gregorian month, as the
+        ' queries bound the Gregorian month of the server clock.
         Dim monthName As String = Date.Today.ToString("MMMM", Arabic)
         LabelControl2.Text = "(" & monthName & ")" + Space(1) + LabelControl2.Text
 
@@ -140,6 +141,7 @@ where  receipt_type in ('F') AND receipt_date >= DATEFROMPARTS(YEAR(getdate()), 
                 TileItem16.Text = Decimal.Parse(dtrE.GetValue(5)).ToString("N0") + vbCrLf + "SAR" '  '  WITHOUT_INS
             End If
         End If
+        dtrE.Close()
         '------------------------------------
         Dim cmdc As SqlCommand = New SqlCommand("Select sum(Dr) - sum(Cr) as 'المبلغ' from ledgerview where receipt_mode = 'C' ", Conn)
         Dim dtrc As SqlDataReader = cmdc.ExecuteReader
@@ -155,6 +157,7 @@ where  receipt_type in ('F') AND receipt_date >= DATEFROMPARTS(YEAR(getdate()), 
             End If
         End If
 
+        dtrc.Close()
         '--------------------------------------------------------------------------------------------------
         Dim cmdT As SqlCommand = New SqlCommand("
  select 
@@ -249,7 +252,10 @@ where  receipt_type in ('F') AND receipt_date= cast(getdate() as date)
             End If
 
         End If
+        dtrT.Close()
+        Finally
         MainForm.SplashScreenManager2.CloseWaitForm()
+        End Try
     End Sub
 
     Private Sub TileItem15_ItemClick(sender As Object, e As TileItemEventArgs) Handles TileItem15.ItemClick
