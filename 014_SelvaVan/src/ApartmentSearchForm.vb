@@ -143,7 +143,7 @@ Public Class ApartmentSearchForm
             BS.DataSource = dv
             DGV1.DataSource = dv
 
-            ' SetLang replaces these English headers at load.
+            ' SetLang replaces these English headers after each fill.
             DGV1.Columns("a_id").HeaderText = "Apartment Id"
             DGV1.Columns("a_id").Width = 65
             DGV1.Columns("a_id").Visible = False
@@ -190,5 +190,7 @@ Public Class ApartmentSearchForm
 
     Private Sub SearchButton_Click(sender As Object, e As EventArgs) Handles SearchButton.Click
         PopulateGrid("Search")
+        DGV1.Columns(2).Visible = False
+        SetLang(gLang)
     End Sub
 End Class
