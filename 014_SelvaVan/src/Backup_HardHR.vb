@@ -102,7 +102,6 @@ Public Class Backup_HardHR
             LabelControl3.Visible = False
 
             ProgressBar1.Visible = True
-            Close()
             CopyFiles(strsource, strdestination)
 
         Catch ex As Exception
@@ -166,7 +165,12 @@ Public Class Backup_HardHR
 
         ' Set the RunWorkerCompleted event handler to handle completion of the operation
         AddHandler worker.RunWorkerCompleted, Sub(sender, e)
-                                                  XtraMessageBox.Show("Copy operation completed!")
+                                                  If e.Error IsNot Nothing Then
+                                                      XtraMessageBox.Show("Done!, but not all files copied..", "Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                                                  Else
+                                                      XtraMessageBox.Show("Copy operation completed!")
+                                                  End If
+                                                  Close()
                                               End Sub
 
         ' Set the minimum and maximum values of the progress bar
