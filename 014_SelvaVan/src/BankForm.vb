@@ -159,7 +159,11 @@ Public Class BankForm
                 imagePasted = True
                 ' Replaces the clipboard content with the amount text once the bitmap has been
                 ' taken.
-                Clipboard.SetText(Amt_TXT.Text)
+                If Amt_TXT.Text.Length > 0 Then
+                    Clipboard.SetText(Amt_TXT.Text)
+                Else
+                    Clipboard.Clear()
+                End If
             End If
         Catch ex As Exception
             XtraMessageBox.Show("Error: " & ex.Message)
@@ -270,7 +274,7 @@ Public Class BankForm
                 End Try
                 ' Must run straight after the insert on the same Conn, because SaveImageToDatabase
                 ' finds the new row through SELECT @@IDENTITY.
-                SaveImageToDatabase()
+                If rowsAffected = 1 Then SaveImageToDatabase()
             End If
             ' Success requires exactly one affected row. Clearing the form and reloading the grid
             ' happen only then.
@@ -286,18 +290,19 @@ Public Class BankForm
             ' Runs after every save attempt and sends all unsent rows, not only this one.
             Upload_Expense()
         Catch ex As Exception
-
+            XtraMessageBox.Show("Error: " & ex.Message)
         End Try
     End Sub
     ''' <summary>
     ''' Writes the attached image as image\exp_&lt;exp_no&gt;.jpeg under the startup folder and
-    ''' stores that file name in exp_image. For an edit, mExp_No comes from the current highest
-    ''' exp_non without adding one. For a new row it keeps the value SaveIt built.
+    ''' stores that file name in exp_image. For an edit, mExp_No comes from the edited row's
+    ''' exp_non. For a new row it keeps the value SaveIt built.
     ''' </summary>
     Private Sub SaveImageToDatabase()
         Try
             If Exp_ID.Text.Length > 0 Then
-                Using Aas = New SqlClient.SqlCommand("select max(exp_non) as x from h_expense", Conn)
+                Using Aas = New SqlClient.SqlCommand("select exp_non as x from h_expense where exp_id=@exp_id", Conn)
+                    Aas.Parameters.AddWithValue("@exp_id", Exp_ID.Text)
                     Dim mEXPO = Aas.ExecuteScalar
                     mExp_NoN = Val(mEXPO.ToString)
                 End Using
@@ -724,12 +729,13 @@ Public Class BankForm
             Try
                 Dim cmd As New SqlClient.SqlCommand("DELETE  FROM h_expense WHERE exp_id=@exp_id", Conn)
                 cmd.Parameters.AddWithValue("@exp_id", DGV1.GetRowCellValue(DGV1.FocusedRowHandle, "exp_id").ToString)
-                If Conn.State = ConnectionState.Closed Then
+                Dim wasClosed As Boolean = (Conn.State = ConnectionState.Closed)
+                If wasClosed Then
                     Conn.Open()
                 End If
                 cmd.ExecuteNonQuery()
-                ' Conn is left closed after this. Later code must open it before running commands.
-                Conn.Close()
+                ' Conn is returned to the state it had before the delete.
+                If wasClosed Then Conn.Close()
                 DGV1.DeleteRow(DGV1.FocusedRowHandle)
             Catch ex As Exception
                 XtraMessageBox.Show("خطأ في الحذف")
@@ -809,7 +815,7 @@ Public Class BankForm
                             Dim exp_amt As String = IIf(IsDBNull(dr("exp_amt")) = True, "", dr("exp_amt"))
                             Dim exp_vatamt As String = IIf(IsDBNull(dr("exp_vatamt")) = True, "", dr("exp_vatamt"))
                             Dim wh_id As String = IIf(IsDBNull(dr("wh_id")) = True, "", dr("wh_id"))
-                            Dim exp_data_str As String = "&exp_desc=" & exp_desc & "&expcat_id=" & expcat_id & "&exp_amt=" & exp_amt & "&exp_vatamt=" & exp_vatamt & "&wh_id=" & wh_id
+                            Dim exp_data_str As String = "&exp_desc=" & Uri.EscapeDataString(exp_desc) & "&expcat_id=" & expcat_id & "&exp_amt=" & exp_amt & "&exp_vatamt=" & exp_vatamt & "&wh_id=" & wh_id
                             Dim u_id As String = IIf(IsDBNull(dr("u_ID")) = True, "", dr("u_ID"))
                             Dim u_name As String = IIf(IsDBNull(dr("u_Name")) = True, "", dr("u_Name"))
                             Dim exp_receipt As String = IIf(IsDBNull(dr("exp_receipt")) = True, "", dr("exp_receipt"))
@@ -823,7 +829,7 @@ Public Class BankForm
                             End If
 
                             Dim ue_id As String = IIf(IsDBNull(dr("uE_ID")) = True, "0", dr("uE_ID"))
-                            Dim user_str = "&u_id=" & u_id & "&u_name=" & u_name & "&u_datetime=" & u_datetime & "&ue_id=" & ue_id
+                            Dim user_str = "&u_id=" & u_id & "&u_name=" & Uri.EscapeDataString(u_name) & "&u_datetime=" & u_datetime & "&ue_id=" & ue_id
                             Dim ue_name As String = IIf(IsDBNull(dr("ue_Name")) = True, "", dr("ue_Name"))
                             Dim ue_datetime As String = "0000-00-00 00:00:00"
                             If IsDBNull(dr("ue_datetime")) = False Then
@@ -832,12 +838,12 @@ Public Class BankForm
                             End If
                             ' A NULL exp_image makes this line throw. That row's error is shown
                             ' and it stays unsent.
-                            Dim user_update_str As String = "&ue_name=" + ue_name.Trim + "&ue_datetime=" + ue_datetime + "&exp_image=" + dr("exp_image") + "&wh_id_external=" + dr("wh_id_external").ToString + "&expcat_id2=" + dr("expcat_id2").ToString
+                            Dim user_update_str As String = "&ue_name=" + Uri.EscapeDataString(ue_name.Trim) + "&ue_datetime=" + ue_datetime + "&exp_image=" + dr("exp_image") + "&wh_id_external=" + dr("wh_id_external").ToString + "&expcat_id2=" + dr("expcat_id2").ToString
                             Dim exp_withvat As String = IIf(IsDBNull(dr("exp_withvat")) = True, "", dr("exp_withvat"))
                             Dim Exp_sup_name As String = IIf(IsDBNull(dr("Exp_sup_name")) = True, "", dr("Exp_sup_name"))
                             Dim exp_invno As String = IIf(IsDBNull(dr("exp_invno")) = True, "", dr("exp_invno"))
                             Dim exp_vatnum As String = IIf(IsDBNull(dr("exp_vatnum")) = True, "", dr("exp_vatnum"))
-                            Dim supplier_str = "&exp_withvat=" & exp_withvat.ToString & "&exp_sup_name=" & Exp_sup_name.ToString & "&exp_invno=" & exp_invno.ToString & "&exp_vatnum=" & exp_vatnum.ToString
+                            Dim supplier_str = "&exp_withvat=" & exp_withvat.ToString & "&exp_sup_name=" & Uri.EscapeDataString(Exp_sup_name.ToString) & "&exp_invno=" & Uri.EscapeDataString(exp_invno.ToString) & "&exp_vatnum=" & Uri.EscapeDataString(exp_vatnum.ToString)
                             Dim receipt_str As String = "&exp_receipt=" & exp_receipt & "&gversion=" & gVersion.ToString & "&b_uploaded=" & b_uploaded
                             Dim TotalStr As String = exp_nokey_str & exp_data_str & user_str & user_update_str & supplier_str & receipt_str
                             ' "#" would start a URL fragment and cut off the rest of the query, so
@@ -874,6 +880,7 @@ Public Class BankForm
                         System.Windows.Forms.Application.DoEvents()
                     End While
                 End If
+                dr.Close()
             Else
             End If
 
