@@ -57,7 +57,7 @@ Public Class BookingDaysFRM
             Dim mDiscount As Decimal = 0.0
 
             mQ = "select bd.dv_id, bd.b_id, bd.a_id, b.b_no, bd.dv_date, bd.dv_datetime, a.a_name, bd.dv_price, bd.dv_lodgingtax, bd.dv_vat, bd.dv_total, bd.dv_received, bd.dv_pending, bd.dv_approved, bd.dv_remarks, b.discount, bd.bdUserName from (h_bookingdays as bd  inner join h_bookings as b on b.b_id = bd.b_id) inner join h_apartment as a on bd.a_id = a.a_id where b.b_id = " & BookingID.ToString & " order by bd.dv_date "
-            Dim i As Short = 0
+            Dim i As Decimal = 0
             Dim j As Integer = 1
             Using mCMD As New SqlClient.SqlCommand(mQ, Conn)
                 If Conn.State = ConnectionState.Closed Then Conn.Open()
@@ -353,7 +353,7 @@ Public Class BookingDaysFRM
                 ' Only edits to price or remarks are handled. MyPrice and MyRemark hold the values
                 ' from before the edit.
                 If (BDays_DGV.CurrentRow.Cells("dv_price").Selected) Or (BDays_DGV.CurrentRow.Cells("dv_remarks").Selected) Then
-                    If (BDays_DGV.CurrentRow.Cells("dv_price").Value.ToString <> MyPrice) Or (BDays_DGV.CurrentRow.Cells("dv_remarks").Value.ToString <> MyRemark) Then
+                    If (Not IsNumeric(BDays_DGV.CurrentRow.Cells("dv_price").Value) OrElse CDbl(BDays_DGV.CurrentRow.Cells("dv_price").Value) <> MyPrice) Or (BDays_DGV.CurrentRow.Cells("dv_remarks").Value.ToString <> MyRemark) Then
                         If IsNumeric(BDays_DGV.CurrentRow.Cells("dv_price").Value) Then
                             ' The price is always reformatted to 2 decimals, whatever gRounding
                             ' is.
@@ -362,10 +362,12 @@ Public Class BookingDaysFRM
                             MsgBox("قيمة غير مقبولة")
                             BDays_DGV.CurrentRow.Cells("dv_price").Value = "0.00"
                         End If
-                        ' An edited night gets total and received equal to the new price. The
+                        ' A night whose price is edited gets total and received equal to the new price. The
                         ' lodging tax and VAT cells keep their loaded values.
-                        BDays_DGV.CurrentRow.Cells("dv_total").Value = BDays_DGV.CurrentRow.Cells("dv_price").Value
-                        BDays_DGV.CurrentRow.Cells("dv_received").Value = BDays_DGV.CurrentRow.Cells("dv_price").Value
+                        If CDbl(BDays_DGV.CurrentRow.Cells("dv_price").Value) <> MyPrice Then
+                            BDays_DGV.CurrentRow.Cells("dv_total").Value = BDays_DGV.CurrentRow.Cells("dv_price").Value
+                            BDays_DGV.CurrentRow.Cells("dv_received").Value = BDays_DGV.CurrentRow.Cells("dv_price").Value
+                        End If
                         ' The current user is recorded as the last editor of the row.
                         BDays_DGV.CurrentRow.Cells("LoginName").Value = My.Settings.UserName
                     End If
