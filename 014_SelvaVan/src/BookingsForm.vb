@@ -148,7 +148,7 @@ Public Class BookingsForm
                 While (DR.Read())
                     ' The price total is floored to whole units. Lodging tax gets
                     ' gRoundingAdjustment added before rounding, and VAT uses banker's rounding.
-                    Dim nv_price As Decimal = FormatNumber(Math.Floor(DR!v_price), gRoundingShow)
+                    Dim nv_price As Decimal = FormatNumber(Math.Floor(Val(DR!v_price.ToString)), gRoundingShow)
                     Dim nv_discount As Decimal = Math.Round(Val(DR!v_discount.ToString), gRoundingShow)
                     Dim nv_lodgingtax As Double = Math.Round(Val(DR!v_lodgingtax.ToString) + CDbl(gRoundingAdjustment), gRoundingShow)
                     Dim nv_vat As Decimal = Decimal.Round(CDec(Val(DR!v_vat.ToString)), gRoundingShow, MidpointRounding.ToEven)
@@ -271,6 +271,8 @@ Public Class BookingsForm
                 Next
             End If
         Catch ex As Exception
+            SimpleButton1.Enabled = False
+            XtraMessageBox.Show("حدث خطأ غير متوقع أثناء تحميل بيانات الحجز")
         Finally
         End Try
 
@@ -422,6 +424,7 @@ Public Class BookingsForm
                 ' already charged.
                 q = "update h_bookingdays" &
                         " set dv_price=" & vamt.ToString &
+                        ", dv_discount=" & vdamt.ToString &
                         ", dv_lodgingtax=" & vlt.ToString &
                         ", dv_vat=" & vv.ToString &
                         ", dv_total=" & vtt.ToString &
