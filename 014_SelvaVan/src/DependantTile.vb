@@ -38,6 +38,7 @@ Public Class DependantTile
         If MessageBox.Show("Delete Dependant?", "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = vbNo Then Exit Sub
         ' This only detaches the tile from its parent; nothing is deleted from the database here.
         Me.Parent.Controls.Remove(Me)
+        Me.Dispose()
     End Sub
     Private Sub SetCustomerInfo()
         ' Zero means no companion yet, so nothing is queried.
@@ -55,7 +56,7 @@ Public Class DependantTile
         re = cmd.ExecuteReader
         ' A null or missing image makes the cast throw, and the catch then clears the picture
         ' while keeping the name already shown.
-        re.Read()
+        If Not re.Read() Then Me.Label1.Text = ""
         Try
             Me.Label1.Text = re.Item("ch_name").ToString
             Dim mybytes() As Byte = CType(re("ch_image"), Byte())
@@ -74,10 +75,11 @@ Public Class DependantTile
             cmd.Parameters.AddWithValue("@CR_id", RelationId)
             cmd.CommandText = sSql
             re = cmd.ExecuteReader
-            re.Read()
-            ' The label shows the CR_Name_ar column, wrapped in parentheses by the RelationName
-            ' setter.
-            Me.RelationName = re.Item("CR_Name_ar").ToString
+            If re.Read() Then
+                ' The label shows the CR_Name_ar column, wrapped in parentheses by the RelationName
+                ' setter.
+                Me.RelationName = re.Item("CR_Name_ar").ToString
+            End If
 
         End If
         re.Close()
@@ -107,67 +109,73 @@ Public Class DependantTile
     ''' </summary>
     Private Sub Label1_Click(sender As Object, e As EventArgs) Handles Label1.Click
         If DependantId > 0 Then
-            Dim f As New PersonForm()
-            f.EditModeLabel.Text = "Edit"
-            f.PersonId = DependantId
-            f.ShowDialog()
+            Using f As New PersonForm()
+                f.EditModeLabel.Text = "Edit"
+                f.PersonId = DependantId
+                f.ShowDialog()
 
-            If f.RecordSaved Then
-                Dim v As New frmConfirm
-                v.ShowDialog()
-                ' When confirmation fails, the tile keeps its old data and isdone is not set.
-                If Not v.MyUserPrems Then
-                    MsgBox("فشلت عملية الحفظ")
-                    Exit Sub
+                If f.RecordSaved Then
+                    Using v As New frmConfirm
+                        v.ShowDialog()
+                        ' When confirmation fails, the tile keeps its old data and isdone is not set.
+                        If Not v.MyUserPrems Then
+                            MsgBox("فشلت عملية الحفظ")
+                            Exit Sub
+                        End If
+                    End Using
+
+                    SetCustomerInfo()
+                    My.Settings.isdone = True
                 End If
-
-                SetCustomerInfo()
-                My.Settings.isdone = True
-            End If
+            End Using
 
         End If
     End Sub
 
     Private Sub Label2_Click(sender As Object, e As EventArgs) Handles Label2.Click
         If DependantId > 0 Then
-            Dim f As New PersonForm()
-            f.EditModeLabel.Text = "Edit"
-            f.PersonId = DependantId
-            f.ShowDialog()
+            Using f As New PersonForm()
+                f.EditModeLabel.Text = "Edit"
+                f.PersonId = DependantId
+                f.ShowDialog()
 
-            If f.RecordSaved Then
-                Dim v As New frmConfirm
-                v.ShowDialog()
-                If Not v.MyUserPrems Then
-                    MsgBox("فشلت عملية الحفظ")
-                    Exit Sub
+                If f.RecordSaved Then
+                    Using v As New frmConfirm
+                        v.ShowDialog()
+                        If Not v.MyUserPrems Then
+                            MsgBox("فشلت عملية الحفظ")
+                            Exit Sub
+                        End If
+                    End Using
+
+                    SetCustomerInfo()
+                    My.Settings.isdone = True
                 End If
-
-                SetCustomerInfo()
-                My.Settings.isdone = True
-            End If
+            End Using
 
         End If
     End Sub
 
     Private Sub CustomerPictureBox_Click(sender As Object, e As EventArgs) Handles CustomerPictureBox.Click
         If DependantId > 0 Then
-            Dim f As New PersonForm()
-            f.EditModeLabel.Text = "Edit"
-            f.PersonId = DependantId
-            f.ShowDialog()
+            Using f As New PersonForm()
+                f.EditModeLabel.Text = "Edit"
+                f.PersonId = DependantId
+                f.ShowDialog()
 
-            If f.RecordSaved Then
-                Dim v As New frmConfirm
-                v.ShowDialog()
-                If Not v.MyUserPrems Then
-                    MsgBox("فشلت عملية الحفظ")
-                    Exit Sub
+                If f.RecordSaved Then
+                    Using v As New frmConfirm
+                        v.ShowDialog()
+                        If Not v.MyUserPrems Then
+                            MsgBox("فشلت عملية الحفظ")
+                            Exit Sub
+                        End If
+                    End Using
+
+                    SetCustomerInfo()
+                    My.Settings.isdone = True
                 End If
-
-                SetCustomerInfo()
-                My.Settings.isdone = True
-            End If
+            End Using
 
         End If
     End Sub
