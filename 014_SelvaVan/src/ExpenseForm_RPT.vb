@@ -42,7 +42,7 @@ FROM  dbo.h_expcat WHERE expcat_id in(17,91,92,93,94,95,110,180,1077,1078,1079,1
             CheckedComboBoxEdit1.Properties.DisplayMember = "expcat_name"
 
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
 
