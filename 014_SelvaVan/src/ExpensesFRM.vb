@@ -144,7 +144,11 @@ Public Class ExpensesFRM
                 imagePasted = True
                 ' Overwriting the clipboard with the amount text removes the bitmap. A clipboard
                 ' image leaves Attach_PIC.Tag unchanged.
-                Clipboard.SetText(Amt_TXT.Text)
+                If Amt_TXT.Text.Length > 0 Then
+                    Clipboard.SetText(Amt_TXT.Text)
+                Else
+                    Clipboard.Clear()
+                End If
             End If
         Catch ex As Exception
             XtraMessageBox.Show("Error: " & ex.Message)
@@ -278,7 +282,7 @@ Public Class ExpensesFRM
                 ' This must stay directly after the insert on the same Conn. SaveImageToDatabase
                 ' reads SELECT @@IDENTITY, which reports the last identity value of this session,
                 ' including one produced by a trigger.
-                SaveImageToDatabase()
+                If MyCount = 1 Then SaveImageToDatabase()
             End If
             ' Success means exactly one affected row.
             If MyCount = 1 Then
@@ -303,12 +307,13 @@ Public Class ExpensesFRM
     ''' </summary>
     Private Sub SaveImageToDatabase()
         Try
+            If Attach_PIC.Image Is Nothing Then Exit Sub
             If Exp_ID.Text.Length > 0 Then
                 'update
-                Using mycom As New SqlClient.SqlCommand("select max(exp_non) as x from h_expense", Conn)
-                    ' On the update path the name comes from the table-wide max(exp_non) with no
-                    ' +1. For example, a max of 42 gives exp_<gDocPrefix>42.jpeg whichever row is
-                    ' being edited.
+                Using mycom As New SqlClient.SqlCommand("select exp_non from h_expense where exp_id=@exp_id", Conn)
+                    ' On the update path the name comes from the edited row's own exp_non. For
+                    ' example, exp_non 42 gives exp_<gDocPrefix>42.jpeg.
+                    mycom.Parameters.AddWithValue("@exp_id", Exp_ID.Text)
                     mExp_NoN = Val(mycom.ExecuteScalar.ToString)
                 End Using
                 If IsDBNull(mExp_NoN) Then
@@ -776,9 +781,8 @@ Public Class ExpensesFRM
                             End If
 
 
-                            ' CStr on a NULL exp_image throws here. The row is skipped and stays
-                            ' unsent.
-                            Dim ue_image_withvat_wh_id_exp_receipt As String = "&ue_name=" + EncodeQueryValue(ueName.Trim) + "&ue_datetime=" + EncodeQueryValue(ue_datetime) + "&exp_image=" + EncodeQueryValue(CStr(dr("exp_image"))) + "&wh_id_external=" + EncodeQueryValue(dr("wh_id_external").ToString) + "&expcat_id2=" + EncodeQueryValue(dr("expcat_id2").ToString)
+                            ' A NULL exp_image is sent as an empty value.
+                            Dim ue_image_withvat_wh_id_exp_receipt As String = "&ue_name=" + EncodeQueryValue(ueName.Trim) + "&ue_datetime=" + EncodeQueryValue(ue_datetime) + "&exp_image=" + EncodeQueryValue(dr("exp_image").ToString) + "&wh_id_external=" + EncodeQueryValue(dr("wh_id_external").ToString) + "&expcat_id2=" + EncodeQueryValue(dr("expcat_id2").ToString)
                             'Adding the new fields
                             Dim exp_withvat As String = IIf(IsDBNull(dr("exp_withvat")) = True, "", dr("exp_withvat"))
                             Dim Exp_sup_name As String = IIf(IsDBNull(dr("Exp_sup_name")) = True, "", dr("Exp_sup_name"))
@@ -800,13 +804,16 @@ Public Class ExpensesFRM
 
                             Dim bookNodeList As XmlNodeList = foodItems.GetElementsByTagName("expenses")
                             ' uploading image picture to the server
-                            UploadPic(Application.StartupPath & "\image\" & dr("exp_image"))
+                            Dim picUploaded As Boolean = True
+                            If dr("exp_image").ToString.Length > 0 Then
+                                picUploaded = UploadPic(Application.StartupPath & "\image\" & dr("exp_image"))
+                            End If
                             ' getting information about expenses successfuly uploaded to the server or failed
                             For Each bookNode As XmlNode In bookNodeList
                                 Dim Result As String = bookNode.SelectSingleNode("descendant::expense").InnerText
-                                ' Only "success" marks the row sent. "fail" or a missing node
+                                ' Only "success" with the image uploaded marks the row sent. "fail" or a missing node
                                 ' leaves it for the next save to retry.
-                                If Result = "success" Then
+                                If Result = "success" AndAlso picUploaded Then
                                     Dim sql2 As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat  where exp_id=@exp_id"
                                     Dim cmd2 As New SqlClient.SqlCommand(sql2, Conn)
                                     cmd2.Parameters.AddWithValue("@exp_uploadedat", SqlDbType.Int).Value = Date.Now
@@ -825,6 +832,7 @@ Public Class ExpensesFRM
                         Application.DoEvents()
                     Loop
                 End If
+                dr.Close()
             Else
             End If
         Catch ex As Exception
