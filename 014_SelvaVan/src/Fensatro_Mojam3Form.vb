@@ -27,6 +27,7 @@ Public Class Fensatro_Mojam3Form
     Private org_BranchCode As String = ""
     Private org_UserId As String = ""
     Private org_dbName As String
+    Private org_ConnString As String = ""
     Dim currentDateFilter As String = ""
 #End Region
 
@@ -70,6 +71,7 @@ Public Class Fensatro_Mojam3Form
         org_BranchCode = GlobalModule.gBranchCode
         org_UserId = GlobalModule.gUserId
         org_dbName = GlobalModule.dbName
+        org_ConnString = gConnString
 
         populate_Transactions()
 
@@ -91,7 +93,7 @@ Public Class Fensatro_Mojam3Form
 
     End Sub
     Private Sub populate_Transactions(Optional filter As String = "")
-        ' Tables are cleared before the query. If the query throws, the error is swallowed,
+        ' Tables are cleared before the query. If the query throws, the error is shown,
         ' Tables("fensatro") is Nothing, and the grid shows no rows.
         k_Dataset.Clear()
         k_Dataset.Tables.Clear()
@@ -193,7 +195,7 @@ LEFT OUTER JOIN
             adapter.Fill(k_Dataset, "fensatro")
 
         Catch ex As Exception
-
+            XtraMessageBox.Show("Error: " & ex.Message)
         End Try
 
 
@@ -493,6 +495,7 @@ LEFT OUTER JOIN
             GlobalModule.gBranchCode = org_BranchCode
             GlobalModule.gUserId = org_UserId
             GlobalModule.dbName = org_dbName
+            gConnString = org_ConnString
 
         End If
     End Sub
@@ -532,6 +535,7 @@ LEFT OUTER JOIN
         GlobalModule.gBranchCode = org_BranchCode
         GlobalModule.gUserId = org_UserId
         GlobalModule.dbName = org_dbName
+        gConnString = org_ConnString
     End Sub
 
 End Class
