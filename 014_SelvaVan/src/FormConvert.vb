@@ -29,16 +29,22 @@ Public Class FormConvert
     Dim sConn = New SqlConnection
 
     ''' <summary>
-    ''' Both connections are opened once here and left open for the life of the form. An open
-    ''' failure is only written to the log, and a transfer on that connection then throws when its
-    ''' command runs.
+    ''' True while a transfer is running. Clicks on other transfer buttons are ignored until it ends.
+    ''' </summary>
+    Dim busy As Boolean = False
+
+    ''' <summary>
+    ''' Both connections are opened once here and left open for the life of the form. If either
+    ''' fails to open, the error is logged, a message is shown and the form closes.
     ''' </summary>
     Private Sub FormConvert_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim cSQL As String = ""
         Dim SerialX As String = ""
 
-        oConnOpen()
-        sConnOpen()
+        If oConnOpen() = 0 Or sConnOpen() = 0 Then
+            MsgBox("ERROR:  Could not open the Access or SQL Server database. See the log for details.")
+            Me.Close()
+        End If
 
     End Sub
 
@@ -90,7 +96,7 @@ Public Class FormConvert
                         ' green means at least one row was copied, not every row.
                         config.BackColor = System.Drawing.Color.Green
                     Catch ex As Exception
-
+                        WriteLog("Could not insert config row " & i.ToString & ". " & ex.Message)
                     End Try
                 End While
                 ' The counts are compared only after the whole table has been read. For example,
@@ -102,7 +108,7 @@ Public Class FormConvert
         End Using
     End Sub
     ''' <summary>
-    ''' Copies the room-change history, converting the dates to text on the way.
+    ''' Copies the room-change history, sending its dates as date values.
     ''' </summary>
     Private Sub Transfer_x2()
         '================================= history =================================
@@ -125,18 +131,15 @@ Public Class FormConvert
                         Using scommand As New SqlCommand(foo, sConn)
                             scommand.Parameters.AddWithValue("@b_id", reader!b_id)
                             scommand.Parameters.AddWithValue("@a_id", reader!a_id)
-                            ' Format returns text, so this parameter goes to SQL Server as a
-                            ' string, and the server converts it to the column's type. The "/" in
-                            ' the pattern is the current culture's date separator, so the text can
-                            ' differ between machines.
-                            scommand.Parameters.AddWithValue("@fromdate", Format(reader!fromdate, "yyyy/MM/dd"))
-                            scommand.Parameters.AddWithValue("@toDate", Format(reader!toDate, "yyyy/MM/dd"))
+                            ' The date is sent as a date value with the time of day removed, so
+                            ' it does not depend on the culture. An empty date is sent as NULL.
+                            scommand.Parameters.AddWithValue("@fromdate", DateOnly(reader!fromdate))
+                            scommand.Parameters.AddWithValue("@toDate", DateOnly(reader!toDate))
                             scommand.Parameters.AddWithValue("@Days", reader!Days)
                             scommand.Parameters.AddWithValue("@cmp_id", reader!cmp_id)
                             scommand.Parameters.AddWithValue("@Reason", reader!Reason)
-                            ' The time is written with a 24-hour clock and whole seconds. Any
-                            ' fraction of a second in the Access value is lost in the copy.
-                            scommand.Parameters.AddWithValue("@changedatetime", Format(reader!changedatetime, "yyyy/MM/dd HH:mm:ss"))
+                            ' The date and time are sent as a date value, as read from Access.
+                            scommand.Parameters.AddWithValue("@changedatetime", reader!changedatetime)
                             scommand.Parameters.AddWithValue("@o_Price", reader!o_Price)
                             scommand.Parameters.AddWithValue("@o_period", reader!o_period)
                             scommand.Parameters.AddWithValue("@o_discount", reader!o_discount)
@@ -149,10 +152,10 @@ Public Class FormConvert
                         j += 1
                         history.BackColor = System.Drawing.Color.Green
                     Catch ex As Exception
-
+                        WriteLog("Could not insert h_abhistory row " & i.ToString & ". " & ex.Message)
                     End Try
-                    ' DoEvents repaints the label and also handles clicks. Clicking another button
-                    ' here starts another transfer inside this loop, on the same two connections.
+                    ' DoEvents repaints the label and also handles clicks. Clicks on another
+                    ' transfer button are ignored while this transfer runs.
                     Application.DoEvents()
                 End While
                 If (i <> j) Then
@@ -212,7 +215,7 @@ Public Class FormConvert
                         j += 1
                         apartment.BackColor = System.Drawing.Color.Green
                     Catch ex As Exception
-
+                        WriteLog("Could not insert h_apartment row " & i.ToString & ". " & ex.Message)
                     End Try
                     Application.DoEvents()
                 End While
@@ -250,7 +253,7 @@ Public Class FormConvert
                         j += 1
                         apartfeature.BackColor = System.Drawing.Color.Green
                     Catch ex As Exception
-
+                        WriteLog("Could not insert h_apartmentfeature row " & i.ToString & ". " & ex.Message)
                     End Try
                     Application.DoEvents()
                 End While
@@ -265,7 +268,7 @@ Public Class FormConvert
 
     End Sub
     ''' <summary>
-    ''' Copies the daily booking charges. dv_date and dv_datetime are sent as formatted text, the
+    ''' Copies the daily booking charges. dv_date and dv_datetime are sent as date values, the
     ''' same way as in the history copy.
     ''' </summary>
     Private Sub Transfer_x6()
@@ -289,7 +292,7 @@ Public Class FormConvert
                             scommand.Parameters.AddWithValue("@b_id", reader!b_id)
                             scommand.Parameters.AddWithValue("@a_id", reader!a_id)
                             ' Only the date part is kept, with no time of day.
-                            scommand.Parameters.AddWithValue("@dv_date", Format(reader!dv_date, "yyyy/MM/dd"))
+                            scommand.Parameters.AddWithValue("@dv_date", DateOnly(reader!dv_date))
                             scommand.Parameters.AddWithValue("@dv_price", reader!dv_price)
                             scommand.Parameters.AddWithValue("@dv_discount", reader!dv_discount)
                             scommand.Parameters.AddWithValue("@dv_lodgingtax", reader!dv_lodgingtax)
@@ -299,14 +302,14 @@ Public Class FormConvert
                             scommand.Parameters.AddWithValue("@dv_received", reader!dv_received)
                             scommand.Parameters.AddWithValue("@dv_pending", reader!dv_pending)
                             scommand.Parameters.AddWithValue("@dv_approved", reader!dv_approved)
-                            scommand.Parameters.AddWithValue("@dv_datetime", Format(reader!dv_datetime, "yyyy/MM/dd HH:mm:ss"))
+                            scommand.Parameters.AddWithValue("@dv_datetime", reader!dv_datetime)
                             scommand.Parameters.AddWithValue("@bdUserName", reader!bdUserName)
                             scommand.ExecuteNonQuery()
                         End Using
                         j += 1
                         h_bookingdays.BackColor = System.Drawing.Color.Green
                     Catch ex As Exception
-
+                        WriteLog("Could not insert h_bookingdays row " & i.ToString & ". " & ex.Message)
                     End Try
                     Application.DoEvents()
                 End While
@@ -357,21 +360,42 @@ Public Class FormConvert
         End Try
     End Function
 
+    ''' <summary>
+    ''' Returns the date part of an Access date value, or DBNull when the value is empty.
+    ''' </summary>
+    Private Function DateOnly(v As Object) As Object
+        If IsDBNull(v) Then Return DBNull.Value
+        Return CDate(v).Date
+    End Function
+
+    ''' <summary>
+    ''' Runs a transfer unless one is already running.
+    ''' </summary>
+    Private Sub RunTransfer(work As Action)
+        If busy Then Return
+        busy = True
+        Try
+            work()
+        Finally
+            busy = False
+        End Try
+    End Sub
+
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles config.Click
-        Transfer_x1()
+        RunTransfer(AddressOf Transfer_x1)
     End Sub
 
     Private Sub history_Click(sender As Object, e As EventArgs) Handles history.Click
-        Transfer_x2()
+        RunTransfer(AddressOf Transfer_x2)
     End Sub
 
     Private Sub apartment_Click(sender As Object, e As EventArgs) Handles apartment.Click
-        Transfer_x3()
+        RunTransfer(AddressOf Transfer_x3)
 
     End Sub
 
     Private Sub apartfeature_Click(sender As Object, e As EventArgs) Handles apartfeature.Click
-        Transfer_x4()
+        RunTransfer(AddressOf Transfer_x4)
 
     End Sub
 
@@ -384,16 +408,18 @@ Public Class FormConvert
     ''' exception outside the per-row Try, such as a closed connection, ends the whole run.
     ''' </summary>
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
-        Transfer_x1()
-        Transfer_x2()
-        Transfer_x3()
-        Transfer_x4()
-        Transfer_x6()
+        RunTransfer(Sub()
+                        Transfer_x1()
+                        Transfer_x2()
+                        Transfer_x3()
+                        Transfer_x4()
+                        Transfer_x6()
+                    End Sub)
 
     End Sub
 
     Private Sub h_bookingdays_Click(sender As Object, e As EventArgs) Handles h_bookingdays.Click
-        Transfer_x6()
+        RunTransfer(AddressOf Transfer_x6)
 
     End Sub
 End Class
