@@ -1,6 +1,7 @@
 Public Class FullScreenForm
 
     Public Sub New(ByVal image As Image)
+        InitializeComponent()
         FormBorderStyle = FormBorderStyle.Sizable
         WindowState = FormWindowState.Maximized
 
