@@ -94,7 +94,7 @@ Public Class GuardForm
             Me.GridControl2.DataSource = dt
 
             ' Get the GridView instance from the GridControl
-            Dim mainView As GridView = TryCast(GridControl1.MainView, GridView)
+            Dim mainView As GridView = TryCast(GridControl2.MainView, GridView)
 
             ' Set ShowColumnHeaders to True
             mainView.OptionsView.ShowColumnHeaders = True
@@ -320,11 +320,11 @@ Public Class GuardForm
         Return dtBranch
     End Function
     ''' <summary>
-    ''' A zero argument means that column is left unchanged. At least one of cityId or whId must be
-    ''' nonzero, or the SET list is empty.
+    ''' A zero argument means that column is left unchanged. With both cityId and whId zero,
+    ''' nothing is updated.
     ''' </summary>
     Private Sub UpdateEmployee(Optional id As Integer = 0, Optional cityId As Integer = 0, Optional whId As Integer = 0)
-        If id = 0 Then Return ' Ensure there's a valid id
+        If id = 0 OrElse (cityId = 0 AndAlso whId = 0) Then Return ' Ensure there's a valid id and a change
 
         Try
             Dim query As String = "UPDATE [Veldevan].[dbo].[h_employee] SET "
