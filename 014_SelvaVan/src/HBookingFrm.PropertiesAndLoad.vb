@@ -452,12 +452,13 @@ Partial Public Class HBookingFrm
     End Sub
 
     Private Sub AddPersonPictureBox_Click(sender As Object, e As EventArgs) Handles AddPerson_PIC.Click
-        Dim PersonForm As PersonForm = New PersonForm
-        PersonForm.ShowDialog()
-        If PersonForm.RecordSaved Then
-            _CustomerId = PersonForm.PersonId
-            SetCustomerInfo()
-        End If
+        Using PersonForm As PersonForm = New PersonForm
+            PersonForm.ShowDialog()
+            If PersonForm.RecordSaved Then
+                _CustomerId = PersonForm.PersonId
+                SetCustomerInfo()
+            End If
+        End Using
     End Sub
 
     Private Sub EditPersonPictureBox_Click(sender As Object, e As EventArgs) Handles EditPerson_PIC.Click
@@ -466,26 +467,28 @@ Partial Public Class HBookingFrm
             MsgBox("Nothing to Edit, Select customer and then edit", MsgBoxStyle.OkOnly)
             Exit Sub
         End If
-        Dim PersonForm As PersonForm = New PersonForm
-        PersonForm.PersonId = _CustomerId
-        PersonForm.ShowDialog()
-        If PersonForm.RecordSaved Then
-            SetCustomerInfo()
-        End If
+        Using PersonForm As PersonForm = New PersonForm
+            PersonForm.PersonId = _CustomerId
+            PersonForm.ShowDialog()
+            If PersonForm.RecordSaved Then
+                SetCustomerInfo()
+            End If
+        End Using
     End Sub
 
     Private Sub SearchPersonPictureBox_Click(sender As Object, e As EventArgs) Handles SearchPerson_PIC.Click
-        Dim PersonSearchForm As PersomSearchForm2 = New PersomSearchForm2()
-        PersonSearchForm.ShowDialog()
-        If PersonSearchForm.Selected Then
-            CustomerName = PersonSearchForm.PersonName
-            CustomerId = PersonSearchForm.PersonId
-            ' CustomerBlocked is set after the name so the label gets the blocked colour whatever
-            ' its text.
-            Label20.Text = CustomerName
-            CustomerBlocked = PersonSearchForm.IsBlocked
-            SetCustomerInfo()
-        End If
+        Using PersonSearchForm As PersomSearchForm2 = New PersomSearchForm2()
+            PersonSearchForm.ShowDialog()
+            If PersonSearchForm.Selected Then
+                CustomerName = PersonSearchForm.PersonName
+                CustomerId = PersonSearchForm.PersonId
+                ' CustomerBlocked is set after the name so the label gets the blocked colour whatever
+                ' its text.
+                Label20.Text = CustomerName
+                CustomerBlocked = PersonSearchForm.IsBlocked
+                SetCustomerInfo()
+            End If
+        End Using
     End Sub
 
     Private Sub DependantPictureBox_Click(sender As Object, e As EventArgs) Handles Dependant_PIC.Click
@@ -504,7 +507,7 @@ Partial Public Class HBookingFrm
     ''' each reader has to be closed before the next ExecuteReader.
     ''' </summary>
     Private Sub PopulateCombobox()
-        Dim cmd As New SqlCommand()
+        Using cmd As New SqlCommand()
         Dim dr As SqlDataReader
         Dim sql As String
         'Booking Source
@@ -518,6 +521,7 @@ Partial Public Class HBookingFrm
         sql = "SELECT Bs_id, Bs_name  + bs_name_ar as bs_name FROM h_bookingsource"
         cmd.CommandText = sql
         dr = cmd.ExecuteReader()
+        Using dr
 
         BookingSourceComboBox.Items.Clear()
         BookingSourceComboBox.DisplayMember = "Text"
@@ -534,11 +538,13 @@ Partial Public Class HBookingFrm
         ' Without this Close, the next ExecuteReader on the same connection fails while the reader
         ' is still open.
         dr.Close()
+        End Using
 
         'Discount Types
         sql = "SELECT dt_id, dt_name FROM h_DiscountType"
         cmd.CommandText = sql
         dr = cmd.ExecuteReader()
+        Using dr
 
         DiscountType_CMB.Items.Clear()
         DiscountType_CMB.DisplayMember = "Text"
@@ -553,6 +559,8 @@ Partial Public Class HBookingFrm
         DiscountType_CMB.DataSource = RecList2
         DiscountType_CMB.SelectedIndex = 0
         dr.Close()
+        End Using
+        End Using
         ' A failure here is swallowed, and Hall_CMB stays unfilled. The list is ordered by name,
         ' so index 0 is the first apartment alphabetically.
         Try
