@@ -15,6 +15,7 @@ Partial Public Class HBookingFrm
     ''' anything when no customer is selected, the customer is blocked or no hall is chosen.
     ''' </summary>
     Private Sub SaveRecord()
+        Dim tran As SqlClient.SqlTransaction = Nothing
         Try
             Dim notselectedcustomer As String = ""
             ' For a language other than these three, the message stays empty.
@@ -63,10 +64,11 @@ Partial Public Class HBookingFrm
             Catch ex99 As Exception
 
             End Try
+            tran = Conn.BeginTransaction()
             Dim bk_non As UInt32 = 1
             ' The next booking number is the highest b_non plus one. An empty table returns NULL,
             ' which gives 1. The visible booking number is that value with gDocPrefix in front.
-            Using cmd_xy As New SqlClient.SqlCommand("Select max(b_non) as x from h_bookings", Conn)
+            Using cmd_xy As New SqlClient.SqlCommand("Select max(b_non) as x from h_bookings with (updlock, holdlock)", Conn, tran)
                 Using reader88 As SqlClient.SqlDataReader = cmd_xy.ExecuteReader
                     If reader88.HasRows Then
                         reader88.Read()
@@ -86,6 +88,7 @@ Partial Public Class HBookingFrm
             ' SQL as a literal 1 or 0, not as a parameter.
             Dim cmd99 = "insert into h_Bookings (b_datetime,B_date,B_No,B_Non,BS_Id,Customer_id, ch_no ,Rental,Calendar,FromDate,ToDate,GFromDate,GToDate,Days,PeakDays,FromTime,ToTime,Hours,Months,ApartmentId,NormalPrice,IsPeakPrice,Company_id,u_id,PeakPrice,RentalAmount,Total,Discount,NetAmount,TotalWithTax,AmountPaid,BalanceAmount,VatRate,VatAmount,LodgingTaxRate,LodgingTaxAmount,Dependants,dt_id, taxincluded, s1, s2, s3, s4, s5, s6, HDate, wh_id, discountreason " & IIf(Val(Discount_TXT.Text.ToString) <> CDbl(xDiscount), ", discountdate", "") & ", comments " & ") values (@b_datetime" & ",@B_date, @B_No,@B_non,@BS_Id,@Customer_id,@ch_num,@Rental,@Calendar,@FromDate,@ToDate,@GFromDate,@GToDate, @Days,@PeakDays" & ",@FromTime,@ToTime,@Hours,@Months,@ApartmentId,@NormalPrice,@IsPeakPrice,@Company_id" & ",@u_id,@PeakPrice,@RentalAmount,@Total,@Discount,@NetAmount,@TotalWithTax,@AmountPaid,@BalanceAmount" & ",@VatRate,@VatAmount,@LodgingTaxRate,@LodgingTaxAmount,@Dependants,@dt_id, " & IIf(TaxIncluded_CHK.Checked, 1, 0).ToString & ",@s1, @s2, @s3, @s4, @s5, @s6, @HDate,@wh_id, @discountreason " & IIf(CDbl(xDiscount) <> Val(Discount_TXT.Text.ToString), ",@discountdate", "") & ", @note_txt" & ")"
             sqlQuery = cmd99
+            cmd.Transaction = tran
             cmd.CommandText = sqlQuery
             cmd.Parameters.AddWithValue("@B_DateTime", Time_DTP2.Value)
             cmd.Parameters.AddWithValue("@B_date", BookingDateTimePicker.Value)
@@ -209,16 +212,20 @@ Partial Public Class HBookingFrm
                 ' count writes no rows.
                 For day As Double = 1 To Val(Days_TXT.Text.ToString)
                     qrString = "insert into h_bookingdays (b_id, a_id,  dv_date, dv_price, dv_discount, dv_lodgingtax, dv_vat, dv_total )  " &
-                        "values (" & BookingId.ToString & " , " & ApartmentId.ToString & ", @dv_date, " & rentals.ToString & ", " & DiscountAmt.ToString & ", " & LodgingTax.ToString & ", " & Vat.ToString & ", " & total.ToString & "    ) "
-                    Using cmd_nx As New SqlClient.SqlCommand(qrString, Conn)
+                        "values (" & BookingId.ToString & " , " & ApartmentId.ToString & ", @dv_date, " & rentals.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & DiscountAmt.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & LodgingTax.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & Vat.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", " & total.ToString(System.Globalization.CultureInfo.InvariantCulture) & "    ) "
+                    Using cmd_nx As New SqlClient.SqlCommand(qrString, Conn, tran)
                         ' Day 1 falls on the from-date itself, so the offset is day - 1.
                         cmd_nx.Parameters.Add("@dv_date", DateAdd(DateInterval.Day, day - 1, GFromDate_DTP.Value.Date))
                         cmd_nx.ExecuteNonQuery()
                     End Using
                 Next
             Catch exx As Exception
+                tran.Rollback()
+                BookingId = 0
                 MsgBox(exx.Message)
+                Return
             End Try
+            tran.Commit()
 
             cmd.Parameters.Clear()
 
@@ -239,6 +246,7 @@ Partial Public Class HBookingFrm
 
 
         Catch ex As Exception
+            If tran IsNot Nothing AndAlso tran.Connection IsNot Nothing Then tran.Rollback()
 
             WriteLog(ex.Message)
             MsgBox(ex.Message)
