@@ -30,12 +30,13 @@ Partial Public Class HBookingFrm
                 End If
                 Dim RentalTot As Decimal
                 If Daily_RB.Checked Then
-                    RentalTot = DayMinPrice * Days_TXT.Text
+                    RentalTot = DayMinPrice * Val(Days_TXT.Text)
                 End If
                 Try
                     ' This reads the stored rent before the booking row is overwritten. If the
                     ' read fails, OLD_RentalPrice keeps whatever value it held before.
                     OLD_check = "select rentalamount from h_bookings  where b_id=" & BookingId.ToString
+                    If Conn.State <> ConnectionState.Open Then OpenConn()
                     Using oldCmd As New SqlClient.SqlCommand(OLD_check, Conn)
                         OLD_RentalPrice = oldCmd.ExecuteScalar
                     End Using
@@ -123,8 +124,8 @@ Partial Public Class HBookingFrm
                     " Where B_Id = " & BookingId.ToString
 
 
-                ' If this update fails, only the message is shown. The repricing, companions and
-                ' room steps below still run.
+                ' If this update fails, the message is shown and the save stops before the
+                ' repricing, companions and room steps below.
                 Try
                     ' Create SqlCommand and set parameters
                     Using updateCmd As New SqlClient.SqlCommand(Query, Conn)
@@ -154,6 +155,7 @@ Partial Public Class HBookingFrm
                     End Using
                 Catch ex As Exception
                     MsgBox(ex.Message)
+                    Return
                 End Try
                 Dim _price As Short
                 Dim _lodgingtax As Decimal
@@ -225,7 +227,8 @@ Partial Public Class HBookingFrm
 
 
                 Catch ex As Exception
-
+                    WriteLog("updaterec: " & ex.Message)
+                    MsgBox(ex.Message)
                 End Try
 
 
@@ -278,8 +281,8 @@ Partial Public Class HBookingFrm
                     Cmd.CommandText = Query
                     Cmd.Parameters.AddWithValue("@a_Id", AidOld)
                     Cmd.Parameters.AddWithValue("@B_id", BookingId)
-                    Cmd.Parameters.AddWithValue("@FromDate", GFromDate_DTP.Text)
-                    Cmd.Parameters.AddWithValue("@ToDate", Now.ToShortDateString)
+                    Cmd.Parameters.AddWithValue("@FromDate", GFromDate_DTP.Value.Date)
+                    Cmd.Parameters.AddWithValue("@ToDate", Now.Date)
                     ' The day count runs from the stay's start date to the current time.
                     Cmd.Parameters.AddWithValue("@Days", GetDays(GFromDate_DTP.Value, Now))
                     Cmd.Parameters.AddWithValue("@cmp_id", My.Settings.CompanyId)
@@ -309,11 +312,11 @@ Partial Public Class HBookingFrm
                 Cmd.CommandText = ""
 
             Catch ex As Exception
-                ' Errors from the companion and room steps end here. In Arabic mode they are only
-                ' logged, with no message shown.
+                ' Errors from the companion and room steps end here. They are logged and a message
+                ' is shown.
                 WriteLog("updaterec: " & ex.Message)
                 If gLang = "ar" Then
-
+                    MsgBox("تعذر تحديث السجل", MsgBoxStyle.Critical)
                 Else
                     MsgBox("Record could not be updated.", MsgBoxStyle.Critical)
                 End If
