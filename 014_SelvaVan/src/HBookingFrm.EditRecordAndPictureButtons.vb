@@ -32,6 +32,7 @@ Partial Public Class HBookingFrm
         ' One SqlConnection can have only one open reader unless MARS is on. Each reader on Conn
         ' is closed before the next query runs.
         Sdr = Cmd.ExecuteReader
+        Try
         Sdr.Read()
 
         BookingDateTimePicker.Value = CDate(Sdr.Item("B_Date"))
@@ -108,11 +109,13 @@ Partial Public Class HBookingFrm
 
         HDate_TXT.Text = Sdr.Item("hdate").ToString
         Note_TXT.Text = Sdr.Item("comments").ToString
+        Finally
+            Sdr.Close()
+        End Try
 
         ' Clearing the parameters lets @B_Id be added again for the next query. Without this the
         ' command would carry the name twice.
         Cmd.Parameters.Clear()
-        Sdr.Close()
 
         Sql = "Select BD_id,ch_id,Company_id,Rel_id From h_bookingsDependant where B_Id = @B_Id"
 
@@ -523,7 +526,7 @@ Partial Public Class HBookingFrm
 
     ''' <summary>
     ''' Moves the guest to another room from today onward and reprices the remaining days. Any error
-    ''' in the dialog, the pricing or the update is ignored with no message.
+    ''' in the dialog, the pricing or the update is shown in a message.
     ''' </summary>
     Private Sub ApartmentChangePictureBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApartmentChange_PIC.Click
         Try
@@ -624,7 +627,7 @@ Partial Public Class HBookingFrm
                 End If
             End Using
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
