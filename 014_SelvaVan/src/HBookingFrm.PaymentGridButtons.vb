@@ -19,7 +19,7 @@ Partial Public Class HBookingFrm
             MainForm.SplashScreenManager2.ShowWaitForm()
 
             ' Get the focused row's data
-            Dim gCopies As Short = 0
+            Dim gCopies As Double = 0
             Dim focusedRowHandle As Integer
             focusedRowHandle = grdReceipts.FocusedRowHandle
             ' With no focused data row this is Nothing. It is sent as NULL, so no row matches and
@@ -35,9 +35,7 @@ Partial Public Class HBookingFrm
                         ' words for 0.
                         dr.Read()
                         If dr.HasRows Then
-                            ' gCopies is a Short, so the amount is rounded to a whole number, e.g.
-                            ' 1250.75 becomes 1251. A total above 32767 throws here, the empty
-                            ' Catch takes it, and the words are built from 0.
+                            ' gCopies is a Double, so the full amount and its fraction are kept.
                             gCopies = Val(dr("total_received").ToString)
                         End If
                     End Using
@@ -57,16 +55,14 @@ Partial Public Class HBookingFrm
                     Using dr As SqlClient.SqlDataReader = cmd.ExecuteReader()
                         dr.Read()
                         If dr.HasRows Then
-                            ' Val turns the text into a number first, so leading zeros and any
-                            ' trailing letters are lost, e.g. "012A" is stored as "12". Empty text
-                            ' becomes "0".
-                            gBuilding_Name = Val(dr("building_no").ToString)
+                            ' The text is kept as stored, so leading zeros and letters stay. Empty
+                            ' text stays empty.
+                            gBuilding_Name = dr("building_no").ToString
                             gStreetName = dr("street_name").ToString
                             gCityName = dr("city_name").ToString
-                            ' Goes through Val like the building number, e.g. postal code "01234"
-                            ' prints as "1234". With no Config row for gWh_ID, all four address
-                            ' fields stay empty.
-                            gPostalCode = Val(dr("postal_code").ToString)
+                            ' Kept as text like the building number. With no Config row for
+                            ' gWh_ID, all four address fields stay empty.
+                            gPostalCode = dr("postal_code").ToString
                         End If
                     End Using
                 End Using
@@ -129,10 +125,12 @@ Partial Public Class HBookingFrm
                 MainForm.SplashScreenManager2.CloseWaitForm()
                 MAIN_Reports.ShowDialog()
             Catch ex As Exception
+                If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
                 XtraMessageBox.Show(ex.Message)
             End Try
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -147,7 +145,7 @@ Partial Public Class HBookingFrm
             MainForm.SplashScreenManager2.ShowWaitForm()
 
             ' Get the focused row's data
-            Dim gCopies As Short = 0
+            Dim gCopies As Double = 0
             Dim focusedRowHandle As Integer
             focusedRowHandle = grdReceipts.FocusedRowHandle
             Dim IdCol As Object = grdReceipts.GetRowCellValue(focusedRowHandle, grdReceipts.Columns("R_ID"))
@@ -207,6 +205,7 @@ Partial Public Class HBookingFrm
                 MainForm.SplashScreenManager2.CloseWaitForm()
                 MAIN_Reports.ShowDialog()
             Catch ex As Exception
+                If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
                 XtraMessageBox.Show(ex.Message)
             End Try
         Catch ex As Exception
@@ -240,9 +239,9 @@ Partial Public Class HBookingFrm
             If rowHandle < 0 Then Continue For
             R_ID = grdRefunds.GetRowCellValue(rowHandle, "R_ID").ToString()
             NewRefundform.Label18.Text = R_ID
-            ' The date goes to text and back, so only the day is kept. The time of day comes from
+            ' Only the day is kept. The time of day comes from
             ' Receipt_Time on the next lines.
-            NewRefundform.ReceiptDateTimePicker.Value = Format(CDate(grdRefunds.GetRowCellValue(rowHandle, "Receipt_date")).ToString("dd/MM/yyyy"), "")
+            NewRefundform.ReceiptDateTimePicker.Value = CDate(grdRefunds.GetRowCellValue(rowHandle, "Receipt_date")).Date
             Dim Receipt_date = NewRefundform.ReceiptDateTimePicker.Value
             NewRefundform.Time_DTP2.Text = grdRefunds.GetRowCellValue(rowHandle, "Receipt_Time")
 
@@ -318,7 +317,7 @@ Partial Public Class HBookingFrm
             MainForm.SplashScreenManager2.ShowWaitForm()
 
             ' Get the focused row's data
-            Dim gCopies As Short = 0
+            Dim gCopies As Double = 0
             Dim focusedRowHandle As Integer
             focusedRowHandle = grdRefunds.FocusedRowHandle
             Dim IdCol As Object = grdRefunds.GetRowCellValue(focusedRowHandle, grdRefunds.Columns("R_ID"))
@@ -329,8 +328,7 @@ Partial Public Class HBookingFrm
                     Using dr As SqlClient.SqlDataReader = cmd.ExecuteReader()
                         dr.Read()
                         If dr.HasRows Then
-                            ' The same Short rounding and 32767 limit as the receipt amounts apply
-                            ' here.
+                            ' Kept as a Double with its fraction, like the receipt amounts.
                             gCopies = Val(dr("total_received").ToString)
                         End If
                     End Using
@@ -380,6 +378,7 @@ Partial Public Class HBookingFrm
                 MainForm.SplashScreenManager2.CloseWaitForm()
                 MAIN_Reports.ShowDialog()
             Catch ex As Exception
+                If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
                 XtraMessageBox.Show(ex.Message)
             End Try
         Catch ex As Exception
