@@ -233,7 +233,7 @@ Public Class HideRoomForm
                 If bookingId > 0 Then
                     ' Show an error message
                     XtraMessageBox.Show("لا يمكن تحديث هذه الغرفة أثناء استخدامها.", "تحذير", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    Return ' Exit the method if the room is in use
+                    Continue For ' Skip this room if it is in use
                 End If
             End If
             ' Check if the room being modified is a parent and has children
