@@ -287,6 +287,7 @@ Public Class LoginForm
                             End If
                         Catch ex As Exception
                             XtraMessageBox.Show("Invalid Login name or password")
+                            Me.Enabled = True
                             ClearLogin()
                         End Try
 
@@ -339,7 +340,7 @@ Public Class LoginForm
             wcount.Encoding = System.Text.Encoding.UTF8
             Dim Xdoc As New Xml.XmlDocument
             Xdoc.XmlResolver = Nothing
-            Dim Strlink = Address_srvr & "user_xmlreturn.php" & xmlUserPass & "&u=" & LoginName_TXT.Text & "&p=" & Password_TXT.Text & "&mb=" & Chk_MB("mb")
+            Dim Strlink = Address_srvr & "user_xmlreturn.php" & xmlUserPass & "&u=" & Uri.EscapeDataString(LoginName_TXT.Text) & "&p=" & Uri.EscapeDataString(Password_TXT.Text) & "&mb=" & Chk_MB("mb")
             Xdoc.LoadXml(wcount.DownloadString(Strlink))
 
             Dim xNodes As Xml.XmlNodeList = Xdoc.GetElementsByTagName("AllData")
@@ -349,6 +350,7 @@ Public Class LoginForm
 
                 If total > 0 Then
                     For Each xe As Xml.XmlElement In xnode
+                        Dim tx As SqlClient.SqlTransaction = Nothing
                         Try
                             Dim xu_id As String = xe.SelectSingleNode("descendant::u_id").InnerText
                             Dim xu_Login As String = xe.SelectSingleNode("descendant::u_login").InnerText
@@ -373,7 +375,8 @@ Public Class LoginForm
                             Dim xu_flag16 As String = xe.SelectSingleNode("descendant::u_flag16").InnerText
                             Dim xcity_id As String = xe.SelectSingleNode("descendant::city_id").InnerText
 
-                            Using d As Data.SqlClient.SqlCommand = New Data.SqlClient.SqlCommand("delete from h_users where loginname=@loginname", Conn)
+                            tx = Conn.BeginTransaction()
+                            Using d As Data.SqlClient.SqlCommand = New Data.SqlClient.SqlCommand("delete from h_users where loginname=@loginname", Conn, tx)
                                 d.Parameters.AddWithValue("@loginname", LoginName_TXT.Text)
                                 d.ExecuteNonQuery()
 
@@ -381,6 +384,7 @@ Public Class LoginForm
 
                             con = New SqlClient.SqlCommand
                             con.Connection = Conn
+                            con.Transaction = tx
 
                             con.CommandText = "Insert into h_users (u_id, wh_id, loginname, fname, u_disabled, u_password, u_flag1, u_flag2, u_flag3, u_flag4, u_flag5, u_flag6, u_flag7, u_flag8, u_flag9, u_flag10, u_flag11, u_flag12, u_flag13, u_flag14, u_flag15, u_flag16, city_id)  values(@u_Id, @wh_id ,@u_Login, @u_Name,@u_Disabled,@u_password, @u_flag1,@u_flag2,@u_flag3,@u_flag4,@u_flag5,@u_flag6,@u_flag7,@u_flag8,@u_flag9,@u_flag10,@u_flag11,@u_flag12,@u_flag13,@u_flag14,@u_flag15,@u_flag16,@city_id)"
                             con.Parameters.AddWithValue("@u_id", SqlDbType.Int).Value = xu_id
@@ -414,11 +418,12 @@ Public Class LoginForm
                             End If
 
                             Dim value As Integer = con.ExecuteNonQuery()
+                            tx.Commit()
                             If (value <> -1) Then
                             End If
                             MainForm.SplashScreenManager2.CloseWaitForm()
                         Catch ex As Exception
-
+                            If tx IsNot Nothing AndAlso tx.Connection IsNot Nothing Then tx.Rollback()
                         End Try
                         Application.DoEvents()
                     Next
@@ -521,7 +526,7 @@ Public Class LoginForm
     End Sub
 
     Private Sub Label4_Click(sender As Object, e As EventArgs) Handles Label4.Click
-        LoginUser()
+        If Not LoginUser() Then Return
 
         If gFlag2 = 0 Then
             gExit = False
