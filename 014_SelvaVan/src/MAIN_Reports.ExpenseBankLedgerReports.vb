@@ -44,12 +44,12 @@ ORDER BY exp_date"
             ' Rows must fall inside both the picked range and the gFromDate to gToDate window, so
             ' the effective range is their overlap. For example, picking 1 to 31 January with a
             ' window starting 15 January returns only 15 to 31 January.
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
             ' Dates go as date-only text, so the range starts at midnight. In a custom format, "/"
-            ' is replaced by the current culture's date separator.
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' is replaced by the date separator of the culture passed, here the invariant one.
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
             Dim _dset As New DataSet
             ' RequestParameters = False keeps the report from prompting for values. The values are
             ' filled in below and hidden from the parameters panel.
@@ -85,6 +85,7 @@ ORDER BY exp_date"
             Dim tool As DevExpress.XtraReports.UI.ReportPrintTool = New ReportPrintTool(report, False)
 
             tool.PreviewForm.PrintControl.SetPageView(1, 1)
+            tool.Dispose()
 
             ' The document is built here and handed to the embedded viewer. The print tool's own
             ' preview form is never shown.
@@ -147,6 +148,7 @@ ORDER BY exp_date"
             Dim tool As DevExpress.XtraReports.UI.ReportPrintTool = New ReportPrintTool(report, False)
 
             tool.PreviewForm.PrintControl.SetPageView(1, 1)
+            tool.Dispose()
 
             report.CreateDocument()
 
@@ -216,6 +218,7 @@ ORDER BY gFromDate"
             Dim tool As DevExpress.XtraReports.UI.ReportPrintTool = New ReportPrintTool(report, False)
 
             tool.PreviewForm.PrintControl.SetPageView(1, 1)
+            tool.Dispose()
 
             report.CreateDocument()
 
@@ -228,7 +231,7 @@ ORDER BY gFromDate"
     End Sub
 
     Private Sub btnLedger_rpt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLedger_rpt.Click
-        ' When opening fails, the error is dropped here and only surfaces when a query runs. In
+        ' When opening fails, the error is shown here and the handler stops. In
         ' this handler the queries sit outside any Try, so their exceptions go up to the caller
         ' instead of a message box.
         Try
@@ -236,6 +239,8 @@ ORDER BY gFromDate"
                 OpenConn()
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+            Return
         End Try
 
 
@@ -329,6 +334,7 @@ from h_expense AS expenses WHERE exp_date between @FromDate and @ToDate"
         Dim tool As DevExpress.XtraReports.UI.ReportPrintTool = New ReportPrintTool(report, False)
 
         tool.PreviewForm.PrintControl.SetPageView(1, 1)
+        tool.Dispose()
 
         report.CreateDocument()
 
@@ -402,6 +408,7 @@ ORDER BY Receipt_No"
             Dim tool As DevExpress.XtraReports.UI.ReportPrintTool = New ReportPrintTool(report, False)
 
             tool.PreviewForm.PrintControl.SetPageView(1, 1)
+            tool.Dispose()
 
             report.CreateDocument()
 
