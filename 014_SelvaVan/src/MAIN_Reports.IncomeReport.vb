@@ -88,7 +88,7 @@ group by a.Receipt_Date", Conn)
             xtr.DataAdapter = da
             xtr.DataMember = "DataTable6"
 
-            Dim pt As New DevExpress.XtraReports.UI.ReportPrintTool(xtr, False) : pt.PreviewForm.PrintControl.SetPageView(1, 1) : xtr.CreateDocument() : DocumentViewer1.DocumentSource = xtr
+            Dim pt As New DevExpress.XtraReports.UI.ReportPrintTool(xtr, False) : pt.PreviewForm.PrintControl.SetPageView(1, 1) : xtr.CreateDocument() : DocumentViewer1.DocumentSource = xtr : pt.Dispose()
 
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
