@@ -18,6 +18,8 @@ Partial Public Class MAIN_Reports
                 OpenConn()
             End If
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
+            Exit Sub
         End Try
         BarButtonItem1.Enabled = True
 
@@ -280,6 +282,7 @@ ORDER BY Receipt_Date  ASC
 
             Dim pt2 As ReportPrintTool = New ReportPrintTool(reprt4, False)
             pt2.PreviewForm.PrintControl.SetPageView(1, 1)
+            pt2.Dispose()
             ' Pages are generated before the report is handed to the viewer, so the viewer shows a
             ' finished document.
             reprt4.CreateDocument()
