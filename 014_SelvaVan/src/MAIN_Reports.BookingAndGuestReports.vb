@@ -55,12 +55,12 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
 ", Conn)
             ' A row must fall inside both the picker range and the global gFromDate to gToDate
             ' range, so the effective window is where they overlap. BETWEEN and the >= and <=
-            ' checks all include their end dates. The dates are sent as yyyy/MM/dd text, and SQL
-            ' Server converts them for the comparison.
-            Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' checks all include their end dates. The dates are sent as date values without their
+            ' time of day.
+            Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", CDate(gFromDate).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", CDate(gTodate).Date)
 
             Dim dt As New DataSet
             Dim rpt As XtraReport = New rptBalady
@@ -96,6 +96,7 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
 
             Dim rpttool As New ReportPrintTool(rpt, False)
             rpttool.PreviewForm.PrintControl.SetPageView(1, 1)
+            rpttool.Dispose()
             ' CreateDocument builds the pages from dt1 before the report is handed to the viewer.
             rpt.CreateDocument()
 
@@ -123,10 +124,10 @@ FROM            dbo.h_refunds AS Refunds INNER JOIN
                          dbo.h_users AS Users ON Refunds.u_id = Users.u_ID
 WHERE        (Refunds.Receipt_Type IN ('F', 'O')) AND Refunds.Receipt_date BETWEEN @FromDate and @ToDate and Refunds.Receipt_date>=@gFromDate and Refunds.Receipt_date<=@gToDate
 ORDER BY Refunds.Receipt_No", Conn)
-            Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", CDate(gFromDate).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", CDate(gTodate).Date)
 
             Dim dt As New DataSet
             Dim rpt As XtraReport = New rptRefunds
@@ -156,6 +157,7 @@ ORDER BY Refunds.Receipt_No", Conn)
 
             Dim rpttool As New ReportPrintTool(rpt, False)
             rpttool.PreviewForm.PrintControl.SetPageView(1, 1)
+            rpttool.Dispose()
             rpt.CreateDocument()
 
             DocumentViewer1.DocumentSource = rpt
@@ -175,10 +177,10 @@ ORDER BY Refunds.Receipt_No", Conn)
             ' excluded.
             Dim Cmd = New SqlDataAdapter(" Select a.Receipt_No, a.Received_From, a.b_no, a.receipt_fromdate, a.receipt_todate, a.total_received, a.u_name, a.ue_name, a.BS_Id, h_bookingSource.bs_name_ar FROM h_bookingSource INNER JOIN h_receipts As a On h_bookingSource.BS_ID = a.BS_Id WHERE a.checked1=0 
                                        And Receipt_date BETWEEN @FromDate and @ToDate And (h_bookingSource.BS_ID)<>1 and Receipt_date>=@gFromDate and Receipt_date<=@gToDate", Conn)
-            Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", CDate(gFromDate).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", CDate(gTodate).Date)
 
             Dim dt As New DataSet
             Dim rpt As XtraReport = New rptBooking
@@ -207,6 +209,7 @@ ORDER BY Refunds.Receipt_No", Conn)
 
             Dim rpttool As New ReportPrintTool(rpt, False)
             rpttool.PreviewForm.PrintControl.SetPageView(1, 1)
+            rpttool.Dispose()
             rpt.CreateDocument()
 
             DocumentViewer1.DocumentSource = rpt
@@ -234,10 +237,10 @@ INNER JOIN h_bookings AS bk ON Cust.ch_id = bk.Customer_id) ON ap.a_id = bk.Apar
 INNER JOIN h_apartmenttype ON ap.atype_id = h_apartmenttype.atype_id) 
 INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 and bk.BookingClosed='True'  
 AND bk.checkoutdate BETWEEN @FromDate and @ToDate and bk.checkoutdate>=@gFromDate and bk.checkoutdate<=@gToDate", Conn)
-            Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", CDate(gFromDate).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", CDate(gTodate).Date)
 
             Dim dt As New DataSet
             Dim rpt As XtraReport = New rptCheckOutCust
@@ -266,6 +269,7 @@ AND bk.checkoutdate BETWEEN @FromDate and @ToDate and bk.checkoutdate>=@gFromDat
 
             Dim rpttool As New ReportPrintTool(rpt, False)
             rpttool.PreviewForm.PrintControl.SetPageView(1, 1)
+            rpttool.Dispose()
             rpt.CreateDocument()
 
             DocumentViewer1.DocumentSource = rpt
@@ -320,6 +324,7 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
 
             Dim rpttool As New ReportPrintTool(rpt, False)
             rpttool.PreviewForm.PrintControl.SetPageView(1, 1)
+            rpttool.Dispose()
             rpt.CreateDocument()
 
             DocumentViewer1.DocumentSource = rpt
@@ -394,6 +399,7 @@ ORDER BY gFromDate", Conn)
 
             Dim rpttool As New ReportPrintTool(rpt, False)
             rpttool.PreviewForm.PrintControl.SetPageView(1, 1)
+            rpttool.Dispose()
             rpt.CreateDocument()
 
             DocumentViewer1.DocumentSource = rpt
