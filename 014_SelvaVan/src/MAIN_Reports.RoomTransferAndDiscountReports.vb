@@ -100,12 +100,13 @@ Partial Public Class MAIN_Reports
             rpt.DataAdapter = da
             rpt.DataMember = "DataTable112"
 
-            Dim printTool As ReportPrintTool = New ReportPrintTool(rpt, False)
+            Using printTool As ReportPrintTool = New ReportPrintTool(rpt, False)
 
-            ' Shows the preview one page across and one page down.
-            printTool.PreviewForm.PrintControl.SetPageView(1, 1)
-            rpt.CreateDocument()
-            DocumentViewer1.DocumentSource = rpt
+                ' Shows the preview one page across and one page down.
+                printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+                rpt.CreateDocument()
+                DocumentViewer1.DocumentSource = rpt
+            End Using
 
         Catch ex As Exception
             XtraMessageBox.Show(ex.Message)
@@ -146,7 +147,7 @@ Partial Public Class MAIN_Reports
             ' both the picked range and the global range. The effective range is their overlap:
             ' picked days 1–31 and global days 10–40 give days 10–31.
             Dim da As SqlDataAdapter = New SqlDataAdapter("SELECT Bookings.b_date, Bookings.Discount, Bookings.Discount_R_amt, Bookings.b_no, apartment.a_name, Users.FName, DiscountTypes.dt_name, Bookings.discountreason, Bookings.discountdate
-FROM ((h_bookings AS Bookings LEFT JOIN h_apartment AS apartment ON Bookings.ApartmentId = apartment.a_id) LEFT JOIN h_Users AS Users ON Bookings.u_id = Users.u_id) LEFT JOIN h_DiscountType AS DiscountTypes ON Bookings.dt_id = DiscountTypes.dt_id  WHERE bookings.discount > 0 and Bookings.discountdate  
+FROM ((h_bookings AS Bookings LEFT JOIN h_apartment AS apartment ON Bookings.ApartmentId = apartment.a_id) LEFT JOIN h_Users AS Users ON Bookings.u_id = Users.u_id) LEFT JOIN h_DiscountType AS DiscountTypes ON Bookings.dt_id = DiscountTypes.dt_id  WHERE bookings.discount > 0 and CAST(Bookings.discountdate AS DATE)  
  BETWEEN @FromDate and @ToDate and discountdate>=@GlobalFromDate and discountdate<=@GlobalToDate", Conn)
             da.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
             da.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
@@ -175,10 +176,11 @@ FROM ((h_bookings AS Bookings LEFT JOIN h_apartment AS apartment ON Bookings.Apa
             rpt.DataAdapter = da
             rpt.DataMember = "DataTable11"
 
-            Dim printTool As ReportPrintTool = New ReportPrintTool(rpt, False)
-            printTool.PreviewForm.PrintControl.SetPageView(1, 1)
-            rpt.CreateDocument()
-            DocumentViewer1.DocumentSource = rpt
+            Using printTool As ReportPrintTool = New ReportPrintTool(rpt, False)
+                printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+                rpt.CreateDocument()
+                DocumentViewer1.DocumentSource = rpt
+            End Using
 
         Catch ex As Exception
             XtraMessageBox.Show(ex.Message)
