@@ -26,7 +26,8 @@ Partial Public Class MAIN_Reports
             End If
 
         Catch ex As Exception
-
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+            Exit Sub
         End Try
         Dim PDFfolder As String = Application.StartupPath & "\PDF"
         Try
@@ -81,7 +82,8 @@ Partial Public Class MAIN_Reports
         Dim sqlString_asas = "
 SELECT  TOP 1  ( exp_amt) as exp_amt2 
 FROM h_expense 
-where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToDate"
+where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToDate
+ORDER BY exp_Date ASC"
 
         ' Nothing for a Decimal is 0.
         Dim pFirstIda3 As Decimal = Nothing
@@ -125,7 +127,7 @@ where b_id > 0 and receipt_type in ('R', 'O', 'I') AND checked1=0 AND Receipt_Da
 UNION ALL
 
 SELECT Receipt_Date, 0 As TotalRec, total_received AS Totalref, 0 AS NETWORK,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS Cash
-FROM h_refunds WHERE Receipt_Date BETWEEN @FromDate and @ToDate AND b_id > 0 
+FROM h_refunds WHERE Receipt_Date BETWEEN @FromDate and @ToDate AND b_id > 0 and Receipt_Date>=@gFromDate and Receipt_Date<=@gToDate
 
 UNION ALL
 
@@ -261,10 +263,8 @@ ORDER BY Receipt_Date  ASC
             Dim pdfFullNameArr() As String = fileFullName.Split("\")
             ' واعلم انه في علم البرمجه يبدا العد دائما بصفر ولهذا السبب قمت بطرح رقم واحد
             Dim PDFFullName = pdfFullNameArr(pdfFullNameArr.Length - 1)
-            ' pdfPath always ends in "_" plus ".pdf", so the last piece after splitting on "_" is
-            ' ".pdf". For example "013005__Name_.pdf" gives FileName ".pdf".
-            Dim fileNameArr() As String = PDFFullName.Split("_")
-            Dim FileName = fileNameArr(fileNameArr.Length - 1)
+            ' The whole file name is sent, for example "013005__Name_.pdf".
+            Dim FileName = PDFFullName
 
             If Conn.State = ConnectionState.Open Then
             Else
@@ -284,8 +284,8 @@ ORDER BY Receipt_Date  ASC
             ' The caption takes its month and year from the From date only.
             myParameters = "token=YOUR_ULTRAMSG_TOKEN" & "&to=" &
                        IIf(getWhatsApp_no <> "", getWhatsApp_no, "966500000001") _
-                           & "" & "&document=" & HttpUtility.UrlEncode(bytestr) & "&filename=" & FileName &
-                           "&caption=" & "" & " تقفيل شهر " & (From_dtp.DateTime.Month) & "" & "لعام " & (From_dtp.DateTime.Year) & vbNewLine & gWH_Name.ToString
+                           & "" & "&document=" & HttpUtility.UrlEncode(bytestr) & "&filename=" & HttpUtility.UrlEncode(FileName) &
+                           "&caption=" & HttpUtility.UrlEncode("" & " تقفيل شهر " & (From_dtp.DateTime.Month) & "" & "لعام " & (From_dtp.DateTime.Year) & vbNewLine & gWH_Name.ToString)
 
 
             ' UTF-8 keeps the Arabic caption intact in the request bytes.
