@@ -70,6 +70,7 @@ Partial Public Class MAIN_Reports
 
         Catch ex As Exception
             ' يمكنك تسجيل الخطأ أو إظهار رسالة للمستخدم
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub CMB_YEAR_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CMB_YEAR.SelectedIndexChanged
@@ -116,10 +117,12 @@ Partial Public Class MAIN_Reports
         Dim sql_str1 As String
         Dim SumGuard As Decimal
         Try
-            ' A failure to open is swallowed here. The scalar query below runs outside any Try and
-            ' raises the error to the caller.
+            ' A failure to open is reported here and the report is not run, since the scalar query
+            ' below runs outside any Try.
             If Conn.State <> ConnectionState.Open Then OpenConn()
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
+            Exit Sub
         End Try
 
         ' The guarantee sum counts only receipts with checked1=0 and postal_code=1. Both date
@@ -203,6 +206,7 @@ ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
             Report.DataMember = "DataTable1"
             Dim printTool = New ReportPrintTool(Report, False)
             printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            printTool.PreviewForm.Dispose()
             Report.CreateDocument()
             DocumentViewer1.DocumentSource = Report
         Catch ex As Exception
