@@ -39,9 +39,9 @@ Partial Public Class MainForm
                 Dim sql As String = "Select * from h_expense where  " _
                                       & "b_uploaded=0 or b_uploaded is null order by exp_id "
 
-                Dim cmd1 As New SqlCommand(sql, Conn)
+                Using cmd1 As New SqlCommand(sql, Conn)
                 Dim c = Conn.ConnectionString
-                Dim dr As SqlDataReader = cmd1.ExecuteReader
+                Using dr As SqlDataReader = cmd1.ExecuteReader
 
                 If dr.HasRows Then
                     While dr.Read
@@ -90,7 +90,7 @@ Partial Public Class MainForm
                             exp_amt = IIf(IsDBNull(dr("exp_amt")), "", dr("exp_amt"))
                             exp_vatamt = IIf(IsDBNull(dr("exp_vatamt")), "", dr("exp_vatamt"))
                             wh_id = IIf(IsDBNull(dr("wh_id")), "", dr("wh_id"))
-                            s2 = "&exp_desc=" & exp_desc & "&expcat_id=" & expcat_id & "&exp_amt=" & exp_amt & "&exp_vatamt=" & exp_vatamt & "&wh_id=" & wh_id
+                            s2 = "&exp_desc=" & Uri.EscapeDataString(exp_desc) & "&expcat_id=" & expcat_id & "&exp_amt=" & exp_amt & "&exp_vatamt=" & exp_vatamt & "&wh_id=" & wh_id
                             u_id = IIf(IsDBNull(dr("u_ID")), "", dr("u_ID"))
                             u_name = IIf(IsDBNull(dr("u_Name")), "", dr("u_Name"))
                             exp_receipt = IIf(IsDBNull(dr("exp_receipt")), "", dr("exp_receipt"))
@@ -130,19 +130,21 @@ Partial Public Class MainForm
                             exp_sup_name = IIf(IsDBNull(dr("Exp_sup_name")), "", dr("Exp_sup_name"))
                             exp_invno = IIf(IsDBNull(dr("exp_invno")), "", dr("exp_invno"))
                             exp_vatnum = IIf(IsDBNull(dr("exp_vatnum")), "", dr("exp_vatnum"))
-                            s4 += "&exp_withvat=" & exp_withvat.ToString + "&exp_sup_name=" & exp_sup_name.ToString + "&exp_invno=" & exp_invno.ToString + "&exp_vatnum=" & exp_vatnum.ToString
+                            s4 += "&exp_withvat=" & exp_withvat.ToString + "&exp_sup_name=" & Uri.EscapeDataString(exp_sup_name.ToString) + "&exp_invno=" & exp_invno.ToString + "&exp_vatnum=" & exp_vatnum.ToString
                             s4 += "&exp_receipt=" & exp_receipt & "&gversion=" & gVersion.ToString & "&b_uploaded=" & b_uploaded
                             s += s2 & s4
-                            ' Only '#' is escaped. An unescaped '#' would start a URL fragment and
+                            ' Description and supplier name are fully escaped; in the other fields only
+                            ' '#' is escaped. An unescaped '#' would start a URL fragment and
                             ' cut off every field after it.
                             s = s.Replace("#", "%23")
-                            Dim client = New WebClient
                             Dim document = New XmlDocument
                             Dim uurl = Address_srvr & "expense_xmladd.php?" & s
                             ' A failed request or a reply that is not XML throws here. The handler
                             ' at the end of the loop catches it, so the row keeps b_uploaded unset
                             ' and is retried on the next run.
-                            document.LoadXml(client.DownloadString(uurl))
+                            Using client = New WebClient
+                                document.LoadXml(client.DownloadString(uurl))
+                            End Using
                             Dim table = document.GetElementsByTagName("expenses")
 
                             ' The receipt image is sent whatever the server replied, so a row that
@@ -172,6 +174,8 @@ Partial Public Class MainForm
                         Application.DoEvents()
                     End While
                 End If
+                End Using
+                End Using
             Else
             End If
 
