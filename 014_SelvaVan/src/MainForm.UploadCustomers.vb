@@ -40,10 +40,11 @@ Partial Public Class MainForm
             ' waiting. The ORDER BY sends them in ch_id order.
             Dim S As String = "Select * from h_customer where b_uploaded = 0 or b_uploaded is null order by ch_id "
 
-            Dim Cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand(S, Conn)
+            Using Cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand(S, Conn)
             Dim Rd As SqlClient.SqlDataReader
 
             Rd = Cmd.ExecuteReader
+            Using Rd
             If Rd.HasRows Then
                 While Rd.Read
 
@@ -187,8 +188,8 @@ Partial Public Class MainForm
 
                         str_fin = str_fin.Replace("#", "%23")
 
-                        Dim srvr As New System.Net.WebClient
                         Dim post_data As New System.Xml.XmlDocument
+                        Using srvr As New System.Net.WebClient
 
 
                         ' customer_xmladd.php is appended straight to Address_srvr, so that
@@ -197,6 +198,7 @@ Partial Public Class MainForm
                         ' A network error or a reply that is not well-formed XML throws here. The
                         ' row is then logged and left unmarked, so the next run sends it again.
                         post_data.LoadXml(srvr.DownloadString((URL)))
+                        End Using
 
                         Dim divs As Xml.XmlNodeList = post_data.GetElementsByTagName("customers")
                         For Each Node As XmlNode In divs
@@ -227,6 +229,8 @@ Partial Public Class MainForm
                     Application.DoEvents()
                 End While
             End If
+            End Using
+            End Using
 
         Catch ex As Exception
         End Try
