@@ -136,10 +136,9 @@ Partial Public Class MainForm
                             Dim Gtoyear As String = CDate(rbu("GToDate")).Year.ToString() & "-" & Format(CDate(rbu("GToDate")).Month, "00") & "-" & Format(CDate(rbu("GToDate")).Day, "00")
 
 
-                            ' Values are joined into the URL as they are, with no encoding. A
-                            ' field other than comments that contains & or # would split the
-                            ' parameters or cut off the rest of the URL.
-                            Dim Firstq As String = "b_id=" & Bid & "&b_no=" & Bno & "&B_Non=" & Bnon & "&b_key=" & Bkey & "&b_date=" & BDatessss & "&bs_id=" & Bsid & "&customer_id=" & Cus & "&ch_num=" & room & "&rental=" & Rental & "&calendar=" & Calendar & "&hb_time_from=" & fromyear & "&hb_time_to=" & toyear & "&ucoutdt=" & couttime.ToString & "&checkoutdate=" & checkoutdate.ToString & "&B_DateTime=" & bookdatime.ToString & "&vp_id=" & vpid.ToString & "&hb_g_from=" & Gfromyear & "&hb_g_to=" & Gtoyear
+                            ' The stored text fields in this first part, and bdUserName below, are
+                            ' escaped. Other values are joined into the URL as they are.
+                            Dim Firstq As String = "b_id=" & Uri.EscapeDataString(Bid) & "&b_no=" & Uri.EscapeDataString(Bno) & "&B_Non=" & Uri.EscapeDataString(Bnon) & "&b_key=" & Uri.EscapeDataString(Bkey) & "&b_date=" & BDatessss & "&bs_id=" & Uri.EscapeDataString(Bsid) & "&customer_id=" & Uri.EscapeDataString(Cus) & "&ch_num=" & Uri.EscapeDataString(room) & "&rental=" & Uri.EscapeDataString(Rental) & "&calendar=" & Uri.EscapeDataString(Calendar) & "&hb_time_from=" & fromyear & "&hb_time_to=" & toyear & "&ucoutdt=" & couttime.ToString & "&checkoutdate=" & checkoutdate.ToString & "&B_DateTime=" & bookdatime.ToString & "&vp_id=" & vpid.ToString & "&hb_g_from=" & Gfromyear & "&hb_g_to=" & Gtoyear
                             Dim Hfromyear As String = IIf(IsDBNull(rbu("HFromDate")), "", rbu("hfromdate"))
                             Dim Htoyear As String = IIf(IsDBNull(rbu("HToDate")), "", rbu("htodate"))
                             Dim days As String = IIf(IsDBNull(rbu("Days")), "0", rbu("days"))
@@ -179,29 +178,29 @@ Partial Public Class MainForm
                             Dim usdisc3 As String = IIf(IsDBNull(rbu("s1")), "0", rbu("s1"))
                             Dim usdisc4 As String = IIf(IsDBNull(rbu("bdUserName")), "", rbu("bdUserName"))
                             ' An & in comments would start a new parameter, and a # would turn
-                            ' everything after it into a URL fragment that is never sent. Both are
-                            ' escaped so the comment arrives whole.
-                            comments = comments.Replace("&", "%26")
-                            comments = comments.Replace("#", "%23")
+                            ' everything after it into a URL fragment that is never sent. The whole
+                            ' comment is escaped so it arrives whole.
+                            comments = Uri.EscapeDataString(comments)
                             Dim qryg As String = "&balanceamount=" & balanceamount & "&vatrate=" & vatrate & "&vatamount=" & vatamount & "&lodgingtaxrate=" & lodgintaxrate & "&lodgingtaxamount=" & lodgingtaxamount & "&dependants=" & dependants & "&discount_r_amt=" & discout_r_amt & "&comments=" & comments & "&dt_id=" & dtid
                             Dim usdisc As String = "&wh_id=" & gWh_ID.ToString & "&bookingclosed=" & IIf(rbu("bookingclosed") = True, 1, 0).ToString
 
                             ' Only rows with b_uploaded 0 or NULL reach this point, so this field
                             ' always carries the not-yet-uploaded state.
                             Dim qq As String = "&b_persons=" & Bpersons.ToString & "&ch_gender=" & GCode.ToString & "&gtype_id=" & GType.ToString & "&n_id=" & GN.ToString & "&bcout=" & couttime.ToString & "&hb_checkoutdate=" & checkoutdate.ToString & "&vpid=" & vpid.ToString & "&b_calcbalance=" & calcbalance.ToString & "&b_uploaded=" & b_uploaded.ToString & "&floor_id=" & floor_id.ToString
-                            Dim qqr As String = "&taxincluded=" & usdisc2.ToString & "&s1=" & usdisc3.ToString & "&bdUserName=" & usdisc4.ToString
+                            Dim qqr As String = "&taxincluded=" & usdisc2.ToString & "&s1=" & usdisc3.ToString & "&bdUserName=" & Uri.EscapeDataString(usdisc4)
 
                             ' The server receives the parts in the order they are concatenated.
                             ' Some values, such as couttime, checkoutdate and vpid, are sent twice
                             ' under different names.
                             Dim firstpost As String = Firstq & qrytwo & qtqry & qryg & usdisc & qq & qqr
-                            Dim wcl As New Net.WebClient
                             Dim xmll As New Xml.XmlDocument
                             Dim ui As String = Address_srvr & "booking_xmladd.php?" & firstpost
                             ' This sends an HTTP GET, and the reply must parse as XML. A network
                             ' error or a reply that is not XML throws, and the catch at the end of
                             ' the loop skips this booking.
-                            xmll.LoadXml(wcl.DownloadString(ui))
+                            Using wcl As New Net.WebClient
+                                xmll.LoadXml(wcl.DownloadString(ui))
+                            End Using
                             Threading.Thread.Sleep(300)
                             Dim xmldtl As Xml.XmlNodeList = xmll.GetElementsByTagName("bookings")
                             Threading.Thread.Sleep(300)
