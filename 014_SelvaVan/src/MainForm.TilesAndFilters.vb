@@ -109,8 +109,10 @@ Partial Public Class MainForm
             ApartmentId = view.GetRowCellValue(e.Item.RowHandle, "a_id").ToString()
             bookingId = view.GetRowCellValue(e.Item.RowHandle, "Booking_id").ToString()
             CustomerN = view.GetRowCellValue(e.Item.RowHandle, "ch_name").ToString()
-            _FromDate = CDate(view.GetRowCellValue(e.Item.RowHandle, "fromdate").ToString())
-            _ToDate = CDate(view.GetRowCellValue(e.Item.RowHandle, "GToDate").ToString())
+            Dim fromText As String = view.GetRowCellValue(e.Item.RowHandle, "fromdate").ToString()
+            _FromDate = If(String.IsNullOrEmpty(fromText), "", CStr(CDate(fromText)))
+            Dim toText As String = view.GetRowCellValue(e.Item.RowHandle, "GToDate").ToString()
+            _ToDate = If(String.IsNullOrEmpty(toText), "", CStr(CDate(toText)))
             ApartmentName = view.GetRowCellValue(e.Item.RowHandle, "a_name").ToString()
             ApartmentTypename = view.GetRowCellValue(e.Item.RowHandle, "atype_name").ToString()
         Else
@@ -169,8 +171,8 @@ h_apartmenttype as atype on h_apartment.atype_id = atype.atype_id) INNER JOIN
                                  dbo.h_customer  ON dbo.h_customer.ch_id = b.Customer_id  left outer join 
 (select b_id, max(receipt_todate) as mrd from h_receipts group by b_id) as md on b.b_id = md.b_id  ) left outer join (select b_id, max(ToDate) as mrd1 from h_bookings
 group by b_id) as md1 on b.b_id = md1.b_id " _
-             & " WHERE a_status = 'O' AND a_active=1 and md.mrd<='" & Now.Date.ToString("MM/dd/yyyy") &
-             "' OR md1.mrd1<='" & Now.Date.ToString("MM/dd/yyyy") & "'
+             & " WHERE a_status = 'O' AND a_active=1 and (md.mrd<='" & Now.Date.ToString("MM/dd/yyyy") &
+             "' OR md1.mrd1<='" & Now.Date.ToString("MM/dd/yyyy") & "')
 ORDER BY CASE WHEN isnumeric(a_name) = 1 THEN a_name ELSE 101 END, dbo.h_apartment.show_order"
         Else
             strSQL = "SELECT h_apartment.a_id, a_name, a_name_ar, a_floorId,a_price_dp,a_price_d,a_price_dm,a_price_m,a_price_mm,a_price_h,a_price_hm,  dbo.h_apartment.a_price_daily, dbo.h_apartment.a_price_monthly,
@@ -179,7 +181,8 @@ h_apartmenttype as atype on h_apartment.atype_id = atype.atype_id) INNER JOIN
                                  dbo.h_customer  ON dbo.h_customer.ch_id = b.Customer_id  left outer join 
 (select b_id, max(receipt_todate) as mrd from h_receipts group by b_id) as md on b.b_id = md.b_id  ) left outer join (select b_id, max(ToDate) as mrd1 from h_bookings
 group by b_id) as md1 on b.b_id = md1.b_id " _
-             & " WHERE a_status = 'O' AND a_active=1 AND a_floorId = " & MyFloorID.ToString() & "
+             & " WHERE a_status = 'O' AND a_active=1 AND a_floorId = " & MyFloorID.ToString() & " and (md.mrd<='" & Now.Date.ToString("MM/dd/yyyy") &
+             "' OR md1.mrd1<='" & Now.Date.ToString("MM/dd/yyyy") & "')
 ORDER BY CASE WHEN isnumeric(a_name) = 1 THEN a_name ELSE 101 END, dbo.h_apartment.show_order"
         End If
 
@@ -198,7 +201,7 @@ ORDER BY CASE WHEN isnumeric(a_name) = 1 THEN a_name ELSE 101 END, dbo.h_apartme
 
     End Sub
     Private Sub DefaultButtons()
-        For Each myButton As DevExpress.XtraEditors.SimpleButton In Me.Controls
+        For Each myButton As DevExpress.XtraEditors.SimpleButton In Me.Controls.OfType(Of DevExpress.XtraEditors.SimpleButton)()
 
             myButton.BackColor = Color.Red
         Next
@@ -209,7 +212,7 @@ ORDER BY CASE WHEN isnumeric(a_name) = 1 THEN a_name ELSE 101 END, dbo.h_apartme
         Try
             New_Load()
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -257,7 +260,7 @@ ORDER BY CASE WHEN isnumeric(a_name) = 1 THEN a_name ELSE 101 END, dbo.h_apartme
             web.Encoding = System.Text.Encoding.UTF8
             Dim doc As New Xml.XmlDocument
 
-            Dim a As String = Address_srvr & "user_xmlreturn.php" & xmlUserPass & "&u=" & LoginForm.LoginName_TXT.Text & "&p=" & LoginForm.Password_TXT.Text & "&mb=" & Chk_MB("mb")
+            Dim a As String = Address_srvr & "user_xmlreturn.php" & xmlUserPass & "&u=" & Uri.EscapeDataString(LoginForm.LoginName_TXT.Text) & "&p=" & Uri.EscapeDataString(LoginForm.Password_TXT.Text) & "&mb=" & Chk_MB("mb")
             doc.LoadXml(web.DownloadString(a))
 
             Dim ss As Xml.XmlNodeList = doc.GetElementsByTagName("AllData")
@@ -327,6 +330,7 @@ ORDER BY CASE WHEN isnumeric(a_name) = 1 THEN a_name ELSE 101 END, dbo.h_apartme
                             If Conn.State <> ConnectionState.Open Then Conn.Open()
                             Dim i As Integer = lvl_com.ExecuteNonQuery()
                         Catch ex As Exception
+                            WriteLog("du2:   " & ex.Message)
                         End Try
                         Application.DoEvents()
                     Next
