@@ -89,16 +89,16 @@ Partial Public Class MainForm
                 objfrm.ToDate_DTP_1.Value = CDate(_ToDate).AddDays(1)
             End If
 
-            ' A Short holds at most 32767. A larger or null stored amount fails the conversion,
-            ' the error is caught, and the amount field is prefilled with 0.
-            Dim rAmt As Short = 0
+            ' A null stored amount fails the conversion, the error is caught, and the amount
+            ' field is prefilled with 0.
+            Dim rAmt As Decimal = 0
             Try
                 Using xCMD1 As New SqlClient.SqlCommand("select RentalAmount from h_bookings where b_id = " & bookingId.ToString, Conn)
                     rAmt = xCMD1.ExecuteScalar
                 End Using
             Catch xx As Exception
             End Try
-            objfrm.AmtRcvd_TXT.Text = Val(rAmt.ToString)
+            objfrm.AmtRcvd_TXT.Text = Val(rAmt.ToString(Globalization.CultureInfo.InvariantCulture))
             objfrm.ReceivedFromTextBox.Text = CustomerN.ToString
 
             Dim pCount As Integer = 0
@@ -203,8 +203,9 @@ Partial Public Class MainForm
             Return
         End If
 
-        Dim objfrm As New MAIN_Reports
-        objfrm.ShowDialog()
+        Using objfrm As New MAIN_Reports
+            objfrm.ShowDialog()
+        End Using
     End Sub
 
     Private Sub btnRoomArrang_ItemClick(sender As Object, e As ItemClickEventArgs) Handles btnRoomArrang.ItemClick
@@ -237,9 +238,10 @@ Partial Public Class MainForm
             Return
         End If
 
-        Dim objfrm As New frmRoomArrange
+        Using objfrm As New frmRoomArrange
 
-        objfrm.ShowDialog()
+            objfrm.ShowDialog()
+        End Using
     End Sub
 
     Private Sub BarButtonItem9_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem9.ItemClick
