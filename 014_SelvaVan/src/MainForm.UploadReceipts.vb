@@ -24,7 +24,7 @@ Partial Public Class MainForm
                 xcount = cmd.ExecuteScalar
             End Using
         Catch ex As Exception
-
+            WriteLog(ex.Message)
         End Try
 
         If xcount > 0 Then
@@ -90,8 +90,8 @@ Partial Public Class MainForm
   FROM [dbo].[h_receipts] where  b_uploaded=0  order by r_id "
 
 
-            Dim comm As SqlCommand = New SqlCommand(xsql, Conn)
-            Dim readerdata As SqlDataReader = comm.ExecuteReader()
+            Using comm As SqlCommand = New SqlCommand(xsql, Conn)
+            Using readerdata As SqlDataReader = comm.ExecuteReader()
             If readerdata.HasRows = True Then
                 While readerdata.Read = True
                     Try
@@ -144,7 +144,7 @@ Partial Public Class MainForm
                         Dim Comments As String = IIf(IsDBNull(readerdata("Comments")) = True, "", readerdata("Comments"))
                         Dim Cheque_No As String = IIf(IsDBNull(readerdata("Cheque_No")) = True, "", readerdata("Cheque_No"))
 
-                        Dim sdata4 As String = "&" & "receivedfrom_id=" & ReceivedFrom_id & "&" & "received_from=" & Received_From & "&" & "purpose=" & Purpose & "&" & "comments=" & Comments & "&" & "cheque_no=" & Cheque_No
+                        Dim sdata4 As String = "&" & "receivedfrom_id=" & ReceivedFrom_id & "&" & "received_from=" & Uri.EscapeDataString(Received_From) & "&" & "purpose=" & Uri.EscapeDataString(Purpose) & "&" & "comments=" & Uri.EscapeDataString(Comments) & "&" & "cheque_no=" & Uri.EscapeDataString(Cheque_No)
 
                         Dim Bank_Name As String = IIf(IsDBNull(readerdata("Bank_Name")) = True, "", readerdata("Bank_Name"))
                         Dim Transaction_No As String = IIf(IsDBNull(readerdata("Transaction_No")) = True, "", readerdata("Transaction_No"))
@@ -153,7 +153,7 @@ Partial Public Class MainForm
                         Dim u_name As String = IIf(IsDBNull(readerdata("U_Name")) = True, "", readerdata("U_Name"))
                         Dim wh_id As String = IIf(IsDBNull(readerdata("wh_id")) = True, "", readerdata("wh_id"))
 
-                        Dim sdata5 As String = "&" & "bank_name=" & Bank_Name & "&" & "transaction_no=" & Transaction_No & "&" & "trans_type=" & Trans_Type & "&" & "u_id=" & u_id & "&" & "u_name=" & u_name & "&" & "wh_id=" & wh_id
+                        Dim sdata5 As String = "&" & "bank_name=" & Uri.EscapeDataString(Bank_Name) & "&" & "transaction_no=" & Uri.EscapeDataString(Transaction_No) & "&" & "trans_type=" & Trans_Type & "&" & "u_id=" & u_id & "&" & "u_name=" & Uri.EscapeDataString(u_name) & "&" & "wh_id=" & wh_id
 
                         Dim R_Type As String = IIf(IsDBNull(readerdata("receipt_type")) = True, "R", readerdata("receipt_type"))
                         ' A null u_datetime is sent as the text "Null", but a null ue_datetime is
@@ -189,7 +189,7 @@ Partial Public Class MainForm
 
 
 
-                        Dim sdata8 As String = "&bs_id=" & bs_id & "&ue_name=" & ue_name & "&checked1=" & checked1 & "&b_uploaded=" & b_uploaded & "&floor_id=" & floor_id
+                        Dim sdata8 As String = "&bs_id=" & bs_id & "&ue_name=" & Uri.EscapeDataString(ue_name) & "&checked1=" & checked1 & "&b_uploaded=" & b_uploaded & "&floor_id=" & floor_id
 
                         Dim sdata As String = sdata1 & sdata2 & sdata3 & sdata4 & sdata5 & sdata6 & sdata7 & rcpt_taxincluded & strrfrm & sdata8
 
@@ -231,6 +231,8 @@ Partial Public Class MainForm
 
                 End While
             End If
+            End Using
+            End Using
         Else
         End If
 
