@@ -113,7 +113,7 @@ Partial Public Class MainForm
                         ' There is no NULL check here, so a NULL Receipt_date throws and the row
                         ' is logged and skipped.
                         Dim receipt_date As String = Hreader("Receipt_date").Year.ToString & "-" & Format(Hreader("Receipt_date").Month, "00") & "-" & Format(Hreader("Receipt_date").Day, "00")
-                        Dim pstr_1 As String = "r_id=" & r_Id & "&b_id=" & b_id & "&hb_booking_no=" & b_No & "&receipt_no=" & receipt_no & "&Rcpt_id_used=" & rcpt_id_used & "&receipt_non=" & rcptnon & "&receipt_date=" & receipt_date
+                        Dim pstr_1 As String = "r_id=" & r_Id & "&b_id=" & b_id & "&hb_booking_no=" & Uri.EscapeDataString(b_No) & "&receipt_no=" & Uri.EscapeDataString(receipt_no) & "&Rcpt_id_used=" & Uri.EscapeDataString(rcpt_id_used) & "&receipt_non=" & Uri.EscapeDataString(rcptnon) & "&receipt_date=" & receipt_date
                         Dim R_time As String = "00:00:00"
                         If Not IsDBNull(Hreader("Receipt_time")) Then
                             R_time = Hreader("receipt_time")
@@ -128,7 +128,7 @@ Partial Public Class MainForm
                             amount_received = Hreader("amount_received") - Hreader("Vat_Amount") - Hreader("LodgingTaxAmount")
 
                         End If
-                        Dim pstr_2 As String = "&r_time=" & R_time & "&r_mode=" & r_mode & "&vatenabled=" & vatenabled & "&amount_received=" & amount_received
+                        Dim pstr_2 As String = "&r_time=" & Uri.EscapeDataString(R_time) & "&r_mode=" & Uri.EscapeDataString(r_mode) & "&vatenabled=" & vatenabled & "&amount_received=" & amount_received
 
                         Dim vat_rate As String = IIf(IsDBNull(Hreader("Vat_Rate")), "", Hreader("Vat_Rate"))
                         Dim vat_amount As String = IIf(IsDBNull(Hreader("vat_amount")), "", Hreader("Vat_Amount"))
@@ -143,14 +143,14 @@ Partial Public Class MainForm
                         Dim purpose As String = IIf(IsDBNull(Hreader("Purpose")), "", Hreader("Purpose"))
                         Dim comments As String = IIf(IsDBNull(Hreader("Comments")), "", Hreader("Comments"))
                         Dim cheque_no As String = IIf(IsDBNull(Hreader("Cheque_No")), "", Hreader("Cheque_No"))
-                        Dim pstr_4 As String = "&r_receipt_id=" & r_receipt_id & "&received_from=" & received_from & "&purpose=" & purpose & "&comments=" & comments & "&cheque_no=" & cheque_no
+                        Dim pstr_4 As String = "&r_receipt_id=" & Uri.EscapeDataString(r_receipt_id) & "&received_from=" & Uri.EscapeDataString(received_from) & "&purpose=" & Uri.EscapeDataString(purpose) & "&comments=" & Uri.EscapeDataString(comments) & "&cheque_no=" & Uri.EscapeDataString(cheque_no)
                         Dim bank_name As String = IIf(IsDBNull(Hreader("Bank_Name")), "", Hreader("Bank_Name"))
                         Dim transaction_no As String = IIf(IsDBNull(Hreader("Transaction_No")), "", Hreader("Transaction_No"))
                         Dim trans_type As String = IIf(IsDBNull(Hreader("Trans_Type")), "", Hreader("Trans_Type"))
                         Dim u_id As String = IIf(IsDBNull(Hreader("U_ID")), "", Hreader("U_ID"))
                         Dim u_name As String = IIf(IsDBNull(Hreader("U_Name")), "", Hreader("U_Name"))
                         Dim wh_id As String = IIf(IsDBNull(Hreader("wh_id")), "", Hreader("wh_id"))
-                        Dim pstr_5 As String = "&bank_name=" & bank_name & "&transaction_no=" & transaction_no & "&trans_type=" & trans_type & "&u_id=" & u_id & "&u_name=" & u_name & "&wh_id=" & wh_id
+                        Dim pstr_5 As String = "&bank_name=" & Uri.EscapeDataString(bank_name) & "&transaction_no=" & Uri.EscapeDataString(transaction_no) & "&trans_type=" & Uri.EscapeDataString(trans_type) & "&u_id=" & u_id & "&u_name=" & Uri.EscapeDataString(u_name) & "&wh_id=" & wh_id
                         Dim r_type As String = IIf(IsDBNull(Hreader("receipt_type")), "R", Hreader("receipt_type"))
                         ' Each timestamp uses its own placeholder when NULL: u_datetime becomes
                         ' "Null" and ue_datetime becomes "0000-00-00 00:00:00".
@@ -171,7 +171,7 @@ Partial Public Class MainForm
                         ' reports the not-yet-uploaded state.
                         Dim b_uploaded As String = IIf(IsDBNull(Hreader("b_uploaded")), "0", Hreader("b_uploaded"))
                         Dim floor_id As String = IIf(IsDBNull(Hreader("floor_id")), "0", Hreader("floor_id"))
-                        Dim pstr_6 As String = "&r_type=" & r_type & "&u_datetime=" & u_datetime & "&ue_id=" & ue_id & "&ue_datetime=" & ue_datetime & "&b_uploaded=" & b_uploaded & "&floor_id=" & floor_id
+                        Dim pstr_6 As String = "&r_type=" & Uri.EscapeDataString(r_type) & "&u_datetime=" & Uri.EscapeDataString(u_datetime) & "&ue_id=" & ue_id & "&ue_datetime=" & Uri.EscapeDataString(ue_datetime) & "&b_uploaded=" & b_uploaded & "&floor_id=" & floor_id
                         Dim pstr_7 As String = "&rcpt_taxincluded=" & Hreader("rcpt_taxincluded").ToString & "&gversion=" & gVersion.ToString & "&ch_rcpt=" & ChRcpt.ToString
                         Dim postString As String = pstr_1 & pstr_2 & pstr_3 & pstr_4 & pstr_5 & pstr_6 & pstr_7
 
@@ -180,13 +180,14 @@ Partial Public Class MainForm
                         postString = postString.Replace("#", "%23")
 
 
-                        Dim client = New WebClient()
                         Dim doc As XmlDocument = New XmlDocument()
                         Dim address As String = Address_srvr & "refund_xmladd.php?" & postString
 
                         ' The server replies with XML. A network error or a reply that is not
                         ' valid XML throws here, and the row stays pending.
-                        doc.LoadXml(client.DownloadString(address))
+                        Using client = New WebClient()
+                            doc.LoadXml(client.DownloadString(address))
+                        End Using
                         Dim ReceiptList As XmlNodeList = doc.GetElementsByTagName("refunds")
 
                         For Each x As XmlNode In ReceiptList
@@ -216,6 +217,7 @@ Partial Public Class MainForm
                     Application.DoEvents()
                 End While
             End If
+            Hreader.Close()
         Else
             'no need to upload
 
