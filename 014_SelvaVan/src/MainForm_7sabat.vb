@@ -218,7 +218,13 @@ Public Class MainForm_7sabat
             XtraMessageBox.Show("Please Check your connection.", "Connection was Lost", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
             MainForm.SplashScreenManager2.ShowWaitForm()
-            Get_Bookings()
+            Try
+                Get_Bookings()
+            Catch ex As Exception
+                MainForm.SplashScreenManager2.CloseWaitForm()
+                XtraMessageBox.Show(ex.Message)
+                Exit Sub
+            End Try
             MainForm.SplashScreenManager2.CloseWaitForm()
         End If
     End Sub
@@ -273,8 +279,8 @@ Public Class MainForm_7sabat
                     xlWorkBook.Close()
                     xlApp.Quit()
 
+                    XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-                XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
 
             End If
@@ -555,6 +561,7 @@ Public Class MainForm_7sabat
             Dim form = New LoginForm
             MainForm.SplashScreenManager2.CloseWaitForm()
             form.ShowDialog()
+            form.Dispose()
             btnYear.Text = "عام" & Strings.Space(1) & gFinancial_name.ToString
         Catch ex As Exception
 
