@@ -10,13 +10,14 @@ Partial Public Class Main_Reports_shops
     ''' </summary>
     Private Sub btnCMonth_Click(sender As Object, e As EventArgs) Handles btnCMonth.Click
         Try
-            ' A failure while opening Conn is ignored here, so a connection that is still closed
-            ' first shows up at ExecuteScalar below.
+            ' A failure while opening Conn is reported here and the report is not built.
             If Conn.State <> ConnectionState.Open Then
                 OpenConn()
             End If
 
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+            Exit Sub
         End Try
 
 
@@ -25,7 +26,7 @@ Partial Public Class Main_Reports_shops
         Dim Sql_First_Ida3 As String = "
 SELECT  TOP 1  ( exp_amt) as exp_amt2 
 FROM h_expense 
-where  expcat_id in (712, 713, 714, 715)  and floor_id=@floor_id AND exp_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "'"
+where  expcat_id in (712, 713, 714, 715)  and floor_id=@floor_id AND exp_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' ORDER BY exp_Date ASC"
         Dim First_Ida3 As Decimal = 0
         Using cmd0 As New SqlClient.SqlCommand(Sql_First_Ida3, Conn)
             ' With no floor selected this passes NULL, and floor_id = NULL matches no row under
@@ -179,6 +180,7 @@ ORDER BY Receipt_Date  ASC
             Dim printTool As New DevExpress.XtraReports.UI.ReportPrintTool(xtraReport, False)
             'now Its only one page 
             printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            printTool.Dispose()
 
             ' The document is built before it is handed to the viewer, so the viewer displays the
             ' finished pages.
