@@ -32,12 +32,12 @@ FROM dbo.h_expense  INNER JOIN
 AND h_expense.expcat_id IN (712,713,714,715) where h_expense.floor_id=@floor_id and exp_date between @from_date and @to_date and exp_date>=@g_from_date and exp_date<=@g_to_date
 ORDER BY exp_date", Conn)
             da.SelectCommand.Parameters.AddWithValue("@floor_id", Shops_CMB.EditValue)
-            ' Dates are passed as "yyyy/MM/dd" text, which drops any time part. SQL Server
-            ' converts the text when comparing it with the date column.
-            da.SelectCommand.Parameters.AddWithValue("@from_date", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@to_date", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@g_from_date", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@g_to_date", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' Dates are passed as date values with any time part dropped, so SQL Server
+            ' compares them with the date column directly.
+            da.SelectCommand.Parameters.AddWithValue("@from_date", CDate(From_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@to_date", CDate(ToDate_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@g_from_date", gFromDate.Date)
+            da.SelectCommand.Parameters.AddWithValue("@g_to_date", gTodate.Date)
             Dim ds As New DataSet
             Dim report As XtraReport
 
@@ -77,6 +77,7 @@ ORDER BY exp_date", Conn)
             pt = New ReportPrintTool(report, False)
             Dim documentViewerBase1 As DevExpress.DocumentView.Controls.DocumentViewerBase = pt.PreviewForm.PrintControl
             documentViewerBase1.SetPageView(1, 1)
+            pt.Dispose()
             ' Builds the pages before the report is handed to the viewer, so the pane shows a
             ' finished document.
             report.CreateDocument()
