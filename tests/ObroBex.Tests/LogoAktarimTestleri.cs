@@ -2,7 +2,9 @@
 // (FaturalariLogoyaGonder) and a payment (TahsilatlariLogoyaGonder), as the main window's sync runs them.
 using System;
 using System.Data.SqlClient;
+using System.IO;
 using System.Linq;
+using System.Text.RegularExpressions;
 using ObroBex.BLL;
 using ObroBex.DAL.Enums;
 using Xunit;
@@ -40,6 +42,26 @@ namespace ObroBex.Tests
             Assert.Equal(1, Erp("SELECT COUNT(*) FROM LG_001_01_STFICHE WHERE FICHENO = @no", fis.FICHENO));
             Assert.Equal(0, Erp("SELECT COUNT(*) FROM LG_001_01_STLINE"));
             Assert.Equal((short)0, new FisRepository().FirstOrDefault(a => a.LOGICALREF == fis.LOGICALREF).STATUS);
+        }
+
+        [Fact]
+        public void Fis_FirmaDegisinceYeniFirmaninTablolarinaYazilir()
+        {
+            var su = UrunEkle("SU", 5);
+            SatisYap(OdemeTipi.Nakit, Cari(), false, Kalem(su, 1));
+            new OperasyonERP().FisleriLogoyaGonder();
+            // firm 2 gets the same tables under its own number
+            string betik = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Database", "05_Logo_Tables.sql"));
+            foreach (string parti in Regex.Split(betik, @"^\s*GO\s*$", RegexOptions.Multiline).Where(p => p.Contains("CREATE TABLE [dbo].[LG_001_")))
+                Sql.Calistir(Sql.ErpVeritabani, parti.Replace("LG_001_", "LG_002_"));
+            var ayar = Ayarlar;
+            ayar.ERP_FIRMA_NO = 2;
+            new AyarlarRepository().Update(ayar);
+            var fis = SatisYap(OdemeTipi.Nakit, Cari(), false, Kalem(su, 2));
+
+            new OperasyonERP().FisleriLogoyaGonder();
+
+            Assert.Equal(1, Erp("SELECT COUNT(*) FROM LG_002_01_STFICHE WHERE FICHENO = @no", fis.FICHENO));
         }
 
         [Fact]
