@@ -241,9 +241,9 @@ namespace ObroBex.Wpf.Pages
                 stok.Hareket_LogicalRef = item.LOGICALREF;
                 stok.Stok_LogicalRef = item.STOCKREF.Value;
                 // One stock card lookup per line, made on the UI thread. If a line's card is
-                // missing, urunAdi is null and the next line throws.
+                // missing, urunAdi is null and the name stays empty.
                 var urunAdi = new StokKartRepository().FirstOrDefault(a => a.Logicalref == item.STOCKREF);
-                stok.UrunAdi = urunAdi.Name;
+                stok.UrunAdi = urunAdi?.Name;
                 stok.UrunKodu = item.STOCKREF.ToString();
                 stok.Miktar = decimal.Parse(item.AMOUNT.Value.ToString());
                 stok.BirimAdi ="1";
@@ -1066,9 +1066,9 @@ namespace ObroBex.Wpf.Pages
         }
 
         /// <summary>
-        /// Backward calculation from a total that includes VAT: 118.00 at 18 % gives AraTutar
-        /// 100.00, and for Miktar 4 that means BirimFiyati 25.00 and VAT 18.00. Miktar must be
-        /// non-zero, because the decimal division throws DivideByZeroException. Tutar keeps the
+        /// Backward calculation from a total that includes VAT (for fiş types 7 and 2 the total is
+        /// already net): 118.00 at 18 % gives AraTutar 100.00, and for Miktar 4 that means
+        /// BirimFiyati 25.00 and VAT 18.00. With Miktar 0 the unit price is left as it was. Tutar keeps the
         /// typed amount, so AraTutar plus VAT may differ from it by rounding.
         /// </summary>
         public void ToplamTutardanBirimFiyatHesapla()
@@ -1091,12 +1091,13 @@ namespace ObroBex.Wpf.Pages
                     }
                 }
                 // At a 0 % rate the total is already the net amount.
-                if(KdvOrani !=0)
+                if(KdvOrani !=0 && !iadeislemiKdvHaric)
                     AraTutar = decimal.Round(toplamtutar / (1 + KdvOrani / 100), 2, MidpointRounding.AwayFromZero);
                 else
                     AraTutar = decimal.Round(toplamtutar, 2, MidpointRounding.AwayFromZero);
 
-                BirimFiyati=decimal.Round((AraTutar)/Miktar, 2, MidpointRounding.AwayFromZero);
+                if (Miktar != 0)
+                    BirimFiyati=decimal.Round((AraTutar)/Miktar, 2, MidpointRounding.AwayFromZero);
                 this.StokAlisFiyati.EditValue = BirimFiyati;
 
                 xx_IskontoTutar = IskontoTutar;
@@ -1210,7 +1211,8 @@ namespace ObroBex.Wpf.Pages
                     // The account is looked up again by the code in the editor, not taken from
                     // SeciliCari.
                     var cari = new CarilerViewRepository().GetAll(a => a.CODE == CariKod.Text).FirstOrDefault();
-                    // All stocks are loaded once so each row is matched in memory.
+                    // All stocks are loaded once so each row is matched in memory; when editing,
+                    // each row gets its own stock object because its reference is rewritten below.
                     var stoklar = new StoklarViewRepository().GetAll().ToList();
                     // ComboFisTuru.EditValue must hold a number, because it is parsed as a short.
                     var comboindex = short.Parse(ComboFisTuru.EditValue.ToString());
@@ -1232,7 +1234,9 @@ namespace ObroBex.Wpf.Pages
                                 foreach (var faturaStok in faturastoklistesi)
                                 {
                                     sira++;
-                                    DPV_STOKLAR by = stoklar.Where(a => a.Logicalref == faturaStok.Stok_LogicalRef).FirstOrDefault();
+                                    DPV_STOKLAR by = _fatura != null
+                                        ? new StoklarViewRepository().FirstOrDefault(a => a.Logicalref == faturaStok.Stok_LogicalRef)
+                                        : stoklar.Where(a => a.Logicalref == faturaStok.Stok_LogicalRef).FirstOrDefault();
                                     // A row whose stock is no longer in the view is left out with
                                     // an alert; the other rows are still saved.
                                     if (by != null)
@@ -1321,10 +1325,10 @@ namespace ObroBex.Wpf.Pages
                     MessageBox.Alert("Satır Tanımlarını Tamamlayınız!");
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
-
-
+                Genel.LoadingPanelClose();
+                MessageBox.Alert(ex.Message);
             }
 
         }
