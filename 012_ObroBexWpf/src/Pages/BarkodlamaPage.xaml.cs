@@ -560,7 +560,7 @@ namespace ObroBex.Wpf.Pages
         }
 
         /// <summary>
-        /// After the alert the exception is rethrown, so it still reaches the caller.
+        /// An error is shown in an alert and ends here.
         /// </summary>
         private void btn_stok_esitle_erp_Click(object sender, RoutedEventArgs e)
         {
@@ -578,7 +578,6 @@ namespace ObroBex.Wpf.Pages
             {
                 Genel.LoadingPanelClose();
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex?.ToString());
-                throw;
             }
         }
 
