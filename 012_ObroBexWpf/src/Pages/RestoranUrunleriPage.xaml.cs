@@ -516,9 +516,6 @@ namespace ObroBex.Wpf.Pages
                 Genel.LoadingPanelClose();
 
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                // The exception is rethrown after the alert, so it still reaches the dispatcher's
-                // unhandled-exception path.
-                throw;
             }
         }
 
