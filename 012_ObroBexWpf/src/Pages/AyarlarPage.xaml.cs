@@ -950,7 +950,7 @@ namespace ObroBex.Wpf.Pages
         }
 
         /// <summary>
-        /// ERP calls run synchronously on the UI thread. Errors are shown and then rethrown.
+        /// ERP calls run synchronously on the UI thread. Errors are shown in an alert.
         /// </summary>
         private void btn_carileri_ekle_Click(object sender, RoutedEventArgs e)
         {
@@ -963,7 +963,6 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 
@@ -978,7 +977,6 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 
@@ -1007,7 +1005,6 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 
@@ -1022,7 +1019,6 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 
