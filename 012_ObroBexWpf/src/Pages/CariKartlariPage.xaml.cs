@@ -414,7 +414,7 @@ namespace ObroBex.Wpf.Pages
 
         /// <summary>
         /// The ERP sync runs on the UI thread. The loading panel is closed on both paths before any
-        /// message, and the exception is rethrown after the alert.
+        /// message.
         /// </summary>
         private void btn_cari_esitle_Click(object sender, RoutedEventArgs e)
         {
@@ -432,7 +432,6 @@ namespace ObroBex.Wpf.Pages
             {
                 Genel.LoadingPanelClose();
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 
