@@ -305,11 +305,10 @@ namespace ObroBex.Wpf.UserControls
             }
             catch (Exception exx)
             {
-                // The panel is closed before the alert so it does not stay over the screen. The
-                // rethrow means the remaining steps do not run once one step throws.
+                // The panel is closed before the alert so it does not stay over the screen. Once
+                // one step throws, the remaining steps do not run.
                 Genel.LoadingPanelClose();
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + exx);
-                throw;
             }
         }
 
