@@ -275,9 +275,9 @@ namespace ObroBex.Wpf.Pages
                 {
                     foreach (var item in gridListe)
                     {
-                        // The stored row is found by FICHENO alone, so when rows share a fiche
-                        // number the first match gets the status.
-                        var tahsilatlar = new TahsilatRepository().FirstOrDefault(a => a.FICHENO == item.FICHENO);
+                        // The stored row is found by its ID, so rows that share a fiche number
+                        // each get the status.
+                        var tahsilatlar = new TahsilatRepository().FirstOrDefault(a => a.ID == item.ID);
                         tahsilatlar.STATUS = 1;
                         new TahsilatRepository().Update(tahsilatlar);
                     }
@@ -378,7 +378,7 @@ namespace ObroBex.Wpf.Pages
                 {
                     foreach (var item in gridListe)
                     {
-                        var tahsilatlar = new TahsilatRepository().FirstOrDefault(a => a.FICHENO == item.FICHENO);
+                        var tahsilatlar = new TahsilatRepository().FirstOrDefault(a => a.ID == item.ID);
                         tahsilatlar.STATUS = 1;
                         new TahsilatRepository().Update(tahsilatlar);
                     }
