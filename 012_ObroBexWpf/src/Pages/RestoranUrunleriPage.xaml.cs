@@ -457,7 +457,9 @@ namespace ObroBex.Wpf.Pages
         {
             ObroBex.DAL.Models.DPV_STOKLAR temp = new ObroBex.DAL.Models.DPV_STOKLAR();
             StokListesiTemp dataRow = grid.SelectedItem as StokListesiTemp;
-            // This requires a selected row. btn_sec is only visible in popup mode.
+            // btn_sec is only visible in popup mode.
+            if (dataRow == null)
+                return;
             temp = dataRow.StokKartiView;
             seciliStok = temp;
 
