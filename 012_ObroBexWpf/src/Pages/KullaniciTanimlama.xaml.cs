@@ -118,6 +118,7 @@ namespace ObroBex.Wpf.Pages
                     // Storage is updated first, then the selected grid row is removed locally
                     // without a reload.
                     new KullanicilarRepository().Delete(AktifKullanici);
+                    AktifKullanici = null;
                     grid.SeciliRowSil();
                     btn_sil.IsEnabled = false;
                     btn_duzelt.IsEnabled = false;
