@@ -143,6 +143,7 @@ namespace ObroBex.Wpf.Popup
                 if (item.GetType().Name == "OdemeTahsilatItem")
                 {
                     OdemeTahsilatItem temp_item = (OdemeTahsilatItem)item;
+                    temp_item.TahsilatEdilenTutar = (temp_item.GirilenTahsilatTutari > this.Bakiye - GirilenToplam) ? this.Bakiye - GirilenToplam : temp_item.GirilenTahsilatTutari;
                     GirilenToplam = GirilenToplam + temp_item.GirilenTahsilatTutari;
                     ToplamTahsilEdilen = ToplamTahsilEdilen + temp_item.TahsilatEdilenTutar;
                     if (ToplamTahsilEdilen != 0)
