@@ -38,6 +38,7 @@ namespace ObroBex.Wpf.Pages
         /// </summary>
         public DAL.Models.DP_AYARLAR Parametre { get; set; }
         private string fis_UstImage;
+        private readonly System.Threading.SemaphoreSlim kaydetKilidi = new System.Threading.SemaphoreSlim(1, 1);
         public class TeraziTuru
         {
             public int Index { get; set; }
@@ -381,6 +382,7 @@ namespace ObroBex.Wpf.Pages
         /// </summary>
         private async Task DirekRaporYetkilendirmeKaydet()
         {
+            await kaydetKilidi.WaitAsync();
             try
             {
                 var secilenKullanici = cmb_kullanicilar.SelectedItem;
@@ -461,6 +463,10 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 throw ex;
+            }
+            finally
+            {
+                kaydetKilidi.Release();
             }
         }
 
