@@ -131,7 +131,7 @@ namespace ObroBex.Wpf.UserControls
                         Inpos.InposEcrSaleState satisDurumu;
                         // Reads the z number and receipt number that the sale is closed with.
                         Inpos.InposExt.SaleState(timeout, out satisDurumu, ref salerTotal, ref receipt);
-                        KasaOperasyonu(OdemeTipi.Nakit, receipt.zNo, receipt.receiptNo);
+                        KasaOperasyonu(odemeTipi, receipt.zNo, receipt.receiptNo);
                         new OperasyonManager().Log_Olustur(LogIslemTuru.POS, "Satis Sonlandı kasa kapandı pos", Genel.AktifKullanici().ADI_SOYADI);
                     }
                     this.Opacity = 1;
