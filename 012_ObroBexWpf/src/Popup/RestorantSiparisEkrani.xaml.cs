@@ -289,7 +289,7 @@ namespace ObroBex.Wpf.Popup
                     this.lbl_veresiye.Text = this.seciliveresiye.DEFINITION_ + " <> " + (seciliveresiye.LIMITKONTROL == 3 ? "" : "Risk Limiti : " + seciliveresiye.RISKLIMITI.ToPara() + " | Bakiye: " + seciliveresiye.BAKIYE.ToPara() + " | Kalan: " + (seciliveresiye.RISKLIMITI - seciliveresiye.BAKIYE).ToPara());
                     btn_veresiye.IsEnabled = false;
 
-                    decimal kullanilabilecekRisk = decimal.Parse(seciliveresiye.RISKLIMITI.ToString()) - decimal.Parse(seciliveresiye.BAKIYE.ToString());
+                    decimal kullanilabilecekRisk = Convert.ToDecimal(seciliveresiye.RISKLIMITI.GetValueOrDefault()) - Convert.ToDecimal(seciliveresiye.BAKIYE);
 
                     // Red when the basket total exceeds the remaining limit, e.g. a total of 300
                     // against 250. The colour is set only when the customer is assigned, so it
