@@ -70,15 +70,21 @@ namespace ObroBex.Wpf.Popup
                         aciklamaList = null;
                     }
                 }
+                // A weighed product with a flagged but unstable scale adds nothing and returns
+                // before the totals, beep and display steps below.
+                if (Urun.PLU == "2" && terazi1flag == true && Terazi1Sabitmi == false)
+                {
+                    return;
+                }
                 bool urunSepette = false;
-                // Lines are matched on product id and unit name only. The chosen options are not
-                // part of the key, so a repeat keeps the existing line's description and unit
-                // price. The break stops at the first match.
+                // Lines are matched on product id and unit name only. A product with chosen
+                // options never merges and gets its own line with their text and extra price.
+                // The break stops at the first match.
                 if (Genel.AYARLAR.SATIS_URUN_GRUBLA == true)
                 {
                     foreach (var i in SepeturunListesi)
                     {
-                        if (i.UrunId == Urun.Logicalref && i.STOK.Unitname == Urun.Unitname)
+                        if (i.UrunId == Urun.Logicalref && i.STOK.Unitname == Urun.Unitname && (AciklamaList == null || AciklamaList.Count == 0))
                         {
                             // Products with PLU "2" take the scale or quantity-entry path; all
                             // others are counted by units.
