@@ -6,6 +6,7 @@ using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.UserControls;
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Windows;
 using System.Windows.Documents;
@@ -201,12 +202,11 @@ namespace ObroBex.Wpf.Popup
                                             {
                                                 // After creation the lookup matches Barcode only,
                                                 // against the full scanned text. The product is
-                                                // added with the default quantity, not the weighed
-                                                // amount.
+                                                // added with the weighed amount.
                                                 var v = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text).FirstOrDefault();
                                                 if (v != null)
                                                 {
-                                                    SepeteUrunEkle(v);
+                                                    SepeteUrunEkle(v, tartim);
                                                 }
                                             }
                                         }
@@ -308,10 +308,10 @@ namespace ObroBex.Wpf.Popup
                     {
                         var quantityLine = txtBarcode.Text.Split('*');
                         decimal quantity;
-                        // TryParse uses the current culture, so whether "1,5" or "1.5" is read as
-                        // one and a half depends on the machine. Text that does not parse becomes
-                        // 0 and is rejected as "Hatalı Barkod".
-                        if (!decimal.TryParse(quantityLine[0], out quantity))
+                        // A point or a comma is taken as the decimal separator, so "1,5" and "1.5"
+                        // are both one and a half. Text that does not parse becomes 0 and is
+                        // rejected as "Hatalı Barkod".
+                        if (!decimal.TryParse(quantityLine[0].Replace(',', '.'), NumberStyles.Number, CultureInfo.InvariantCulture, out quantity))
                         {
                             quantity = 0;
                         }
