@@ -68,9 +68,9 @@ namespace ObroBex.Wpf.UserControls
                         foreach (var odememodu in odemeales)
                         {
                             // One TahsilatOlustur call per (OdemeTipi, TahsilatAdi) group, using
-                            // the Cari and TahsilatEdilenTutar of the group's first entry.
+                            // the Cari of the group's first entry and the sum of its amounts.
                             new OperasyonManager().TahsilatOlustur(aktifFis, odememodu.FirstOrDefault().Cari, Genel.AktifKullanici(),
-                                        SeciliSatisiDanismani, Convert.ToDouble(odememodu.FirstOrDefault().TahsilatEdilenTutar),
+                                        SeciliSatisiDanismani, Convert.ToDouble(odememodu.Sum(a => a.TahsilatEdilenTutar)),
                                         ZNO, Z_SIRANO, odememodu.FirstOrDefault().OdemeTipi, IadeIslemi, 0);
                         }
                     }
@@ -78,9 +78,6 @@ namespace ObroBex.Wpf.UserControls
                     kasaOperasyonuBasarili = true;
 
                     SiparisTemizleVeyaKapat(false);
-                    SonOdenenTutar = SepeturunListesi.Sum(p => p.Tutar);
-                    SeciliVeresiye = Genel.ONTANIMLICARI;
-                    SepetTemize(false);
                 }
             }
             else
@@ -122,7 +119,7 @@ namespace ObroBex.Wpf.UserControls
         {
             // Split payment is refused without a message when a non-default account is selected
             // and SATIS_ODEMETURU_AKTIF is on.
-            if (seciliveresiye.LOGICALREF != Genel.ONTANIMLICARI.LOGICALREF && Genel.AYARLAR.SATIS_ODEMETURU_AKTIF == true)
+            if (seciliveresiye.LOGICALREF != Genel.ONTANIMLICARI?.LOGICALREF && Genel.AYARLAR.SATIS_ODEMETURU_AKTIF == true)
             {
                 return;
             }
@@ -193,9 +190,9 @@ namespace ObroBex.Wpf.UserControls
                                 // 12.50 is sent as 1250. Convert.ToUInt64 rounds to the nearest
                                 // whole number and throws OverflowException for a negative price.
                                 saleItem.unitPrice = Convert.ToUInt64(item.BirimFiyati * 100);
-                                // The quantity is turned into a whole number first and then scaled
-                                // by 1000, so a quantity of 3 is sent as 3000.
-                                saleItem.multiplier = Convert.ToUInt32(item.Miktar) * 1000;
+                                // The quantity is scaled by 1000, so a quantity of 3 is sent as
+                                // 3000 and 1.25 as 1250.
+                                saleItem.multiplier = Convert.ToUInt32(item.Miktar * 1000);
                                 saleItem.discountRate = 0;
                                 saleItem.discountAmount = 0;
                                 // Maps the VAT rate to a register section: 0 goes to 1, 1 to 2, 10
@@ -250,7 +247,7 @@ namespace ObroBex.Wpf.UserControls
                             if (odemeTipi == OdemeTipi.Nakit || odemeTipi == OdemeTipi.Kart || odemeTipi == OdemeTipi.Dolar)
                             {
                                 new OperasyonManager().TahsilatOlustur(aktifFis, odememodu.FirstOrDefault().Cari, Genel.AktifKullanici(),
-                                            SeciliSatisiDanismani, Convert.ToDouble(odememodu.FirstOrDefault().TahsilatEdilenTutar),
+                                            SeciliSatisiDanismani, Convert.ToDouble(odememodu.Sum(a => a.TahsilatEdilenTutar)),
                                             0, 0, odemeTipi, IadeIslemi, 0);
                             }
                         }
