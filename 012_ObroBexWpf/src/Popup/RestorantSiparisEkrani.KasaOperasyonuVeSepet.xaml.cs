@@ -131,7 +131,7 @@ namespace ObroBex.Wpf.Popup
         {
             // A customer other than the default one blocks split payment while
             // SATIS_ODEMETURU_AKTIF is on.
-            if (!(seciliveresiye.LOGICALREF == Genel.ONTANIMLICARI.LOGICALREF) && Genel.AYARLAR.SATIS_ODEMETURU_AKTIF.GetValueOrDefault())
+            if (!(seciliveresiye.LOGICALREF == Genel.ONTANIMLICARI?.LOGICALREF) && Genel.AYARLAR.SATIS_ODEMETURU_AKTIF.GetValueOrDefault())
             {
                 return;
             }
