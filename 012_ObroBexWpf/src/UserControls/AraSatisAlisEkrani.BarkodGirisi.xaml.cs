@@ -9,6 +9,7 @@ using static ObroBex.Wpf.Classes.Genel;
 using ObroBex.Wpf.Popup;
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
@@ -313,10 +314,10 @@ namespace ObroBex.Wpf.UserControls
                         // so index 1 exists. More than one "*" is rejected below.
                         string[] arrListStr = txtBarcode.Text.Split('*');
                         decimal miktar;
-                        // Parsing uses the current culture's decimal separator. A failed parse
+                        // A point or a comma is taken as the decimal separator. A failed parse
                         // leaves 0, which is reported as "Hatalı Barkod". Example: "3*X" adds
                         // quantity 3 of the product with barcode "X".
-                        decimal.TryParse(arrListStr[0], out miktar);
+                        decimal.TryParse(arrListStr[0].Replace(',', '.'), NumberStyles.Number, CultureInfo.InvariantCulture, out miktar);
                         var barkod = arrListStr[1];
                         if (arrListStr.Length == 2)
                         {
