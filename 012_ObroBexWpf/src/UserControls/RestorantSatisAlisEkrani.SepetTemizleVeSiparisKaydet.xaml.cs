@@ -72,13 +72,14 @@ namespace ObroBex.Wpf.UserControls
         private void btn_tumu_iptal_Click(object sender, RoutedEventArgs e)
         {
             // A sale already sent to a connected cash register is cancelled on the register. The
-            // local basket is then reset by ClearCart without writing a cancellation log.
+            // local basket is then cleared by SepetTemize without writing a cancellation log.
             if (Genel.TerminalAyar.YAZARKASA_AKTIF.GetValueOrDefault() && Genel.YazarKasaBaglandimi && odemebutonubasildi)
             {
                 // The flag is reset so that a later cancel takes the local logging path.
                 odemebutonubasildi = false;
                 saleItems.count = 0;
                 InposExt.CancelSale(timeout);
+                SepetTemize(false);
                 Genel.LoadingPanelClose();
             }
             else
@@ -86,8 +87,7 @@ namespace ObroBex.Wpf.UserControls
                 SepetTemize(true);
             }
             ClearCart();
-            // After SepetTemize this call finds no active order and returns at once. It matters on
-            // the register path.
+            // After SepetTemize this call finds no active order and returns at once.
             SiparisTemizleVeyaKapat(true);
         }
 
