@@ -139,6 +139,11 @@ namespace ObroBex.Wpf.Popup
                             // characters appear anywhere in it. Every other flag uses the quantity
                             // divisor.
                             int? bolen = Classes.Genel.TerminalAyar.BARKOD_TERAZI_AGIRLIK_BAYRAK_KODLARI.Contains(s) ? Classes.Genel.TerminalAyar.BARKOD_TERAZI_AGIRLIK_BAYRAK_KODLARI_BOLEN : Classes.Genel.TerminalAyar.BARKOD_TERAZI_ADET_BAYRAK_KODLARI_BOLEN;
+                            if (bolen == null)
+                            {
+                                JalmevexMessageBox.Alert("Barkod Terazi Bölen Ayarlı Değil");
+                                return;
+                            }
                             // The flag plus item code, the first seven characters, is the lookup
                             // barcode.
                             var barkod = txtBarcode.Text.Substring(0, 7);
@@ -150,10 +155,9 @@ namespace ObroBex.Wpf.Popup
                             // still cleared.
                             if (quntity != 0)
                             {
-                                // The chosen divisor must be set and non-zero. A null converts to
-                                // 0 and the division throws. For example, "2112345012505" gives
-                                // barkod "2112345" and value 01250; with a divisor of 1000 that
-                                // becomes a quantity of 1.25.
+                                // The chosen divisor must be non-zero, or the division throws.
+                                // For example, "2112345012505" gives barkod "2112345" and value
+                                // 01250; with a divisor of 1000 that becomes a quantity of 1.25.
                                 var tartim = (Convert.ToDecimal(txtBarcode.Text.Substring(7, 5)) / Convert.ToDecimal(bolen));
                                 var stokUrun = new DPV_STOKLAR();
                                 // The full 13-character text is tried as an extra barcode first.
