@@ -249,8 +249,8 @@ namespace ObroBex.Wpf.Popup
                             item.BirimTuru = Urun.Unitname;
                             item.KDV = Urun.VAT ?? 0;
                             // With no scale reading, the line is only added when the quantity
-                            // dialog is confirmed. If the dialog is cancelled or suppressed, the
-                            // item is dropped without touching the basket.
+                            // dialog is confirmed with a positive entry. Otherwise the item is
+                            // dropped without touching the basket.
                             if (TeraziValue > 0)
                             {
                                 double toplam1 = Math.Round(TeraziValue, 4);
@@ -273,12 +273,19 @@ namespace ObroBex.Wpf.Popup
                                     miktarPopup.ShowDialog();
                                     if (miktarPopup.DialogResult == true)
                                     {
-                                        decimal Miktar1 = Math.Round(popup.GirilenMiktar, 4);
-                                        item.Miktar = Convert.ToDecimal(Miktar1);
-                                        item.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
+                                        if (popup.GirilenMiktar > 0)
+                                        {
+                                            decimal Miktar1 = Math.Round(popup.GirilenMiktar, 4);
+                                            item.Miktar = Convert.ToDecimal(Miktar1);
+                                            item.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
 
-                                        SepetLayoutEkle(item);
-                                        item.TutarHesapla();
+                                            SepetLayoutEkle(item);
+                                            item.TutarHesapla();
+                                        }
+                                        else
+                                        {
+                                            JalmevexMessageBox.Alert("0 dan Büyük Miktar Girmelisiniz");
+                                        }
                                     }
                                     this.Opacity = 1;
 
