@@ -300,6 +300,7 @@ Public Class BankForm
     ''' </summary>
     Private Sub SaveImageToDatabase()
         Try
+            If Attach_PIC.Image Is Nothing Then Exit Sub
             If Exp_ID.Text.Length > 0 Then
                 Using Aas = New SqlClient.SqlCommand("select exp_non as x from h_expense where exp_id=@exp_id", Conn)
                     Aas.Parameters.AddWithValue("@exp_id", Exp_ID.Text)
@@ -330,8 +331,6 @@ Public Class BankForm
             End If
 
 
-            ' Attach_PIC.Image must be set here. Save_BTN_Click enforces that only when gFlag2 <>
-            ' 1; otherwise the error is shown by the Catch below.
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(imagePath))
             Attach_PIC.Image.Save(imagePath, Imaging.ImageFormat.Jpeg)
 
