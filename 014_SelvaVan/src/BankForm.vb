@@ -767,8 +767,8 @@ Public Class BankForm
     End Function
     ''' <summary>
     ''' Sends each row with b_uploaded 0 or NULL as one GET query string to expense_xmladd.php. A
-    ''' row is marked uploaded only when the reply's expense node reads "success"; any other reply
-    ''' leaves it for the next run.
+    ''' row is marked uploaded only when the reply's expense node reads "success" and its picture, if
+    ''' any, was sent; otherwise it is left for the next run.
     ''' </summary>
     Private Sub Upload_Expense()
 
@@ -855,11 +855,12 @@ Public Class BankForm
                             Dim aXmlNodeList As System.Xml.XmlNodeList = axml.GetElementsByTagName("expenses")
                             ' The image is uploaded before the reply is checked, so a row that is
                             ' retried uploads its image again.
-                            UploadPic(Application.StartupPath + "\image\" & dr("exp_image"))
+                            Dim picUploaded As Boolean = True
+                            If dr("exp_image").ToString.Length > 0 Then picUploaded = UploadPic(Application.StartupPath + "\image\" & dr("exp_image"))
                             ' Loop over all results
                             For Each aXmlNodeval As System.Xml.XmlNode In aXmlNodeList
                                 Dim valx As String = aXmlNodeval.SelectSingleNode("descendant::expense").InnerText
-                                If valx = "success" Then
+                                If valx = "success" AndAlso picUploaded Then
                                     Dim str2 As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat " &
                         " where exp_id=@exp_id"
                                     Dim cmd2 As New SqlClient.SqlCommand(str2, Conn)
