@@ -137,6 +137,27 @@ Public Class JobsTests
         Assert.Equal(800D, Convert.ToDecimal(Scalar($"SELECT target_got FROM h_target WHERE target_date = '{day}' AND target_num = 100000")))
     End Sub
 
+    ''' <summary>J70: a target for another month than the current one is saved with that month's net income.</summary>
+    <Fact>
+    Public Sub TargetOfAnotherMonthIsSavedWithThatMonthsNetIncome()
+        Dim month = New Date(Now.Year, Now.Month, 1).AddMonths(1)
+        sql.Execute($"INSERT INTO h_receipts (receipt_no, receipt_date, total_received, vat_amount, lodgingtaxamount) VALUES ('T71', '{month.AddDays(9):yyyy-MM-dd}', 575, 75, 0)")
+        steps("Add_Target") = Sub(f)
+                                  Dim target = CType(f, Add_Target)
+                                  target.FromDate_DTP.EditValue = month
+                                  target.txtTarget.Text = "90000"
+                                  target.txtMin.Text = "80"
+                                  target.txtMax.Text = "120"
+                                  target.btnSave.PerformClick()
+                              End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem13)
+
+        sql.Execute("DELETE FROM h_receipts WHERE receipt_no = 'T71'")
+        Assert.Equal(500D, Convert.ToDecimal(Scalar($"SELECT target_got FROM h_target WHERE target_date = '{month:yyyy-MM-dd}' AND target_num = 90000")))
+    End Sub
+
     ''' <summary>J65: new prices given for a room type are set on every room of that type, and the price lists show the rooms.</summary>
     <Fact>
     Public Sub RoomTypePricesAreSetOnAllRoomsOfTheType()
