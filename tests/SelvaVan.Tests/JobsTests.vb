@@ -158,6 +158,29 @@ Public Class JobsTests
         Assert.Equal(500D, Convert.ToDecimal(Scalar($"SELECT target_got FROM h_target WHERE target_date = '{month:yyyy-MM-dd}' AND target_num = 90000")))
     End Sub
 
+    ''' <summary>A stay checked out today whose day rows were all deleted opens from the closed stays' list in the booking editor, with nothing charged.</summary>
+    <Fact>
+    Public Sub StayWithoutDayRowsOpensInTheBookingEditor()
+        sql.Execute("UPDATE h_users SET u_flag4 = 1 WHERE loginname = 'admin'")
+        sql.Execute("INSERT INTO h_customer (ch_name) VALUES (N'No Days Guest')")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (81, '801', '801', 1, 'V', 1, 0, 81)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, b_datetime, apartmentid, customer_id, rental, days, fromdate, todate, gfromdate, gtodate, company_id, taxincluded, bookingclosed, checkoutdate) " &
+                    $"SELECT 'B81', '{Today.AddDays(-1):yyyy-MM-dd}', '{Today.AddDays(-1):yyyy-MM-dd}', 81, ch_id, 'd', 1, '{Today.AddDays(-1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(-1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', 0, 0, 1, '{Today:yyyy-MM-dd}' FROM h_customer WHERE ch_name = N'No Days Guest'")
+        Dim total As String = Nothing
+        steps("frmBookingClosed") = Sub(f)
+                                        Dim list = CType(f, frmBookingClosed)
+                                        list.grdBookings.FocusedRowHandle = Enumerable.Range(0, list.grdBookings.RowCount).First(Function(r) list.grdBookings.GetRowCellValue(r, "B_No").ToString() = "B81")
+                                        GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list.RepositoryItemButtonSearch, {list.GridControl1, EventArgs.Empty})
+                                    End Sub
+        steps("BookingsForm") = Sub(f) total = CType(f, BookingsForm).TotalWithTax_LBL.Text
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem17)
+
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'B81'; DELETE FROM h_apartment WHERE a_id = 81; DELETE FROM h_customer WHERE ch_name = N'No Days Guest'")
+        Assert.Equal("0", total)
+    End Sub
+
     ''' <summary>J65: new prices given for a room type are set on every room of that type, and the price lists show the rooms.</summary>
     <Fact>
     Public Sub RoomTypePricesAreSetOnAllRoomsOfTheType()
