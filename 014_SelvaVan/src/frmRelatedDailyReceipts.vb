@@ -310,10 +310,8 @@ Public Class frmRelatedDailyReceipts
             Dim gridView As DevExpress.XtraGrid.Views.Grid.GridView = GridControl1.MainView
             MainForm.SplashScreenManager2.ShowWaitForm()
 
-            ' Int16 holds -32768 to 32767, and Val returns a Double that is rounded on assignment.
-            ' So 1234.5 becomes 1234 and 1235.5 becomes 1236. A total above 32767 throws, the
-            ' inner Catch swallows it, and the amount in words is built from 0.
-            Dim total_received As Int16 = 0
+            ' A Double keeps the whole total with its fraction for the amount in words.
+            Dim total_received As Double = 0
             Dim i As Integer = grdReceipts.FocusedRowHandle
             ' The R_ID value selects the voucher layout. At or above 65114 it uses rptRecSimple;
             ' below 65114 it uses rptRecCompany, which also takes the branch address fields from
@@ -422,10 +420,10 @@ Public Class frmRelatedDailyReceipts
                         Using myReader As SqlClient.SqlDataReader = com.ExecuteReader()
                             myReader.Read()
                             If myReader.HasRows = True Then
-                                Building_no = Val(myReader.Item("building_no").ToString)
-                                street_name = Val(myReader.Item("street_name").ToString)
-                                city_name = Val(myReader.Item("city_name").ToString)
-                                postal_code = Val(myReader.Item("postal_code").ToString)
+                                Building_no = myReader.Item("building_no").ToString
+                                street_name = myReader.Item("street_name").ToString
+                                city_name = myReader.Item("city_name").ToString
+                                postal_code = myReader.Item("postal_code").ToString
 
                             End If
                         End Using
@@ -735,9 +733,8 @@ Public Class frmRelatedDailyReceipts
         ' This handler has no Finally, so every exit path must close the wait form itself.
         Try
             MainForm.SplashScreenManager2.ShowWaitForm()
-            ' Same Int16 limit as receipt printing: totals above 32767 throw inside the inner Try,
-            ' which leaves 0 for the amount in words.
-            Dim total_received As Int16 = 0
+            ' A Double, like receipt printing, so the whole refund with its fraction is kept.
+            Dim total_received As Double = 0
             Dim i As Integer = grdRefunds.FocusedRowHandle
             Dim r_id = grdRefunds.GetRowCellValue(i, grdRefunds.Columns("R_ID"))
             Try
