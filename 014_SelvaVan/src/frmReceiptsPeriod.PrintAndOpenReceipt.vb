@@ -152,15 +152,11 @@ Partial Public Class frmReceiptsPeriod
                             Using myReader_Info = myCommand_Info.ExecuteReader
                                 myReader_Info.Read()
                                 If myReader_Info.HasRows Then
-                                    ' Val keeps only the leading number and the result is stored
-                                    ' as text. For example, "0123" becomes "123" and "12A" becomes
-                                    ' "12". Empty or non-numeric text gives "0".
-                                    building_no = Val(myReader_Info.Item("building_no").ToString)
+                                    ' The text is kept as stored, so leading zeros and letters stay.
+                                    building_no = myReader_Info.Item("building_no").ToString
                                     street_name = myReader_Info.Item("street_name").ToString
                                     city_name = myReader_Info.Item("city_name").ToString
-                                    ' This is the same Val conversion, so a postal code such as
-                                    ' "01234" becomes "1234".
-                                    postal_code = Val(myReader_Info.Item("postal_code").ToString)
+                                    postal_code = myReader_Info.Item("postal_code").ToString
                                 End If
                             End Using
                         End Using
