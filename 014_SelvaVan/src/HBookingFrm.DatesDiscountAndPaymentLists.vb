@@ -300,9 +300,8 @@ Partial Public Class HBookingFrm
 
         Try
 
-            ' Assigning Val's Double to an Integer rounds to even, so 150.5 prints as 150 and
-            ' 151.5 as 152. The amount in words never shows fractions.
-            Dim My_total_cash As Integer = 0
+            ' A Double keeps the refund's fraction for the amount in words.
+            Dim My_total_cash As Double = 0
             Dim selectedRow As Integer
             selectedRow = grdRefunds.FocusedRowHandle
 
