@@ -116,10 +116,10 @@ AND h_expense.expcat_id IN (712,713,714,715) where exp_date between @FromDate an
 ORDER BY exp_date"
 
             Dim dagrdGrid As New SqlDataAdapter(qry, Conn)
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
             Dim _dset As New DataSet
             Dim report = New rptBank With {.RequestParameters = False}
             report.Parameters("ParamFrom_Date").Value = From_dtp.EditValue
@@ -188,8 +188,8 @@ and Bookings.ToDate  between @FromDate and @ToDate
 ORDER BY gFromDate"
 
             Dim dagrdGrid As New SqlDataAdapter(qry, Conn)
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
             Dim _dset As New DataSet
             Dim report = New rptMoghadreen With {.RequestParameters = False}
             report.Parameters("ParamFrom_Date").Value = From_dtp.EditValue
@@ -299,8 +299,8 @@ from h_expense AS expenses WHERE exp_date between @FromDate and @ToDate"
         Dim dagrdGrid As New SqlDataAdapter(qry, Conn)
         ' The ledger applies only the picked range; the gFromDate to gToDate window is not used
         ' here.
-        dagrdGrid.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-        dagrdGrid.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+        dagrdGrid.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
+        dagrdGrid.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
         Dim _dset As New DataSet
         Dim report = New rptLedger With {.RequestParameters = False}
         report.Parameters("ParamFrom_Date").Value = From_dtp.EditValue
@@ -373,10 +373,10 @@ ORDER BY Receipt_No"
             Dim dagrdGrid As New SqlDataAdapter(qry, Conn)
             ' The branch id is sent as text, and SQL Server converts it when comparing with wh_id.
             dagrdGrid.SelectCommand.Parameters.AddWithValue("@WhId", gWh_ID.ToString)
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
+            dagrdGrid.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture), ""))
             Dim _dset As New DataSet
             Dim report = New rptNetwork With {.RequestParameters = False}
             report.Parameters("ParamFrom_Date").Value = From_dtp.EditValue
