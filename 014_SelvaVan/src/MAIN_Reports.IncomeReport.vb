@@ -55,10 +55,10 @@ FROM h_refunds
 where b_id = 0 and receipt_type in ('F', 'O') AND Receipt_Date  between @FromDate and @ToDate and Receipt_Date>=@gFromDate and Receipt_Date<=@gToDate
 ) AS a
 group by a.Receipt_Date", Conn)
-            da.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            da.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            da.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             Dim dts As New DataSet()
 
