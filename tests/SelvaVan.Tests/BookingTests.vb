@@ -230,6 +230,26 @@ Public Class BookingTests
     End Sub
 
     <Fact>
+    Public Sub ReceiptPrintedFromTheBookingDialogSpellsItsHalalas()
+        CheckedInBooking(1250.75D, 1250.75D)
+        Dim printed As String = Nothing
+        Using driver As New DialogDriver
+            driver.Then(Of XtraForm1)(Sub(f)
+                                          f.grdReceipts.FocusedRowHandle = 0
+                                          f.BeginInvoke(Sub() GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.RepositoryItemButtonPrint, {f.GridControl3, EventArgs.Empty}))
+                                      End Sub, Function(f) f.grdReceipts.RowCount = 1)
+            driver.Then(Of MAIN_Reports)(Sub(f)
+                                             printed = f.DocumentViewer1.DocumentText
+                                             f.Close()
+                                         End Sub)
+            driver.Then(Of XtraForm1)(Sub(f) f.Close())
+            RoomMenu(main.btnAddRec)
+            driver.AssertDone()
+        End Using
+        Assert.Contains("One Thousand Two Hundred Fifty Riyals and Seventy-Five Halalas Only", printed)
+    End Sub
+
+    <Fact>
     Public Sub RefundsOfTheDayAreListedWithTheirTotal()
         Dim bookingId = CheckedInBooking(235.75D, 300D)
         sql.Execute($"INSERT INTO h_refunds (b_id, apartment_id, receipt_no, receipt_date, receipt_type, receipt_mode, total_received, wh_id) VALUES ({bookingId}, 702, 'SV-F702', '{Today:yyyy-MM-dd}', 'F', 'C', 64.25, 1)")
