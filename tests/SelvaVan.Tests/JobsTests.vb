@@ -399,6 +399,25 @@ Public Class JobsTests
         Assert.Equal(2, Convert.ToInt32(Scalar("SELECT s_id FROM h_ServiceTrans_d")))
     End Sub
 
+    ''' <summary>The hide-rooms screen saves every changed room; an occupied main room with sub-rooms is refused and skipped.</summary>
+    <Fact>
+    Public Sub HiddenRoomsAreSavedPastAnOccupiedMainRoom()
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, parent_id, booking_id) VALUES (96, '961', '961', 1, 'O', 1, 0, 96, NULL, 9096), (97, '962', '962', 1, 'V', 1, 1, 97, 96, NULL), (98, '963', '963', 1, 'V', 1, 0, 98, NULL, NULL)")
+        steps("HideRoomForm") = Sub(f)
+                                    Dim hide = CType(f, HideRoomForm)
+                                    For Each row In hide.DataGridView1.Rows.Cast(Of DataGridViewRow)().Where(Function(r) {"961", "963"}.Contains(r.Cells("RoomName").Value.ToString()))
+                                        row.Cells("IsActive").Value = True
+                                    Next
+                                    hide.btnSave.PerformClick()
+                                End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem27)
+
+        Assert.Contains("لا يمكن تحديث هذه الغرفة أثناء استخدامها.", messages)
+        Assert.Equal("0|1", Scalar("SELECT CAST(a_active2 AS NVARCHAR(1)) + '|' + (SELECT CAST(a_active2 AS NVARCHAR(1)) FROM h_apartment WHERE a_id = 98) FROM h_apartment WHERE a_id = 96").ToString())
+    End Sub
+
     ''' <summary>The numbered ribbon items open the branch screens nothing else opened.</summary>
     <Fact>
     Public Sub NumberedRibbonItemsOpenTheBranchScreens()
