@@ -1,3 +1,5 @@
+Imports System.Globalization
+
 Partial Public Class HBookingFrm
     Inherits System.Windows.Forms.Form
 
@@ -88,35 +90,35 @@ Partial Public Class HBookingFrm
                     ",PeakDays = " & PeakDays.ToString &
                     ",FromTime = @fromtime" &
                     ",ToTime = @totime" &
-                    ",Hours = " & Val(HoursTextBox.Text.ToString).ToString &
+                    ",Hours = " & Val(HoursTextBox.Text.ToString).ToString(CultureInfo.InvariantCulture) &
                     ",Months = " & Val(Months_TXT.Text.ToString).ToString &
                     ",ApartmentId = " & ApartmentId.ToString &
-                    ",NormalPrice = " & Val(Price_TXT.Text.ToString).ToString &
+                    ",NormalPrice = " & Val(Price_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
                     ",Company_id =" & CompanyId.ToString &
                     ",u_id = " & My.Settings.UserId.ToString &
                     ",PeakPrice = " & Val(PeakPrice.ToString).ToString &
-                    ",RentalAmount = " & Val(RentalAmount_TXT.Text).ToString &
-                    ",Total = " & TotalAmt.ToString &
-                    ",Discount = " & Val(Discount_TXT.Text).ToString &
-                    ",NetAmount = " & NetAmount.ToString &
-                    ",TotalWithTax = " & TotalWithTax.ToString &
-                    ",AmountPaid =" & Val(AmountPaid_TXT.Text).ToString &
-                    ",BalanceAmount = " & BalanceAmount.ToString &
-                    ",VatRate = " & VatRate.ToString &
-                    ",VatAmount = " & VatAmount.ToString &
-                    ",LodgingTaxRate = " & LodgingTaxRate.ToString &
-                    ",LodgingTaxAmount = " & LodgingTaxAmount.ToString &
+                    ",RentalAmount = " & Val(RentalAmount_TXT.Text).ToString(CultureInfo.InvariantCulture) &
+                    ",Total = " & TotalAmt.ToString(CultureInfo.InvariantCulture) &
+                    ",Discount = " & Val(Discount_TXT.Text).ToString(CultureInfo.InvariantCulture) &
+                    ",NetAmount = " & NetAmount.ToString(CultureInfo.InvariantCulture) &
+                    ",TotalWithTax = " & TotalWithTax.ToString(CultureInfo.InvariantCulture) &
+                    ",AmountPaid =" & Val(AmountPaid_TXT.Text).ToString(CultureInfo.InvariantCulture) &
+                    ",BalanceAmount = " & BalanceAmount.ToString(CultureInfo.InvariantCulture) &
+                    ",VatRate = " & VatRate.ToString(CultureInfo.InvariantCulture) &
+                    ",VatAmount = " & VatAmount.ToString(CultureInfo.InvariantCulture) &
+                    ",LodgingTaxRate = " & LodgingTaxRate.ToString(CultureInfo.InvariantCulture) &
+                    ",LodgingTaxAmount = " & LodgingTaxAmount.ToString(CultureInfo.InvariantCulture) &
                     ",Dependants = " & Val(DependantsCountLabel.Text).ToString &
-                    ",Discount_R_amt =" & Val(Discount_CMB.Text.ToString).ToString &
+                    ",Discount_R_amt =" & Val(Discount_CMB.Text.ToString).ToString(CultureInfo.InvariantCulture) &
                     ",dt_id = " & DiscountType_CMB.SelectedValue.ToString &
                     ",b_uploaded = 0" &
                     ",taxincluded=" & IIf(TaxIncluded_CHK.Checked, 1, 0).ToString &
-                    ",s1=" & Val(S1_TXT.Text.ToString).ToString &
-                    ",s2=" & Val(S2_TXT.Text.ToString).ToString &
-                    ",s3=" & Val(S3_TXT.Text.ToString).ToString &
-                    ",s4=" & Val(S4_TXT.Text.ToString).ToString &
-                    ",s5=" & Val(S5_TXT.Text.ToString).ToString &
-                    ",s6=" & Val(S6_TXT.Text.ToString).ToString &
+                    ",s1=" & Val(S1_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
+                    ",s2=" & Val(S2_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
+                    ",s3=" & Val(S3_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
+                    ",s4=" & Val(S4_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
+                    ",s5=" & Val(S5_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
+                    ",s6=" & Val(S6_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
                     ",hdate=@hdate" &
                     ",discountreason=@discountreason" &
                     IIf(xDiscount <> Val(Discount_TXT.Text.ToString), ", discountdate=@discountdate ", "") &
@@ -216,8 +218,8 @@ Partial Public Class HBookingFrm
                         ' Only days dated today or later get the new price. Past days keep what
                         ' was already charged. The date is written as yyyy-MM-dd, a form SQL
                         ' Server reads the same under any language setting.
-                        _OLD_check = "update h_bookingdays set dv_price=" & _nRentalAmount.ToString & ", dv_discount=" & _nDiscount.ToString &
-                            ", dv_lodgingtax=" & _lodgingtax.ToString & ", dv_vat=" & _lnVatAmount.ToString & ", dv_total=" & _total.ToString &
+                        _OLD_check = "update h_bookingdays set dv_price=" & _nRentalAmount.ToString(CultureInfo.InvariantCulture) & ", dv_discount=" & _nDiscount.ToString(CultureInfo.InvariantCulture) &
+                            ", dv_lodgingtax=" & _lodgingtax.ToString(CultureInfo.InvariantCulture) & ", dv_vat=" & _lnVatAmount.ToString(CultureInfo.InvariantCulture) & ", dv_total=" & _total.ToString(CultureInfo.InvariantCulture) &
                             " where b_id = " & BookingId.ToString &
                             " and dv_date >= '" & DateTime.Today.ToString("yyyy-MM-dd") & "'"
                         Using daysCmd As New SqlClient.SqlCommand(_OLD_check, Conn)
