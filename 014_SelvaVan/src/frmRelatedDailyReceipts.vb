@@ -793,6 +793,7 @@ Public Class frmRelatedDailyReceipts
                 MainForm.SplashScreenManager2.CloseWaitForm()
                 MAIN_Reports.ShowDialog()
             Catch ex As Exception
+                If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
                 XtraMessageBox.Show(ex.Message)
             End Try
 
