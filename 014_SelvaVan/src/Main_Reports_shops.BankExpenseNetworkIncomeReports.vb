@@ -107,10 +107,10 @@ FROM dbo.h_expense  INNER JOIN
 AND h_expense.expcat_id NOT IN (712,713,714,715) where h_expense.floor_id=@floor_id and exp_date between @from_date and @to_date and exp_date>=@g_from_date and exp_date<=@g_to_date
 ORDER BY exp_date", Conn)
             da.SelectCommand.Parameters.AddWithValue("@floor_id", Shops_CMB.EditValue)
-            da.SelectCommand.Parameters.AddWithValue("@from_date", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@to_date", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@g_from_date", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@g_to_date", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            da.SelectCommand.Parameters.AddWithValue("@from_date", CDate(From_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@to_date", CDate(ToDate_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@g_from_date", gFromDate.Date)
+            da.SelectCommand.Parameters.AddWithValue("@g_to_date", gTodate.Date)
             Dim ds As New DataSet
             Dim report As XtraReport
 
@@ -143,6 +143,7 @@ ORDER BY exp_date", Conn)
             pt = New ReportPrintTool(report, False)
             Dim documentViewerBase1 As DevExpress.DocumentView.Controls.DocumentViewerBase = pt.PreviewForm.PrintControl
             documentViewerBase1.SetPageView(1, 1)
+            pt.Dispose()
             report.CreateDocument()
 
             DocumentViewer1.DocumentSource = report
@@ -184,10 +185,10 @@ AND Receipts.Receipt_Date  between @from_date and @to_date and Receipts.Receipt_
 ORDER BY Receipt_No", Conn)
             da.SelectCommand.Parameters.AddWithValue("@floor_id", Me.Shops_CMB.EditValue)
             da.SelectCommand.Parameters.AddWithValue("@wh_id", gWh_ID.ToString())
-            da.SelectCommand.Parameters.AddWithValue("@from_date", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@to_date", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@g_from_date", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@g_to_date", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            da.SelectCommand.Parameters.AddWithValue("@from_date", CDate(From_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@to_date", CDate(ToDate_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@g_from_date", gFromDate.Date)
+            da.SelectCommand.Parameters.AddWithValue("@g_to_date", gTodate.Date)
             Dim ds As New DataSet
             Dim report As XtraReport
 
@@ -220,6 +221,7 @@ ORDER BY Receipt_No", Conn)
             pt = New ReportPrintTool(report, False)
             Dim documentViewerBase1 As DevExpress.DocumentView.Controls.DocumentViewerBase = pt.PreviewForm.PrintControl
             documentViewerBase1.SetPageView(1, 1)
+            pt.Dispose()
             report.CreateDocument()
 
             DocumentViewer1.DocumentSource = report
@@ -278,10 +280,10 @@ where b_id = 0 and receipt_type in ('F', 'O') AND floor_id=@floor_id AND Receipt
 ) AS a
 group by a.Receipt_Date", Conn)
             da.SelectCommand.Parameters.AddWithValue("@floor_id", Shops_CMB.EditValue)
-            da.SelectCommand.Parameters.AddWithValue("@from_date", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@to_date", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@g_from_date", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@g_to_date", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            da.SelectCommand.Parameters.AddWithValue("@from_date", CDate(From_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@to_date", CDate(ToDate_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@g_from_date", gFromDate.Date)
+            da.SelectCommand.Parameters.AddWithValue("@g_to_date", gTodate.Date)
             Dim ds As New DataSet
             Dim report As XtraReport
 
@@ -314,6 +316,7 @@ group by a.Receipt_Date", Conn)
             pt = New ReportPrintTool(report, False)
             Dim documentViewerBase1 As DevExpress.DocumentView.Controls.DocumentViewerBase = pt.PreviewForm.PrintControl
             documentViewerBase1.SetPageView(1, 1)
+            pt.Dispose()
             report.CreateDocument()
 
             DocumentViewer1.DocumentSource = report
