@@ -147,7 +147,8 @@ group by a.Receipt_Date", Conn)
         sqlExp = "
 SELECT  TOP 1  ( exp_amt) as exp_amt2 
 FROM h_expense 
-where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToDate"
+where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToDate
+ORDER BY exp_Date ASC"
         Dim TotalExpected As Decimal = 0
         Using EXPcmd As New SqlCommand(sqlExp, Conn)
             EXPcmd.Parameters.AddWithValue("@FromDate", Format(CType(From_dtp.EditValue, Date).ToString("yyyy/MM/dd"), ""))
