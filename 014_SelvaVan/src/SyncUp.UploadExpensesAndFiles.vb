@@ -74,7 +74,7 @@ Partial Public Class SyncUp
                             Dim exp_vatamt As String = IIf(IsDBNull(Readerjornals.Item("exp_vatamt")), "", Readerjornals.Item("exp_vatamt"))
                             Dim _wh_id As String = IIf(IsDBNull(Readerjornals.Item("wh_id")), "", Readerjornals.Item("wh_id"))
 
-                            Dim _Qurey1 As String = "&exp_desc=" & exp_desc & "&expcat_id=" & expcat_id & "&exp_amt=" & Exp_amt & "&exp_vatamt=" & exp_vatamt & "&wh_id=" & _wh_id
+                            Dim _Qurey1 As String = "&exp_desc=" & Uri.EscapeDataString(exp_desc) & "&expcat_id=" & expcat_id & "&exp_amt=" & Exp_amt & "&exp_vatamt=" & exp_vatamt & "&wh_id=" & _wh_id
 
 
                             Dim _u_ID As String = IIf(IsDBNull(Readerjornals.Item("u_ID")), "", Readerjornals.Item("u_ID"))
@@ -101,7 +101,7 @@ Partial Public Class SyncUp
                             Dim exp_invno As String = IIf(IsDBNull(Readerjornals.Item("exp_invno")), "", Readerjornals.Item("exp_invno"))
                             Dim exp_vatnum As String = IIf(IsDBNull(Readerjornals.Item("exp_vatnum")), "", Readerjornals.Item("exp_vatnum"))
 
-                            Dim _Qurey4 As String = "&exp_withvat=" & exp_withvat.ToString & "&exp_sup_name=" & Exp_sup_name.ToString & "&exp_invno=" & exp_invno.ToString & "&exp_vatnum=" & exp_vatnum.ToString
+                            Dim _Qurey4 As String = "&exp_withvat=" & exp_withvat.ToString & "&exp_sup_name=" & Uri.EscapeDataString(Exp_sup_name) & "&exp_invno=" & exp_invno.ToString & "&exp_vatnum=" & exp_vatnum.ToString
 
 
                             Dim _Qurey5 As String = "&exp_receipt=" & _exp_receipt & "&gversion=" & gVersion.ToString & "&b_uploaded=" & _b_uploaded
@@ -110,7 +110,7 @@ Partial Public Class SyncUp
                             Dim _Qurey As String = _Qurey0 & _Qurey1 & _Qurey2 & _Qurey3 & _Qurey4 & _Qurey5
 
 
-                            ' Values are not URL-encoded; "#" must be escaped, since it would
+                            ' Other values are not URL-encoded; "#" must be escaped, since it would
                             ' otherwise start a URL fragment and everything after it would never
                             ' reach the server.
                             _Qurey = _Qurey.Replace("#", "%23")
