@@ -150,7 +150,7 @@ Partial Public Class SyncUp
                         Dim purpose As String = IIf(IsDBNull(rdr("Purpose")), "", rdr("Purpose"))
                         Dim comments As String = IIf(IsDBNull(rdr("Comments")), "", rdr("Comments"))
                         Dim cheque_no As String = IIf(IsDBNull(rdr("Cheque_No")), "", rdr("Cheque_No"))
-                        Dim par4 As String = "&receivedfrom_id=" & receivedfrom_id & "&received_from=" & received_from & "&purpose=" & purpose & "&comments=" & comments & "&cheque_no=" & cheque_no
+                        Dim par4 As String = "&receivedfrom_id=" & receivedfrom_id & "&received_from=" & Uri.EscapeDataString(received_from) & "&purpose=" & Uri.EscapeDataString(purpose) & "&comments=" & Uri.EscapeDataString(comments) & "&cheque_no=" & cheque_no
                         Dim bank_name As String = IIf(IsDBNull(rdr("Bank_Name")), "", rdr("Bank_Name"))
                         Dim transaction_no As String = IIf(IsDBNull(rdr("Transaction_No")), "", rdr("Transaction_No"))
                         Dim trans_type As String = IIf(IsDBNull(rdr("Trans_Type")), "", rdr("Trans_Type"))
