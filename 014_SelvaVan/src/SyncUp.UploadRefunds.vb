@@ -131,7 +131,7 @@ Partial Public Class SyncUp
                         Dim r_comments As String = IIf(IsDBNull(RefundReader.Item("Comments")), "", RefundReader.Item("Comments"))
                         Dim r_cheque_no As String = IIf(IsDBNull(RefundReader.Item("Cheque_No")), "", RefundReader.Item("Cheque_No"))
 
-                        Dim refund4 As String = "&r_receipt_id=" & r_receipt_id & "&received_from=" & r_received_from & "&purpose=" & r_purpose & "&comments=" & r_comments & "&cheque_no=" & r_cheque_no
+                        Dim refund4 As String = "&r_receipt_id=" & r_receipt_id & "&received_from=" & Uri.EscapeDataString(r_received_from) & "&purpose=" & Uri.EscapeDataString(r_purpose) & "&comments=" & Uri.EscapeDataString(r_comments) & "&cheque_no=" & r_cheque_no
 
                         Dim r_bank_name As String = IIf(IsDBNull(RefundReader.Item("Bank_Name")), "", RefundReader.Item("Bank_Name"))
                         Dim r_transaction_no As String = IIf(IsDBNull(RefundReader.Item("Transaction_No")), "", RefundReader.Item("Transaction_No"))
