@@ -209,8 +209,7 @@ Partial Public Class SyncUp
                             ' string. An unescaped & would start a new parameter, and an unescaped
                             ' # would cut the URL off at a fragment. All other values are appended
                             ' as they are.
-                            bcomments = bcomments.Replace("&", "%26")
-                            bcomments = bcomments.Replace("#", "%23")
+                            bcomments = Uri.EscapeDataString(bcomments)
                             Dim ostr3 As String = "&balanceamount=" & baccount &
                                 "&vatrate=" & bvatrate &
                                 "&vatamount=" & bvatamount &
