@@ -174,6 +174,29 @@ Public Class ServerStandInTests
         Assert.Equal(3, System.Text.RegularExpressions.Regex.Matches(sent, "966588888888").Count)
     End Sub
 
+    ''' <summary>The month's closing sent by WhatsApp (the branch reports' close-month item) reaches UltraMsg under its file name, with the branch's name in its caption.</summary>
+    <Fact>
+    Public Sub MonthClosingSentByWhatsAppKeepsItsFileNameAndCaption()
+        sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, receipt_type, receipt_mode, total_received, checked1) VALUES (671, 'M-R1', '2026-02-10', 'R', 'C', 500, 0)")
+        Dim branchName = gWH_Name
+        gWH_Name = "Sun & Sea"
+        Using hub As New MAIN_Reports(), driver As New DialogDriver
+            hub.Show()
+            hub.From_dtp.EditValue = #2/1/2026#
+            hub.ToDate_dtp.EditValue = #2/28/2026#
+            driver.Then(Of WhatsAppForm)(Sub(f)
+                                             f.Number_TXT.Text = "966599999999"
+                                             f.BeginInvoke(Sub() f.OK_BTN.PerformClick())
+                                         End Sub)
+            ClickItem(hub.BarButtonItem1)
+            driver.AssertDone()
+        End Using
+        gWH_Name = branchName
+        Dim sent = File.ReadAllText(Directory.GetFiles(servers.DataFolder, "messages.json", SearchOption.AllDirectories).Single())
+        Assert.Matches("""document"": ""[0-9]+_[0-9]{6}__" & gFinancial_name & "_\.pdf""", sent)
+        Assert.Contains("Sun & Sea", sent)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         closer.Stop()
         For Each form In Application.OpenForms.Cast(Of Form)().ToList()
