@@ -72,6 +72,23 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>A shop's period closing shows the period's first deposit of the shop as its deposit.</summary>
+    <Fact>
+    Public Sub ShopsPeriodClosingShowsThePeriodsFirstDeposit()
+        sql.Execute("INSERT INTO h_expense (exp_no, exp_amt, exp_desc, exp_date, expcat_id, floor_id) VALUES ('E5', 900, N'later deposit', '2026-05-20', 712, 681), ('E6', 300, N'first deposit', '2026-05-05', 712, 681)")
+        Using hub As New Main_Reports_shops()
+            hub.Show()
+            hub.Shops_CMB.EditValue = 681
+            hub.From_dtp.EditValue = #5/1/2026#
+            hub.ToDate_dtp.EditValue = #5/31/2026#
+            hub.btnCMonth.PerformClick()
+
+            Dim deposit = hub.DocumentViewer1.DocumentText.Split({Environment.NewLine}, StringSplitOptions.None).Single(Function(l) l.StartsWith("الإيداع:"))
+            Assert.Empty(messages)
+            Assert.Contains("300", deposit)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AccountsHubListsTheBuildingsAndReportsOnTheChosenOne()
         sql.Execute("INSERT INTO h_DataBasesName (wh_id, city_id, db_name) VALUES (1, 1, 'RHotel_db')")
