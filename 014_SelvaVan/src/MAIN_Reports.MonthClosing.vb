@@ -116,12 +116,13 @@ FROM (
         Dim finalResult As Decimal = (openingDr + ClosingBalance) - openingCr
 
 
-        ' Uses the same category list as the BANK column below. TOP 1 returns one row's amount,
-        ' not a total, and this query is bounded only by the picked range.
+        ' Uses the same category list as the BANK column below. TOP 1 returns the first deposit's
+        ' amount, not a total, and this query is bounded only by the picked range.
         Dim str2 As String = "
 SELECT  TOP 1  ( exp_amt) as exp_amt2 
 FROM h_expense 
-where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToDate"
+where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToDate
+ORDER BY exp_Date ASC"
         Dim firstIda32 As Decimal = 0
         Using cmd As New SqlClient.SqlCommand(str2, Conn)
             cmd.Parameters.Add("@FromDate", SqlDbType.Date).Value = CDate(From_dtp.EditValue)
