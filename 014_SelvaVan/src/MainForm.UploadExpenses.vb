@@ -13,8 +13,8 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Sends each unsynced h_expense row to the server as one GET request, then marks it uploaded
-    ''' only when the server answers "success". Any error outside the per-row handler is swallowed,
-    ''' so nothing is uploaded and no message appears.
+    ''' only when the server answers "success" and its picture, if any, was sent. Any error outside
+    ''' the per-row handler is swallowed, so nothing is uploaded and no message appears.
     ''' </summary>
     Private Sub Upload_Expense()
         Try
@@ -149,12 +149,13 @@ Partial Public Class MainForm
 
                             ' The receipt image is sent whatever the server replied, so a row that
                             ' is retried will send its image again.
-                            UploadPic(Application.StartupPath & "\image\" & dr("exp_image"))
+                            Dim picUploaded As Boolean = True
+                            If dr("exp_image").ToString.Length > 0 Then picUploaded = UploadPic(Application.StartupPath & "\image\" & dr("exp_image"))
                             For Each row As XmlNode In table
                                 Dim v0 = row.SelectSingleNode("descendant::expense").InnerText
-                                ' Only "success" marks the row. A "fail" reply, or a reply with no
-                                ' expenses element, leaves it pending for another attempt.
-                                If v0 = "success" Then
+                                ' Only "success" with the picture, if any, sent marks the row. A "fail" reply, a
+                                ' failed picture or a reply with no expenses element leaves it pending.
+                                If v0 = "success" AndAlso picUploaded Then
                                     Dim v3 As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat  where exp_id=@exp_id"
                                     Dim cmd5 As New SqlCommand(v3, Conn)
                                     cmd5.Parameters.AddWithValue("@exp_uploadedat", SqlDbType.Int).Value = Date.Now
