@@ -243,6 +243,7 @@ ORDER BY Receipt_Date  ASC
 
             Dim Tool As New ReportPrintTool(report, False)
             Tool.PreviewForm.PrintControl.SetPageView(1, 1)
+            Tool.Dispose()
 
             report.CreateDocument()
 
