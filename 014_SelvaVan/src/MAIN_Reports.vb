@@ -133,9 +133,13 @@ SELECT sum(total_received) as Guard
 FROM h_receipts AS receipts
 WHERE receipts .checked1=0  
 AND receipts.postal_code=1
-AND receipts.receipt_date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'"
+AND receipts.receipt_date BETWEEN @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate"
         SumGuard = 0
         Using cmd1 As New SqlCommand(sql_str1, Conn)
+            cmd1.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            cmd1.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            cmd1.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            cmd1.Parameters.AddWithValue("@gToDate", gTodate.Date)
             ' SUM over no rows yields NULL, which ToString turns into an empty string, and Val of
             ' that gives 0.
             SumGuard = Val(cmd1.ExecuteScalar.ToString)
@@ -158,7 +162,7 @@ AND receipts.receipt_date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString
 FROM ((h_receipts AS receipts LEFT JOIN h_bookings as Bookings ON receipts.B_Id = Bookings.B_Id)
 LEFT JOIN h_Customer AS Customer On receipts.receivedfrom_id = Customer.ch_id)
 LEFT JOIN h_apartment AS apartment ON receipts.Apartment_id  = apartment.a_id 
-WHERE Bookings.checked1=0  and receipts.receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'  
+WHERE Bookings.checked1=0  and receipts.receipt_date between @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate  
 Union All
 SELECT 2 as doc, receipts.R_ID, receipts.B_Id, receipts.b_no
 , receipts.Receipt_no, receipts.receipt_date
@@ -170,8 +174,12 @@ SELECT 2 as doc, receipts.R_ID, receipts.B_Id, receipts.b_no
 , apartment.a_name, u_datetime
 FROM ((h_refunds AS receipts LEFT JOIN h_bookings as Bookings ON receipts.B_Id = Bookings.B_Id)
 LEFT JOIN h_Customer AS Customer On receipts.receivedfrom_id = Customer.ch_id)
-LEFT JOIN h_apartment AS apartment ON receipts.Apartment_id  = apartment.a_id where receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+LEFT JOIN h_apartment AS apartment ON receipts.Apartment_id  = apartment.a_id where receipt_date between @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate
 ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
+            SELECT_Reservation.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            SELECT_Reservation.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            SELECT_Reservation.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            SELECT_Reservation.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             Dim DATA_Reservation As New DataSet
 
