@@ -51,6 +51,28 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub DailyReportUnderTheSaudiCultureShowsThePeriodsReceipts()
+        sql.Execute("INSERT INTO h_customer (ch_id, ch_name) VALUES (621, N'Guest 621')")
+        sql.Execute("INSERT INTO h_bookings (b_id, b_no, checked1, customer_id, apartmentid) VALUES (621, 'B621', 0, 621, 1)")
+        sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, total_received, receipt_mode, receivedfrom_id, apartment_id, checked1, u_datetime) VALUES (621, 'R621', '2026-05-14', 700, 'C', 621, 1, 0, '2026-05-14 10:00')")
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Using hub As New MAIN_Reports()
+            hub.Show()
+            hub.From_dtp.EditValue = #5/1/2026#
+            hub.ToDate_dtp.EditValue = #5/31/2026#
+            ' The Saudi culture writes dates in the Hijri calendar.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ar-SA")
+            Try
+                hub.btnDaily_rpt.PerformClick()
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Assert.Empty(messages)
+            Assert.Contains("R621", hub.DocumentViewer1.DocumentText)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ShopsHubListsTheShopsAndShowsOneShopsExpenses()
         sql.Execute("INSERT INTO h_floor (floor_id, floor_name, wh_id) VALUES (679, N'Shop A', 860), (680, N'Shop B', 860)")
         sql.Execute("INSERT INTO h_expcat (expcat_id, expcat_name) VALUES (601, N'Cleaning')")
