@@ -124,14 +124,15 @@ Partial Public Class SyncUp
                             Dim nodes As XmlNodeList = xdoc.GetElementsByTagName("expenses")
 
 
-                            ' The receipt image is uploaded whatever the server answered; a failed
-                            ' image upload is only logged.
-                            UploadPic(Application.StartupPath + "\image\" & Readerjornals.Item("exp_image"))
+                            ' The receipt image is uploaded whatever the server answered; a row
+                            ' whose image upload fails stays unsent.
+                            Dim picUploaded As Boolean = True
+                            If Readerjornals.Item("exp_image").ToString.Length > 0 Then picUploaded = UploadPic(Application.StartupPath + "\image\" & Readerjornals.Item("exp_image"))
                             For Each node As XmlNode In nodes
-                                ' Only the exact text "success" marks the row; "fail" or any other
-                                ' answer leaves it to be retried.
+                                ' Only the exact text "success" with the image, if any, sent marks
+                                ' the row; "fail" or any other answer leaves it to be retried.
                                 Dim mYresult As String = node.SelectSingleNode("descendant::expense").InnerText
-                                If mYresult = "success" Then
+                                If mYresult = "success" AndAlso picUploaded Then
                                     Dim Updatejournal As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat  where exp_id=@exp_id"
                                     Dim cmdUpdatejournals As New SqlCommand(Updatejournal, Conn)
                                     cmdUpdatejournals.Parameters.AddWithValue("@exp_uploadedat", SqlDbType.Int).Value = DateTime.Now
