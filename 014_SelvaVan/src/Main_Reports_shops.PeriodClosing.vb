@@ -26,7 +26,7 @@ Partial Public Class Main_Reports_shops
         Dim Sql_First_Ida3 As String = "
 SELECT  TOP 1  ( exp_amt) as exp_amt2 
 FROM h_expense 
-where  expcat_id in (712, 713, 714, 715)  and floor_id=@floor_id AND exp_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' ORDER BY exp_Date ASC"
+where  expcat_id in (712, 713, 714, 715)  and floor_id=@floor_id AND exp_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' ORDER BY exp_Date ASC"
         Dim First_Ida3 As Decimal = 0
         Using cmd0 As New SqlClient.SqlCommand(Sql_First_Ida3, Conn)
             ' With no floor selected this passes NULL, and floor_id = NULL matches no row under
@@ -61,32 +61,32 @@ from
 (
 SELECT Receipt_Date, total_received As TotalRec, 0 AS Totalref, 0 AS NETWORK,0 AS BANK,0 AS FAWATEER , 0 AS WITHOUT_INS, 0 AS Shabka_men_Emara, 0 AS OGOZAT_MADFO3A, 0 AS TA7WEEL_BANK , 0 AS  WITHOUT_REF, 0 AS Cash
 FROM h_receipts 
-where b_id > 0 and receipt_type in ('R', 'O', 'I') AND checked1=0 and floor_id=@floor_id AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and receipt_type in ('R', 'O', 'I') AND checked1=0 and floor_id=@floor_id AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 
 
 UNION ALL
 
 SELECT Receipt_Date, 0 As TotalRec, total_received AS Totalref, 0 AS NETWORK,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS Cash
-FROM h_refunds WHERE  floor_id=@floor_id AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' AND b_id > 0 
+FROM h_refunds WHERE  floor_id=@floor_id AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' AND b_id > 0 
 
 UNION ALL
 
 SELECT Receipt_Date, 0 As TotalRec, 0 AS Totalref,  total_received AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS Cash
 FROM h_receipts 
-where b_id > 0  and floor_id=@floor_id AND Receipt_Mode in ('N', 'O', 'T') AND checked1=0 AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0  and floor_id=@floor_id AND Receipt_Mode in ('N', 'O', 'T') AND checked1=0 AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 
 
 UNION ALL
 
 SELECT Receipt_Date, 0 As TotalRec, 0 AS Totalref,  0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , total_received AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS Cash
 FROM h_receipts 
-where b_id > 0 and floor_id=@floor_id and Receipt_Mode in ('N') AND checked1=0 AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and floor_id=@floor_id and Receipt_Mode in ('N') AND checked1=0 AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 
 UNION ALL
 
 SELECT Receipt_Date, 0 As TotalRec, 0 AS Totalref,  0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, total_received AS Cash
 FROM h_receipts 
-where b_id > 0 and floor_id=@floor_id and Receipt_Mode in ('C') AND checked1=0 AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and floor_id=@floor_id and Receipt_Mode in ('C') AND checked1=0 AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 
 
 
@@ -94,34 +94,34 @@ UNION ALL
 
 SELECT Receipt_Date, 0 As TotalRec, 0 AS Totalref,  0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A, total_received AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS Cash
 FROM h_receipts 
-where b_id > 0 and floor_id=@floor_id and Receipt_Mode in ('T')  AND checked1=0 AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and floor_id=@floor_id and Receipt_Mode in ('T')  AND checked1=0 AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 
 UNION ALL
 
 SELECT Receipt_Date, 0 As TotalRec, 0 AS Totalref,  0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara,total_received AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS Cash
 FROM h_receipts 
-where b_id > 0 and floor_id=@floor_id and Receipt_Mode in ('O') AND checked1=0 AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and floor_id=@floor_id and Receipt_Mode in ('O') AND checked1=0 AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 
 
 UNION ALL
 
 SELECT exp_date, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,exp_amt AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS Cash
 FROM h_expense 
-where  expcat_id in ('712', '713', '714', '715') and floor_id=@floor_id AND exp_date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where  expcat_id in ('712', '713', '714', '715') and floor_id=@floor_id AND exp_date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 
 
 UNION ALL
 
 SELECT exp_date, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,exp_amt AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS Cash
 FROM h_expense 
-where  expcat_id NOT in ('712', '713', '714', '715') and floor_id=@floor_id AND exp_date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where  expcat_id NOT in ('712', '713', '714', '715') and floor_id=@floor_id AND exp_date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 
 
 UNION ALL
 
 SELECT Receipt_Date, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER, total_received-Vat_Amount-LodgingTaxAmount AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS Cash
 FROM h_receipts 
-where  receipt_type in ('R', 'O')  AND checked1=0 and floor_id=@floor_id AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where  receipt_type in ('R', 'O')  AND checked1=0 and floor_id=@floor_id AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 
 
 
@@ -129,7 +129,7 @@ UNION ALL
 
 SELECT Receipt_Date, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER, 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK, total_received-Vat_Amount-LodgingTaxAmount AS  WITHOUT_REF, 0 AS Cash
 FROM h_refunds 
-where  receipt_type in ('F') and floor_id=@floor_id AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where  receipt_type in ('F') and floor_id=@floor_id AND Receipt_Date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and Receipt_Date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 
 
 ) AS a
