@@ -137,10 +137,10 @@ group by a.floor_name
             ' The dates are sent as text with no time of day, which SQL Server reads as midnight.
             ' If the date columns hold times, rows later on the last chosen day fall outside
             ' BETWEEN.
-            DA_r.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            DA_r.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            DA_r.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            DA_r.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            DA_r.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            DA_r.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            DA_r.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            DA_r.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             Dim DS_r As New DataSet
 
