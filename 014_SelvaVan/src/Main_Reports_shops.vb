@@ -145,11 +145,11 @@ LEFT JOIN h_Customer AS Customer On receipts.receivedfrom_id = Customer.ch_id)
 LEFT JOIN h_apartment AS apartment ON Bookings.ApartmentId = apartment.a_id where receipts.floor_id=@FloorId and receipt_date between @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate
 ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
             adapter.SelectCommand.Parameters.AddWithValue("@FloorId", Shops_CMB.EditValue)
-            ' Dates are sent as "yyyy/MM/dd" strings, so any time part of the pickers is dropped.
-            adapter.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            adapter.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            adapter.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            adapter.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' Dates are sent as date values, so any time part of the pickers is dropped.
+            adapter.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            adapter.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            adapter.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            adapter.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
             Dim ds As DataSet = New DataSet()
             Dim rpt As XtraReport = New rptDaily()
             ' The parameters are set from code, so the report must not prompt for them in the
