@@ -348,7 +348,7 @@ namespace ObroBex.Wpf.Popup
                     terazi_border.Background = Brushes.LightGreen;
                     txt_terazi.Foreground = Brushes.Black;
                     // formatı kontrol et
-                    string veri = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower()
+                    string veri = message.Trim(new char[] { 'S', 'T', 'U', 'I', 'K' }).Trim().ToLower()
                          .Replace("kg", "")
                          .Replace(".", ",")
                          .Replace(" ", "");
@@ -376,7 +376,7 @@ namespace ObroBex.Wpf.Popup
                     // both flags are cleared, so only S readings count as usable weight.
                     terazi_border.Background = Brushes.Red;
                     txt_terazi.Foreground = Brushes.White;
-                    string veri = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower()
+                    string veri = message.Trim(new char[] { 'S', 'T', 'U', 'I', 'K' }).Trim().ToLower()
                                         .Replace("kg", "")
                                         .Replace(".", ",")
                                         .Replace(" ", "");
