@@ -194,20 +194,20 @@ namespace ObroBex.Wpf.Popup
                                         if (result)
                                         {
 
-                                            // The new card is prefilled with the full scanned
-                                            // text, not the seven-character prefix.
+                                            // The new card is prefilled with the
+                                            // seven-character prefix.
                                             JalmevexPopup a = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
                                             {
-                                                Barcode = txtBarcode.Text,
+                                                Barcode = barkod,
                                             }, true), true);
                                             a.Baslik = "Stok Karti Ekle";
                                             a.ShowDialog();
                                             if (a.DialogResult == true)
                                             {
                                                 // After creation the lookup matches Barcode only,
-                                                // against the full scanned text. The product is
-                                                // added with the weighed amount.
-                                                var v = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text).FirstOrDefault();
+                                                // against the prefix. The product is added with
+                                                // the weighed amount.
+                                                var v = new StoklarViewRepository().GetAll(a => a.Barcode == barkod).FirstOrDefault();
                                                 if (v != null)
                                                 {
                                                     SepeteUrunEkle(v, tartim);
