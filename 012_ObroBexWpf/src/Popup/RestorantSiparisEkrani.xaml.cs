@@ -335,11 +335,11 @@ namespace ObroBex.Wpf.Popup
                     btn_para_ustu.Visibility = Visibility.Visible;
                     btn_fis_yazdir.Visibility = Visibility.Visible;
                     btn_son_fis_yazdir.Visibility = Visibility.Visible;
-                    btn_sepetliste_indirim.Visibility = Visibility.Visible;
+                    btn_sepetliste_indirim.Visibility = Genel.AYARLAR.SATISTA_INDIRIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
                     btn_arasatis.Visibility = Visibility.Visible;
                     btn_parcali_odeme.Visibility = Visibility.Visible;
-                    btn_sepet_urun_indirim.Visibility = Visibility.Visible;
-                    btn_sepet_urun_fiyat_degistir.Visibility = Visibility.Visible;
+                    btn_sepet_urun_indirim.Visibility = Genel.AYARLAR.SATISTA_INDIRIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
+                    btn_sepet_urun_fiyat_degistir.Visibility = Genel.AYARLAR.SATISTA_FIYAT_DEGISIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
                     btn_sepet_miktar_degistir.Visibility = Visibility.Visible;
                     btn_hediye_fisi.Visibility = Visibility.Visible;
                     btn_sepet_urun_arttir.Visibility = Visibility.Visible;
