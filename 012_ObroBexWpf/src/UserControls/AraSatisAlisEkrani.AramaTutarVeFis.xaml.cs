@@ -497,6 +497,8 @@ namespace ObroBex.Wpf.UserControls
                 return true;
             }
         }
+        private bool makbuzSor;
+
         private void btn_veresiye_satis_yap_my_Click(object sender, EventArgs e)
         {
             if (SeciliVeresiye.LOGICALREF.Equals(Genel.ONTANIMLICARI.LOGICALREF))
@@ -512,19 +514,13 @@ namespace ObroBex.Wpf.UserControls
                     {
                         SeciliVeresiye = popup.SeciliVeresiye;
 
-                        // The receipt is offered before the sale itself, which KasaButtonIslem
-                        // carries out in the call below.
-                        bool fisYazdirma = JalmevexMessageBox.Confirm("İşlem Tamamlandı. Makbuz Yazdırmak İstermisiniz?");
-                        if (fisYazdirma)
-                        {
-                            fisYazdir("", SeciliVeresiye, "");
-                        }
-
-
                         // Runs this handler again now that a non-default customer is set, so it
                         // takes the else branch with the risk check and the sale. If the chosen
-                        // card is the default customer, the picker opens again.
+                        // card is the default customer, the picker opens again. KasaOperasyonu
+                        // offers the receipt only when the sale went through.
+                        makbuzSor = true;
                         btn_veresiye_satis_yap_my_Click(sender, e);
+                        makbuzSor = false;
                     }
                 }
             }

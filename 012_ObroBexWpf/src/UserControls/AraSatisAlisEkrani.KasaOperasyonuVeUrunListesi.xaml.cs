@@ -97,6 +97,10 @@ namespace ObroBex.Wpf.UserControls
                 {
                     FisBas(yeniFis.FICHENO, SeciliVeresiye, "");
                 }
+                if (makbuzSor && JalmevexMessageBox.Confirm("İşlem Tamamlandı. Makbuz Yazdırmak İstermisiniz?"))
+                {
+                    fisYazdir("", SeciliVeresiye, "");
+                }
                 // The total must be read before SepetTemize empties the list, or it would be 0.
                 SonOdenenTutar = SepeturunListesi.Sum(p => p.Tutar);
                 // The next sale starts with the default customer.
