@@ -511,11 +511,9 @@ namespace ObroBex.Wpf.Popup
             }
             catch (Exception ex)
             {
-                // The panel is closed and the error shown before the exception is rethrown out of
-                // the click handler.
+                // The panel is closed and the error shown; it ends here.
                 Classes.Genel.LoadingPanelClose();
                 Classes.JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 
