@@ -1,3 +1,5 @@
+Imports System.Globalization
+
 Partial Public Class HBookingFrm
     Inherits System.Windows.Forms.Form
 
@@ -30,12 +32,13 @@ Partial Public Class HBookingFrm
                 End If
                 Dim RentalTot As Decimal
                 If Daily_RB.Checked Then
-                    RentalTot = DayMinPrice * Days_TXT.Text
+                    RentalTot = DayMinPrice * Val(Days_TXT.Text)
                 End If
                 Try
                     ' This reads the stored rent before the booking row is overwritten. If the
                     ' read fails, OLD_RentalPrice keeps whatever value it held before.
                     OLD_check = "select rentalamount from h_bookings  where b_id=" & BookingId.ToString
+                    If Conn.State <> ConnectionState.Open Then OpenConn()
                     Using oldCmd As New SqlClient.SqlCommand(OLD_check, Conn)
                         OLD_RentalPrice = oldCmd.ExecuteScalar
                     End Using
@@ -87,35 +90,35 @@ Partial Public Class HBookingFrm
                     ",PeakDays = " & PeakDays.ToString &
                     ",FromTime = @fromtime" &
                     ",ToTime = @totime" &
-                    ",Hours = " & Val(HoursTextBox.Text.ToString).ToString &
+                    ",Hours = " & Val(HoursTextBox.Text.ToString).ToString(CultureInfo.InvariantCulture) &
                     ",Months = " & Val(Months_TXT.Text.ToString).ToString &
                     ",ApartmentId = " & ApartmentId.ToString &
-                    ",NormalPrice = " & Val(Price_TXT.Text.ToString).ToString &
+                    ",NormalPrice = " & Val(Price_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
                     ",Company_id =" & CompanyId.ToString &
                     ",u_id = " & My.Settings.UserId.ToString &
                     ",PeakPrice = " & Val(PeakPrice.ToString).ToString &
-                    ",RentalAmount = " & Val(RentalAmount_TXT.Text).ToString &
-                    ",Total = " & TotalAmt.ToString &
-                    ",Discount = " & Val(Discount_TXT.Text).ToString &
-                    ",NetAmount = " & NetAmount.ToString &
-                    ",TotalWithTax = " & TotalWithTax.ToString &
-                    ",AmountPaid =" & Val(AmountPaid_TXT.Text).ToString &
-                    ",BalanceAmount = " & BalanceAmount.ToString &
-                    ",VatRate = " & VatRate.ToString &
-                    ",VatAmount = " & VatAmount.ToString &
-                    ",LodgingTaxRate = " & LodgingTaxRate.ToString &
-                    ",LodgingTaxAmount = " & LodgingTaxAmount.ToString &
+                    ",RentalAmount = " & Val(RentalAmount_TXT.Text).ToString(CultureInfo.InvariantCulture) &
+                    ",Total = " & TotalAmt.ToString(CultureInfo.InvariantCulture) &
+                    ",Discount = " & Val(Discount_TXT.Text).ToString(CultureInfo.InvariantCulture) &
+                    ",NetAmount = " & NetAmount.ToString(CultureInfo.InvariantCulture) &
+                    ",TotalWithTax = " & TotalWithTax.ToString(CultureInfo.InvariantCulture) &
+                    ",AmountPaid =" & Val(AmountPaid_TXT.Text).ToString(CultureInfo.InvariantCulture) &
+                    ",BalanceAmount = " & BalanceAmount.ToString(CultureInfo.InvariantCulture) &
+                    ",VatRate = " & VatRate.ToString(CultureInfo.InvariantCulture) &
+                    ",VatAmount = " & VatAmount.ToString(CultureInfo.InvariantCulture) &
+                    ",LodgingTaxRate = " & LodgingTaxRate.ToString(CultureInfo.InvariantCulture) &
+                    ",LodgingTaxAmount = " & LodgingTaxAmount.ToString(CultureInfo.InvariantCulture) &
                     ",Dependants = " & Val(DependantsCountLabel.Text).ToString &
-                    ",Discount_R_amt =" & Val(Discount_CMB.Text.ToString).ToString &
+                    ",Discount_R_amt =" & Val(Discount_CMB.Text.ToString).ToString(CultureInfo.InvariantCulture) &
                     ",dt_id = " & DiscountType_CMB.SelectedValue.ToString &
                     ",b_uploaded = 0" &
                     ",taxincluded=" & IIf(TaxIncluded_CHK.Checked, 1, 0).ToString &
-                    ",s1=" & Val(S1_TXT.Text.ToString).ToString &
-                    ",s2=" & Val(S2_TXT.Text.ToString).ToString &
-                    ",s3=" & Val(S3_TXT.Text.ToString).ToString &
-                    ",s4=" & Val(S4_TXT.Text.ToString).ToString &
-                    ",s5=" & Val(S5_TXT.Text.ToString).ToString &
-                    ",s6=" & Val(S6_TXT.Text.ToString).ToString &
+                    ",s1=" & Val(S1_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
+                    ",s2=" & Val(S2_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
+                    ",s3=" & Val(S3_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
+                    ",s4=" & Val(S4_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
+                    ",s5=" & Val(S5_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
+                    ",s6=" & Val(S6_TXT.Text.ToString).ToString(CultureInfo.InvariantCulture) &
                     ",hdate=@hdate" &
                     ",discountreason=@discountreason" &
                     IIf(xDiscount <> Val(Discount_TXT.Text.ToString), ", discountdate=@discountdate ", "") &
@@ -123,8 +126,8 @@ Partial Public Class HBookingFrm
                     " Where B_Id = " & BookingId.ToString
 
 
-                ' If this update fails, only the message is shown. The repricing, companions and
-                ' room steps below still run.
+                ' If this update fails, the message is shown and the save stops before the
+                ' repricing, companions and room steps below.
                 Try
                     ' Create SqlCommand and set parameters
                     Using updateCmd As New SqlClient.SqlCommand(Query, Conn)
@@ -154,6 +157,7 @@ Partial Public Class HBookingFrm
                     End Using
                 Catch ex As Exception
                     MsgBox(ex.Message)
+                    Return
                 End Try
                 Dim _price As Short
                 Dim _lodgingtax As Decimal
@@ -214,8 +218,8 @@ Partial Public Class HBookingFrm
                         ' Only days dated today or later get the new price. Past days keep what
                         ' was already charged. The date is written as yyyy-MM-dd, a form SQL
                         ' Server reads the same under any language setting.
-                        _OLD_check = "update h_bookingdays set dv_price=" & _nRentalAmount.ToString & ", dv_discount=" & _nDiscount.ToString &
-                            ", dv_lodgingtax=" & _lodgingtax.ToString & ", dv_vat=" & _lnVatAmount.ToString & ", dv_total=" & _total.ToString &
+                        _OLD_check = "update h_bookingdays set dv_price=" & _nRentalAmount.ToString(CultureInfo.InvariantCulture) & ", dv_discount=" & _nDiscount.ToString(CultureInfo.InvariantCulture) &
+                            ", dv_lodgingtax=" & _lodgingtax.ToString(CultureInfo.InvariantCulture) & ", dv_vat=" & _lnVatAmount.ToString(CultureInfo.InvariantCulture) & ", dv_total=" & _total.ToString(CultureInfo.InvariantCulture) &
                             " where b_id = " & BookingId.ToString &
                             " and dv_date >= '" & DateTime.Today.ToString("yyyy-MM-dd") & "'"
                         Using daysCmd As New SqlClient.SqlCommand(_OLD_check, Conn)
@@ -225,7 +229,8 @@ Partial Public Class HBookingFrm
 
 
                 Catch ex As Exception
-
+                    WriteLog("updaterec: " & ex.Message)
+                    MsgBox(ex.Message)
                 End Try
 
 
@@ -278,8 +283,8 @@ Partial Public Class HBookingFrm
                     Cmd.CommandText = Query
                     Cmd.Parameters.AddWithValue("@a_Id", AidOld)
                     Cmd.Parameters.AddWithValue("@B_id", BookingId)
-                    Cmd.Parameters.AddWithValue("@FromDate", GFromDate_DTP.Text)
-                    Cmd.Parameters.AddWithValue("@ToDate", Now.ToShortDateString)
+                    Cmd.Parameters.AddWithValue("@FromDate", GFromDate_DTP.Value.Date)
+                    Cmd.Parameters.AddWithValue("@ToDate", Now.Date)
                     ' The day count runs from the stay's start date to the current time.
                     Cmd.Parameters.AddWithValue("@Days", GetDays(GFromDate_DTP.Value, Now))
                     Cmd.Parameters.AddWithValue("@cmp_id", My.Settings.CompanyId)
@@ -309,11 +314,11 @@ Partial Public Class HBookingFrm
                 Cmd.CommandText = ""
 
             Catch ex As Exception
-                ' Errors from the companion and room steps end here. In Arabic mode they are only
-                ' logged, with no message shown.
+                ' Errors from the companion and room steps end here. They are logged and a message
+                ' is shown.
                 WriteLog("updaterec: " & ex.Message)
                 If gLang = "ar" Then
-
+                    MsgBox("تعذر تحديث السجل", MsgBoxStyle.Critical)
                 Else
                     MsgBox("Record could not be updated.", MsgBoxStyle.Critical)
                 End If

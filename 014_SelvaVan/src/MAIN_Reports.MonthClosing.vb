@@ -18,6 +18,8 @@ Partial Public Class MAIN_Reports
                 OpenConn()
             End If
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
+            Exit Sub
         End Try
         BarButtonItem1.Enabled = True
 
@@ -114,12 +116,13 @@ FROM (
         Dim finalResult As Decimal = (openingDr + ClosingBalance) - openingCr
 
 
-        ' Uses the same category list as the BANK column below. TOP 1 returns one row's amount,
-        ' not a total, and this query is bounded only by the picked range.
+        ' Uses the same category list as the BANK column below. TOP 1 returns the first deposit's
+        ' amount, not a total, and this query is bounded only by the picked range.
         Dim str2 As String = "
 SELECT  TOP 1  ( exp_amt) as exp_amt2 
 FROM h_expense 
-where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToDate"
+where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToDate
+ORDER BY exp_Date ASC"
         Dim firstIda32 As Decimal = 0
         Using cmd As New SqlClient.SqlCommand(str2, Conn)
             cmd.Parameters.Add("@FromDate", SqlDbType.Date).Value = CDate(From_dtp.EditValue)
@@ -280,6 +283,7 @@ ORDER BY Receipt_Date  ASC
 
             Dim pt2 As ReportPrintTool = New ReportPrintTool(reprt4, False)
             pt2.PreviewForm.PrintControl.SetPageView(1, 1)
+            pt2.Dispose()
             ' Pages are generated before the report is handed to the viewer, so the viewer shows a
             ' finished document.
             reprt4.CreateDocument()

@@ -70,6 +70,7 @@ Partial Public Class MAIN_Reports
 
         Catch ex As Exception
             ' يمكنك تسجيل الخطأ أو إظهار رسالة للمستخدم
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub CMB_YEAR_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CMB_YEAR.SelectedIndexChanged
@@ -116,10 +117,12 @@ Partial Public Class MAIN_Reports
         Dim sql_str1 As String
         Dim SumGuard As Decimal
         Try
-            ' A failure to open is swallowed here. The scalar query below runs outside any Try and
-            ' raises the error to the caller.
+            ' A failure to open is reported here and the report is not run, since the scalar query
+            ' below runs outside any Try.
             If Conn.State <> ConnectionState.Open Then OpenConn()
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
+            Exit Sub
         End Try
 
         ' The guarantee sum counts only receipts with checked1=0 and postal_code=1. Both date
@@ -130,9 +133,13 @@ SELECT sum(total_received) as Guard
 FROM h_receipts AS receipts
 WHERE receipts .checked1=0  
 AND receipts.postal_code=1
-AND receipts.receipt_date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'"
+AND receipts.receipt_date BETWEEN @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate"
         SumGuard = 0
         Using cmd1 As New SqlCommand(sql_str1, Conn)
+            cmd1.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            cmd1.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            cmd1.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            cmd1.Parameters.AddWithValue("@gToDate", gTodate.Date)
             ' SUM over no rows yields NULL, which ToString turns into an empty string, and Val of
             ' that gives 0.
             SumGuard = Val(cmd1.ExecuteScalar.ToString)
@@ -155,7 +162,7 @@ AND receipts.receipt_date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString
 FROM ((h_receipts AS receipts LEFT JOIN h_bookings as Bookings ON receipts.B_Id = Bookings.B_Id)
 LEFT JOIN h_Customer AS Customer On receipts.receivedfrom_id = Customer.ch_id)
 LEFT JOIN h_apartment AS apartment ON receipts.Apartment_id  = apartment.a_id 
-WHERE Bookings.checked1=0  and receipts.receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'  
+WHERE Bookings.checked1=0  and receipts.receipt_date between @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate  
 Union All
 SELECT 2 as doc, receipts.R_ID, receipts.B_Id, receipts.b_no
 , receipts.Receipt_no, receipts.receipt_date
@@ -167,8 +174,12 @@ SELECT 2 as doc, receipts.R_ID, receipts.B_Id, receipts.b_no
 , apartment.a_name, u_datetime
 FROM ((h_refunds AS receipts LEFT JOIN h_bookings as Bookings ON receipts.B_Id = Bookings.B_Id)
 LEFT JOIN h_Customer AS Customer On receipts.receivedfrom_id = Customer.ch_id)
-LEFT JOIN h_apartment AS apartment ON receipts.Apartment_id  = apartment.a_id where receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+LEFT JOIN h_apartment AS apartment ON receipts.Apartment_id  = apartment.a_id where receipt_date between @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate
 ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
+            SELECT_Reservation.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            SELECT_Reservation.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            SELECT_Reservation.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            SELECT_Reservation.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             Dim DATA_Reservation As New DataSet
 
@@ -203,6 +214,7 @@ ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
             Report.DataMember = "DataTable1"
             Dim printTool = New ReportPrintTool(Report, False)
             printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            printTool.PreviewForm.Dispose()
             Report.CreateDocument()
             DocumentViewer1.DocumentSource = Report
         Catch ex As Exception

@@ -137,6 +137,50 @@ Public Class JobsTests
         Assert.Equal(800D, Convert.ToDecimal(Scalar($"SELECT target_got FROM h_target WHERE target_date = '{day}' AND target_num = 100000")))
     End Sub
 
+    ''' <summary>J70: a target for another month than the current one is saved with that month's net income.</summary>
+    <Fact>
+    Public Sub TargetOfAnotherMonthIsSavedWithThatMonthsNetIncome()
+        Dim month = New Date(Now.Year, Now.Month, 1).AddMonths(1)
+        sql.Execute($"INSERT INTO h_receipts (receipt_no, receipt_date, total_received, vat_amount, lodgingtaxamount) VALUES ('T71', '{month.AddDays(9):yyyy-MM-dd}', 575, 75, 0)")
+        steps("Add_Target") = Sub(f)
+                                  Dim target = CType(f, Add_Target)
+                                  target.FromDate_DTP.EditValue = month
+                                  target.txtTarget.Text = "90000"
+                                  target.txtMin.Text = "80"
+                                  target.txtMax.Text = "120"
+                                  target.btnSave.PerformClick()
+                              End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem13)
+
+        sql.Execute("DELETE FROM h_receipts WHERE receipt_no = 'T71'")
+        Assert.Equal(500D, Convert.ToDecimal(Scalar($"SELECT target_got FROM h_target WHERE target_date = '{month:yyyy-MM-dd}' AND target_num = 90000")))
+    End Sub
+
+    ''' <summary>A stay checked out today whose day rows were all deleted opens from the closed stays' list in the booking editor, with nothing charged.</summary>
+    <Fact>
+    Public Sub StayWithoutDayRowsOpensInTheBookingEditor()
+        sql.Execute("UPDATE h_users SET u_flag4 = 1 WHERE loginname = 'admin'")
+        sql.Execute("INSERT INTO h_customer (ch_name) VALUES (N'No Days Guest')")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (81, '801', '801', 1, 'V', 1, 0, 81)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, b_datetime, apartmentid, customer_id, rental, days, fromdate, todate, gfromdate, gtodate, company_id, taxincluded, bookingclosed, checkoutdate) " &
+                    $"SELECT 'B81', '{Today.AddDays(-1):yyyy-MM-dd}', '{Today.AddDays(-1):yyyy-MM-dd}', 81, ch_id, 'd', 1, '{Today.AddDays(-1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(-1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', 0, 0, 1, '{Today:yyyy-MM-dd}' FROM h_customer WHERE ch_name = N'No Days Guest'")
+        Dim total As String = Nothing
+        steps("frmBookingClosed") = Sub(f)
+                                        Dim list = CType(f, frmBookingClosed)
+                                        list.grdBookings.FocusedRowHandle = Enumerable.Range(0, list.grdBookings.RowCount).First(Function(r) list.grdBookings.GetRowCellValue(r, "B_No").ToString() = "B81")
+                                        GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list.RepositoryItemButtonSearch, {list.GridControl1, EventArgs.Empty})
+                                    End Sub
+        steps("BookingsForm") = Sub(f) total = CType(f, BookingsForm).TotalWithTax_LBL.Text
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem17)
+
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'B81'; DELETE FROM h_apartment WHERE a_id = 81; DELETE FROM h_customer WHERE ch_name = N'No Days Guest'")
+        Assert.Equal("0", total)
+    End Sub
+
     ''' <summary>J65: new prices given for a room type are set on every room of that type, and the price lists show the rooms.</summary>
     <Fact>
     Public Sub RoomTypePricesAreSetOnAllRoomsOfTheType()
@@ -353,6 +397,25 @@ Public Class JobsTests
 
         Assert.Equal($"{bookingId}|61|25", Scalar("SELECT CAST(b_id AS NVARCHAR(10)) + '|' + CAST(a_id AS NVARCHAR(10)) + '|' + CAST(CAST(total_amt AS INT) AS NVARCHAR(10)) FROM h_ServiceTrans").ToString())
         Assert.Equal(2, Convert.ToInt32(Scalar("SELECT s_id FROM h_ServiceTrans_d")))
+    End Sub
+
+    ''' <summary>The hide-rooms screen saves every changed room; an occupied main room with sub-rooms is refused and skipped.</summary>
+    <Fact>
+    Public Sub HiddenRoomsAreSavedPastAnOccupiedMainRoom()
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, parent_id, booking_id) VALUES (96, '961', '961', 1, 'O', 1, 0, 96, NULL, 9096), (97, '962', '962', 1, 'V', 1, 1, 97, 96, NULL), (98, '963', '963', 1, 'V', 1, 0, 98, NULL, NULL)")
+        steps("HideRoomForm") = Sub(f)
+                                    Dim hide = CType(f, HideRoomForm)
+                                    For Each row In hide.DataGridView1.Rows.Cast(Of DataGridViewRow)().Where(Function(r) {"961", "963"}.Contains(r.Cells("RoomName").Value.ToString()))
+                                        row.Cells("IsActive").Value = True
+                                    Next
+                                    hide.btnSave.PerformClick()
+                                End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem27)
+
+        Assert.Contains("لا يمكن تحديث هذه الغرفة أثناء استخدامها.", messages)
+        Assert.Equal("0|1", Scalar("SELECT CAST(a_active2 AS NVARCHAR(1)) + '|' + (SELECT CAST(a_active2 AS NVARCHAR(1)) FROM h_apartment WHERE a_id = 98) FROM h_apartment WHERE a_id = 96").ToString())
     End Sub
 
     ''' <summary>The numbered ribbon items open the branch screens nothing else opened.</summary>

@@ -38,6 +38,7 @@ namespace ObroBex.Wpf.Pages
         /// </summary>
         public DAL.Models.DP_AYARLAR Parametre { get; set; }
         private string fis_UstImage;
+        private readonly System.Threading.SemaphoreSlim kaydetKilidi = new System.Threading.SemaphoreSlim(1, 1);
         public class TeraziTuru
         {
             public int Index { get; set; }
@@ -381,6 +382,7 @@ namespace ObroBex.Wpf.Pages
         /// </summary>
         private async Task DirekRaporYetkilendirmeKaydet()
         {
+            await kaydetKilidi.WaitAsync();
             try
             {
                 var secilenKullanici = cmb_kullanicilar.SelectedItem;
@@ -461,6 +463,10 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 throw ex;
+            }
+            finally
+            {
+                kaydetKilidi.Release();
             }
         }
 
@@ -950,7 +956,7 @@ namespace ObroBex.Wpf.Pages
         }
 
         /// <summary>
-        /// ERP calls run synchronously on the UI thread. Errors are shown and then rethrown.
+        /// ERP calls run synchronously on the UI thread. Errors are shown in an alert.
         /// </summary>
         private void btn_carileri_ekle_Click(object sender, RoutedEventArgs e)
         {
@@ -963,7 +969,6 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 
@@ -978,7 +983,6 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 
@@ -1007,7 +1011,6 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 
@@ -1022,7 +1025,6 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex);
-                throw;
             }
         }
 

@@ -361,6 +361,7 @@ namespace ObroBex.Wpf.Pages
         {
             DPV_STOKLAR stok = new DPV_STOKLAR();
             StokListesiTemp seciliStok = this.grid.SelectedItem as StokListesiTemp;
+            if (seciliStok == null) return;
             stok = seciliStok.StokKartiView;
             this.seciliStok = stok;
             btn_Guncelle.IsEnabled = true;
@@ -527,6 +528,7 @@ namespace ObroBex.Wpf.Pages
         {
             DPV_STOKLAR stok = new DPV_STOKLAR();
             StokListesiTemp seciliStok = this.grid.SelectedItem as StokListesiTemp;
+            if (seciliStok == null) return;
             stok = seciliStok.StokKartiView;
             this.seciliStok = stok;
             popup.SeciliStok = this.seciliStok;
@@ -543,6 +545,7 @@ namespace ObroBex.Wpf.Pages
         {
             DPV_STOKLAR stok = new DPV_STOKLAR();
             StokListesiTemp seciliStok = this.grid.SelectedItem as StokListesiTemp;
+            if (seciliStok == null) return;
             stok = seciliStok.StokKartiView;
             this.seciliStok = stok;
             btn_Guncelle.IsEnabled = true;
@@ -557,7 +560,7 @@ namespace ObroBex.Wpf.Pages
         }
 
         /// <summary>
-        /// After the alert the exception is rethrown, so it still reaches the caller.
+        /// An error is shown in an alert and ends here.
         /// </summary>
         private void btn_stok_esitle_erp_Click(object sender, RoutedEventArgs e)
         {
@@ -575,7 +578,6 @@ namespace ObroBex.Wpf.Pages
             {
                 Genel.LoadingPanelClose();
                 JalmevexMessageBox.Alert("İşlem sırasında bir hata oluştu." + ex?.ToString());
-                throw;
             }
         }
 

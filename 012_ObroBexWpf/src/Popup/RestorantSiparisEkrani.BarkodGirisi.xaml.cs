@@ -6,6 +6,7 @@ using ObroBex.Wpf.Classes;
 using ObroBex.Wpf.UserControls;
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Windows;
 using System.Windows.Documents;
@@ -138,6 +139,11 @@ namespace ObroBex.Wpf.Popup
                             // characters appear anywhere in it. Every other flag uses the quantity
                             // divisor.
                             int? bolen = Classes.Genel.TerminalAyar.BARKOD_TERAZI_AGIRLIK_BAYRAK_KODLARI.Contains(s) ? Classes.Genel.TerminalAyar.BARKOD_TERAZI_AGIRLIK_BAYRAK_KODLARI_BOLEN : Classes.Genel.TerminalAyar.BARKOD_TERAZI_ADET_BAYRAK_KODLARI_BOLEN;
+                            if (bolen == null)
+                            {
+                                JalmevexMessageBox.Alert("Barkod Terazi Bölen Ayarlı Değil");
+                                return;
+                            }
                             // The flag plus item code, the first seven characters, is the lookup
                             // barcode.
                             var barkod = txtBarcode.Text.Substring(0, 7);
@@ -149,10 +155,9 @@ namespace ObroBex.Wpf.Popup
                             // still cleared.
                             if (quntity != 0)
                             {
-                                // The chosen divisor must be set and non-zero. A null converts to
-                                // 0 and the division throws. For example, "2112345012505" gives
-                                // barkod "2112345" and value 01250; with a divisor of 1000 that
-                                // becomes a quantity of 1.25.
+                                // The chosen divisor must be non-zero, or the division throws.
+                                // For example, "2112345012505" gives barkod "2112345" and value
+                                // 01250; with a divisor of 1000 that becomes a quantity of 1.25.
                                 var tartim = (Convert.ToDecimal(txtBarcode.Text.Substring(7, 5)) / Convert.ToDecimal(bolen));
                                 var stokUrun = new DPV_STOKLAR();
                                 // The full 13-character text is tried as an extra barcode first.
@@ -189,24 +194,23 @@ namespace ObroBex.Wpf.Popup
                                         if (result)
                                         {
 
-                                            // The new card is prefilled with the full scanned
-                                            // text, not the seven-character prefix.
+                                            // The new card is prefilled with the
+                                            // seven-character prefix.
                                             JalmevexPopup a = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
                                             {
-                                                Barcode = txtBarcode.Text,
+                                                Barcode = barkod,
                                             }, true), true);
                                             a.Baslik = "Stok Karti Ekle";
                                             a.ShowDialog();
                                             if (a.DialogResult == true)
                                             {
                                                 // After creation the lookup matches Barcode only,
-                                                // against the full scanned text. The product is
-                                                // added with the default quantity, not the weighed
-                                                // amount.
-                                                var v = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text).FirstOrDefault();
+                                                // against the prefix. The product is added with
+                                                // the weighed amount.
+                                                var v = new StoklarViewRepository().GetAll(a => a.Barcode == barkod).FirstOrDefault();
                                                 if (v != null)
                                                 {
-                                                    SepeteUrunEkle(v);
+                                                    SepeteUrunEkle(v, tartim);
                                                 }
                                             }
                                         }
@@ -308,10 +312,10 @@ namespace ObroBex.Wpf.Popup
                     {
                         var quantityLine = txtBarcode.Text.Split('*');
                         decimal quantity;
-                        // TryParse uses the current culture, so whether "1,5" or "1.5" is read as
-                        // one and a half depends on the machine. Text that does not parse becomes
-                        // 0 and is rejected as "Hatalı Barkod".
-                        if (!decimal.TryParse(quantityLine[0], out quantity))
+                        // A point or a comma is taken as the decimal separator, so "1,5" and "1.5"
+                        // are both one and a half. Text that does not parse becomes 0 and is
+                        // rejected as "Hatalı Barkod".
+                        if (!decimal.TryParse(quantityLine[0].Replace(',', '.'), NumberStyles.Number, CultureInfo.InvariantCulture, out quantity))
                         {
                             quantity = 0;
                         }

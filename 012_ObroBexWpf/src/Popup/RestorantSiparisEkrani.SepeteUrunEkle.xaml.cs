@@ -70,15 +70,21 @@ namespace ObroBex.Wpf.Popup
                         aciklamaList = null;
                     }
                 }
+                // A weighed product with a flagged but unstable scale adds nothing and returns
+                // before the totals, beep and display steps below.
+                if (Urun.PLU == "2" && terazi1flag == true && Terazi1Sabitmi == false)
+                {
+                    return;
+                }
                 bool urunSepette = false;
-                // Lines are matched on product id and unit name only. The chosen options are not
-                // part of the key, so a repeat keeps the existing line's description and unit
-                // price. The break stops at the first match.
+                // Lines are matched on product id and unit name only. A product with chosen
+                // options never merges and gets its own line with their text and extra price.
+                // The break stops at the first match.
                 if (Genel.AYARLAR.SATIS_URUN_GRUBLA == true)
                 {
                     foreach (var i in SepeturunListesi)
                     {
-                        if (i.UrunId == Urun.Logicalref && i.STOK.Unitname == Urun.Unitname)
+                        if (i.UrunId == Urun.Logicalref && i.STOK.Unitname == Urun.Unitname && (AciklamaList == null || AciklamaList.Count == 0))
                         {
                             // Products with PLU "2" take the scale or quantity-entry path; all
                             // others are counted by units.
@@ -243,8 +249,8 @@ namespace ObroBex.Wpf.Popup
                             item.BirimTuru = Urun.Unitname;
                             item.KDV = Urun.VAT ?? 0;
                             // With no scale reading, the line is only added when the quantity
-                            // dialog is confirmed. If the dialog is cancelled or suppressed, the
-                            // item is dropped without touching the basket.
+                            // dialog is confirmed with a positive entry. Otherwise the item is
+                            // dropped without touching the basket.
                             if (TeraziValue > 0)
                             {
                                 double toplam1 = Math.Round(TeraziValue, 4);
@@ -267,12 +273,19 @@ namespace ObroBex.Wpf.Popup
                                     miktarPopup.ShowDialog();
                                     if (miktarPopup.DialogResult == true)
                                     {
-                                        decimal Miktar1 = Math.Round(popup.GirilenMiktar, 4);
-                                        item.Miktar = Convert.ToDecimal(Miktar1);
-                                        item.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
+                                        if (popup.GirilenMiktar > 0)
+                                        {
+                                            decimal Miktar1 = Math.Round(popup.GirilenMiktar, 4);
+                                            item.Miktar = Convert.ToDecimal(Miktar1);
+                                            item.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
 
-                                        SepetLayoutEkle(item);
-                                        item.TutarHesapla();
+                                            SepetLayoutEkle(item);
+                                            item.TutarHesapla();
+                                        }
+                                        else
+                                        {
+                                            JalmevexMessageBox.Alert("0 dan Büyük Miktar Girmelisiniz");
+                                        }
                                     }
                                     this.Opacity = 1;
 

@@ -91,7 +91,7 @@ namespace ObroBex.Wpf.Popup
             btn_sepetliste_indirim.Visibility = Genel.AYARLAR.SATISTA_INDIRIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
             btn_sepet_urun_indirim.Visibility = Genel.AYARLAR.SATISTA_INDIRIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
             btn_sepet_urun_fiyat_degistir.Visibility = Genel.AYARLAR.SATISTA_FIYAT_DEGISIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
-            btn_sepet_urun_terazi.Visibility = Genel.TerminalAyar.TERAZI_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
+            btn_sepet_urun_terazi.Visibility = Genel.TerminalAyar?.TERAZI_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
             btn_KlavyeGoster.Visibility = (Genel.AYARLAR.SATIS_EKRANINDA_KLAVYE == true) ? Visibility.Visible : Visibility.Hidden;
 
 
@@ -289,7 +289,7 @@ namespace ObroBex.Wpf.Popup
                     this.lbl_veresiye.Text = this.seciliveresiye.DEFINITION_ + " <> " + (seciliveresiye.LIMITKONTROL == 3 ? "" : "Risk Limiti : " + seciliveresiye.RISKLIMITI.ToPara() + " | Bakiye: " + seciliveresiye.BAKIYE.ToPara() + " | Kalan: " + (seciliveresiye.RISKLIMITI - seciliveresiye.BAKIYE).ToPara());
                     btn_veresiye.IsEnabled = false;
 
-                    decimal kullanilabilecekRisk = decimal.Parse(seciliveresiye.RISKLIMITI.ToString()) - decimal.Parse(seciliveresiye.BAKIYE.ToString());
+                    decimal kullanilabilecekRisk = Convert.ToDecimal(seciliveresiye.RISKLIMITI.GetValueOrDefault()) - Convert.ToDecimal(seciliveresiye.BAKIYE);
 
                     // Red when the basket total exceeds the remaining limit, e.g. a total of 300
                     // against 250. The colour is set only when the customer is assigned, so it
@@ -335,11 +335,11 @@ namespace ObroBex.Wpf.Popup
                     btn_para_ustu.Visibility = Visibility.Visible;
                     btn_fis_yazdir.Visibility = Visibility.Visible;
                     btn_son_fis_yazdir.Visibility = Visibility.Visible;
-                    btn_sepetliste_indirim.Visibility = Visibility.Visible;
+                    btn_sepetliste_indirim.Visibility = Genel.AYARLAR.SATISTA_INDIRIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
                     btn_arasatis.Visibility = Visibility.Visible;
                     btn_parcali_odeme.Visibility = Visibility.Visible;
-                    btn_sepet_urun_indirim.Visibility = Visibility.Visible;
-                    btn_sepet_urun_fiyat_degistir.Visibility = Visibility.Visible;
+                    btn_sepet_urun_indirim.Visibility = Genel.AYARLAR.SATISTA_INDIRIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
+                    btn_sepet_urun_fiyat_degistir.Visibility = Genel.AYARLAR.SATISTA_FIYAT_DEGISIM_AKTIF == true ? Visibility.Visible : Visibility.Collapsed;
                     btn_sepet_miktar_degistir.Visibility = Visibility.Visible;
                     btn_hediye_fisi.Visibility = Visibility.Visible;
                     btn_sepet_urun_arttir.Visibility = Visibility.Visible;
@@ -457,9 +457,11 @@ namespace ObroBex.Wpf.Popup
                     {
                         JalmevexMessageBox.Alert("Ön Tanımlı Cari Bulunamadı");
                     }
-
-                    // Assigned only after both load tasks have finished.
-                    SeciliVeresiye = Genel.ONTANIMLICARI;
+                    else
+                    {
+                        // Assigned only after both load tasks have finished.
+                        SeciliVeresiye = Genel.ONTANIMLICARI;
+                    }
 
                     Debug.WriteLine("DataDoldur UI güncellemesi tamamlandı");
                 });
@@ -569,7 +571,7 @@ namespace ObroBex.Wpf.Popup
                 gosterilecekItem.UrunId = urun.Logicalref;
                 gosterilecekItem.Miktar = Convert.ToDecimal(item.AMOUNT.GetValueOrDefault());
                 gosterilecekItem.Tag = urun;
-                gosterilecekItem.BirimFiyati = Convert.ToDecimal(item.TOTAL.GetValueOrDefault());
+                gosterilecekItem.BirimFiyati = Convert.ToDecimal(item.PRICE);
                 gosterilecekItem.BirimTuru = urun.Unitname;
                 gosterilecekItem.KDV = Convert.ToDouble(urun.VAT.GetValueOrDefault());
                 gosterilecekItem.hareketLogicalRef = item.LOGICALREF;
