@@ -105,9 +105,9 @@ Public Class DependantTile
     End Sub
 
     ''' <summary>
-    ''' Label2 and the picture run this same flow, so a change here must be made in all three.
+    ''' Both labels and the picture run this flow.
     ''' </summary>
-    Private Sub Label1_Click(sender As Object, e As EventArgs) Handles Label1.Click
+    Private Sub Label1_Click(sender As Object, e As EventArgs) Handles Label1.Click, Label2.Click, CustomerPictureBox.Click
         If DependantId > 0 Then
             Using f As New PersonForm()
                 f.EditModeLabel.Text = "Edit"
@@ -118,54 +118,6 @@ Public Class DependantTile
                     Using v As New frmConfirm
                         v.ShowDialog()
                         ' When confirmation fails, the tile keeps its old data and isdone is not set.
-                        If Not v.MyUserPrems Then
-                            MsgBox("فشلت عملية الحفظ")
-                            Exit Sub
-                        End If
-                    End Using
-
-                    SetCustomerInfo()
-                    My.Settings.isdone = True
-                End If
-            End Using
-
-        End If
-    End Sub
-
-    Private Sub Label2_Click(sender As Object, e As EventArgs) Handles Label2.Click
-        If DependantId > 0 Then
-            Using f As New PersonForm()
-                f.EditModeLabel.Text = "Edit"
-                f.PersonId = DependantId
-                f.ShowDialog()
-
-                If f.RecordSaved Then
-                    Using v As New frmConfirm
-                        v.ShowDialog()
-                        If Not v.MyUserPrems Then
-                            MsgBox("فشلت عملية الحفظ")
-                            Exit Sub
-                        End If
-                    End Using
-
-                    SetCustomerInfo()
-                    My.Settings.isdone = True
-                End If
-            End Using
-
-        End If
-    End Sub
-
-    Private Sub CustomerPictureBox_Click(sender As Object, e As EventArgs) Handles CustomerPictureBox.Click
-        If DependantId > 0 Then
-            Using f As New PersonForm()
-                f.EditModeLabel.Text = "Edit"
-                f.PersonId = DependantId
-                f.ShowDialog()
-
-                If f.RecordSaved Then
-                    Using v As New frmConfirm
-                        v.ShowDialog()
                         If Not v.MyUserPrems Then
                             MsgBox("فشلت عملية الحفظ")
                             Exit Sub
