@@ -42,8 +42,9 @@ Partial Public Class Main_Reports_shops
     Private Sub PopulateShops()
 
         Try
-            ' Runs on Conn as it is. Load does not open it, and any error in this method is
-            ' swallowed, which leaves the list empty.
+            ' Runs on Conn, opening it first if needed. Any error in this method is shown,
+            ' and the list then stays empty.
+            If Conn.State = ConnectionState.Open Then Else OpenConn()
             Using cmd As New SqlCommand("SELECT floor_id, floor_name from h_floor where wh_id=860", Conn)
                 Using reader As SqlDataReader = cmd.ExecuteReader()
                     Dim table As New DataTable()
@@ -89,13 +90,14 @@ Partial Public Class Main_Reports_shops
             End Using
 
             ' The columns are generated first so Value can be hidden and only the shop name shows.
-            Shops_CMB.Properties.View.PopulateColumns()
+            Shops_CMB.Properties.View.PopulateColumns(Shops_CMB.Properties.DataSource)
 
             ' Set column visibility as needed
-            Shops_CMB.Properties.View.Columns.AddField("Value").Visible = False
-            Shops_CMB.Properties.View.Columns.AddField("Text").Visible = True
+            Shops_CMB.Properties.View.Columns("Value").Visible = False
+            Shops_CMB.Properties.View.Columns("Text").Visible = True
             Shops_CMB.Properties.View.OptionsView.ShowColumnHeaders = False
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
         End Try
 
 
@@ -184,6 +186,7 @@ ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
             printTool.PreviewForm.PrintControl.SetPageView(1, 1)
             rpt.CreateDocument()
             DocumentViewer1.DocumentSource = rpt
+            printTool.Dispose()
         Catch ex As Exception
             XtraMessageBox.Show(ex.Message)
 
