@@ -91,10 +91,11 @@ ORDER BY exp_date", Conn)
             xtraRep.DataAdapter = da
 
             xtraRep.DataMember = "DataTable2"
-            Dim pt As New ReportPrintTool(xtraRep, False)
-            ' This only sets up the print tool's own preview form. The document shown on this
-            ' screen comes from DocumentViewer1.
-            pt.PreviewForm.PrintControl.SetPageView(PageViewMode.SinglePage, 1)
+            Using pt As New ReportPrintTool(xtraRep, False)
+                ' This only sets up the print tool's own preview form. The document shown on this
+                ' screen comes from DocumentViewer1.
+                pt.PreviewForm.PrintControl.SetPageView(PageViewMode.SinglePage, 1)
+            End Using
             ' The document is built before it is handed to the viewer, so the page count is known
             ' when it appears.
             xtraRep.CreateDocument()
@@ -153,8 +154,9 @@ ORDER BY exp_date", Conn)
             xtraRep.DataAdapter = da
 
             xtraRep.DataMember = "DataTable3"
-            Dim pt As New ReportPrintTool(xtraRep, False)
-            pt.PreviewForm.PrintControl.SetPageView(PageViewMode.SinglePage, 1)
+            Using pt As New ReportPrintTool(xtraRep, False)
+                pt.PreviewForm.PrintControl.SetPageView(PageViewMode.SinglePage, 1)
+            End Using
             xtraRep.CreateDocument()
             DocumentViewer1.DocumentSource = xtraRep
         Catch ex As Exception
@@ -218,8 +220,9 @@ ORDER BY gFromDate", Conn)
             xtraRep.DataAdapter = da
 
             xtraRep.DataMember = "DataTable4"
-            Dim pt As New ReportPrintTool(xtraRep, False)
-            pt.PreviewForm.PrintControl.SetPageView(PageViewMode.SinglePage, 1)
+            Using pt As New ReportPrintTool(xtraRep, False)
+                pt.PreviewForm.PrintControl.SetPageView(PageViewMode.SinglePage, 1)
+            End Using
             xtraRep.CreateDocument()
             DocumentViewer1.DocumentSource = xtraRep
         Catch ex As Exception
@@ -251,14 +254,19 @@ ORDER BY gFromDate", Conn)
         Dim sSql As String = "Select sum(Dr) - sum(Cr) from ledgerview where receipt_mode = 'C' and vdate < @vdate"
         Dim count_nums As Integer = 0
         Dim l_withdraw As Decimal = 0.0
-        Using cmd3 = New SqlCommand(sSql, Conn)
-            cmd3.Parameters.Add("@vdate", SqlDbType.Date).Value = From_dtp.EditValue
-            ' The scalar is read as text and then parsed with Val.
-            l_withdraw = Val(cmd3.ExecuteScalar().ToString)
-            ' Used only for the no-data message below. Convert.ToInt32 rounds half to even, so
-            ' 1234.5 shows as 1234 and 1235.5 as 1236.
-            count_nums = Convert.ToInt32(l_withdraw)
-        End Using
+        Try
+            Using cmd3 = New SqlCommand(sSql, Conn)
+                cmd3.Parameters.Add("@vdate", SqlDbType.Date).Value = From_dtp.EditValue
+                ' The scalar is read as text and then parsed with Val.
+                l_withdraw = Val(cmd3.ExecuteScalar().ToString)
+                ' Used only for the no-data message below. Convert.ToInt32 rounds half to even, so
+                ' 1234.5 shows as 1234 and 1235.5 as 1236.
+                count_nums = Convert.ToInt32(l_withdraw)
+            End Using
+        Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+            Exit Sub
+        End Try
         '****************************************
 
 
@@ -316,17 +324,18 @@ from h_expense AS expenses WHERE exp_date between @FromDate and @ToDate", Conn)
             If dt.Rows.Count = 0 Then ' if query has no result / No data 
                 DocumentViewer1.DocumentSource = "" ''' if no data can be displayed after search, it will show the previous report
                 ' When the period has no ledger rows, this shows the current cash balance as an
-                ' information box instead of the usual warning. The "#,#" format groups thousands,
+                ' information box instead of the usual warning. The "#,0" format groups thousands,
                 ' so 12345 shows as 12,345 with the culture's separator.
-                XtraMessageBox.Show("كشف حساب النقدية حالياً " & vbCrLf & "------------------------" & vbCrLf & "(" & count_nums.ToString("#,#") & ")", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                XtraMessageBox.Show("كشف حساب النقدية حالياً " & vbCrLf & "------------------------" & vbCrLf & "(" & count_nums.ToString("#,0") & ")", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
             xtraRep.DataSource = dt
             xtraRep.DataAdapter = da
 
             xtraRep.DataMember = "DataTable5"
-            Dim pt As New ReportPrintTool(xtraRep, False)
-            pt.PreviewForm.PrintControl.SetPageView(PageViewMode.SinglePage, 1)
+            Using pt As New ReportPrintTool(xtraRep, False)
+                pt.PreviewForm.PrintControl.SetPageView(PageViewMode.SinglePage, 1)
+            End Using
             xtraRep.CreateDocument()
             DocumentViewer1.DocumentSource = xtraRep
         Catch ex As Exception
@@ -396,8 +405,9 @@ ORDER BY Receipt_No", Conn)
             xtraRep.DataAdapter = da
 
             xtraRep.DataMember = "DataTable6"
-            Dim pt As New ReportPrintTool(xtraRep, False)
-            pt.PreviewForm.PrintControl.SetPageView(PageViewMode.SinglePage, 1)
+            Using pt As New ReportPrintTool(xtraRep, False)
+                pt.PreviewForm.PrintControl.SetPageView(PageViewMode.SinglePage, 1)
+            End Using
             xtraRep.CreateDocument()
             DocumentViewer1.DocumentSource = xtraRep
         Catch ex As Exception
