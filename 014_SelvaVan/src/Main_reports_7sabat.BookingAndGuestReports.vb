@@ -91,6 +91,7 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
             Dim tool As New ReportPrintTool(report, False)
             Dim printControl As PrintControl = tool.PreviewForm.PrintControl
             printControl.SetPageView(1, 1)
+            tool.Dispose()
             ' The document is built before it is handed to the viewer, so the viewer shows pages
             ' from the table filled above.
             report.CreateDocument()
@@ -159,6 +160,7 @@ ORDER BY Refunds.Receipt_No", Conn)
             Dim tool As New ReportPrintTool(report, False)
             Dim printControl As PrintControl = tool.PreviewForm.PrintControl
             printControl.SetPageView(1, 1)
+            tool.Dispose()
             report.CreateDocument()
             DocumentViewer1.DocumentSource = report
 
@@ -218,6 +220,7 @@ ORDER BY Refunds.Receipt_No", Conn)
             Dim tool As New ReportPrintTool(report, False)
             Dim printControl As PrintControl = tool.PreviewForm.PrintControl
             printControl.SetPageView(1, 1)
+            tool.Dispose()
             report.CreateDocument()
             DocumentViewer1.DocumentSource = report
 
@@ -283,6 +286,7 @@ AND bk.checkoutdate BETWEEN @FromDate and @ToDate and bk.checkoutdate>=@gFromDat
             Dim tool As New ReportPrintTool(report, False)
             Dim printControl As PrintControl = tool.PreviewForm.PrintControl
             printControl.SetPageView(1, 1)
+            tool.Dispose()
             report.CreateDocument()
             DocumentViewer1.DocumentSource = report
 
@@ -345,6 +349,7 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
             Dim tool As New ReportPrintTool(report, False)
             Dim printControl As PrintControl = tool.PreviewForm.PrintControl
             printControl.SetPageView(1, 1)
+            tool.Dispose()
             report.CreateDocument()
             DocumentViewer1.DocumentSource = report
 
@@ -387,6 +392,9 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
             OpenConn()
 
         Catch ex As Exception
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message)
+            Exit Sub
         End Try
         New_Load()
         MainForm.SplashScreenManager2.CloseWaitForm()
