@@ -2,6 +2,7 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.XtraGrid.Views.Base
 Imports DevExpress.XtraReports.UI
 Imports System.Data.SqlClient
+Imports System.Globalization
 Partial Public Class Main_reports_7sabat
     Inherits DevExpress.XtraEditors.XtraForm
 
@@ -73,11 +74,11 @@ Partial Public Class Main_reports_7sabat
                 cbDataBase.Properties.ValueMember = "wh_id"
                 cbDataBase.Properties.DisplayMember = "db_name"
 
-                cbDataBase.Properties.View.PopulateColumns()
-                ' PopulateColumns is followed by explicit fields so that only db_name shows, while
+                cbDataBase.Properties.View.PopulateColumns(ds.Tables(0))
+                ' PopulateColumns is followed by setting column visibility so that only db_name shows, while
                 ' wh_id stays the ValueMember.
-                cbDataBase.Properties.View.Columns.AddField("wh_id").Visible = False
-                cbDataBase.Properties.View.Columns.AddField("db_name").Visible = True
+                cbDataBase.Properties.View.Columns("wh_id").Visible = False
+                cbDataBase.Properties.View.Columns("db_name").Visible = True
                 cbDataBase.Properties.View.OptionsView.ShowColumnHeaders = False
             End Using
 
@@ -127,6 +128,8 @@ Partial Public Class Main_reports_7sabat
         Try
             If Conn.State <> ConnectionState.Open Then OpenConn()
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
+            Exit Sub
         End Try
 
         ' تحقق من الاختيار
@@ -140,10 +143,10 @@ Partial Public Class Main_reports_7sabat
           "FROM h_receipts AS receipts" & vbCrLf &
           "WHERE receipts .checked1=0  " & vbCrLf &
           "AND receipts.postal_code=1" & vbCrLf &
-          "AND receipts.receipt_date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") &
-          "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") &
-          "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") &
-          "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'"
+          "AND receipts.receipt_date BETWEEN '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") &
+          "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") &
+          "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") &
+          "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'"
         ' The guard total has its own filters (receipts checked1=0 and postal_code=1). It goes to
         ' the report as ParamGuard, not as detail rows.
         guard = 0
@@ -171,10 +174,10 @@ Partial Public Class Main_reports_7sabat
       "FROM ((h_receipts AS receipts LEFT JOIN h_bookings as Bookings ON receipts.B_Id = Bookings.B_Id)" & vbCrLf &
       "LEFT JOIN h_Customer AS Customer On receipts.receivedfrom_id = Customer.ch_id)" & vbCrLf &
       "LEFT JOIN h_apartment AS apartment ON Bookings.ApartmentId = apartment.a_id " & vbCrLf &
-      "WHERE Bookings.checked1=0  and receipts.receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") &
-      "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") &
-      "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "'" &
-      " and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'  " & vbCrLf &
+      "WHERE Bookings.checked1=0  and receipts.receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") &
+      "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") &
+      "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'" &
+      " and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'  " & vbCrLf &
       "Union All" & vbCrLf &
       "SELECT 2 as doc, receipts.R_ID, receipts.B_Id, receipts.b_no" & vbCrLf &
       ", receipts.Receipt_no, receipts.receipt_date" & vbCrLf &
@@ -186,10 +189,10 @@ Partial Public Class Main_reports_7sabat
       ", apartment.a_name, u_datetime" & vbCrLf &
       "FROM ((h_refunds AS receipts LEFT JOIN h_bookings as Bookings ON receipts.B_Id = Bookings.B_Id)" & vbCrLf &
       "LEFT JOIN h_Customer AS Customer On receipts.receivedfrom_id = Customer.ch_id)" & vbCrLf &
-      "LEFT JOIN h_apartment AS apartment ON Bookings.ApartmentId = apartment.a_id where receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") &
-      "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") &
-      "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "'" &
-      " and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'" & vbCrLf &
+      "LEFT JOIN h_apartment AS apartment ON Bookings.ApartmentId = apartment.a_id where receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") &
+      "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") &
+      "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'" &
+      " and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'" & vbCrLf &
       "ORDER BY receipts.receipt_date, 1,  u_datetime"
 
 
@@ -228,6 +231,7 @@ Partial Public Class Main_reports_7sabat
 
             Dim printTool As ReportPrintTool = New ReportPrintTool(Report, False)
             printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            printTool.Dispose()
             ' The pages are generated before the report is handed to the viewer.
             Report.CreateDocument()
 
