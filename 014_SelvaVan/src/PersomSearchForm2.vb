@@ -49,7 +49,7 @@ Public Class PersomSearchForm2
             Adapter.Fill(ds, "Query")
             GridControl1.DataSource = ds.Tables("Query")
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -69,10 +69,11 @@ Public Class PersomSearchForm2
                 Selected = True
                 PersonName = DGV1.GetRowCellValue(rowHandle, DGV1.Columns("ch_name"))
                 PersonId = DGV1.GetRowCellValue(rowHandle, DGV1.Columns("ch_id"))
-                IsBlocked = DGV1.GetRowCellValue(rowHandle, DGV1.Columns("ch_block"))
+                ' A NULL block flag reads as not blocked.
+                IsBlocked = Not IsDBNull(DGV1.GetRowCellValue(rowHandle, DGV1.Columns("ch_block"))) AndAlso CBool(DGV1.GetRowCellValue(rowHandle, DGV1.Columns("ch_block")))
             End If
         Catch ex As Exception
-
+            Selected = False
         End Try
         Me.Close()
     End Sub
