@@ -203,7 +203,7 @@ Partial Public Class PersonForm
         Nationality_CMB.Enabled = True
         TabPageHide("idnumber_tp", False)
         TabPageHide("familyid_tp", False)
-        TabPageHide("Passport", False)
+        TabPageHide("Passport_TP", False)
         TabPageHide("iqama_tp", False)
         TabPageHide("gccid_tp", False)
 
@@ -218,9 +218,9 @@ Partial Public Class PersonForm
             Catch ex As Exception
             End Try
 
+            TabPageHide("Passport_TP", True)
             TabPageHide("idnumber_tp", True)
             TabPageHide("familyid_tp", True)
-            TabPageHide("Passport", True)
             Nationality_CMB.Text = _defaultCountry
             Nationality_CMB.Enabled = False
 
@@ -231,7 +231,7 @@ Partial Public Class PersonForm
                 IdTypesTable.Rows.Add("GCC ID", IdTypeDictionary("GCC ID"))
             Catch ex As Exception
             End Try
-            TabPageHide("Passport", True)
+            TabPageHide("Passport_TP", True)
             TabPageHide("gccid_tp", True)
 
 
@@ -242,7 +242,7 @@ Partial Public Class PersonForm
                 IdTypesTable.Rows.Add("Residance Permit", IdTypeDictionary("Residance Permit"))
             Catch ex As Exception
             End Try
-            TabPageHide("Passport", True)
+            TabPageHide("Passport_TP", True)
             TabPageHide("iqama_tp", True)
             ' Index 1 is the second page shown, counted in the order the pages were added back
             ' just above.
@@ -255,7 +255,7 @@ Partial Public Class PersonForm
                 IdTypesTable.Rows.Add("Passport", IdTypeDictionary("Passport"))
             Catch ex As Exception
             End Try
-            TabPageHide("Passport", True)
+            TabPageHide("Passport_TP", True)
 
         End If
 
