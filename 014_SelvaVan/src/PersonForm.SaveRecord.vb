@@ -4,7 +4,7 @@ Partial Public Class PersonForm
     ''' <summary>
     ''' Validates the form, rejects a document number already in h_customer, asks for confirmation,
     ''' inserts the guest under the next number and fills PersonId, PersonName and RecordSaved. Any
-    ''' exception ends in the empty Catch, so a failed save shows no message.
+    ''' exception ends in the Catch, which shows the exception message.
     ''' </summary>
     Private Sub SaveRecord()
         Try
@@ -190,7 +190,7 @@ Partial Public Class PersonForm
                 Dim Photo As Byte()
                 Dim mstream As New System.IO.MemoryStream
                 ' The implicit cast to Bitmap throws if the image is another Image type. That
-                ' throw is swallowed by the outer Catch and nothing is saved.
+                ' throw is caught by the outer Catch, which shows its message, and nothing is saved.
                 Dim Bitmap1 As Bitmap = PictureBox1.Image
                 ' The image is always re-encoded as JPEG, whatever format it was loaded from.
                 Bitmap1.Save(mstream, System.Drawing.Imaging.ImageFormat.Jpeg)
@@ -292,7 +292,7 @@ Partial Public Class PersonForm
             ' The message text follows gLang: Arabic for "ar", English otherwise.
             MessageBox.Show(IIf(gLang = "ar", "تم الحفظ", "Record added"))
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
