@@ -284,7 +284,7 @@ Partial Public Class PersonForm
 
     ''' <summary>
     ''' Loads the row for PersonId into the form. A missing row leaves the form as it is. Any
-    ''' exception is swallowed, so fields after the failing read keep their previous values.
+    ''' exception shows a "could not load" message; fields after the failing read keep their previous values.
     ''' </summary>
     Private Sub EditRecord()
 
@@ -353,9 +353,8 @@ Partial Public Class PersonForm
                         AddressTextBox.Text = dr("ch_address").ToString
                         PrivateComments_TXT.Text = dr("ch_commentsp").ToString
                         CommentsTextBox.Text = dr("ch_comments").ToString
-                        ' ch_block comes back as "True" or "False" text. A NULL makes CBool throw,
-                        ' which ends the load here through the outer Catch.
-                        IsBlocked = CBool(dr("ch_block").ToString)
+                        ' ch_block comes back as "True" or "False" text. A NULL reads as not blocked.
+                        IsBlocked = Not IsDBNull(dr("ch_block")) AndAlso CBool(dr("ch_block").ToString)
 
                         ' Only "2" shows as female; NULL or any other value shows as male.
                         If dr("ch_gender").ToString = "2" Then
@@ -428,6 +427,11 @@ Partial Public Class PersonForm
             End Using
 
         Catch ex As Exception
+            If gLang = "ar" Then
+                MessageBox.Show("لا يمكن تحميل السجل")
+            Else
+                MsgBox("Could not Load Record")
+            End If
         End Try
 
     End Sub
@@ -444,7 +448,7 @@ Partial Public Class PersonForm
         ' Assign the files to an array.
         MyFiles = e.Data.GetData(DataFormats.FileDrop)
         For Each i In MyFiles
-            PictureBox1.Image = Bitmap.FromFile(i)
+            LoadPicture(PictureBox1, i)
         Next
     End Sub
 
@@ -476,8 +480,24 @@ Partial Public Class PersonForm
             Return
         End If
 
-        PictureBox1.Image = Bitmap.FromFile(ofd.FileName)
+        Try
+            LoadPicture(PictureBox1, ofd.FileName)
+        Catch ex As Exception
+            If gLang = "ar" Then
+                MessageBox.Show("لا يمكن فتح الصورة")
+            Else
+                MsgBox("Could not open image")
+            End If
+        End Try
 
+    End Sub
+
+    Private Sub LoadPicture(box As PictureBox, path As String)
+        Dim old As Image = box.Image
+        Using img As Image = Image.FromFile(path)
+            box.Image = New Bitmap(img)
+        End Using
+        If old IsNot Nothing Then old.Dispose()
     End Sub
 
     ''' <summary>
@@ -488,14 +508,13 @@ Partial Public Class PersonForm
     Private Sub PopulateCombobox()
 
         Dim cmd As New SqlCommand
+        Dim dr As SqlDataReader = Nothing
 
 
         Try
 
             'Open Sql Connection
             OpenConn()
-
-            Dim dr As SqlDataReader
 
             'Populate GuestType Combobox
             Dim sql As String = "SELECT gtype_id, gtype_name, gtype_name_ar FROM h_guesttype"
@@ -634,6 +653,8 @@ Partial Public Class PersonForm
 
             Exit Sub
 
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
         End Try
 
 
@@ -656,7 +677,7 @@ Partial Public Class PersonForm
         ' Assign the files to an array.
         MyFiles = e.Data.GetData(DataFormats.FileDrop)
         For Each i In MyFiles
-            IdPictureBox.Image = Bitmap.FromFile(i)
+            LoadPicture(IdPictureBox, i)
         Next
     End Sub
 
