@@ -12,7 +12,9 @@ Partial Public Class PersonForm
         ' Assign the files to an array.
         MyFiles = e.Data.GetData(DataFormats.FileDrop)
         For Each MyFile In MyFiles
+            Dim _oldImage As Image = PassportPictureBox.Image
             PassportPictureBox.Image = Image.FromFile(MyFile)
+            If _oldImage IsNot Nothing Then _oldImage.Dispose()
         Next
     End Sub
 
@@ -29,7 +31,9 @@ Partial Public Class PersonForm
         ' Assign the files to an array.
         MyFiles = e.Data.GetData(DataFormats.FileDrop)
         For Each MyFile In MyFiles
+            Dim _oldImage As Image = FamilyIdPictureBox.Image
             FamilyIdPictureBox.Image = Image.FromFile(MyFile)
+            If _oldImage IsNot Nothing Then _oldImage.Dispose()
         Next
     End Sub
 
@@ -44,7 +48,9 @@ Partial Public Class PersonForm
         ' Assign the files to an array.
         MyFiles = e.Data.GetData(DataFormats.FileDrop)
         For Each MyFile In MyFiles
+            Dim _oldImage As Image = IqamaPictureBox.Image
             IqamaPictureBox.Image = Image.FromFile(MyFile)
+            If _oldImage IsNot Nothing Then _oldImage.Dispose()
         Next
     End Sub
 
@@ -59,7 +65,9 @@ Partial Public Class PersonForm
         ' Assign the files to an array.
         MyFiles = e.Data.GetData(DataFormats.FileDrop)
         For Each MyFile In MyFiles
+            Dim _oldImage As Image = GccIdPictureBox.Image
             GccIdPictureBox.Image = Image.FromFile(MyFile)
+            If _oldImage IsNot Nothing Then _oldImage.Dispose()
         Next
     End Sub
 #End Region
@@ -265,7 +273,8 @@ Partial Public Class PersonForm
             grdSearch.Visible = True
             grdSearch.Columns(0).Visible = False
         Else
-            grdSearch.Visible = True
+            grdSearch.DataSource = Nothing
+            grdSearch.Visible = False
         End If
     End Sub
     Private Sub txtNationality_KeyDown(sender As Object, e As KeyEventArgs) Handles txtNationality.KeyDown
@@ -316,8 +325,9 @@ Partial Public Class PersonForm
     End Sub
     Private Sub FirstName_TXT_KeyDown(sender As Object, e As KeyEventArgs) Handles FirstName_TXT.KeyDown, txtCompany.KeyDown
         If e.KeyCode = Keys.A AndAlso e.Modifiers = Keys.Control Then 'Select All ----------------------------------------------
-            Me.FirstName_TXT.Select()
-            Me.FirstName_TXT.SelectAll()
+            Dim _box As TextBoxBase = DirectCast(sender, TextBoxBase)
+            _box.Select()
+            _box.SelectAll()
         End If
     End Sub
     Private Sub Mobile_TXT_KeyDown(sender As Object, e As KeyEventArgs) Handles Mobile_TXT.KeyDown
@@ -369,11 +379,13 @@ Partial Public Class PersonForm
     Private Sub FirstName_TXT_keypress(sender As Object, e As EventArgs) Handles FirstName_TXT.KeyPress
         ' Allowed are Latin and Arabic letters, space, hyphen, underscore and slash.
         Dim _allowedkeys As String = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ ةأإابتثجحخدذرزسشصضطظعغفقكلمنهوىي-_/ ؤءئ"
+        Dim _kp As KeyPressEventArgs = DirectCast(e, KeyPressEventArgs)
+        If Not Char.IsControl(_kp.KeyChar) AndAlso Not _allowedkeys.Contains(_kp.KeyChar) Then _kp.Handled = True
         ' Scans the whole current text on each key press. For every disallowed character found,
-        ' the character before the caret is removed and the caret moves to the end.
+        ' that character is removed and the caret moves to the end.
         For Each _c As Char In FirstName_TXT.Text
             If Not _allowedkeys.Contains(_c) Then
-                FirstName_TXT.Text = FirstName_TXT.Text.Remove(FirstName_TXT.SelectionStart - 1, 1)
+                FirstName_TXT.Text = FirstName_TXT.Text.Replace(_c.ToString, "")
                 FirstName_TXT.Select(FirstName_TXT.Text.Count, 0)
             End If
         Next
