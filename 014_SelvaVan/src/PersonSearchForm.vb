@@ -73,7 +73,7 @@ WHERE ch_enteredat >= @FromDate AND ch_enteredat < DATEADD(day, 1, @ToDate)"
             GridControl1.DataSource = ds.Tables("Query")
 
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -126,6 +126,7 @@ WHERE ch_enteredat >= @FromDate AND ch_enteredat < DATEADD(day, 1, @ToDate)"
                 .SelectCommand = cmd
             End With
 
+            ds_customer.Clear()
             adp.Fill(ds_customer, "Customers")
             Dim dr As DataRow
             ' Each row overwrites the same form fields, so with several rows the last one read is
@@ -190,7 +191,7 @@ WHERE ch_enteredat >= @FromDate AND ch_enteredat < DATEADD(day, 1, @ToDate)"
                 FenquickGuests.GccIdNoteTextBox.Text = dr("ch_note_g").ToString
                 FenquickGuests.PrivateComments_TXT.Text = dr("ch_commentsp").ToString
                 FenquickGuests.CommentsTextBox.Text = dr("ch_comments").ToString
-                IsBlocked = dr("ch_block").ToString
+                IsBlocked = dr("ch_block").ToString <> "" AndAlso CBool(dr("ch_block").ToString)
                 ' Only "2" selects female; any other value, NULL included, selects male.
                 If dr("ch_gender").ToString = "2" Then
                     FenquickGuests.Male_RB.Checked = False
@@ -224,9 +225,14 @@ WHERE ch_enteredat >= @FromDate AND ch_enteredat < DATEADD(day, 1, @ToDate)"
             Me.Enabled = True
             MainForm.SplashScreenManager2.CloseWaitForm()
             FenquickGuests.ShowDialog()
+            FenquickGuests.Dispose()
 
         Catch ex As Exception
-
+            Me.Enabled = True
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message)
         End Try
 
     End Sub
