@@ -36,7 +36,7 @@ Public Class PictureLocated_Form
             ' Determine the rotation direction based on the input parameter
             Select Case direction
                 Case RotationDirection.Clockwise0
-                    img.RotateFlip(RotateFlipType.Rotate270FlipNone)
+                    img.RotateFlip(RotateFlipType.RotateNoneFlipNone)
                 Case RotationDirection.Clockwise90
                     img.RotateFlip(RotateFlipType.Rotate90FlipNone)
                 Case RotationDirection.Clockwise180
@@ -55,7 +55,7 @@ Public Class PictureLocated_Form
     Private Sub RotateButton_Click(sender As Object, e As EventArgs) Handles RotateButton.Click
         ' Rotate the image when the button is clicked
         CurrentRotation = CType((CurrentRotation) + 1, RotationDirection) Mod 4
-        RotateImage(CurrentRotation)
+        RotateImage(RotationDirection.Clockwise90)
     End Sub
     Private Sub RotateClockwise180Button_Click(sender As Object, e As EventArgs)
         RotateImage(RotationDirection.Clockwise180)
