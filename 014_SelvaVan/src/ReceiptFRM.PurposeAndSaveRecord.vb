@@ -176,7 +176,7 @@ Partial Public Class ReceiptFRM
             Else
                 FCalcRoomBalance(0)
             End If
-            If FromOutside Then
+            If FromOutside AndAlso IsRecordSaved Then
                 ' Prints the receipt whose id SaveRecord read back after its insert.
                 Using rptform As New ReportForm("NewarReceipt.rpt", ReceiptId)
                     rptform.ShowDialog()
@@ -190,6 +190,7 @@ Partial Public Class ReceiptFRM
     Private Function SaveRecord() As Boolean
         Dim Sql As String
         Dim cmd As New SqlCommand
+        Dim receiptSaved As Boolean = False
         cmd.Connection = Conn
         Try
             Dim BookingNo As String = ""
@@ -259,7 +260,7 @@ Partial Public Class ReceiptFRM
             Dim Chrcptint As Int16 = 0
             Try
                 Chrcptint = ChRcpt_CMB.SelectedValue
-                txt_Other.Text = ChRcpt_CMB.SelectedText
+                txt_Other.Text = ChRcpt_CMB.Text
 
             Catch ex As Exception
                 Chrcptint = 0
@@ -364,6 +365,7 @@ Partial Public Class ReceiptFRM
             cmd.Parameters.AddWithValue("@base64", txtHexToBase64.Text.ToString)
             cmd.Parameters.AddWithValue("@city_id", gcity_id.ToString)
             cmd.ExecuteNonQuery()
+            receiptSaved = True
 
 
             ' Runs on the same command and connection right after the insert. It must come before
@@ -424,14 +426,16 @@ Partial Public Class ReceiptFRM
         Catch ex As Exception
             WriteLog("rcpt:save:" & ex.Message)
             ' A language other than en, ar or ur gets no message, only the log line.
-            If (gLang = "en") Then
-                MsgBox("Could Not Save Record", MsgBoxStyle.Critical)
-            ElseIf (gLang = "ar") Then
-                MsgBox(" لا يتم حفظ السجل", MsgBoxStyle.Critical)
-            ElseIf (gLang = "ur") Then
-                MsgBox("Could not save record.", MsgBoxStyle.Critical)
+            If Not receiptSaved Then
+                If (gLang = "en") Then
+                    MsgBox("Could Not Save Record", MsgBoxStyle.Critical)
+                ElseIf (gLang = "ar") Then
+                    MsgBox(" لا يتم حفظ السجل", MsgBoxStyle.Critical)
+                ElseIf (gLang = "ur") Then
+                    MsgBox("Could not save record.", MsgBoxStyle.Critical)
+                End If
             End If
-            SaveRecord = False
+            SaveRecord = receiptSaved
         End Try
 
 
