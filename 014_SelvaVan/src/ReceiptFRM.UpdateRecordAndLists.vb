@@ -159,6 +159,7 @@ Partial Public Class ReceiptFRM
                 Cmd.Parameters.AddWithValue("@hex", txtBase64ToHex.Text.ToString)
                 Cmd.Parameters.AddWithValue("@base64", txtHexToBase64.Text.ToString)
             Catch ex1 As Exception
+                WriteLog("ReceiptFRM:UpdateRecord:2:" & ex1.Message)
 
             End Try
 
@@ -270,7 +271,7 @@ Partial Public Class ReceiptFRM
             Cmd.Parameters.Add(New SqlParameter("@Receipt_fromdate", SqlDbType.Date)).Value = FromDate_DTP.Value.Date
             Cmd.Parameters.Add(New SqlParameter("@Receipt_todate", SqlDbType.Date)).Value = ToDate_DTP.Value.Date
             Try
-                Cmd.Parameters.AddWithValue("@ch_rcpt", ChRcpt_CMB.SelectedValue)
+                Cmd.Parameters.AddWithValue("@ch_rcpt", If(ChRcpt_CMB.SelectedValue, 0))
             Catch exd As Exception
                 Cmd.Parameters.AddWithValue("@ch_rcpt", 0)
             End Try
@@ -283,6 +284,7 @@ Partial Public Class ReceiptFRM
                 Cmd.Parameters.AddWithValue("@b_uploaded", 0)
                 Cmd.Parameters.Add(New SqlParameter("@b_arrivaldate", SqlDbType.Date)).Value = Arrival_DTP.Value.Date
             Catch ex1 As Exception
+                WriteLog("ReceiptFRM:UpdateRecord1:2:" & ex1.Message)
 
             End Try
 
