@@ -8,13 +8,13 @@ Partial Public Class ReceiptFRM
     ''' error leaves the form partly filled without a message.
     ''' </summary>
     Public Sub EditRecord()
+        Dim reader As SqlClient.SqlDataReader = Nothing
         Try
             If ReceiptId = 0 Then Exit Sub
             If Conn.State <> ConnectionState.Open Then OpenConn()
             Dim ReceiptDate As DateTime
             Dim cmd As New SqlClient.SqlCommand
             cmd.Connection = Conn
-            Dim reader As SqlClient.SqlDataReader
             Dim qry As String = "Select B_id,BS_Id,b_uploaded,ch_rcpt,Receipt_No,Receipt_date,contamt,Receipt_Time,Receipt_Type,Receipt_Mode,VatEnabled,Amount_Received,Vat_Rate,Vat_Amount,LodgingTaxRate,LodgingTaxAmount,Apartment_id,ReceivedFrom_id,Received_From,Receipt_fromdate,Receipt_todate,Comments,Purpose,Comments,cheque_no,Bank_name,ue_name,Transaction_no,Trans_Type, ch_id_bank, rcpt_taxincluded, u_datetime,hex, base64 From h_receipts where R_Id = @R_Id"
             cmd.Parameters.AddWithValue("@R_Id", ReceiptId)
             cmd.CommandText = qry
@@ -82,23 +82,24 @@ Partial Public Class ReceiptFRM
             cmd.Parameters.Clear()
             cmd.CommandText = ""
         Catch ex As Exception
-
+            If reader IsNot Nothing AndAlso Not reader.IsClosed Then reader.Close()
         End Try
     End Sub
 
     Private Sub AddPersonPictureBox_Click(sender As System.Object, e As System.EventArgs) Handles AddPersonPictureBox.Click
-        Dim Frm As New PersonForm
+        Using Frm As New PersonForm
 
-        Frm.EditModeLabel.Text = "Add"
-        Frm.ShowDialog()
+            Frm.EditModeLabel.Text = "Add"
+            Frm.ShowDialog()
 
-        ' PersonId and the name change only when the new person was saved.
-        If Frm.RecordSaved = True Then
-            PersonId = Frm.PersonId
-            ReceivedFromTextBox.Text = Frm.PersonName
-        Else
-            Exit Sub
-        End If
+            ' PersonId and the name change only when the new person was saved.
+            If Frm.RecordSaved = True Then
+                PersonId = Frm.PersonId
+                ReceivedFromTextBox.Text = Frm.PersonName
+            Else
+                Exit Sub
+            End If
+        End Using
 
     End Sub
 
@@ -214,7 +215,7 @@ Partial Public Class ReceiptFRM
             LodgingAmount_TXT.Text = LodgeVal
 
 
-            AfterLodgingTax_LBL.Text = TotalNoVatNoLodge + LodgeVal
+            AfterLodgingTax_LBL.Text = TotalNoVatNoLodge - VatVal
             txtvat_total.Text = VatVal
             txtinvoice_total.Text = TotalNoVatNoLodge
             BeforeTax_TXT.Text = TotalNoVatNoLodge - LodgeVal - VatVal
@@ -398,10 +399,10 @@ Partial Public Class ReceiptFRM
         ' The booking's customer name is used only when no name was entered, but PersonId is
         ' always replaced by the booking's customer.
         If Len(ReceivedFromTextBox.Text) < 1 Then
-            ReceivedFromTextBox.Text = reader("ch_name")
+            ReceivedFromTextBox.Text = reader("ch_name").ToString
         End If
-        PersonId_TXT.Text = reader("customer_id")
-        PersonId = reader("customer_id")
+        PersonId_TXT.Text = reader("customer_id").ToString
+        PersonId = CInt(Val(reader("customer_id").ToString))
         reader.Close()
         cmd.Parameters.Clear()
         cmd.CommandText = ""
@@ -556,9 +557,9 @@ Partial Public Class ReceiptFRM
 
 
     Private Sub FromDate_DTP_ValueChanged(sender As System.Object, e As System.EventArgs) Handles FromDate_DTP.ValueChanged
-        ' The amount is recalculated from dates only when no booking is linked. Otherwise only the
-        ' purpose text is refreshed.
-        If BookingId < 1 Then 'From screen
+        ' The amount is recalculated from dates only for a new receipt with no booking linked.
+        ' Otherwise only the purpose text is refreshed.
+        If BookingId < 1 AndAlso ReceiptId < 1 Then 'From screen
             AmtRcvd_TXT.Text = CalcAmtDateBased()
             SetPurpose()
         Else
