@@ -271,7 +271,9 @@ Partial Public Class ReceiptFRM
   Private Sub txtHexToBase64_TextChanged(sender As Object, e As EventArgs) Handles txtHexToBase64.TextChanged
 
     ' Clearing first means empty text leaves no old code on screen.
+    Dim oldImg As System.Drawing.Image = PicQR.Image
     PicQR.Image = Nothing
+    If oldImg IsNot Nothing Then oldImg.Dispose()
 
     If Not txtHexToBase64.Text = "" Then
 
@@ -282,6 +284,9 @@ Partial Public Class ReceiptFRM
       Dim qrimg As QRCode = New QRCode(code)
       ' 20 is the number of pixels per QR module.
       PicQR.Image = qrimg.GetGraphic(20)
+      qrimg.Dispose()
+      code.Dispose()
+      qr.Dispose()
     End If
 
 
