@@ -25,6 +25,7 @@ Public Class ReceiptTransferForm
             ' booking number instead.
             B_CMB.Properties.View.Columns(1).Visible = False
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub PopulateApartments_Numbers() ' تعبئة الشقق السابقة
@@ -93,9 +94,10 @@ Public Class ReceiptTransferForm
                 XtraMessageBox.Show("تم تحويل السند بنجاح", "Success", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End Using
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End Try
-        ' This runs after the Try, so it is set whether or not the update succeeded.
+        ' This runs after the Try, so it is set only when the update succeeded.
         My.Settings.isdone = True
         Me.Close()
     End Sub
