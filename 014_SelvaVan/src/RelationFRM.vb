@@ -88,9 +88,10 @@ Public Class RelationFRM
     End Sub
 
     ''' <summary>
-    ''' This fires for a click on the content of any cell, not just the Select button.
+    ''' This fires for a click on the content of any cell; only the Select button column (3) selects.
     ''' </summary>
     Private Sub DGV1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV1.CellContentClick
+        If e.RowIndex < 0 OrElse e.ColumnIndex <> 3 Then Exit Sub
         If DGV1.SelectedRows.Count = 0 Then
             Me.Selected = False
         Else
