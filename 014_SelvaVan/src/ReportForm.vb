@@ -13,6 +13,7 @@ Public Class ReportForm
     Public Property QuotId As Integer
     Public Property mReceiptID As UInteger
     Dim rptDT As New DataTable
+    Private oReportDoc As ReportDocument
 
     Private Sub ReportForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
@@ -62,7 +63,7 @@ Public Class ReportForm
                         If drd.HasRows Then
                             ' Val reads the leading number and always takes "." as the decimal
                             ' point, e.g. "1500.50" gives 1500.5, whatever the Windows locale.
-                            rsAmt = Val(drd("total_received").ToString)
+                            rsAmt = Val(Convert.ToString(drd("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                             rsnum = drd("receipt_no").ToString
                         End If
                     End Using
@@ -77,7 +78,7 @@ Public Class ReportForm
                     Using drd As SqlDataReader = cmd.ExecuteReader()
                         drd.Read()
                         If drd.HasRows Then
-                            insAmt = Val(drd("total_received").ToString)
+                            insAmt = Val(Convert.ToString(drd("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                             insNum = drd("receipt_no").ToString
                         End If
                     End Using
@@ -132,7 +133,7 @@ Public Class ReportForm
                     Using drd As SqlDataReader = cmd.ExecuteReader()
                         drd.Read()
                         If drd.HasRows Then
-                            rsAmt = Val(drd("total_received").ToString)
+                            rsAmt = Val(Convert.ToString(drd("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                             rsnum = drd("receipt_no").ToString
                         End If
                     End Using
@@ -148,7 +149,7 @@ Public Class ReportForm
                     Using drd As SqlDataReader = cmd.ExecuteReader()
                         drd.Read()
                         If drd.HasRows Then
-                            rsAmt = Val(drd("total_received").ToString)
+                            rsAmt = Val(Convert.ToString(drd("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                             rsnum = drd("receipt_no").ToString
                         End If
                     End Using
@@ -201,9 +202,17 @@ Public Class ReportForm
         Me.ReportName = rptName
         Me.QuotId = quotationId
     End Sub
+    Private Sub ReleaseReport(sender As Object, e As EventArgs) Handles Me.FormClosed, Me.Disposed
+        If oReportDoc IsNot Nothing Then
+            oReportDoc.Close()
+            oReportDoc.Dispose()
+            oReportDoc = Nothing
+        End If
+    End Sub
     Public Sub SetDb()
         Try
             Dim oReport As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+            oReportDoc = oReport
             ' The template file is loaded from the application folder by the same name that picks
             ' the queries in Load.
             oReport.Load(Application.StartupPath & "\" & ReportName)

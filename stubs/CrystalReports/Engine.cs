@@ -116,6 +116,9 @@ namespace CrystalDecisions.CrystalReports.Engine
 
         public void Refresh() => EnsureLoaded();
 
+        /// <summary>Unloads the report; it must be loaded again before use.</summary>
+        public void Close() => fileName = null;
+
         /// <summary>Writes the report to the disk file of its export options: a plain PDF for PortableDocFormat,
         /// plain text otherwise.</summary>
         public void Export()
