@@ -186,10 +186,14 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
 
             Dim printt As New ReportPrintTool(report, False)
             printt.PreviewForm.PrintControl.SetPageView(1, 1)
+            printt.PreviewForm.Dispose()
             ' Pages are built before the report is given to the viewer.
             report.CreateDocument()
             DocumentViewer1.DocumentSource = report
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
             XtraMessageBox.Show(ex.Message)
         End Try
 
