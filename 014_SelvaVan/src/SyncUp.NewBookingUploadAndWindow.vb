@@ -157,11 +157,11 @@ Partial Public Class SyncUp
               chnumber = IIf(IsDBNull(reader("ch_no")) = True, "", reader("ch_no"))
               rental = IIf(IsDBNull(reader("Rental")) = True, "", reader("rental"))
               calendar = IIf(IsDBNull(reader("Calendar")) = True, "", reader("calendar"))
-              fromdate = CType(reader("fromdate"), Date).Year.ToString & "-" & Format(CType(reader("gfromdate"), Date).Month, "00") & "-" & Format(CType(reader("gfromdate"), Date).Day, "00")
-              todate = CType(reader("todate"), Date).Year.ToString & "-" & Format(CType(reader("gtodate"), Date).Month, "00") & "-" & Format(CType(reader("gtodate"), Date).Day, "00")
-              ' Values are joined straight into the query string. Each checkout value, the booking
-              ' time and vp_id are sent again later under a second parameter name.
-              Dim S_str As String = "b_id=" & bookingid & "&b_no=" & bookingno & "&b_key=" & bookingkey & "&b_date=" & bookingdate & "&bs_id=" & bookingstatus & "&customer_id=" & customerid & "&ch_num=" & chnumber & "&rental=" & rental & "&calendar=" & calendar & "&gfromdate=" & fromdate & "&gtodate=" & todate & "&ucoutdt=" & checkoutdatetime.ToString & "&checkoutdate=" & checkoutdate.ToString & "&ucintime=" & bookingtime.ToString & "&vp_id=" & bookingvpid.ToString
+              fromdate = CType(reader("gfromdate"), Date).Year.ToString & "-" & Format(CType(reader("gfromdate"), Date).Month, "00") & "-" & Format(CType(reader("gfromdate"), Date).Day, "00")
+              todate = CType(reader("gtodate"), Date).Year.ToString & "-" & Format(CType(reader("gtodate"), Date).Month, "00") & "-" & Format(CType(reader("gtodate"), Date).Day, "00")
+              ' Text values are escaped as they are joined into the query string. Each checkout
+              ' value, the booking time and vp_id are sent again later under a second parameter name.
+              Dim S_str As String = "b_id=" & bookingid & "&b_no=" & Uri.EscapeDataString(bookingno) & "&b_key=" & Uri.EscapeDataString(bookingkey) & "&b_date=" & bookingdate & "&bs_id=" & bookingstatus & "&customer_id=" & customerid & "&ch_num=" & Uri.EscapeDataString(chnumber) & "&rental=" & Uri.EscapeDataString(rental) & "&calendar=" & Uri.EscapeDataString(calendar) & "&gfromdate=" & fromdate & "&gtodate=" & todate & "&ucoutdt=" & checkoutdatetime.ToString & "&checkoutdate=" & checkoutdate.ToString & "&ucintime=" & bookingtime.ToString & "&vp_id=" & bookingvpid.ToString
               HFromDate = IIf(IsDBNull(reader("HFromDate")) = True, "", reader("hfromdate"))
               HToDate = IIf(IsDBNull(reader("HToDate")) = True, "", reader("htodate"))
               Days = IIf(IsDBNull(reader("Days")) = True, "0", reader("days"))
@@ -172,7 +172,7 @@ Partial Public Class SyncUp
               Months = IIf(IsDBNull(reader("Months")) = True, "", reader("months"))
               ApartmentId = IIf(IsDBNull(reader("ApartmentId")) = True, "0", reader("apartmentid"))
               NormalPrice = IIf(IsDBNull(reader("NormalPrice")) = True, "0", reader("normalprice"))
-              S_str = S_str & "&Hfromdate=" & HFromDate & "&htodate=" & HToDate & "&days=" & Days & "&peakdays=" & PeakDays & "&fromtime=" & FromTime & "&totime=" & ToTime & "&hours=" & Hours & "&months=" & Months & "&apartmentid=" & ApartmentId & "&normalprice=" & NormalPrice
+              S_str = S_str & "&Hfromdate=" & Uri.EscapeDataString(HFromDate) & "&htodate=" & Uri.EscapeDataString(HToDate) & "&days=" & Days & "&peakdays=" & PeakDays & "&fromtime=" & Uri.EscapeDataString(FromTime) & "&totime=" & Uri.EscapeDataString(ToTime) & "&hours=" & Hours & "&months=" & Months & "&apartmentid=" & ApartmentId & "&normalprice=" & NormalPrice
               IsPeakPrice = IIf(IsDBNull(reader("IsPeakPrice")) = True, "0", reader("ispeakprice"))
               Company_id = IIf(IsDBNull(reader("Company_id")) = True, "0", reader("company_id"))
               u_id = IIf(IsDBNull(reader("u_id")) = True, "0", reader("u_id"))
@@ -196,9 +196,9 @@ Partial Public Class SyncUp
               whID = IIf(IsDBNull(reader("wh_id")) = True, "", reader("wh_id"))
               ' An unescaped "&" would start a new parameter. An unescaped "#" would start a URL
               ' fragment and cut off everything after it.
-              comments = comments.Replace("&", "%26")
+              comments = Uri.EscapeDataString(comments)
               comments = comments.Replace("#", "%23")
-              S_str = S_str & "&balanceamount=" & BalanceAmount & "&vatrate=" & VatRate & "&vatamount=" & Vatamount & "&lodgingtaxrate=" & LodgingTaxRate & "&lodgingtaxamount=" & LodgingTaxAmount & "&dependants=" & Dependants & "&discount_r_amt=" & Discount_R_Amt & "&comments=" & comments & "&dt_id=" & dt_id & "&wh_id=" & whID
+              S_str = S_str & "&balanceamount=" & BalanceAmount & "&vatrate=" & VatRate & "&vatamount=" & Vatamount & "&lodgingtaxrate=" & LodgingTaxRate & "&lodgingtaxamount=" & LodgingTaxAmount & "&dependants=" & Dependants & "&discount_r_amt=" & Discount_R_Amt & "&comments=" & comments & "&dt_id=" & dt_id & "&wh_id=" & Uri.EscapeDataString(whID)
               ' Sent as 1 or 0.
               BookingClosed = "&bookingclosed=" & IIf(reader("bookingclosed") = True, 1, 0).ToString
               S_str = S_str & BookingClosed & "&b_persons=" & bookingnumber.ToString & "&ch_gender=" & CustomerGender.ToString & "&gtype_id=" & CustomerType.ToString & "&n_id=" & Nationality.ToString & "&bcout=" & checkoutdatetime.ToString & "&hb_checkoutdate=" & checkoutdate.ToString & "&bcin=" & bookingtime.ToString & "&vpid=" & bookingvpid.ToString
@@ -280,6 +280,8 @@ Partial Public Class SyncUp
       End If
     Catch ex As Exception
       internet_conn = 0
+      Label1.Text = "Cloud Disconnected"
+      Label1.ForeColor = Color.Red
     End Try
   End Sub
   Private Sub add_item(ByVal str As String)
