@@ -18,6 +18,7 @@ Public Class SalesForm
         Try
             If Conn.State <> ConnectionState.Open Then OpenConn()
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
         End Try
         Try
             Dim sqlText As String = ""
@@ -26,6 +27,7 @@ Public Class SalesForm
             AdaptersT = New SqlClient.SqlDataAdapter(sqlText, Conn)
             AdaptersT.Fill(s_Dataset, "Services")
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
         End Try
         ' If the fill failed, the Services table does not exist and the grid is bound to Nothing,
         ' so it shows empty.
@@ -51,6 +53,8 @@ Public Class SalesForm
                 adapter2.Fill(dt)
                 frm.lblOrderN.Text = grd_V.GetRowCellValue(grd_V.FocusedRowHandle, "st_no").ToString & Space(1) & ": رقم الطلب"
             Catch ex As Exception
+                dt.Rows.Clear()
+                XtraMessageBox.Show(ex.Message)
             End Try
             frm.GridControl1.DataSource = dt
             frm.ShowDialog()
