@@ -242,10 +242,10 @@ Public Class ServiceFRM
         If VatEnableCheckBox.Checked = True Then
             If TaxIncluded = False Then
                 'Calc (line_amt * Vat)/ 100
-                _vat = (_balance * gVatRate) / 100
+                _vat = (_balance * VatRate) / 100
             Else
                 'VAT is included: Actual Vat = Balance - Balance * 100 / (100 + Vat%)
-                _vat = _balance - ((_balance) * (100 / (100 + gVatRate)))
+                _vat = _balance - ((_balance) * (100 / (100 + VatRate)))
                 _vat = Math.Round(_vat, 2, MidpointRounding.ToEven)
             End If
         Else
@@ -446,7 +446,7 @@ Public Class ServiceFRM
 
             sqlCom.Parameters.AddWithValue("@VatRate", gVatRate)
             sqlCom.Parameters.AddWithValue("@VatAmt", Val(VatAmt_TXT.Text.ToString))
-            sqlCom.Parameters.AddWithValue("@NetPrice", Val(TotalAmount_TXT.Text.ToString))
+            sqlCom.Parameters.AddWithValue("@NetPrice", Val(NetPrice_TXT.Text.ToString))
 
             sqlCom.Parameters.AddWithValue("@Receipt_mode", "C")
 
@@ -550,13 +550,13 @@ Public Class ServiceFRM
                 sqlCom.Parameters.AddWithValue("@ch_id", DBNull.Value)
             End If
 
-            sqlCom.Parameters.AddWithValue("@Total_amt", Val(TotalAmount_TXT.Text.ToString) + Val(VatAmt_TXT.Text.ToString))
+            sqlCom.Parameters.AddWithValue("@Total_amt", Val(TotalAmount_TXT.Text.ToString))
             sqlCom.Parameters.AddWithValue("@DiscRate", Val(DiscountRateTextBox.Text.ToString))
             sqlCom.Parameters.AddWithValue("@DiscAmt", Val(DiscountAmtTextBox.Text.ToString))
 
-            sqlCom.Parameters.AddWithValue("@BalanceAmt", Val(BalanceAmt_TXT.Text.ToString) + Val(VatAmt_TXT.Text.ToString))
+            sqlCom.Parameters.AddWithValue("@BalanceAmt", Val(BalanceAmt_TXT.Text.ToString))
             sqlCom.Parameters.AddWithValue("@VatEnable", VatEnableCheckBox.Checked)
-            sqlCom.Parameters.AddWithValue("@VatRate", gVatRate)
+            sqlCom.Parameters.AddWithValue("@VatRate", VatRate)
             sqlCom.Parameters.AddWithValue("@VatAmt", Val(VatAmt_TXT.Text.ToString))
 
             sqlCom.Parameters.AddWithValue("@NetPrice", Val(NetPrice_TXT.Text.ToString))
@@ -694,6 +694,8 @@ Public Class ServiceFRM
                                    Val(_Rd("Price").ToString),
                                    Val(_Rd("Total").ToString))
         Loop
+
+        _Rd.Close()
 
         SqlComm.Parameters.Clear()
         SqlComm.CommandText = ""
