@@ -101,12 +101,14 @@ Public Class ServicesListForm
 
             dr = cmd.ExecuteReader
 
-            ' A query that throws leaves the previous rows in place.
-            Me.DGV1.Rows.Clear()
+            Using dr
+                ' A query that throws leaves the previous rows in place.
+                Me.DGV1.Rows.Clear()
 
-            While dr.Read()
-                Me.DGV1.Rows.Add(dr("s_id").ToString(), False, dr("s_name").ToString(), dr("s_price").ToString())
-            End While
+                While dr.Read()
+                    Me.DGV1.Rows.Add(dr("s_id").ToString(), False, dr("s_name").ToString(), dr("s_price").ToString())
+                End While
+            End Using
         End Using
     End Sub
 
