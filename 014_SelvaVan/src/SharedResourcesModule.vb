@@ -180,11 +180,12 @@ Module SharedResourcesModule
 
             ' Execute the insert command
             Try
-                ' Errors are shown in a message box and not rethrown, so the caller carries on as
-                ' though the row was written.
+                ' Errors are shown in a message box and then rethrown, so the caller does not carry
+                ' on as though the row was written.
                 cmd.ExecuteNonQuery()
             Catch ex As Exception
                 MsgBox("Error inserting data: " & ex.Message)
+                Throw
             End Try
         End Using
     End Sub
