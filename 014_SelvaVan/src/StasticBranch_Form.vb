@@ -11,6 +11,8 @@ Public Class StasticBranch_Form
     Private Sub Button_Click(sender As Object, e As EventArgs) Handles btnYear2024.Click, btnYear2023.Click, btnYear2022.Click, btnYear2021.Click, btnYear2020.Click, btnYear2019.Click
         ' Clearing both panels and hiding the grid keeps types, rooms and receipts from the
         ' previous year from staying on screen.
+        DisposeChildren(FlowLayoutPanel1)
+        DisposeChildren(FlowLayoutPanel2)
         FlowLayoutPanel1.Controls.Clear()
         FlowLayoutPanel2.Controls.Clear()
         GridControl1.Visible = False
@@ -19,6 +21,17 @@ Public Class StasticBranch_Form
         Dim selectedYear As Integer = Integer.Parse(selectedButton.Text)
         ExecuteQuery(selectedYear)
         ApplyAdvancedView(selectedButton)
+    End Sub
+
+    ''' <summary>
+    ''' Disposes the child controls of a panel together with any component kept in their Tag.
+    ''' </summary>
+    Private Sub DisposeChildren(panel As Control)
+        For i As Integer = panel.Controls.Count - 1 To 0 Step -1
+            Dim ctrl As Control = panel.Controls(i)
+            TryCast(ctrl.Tag, IDisposable)?.Dispose()
+            ctrl.Dispose()
+        Next
     End Sub
 
     ''' <summary>
@@ -171,6 +184,7 @@ GROUP BY
                 notification.Offset = New Point(2, 5)
                 notification.Text = AtypeCount.ToString()
                 notification.FillColor = Color.FromArgb(255, 128, 0) 'COLOR ORANGE
+                apartmentTypeButton.Tag = notification
 
                 FlowLayoutPanel1.Controls.Add(apartmentTypeButton)
             End While
@@ -207,6 +221,7 @@ GROUP BY
     Private Sub DisplayRooms(atypeId As Integer, selectedYear As Integer)
         ' Rooms are rebuilt on every type click, so buttons from the previous type never mix with
         ' the new ones.
+        DisposeChildren(FlowLayoutPanel2)
         FlowLayoutPanel2.Controls.Clear()
 
         ' SQL query to retrieve room data
@@ -221,7 +236,7 @@ GROUP BY
                 r.total_received * DATEDIFF(DAY, CAST(CAST(@SelectedYear AS VARCHAR(4)) + '-01-01' AS DATETIME), r.receipt_todate) / NULLIF(DATEDIFF(DAY, r.receipt_fromdate, r.receipt_todate), 0)
             ELSE 0 
         END) AS total_amount_paid,
-    SUM(COALESCE(rr.total_received, 0)) AS total_refunds,
+    (SELECT COALESCE(SUM(f.total_received), 0) FROM h_refunds AS f INNER JOIN h_apartment AS fa ON f.Apartment_id = fa.a_id WHERE fa.a_name = a.a_name AND fa.atype_id = @TypeId AND YEAR(f.Receipt_date) = @SelectedYear) AS total_refunds,
     SUM(CASE 
             WHEN YEAR(r.receipt_fromdate) = @SelectedYear AND YEAR(r.receipt_todate) = @SelectedYear THEN r.total_received 
             WHEN YEAR(r.receipt_fromdate) = @SelectedYear AND YEAR(r.receipt_todate) <> @SelectedYear THEN 
@@ -229,7 +244,7 @@ GROUP BY
             WHEN YEAR(r.receipt_fromdate) <> @SelectedYear AND YEAR(r.receipt_todate) = @SelectedYear THEN 
                 r.total_received * DATEDIFF(day, CAST(CAST(@SelectedYear AS VARCHAR(4)) + '-01-01' AS DATETIME), r.receipt_todate) / DATEDIFF(day, r.receipt_fromdate, r.receipt_todate)
             ELSE 0 
-        END) - SUM(COALESCE(rr.total_received, 0)) AS safy
+        END) - (SELECT COALESCE(SUM(f.total_received), 0) FROM h_refunds AS f INNER JOIN h_apartment AS fa ON f.Apartment_id = fa.a_id WHERE fa.a_name = a.a_name AND fa.atype_id = @TypeId AND YEAR(f.Receipt_date) = @SelectedYear) AS safy
 FROM 
     h_apartment AS a
 LEFT JOIN 
@@ -280,7 +295,7 @@ ORDER BY
 
                 ' Column 4 is safy, the net after refunds. Column 2 is gross and only drives the
                 ' ORDER BY, so the buttons are sorted by gross but show net.
-                Dim totalAmountPaid As Decimal = reader.GetDecimal(4)
+                Dim totalAmountPaid As Decimal = Convert.ToDecimal(reader(4))
 
                 Dim roomText As String = $"{roomName}{Environment.NewLine}" &
                                          $"Bookings: {bookingCount}{Environment.NewLine}" &
@@ -324,19 +339,29 @@ ORDER BY
     CASE 
         WHEN YEAR(Receipt_date) = @SelectedYear AND YEAR(receipt_todate) = @SelectedYear THEN total_received 
         WHEN YEAR(Receipt_date) = @SelectedYear AND YEAR(receipt_todate) <> @SelectedYear THEN 
-            total_received * DATEDIFF(day, receipt_date, DATEADD(year, 1, CAST(CAST(@SelectedYear AS varchar(4)) + '-12-31' AS datetime))) / DATEDIFF(day, receipt_date, receipt_todate)
+            total_received * DATEDIFF(day, receipt_date, CAST(CAST(@SelectedYear AS varchar(4)) + '-12-31' AS datetime)) / DATEDIFF(day, receipt_date, receipt_todate)
         WHEN YEAR(Receipt_date) <> @SelectedYear AND YEAR(receipt_todate) = @SelectedYear THEN 
             total_received * DATEDIFF(day, CAST(CAST(@SelectedYear AS varchar(4)) + '-01-01' AS datetime), receipt_todate) / DATEDIFF(day, receipt_date, receipt_todate)
         ELSE 0 
     END AS amount_paid,
     CASE 
-        WHEN YEAR(Receipt_date) = @SelectedYear AND YEAR(receipt_todate) = @SelectedYear THEN 'قبض'
+        WHEN YEAR(Receipt_date) = @SelectedYear OR YEAR(receipt_todate) = @SelectedYear THEN 'قبض'
         ELSE 'صرف' 
     END AS transaction_type
 FROM 
     h_receipts 
 WHERE 
     (YEAR(Receipt_date) = @SelectedYear OR YEAR(receipt_todate) = @SelectedYear) AND 
+    b_id IN (SELECT b_id FROM h_bookings WHERE ApartmentId = (SELECT TOP 1 a_id FROM h_apartment WHERE a_name = @RoomName))
+UNION ALL
+SELECT 
+    b_id,
+    total_received AS amount_paid,
+    'صرف' AS transaction_type
+FROM 
+    h_refunds 
+WHERE 
+    YEAR(Receipt_date) = @SelectedYear AND 
     b_id IN (SELECT b_id FROM h_bookings WHERE ApartmentId = (SELECT TOP 1 a_id FROM h_apartment WHERE a_name = @RoomName))"
 
         Using cmd As New SqlCommand(query, Conn)
