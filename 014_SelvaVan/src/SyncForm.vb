@@ -172,6 +172,7 @@ Public Class SyncForm
                                 foundRecord = True
                             Else
                             End If
+                            rdr.Close()
                         End Using
 
                         Dim xwh_address As String = element.SelectSingleNode("descendant::wh_address").InnerText
@@ -461,6 +462,7 @@ Public Class SyncForm
                                 FoundRecord = True
                             Else
                             End If
+                            rdr.Close()
                         End Using
                         Dim xapartment_name_ar As String = element.SelectSingleNode("descendant::a_name_ar").InnerText
                         Dim xFloor_No As String = element.SelectSingleNode("descendant::floor_id").InnerText
@@ -536,6 +538,8 @@ Public Class SyncForm
                             add_item("Room Updated: " & xapartment_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadRoom:1:" & ex.ToString)
 
                     End Try
 
@@ -672,8 +676,8 @@ Public Class SyncForm
 
     End Function
     ''' <summary>
-    ''' The whole body is wrapped, so a failed download or parse is swallowed and Timer1_Tick shows
-    ''' nothing. By then the table may already be empty.
+    ''' The whole body is wrapped, so a failed download or parse is only listed and logged, and
+    ''' Timer1_Tick shows no message box. By then the table may already be empty.
     ''' </summary>
     Public Function Download_BookingSource()
         Try
@@ -731,6 +735,8 @@ Public Class SyncForm
             Next
             add_item("All BS Data Updated....")
         Catch ex As Exception
+            add_item(ex.Message)
+            WriteLog("DownloadBookingSource:1:" & ex.ToString)
 
         End Try
 
@@ -1655,8 +1661,9 @@ Public Class SyncForm
     Function ImageToStream(ByVal fileName As String) As Byte()
         Dim stream As New System.IO.MemoryStream
         Try
-            Dim image__1 As New Bitmap(fileName)
-            image__1.Save(stream, System.Drawing.Imaging.ImageFormat.Jpeg)
+            Using image__1 As New Bitmap(fileName)
+                image__1.Save(stream, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
         Catch ex As Exception
 
         End Try
