@@ -34,7 +34,7 @@ Partial Public Class SyncUp
 
             Dim sql2 As String = "SELECT  * FROM h_bookingdays where b_uploaded=0  order by dv_id "
             Dim com2 As New SqlCommand(sql2, Conn)
-            Dim myreader2 As SqlDataReader = com2.ExecuteReader()
+            Using myreader2 As SqlDataReader = com2.ExecuteReader()
 
             If myreader2.HasRows Then
 
@@ -85,8 +85,8 @@ Partial Public Class SyncUp
                         Dim b_uploaded As String = CType(IIf(IsDBNull(myreader2("b_uploaded")), "0", myreader2("b_uploaded")), String)
 
                         Dim ReqString2 = "&dv_price=" & dv_price & "&dv_discount=" & dv_discount & "&dv_lodgingtax=" & dv_lodgingtax & "&dv_vat=" & dv_vat
-                        Dim ReqString3 = "&dv_total=" & dv_total & "&dv_remarks=" & dv_remarks & "&dv_received=" & dv_received & "&dv_pending=" & dv_pending
-                        Dim ReqString4 = "&dv_approved=" & dv_approved & "&bdUserName=" & bdUserName & "&wh_id=" & wh_id & "&b_uploaded=" & b_uploaded
+                        Dim ReqString3 = "&dv_total=" & dv_total & "&dv_remarks=" & Uri.EscapeDataString(dv_remarks) & "&dv_received=" & dv_received & "&dv_pending=" & dv_pending
+                        Dim ReqString4 = "&dv_approved=" & dv_approved & "&bdUserName=" & Uri.EscapeDataString(bdUserName) & "&wh_id=" & wh_id & "&b_uploaded=" & b_uploaded
 
                         Dim ReqString_F = ReqString & ReqString2 & ReqString3 & ReqString4
 
@@ -148,6 +148,7 @@ Partial Public Class SyncUp
                     End Try
                 End While
             End If
+            End Using
 
             add_item(rowsread.ToString() + " Booking Days Uploaded......")
 
@@ -285,8 +286,8 @@ Partial Public Class SyncUp
                                              ",ch_docnum_id ,ch_docnum_p ,ch_docnum_f ,ch_docnum_i ,ch_docnum_g" &
                                              ",ch_issueplace_id ,ch_issueplace_p ,ch_issueplace_f ,ch_issueplace_i ,ch_issueplace_g" &
                                              ",ch_expdate_id ,ch_expdate_p ,ch_expdate_f ,ch_expdate_i ,ch_expdate_g" &
-                                             ", ch_mobileno, ch_workphone, ch_workplace, ch_email, ch_address" &
                                              ",ch_note_id ,ch_note_p ,ch_note_f ,ch_note_i ,ch_note_g" &
+                                             ", ch_mobileno, ch_workphone, ch_workplace, ch_email, ch_address" &
                                              ", ch_commentsp, ch_comments, ch_block, cmp_id, wh_id, ch_enteredby, ch_enteredat  " &
                                              " ,guest_categoryid ) " &
                                              "values (@ch_no, @ch_name,@gtype_id ,@n_id,@id_type,@ch_idserial_id, @ch_idserial_f,@ch_idserial_i " &
