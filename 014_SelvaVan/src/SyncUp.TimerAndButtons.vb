@@ -33,14 +33,15 @@ Partial Public Class SyncUp
         internet_conn = 0
 
         Try 'checking for internet connection
-            Dim client As WebClient = New WebClient()
             Dim xmlresult As XmlDocument
             xmlresult = New XmlDocument()
+            Using client As WebClient = New WebClient()
 
 
             Dim mUrl = Address_Srvr & "internet-check.php"
 
             xmlresult.LoadXml(client.DownloadString(mUrl))
+            End Using
             Dim nodes As XmlNodeList = xmlresult.GetElementsByTagName("Data")
 
             For Each childnodes As XmlNode In nodes
@@ -65,12 +66,15 @@ Partial Public Class SyncUp
                     Application.DoEvents()
 
                 Catch ex As Exception
-
+                    WriteLog(ex.ToString)
+                    add_item(ex.Message)
                 End Try
 
             Catch ex As Exception
             End Try
         Else
+            Label1.Text = "Cloud Disconnected"
+            Label1.ForeColor = Color.Red
             add_item("Could Not Connect to Cloud Server.... ")
 
         End If
@@ -143,6 +147,7 @@ Partial Public Class SyncUp
                 DeleteDirectory(mLocalUpdatePath)
             End If
         Catch ex As Exception
+            WriteLog(ex.ToString)
         End Try
     End Sub
 
