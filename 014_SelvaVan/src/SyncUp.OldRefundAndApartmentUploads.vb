@@ -56,7 +56,7 @@ Partial Public Class SyncUp
 
                         Dim str As String = "r_id=" & r_Id & "&b_id=" & r_b_Id & "&b_no=" & r_bNo & "&receipt_no=" & r_receiptNo & "&receipt_non=" & r_receiptNon & "&receipt_date=" & r_receiptDate
 
-                        Dim r_receiptTime As String = IIf(IsDBNull(reader("Receipt_hdate")) = True, "", reader("Receipt_time"))
+                        Dim r_receiptTime As String = IIf(IsDBNull(reader("Receipt_time")) = True, "", reader("Receipt_time"))
                         Dim r_receiptMode As String = IIf(IsDBNull(reader("Receipt_Mode")) = True, "", reader("Receipt_Mode"))
                         Dim r_vatenabled As String = IIf(reader("vatenabled") = True, "1", "0")
                         Dim r_amount As String = IIf(IsDBNull(reader("amount_received")) = True, "", reader("amount_received"))
@@ -80,7 +80,7 @@ Partial Public Class SyncUp
                         Dim r_comments As String = IIf(IsDBNull(reader("Comments")) = True, "", reader("Comments"))
                         Dim r_chequeno As String = IIf(IsDBNull(reader("Cheque_No")) = True, "", reader("Cheque_No"))
 
-                        str += "&receivedfrom_id=" & r_receivedfromid & "&received_from=" & r_receivedfrom & "&purpose=" & r_purpose & "&comments=" & r_comments & "&cheque_no=" & r_chequeno
+                        str += "&receivedfrom_id=" & r_receivedfromid & "&received_from=" & Uri.EscapeDataString(r_receivedfrom) & "&purpose=" & Uri.EscapeDataString(r_purpose) & "&comments=" & Uri.EscapeDataString(r_comments) & "&cheque_no=" & Uri.EscapeDataString(r_chequeno)
 
                         Dim r_bankname As String = IIf(IsDBNull(reader("Bank_Name")) = True, "", reader("Bank_Name"))
                         Dim r_transactionno As String = IIf(IsDBNull(reader("Transaction_No")) = True, "", reader("Transaction_No"))
@@ -89,7 +89,7 @@ Partial Public Class SyncUp
                         Dim r_uname As String = IIf(IsDBNull(reader("U_Name")) = True, "", reader("U_Name"))
                         Dim r_wh_id As String = IIf(IsDBNull(reader("wh_id")) = True, "", reader("wh_id"))
 
-                        str += "&bank_name=" & r_bankname & "&transaction_no=" & r_transactionno & "&trans_type=" & r_transType & "&u_id=" & r_uid & "&u_name=" & r_uname & "&wh_id=" & r_wh_id
+                        str += "&bank_name=" & Uri.EscapeDataString(r_bankname) & "&transaction_no=" & r_transactionno & "&trans_type=" & r_transType & "&u_id=" & r_uid & "&u_name=" & Uri.EscapeDataString(r_uname) & "&wh_id=" & r_wh_id
 
                         Dim r_type As String = IIf(IsDBNull(reader("receipt_type")) = True, "R", reader("receipt_type"))
                         ' A missing u_datetime is sent as the text "Null", while a missing
@@ -110,7 +110,7 @@ Partial Public Class SyncUp
 
                         Dim strcomm As String = str
 
-                        ' Values are concatenated into the query string as they are. A raw '#'
+                        ' Free-text values are escaped above; the rest are concatenated as they are. A raw '#'
                         ' would start a URL fragment and drop every parameter after it, so it is
                         ' escaped as %23.
                         strcomm = strcomm.Replace("#", "%23")
@@ -160,6 +160,7 @@ Partial Public Class SyncUp
                     End Try
                 End While
             End If
+            reader.Close()
             add_item(Cntr & " Refunds Uploaded......")
         Else
             add_item("No Refunds to be uploaded")
@@ -175,7 +176,7 @@ Partial Public Class SyncUp
         If Conn.State <> ConnectionState.Open Then Conn.Open()
         Dim counter As UInt32 = 0
         Try
-            Using sqlComm As New SqlCommand("Select count(*) from h_apartment where  b_uploaded=0 or b_uploaded is null AND a_active=1", Conn)
+            Using sqlComm As New SqlCommand("Select count(*) from h_apartment where  (b_uploaded=0 or b_uploaded is null) AND a_active=1", Conn)
                 counter = CType(sqlComm.ExecuteScalar(), UInt32)
 
             End Using
@@ -189,7 +190,7 @@ Partial Public Class SyncUp
             End Try
             Dim Cntr As UInt32 = 0
 
-            Dim sqlstr As String = "Select * from h_apartment where  b_uploaded=0 or b_uploaded is null AND a_active=1 order by a_id "
+            Dim sqlstr As String = "Select * from h_apartment where  (b_uploaded=0 or b_uploaded is null) AND a_active=1 order by a_id "
             Dim sqlCmd As New SqlCommand(sqlstr, Conn)
             Dim reader As SqlDataReader = sqlCmd.ExecuteReader
             If reader.HasRows Then
@@ -251,6 +252,7 @@ Partial Public Class SyncUp
                 End While
 
             End If
+            reader.Close()
             add_item(Cntr & " Apartment Uploaded......")
         Else
             add_item("No apartment to be uploaded")
