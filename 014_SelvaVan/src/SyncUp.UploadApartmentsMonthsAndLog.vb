@@ -42,7 +42,11 @@ Partial Public Class SyncUp
             ' Apartments are sent in ascending a_id order.
             Dim CMDString As String = "Select * from h_apartment where  (b_uploaded=0 or b_uploaded is null) AND a_active=1 order by a_id "
             Dim command_1 As SqlCommand = New SqlCommand(CMDString, Conn)
-            Dim reader_1 As SqlDataReader = command_1.ExecuteReader
+            Dim table_1 As New DataTable
+            Using dbReader_1 As SqlDataReader = command_1.ExecuteReader
+                table_1.Load(dbReader_1)
+            End Using
+            Dim reader_1 As DataTableReader = table_1.CreateDataReader
             If reader_1.HasRows Then
                 While reader_1.Read
 
@@ -127,6 +131,7 @@ Partial Public Class SyncUp
 
                 End While
             End If
+            reader_1.Close()
             ' Only rows the server confirmed are counted here.
             add_item(adding.ToString + " Apartment Uploaded......")
         Else
@@ -170,7 +175,11 @@ Partial Public Class SyncUp
             Dim adding As UInteger = 0
             Dim CMDString As String = "Select * from LedgerView where  b_uploaded=0 or b_uploaded is null"
             Dim command_1 As SqlCommand = New SqlCommand(CMDString, Conn)
-            Dim reader_1 As SqlDataReader = command_1.ExecuteReader
+            Dim table_1 As New DataTable
+            Using dbReader_1 As SqlDataReader = command_1.ExecuteReader
+                table_1.Load(dbReader_1)
+            End Using
+            Dim reader_1 As DataTableReader = table_1.CreateDataReader
             If reader_1.HasRows Then
                 While reader_1.Read
 
@@ -187,8 +196,8 @@ Partial Public Class SyncUp
                         Cr = IIf(IsDBNull(reader_1("Cr")), 0, reader_1("Cr"))
                         receipt_mode = IIf(IsDBNull(reader_1("receipt_mode")), "", reader_1("receipt_mode"))
 
-                        Dim contents As String = "wh_id=" + wh_id + "&VDate=" + VDate + "&VNo=" + VNo.ToString + "&Description=" + Description + "&BranchName=" + BranchName +
-                                                    "&Dr=" + Dr + "&Cr=" + Cr + "&receipt_mode=" + receipt_mode
+                        Dim contents As String = "wh_id=" + Uri.EscapeDataString(wh_id) + "&VDate=" + Uri.EscapeDataString(VDate) + "&VNo=" + Uri.EscapeDataString(VNo.ToString) + "&Description=" + Uri.EscapeDataString(Description) + "&BranchName=" + Uri.EscapeDataString(BranchName) +
+                                                    "&Dr=" + Uri.EscapeDataString(Dr) + "&Cr=" + Uri.EscapeDataString(Cr) + "&receipt_mode=" + Uri.EscapeDataString(receipt_mode)
 
                         Dim encodedString As String = contents
                         'months
@@ -234,7 +243,8 @@ Partial Public Class SyncUp
 
                 End While
             End If
-            add_item(Countering_.ToString + " Monthly Uploaded......")
+            reader_1.Close()
+            add_item(adding.ToString + " Monthly Uploaded......")
         Else
 
             add_item("No Monthly to be uploaded")
@@ -274,7 +284,11 @@ Partial Public Class SyncUp
             Dim adding As UInteger = 0
             Dim CMDString As String = "Select * from tblLogWatch where  b_uploaded=0 or b_uploaded is null"
             Dim command_1 As SqlCommand = New SqlCommand(CMDString, Conn)
-            Dim reader_1 As SqlDataReader = command_1.ExecuteReader
+            Dim table_1 As New DataTable
+            Using dbReader_1 As SqlDataReader = command_1.ExecuteReader
+                table_1.Load(dbReader_1)
+            End Using
+            Dim reader_1 As DataTableReader = table_1.CreateDataReader
             If reader_1.HasRows Then
                 While reader_1.Read
 
@@ -304,9 +318,9 @@ Partial Public Class SyncUp
                         LogDetails = IIf(IsDBNull(reader_1("LogDetails")), "", reader_1("LogDetails"))
                         wh_id = IIf(IsDBNull(reader_1("wh_id")), "0", reader_1("wh_id"))
 
-                        Dim contents As String = "LogID=" + LogID + "&LogDate=" + LogDate + "&LogDateVal=" + LogDateVal + "&LogTime=" + LogTime +
-                                                    "&UserName=" + UserName + "&LogForm=" + LogForm + "&LogState=" + LogState + "&LogNotes=" + LogNotes +
-                                                    "&LogDetails=" + LogDetails + "&wh_id=" + wh_id
+                        Dim contents As String = "LogID=" + Uri.EscapeDataString(LogID) + "&LogDate=" + Uri.EscapeDataString(LogDate) + "&LogDateVal=" + Uri.EscapeDataString(LogDateVal) + "&LogTime=" + Uri.EscapeDataString(LogTime) +
+                                                    "&UserName=" + Uri.EscapeDataString(UserName) + "&LogForm=" + Uri.EscapeDataString(LogForm) + "&LogState=" + Uri.EscapeDataString(LogState) + "&LogNotes=" + Uri.EscapeDataString(LogNotes) +
+                                                    "&LogDetails=" + Uri.EscapeDataString(LogDetails) + "&wh_id=" + Uri.EscapeDataString(wh_id)
 
                         Dim encodedString As String = contents
                         'logwatchs
@@ -345,7 +359,8 @@ Partial Public Class SyncUp
 
                 End While
             End If
-            add_item(Countering_.ToString + " Transactions Uploaded......")
+            reader_1.Close()
+            add_item(adding.ToString + " Transactions Uploaded......")
         Else
 
             add_item("No Logs to be uploaded")
