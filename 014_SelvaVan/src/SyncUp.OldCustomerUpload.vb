@@ -43,8 +43,8 @@ Partial Public Class SyncUp
             PB2.Value = 0
             PB2.Maximum = cc1
             Dim sSQ As String = "Select * from h_customer where b_uploaded = 0 or b_uploaded is null order by ch_id "
-            Dim cmd As New SqlCommand(sSQ, Conn)
-            Dim rdr As SqlDataReader = cmd.ExecuteReader()
+            Using cmd As New SqlCommand(sSQ, Conn)
+            Using rdr As SqlDataReader = cmd.ExecuteReader()
             If rdr.HasRows Then
                 While rdr.Read
                     ' A failure on one guest (network, XML or conversion) is logged and the loop
@@ -209,12 +209,15 @@ Partial Public Class SyncUp
                     End Try
                 End While
             End If
+            End Using
+            End Using
             ' This reports accepted guests, not rows read.
             add_item(cc.ToString & " Customer Uploaded......")
 
         Catch ex As Exception
             ' Covers failures opening the connection or running the reader. No rows are marked in
             ' that case.
+            WriteLog("UploadCustomer:0:" & ex.Message)
             add_item("!! error uploading customers")
         End Try
     End Sub
