@@ -37,8 +37,8 @@ Partial Public Class SyncUp
             ' counts as not uploaded.
             Dim SQL As String = "Select * from h_customer where b_uploaded = 0 or b_uploaded is null order by ch_id "
 
-            Dim Command0 = New SqlCommand(SQL, Conn)
-            Dim Reader0 As SqlDataReader = Command0.ExecuteReader
+            Using Command0 = New SqlCommand(SQL, Conn)
+            Using Reader0 As SqlDataReader = Command0.ExecuteReader
             Dim v_Datum As String
             Dim v_comments As String
             Dim div As Double
@@ -68,7 +68,7 @@ Partial Public Class SyncUp
                             enter_date = CDate(Reader0("ch_enteredat")).Year.ToString & "-" & Format(CDate(Reader0("ch_enteredat")).Month, "00") & "-" & Format(CDate(Reader0("ch_enteredat")).Day, "00")
                         End If
 
-                        Dim nam As String = "ch_id2=" & ch_id & "&ch_no=" & p_no & "&ch_numn=" & nat & "&ch_enteredat=" & enter_date
+                        Dim nam As String = "ch_id2=" & EncodeValue(ch_id) & "&ch_no=" & EncodeValue(p_no) & "&ch_numn=" & EncodeValue(nat) & "&ch_enteredat=" & enter_date
 
                         ' Id-like fields default to "0" when NULL, while text fields default to an
                         ' empty string.
@@ -78,27 +78,27 @@ Partial Public Class SyncUp
                         Dim id_type As String = IIf(IsDBNull(Reader0.Item("id_type")), "0", Reader0.Item("id_type"))
                         nam = nam & "&gc_id=" & g_catid & "&n_id=" & n_id & "&gtype_id=" & gtype_id & "&id_type=" & id_type
                         Dim ch_name As String = IIf(IsDBNull(Reader0.Item("ch_name")), "", Reader0.Item("ch_name"))
-                        Dim ch_full_name As String = "&ch_name=" & ch_name
+                        Dim ch_full_name As String = "&ch_name=" & EncodeValue(ch_name)
 
                         Dim ch_idserial_id As String = IIf(IsDBNull(Reader0.Item("ch_idserial_id")), "0", Reader0.Item("ch_idserial_id"))
                         Dim ch_idserial_p As String = IIf(IsDBNull(Reader0.Item("ch_idserial_p")), "0", Reader0.Item("ch_idserial_p"))
                         Dim ch_idserial_f As String = IIf(IsDBNull(Reader0.Item("ch_idserial_f")), "0", Reader0.Item("ch_idserial_f"))
                         Dim ch_idserial_i As String = IIf(IsDBNull(Reader0.Item("ch_idserial_i")), "0", Reader0.Item("ch_idserial_i"))
                         Dim ch_idserial_g As String = IIf(IsDBNull(Reader0.Item("ch_idserial_g")), "0", Reader0.Item("ch_idserial_g"))
-                        Dim ch_idserial As String = "&ch_idserial_id=" & ch_idserial_id & "&ch_idserial_p=" & ch_idserial_p & "&ch_idserial_f=" & ch_idserial_f & "&ch_idserial_i=" & ch_idserial_i & "&ch_idserial_g=" & ch_idserial_g
+                        Dim ch_idserial As String = "&ch_idserial_id=" & EncodeValue(ch_idserial_id) & "&ch_idserial_p=" & EncodeValue(ch_idserial_p) & "&ch_idserial_f=" & EncodeValue(ch_idserial_f) & "&ch_idserial_i=" & EncodeValue(ch_idserial_i) & "&ch_idserial_g=" & EncodeValue(ch_idserial_g)
                         Dim ch_visano_p As String = IIf(IsDBNull(Reader0.Item("ch_visano_p")), "0", Reader0.Item("ch_visano_p"))
                         Dim ch_docnum_id As String = IIf(IsDBNull(Reader0.Item("ch_docnum_id")), "0", Reader0.Item("ch_docnum_id"))
                         Dim ch_docnum_p As String = IIf(IsDBNull(Reader0.Item("ch_docnum_p")), "0", Reader0.Item("ch_docnum_p"))
                         Dim ch_docnum_f As String = IIf(IsDBNull(Reader0.Item("ch_docnum_f")), "0", Reader0.Item("ch_docnum_f"))
                         Dim ch_docnum_i As String = IIf(IsDBNull(Reader0.Item("ch_docnum_i")), "0", Reader0.Item("ch_docnum_i"))
                         Dim ch_docnum_g As String = IIf(IsDBNull(Reader0.Item("ch_docnum_g")), "0", Reader0.Item("ch_docnum_g"))
-                        Dim ch_docnum As String = "&ch_visano_p=" & ch_visano_p & "&ch_docnum_id=" & ch_docnum_id & "&ch_docnum_p=" & ch_docnum_p & "&ch_docnum_f=" & ch_docnum_f & "&ch_docnum_i=" & ch_docnum_i & "&ch_docnum_g=" & ch_docnum_g
+                        Dim ch_docnum As String = "&ch_visano_p=" & EncodeValue(ch_visano_p) & "&ch_docnum_id=" & EncodeValue(ch_docnum_id) & "&ch_docnum_p=" & EncodeValue(ch_docnum_p) & "&ch_docnum_f=" & EncodeValue(ch_docnum_f) & "&ch_docnum_i=" & EncodeValue(ch_docnum_i) & "&ch_docnum_g=" & EncodeValue(ch_docnum_g)
                         Dim ch_issueplace_id As String = IIf(IsDBNull(Reader0.Item("ch_issueplace_id")), "", Reader0.Item("ch_issueplace_id"))
                         Dim ch_issueplace_p As String = IIf(IsDBNull(Reader0.Item("ch_issueplace_p")), "", Reader0.Item("ch_issueplace_p"))
                         Dim ch_issueplace_f As String = IIf(IsDBNull(Reader0.Item("ch_issueplace_f")), "", Reader0.Item("ch_issueplace_f"))
                         Dim ch_issueplace_i As String = IIf(IsDBNull(Reader0.Item("ch_issueplace_i")), "", Reader0.Item("ch_issueplace_i"))
                         Dim ch_issueplace_g As String = IIf(IsDBNull(Reader0.Item("ch_issueplace_g")), "", Reader0.Item("ch_issueplace_g"))
-                        Dim ch_issueplace As String = "&ch_issueplace_id=" & ch_issueplace_id & "&ch_issueplace_p=" & ch_issueplace_p & "&ch_issueplace_f=" & ch_issueplace_f & "&ch_issueplace_i=" & ch_issueplace_i & "&ch_issueplace_g=" & ch_issueplace_g
+                        Dim ch_issueplace As String = "&ch_issueplace_id=" & EncodeValue(ch_issueplace_id) & "&ch_issueplace_p=" & EncodeValue(ch_issueplace_p) & "&ch_issueplace_f=" & EncodeValue(ch_issueplace_f) & "&ch_issueplace_i=" & EncodeValue(ch_issueplace_i) & "&ch_issueplace_g=" & EncodeValue(ch_issueplace_g)
 
                         Dim expidate_id As String = ""
                         Dim expidate_p As String = ""
@@ -136,7 +136,7 @@ Partial Public Class SyncUp
                         Dim ch_note_f As String = IIf(IsDBNull(Reader0.Item("ch_note_f")), "", Reader0.Item("ch_note_f"))
                         Dim ch_note_i As String = IIf(IsDBNull(Reader0.Item("ch_note_i")), "", Reader0.Item("ch_note_i"))
                         Dim ch_note_g As String = IIf(IsDBNull(Reader0.Item("ch_note_g")), "", Reader0.Item("ch_note_g"))
-                        Dim ch_note As String = "&ch_note_id=" & ch_note_id & "&ch_note_p=" & ch_note_p & "&ch_note_f=" & ch_note_f & "&ch_note_i=" & ch_note_i & "&ch_note_g=" & ch_note_g
+                        Dim ch_note As String = "&ch_note_id=" & EncodeValue(ch_note_id) & "&ch_note_p=" & EncodeValue(ch_note_p) & "&ch_note_f=" & EncodeValue(ch_note_f) & "&ch_note_i=" & EncodeValue(ch_note_i) & "&ch_note_g=" & EncodeValue(ch_note_g)
 
 
                         Dim ch_mobileno As String = IIf(IsDBNull(Reader0.Item("ch_mobileno")), "", Reader0.Item("ch_mobileno"))
@@ -151,18 +151,18 @@ Partial Public Class SyncUp
                         Dim ch_lock As String = Math.Abs(IIf(IsDBNull(Reader0.Item("ch_block")), "0", Reader0.Item("ch_block"))).ToString
                         Dim wh_id As String = IIf(IsDBNull(Reader0.Item("wh_id")), "0", Reader0.Item("wh_id"))
                         Dim ch_enteredby As String = IIf(IsDBNull(Reader0.Item("ch_enteredby")), "", Reader0.Item("ch_enteredby"))
-                        Dim opt As String = "&ch_mobileno=" & ch_mobileno & "&ch_workphone=" & ch_workphone & "&ch_workplace=" & ch_workplace & "&ch_email=" & ch_email & "&ch_address=" & ch_address & _
-                        "&ch_commentsp=" & ch_commentsp & "&ch_block=" & ch_lock & "&wh_id=" & wh_id & "&ch_enteredby=" & ch_enteredby
+                        Dim opt As String = "&ch_mobileno=" & EncodeValue(ch_mobileno) & "&ch_workphone=" & EncodeValue(ch_workphone) & "&ch_workplace=" & EncodeValue(ch_workplace) & "&ch_email=" & EncodeValue(ch_email) & "&ch_address=" & EncodeValue(ch_address) & _
+                        "&ch_commentsp=" & EncodeValue(ch_commentsp) & "&ch_block=" & ch_lock & "&wh_id=" & EncodeValue(wh_id) & "&ch_enteredby=" & EncodeValue(ch_enteredby)
                         ' ToString turns a NULL gender into an empty string instead of throwing.
                         Dim gender As String = Reader0("ch_gender").ToString
                         Dim b_uploaded As String = IIf(IsDBNull(Reader0.Item("b_uploaded")), "0", Reader0.Item("b_uploaded"))
                         Dim Ch_Syrian As String = IIf(IsDBNull(Reader0.Item("floor_id")), "0", Reader0.Item("floor_id"))
 
-                        Dim obj As String = "&gender=" & gender & "&b_uploaded=" & b_uploaded & "&floor_id=" & Ch_Syrian
+                        Dim obj As String = "&gender=" & EncodeValue(gender) & "&b_uploaded=" & EncodeValue(b_uploaded) & "&floor_id=" & EncodeValue(Ch_Syrian)
                         ' Fields are joined in a fixed order into one query string, and each group
                         ' already starts with its own "&".
                         Dim param As String = nam & ch_full_name & ch_idserial & ch_docnum & ch_issueplace & ch_expdate & ch_note & opt & obj
-                        ' Apart from these two characters, values are sent unencoded. An unescaped
+                        ' Text values are percent-encoded as each group is built. An unescaped
                         ' "#" would start a URL fragment and drop every field after it. An
                         ' unescaped "+" would be read as a space by the server.
                         param = param.Replace("#", "%23")
@@ -194,8 +194,10 @@ Partial Public Class SyncUp
                                 ' The update keys on the same ch_id value that was sent, so only
                                 ' the accepted row is flagged.
                                 Dim ComNew = New SqlCommand("update h_customer set b_uploaded=1 where Ch_id=@ch_id", Conn)
+                                Using ComNew
                                 ComNew.Parameters.AddWithValue("@ch_id", ch_id)
                                 Dim rdNew As Integer = ComNew.ExecuteNonQuery()
+                                End Using
                                 add_item("         Uploaded: " & p_no.ToString)
                                 ' Checked_In counts accepted rows only.
                                 Checked_In = Checked_In + 1
@@ -216,6 +218,8 @@ Partial Public Class SyncUp
                     Application.DoEvents()
                 End While
             End If
+            End Using
+            End Using
         Catch ex As Exception
             ' Reaching here means the connection or the reader failed. The whole upload stops,
             ' only a list message is shown, and nothing is logged.
@@ -223,4 +227,8 @@ Partial Public Class SyncUp
             Exit Sub
         End Try
     End Sub
+
+    Private Shared Function EncodeValue(ByVal value As String) As String
+        Return Uri.EscapeDataString(value)
+    End Function
 End Class
