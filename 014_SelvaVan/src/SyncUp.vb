@@ -381,6 +381,7 @@ Partial Public Class SyncUp
             ' cloud cannot be reached, it stays open and the timer resumes.
             Me.Dispose()
             Me.Close()
+            Exit Sub
         Else
             add_item("Could Not Connect to Cloud Server.... ")
         End If
