@@ -73,6 +73,7 @@ Public Class TargetForm_Hesab
 
         End Try
         MainForm.SplashScreenManager2.ShowWaitForm()
+        Dim loadError As String = Nothing
         Try
 
             ' Net revenue is receipts minus refunds, both without VAT and lodging tax. A null
@@ -137,18 +138,19 @@ Public Class TargetForm_Hesab
             dt = New DataTable()
             dt = FillDatatable(TargetSql, FromDateParam, ToDateParam, TargetDateParam)
 
-            ' An empty result leaves the grid bound to the table from the previous search.
-            If dt.Rows.Count > 0 Then
-                GridControl1.DataSource = dt
-            End If
+            ' An empty result replaces the table from the previous search.
+            GridControl1.DataSource = dt
 
         Catch ex As Exception
-
+            loadError = ex.Message
         End Try
 
         ' This runs after both Try blocks, so the wait form closes even when the connection or the
         ' query fails.
         MainForm.SplashScreenManager2.CloseWaitForm()
+        If loadError IsNot Nothing Then
+            XtraMessageBox.Show(loadError)
+        End If
     End Sub
 
     ''' <summary>
@@ -161,7 +163,8 @@ Public Class TargetForm_Hesab
         Dim TargetNum As Decimal = 0
         TargetNum = Convert.ToDecimal(view.GetListSourceRowCellValue(listSourceRowIndex, "TargetNum"))
         Dim cash_amt As Decimal = 0
-        cash_amt = Convert.ToDecimal(view.GetListSourceRowCellValue(listSourceRowIndex, "Final_value"))
+        Dim finalValue As Object = view.GetListSourceRowCellValue(listSourceRowIndex, "Final_value")
+        If Not IsDBNull(finalValue) Then cash_amt = Convert.ToDecimal(finalValue)
         Dim maxper As Decimal = 0
         maxper = Convert.ToDecimal(view.GetListSourceRowCellValue(listSourceRowIndex, "Maxper"))
 
@@ -219,6 +222,8 @@ Public Class TargetForm_Hesab
     End Function
     Private Sub SimpleButton2_Click(sender As Object, e As EventArgs) Handles SimpleButton2.Click
         Try
+            DateTimePicker1.Value = New DateTime(FromDate_DTP.EditValue.Year, FromDate_DTP.EditValue.Month, 1)
+            DateTimePicker2.Value = New DateTime(FromDate_DTP.EditValue.Year, FromDate_DTP.EditValue.Month, 1).AddMonths(1).AddDays(-1)
 
 
             ' This query includes receipt type 'I' in both receipts and refunds, unlike the grid
@@ -314,6 +319,8 @@ Public Class TargetForm_Hesab
                 Rep_Form.Text = "تقرير"
                 Rep_Form.ShowDialog()
             End Using
+            printTool.Dispose()
+            Xrpt.Dispose()
         Catch exp As Exception
             XtraMessageBox.Show(exp.Message)
         End Try
@@ -327,7 +334,7 @@ Public Class TargetForm_Hesab
 
             If SaveFileDialog1.ShowDialog = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
 
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim FileToSave As String = SaveFileDialog1.FileName.ToString()
                     ' The grid is exported first. Excel is then opened only to auto-fit column
                     ' widths; the sheet name "Sheet" must match the one the export writes.
@@ -358,6 +365,7 @@ Public Class TargetForm_Hesab
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
 End Class
