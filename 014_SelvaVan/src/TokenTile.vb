@@ -43,14 +43,13 @@ Public Class TokenTile
         End Set
     End Property ' Read/Write property
 
-    Dim _tokenAmount As Integer
+    Dim _tokenAmount As Decimal
     Public Property TokenAmount As Decimal
         Get
             Return _tokenAmount
         End Get
         Set(value As Decimal)
-            ' The backing field is an Integer, so the amount is rounded when stored, half to even:
-            ' 10.5 becomes 10 and 11.5 becomes 12.
+            ' The amount is stored as given, with no rounding.
             _tokenAmount = value
             Label1.Text = value
         End Set
@@ -164,8 +163,8 @@ Public Class TokenTile
                     Type = receiptfrm.ReceiptType_CMB.Text.ToString
                     TokenId = receiptfrm.ReceiptId
                     TokenNo = receiptfrm.ReceiptNoTextBox.Text.ToString
-                    ' Val reads only the leading number, so "12.5 SR" gives 12.5, which the setter
-                    ' then stores as 12. Text with no leading digits gives 0.
+                    ' Val reads only the leading number, so "12.5 SR" gives 12.5.
+                    ' Text with no leading digits gives 0.
                     TokenAmount = Val(receiptfrm.txtinvoice_total.Text.ToString)
                     TokenFromDate = receiptfrm.FromDate_DTP.Text.ToString
                     TokenToDate = receiptfrm.ToDate_DTP.Text.ToString
@@ -192,13 +191,13 @@ Public Class TokenTile
 
                 servicefrm.ViewMode = "Edit"
                 servicefrm.SpId = TokenId
+                If gFlag2 = 1 Then
+                    servicefrm.Save_BTN.Visible = True
+                Else
+                    servicefrm.Save_BTN.Visible = False
+                End If
                 servicefrm.ShowDialog()
                 If servicefrm.IsRecordSaved = True Then
-                    If gFlag2 = -1 Then
-                        servicefrm.Save_BTN.Visible = True
-                    Else
-                        servicefrm.Save_BTN.Visible = False
-                    End If
                     TokenId = servicefrm.SpId
                     ' Val drops leading zeros, so "0042" is shown as "42".
                     TokenNo = Val(servicefrm.ServiceTransNoTextBox.Text.ToString)
@@ -267,7 +266,7 @@ Public Class TokenTile
 
 
         Catch ex As Exception
-
+            Return False
         End Try
         Return True
     End Function
