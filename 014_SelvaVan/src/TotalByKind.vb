@@ -36,7 +36,9 @@ Public Class TotalByKind
             GridControl1.DataSource = ds_Details.Tables("Bookings_Details")
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
+            GridControl1.DataSource = Nothing
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
