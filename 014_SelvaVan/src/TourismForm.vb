@@ -28,6 +28,7 @@ WHERE B_date BETWEEN @FromDate and @ToDate "
             s_DataAdapter.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
             s_DataAdapter.Fill(s_Dataset, "Tourism")
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
         Try
