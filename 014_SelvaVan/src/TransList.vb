@@ -106,7 +106,7 @@ Public Class TransList
             For i As Integer = 0 To Me.DGV1.Rows.Count - 1
 
                 ' REC also carries service NetPrice, so Label3 is receipts plus services. A NULL
-                ' amount throws here, and the empty Catch then skips the remaining label updates.
+                ' amount throws here, and the Catch then skips the remaining label updates.
                 REC = REC + Me.DGV1.Rows(i).Cells(8).Value
             Next
 
@@ -120,6 +120,8 @@ Public Class TransList
 
 
         Catch ex As Exception
+            WriteLog("translist:" & ex.Message)
+            MsgBox(ex.Message)
         End Try
 
 
