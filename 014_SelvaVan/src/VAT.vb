@@ -55,10 +55,10 @@ Module VAT
             Dim response As RestResponse = complianceClient.Execute(complianceHeaders)
             Dim Resp As New ComplianceCsrResponse
 
-            ' Completed means the HTTP exchange finished, whatever the status code. The indexers
+            ' Only a completed exchange with a successful status code reads the body. The indexers
             ' below then need binarySecurityToken, secret and requestID all present in the body; a
             ' missing key throws KeyNotFoundException.
-            If response.ResponseStatus = ResponseStatus.Completed Then
+            If response.ResponseStatus = ResponseStatus.Completed AndAlso response.IsSuccessful Then
                 Dim jsonObject = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(response.Content)
 
                 Resp.binarySecurityToken = jsonObject("binarySecurityToken").ToString
@@ -69,7 +69,7 @@ Module VAT
                 'IMPORTANT: OutPut should be used as  Basic Auth Hash. combination of the Binary security token + Secret
                 SaveDataToTxtFile("Data\CSID.txt", response.Content)
             Else
-                Resp.error_msg = response.Content & vbNewLine & "Error :" & response.ErrorMessage & vbNewLine & "ErrorException: " & response.ErrorException.Message.ToString
+                Resp.error_msg = response.Content & vbNewLine & "Error :" & response.ErrorMessage & vbNewLine & "ErrorException: " & response.ErrorException?.Message
 
 
             End If
@@ -707,7 +707,7 @@ Module VAT
 
             .Note = {New UblLarsen.Ubl2.Udt.TextType With {.languageID = InvoiceResultClass_var.Note_languageID_AR_Or_EN, .Value = InvoiceResultClass_var.Note_Value}}
             .DocumentCurrencyCode = InvoiceResultClass_var.DocumentCurrencyCode_SAR
-            .TaxCurrencyCode = InvoiceResultClass_var.DocumentCurrencyCode_SAR
+            .TaxCurrencyCode = InvoiceResultClass_var.TaxCurrencyCode_SAR
             ' A billing reference to the original invoice is added only for codes 381 and 383. The
             ' comparison is against string literals, so InovoiceTypeClass.List must keep these
             ' values.
@@ -765,8 +765,8 @@ Module VAT
 
             ' A single document-level allowance is always written, with ChargeIndicator false.
             ' Amount goes through Val, so an empty or non-numeric value becomes 0, but Percent
-            ' goes through CDec and throws on an empty string. This amount is not taken off any
-            ' total below, and AllowanceTotalAmount stays 0.
+            ' goes through CDec and throws on an empty string. This amount and its tax are taken
+            ' off the totals below, and the amount is written as AllowanceTotalAmount.
             .AllowanceCharge = {
                 New UblLarsen.Ubl2.Cac.AllowanceChargeType() With {
                     .ChargeIndicator = CBool("false"),
@@ -795,7 +795,9 @@ Module VAT
 
             ' Continuing the example, 100 + 15 = 115, which becomes TaxInclusiveAmount and
             ' PayableAmount. Values stay Double until ToCurrency rounds them.
-            _TotalInvoiceWithTax = _TotalInvoice + _TotalTaxAmount
+            Dim _AllowanceAmount As Double = Val(InvoiceResultClass_var.AllowanceCharge_Var.Amount)
+            _TotalTaxAmount -= _AllowanceAmount * Val(InvoiceResultClass_var.AllowanceCharge_Var.TaxCategory_Var.Percent) / 100
+            _TotalInvoiceWithTax = _TotalInvoice - _AllowanceAmount + _TotalTaxAmount
 
             .TaxTotal = New UblLarsen.Ubl2.Cac.TaxTotalType(2) {}
             .TaxTotal(1) = New UblLarsen.Ubl2.Cac.TaxTotalType() With {.TaxAmount = ToCurrency(_TotalTaxAmount)}
@@ -806,7 +808,7 @@ Module VAT
             If InvoiceResultClass_var.TaxCategory_ID_Value = "O" Then
                 .TaxTotal = {New UblLarsen.Ubl2.Cac.TaxTotalType() With {.TaxAmount = ToCurrency(_TotalTaxAmount)},
                             New UblLarsen.Ubl2.Cac.TaxTotalType() With {.TaxAmount = ToCurrency(_TotalTaxAmount),
-                                .TaxSubtotal = {New UblLarsen.Ubl2.Cac.TaxSubtotalType() With {.TaxableAmount = ToCurrency(_TotalInvoice),
+                                .TaxSubtotal = {New UblLarsen.Ubl2.Cac.TaxSubtotalType() With {.TaxableAmount = ToCurrency(_TotalInvoice - _AllowanceAmount),
                                     .TaxAmount = ToCurrency(_TotalTaxAmount),
                                     .TaxCategory = New UblLarsen.Ubl2.Cac.TaxCategoryType() With {.ID = New UblLarsen.Ubl2.Udt.IdentifierType With {.schemeID = "UN/ECE 5305", .schemeAgencyID = "6", .Value = InvoiceResultClass_var.TaxCategory_ID_Value},
                                         .Percent = CDec(InvoiceResultClass_var.TaxCategory_Percent_var),
@@ -816,7 +818,7 @@ Module VAT
             Else
                 .TaxTotal = {New UblLarsen.Ubl2.Cac.TaxTotalType() With {.TaxAmount = ToCurrency(_TotalTaxAmount)},
                             New UblLarsen.Ubl2.Cac.TaxTotalType() With {.TaxAmount = ToCurrency(_TotalTaxAmount),
-                                .TaxSubtotal = {New UblLarsen.Ubl2.Cac.TaxSubtotalType() With {.TaxableAmount = ToCurrency(_TotalInvoice),
+                                .TaxSubtotal = {New UblLarsen.Ubl2.Cac.TaxSubtotalType() With {.TaxableAmount = ToCurrency(_TotalInvoice - _AllowanceAmount),
                                     .TaxAmount = ToCurrency(_TotalTaxAmount),
                                     .TaxCategory = New UblLarsen.Ubl2.Cac.TaxCategoryType() With {.ID = New UblLarsen.Ubl2.Udt.IdentifierType With {.schemeID = "UN/ECE 5305", .schemeAgencyID = "6", .Value = InvoiceResultClass_var.TaxCategory_ID_Value},
                                         .Percent = CDec(InvoiceResultClass_var.TaxCategory_Percent_var),
@@ -824,9 +826,9 @@ Module VAT
             End If
 
 
-            ' LineExtensionAmount and TaxExclusiveAmount are both the sum of quantity times price.
-            ' In the example above they are 100.00, and TaxInclusive and Payable are 115.00.
-            .LegalMonetaryTotal = New UblLarsen.Ubl2.Cac.MonetaryTotalType() With {.LineExtensionAmount = ToCurrency(_TotalInvoice), .TaxExclusiveAmount = ToCurrency(_TotalInvoice), .TaxInclusiveAmount = ToCurrency(_TotalInvoiceWithTax), .AllowanceTotalAmount = ToCurrency(0), .PrepaidAmount = ToCurrency(0), .PayableAmount = ToCurrency(_TotalInvoiceWithTax)}
+            ' LineExtensionAmount is the sum of quantity times price, and TaxExclusiveAmount is that
+            ' sum less the allowance. In the example above they are 100.00, and TaxInclusive and Payable are 115.00.
+            .LegalMonetaryTotal = New UblLarsen.Ubl2.Cac.MonetaryTotalType() With {.LineExtensionAmount = ToCurrency(_TotalInvoice), .TaxExclusiveAmount = ToCurrency(_TotalInvoice - _AllowanceAmount), .TaxInclusiveAmount = ToCurrency(_TotalInvoiceWithTax), .AllowanceTotalAmount = ToCurrency(_AllowanceAmount), .PrepaidAmount = ToCurrency(0), .PayableAmount = ToCurrency(_TotalInvoiceWithTax)}
 
             ' The upper bound is Count - 1, giving exactly Count elements. An empty line list
             ' gives an empty array.
@@ -1112,10 +1114,11 @@ Module VAT
             Return _instance
         End Function
         ''' <summary>
-        ''' CRN_Value is not reset, so it keeps the previous customer's value after Clear.
+        ''' Resets every field to an empty string.
         ''' </summary>
         Public Sub Clear()
             Me.CRN = String.Empty
+            Me.CRN_Value = String.Empty
             Me.StreetName = String.Empty
             Me.BuildingNumber = String.Empty
             Me.PlotIdentification = String.Empty
