@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.IO
+Imports System.Linq
 Imports System.Xml
 
 
@@ -16,12 +17,14 @@ Public Class XML_Form
    
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1_DEP.Click
         ' Each click reads the file again into the same DataSet.
+        ds.Clear()
         ds.ReadXml(Directory.GetCurrentDirectory & "\\temp\\DataSet.xml")
         DataGridView1.DataSource = ds.Tables("h_receipts")
 
     End Sub
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2_DEP.Click
         ' This reads the same file as Receipts, into its own DataSet.
+        ds1.Clear()
         ds1.ReadXml(Directory.GetCurrentDirectory & "\\temp\\DataSet.xml")
         DataGridView1.DataSource = ds1.Tables("h_refunds")
 
@@ -30,8 +33,9 @@ Public Class XML_Form
         Dim xmlFilePath As String = System.IO.Directory.GetCurrentDirectory & "\\temp\\h_receipts.xml"
         Dim DRR As DataRow
 
-        ' The h_receipts table exists only after the Receipts button has read DataSet.xml; before
-        ' that, this line fails on Nothing.
+        ' The h_receipts table exists only after DataSet.xml has been read, so it is read here
+        ' if the Receipts button has not done so yet.
+        If ds.Tables("h_receipts") Is Nothing Then ds.ReadXml(Directory.GetCurrentDirectory & "\\temp\\DataSet.xml")
         DRR = ds.Tables("h_receipts").NewRow
 
 
@@ -64,16 +68,16 @@ Public Class XML_Form
 
             End With
 
-            ' WriteXml names each row element after its table, so this inserts every receipt row,
-            ' including those read from DataSet.xml, not just the new one.
-            For Each receiptElement As XElement In xm1.Descendants("h_receipts")
+            ' WriteXml names each row element after its table; only the last one, the row just
+            ' added, is inserted.
+            For Each receiptElement As XElement In {xm1.Descendants("h_receipts").Last()}
 
                 ' A missing element converts to Nothing rather than DBNull.
                 Dim EmpIDStr As String = CStr(receiptElement.Element("EMPID"))
                 Dim EMPNameStr As String = CStr(receiptElement.Element("EMPName"))
                 Dim EMPRoleStr As String = CStr(receiptElement.Element("EMPRole"))
                 Dim EMPAddressStr As String = CStr(receiptElement.Element("EMPAddress"))
-                Dim EMPMailStr As String = CStr(receiptElement.Element("Email"))
+                Dim EMPMailStr As String = CStr(receiptElement.Element("EMPMail"))
                 Dim EMPNumberStr As String = CStr(receiptElement.Element("EMPNumber"))
 
 
