@@ -32,7 +32,7 @@ Public Class clsLogWatch
             .AddWithValue("@LogState", LogState)
             .AddWithValue("@LogNotes", LogNotes)
             .AddWithValue("@LogDetails", LogDetails)
-            .AddWithValue("@wh_id", gWh_ID.ToString)
+            .AddWithValue("@wh_id", If(wh_id <> 0, wh_id.ToString, gWh_ID.ToString))
         End With
 
         ' The shared connection is opened if it is closed and then left open. Any failure while
@@ -395,19 +395,24 @@ Public Class clsLogWatch
             ValUnite = Mid$(Line, I, 1)
             If ValUnite = "0" Then
                 PN = New Pen(Color.Black, 1)
-                PA = New Point(I, 0)
-                PB = New Point(I, 40)
+                PA = New Point(I - 1, 0)
+                PB = New Point(I - 1, 40)
                 G.DrawLine(PN, PA, PB)
+                PN.Dispose()
             Else
                 PN = New Pen(Color.White, 1)
-                PA = New Point(I, 0)
-                PB = New Point(I, 40)
+                PA = New Point(I - 1, 0)
+                PB = New Point(I - 1, 40)
                 G.DrawLine(PN, PA, PB)
+                PN.Dispose()
             End If
         Next
         ' The caption is drawn at (20, 40) within the bitmap's fixed width. Any text past the
         ' right edge is not shown.
-        G.DrawString(TheText, New Font("times new roman", 12, FontStyle.Bold), New SolidBrush(Color.DarkBlue), 20, 40)
+        Using F As New Font("times new roman", 12, FontStyle.Bold), SB As New SolidBrush(Color.DarkBlue)
+            G.DrawString(TheText, F, SB, 20, 40)
+        End Using
+        GB.Dispose() : G.Dispose()
         Return BC
     End Function
 
