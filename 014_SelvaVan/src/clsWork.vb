@@ -47,7 +47,7 @@ Public Class clsWork
         Dim dtt As New DataTable
         dtt = FillDatatable(SqlStr)
         If dtt.Rows.Count > 0 Then
-            rslt = dtt(0)(0)
+            If Not IsDBNull(dtt(0)(0)) Then rslt = dtt(0)(0)
         End If
         Return rslt
     End Function
