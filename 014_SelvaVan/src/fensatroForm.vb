@@ -55,6 +55,7 @@ Public Class fensatroForm
         ' The wait form is closed before the modal dialog, so it is not left showing while the
         ' dialog blocks.
         person.ShowDialog()
+        person.Dispose()
 
     End Sub
     Private Sub fensatro_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -209,6 +210,7 @@ Public Class fensatroForm
             dataAdapt = New SqlDataAdapter(retval1, Conn)
             dataAdapt.Fill(k_Dataset, "fensatro")
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error: " & ex.Message)
         End Try
 
         ' Set the DataSource after the DataSet is populated
@@ -217,12 +219,19 @@ Public Class fensatroForm
 
     ''' <summary>
     ''' Choices 1 and 2 filter only the rows already loaded. Choices 3 and 4 set no filter, so they
-    ''' show a copy of every row. Choice 5 goes back to the database. When no rows are loaded, no
-    ''' choice has any effect.
+    ''' show a copy of every row. Choice 5 goes back to the database. When no rows are loaded, only
+    ''' choice 5 has any effect.
     ''' </summary>
     Private Sub ResourcesPopupCheckedListBoxControl3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ResourcesPopupCheckedListBoxControl3.SelectedIndexChanged
 
         Try
+
+            If ResourcesPopupCheckedListBoxControl3.SelectedIndex = 5 Then
+
+                currentDateFilter = "(shin = 1) AND (shout = 0 OR shout IS NULL)"
+                populate_Transactions(currentDateFilter)
+                Return
+            End If
 
             If k_Dataset.Tables.Count > 0 Then
                 If k_Dataset.Tables("fensatro").Rows.Count > 0 Then
@@ -234,11 +243,6 @@ Public Class fensatroForm
                         dataView.RowFilter = "(shin = 0 OR shin IS NULL) AND BookingClosed = 0"
                     ElseIf ResourcesPopupCheckedListBoxControl3.SelectedIndex = 2 Then
                         dataView.RowFilter = "(shout = 0 OR shout IS NULL) AND shin = 1"
-                    ElseIf ResourcesPopupCheckedListBoxControl3.SelectedIndex = 5 Then
-
-                        currentDateFilter = "(shin = 1) AND (shout = 0 OR shout IS NULL)"
-                        populate_Transactions(currentDateFilter)
-                        Return
                     End If
 
                     ' ToTable makes a copy, so after filtering, the grid rows are no longer the
@@ -347,6 +351,7 @@ WHERE 1=1"
             If dt.Rows.Count = 0 Then
                 '   If the query returns no data, display a message
                 DevExpress.XtraEditors.XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                r.Dispose()
                 Return
             End If
 
@@ -354,15 +359,17 @@ WHERE 1=1"
             r.DataAdapter = dataAdapter
             r.DataMember = "DataTable2"
 
-            Dim printTool As New DevExpress.XtraReports.UI.ReportPrintTool(r, False)
-            printTool.PreviewForm.PrintControl.SetPageView(1, 1)
-            r.CreateDocument()
-            Using s = New Sub_Reports()
-                s.DocumentViewer1.DocumentSource = r
-                s.Text = "تقرير مدفوعات النزيل"
+            Using printTool As New DevExpress.XtraReports.UI.ReportPrintTool(r, False)
+                printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+                r.CreateDocument()
+                Using s = New Sub_Reports()
+                    s.DocumentViewer1.DocumentSource = r
+                    s.Text = "تقرير مدفوعات النزيل"
 
-                s.ShowDialog()
+                    s.ShowDialog()
+                End Using
             End Using
+            r.Dispose()
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
         End Try
@@ -441,6 +448,7 @@ WHERE 1=1"
                                     ' InsertReqId only when the result is 0.
                                     Dim rResult As Integer = shnCheckin_94(My.Settings.XServer, dbName, My.Settings.XUserID, My.Settings.XPassword, B_Id, gReq_id, gUserId, gBranchCode, gBranchSecret, "ar", rRes)
                                     If rResult = 0 Then
+                                        dataView("shin") = 1
                                         Dim customMessageBox As New CustomMessageBoxForm("shnCheckin_94 Successful result no: " & rRes, "shnCheckin_94", If(rResult = 0, Color.Green, Color.Red))
                                         MainForm.SplashScreenManager2.CloseWaitForm()
                                         customMessageBox.ShowDialog()
@@ -491,6 +499,7 @@ WHERE 1=1"
                                     ' The grid is not reloaded after posting, so the status
                                     ' columns keep their old text until the next query.
                                     If rResult = 0 Then
+                                        dataView("shout") = 1
                                         Dim customMessageBox As New CustomMessageBoxForm("shnCheckout_94 Successful result no: " & rRes, "shnCheckout_94", If(rResult = 0, Color.Green, Color.Red))
                                         MainForm.SplashScreenManager2.CloseWaitForm()
                                         customMessageBox.ShowDialog()
@@ -609,6 +618,9 @@ WHERE 1=1"
             End If
         Catch ex As Exception
             ' Handle any exceptions that occur
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
             MessageBox.Show("An error occurred: " & ex.Message)
         End Try
     End Sub
