@@ -17,9 +17,9 @@ Public Class frmBookingClosed
     Dim BookingId As Integer = 0
     Dim Ch_name As String = ""
     Dim A_name As String = ""
-    Dim mB_DateTime As String
-    Dim mB_DateTime2 As String
-    Dim mB_No As String
+    Dim mB_DateTime As String = ""
+    Dim mB_DateTime2 As String = ""
+    Dim mB_No As String = ""
 
 
 #Region " Windows Form Designer generated code "
@@ -248,9 +248,7 @@ Public Class frmBookingClosed
     ''' </summary>
     Private Sub SimpleButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SimpleButton1.Click
 
-        Dim DefualtFormIcon As Bitmap
-        DefualtFormIcon = My.Resources.apply_16x16
-        Me.Icon = System.Drawing.Icon.FromHandle(DefualtFormIcon.GetHicon)
+        ' The form keeps the icon Load gave it; no new icon handle is made per click.
         CheckEdit1.Checked = False
         Call Get_Bookings()
     End Sub
@@ -304,6 +302,7 @@ Public Class frmBookingClosed
         MainForm.SplashScreenManager2.ShowWaitForm()
 
         Dim BookingsForm1 As BookingsForm = New BookingsForm
+        Try
 
         Dim SelectedRows = grdBookings.GetSelectedRows
         Dim i As Integer = 0
@@ -429,7 +428,9 @@ Public Class frmBookingClosed
         Next
         ' The wait form is closed before ShowDialog so it does not stay over the modal editor.
         ' With no row selected, the editor opens empty.
-        MainForm.SplashScreenManager2.CloseWaitForm()
+        Finally
+            MainForm.SplashScreenManager2.CloseWaitForm()
+        End Try
         BookingsForm1.ShowDialog()
 
     End Sub
@@ -625,8 +626,9 @@ Public Class frmBookingClosed
                 frmcustomer.PrivateComments_TXT.Text = Row("ch_commentsp").ToString()
                 frmcustomer.CommentsTextBox.Text = Row("ch_comments").ToString()
 
-                ' ch_block is converted from its text to Boolean by VB conversion rules.
-                IsBlocked = Row("ch_block").ToString()
+                ' ch_block is converted from its text to Boolean by VB conversion rules; an empty
+                ' cell counts as not blocked.
+                IsBlocked = (Row("ch_block").ToString() <> "") AndAlso CBool(Row("ch_block").ToString())
 
 
                 ' Only "2" selects female; anything else, including an empty cell, selects male.
@@ -663,6 +665,11 @@ Public Class frmBookingClosed
             frmcustomer.ShowDialog()
 
         Catch ex As Exception
+            Me.Enabled = True
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -770,6 +777,7 @@ order by receipt_date"
                 frmReport.Text = "تقرير مدفوعات النزيل"
                 frmReport.ShowDialog()
             End Using
+            rpt_printing.PreviewForm.Dispose()
 
         Catch ex As Exception
             XtraMessageBox.Show(ex.Message)
@@ -803,8 +811,7 @@ order by receipt_date"
 
             ' Sums every receipt of the booking with no checked1 filter, so the QR totals can
             ' differ from the payments statement. With no receipts, SUM gives one row of NULLs:
-            ' HasRows is still true, the empty text fails to convert to Decimal, the Catch
-            ' swallows it and qr2 keeps its earlier value.
+            ' HasRows is still true and both totals are taken as zero.
             Dim mysql5 As String = "SELECT sum([total_received]) as paid, " _
              & " sum([Vat_Amount]) as VAT" _
               & " from h_receipts WHERE [B_Id]= @BookingId"
@@ -815,15 +822,16 @@ order by receipt_date"
                 Using rd_Mysql As SqlDataReader = cmd_mysql.ExecuteReader
                     rd_Mysql.Read()
                     If rd_Mysql.HasRows Then
-                        AmountPaid = rd_Mysql("paid").ToString
-                        VATT = rd_Mysql("VAT").ToString
+                        AmountPaid = If(IsDBNull(rd_Mysql("paid")), 0D, CDec(rd_Mysql("paid")))
+                        VATT = If(IsDBNull(rd_Mysql("VAT")), 0D, CDec(rd_Mysql("VAT")))
                     End If
 
                 End Using
             End Using
             ' The picker is made visible only while its Text is read with the custom format, then
-            ' hidden again. Nothing here sets its Value, so the text holds the picker's own time
-            ' from when it was created.
+            ' hidden again. Its Value is first set to the current UTC time, which the Z suffix
+            ' labels.
+            DateTimePicker1_ref.Value = Date.UtcNow
             DateTimePicker1_ref.Visible = True
             DateTimePicker1_ref.Format = DateTimePickerFormat.Custom
             DateTimePicker1_ref.CustomFormat = "yyyy-MM-ddTHH:mm:ssZ"
@@ -942,6 +950,7 @@ order by receipt_date"
                 frmReport.Text = "تقرير  فاتورة نزيل"
                 frmReport.ShowDialog()
             End Using
+            rpt_printing.PreviewForm.Dispose()
 
         Catch ex As Exception
             XtraMessageBox.Show(ex.Message)
@@ -958,7 +967,7 @@ order by receipt_date"
         Dim SelectedRows = grdBookings.GetSelectedRows
         Dim A_name As String = ""
         Dim Ch_name As String = ""
-        Dim AmountPaid As Integer = 0
+        Dim AmountPaid As Decimal = 0
         Dim ToDate As String = ""
         For Each rowIndex In SelectedRows
 
@@ -966,8 +975,7 @@ order by receipt_date"
                 BookingId = grdBookings.GetRowCellValue(rowIndex, "B_Id").ToString()
                 A_name = grdBookings.GetRowCellValue(rowIndex, "a_name").ToString()
                 Ch_name = "(" & grdBookings.GetRowCellValue(rowIndex, "ch_name").ToString & ")"
-                ' AmountPaid is an Integer, so text such as "150.75" is rounded on assignment to
-                ' 151, and "150.5" rounds half to even to 150.
+                ' AmountPaid is a Decimal, so text such as "150.75" keeps its fractional part.
                 AmountPaid = grdBookings.GetRowCellValue(rowIndex, "AmountPaid").ToString()
                 ' This date is formatted day first, unlike the year-first strings used elsewhere
                 ' in this form.
@@ -1062,6 +1070,7 @@ order by receipt_date"
                 frmReport.Text = "تقريرعقدإيجار"
                 frmReport.ShowDialog()
             End Using
+            rpt_printing.PreviewForm.Dispose()
 
         Catch ex As Exception
             XtraMessageBox.Show(ex.Message)
