@@ -89,8 +89,8 @@ Public Class frmBranchesDaily
                 ' one is picked. Otherwise the first row is selected.
                 If gFlag2 = 1 Then
                 Else
-                    ' An empty result makes Rows(0) throw, and the empty Catch then skips the
-                    ' column setup below.
+                    ' An empty result makes Rows(0) throw, and the Catch then reports it and skips
+                    ' the column setup below.
                     SearchLookUpEdit1.EditValue = dt.Rows(0).Item(SearchLookUpEdit1.Properties.ValueMember)
                 End If
                 SearchLookUpEdit1.Properties.View.PopulateColumns()
@@ -99,6 +99,7 @@ Public Class frmBranchesDaily
                 SearchLookUpEdit1.Properties.View.OptionsView.ShowColumnHeaders = False
             End Using
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -116,7 +117,7 @@ Public Class frmBranchesDaily
             ' totalrec - totalref - network - fawateer - bank + firstIda3, for example 10,000 -
             ' 1,000 - 3,000 - 500 - 4,000 + 2,000 = 3,500.
             Dim xQuery = "SELECT b.wh_id, b.city_id, w.wh_name, 
-b.totalrec, b.totalref, totalrec-totalref AS safy, without_ins-without_ref as withoutDareeba, b.fawateer, totalrec-totalref-network-fawateer-bank+firstIda3 AS sando2, b.network, b.bank, 
+b.totalrec, b.totalref, totalrec-totalref AS safy, without_ins-without_ref as withoutDareeba, b.fawateer, totalrec-totalref-network-fawateer-bank+ISNULL(fi3.firstIda3, 0) AS sando2, b.network, b.bank, 
  b.without_ins, b.shabka_men_emara, b.ogozat_madfo3a, 
 b.ta7weel_bank, b.without_ref, fi3.firstIda3, 
  sarf_ejar, sarf_ta2meen, booking
@@ -261,6 +262,7 @@ ORDER BY w.wh_delivery"
             selectCMD.Connection = Conn
             selectCMD.CommandTimeout = 0
             selectCMD2 = New SqlDataAdapter(xQuery, Conn)
+            selectCMD2.SelectCommand.CommandTimeout = 0
             selectCMD2.SelectCommand.Parameters.AddWithValue("@CityId", SearchLookUpEdit1.EditValue)
             selectCMD2.Fill(ds, "[Oblalin1].[dbo].[vCombinedConfig]")
 
@@ -270,6 +272,7 @@ ORDER BY w.wh_delivery"
             bindingSource1.DataSource = dataView
             Me.GridControl1.DataSource = dataView
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Public Sub Get_Bookings()
@@ -579,11 +582,12 @@ ORDER BY w.wh_delivery"
 
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-            ' Any error from the load is discarded here. The wait form is closed only if it is
+            ' Any error from the load is shown to the user here. The wait form is closed only if it is
             ' still showing, so this does not fail when it is already closed.
             If MainForm.SplashScreenManager2.IsSplashFormVisible Then
                 MainForm.SplashScreenManager2.CloseWaitForm()
             End If
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -595,9 +599,8 @@ ORDER BY w.wh_delivery"
             If (SaveFileDialog1.ShowDialog()) = vbOK And SaveFileDialog1.FileName <> vbNullString Then
 
 
-                ' EndsWith is case-sensitive by default, so a name ending in ".XLSX" is not
-                ' exported.
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                ' Only names ending in ".xlsx", in any letter case, are exported.
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim newFile As String = SaveFileDialog1.FileName.ToString()
 
                     ' The grid is exported as displayed. Excel is opened afterwards only to
@@ -620,8 +623,8 @@ ORDER BY w.wh_delivery"
                     bookxl.Close()
                     appxl.Quit()
 
+                    DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-                DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
                 ' Clearing the name makes the next export dialog start with an empty file name.
                 SaveFileDialog1.FileName = Nothing
