@@ -45,6 +45,8 @@ Public Class frmChangeBooking
                         cmmdUPD.ExecuteNonQuery()
                     End Using
                 Catch ex As Exception
+                    MsgBox(ex.Message)
+                    Exit Sub
 
                 End Try
 
@@ -106,7 +108,7 @@ Public Class frmChangeBooking
                 da.Fill(dt)
                 ' The first open booking of the chosen room becomes the target contract saved in
                 ' tblMerge.
-                If dt(0)(0) IsNot Nothing Then
+                If dt.Rows.Count > 0 AndAlso dt(0)(0) IsNot Nothing Then
                     txtToB_ID.Text = dt(0)(0)
 
                 End If
