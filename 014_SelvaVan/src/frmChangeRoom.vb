@@ -41,6 +41,7 @@ Public Class frmChangeRoom
                 End Using
             End Using
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         '-------------
