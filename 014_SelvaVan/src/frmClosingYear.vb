@@ -88,6 +88,7 @@ Public Class frmClosingYear
             GridControl1.DataSource = dt
 
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 
@@ -134,6 +135,7 @@ Public Class frmClosingYear
             GridControl2.DataSource = dt
 
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -226,18 +228,22 @@ Public Class frmClosingYear
                     End If
 
                     Dim xlApp As New Excel.Application()
-                    Dim xlWorkbook As Excel.Workbook = xlApp.Workbooks.Open(str)
-                    ' The sheet is looked up by the name "Sheet". If the exported workbook uses
-                    ' another name this throws, and the catch skips the autofit and the message.
-                    Dim xlWorkSheet1 As Excel.Worksheet = CType(xlWorkbook.Sheets("Sheet"), Excel.Worksheet)
+                    Try
+                        Dim xlWorkbook As Excel.Workbook = xlApp.Workbooks.Open(str)
+                        ' The sheet is looked up by the name "Sheet". If the exported workbook uses
+                        ' another name this throws, and the catch skips the autofit and the message.
+                        Dim xlWorkSheet1 As Excel.Worksheet = CType(xlWorkbook.Sheets("Sheet"), Excel.Worksheet)
 
-                    ' A1:XFD1 spans all 16384 columns of an xlsx sheet, so every column gets
-                    ' autofitted.
-                    xlWorkSheet1.Range("A1:XFD1").EntireColumn.AutoFit
+                        ' A1:XFD1 spans all 16384 columns of an xlsx sheet, so every column gets
+                        ' autofitted.
+                        xlWorkSheet1.Range("A1:XFD1").EntireColumn.AutoFit
 
-                    xlWorkbook.Save()
-                    xlWorkbook.Close()
-                    xlApp.Quit()
+                        xlWorkbook.Save()
+                        xlWorkbook.Close()
+                    Finally
+                        xlApp.DisplayAlerts = False
+                        xlApp.Quit()
+                    End Try
 
                 End If
 
@@ -248,6 +254,7 @@ Public Class frmClosingYear
 
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -17,6 +17,9 @@ namespace Microsoft.Office.Interop.Excel
 
         public Workbooks Workbooks { get; }
 
+        /// <summary>Whether Excel would ask before closing an unsaved workbook; it never asks here.</summary>
+        public bool DisplayAlerts { get; set; } = true;
+
         /// <summary>Ends the application; workbooks still open are closed without saving.</summary>
         public void Quit()
         {
