@@ -27,7 +27,7 @@ Public Class frmConnectionDBData
             End Using
 
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -63,7 +63,7 @@ Public Class frmConnectionDBData
             End Using
 
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -111,6 +111,7 @@ Public Class frmConnectionDBData
         ' chosen; both must change together.
         If cbDataBase.Text = "[اختر العمارة]" Then
             XtraMessageBox.Show("يجب اختيار عمارة !")
+            Me.Enabled = True
             Exit Sub
         End If
 
@@ -136,7 +137,9 @@ Public Class frmConnectionDBData
 
 
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message)
+            Me.Enabled = True
+            Exit Sub
         End Try
 
         Try
@@ -147,8 +150,8 @@ Public Class frmConnectionDBData
 
         End Try
 
-        ' Reached whether or not the connection opened, since the catch above lets execution go
-        ' on.
+        ' Reached only when no error was raised while opening the connection, since the catch
+        ' above leaves the handler.
         My.Settings.XServer = cbServer.Text
         My.Settings.XDatabase = cbDataBase.Text
         dbName = My.Settings.XDatabase
