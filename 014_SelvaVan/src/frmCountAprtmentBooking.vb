@@ -81,7 +81,7 @@ Public Class frmCountAprtmentBooking
                 Next
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
