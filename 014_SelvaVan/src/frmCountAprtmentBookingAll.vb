@@ -67,7 +67,7 @@ Public Class frmCountAprtmentBookingAll
                 grdBooking.Rows(i).Cells("BookingTotal").Value = dt(i)("BookingTotal")
                 grdBooking.Rows(i).Cells("BookingAmountPaid").Value = dt(i)("BookingAmountPaid")
                 grdBooking.Rows(i).Cells("BookingNet").Value = dt(i)("BookingNet")
-                grdBooking.Rows(i).Cells("BranchName").Value = gWH_Name
+                grdBooking.Rows(i).Cells("BranchName").Value = dt(i)("BranchName")
             Next
         End If
     End Sub
