@@ -73,7 +73,7 @@ Public Class frmLogWatch
             grdLog.DataSource = DTLOG
 
             ' These column names must match the table PobulateAllLogs returns; a missing name
-            ' throws, the Catch swallows it, and the remaining formatting is skipped.
+            ' throws, the Catch reports it, and the remaining formatting is skipped.
             If grdLog.Columns.Count > 0 Then
                 With grdLog
                     .Columns("LogDateVal").Visible = False
@@ -92,7 +92,7 @@ Public Class frmLogWatch
                 End With
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         ' Outside the Try so double buffering is set even when loading or formatting fails.
         DoubleBufferedd(grdLog, True)
@@ -142,6 +142,8 @@ Public Class frmLogWatch
 
                 str = str & " FROM tblLogWatch where LogState like @Search OR LogNotes like @Search OR LogDetails like @Search ORDER BY LogID"
             Else
+                btnShow_Click(Nothing, Nothing)
+                Exit Sub
             End If
             ds = New System.Data.DataSet
             tbls = ds.Tables
@@ -184,12 +186,12 @@ Public Class frmLogWatch
                     .Columns("LogDate").DefaultCellStyle.Format = "yyyy/MM/dd"
                 End With
 
-                grdLog.FirstDisplayedScrollingRowIndex = txtSearch.Text
+                If grdLog.Rows.Count > 0 Then grdLog.FirstDisplayedScrollingRowIndex = 0
 
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
