@@ -39,7 +39,7 @@ Partial Public Class frmPerson
         End Set
     End Property
     ''' <summary>
-    ''' Fills the controls from customerData, then writes gender and IDType back into the same
+    ''' Fills the controls from customerData, then writes IDType back into the same
     ''' object, so the caller's instance is changed.
     ''' </summary>
     Public Sub PopulateControls(customerData As CustomerData)
@@ -101,16 +101,10 @@ Partial Public Class frmPerson
         ' property also updates the label.
         IsBlocked = If(customerData.Block <> 0, True, False)
 
-        ' Gender comes from the radio buttons as they stand, not from customerData, which this
-        ' method never reads for gender. "1" is male and "2" is female. If neither is checked,
-        ' Gender keeps its old value.
-        If Male_RB.Checked = True Then
-            customerData.Gender = "1"
-        ElseIf Female_RB.Checked = True Then
-            customerData.Gender = "2"
-        Else
-
-        End If
+        ' The radio buttons are set from customerData.Gender. Only "2" is female; "1", NULL and any
+        ' other value show as male, as the save writes "1" for male and "2" otherwise.
+        Male_RB.Checked = (customerData.Gender <> "2")
+        Female_RB.Checked = (customerData.Gender = "2")
 
         ' This reads the value assigned to IDType_CMB above, so the override runs only when a
         ' stored ID type was loaded. If every number field is empty, IDType keeps its stored
@@ -202,7 +196,7 @@ Partial Public Class frmPerson
         customerDataTable.Columns.Add("ch_enteredby", GetType(Integer))
         customerDataTable.Columns.Add("ch_enteredat", GetType(Date))
 
-        ' Gender is stored as text, matching the "1"/"2" strings set in PopulateControls. Birthday
+        ' Gender is stored as text, matching the "1"/"2" strings used in PopulateControls. Birthday
         ' is also text, matching the text assigned to the Hijri date field.
         customerDataTable.Columns.Add("ch_gender", GetType(String))
         customerDataTable.Columns.Add("ch_birthday", GetType(String))
