@@ -19,7 +19,7 @@ Partial Public Class frmPerson
             command.Parameters.AddWithValue("@customerId", customerId)
             command.Parameters.AddWithValue("@wh_id", whId)
             Try
-                Dim reader As SqlDataReader = command.ExecuteReader()
+                Using reader As SqlDataReader = command.ExecuteReader()
 
                 ' Check if a customer record exists
                 If reader.Read() Then
@@ -97,6 +97,7 @@ Partial Public Class frmPerson
                     customer.FloorID = If(reader("floor_id") IsNot DBNull.Value, Convert.ToInt32(reader("floor_id")), 0)
                 End If
                 reader.Close()
+                End Using
             Catch ex As Exception
                 XtraMessageBox.Show("Error fetching customer data: " & ex.Message)
             End Try
@@ -224,7 +225,7 @@ Partial Public Class frmPerson
         ' tab positions.
         TabPageHide("idnumber_tp", False)
         TabPageHide("familyid_tp", False)
-        TabPageHide("Passport", False)
+        TabPageHide("Passport_TP", False)
         TabPageHide("iqama_tp", False)
         TabPageHide("gccid_tp", False)
 
@@ -234,9 +235,9 @@ Partial Public Class frmPerson
         ' IDType_CMB.EditValue from the selected page's name. That happens after the IDType_CMB
         ' assignment in the same branch, so the tab's value is the one that remains.
         If GuestType_CMB.EditValue = 1 Then
+            TabPageHide("Passport_TP", True)
             TabPageHide("idnumber_tp", True)
             TabPageHide("familyid_tp", True)
-            TabPageHide("Passport", True)
             IDType_CMB.EditValue = 1
             ' Guest type 1 resets the nationality to the default and locks the list, so it cannot
             ' be edited for this type.
@@ -244,26 +245,26 @@ Partial Public Class frmPerson
             Nationality_CMB.Enabled = False
             Doc_TAB.SelectedIndex = 1
         ElseIf GuestType_CMB.EditValue = 3 Then
-            TabPageHide("Passport", True)
+            TabPageHide("Passport_TP", True)
 
             TabPageHide("gccid_tp", True)
             IDType_CMB.EditValue = 5
         ElseIf GuestType_CMB.EditValue = 2 Then
 
-            TabPageHide("Passport", True)
+            TabPageHide("Passport_TP", True)
             TabPageHide("iqama_tp", True)
             IDType_CMB.EditValue = 4
 
             Doc_TAB.SelectedIndex = 1
         ElseIf GuestType_CMB.EditValue = 4 Then
-            TabPageHide("Passport", True)
+            TabPageHide("Passport_TP", True)
             IDType_CMB.EditValue = 6
         End If
 
         ' EditValue is an Object and is compared late bound, where Nothing equals 0. A cleared
         ' guest type therefore also lands here.
         If GuestType_CMB.EditValue = 0 Then
-            Doc_TAB.TabPages("IDNumber_TP").[Select]()
+            Doc_TAB.TabPages("IDNumber_TP")?.[Select]()
             Doc_TAB.SelectedIndex = 1
         End If
 
