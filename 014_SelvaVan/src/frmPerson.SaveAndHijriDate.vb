@@ -99,6 +99,7 @@ Partial Public Class frmPerson
 
 
             End While
+            readerDB.Close()
 
 
             ' The table is prefixed with the database name resolved above, so the update lands
@@ -345,11 +346,8 @@ Partial Public Class frmPerson
             '===============================================================================================================
             MyLog.AddLogWatch("شاشة تعديل العملاء", "تعديل عميل", FirstName_TXT.Text, "", My.Settings.UserName, gWh_ID)
 
-            ' The Tag is reset together with getPersonId on every exit path.
+            ' The Tag is reset here; getPersonId is kept until the form closes.
             PictureBox1.Tag = ""
-            ' getPersonId is cleared here, on cancel and on closing, so each opening of the
-            ' form must set it again.
-            getPersonId = 0
 
 
             ' The tourism check-in runs only when a platform user is configured. Otherwise the
@@ -385,6 +383,10 @@ Partial Public Class frmPerson
                         ' failed attempt leaves the stored request id as it was.
                         Dim insertRe As Integer = InsertReqId_Private(gWh_ID, CLng(gReq_id))
 
+
+                        ' getPersonId is cleared here, on cancel and on closing, so each opening of the
+                        ' form must set it again.
+                        getPersonId = 0
 
                         ' The form closes only after a successful check-in. On failure it
                         ' stays open with the saved data.
@@ -438,6 +440,7 @@ Partial Public Class frmPerson
             dbName = readerDB.GetString(0)
             gConnString = "Data Source= " & My.Settings.XServer & ";Initial Catalog= " + dbName + " ;User ID=<db-user>;Password=<db-password>;MultipleActiveResultSets=true"
         End While
+        readerDB.Close()
 
         Dim affectedRows As Integer = 0
         Try
@@ -561,13 +564,17 @@ Partial Public Class frmPerson
                                           "d.M.yyyy",   ' Dot as separator, single digits for day and month
                                           "yyyy.MM.dd", ' Dot as separator, central zeros
                                           "yyyy.M.d"    ' Dot as separator, single digits
-                                      }, CultureInfo.InvariantCulture, DateTimeStyles.None, date1) Then
+                                      }, CultureInfo.InvariantCulture, DateTimeStyles.None, date1) AndAlso date1.Day <= hijriCalendar.GetDaysInMonth(date1.Year, date1.Month) Then
 
                         ' date1 is only a carrier for the year, month and day parsed from the
                         ' text. Those numbers are read back as Hijri values, so the Gregorian
                         ' calendar rules only decide whether the text parses.
                         Dim gregorianDate As DateTime = hijriCalendar.ToDateTime(date1.Year, date1.Month, date1.Day, 0, 0, 0, 0)
                         txtBirthday.EditValue = gregorianDate.ToString("yyyy/MM/dd") ' Set Gregorian date format
+                        Exit Sub
+                    ElseIf parts.Length = 3 AndAlso month >= 1 AndAlso month <= 12 AndAlso day >= 1 AndAlso day <= hijriCalendar.GetDaysInMonth(year, month) Then
+                        ' A Hijri day that the Gregorian rules reject is converted from the parsed numbers.
+                        txtBirthday.EditValue = hijriCalendar.ToDateTime(year, month, day, 0, 0, 0, 0).ToString("yyyy/MM/dd")
                         Exit Sub
                     End If
                 End If
