@@ -233,7 +233,7 @@ Public Class frmPricesRoom
                         cmd.Parameters.AddWithValue("@a_price_dm", CDec(IIf(txtMinDay.EditValue = "", 0, txtMinDay.EditValue)))
                         cmd.Parameters.AddWithValue("@a_price_m", CDec(IIf(txtMaxMonth.EditValue = "", 0, txtMaxMonth.EditValue)))
                         cmd.Parameters.AddWithValue("@a_price_mm", CDec(IIf(txtMinMonth.EditValue = "", 0, txtMinMonth.EditValue)))
-                        cmd.Parameters.AddWithValue("@a_id", grd_V.GetRowCellValue(grd_V.FocusedRowHandle, "a_id").ToString())
+                        cmd.Parameters.AddWithValue("@a_id", grd_V.GetRowCellValue(rowHandle, "a_id").ToString())
 
                         cmd.ExecuteNonQuery()
 
@@ -271,7 +271,7 @@ Public Class frmPricesRoom
                         cmd.Parameters.AddWithValue("@a_price_dm", CDec(IIf(txtMinDay.EditValue = "", 0, txtMinDay.EditValue)))
                         cmd.Parameters.AddWithValue("@a_price_m", CDec(IIf(txtMaxMonth.EditValue = "", 0, txtMaxMonth.EditValue)))
                         cmd.Parameters.AddWithValue("@a_price_mm", CDec(IIf(txtMinMonth.EditValue = "", 0, txtMinMonth.EditValue)))
-                        cmd.Parameters.AddWithValue("@a_id", grdAll.GetRowCellValue(grdAll.FocusedRowHandle, "a_id").ToString())
+                        cmd.Parameters.AddWithValue("@a_id", grdAll.GetRowCellValue(rowHandle, "a_id").ToString())
 
                         cmd.ExecuteNonQuery()
 
@@ -300,7 +300,7 @@ Public Class frmPricesRoom
             ' Only active rooms of the chosen type feed the dialog's starting prices.
             Using cmd As New SqlCommand("SELECT * from h_apartment WHERE atype_id =@atype_id AND  (a_active = 1) ", Conn)
                 cmd.Parameters.AddWithValue("@atype_id", SearchLookUpEdit2.EditValue)
-                Dim Dr As SqlDataReader = cmd.ExecuteReader()
+                Using Dr As SqlDataReader = cmd.ExecuteReader()
                 ' With several active rooms of the type, the loop leaves the last row's prices in
                 ' the dialog; with none, the price boxes stay empty.
                 While Dr.Read()
@@ -310,6 +310,7 @@ Public Class frmPricesRoom
                     frmPriceRoome.txtMinMonth.Text = Dr("a_price_mm")
 
                 End While
+                End Using
             End Using
         Catch ex As Exception
         End Try
