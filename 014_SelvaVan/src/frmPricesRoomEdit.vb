@@ -23,7 +23,7 @@ Public Class frmPricesRoomEdit
             End Using
 
         Catch ex As Exception
-
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
         End Try
 
     End Sub
