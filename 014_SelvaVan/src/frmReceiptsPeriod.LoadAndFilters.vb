@@ -39,7 +39,7 @@ Partial Public Class frmReceiptsPeriod
             Me.SearchLookUpEdit1.Properties.View.OptionsView.ShowColumnHeaders = False
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error")
         End Try
     End Sub
     Sub fillcomboxEdit()
@@ -99,9 +99,9 @@ FROM            dbo.h_receipts INNER JOIN
                 If rowHandle >= 0 Then
                     Dim review_no As String = grdReceipts.GetRowCellValue(rowHandle, grdReceipts.Columns("Receipt_No"))
                     r_provider.txtOldReceiptName.Text = review_no
-                    Dim bookingnum As String = grdReceipts.GetRowCellValue(rowHandle, grdReceipts.Columns("b_no"))
+                    Dim bookingnum As String = Convert.ToString(grdReceipts.GetRowCellValue(rowHandle, grdReceipts.Columns("b_no")))
                     r_provider.txtOldBookingName.Text = bookingnum
-                    Dim purpose As String = grdReceipts.GetRowCellValue(rowHandle, grdReceipts.Columns("Purpose"))
+                    Dim purpose As String = Convert.ToString(grdReceipts.GetRowCellValue(rowHandle, grdReceipts.Columns("Purpose")))
                     r_provider.txtPurpose.Text = purpose
 
 
@@ -155,7 +155,9 @@ FROM            dbo.h_receipts INNER JOIN
         Dim final As DataView = New DataView(ds.Tables("Receipts"))
         ' The value is joined straight into the filter text, so it works as a numeric u_id
         ' comparison.
-        final.RowFilter = "u_id=" & SearchLookUpEdit1.EditValue & ""
+        If SearchLookUpEdit1.EditValue IsNot Nothing AndAlso SearchLookUpEdit1.EditValue.ToString() <> "" Then
+            final.RowFilter = "u_id=" & SearchLookUpEdit1.EditValue & ""
+        End If
         GridControl1.DataSource = final
         ' When no row matches, TextEdit1 keeps the previous total.
         If grdReceipts.RowCount > 0 Then
