@@ -17,7 +17,7 @@ Partial Public Class frmReceiptsPeriod
     Private Sub RepositoryItemButtonPDF_Click(sender As Object, e As EventArgs) Handles RepositoryItemButtonPDF.Click
         ' Errors outside the inner Try blocks end here silently, with no message.
         Try
-            Dim gTotal_received As Int16 = 0
+            Dim gTotal_received As Decimal = 0
             Dim k As Integer = grdReceipts.FocusedRowHandle
             Dim Rid As Object = grdReceipts.GetRowCellValue(k, grdReceipts.Columns("R_ID"))
             Dim RecType_Zatca_Obj As Object = grdReceipts.GetRowCellValue(k, grdReceipts.Columns("RecType_Zatca"))
@@ -57,10 +57,8 @@ Partial Public Class frmReceiptsPeriod
                         Using dr As SqlDataReader = cmdA.ExecuteReader()
                             dr.Read()
                             If dr.HasRows Then
-                                ' Val returns a Double, and assigning it to Int16 rounds it with
-                                ' banker's rounding, so 150.5 gives 150 and 151.5 gives 152. A
-                                ' total above 32767 throws here. The empty Catch then leaves the
-                                ' total at 0, so the amount in words reads zero.
+                                ' Val returns a Double, which is stored as a Decimal, so the
+                                ' fraction and totals above 32767 are kept.
                                 gTotal_received = Val(dr.Item("total_received").ToString)
 
                             End If
@@ -69,6 +67,8 @@ Partial Public Class frmReceiptsPeriod
 
 
                 Catch ex As Exception
+                    XtraMessageBox.Show(ex.Message)
+                    Exit Sub
                 End Try
 
                 ' Both results are passed to the report as ParamWordsArab and ParamWordsEng.
@@ -116,8 +116,8 @@ Partial Public Class frmReceiptsPeriod
                     Dim FullFilePath As String = ""
                     MAIN_Reports.DocumentViewer1.DocumentSource = R
 
-                    ' hh is the 12-hour clock, so 13:05:09 and 01:05:09 both stamp 010509.
-                    FullFilePath = Application.StartupPath & "\PDF\" & Format(Now, "hhmmss") & "_" & grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("a_name")) & "_" & gFinancial_name & "_" & grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("Received_From")) & ".pdf"
+                    ' HH is the 24-hour clock, so 13:05:09 and 01:05:09 stamp differently.
+                    FullFilePath = Application.StartupPath & "\PDF\" & Format(Now, "HHmmss") & "_" & SafeFileNamePart(grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("a_name"))) & "_" & SafeFileNamePart(gFinancial_name) & "_" & SafeFileNamePart(grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("Received_From"))) & ".pdf"
 
                     Dim [option] = New PdfExportOptions()
                     [option].DocumentOptions().Application = "koko"
@@ -155,14 +155,13 @@ Partial Public Class frmReceiptsPeriod
 
                             Dim request As HttpWebRequest = DirectCast(WebRequest.Create(My.Settings.UltraMsgApi & "YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
 
-                            ' IIf evaluates both arguments, so ch_mobileno is read even when a
-                            ' typed number is used. With no matching row this throws and no
-                            ' message is sent.
-                            Dim postData As String = "token=YOUR_ULTRAMSG_TOKEN&to=" & IIf(getWhatsApp_no <> "", getWhatsApp_no, dr.Item("ch_mobileno")) & ""
+                            ' If evaluates only the chosen argument, so ch_mobileno is read only
+                            ' when no number was typed.
+                            Dim postData As String = "token=YOUR_ULTRAMSG_TOKEN&to=" & If(getWhatsApp_no <> "", getWhatsApp_no, dr.Item("ch_mobileno")) & ""
                             ' Base64 contains '+', '/' and '=', which form decoding would alter,
                             ' so the payload is URL-encoded.
                             postData &= "&document=" & System.Web.HttpUtility.UrlEncode(base64) & ""
-                            postData &= "&filename=" & PdfName & ""
+                            postData &= "&filename=" & System.Web.HttpUtility.UrlEncode(PdfName) & ""
                             postData &= "&caption=" & "نتمنى لكم إقامة سعيدة"
 
                             Dim encoding As New UTF8Encoding()
@@ -171,18 +170,26 @@ Partial Public Class frmReceiptsPeriod
                             Dim sr As StreamReader
                             request.Method = "POST"
                             request.ContentType = "application/x-www-form-urlencoded"
-                            request.GetRequestStream().Write(bytes, 0, bytes.Length)
+                            Using reqStream As Stream = request.GetRequestStream()
+                                reqStream.Write(bytes, 0, bytes.Length)
+                            End Using
                             ' GetResponse throws for an HTTP error status, and the Catch below
                             ' reports it. A successful status whose body reports a failure still
                             ' reaches the success message, because the body only goes to the
                             ' console.
-                            sr = New StreamReader(request.GetResponse().GetResponseStream())
-                            Console.WriteLine(sr.ReadToEnd())
+                            Using response As WebResponse = request.GetResponse()
+                                sr = New StreamReader(response.GetResponseStream())
+                                Using sr
+                                    Console.WriteLine(sr.ReadToEnd())
+                                End Using
+                            End Using
                             sr.Close()
                         End Using
                     End Using
 
-                    MainForm.SplashScreenManager2.CloseWaitForm()
+                    If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                        MainForm.SplashScreenManager2.CloseWaitForm()
+                    End If
                     XtraMessageBox.Show("تم إرسال الملف بنجاح", "PDF", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     ' Reset only on success. After a failure, the typed number stays set for the
                     ' next send unless the user enters a new one.
@@ -231,6 +238,8 @@ Partial Public Class frmReceiptsPeriod
 
 
                 Catch ex As Exception
+                    XtraMessageBox.Show(ex.Message)
+                    Exit Sub
                 End Try
 
                 gNumToWord = NumToWord(CDec(gTotal_received), 2, 0)
@@ -274,8 +283,8 @@ Partial Public Class frmReceiptsPeriod
                     Dim FullFilePath As String = ""
                     MAIN_Reports.DocumentViewer1.DocumentSource = R
 
-                    ' Same file naming as the simple branch, including the 12-hour stamp.
-                    FullFilePath = Application.StartupPath & "\PDF\" & Format(Now, "hhmmss") & "_" & grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("a_name")) & "_" & gFinancial_name & "_" & grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("Received_From")) & ".pdf"
+                    ' Same file naming as the simple branch, with the 24-hour stamp.
+                    FullFilePath = Application.StartupPath & "\PDF\" & Format(Now, "HHmmss") & "_" & SafeFileNamePart(grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("a_name"))) & "_" & SafeFileNamePart(gFinancial_name) & "_" & SafeFileNamePart(grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("Received_From"))) & ".pdf"
 
                     Dim [option] = New PdfExportOptions()
                     [option].DocumentOptions().Application = "koko"
@@ -306,11 +315,11 @@ Partial Public Class frmReceiptsPeriod
 
                             Dim request As HttpWebRequest = DirectCast(WebRequest.Create(My.Settings.UltraMsgApi & "YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
 
-                            ' As in the other branch, both IIf arguments are evaluated, so a
-                            ' customer without a booking row makes this throw.
-                            Dim postData As String = "token=YOUR_ULTRAMSG_TOKEN&to=" & IIf(getWhatsApp_no <> "", getWhatsApp_no, dr.Item("ch_mobileno")) & ""
+                            ' As in the other branch, If reads ch_mobileno only when no number
+                            ' was typed.
+                            Dim postData As String = "token=YOUR_ULTRAMSG_TOKEN&to=" & If(getWhatsApp_no <> "", getWhatsApp_no, dr.Item("ch_mobileno")) & ""
                             postData &= "&document=" & System.Web.HttpUtility.UrlEncode(base64) & ""
-                            postData &= "&filename=" & PdfName & ""
+                            postData &= "&filename=" & System.Web.HttpUtility.UrlEncode(PdfName) & ""
                             postData &= "&caption=" & "نتمنى لكم إقامة سعيدة"
 
                             Dim encoding As New UTF8Encoding()
@@ -319,14 +328,22 @@ Partial Public Class frmReceiptsPeriod
                             Dim sr As StreamReader
                             request.Method = "POST"
                             request.ContentType = "application/x-www-form-urlencoded"
-                            request.GetRequestStream().Write(bytes, 0, bytes.Length)
-                            sr = New StreamReader(request.GetResponse().GetResponseStream())
-                            Console.WriteLine(sr.ReadToEnd())
+                            Using reqStream As Stream = request.GetRequestStream()
+                                reqStream.Write(bytes, 0, bytes.Length)
+                            End Using
+                            Using response As WebResponse = request.GetResponse()
+                                sr = New StreamReader(response.GetResponseStream())
+                                Using sr
+                                    Console.WriteLine(sr.ReadToEnd())
+                                End Using
+                            End Using
                             sr.Close()
                         End Using
                     End Using
 
-                    MainForm.SplashScreenManager2.CloseWaitForm()
+                    If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                        MainForm.SplashScreenManager2.CloseWaitForm()
+                    End If
                     XtraMessageBox.Show("تم إرسال الملف بنجاح", "PDF", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     getWhatsApp_no = ""
                 Catch ex As Exception
@@ -343,4 +360,12 @@ Partial Public Class frmReceiptsPeriod
 
         End Try
     End Sub
+
+    Private Function SafeFileNamePart(value As Object) As String
+        Dim s As String = Convert.ToString(value)
+        For Each c As Char In Path.GetInvalidFileNameChars()
+            s = s.Replace(c, "-"c)
+        Next
+        Return s
+    End Function
 End Class
