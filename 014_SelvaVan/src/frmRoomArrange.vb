@@ -77,11 +77,18 @@ Public Class frmRoomArrange
                 CMDUpdate.ExecuteNonQuery()
             End Using
         Catch ex As Exception
-
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message)
+            Return
         End Try
         ' Writes the room order through the closing handler. Me.Close below runs it again, finding
         ' no pending changes.
-        frmRoomArrange_FormClosing(Nothing, Nothing)
+        Dim closingArgs As New FormClosingEventArgs(CloseReason.None, False)
+        frmRoomArrange_FormClosing(Me, closingArgs)
+        If closingArgs.Cancel Then
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            Return
+        End If
         ' Reloads settings so the reset wh_oclock flag takes effect.
         LoadConfigSettings()
         MainForm.SplashScreenManager2.CloseWaitForm()
