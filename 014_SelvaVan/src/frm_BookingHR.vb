@@ -20,8 +20,8 @@ Public Class frm_BookingHR
                 OpenConn()
             End If
         Catch ex As Exception
-
-
+            MsgBox(ex.Message)
+            Exit Sub
         End Try
 
         Call MainForm.SplashScreenManager2.ShowWaitForm()
@@ -51,6 +51,7 @@ Public Class frm_BookingHR
         Catch ex As Exception
             ' Closes the wait form on failure too, so it never stays open.
             Call MainForm.SplashScreenManager2.CloseWaitForm()
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -68,7 +69,7 @@ Public Class frm_BookingHR
     Dim sumItem As GridColumnSummaryItem
 
     Private Sub grdBookings_PopupMenuShowing(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.PopupMenuShowingEventArgs) Handles grdBookings.PopupMenuShowing
-        If e.MenuType = DevExpress.XtraGrid.Views.Grid.GridMenuType.Column Then
+        If e.MenuType = DevExpress.XtraGrid.Views.Grid.GridMenuType.Summary Then
             ' Nothing when the column has no summary, so the copy then does nothing.
             sumItem = TryCast(e.HitInfo.FooterCell.SummaryItem, GridColumnSummaryItem)
             Dim item As New DXMenuItem("Copy to clipboard")
