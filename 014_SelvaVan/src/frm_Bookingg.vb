@@ -47,9 +47,10 @@ Public Class frm_Bookingg
             Adapter.Fill(ds_Details, "Bookings_Details")
             GridControl1.DataSource = ds_Details.Tables("Bookings_Details")
 
-            MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            MainForm.SplashScreenManager2.CloseWaitForm()
         End Try
 
     End Sub
@@ -78,20 +79,23 @@ Public Class frm_Bookingg
                     'Auto fit the Excel     
                     Dim Excel As Microsoft.Office.Interop.Excel.Application
                     Excel = New Microsoft.Office.Interop.Excel.Application
-                    Dim ExcelSheet As Microsoft.Office.Interop.Excel.Workbook
-                    Dim ExcelSheetWorksheet As Microsoft.Office.Interop.Excel.Worksheet
+                    Dim ExcelSheet As Microsoft.Office.Interop.Excel.Workbook = Nothing
+                    Dim ExcelSheetWorksheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing
 
-                    ExcelSheet = Excel.Workbooks.Open(xlsfilename)
-                    ' The sheet is looked up by name. If the export names it otherwise, this
-                    ' throws and the empty catch ends silently.
-                    ExcelSheetWorksheet = ExcelSheet.Sheets("Sheet")
-                    ' A1:XFD1 spans all 16,384 columns of an xlsx sheet, so every exported column
-                    ' is fitted.
-                    ExcelSheetWorksheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                    Try
+                        ExcelSheet = Excel.Workbooks.Open(xlsfilename)
+                        ' The sheet is looked up by name. If the export names it otherwise, this
+                        ' throws and the catch below reports the error.
+                        ExcelSheetWorksheet = ExcelSheet.Sheets("Sheet")
+                        ' A1:XFD1 spans all 16,384 columns of an xlsx sheet, so every exported column
+                        ' is fitted.
+                        ExcelSheetWorksheet.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    ExcelSheet.Save()
-                    ExcelSheet.Close()
-                    Excel.Quit()
+                        ExcelSheet.Save()
+                        ExcelSheet.Close()
+                    Finally
+                        Excel.Quit()
+                    End Try
                     'End Auto fit
                 End If
                 XtraMessageBox.Show("Data Exported to :" + vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -100,6 +104,7 @@ Public Class frm_Bookingg
             End If
 
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
