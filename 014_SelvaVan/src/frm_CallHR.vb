@@ -35,15 +35,15 @@ Public Class frm_CallHR
             GSQLCmd.CommandText = "SELECT r.u_name, sum( r.total_received) as total
                             FROM [Oblalin1].[dbo].[vCombinedReceipts] as r 
                            INNER      JOIN [Oblalin1].[dbo].[vCombinedConfig]   as w  ON w.wh_id= r.wh_id
-                          WHERE r.Receipt_date BETWEEN @FromDate and @ToDate AND r.u_ID IN (277,358,400,410,411,412,413,414, 420,421,428,440,442,443,444,447)
+                          WHERE r.Receipt_date >= @FromDate and r.Receipt_date < @ToDate AND r.u_ID IN (277,358,400,410,411,412,413,414, 420,421,428,440,442,443,444,447)
         GROUP BY u_name"
             Dim cmd As SqlCommand
             cmd = New SqlCommand(GSQLCmd.CommandText, Conn)
             cmd.CommandType = CommandType.Text
-            ' Each date goes in as text with no time of day, so both ends of the range are
-            ' midnight of the chosen days.
+            ' Each date goes in as text with no time of day; the range starts at midnight of the
+            ' first chosen day and ends, excluded, at midnight after the last chosen day.
             cmd.Parameters.AddWithValue("@FromDate", Format(CType(From_dtp.EditValue, Date).ToString("yyyy/MM/dd")))
-            cmd.Parameters.AddWithValue("@ToDate", Format(CType(ToDate_dtp.EditValue, Date).ToString("yyyy/MM/dd")))
+            cmd.Parameters.AddWithValue("@ToDate", Format(CType(ToDate_dtp.EditValue, Date).AddDays(1).ToString("yyyy/MM/dd")))
             Adapter.SelectCommand = cmd
             ' Rows and tables are both dropped so Fill rebuilds "Bookings_Details" from this query
             ' rather than adding to the last search.
@@ -53,7 +53,8 @@ Public Class frm_CallHR
             GridControl1.DataSource = ds_Details.Tables("Bookings_Details")
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -94,22 +95,25 @@ Public Class frm_CallHR
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") = True Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) = True Then
                     Dim WorksheetName As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(WorksheetName)
                     Dim oExcel As Object
                     Dim oBook As Object
                     Dim oSheet As Object
                     oExcel = CreateObject("Excel.Application")
-                    oBook = oExcel.Workbooks.Open(WorksheetName)
+                    Try
+                        oBook = oExcel.Workbooks.Open(WorksheetName)
 
-                    ' This lookup depends on the exported worksheet being named "Sheet".
-                    oSheet = oBook.Sheets("Sheet")
-                    ' XFD is the last Excel column, so every column is auto-fitted.
-                    oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    oBook.Save()
-                    oBook.Close()
-                    oExcel.Quit()
+                        ' This lookup depends on the exported worksheet being named "Sheet".
+                        oSheet = oBook.Sheets("Sheet")
+                        ' XFD is the last Excel column, so every column is auto-fitted.
+                        oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        oBook.Save()
+                        oBook.Close()
+                    Finally
+                        oExcel.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 ' Clearing the name makes the dialog open empty next time.
@@ -117,7 +121,7 @@ Public Class frm_CallHR
 
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
