@@ -49,7 +49,8 @@ Public Class frm_CallHR_Night
 
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -99,20 +100,24 @@ Public Class frm_CallHR_Night
                     Dim filePath As String = SaveFileDialog1.FileName.ToString
                     GridControl1.ExportToXlsx(filePath)
                     Dim APP As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application
-                    Dim MyWorkBook As Microsoft.Office.Interop.Excel.Workbook = APP.Workbooks.Open(filePath)
-                    ' Excel reopens the export only to auto-fit the column widths. The sheet is
-                    ' looked up by the name "Sheet".
-                    Dim MySheet As Microsoft.Office.Interop.Excel.Worksheet = MyWorkBook.Sheets("Sheet")
-                    MySheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    MyWorkBook.Save()
-                    MyWorkBook.Close()
-                    APP.Quit()
+                    Try
+                        Dim MyWorkBook As Microsoft.Office.Interop.Excel.Workbook = APP.Workbooks.Open(filePath)
+                        ' Excel reopens the export only to auto-fit the column widths. The sheet is
+                        ' looked up by the name "Sheet".
+                        Dim MySheet As Microsoft.Office.Interop.Excel.Worksheet = MyWorkBook.Sheets("Sheet")
+                        MySheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        MyWorkBook.Save()
+                        MyWorkBook.Close()
+                    Finally
+                        APP.DisplayAlerts = False
+                        APP.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub grdBookings_RowStyle(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.RowStyleEventArgs) Handles grdBookings.RowStyle
