@@ -134,7 +134,7 @@ where  receipt_type in ('F') AND Receipt_Date  between @FromDate and @ToDate and
 ) AS a
 group by a.floor_name
 ", Conn)
-            ' The dates are sent as text with no time of day, which SQL Server reads as midnight.
+            ' The dates are sent with no time of day, which SQL Server reads as midnight.
             ' If the date columns hold times, rows later on the last chosen day fall outside
             ' BETWEEN.
             DA_r.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
@@ -186,6 +186,7 @@ group by a.floor_name
             Report.CreateDocument()
 
             DocumentViewer1.DocumentSource = Report
+            printTool.Dispose()
         Catch ex As Exception
 
             XtraMessageBox.Show(ex.Message)
