@@ -145,19 +145,19 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
     ) as without_amt on without_amt.wh_id = wh.wh_id
 
     ORDER BY wh.wh_delivery ASC", Conn)
-            ' Only the date part is sent, as yyyy/MM/dd text, so each bound is midnight of that
-            ' day when compared with receipt_date.
-            da.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' Only the date part is sent, so each bound is midnight of that day when compared
+            ' with receipt_date.
+            da.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            da.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            da.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             Dim ds As DataSet = New DataSet
             Dim report As XtraReport = New rpt7esabat_1
             ' Parameter values are set from code and hidden, so the preview never prompts the user
             ' for them.
             report.RequestParameters = False
-            ' The report receives the raw picker values, not the date-only text sent to the query.
+            ' The report receives the raw picker values, not the date-only values sent to the query.
             report.Parameters("ParamFrom_Date").Value = From_dtp.EditValue
             report.Parameters("ParamTo_Date").Value = ToDate_dtp.EditValue
             report.Parameters("ParamWh_name").Value = gWH_Name.ToString()
