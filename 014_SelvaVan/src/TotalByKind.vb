@@ -25,8 +25,8 @@ Public Class TotalByKind
                     GROUP BY  bs_name_ar"
             Dim cmd As New SqlCommand(GSQLCmd.CommandText, Conn)
             cmd.CommandType = CommandType.Text
-            cmd.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            cmd.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            cmd.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            cmd.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
             Adapter.SelectCommand = cmd
             ' Tables are dropped as well as rows, so Fill rebuilds "Bookings_Details" from the
             ' query's columns on every search.
