@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports Excel = Microsoft.Office.Interop.Excel
 ''' <summary>
 ''' Daily summary per building for one branch, or for all branches, over a date range, with export
@@ -143,72 +144,72 @@ from
 SELECT wh_id, city_id, total_received As TotalRec, 0 AS Totalref, 0 AS NETWORK,0 AS BANK,0 AS FAWATEER , 0 AS WITHOUT_INS, 0 AS Shabka_men_Emara, 0 AS OGOZAT_MADFO3A, 0 AS TA7WEEL_BANK , 0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts]
 where b_id > 0 and receipt_type in ('R', 'O', 'I')         AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id, city_id, 0 As TotalRec, total_received AS Totalref, 0 AS NETWORK,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedRefunds] 
 where b_id > 0 and receipt_type in ('F', 'I')
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref, 0 AS NETWORK,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, total_received AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedRefunds] 
 where b_id > 0 and receipt_type in ('F')
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref, 0 AS NETWORK,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, total_received AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedRefunds] 
 where b_id > 0 and receipt_type in ( 'I')
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 
 
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref,  total_received AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
 where b_id > 0 and Receipt_Mode in ('N', 'O', 'T') AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref,  0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , total_received AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
 where b_id > 0 and Receipt_Mode in ('N') AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref,  0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A, total_received AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
 where b_id > 0 and Receipt_Mode in ('T')  AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref,  0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara,total_received AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
 where b_id > 0 and Receipt_Mode in ('O') AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,exp_amt AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].dbo.[vCombinedexpense] 
 where  expcat_id in (712, 713, 714, 715)
-and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,exp_amt AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].dbo.[vCombinedexpense] 
 where  expcat_id NOT in (712, 713, 714, 715)
-and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER, total_received-Vat_Amount-LodgingTaxAmount AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts]  
 where  receipt_type in ('R', 'O')  AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER, 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK, total_received-Vat_Amount-LodgingTaxAmount AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedRefunds] 
 where  receipt_type in ('F')
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER, 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK, 0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, total_received AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
 where  BS_Id not in (1) AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 ) AS a
 
 group by a.wh_id, a.city_id
@@ -224,10 +225,10 @@ FROM [Oblalin1].dbo.[vCombinedexpense] as e
 INNER JOIN (
 SELECT wh_id, min(exp_date) as exp_date
 FROM [Oblalin1].dbo.[vCombinedexpense] 
-WHERE  expcat_id  in (712, 713, 714, 715)   and e.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+WHERE  expcat_id  in (712, 713, 714, 715)   and e.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 GROUP BY wh_id
 ) as e2 on e.wh_id = e2.wh_id  
-WHERE  expcat_id  in (712, 713, 714, 715 ) and e.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+WHERE  expcat_id  in (712, 713, 714, 715 ) and e.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 group by e.wh_id	
 ) as exp2 on exp.exp_id = exp2.exp_id */
 							
@@ -241,10 +242,10 @@ FROM [Oblalin1].dbo.[vCombinedexpense] as w
 	inner join (select wh_id, min(exp_date) as exp_date
 				from [Oblalin1].dbo.[vCombinedexpense] as w 
 				where  expcat_id in (712, 713, 714, 715)
-						and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+						and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 				group by wh_id 
 				) as w2 on w.wh_id = w2.wh_id and w.exp_date = w2.exp_date
-where  w.expcat_id in (712, 713, 714, 715) and w.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' 
+where  w.expcat_id in (712, 713, 714, 715) and w.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' 
 GROUP BY w.wh_id			
 ) as x 
 )  as wm2 on wm.wh_id = wm2.wh_id and wm.exp_id = wm2.exp_id 
@@ -354,8 +355,8 @@ ORDER BY w.wh_delivery"
         ORDER BY wh.wh_delivery ASC"
 
         Dim selectCMD As New SqlCommand(query, Conn)
-        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"))
-        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"))
+        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).Date)
+        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).Date)
         selectCMD.Parameters.AddWithValue("@CityId", Convert.ToInt32(SearchLookUpEdit1.EditValue))
 
         Adapter.SelectCommand = selectCMD
@@ -442,8 +443,8 @@ ORDER BY w.wh_delivery"
         ORDER BY wh.wh_delivery ASC"
 
         Dim selectCMD As New SqlCommand(query, Conn)
-        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"))
-        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"))
+        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).Date)
+        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).Date)
 
         Adapter.SelectCommand = selectCMD
         ds.Clear()
@@ -551,10 +552,10 @@ ORDER BY w.wh_delivery"
 
         query += " ORDER BY wh.wh_delivery ASC"
         Dim selectCMD As New SqlCommand(query, Conn)
-        ' Dates are sent as yyyy/MM/dd text, which drops the time of day that Date.Now put in the
+        ' Dates are sent as date values, which drops the time of day that Date.Now put in the
         ' editors. BETWEEN includes both bounds.
-        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"))
-        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"))
+        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).Date)
+        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).Date)
         If Convert.ToInt32(SearchLookUpEdit1.EditValue) <> 0 Then
 
             selectCMD.Parameters.AddWithValue("@CityId", Convert.ToInt32(SearchLookUpEdit1.EditValue))
