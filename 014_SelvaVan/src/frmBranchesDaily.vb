@@ -94,9 +94,9 @@ Public Class frmBranchesDaily
                     ' the column setup below.
                     SearchLookUpEdit1.EditValue = dt.Rows(0).Item(SearchLookUpEdit1.Properties.ValueMember)
                 End If
-                SearchLookUpEdit1.Properties.View.PopulateColumns()
-                SearchLookUpEdit1.Properties.View.Columns.AddField("city_id").Visible = False
-                SearchLookUpEdit1.Properties.View.Columns.AddField("city_name").Visible = True
+                SearchLookUpEdit1.Properties.View.PopulateColumns(dt)
+                SearchLookUpEdit1.Properties.View.Columns("city_id").Visible = False
+                SearchLookUpEdit1.Properties.View.Columns("city_name").Visible = True
                 SearchLookUpEdit1.Properties.View.OptionsView.ShowColumnHeaders = False
             End Using
         Catch ex As Exception
