@@ -266,6 +266,32 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>The accounts hub's daily report finds the period's receipts when the user's culture writes dates in the Hijri calendar.</summary>
+    <Fact>
+    Public Sub AccountsDailyReportUnderTheSaudiCultureShowsThePeriodsReceipts()
+        sql.Execute("INSERT INTO h_DataBasesName (wh_id, city_id, db_name) VALUES (2, 1, 'RHotel_db')")
+        sql.Execute("INSERT INTO h_customer (ch_id, ch_name) VALUES (631, N'Guest 631')")
+        sql.Execute("INSERT INTO h_bookings (b_id, b_no, checked1, customer_id, apartmentid) VALUES (631, 'B631', 0, 631, 1)")
+        sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, total_received, receipt_mode, receivedfrom_id, apartment_id, checked1, u_datetime) VALUES (631, 'R631', '2026-07-14', 800, 'C', 631, 1, 0, '2026-07-14 10:00')")
+        gFlag8 = 1
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Using hub As New Main_reports_7sabat()
+            hub.Show()
+            hub.cbDataBase.EditValue = 2
+            hub.From_dtp.EditValue = #7/1/2026#
+            hub.ToDate_dtp.EditValue = #7/31/2026#
+            ' The Saudi culture writes dates in the Hijri calendar.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ar-SA")
+            Try
+                hub.btnDaily_rpt.PerformClick()
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Assert.Empty(messages)
+            Assert.Contains("R631", hub.DocumentViewer1.DocumentText)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         dialogCloser.Stop()
     End Sub
