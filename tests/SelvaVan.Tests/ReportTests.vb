@@ -292,6 +292,24 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>The branch statistics show a room's year net of its refund, taken once however many receipts the booking has.</summary>
+    <Fact>
+    Public Sub BranchStatisticsShowARoomsYearNetOfItsRefund()
+        sql.Execute("INSERT INTO h_apartmenttype (atype_id, atype_name) VALUES (651, N'Type 651')")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, atype_id, a_active) VALUES (651, '651', 651, 1)")
+        sql.Execute("INSERT INTO h_bookings (b_id, b_no, b_date, checked1, apartmentid) VALUES (651, 'B651', '2024-03-01', 0, 651)")
+        sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, receipt_fromdate, receipt_todate, total_received, apartment_id, checked1) VALUES (651, 'R651', '2024-03-01', '2024-03-01', '2024-03-31', 1000, 651, 0), (651, 'R652', '2024-04-01', '2024-04-01', '2024-04-30', 500, 651, 0)")
+        sql.Execute("INSERT INTO h_refunds (b_id, receipt_no, receipt_date, total_received, apartment_id) VALUES (651, 'F651', '2024-04-15', 200, 651)")
+        Using stats As New StasticBranch_Form()
+            stats.Show()
+            stats.btnYear2024.PerformClick()
+            CType(stats.FlowLayoutPanel1.Controls.Cast(Of Control)().Single(Function(c) c.Text.StartsWith("Type 651")), Button).PerformClick()
+
+            Dim room = stats.FlowLayoutPanel2.Controls.Cast(Of Control)().Single(Function(c) c.Text.StartsWith("651"))
+            Assert.Contains("Amount: 1,300.00", room.Text)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         dialogCloser.Stop()
     End Sub
