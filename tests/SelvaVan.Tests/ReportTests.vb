@@ -310,6 +310,23 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>The targets screen lists nothing for a month without targets, instead of the month searched before.</summary>
+    <Fact>
+    Public Sub TargetsOfAMonthWithoutTargetsListNothing()
+        sql.Execute("INSERT INTO h_target (wh_id, city_id, target_date, target_num, max_percent, min_percent) VALUES (1, 1, '2026-02-01', 50000, 20, 10)")
+        Using targets As New TargetForm_Hesab()
+            targets.Show()
+            targets.FromDate_DTP.EditValue = #2/1/2026#
+            targets.SimpleButton1.PerformClick()
+            Assert.Equal(1, CType(targets.GridControl1.DataSource, DataTable).Rows.Count)
+
+            targets.FromDate_DTP.EditValue = #3/1/2026#
+            targets.SimpleButton1.PerformClick()
+            Assert.Empty(messages)
+            Assert.Empty(CType(targets.GridControl1.DataSource, DataTable).Rows)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         dialogCloser.Stop()
     End Sub
