@@ -113,9 +113,9 @@ Public Class ApartmentChangeForm
                 .Properties.ValueMember = "a_id"
                 .Properties.DisplayMember = "a_name"
 
-                .Properties.View.PopulateColumns()
-                .Properties.View.Columns.AddField("a_id").Visible = False
-                .Properties.View.Columns.AddField("a_name").Visible = True
+                .Properties.View.PopulateColumns(comboDT)
+                .Properties.View.Columns("a_id").Visible = False
+                .Properties.View.Columns("a_name").Visible = True
                 .Properties.View.OptionsView.ShowColumnHeaders = False
 
                 ' With no vacant rooms Rows(0) throws, the empty Catch swallows it, and EditValue
