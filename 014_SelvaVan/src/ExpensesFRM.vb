@@ -402,9 +402,9 @@ Public Class ExpensesFRM
                 Category_CMB.Properties.DisplayMember = "expcat_name"
             End If
             Category_CMB.EditValue = 17
-            Category_CMB.Properties.View.PopulateColumns()
-            Category_CMB.Properties.View.Columns.AddField("expcat_id").Visible = False
-            Category_CMB.Properties.View.Columns.AddField("expcat_name").Visible = True
+            Category_CMB.Properties.View.PopulateColumns(dtSource)
+            Category_CMB.Properties.View.Columns("expcat_id").Visible = False
+            Category_CMB.Properties.View.Columns("expcat_name").Visible = True
             Category_CMB.Properties.View.OptionsView.ShowColumnHeaders = False
         Catch ex As Exception
 
