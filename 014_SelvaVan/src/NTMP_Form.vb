@@ -53,9 +53,9 @@ Public Class NTMP_Form
             MainBranchCMB.EditValue = 0
 
             'Configure GridView
-            MainBranchCMB.Properties.View.PopulateColumns()
-            MainBranchCMB.Properties.View.Columns.AddField("wh_id").Visible = False
-            MainBranchCMB.Properties.View.Columns.AddField("wh_name").Visible = True
+            MainBranchCMB.Properties.View.PopulateColumns(dt)
+            MainBranchCMB.Properties.View.Columns("wh_id").Visible = False
+            MainBranchCMB.Properties.View.Columns("wh_name").Visible = True
             MainBranchCMB.Properties.View.OptionsView.ShowColumnHeaders = False
 
         Catch ex As Exception
