@@ -317,11 +317,10 @@ from h_expense AS expenses WHERE exp_date between @FromDate and @ToDate"
 
         If dtbl.Rows.Count = 0 Then
             DocumentViewer1.DocumentSource = ""
-            ' With format "#,#", 1234567 shows as "1,234,567", -500 as "-500", and zero shows
-            ' nothing, leaving "()".
+            ' With format "#,0", 1234567 shows as "1,234,567", -500 as "-500", and zero as "0".
             DevExpress.XtraEditors.XtraMessageBox.Show("كشف حساب النقدية حالياً " & vbNewLine &
                                                        "------------------------" & vbNewLine &
-                                                       "(" & OpeningBalance.ToString("#,#") & ")", "",
+                                                       "(" & OpeningBalance.ToString("#,0") & ")", "",
                                                           System.Windows.Forms.MessageBoxButtons.OK,
                                                           System.Windows.Forms.MessageBoxIcon.Information)
             Return
