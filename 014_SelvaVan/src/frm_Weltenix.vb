@@ -248,9 +248,9 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
             ' VB treats Nothing as an empty string when comparing, so this only requires a
             ' non-empty name.
             If SaveFileDialog1.ShowDialog = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                ' The check is case-sensitive. A name not ending in lower-case ".xlsx" skips the
-                ' export, yet the message below is still shown.
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                ' A name not ending in ".xlsx", in any letter case, skips the export, yet the
+                ' message below is still shown.
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim fileName As String = SaveFileDialog1.FileName.ToString
                     GridControl1.ExportToXlsx(fileName)
 
