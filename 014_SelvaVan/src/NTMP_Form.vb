@@ -247,12 +247,12 @@ GROUP BY
     B_No, nmtp_code, GFromDate, GToDate, RentalAmount, a_name, Checkoutdatetime;"
 
         Using adapterCmd As New SqlCommand(QueryString, Conn)
-            ' Both bounds are day strings, so each compares as midnight of that day. B_date must
-            ' also fall within gFromDate and gTodate.
-            adapterCmd.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            adapterCmd.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            adapterCmd.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            adapterCmd.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' Both bounds are dates without a time, so each compares as midnight of that day. B_date
+            ' must also fall within gFromDate and gTodate.
+            adapterCmd.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            adapterCmd.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            adapterCmd.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            adapterCmd.Parameters.AddWithValue("@gToDate", gTodate.Date)
             Dim da As New SqlDataAdapter(adapterCmd)
             da.Fill(bookingsTable)
         End Using
