@@ -361,7 +361,7 @@ Public Class BankForm
             Dim aSql As String = ""
             aSql = "select b_uploaded, exp_id, exp_date, exp_no, exp_amt, ec.expcat_name, exp_desc, u_name, ec.expcat_id, exp_image from h_expense as e 
                    left outer join h_expcat as ec on e.expcat_id = ec.expcat_id  WHERE ec.ch_id_bank=1
-                   and  exp_date = '" & Format((CDate(Date_DTP.EditValue).ToString("yyyy/MM/dd")), "") & "' " & " order by exp_date , exp_id DESC"
+                   and  exp_date = '" & Format((CDate(Date_DTP.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)), "") & "' " & " order by exp_date , exp_id DESC"
 
             Using cmd As New SqlClient.SqlCommand(aSql, Conn)
                 Using da As New SqlClient.SqlDataAdapter(cmd)
