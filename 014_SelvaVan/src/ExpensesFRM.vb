@@ -370,7 +370,7 @@ Public Class ExpensesFRM
                    and  exp_date = @exp_date  order by exp_date , exp_id DESC"
 
             Using myCMD As New SqlCommand(MyQuery, Conn)
-                myCMD.Parameters.AddWithValue("@exp_date", Format(CDate(Date_DTP.EditValue).ToString("yyyy/MM/dd"), ""))
+                myCMD.Parameters.AddWithValue("@exp_date", CDate(Date_DTP.EditValue).Date)
                 Using myDa As New SqlDataAdapter(myCMD)
                     Using ds As New DataSet
                         myDa.Fill(ds)
