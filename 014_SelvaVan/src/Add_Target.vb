@@ -44,8 +44,8 @@ Public Class Add_Target
           as x"
         Dim res As Decimal = 0D
         Using cmd As New SqlCommand(sSQL, Conn)
-            cmd.Parameters.AddWithValue("@date_from", DateTimePicker1.Value.ToString("yyyy-MM-dd"))
-            cmd.Parameters.AddWithValue("@date_to", DateTimePicker2.Value.ToString("yyyy-MM-dd"))
+            cmd.Parameters.AddWithValue("@date_from", DateTimePicker1.Value.Date)
+            cmd.Parameters.AddWithValue("@date_to", DateTimePicker2.Value.Date)
             If Conn.State <> ConnectionState.Open Then
                 Conn.Open()
             End If
@@ -82,7 +82,7 @@ Public Class Add_Target
         If txtID.Text = "" Then
             If Not String.IsNullOrEmpty(FromDate_DTP.Text) Then
                 Cmd.CommandText = "Select count(*) from h_target where target_date = @target_date"
-                Cmd.Parameters.AddWithValue("@target_date", [Format](CDate(FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), ""))
+                Cmd.Parameters.AddWithValue("@target_date", CDate(FromDate_DTP.EditValue).Date)
                 ' Only one target is allowed per month, and this is checked only when adding.
                 If Cmd.ExecuteScalar > 0 Then
                     XtraMessageBox.Show(IIf(gLang = "ar", "هذا الشهر تم تسجيله مسبقاً بالفعل ", "This Date Already exist"))
@@ -97,7 +97,7 @@ Public Class Add_Target
 
         Dim ParamNames() As String = {"@target_num", "@target_date", "@min_percent", "@max_percent", "@target_got", "@done", "@wh_id", "@city_id"}
         ' Values are matched to ParamNames by position, so both arrays must keep the same order.
-        Dim ParamValues() As String = {txtTarget.Text, [Format](CDate(FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), ""), txtMin.Text, txtMax.Text, txtTargetgot.Text, Val(txtDone.Text), txtWh_id.Text, txtCity_id.Text}
+        Dim ParamValues() As String = {txtTarget.Text, [Format](CDate(FromDate_DTP.EditValue).ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture), ""), txtMin.Text, txtMax.Text, txtTargetgot.Text, Val(txtDone.Text), txtWh_id.Text, txtCity_id.Text}
 
         Try
             If MDC.SaveData(sSQL, ParamNames, ParamValues) = True Then
