@@ -221,7 +221,7 @@ Partial Public Class HBookingFrm
                         _OLD_check = "update h_bookingdays set dv_price=" & _nRentalAmount.ToString(CultureInfo.InvariantCulture) & ", dv_discount=" & _nDiscount.ToString(CultureInfo.InvariantCulture) &
                             ", dv_lodgingtax=" & _lodgingtax.ToString(CultureInfo.InvariantCulture) & ", dv_vat=" & _lnVatAmount.ToString(CultureInfo.InvariantCulture) & ", dv_total=" & _total.ToString(CultureInfo.InvariantCulture) &
                             " where b_id = " & BookingId.ToString &
-                            " and dv_date >= '" & DateTime.Today.ToString("yyyy-MM-dd") & "'"
+                            " and dv_date >= '" & DateTime.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) & "'"
                         Using daysCmd As New SqlClient.SqlCommand(_OLD_check, Conn)
                             daysCmd.ExecuteNonQuery()
                         End Using
