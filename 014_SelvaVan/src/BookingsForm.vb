@@ -428,7 +428,7 @@ Public Class BookingsForm
                         ", dv_lodgingtax=" & vlt.ToString &
                         ", dv_vat=" & vv.ToString &
                         ", dv_total=" & vtt.ToString &
-                        " where b_id = @b_id and dv_date >= '" & Date.Today.ToString("yyyy-MM-dd") & "'"
+                        " where b_id = @b_id and dv_date >= '" & Date.Today.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "'"
                 Using xCmd As New SqlClient.SqlCommand(q, Conn)
                     xCmd.Parameters.AddWithValue("@b_id", txtBookingId.Text.ToString)
                     xCmd.ExecuteNonQuery()
