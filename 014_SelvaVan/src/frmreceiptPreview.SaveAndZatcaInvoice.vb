@@ -270,7 +270,7 @@ Partial Public Class frmreceiptPreview
                     ' The stay dates go into the SQL text as yyyy/MM/dd. b_uploaded is reset to 0
                     ' together with them. A failure here is only logged and does not stop the rest
                     ' of the save.
-                    Using Cmd As New SqlClient.SqlCommand("UPDATE h_bookings SET b_uploaded=0, FromDate='" & Format((CDate(FromDate_DTP_1.EditValue).ToString("yyyy/MM/dd")), "") & "' ,ToDate='" & Format((CDate(ToDate_DTP_1.EditValue).ToString("yyyy/MM/dd")), "") & "' WHERE B_Id= @B_Id ", Conn)
+                    Using Cmd As New SqlClient.SqlCommand("UPDATE h_bookings SET b_uploaded=0, FromDate='" & Format((CDate(FromDate_DTP_1.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture)), "") & "' ,ToDate='" & Format((CDate(ToDate_DTP_1.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture)), "") & "' WHERE B_Id= @B_Id ", Conn)
                         Cmd.Parameters.AddWithValue("@B_Id", txtBookingId.Text.ToString)
                         Cmd.ExecuteNonQuery()
                     End Using
