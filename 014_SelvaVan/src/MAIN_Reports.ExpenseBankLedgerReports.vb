@@ -231,9 +231,9 @@ ORDER BY gFromDate"
     End Sub
 
     Private Sub btnLedger_rpt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLedger_rpt.Click
-        ' When opening fails, the error is shown here and the handler stops. In
-        ' this handler the queries sit outside any Try, so their exceptions go up to the caller
-        ' instead of a message box.
+        ' When opening fails, or the opening balance cannot be read, the error is shown and the
+        ' handler stops. The ledger query sits outside any Try, so its exceptions go up to the
+        ' caller instead of a message box.
         Try
             If Conn.State <> ConnectionState.Open Then
                 OpenConn()
@@ -250,19 +250,24 @@ ORDER BY gFromDate"
         Dim qryOpeningBal = "Select sum(Dr) - sum(Cr) from ledgerview where receipt_mode = 'C' and vdate < @vdate"
         Dim OpeningBalance As Integer = 0
         Dim dOpeningBalance As Decimal = 0
-        Using cmd As New SqlCommand(qryOpeningBal, Conn)
-            ' The parameter is typed Date, so any time part of the picked value is dropped before
-            ' comparing.
-            cmd.Parameters.Add("@vdate", SqlDbType.Date).Value = From_dtp.EditValue
-            ' An empty ledger before the start date makes the SUM return NULL, which arrives as
-            ' DBNull; DBNull.ToString() gives "", and Val("") gives 0, so the opening balance
-            ' falls back to zero instead of failing.
-            dOpeningBalance = Val(cmd.ExecuteScalar().ToString())
-            ' Decimal to Integer rounds to the nearest even whole number, so 1234.5 becomes 1234
-            ' and 1235.5 becomes 1236. Only the message box uses this value; the report gets the
-            ' exact decimal through pOpeningBal.
-            OpeningBalance = dOpeningBalance
-        End Using
+        Try
+            Using cmd As New SqlCommand(qryOpeningBal, Conn)
+                ' The parameter is typed Date, so any time part of the picked value is dropped before
+                ' comparing.
+                cmd.Parameters.Add("@vdate", SqlDbType.Date).Value = From_dtp.EditValue
+                ' An empty ledger before the start date makes the SUM return NULL, which arrives as
+                ' DBNull; DBNull.ToString() gives "", and Val("") gives 0, so the opening balance
+                ' falls back to zero instead of failing.
+                dOpeningBalance = Val(cmd.ExecuteScalar().ToString())
+                ' Decimal to Integer rounds to the nearest even whole number, so 1234.5 becomes 1234
+                ' and 1235.5 becomes 1236. Only the message box uses this value; the report gets the
+                ' exact decimal through pOpeningBal.
+                OpeningBalance = dOpeningBalance
+            End Using
+        Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+            Return
+        End Try
 
         ' Receipts count as debits only when unchecked and cash. Refunds count as credits whatever
         ' their mode, and expenses are always tagged 'C'. The union has no ORDER BY, so row order
