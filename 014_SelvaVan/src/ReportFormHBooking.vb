@@ -4,6 +4,7 @@ Imports CrystalDecisions.CrystalReports.Engine
 Public Class ReportFormHBooking
     Public Property ReportName As String
     Public Property QuotId As Integer
+    Private oReportDoc As ReportDocument
     Private Sub ReportForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             ' A missing or unreadable icon file is ignored, and the form keeps its default icon.
@@ -45,11 +46,19 @@ Public Class ReportFormHBooking
         ReportName = rptName
         Me.QuotId = quotId
     End Sub
+    Private Sub ReleaseReport(sender As Object, e As EventArgs) Handles Me.FormClosed, Me.Disposed
+        If oReportDoc IsNot Nothing Then
+            oReportDoc.Close()
+            oReportDoc.Dispose()
+            oReportDoc = Nothing
+        End If
+    End Sub
     Private Sub SetDb()
 
 
         Try
             Dim repDoc As New ReportDocument
+            oReportDoc = repDoc
             ' The report file is looked up in the application's startup folder, so ReportName is a
             ' file name relative to it.
             repDoc.Load(Application.StartupPath & "\" & ReportName)
