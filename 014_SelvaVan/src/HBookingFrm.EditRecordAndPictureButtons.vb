@@ -238,7 +238,7 @@ Partial Public Class HBookingFrm
         Sdr = Cmd.ExecuteReader
         Sdr.Read()
         CustomerName = Sdr.Item("ch_name").ToString
-        CustomerBlocked = Sdr.Item("ch_block").ToString
+        CustomerBlocked = Sdr.Item("ch_block").ToString <> "" AndAlso CBool(Sdr.Item("ch_block").ToString)
         Label20.Text = CustomerName
         ' A NULL or unreadable image clears the picture instead of stopping the load.
         Try
