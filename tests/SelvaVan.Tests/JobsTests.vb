@@ -582,4 +582,32 @@ Public Class JobsTests
         Global.SelvaVan.My.MyProject.Forms.MainForm = Nothing
         If stepError IsNot Nothing Then Throw New Exception("A step failed", stepError)
     End Sub
+
+    ''' <summary>J40/J44: a guest with no block flag opens from the guest search, and the second of two saves in the open guest form is kept.</summary>
+    <Fact>
+    Public Sub GuestSavedTwiceFromTheSearchKeepsTheSecondEdit()
+        sql.Execute($"INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_enteredat, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id) VALUES (N'Twice Saved Guest', '966500000031', '1000000031', '{Now.AddDays(-2):yyyy-MM-dd}', '1990/05/17', 1, 1, 1, 1)")
+        Try
+            steps("PersonSearchForm") = Sub(f)
+                                            Dim search = CType(f, PersonSearchForm)
+                                            Dim row = CType(search.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList().FindIndex(Function(r) r("ch_name").ToString() = "Twice Saved Guest")
+                                            ClickGridButton(search.GridControl1, row, search.GridColumn1)
+                                        End Sub
+            steps("frmPerson") = Sub(f)
+                                     Dim person = CType(f, frmPerson)
+                                     person.Mobile_TXT.Text = "966511111131"
+                                     person.ToolStripButton2.PerformClick()
+                                     person.Mobile_TXT.Text = "966511111132"
+                                     person.ToolStripButton2.PerformClick()
+                                 End Sub
+            Dim main = SignIn()
+
+            ClickItem(main.BarButtonItem12)
+
+            Assert.Equal("966511111132", Scalar("SELECT ch_mobileno FROM h_customer WHERE ch_name = N'Twice Saved Guest'").ToString())
+        Finally
+            ' Out of the searches' last 30 days; the row stays, as other tests count on the first ch_id.
+            sql.Execute("UPDATE h_customer SET ch_enteredat = '2000-01-01' WHERE ch_name = N'Twice Saved Guest'")
+        End Try
+    End Sub
 End Class
