@@ -610,4 +610,32 @@ Public Class JobsTests
             sql.Execute("UPDATE h_customer SET ch_enteredat = '2000-01-01' WHERE ch_name = N'Twice Saved Guest'")
         End Try
     End Sub
+
+    ''' <summary>J20/J41: a guest with no block flag, picked in the booking dialog's guest search, becomes its guest.</summary>
+    <Fact>
+    Public Sub GuestWithNoBlockFlagPickedInTheBookingDialogBecomesItsGuest()
+        sql.Execute($"INSERT INTO h_customer (ch_name, ch_mobileno, ch_enteredat) VALUES (N'Unflagged Guest', '966544444432', '{Now.AddDays(-1):yyyy-MM-dd}')")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (92, '902', '902', 1, 'V', 1, 0, 92)")
+        Try
+            Dim picked As String = Nothing
+            steps("XtraForm1") = Sub(f)
+                                     Dim booking = CType(f, XtraForm1)
+                                     Press(booking.SearchPerson_PIC)
+                                     picked = booking.PersonId & "|" & booking.Label20.Text
+                                 End Sub
+            steps("PersomSearchForm2") = Sub(f)
+                                             Dim search = CType(f, PersomSearchForm2)
+                                             Dim row = CType(search.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList().FindIndex(Function(r) r("ch_name").ToString() = "Unflagged Guest")
+                                             ClickGridButton(search.GridControl1, row, search.GridColumn111)
+                                         End Sub
+            Dim main = SignIn()
+
+            ClickTile(main, "902", MouseButtons.Left)
+
+            Assert.Equal(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = N'Unflagged Guest'").ToString() & "|Unflagged Guest", picked)
+        Finally
+            ' Out of the searches' last 30 days; the row stays, as other tests count on the first ch_id.
+            sql.Execute("UPDATE h_customer SET ch_enteredat = '2000-01-01' WHERE ch_name = N'Unflagged Guest'; DELETE FROM h_apartment WHERE a_id = 92")
+        End Try
+    End Sub
 End Class
