@@ -638,4 +638,16 @@ Public Class JobsTests
             sql.Execute("UPDATE h_customer SET ch_enteredat = '2000-01-01' WHERE ch_name = N'Unflagged Guest'; DELETE FROM h_apartment WHERE a_id = 92")
         End Try
     End Sub
+
+    ''' <summary>J44: a Hijri birthday on a 30th that the Gregorian calendar lacks becomes its Gregorian date; a 30th that the Hijri month lacks is kept as typed.</summary>
+    <Fact>
+    Public Sub HijriBirthdayOnTheThirtiethIsTurnedIntoItsGregorianDate()
+        Using person As New frmPerson()
+            person.txtHijriDate.Text = "1411/02/30"
+            Assert.Equal("1990/09/19", person.txtBirthday.Text)
+
+            person.txtHijriDate.Text = "1410/06/30"
+            Assert.Equal("1410/06/30", person.txtBirthday.Text)
+        End Using
+    End Sub
 End Class
