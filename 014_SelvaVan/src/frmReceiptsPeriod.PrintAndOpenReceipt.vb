@@ -40,9 +40,8 @@ Partial Public Class frmReceiptsPeriod
             Dim ReceiId As Object = grdReceipts.GetRowCellValue(focusedRowHandle, grdReceipts.Columns("R_ID"))
             Dim Rcpt_TYPE As Object = grdReceipts.GetRowCellValue(focusedRowHandle, grdReceipts.Columns("RecType_Zatca"))
             Dim Rcpt_T As String
-            ' A missing cell becomes "0". A DBNull cell turns into an empty string, which matches
-            ' neither case, so nothing is printed.
-            Rcpt_T = If(Rcpt_TYPE Is Nothing, "0", Rcpt_TYPE.ToString)
+            ' A missing or DBNull cell becomes "0", as in the search handler.
+            Rcpt_T = If(Rcpt_TYPE Is Nothing OrElse IsDBNull(Rcpt_TYPE), "0", Rcpt_TYPE.ToString)
             Select Case Rcpt_T
                 Case "0" '*********************************** YES company ************************************
                     Try
@@ -52,8 +51,8 @@ Partial Public Class frmReceiptsPeriod
                             myCommand3.Parameters.AddWithValue("@R_ID", ReceiId)
                             Using myReader3 = myCommand3.ExecuteReader
                                 ' If no row comes back, TotalReceived stays 0, and the amount in
-                                ' words is built for zero. A failed query is also swallowed and
-                                ' leaves 0.
+                                ' words is built for zero. A failed query shows its message and
+                                ' nothing is printed.
                                 myReader3.Read()
                                 If myReader3.HasRows Then
                                     ' Val parses with "." as the decimal point, and DBNull gives
@@ -63,7 +62,8 @@ Partial Public Class frmReceiptsPeriod
                             End Using
                         End Using
                     Catch ex As Exception
-
+                        DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+                        Return
                     End Try
                     ' The words must be computed here, before the report parameters below copy
                     ' gNumToWord and gNumToWord2.
@@ -139,7 +139,8 @@ Partial Public Class frmReceiptsPeriod
                             End Using
                         End Using
                     Catch ex As Exception
-
+                        DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+                        Return
                     End Try
                     gNumToWord = NumToWord(TotalReceived, 2, 0) ' ARABIC
                     gNumToWord2 = NumToWord(TotalReceived, 2, 1) 'English
@@ -250,6 +251,7 @@ Partial Public Class frmReceiptsPeriod
         Dim bk_id As Integer = 0
         Dim rec_id As Integer = 0
         Dim Pr_id As Integer = 0
+        Try
         ' Each selected row writes into the same frm fields, so the last valid selected row
         ' decides what the form shows. The form is shown once, after the loop.
         For Each selectedRow As Integer In rows
@@ -425,6 +427,12 @@ Partial Public Class frmReceiptsPeriod
             Catch ex As Exception
             End Try
         Next
+        Catch ex As Exception
+            ' A row value that fails to convert ends the loop; the wait form is closed before the message.
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+            Return
+        End Try
 
         MainForm.SplashScreenManager2.CloseWaitForm()
         ' The handler is attached before ShowDialog so edits saved in the dialog reach the grid. A
