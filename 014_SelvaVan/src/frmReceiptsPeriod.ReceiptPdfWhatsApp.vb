@@ -23,8 +23,8 @@ Partial Public Class frmReceiptsPeriod
             Dim RecType_Zatca_Obj As Object = grdReceipts.GetRowCellValue(k, grdReceipts.Columns("RecType_Zatca"))
 
 
-            ' A missing cell value is treated as "0", so it gets the simple layout.
-            Dim RecType_Zatca As String = If(RecType_Zatca_Obj Is Nothing, "0", RecType_Zatca_Obj.ToString)
+            ' A missing or NULL cell value is treated as "0", so it gets the simple layout.
+            Dim RecType_Zatca As String = If(RecType_Zatca_Obj Is Nothing OrElse IsDBNull(RecType_Zatca_Obj), "0", RecType_Zatca_Obj.ToString)
             Dim folder As String = Application.StartupPath & "\PDF"
             If RecType_Zatca = "0" Then
 
