@@ -256,6 +256,7 @@ Public Class frmRelatedDailyReceipts
         ' Attached before ShowDialog so that saves made while the dialog is open reach this grid.
         AddHandler frm.RecordUpdated, AddressOf OnReceiptUpdated ' Hook into the event
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
 
@@ -536,9 +537,9 @@ Public Class frmRelatedDailyReceipts
         End Try
 
         Using frm As New frmreceiptPreview()
-            ' Int16 again: a RentalAmount above 32767 or a NULL value throws, the Catch keeps 0,
-            ' and the new receipt opens with amount 0.
-            Dim RentalAmount As Int16 = 0
+            ' A NULL RentalAmount throws on conversion, the Catch keeps 0, and the new receipt
+            ' opens with amount 0.
+            Dim RentalAmount As Decimal = 0
             Try
                 Using cmd As New SqlClient.SqlCommand("select RentalAmount from h_bookings where b_id = @b_id", Conn)
                     cmd.Parameters.AddWithValue("@b_id", bookingId)
@@ -607,9 +608,8 @@ Public Class frmRelatedDailyReceipts
 
                 RefundId = grdRefunds.GetRowCellValue(rh, "R_ID").ToString
                 frm.Label18.Text = RefundId
-                ' The date round-trips through a dd/MM/yyyy string, so assigning it back to Value
-                ' relies on the current culture reading day first.
-                frm.ReceiptDateTimePicker.Value = Format(CDate(grdRefunds.GetRowCellValue(rh, "Receipt_date")).ToString("dd/MM/yyyy"))
+                ' The date is assigned as a date, whatever order the culture reads day and month in.
+                frm.ReceiptDateTimePicker.Value = CDate(grdRefunds.GetRowCellValue(rh, "Receipt_date")).Date
                 Dim t As Date = frm.ReceiptDateTimePicker.Value
                 frm.Time_DTP2.Text = grdRefunds.GetRowCellValue(rh, "Receipt_Time")
                 B_Id = grdRefunds.GetRowCellValue(rh, "B_Id").ToString
@@ -681,6 +681,7 @@ Public Class frmRelatedDailyReceipts
         Next
         MainForm.SplashScreenManager2.CloseWaitForm()
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
     Private Sub CustomizeSearchLookUpEdit(ByVal form As NewRefundForm)
         ' All columns are hidden first, so only the three fields named below can show. A field
