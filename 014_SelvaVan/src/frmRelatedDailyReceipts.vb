@@ -71,8 +71,8 @@ Public Class frmRelatedDailyReceipts
             For Each rh In rowHandlesArray
                 If rh >= 0 Then
                     frm.txtOldReceiptName.Text = grdReceipts.GetRowCellValue(rh, grdReceipts.Columns("Receipt_No"))
-                    frm.txtOldBookingName.Text = grdReceipts.GetRowCellValue(rh, grdReceipts.Columns("b_no"))
-                    frm.txtPurpose.Text = grdReceipts.GetRowCellValue(rh, grdReceipts.Columns("Purpose"))
+                    frm.txtOldBookingName.Text = Convert.ToString(grdReceipts.GetRowCellValue(rh, grdReceipts.Columns("b_no")))
+                    frm.txtPurpose.Text = Convert.ToString(grdReceipts.GetRowCellValue(rh, grdReceipts.Columns("Purpose")))
                 End If
             Next
             frm.ShowDialog()
