@@ -439,6 +439,7 @@ Partial Public Class frmReceiptsPeriod
         ' new frm is created per click, so handlers do not pile up.
         AddHandler frm.RecordUpdated, AddressOf OnReceiptUpdated
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     ''' <summary>
