@@ -527,6 +527,7 @@ Partial Public Class HBookingFrm
         MainForm.SplashScreenManager2.CloseWaitForm()
 
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
 
