@@ -303,6 +303,7 @@ Partial Public Class HBookingFrm
         ' Closed before ShowDialog, which blocks until the refund form is closed.
         MainForm.SplashScreenManager2.CloseWaitForm()
         NewRefundform.ShowDialog()
+        NewRefundform.Dispose()
 
     End Sub
 
