@@ -365,7 +365,7 @@ Partial Public Class frmreceiptPreview
             LodgingAmtTemp = LodgingAmtTemp
 
             Me.LodgingAmount_TXT.Text = LodgingAmtTemp
-            Me.AfterLodgingTax_LBL.Text = amt + LodgingAmtTemp
+            Me.AfterLodgingTax_LBL.Text = amt - VatAmt
             Me.txtvat_total.Text = VatAmt
             Me.txtinvoice_total.Text = amt
 
