@@ -356,6 +356,7 @@ Partial Public Class ReceiptFRM
                 cmd.Parameters.AddWithValue("@b_periodtype", PeriodType_CMB.SelectedItem.ToString.Substring(0, 2))
                 cmd.Parameters.Add(New SqlParameter("@b_arrivaldate", SqlDbType.[Date])).Value = Arrival_DTP.Value.Date
             Catch ex As Exception
+                WriteLog("ReceiptFRM:SaveRecord:2:" & ex.Message)
             End Try
 
             ' Stored as 1 or 0 rather than a boolean.
