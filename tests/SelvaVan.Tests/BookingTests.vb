@@ -526,6 +526,28 @@ Public Class BookingTests
         Assert.Equal(20D, share)
         Assert.False(waiting)
     End Sub
+
+    <Fact>
+    Public Sub RefundDatedAfterTheTwelfthOpensFromTheRoomsBookingList()
+        Dim bookingId = CheckedInBooking(235.75D, 300D)
+        sql.Execute($"UPDATE h_bookings SET bookingclosed = 1 WHERE b_id = {bookingId};
+            INSERT INTO h_refunds (b_id, apartment_id, receipt_no, receipt_date, receipt_time, receipt_type, receipt_mode, vatenabled, total_received, wh_id) VALUES ({bookingId}, 702, 'SV-F725', '2026-01-25', '10:00:00', 'F', 'C', 1, 64.25, 1)")
+        Dim shown As Date
+        Using driver As New DialogDriver
+            driver.Then(Of frmSingleBookings)(Sub(f) f.BeginInvoke(Sub() ClickGridButton(f.GridControl1, f.GridColumn10, 0)))
+            driver.Then(Of frmRelatedDailyReceipts)(Sub(f) f.BeginInvoke(Sub() ClickGridButton(f.GridControl2, f.GridColumn96, 0)))
+            driver.Then(Of NewRefundForm)(Sub(f)
+                                              shown = f.ReceiptDateTimePicker.Value.Date
+                                              f.Close()
+                                          End Sub)
+            driver.Then(Of frmRelatedDailyReceipts)(Sub(f) f.Close())
+            driver.Then(Of frmSingleBookings)(Sub(f) f.Close())
+            RoomMenu(main.btnRoomBookingList)
+            driver.AssertDone()
+        End Using
+        Assert.Equal(New Date(2026, 1, 25), shown)
+    End Sub
+
 End Class
 
 ''' <summary>
