@@ -548,6 +548,28 @@ Public Class BookingTests
         Assert.Equal(New Date(2026, 1, 25), shown)
     End Sub
 
+    <Fact>
+    Public Sub ClearingTheUserFilterListsEveryUsersReceiptsAgain()
+        Dim bookingId = CheckedInBooking(235.75D, 120D)
+        sql.Execute($"INSERT INTO h_receipts (b_id, apartment_id, receipt_no, receipt_date, receipt_type, receipt_mode, total_received, checked1, u_id, wh_id, RecType_Zatca) VALUES ({bookingId}, 702, 'SV-R703', '{Today:yyyy-MM-dd}', 'R', 'C', 80, 0, 2, 1, 0)")
+        Dim filtered As String() = Nothing, cleared As String() = Nothing
+        Using driver As New DialogDriver
+            driver.Then(Of frmReceiptsPeriod)(Sub(f)
+                                                   Dim numbers = Function() Enumerable.Range(0, f.grdReceipts.RowCount).Select(Function(r) f.grdReceipts.GetRowCellValue(r, "Receipt_No").ToString()).ToArray()
+                                                   f.SearchLookUpEdit1.EditValue = 1
+                                                   filtered = numbers()
+                                                   f.SearchLookUpEdit1.EditValue = Nothing
+                                                   cleared = numbers()
+                                                   f.Close()
+                                               End Sub, Function(f) f.grdReceipts.RowCount > 0)
+            ClickItem(main.BarButtonItem9)
+            driver.AssertDone()
+        End Using
+        Assert.Contains("SV-R702", filtered)
+        Assert.DoesNotContain("SV-R703", filtered)
+        Assert.Contains("SV-R702", cleared)
+        Assert.Contains("SV-R703", cleared)
+    End Sub
 End Class
 
 ''' <summary>
