@@ -135,16 +135,16 @@ Partial Public Class SyncUp
                             Dim btod As String = CDate(dtrs.Item("todate")).Year.ToString() & "-" & Format(CDate(dtrs.Item("todate")).Month, "00") & "-" & Format(CDate(dtrs.Item("todate")).Day, "00")
                             Dim bgfrom As String = CDate(dtrs.Item("GFromDate")).Year.ToString() & "-" & Format(CDate(dtrs.Item("GFromDate")).Month, "00") & "-" & Format(CDate(dtrs.Item("GFromDate")).Day, "00")
                             Dim bgto As String = CDate(dtrs.Item("GToDate")).Year.ToString() & "-" & Format(CDate(dtrs.Item("GToDate")).Month, "00") & "-" & Format(CDate(dtrs.Item("GToDate")).Day, "00")
-                            Dim ostr As String = "b_id=" & bid &
-                                   "&b_no=" & bno &
-                                   "&B_Non=" & bnon &
-                                   "&b_key=" & bkey &
+                            Dim ostr As String = "b_id=" & Uri.EscapeDataString(bid) &
+                                   "&b_no=" & Uri.EscapeDataString(bno) &
+                                   "&B_Non=" & Uri.EscapeDataString(bnon) &
+                                   "&b_key=" & Uri.EscapeDataString(bkey) &
                                    "&b_date=" & bdate &
                                    "&bs_id=" & bsid &
                                    "&customer_id=" & bcid &
-                                   "&ch_num=" & bchno &
-                                   "&rental=" & brental &
-                                   "&calendar=" & bcalendar &
+                                   "&ch_num=" & Uri.EscapeDataString(bchno) &
+                                   "&rental=" & Uri.EscapeDataString(brental) &
+                                   "&calendar=" & Uri.EscapeDataString(bcalendar) &
                                    "&hb_time_from=" & bfromd &
                                    "&hb_time_to=" & btod &
                                    "&ucoutdt=" & bctime.ToString &
@@ -163,12 +163,12 @@ Partial Public Class SyncUp
                             Dim bmonths As String = IIf(IsDBNull(dtrs.Item("Months")), "0", dtrs.Item("months"))
                             Dim bapartid As String = IIf(IsDBNull(dtrs.Item("ApartmentId")), "0", dtrs.Item("apartmentid"))
                             Dim bnormp As String = IIf(IsDBNull(dtrs.Item("NormalPrice")), "0", dtrs.Item("normalprice"))
-                            Dim ostr1 As String = "&Hfromdate=" & bhfromd &
-                                "&htodate=" & bhtod &
+                            Dim ostr1 As String = "&Hfromdate=" & Uri.EscapeDataString(bhfromd) &
+                                "&htodate=" & Uri.EscapeDataString(bhtod) &
                                 "&days=" & bdays &
                                 "&peakdays=" & bpeakdays &
-                                "&fromtime=" & bftime &
-                                "&totime=" & bttime &
+                                "&fromtime=" & Uri.EscapeDataString(bftime) &
+                                "&totime=" & Uri.EscapeDataString(bttime) &
                                 "&hours=" & bhours &
                                 "&months=" & bmonths &
                                 "&apartmentid=" & bapartid &
@@ -205,10 +205,10 @@ Partial Public Class SyncUp
                             Dim btaxincluded As String = IIf(IsDBNull(dtrs.Item("taxincluded")), "0", dtrs.Item("taxincluded"))
                             Dim bs1 As String = IIf(IsDBNull(dtrs.Item("s1")), "0", dtrs.Item("s1"))
                             Dim bdbuser As String = IIf(IsDBNull(dtrs.Item("bdUserName")), "", dtrs.Item("bdUserName"))
-                            ' Comments is the only value escaped before it goes into the query
+                            ' Text values are escaped before they go into the query
                             ' string. An unescaped & would start a new parameter, and an unescaped
-                            ' # would cut the URL off at a fragment. All other values are appended
-                            ' as they are.
+                            ' # would cut the URL off at a fragment. Numeric and date values are
+                            ' appended as they are.
                             bcomments = Uri.EscapeDataString(bcomments)
                             Dim ostr3 As String = "&balanceamount=" & baccount &
                                 "&vatrate=" & bvatrate &
@@ -220,8 +220,8 @@ Partial Public Class SyncUp
                                 "&comments=" & bcomments &
                                 "&dt_id=" & bdt_id
                             ' The bookingclosed value is sent as 1 when the column equals True and
-                            ' 0 otherwise.
-                            Dim bbookinclosed As String = IIf(dtrs.Item("bookingclosed") = True, 1, 0)
+                            ' 0 otherwise, a NULL included.
+                            Dim bbookinclosed As String = IIf(Not IsDBNull(dtrs.Item("bookingclosed")) AndAlso dtrs.Item("bookingclosed") = True, 1, 0)
                             Dim ostr4 As String = "&wh_id=" & gWh_ID.ToString() &
                              "&bookingclosed=" & bbookinclosed.ToString()
                             Dim ostr5 As String = "&b_persons=" & bperson.ToString() &
@@ -236,11 +236,11 @@ Partial Public Class SyncUp
                                     "&floor_id=" & bfloor.ToString()
                             Dim ostr6 As String = "&taxincluded=" & btaxincluded.ToString() &
                                     "&s1=" & bs1.ToString() &
-                                    "&bdUserName=" & bdbuser.ToString()
+                                    "&bdUserName=" & Uri.EscapeDataString(bdbuser.ToString())
                             Dim str As String = ostr + ostr1 +
                                ostr2 + ostr3 + ostr4 + ostr5 + ostr6
 
-                            Dim oWebClient As New WebClient
+                            Using oWebClient As New WebClient
                             Dim xml As New XmlDocument
                             ' The script name is appended directly, so Address_Srvr must end with
                             ' the path separator.
@@ -265,18 +265,21 @@ Partial Public Class SyncUp
                                 Debug.Write(dresult)
                                 If dresult = "success" Then
                                     Dim sup As String = "update h_bookings set b_uploaded=1 where b_id=@bid"
-                                    Dim cmdup As New SqlCommand(sup, Conn)
+                                    Using cmdup As New SqlCommand(sup, Conn)
                                     cmdup.Parameters.AddWithValue("@bid", bid)
                                     Dim mi As Integer = cmdup.ExecuteNonQuery
+                                    End Using
                                     add_item("Uploaded: " & bid.ToString)
                                 ElseIf dresult = "fail" Then
                                     Dim sup As String = "update h_bookings set b_uploaded=0 where b_id=@bid"
-                                    Dim cmdup As New SqlCommand(sup, Conn)
+                                    Using cmdup As New SqlCommand(sup, Conn)
                                     cmdup.Parameters.AddWithValue("@bid", bid)
                                     Dim mi As Integer = cmdup.ExecuteNonQuery
+                                    End Using
                                     add_item("Failed: ")
                                 End If
                             Next
+                            End Using
                         Catch ex As Exception
                             MessageBox.Show(ex.Message)
                             WriteLog("uploadbooking:x:" & ex.Message)
