@@ -20,8 +20,8 @@ Partial Public Class SyncUp
         mno = ""
         If Conn.State <> ConnectionState.Open Then Conn.Open()
 
-        ' If the count query fails, nm stays 0 and the method only reports that there is nothing
-        ' to upload.
+        ' If the count query fails, the error is reported and logged and the method stops without
+        ' uploading.
         Dim nm As UInteger = 0
 
         Try
@@ -29,7 +29,9 @@ Partial Public Class SyncUp
                 nm = cmd.ExecuteScalar
             End Using
         Catch ex As Exception
-
+            add_item("Could not count the Receipts to be uploaded")
+            WriteLog(ex.Message)
+            Exit Sub
         End Try
 
         If nm > 0 Then
@@ -106,9 +108,8 @@ Partial Public Class SyncUp
       ,[floor_id]
   FROM [dbo].[h_receipts] where  b_uploaded=0  order by r_id "
 
-            Dim cm As New SqlCommand(qry, Conn)
-            Dim rdr As SqlDataReader
-            rdr = cm.ExecuteReader
+            Using cm As New SqlCommand(qry, Conn)
+            Using rdr As SqlDataReader = cm.ExecuteReader
             If rdr.HasRows Then
                 While rdr.Read()
                     Try
@@ -197,7 +198,11 @@ Partial Public Class SyncUp
                         ' Address_Srvr is joined directly to the script name, so it has to end
                         ' with the path separator.
                         Dim url As String = Address_Srvr & "receipt_xmladd.php?" & par
-                        doc.LoadXml(wc.DownloadString(url))
+                        Try
+                            doc.LoadXml(wc.DownloadString(url))
+                        Finally
+                            wc.Dispose()
+                        End Try
                         ' The reply is XML. The text of the first receipt element under each
                         ' receipts element is the status.
                         Dim nodes As XmlNodeList = doc.GetElementsByTagName("receipts")
@@ -249,6 +254,8 @@ Partial Public Class SyncUp
                 add_item(cntr.ToString & " Receipts Uploaded......")
 
             End If
+            End Using
+            End Using
 
         Else
             add_item("No Receipts to be uploaded")
