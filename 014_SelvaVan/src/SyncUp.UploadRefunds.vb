@@ -29,13 +29,14 @@ Partial Public Class SyncUp
         Try
 
             ' A refund is pending when b_uploaded is 0 or NULL. This must match the filter in the
-            ' SELECT below so the count and the rows agree. If the count fails, TotalRefunds stays
-            ' 0 and nothing is uploaded.
+            ' SELECT below so the count and the rows agree. If the count fails, the error is logged
+            ' and nothing is uploaded.
             Using sqlcommnd1 As SqlCommand = New SqlCommand("Select count(*) from h_refunds where  b_uploaded=0 or b_uploaded is null", Conn)
                 TotalRefunds = sqlcommnd1.ExecuteScalar
             End Using
         Catch ex As Exception
-
+            WriteLog(ex.Message)
+            Exit Sub
         End Try
         If TotalRefunds > 0 Then
 
@@ -139,7 +140,7 @@ Partial Public Class SyncUp
                         Dim r_u_id As String = IIf(IsDBNull(RefundReader.Item("U_ID")), "", RefundReader.Item("U_ID"))
                         Dim r_u_name As String = IIf(IsDBNull(RefundReader.Item("U_Name")), "", RefundReader.Item("U_Name"))
                         Dim r_wh_id As String = IIf(IsDBNull(RefundReader.Item("wh_id")), "", RefundReader.Item("wh_id"))
-                        Dim refund5 As String = "&bank_name=" & r_bank_name & "&transaction_no=" & r_transaction_no & "&trans_type=" & r_trans_type & "&u_id=" & r_u_id & "&u_name=" & r_u_name & "&wh_id=" & r_wh_id
+                        Dim refund5 As String = "&bank_name=" & Uri.EscapeDataString(r_bank_name) & "&transaction_no=" & r_transaction_no & "&trans_type=" & r_trans_type & "&u_id=" & r_u_id & "&u_name=" & Uri.EscapeDataString(r_u_name) & "&wh_id=" & r_wh_id
                         Dim r_type As String = IIf(IsDBNull(RefundReader.Item("receipt_type")), "R", RefundReader.Item("receipt_type"))
                         ' A missing u_datetime sends the text "Null", while a missing ue_datetime
                         ' sends an all-zero timestamp. The two fields use different placeholders.
@@ -160,8 +161,8 @@ Partial Public Class SyncUp
                         Dim refund7 As String = "&rcpt_taxincluded=" & RefundReader.Item("rcpt_taxincluded").ToString & "&gversion=" & gVersion.ToString & "&ch_rcpt=" & chrcpt.ToString
                         Dim RefundString As String = refund1 & refund2 & refund3 & refund4 & refund5 & refund6 & refund7
 
-                        ' Only '#' is escaped here, because a bare '#' would end the query string
-                        ' and everything after it would be treated as a URL fragment.
+                        ' The other fields are sent as they are; a bare '#' in them would end the
+                        ' query string, so it is escaped here.
                         RefundString = RefundString.Replace("#", "%23")
 
                         Dim RefundClient As New System.Net.WebClient
@@ -206,6 +207,8 @@ Partial Public Class SyncUp
                     Application.DoEvents()
                 Loop
             End If
+            RefundReader.Close()
+            RefundsCommand.Dispose()
 
         Else
             add_item("No Refunds to be uploaded")
