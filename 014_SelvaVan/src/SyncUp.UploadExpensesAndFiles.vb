@@ -164,6 +164,7 @@ Partial Public Class SyncUp
                     ' This counts rows processed, not rows the server accepted.
                     add_item(PB2.Value.ToString & " Expenses Uploaded......")
                 End If
+                Readerjornals.Close()
             Else
                 add_item("No Expenses to be uploaded")
             End If
@@ -246,7 +247,8 @@ Partial Public Class SyncUp
                     End If
 
                 Catch ex As Exception
-
+                    WriteLog("Upload_backup could not be done. " & ex.Message)
+                    Return False
                 End Try
             End If
 
@@ -294,7 +296,7 @@ Partial Public Class SyncUp
             Dim _Stream_FileToUpload As System.IO.FileStream = _FileInfo.OpenRead()
             Try
                 ' Get stream from file to be uploaded (will be uploaded into stream by following code).
-                Dim _Stream_UploadTo As IO.Stream = _FtpWebRequest.GetRequestStream
+                Using _Stream_UploadTo As IO.Stream = _FtpWebRequest.GetRequestStream
                 ' Reads once before the loop; Read returning 0 marks end of file and stops the
                 ' loop.
                 Dim contentLen As Integer = _Stream_FileToUpload.Read(buff, 0, buffLength)
@@ -310,12 +312,15 @@ Partial Public Class SyncUp
 
                 _Stream_UploadTo.Close()
                 _Stream_UploadTo.Dispose()
+                End Using
 
                 _Stream_FileToUpload.Close()
                 _Stream_FileToUpload.Dispose()
 
             Catch ex As Exception
                 Return False
+            Finally
+                _Stream_FileToUpload.Close()
             End Try
             Return True
 
