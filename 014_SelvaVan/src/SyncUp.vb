@@ -253,7 +253,7 @@ Partial Public Class SyncUp
                 DeleteDirectory(mLocalUpdatePath)
             End If
         Catch ex As Exception
-
+            WriteLog(ex.ToString)
         End Try
 
     End Sub
