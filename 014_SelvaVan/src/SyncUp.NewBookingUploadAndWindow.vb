@@ -199,8 +199,8 @@ Partial Public Class SyncUp
               comments = Uri.EscapeDataString(comments)
               comments = comments.Replace("#", "%23")
               S_str = S_str & "&balanceamount=" & BalanceAmount & "&vatrate=" & VatRate & "&vatamount=" & Vatamount & "&lodgingtaxrate=" & LodgingTaxRate & "&lodgingtaxamount=" & LodgingTaxAmount & "&dependants=" & Dependants & "&discount_r_amt=" & Discount_R_Amt & "&comments=" & comments & "&dt_id=" & dt_id & "&wh_id=" & Uri.EscapeDataString(whID)
-              ' Sent as 1 or 0.
-              BookingClosed = "&bookingclosed=" & IIf(reader("bookingclosed") = True, 1, 0).ToString
+              ' Sent as 1 or 0, a NULL as 0.
+              BookingClosed = "&bookingclosed=" & IIf(Not IsDBNull(reader("bookingclosed")) AndAlso reader("bookingclosed") = True, 1, 0).ToString
               S_str = S_str & BookingClosed & "&b_persons=" & bookingnumber.ToString & "&ch_gender=" & CustomerGender.ToString & "&gtype_id=" & CustomerType.ToString & "&n_id=" & Nationality.ToString & "&bcout=" & checkoutdatetime.ToString & "&hb_checkoutdate=" & checkoutdate.ToString & "&bcin=" & bookingtime.ToString & "&vpid=" & bookingvpid.ToString
               Dim client As New WebClient()
               Dim doc As New XmlDocument()
