@@ -182,7 +182,7 @@ Partial Public Class MainForm
                             ' comment is escaped so it arrives whole.
                             comments = Uri.EscapeDataString(comments)
                             Dim qryg As String = "&balanceamount=" & balanceamount & "&vatrate=" & vatrate & "&vatamount=" & vatamount & "&lodgingtaxrate=" & lodgintaxrate & "&lodgingtaxamount=" & lodgingtaxamount & "&dependants=" & dependants & "&discount_r_amt=" & discout_r_amt & "&comments=" & comments & "&dt_id=" & dtid
-                            Dim usdisc As String = "&wh_id=" & gWh_ID.ToString & "&bookingclosed=" & IIf(rbu("bookingclosed") = True, 1, 0).ToString
+                            Dim usdisc As String = "&wh_id=" & gWh_ID.ToString & "&bookingclosed=" & IIf(Not IsDBNull(rbu("bookingclosed")) AndAlso rbu("bookingclosed") = True, 1, 0).ToString
 
                             ' Only rows with b_uploaded 0 or NULL reach this point, so this field
                             ' always carries the not-yet-uploaded state.
