@@ -25,12 +25,13 @@ Partial Public Class SyncUp
 
             Dim _Result As UInteger = 0
             Try
-                ' If this count fails, _Result stays 0 and the run reports nothing to upload.
+                ' If this count fails, the error is logged and nothing is uploaded.
                 Using cmd As New SqlCommand("Select count(*) from h_expense where  b_uploaded=0 or b_uploaded is null", Conn)
                     _Result = cmd.ExecuteScalar
                 End Using
             Catch ex As Exception
-
+                WriteLog(ex.Message)
+                Exit Sub
             End Try
             If _Result > 0 Then
                 PB2.Value = 0
