@@ -18,14 +18,14 @@ Partial Public Class SyncUp
         Dim Countering_ As UInteger = 0
         Try
             Using countCommand_ As SqlCommand = New SqlCommand("Select count(*) from h_apartment where  (b_uploaded=0 or b_uploaded is null) AND a_active=1", Conn)
-                ' If the count query fails, Countering_ stays 0 and the method reports that
-                ' nothing needs uploading.
+                ' If the count query fails, the error is logged and nothing is uploaded.
                 Countering_ = countCommand_.ExecuteScalar()
 
 
             End Using
         Catch ex As Exception
-
+            WriteLog(ex.Message)
+            Exit Sub
 
         End Try
 
