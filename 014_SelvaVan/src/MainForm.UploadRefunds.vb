@@ -36,13 +36,15 @@ Partial Public Class MainForm
         Else
             Conn.Open()
         End If
-        ' If the count query throws, v_cnt stays 0 and nothing is uploaded this run.
+        ' If the count query throws, the error is logged, v_cnt stays 0 and nothing is uploaded
+        ' this run.
         Dim v_cnt As UInteger = 0
         Try
             Using Cmd As New SqlCommand("Select count(*) from h_refunds where  b_uploaded=0 or b_uploaded is null", Conn)
                 v_cnt = Cmd.ExecuteScalar
             End Using
         Catch ex As Exception
+            WriteLog(ex.Message)
         End Try
         If v_cnt > 0 Then
             'Process
