@@ -28,11 +28,12 @@ Partial Public Class MainForm
             Try
                 Using cmd = New SqlCommand("Select count(*) from h_expense where  " _
                                       & "b_uploaded=0 or b_uploaded is null", Conn)
-                    ' If this count query throws, v stays 0 and the whole upload is skipped for
-                    ' this run.
+                    ' If this count query throws, the error is logged, v stays 0 and the whole
+                    ' upload is skipped for this run.
                     v = cmd.ExecuteScalar()
                 End Using
             Catch ex As Exception
+                WriteLog(ex.Message)
             End Try
 
             If v > 0 Then
