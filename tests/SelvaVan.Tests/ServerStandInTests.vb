@@ -205,4 +205,22 @@ Public Class ServerStandInTests
         GlobalModule.Conn.Close()
         GlobalModule.Conn.ConnectionString = previousConnection
     End Sub
+
+    ''' <summary>A refund paid through a bank whose name holds "&amp;" reaches the sync server whole through the upload timer's refund upload (SyncUp).</summary>
+    <Fact>
+    Public Sub RefundBankNameWithAmpersandReachesTheSyncServerWhole()
+        sql.Execute("INSERT INTO h_refunds (b_id, receipt_no, receipt_date, receipt_type, receipt_mode, total_received, amount_received, vatenabled, rcpt_taxincluded, bank_name, b_uploaded, wh_id) VALUES (681, 'F681', '2026-04-02', 'F', 'B', 120, 120, 0, 0, N'Arab National & Gulf Bank', 0, 1)")
+        Dim syncAddress = Global.SelvaVan.My.MySettings.Default.SyncUpAddress
+        Global.SelvaVan.My.MySettings.Default.SyncUpAddress = GlobalModule.Address_srvr & "xml_files/"
+        Try
+            Using upload As New SyncUp()
+                GetType(SyncUp).GetMethod("Upload_Refund", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(upload, Nothing)
+            End Using
+        Finally
+            Global.SelvaVan.My.MySettings.Default.SyncUpAddress = syncAddress
+        End Try
+
+        Assert.Equal(1, CInt(Scalar("SELECT b_uploaded FROM h_refunds WHERE receipt_no = 'F681'")))
+        Assert.Contains("""bank_name"": ""Arab National & Gulf Bank""", File.ReadAllText(Path.Combine(servers.DataFolder, "sync", "refund.json")))
+    End Sub
 End Class
