@@ -223,4 +223,21 @@ Public Class ServerStandInTests
         Assert.Equal(1, CInt(Scalar("SELECT b_uploaded FROM h_refunds WHERE receipt_no = 'F681'")))
         Assert.Contains("""bank_name"": ""Arab National & Gulf Bank""", File.ReadAllText(Path.Combine(servers.DataFolder, "sync", "refund.json")))
     End Sub
+
+    ''' <summary>The master download's booking sources (SyncForm), when the sync server cannot be reached after the table was emptied, list the failure instead of ending silently.</summary>
+    <Fact>
+    Public Sub BookingSourceDownloadThatCannotReachTheServerSaysSo()
+        Dim address = GlobalModule.Address_srvr
+        GlobalModule.Address_srvr = "http://127.0.0.1:1/hotel/"
+        Try
+            Using download As New SyncForm()
+                download.Download_BookingSource()
+
+                Assert.Equal(1, download.ListBox1.Items.Count)
+                Assert.NotEqual("All BS Data Updated....", download.ListBox1.Items(0).ToString())
+            End Using
+        Finally
+            GlobalModule.Address_srvr = address
+        End Try
+    End Sub
 End Class
