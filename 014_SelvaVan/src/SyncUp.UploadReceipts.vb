@@ -158,7 +158,7 @@ Partial Public Class SyncUp
                         Dim u_id As String = IIf(IsDBNull(rdr("U_ID")), "", rdr("U_ID"))
                         Dim u_name As String = IIf(IsDBNull(rdr("U_Name")), "", rdr("U_Name"))
                         Dim wh_id As String = IIf(IsDBNull(rdr("wh_id")), "", rdr("wh_id"))
-                        Dim par5 As String = "&bank_name=" & bank_name & "&transaction_no=" & transaction_no & "&trans_type=" & trans_type & "&u_id=" & u_id & "&u_name=" & u_name & "&wh_id=" & wh_id
+                        Dim par5 As String = "&bank_name=" & Uri.EscapeDataString(bank_name) & "&transaction_no=" & transaction_no & "&trans_type=" & trans_type & "&u_id=" & u_id & "&u_name=" & Uri.EscapeDataString(u_name) & "&wh_id=" & wh_id
                         Dim r_type As String = IIf(IsDBNull(rdr("receipt_type")), "R", rdr("receipt_type"))
                         ' A missing creation time is sent as the literal text "Null".
                         Dim u_datetime As String = "Null"
