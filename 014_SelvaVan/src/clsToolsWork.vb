@@ -41,14 +41,14 @@ Public Class clsToolsWork
     End Function
 
     ''' <summary>
-    ''' Returns the first column of the first row, or "" when no rows come back.
+    ''' Returns the first column of the first row, or "" when no rows come back or that value is null.
     ''' </summary>
     Public Function GetValue(SqlStr As String) As String
         Dim rslt As String = ""
         Dim dtt As New DataTable
         dtt = FillDatatable(SqlStr)
         If dtt.Rows.Count > 0 Then
-            rslt = dtt(0)(0)
+            If Not IsDBNull(dtt(0)(0)) Then rslt = dtt(0)(0)
         End If
         Return rslt
     End Function
