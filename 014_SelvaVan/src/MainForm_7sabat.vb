@@ -273,12 +273,16 @@ Public Class MainForm_7sabat
                     Dim fileName As String = SaveFileDialog1.FileName.ToString
                     Me.GridControl1.ExportToXlsx(fileName)
                     Dim xlApp = New Microsoft.Office.Interop.Excel.Application()
-                    Dim xlWorkBook = xlApp.Workbooks.Open(fileName)
-                    Dim xlWorkSheet = DirectCast(xlWorkBook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
-                    xlWorkSheet("A1:XFD1").EntireColumn.AutoFit()
-                    xlWorkBook.Save()
-                    xlWorkBook.Close()
-                    xlApp.Quit()
+                    Try
+                        Dim xlWorkBook = xlApp.Workbooks.Open(fileName)
+                        Dim xlWorkSheet = DirectCast(xlWorkBook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
+                        xlWorkSheet("A1:XFD1").EntireColumn.AutoFit()
+                        xlWorkBook.Save()
+                        xlWorkBook.Close()
+                    Finally
+                        xlApp.DisplayAlerts = False
+                        xlApp.Quit()
+                    End Try
 
                     XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
@@ -287,7 +291,7 @@ Public Class MainForm_7sabat
             End If
 
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
