@@ -127,24 +127,29 @@ Public Class frm_Expens
 
                     ' Step 2: Open the exported Excel file
                     Dim excelApp As New Microsoft.Office.Interop.Excel.Application()
-                    Dim workbook As Microsoft.Office.Interop.Excel.Workbook = excelApp.Workbooks.Open(export)
-                    ' This relies on the exported worksheet being named "Sheet".
-                    Dim worksheet As Microsoft.Office.Interop.Excel.Worksheet = CType(workbook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
+                    Try
+                        Dim workbook As Microsoft.Office.Interop.Excel.Workbook = excelApp.Workbooks.Open(export)
+                        ' This relies on the exported worksheet being named "Sheet".
+                        Dim worksheet As Microsoft.Office.Interop.Excel.Worksheet = CType(workbook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
 
-                    ' Step 3: Auto-fit all columns
-                    worksheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        ' Step 3: Auto-fit all columns
+                        worksheet.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    ' Step 4: Save changes
-                    workbook.Save()
+                        ' Step 4: Save changes
+                        workbook.Save()
 
-                    ' Step 5: Close the workbook and Excel application
-                    workbook.Close()
-                    excelApp.Quit()
+                        ' Step 5: Close the workbook and Excel application
+                        workbook.Close()
+                    Finally
+                        excelApp.DisplayAlerts = False
+                        excelApp.Quit()
+                    End Try
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
