@@ -94,16 +94,20 @@ Public Class frm_Ledger
                     Dim MyWs As Microsoft.Office.Interop.Excel.Worksheet
                     'create new excel Application
                     MyApp = New Microsoft.Office.Interop.Excel.Application()
-                    'Open excel file by specified path
-                    MyWb = MyApp.Workbooks.Open(Path)
-                    ' Expects the exported workbook to hold a sheet named "Sheet"; any other name
-                    ' throws, and the catch below skips the message.
-                    MyWs = CType(MyWb.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
-                    ' A1:XFD1 spans all 16384 columns, so every used column is autofitted.
-                    MyWs.Range("A1:XFD1").EntireColumn.AutoFit()
-                    MyWb.Save()
-                    MyWb.Close()
-                    MyApp.Quit()
+                    Try
+                        'Open excel file by specified path
+                        MyWb = MyApp.Workbooks.Open(Path)
+                        ' Expects the exported workbook to hold a sheet named "Sheet"; any other name
+                        ' throws, and the catch below shows the error instead of the message.
+                        MyWs = CType(MyWb.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
+                        ' A1:XFD1 spans all 16384 columns, so every used column is autofitted.
+                        MyWs.Range("A1:XFD1").EntireColumn.AutoFit()
+                        MyWb.Save()
+                        MyWb.Close()
+                    Finally
+                        MyApp.DisplayAlerts = False
+                        MyApp.Quit()
+                    End Try
 
 
                 End If
@@ -112,6 +116,7 @@ Public Class frm_Ledger
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
