@@ -237,16 +237,20 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
                     Me.GridControl1.ExportToXlsx(filename)
                     Dim objApp As Microsoft.Office.Interop.Excel.Application
                     objApp = New Microsoft.Office.Interop.Excel.Application()
-                    Dim excelDoc As Microsoft.Office.Interop.Excel.Workbook = objApp.Workbooks.Open(filename)
-                    Dim mysheet As Microsoft.Office.Interop.Excel.Worksheet
-                    ' The sheet is looked up by the name "Sheet", which must match what
-                    ' ExportToXlsx writes. Any failure goes to the empty Catch.
-                    mysheet = excelDoc.Sheets("Sheet")
-                    ' Row 1 spans every column up to XFD, so all exported columns are autofitted.
-                    CType(mysheet, Microsoft.Office.Interop.Excel.Worksheet).Range("A1:XFD1").EntireColumn.AutoFit()
-                    excelDoc.Save()
-                    excelDoc.Close()
-                    objApp.Quit()
+                    Try
+                        Dim excelDoc As Microsoft.Office.Interop.Excel.Workbook = objApp.Workbooks.Open(filename)
+                        Dim mysheet As Microsoft.Office.Interop.Excel.Worksheet
+                        ' The sheet is looked up by the name "Sheet", which must match what
+                        ' ExportToXlsx writes. Any failure goes to the Catch, which shows it.
+                        mysheet = excelDoc.Sheets("Sheet")
+                        ' Row 1 spans every column up to XFD, so all exported columns are autofitted.
+                        CType(mysheet, Microsoft.Office.Interop.Excel.Worksheet).Range("A1:XFD1").EntireColumn.AutoFit()
+                        excelDoc.Save()
+                        excelDoc.Close()
+                    Finally
+                        objApp.DisplayAlerts = False
+                        objApp.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' FileName is reset because both export buttons share this dialog, so the next
@@ -254,7 +258,7 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub SimpleButton3_Click(sender As Object, e As EventArgs) Handles SimpleButton3.Click
@@ -266,19 +270,23 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
                     Me.GridControl2.ExportToXlsx(filename)
                     Dim objApp As Microsoft.Office.Interop.Excel.Application
                     objApp = New Microsoft.Office.Interop.Excel.Application()
-                    Dim excelDoc As Microsoft.Office.Interop.Excel.Workbook = objApp.Workbooks.Open(filename)
-                    Dim mysheet As Microsoft.Office.Interop.Excel.Worksheet
-                    mysheet = excelDoc.Sheets("Sheet")
-                    CType(mysheet, Microsoft.Office.Interop.Excel.Worksheet).Range("A1:XFD1").EntireColumn.AutoFit()
-                    excelDoc.Save()
-                    excelDoc.Close()
-                    objApp.Quit()
+                    Try
+                        Dim excelDoc As Microsoft.Office.Interop.Excel.Workbook = objApp.Workbooks.Open(filename)
+                        Dim mysheet As Microsoft.Office.Interop.Excel.Worksheet
+                        mysheet = excelDoc.Sheets("Sheet")
+                        CType(mysheet, Microsoft.Office.Interop.Excel.Worksheet).Range("A1:XFD1").EntireColumn.AutoFit()
+                        excelDoc.Save()
+                        excelDoc.Close()
+                    Finally
+                        objApp.DisplayAlerts = False
+                        objApp.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub RepositoryItemButtonEdit1_Click(sender As Object, e As EventArgs) Handles RepositoryItemButtonEdit1.Click
