@@ -84,15 +84,19 @@ Public Class frm_Total
 
                     ' Open the exported workbook to post-edit it.
                     Dim excelApp As New Microsoft.Office.Interop.Excel.Application()
-                    Dim workbook As Microsoft.Office.Interop.Excel.Workbook = excelApp.Workbooks.Open(LocalFile)
-                    ' Looks up the exported sheet by the name "Sheet". If it is named otherwise,
-                    ' this throws and the autofit step is skipped.
-                    Dim worksheet As Microsoft.Office.Interop.Excel.Worksheet = CType(workbook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
-                    ' A through XFD covers every column an xlsx sheet can hold.
-                    worksheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    workbook.Save()
-                    workbook.Close()
-                    excelApp.Quit()
+                    Try
+                        Dim workbook As Microsoft.Office.Interop.Excel.Workbook = excelApp.Workbooks.Open(LocalFile)
+                        ' Looks up the exported sheet by the name "Sheet". If it is named otherwise,
+                        ' this throws and the autofit step is skipped.
+                        Dim worksheet As Microsoft.Office.Interop.Excel.Worksheet = CType(workbook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
+                        ' A through XFD covers every column an xlsx sheet can hold.
+                        worksheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        workbook.Save()
+                        workbook.Close()
+                    Finally
+                        excelApp.DisplayAlerts = False
+                        excelApp.Quit()
+                    End Try
 
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & ControlChars.CrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
@@ -102,6 +106,7 @@ Public Class frm_Total
 
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
