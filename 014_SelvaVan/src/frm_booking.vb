@@ -152,18 +152,22 @@ ORDER BY w.wh_delivery"
                     Dim oSheets As Microsoft.Office.Interop.Excel.Sheets
                     Dim oSheet As Microsoft.Office.Interop.Excel.Worksheet
 
-                    oBooks = oExcel.Workbooks
-                    oBook = oBooks.Open(fileSavePath)
+                    Try
+                        oBooks = oExcel.Workbooks
+                        oBook = oBooks.Open(fileSavePath)
 
-                    oSheets = oBook.Worksheets
-                    oSheet = oSheets(1)
+                        oSheets = oBook.Worksheets
+                        oSheet = oSheets(1)
 
-                    ' XFD is the last sheet column, so every column is autofitted. This needs
-                    ' Excel installed, and Save overwrites the exported file.
-                    oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    oBook.Save()
-                    oBook.Close(False)
-                    oExcel.Quit()
+                        ' XFD is the last sheet column, so every column is autofitted. This needs
+                        ' Excel installed, and Save overwrites the exported file.
+                        oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        oBook.Save()
+                        oBook.Close(False)
+                    Finally
+                        oExcel.DisplayAlerts = False
+                        oExcel.Quit()
+                    End Try
                 End If
 
                 XtraMessageBox.Show("Data Exported to :
@@ -172,7 +176,7 @@ ORDER BY w.wh_delivery"
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
