@@ -55,6 +55,7 @@ Public Class Fensatro_Mojam3Form
         ' behind it.
         MainForm.SplashScreenManager2.CloseWaitForm()
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub fensatro_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -203,6 +204,13 @@ LEFT OUTER JOIN
     End Sub
     Private Sub ResourcesPopupCheckedListBoxControl3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ResourcesPopupCheckedListBoxControl3.SelectedIndexChanged
         Try
+            ' Index 5 reloads from the database instead of filtering in memory, without the date
+            ' range, so it runs even when the loaded set is empty.
+            If ResourcesPopupCheckedListBoxControl3.SelectedIndex = 5 Then
+                currentDateFilter = "(shin = 1) AND (shout = 0 OR shout IS NULL) AND BookingClosed=1"
+                populate_Transactions(currentDateFilter)
+                Return
+            End If
             ' Filtering only happens on an already loaded, non-empty result. Otherwise the grid is
             ' left as it is.
             If k_Dataset.Tables.Count > 0 AndAlso k_Dataset.Tables("fensatro").Rows.Count > 0 Then
@@ -214,12 +222,6 @@ LEFT OUTER JOIN
                     dv.RowFilter = "(shin = 0 OR shin IS NULL) AND BookingClosed = 0"
                 ElseIf ResourcesPopupCheckedListBoxControl3.SelectedIndex = 2 Then
                     dv.RowFilter = "(shout = 0 OR shout IS NULL) AND shin = 1"
-                ElseIf ResourcesPopupCheckedListBoxControl3.SelectedIndex = 5 Then
-                    ' Index 5 reloads from the database instead of filtering in memory. Those rows
-                    ' are selected without the date range, so the loaded set may not contain them.
-                    currentDateFilter = "(shin = 1) AND (shout = 0 OR shout IS NULL) AND BookingClosed=1"
-                    populate_Transactions(currentDateFilter)
-                    Return
                 End If
 
                 ' ToTable copies the filtered rows, so k_Dataset still holds the full result for
@@ -386,6 +388,7 @@ LEFT OUTER JOIN
                                     res = shnCheckin_94(My.Settings.XServer, GlobalModule.dbName, My.Settings.XUserID, My.Settings.XPassword, CStr(B_ID), CStr(gReq_id), gUserId, gBranchCode, gBranchSecret, "ar", result)
 
                                     If res = 0 Then
+                                        dataRow("shin") = 1
                                         Dim messageForm As New CustomMessageBoxForm("shnCheckin_94 Successful result no: " & result, "shnCheckin_94", If(res = 0, Color.Green, Color.Red))
                                         ' The wait form is closed before each modal result box, so
                                         ' it does not stay on screen behind the dialog.
@@ -437,6 +440,7 @@ LEFT OUTER JOIN
                                     res = shnCheckout_94(My.Settings.XServer, GlobalModule.dbName, My.Settings.XUserID, My.Settings.XPassword, CStr(B_ID), CStr(gReq_id), gUserId, gBranchCode, gBranchSecret, "ar", result)
 
                                     If res = 0 Then
+                                        dataRow("shout") = 1
                                         Dim messageForm As New CustomMessageBoxForm("shnCheckout_94 Successful result no: " & result, "shnCheckout_94", If(res = 0, Color.Green, Color.Red))
                                         MainForm.SplashScreenManager2.CloseWaitForm()
 
