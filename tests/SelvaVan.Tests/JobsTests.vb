@@ -650,4 +650,38 @@ Public Class JobsTests
             Assert.Equal("1410/06/30", person.txtBirthday.Text)
         End Using
     End Sub
+
+    ''' <summary>A discount given on a service posted to a room's booking lowers the net price the booking is charged.</summary>
+    <Fact>
+    Public Sub DiscountedServiceIsSavedWithItsNetPrice()
+        sql.Execute("INSERT INTO h_scategory (sc_id, sc_name, sc_active) VALUES (7, N'Minibar', 1)")
+        sql.Execute("INSERT INTO h_service (s_id, s_name, s_price, sc_id, s_active) VALUES (71, N'Water', 5, 7, 1), (72, N'Snacks', 40, 7, 1)")
+        sql.Execute("INSERT INTO h_customer (ch_name) VALUES (N'Minibar Guest')")
+        sql.Execute("INSERT INTO h_bookings (b_no, apartmentid, customer_id, fromdate, gfromdate, gtodate, bookingclosed) SELECT 'B62', 62, ch_id, '2026-01-01', '2026-01-01', '2026-01-05', 0 FROM h_customer WHERE ch_name = N'Minibar Guest'")
+        Dim bookingId = Convert.ToInt32(Scalar("SELECT b_id FROM h_bookings WHERE b_no = 'B62'"))
+        sql.Execute($"INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) VALUES (62, '602', '602', 1, 'O', 1, 0, 62, {bookingId})")
+        steps("ServiceFRM") = Sub(f)
+                                  Dim service = CType(f, ServiceFRM)
+                                  service.PostToBooking_CHK.Checked = True
+                                  Press(Descendants(service).OfType(Of ServiceCategoryTile)().Single(Function(t) t.ServiceCategoryId = 7).PictureBox1)
+                                  Application.DoEvents()
+                                  service.DiscountAmtTextBox.Text = "10"
+                                  GetType(Control).GetMethod("OnLeave", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(service.DiscountAmtTextBox, {EventArgs.Empty})
+                                  service.Save_BTN.PerformClick()
+                              End Sub
+        steps("ServicesListForm") = Sub(f)
+                                        Dim list = CType(f, ServicesListForm)
+                                        list.DGV1.Rows(1).Cells("SelectColumn").Value = True
+                                        list.SelectButton.PerformClick()
+                                    End Sub
+        Dim main = SignIn()
+        ClickTile(main, "602", MouseButtons.Right)
+
+        main.btnAddService.PerformClick()
+
+        Dim saved = Scalar($"SELECT CAST(CAST(total_amt AS INT) AS NVARCHAR(10)) + '|' + CAST(CAST(discamt AS INT) AS NVARCHAR(10)) + '|' + CAST(CAST(netprice AS INT) AS NVARCHAR(10)) FROM h_ServiceTrans WHERE b_id = {bookingId}")?.ToString()
+        sql.Execute($"DELETE FROM h_ServiceTrans_d WHERE st_id IN (SELECT st_id FROM h_ServiceTrans WHERE b_id = {bookingId}); DELETE FROM h_ServiceTrans WHERE b_id = {bookingId}; DELETE FROM h_service WHERE sc_id = 7; DELETE FROM h_scategory WHERE sc_id = 7")
+        Assert.Equal("40|10|30", saved)
+    End Sub
+
 End Class
