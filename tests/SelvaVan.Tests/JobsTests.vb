@@ -684,4 +684,28 @@ Public Class JobsTests
         Assert.Equal("40|10|30", saved)
     End Sub
 
+    ''' <summary>The Shomoos screen's open-stays choice lists the guests posted in and not out, also after a date range that found no bookings.</summary>
+    <Fact>
+    Public Sub OpenStaysChoiceListsThePostedGuestsAfterAnEmptyDateRange()
+        sql.Execute("UPDATE h_users SET u_flag4 = 1 WHERE loginname = 'admin'")
+        sql.Execute("INSERT INTO h_customer (ch_name, wh_id) VALUES (N'Posted Guest', 1)")
+        sql.Execute("INSERT INTO h_bookings (b_no, apartmentid, customer_id, wh_id, b_date, b_datetime, todate, bookingclosed, shin) SELECT 'SH5', 0, ch_id, 1, '2020-03-01', '2020-03-01 12:00:00', '2020-03-03', 1, '1' FROM h_customer WHERE ch_name = N'Posted Guest'")
+        Dim inRange As Integer = -1, listed As String() = Nothing
+        steps("fensatroForm") = Sub(f)
+                                    Dim shomoos = CType(f, fensatroForm)
+                                    shomoos.From_data.EditValue = New Date(2001, 1, 1)
+                                    shomoos.ToDate_data.EditValue = New Date(2001, 1, 2)
+                                    shomoos.btnDaily_rpt.PerformClick()
+                                    inRange = shomoos.BandedGridView1.RowCount
+                                    shomoos.ResourcesPopupCheckedListBoxControl3.SelectedIndex = 5
+                                    listed = Enumerable.Range(0, shomoos.BandedGridView1.RowCount).Select(Function(r) shomoos.BandedGridView1.GetRowCellValue(r, "B_No").ToString()).ToArray()
+                                End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem26)
+
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'SH5'; DELETE FROM h_customer WHERE ch_name = N'Posted Guest'")
+        Assert.Equal(0, inRange)
+        Assert.Contains("SH5", listed)
+    End Sub
 End Class
