@@ -73,7 +73,7 @@ Public Class frm_Bookingg
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim xlsfilename As String = SaveFileDialog1.FileName.ToString
                     GridControl1.ExportToXlsx(xlsfilename)
                     'Auto fit the Excel     
