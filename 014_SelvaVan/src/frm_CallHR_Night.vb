@@ -96,7 +96,7 @@ Public Class frm_CallHR_Night
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim filePath As String = SaveFileDialog1.FileName.ToString
                     GridControl1.ExportToXlsx(filePath)
                     Dim APP As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application
