@@ -47,7 +47,8 @@ Public Class frm_GuardHR
             GridControl1.DataSource = ds_Details.Tables("Bookings_Details")
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Dim sumItem As GridColumnSummaryItem
@@ -60,7 +61,7 @@ Public Class frm_GuardHR
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
     End Sub
     Private Sub grdBookings_PopupMenuShowing(sender As Object, e As PopupMenuShowingEventArgs) Handles grdBookings.PopupMenuShowing
-        If e.MenuType = GridMenuType.Column Then
+        If e.MenuType = GridMenuType.Summary Then
             ' Keeps the footer summary the menu opened on. item_Click copies its raw value without
             ' the footer's formatting.
             sumItem = TryCast(e.HitInfo.FooterCell.SummaryItem, GridColumnSummaryItem)
@@ -84,26 +85,29 @@ Public Class frm_GuardHR
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim SaveFilePath As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(SaveFilePath)
                     Dim app As Excel.Application = New Excel.Application()
-                    Dim workBook As Excel.Workbook = app.Workbooks.Open(SaveFilePath)
-                    ' The exported workbook must have a sheet named "Sheet". Otherwise this call
-                    ' throws, the catch ends the export, and no message appears.
-                    Dim workSheet As Excel.Worksheet = workBook.Sheets("Sheet")
-                    ' Reopening in Excel is only to autofit every column of the exported file.
-                    ' Excel is closed again before the message.
-                    workSheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    workBook.Save()
-                    workBook.Close()
-                    app.Quit()
+                    Try
+                        Dim workBook As Excel.Workbook = app.Workbooks.Open(SaveFilePath)
+                        ' The exported workbook must have a sheet named "Sheet". Otherwise this call
+                        ' throws, Excel is closed, and the catch shows the error.
+                        Dim workSheet As Excel.Worksheet = workBook.Sheets("Sheet")
+                        ' Reopening in Excel is only to autofit every column of the exported file.
+                        ' Excel is closed again before the message.
+                        workSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        workBook.Save()
+                        workBook.Close()
+                    Finally
+                        app.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub grdBookings_RowStyle(sender As Object, e As RowStyleEventArgs) Handles grdBookings.RowStyle
