@@ -79,6 +79,8 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
                 GridControl1.DataSource = ds.Tables("Bookings")
                 MainForm.SplashScreenManager2.CloseWaitForm()
             Catch ex As Exception
+                MainForm.SplashScreenManager2.CloseWaitForm()
+                XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         Else
             MainForm.SplashScreenManager2.ShowWaitForm()
@@ -106,6 +108,8 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
                 GridControl1.DataSource = ds.Tables("Bookings")
                 MainForm.SplashScreenManager2.CloseWaitForm()
             Catch ex As Exception
+                MainForm.SplashScreenManager2.CloseWaitForm()
+                XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
 
@@ -134,6 +138,8 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
             GridControl2.DataSource = ds_Details.Tables("Bookings_Details")
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -192,7 +198,7 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
     End Sub
 
     Private Sub grdBookings_PopupMenuShowing(sender As Object, e As PopupMenuShowingEventArgs) Handles grdBookings.PopupMenuShowing
-        If e.MenuType <> GridMenuType.Column Then
+        If e.MenuType <> GridMenuType.Summary Then
             Return
         End If
 
@@ -215,7 +221,7 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
         End If
     End Sub
     Private Sub GridView1_PopupMenuShowing(sender As Object, e As PopupMenuShowingEventArgs) Handles GridView1.PopupMenuShowing
-        If e.MenuType <> GridMenuType.Column Then
+        If e.MenuType <> GridMenuType.Summary Then
             Return
         End If
 
@@ -237,36 +243,39 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
 
     ''' <summary>
     ''' Exports the totals grid. The file is then reopened through Excel Interop to auto-fit its
-    ''' columns, which needs Excel installed and a sheet named "Sheet". Any failure is swallowed by
-    ''' the catch.
+    ''' columns, which needs Excel installed and a sheet named "Sheet". Excel is closed on any failure
+    ''' and the catch shows it.
     ''' </summary>
     Private Sub SimpleButton5_Click(sender As Object, e As EventArgs) Handles SimpleButton5.Click
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
 
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim strFile As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(strFile)
 
                     Dim oExcel As Excel.Application = New Excel.Application()
-                    Dim oBooks As Excel.Workbook = oExcel.Workbooks.Open(strFile)
+                    Try
+                        Dim oBooks As Excel.Workbook = oExcel.Workbooks.Open(strFile)
 
-                    Dim oSheet As Excel.Worksheet = oBooks.Sheets("Sheet")
+                        Dim oSheet As Excel.Worksheet = oBooks.Sheets("Sheet")
 
-                    ' A1:XFD1 spans every worksheet column, so all used columns are fitted.
-                    oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        ' A1:XFD1 spans every worksheet column, so all used columns are fitted.
+                        oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    oBooks.Save()
-                    oBooks.Close()
-                    oExcel.Quit()
+                        oBooks.Save()
+                        oBooks.Close()
+                    Finally
+                        oExcel.Quit()
+                    End Try
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
                 ' Cleared so the next save dialog starts without the previous name.
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -279,26 +288,29 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
 
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim strFile As String = SaveFileDialog1.FileName.ToString()
                     GridControl2.ExportToXlsx(strFile)
 
                     Dim oExcel As Excel.Application = New Excel.Application()
-                    Dim oBooks As Excel.Workbook = oExcel.Workbooks.Open(strFile)
+                    Try
+                        Dim oBooks As Excel.Workbook = oExcel.Workbooks.Open(strFile)
 
-                    Dim oSheet As Excel.Worksheet = oBooks.Sheets("Sheet")
+                        Dim oSheet As Excel.Worksheet = oBooks.Sheets("Sheet")
 
-                    oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    oBooks.Save()
-                    oBooks.Close()
-                    oExcel.Quit()
+                        oBooks.Save()
+                        oBooks.Close()
+                    Finally
+                        oExcel.Quit()
+                    End Try
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
