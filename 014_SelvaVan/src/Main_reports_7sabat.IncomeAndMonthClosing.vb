@@ -108,6 +108,7 @@ group by a.Receipt_Date", Conn)
             x.DataMember = "DataTable6"
             Dim PrintTool As New ReportPrintTool(x, False)
             PrintTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            PrintTool.Dispose()
 
             ' Build the document before handing it to the viewer so its pages exist when shown.
             x.CreateDocument()
@@ -298,6 +299,7 @@ ORDER BY Receipt_Date  ASC
             x.DataMember = "DataTable7"
             Dim PrintTool As New ReportPrintTool(x, False)
             PrintTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            PrintTool.Dispose()
 
             x.CreateDocument()
             DocumentViewer1.DocumentSource = x
