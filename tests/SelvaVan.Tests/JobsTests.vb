@@ -708,4 +708,27 @@ Public Class JobsTests
         Assert.Equal(0, inRange)
         Assert.Contains("SH5", listed)
     End Sub
+
+    ''' <summary>The rental contract printed from the closed stays' list gives what the guest paid with its halalas.</summary>
+    <Fact>
+    Public Sub ContractFromTheClosedStaysShowsThePaidAmountWithItsHalalas()
+        sql.Execute("UPDATE h_users SET u_flag4 = 1 WHERE loginname = 'admin'")
+        sql.Execute("INSERT INTO h_customer (ch_name, ch_block) VALUES (N'Contract Guest', 0)")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (82, '802', '802', 1, 'V', 1, 0, 82)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, b_datetime, apartmentid, customer_id, rental, days, fromdate, todate, gfromdate, gtodate, company_id, taxincluded, rentalamount, amountpaid, bookingclosed, checkoutdate) " &
+                    $"SELECT 'B82', '{Today.AddDays(-1):yyyy-MM-dd}', '{Today.AddDays(-1):yyyy-MM-dd}', 82, ch_id, 'd', 1, '{Today.AddDays(-1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(-1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', 0, 0, 200, 235.75, 1, '{Today:yyyy-MM-dd}' FROM h_customer WHERE ch_name = N'Contract Guest'")
+        Dim contract As String = Nothing
+        steps("frmBookingClosed") = Sub(f)
+                                        Dim list = CType(f, frmBookingClosed)
+                                        list.grdBookings.FocusedRowHandle = Enumerable.Range(0, list.grdBookings.RowCount).First(Function(r) list.grdBookings.GetRowCellValue(r, "B_No").ToString() = "B82")
+                                        list.SimpleButton3.PerformClick()
+                                    End Sub
+        steps("Sub_Reports") = Sub(f) contract = CType(f, Sub_Reports).DocumentViewer1.DocumentText
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem17)
+
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'B82'; DELETE FROM h_apartment WHERE a_id = 82; DELETE FROM h_customer WHERE ch_name = N'Contract Guest'")
+        Assert.Contains(contract.Split({Environment.NewLine}, StringSplitOptions.None), Function(l) l.Contains("المدفوع") AndAlso l.Contains("235.75"))
+    End Sub
 End Class
