@@ -330,4 +330,16 @@ Public Class ReportTests
     Public Sub Dispose() Implements IDisposable.Dispose
         dialogCloser.Stop()
     End Sub
+
+    ''' <summary>A right click on a column header of the head office's booking-sources screen is not taken for its footer.</summary>
+    <Fact>
+    Public Sub BookingSourcesScreenTakesARightClickOnAColumnHeader()
+        Using sources As New frm_BookingHR()
+            sources.Show()
+            Dim table = Descendants(sources.GridControl1).OfType(Of DataGridView)().First()
+            Dim header = table.GetCellDisplayRectangle(table.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Visible).Index, -1, False)
+            GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(table, {New MouseEventArgs(MouseButtons.Right, 1, header.X + header.Width \ 2, header.Y + header.Height \ 2, 0)})
+            Assert.True(sources.Visible)
+        End Using
+    End Sub
 End Class
