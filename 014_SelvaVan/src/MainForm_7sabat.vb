@@ -200,8 +200,8 @@ Public Class MainForm_7sabat
 
         Dim daCommand As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
         daCommand.CommandType = CommandType.Text
-        daCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-        daCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+        daCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+        daCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
         Adapter.SelectCommand = daCommand
         ds.Clear()
         ds.Tables.Clear()
@@ -511,8 +511,8 @@ Public Class MainForm_7sabat
             ) as guard on guard.wh_id = wh.wh_id
 
             ORDER BY wh.wh_delivery ASC", Conn)
-            adapter_main.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            adapter_main.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            adapter_main.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            adapter_main.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
 
 
             Dim ds_main As New DataSet
