@@ -269,7 +269,7 @@ Public Class MainForm_7sabat
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             Dim dr As DialogResult = SaveFileDialog1.ShowDialog
             If (dr = DialogResult.OK) And (SaveFileDialog1.FileName <> Nothing) Then
-                If (SaveFileDialog1.FileName.EndsWith(".xlsx")) Then
+                If (SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase)) Then
                     Dim fileName As String = SaveFileDialog1.FileName.ToString
                     Me.GridControl1.ExportToXlsx(fileName)
                     Dim xlApp = New Microsoft.Office.Interop.Excel.Application()
