@@ -538,6 +538,7 @@ Public Class MainForm_7sabat
             Dim Tool As New ReportPrintTool(rpt)
 
             DirectCast(Tool.PreviewForm, DevExpress.XtraPrinting.Preview.PrintPreviewFormEx).PrintControl.SetPageView(1, 1)
+            Tool.Dispose()
             rpt.CreateDocument()
 
             Using Form = New Sub_Reports
