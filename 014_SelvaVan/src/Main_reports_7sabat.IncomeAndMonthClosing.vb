@@ -74,11 +74,11 @@ FROM h_refunds
 where b_id = 0 and receipt_type in ('F', 'O') AND Receipt_Date  between @FromDate and @ToDate and Receipt_Date>=@gFromDate and Receipt_Date<=@gToDate
 ) AS a
 group by a.Receipt_Date", Conn)
-            ' Dates are sent as yyyy/MM/dd text, so any time part in the editors is dropped.
-            da.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CType(From_dtp.EditValue, Date).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CType(ToDate_dtp.EditValue, Date).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' Dates are sent with no time of day, so any time part in the editors is dropped.
+            da.SelectCommand.Parameters.AddWithValue("@FromDate", CType(From_dtp.EditValue, Date).Date)
+            da.SelectCommand.Parameters.AddWithValue("@ToDate", CType(ToDate_dtp.EditValue, Date).Date)
+            da.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            da.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             ds = New DataSet
             Dim x As XtraReport = New rptIncome()
@@ -152,8 +152,8 @@ where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToD
 ORDER BY exp_Date ASC"
         Dim TotalExpected As Decimal = 0
         Using EXPcmd As New SqlCommand(sqlExp, Conn)
-            EXPcmd.Parameters.AddWithValue("@FromDate", Format(CType(From_dtp.EditValue, Date).ToString("yyyy/MM/dd"), ""))
-            EXPcmd.Parameters.AddWithValue("@ToDate", Format(CType(ToDate_dtp.EditValue, Date).ToString("yyyy/MM/dd"), ""))
+            EXPcmd.Parameters.AddWithValue("@FromDate", CType(From_dtp.EditValue, Date).Date)
+            EXPcmd.Parameters.AddWithValue("@ToDate", CType(ToDate_dtp.EditValue, Date).Date)
             ' ExecuteScalar returns Nothing when no expense matches, and Val turns that into 0, so
             ' the opening deposit defaults to zero.
             TotalExpected = Val(EXPcmd.ExecuteScalar())
@@ -261,10 +261,10 @@ where  receipt_type in ('F') AND Receipt_Date BETWEEN @FromDate and @ToDate and 
 group by a.Receipt_Date
 ORDER BY Receipt_Date  ASC
 ", Conn)
-            da.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CType(From_dtp.EditValue, Date).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CType(ToDate_dtp.EditValue, Date).ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            da.SelectCommand.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            da.SelectCommand.Parameters.AddWithValue("@FromDate", CType(From_dtp.EditValue, Date).Date)
+            da.SelectCommand.Parameters.AddWithValue("@ToDate", CType(ToDate_dtp.EditValue, Date).Date)
+            da.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            da.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             ds = New DataSet
 
