@@ -63,7 +63,7 @@ FROM  dbo.h_expcat WHERE expcat_id in(17,91,92,93,94,95,110,180,1077,1078,1079,1
 FROM dbo.h_expense AS h_expense INNER JOIN
  dbo.h_expcat ON h_expense.expcat_id = dbo.h_expcat.expcat_id 
 AND h_expense.expcat_id NOT IN (712,713,714,715) where exp_date between '" &
-                                        Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd")) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd")) & "'
+                                        Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "'
 ORDER BY exp_date", Conn)
 
             ' Dt is cleared rather than replaced so that dv keeps pointing at the table being
@@ -166,7 +166,7 @@ ORDER BY exp_date", Conn)
 FROM dbo.h_expense AS h_expense INNER JOIN
  dbo.h_expcat ON h_expense.expcat_id = dbo.h_expcat.expcat_id 
 AND h_expense.expcat_id NOT IN (712,713,714,715) where exp_date between '" &
-                                    Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd")) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd")) & "'
+                                    Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "'
 ORDER BY exp_date", Conn)
         Else
             ' Each id passes through Val and CLng, so only integers reach the IN list: "17, 91"
@@ -177,7 +177,7 @@ ORDER BY exp_date", Conn)
 FROM dbo.h_expense AS h_expense INNER JOIN
  dbo.h_expcat ON h_expense.expcat_id = dbo.h_expcat.expcat_id 
 AND h_expense.expcat_id NOT IN (712,713,714,715) where exp_date between '" &
-                                    Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd")) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd")) & "' and dbo.h_expcat.expcat_id IN (" & catIds & ")
+                                    Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and dbo.h_expcat.expcat_id IN (" & catIds & ")
 ORDER BY exp_date", Conn)
         End If
 
