@@ -211,6 +211,7 @@ ORDER BY exp_date", Conn)
 
             Dim printTool As DevExpress.XtraReports.UI.ReportPrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(report, False)
             printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            printTool.Dispose()
             report.CreateDocument()
             MAIN_Reports.DocumentViewer1.DocumentSource = report
             MAIN_Reports.ShowDialog()
