@@ -55,12 +55,12 @@ Public Class frm_Expens
             strcomd = GSQLCmd.CommandText
             selectCMD = New SqlClient.SqlCommand(strcomd, Conn)
             selectCMD.CommandType = CommandType.Text
-            ' The dates are sent as yyyy/MM/dd text, so the time of day is dropped and each bound
-            ' compares against the start of its day.
-            selectCMD.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gTodate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' The dates are sent with no time of day, so each bound compares against the start of
+            ' its day.
+            selectCMD.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            selectCMD.Parameters.AddWithValue("@gTodate", gTodate.Date)
             Adapter.SelectCommand = selectCMD
             ' Clearing the rows and the tables lets Fill rebuild "Bookings" from scratch.
             ' OkButton_Click looks the table up by that name.
