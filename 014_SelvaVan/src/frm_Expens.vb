@@ -120,8 +120,7 @@ Public Class frm_Expens
             ' Step 1: Export the GridControl to the selected Excel file
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                ' The check is case-sensitive, so a name ending in ".XLSX" is not exported.
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim export As String = SaveFileDialog1.FileName.ToString
                     Me.GridControl1.ExportToXlsx(export)
 
