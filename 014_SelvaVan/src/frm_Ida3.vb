@@ -51,11 +51,11 @@ Public Class frm_Ida3
 
             Dim selectCMD As SqlCommand = New SqlCommand(GSQLCmd.CommandText, Conn)
             selectCMD.CommandType = CommandType.Text
-            ' The date is sent as text in yyyy/MM/dd form, so the picker's time of day is dropped.
-            selectCMD.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' The date is sent with no time of day, so the picker's time of day is dropped.
+            selectCMD.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            selectCMD.Parameters.AddWithValue("@gToDate", gTodate.Date)
             Adapter.SelectCommand = selectCMD
             ' Rows and tables are both dropped so each Fill builds a fresh Bookings table instead
             ' of adding to the previous search.
