@@ -112,7 +112,7 @@ Public Class frm_Ida3
 
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim LocationFileName As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(LocationFileName)
 
