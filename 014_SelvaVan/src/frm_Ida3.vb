@@ -121,22 +121,26 @@ Public Class frm_Ida3
                     Dim workB As Microsoft.Office.Interop.Excel.Workbook
                     Dim workS As Microsoft.Office.Interop.Excel.Worksheet
 
-                    workB = workBook.Workbooks.Open(LocationFileName)
-                    ' The workbook must contain a sheet named "Sheet"; otherwise the catch below
-                    ' skips the autofit and the rest.
-                    workS = CType(workB.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
-                    ' A1:XFD1 spans all 16384 columns of an xlsx sheet.
-                    workS.Range("A1:XFD1").EntireColumn.AutoFit()
+                    Try
+                        workB = workBook.Workbooks.Open(LocationFileName)
+                        ' The workbook must contain a sheet named "Sheet"; otherwise the catch below
+                        ' skips the autofit and the rest and shows the error.
+                        workS = CType(workB.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
+                        ' A1:XFD1 spans all 16384 columns of an xlsx sheet.
+                        workS.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    workB.Save()
-                    workB.Close()
-                    workBook.Quit()
+                        workB.Save()
+                        workB.Close()
+                    Finally
+                        workBook.DisplayAlerts = False
+                        workBook.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" + vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
