@@ -85,7 +85,7 @@ Public Class frm_Ledger
 
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If (SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK And Not (SaveFileDialog1.FileName = Nothing)) Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim Path As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(Path)
                     'Create Excel application and open generated Xlsx file into it
