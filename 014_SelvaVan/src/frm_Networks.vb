@@ -232,7 +232,7 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And (SaveFileDialog1.FileName <> Nothing) Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim filename As String = SaveFileDialog1.FileName.ToString
                     Me.GridControl1.ExportToXlsx(filename)
                     Dim objApp As Microsoft.Office.Interop.Excel.Application
@@ -265,7 +265,7 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And (SaveFileDialog1.FileName <> Nothing) Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim filename As String = SaveFileDialog1.FileName.ToString
                     Me.GridControl2.ExportToXlsx(filename)
                     Dim objApp As Microsoft.Office.Interop.Excel.Application
