@@ -65,7 +65,7 @@ SELECT Receipt_Date, total_received AS Network, w.wh_name, c.city_name, w.wh_id,
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('T') AND checked1=0  and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and receipt_mode in ('T') AND checked1=0  and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 ) AS a
 group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_delivery"
                 Dim sqlCmd = New SqlCommand(GSQLCmd.CommandText, Conn)
@@ -102,7 +102,7 @@ SELECT Receipt_Date, total_received AS Network, w.wh_name, c.city_name, w.wh_id,
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id IN (" & String.Join(",", whParams) & ") and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id IN (" & String.Join(",", whParams) & ") and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 ) AS a
 group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_delivery"
                 Dim sqlCmd = New SqlCommand(GSQLCmd.CommandText, Conn)
@@ -137,7 +137,7 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  and receipt_date = '" & Format(CDate(grdBookings.GetRowCellValue(grdBookings.FocusedRowHandle, "Receipt_Date")).ToString("yyyy/MM/dd"), "") & "'"
+where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  and receipt_date = '" & Format(CDate(grdBookings.GetRowCellValue(grdBookings.FocusedRowHandle, "Receipt_Date")).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'"
             Dim sqlCmd = New SqlCommand(GSQLCmd.CommandText, Conn)
             sqlCmd.CommandType = CommandType.Text
             sqlCmd.Parameters.AddWithValue("@wh_id", grdBookings.GetRowCellValue(grdBookings.FocusedRowHandle, "wh_id").ToString)
