@@ -246,7 +246,7 @@ where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  an
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             ' SimpleButton3 uses the same dialog to export the detail grid.
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim path As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(path)
 
@@ -278,7 +278,7 @@ where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  an
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim path As String = SaveFileDialog1.FileName.ToString()
                     GridControl2.ExportToXlsx(path)
 
