@@ -252,17 +252,21 @@ where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  an
 
                     'If you want to open excel after export 
                     Dim xlApp As New Microsoft.Office.Interop.Excel.Application
-                    Dim xlWb As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(path)
-                    ' The worksheet is looked up by the name "Sheet", so the file written by
-                    ' ExportToXlsx must contain a sheet with that name.
-                    Dim xlWs As Microsoft.Office.Interop.Excel.Worksheet = xlWb.Sheets("Sheet")
-                    ' A1:XFD1 spans every column of an .xlsx sheet, so every column used gets
-                    ' autofit.
-                    xlWs.Range("A1:XFD1").EntireColumn.AutoFit() 'to autofit all columns
-                    xlWb.Save()
-                    xlWb.Close()
-                    ' Ends the Excel instance created above, which was never made visible.
-                    xlApp.Quit()
+                    Try
+                        Dim xlWb As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(path)
+                        ' The worksheet is looked up by the name "Sheet", so the file written by
+                        ' ExportToXlsx must contain a sheet with that name.
+                        Dim xlWs As Microsoft.Office.Interop.Excel.Worksheet = xlWb.Sheets("Sheet")
+                        ' A1:XFD1 spans every column of an .xlsx sheet, so every column used gets
+                        ' autofit.
+                        xlWs.Range("A1:XFD1").EntireColumn.AutoFit() 'to autofit all columns
+                        xlWb.Save()
+                        xlWb.Close()
+                    Finally
+                        ' Ends the Excel instance created above, which was never made visible.
+                        xlApp.DisplayAlerts = False
+                        xlApp.Quit()
+                    End Try
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' Resets the name so the next export, from either button, opens without the last
@@ -270,6 +274,7 @@ where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  an
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -284,17 +289,22 @@ where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  an
 
                     'If you want to open excel after export 
                     Dim xlApp As New Microsoft.Office.Interop.Excel.Application
-                    Dim xlWb As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(path)
-                    Dim xlWs As Microsoft.Office.Interop.Excel.Worksheet = xlWb.Sheets("Sheet")
-                    xlWs.Range("A1:XFD1").EntireColumn.AutoFit() 'to autofit all columns
-                    xlWb.Save()
-                    xlWb.Close()
-                    xlApp.Quit()
+                    Try
+                        Dim xlWb As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(path)
+                        Dim xlWs As Microsoft.Office.Interop.Excel.Worksheet = xlWb.Sheets("Sheet")
+                        xlWs.Range("A1:XFD1").EntireColumn.AutoFit() 'to autofit all columns
+                        xlWb.Save()
+                        xlWb.Close()
+                    Finally
+                        xlApp.DisplayAlerts = False
+                        xlApp.Quit()
+                    End Try
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
