@@ -35,10 +35,10 @@ Public Class frm_Total
             selectCMD.CommandType = CommandType.Text
             ' The pickers bound receipt_Hdate and the global period dates bound receipt_date, so
             ' rows outside the working period are dropped even inside the picked range.
-            selectCMD.Parameters.AddWithValue("@FromHDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@ToHDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@FromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@ToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            selectCMD.Parameters.AddWithValue("@FromHDate", CDate(From_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@ToHDate", CDate(ToDate_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@FromDate", gFromDate.Date)
+            selectCMD.Parameters.AddWithValue("@ToDate", gTodate.Date)
             Adapter.SelectCommand = selectCMD
             ds_Details.Clear()
             ' Dropping the tables lets Fill rebuild Bookings_Details with this query's columns
