@@ -78,7 +78,7 @@ Public Class frm_Total
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
 
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim LocalFile As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(LocalFile)
 
