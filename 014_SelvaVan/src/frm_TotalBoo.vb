@@ -31,10 +31,10 @@ Public Class frm_TotalBoo
             {
                 .CommandType = CommandType.Text
             }
-            ' Dates go in as "yyyy/MM/dd" strings, not DateTime values, and BETWEEN keeps both
-            ' ends, so the same day in both pickers returns that single day.
-            Adapter.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            Adapter.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            ' Dates go in with no time of day, and BETWEEN keeps both ends, so the same day in
+            ' both pickers returns that single day.
+            Adapter.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            Adapter.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
             ' Clearing the tables as well as the rows lets Fill rebuild Bookings_Details from the
             ' query's columns on every search.
             ds_Details.Clear()
