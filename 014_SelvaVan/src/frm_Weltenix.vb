@@ -262,19 +262,23 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
                     Dim oSheets As Microsoft.Office.Interop.Excel.Sheets
                     Dim oSheet As Microsoft.Office.Interop.Excel.Worksheet
 
-                    oBooks = oExcel.Workbooks
-                    oBook = oBooks.Open(fileName)          'name of the workbook to open
-                    oSheets = oBook.Sheets
-                    ' The sheet is looked up by the name "Sheet". If no sheet has that name, the
-                    ' lookup throws and the catch below ends the handler silently.
-                    oSheet = CType(oSheets("Sheet"),
-                           Microsoft.Office.Interop.Excel.Worksheet)   'name of the sheet
-                    ' XFD is the last column of an xlsx sheet, so this fits every column of the
-                    ' sheet.
-                    oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    oBook.Save()
-                    oBook.Close()
-                    oExcel.Quit()
+                    Try
+                        oBooks = oExcel.Workbooks
+                        oBook = oBooks.Open(fileName)          'name of the workbook to open
+                        oSheets = oBook.Sheets
+                        ' The sheet is looked up by the name "Sheet". If no sheet has that name, the
+                        ' lookup throws and the catch below shows the error.
+                        oSheet = CType(oSheets("Sheet"),
+                               Microsoft.Office.Interop.Excel.Worksheet)   'name of the sheet
+                        ' XFD is the last column of an xlsx sheet, so this fits every column of the
+                        ' sheet.
+                        oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        oBook.Save()
+                        oBook.Close()
+                    Finally
+                        oExcel.DisplayAlerts = False
+                        oExcel.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' Reset so the next dialog opens without the previous name.
@@ -282,7 +286,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
             End If
 
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
