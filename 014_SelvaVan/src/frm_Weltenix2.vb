@@ -59,12 +59,12 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
 
             Dim selectCMD As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
             selectCMD.CommandType = CommandType.Text
-            ' The dates are sent as time-less "yyyy/MM/dd" strings, so each bound compares as
-            ' midnight of that day.
-            selectCMD.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' The dates are sent with no time of day, so each bound compares as midnight of that
+            ' day.
+            selectCMD.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            selectCMD.Parameters.AddWithValue("@gToDate", gTodate.Date)
             Adapter.SelectCommand = selectCMD
             ' Rows and tables are both cleared so that Fill rebuilds "Bookings" from the new
             ' result on every search.
