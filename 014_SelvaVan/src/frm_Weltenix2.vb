@@ -164,7 +164,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK And SaveFileDialog1.FileName <> vbNullString Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim filename As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(filename)
                     Dim app As New Microsoft.Office.Interop.Excel.Application
