@@ -170,13 +170,17 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
                     Dim app As New Microsoft.Office.Interop.Excel.Application
                     Dim book As Microsoft.Office.Interop.Excel.Workbook
                     Dim sheet As Microsoft.Office.Interop.Excel.Worksheet
-                    book = app.Workbooks.Open(filename)
-                    sheet = book.Sheets("Sheet")
-                    ' A1:XFD1 spans every column a worksheet can hold.
-                    sheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    book.Save()
-                    book.Close()
-                    app.Quit()
+                    Try
+                        book = app.Workbooks.Open(filename)
+                        sheet = book.Sheets("Sheet")
+                        ' A1:XFD1 spans every column a worksheet can hold.
+                        sheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        book.Save()
+                        book.Close()
+                    Finally
+                        app.DisplayAlerts = False
+                        app.Quit()
+                    End Try
                 End If
 
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -185,7 +189,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
             End If
 
         Catch ex As Exception
-
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
