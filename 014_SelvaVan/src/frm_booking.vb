@@ -53,12 +53,11 @@ ORDER BY w.wh_delivery"
 
             Dim GSQLCmd1 As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
             GSQLCmd1.CommandType = CommandType.Text
-            ' Dates are sent as "yyyy/MM/dd" text with the time part of the picker value dropped.
-            ' Format with an empty pattern returns that string unchanged.
-            GSQLCmd1.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            GSQLCmd1.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            GSQLCmd1.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            GSQLCmd1.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' Dates are sent with the time part of the picker value dropped.
+            GSQLCmd1.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            GSQLCmd1.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            GSQLCmd1.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            GSQLCmd1.Parameters.AddWithValue("@gToDate", gTodate.Date)
             Adapter.SelectCommand = GSQLCmd1
             ' Clearing both rows and tables lets Fill rebuild Bookings_Details from this query.
             ' OkButton_Click looks the table up by that name.
