@@ -140,7 +140,7 @@ ORDER BY w.wh_delivery"
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim fileSavePath = SaveFileDialog1.FileName.ToString()
 
                     GridControl1.ExportToXlsx(fileSavePath)
