@@ -76,30 +76,30 @@ Public Class frm_targetHR
              left outer join  (
               select wh_id, SUM([Oblalin1].[dbo].[vCombinedReceipts].total_received-vat_amount-lodgingtaxamount) AS cash_amt
               from [Oblalin1].[dbo].[vCombinedReceipts]
-              WHERE [Oblalin1].[dbo].[vCombinedReceipts].checked1=0 AND  receipt_type in ('R', 'O', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd") & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd") & "'
+              WHERE [Oblalin1].[dbo].[vCombinedReceipts].checked1=0 AND  receipt_type in ('R', 'O', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'
               GROUP BY wh_id
               ) as rcpt on wh.wh_id = rcpt.wh_id
               left outer join  (select wh_id, SUM([Oblalin1].[dbo].[vCombinedRefunds].total_received-vat_amount-lodgingtaxamount) AS rf_amt
-              from [Oblalin1].[dbo].[vCombinedRefunds] WHERE receipt_type in ('F', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd") & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd") & "'
+              from [Oblalin1].[dbo].[vCombinedRefunds] WHERE receipt_type in ('F', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'
               GROUP BY wh_id
               ) as rfund ON rfund.wh_id = wh.wh_id
               left outer join  (
               select wh_id, sum(target_num)  AS TargetNum
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "'  
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "'  
               GROUP BY wh_id
               ) as TargetNum on TargetNum.wh_id = wh.wh_id
 
             left outer join  (
               select wh_id, sum(max_percent)  AS MaxPer
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
               GROUP BY wh_id
               ) as MaxPer on MaxPer.wh_id = wh.wh_id
             left outer join  (
               select wh_id, sum(min_percent)  AS MinPer
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id
               ) as MinPer on MinPer.wh_id = wh.wh_id
 
@@ -107,14 +107,14 @@ Public Class frm_targetHR
              left outer join  (
               select wh_id, sum(target_id)  AS target_id
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id
               ) as target_id on target_id.wh_id = wh.wh_id
 
                 left outer join  (
               select wh_id, target_date  AS target_date
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id, target_date
               ) as target_date on target_date.wh_id = wh.wh_id
              WHERE TargetNum is not null
@@ -213,30 +213,30 @@ Public Class frm_targetHR
              left outer join  (
               select wh_id, SUM([Oblalin1].[dbo].[vCombinedReceipts].total_received-vat_amount-lodgingtaxamount) AS cash_amt
               from [Oblalin1].[dbo].[vCombinedReceipts]
-              WHERE [Oblalin1].[dbo].[vCombinedReceipts].checked1=0 AND  receipt_type in ('R', 'O', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd") & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd") & "'
+              WHERE [Oblalin1].[dbo].[vCombinedReceipts].checked1=0 AND  receipt_type in ('R', 'O', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'
               GROUP BY wh_id
               ) as rcpt on wh.wh_id = rcpt.wh_id
               left outer join  (select wh_id, SUM([Oblalin1].[dbo].[vCombinedRefunds].total_received-vat_amount-lodgingtaxamount) AS rf_amt
-              from [Oblalin1].[dbo].[vCombinedRefunds] WHERE receipt_type in ('F', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd") & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd") & "'
+              from [Oblalin1].[dbo].[vCombinedRefunds] WHERE receipt_type in ('F', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'
               GROUP BY wh_id
               ) as rfund ON rfund.wh_id = wh.wh_id
               left outer join  (
               select wh_id, sum(target_num)  AS TargetNum
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "'  
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "'  
               GROUP BY wh_id
               ) as TargetNum on TargetNum.wh_id = wh.wh_id
 
             left outer join  (
               select wh_id, sum(max_percent)  AS MaxPer
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
               GROUP BY wh_id
               ) as MaxPer on MaxPer.wh_id = wh.wh_id
             left outer join  (
               select wh_id, sum(min_percent)  AS MinPer
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id
               ) as MinPer on MinPer.wh_id = wh.wh_id
 
@@ -244,14 +244,14 @@ Public Class frm_targetHR
              left outer join  (
               select wh_id, sum(target_id)  AS target_id
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id
               ) as target_id on target_id.wh_id = wh.wh_id
 
                 left outer join  (
               select wh_id, target_date  AS target_date
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id, target_date
               ) as target_date on target_date.wh_id = wh.wh_id
              WHERE TargetNum is not null
