@@ -303,7 +303,7 @@ Public Class frm_targetHR
             Me.SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
 
             If Me.SaveFileDialog1.ShowDialog = DialogResult.OK And Me.SaveFileDialog1.FileName <> Nothing Then
-                If Me.SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If Me.SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim filename As String = SaveFileDialog1.FileName.ToString
                     ' The grid is written first, then reopened in Excel only to autofit the column
                     ' widths.
