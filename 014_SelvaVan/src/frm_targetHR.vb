@@ -285,6 +285,7 @@ Public Class frm_targetHR
             ' **5. معاينة أو طباعة**
             Dim printTool As New ReportPrintTool(report, False)
             printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            printTool.Dispose()
             report.CreateDocument()
             ' Using disposes the viewer form once its dialog closes.
             Using customReports_frm As New Sub_Reports()
