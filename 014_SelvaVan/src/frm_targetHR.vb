@@ -311,19 +311,23 @@ Public Class frm_targetHR
                     Me.GridControl1.ExportToXlsx(filename)
 
                     Dim xlApp As New Microsoft.Office.Interop.Excel.Application
-                    Dim xlBook As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(filename)
-                    ' This needs the exported workbook to contain a sheet named "Sheet". Otherwise
-                    ' the lookup throws and the empty Catch ends the export silently.
-                    Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet = xlBook.Sheets("Sheet")
+                    Try
+                        Dim xlBook As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(filename)
+                        ' This needs the exported workbook to contain a sheet named "Sheet". Otherwise
+                        ' the lookup throws and the Catch shows the error instead of the message.
+                        Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet = xlBook.Sheets("Sheet")
 
-                    ' A1 through XFD1 spans every column of the sheet, so each used column is
-                    ' autofitted.
-                    xlSheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    xlBook.Save()
-                    xlBook.Close()
-
-                    ' Quit runs after Close so the Excel instance started here does not stay open.
-                    xlApp.Quit()
+                        ' A1 through XFD1 spans every column of the sheet, so each used column is
+                        ' autofitted.
+                        xlSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        xlBook.Save()
+                        xlBook.Close()
+                    Finally
+                        ' Quit runs even when a step above fails, so the Excel instance started here
+                        ' does not stay open.
+                        xlApp.DisplayAlerts = False
+                        xlApp.Quit()
+                    End Try
 
                 End If
 
@@ -334,6 +338,7 @@ Public Class frm_targetHR
             End If
 
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
