@@ -181,10 +181,10 @@ Public Class frmClosingYear
                 ' catch leaves the lookup unselected with its columns unset.
                 SearchLookUpEdit1.EditValue = dt.Rows(0)(SearchLookUpEdit1.Properties.ValueMember)
 
-                SearchLookUpEdit1.Properties.View.PopulateColumns()
+                SearchLookUpEdit1.Properties.View.PopulateColumns(dt)
                 ' Only the name is shown in the popup; the id stays hidden as the value.
-                CType(SearchLookUpEdit1.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns.AddField("wh_id").Visible = False
-                CType(SearchLookUpEdit1.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns.AddField("wh_name").Visible = True
+                CType(SearchLookUpEdit1.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns("wh_id").Visible = False
+                CType(SearchLookUpEdit1.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns("wh_name").Visible = True
                 SearchLookUpEdit1.Properties.View.OptionsView.ShowColumnHeaders = False
             End Using
 
