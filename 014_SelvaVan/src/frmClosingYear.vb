@@ -217,7 +217,7 @@ Public Class frmClosingYear
             ' "And" evaluates both sides.
             If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK And SaveFileDialog1.FileName = Nothing = False Then
 
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") = True Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) = True Then
                     Dim str As String = SaveFileDialog1.FileName.ToString()
                     Dim selectedTab As DevExpress.XtraTab.XtraTabPage = XtraTabControl1.SelectedTabPage
 
