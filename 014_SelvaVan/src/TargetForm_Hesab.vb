@@ -343,17 +343,20 @@ Public Class TargetForm_Hesab
 
 
                     Dim excelApp As New Microsoft.Office.Interop.Excel.Application
-                    Dim excelBooks As Microsoft.Office.Interop.Excel.Workbook = excelApp.Workbooks.Open(FileToSave)
-                    Dim excelSheet As Microsoft.Office.Interop.Excel.Worksheet = excelBooks.Sheets("Sheet")
+                    Try
+                        Dim excelBooks As Microsoft.Office.Interop.Excel.Workbook = excelApp.Workbooks.Open(FileToSave)
+                        Dim excelSheet As Microsoft.Office.Interop.Excel.Worksheet = excelBooks.Sheets("Sheet")
 
-                    ' A1:XFD1 spans all 16,384 worksheet columns, so every used column is
-                    ' auto-fitted.
-                    excelSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        ' A1:XFD1 spans all 16,384 worksheet columns, so every used column is
+                        ' auto-fitted.
+                        excelSheet.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    excelBooks.Save()
-                    excelBooks.Close()
-
-                    excelApp.Quit()
+                        excelBooks.Save()
+                        excelBooks.Close()
+                    Finally
+                        excelApp.DisplayAlerts = False
+                        excelApp.Quit()
+                    End Try
 
                 End If
 
