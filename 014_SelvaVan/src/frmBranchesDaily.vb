@@ -610,20 +610,23 @@ ORDER BY w.wh_delivery"
                     GridControl1.ExportToXlsx(newFile)
 
                     Dim appxl As New Excel.Application
+                    Try
+                        Dim bookxl As Excel.Workbook = appxl.Workbooks.Open(newFile)
 
-                    Dim bookxl As Excel.Workbook = appxl.Workbooks.Open(newFile)
+                        ' This relies on the export naming its sheet "Sheet". Any other name throws
+                        ' here, and the Catch then skips the save and the message and shows the error.
+                        Dim Sheetxl As Excel.Worksheet = bookxl.Sheets.Item("Sheet")
 
-                    ' This relies on the export naming its sheet "Sheet". Any other name throws
-                    ' here, and the empty Catch then skips the save, the Quit and the message.
-                    Dim Sheetxl As Excel.Worksheet = bookxl.Sheets.Item("Sheet")
+                        ' Row 1 through column XFD spans every column in the sheet, so all exported
+                        ' columns are auto-fitted.
+                        Sheetxl.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    ' Row 1 through column XFD spans every column in the sheet, so all exported
-                    ' columns are auto-fitted.
-                    Sheetxl.Range("A1:XFD1").EntireColumn.AutoFit()
-
-                    bookxl.Save()
-                    bookxl.Close()
-                    appxl.Quit()
+                        bookxl.Save()
+                        bookxl.Close()
+                    Finally
+                        appxl.DisplayAlerts = False
+                        appxl.Quit()
+                    End Try
 
                     DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
@@ -634,7 +637,7 @@ ORDER BY w.wh_delivery"
 
             End If
         Catch ex As Exception
-
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
