@@ -35,10 +35,9 @@ Public Class frm_BookingHR
 
             Dim CMDT As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
             CMDT.CommandType = CommandType.Text
-            ' Only the date part is sent, as text, so the time of day on the date editors is
-            ' ignored.
-            CMDT.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            CMDT.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            ' Only the date part is sent, so the time of day on the date editors is ignored.
+            CMDT.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            CMDT.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
             Adapter.SelectCommand = CMDT
             ' Clearing both rows and tables makes Fill rebuild the table for this search rather
             ' than append to the last one.
