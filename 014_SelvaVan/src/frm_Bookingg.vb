@@ -32,12 +32,12 @@ Public Class frm_Bookingg
 
             Dim selectCMD2 As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
             selectCMD2.CommandType = CommandType.Text
-            selectCMD2.Parameters.AddWithValue("@FromHDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD2.Parameters.AddWithValue("@ToHDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            selectCMD2.Parameters.AddWithValue("@FromHDate", CDate(From_dtp.EditValue).Date)
+            selectCMD2.Parameters.AddWithValue("@ToHDate", CDate(ToDate_dtp.EditValue).Date)
             ' The picked range bounds receipt_Hdate, while the fiscal period bounds receipt_date.
             ' Both must hold, so a picked range outside the period returns no rows.
-            selectCMD2.Parameters.AddWithValue("@FromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            selectCMD2.Parameters.AddWithValue("@ToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            selectCMD2.Parameters.AddWithValue("@FromDate", gFromDate.Date)
+            selectCMD2.Parameters.AddWithValue("@ToDate", gTodate.Date)
             Adapter.SelectCommand = selectCMD2
 
             ' Clearing the tables as well as the rows lets Fill build a fresh table rather than
