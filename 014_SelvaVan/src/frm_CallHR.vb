@@ -40,10 +40,10 @@ Public Class frm_CallHR
             Dim cmd As SqlCommand
             cmd = New SqlCommand(GSQLCmd.CommandText, Conn)
             cmd.CommandType = CommandType.Text
-            ' Each date goes in as text with no time of day; the range starts at midnight of the
-            ' first chosen day and ends, excluded, at midnight after the last chosen day.
-            cmd.Parameters.AddWithValue("@FromDate", Format(CType(From_dtp.EditValue, Date).ToString("yyyy/MM/dd")))
-            cmd.Parameters.AddWithValue("@ToDate", Format(CType(ToDate_dtp.EditValue, Date).AddDays(1).ToString("yyyy/MM/dd")))
+            ' Each date goes in with no time of day; the range starts at midnight of the first
+            ' chosen day and ends, excluded, at midnight after the last chosen day.
+            cmd.Parameters.AddWithValue("@FromDate", CType(From_dtp.EditValue, Date).Date)
+            cmd.Parameters.AddWithValue("@ToDate", CType(ToDate_dtp.EditValue, Date).AddDays(1).Date)
             Adapter.SelectCommand = cmd
             ' Rows and tables are both dropped so Fill rebuilds "Bookings_Details" from this query
             ' rather than adding to the last search.
