@@ -34,10 +34,10 @@ Public Class frm_CallHR_Night
 
             Dim cmd As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
             cmd.CommandType = System.Data.CommandType.Text
-            ' Both dates are sent as date-only text, so any time of day in the editors is dropped.
+            ' Both dates are sent as date-only values, so any time of day in the editors is dropped.
             ' BETWEEN includes both ends of the range.
-            cmd.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            cmd.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            cmd.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            cmd.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
             Adapter.SelectCommand = cmd
             ' Rows and tables are both cleared so each search shows only the new range instead of
             ' adding to the previous fill.
