@@ -36,8 +36,8 @@ Public Class frm_GuardHR
             Dim Cmd As New SqlCommand(GSQLCmd.CommandText, Conn)
             Cmd.CommandType = CommandType.Text
             ' Only the date part is sent. BETWEEN includes both the from and the to value.
-            Cmd.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue()).ToString("yyyy/MM/dd")))
-            Cmd.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue()).ToString("yyyy/MM/dd")))
+            Cmd.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue()).Date)
+            Cmd.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue()).Date)
             Adapter.SelectCommand = Cmd
             ' Dropping the tables as well as the rows lets Fill build Bookings_Details fresh from
             ' this query's columns, instead of merging into the last result.
