@@ -24,8 +24,8 @@ WHERE B_date BETWEEN @FromDate and @ToDate "
             s_DataAdapter = New SqlDataAdapter(sql, Conn)
             ' The picker's time is dropped, so the range is whole dates, e.g. 2023/07/20 to
             ' 2023/07/20.
-            s_DataAdapter.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            s_DataAdapter.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            s_DataAdapter.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            s_DataAdapter.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
             s_DataAdapter.Fill(s_Dataset, "Tourism")
         Catch ex As Exception
             MsgBox(ex.Message)
