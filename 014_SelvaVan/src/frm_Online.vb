@@ -1,5 +1,6 @@
 Imports Microsoft.Office.Interop
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports DevExpress.XtraEditors.Repository
 Imports DevExpress.Utils
 Imports DevExpress.XtraGrid
@@ -64,7 +65,7 @@ SELECT Receipt_Date, total_received AS Network, w.wh_name, c.city_name, w.wh_id,
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('O') AND checked1=0  and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and receipt_mode in ('O') AND checked1=0  and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 ) AS a
 group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_delivery"
                 Dim selectCMD As New SqlCommand(GSQLCmd.CommandText, Conn)
@@ -96,7 +97,7 @@ SELECT Receipt_Date, total_received AS Network, w.wh_name, c.city_name, w.wh_id,
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id IN (" & whIds & ") and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id IN (" & whIds & ") and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 ) AS a
 group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_delivery"
                 Dim selectCMD As New SqlCommand(GSQLCmd.CommandText, Conn)
@@ -125,7 +126,7 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and receipt_date = '" & Format(CDate(grdBookings.GetRowCellValue(grdBookings.FocusedRowHandle, "Receipt_Date")).ToString("yyyy/MM/dd"), "") & "'"
+where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and receipt_date = '" & Format(CDate(grdBookings.GetRowCellValue(grdBookings.FocusedRowHandle, "Receipt_Date")).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'"
 
             Dim selectCMD As New SqlCommand(GSQLCmd.CommandText, Conn)
             selectCMD.CommandType = CommandType.Text
