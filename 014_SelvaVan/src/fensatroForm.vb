@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports System.Runtime.InteropServices
 Imports DevExpress.XtraBars
 
@@ -198,7 +199,7 @@ Public Class fensatroForm
             If ResourcesPopupCheckedListBoxControl3.SelectedIndex <> 5 Then
                 ' The dates use the yyyy/MM/dd pattern, the same form that style 111 gives B_date
                 ' in the select list.
-                retval1 &= " WHERE B_date BETWEEN '" & Format(CDate(From_data.EditValue), "yyyy/MM/dd") & "' and '" & Format(CDate(ToDate_data.EditValue), "yyyy/MM/dd") & "'"
+                retval1 &= " WHERE B_date BETWEEN '" & CDate(From_data.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture) & "' and '" & CDate(ToDate_data.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture) & "'"
             ElseIf ResourcesPopupCheckedListBoxControl3.SelectedIndex = 5 Then
                 retval1 &= " WHERE (shin = 1) AND (shout = 0 OR shout IS NULL)"
             End If
@@ -318,10 +319,10 @@ WHERE 1=1"
             ' DropDownButton1.Tag is an Object, so these checks are late-bound string comparisons
             ' against the Tag set in UpdateDropDownButton.
             If DropDownButton1.Tag <> "in" Then
-                query &= " AND B_Date BETWEEN '" & Format(CDate(From_data.EditValue).ToString("yyyy/MM/dd"), "") & "' 
-    AND '" & Format(CDate(ToDate_data.EditValue).ToString("yyyy/MM/dd"), "") & "' 
-    AND B_Date >= '" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' 
-    AND B_Date <= '" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "' AND dbo.h_customer.ch_name IS NOT NULL"
+                query &= " AND B_Date BETWEEN '" & Format(CDate(From_data.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' 
+    AND '" & Format(CDate(ToDate_data.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' 
+    AND B_Date >= '" & Format(gFromDate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' 
+    AND B_Date <= '" & Format(gTodate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' AND dbo.h_customer.ch_name IS NOT NULL"
             End If
             ' Append the checked condition to the query
             query &= checkedCondition
