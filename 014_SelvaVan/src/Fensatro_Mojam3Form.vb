@@ -101,14 +101,14 @@ Public Class Fensatro_Mojam3Form
         Try
             Dim sql As String = ""
             Dim adapter As New SqlClient.SqlDataAdapter
-            Dim fromDate As String = ""
-            Dim toDate As String = ""
+            Dim fromDate As Object = DBNull.Value
+            Dim toDate As Object = DBNull.Value
             Dim whPattern As String = ""
 
             ' LastMessage keeps only the text after the second colon. For example, "A:B:text"
             ' becomes "text". With fewer than two colons, both CHARINDEX steps fall back to
-            ' position 1, so "A:text" stays whole. B_date is style 111 text (yyyy/mm/dd), so the
-            ' BETWEEN below compares strings that sort like dates.
+            ' position 1, so "A:text" stays whole. The BETWEEN below compares the bookings' B_date
+            ' column with date values.
             sql = "SELECT
     CB.B_Id,
     CC.wh_name,
@@ -146,10 +146,10 @@ LEFT OUTER JOIN
 
             ' Index 5 lists checked-in, not checked-out, closed bookings from all dates.
             If ResourcesPopupCheckedListBoxControl3.SelectedIndex() <> 5 Then
-                ' Both bounds use the same yyyy/MM/dd text as B_date, so the string comparison
-                ' keeps date order. For index 5 they stay empty and the date range is not applied.
-                fromDate = Format(CDate(From_data.EditValue), "yyyy/MM/dd")
-                toDate = Format(CDate(ToDate_data.EditValue), "yyyy/MM/dd")
+                ' Both bounds are sent as dates with no time of day. For index 5 they stay NULL
+                ' and the date range is not applied.
+                fromDate = CDate(From_data.EditValue).Date
+                toDate = CDate(ToDate_data.EditValue).Date
                 sql &= " WHERE B_date BETWEEN @FromDate and @ToDate"
             ElseIf ResourcesPopupCheckedListBoxControl3.SelectedIndex() = 5 Then
                 sql &= " WHERE (shin = 1) AND (shout = 0 OR shout IS NULL) AND BookingClosed=1"
