@@ -91,11 +91,11 @@ Public Class frmBookingClosed
 
         Dim SQLCmd1 As New SqlCommand(GSQLCmd.CommandText, Conn)
         SQLCmd1.CommandType = CommandType.Text
-        ' The bounds are sent as date-only "yyyy/MM/dd" strings, so each compares as midnight of
-        ' its day. If checkoutdate holds a time of day, a checkout later on the To day falls
-        ' outside BETWEEN.
-        SQLCmd1.Parameters.AddWithValue("@FromDate", Format(CType(From_dtp.EditValue, Date).ToString("yyyy/MM/dd"), ""))
-        SQLCmd1.Parameters.AddWithValue("@ToDate", Format(CType(ToDate_dtp.EditValue, Date).ToString("yyyy/MM/dd"), ""))
+        ' The bounds are sent as dates with no time of day, so each compares as midnight of its
+        ' day. If checkoutdate holds a time of day, a checkout later on the To day falls outside
+        ' BETWEEN.
+        SQLCmd1.Parameters.AddWithValue("@FromDate", CType(From_dtp.EditValue, Date).Date)
+        SQLCmd1.Parameters.AddWithValue("@ToDate", CType(ToDate_dtp.EditValue, Date).Date)
         Adapter.SelectCommand = SQLCmd1
         ' Clearing the rows and then the table list makes Fill create a fresh "Bookings" table.
         ' Both loaders share ds and Adapter, so neither sees rows left by the other.
