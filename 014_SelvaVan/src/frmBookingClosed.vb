@@ -551,10 +551,9 @@ Public Class frmBookingClosed
             cmdSelect.CommandType = CommandType.Text
             cmdSelect.Parameters.AddWithValue("@ch_id", PersonId)
             MyDataAdapter.SelectCommand = cmdSelect
-            ' ds_customer lives as long as the form and is not cleared, so the Customers table
-            ' grows with each call. The loop writes every row in turn, and the fields end up
-            ' holding the last row added. If the new query returns nothing, that is the previous
-            ' customer.
+            ' ds_customer lives as long as the form, so it is cleared first and the Customers
+            ' table holds only this customer's row.
+            ds_customer.Clear()
             MyDataAdapter.Fill(ds_customer, "Customers")
 
             Dim Row As DataRow
@@ -663,6 +662,7 @@ Public Class frmBookingClosed
             Me.Enabled = True
             MainForm.SplashScreenManager2.CloseWaitForm()
             frmcustomer.ShowDialog()
+            frmcustomer.Dispose()
 
         Catch ex As Exception
             Me.Enabled = True
