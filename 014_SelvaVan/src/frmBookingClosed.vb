@@ -502,6 +502,7 @@ Public Class frmBookingClosed
         If dt.Rows.Count > 0 Then
             Dim BookingReceipts As frmRelatedDailyReceipts = New frmRelatedDailyReceipts(dt, Nothing)
             BookingReceipts.ShowDialog()
+            BookingReceipts.Dispose()
 
         End If
 
