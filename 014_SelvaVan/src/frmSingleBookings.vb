@@ -84,7 +84,7 @@ Public Class frmSingleBookings
                 If From_dtp.EditValue IsNot Nothing AndAlso ToDate_dtp.EditValue IsNot Nothing Then
                     ' BETWEEN is inclusive. Both ends are dates without a time, so B_date must
                     ' hold plain dates for the end day to match.
-                    dateFilter = "AND B.B_date BETWEEN '" & Format(CDate(From_dtp.EditValue), "yyyy/MM/dd") & "' AND '" & Format(CDate(ToDate_dtp.EditValue), "yyyy/MM/dd") & "'"
+                    dateFilter = "AND B.B_date BETWEEN '" & CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) & "' AND '" & CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) & "'"
                 End If
             End If
 
