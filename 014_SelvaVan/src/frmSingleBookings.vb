@@ -496,8 +496,9 @@ Public Class frmSingleBookings
             selectCMD2 = New SqlCommand(Strsql, Conn)
             selectCMD2.CommandType = CommandType.Text
             workDA.SelectCommand = selectCMD2
-            ' ds_customer is a field, so Fill appends a row to "Customers" on every call. The
-            ' newest row is last, so the loop leaves the form showing the current guest.
+            ' ds_customer is a field, so it is cleared first and "Customers" holds only the
+            ' current guest.
+            ds_customer.Clear()
             workDA.Fill(ds_customer, "Customers")
 
             For Each row As DataRow In ds_customer.Tables("Customers").Rows
@@ -556,8 +557,9 @@ Public Class frmSingleBookings
                 NewForm.GccIdNoteTextBox.Text = row("ch_note_g").ToString()
                 NewForm.PrivateComments_TXT.Text = row("ch_commentsp").ToString()
                 NewForm.CommentsTextBox.Text = row("ch_comments").ToString()
-                ' ch_block comes through as "True" or "False" and converts to Boolean here.
-                Me.IsBlocked = row("ch_block").ToString
+                ' ch_block comes through as "True" or "False" and converts to Boolean here; an
+                ' empty cell counts as not blocked.
+                Me.IsBlocked = row("ch_block").ToString <> "" AndAlso CBool(row("ch_block").ToString)
                 ' Only "2" selects female. Any other value, including an empty one, selects male.
                 If row("ch_gender").ToString = "2" Then
                     NewForm.Male_RB.Checked = False
@@ -588,7 +590,13 @@ Public Class frmSingleBookings
             Me.Enabled = True
             MainForm.SplashScreenManager2.CloseWaitForm()
             NewForm.ShowDialog()
+            NewForm.Dispose()
         Catch ex As Exception
+            Me.Enabled = True
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
 
