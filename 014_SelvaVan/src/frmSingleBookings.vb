@@ -475,6 +475,7 @@ Public Class frmSingleBookings
 
         Dim frm As New frmRelatedDailyReceipts(departmentsTable, departmentsTable1)
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     ''' <summary>
