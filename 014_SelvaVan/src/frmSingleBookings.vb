@@ -710,23 +710,25 @@ order by receipt_date", Conn)
         Dim total1, vat As Decimal
         Try
             ' SUM always returns exactly one row, so HasRows is true even when the booking has no
-            ' receipts. In that case paid and VAT come back as NULL.
+            ' receipts. In that case paid and VAT come back as NULL and both totals are taken as
+            ' zero.
             Dim query = "SELECT sum([total_received]) as paid,  sum([Vat_Amount]) as VAT from h_receipts WHERE [B_Id]= " & BookingId & ""
             Using cmd As New SqlCommand(query, Conn)
                 Using dr As SqlDataReader = cmd.ExecuteReader
                     dr.Read()
                     If dr.HasRows = True Then
 
-                        total1 = CDec(dr("paid").ToString)
-                        vat = CDec(dr("VAT").ToString)
+                        total1 = If(IsDBNull(dr("paid")), 0D, CDec(dr("paid")))
+                        vat = If(IsDBNull(dr("VAT")), 0D, CDec(dr("VAT")))
 
                     End If
                 End Using
             End Using
+            DateTimePicker1_ref.Value = Date.UtcNow
             DateTimePicker1_ref.Visible = True
             DateTimePicker1_ref.Format = DateTimePickerFormat.Custom
-            ' The QR timestamp is the picker's Text in this custom format. The picker's Value is
-            ' never set in this class.
+            ' The QR timestamp is the picker's Text in this custom format. Its Value is set above
+            ' to the current UTC time, which the Z suffix labels.
             DateTimePicker1_ref.CustomFormat = "yyyy-MM-ddTHH:mm:ssZ"
 
             ' The arguments are the seller text with the branch name gWH_Name on a second line, a
