@@ -1161,9 +1161,9 @@ order by receipt_date", Conn)
                 End Using
             Catch ex As Exception
             End Try
-            ' RentalAmount is an Int16. A value above 32767 fails inside the Try and the amount
-            ' stays 0. A fractional amount is rounded.
-            Dim RentalAmount As Int16 = 0
+            ' A NULL RentalAmount throws on conversion, the Catch keeps 0, and the new receipt
+            ' opens with amount 0.
+            Dim RentalAmount As Decimal = 0
             Try
                 Using cmd As New SqlCommand("select RentalAmount from h_bookings where b_id = " & selBookingId, Conn)
                     RentalAmount = cmd.ExecuteScalar()
