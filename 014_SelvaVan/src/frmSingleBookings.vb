@@ -837,9 +837,9 @@ order by receipt_date", Conn)
         Dim selectedRows() As Integer = grdBookings.GetSelectedRows()
         Dim aName As String = "" ' Declare the variable outside the loop
         Dim chName As String = ""
-        ' AmountPaid is an Integer, so the grid value is rounded to a whole number, for example
-        ' 1500.75 becomes 1501.
-        Dim AmountPaid As Integer = 0
+        ' AmountPaid is a Decimal, so the grid value keeps its fractional part, for example
+        ' 1500.75.
+        Dim AmountPaid As Decimal = 0
         Dim TODATE As String = ""
         For Each rowHandle As Integer In selectedRows
             If rowHandle >= 0 Then
