@@ -681,6 +681,7 @@ order by receipt_date", Conn)
             Dim PrintTool As DevExpress.XtraReports.UI.ReportPrintTool
             PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(report)
             PrintTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            PrintTool.Dispose()
 
             report.CreateDocument()
             Using newF As New Sub_Reports()
@@ -820,6 +821,7 @@ order by receipt_date", Conn)
             Dim PrintTool As DevExpress.XtraReports.UI.ReportPrintTool
             PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(report)
             PrintTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            PrintTool.Dispose()
 
             report.CreateDocument()
             Using newF As New Sub_Reports()
@@ -904,6 +906,7 @@ order by receipt_date", Conn)
             Dim PrintTool As DevExpress.XtraReports.UI.ReportPrintTool
             PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(report)
             PrintTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            PrintTool.Dispose()
 
             report.CreateDocument()
             Using newF As New Sub_Reports()
