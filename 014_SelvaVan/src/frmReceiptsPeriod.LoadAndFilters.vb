@@ -75,12 +75,12 @@ FROM            dbo.h_receipts INNER JOIN
 
         Dim sqlComm As New SqlCommand(GSQLCmd.CommandText, Conn)
         sqlComm.CommandType = CommandType.Text
-        ' Dates are sent as yyyy/MM/dd text. The time part of the picker value is dropped, so a
+        ' Dates are sent as date values. The time part of the picker value is dropped, so a
         ' range starting today begins at the start of the day.
-        sqlComm.Parameters.Add("@FromDate", SqlDbType.VarChar).Value = Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "")
-        sqlComm.Parameters.Add("@ToDate", SqlDbType.VarChar).Value = Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "")
-        sqlComm.Parameters.Add("@gFromDate", SqlDbType.VarChar).Value = Format(gFromDate.ToString("yyyy/MM/dd"), "")
-        sqlComm.Parameters.Add("@gToDate", SqlDbType.VarChar).Value = Format(gTodate.ToString("yyyy/MM/dd"), "")
+        sqlComm.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+        sqlComm.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+        sqlComm.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+        sqlComm.Parameters.AddWithValue("@gToDate", gTodate.Date)
         Adapter.SelectCommand = sqlComm
         ' Dropping the old table as well as its rows lets Fill rebuild "Receipts" with the current
         ' columns. The filter handlers look the table up by that name.
