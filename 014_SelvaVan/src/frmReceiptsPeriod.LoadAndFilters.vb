@@ -30,12 +30,12 @@ Partial Public Class frmReceiptsPeriod
             Me.SearchLookUpEdit1.Properties.DataSource = dt
             Me.SearchLookUpEdit1.Properties.ValueMember = "u_ID"
             Me.SearchLookUpEdit1.Properties.DisplayMember = "FName"
-            ' PopulateColumns creates columns from the table, and the two AddField calls after it
-            ' set which are visible.
-            Me.SearchLookUpEdit1.Properties.View.PopulateColumns()
+            ' PopulateColumns creates columns from the table, and the two lines after it set
+            ' which are visible.
+            Me.SearchLookUpEdit1.Properties.View.PopulateColumns(dt)
 
-            Me.SearchLookUpEdit1.Properties.View.Columns.AddField("u_ID").Visible = False
-            Me.SearchLookUpEdit1.Properties.View.Columns.AddField("FName").Visible = True
+            Me.SearchLookUpEdit1.Properties.View.Columns("u_ID").Visible = False
+            Me.SearchLookUpEdit1.Properties.View.Columns("FName").Visible = True
             Me.SearchLookUpEdit1.Properties.View.OptionsView.ShowColumnHeaders = False
 
         Catch ex As Exception
