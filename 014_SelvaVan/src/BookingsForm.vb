@@ -105,9 +105,9 @@ Public Class BookingsForm
             ' with no default value and without the column setup.
             DiscountType_CMB.EditValue = dt_.Rows(0).Item(DiscountType_CMB.Properties.ValueMember)
 
-            DiscountType_CMB.Properties.View.PopulateColumns()
-            DiscountType_CMB.Properties.View.Columns.AddField("dt_id").Visible = False
-            DiscountType_CMB.Properties.View.Columns.AddField("dt_name").Visible = True
+            DiscountType_CMB.Properties.View.PopulateColumns(dt_)
+            DiscountType_CMB.Properties.View.Columns("dt_id").Visible = False
+            DiscountType_CMB.Properties.View.Columns("dt_name").Visible = True
             DiscountType_CMB.Properties.View.OptionsView.ShowColumnHeaders = False
 
         Catch ex As Exception
@@ -126,9 +126,9 @@ Public Class BookingsForm
             ' with no default value and without the column setup.
             VisitPurpose_CMB.EditValue = dt_.Rows(0).Item(VisitPurpose_CMB.Properties.ValueMember)
 
-            VisitPurpose_CMB.Properties.View.PopulateColumns()
-            VisitPurpose_CMB.Properties.View.Columns.AddField("vp_id").Visible = False
-            VisitPurpose_CMB.Properties.View.Columns.AddField("vb").Visible = True
+            VisitPurpose_CMB.Properties.View.PopulateColumns(dt_)
+            VisitPurpose_CMB.Properties.View.Columns("vp_id").Visible = False
+            VisitPurpose_CMB.Properties.View.Columns("vb").Visible = True
             VisitPurpose_CMB.Properties.View.OptionsView.ShowColumnHeaders = False
 
         Catch ex As Exception
