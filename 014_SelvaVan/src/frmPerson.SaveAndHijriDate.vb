@@ -321,12 +321,10 @@ Partial Public Class frmPerson
 
                 ' تحويل قيمة txtBirthday إلى تنسيق التاريخ المناسب
                 Dim inputDate As Date
-                ' The date is parsed with the current culture and stored as "yyyy/MM/dd" text.
+                ' The date is parsed with the current culture and sent as a date value.
                 ' A parse failure exits before ExecuteNonQuery, so nothing is written.
                 If DateTime.TryParse(txtBirthday.EditValue.ToString, inputDate) Then
-                    Dim formattedDate As String = inputDate.ToString("yyyy/MM/dd") ' تنسيق التاريخ كسلسلة
-
-                    cms.Parameters.AddWithValue("@ch_birthday", formattedDate)
+                    cms.Parameters.AddWithValue("@ch_birthday", inputDate.Date)
                 Else
                     MessageBox.Show("Invalid date format detected. Please enter the date in the following format: yyyy/MM/dd", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub ' إيقاف العملية في حالة وجود خطأ في تنسيق التاريخ
