@@ -190,9 +190,9 @@ Partial Public Class frmPerson
 
             ' The n_id column is kept in the view but hidden, so that only the combined "English /
             ' Arabic" name is shown.
-            Nationality_CMB.Properties.View.PopulateColumns()
-            Nationality_CMB.Properties.View.Columns.AddField("n_id").Visible = False
-            Nationality_CMB.Properties.View.Columns.AddField("Nationality").Visible = True
+            Nationality_CMB.Properties.View.PopulateColumns(dt)
+            Nationality_CMB.Properties.View.Columns("n_id").Visible = False
+            Nationality_CMB.Properties.View.Columns("Nationality").Visible = True
             Nationality_CMB.Properties.View.OptionsView.ShowColumnHeaders = False
 
         Catch ex As Exception
