@@ -102,10 +102,10 @@ Public Class frmPricesRoom
             View = SearchLookUpEdit1.Properties.View
             ' The id column stays hidden so the popup shows only names, and headers are turned off
             ' below.
-            View.PopulateColumns()
+            View.PopulateColumns(dataTable)
 
-            View.Columns.AddField("atype_id").Visible = False
-            View.Columns.AddField("aType_name").Visible = True
+            View.Columns("atype_id").Visible = False
+            View.Columns("aType_name").Visible = True
 
             SearchLookUpEdit1.Properties.View.OptionsView.ShowColumnHeaders = False
 
@@ -132,10 +132,10 @@ Public Class frmPricesRoom
             End If
             Dim View As GridView
             View = SearchLookUpEdit2.Properties.View
-            View.PopulateColumns()
+            View.PopulateColumns(dataTable)
 
-            View.Columns.AddField("atype_id").Visible = False
-            View.Columns.AddField("aType_name").Visible = True
+            View.Columns("atype_id").Visible = False
+            View.Columns("aType_name").Visible = True
 
             SearchLookUpEdit2.Properties.View.OptionsView.ShowColumnHeaders = False
 
@@ -160,10 +160,10 @@ Public Class frmPricesRoom
             End If
             Dim View As GridView
             View = SearchLookUpEdit3.Properties.View
-            View.PopulateColumns()
+            View.PopulateColumns(dataTable)
 
-            View.Columns.AddField("atype_id").Visible = False
-            View.Columns.AddField("aType_name").Visible = True
+            View.Columns("atype_id").Visible = False
+            View.Columns("aType_name").Visible = True
 
             SearchLookUpEdit3.Properties.View.OptionsView.ShowColumnHeaders = False
 
