@@ -243,6 +243,7 @@ Partial Public Class HBookingFrm
         MyForm.PersonId = _CustomerId
         Dim PreviousCaption = Label20.Text
         MyForm.ShowDialog()
+        MyForm.Dispose()
 
         If MyForm.RecordSaved = True Then
 
