@@ -316,7 +316,7 @@ Partial Public Class HBookingFrm
                         ' When no row matches, the total stays 0.
                         MyReader.Read()
                         If MyReader.HasRows Then
-                            My_total_cash = Val(MyReader("total_received").ToString)
+                            My_total_cash = Val(Convert.ToString(MyReader("total_received"), CultureInfo.InvariantCulture))
 
                         End If
                     End Using
@@ -424,7 +424,7 @@ Partial Public Class HBookingFrm
                 frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rw, "receipt_fromdate")
                 frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rw, "receipt_todate")
                 frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(rw, "Purpose").ToString
-                frm.AmtRcvd_TXT.Text = Val((grdReceipts.GetRowCellValue(rw, "total_received").ToString))
+                frm.AmtRcvd_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "total_received"), CultureInfo.InvariantCulture))
 
                 frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(rw, "Comments").ToString
                 frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(rw, "ue_name").ToString
@@ -446,23 +446,23 @@ Partial Public Class HBookingFrm
                 End If
 
                 frm.EnableVat_CHK.Checked = grdReceipts.GetRowCellValue(rw, "VatEnabled").ToString
-                frm.txtvat_total.Text = Val((grdReceipts.GetRowCellValue(rw, "Vat_Amount").ToString))
+                frm.txtvat_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "Vat_Amount"), CultureInfo.InvariantCulture))
 
                 ' The VAT box is checked from a positive amount, not from the VatEnabled column.
-                If Val((grdReceipts.GetRowCellValue(rw, "Vat_Amount").ToString)) > 0 Then
+                If Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "Vat_Amount"), CultureInfo.InvariantCulture)) > 0 Then
                     frm.VAT_CHK.Checked = True
                 Else
                     frm.VAT_CHK.Checked = False
                 End If
 
-                frm.LodgingAmount_TXT.Text = Val((grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount").ToString))
+                frm.LodgingAmount_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount"), CultureInfo.InvariantCulture))
 
-                If Val((grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount").ToString)) > 0 Then
+                If Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount"), CultureInfo.InvariantCulture)) > 0 Then
                     frm.LodgingTax_CHK.Checked = True
                 Else
                     frm.LodgingTax_CHK.Checked = False
                 End If
-                frm.txtinvoice_total.Text = Val((grdReceipts.GetRowCellValue(rw, "total_received").ToString))
+                frm.txtinvoice_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "total_received"), CultureInfo.InvariantCulture))
 
 
                 ' Position 2 (type "O") is the only case that shows and fills the linked receipt.
