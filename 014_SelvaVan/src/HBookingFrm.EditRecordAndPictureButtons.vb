@@ -43,7 +43,7 @@ Partial Public Class HBookingFrm
         ' Company_id stops the load here. Columns read through Val become 0 instead.
         _CustomerId = CInt(Sdr.Item("Customer_id").ToString)
         Hall_CMB.SelectedValue = Sdr.Item("apartmentid")
-        xDiscount = CDec(Val(Sdr.Item("Discount").ToString))
+        xDiscount = CDec(Val(Convert.ToString(Sdr.Item("Discount"), System.Globalization.CultureInfo.InvariantCulture)))
         ' Rental codes are h (hourly), d (daily) and m (monthly). Any other value leaves the radio
         ' buttons as they were.
         If Sdr.Item("Rental").ToString = "h" Then
@@ -82,18 +82,18 @@ Partial Public Class HBookingFrm
         Price_TXT.Text = Sdr.Item("NormalPrice").ToString
         DayPrice = CDec(Sdr.Item("NormalPrice").ToString)
         PeakPriceCheckBox.Checked = Sdr.Item("IsPeakPrice")
-        PeakPrice = CInt(Val(Sdr.Item("PeakPrice").ToString))
-        RentalAmount_TXT.Text = Val(Sdr.Item("RentalAmount").ToString)
-        TotalAmt = CDec(Val(Sdr.Item("Total").ToString))
-        Discount_TXT.Text = Val(Sdr.Item("Discount").ToString)
-        NetAmount = CDec(Val(Sdr.Item("NetAmount").ToString))
-        TotalWithTax = CDec(Val(Sdr.Item("TotalWithTax").ToString))
-        AmountPaid_TXT.Text = Val(Sdr.Item("AmountPaid").ToString)
-        BalanceAmount = CDec(Val(Sdr.Item("BalanceAmount").ToString))
-        VatRate = CDec(Val(Sdr.Item("VatRate").ToString))
-        VatAmount = CDec(Val(Sdr.Item("VatAmount").ToString))
-        LodgingTaxRate = CDec(Val(Sdr.Item("LodgingTaxRate").ToString))
-        LodgingTaxAmount = CDec(Val(Sdr.Item("LodgingTaxAmount").ToString))
+        PeakPrice = CInt(Val(Convert.ToString(Sdr.Item("PeakPrice"), System.Globalization.CultureInfo.InvariantCulture)))
+        RentalAmount_TXT.Text = Val(Convert.ToString(Sdr.Item("RentalAmount"), System.Globalization.CultureInfo.InvariantCulture))
+        TotalAmt = CDec(Val(Convert.ToString(Sdr.Item("Total"), System.Globalization.CultureInfo.InvariantCulture)))
+        Discount_TXT.Text = Val(Convert.ToString(Sdr.Item("Discount"), System.Globalization.CultureInfo.InvariantCulture))
+        NetAmount = CDec(Val(Convert.ToString(Sdr.Item("NetAmount"), System.Globalization.CultureInfo.InvariantCulture)))
+        TotalWithTax = CDec(Val(Convert.ToString(Sdr.Item("TotalWithTax"), System.Globalization.CultureInfo.InvariantCulture)))
+        AmountPaid_TXT.Text = Val(Convert.ToString(Sdr.Item("AmountPaid"), System.Globalization.CultureInfo.InvariantCulture))
+        BalanceAmount = CDec(Val(Convert.ToString(Sdr.Item("BalanceAmount"), System.Globalization.CultureInfo.InvariantCulture)))
+        VatRate = CDec(Val(Convert.ToString(Sdr.Item("VatRate"), System.Globalization.CultureInfo.InvariantCulture)))
+        VatAmount = CDec(Val(Convert.ToString(Sdr.Item("VatAmount"), System.Globalization.CultureInfo.InvariantCulture)))
+        LodgingTaxRate = CDec(Val(Convert.ToString(Sdr.Item("LodgingTaxRate"), System.Globalization.CultureInfo.InvariantCulture)))
+        LodgingTaxAmount = CDec(Val(Convert.ToString(Sdr.Item("LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture)))
         Dependants = CInt(Val(Sdr.Item("Dependants").ToString))
         Discount_CMB.Text = Sdr.Item("Discount_R_amt").ToString
         DiscountType_CMB.SelectedValue = CInt(Val(Sdr.Item("dt_id").ToString))
