@@ -23,13 +23,13 @@ Partial Public Class HBookingFrm
                     If dr.Read() Then
                         ApartmentName = dr("a_name").ToString
                         ApartmentName_LBL.Text = ApartmentName
-                        DayPrice = CDec(Val(dr("a_price_d").ToString))
-                        DayMinPrice = CDec(Val(dr("a_price_dm").ToString))
-                        DayPeakPrice = CDec(Val(dr("a_price_dp").ToString))
-                        MonthPrice = CDec(Val(dr("a_price_m").ToString))
-                        MontyMinPric = CDec(Val(dr("a_price_mm").ToString))
-                        HourPrice = CDec(Val(dr("a_price_h").ToString))
-                        HourMinPrice = CDec(Val(dr("a_price_hm").ToString))
+                        DayPrice = CDec(Val(Convert.ToString(dr("a_price_d"), System.Globalization.CultureInfo.InvariantCulture)))
+                        DayMinPrice = CDec(Val(Convert.ToString(dr("a_price_dm"), System.Globalization.CultureInfo.InvariantCulture)))
+                        DayPeakPrice = CDec(Val(Convert.ToString(dr("a_price_dp"), System.Globalization.CultureInfo.InvariantCulture)))
+                        MonthPrice = CDec(Val(Convert.ToString(dr("a_price_m"), System.Globalization.CultureInfo.InvariantCulture)))
+                        MontyMinPric = CDec(Val(Convert.ToString(dr("a_price_mm"), System.Globalization.CultureInfo.InvariantCulture)))
+                        HourPrice = CDec(Val(Convert.ToString(dr("a_price_h"), System.Globalization.CultureInfo.InvariantCulture)))
+                        HourMinPrice = CDec(Val(Convert.ToString(dr("a_price_hm"), System.Globalization.CultureInfo.InvariantCulture)))
                         NormalPrice = DayPrice
                     End If
                 End Using
@@ -156,7 +156,7 @@ Partial Public Class HBookingFrm
                 Dim balance As Decimal
                 Using cmd As New SqlCommand("SELECT b_calcbalance FROM h_bookings WHERE b_id = @b_id", Conn)
                     cmd.Parameters.AddWithValue("@b_id", BookingId)
-                    balance = CDec(Val(cmd.ExecuteScalar().ToString))
+                    balance = CDec(Val(Convert.ToString(cmd.ExecuteScalar(), System.Globalization.CultureInfo.InvariantCulture)))
                 End Using
                 If balance > 0 Then
                     MsgBox(IIf(gLang = "ar", "عفوا يجب تصفية حساب النزيل بمبلغ", "Balance Amount Must be NILL to proceed with checkout") & " (" & balance & ")")
@@ -274,8 +274,8 @@ Partial Public Class HBookingFrm
                 Using cmd As New SqlCommand("SELECT TOP 1 cfg_vatrate, cfg_lodgingtaxrate FROM config", Conn)
                     Using dr As SqlDataReader = cmd.ExecuteReader()
                         If dr.Read() Then
-                            VatRate = CDec(Val(dr("cfg_vatrate").ToString))
-                            LodgingTaxRate = CDec(Val(dr("cfg_lodgingtaxrate").ToString))
+                            VatRate = CDec(Val(Convert.ToString(dr("cfg_vatrate"), System.Globalization.CultureInfo.InvariantCulture)))
+                            LodgingTaxRate = CDec(Val(Convert.ToString(dr("cfg_lodgingtaxrate"), System.Globalization.CultureInfo.InvariantCulture)))
                         End If
                     End Using
                 End Using
