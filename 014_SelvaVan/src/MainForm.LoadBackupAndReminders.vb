@@ -19,7 +19,7 @@ Partial Public Class MainForm
         ' This matches only open bookings whose ToDate equals today, written as MM/dd/yyyy.
         Dim str As String = "SELECT c.ch_mobileno, b.BookingClosed, c.ch_name" & " FROM (h_customer AS " &
                             "c INNER JOIN h_bookings AS b ON c.ch_id = b.customer_id) " & " WHERE b.BookingClos" &
-                            "ed='False' and b.ToDate='" & Now.Date.ToString("MM/dd/yyyy") & "'"
+                            "ed='False' and b.ToDate='" & Now.Date.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & "'"
         Using cmd As SqlCommand = New SqlCommand(str, Conn)
             Using reader As SqlDataReader = cmd.ExecuteReader()
                 While reader.Read()
