@@ -171,8 +171,8 @@ h_apartmenttype as atype on h_apartment.atype_id = atype.atype_id) INNER JOIN
                                  dbo.h_customer  ON dbo.h_customer.ch_id = b.Customer_id  left outer join 
 (select b_id, max(receipt_todate) as mrd from h_receipts group by b_id) as md on b.b_id = md.b_id  ) left outer join (select b_id, max(ToDate) as mrd1 from h_bookings
 group by b_id) as md1 on b.b_id = md1.b_id " _
-             & " WHERE a_status = 'O' AND a_active=1 and (md.mrd<='" & Now.Date.ToString("MM/dd/yyyy") &
-             "' OR md1.mrd1<='" & Now.Date.ToString("MM/dd/yyyy") & "')
+             & " WHERE a_status = 'O' AND a_active=1 and (md.mrd<='" & Now.Date.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) &
+             "' OR md1.mrd1<='" & Now.Date.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & "')
 ORDER BY CASE WHEN isnumeric(a_name) = 1 THEN a_name ELSE 101 END, dbo.h_apartment.show_order"
         Else
             strSQL = "SELECT h_apartment.a_id, a_name, a_name_ar, a_floorId,a_price_dp,a_price_d,a_price_dm,a_price_m,a_price_mm,a_price_h,a_price_hm,  dbo.h_apartment.a_price_daily, dbo.h_apartment.a_price_monthly,
@@ -181,8 +181,8 @@ h_apartmenttype as atype on h_apartment.atype_id = atype.atype_id) INNER JOIN
                                  dbo.h_customer  ON dbo.h_customer.ch_id = b.Customer_id  left outer join 
 (select b_id, max(receipt_todate) as mrd from h_receipts group by b_id) as md on b.b_id = md.b_id  ) left outer join (select b_id, max(ToDate) as mrd1 from h_bookings
 group by b_id) as md1 on b.b_id = md1.b_id " _
-             & " WHERE a_status = 'O' AND a_active=1 AND a_floorId = " & MyFloorID.ToString() & " and (md.mrd<='" & Now.Date.ToString("MM/dd/yyyy") &
-             "' OR md1.mrd1<='" & Now.Date.ToString("MM/dd/yyyy") & "')
+             & " WHERE a_status = 'O' AND a_active=1 AND a_floorId = " & MyFloorID.ToString() & " and (md.mrd<='" & Now.Date.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) &
+             "' OR md1.mrd1<='" & Now.Date.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & "')
 ORDER BY CASE WHEN isnumeric(a_name) = 1 THEN a_name ELSE 101 END, dbo.h_apartment.show_order"
         End If
 
