@@ -320,7 +320,7 @@ GROUP BY
 
                 ' Only responses with a success status are logged, together with the JSON that was
                 ' posted.
-                Call InsertLogStatus(responseData, Date.Now.ToString("yyyy-MM-dd HH:mm:ss"), "booking", errorCode, corelationId, jsonData, bookingId) 'insert into log table
+                Call InsertLogStatus(responseData, Date.Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), "booking", errorCode, corelationId, jsonData, bookingId) 'insert into log table
 
             Else
                 ' Handle error response
