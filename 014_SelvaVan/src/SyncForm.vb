@@ -285,7 +285,7 @@ Public Class SyncForm
     ''' <summary>
     ''' Replaces H_Floor with the server's list. The table is emptied before the download, so if the
     ''' request or parsing throws, floors stay empty until the next sync. Rows that fail to insert
-    ''' are skipped without a message.
+    ''' are skipped, their error listed and logged.
     ''' </summary>
     Public Function Download_Floor()
 
@@ -339,6 +339,8 @@ Public Class SyncForm
                             add_item("Floor Updated: " & xfloor_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadFloor:1:" & ex.ToString)
 
                     End Try
 
@@ -604,6 +606,8 @@ Public Class SyncForm
                             add_item("AType Updated: " & xatype_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadApartmentType:1:" & ex.ToString)
                     End Try
 
                     '-----------------------------------------------------------
@@ -615,7 +619,7 @@ Public Class SyncForm
     End Function
     ''' <summary>
     ''' Replaces h_visitpurpose, emptying it before the download like Download_Floor. Row failures
-    ''' are silent.
+    ''' are listed and logged.
     ''' </summary>
     Public Function Download_VisitPurpose()
 
@@ -663,6 +667,8 @@ Public Class SyncForm
                             add_item("Visit Purpose Updated: " & xvp_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadVisitPurpose:1:" & ex.ToString)
 
                     End Try
 
@@ -724,6 +730,8 @@ Public Class SyncForm
                                 add_item("BS Updated: " & xbs_name.ToString)
                             End If
                         Catch ex As Exception
+                            add_item(ex.Message)
+                            WriteLog("DownloadBookingSource:2:" & ex.ToString)
 
                         End Try
 
@@ -744,7 +752,7 @@ Public Class SyncForm
     End Function
     ''' <summary>
     ''' Replaces h_guestcategory, emptying it before the download. Rows that fail to insert are
-    ''' skipped without a message.
+    ''' skipped, their error listed and logged.
     ''' </summary>
     Public Function Download_GuestCategory()
 
@@ -791,6 +799,8 @@ Public Class SyncForm
                             add_item("GC Updated: " & xgc_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadGuestCategory:1:" & ex.ToString)
 
                     End Try
 
@@ -851,6 +861,8 @@ Public Class SyncForm
                             add_item("FC Updated: " & xfc_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadFeatureCategory:1:" & ex.ToString)
 
                     End Try
 
@@ -922,6 +934,8 @@ Public Class SyncForm
                                 add_item("Feature Updated: " & xf_name.ToString)
                             End If
                         Catch ex As Exception
+                            add_item(ex.Message)
+                            WriteLog("DownloadFeature:1:" & ex.ToString)
 
                         End Try
 
@@ -990,6 +1004,8 @@ Public Class SyncForm
                                 add_item("AF Updated: " & xaf_id.ToString)
                             End If
                         Catch ex As Exception
+                            add_item(ex.Message)
+                            WriteLog("DownloadAFeature:1:" & ex.ToString)
 
                         End Try
 
@@ -1058,6 +1074,8 @@ Public Class SyncForm
                             add_item("Nationality Updated: " & xnationality_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadNationality:1:" & ex.ToString)
 
                     End Try
 
@@ -1116,6 +1134,8 @@ Public Class SyncForm
                             add_item("DiscountType Updated: " & xdis_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadDiscountType:1:" & ex.ToString)
 
                     End Try
 
@@ -1181,6 +1201,8 @@ Public Class SyncForm
                             add_item("Relation Updated: " & xr_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadRelation:1:" & ex.ToString)
 
                     End Try
 
@@ -1241,7 +1263,8 @@ Public Class SyncForm
                             add_item("ExpCat Updated: " & xexpcat_name.ToString)
                         End If
                     Catch ex As Exception
-                        ' Row errors are shown in full in the list, unlike most other steps.
+                        ' Row errors are shown in full in the list; most other steps list only
+                        ' the message.
                         add_item(ex.ToString)
                     End Try
 
@@ -1361,6 +1384,8 @@ Public Class SyncForm
                                 add_item("guesttyp Updated: " & xgtype_name.ToString)
                             End If
                         Catch ex As Exception
+                            add_item(ex.Message)
+                            WriteLog("DownloadKindGuest:1:" & ex.ToString)
 
                         End Try
                         Application.DoEvents()
@@ -1419,6 +1444,8 @@ Public Class SyncForm
                                 add_item("Idtypes Updated: " & xgtype_name.ToString)
                             End If
                         Catch ex As Exception
+                            add_item(ex.Message)
+                            WriteLog("DownloadIdTypes:1:" & ex.ToString)
 
                         End Try
                         Application.DoEvents()
@@ -1557,6 +1584,8 @@ Public Class SyncForm
                             add_item("Services Updated: " & xs_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadService:1:" & ex.ToString)
 
                     End Try
 
@@ -1640,6 +1669,8 @@ Public Class SyncForm
                             add_item("Service Category Updated: " & xsc_name.ToString)
                         End If
                     Catch ex As Exception
+                        add_item(ex.Message)
+                        WriteLog("DownloadServiceCategory:1:" & ex.ToString)
 
                     End Try
 
