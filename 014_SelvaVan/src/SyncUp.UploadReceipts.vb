@@ -188,7 +188,7 @@ Partial Public Class SyncUp
                         Dim checked1 As String = IIf(IsDBNull(rdr("checked1")), "0", rdr("checked1"))
                         Dim b_uploaded As String = IIf(IsDBNull(rdr("b_uploaded")), "0", rdr("b_uploaded"))
                         Dim floor_id As String = IIf(IsDBNull(rdr("floor_id")), "0", rdr("floor_id"))
-                        Dim par10 As String = "&bs_id=" & bs_id & "&ue_name=" & ue_name & "&checked1=" & checked1 & "&b_uploaded=" & b_uploaded & "&floor_id=" & floor_id
+                        Dim par10 As String = "&bs_id=" & bs_id & "&ue_name=" & Uri.EscapeDataString(ue_name) & "&checked1=" & checked1 & "&b_uploaded=" & b_uploaded & "&floor_id=" & floor_id
                         Dim par As String = par1 & par2 & par3 & par4 & par5 & par6 & par7 & par8 & par9 & par10
                         ' An unescaped "#" would start a URL fragment, and everything after it
                         ' would not reach the server.
