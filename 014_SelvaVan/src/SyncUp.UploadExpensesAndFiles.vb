@@ -89,13 +89,13 @@ Partial Public Class SyncUp
                                                                  Format(CDate(Readerjornals.Item("u_datetime")).Hour, "00") & ":" & Format(CDate(Readerjornals.Item("u_datetime")).Minute, "00") & ":" & Format(CDate(Readerjornals.Item("u_datetime")).Second, "00")
                             Dim _uE_ID As String = IIf(IsDBNull(Readerjornals.Item("uE_ID")), "0", Readerjornals.Item("uE_ID"))
 
-                            Dim _Qurey2 As String = "&u_id=" & _u_ID & "&u_name=" & _u_Name & "&u_datetime=" & u_datetime_uploaded & "&ue_id=" & _uE_ID
+                            Dim _Qurey2 As String = "&u_id=" & _u_ID & "&u_name=" & Uri.EscapeDataString(_u_Name) & "&u_datetime=" & u_datetime_uploaded & "&ue_id=" & _uE_ID
                             Dim _ue_Name As String = IIf(IsDBNull(Readerjornals.Item("ue_Name")), "", Readerjornals.Item("ue_Name"))
                             Dim ue_datetime_uploaded As String = "0000-00-00 00:00:00"
                             If Not IsDBNull(Readerjornals.Item("ue_datetime")) Then ue_datetime_uploaded = CDate(Readerjornals.Item("ue_datetime")).Year.ToString & "-" & Format(CDate(Readerjornals.Item("ue_datetime")).Month, "00") & "-" & Format(CDate(Readerjornals.Item("ue_datetime")).Day, "00") & " " & _
                                                                  Format(CDate(Readerjornals.Item("ue_datetime")).Hour, "00") & ":" & Format(CDate(Readerjornals.Item("ue_datetime")).Minute, "00") & ":" & Format(CDate(Readerjornals.Item("ue_datetime")).Second, "00")
 
-                            Dim _Qurey3 As String = "&ue_name=" + _ue_Name.Trim + "&ue_datetime=" + ue_datetime_uploaded + "&exp_image=" + Readerjornals.Item("exp_image") + "&wh_id_external=" + Readerjornals.Item("wh_id_external").ToString + "&expcat_id2=" + Readerjornals.Item("expcat_id2").ToString
+                            Dim _Qurey3 As String = "&ue_name=" + Uri.EscapeDataString(_ue_Name.Trim) + "&ue_datetime=" + ue_datetime_uploaded + "&exp_image=" + Readerjornals.Item("exp_image") + "&wh_id_external=" + Readerjornals.Item("wh_id_external").ToString + "&expcat_id2=" + Readerjornals.Item("expcat_id2").ToString
 
                             Dim exp_withvat As String = IIf(IsDBNull(Readerjornals.Item("exp_withvat")), "", Readerjornals.Item("exp_withvat"))
                             Dim Exp_sup_name As String = IIf(IsDBNull(Readerjornals.Item("Exp_sup_name")), "", Readerjornals.Item("Exp_sup_name"))
