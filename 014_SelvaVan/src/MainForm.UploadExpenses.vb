@@ -112,7 +112,7 @@ Partial Public Class MainForm
 
                             ' A NULL editor id is sent as "0" rather than empty.
                             uE_ID = IIf(IsDBNull(dr("uE_ID")), "0", dr("uE_ID"))
-                            s4 = "&u_id=" & u_id & "&u_name=" & u_name & "&u_datetime=" & u_datetime & "&ue_id=" & uE_ID
+                            s4 = "&u_id=" & u_id & "&u_name=" & Uri.EscapeDataString(u_name) & "&u_datetime=" & u_datetime & "&ue_id=" & uE_ID
                             ue_name = IIf(IsDBNull(dr("ue_Name")), "", dr("ue_Name"))
 
                             ue_datetime = "0000-00-00 00:00:00"
@@ -125,7 +125,7 @@ Partial Public Class MainForm
                                            & Format(CDate(dr("ue_datetime")).Second, "00")
                             End If
 
-                            s4 += "&ue_name=" & ue_name.Trim & "&ue_datetime=" & ue_datetime & "&exp_image="
+                            s4 += "&ue_name=" & Uri.EscapeDataString(ue_name.Trim) & "&ue_datetime=" & ue_datetime & "&exp_image="
                             s4 += dr("exp_image") + "&wh_id_external=" + dr("wh_id_external").ToString + "&expcat_id2=" + dr("expcat_id2").ToString
                             exp_withvat = IIf(IsDBNull(dr("exp_withvat")), "", dr("exp_withvat"))
                             exp_sup_name = IIf(IsDBNull(dr("Exp_sup_name")), "", dr("Exp_sup_name"))
@@ -134,9 +134,9 @@ Partial Public Class MainForm
                             s4 += "&exp_withvat=" & exp_withvat.ToString + "&exp_sup_name=" & Uri.EscapeDataString(exp_sup_name.ToString) + "&exp_invno=" & exp_invno.ToString + "&exp_vatnum=" & exp_vatnum.ToString
                             s4 += "&exp_receipt=" & exp_receipt & "&gversion=" & gVersion.ToString & "&b_uploaded=" & b_uploaded
                             s += s2 & s4
-                            ' Description and supplier name are fully escaped; in the other fields only
-                            ' '#' is escaped. An unescaped '#' would start a URL fragment and
-                            ' cut off every field after it.
+                            ' Description, supplier and user names are fully escaped; in the other
+                            ' fields only '#' is escaped. An unescaped '#' would start a URL
+                            ' fragment and cut off every field after it.
                             s = s.Replace("#", "%23")
                             Dim document = New XmlDocument
                             Dim uurl = Address_srvr & "expense_xmladd.php?" & s
