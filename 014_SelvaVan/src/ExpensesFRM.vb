@@ -732,7 +732,7 @@ Public Class ExpensesFRM
                     mCount = cmd.ExecuteScalar()
                 End Using
             Catch ex As Exception
-
+                WriteLog(ex.Message)
             End Try
             If mCount > 0 Then
                 Dim sql As String = "Select * from h_expense where  b_uploaded=0 or b_uploaded is null order by exp_id "
