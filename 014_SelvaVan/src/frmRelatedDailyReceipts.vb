@@ -378,6 +378,7 @@ Public Class frmRelatedDailyReceipts
                     rpt.DataAdapter = Adapter
                     rpt.DataMember = "DataTable1"
                     Dim tool As ReportPrintTool = New ReportPrintTool(rpt, False)
+                    tool.Dispose()
 
                     rpt.CreateDocument()
 
@@ -471,6 +472,7 @@ Public Class frmRelatedDailyReceipts
                     rpt.DataAdapter = Adapter
                     rpt.DataMember = "DataTable1"
                     Dim tool As ReportPrintTool = New ReportPrintTool(rpt, False)
+                    tool.Dispose()
 
                     rpt.CreateDocument()
                     MAIN_Reports.DocumentViewer1.DocumentSource = rpt
@@ -785,6 +787,7 @@ Public Class frmRelatedDailyReceipts
                 rpt.DataAdapter = Adapter
                 rpt.DataMember = "DataTable1"
                 Dim tool As ReportPrintTool = New ReportPrintTool(rpt, False)
+                tool.Dispose()
 
                 rpt.CreateDocument()
 
