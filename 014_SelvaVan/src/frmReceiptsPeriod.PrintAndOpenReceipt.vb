@@ -57,7 +57,7 @@ Partial Public Class frmReceiptsPeriod
                                 If myReader3.HasRows Then
                                     ' Val parses with "." as the decimal point, and DBNull gives
                                     ' "". Example: "1500.75" gives 1500.75, and "" gives 0.
-                                    TotalReceived = Val(myReader3.Item("total_received").ToString)
+                                    TotalReceived = Val(Convert.ToString(myReader3.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                                 End If
                             End Using
                         End Using
@@ -134,7 +134,7 @@ Partial Public Class frmReceiptsPeriod
                             Using myReader3 = myCommand3.ExecuteReader
                                 myReader3.Read()
                                 If myReader3.HasRows Then
-                                    TotalReceived = Val(myReader3.Item("total_received").ToString)
+                                    TotalReceived = Val(Convert.ToString(myReader3.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                                 End If
                             End Using
                         End Using
@@ -297,7 +297,7 @@ Partial Public Class frmReceiptsPeriod
                 frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(selectedRow, "receipt_fromdate")
                 frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(selectedRow, "receipt_todate")
                 frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Purpose").ToString
-                frm.AmtRcvd_TXT.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "total_received").ToString)
+                frm.AmtRcvd_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
                 frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(selectedRow, "Comments").ToString
                 frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(selectedRow, "ue_name").ToString
                 frm.TransNoTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Transaction_no").ToString
@@ -320,26 +320,26 @@ Partial Public Class frmReceiptsPeriod
                 ' throws InvalidCastException.
                 frm.EnableVat_CHK.Checked = CBool(grdReceipts.GetRowCellValue(selectedRow, "VatEnabled").ToString)
 
-                frm.txtvat_total.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount").ToString)
+                frm.txtvat_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture))
                 ' Only a positive amount checks VAT_CHK, while zero or a negative amount unchecks
                 ' it.
-                If Val(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount").ToString) > 0 Then
+                If Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture)) > 0 Then
                     frm.VAT_CHK.Checked = True
                 Else
                     frm.VAT_CHK.Checked = False
                 End If
 
 
-                frm.LodgingAmount_TXT.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount").ToString)
+                frm.LodgingAmount_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture))
 
-                If Val(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount").ToString) > 0 Then ' IS THRE LODGING TAX OR VAT ON RECEIPT YES WE CHECK EM
+                If Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture)) > 0 Then ' IS THRE LODGING TAX OR VAT ON RECEIPT YES WE CHECK EM
                     frm.LodgingTax_CHK.Checked = True
                 Else
                     frm.LodgingTax_CHK.Checked = False
                 End If
 
 
-                frm.txtinvoice_total.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "total_received").ToString)
+                frm.txtinvoice_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
 
                 ' Index 2 is the "O" receipt type. Only that type shows ChRcpt_CMB.
                 If frm.ReceiptType_CMB.SelectedIndex = 2 Then
@@ -374,7 +374,7 @@ Partial Public Class frmReceiptsPeriod
                     frm.Male_RB_1.Checked = True
                     frm.Female_RB_1.Checked = False
                 End If
-                frm.txtTaxableAmount.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "before_tax").ToString) ' تحتوي فقط على Taxable Amount
+                frm.txtTaxableAmount.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "before_tax"), System.Globalization.CultureInfo.InvariantCulture)) ' تحتوي فقط على Taxable Amount
 
                 Dim RcType_FromGrid As Object = grdReceipts.GetRowCellValue(selectedRow, "RecType_Zatca") '"0" default if null
                 Dim Rct_T As String
