@@ -107,6 +107,7 @@ Partial Public Class frmReceiptsPeriod
                         report.DataMember = "DataTable1"
 
                         Dim tool As New ReportPrintTool(report, False)
+                        tool.Dispose()
                         ' The document is built before it is handed to the viewer, so the preview
                         ' opens with pages already generated.
                         report.CreateDocument()
@@ -205,6 +206,7 @@ Partial Public Class frmReceiptsPeriod
                         report.DataMember = "DataTable1"
 
                         Dim tool As New ReportPrintTool(report, False)
+                        tool.Dispose()
 
                         report.CreateDocument()
                         MAIN_Reports.DocumentViewer1.DocumentSource = report ' pass the reportr to the print preview control
