@@ -59,7 +59,7 @@ Partial Public Class frmReceiptsPeriod
                             If dr.HasRows Then
                                 ' Val returns a Double, which is stored as a Decimal, so the
                                 ' fraction and totals above 32767 are kept.
-                                gTotal_received = Val(dr.Item("total_received").ToString)
+                                gTotal_received = Val(Convert.ToString(dr.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
 
                             End If
                         End Using
@@ -230,7 +230,7 @@ Partial Public Class frmReceiptsPeriod
                         Using dr As SqlDataReader = cmdA.ExecuteReader()
                             dr.Read()
                             If dr.HasRows Then
-                                gTotal_received = Val(dr.Item("total_received").ToString)
+                                gTotal_received = Val(Convert.ToString(dr.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
 
                             End If
                         End Using
