@@ -111,6 +111,7 @@ Partial Public Class frmReceiptsPeriod
                     R.DataAdapter = A
                     R.DataMember = "DataTable1"
                     Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
+                    PrintTool.Dispose()
                     ' The document is built once and reused by the viewer and by the PDF export.
                     R.CreateDocument()
                     Dim FullFilePath As String = ""
@@ -279,6 +280,7 @@ Partial Public Class frmReceiptsPeriod
                     R.DataAdapter = A
                     R.DataMember = "DataTable1"
                     Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
+                    PrintTool.Dispose()
                     R.CreateDocument()
                     Dim FullFilePath As String = ""
                     MAIN_Reports.DocumentViewer1.DocumentSource = R
