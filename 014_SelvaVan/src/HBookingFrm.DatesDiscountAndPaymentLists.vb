@@ -360,6 +360,7 @@ Partial Public Class HBookingFrm
                 rpt1.DataAdapter = refundAdapter
                 rpt1.DataMember = "DataTable1"
                 Dim printTool As New ReportPrintTool(rpt1, False)
+                printTool.Dispose()
                 rpt1.CreateDocument()
                 MAIN_Reports.DocumentViewer1.DocumentSource = rpt1
                 MAIN_Reports.ShowDialog()
