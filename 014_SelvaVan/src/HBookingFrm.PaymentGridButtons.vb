@@ -117,6 +117,7 @@ Partial Public Class HBookingFrm
                 xt.DataMember = "DataTable1"
 
                 Dim ReportPrintTool1 As New DevExpress.XtraReports.UI.ReportPrintTool(xt, False)
+                ReportPrintTool1.Dispose()
                 ' The pages are built before they reach the shared viewer. DocumentSource replaces
                 ' whatever report it showed last.
                 xt.CreateDocument()
@@ -200,6 +201,7 @@ Partial Public Class HBookingFrm
                 xt.DataMember = "DataTable1"
 
                 Dim ReportPrintTool1 As New DevExpress.XtraReports.UI.ReportPrintTool(xt, False)
+                ReportPrintTool1.Dispose()
                 xt.CreateDocument()
                 MAIN_Reports.DocumentViewer1.DocumentSource = xt
                 MainForm.SplashScreenManager2.CloseWaitForm()
@@ -374,6 +376,7 @@ Partial Public Class HBookingFrm
                 xt.DataMember = "DataTable1"
 
                 Dim ReportPrintTool1 As New DevExpress.XtraReports.UI.ReportPrintTool(xt, False)
+                ReportPrintTool1.Dispose()
                 xt.CreateDocument()
                 MAIN_Reports.DocumentViewer1.DocumentSource = xt
                 MainForm.SplashScreenManager2.CloseWaitForm()
