@@ -85,9 +85,9 @@ Partial Public Class frmreceiptPreview
         Me.BookingSourceComboBox.EditValue = dt.Rows(0).Item(Me.BookingSourceComboBox.Properties.ValueMember)
 
         With Me.BookingSourceComboBox.Properties.View
-            .PopulateColumns()
-            .Columns.AddField("Value").Visible = False
-            .Columns.AddField("Text").Visible = True
+            .PopulateColumns(dt)
+            .Columns("Value").Visible = False
+            .Columns("Text").Visible = True
             .OptionsView.ShowColumnHeaders = False
         End With
         dr.Close()
@@ -121,9 +121,9 @@ Partial Public Class frmreceiptPreview
                 .EditValue = ds.Tables(0).Rows(1).Item(Bank_CMB.Properties.ValueMember)
                 With CType(.Properties, RepositoryItemSearchLookUpEdit)
                     With CType(.View, GridView)
-                        .PopulateColumns()
-                        .Columns.AddField("expcat_id").Visible = False
-                        .Columns.AddField("expcat_name").Visible = True
+                        .PopulateColumns(ds.Tables(0))
+                        .Columns("expcat_id").Visible = False
+                        .Columns("expcat_name").Visible = True
                         .OptionsView.ShowColumnHeaders = False
                     End With
 
