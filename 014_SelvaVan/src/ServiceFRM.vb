@@ -218,10 +218,10 @@ Public Class ServiceFRM
         For Each dr As DataGridViewRow In DataGridView2.Rows
             Dim _total As Decimal
             Try
-                ' An empty Qty or Price cell throws on ToString, so that row counts as 0 and its
-                ' Total cell keeps its old value. Val reads only a leading number, so "3x" counts
-                ' as 3 and plain text as 0.
-                _total = Math.Round(Val(dr.Cells("QntyColumn").Value.ToString) * Val(dr.Cells("PriceColumn").Value.ToString), 2)
+                ' An empty Qty cell throws on ToString, so that row counts as 0 and its Total cell
+                ' keeps its old value; an empty Price cell counts as 0. Val reads only a leading
+                ' number, so "3x" counts as 3 and plain text as 0.
+                _total = Math.Round(Val(dr.Cells("QntyColumn").Value.ToString) * Val(Convert.ToString(dr.Cells("PriceColumn").Value, System.Globalization.CultureInfo.InvariantCulture)), 2)
                 dr.Cells("TotalColumn").Value = _total
 
             Catch ex As Exception
@@ -494,8 +494,8 @@ Public Class ServiceFRM
 
                 sqlCom.Parameters.AddWithValue("@s_id", Val(DataGridView2.Rows(i).Cells("ServiceIdColumn").Value.ToString))
                 sqlCom.Parameters.AddWithValue("@Qnty", Val(DataGridView2.Rows(i).Cells("QntyColumn").Value.ToString))
-                sqlCom.Parameters.AddWithValue("@Price", Val(DataGridView2.Rows(i).Cells("PriceColumn").Value.ToString))
-                sqlCom.Parameters.AddWithValue("@Total", Val(DataGridView2.Rows(i).Cells("TotalColumn").Value.ToString))
+                sqlCom.Parameters.AddWithValue("@Price", Val(Convert.ToString(DataGridView2.Rows(i).Cells("PriceColumn").Value, System.Globalization.CultureInfo.InvariantCulture)))
+                sqlCom.Parameters.AddWithValue("@Total", Val(Convert.ToString(DataGridView2.Rows(i).Cells("TotalColumn").Value, System.Globalization.CultureInfo.InvariantCulture)))
 
                 sqlCom.ExecuteNonQuery()
 
@@ -607,8 +607,8 @@ Public Class ServiceFRM
                 sqlCom.Parameters.AddWithValue("@St_id", SpId)
                 sqlCom.Parameters.AddWithValue("@s_id", Val(DataGridView2.Rows(i).Cells("ServiceIdColumn").Value.ToString))
                 sqlCom.Parameters.AddWithValue("@Qnty", Val(DataGridView2.Rows(i).Cells("QntyColumn").Value.ToString))
-                sqlCom.Parameters.AddWithValue("@Price", Val(DataGridView2.Rows(i).Cells("PriceColumn").Value.ToString))
-                sqlCom.Parameters.AddWithValue("@Total", Val(DataGridView2.Rows(i).Cells("TotalColumn").Value.ToString))
+                sqlCom.Parameters.AddWithValue("@Price", Val(Convert.ToString(DataGridView2.Rows(i).Cells("PriceColumn").Value, System.Globalization.CultureInfo.InvariantCulture)))
+                sqlCom.Parameters.AddWithValue("@Total", Val(Convert.ToString(DataGridView2.Rows(i).Cells("TotalColumn").Value, System.Globalization.CultureInfo.InvariantCulture)))
 
                 sqlCom.ExecuteNonQuery()
             Next
@@ -669,9 +669,9 @@ Public Class ServiceFRM
         BalanceAmt_TXT.Text = _Rd("BalanceAmt").ToString
 
         VatEnableCheckBox.Checked = _Rd("VatEnable").ToString
-        VatRate = Val(_Rd("VatRate").ToString)
-        VatAmt_TXT.Text = Val(_Rd("VatAmt").ToString)
-        NetPrice_TXT.Text = Val(_Rd("NetPrice").ToString)
+        VatRate = Val(Convert.ToString(_Rd("VatRate"), System.Globalization.CultureInfo.InvariantCulture))
+        VatAmt_TXT.Text = Val(Convert.ToString(_Rd("VatAmt"), System.Globalization.CultureInfo.InvariantCulture))
+        NetPrice_TXT.Text = Val(Convert.ToString(_Rd("NetPrice"), System.Globalization.CultureInfo.InvariantCulture))
 
         _Rd.Close()
 
@@ -691,8 +691,8 @@ Public Class ServiceFRM
             DataGridView2.Rows.Add(Val(_Rd("s_id").ToString), True,
                                    GetServiceName(Val(_Rd("s_id").ToString)),
                                    Val(_Rd("Qnty").ToString),
-                                   Val(_Rd("Price").ToString),
-                                   Val(_Rd("Total").ToString))
+                                   Val(Convert.ToString(_Rd("Price"), System.Globalization.CultureInfo.InvariantCulture)),
+                                   Val(Convert.ToString(_Rd("Total"), System.Globalization.CultureInfo.InvariantCulture)))
         Loop
 
         _Rd.Close()
