@@ -81,7 +81,7 @@ Public Class BookingDaysFRM
                         End If
                         ' Discount belongs to the booking and repeats on every row, so the value
                         ' from the last row is used; with no rows it stays 0.
-                        mDiscount = Val(mReader("discount").ToString)
+                        mDiscount = Val(Convert.ToString(mReader("discount"), System.Globalization.CultureInfo.InvariantCulture))
                         If (i <> mReader("dv_price")) Then
                             i = mReader("dv_price")
                             Try
