@@ -146,8 +146,8 @@ Public Module GlobalModule
                         gStaging = dr("wh_staging_ntmp").ToString
                         gDocPrefix = dr("wh_docprefix").ToString
                         gDefaultExpenseHead = CInt(Val(dr("wh_defaultexpensehead").ToString))
-                        gVatRate = CDec(Val(dr("cfg_vatrate").ToString))
-                        gLodgingTaxRate = CDec(Val(dr("cfg_lodgingtaxrate").ToString))
+                        gVatRate = CDec(Val(Convert.ToString(dr("cfg_vatrate"), System.Globalization.CultureInfo.InvariantCulture)))
+                        gLodgingTaxRate = CDec(Val(Convert.ToString(dr("cfg_lodgingtaxrate"), System.Globalization.CultureInfo.InvariantCulture)))
                         gPhone = dr("wh_phone").ToString
                         gAddress = dr("wh_address").ToString
                         gemployee_name = dr("employee_name").ToString
