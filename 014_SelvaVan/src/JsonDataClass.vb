@@ -49,8 +49,8 @@ Public Class JsonDataClass
                         ' becomes 12.
                         gDefaultExpenseHead = CInt(Val(dr.Item("wh_defaultexpensehead").ToString))
                         gScreen = CInt(Val(dr.Item("wh_screen").ToString))
-                        gVatRate = CDec(Val(dr.Item("cfg_vatrate").ToString))
-                        gLodgingTaxRate = CDec(Val(dr.Item("cfg_lodgingtaxrate").ToString))
+                        gVatRate = CDec(Val(Convert.ToString(dr.Item("cfg_vatrate"), System.Globalization.CultureInfo.InvariantCulture)))
+                        gLodgingTaxRate = CDec(Val(Convert.ToString(dr.Item("cfg_lodgingtaxrate"), System.Globalization.CultureInfo.InvariantCulture)))
 
                         gWH_Name = dr.Item("wh_name").ToString
                         ' CUInt throws on empty or negative text, which skips every later
