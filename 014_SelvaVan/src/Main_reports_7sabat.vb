@@ -106,8 +106,8 @@ Partial Public Class Main_reports_7sabat
                 While MyReader.Read()
                     gWh_ID = CUInt(MyReader.Item("wh_id").ToString())
                     gDocPrefix = MyReader.Item("wh_docprefix").ToString()
-                    gVatRate = Val(MyReader.Item("cfg_vatrate").ToString())
-                    gLodgingTaxRate = Val(MyReader.Item("cfg_lodgingtaxrate").ToString())
+                    gVatRate = Val(Convert.ToString(MyReader.Item("cfg_vatrate"), CultureInfo.InvariantCulture))
+                    gLodgingTaxRate = Val(Convert.ToString(MyReader.Item("cfg_lodgingtaxrate"), CultureInfo.InvariantCulture))
                     gWH_Name = MyReader.Item("wh_name").ToString()
                     gConfig_Active = CInt(MyReader.Item("wh_active").ToString())
                     ' This replaces gcity_id with a single building's city, and PopulateAllBranch
@@ -154,9 +154,9 @@ Partial Public Class Main_reports_7sabat
         ' حساب الإيرادات باستخدام ExecuteScalar
         Using Cmd As New SqlCommand(str, Conn)
             ' SUM with no GROUP BY always returns one row, holding DBNull when nothing matches.
-            ' DBNull.ToString gives an empty string and Val of that is 0, so an empty range gives
+            ' DBNull converts to an empty string and Val of that is 0, so an empty range gives
             ' a guard total of 0 rather than an error.
-            guard = CDec(Val(Cmd.ExecuteScalar.ToString))
+            guard = CDec(Val(Convert.ToString(Cmd.ExecuteScalar, CultureInfo.InvariantCulture)))
         End Using
 
         ' Receipts come out as doc 1 with the amount in Received, and refunds as doc 2 with it in
