@@ -355,14 +355,14 @@ Public Class frmBookingClosed
                 BookingsForm1.LodgingTaxLabelValue.Text = grdBookings.GetRowCellValue(RowHandle, "LodgingTaxAmount").ToString
                 ' Val reads the leading number with "." as the decimal sign and returns 0 for an
                 ' empty cell. Example: Val("150.5") = 150.5 and Val("") = 0.
-                BookingsForm1.VatLabelValue.Text = Val(grdBookings.GetRowCellValue(RowHandle, "VatAmount").ToString)
-                BookingsForm1.RentalAmount_TXT.Text = Val(grdBookings.GetRowCellValue(RowHandle, "RentalAmount").ToString)
-                BookingsForm1.Discount_TXT.Text = Val(grdBookings.GetRowCellValue(RowHandle, "Discount").ToString)
-                BookingsForm1.TotalWithTax = Val(grdBookings.GetRowCellValue(RowHandle, "TotalWithTax").ToString)
-                BookingsForm1.AmountPaid_TXT.Text = Val(grdBookings.GetRowCellValue(RowHandle, "AmountPaid").ToString)
+                BookingsForm1.VatLabelValue.Text = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "VatAmount"), System.Globalization.CultureInfo.InvariantCulture))
+                BookingsForm1.RentalAmount_TXT.Text = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "RentalAmount"), System.Globalization.CultureInfo.InvariantCulture))
+                BookingsForm1.Discount_TXT.Text = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "Discount"), System.Globalization.CultureInfo.InvariantCulture))
+                BookingsForm1.TotalWithTax = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "TotalWithTax"), System.Globalization.CultureInfo.InvariantCulture))
+                BookingsForm1.AmountPaid_TXT.Text = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "AmountPaid"), System.Globalization.CultureInfo.InvariantCulture))
                 BookingsForm1.TaxIncluded_CHK.Checked = IIf(grdBookings.GetRowCellValue(RowHandle, "taxincluded") = 1, True, False)
 
-                BookingsForm1.BalanceValue_LBL.Text = Val(grdBookings.GetRowCellValue(RowHandle, "b_calcbalance").ToString)
+                BookingsForm1.BalanceValue_LBL.Text = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "b_calcbalance"), System.Globalization.CultureInfo.InvariantCulture))
                 ' Both radios are set explicitly so that exactly one is checked: "1" is new,
                 ' anything else is old.
                 If grdBookings.GetRowCellValue(RowHandle, "B_Key").ToString = "1" Then
