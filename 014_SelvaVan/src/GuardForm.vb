@@ -225,9 +225,9 @@ Public Class GuardForm
 
             ' Update branchLookupEdit data source with filtered branches
             branchLookupEdit.DataSource = filteredBranches
-            branchLookupEdit.View.PopulateColumns()
-            branchLookupEdit.View.Columns.AddField("wh_id").Visible = False
-            branchLookupEdit.View.Columns.AddField("wh_name").Visible = True
+            branchLookupEdit.View.PopulateColumns(branchLookupEdit.DataSource)
+            branchLookupEdit.View.Columns("wh_id").Visible = False
+            branchLookupEdit.View.Columns("wh_name").Visible = True
             branchLookupEdit.View.OptionsView.ShowColumnHeaders = False
 
             ' Update the employee data in the database
@@ -248,10 +248,10 @@ Public Class GuardForm
             Dim selectedRowHandle As Integer = mainView.FocusedRowHandle
             Dim selid As Integer = Convert.ToInt32(mainView.GetRowCellValue(selectedRowHandle, "id"))
 
-            branchLookupEdit.View.PopulateColumns()
-            ' Add fields or columns you want to show and hide
-            branchLookupEdit.View.Columns.AddField("wh_id").Visible = False
-            branchLookupEdit.View.Columns.AddField("wh_name").Visible = True
+            branchLookupEdit.View.PopulateColumns(branchLookupEdit.DataSource)
+            ' Hide or show the columns PopulateColumns made
+            branchLookupEdit.View.Columns("wh_id").Visible = False
+            branchLookupEdit.View.Columns("wh_name").Visible = True
 
             ' Hide column headers
             branchLookupEdit.View.OptionsView.ShowColumnHeaders = False
