@@ -258,7 +258,7 @@ ORDER BY gFromDate"
                 ' An empty ledger before the start date makes the SUM return NULL, which arrives as
                 ' DBNull; DBNull.ToString() gives "", and Val("") gives 0, so the opening balance
                 ' falls back to zero instead of failing.
-                dOpeningBalance = Val(cmd.ExecuteScalar().ToString())
+                dOpeningBalance = Val(Convert.ToString(cmd.ExecuteScalar(), System.Globalization.CultureInfo.InvariantCulture))
                 ' Decimal to Integer rounds to the nearest even whole number, so 1234.5 becomes 1234
                 ' and 1235.5 becomes 1236. Only the message box uses this value; the report gets the
                 ' exact decimal through pOpeningBal.
