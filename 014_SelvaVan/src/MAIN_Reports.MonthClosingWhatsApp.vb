@@ -74,7 +74,7 @@ Partial Public Class MAIN_Reports
             cmdr.Parameters.Add("@vdate", SqlDbType.Date).Value = From_dtp.EditValue
             ' When no rows match, SUM gives NULL, ToString gives an empty string and Val turns
             ' that into 0.
-            pOpeningBal_dec = (Val(cmdr.ExecuteScalar.ToString))
+            pOpeningBal_dec = (Val(Convert.ToString(cmdr.ExecuteScalar, System.Globalization.CultureInfo.InvariantCulture)))
             pOpeningBal = Convert.ToInt32(pOpeningBal_dec)
 
         End Using
