@@ -142,7 +142,7 @@ AND receipts.receipt_date BETWEEN @FromDate and @ToDate and receipt_date>=@gFrom
             cmd1.Parameters.AddWithValue("@gToDate", gTodate.Date)
             ' SUM over no rows yields NULL, which ToString turns into an empty string, and Val of
             ' that gives 0.
-            SumGuard = Val(cmd1.ExecuteScalar.ToString)
+            SumGuard = Val(Convert.ToString(cmd1.ExecuteScalar, System.Globalization.CultureInfo.InvariantCulture))
         End Using
 
         Try
