@@ -258,7 +258,7 @@ ORDER BY gFromDate", Conn)
             Using cmd3 = New SqlCommand(sSql, Conn)
                 cmd3.Parameters.Add("@vdate", SqlDbType.Date).Value = From_dtp.EditValue
                 ' The scalar is read as text and then parsed with Val.
-                l_withdraw = Val(cmd3.ExecuteScalar().ToString)
+                l_withdraw = Val(Convert.ToString(cmd3.ExecuteScalar(), System.Globalization.CultureInfo.InvariantCulture))
                 ' Used only for the no-data message below. Convert.ToInt32 rounds half to even, so
                 ' 1234.5 shows as 1234 and 1235.5 as 1236.
                 count_nums = Convert.ToInt32(l_withdraw)
