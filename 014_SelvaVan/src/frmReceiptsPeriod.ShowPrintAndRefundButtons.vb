@@ -57,7 +57,7 @@ Partial Public Class frmReceiptsPeriod
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            Dim total As Decimal = CDec(Val(dt.Rows(0)("total_received").ToString))
+            Dim total As Decimal = CDec(Val(Convert.ToString(dt.Rows(0)("total_received"), System.Globalization.CultureInfo.InvariantCulture)))
             Dim report As XtraReport = New rptRecCompany()
             report.RequestParameters = False
             report.Parameters("ParamPhone").Value = gPhone
