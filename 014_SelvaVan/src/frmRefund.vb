@@ -72,7 +72,7 @@ Public Class frmRefund
                 da.Fill(dt)
             End Using
             If dt.Rows.Count = 0 Then Exit Sub
-            Dim total As Decimal = CDec(Val(dt.Rows(0)("total_received").ToString))
+            Dim total As Decimal = CDec(Val(Convert.ToString(dt.Rows(0)("total_received"), System.Globalization.CultureInfo.InvariantCulture)))
             Dim rpt As XtraReport = New rptRefund
             rpt.RequestParameters = False
             rpt.Parameters("ParamPhone").Value = gPhone
