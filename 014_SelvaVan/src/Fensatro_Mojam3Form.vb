@@ -260,6 +260,7 @@ LEFT OUTER JOIN
 
             ' عرض التقرير في نافذة معاينة
             printTool.ShowPreviewDialog()
+            printTool.Dispose()
 
         Catch ex As Exception
             MessageBox.Show("حدث خطأ أثناء عرض التقرير: " & ex.Message)
