@@ -137,6 +137,7 @@ WHERE dbo.h_bookings.B_date BETWEEN
             ' Show the report in a ReportPrintTool
             Dim printTool As New DevExpress.XtraReports.UI.ReportPrintTool(report, False)
             printTool.ShowPreviewDialog()
+            printTool.Dispose()
         Catch ex As Exception
             MessageBox.Show("حدث خطأ أثناء عرض التقرير: " & ex.Message)
         End Try
