@@ -55,9 +55,9 @@ Public Class frmConnectionDBData
                 Me.cbDataBase.Properties.DataSource = mydataset.Tables(0)
                 Me.cbDataBase.Properties.ValueMember = "wh_id"
                 Me.cbDataBase.Properties.DisplayMember = "db_name"
-                CType(cbDataBase.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).PopulateColumns()
-                CType(cbDataBase.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns().AddField("wh_id").Visible = False
-                CType(cbDataBase.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns().AddField("db_name").Visible = True
+                CType(cbDataBase.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).PopulateColumns(mydataset.Tables(0))
+                CType(cbDataBase.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns("wh_id").Visible = False
+                CType(cbDataBase.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns("db_name").Visible = True
                 cbDataBase.Properties.View.OptionsView.ShowColumnHeaders = False
 
             End Using
