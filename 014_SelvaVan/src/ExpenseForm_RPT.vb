@@ -63,7 +63,7 @@ FROM  dbo.h_expcat WHERE expcat_id in(17,91,92,93,94,95,110,180,1077,1078,1079,1
 FROM dbo.h_expense AS h_expense INNER JOIN
  dbo.h_expcat ON h_expense.expcat_id = dbo.h_expcat.expcat_id 
 AND h_expense.expcat_id NOT IN (712,713,714,715) where exp_date between '" &
-                                        Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd")) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd")) & "'
+                                        Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "'
 ORDER BY exp_date", Conn)
 
             ' Dt is cleared rather than replaced so that dv keeps pointing at the table being
@@ -112,10 +112,11 @@ ORDER BY exp_date", Conn)
             GridControl2.DataSource = dv
         End If
     End Sub
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25F, FontStyle.Bold)
     Private Sub GridView2_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles GridView2.CustomDrawFooterCell
 
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25F, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' The footer shows the sum rounded to whole units with thousands separators, e.g. 12345.6
         ' shows as "12,346", while the cells use N2.
@@ -165,7 +166,7 @@ ORDER BY exp_date", Conn)
 FROM dbo.h_expense AS h_expense INNER JOIN
  dbo.h_expcat ON h_expense.expcat_id = dbo.h_expcat.expcat_id 
 AND h_expense.expcat_id NOT IN (712,713,714,715) where exp_date between '" &
-                                    Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd")) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd")) & "'
+                                    Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "'
 ORDER BY exp_date", Conn)
         Else
             ' Each id passes through Val and CLng, so only integers reach the IN list: "17, 91"
@@ -176,7 +177,7 @@ ORDER BY exp_date", Conn)
 FROM dbo.h_expense AS h_expense INNER JOIN
  dbo.h_expcat ON h_expense.expcat_id = dbo.h_expcat.expcat_id 
 AND h_expense.expcat_id NOT IN (712,713,714,715) where exp_date between '" &
-                                    Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd")) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd")) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd")) & "' and dbo.h_expcat.expcat_id IN (" & catIds & ")
+                                    Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and exp_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture)) & "' and dbo.h_expcat.expcat_id IN (" & catIds & ")
 ORDER BY exp_date", Conn)
         End If
 
@@ -210,6 +211,7 @@ ORDER BY exp_date", Conn)
 
             Dim printTool As DevExpress.XtraReports.UI.ReportPrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(report, False)
             printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            printTool.Dispose()
             report.CreateDocument()
             MAIN_Reports.DocumentViewer1.DocumentSource = report
             MAIN_Reports.ShowDialog()

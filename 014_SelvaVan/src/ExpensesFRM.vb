@@ -370,7 +370,7 @@ Public Class ExpensesFRM
                    and  exp_date = @exp_date  order by exp_date , exp_id DESC"
 
             Using myCMD As New SqlCommand(MyQuery, Conn)
-                myCMD.Parameters.AddWithValue("@exp_date", Format(CDate(Date_DTP.EditValue).ToString("yyyy/MM/dd"), ""))
+                myCMD.Parameters.AddWithValue("@exp_date", CDate(Date_DTP.EditValue).Date)
                 Using myDa As New SqlDataAdapter(myCMD)
                     Using ds As New DataSet
                         myDa.Fill(ds)
@@ -402,9 +402,9 @@ Public Class ExpensesFRM
                 Category_CMB.Properties.DisplayMember = "expcat_name"
             End If
             Category_CMB.EditValue = 17
-            Category_CMB.Properties.View.PopulateColumns()
-            Category_CMB.Properties.View.Columns.AddField("expcat_id").Visible = False
-            Category_CMB.Properties.View.Columns.AddField("expcat_name").Visible = True
+            Category_CMB.Properties.View.PopulateColumns(dtSource)
+            Category_CMB.Properties.View.Columns("expcat_id").Visible = False
+            Category_CMB.Properties.View.Columns("expcat_name").Visible = True
             Category_CMB.Properties.View.OptionsView.ShowColumnHeaders = False
         Catch ex As Exception
 
@@ -598,7 +598,7 @@ Public Class ExpensesFRM
                 ' This assignment can fire Date_DTP_EditValueChanged and reload the grid. Later
                 ' reads still use the captured myRow.
                 Date_DTP.EditValue = DGV1.GetRowCellValue(myRow, "exp_date")
-                Amt_TXT.Text = Val(DGV1.GetRowCellValue(myRow, "exp_amt").ToString)
+                Amt_TXT.Text = Val(Convert.ToString(DGV1.GetRowCellValue(myRow, "exp_amt"), Globalization.CultureInfo.InvariantCulture))
                 Category_CMB.EditValue = DGV1.GetRowCellValue(myRow, "expcat_id").ToString
                 Desc_TXT.Text = DGV1.GetRowCellValue(myRow, "exp_desc").ToString
                 Exp_no.Text = DGV1.GetRowCellValue(myRow, "exp_no").ToString
@@ -732,7 +732,7 @@ Public Class ExpensesFRM
                     mCount = cmd.ExecuteScalar()
                 End Using
             Catch ex As Exception
-
+                WriteLog(ex.Message)
             End Try
             If mCount > 0 Then
                 Dim sql As String = "Select * from h_expense where  b_uploaded=0 or b_uploaded is null order by exp_id "

@@ -55,6 +55,7 @@ Public Class Fensatro_Mojam3Form
         ' behind it.
         MainForm.SplashScreenManager2.CloseWaitForm()
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     Private Sub fensatro_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -100,14 +101,14 @@ Public Class Fensatro_Mojam3Form
         Try
             Dim sql As String = ""
             Dim adapter As New SqlClient.SqlDataAdapter
-            Dim fromDate As String = ""
-            Dim toDate As String = ""
+            Dim fromDate As Object = DBNull.Value
+            Dim toDate As Object = DBNull.Value
             Dim whPattern As String = ""
 
             ' LastMessage keeps only the text after the second colon. For example, "A:B:text"
             ' becomes "text". With fewer than two colons, both CHARINDEX steps fall back to
-            ' position 1, so "A:text" stays whole. B_date is style 111 text (yyyy/mm/dd), so the
-            ' BETWEEN below compares strings that sort like dates.
+            ' position 1, so "A:text" stays whole. The BETWEEN below compares the bookings' B_date
+            ' column with date values.
             sql = "SELECT
     CB.B_Id,
     CC.wh_name,
@@ -145,10 +146,10 @@ LEFT OUTER JOIN
 
             ' Index 5 lists checked-in, not checked-out, closed bookings from all dates.
             If ResourcesPopupCheckedListBoxControl3.SelectedIndex() <> 5 Then
-                ' Both bounds use the same yyyy/MM/dd text as B_date, so the string comparison
-                ' keeps date order. For index 5 they stay empty and the date range is not applied.
-                fromDate = Format(CDate(From_data.EditValue), "yyyy/MM/dd")
-                toDate = Format(CDate(ToDate_data.EditValue), "yyyy/MM/dd")
+                ' Both bounds are sent as dates with no time of day. For index 5 they stay NULL
+                ' and the date range is not applied.
+                fromDate = CDate(From_data.EditValue).Date
+                toDate = CDate(ToDate_data.EditValue).Date
                 sql &= " WHERE B_date BETWEEN @FromDate and @ToDate"
             ElseIf ResourcesPopupCheckedListBoxControl3.SelectedIndex() = 5 Then
                 sql &= " WHERE (shin = 1) AND (shout = 0 OR shout IS NULL) AND BookingClosed=1"
@@ -203,6 +204,13 @@ LEFT OUTER JOIN
     End Sub
     Private Sub ResourcesPopupCheckedListBoxControl3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ResourcesPopupCheckedListBoxControl3.SelectedIndexChanged
         Try
+            ' Index 5 reloads from the database instead of filtering in memory, without the date
+            ' range, so it runs even when the loaded set is empty.
+            If ResourcesPopupCheckedListBoxControl3.SelectedIndex = 5 Then
+                currentDateFilter = "(shin = 1) AND (shout = 0 OR shout IS NULL) AND BookingClosed=1"
+                populate_Transactions(currentDateFilter)
+                Return
+            End If
             ' Filtering only happens on an already loaded, non-empty result. Otherwise the grid is
             ' left as it is.
             If k_Dataset.Tables.Count > 0 AndAlso k_Dataset.Tables("fensatro").Rows.Count > 0 Then
@@ -214,12 +222,6 @@ LEFT OUTER JOIN
                     dv.RowFilter = "(shin = 0 OR shin IS NULL) AND BookingClosed = 0"
                 ElseIf ResourcesPopupCheckedListBoxControl3.SelectedIndex = 2 Then
                     dv.RowFilter = "(shout = 0 OR shout IS NULL) AND shin = 1"
-                ElseIf ResourcesPopupCheckedListBoxControl3.SelectedIndex = 5 Then
-                    ' Index 5 reloads from the database instead of filtering in memory. Those rows
-                    ' are selected without the date range, so the loaded set may not contain them.
-                    currentDateFilter = "(shin = 1) AND (shout = 0 OR shout IS NULL) AND BookingClosed=1"
-                    populate_Transactions(currentDateFilter)
-                    Return
                 End If
 
                 ' ToTable copies the filtered rows, so k_Dataset still holds the full result for
@@ -258,6 +260,7 @@ LEFT OUTER JOIN
 
             ' عرض التقرير في نافذة معاينة
             printTool.ShowPreviewDialog()
+            printTool.Dispose()
 
         Catch ex As Exception
             MessageBox.Show("حدث خطأ أثناء عرض التقرير: " & ex.Message)
@@ -386,6 +389,7 @@ LEFT OUTER JOIN
                                     res = shnCheckin_94(My.Settings.XServer, GlobalModule.dbName, My.Settings.XUserID, My.Settings.XPassword, CStr(B_ID), CStr(gReq_id), gUserId, gBranchCode, gBranchSecret, "ar", result)
 
                                     If res = 0 Then
+                                        dataRow("shin") = 1
                                         Dim messageForm As New CustomMessageBoxForm("shnCheckin_94 Successful result no: " & result, "shnCheckin_94", If(res = 0, Color.Green, Color.Red))
                                         ' The wait form is closed before each modal result box, so
                                         ' it does not stay on screen behind the dialog.
@@ -437,6 +441,7 @@ LEFT OUTER JOIN
                                     res = shnCheckout_94(My.Settings.XServer, GlobalModule.dbName, My.Settings.XUserID, My.Settings.XPassword, CStr(B_ID), CStr(gReq_id), gUserId, gBranchCode, gBranchSecret, "ar", result)
 
                                     If res = 0 Then
+                                        dataRow("shout") = 1
                                         Dim messageForm As New CustomMessageBoxForm("shnCheckout_94 Successful result no: " & result, "shnCheckout_94", If(res = 0, Color.Green, Color.Red))
                                         MainForm.SplashScreenManager2.CloseWaitForm()
 

@@ -200,8 +200,8 @@ Public Class MainForm_7sabat
 
         Dim daCommand As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
         daCommand.CommandType = CommandType.Text
-        daCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-        daCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+        daCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+        daCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
         Adapter.SelectCommand = daCommand
         ds.Clear()
         ds.Tables.Clear()
@@ -228,9 +228,10 @@ Public Class MainForm_7sabat
             MainForm.SplashScreenManager2.CloseWaitForm()
         End If
     End Sub
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
     End Sub
@@ -268,16 +269,20 @@ Public Class MainForm_7sabat
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             Dim dr As DialogResult = SaveFileDialog1.ShowDialog
             If (dr = DialogResult.OK) And (SaveFileDialog1.FileName <> Nothing) Then
-                If (SaveFileDialog1.FileName.EndsWith(".xlsx")) Then
+                If (SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase)) Then
                     Dim fileName As String = SaveFileDialog1.FileName.ToString
                     Me.GridControl1.ExportToXlsx(fileName)
                     Dim xlApp = New Microsoft.Office.Interop.Excel.Application()
-                    Dim xlWorkBook = xlApp.Workbooks.Open(fileName)
-                    Dim xlWorkSheet = DirectCast(xlWorkBook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
-                    xlWorkSheet("A1:XFD1").EntireColumn.AutoFit()
-                    xlWorkBook.Save()
-                    xlWorkBook.Close()
-                    xlApp.Quit()
+                    Try
+                        Dim xlWorkBook = xlApp.Workbooks.Open(fileName)
+                        Dim xlWorkSheet = DirectCast(xlWorkBook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
+                        xlWorkSheet("A1:XFD1").EntireColumn.AutoFit()
+                        xlWorkBook.Save()
+                        xlWorkBook.Close()
+                    Finally
+                        xlApp.DisplayAlerts = False
+                        xlApp.Quit()
+                    End Try
 
                     XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
@@ -286,7 +291,7 @@ Public Class MainForm_7sabat
             End If
 
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -506,8 +511,8 @@ Public Class MainForm_7sabat
             ) as guard on guard.wh_id = wh.wh_id
 
             ORDER BY wh.wh_delivery ASC", Conn)
-            adapter_main.SelectCommand.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            adapter_main.SelectCommand.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            adapter_main.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            adapter_main.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
 
 
             Dim ds_main As New DataSet
@@ -533,6 +538,7 @@ Public Class MainForm_7sabat
             Dim Tool As New ReportPrintTool(rpt)
 
             DirectCast(Tool.PreviewForm, DevExpress.XtraPrinting.Preview.PrintPreviewFormEx).PrintControl.SetPageView(1, 1)
+            Tool.Dispose()
             rpt.CreateDocument()
 
             Using Form = New Sub_Reports

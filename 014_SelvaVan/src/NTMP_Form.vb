@@ -53,9 +53,9 @@ Public Class NTMP_Form
             MainBranchCMB.EditValue = 0
 
             'Configure GridView
-            MainBranchCMB.Properties.View.PopulateColumns()
-            MainBranchCMB.Properties.View.Columns.AddField("wh_id").Visible = False
-            MainBranchCMB.Properties.View.Columns.AddField("wh_name").Visible = True
+            MainBranchCMB.Properties.View.PopulateColumns(dt)
+            MainBranchCMB.Properties.View.Columns("wh_id").Visible = False
+            MainBranchCMB.Properties.View.Columns("wh_name").Visible = True
             MainBranchCMB.Properties.View.OptionsView.ShowColumnHeaders = False
 
         Catch ex As Exception
@@ -247,12 +247,12 @@ GROUP BY
     B_No, nmtp_code, GFromDate, GToDate, RentalAmount, a_name, Checkoutdatetime;"
 
         Using adapterCmd As New SqlCommand(QueryString, Conn)
-            ' Both bounds are day strings, so each compares as midnight of that day. B_date must
-            ' also fall within gFromDate and gTodate.
-            adapterCmd.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            adapterCmd.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            adapterCmd.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            adapterCmd.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' Both bounds are dates without a time, so each compares as midnight of that day. B_date
+            ' must also fall within gFromDate and gTodate.
+            adapterCmd.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            adapterCmd.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            adapterCmd.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            adapterCmd.Parameters.AddWithValue("@gToDate", gTodate.Date)
             Dim da As New SqlDataAdapter(adapterCmd)
             da.Fill(bookingsTable)
         End Using
@@ -320,7 +320,7 @@ GROUP BY
 
                 ' Only responses with a success status are logged, together with the JSON that was
                 ' posted.
-                Call InsertLogStatus(responseData, Date.Now.ToString("yyyy-MM-dd HH:mm:ss"), "booking", errorCode, corelationId, jsonData, bookingId) 'insert into log table
+                Call InsertLogStatus(responseData, Date.Now.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture), "booking", errorCode, corelationId, jsonData, bookingId) 'insert into log table
 
             Else
                 ' Handle error response

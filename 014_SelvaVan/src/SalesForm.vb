@@ -18,6 +18,7 @@ Public Class SalesForm
         Try
             If Conn.State <> ConnectionState.Open Then OpenConn()
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
         End Try
         Try
             Dim sqlText As String = ""
@@ -26,6 +27,7 @@ Public Class SalesForm
             AdaptersT = New SqlClient.SqlDataAdapter(sqlText, Conn)
             AdaptersT.Fill(s_Dataset, "Services")
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
         End Try
         ' If the fill failed, the Services table does not exist and the grid is bound to Nothing,
         ' so it shows empty.
@@ -51,14 +53,17 @@ Public Class SalesForm
                 adapter2.Fill(dt)
                 frm.lblOrderN.Text = grd_V.GetRowCellValue(grd_V.FocusedRowHandle, "st_no").ToString & Space(1) & ": رقم الطلب"
             Catch ex As Exception
+                dt.Rows.Clear()
+                XtraMessageBox.Show(ex.Message)
             End Try
             frm.GridControl1.DataSource = dt
             frm.ShowDialog()
         End Using
     End Sub
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grd_V_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grd_V.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' The footer shows whole numbers with grouping, e.g. 12345.6 is drawn as "12,346".
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)

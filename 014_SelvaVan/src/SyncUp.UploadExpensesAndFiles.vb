@@ -25,12 +25,13 @@ Partial Public Class SyncUp
 
             Dim _Result As UInteger = 0
             Try
-                ' If this count fails, _Result stays 0 and the run reports nothing to upload.
+                ' If this count fails, the error is logged and nothing is uploaded.
                 Using cmd As New SqlCommand("Select count(*) from h_expense where  b_uploaded=0 or b_uploaded is null", Conn)
                     _Result = cmd.ExecuteScalar
                 End Using
             Catch ex As Exception
-
+                WriteLog(ex.Message)
+                Exit Sub
             End Try
             If _Result > 0 Then
                 PB2.Value = 0
@@ -88,13 +89,13 @@ Partial Public Class SyncUp
                                                                  Format(CDate(Readerjornals.Item("u_datetime")).Hour, "00") & ":" & Format(CDate(Readerjornals.Item("u_datetime")).Minute, "00") & ":" & Format(CDate(Readerjornals.Item("u_datetime")).Second, "00")
                             Dim _uE_ID As String = IIf(IsDBNull(Readerjornals.Item("uE_ID")), "0", Readerjornals.Item("uE_ID"))
 
-                            Dim _Qurey2 As String = "&u_id=" & _u_ID & "&u_name=" & _u_Name & "&u_datetime=" & u_datetime_uploaded & "&ue_id=" & _uE_ID
+                            Dim _Qurey2 As String = "&u_id=" & _u_ID & "&u_name=" & Uri.EscapeDataString(_u_Name) & "&u_datetime=" & u_datetime_uploaded & "&ue_id=" & _uE_ID
                             Dim _ue_Name As String = IIf(IsDBNull(Readerjornals.Item("ue_Name")), "", Readerjornals.Item("ue_Name"))
                             Dim ue_datetime_uploaded As String = "0000-00-00 00:00:00"
                             If Not IsDBNull(Readerjornals.Item("ue_datetime")) Then ue_datetime_uploaded = CDate(Readerjornals.Item("ue_datetime")).Year.ToString & "-" & Format(CDate(Readerjornals.Item("ue_datetime")).Month, "00") & "-" & Format(CDate(Readerjornals.Item("ue_datetime")).Day, "00") & " " & _
                                                                  Format(CDate(Readerjornals.Item("ue_datetime")).Hour, "00") & ":" & Format(CDate(Readerjornals.Item("ue_datetime")).Minute, "00") & ":" & Format(CDate(Readerjornals.Item("ue_datetime")).Second, "00")
 
-                            Dim _Qurey3 As String = "&ue_name=" + _ue_Name.Trim + "&ue_datetime=" + ue_datetime_uploaded + "&exp_image=" + Readerjornals.Item("exp_image") + "&wh_id_external=" + Readerjornals.Item("wh_id_external").ToString + "&expcat_id2=" + Readerjornals.Item("expcat_id2").ToString
+                            Dim _Qurey3 As String = "&ue_name=" + Uri.EscapeDataString(_ue_Name.Trim) + "&ue_datetime=" + ue_datetime_uploaded + "&exp_image=" + Readerjornals.Item("exp_image") + "&wh_id_external=" + Readerjornals.Item("wh_id_external").ToString + "&expcat_id2=" + Readerjornals.Item("expcat_id2").ToString
 
                             Dim exp_withvat As String = IIf(IsDBNull(Readerjornals.Item("exp_withvat")), "", Readerjornals.Item("exp_withvat"))
                             Dim Exp_sup_name As String = IIf(IsDBNull(Readerjornals.Item("Exp_sup_name")), "", Readerjornals.Item("Exp_sup_name"))
@@ -164,6 +165,7 @@ Partial Public Class SyncUp
                     ' This counts rows processed, not rows the server accepted.
                     add_item(PB2.Value.ToString & " Expenses Uploaded......")
                 End If
+                Readerjornals.Close()
             Else
                 add_item("No Expenses to be uploaded")
             End If
@@ -246,7 +248,8 @@ Partial Public Class SyncUp
                     End If
 
                 Catch ex As Exception
-
+                    WriteLog("Upload_backup could not be done. " & ex.Message)
+                    Return False
                 End Try
             End If
 
@@ -294,7 +297,7 @@ Partial Public Class SyncUp
             Dim _Stream_FileToUpload As System.IO.FileStream = _FileInfo.OpenRead()
             Try
                 ' Get stream from file to be uploaded (will be uploaded into stream by following code).
-                Dim _Stream_UploadTo As IO.Stream = _FtpWebRequest.GetRequestStream
+                Using _Stream_UploadTo As IO.Stream = _FtpWebRequest.GetRequestStream
                 ' Reads once before the loop; Read returning 0 marks end of file and stops the
                 ' loop.
                 Dim contentLen As Integer = _Stream_FileToUpload.Read(buff, 0, buffLength)
@@ -310,12 +313,15 @@ Partial Public Class SyncUp
 
                 _Stream_UploadTo.Close()
                 _Stream_UploadTo.Dispose()
+                End Using
 
                 _Stream_FileToUpload.Close()
                 _Stream_FileToUpload.Dispose()
 
             Catch ex As Exception
                 Return False
+            Finally
+                _Stream_FileToUpload.Close()
             End Try
             Return True
 

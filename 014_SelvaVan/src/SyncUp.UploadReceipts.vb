@@ -20,8 +20,8 @@ Partial Public Class SyncUp
         mno = ""
         If Conn.State <> ConnectionState.Open Then Conn.Open()
 
-        ' If the count query fails, nm stays 0 and the method only reports that there is nothing
-        ' to upload.
+        ' If the count query fails, the error is reported and logged and the method stops without
+        ' uploading.
         Dim nm As UInteger = 0
 
         Try
@@ -29,7 +29,9 @@ Partial Public Class SyncUp
                 nm = cmd.ExecuteScalar
             End Using
         Catch ex As Exception
-
+            add_item("Could not count the Receipts to be uploaded")
+            WriteLog(ex.Message)
+            Exit Sub
         End Try
 
         If nm > 0 Then
@@ -106,9 +108,8 @@ Partial Public Class SyncUp
       ,[floor_id]
   FROM [dbo].[h_receipts] where  b_uploaded=0  order by r_id "
 
-            Dim cm As New SqlCommand(qry, Conn)
-            Dim rdr As SqlDataReader
-            rdr = cm.ExecuteReader
+            Using cm As New SqlCommand(qry, Conn)
+            Using rdr As SqlDataReader = cm.ExecuteReader
             If rdr.HasRows Then
                 While rdr.Read()
                     Try
@@ -157,7 +158,7 @@ Partial Public Class SyncUp
                         Dim u_id As String = IIf(IsDBNull(rdr("U_ID")), "", rdr("U_ID"))
                         Dim u_name As String = IIf(IsDBNull(rdr("U_Name")), "", rdr("U_Name"))
                         Dim wh_id As String = IIf(IsDBNull(rdr("wh_id")), "", rdr("wh_id"))
-                        Dim par5 As String = "&bank_name=" & bank_name & "&transaction_no=" & transaction_no & "&trans_type=" & trans_type & "&u_id=" & u_id & "&u_name=" & u_name & "&wh_id=" & wh_id
+                        Dim par5 As String = "&bank_name=" & Uri.EscapeDataString(bank_name) & "&transaction_no=" & transaction_no & "&trans_type=" & trans_type & "&u_id=" & u_id & "&u_name=" & Uri.EscapeDataString(u_name) & "&wh_id=" & wh_id
                         Dim r_type As String = IIf(IsDBNull(rdr("receipt_type")), "R", rdr("receipt_type"))
                         ' A missing creation time is sent as the literal text "Null".
                         Dim u_datetime As String = "Null"
@@ -187,7 +188,7 @@ Partial Public Class SyncUp
                         Dim checked1 As String = IIf(IsDBNull(rdr("checked1")), "0", rdr("checked1"))
                         Dim b_uploaded As String = IIf(IsDBNull(rdr("b_uploaded")), "0", rdr("b_uploaded"))
                         Dim floor_id As String = IIf(IsDBNull(rdr("floor_id")), "0", rdr("floor_id"))
-                        Dim par10 As String = "&bs_id=" & bs_id & "&ue_name=" & ue_name & "&checked1=" & checked1 & "&b_uploaded=" & b_uploaded & "&floor_id=" & floor_id
+                        Dim par10 As String = "&bs_id=" & bs_id & "&ue_name=" & Uri.EscapeDataString(ue_name) & "&checked1=" & checked1 & "&b_uploaded=" & b_uploaded & "&floor_id=" & floor_id
                         Dim par As String = par1 & par2 & par3 & par4 & par5 & par6 & par7 & par8 & par9 & par10
                         ' An unescaped "#" would start a URL fragment, and everything after it
                         ' would not reach the server.
@@ -197,7 +198,11 @@ Partial Public Class SyncUp
                         ' Address_Srvr is joined directly to the script name, so it has to end
                         ' with the path separator.
                         Dim url As String = Address_Srvr & "receipt_xmladd.php?" & par
-                        doc.LoadXml(wc.DownloadString(url))
+                        Try
+                            doc.LoadXml(wc.DownloadString(url))
+                        Finally
+                            wc.Dispose()
+                        End Try
                         ' The reply is XML. The text of the first receipt element under each
                         ' receipts element is the status.
                         Dim nodes As XmlNodeList = doc.GetElementsByTagName("receipts")
@@ -249,6 +254,8 @@ Partial Public Class SyncUp
                 add_item(cntr.ToString & " Receipts Uploaded......")
 
             End If
+            End Using
+            End Using
 
         Else
             add_item("No Receipts to be uploaded")

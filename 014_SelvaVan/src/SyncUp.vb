@@ -253,7 +253,7 @@ Partial Public Class SyncUp
                 DeleteDirectory(mLocalUpdatePath)
             End If
         Catch ex As Exception
-
+            WriteLog(ex.ToString)
         End Try
 
     End Sub
@@ -381,6 +381,7 @@ Partial Public Class SyncUp
             ' cloud cannot be reached, it stays open and the timer resumes.
             Me.Dispose()
             Me.Close()
+            Exit Sub
         Else
             add_item("Could Not Connect to Cloud Server.... ")
         End If

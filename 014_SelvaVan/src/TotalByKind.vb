@@ -25,8 +25,8 @@ Public Class TotalByKind
                     GROUP BY  bs_name_ar"
             Dim cmd As New SqlCommand(GSQLCmd.CommandText, Conn)
             cmd.CommandType = CommandType.Text
-            cmd.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            cmd.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            cmd.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            cmd.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
             Adapter.SelectCommand = cmd
             ' Tables are dropped as well as rows, so Fill rebuilds "Bookings_Details" from the
             ' query's columns on every search.
@@ -36,13 +36,16 @@ Public Class TotalByKind
             GridControl1.DataSource = ds_Details.Tables("Bookings_Details")
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
+            GridControl1.DataSource = Nothing
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' Replaces the "{0}" format set at load, so 1234567 shows as "1,234,567".
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)

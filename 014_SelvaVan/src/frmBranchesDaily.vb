@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports Excel = Microsoft.Office.Interop.Excel
 ''' <summary>
 ''' Daily summary per building for one branch, or for all branches, over a date range, with export
@@ -21,9 +22,10 @@ Public Class frmBranchesDaily
         Call PopulateBranch()
     End Sub
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub GridView1_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' Footer totals are rounded to whole numbers with separators, so 12345.67 shows as 12,346,
         ' while the cells use N2 and show 12,345.67.
@@ -89,16 +91,17 @@ Public Class frmBranchesDaily
                 ' one is picked. Otherwise the first row is selected.
                 If gFlag2 = 1 Then
                 Else
-                    ' An empty result makes Rows(0) throw, and the empty Catch then skips the
-                    ' column setup below.
+                    ' An empty result makes Rows(0) throw, and the Catch then reports it and skips
+                    ' the column setup below.
                     SearchLookUpEdit1.EditValue = dt.Rows(0).Item(SearchLookUpEdit1.Properties.ValueMember)
                 End If
-                SearchLookUpEdit1.Properties.View.PopulateColumns()
-                SearchLookUpEdit1.Properties.View.Columns.AddField("city_id").Visible = False
-                SearchLookUpEdit1.Properties.View.Columns.AddField("city_name").Visible = True
+                SearchLookUpEdit1.Properties.View.PopulateColumns(dt)
+                SearchLookUpEdit1.Properties.View.Columns("city_id").Visible = False
+                SearchLookUpEdit1.Properties.View.Columns("city_name").Visible = True
                 SearchLookUpEdit1.Properties.View.OptionsView.ShowColumnHeaders = False
             End Using
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -116,7 +119,7 @@ Public Class frmBranchesDaily
             ' totalrec - totalref - network - fawateer - bank + firstIda3, for example 10,000 -
             ' 1,000 - 3,000 - 500 - 4,000 + 2,000 = 3,500.
             Dim xQuery = "SELECT b.wh_id, b.city_id, w.wh_name, 
-b.totalrec, b.totalref, totalrec-totalref AS safy, without_ins-without_ref as withoutDareeba, b.fawateer, totalrec-totalref-network-fawateer-bank+firstIda3 AS sando2, b.network, b.bank, 
+b.totalrec, b.totalref, totalrec-totalref AS safy, without_ins-without_ref as withoutDareeba, b.fawateer, totalrec-totalref-network-fawateer-bank+ISNULL(fi3.firstIda3, 0) AS sando2, b.network, b.bank, 
  b.without_ins, b.shabka_men_emara, b.ogozat_madfo3a, 
 b.ta7weel_bank, b.without_ref, fi3.firstIda3, 
  sarf_ejar, sarf_ta2meen, booking
@@ -142,72 +145,72 @@ from
 SELECT wh_id, city_id, total_received As TotalRec, 0 AS Totalref, 0 AS NETWORK,0 AS BANK,0 AS FAWATEER , 0 AS WITHOUT_INS, 0 AS Shabka_men_Emara, 0 AS OGOZAT_MADFO3A, 0 AS TA7WEEL_BANK , 0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts]
 where b_id > 0 and receipt_type in ('R', 'O', 'I')         AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id, city_id, 0 As TotalRec, total_received AS Totalref, 0 AS NETWORK,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedRefunds] 
 where b_id > 0 and receipt_type in ('F', 'I')
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref, 0 AS NETWORK,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, total_received AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedRefunds] 
 where b_id > 0 and receipt_type in ('F')
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref, 0 AS NETWORK,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, total_received AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedRefunds] 
 where b_id > 0 and receipt_type in ( 'I')
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 
 
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref,  total_received AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
 where b_id > 0 and Receipt_Mode in ('N', 'O', 'T') AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref,  0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , total_received AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
 where b_id > 0 and Receipt_Mode in ('N') AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref,  0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A, total_received AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
 where b_id > 0 and Receipt_Mode in ('T')  AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref,  0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara,total_received AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
 where b_id > 0 and Receipt_Mode in ('O') AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,exp_amt AS BANK ,0 AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].dbo.[vCombinedexpense] 
 where  expcat_id in (712, 713, 714, 715)
-and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,exp_amt AS FAWATEER , 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].dbo.[vCombinedexpense] 
 where  expcat_id NOT in (712, 713, 714, 715)
-and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER, total_received-Vat_Amount-LodgingTaxAmount AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK ,0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts]  
 where  receipt_type in ('R', 'O')  AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER, 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK, total_received-Vat_Amount-LodgingTaxAmount AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, 0 AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedRefunds] 
 where  receipt_type in ('F')
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 
 UNION ALL
 SELECT wh_id,city_id, 0 As TotalRec, 0 AS Totalref ,0 AS NETWORK ,0 AS BANK ,0 AS FAWATEER, 0 AS WITHOUT_INS , 0 AS Shabka_men_Emara , 0 AS OGOZAT_MADFO3A , 0 AS TA7WEEL_BANK, 0 AS  WITHOUT_REF, 0 AS SARF_EJAR, 0 AS SARF_TA2MEEN, total_received AS BOOKING
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
 where  BS_Id not in (1) AND checked1=0
-and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+and Receipt_Date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 ) AS a
 
 group by a.wh_id, a.city_id
@@ -223,10 +226,10 @@ FROM [Oblalin1].dbo.[vCombinedexpense] as e
 INNER JOIN (
 SELECT wh_id, min(exp_date) as exp_date
 FROM [Oblalin1].dbo.[vCombinedexpense] 
-WHERE  expcat_id  in (712, 713, 714, 715)   and e.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+WHERE  expcat_id  in (712, 713, 714, 715)   and e.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 GROUP BY wh_id
 ) as e2 on e.wh_id = e2.wh_id  
-WHERE  expcat_id  in (712, 713, 714, 715 ) and e.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+WHERE  expcat_id  in (712, 713, 714, 715 ) and e.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 group by e.wh_id	
 ) as exp2 on exp.exp_id = exp2.exp_id */
 							
@@ -240,10 +243,10 @@ FROM [Oblalin1].dbo.[vCombinedexpense] as w
 	inner join (select wh_id, min(exp_date) as exp_date
 				from [Oblalin1].dbo.[vCombinedexpense] as w 
 				where  expcat_id in (712, 713, 714, 715)
-						and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "'
+						and exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 				group by wh_id 
 				) as w2 on w.wh_id = w2.wh_id and w.exp_date = w2.exp_date
-where  w.expcat_id in (712, 713, 714, 715) and w.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"), "") & "' 
+where  w.expcat_id in (712, 713, 714, 715) and w.exp_date between '" & Format(CDate(FromDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_DTP.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' 
 GROUP BY w.wh_id			
 ) as x 
 )  as wm2 on wm.wh_id = wm2.wh_id and wm.exp_id = wm2.exp_id 
@@ -261,6 +264,7 @@ ORDER BY w.wh_delivery"
             selectCMD.Connection = Conn
             selectCMD.CommandTimeout = 0
             selectCMD2 = New SqlDataAdapter(xQuery, Conn)
+            selectCMD2.SelectCommand.CommandTimeout = 0
             selectCMD2.SelectCommand.Parameters.AddWithValue("@CityId", SearchLookUpEdit1.EditValue)
             selectCMD2.Fill(ds, "[Oblalin1].[dbo].[vCombinedConfig]")
 
@@ -270,6 +274,7 @@ ORDER BY w.wh_delivery"
             bindingSource1.DataSource = dataView
             Me.GridControl1.DataSource = dataView
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Public Sub Get_Bookings()
@@ -351,8 +356,8 @@ ORDER BY w.wh_delivery"
         ORDER BY wh.wh_delivery ASC"
 
         Dim selectCMD As New SqlCommand(query, Conn)
-        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"))
-        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"))
+        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).Date)
+        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).Date)
         selectCMD.Parameters.AddWithValue("@CityId", Convert.ToInt32(SearchLookUpEdit1.EditValue))
 
         Adapter.SelectCommand = selectCMD
@@ -439,8 +444,8 @@ ORDER BY w.wh_delivery"
         ORDER BY wh.wh_delivery ASC"
 
         Dim selectCMD As New SqlCommand(query, Conn)
-        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"))
-        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"))
+        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).Date)
+        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).Date)
 
         Adapter.SelectCommand = selectCMD
         ds.Clear()
@@ -548,10 +553,10 @@ ORDER BY w.wh_delivery"
 
         query += " ORDER BY wh.wh_delivery ASC"
         Dim selectCMD As New SqlCommand(query, Conn)
-        ' Dates are sent as yyyy/MM/dd text, which drops the time of day that Date.Now put in the
+        ' Dates are sent as date values, which drops the time of day that Date.Now put in the
         ' editors. BETWEEN includes both bounds.
-        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).ToString("yyyy/MM/dd"))
-        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).ToString("yyyy/MM/dd"))
+        selectCMD.Parameters.AddWithValue("@FromDate", Convert.ToDateTime(FromDate_DTP.EditValue).Date)
+        selectCMD.Parameters.AddWithValue("@ToDate", Convert.ToDateTime(ToDate_DTP.EditValue).Date)
         If Convert.ToInt32(SearchLookUpEdit1.EditValue) <> 0 Then
 
             selectCMD.Parameters.AddWithValue("@CityId", Convert.ToInt32(SearchLookUpEdit1.EditValue))
@@ -579,11 +584,12 @@ ORDER BY w.wh_delivery"
 
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-            ' Any error from the load is discarded here. The wait form is closed only if it is
+            ' Any error from the load is shown to the user here. The wait form is closed only if it is
             ' still showing, so this does not fail when it is already closed.
             If MainForm.SplashScreenManager2.IsSplashFormVisible Then
                 MainForm.SplashScreenManager2.CloseWaitForm()
             End If
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -595,9 +601,8 @@ ORDER BY w.wh_delivery"
             If (SaveFileDialog1.ShowDialog()) = vbOK And SaveFileDialog1.FileName <> vbNullString Then
 
 
-                ' EndsWith is case-sensitive by default, so a name ending in ".XLSX" is not
-                ' exported.
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                ' Only names ending in ".xlsx", in any letter case, are exported.
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim newFile As String = SaveFileDialog1.FileName.ToString()
 
                     ' The grid is exported as displayed. Excel is opened afterwards only to
@@ -605,23 +610,26 @@ ORDER BY w.wh_delivery"
                     GridControl1.ExportToXlsx(newFile)
 
                     Dim appxl As New Excel.Application
+                    Try
+                        Dim bookxl As Excel.Workbook = appxl.Workbooks.Open(newFile)
 
-                    Dim bookxl As Excel.Workbook = appxl.Workbooks.Open(newFile)
+                        ' This relies on the export naming its sheet "Sheet". Any other name throws
+                        ' here, and the Catch then skips the save and the message and shows the error.
+                        Dim Sheetxl As Excel.Worksheet = bookxl.Sheets.Item("Sheet")
 
-                    ' This relies on the export naming its sheet "Sheet". Any other name throws
-                    ' here, and the empty Catch then skips the save, the Quit and the message.
-                    Dim Sheetxl As Excel.Worksheet = bookxl.Sheets.Item("Sheet")
+                        ' Row 1 through column XFD spans every column in the sheet, so all exported
+                        ' columns are auto-fitted.
+                        Sheetxl.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    ' Row 1 through column XFD spans every column in the sheet, so all exported
-                    ' columns are auto-fitted.
-                    Sheetxl.Range("A1:XFD1").EntireColumn.AutoFit()
+                        bookxl.Save()
+                        bookxl.Close()
+                    Finally
+                        appxl.DisplayAlerts = False
+                        appxl.Quit()
+                    End Try
 
-                    bookxl.Save()
-                    bookxl.Close()
-                    appxl.Quit()
-
+                    DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-                DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
                 ' Clearing the name makes the next export dialog start with an empty file name.
                 SaveFileDialog1.FileName = Nothing
@@ -629,7 +637,7 @@ ORDER BY w.wh_delivery"
 
             End If
         Catch ex As Exception
-
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class

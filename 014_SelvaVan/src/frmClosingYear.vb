@@ -88,6 +88,7 @@ Public Class frmClosingYear
             GridControl1.DataSource = dt
 
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 
@@ -134,6 +135,7 @@ Public Class frmClosingYear
             GridControl2.DataSource = dt
 
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -179,10 +181,10 @@ Public Class frmClosingYear
                 ' catch leaves the lookup unselected with its columns unset.
                 SearchLookUpEdit1.EditValue = dt.Rows(0)(SearchLookUpEdit1.Properties.ValueMember)
 
-                SearchLookUpEdit1.Properties.View.PopulateColumns()
+                SearchLookUpEdit1.Properties.View.PopulateColumns(dt)
                 ' Only the name is shown in the popup; the id stays hidden as the value.
-                CType(SearchLookUpEdit1.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns.AddField("wh_id").Visible = False
-                CType(SearchLookUpEdit1.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns.AddField("wh_name").Visible = True
+                CType(SearchLookUpEdit1.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns("wh_id").Visible = False
+                CType(SearchLookUpEdit1.Properties.View, DevExpress.XtraGrid.Views.Grid.GridView).Columns("wh_name").Visible = True
                 SearchLookUpEdit1.Properties.View.OptionsView.ShowColumnHeaders = False
             End Using
 
@@ -191,16 +193,17 @@ Public Class frmClosingYear
         End Try
     End Sub
 
+    Private Shared ReadOnly footerFont As New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
     Private Sub Booking_DGV_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles Booking_DGV.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = HorzAlignment.Center
-        e.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' Shows whole numbers with thousands separators, e.g. 1234567.8 shows as "1,234,568".
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
     End Sub
     Private Sub GridView1_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = HorzAlignment.Center
-        e.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
     End Sub
@@ -214,7 +217,7 @@ Public Class frmClosingYear
             ' "And" evaluates both sides.
             If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK And SaveFileDialog1.FileName = Nothing = False Then
 
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") = True Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) = True Then
                     Dim str As String = SaveFileDialog1.FileName.ToString()
                     Dim selectedTab As DevExpress.XtraTab.XtraTabPage = XtraTabControl1.SelectedTabPage
 
@@ -226,18 +229,22 @@ Public Class frmClosingYear
                     End If
 
                     Dim xlApp As New Excel.Application()
-                    Dim xlWorkbook As Excel.Workbook = xlApp.Workbooks.Open(str)
-                    ' The sheet is looked up by the name "Sheet". If the exported workbook uses
-                    ' another name this throws, and the catch skips the autofit and the message.
-                    Dim xlWorkSheet1 As Excel.Worksheet = CType(xlWorkbook.Sheets("Sheet"), Excel.Worksheet)
+                    Try
+                        Dim xlWorkbook As Excel.Workbook = xlApp.Workbooks.Open(str)
+                        ' The sheet is looked up by the name "Sheet". If the exported workbook uses
+                        ' another name this throws, and the catch skips the autofit and the message.
+                        Dim xlWorkSheet1 As Excel.Worksheet = CType(xlWorkbook.Sheets("Sheet"), Excel.Worksheet)
 
-                    ' A1:XFD1 spans all 16384 columns of an xlsx sheet, so every column gets
-                    ' autofitted.
-                    xlWorkSheet1.Range("A1:XFD1").EntireColumn.AutoFit
+                        ' A1:XFD1 spans all 16384 columns of an xlsx sheet, so every column gets
+                        ' autofitted.
+                        xlWorkSheet1.Range("A1:XFD1").EntireColumn.AutoFit
 
-                    xlWorkbook.Save()
-                    xlWorkbook.Close()
-                    xlApp.Quit()
+                        xlWorkbook.Save()
+                        xlWorkbook.Close()
+                    Finally
+                        xlApp.DisplayAlerts = False
+                        xlApp.Quit()
+                    End Try
 
                 End If
 
@@ -248,6 +255,7 @@ Public Class frmClosingYear
 
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

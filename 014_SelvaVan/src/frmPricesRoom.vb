@@ -102,10 +102,10 @@ Public Class frmPricesRoom
             View = SearchLookUpEdit1.Properties.View
             ' The id column stays hidden so the popup shows only names, and headers are turned off
             ' below.
-            View.PopulateColumns()
+            View.PopulateColumns(dataTable)
 
-            View.Columns.AddField("atype_id").Visible = False
-            View.Columns.AddField("aType_name").Visible = True
+            View.Columns("atype_id").Visible = False
+            View.Columns("aType_name").Visible = True
 
             SearchLookUpEdit1.Properties.View.OptionsView.ShowColumnHeaders = False
 
@@ -132,10 +132,10 @@ Public Class frmPricesRoom
             End If
             Dim View As GridView
             View = SearchLookUpEdit2.Properties.View
-            View.PopulateColumns()
+            View.PopulateColumns(dataTable)
 
-            View.Columns.AddField("atype_id").Visible = False
-            View.Columns.AddField("aType_name").Visible = True
+            View.Columns("atype_id").Visible = False
+            View.Columns("aType_name").Visible = True
 
             SearchLookUpEdit2.Properties.View.OptionsView.ShowColumnHeaders = False
 
@@ -160,10 +160,10 @@ Public Class frmPricesRoom
             End If
             Dim View As GridView
             View = SearchLookUpEdit3.Properties.View
-            View.PopulateColumns()
+            View.PopulateColumns(dataTable)
 
-            View.Columns.AddField("atype_id").Visible = False
-            View.Columns.AddField("aType_name").Visible = True
+            View.Columns("atype_id").Visible = False
+            View.Columns("aType_name").Visible = True
 
             SearchLookUpEdit3.Properties.View.OptionsView.ShowColumnHeaders = False
 
@@ -233,7 +233,7 @@ Public Class frmPricesRoom
                         cmd.Parameters.AddWithValue("@a_price_dm", CDec(IIf(txtMinDay.EditValue = "", 0, txtMinDay.EditValue)))
                         cmd.Parameters.AddWithValue("@a_price_m", CDec(IIf(txtMaxMonth.EditValue = "", 0, txtMaxMonth.EditValue)))
                         cmd.Parameters.AddWithValue("@a_price_mm", CDec(IIf(txtMinMonth.EditValue = "", 0, txtMinMonth.EditValue)))
-                        cmd.Parameters.AddWithValue("@a_id", grd_V.GetRowCellValue(grd_V.FocusedRowHandle, "a_id").ToString())
+                        cmd.Parameters.AddWithValue("@a_id", grd_V.GetRowCellValue(rowHandle, "a_id").ToString())
 
                         cmd.ExecuteNonQuery()
 
@@ -271,7 +271,7 @@ Public Class frmPricesRoom
                         cmd.Parameters.AddWithValue("@a_price_dm", CDec(IIf(txtMinDay.EditValue = "", 0, txtMinDay.EditValue)))
                         cmd.Parameters.AddWithValue("@a_price_m", CDec(IIf(txtMaxMonth.EditValue = "", 0, txtMaxMonth.EditValue)))
                         cmd.Parameters.AddWithValue("@a_price_mm", CDec(IIf(txtMinMonth.EditValue = "", 0, txtMinMonth.EditValue)))
-                        cmd.Parameters.AddWithValue("@a_id", grdAll.GetRowCellValue(grdAll.FocusedRowHandle, "a_id").ToString())
+                        cmd.Parameters.AddWithValue("@a_id", grdAll.GetRowCellValue(rowHandle, "a_id").ToString())
 
                         cmd.ExecuteNonQuery()
 
@@ -300,7 +300,7 @@ Public Class frmPricesRoom
             ' Only active rooms of the chosen type feed the dialog's starting prices.
             Using cmd As New SqlCommand("SELECT * from h_apartment WHERE atype_id =@atype_id AND  (a_active = 1) ", Conn)
                 cmd.Parameters.AddWithValue("@atype_id", SearchLookUpEdit2.EditValue)
-                Dim Dr As SqlDataReader = cmd.ExecuteReader()
+                Using Dr As SqlDataReader = cmd.ExecuteReader()
                 ' With several active rooms of the type, the loop leaves the last row's prices in
                 ' the dialog; with none, the price boxes stay empty.
                 While Dr.Read()
@@ -310,6 +310,7 @@ Public Class frmPricesRoom
                     frmPriceRoome.txtMinMonth.Text = Dr("a_price_mm")
 
                 End While
+                End Using
             End Using
         Catch ex As Exception
         End Try

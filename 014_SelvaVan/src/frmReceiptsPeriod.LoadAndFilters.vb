@@ -30,16 +30,16 @@ Partial Public Class frmReceiptsPeriod
             Me.SearchLookUpEdit1.Properties.DataSource = dt
             Me.SearchLookUpEdit1.Properties.ValueMember = "u_ID"
             Me.SearchLookUpEdit1.Properties.DisplayMember = "FName"
-            ' PopulateColumns creates columns from the table, and the two AddField calls after it
-            ' set which are visible.
-            Me.SearchLookUpEdit1.Properties.View.PopulateColumns()
+            ' PopulateColumns creates columns from the table, and the two lines after it set
+            ' which are visible.
+            Me.SearchLookUpEdit1.Properties.View.PopulateColumns(dt)
 
-            Me.SearchLookUpEdit1.Properties.View.Columns.AddField("u_ID").Visible = False
-            Me.SearchLookUpEdit1.Properties.View.Columns.AddField("FName").Visible = True
+            Me.SearchLookUpEdit1.Properties.View.Columns("u_ID").Visible = False
+            Me.SearchLookUpEdit1.Properties.View.Columns("FName").Visible = True
             Me.SearchLookUpEdit1.Properties.View.OptionsView.ShowColumnHeaders = False
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error")
         End Try
     End Sub
     Sub fillcomboxEdit()
@@ -75,12 +75,12 @@ FROM            dbo.h_receipts INNER JOIN
 
         Dim sqlComm As New SqlCommand(GSQLCmd.CommandText, Conn)
         sqlComm.CommandType = CommandType.Text
-        ' Dates are sent as yyyy/MM/dd text. The time part of the picker value is dropped, so a
+        ' Dates are sent as date values. The time part of the picker value is dropped, so a
         ' range starting today begins at the start of the day.
-        sqlComm.Parameters.Add("@FromDate", SqlDbType.VarChar).Value = Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "")
-        sqlComm.Parameters.Add("@ToDate", SqlDbType.VarChar).Value = Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "")
-        sqlComm.Parameters.Add("@gFromDate", SqlDbType.VarChar).Value = Format(gFromDate.ToString("yyyy/MM/dd"), "")
-        sqlComm.Parameters.Add("@gToDate", SqlDbType.VarChar).Value = Format(gTodate.ToString("yyyy/MM/dd"), "")
+        sqlComm.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+        sqlComm.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+        sqlComm.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+        sqlComm.Parameters.AddWithValue("@gToDate", gTodate.Date)
         Adapter.SelectCommand = sqlComm
         ' Dropping the old table as well as its rows lets Fill rebuild "Receipts" with the current
         ' columns. The filter handlers look the table up by that name.
@@ -99,9 +99,9 @@ FROM            dbo.h_receipts INNER JOIN
                 If rowHandle >= 0 Then
                     Dim review_no As String = grdReceipts.GetRowCellValue(rowHandle, grdReceipts.Columns("Receipt_No"))
                     r_provider.txtOldReceiptName.Text = review_no
-                    Dim bookingnum As String = grdReceipts.GetRowCellValue(rowHandle, grdReceipts.Columns("b_no"))
+                    Dim bookingnum As String = Convert.ToString(grdReceipts.GetRowCellValue(rowHandle, grdReceipts.Columns("b_no")))
                     r_provider.txtOldBookingName.Text = bookingnum
-                    Dim purpose As String = grdReceipts.GetRowCellValue(rowHandle, grdReceipts.Columns("Purpose"))
+                    Dim purpose As String = Convert.ToString(grdReceipts.GetRowCellValue(rowHandle, grdReceipts.Columns("Purpose")))
                     r_provider.txtPurpose.Text = purpose
 
 
@@ -155,7 +155,9 @@ FROM            dbo.h_receipts INNER JOIN
         Dim final As DataView = New DataView(ds.Tables("Receipts"))
         ' The value is joined straight into the filter text, so it works as a numeric u_id
         ' comparison.
-        final.RowFilter = "u_id=" & SearchLookUpEdit1.EditValue & ""
+        If SearchLookUpEdit1.EditValue IsNot Nothing AndAlso SearchLookUpEdit1.EditValue.ToString() <> "" Then
+            final.RowFilter = "u_id=" & SearchLookUpEdit1.EditValue & ""
+        End If
         GridControl1.DataSource = final
         ' When no row matches, TextEdit1 keeps the previous total.
         If grdReceipts.RowCount > 0 Then

@@ -40,9 +40,8 @@ Partial Public Class frmReceiptsPeriod
             Dim ReceiId As Object = grdReceipts.GetRowCellValue(focusedRowHandle, grdReceipts.Columns("R_ID"))
             Dim Rcpt_TYPE As Object = grdReceipts.GetRowCellValue(focusedRowHandle, grdReceipts.Columns("RecType_Zatca"))
             Dim Rcpt_T As String
-            ' A missing cell becomes "0". A DBNull cell turns into an empty string, which matches
-            ' neither case, so nothing is printed.
-            Rcpt_T = If(Rcpt_TYPE Is Nothing, "0", Rcpt_TYPE.ToString)
+            ' A missing or DBNull cell becomes "0", as in the search handler.
+            Rcpt_T = If(Rcpt_TYPE Is Nothing OrElse IsDBNull(Rcpt_TYPE), "0", Rcpt_TYPE.ToString)
             Select Case Rcpt_T
                 Case "0" '*********************************** YES company ************************************
                     Try
@@ -52,18 +51,19 @@ Partial Public Class frmReceiptsPeriod
                             myCommand3.Parameters.AddWithValue("@R_ID", ReceiId)
                             Using myReader3 = myCommand3.ExecuteReader
                                 ' If no row comes back, TotalReceived stays 0, and the amount in
-                                ' words is built for zero. A failed query is also swallowed and
-                                ' leaves 0.
+                                ' words is built for zero. A failed query shows its message and
+                                ' nothing is printed.
                                 myReader3.Read()
                                 If myReader3.HasRows Then
                                     ' Val parses with "." as the decimal point, and DBNull gives
                                     ' "". Example: "1500.75" gives 1500.75, and "" gives 0.
-                                    TotalReceived = Val(myReader3.Item("total_received").ToString)
+                                    TotalReceived = Val(Convert.ToString(myReader3.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                                 End If
                             End Using
                         End Using
                     Catch ex As Exception
-
+                        DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+                        Return
                     End Try
                     ' The words must be computed here, before the report parameters below copy
                     ' gNumToWord and gNumToWord2.
@@ -107,6 +107,7 @@ Partial Public Class frmReceiptsPeriod
                         report.DataMember = "DataTable1"
 
                         Dim tool As New ReportPrintTool(report, False)
+                        tool.Dispose()
                         ' The document is built before it is handed to the viewer, so the preview
                         ' opens with pages already generated.
                         report.CreateDocument()
@@ -134,12 +135,13 @@ Partial Public Class frmReceiptsPeriod
                             Using myReader3 = myCommand3.ExecuteReader
                                 myReader3.Read()
                                 If myReader3.HasRows Then
-                                    TotalReceived = Val(myReader3.Item("total_received").ToString)
+                                    TotalReceived = Val(Convert.ToString(myReader3.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                                 End If
                             End Using
                         End Using
                     Catch ex As Exception
-
+                        DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+                        Return
                     End Try
                     gNumToWord = NumToWord(TotalReceived, 2, 0) ' ARABIC
                     gNumToWord2 = NumToWord(TotalReceived, 2, 1) 'English
@@ -204,6 +206,7 @@ Partial Public Class frmReceiptsPeriod
                         report.DataMember = "DataTable1"
 
                         Dim tool As New ReportPrintTool(report, False)
+                        tool.Dispose()
 
                         report.CreateDocument()
                         MAIN_Reports.DocumentViewer1.DocumentSource = report ' pass the reportr to the print preview control
@@ -250,6 +253,7 @@ Partial Public Class frmReceiptsPeriod
         Dim bk_id As Integer = 0
         Dim rec_id As Integer = 0
         Dim Pr_id As Integer = 0
+        Try
         ' Each selected row writes into the same frm fields, so the last valid selected row
         ' decides what the form shows. The form is shown once, after the loop.
         For Each selectedRow As Integer In rows
@@ -295,7 +299,7 @@ Partial Public Class frmReceiptsPeriod
                 frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(selectedRow, "receipt_fromdate")
                 frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(selectedRow, "receipt_todate")
                 frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Purpose").ToString
-                frm.AmtRcvd_TXT.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "total_received").ToString)
+                frm.AmtRcvd_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
                 frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(selectedRow, "Comments").ToString
                 frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(selectedRow, "ue_name").ToString
                 frm.TransNoTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Transaction_no").ToString
@@ -318,26 +322,26 @@ Partial Public Class frmReceiptsPeriod
                 ' throws InvalidCastException.
                 frm.EnableVat_CHK.Checked = CBool(grdReceipts.GetRowCellValue(selectedRow, "VatEnabled").ToString)
 
-                frm.txtvat_total.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount").ToString)
+                frm.txtvat_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture))
                 ' Only a positive amount checks VAT_CHK, while zero or a negative amount unchecks
                 ' it.
-                If Val(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount").ToString) > 0 Then
+                If Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture)) > 0 Then
                     frm.VAT_CHK.Checked = True
                 Else
                     frm.VAT_CHK.Checked = False
                 End If
 
 
-                frm.LodgingAmount_TXT.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount").ToString)
+                frm.LodgingAmount_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture))
 
-                If Val(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount").ToString) > 0 Then ' IS THRE LODGING TAX OR VAT ON RECEIPT YES WE CHECK EM
+                If Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture)) > 0 Then ' IS THRE LODGING TAX OR VAT ON RECEIPT YES WE CHECK EM
                     frm.LodgingTax_CHK.Checked = True
                 Else
                     frm.LodgingTax_CHK.Checked = False
                 End If
 
 
-                frm.txtinvoice_total.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "total_received").ToString)
+                frm.txtinvoice_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
 
                 ' Index 2 is the "O" receipt type. Only that type shows ChRcpt_CMB.
                 If frm.ReceiptType_CMB.SelectedIndex = 2 Then
@@ -372,7 +376,7 @@ Partial Public Class frmReceiptsPeriod
                     frm.Male_RB_1.Checked = True
                     frm.Female_RB_1.Checked = False
                 End If
-                frm.txtTaxableAmount.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "before_tax").ToString) ' تحتوي فقط على Taxable Amount
+                frm.txtTaxableAmount.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "before_tax"), System.Globalization.CultureInfo.InvariantCulture)) ' تحتوي فقط على Taxable Amount
 
                 Dim RcType_FromGrid As Object = grdReceipts.GetRowCellValue(selectedRow, "RecType_Zatca") '"0" default if null
                 Dim Rct_T As String
@@ -425,12 +429,19 @@ Partial Public Class frmReceiptsPeriod
             Catch ex As Exception
             End Try
         Next
+        Catch ex As Exception
+            ' A row value that fails to convert ends the loop; the wait form is closed before the message.
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message)
+            Return
+        End Try
 
         MainForm.SplashScreenManager2.CloseWaitForm()
         ' The handler is attached before ShowDialog so edits saved in the dialog reach the grid. A
         ' new frm is created per click, so handlers do not pile up.
         AddHandler frm.RecordUpdated, AddressOf OnReceiptUpdated
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     ''' <summary>

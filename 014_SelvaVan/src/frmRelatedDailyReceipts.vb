@@ -71,8 +71,8 @@ Public Class frmRelatedDailyReceipts
             For Each rh In rowHandlesArray
                 If rh >= 0 Then
                     frm.txtOldReceiptName.Text = grdReceipts.GetRowCellValue(rh, grdReceipts.Columns("Receipt_No"))
-                    frm.txtOldBookingName.Text = grdReceipts.GetRowCellValue(rh, grdReceipts.Columns("b_no"))
-                    frm.txtPurpose.Text = grdReceipts.GetRowCellValue(rh, grdReceipts.Columns("Purpose"))
+                    frm.txtOldBookingName.Text = Convert.ToString(grdReceipts.GetRowCellValue(rh, grdReceipts.Columns("b_no")))
+                    frm.txtPurpose.Text = Convert.ToString(grdReceipts.GetRowCellValue(rh, grdReceipts.Columns("Purpose")))
                 End If
             Next
             frm.ShowDialog()
@@ -157,16 +157,16 @@ Public Class frmRelatedDailyReceipts
 
                 frm.EnableVat_CHK.Checked = grdReceipts.GetRowCellValue(rh, "VatEnabled").ToString()
                 ' Val reads the leading number of the text; empty text gives 0.
-                frm.txtvat_total.Text = Val(grdReceipts.GetRowCellValue(rh, "Vat_Amount").ToString())
-                frm.LodgingAmount_TXT.Text = Val(grdReceipts.GetRowCellValue(rh, "LodgingTaxAmount").ToString())
-                frm.txtinvoice_total.Text = Val(grdReceipts.GetRowCellValue(rh, "total_received").ToString())
+                frm.txtvat_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rh, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture))
+                frm.LodgingAmount_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rh, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture))
+                frm.txtinvoice_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rh, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
                 receivedFromId = Val(grdReceipts.GetRowCellValue(rh, "ReceivedFrom_id").ToString())
                 frm.txtPersonId.Text = receivedFromId
                 frm.ReceivedFromTextBox.Text = grdReceipts.GetRowCellValue(rh, "Received_From").ToString()
                 frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rh, "receipt_fromdate")
                 frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rh, "receipt_todate")
                 frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(rh, "Purpose").ToString()
-                frm.AmtRcvd_TXT.Text = Val(grdReceipts.GetRowCellValue(rh, "total_received").ToString())
+                frm.AmtRcvd_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rh, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
                 frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(rh, "Comments").ToString()
                 frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(rh, "ue_name").ToString()
                 frm.TransNoTextBox.Text = grdReceipts.GetRowCellValue(rh, "Transaction_no").ToString()
@@ -207,7 +207,7 @@ Public Class frmRelatedDailyReceipts
                     frm.Female_RB_1.Checked = False
                 End If
 
-                frm.txtTaxableAmount.Text = Val(grdReceipts.GetRowCellValue(rh, "before_tax").ToString())
+                frm.txtTaxableAmount.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rh, "before_tax"), System.Globalization.CultureInfo.InvariantCulture))
 
                 Dim RecType_Zatca As Object = grdReceipts.GetRowCellValue(rh, "RecType_Zatca")
                 ' NULL and "0" both become "0". Any other stored value is kept as text and selects
@@ -256,6 +256,7 @@ Public Class frmRelatedDailyReceipts
         ' Attached before ShowDialog so that saves made while the dialog is open reach this grid.
         AddHandler frm.RecordUpdated, AddressOf OnReceiptUpdated ' Hook into the event
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
 
@@ -331,7 +332,7 @@ Public Class frmRelatedDailyReceipts
                             ' zero.
                             myReader.Read()
                             If myReader.HasRows = True Then
-                                total_received = Val(myReader.Item("total_received").ToString)
+                                total_received = Val(Convert.ToString(myReader.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                             End If
                         End Using
                     End Using
@@ -377,6 +378,7 @@ Public Class frmRelatedDailyReceipts
                     rpt.DataAdapter = Adapter
                     rpt.DataMember = "DataTable1"
                     Dim tool As ReportPrintTool = New ReportPrintTool(rpt, False)
+                    tool.Dispose()
 
                     rpt.CreateDocument()
 
@@ -402,7 +404,7 @@ Public Class frmRelatedDailyReceipts
                         Using myReader As SqlClient.SqlDataReader = com.ExecuteReader()
                             myReader.Read()
                             If myReader.HasRows = True Then
-                                total_received = Val(myReader.Item("total_received").ToString)
+                                total_received = Val(Convert.ToString(myReader.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                             End If
                         End Using
                     End Using
@@ -470,6 +472,7 @@ Public Class frmRelatedDailyReceipts
                     rpt.DataAdapter = Adapter
                     rpt.DataMember = "DataTable1"
                     Dim tool As ReportPrintTool = New ReportPrintTool(rpt, False)
+                    tool.Dispose()
 
                     rpt.CreateDocument()
                     MAIN_Reports.DocumentViewer1.DocumentSource = rpt
@@ -536,9 +539,9 @@ Public Class frmRelatedDailyReceipts
         End Try
 
         Using frm As New frmreceiptPreview()
-            ' Int16 again: a RentalAmount above 32767 or a NULL value throws, the Catch keeps 0,
-            ' and the new receipt opens with amount 0.
-            Dim RentalAmount As Int16 = 0
+            ' A NULL RentalAmount throws on conversion, the Catch keeps 0, and the new receipt
+            ' opens with amount 0.
+            Dim RentalAmount As Decimal = 0
             Try
                 Using cmd As New SqlClient.SqlCommand("select RentalAmount from h_bookings where b_id = @b_id", Conn)
                     cmd.Parameters.AddWithValue("@b_id", bookingId)
@@ -547,7 +550,7 @@ Public Class frmRelatedDailyReceipts
             Catch ex As Exception
 
             End Try
-            frm.AmtRcvd_TXT.Text = Val(RentalAmount.ToString()) ' Set the RentalAmount value in the receipt form
+            frm.AmtRcvd_TXT.Text = Val(Convert.ToString(RentalAmount, System.Globalization.CultureInfo.InvariantCulture)) ' Set the RentalAmount value in the receipt form
 
             ' Count the receipts of this booking
             Dim numReceipts As Integer = 0
@@ -607,9 +610,8 @@ Public Class frmRelatedDailyReceipts
 
                 RefundId = grdRefunds.GetRowCellValue(rh, "R_ID").ToString
                 frm.Label18.Text = RefundId
-                ' The date round-trips through a dd/MM/yyyy string, so assigning it back to Value
-                ' relies on the current culture reading day first.
-                frm.ReceiptDateTimePicker.Value = Format(CDate(grdRefunds.GetRowCellValue(rh, "Receipt_date")).ToString("dd/MM/yyyy"))
+                ' The date is assigned as a date, whatever order the culture reads day and month in.
+                frm.ReceiptDateTimePicker.Value = CDate(grdRefunds.GetRowCellValue(rh, "Receipt_date")).Date
                 Dim t As Date = frm.ReceiptDateTimePicker.Value
                 frm.Time_DTP2.Text = grdRefunds.GetRowCellValue(rh, "Receipt_Time")
                 B_Id = grdRefunds.GetRowCellValue(rh, "B_Id").ToString
@@ -623,13 +625,13 @@ Public Class frmRelatedDailyReceipts
                     frm.ReceiptType_CMB.SelectedIndex = 1
                 End If
                 frm.EnableVat_CHK.Checked = grdRefunds.GetRowCellValue(rh, "VatEnabled").ToString()
-                frm.txtvat_total.Text = Val(grdRefunds.GetRowCellValue(rh, "Vat_Amount").ToString())
-                frm.LodgingAmount_TXT.Text = Val(grdRefunds.GetRowCellValue(rh, "LodgingTaxAmount").ToString())
-                frm.txtinvoice_total.Text = Val(grdRefunds.GetRowCellValue(rh, "total_received").ToString())
+                frm.txtvat_total.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rh, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture))
+                frm.LodgingAmount_TXT.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rh, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture))
+                frm.txtinvoice_total.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rh, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
                 ReceivedFrom_id = Val(grdRefunds.GetRowCellValue(rh, "ReceivedFrom_id").ToString())
                 frm.ReceivedFromTextBox.Text = grdRefunds.GetRowCellValue(rh, "Received_From").ToString()
                 frm.PurposeTextBox.Text = grdRefunds.GetRowCellValue(rh, "Purpose").ToString()
-                frm.AmtRcvd_TXT.Text = Val(grdRefunds.GetRowCellValue(rh, "total_received").ToString())
+                frm.AmtRcvd_TXT.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rh, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
                 frm.CommentsTextBox.Text = grdRefunds.GetRowCellValue(rh, "Comments").ToString()
                 If grdRefunds.GetRowCellValue(rh, "Receipt_Mode") = "C" Then
                     frm.Mode_CMB.SelectedIndex = 0
@@ -681,6 +683,7 @@ Public Class frmRelatedDailyReceipts
         Next
         MainForm.SplashScreenManager2.CloseWaitForm()
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
     Private Sub CustomizeSearchLookUpEdit(ByVal form As NewRefundForm)
         ' All columns are hidden first, so only the three fields named below can show. A field
@@ -745,7 +748,7 @@ Public Class frmRelatedDailyReceipts
                     Using myReader As SqlClient.SqlDataReader = com.ExecuteReader()
                         myReader.Read()
                         If myReader.HasRows = True Then
-                            total_received = Val(myReader.Item("total_received").ToString)
+                            total_received = Val(Convert.ToString(myReader.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
                         End If
                     End Using
                 End Using
@@ -784,6 +787,7 @@ Public Class frmRelatedDailyReceipts
                 rpt.DataAdapter = Adapter
                 rpt.DataMember = "DataTable1"
                 Dim tool As ReportPrintTool = New ReportPrintTool(rpt, False)
+                tool.Dispose()
 
                 rpt.CreateDocument()
 

@@ -84,7 +84,7 @@ Public Class frmSingleBookings
                 If From_dtp.EditValue IsNot Nothing AndAlso ToDate_dtp.EditValue IsNot Nothing Then
                     ' BETWEEN is inclusive. Both ends are dates without a time, so B_date must
                     ' hold plain dates for the end day to match.
-                    dateFilter = "AND B.B_date BETWEEN '" & Format(CDate(From_dtp.EditValue), "yyyy/MM/dd") & "' AND '" & Format(CDate(ToDate_dtp.EditValue), "yyyy/MM/dd") & "'"
+                    dateFilter = "AND B.B_date BETWEEN '" & CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) & "' AND '" & CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture) & "'"
                 End If
             End If
 
@@ -280,12 +280,13 @@ Public Class frmSingleBookings
         isButtonClicked = True
         Get_Bookings_OUT()
     End Sub
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     ''' <summary>
     ''' The footer shows at most two decimals, so 1500.5 shows as 1500.5 and 1500.00 as 1500.
     ''' </summary>
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:0.##}", e.Info.SummaryItem.SummaryValue)
     End Sub
@@ -474,6 +475,7 @@ Public Class frmSingleBookings
 
         Dim frm As New frmRelatedDailyReceipts(departmentsTable, departmentsTable1)
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
     ''' <summary>
@@ -495,8 +497,9 @@ Public Class frmSingleBookings
             selectCMD2 = New SqlCommand(Strsql, Conn)
             selectCMD2.CommandType = CommandType.Text
             workDA.SelectCommand = selectCMD2
-            ' ds_customer is a field, so Fill appends a row to "Customers" on every call. The
-            ' newest row is last, so the loop leaves the form showing the current guest.
+            ' ds_customer is a field, so it is cleared first and "Customers" holds only the
+            ' current guest.
+            ds_customer.Clear()
             workDA.Fill(ds_customer, "Customers")
 
             For Each row As DataRow In ds_customer.Tables("Customers").Rows
@@ -555,8 +558,9 @@ Public Class frmSingleBookings
                 NewForm.GccIdNoteTextBox.Text = row("ch_note_g").ToString()
                 NewForm.PrivateComments_TXT.Text = row("ch_commentsp").ToString()
                 NewForm.CommentsTextBox.Text = row("ch_comments").ToString()
-                ' ch_block comes through as "True" or "False" and converts to Boolean here.
-                Me.IsBlocked = row("ch_block").ToString
+                ' ch_block comes through as "True" or "False" and converts to Boolean here; an
+                ' empty cell counts as not blocked.
+                Me.IsBlocked = row("ch_block").ToString <> "" AndAlso CBool(row("ch_block").ToString)
                 ' Only "2" selects female. Any other value, including an empty one, selects male.
                 If row("ch_gender").ToString = "2" Then
                     NewForm.Male_RB.Checked = False
@@ -587,7 +591,13 @@ Public Class frmSingleBookings
             Me.Enabled = True
             MainForm.SplashScreenManager2.CloseWaitForm()
             NewForm.ShowDialog()
+            NewForm.Dispose()
         Catch ex As Exception
+            Me.Enabled = True
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -671,6 +681,7 @@ order by receipt_date", Conn)
             Dim PrintTool As DevExpress.XtraReports.UI.ReportPrintTool
             PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(report)
             PrintTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            PrintTool.Dispose()
 
             report.CreateDocument()
             Using newF As New Sub_Reports()
@@ -700,23 +711,25 @@ order by receipt_date", Conn)
         Dim total1, vat As Decimal
         Try
             ' SUM always returns exactly one row, so HasRows is true even when the booking has no
-            ' receipts. In that case paid and VAT come back as NULL.
+            ' receipts. In that case paid and VAT come back as NULL and both totals are taken as
+            ' zero.
             Dim query = "SELECT sum([total_received]) as paid,  sum([Vat_Amount]) as VAT from h_receipts WHERE [B_Id]= " & BookingId & ""
             Using cmd As New SqlCommand(query, Conn)
                 Using dr As SqlDataReader = cmd.ExecuteReader
                     dr.Read()
                     If dr.HasRows = True Then
 
-                        total1 = CDec(dr("paid").ToString)
-                        vat = CDec(dr("VAT").ToString)
+                        total1 = If(IsDBNull(dr("paid")), 0D, CDec(dr("paid")))
+                        vat = If(IsDBNull(dr("VAT")), 0D, CDec(dr("VAT")))
 
                     End If
                 End Using
             End Using
+            DateTimePicker1_ref.Value = Date.UtcNow
             DateTimePicker1_ref.Visible = True
             DateTimePicker1_ref.Format = DateTimePickerFormat.Custom
-            ' The QR timestamp is the picker's Text in this custom format. The picker's Value is
-            ' never set in this class.
+            ' The QR timestamp is the picker's Text in this custom format. Its Value is set above
+            ' to the current UTC time, which the Z suffix labels.
             DateTimePicker1_ref.CustomFormat = "yyyy-MM-ddTHH:mm:ssZ"
 
             ' The arguments are the seller text with the branch name gWH_Name on a second line, a
@@ -808,6 +821,7 @@ order by receipt_date", Conn)
             Dim PrintTool As DevExpress.XtraReports.UI.ReportPrintTool
             PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(report)
             PrintTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            PrintTool.Dispose()
 
             report.CreateDocument()
             Using newF As New Sub_Reports()
@@ -825,9 +839,9 @@ order by receipt_date", Conn)
         Dim selectedRows() As Integer = grdBookings.GetSelectedRows()
         Dim aName As String = "" ' Declare the variable outside the loop
         Dim chName As String = ""
-        ' AmountPaid is an Integer, so the grid value is rounded to a whole number, for example
-        ' 1500.75 becomes 1501.
-        Dim AmountPaid As Integer = 0
+        ' AmountPaid is a Decimal, so the grid value keeps its fractional part, for example
+        ' 1500.75.
+        Dim AmountPaid As Decimal = 0
         Dim TODATE As String = ""
         For Each rowHandle As Integer In selectedRows
             If rowHandle >= 0 Then
@@ -892,6 +906,7 @@ order by receipt_date", Conn)
             Dim PrintTool As DevExpress.XtraReports.UI.ReportPrintTool
             PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(report)
             PrintTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            PrintTool.Dispose()
 
             report.CreateDocument()
             Using newF As New Sub_Reports()
@@ -1149,9 +1164,9 @@ order by receipt_date", Conn)
                 End Using
             Catch ex As Exception
             End Try
-            ' RentalAmount is an Int16. A value above 32767 fails inside the Try and the amount
-            ' stays 0. A fractional amount is rounded.
-            Dim RentalAmount As Int16 = 0
+            ' A NULL RentalAmount throws on conversion, the Catch keeps 0, and the new receipt
+            ' opens with amount 0.
+            Dim RentalAmount As Decimal = 0
             Try
                 Using cmd As New SqlCommand("select RentalAmount from h_bookings where b_id = " & selBookingId, Conn)
                     RentalAmount = cmd.ExecuteScalar()
@@ -1160,7 +1175,7 @@ order by receipt_date", Conn)
             End Try
 
 
-            Newform.AmtRcvd_TXT.Text = Val(RentalAmount.ToString)
+            Newform.AmtRcvd_TXT.Text = Val(Convert.ToString(RentalAmount, Globalization.CultureInfo.InvariantCulture))
             Newform.ReceivedFromTextBox.Text = Ch_name.ToString
             Dim iRcptsCnt As Integer = 0
             Dim Purpouse As String = ""

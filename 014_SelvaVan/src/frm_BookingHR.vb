@@ -20,8 +20,8 @@ Public Class frm_BookingHR
                 OpenConn()
             End If
         Catch ex As Exception
-
-
+            MsgBox(ex.Message)
+            Exit Sub
         End Try
 
         Call MainForm.SplashScreenManager2.ShowWaitForm()
@@ -35,10 +35,9 @@ Public Class frm_BookingHR
 
             Dim CMDT As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
             CMDT.CommandType = CommandType.Text
-            ' Only the date part is sent, as text, so the time of day on the date editors is
-            ' ignored.
-            CMDT.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            CMDT.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            ' Only the date part is sent, so the time of day on the date editors is ignored.
+            CMDT.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            CMDT.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
             Adapter.SelectCommand = CMDT
             ' Clearing both rows and tables makes Fill rebuild the table for this search rather
             ' than append to the last one.
@@ -51,13 +50,15 @@ Public Class frm_BookingHR
         Catch ex As Exception
             ' Closes the wait form on failure too, so it never stays open.
             Call MainForm.SplashScreenManager2.CloseWaitForm()
+            MsgBox(ex.Message)
         End Try
 
     End Sub
+    Private Shared ReadOnly footerFont As New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
 
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = System.Drawing.Color.Black
         ' The footer shows whole numbers with separators, e.g. 12345.6 as "12,346", while cells
         ' use N2.
@@ -68,7 +69,7 @@ Public Class frm_BookingHR
     Dim sumItem As GridColumnSummaryItem
 
     Private Sub grdBookings_PopupMenuShowing(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.PopupMenuShowingEventArgs) Handles grdBookings.PopupMenuShowing
-        If e.MenuType = DevExpress.XtraGrid.Views.Grid.GridMenuType.Column Then
+        If e.MenuType = DevExpress.XtraGrid.Views.Grid.GridMenuType.Summary Then
             ' Nothing when the column has no summary, so the copy then does nothing.
             sumItem = TryCast(e.HitInfo.FooterCell.SummaryItem, GridColumnSummaryItem)
             Dim item As New DXMenuItem("Copy to clipboard")

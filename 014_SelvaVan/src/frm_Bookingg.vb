@@ -32,12 +32,12 @@ Public Class frm_Bookingg
 
             Dim selectCMD2 As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
             selectCMD2.CommandType = CommandType.Text
-            selectCMD2.Parameters.AddWithValue("@FromHDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD2.Parameters.AddWithValue("@ToHDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            selectCMD2.Parameters.AddWithValue("@FromHDate", CDate(From_dtp.EditValue).Date)
+            selectCMD2.Parameters.AddWithValue("@ToHDate", CDate(ToDate_dtp.EditValue).Date)
             ' The picked range bounds receipt_Hdate, while the fiscal period bounds receipt_date.
             ' Both must hold, so a picked range outside the period returns no rows.
-            selectCMD2.Parameters.AddWithValue("@FromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            selectCMD2.Parameters.AddWithValue("@ToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            selectCMD2.Parameters.AddWithValue("@FromDate", gFromDate.Date)
+            selectCMD2.Parameters.AddWithValue("@ToDate", gTodate.Date)
             Adapter.SelectCommand = selectCMD2
 
             ' Clearing the tables as well as the rows lets Fill build a fresh table rather than
@@ -47,9 +47,10 @@ Public Class frm_Bookingg
             Adapter.Fill(ds_Details, "Bookings_Details")
             GridControl1.DataSource = ds_Details.Tables("Bookings_Details")
 
-            MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            MainForm.SplashScreenManager2.CloseWaitForm()
         End Try
 
     End Sub
@@ -58,10 +59,11 @@ Public Class frm_Bookingg
         Get_Booking()
     End Sub
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25F, FontStyle.Bold)
     Private Sub Booking_DGV_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles Booking_DGV.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
 
-        e.Appearance.Font = New Font("Tahoma", 8.25F, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' Footer shows whole numbers with grouping, e.g. 12345.6 shows as "12,346".
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
@@ -72,26 +74,29 @@ Public Class frm_Bookingg
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim xlsfilename As String = SaveFileDialog1.FileName.ToString
                     GridControl1.ExportToXlsx(xlsfilename)
                     'Auto fit the Excel     
                     Dim Excel As Microsoft.Office.Interop.Excel.Application
                     Excel = New Microsoft.Office.Interop.Excel.Application
-                    Dim ExcelSheet As Microsoft.Office.Interop.Excel.Workbook
-                    Dim ExcelSheetWorksheet As Microsoft.Office.Interop.Excel.Worksheet
+                    Dim ExcelSheet As Microsoft.Office.Interop.Excel.Workbook = Nothing
+                    Dim ExcelSheetWorksheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing
 
-                    ExcelSheet = Excel.Workbooks.Open(xlsfilename)
-                    ' The sheet is looked up by name. If the export names it otherwise, this
-                    ' throws and the empty catch ends silently.
-                    ExcelSheetWorksheet = ExcelSheet.Sheets("Sheet")
-                    ' A1:XFD1 spans all 16,384 columns of an xlsx sheet, so every exported column
-                    ' is fitted.
-                    ExcelSheetWorksheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                    Try
+                        ExcelSheet = Excel.Workbooks.Open(xlsfilename)
+                        ' The sheet is looked up by name. If the export names it otherwise, this
+                        ' throws and the catch below reports the error.
+                        ExcelSheetWorksheet = ExcelSheet.Sheets("Sheet")
+                        ' A1:XFD1 spans all 16,384 columns of an xlsx sheet, so every exported column
+                        ' is fitted.
+                        ExcelSheetWorksheet.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    ExcelSheet.Save()
-                    ExcelSheet.Close()
-                    Excel.Quit()
+                        ExcelSheet.Save()
+                        ExcelSheet.Close()
+                    Finally
+                        Excel.Quit()
+                    End Try
                     'End Auto fit
                 End If
                 XtraMessageBox.Show("Data Exported to :" + vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -100,6 +105,7 @@ Public Class frm_Bookingg
             End If
 
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class

@@ -34,10 +34,10 @@ Public Class frm_CallHR_Night
 
             Dim cmd As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
             cmd.CommandType = System.Data.CommandType.Text
-            ' Both dates are sent as date-only text, so any time of day in the editors is dropped.
+            ' Both dates are sent as date-only values, so any time of day in the editors is dropped.
             ' BETWEEN includes both ends of the range.
-            cmd.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            cmd.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
+            cmd.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            cmd.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
             Adapter.SelectCommand = cmd
             ' Rows and tables are both cleared so each search shows only the new range instead of
             ' adding to the previous fill.
@@ -49,7 +49,8 @@ Public Class frm_CallHR_Night
 
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -57,11 +58,12 @@ Public Class frm_CallHR_Night
     Private Sub SimpleButton1_Click(sender As Object, e As EventArgs) Handles SimpleButton1.Click
         Get_Booking()
     End Sub
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
 
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
 
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
 
         ' The footer shows the sum rounded to whole numbers, for example 1234.5 as "1,235". The
@@ -95,24 +97,28 @@ Public Class frm_CallHR_Night
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim filePath As String = SaveFileDialog1.FileName.ToString
                     GridControl1.ExportToXlsx(filePath)
                     Dim APP As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.Application
-                    Dim MyWorkBook As Microsoft.Office.Interop.Excel.Workbook = APP.Workbooks.Open(filePath)
-                    ' Excel reopens the export only to auto-fit the column widths. The sheet is
-                    ' looked up by the name "Sheet".
-                    Dim MySheet As Microsoft.Office.Interop.Excel.Worksheet = MyWorkBook.Sheets("Sheet")
-                    MySheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    MyWorkBook.Save()
-                    MyWorkBook.Close()
-                    APP.Quit()
+                    Try
+                        Dim MyWorkBook As Microsoft.Office.Interop.Excel.Workbook = APP.Workbooks.Open(filePath)
+                        ' Excel reopens the export only to auto-fit the column widths. The sheet is
+                        ' looked up by the name "Sheet".
+                        Dim MySheet As Microsoft.Office.Interop.Excel.Worksheet = MyWorkBook.Sheets("Sheet")
+                        MySheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        MyWorkBook.Save()
+                        MyWorkBook.Close()
+                    Finally
+                        APP.DisplayAlerts = False
+                        APP.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub grdBookings_RowStyle(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.RowStyleEventArgs) Handles grdBookings.RowStyle

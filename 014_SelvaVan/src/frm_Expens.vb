@@ -55,12 +55,12 @@ Public Class frm_Expens
             strcomd = GSQLCmd.CommandText
             selectCMD = New SqlClient.SqlCommand(strcomd, Conn)
             selectCMD.CommandType = CommandType.Text
-            ' The dates are sent as yyyy/MM/dd text, so the time of day is dropped and each bound
-            ' compares against the start of its day.
-            selectCMD.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gTodate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' The dates are sent with no time of day, so each bound compares against the start of
+            ' its day.
+            selectCMD.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            selectCMD.Parameters.AddWithValue("@gTodate", gTodate.Date)
             Adapter.SelectCommand = selectCMD
             ' Clearing the rows and the tables lets Fill rebuild "Bookings" from scratch.
             ' OkButton_Click looks the table up by that name.
@@ -78,9 +78,10 @@ Public Class frm_Expens
     End Sub
 
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' The sum is drawn with thousands separators and no decimals, so 1234567.5 shows as
         ' "1,234,568".
@@ -119,31 +120,35 @@ Public Class frm_Expens
             ' Step 1: Export the GridControl to the selected Excel file
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                ' The check is case-sensitive, so a name ending in ".XLSX" is not exported.
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim export As String = SaveFileDialog1.FileName.ToString
                     Me.GridControl1.ExportToXlsx(export)
 
                     ' Step 2: Open the exported Excel file
                     Dim excelApp As New Microsoft.Office.Interop.Excel.Application()
-                    Dim workbook As Microsoft.Office.Interop.Excel.Workbook = excelApp.Workbooks.Open(export)
-                    ' This relies on the exported worksheet being named "Sheet".
-                    Dim worksheet As Microsoft.Office.Interop.Excel.Worksheet = CType(workbook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
+                    Try
+                        Dim workbook As Microsoft.Office.Interop.Excel.Workbook = excelApp.Workbooks.Open(export)
+                        ' This relies on the exported worksheet being named "Sheet".
+                        Dim worksheet As Microsoft.Office.Interop.Excel.Worksheet = CType(workbook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
 
-                    ' Step 3: Auto-fit all columns
-                    worksheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        ' Step 3: Auto-fit all columns
+                        worksheet.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    ' Step 4: Save changes
-                    workbook.Save()
+                        ' Step 4: Save changes
+                        workbook.Save()
 
-                    ' Step 5: Close the workbook and Excel application
-                    workbook.Close()
-                    excelApp.Quit()
+                        ' Step 5: Close the workbook and Excel application
+                        workbook.Close()
+                    Finally
+                        excelApp.DisplayAlerts = False
+                        excelApp.Quit()
+                    End Try
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -51,11 +51,11 @@ Public Class frm_Ida3
 
             Dim selectCMD As SqlCommand = New SqlCommand(GSQLCmd.CommandText, Conn)
             selectCMD.CommandType = CommandType.Text
-            ' The date is sent as text in yyyy/MM/dd form, so the picker's time of day is dropped.
-            selectCMD.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' The date is sent with no time of day, so the picker's time of day is dropped.
+            selectCMD.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            selectCMD.Parameters.AddWithValue("@gToDate", gTodate.Date)
             Adapter.SelectCommand = selectCMD
             ' Rows and tables are both dropped so each Fill builds a fresh Bookings table instead
             ' of adding to the previous search.
@@ -77,9 +77,10 @@ Public Class frm_Ida3
         Call Get_Weltenix()
     End Sub
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25F, FontStyle.Bold)
     Private Sub GridView1_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25F, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Blue
         Dim currentSummaryItem As DevExpress.XtraGrid.GridSummaryItem = TryCast(e.Info.SummaryItem, DevExpress.XtraGrid.GridSummaryItem)
         ' Footer shows the sum grouped and without decimals, e.g. 1234567.4 as "1,234,567".
@@ -111,7 +112,7 @@ Public Class frm_Ida3
 
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim LocationFileName As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(LocationFileName)
 
@@ -120,22 +121,26 @@ Public Class frm_Ida3
                     Dim workB As Microsoft.Office.Interop.Excel.Workbook
                     Dim workS As Microsoft.Office.Interop.Excel.Worksheet
 
-                    workB = workBook.Workbooks.Open(LocationFileName)
-                    ' The workbook must contain a sheet named "Sheet"; otherwise the catch below
-                    ' skips the autofit and the rest.
-                    workS = CType(workB.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
-                    ' A1:XFD1 spans all 16384 columns of an xlsx sheet.
-                    workS.Range("A1:XFD1").EntireColumn.AutoFit()
+                    Try
+                        workB = workBook.Workbooks.Open(LocationFileName)
+                        ' The workbook must contain a sheet named "Sheet"; otherwise the catch below
+                        ' skips the autofit and the rest and shows the error.
+                        workS = CType(workB.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
+                        ' A1:XFD1 spans all 16384 columns of an xlsx sheet.
+                        workS.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    workB.Save()
-                    workB.Close()
-                    workBook.Quit()
+                        workB.Save()
+                        workB.Close()
+                    Finally
+                        workBook.DisplayAlerts = False
+                        workBook.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" + vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -53,9 +53,10 @@ Public Class frm_Ledger
     End Sub
 
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' Replaces the "{0}" format added on load; a sum of 1234567 is drawn as "1,234,567".
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
@@ -84,7 +85,7 @@ Public Class frm_Ledger
 
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If (SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK And Not (SaveFileDialog1.FileName = Nothing)) Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim Path As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(Path)
                     'Create Excel application and open generated Xlsx file into it
@@ -93,16 +94,20 @@ Public Class frm_Ledger
                     Dim MyWs As Microsoft.Office.Interop.Excel.Worksheet
                     'create new excel Application
                     MyApp = New Microsoft.Office.Interop.Excel.Application()
-                    'Open excel file by specified path
-                    MyWb = MyApp.Workbooks.Open(Path)
-                    ' Expects the exported workbook to hold a sheet named "Sheet"; any other name
-                    ' throws, and the catch below skips the message.
-                    MyWs = CType(MyWb.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
-                    ' A1:XFD1 spans all 16384 columns, so every used column is autofitted.
-                    MyWs.Range("A1:XFD1").EntireColumn.AutoFit()
-                    MyWb.Save()
-                    MyWb.Close()
-                    MyApp.Quit()
+                    Try
+                        'Open excel file by specified path
+                        MyWb = MyApp.Workbooks.Open(Path)
+                        ' Expects the exported workbook to hold a sheet named "Sheet"; any other name
+                        ' throws, and the catch below shows the error instead of the message.
+                        MyWs = CType(MyWb.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
+                        ' A1:XFD1 spans all 16384 columns, so every used column is autofitted.
+                        MyWs.Range("A1:XFD1").EntireColumn.AutoFit()
+                        MyWb.Save()
+                        MyWb.Close()
+                    Finally
+                        MyApp.DisplayAlerts = False
+                        MyApp.Quit()
+                    End Try
 
 
                 End If
@@ -111,6 +116,7 @@ Public Class frm_Ledger
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -177,9 +177,10 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
         Call Get_Weltenix()
     End Sub
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' The footer shows whole numbers with thousands separators, e.g. 12345.6 shows as
         ' "12,346".
@@ -187,7 +188,7 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
     End Sub
     Private Sub gridview1_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
     End Sub
@@ -231,21 +232,25 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And (SaveFileDialog1.FileName <> Nothing) Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim filename As String = SaveFileDialog1.FileName.ToString
                     Me.GridControl1.ExportToXlsx(filename)
                     Dim objApp As Microsoft.Office.Interop.Excel.Application
                     objApp = New Microsoft.Office.Interop.Excel.Application()
-                    Dim excelDoc As Microsoft.Office.Interop.Excel.Workbook = objApp.Workbooks.Open(filename)
-                    Dim mysheet As Microsoft.Office.Interop.Excel.Worksheet
-                    ' The sheet is looked up by the name "Sheet", which must match what
-                    ' ExportToXlsx writes. Any failure goes to the empty Catch.
-                    mysheet = excelDoc.Sheets("Sheet")
-                    ' Row 1 spans every column up to XFD, so all exported columns are autofitted.
-                    CType(mysheet, Microsoft.Office.Interop.Excel.Worksheet).Range("A1:XFD1").EntireColumn.AutoFit()
-                    excelDoc.Save()
-                    excelDoc.Close()
-                    objApp.Quit()
+                    Try
+                        Dim excelDoc As Microsoft.Office.Interop.Excel.Workbook = objApp.Workbooks.Open(filename)
+                        Dim mysheet As Microsoft.Office.Interop.Excel.Worksheet
+                        ' The sheet is looked up by the name "Sheet", which must match what
+                        ' ExportToXlsx writes. Any failure goes to the Catch, which shows it.
+                        mysheet = excelDoc.Sheets("Sheet")
+                        ' Row 1 spans every column up to XFD, so all exported columns are autofitted.
+                        CType(mysheet, Microsoft.Office.Interop.Excel.Worksheet).Range("A1:XFD1").EntireColumn.AutoFit()
+                        excelDoc.Save()
+                        excelDoc.Close()
+                    Finally
+                        objApp.DisplayAlerts = False
+                        objApp.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' FileName is reset because both export buttons share this dialog, so the next
@@ -253,31 +258,35 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub SimpleButton3_Click(sender As Object, e As EventArgs) Handles SimpleButton3.Click
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And (SaveFileDialog1.FileName <> Nothing) Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim filename As String = SaveFileDialog1.FileName.ToString
                     Me.GridControl2.ExportToXlsx(filename)
                     Dim objApp As Microsoft.Office.Interop.Excel.Application
                     objApp = New Microsoft.Office.Interop.Excel.Application()
-                    Dim excelDoc As Microsoft.Office.Interop.Excel.Workbook = objApp.Workbooks.Open(filename)
-                    Dim mysheet As Microsoft.Office.Interop.Excel.Worksheet
-                    mysheet = excelDoc.Sheets("Sheet")
-                    CType(mysheet, Microsoft.Office.Interop.Excel.Worksheet).Range("A1:XFD1").EntireColumn.AutoFit()
-                    excelDoc.Save()
-                    excelDoc.Close()
-                    objApp.Quit()
+                    Try
+                        Dim excelDoc As Microsoft.Office.Interop.Excel.Workbook = objApp.Workbooks.Open(filename)
+                        Dim mysheet As Microsoft.Office.Interop.Excel.Worksheet
+                        mysheet = excelDoc.Sheets("Sheet")
+                        CType(mysheet, Microsoft.Office.Interop.Excel.Worksheet).Range("A1:XFD1").EntireColumn.AutoFit()
+                        excelDoc.Save()
+                        excelDoc.Close()
+                    Finally
+                        objApp.DisplayAlerts = False
+                        objApp.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub RepositoryItemButtonEdit1_Click(sender As Object, e As EventArgs) Handles RepositoryItemButtonEdit1.Click

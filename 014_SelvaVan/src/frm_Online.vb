@@ -1,5 +1,6 @@
 Imports Microsoft.Office.Interop
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports DevExpress.XtraEditors.Repository
 Imports DevExpress.Utils
 Imports DevExpress.XtraGrid
@@ -64,7 +65,7 @@ SELECT Receipt_Date, total_received AS Network, w.wh_name, c.city_name, w.wh_id,
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('O') AND checked1=0  and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and receipt_mode in ('O') AND checked1=0  and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 ) AS a
 group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_delivery"
                 Dim selectCMD As New SqlCommand(GSQLCmd.CommandText, Conn)
@@ -79,6 +80,8 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
                 GridControl1.DataSource = ds.Tables("Bookings")
                 MainForm.SplashScreenManager2.CloseWaitForm()
             Catch ex As Exception
+                MainForm.SplashScreenManager2.CloseWaitForm()
+                XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         Else
             MainForm.SplashScreenManager2.ShowWaitForm()
@@ -94,7 +97,7 @@ SELECT Receipt_Date, total_received AS Network, w.wh_name, c.city_name, w.wh_id,
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id IN (" & whIds & ") and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id IN (" & whIds & ") and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'
 ) AS a
 group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_delivery"
                 Dim selectCMD As New SqlCommand(GSQLCmd.CommandText, Conn)
@@ -106,6 +109,8 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
                 GridControl1.DataSource = ds.Tables("Bookings")
                 MainForm.SplashScreenManager2.CloseWaitForm()
             Catch ex As Exception
+                MainForm.SplashScreenManager2.CloseWaitForm()
+                XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
 
@@ -121,7 +126,7 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and receipt_date = '" & Format(CDate(grdBookings.GetRowCellValue(grdBookings.FocusedRowHandle, "Receipt_Date")).ToString("yyyy/MM/dd"), "") & "'"
+where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and receipt_date = '" & Format(CDate(grdBookings.GetRowCellValue(grdBookings.FocusedRowHandle, "Receipt_Date")).ToString("yyyy/MM/dd", CultureInfo.InvariantCulture), "") & "'"
 
             Dim selectCMD As New SqlCommand(GSQLCmd.CommandText, Conn)
             selectCMD.CommandType = CommandType.Text
@@ -134,6 +139,8 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
             GridControl2.DataSource = ds_Details.Tables("Bookings_Details")
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
+            MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -175,10 +182,11 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
         Get_Weltenix()
     End Sub
 
+    Private Shared ReadOnly footerFont As New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
 
-        e.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = System.Drawing.Color.Black
         ' Formats the sum with thousands separators, e.g. 1234567 shows as 1,234,567.
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
@@ -186,13 +194,13 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
     Private Sub gridview1_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
 
-        e.Appearance.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = System.Drawing.Color.Black
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
     End Sub
 
     Private Sub grdBookings_PopupMenuShowing(sender As Object, e As PopupMenuShowingEventArgs) Handles grdBookings.PopupMenuShowing
-        If e.MenuType <> GridMenuType.Column Then
+        If e.MenuType <> GridMenuType.Summary Then
             Return
         End If
 
@@ -215,7 +223,7 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
         End If
     End Sub
     Private Sub GridView1_PopupMenuShowing(sender As Object, e As PopupMenuShowingEventArgs) Handles GridView1.PopupMenuShowing
-        If e.MenuType <> GridMenuType.Column Then
+        If e.MenuType <> GridMenuType.Summary Then
             Return
         End If
 
@@ -237,36 +245,39 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
 
     ''' <summary>
     ''' Exports the totals grid. The file is then reopened through Excel Interop to auto-fit its
-    ''' columns, which needs Excel installed and a sheet named "Sheet". Any failure is swallowed by
-    ''' the catch.
+    ''' columns, which needs Excel installed and a sheet named "Sheet". Excel is closed on any failure
+    ''' and the catch shows it.
     ''' </summary>
     Private Sub SimpleButton5_Click(sender As Object, e As EventArgs) Handles SimpleButton5.Click
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
 
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim strFile As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(strFile)
 
                     Dim oExcel As Excel.Application = New Excel.Application()
-                    Dim oBooks As Excel.Workbook = oExcel.Workbooks.Open(strFile)
+                    Try
+                        Dim oBooks As Excel.Workbook = oExcel.Workbooks.Open(strFile)
 
-                    Dim oSheet As Excel.Worksheet = oBooks.Sheets("Sheet")
+                        Dim oSheet As Excel.Worksheet = oBooks.Sheets("Sheet")
 
-                    ' A1:XFD1 spans every worksheet column, so all used columns are fitted.
-                    oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        ' A1:XFD1 spans every worksheet column, so all used columns are fitted.
+                        oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    oBooks.Save()
-                    oBooks.Close()
-                    oExcel.Quit()
+                        oBooks.Save()
+                        oBooks.Close()
+                    Finally
+                        oExcel.Quit()
+                    End Try
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
                 ' Cleared so the next save dialog starts without the previous name.
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -279,26 +290,29 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
 
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim strFile As String = SaveFileDialog1.FileName.ToString()
                     GridControl2.ExportToXlsx(strFile)
 
                     Dim oExcel As Excel.Application = New Excel.Application()
-                    Dim oBooks As Excel.Workbook = oExcel.Workbooks.Open(strFile)
+                    Try
+                        Dim oBooks As Excel.Workbook = oExcel.Workbooks.Open(strFile)
 
-                    Dim oSheet As Excel.Worksheet = oBooks.Sheets("Sheet")
+                        Dim oSheet As Excel.Worksheet = oBooks.Sheets("Sheet")
 
-                    oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
 
-                    oBooks.Save()
-                    oBooks.Close()
-                    oExcel.Quit()
+                        oBooks.Save()
+                        oBooks.Close()
+                    Finally
+                        oExcel.Quit()
+                    End Try
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -65,7 +65,7 @@ SELECT Receipt_Date, total_received AS Network, w.wh_name, c.city_name, w.wh_id,
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('T') AND checked1=0  and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and receipt_mode in ('T') AND checked1=0  and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 ) AS a
 group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_delivery"
                 Dim sqlCmd = New SqlCommand(GSQLCmd.CommandText, Conn)
@@ -102,7 +102,7 @@ SELECT Receipt_Date, total_received AS Network, w.wh_name, c.city_name, w.wh_id,
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id IN (" & String.Join(",", whParams) & ") and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd"), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd"), "") & "'
+where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id IN (" & String.Join(",", whParams) & ") and receipt_date between '" & Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and '" & Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and receipt_date>='" & Format(gFromDate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "' and receipt_date<='" & Format(gTodate.ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'
 ) AS a
 group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_delivery"
                 Dim sqlCmd = New SqlCommand(GSQLCmd.CommandText, Conn)
@@ -137,7 +137,7 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
 FROM [Oblalin1].[dbo].[vCombinedReceipts] 
  INNER JOIN [Oblalin1].dbo.vCombinedConfig as w ON [Oblalin1].dbo.vCombinedReceipts.wh_id = w.wh_id
   INNER JOIN [Oblalin1].dbo.vCombinedCity as c ON [Oblalin1].dbo.vCombinedReceipts.city_id = c.city_id
-where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  and receipt_date = '" & Format(CDate(grdBookings.GetRowCellValue(grdBookings.FocusedRowHandle, "Receipt_Date")).ToString("yyyy/MM/dd"), "") & "'"
+where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  and receipt_date = '" & Format(CDate(grdBookings.GetRowCellValue(grdBookings.FocusedRowHandle, "Receipt_Date")).ToString("yyyy/MM/dd", Globalization.CultureInfo.InvariantCulture), "") & "'"
             Dim sqlCmd = New SqlCommand(GSQLCmd.CommandText, Conn)
             sqlCmd.CommandType = CommandType.Text
             sqlCmd.Parameters.AddWithValue("@wh_id", grdBookings.GetRowCellValue(grdBookings.FocusedRowHandle, "wh_id").ToString)
@@ -189,16 +189,17 @@ where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  an
         Get_Weltenix()
     End Sub
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25!, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25!, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' Shows the footer sum with thousands separators and no decimals.
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
     End Sub
     Private Sub gridview1_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25!, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
     End Sub
@@ -245,23 +246,27 @@ where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  an
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             ' SimpleButton3 uses the same dialog to export the detail grid.
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim path As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(path)
 
                     'If you want to open excel after export 
                     Dim xlApp As New Microsoft.Office.Interop.Excel.Application
-                    Dim xlWb As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(path)
-                    ' The worksheet is looked up by the name "Sheet", so the file written by
-                    ' ExportToXlsx must contain a sheet with that name.
-                    Dim xlWs As Microsoft.Office.Interop.Excel.Worksheet = xlWb.Sheets("Sheet")
-                    ' A1:XFD1 spans every column of an .xlsx sheet, so every column used gets
-                    ' autofit.
-                    xlWs.Range("A1:XFD1").EntireColumn.AutoFit() 'to autofit all columns
-                    xlWb.Save()
-                    xlWb.Close()
-                    ' Ends the Excel instance created above, which was never made visible.
-                    xlApp.Quit()
+                    Try
+                        Dim xlWb As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(path)
+                        ' The worksheet is looked up by the name "Sheet", so the file written by
+                        ' ExportToXlsx must contain a sheet with that name.
+                        Dim xlWs As Microsoft.Office.Interop.Excel.Worksheet = xlWb.Sheets("Sheet")
+                        ' A1:XFD1 spans every column of an .xlsx sheet, so every column used gets
+                        ' autofit.
+                        xlWs.Range("A1:XFD1").EntireColumn.AutoFit() 'to autofit all columns
+                        xlWb.Save()
+                        xlWb.Close()
+                    Finally
+                        ' Ends the Excel instance created above, which was never made visible.
+                        xlApp.DisplayAlerts = False
+                        xlApp.Quit()
+                    End Try
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' Resets the name so the next export, from either button, opens without the last
@@ -269,6 +274,7 @@ where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  an
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -277,23 +283,28 @@ where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  an
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim path As String = SaveFileDialog1.FileName.ToString()
                     GridControl2.ExportToXlsx(path)
 
                     'If you want to open excel after export 
                     Dim xlApp As New Microsoft.Office.Interop.Excel.Application
-                    Dim xlWb As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(path)
-                    Dim xlWs As Microsoft.Office.Interop.Excel.Worksheet = xlWb.Sheets("Sheet")
-                    xlWs.Range("A1:XFD1").EntireColumn.AutoFit() 'to autofit all columns
-                    xlWb.Save()
-                    xlWb.Close()
-                    xlApp.Quit()
+                    Try
+                        Dim xlWb As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(path)
+                        Dim xlWs As Microsoft.Office.Interop.Excel.Worksheet = xlWb.Sheets("Sheet")
+                        xlWs.Range("A1:XFD1").EntireColumn.AutoFit() 'to autofit all columns
+                        xlWb.Save()
+                        xlWb.Close()
+                    Finally
+                        xlApp.DisplayAlerts = False
+                        xlApp.Quit()
+                    End Try
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -35,10 +35,10 @@ Public Class frm_Total
             selectCMD.CommandType = CommandType.Text
             ' The pickers bound receipt_Hdate and the global period dates bound receipt_date, so
             ' rows outside the working period are dropped even inside the picked range.
-            selectCMD.Parameters.AddWithValue("@FromHDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@ToHDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@FromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@ToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            selectCMD.Parameters.AddWithValue("@FromHDate", CDate(From_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@ToHDate", CDate(ToDate_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@FromDate", gFromDate.Date)
+            selectCMD.Parameters.AddWithValue("@ToDate", gTodate.Date)
             Adapter.SelectCommand = selectCMD
             ds_Details.Clear()
             ' Dropping the tables lets Fill rebuild Bookings_Details with this query's columns
@@ -61,11 +61,12 @@ Public Class frm_Total
     End Sub
 
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25!, FontStyle.Bold)
     Private Sub Booking_DGV_CustomDrawFooterCell(ByVal sender As Object, ByVal e As FooterCellCustomDrawEventArgs) Handles Booking_DGV.CustomDrawFooterCell
         ' Enable text alignment.
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
         ' Style the footer cell grand total text.
-        e.Appearance.Font = New Font("Tahoma", 8.25!, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' Shows the sum with thousands separators and no decimals, so 12345.6 appears as "12,346".
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
@@ -77,21 +78,25 @@ Public Class frm_Total
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
 
             If SaveFileDialog1.ShowDialog() = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim LocalFile As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(LocalFile)
 
                     ' Open the exported workbook to post-edit it.
                     Dim excelApp As New Microsoft.Office.Interop.Excel.Application()
-                    Dim workbook As Microsoft.Office.Interop.Excel.Workbook = excelApp.Workbooks.Open(LocalFile)
-                    ' Looks up the exported sheet by the name "Sheet". If it is named otherwise,
-                    ' this throws and the autofit step is skipped.
-                    Dim worksheet As Microsoft.Office.Interop.Excel.Worksheet = CType(workbook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
-                    ' A through XFD covers every column an xlsx sheet can hold.
-                    worksheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    workbook.Save()
-                    workbook.Close()
-                    excelApp.Quit()
+                    Try
+                        Dim workbook As Microsoft.Office.Interop.Excel.Workbook = excelApp.Workbooks.Open(LocalFile)
+                        ' Looks up the exported sheet by the name "Sheet". If it is named otherwise,
+                        ' this throws and the autofit step is skipped.
+                        Dim worksheet As Microsoft.Office.Interop.Excel.Worksheet = CType(workbook.Sheets("Sheet"), Microsoft.Office.Interop.Excel.Worksheet)
+                        ' A through XFD covers every column an xlsx sheet can hold.
+                        worksheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        workbook.Save()
+                        workbook.Close()
+                    Finally
+                        excelApp.DisplayAlerts = False
+                        excelApp.Quit()
+                    End Try
 
                 End If
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & ControlChars.CrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
@@ -101,6 +106,7 @@ Public Class frm_Total
 
             End If
         Catch ex As Exception
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

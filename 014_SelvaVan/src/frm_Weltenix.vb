@@ -157,9 +157,10 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
         Get_Weltenix()
     End Sub
 
+    Private Shared ReadOnly footerFont As New Drawing.Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(ByVal sender As Object, ByVal e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Drawing.Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' The footer shows whole numbers with separators even though cells use N2. For example, a
         ' sum of 12345.678 shows as "12,346".
@@ -248,9 +249,9 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
             ' VB treats Nothing as an empty string when comparing, so this only requires a
             ' non-empty name.
             If SaveFileDialog1.ShowDialog = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                ' The check is case-sensitive. A name not ending in lower-case ".xlsx" skips the
-                ' export, yet the message below is still shown.
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                ' A name not ending in ".xlsx", in any letter case, skips the export, yet the
+                ' message below is still shown.
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim fileName As String = SaveFileDialog1.FileName.ToString
                     GridControl1.ExportToXlsx(fileName)
 
@@ -261,19 +262,23 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
                     Dim oSheets As Microsoft.Office.Interop.Excel.Sheets
                     Dim oSheet As Microsoft.Office.Interop.Excel.Worksheet
 
-                    oBooks = oExcel.Workbooks
-                    oBook = oBooks.Open(fileName)          'name of the workbook to open
-                    oSheets = oBook.Sheets
-                    ' The sheet is looked up by the name "Sheet". If no sheet has that name, the
-                    ' lookup throws and the catch below ends the handler silently.
-                    oSheet = CType(oSheets("Sheet"),
-                           Microsoft.Office.Interop.Excel.Worksheet)   'name of the sheet
-                    ' XFD is the last column of an xlsx sheet, so this fits every column of the
-                    ' sheet.
-                    oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    oBook.Save()
-                    oBook.Close()
-                    oExcel.Quit()
+                    Try
+                        oBooks = oExcel.Workbooks
+                        oBook = oBooks.Open(fileName)          'name of the workbook to open
+                        oSheets = oBook.Sheets
+                        ' The sheet is looked up by the name "Sheet". If no sheet has that name, the
+                        ' lookup throws and the catch below shows the error.
+                        oSheet = CType(oSheets("Sheet"),
+                               Microsoft.Office.Interop.Excel.Worksheet)   'name of the sheet
+                        ' XFD is the last column of an xlsx sheet, so this fits every column of the
+                        ' sheet.
+                        oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        oBook.Save()
+                        oBook.Close()
+                    Finally
+                        oExcel.DisplayAlerts = False
+                        oExcel.Quit()
+                    End Try
                 End If
                 XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' Reset so the next dialog opens without the previous name.
@@ -281,7 +286,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
             End If
 
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class

@@ -59,12 +59,12 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
 
             Dim selectCMD As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
             selectCMD.CommandType = CommandType.Text
-            ' The dates are sent as time-less "yyyy/MM/dd" strings, so each bound compares as
-            ' midnight of that day.
-            selectCMD.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            selectCMD.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' The dates are sent with no time of day, so each bound compares as midnight of that
+            ' day.
+            selectCMD.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            selectCMD.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            selectCMD.Parameters.AddWithValue("@gToDate", gTodate.Date)
             Adapter.SelectCommand = selectCMD
             ' Rows and tables are both cleared so that Fill rebuilds "Bookings" from the new
             ' result on every search.
@@ -85,9 +85,10 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
         Get_Weltenix()
     End Sub
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = System.Drawing.Color.Black
         ' This replaces the "{0}" text given on Load. 1234.56 shows as 1,235, but the copy menu
         ' puts the raw SummaryValue on the clipboard.
@@ -163,19 +164,23 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK And SaveFileDialog1.FileName <> vbNullString Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim filename As String = SaveFileDialog1.FileName.ToString()
                     GridControl1.ExportToXlsx(filename)
                     Dim app As New Microsoft.Office.Interop.Excel.Application
                     Dim book As Microsoft.Office.Interop.Excel.Workbook
                     Dim sheet As Microsoft.Office.Interop.Excel.Worksheet
-                    book = app.Workbooks.Open(filename)
-                    sheet = book.Sheets("Sheet")
-                    ' A1:XFD1 spans every column a worksheet can hold.
-                    sheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    book.Save()
-                    book.Close()
-                    app.Quit()
+                    Try
+                        book = app.Workbooks.Open(filename)
+                        sheet = book.Sheets("Sheet")
+                        ' A1:XFD1 spans every column a worksheet can hold.
+                        sheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        book.Save()
+                        book.Close()
+                    Finally
+                        app.DisplayAlerts = False
+                        app.Quit()
+                    End Try
                 End If
 
                 DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -184,7 +189,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
             End If
 
         Catch ex As Exception
-
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class

@@ -53,12 +53,11 @@ ORDER BY w.wh_delivery"
 
             Dim GSQLCmd1 As New SqlClient.SqlCommand(GSQLCmd.CommandText, Conn)
             GSQLCmd1.CommandType = CommandType.Text
-            ' Dates are sent as "yyyy/MM/dd" text with the time part of the picker value dropped.
-            ' Format with an empty pattern returns that string unchanged.
-            GSQLCmd1.Parameters.AddWithValue("@FromDate", Format(CDate(From_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            GSQLCmd1.Parameters.AddWithValue("@ToDate", Format(CDate(ToDate_dtp.EditValue).ToString("yyyy/MM/dd"), ""))
-            GSQLCmd1.Parameters.AddWithValue("@gFromDate", Format(gFromDate.ToString("yyyy/MM/dd"), ""))
-            GSQLCmd1.Parameters.AddWithValue("@gToDate", Format(gTodate.ToString("yyyy/MM/dd"), ""))
+            ' Dates are sent with the time part of the picker value dropped.
+            GSQLCmd1.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+            GSQLCmd1.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+            GSQLCmd1.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            GSQLCmd1.Parameters.AddWithValue("@gToDate", gTodate.Date)
             Adapter.SelectCommand = GSQLCmd1
             ' Clearing both rows and tables lets Fill rebuild Bookings_Details from this query.
             ' OkButton_Click looks the table up by that name.
@@ -105,10 +104,11 @@ ORDER BY w.wh_delivery"
 
     End Sub
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub Booking_DGV_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles Booking_DGV.CustomDrawFooterCell
 
         e.Appearance.TextOptions.HAlignment = HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' Thousands separators with no decimals, so 1234567.6 shows as "1,234,568".
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
@@ -140,7 +140,7 @@ ORDER BY w.wh_delivery"
         Try
             SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
             If SaveFileDialog1.ShowDialog = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                If SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim fileSavePath = SaveFileDialog1.FileName.ToString()
 
                     GridControl1.ExportToXlsx(fileSavePath)
@@ -151,18 +151,22 @@ ORDER BY w.wh_delivery"
                     Dim oSheets As Microsoft.Office.Interop.Excel.Sheets
                     Dim oSheet As Microsoft.Office.Interop.Excel.Worksheet
 
-                    oBooks = oExcel.Workbooks
-                    oBook = oBooks.Open(fileSavePath)
+                    Try
+                        oBooks = oExcel.Workbooks
+                        oBook = oBooks.Open(fileSavePath)
 
-                    oSheets = oBook.Worksheets
-                    oSheet = oSheets(1)
+                        oSheets = oBook.Worksheets
+                        oSheet = oSheets(1)
 
-                    ' XFD is the last sheet column, so every column is autofitted. This needs
-                    ' Excel installed, and Save overwrites the exported file.
-                    oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    oBook.Save()
-                    oBook.Close(False)
-                    oExcel.Quit()
+                        ' XFD is the last sheet column, so every column is autofitted. This needs
+                        ' Excel installed, and Save overwrites the exported file.
+                        oSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        oBook.Save()
+                        oBook.Close(False)
+                    Finally
+                        oExcel.DisplayAlerts = False
+                        oExcel.Quit()
+                    End Try
                 End If
 
                 XtraMessageBox.Show("Data Exported to :
@@ -171,7 +175,7 @@ ORDER BY w.wh_delivery"
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -35,9 +35,10 @@ Public Class frm_targetHR
         GridControl1.Visible = True
     End Sub
 
+    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub GridView1_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = New Font("Tahoma", 8.25, FontStyle.Bold)
+        e.Appearance.Font = footerFont
         e.Appearance.ForeColor = Color.Black
         ' This replaces the "{0}" format given when the summaries were added, so totals show
         ' grouped and rounded to whole units: 1234567.8 becomes 1,234,568.
@@ -75,30 +76,30 @@ Public Class frm_targetHR
              left outer join  (
               select wh_id, SUM([Oblalin1].[dbo].[vCombinedReceipts].total_received-vat_amount-lodgingtaxamount) AS cash_amt
               from [Oblalin1].[dbo].[vCombinedReceipts]
-              WHERE [Oblalin1].[dbo].[vCombinedReceipts].checked1=0 AND  receipt_type in ('R', 'O', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd") & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd") & "'
+              WHERE [Oblalin1].[dbo].[vCombinedReceipts].checked1=0 AND  receipt_type in ('R', 'O', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'
               GROUP BY wh_id
               ) as rcpt on wh.wh_id = rcpt.wh_id
               left outer join  (select wh_id, SUM([Oblalin1].[dbo].[vCombinedRefunds].total_received-vat_amount-lodgingtaxamount) AS rf_amt
-              from [Oblalin1].[dbo].[vCombinedRefunds] WHERE receipt_type in ('F', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd") & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd") & "'
+              from [Oblalin1].[dbo].[vCombinedRefunds] WHERE receipt_type in ('F', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'
               GROUP BY wh_id
               ) as rfund ON rfund.wh_id = wh.wh_id
               left outer join  (
               select wh_id, sum(target_num)  AS TargetNum
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "'  
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "'  
               GROUP BY wh_id
               ) as TargetNum on TargetNum.wh_id = wh.wh_id
 
             left outer join  (
               select wh_id, sum(max_percent)  AS MaxPer
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
               GROUP BY wh_id
               ) as MaxPer on MaxPer.wh_id = wh.wh_id
             left outer join  (
               select wh_id, sum(min_percent)  AS MinPer
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id
               ) as MinPer on MinPer.wh_id = wh.wh_id
 
@@ -106,14 +107,14 @@ Public Class frm_targetHR
              left outer join  (
               select wh_id, sum(target_id)  AS target_id
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id
               ) as target_id on target_id.wh_id = wh.wh_id
 
                 left outer join  (
               select wh_id, target_date  AS target_date
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id, target_date
               ) as target_date on target_date.wh_id = wh.wh_id
              WHERE TargetNum is not null
@@ -212,30 +213,30 @@ Public Class frm_targetHR
              left outer join  (
               select wh_id, SUM([Oblalin1].[dbo].[vCombinedReceipts].total_received-vat_amount-lodgingtaxamount) AS cash_amt
               from [Oblalin1].[dbo].[vCombinedReceipts]
-              WHERE [Oblalin1].[dbo].[vCombinedReceipts].checked1=0 AND  receipt_type in ('R', 'O', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd") & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd") & "'
+              WHERE [Oblalin1].[dbo].[vCombinedReceipts].checked1=0 AND  receipt_type in ('R', 'O', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'
               GROUP BY wh_id
               ) as rcpt on wh.wh_id = rcpt.wh_id
               left outer join  (select wh_id, SUM([Oblalin1].[dbo].[vCombinedRefunds].total_received-vat_amount-lodgingtaxamount) AS rf_amt
-              from [Oblalin1].[dbo].[vCombinedRefunds] WHERE receipt_type in ('F', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd") & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd") & "'
+              from [Oblalin1].[dbo].[vCombinedRefunds] WHERE receipt_type in ('F', 'I') AND receipt_date BETWEEN '" & DateTimePicker1.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "' and '" & DateTimePicker2.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'
               GROUP BY wh_id
               ) as rfund ON rfund.wh_id = wh.wh_id
               left outer join  (
               select wh_id, sum(target_num)  AS TargetNum
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "'  
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "'  
               GROUP BY wh_id
               ) as TargetNum on TargetNum.wh_id = wh.wh_id
 
             left outer join  (
               select wh_id, sum(max_percent)  AS MaxPer
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
               GROUP BY wh_id
               ) as MaxPer on MaxPer.wh_id = wh.wh_id
             left outer join  (
               select wh_id, sum(min_percent)  AS MinPer
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id
               ) as MinPer on MinPer.wh_id = wh.wh_id
 
@@ -243,14 +244,14 @@ Public Class frm_targetHR
              left outer join  (
               select wh_id, sum(target_id)  AS target_id
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id
               ) as target_id on target_id.wh_id = wh.wh_id
 
                 left outer join  (
               select wh_id, target_date  AS target_date
               from [Oblalin1].[dbo].[vCombinedTarget]
-              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd"), "") & "' 
+              WHERE target_date = '" & Format(CDate(Me.FromDate_DTP.EditValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture), "") & "' 
              GROUP BY wh_id, target_date
               ) as target_date on target_date.wh_id = wh.wh_id
              WHERE TargetNum is not null
@@ -284,6 +285,7 @@ Public Class frm_targetHR
             ' **5. معاينة أو طباعة**
             Dim printTool As New ReportPrintTool(report, False)
             printTool.PreviewForm.PrintControl.SetPageView(1, 1)
+            printTool.Dispose()
             report.CreateDocument()
             ' Using disposes the viewer form once its dialog closes.
             Using customReports_frm As New Sub_Reports()
@@ -302,26 +304,30 @@ Public Class frm_targetHR
             Me.SaveFileDialog1.Filter = "Excel Workbook|*.xlsx"
 
             If Me.SaveFileDialog1.ShowDialog = DialogResult.OK And Me.SaveFileDialog1.FileName <> Nothing Then
-                If Me.SaveFileDialog1.FileName.EndsWith(".xlsx") Then
+                If Me.SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim filename As String = SaveFileDialog1.FileName.ToString
                     ' The grid is written first, then reopened in Excel only to autofit the column
                     ' widths.
                     Me.GridControl1.ExportToXlsx(filename)
 
                     Dim xlApp As New Microsoft.Office.Interop.Excel.Application
-                    Dim xlBook As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(filename)
-                    ' This needs the exported workbook to contain a sheet named "Sheet". Otherwise
-                    ' the lookup throws and the empty Catch ends the export silently.
-                    Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet = xlBook.Sheets("Sheet")
+                    Try
+                        Dim xlBook As Microsoft.Office.Interop.Excel.Workbook = xlApp.Workbooks.Open(filename)
+                        ' This needs the exported workbook to contain a sheet named "Sheet". Otherwise
+                        ' the lookup throws and the Catch shows the error instead of the message.
+                        Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet = xlBook.Sheets("Sheet")
 
-                    ' A1 through XFD1 spans every column of the sheet, so each used column is
-                    ' autofitted.
-                    xlSheet.Range("A1:XFD1").EntireColumn.AutoFit()
-                    xlBook.Save()
-                    xlBook.Close()
-
-                    ' Quit runs after Close so the Excel instance started here does not stay open.
-                    xlApp.Quit()
+                        ' A1 through XFD1 spans every column of the sheet, so each used column is
+                        ' autofitted.
+                        xlSheet.Range("A1:XFD1").EntireColumn.AutoFit()
+                        xlBook.Save()
+                        xlBook.Close()
+                    Finally
+                        ' Quit runs even when a step above fails, so the Excel instance started here
+                        ' does not stay open.
+                        xlApp.DisplayAlerts = False
+                        xlApp.Quit()
+                    End Try
 
                 End If
 
@@ -332,6 +338,7 @@ Public Class frm_targetHR
             End If
 
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

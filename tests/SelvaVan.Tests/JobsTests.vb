@@ -582,4 +582,153 @@ Public Class JobsTests
         Global.SelvaVan.My.MyProject.Forms.MainForm = Nothing
         If stepError IsNot Nothing Then Throw New Exception("A step failed", stepError)
     End Sub
+
+    ''' <summary>J40/J44: a guest with no block flag opens from the guest search, and the second of two saves in the open guest form is kept.</summary>
+    <Fact>
+    Public Sub GuestSavedTwiceFromTheSearchKeepsTheSecondEdit()
+        sql.Execute($"INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_enteredat, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id) VALUES (N'Twice Saved Guest', '966500000031', '1000000031', '{Now.AddDays(-2):yyyy-MM-dd}', '1990/05/17', 1, 1, 1, 1)")
+        Try
+            steps("PersonSearchForm") = Sub(f)
+                                            Dim search = CType(f, PersonSearchForm)
+                                            Dim row = CType(search.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList().FindIndex(Function(r) r("ch_name").ToString() = "Twice Saved Guest")
+                                            ClickGridButton(search.GridControl1, row, search.GridColumn1)
+                                        End Sub
+            steps("frmPerson") = Sub(f)
+                                     Dim person = CType(f, frmPerson)
+                                     person.Mobile_TXT.Text = "966511111131"
+                                     person.ToolStripButton2.PerformClick()
+                                     person.Mobile_TXT.Text = "966511111132"
+                                     person.ToolStripButton2.PerformClick()
+                                 End Sub
+            Dim main = SignIn()
+
+            ClickItem(main.BarButtonItem12)
+
+            Assert.Equal("966511111132", Scalar("SELECT ch_mobileno FROM h_customer WHERE ch_name = N'Twice Saved Guest'").ToString())
+        Finally
+            ' Out of the searches' last 30 days; the row stays, as other tests count on the first ch_id.
+            sql.Execute("UPDATE h_customer SET ch_enteredat = '2000-01-01' WHERE ch_name = N'Twice Saved Guest'")
+        End Try
+    End Sub
+
+    ''' <summary>J20/J41: a guest with no block flag, picked in the booking dialog's guest search, becomes its guest.</summary>
+    <Fact>
+    Public Sub GuestWithNoBlockFlagPickedInTheBookingDialogBecomesItsGuest()
+        sql.Execute($"INSERT INTO h_customer (ch_name, ch_mobileno, ch_enteredat) VALUES (N'Unflagged Guest', '966544444432', '{Now.AddDays(-1):yyyy-MM-dd}')")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (92, '902', '902', 1, 'V', 1, 0, 92)")
+        Try
+            Dim picked As String = Nothing
+            steps("XtraForm1") = Sub(f)
+                                     Dim booking = CType(f, XtraForm1)
+                                     Press(booking.SearchPerson_PIC)
+                                     picked = booking.PersonId & "|" & booking.Label20.Text
+                                 End Sub
+            steps("PersomSearchForm2") = Sub(f)
+                                             Dim search = CType(f, PersomSearchForm2)
+                                             Dim row = CType(search.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)().ToList().FindIndex(Function(r) r("ch_name").ToString() = "Unflagged Guest")
+                                             ClickGridButton(search.GridControl1, row, search.GridColumn111)
+                                         End Sub
+            Dim main = SignIn()
+
+            ClickTile(main, "902", MouseButtons.Left)
+
+            Assert.Equal(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = N'Unflagged Guest'").ToString() & "|Unflagged Guest", picked)
+        Finally
+            ' Out of the searches' last 30 days; the row stays, as other tests count on the first ch_id.
+            sql.Execute("UPDATE h_customer SET ch_enteredat = '2000-01-01' WHERE ch_name = N'Unflagged Guest'; DELETE FROM h_apartment WHERE a_id = 92")
+        End Try
+    End Sub
+
+    ''' <summary>J44: a Hijri birthday on a 30th that the Gregorian calendar lacks becomes its Gregorian date; a 30th that the Hijri month lacks is kept as typed.</summary>
+    <Fact>
+    Public Sub HijriBirthdayOnTheThirtiethIsTurnedIntoItsGregorianDate()
+        Using person As New frmPerson()
+            person.txtHijriDate.Text = "1411/02/30"
+            Assert.Equal("1990/09/19", person.txtBirthday.Text)
+
+            person.txtHijriDate.Text = "1410/06/30"
+            Assert.Equal("1410/06/30", person.txtBirthday.Text)
+        End Using
+    End Sub
+
+    ''' <summary>A discount given on a service posted to a room's booking lowers the net price the booking is charged.</summary>
+    <Fact>
+    Public Sub DiscountedServiceIsSavedWithItsNetPrice()
+        sql.Execute("INSERT INTO h_scategory (sc_id, sc_name, sc_active) VALUES (7, N'Minibar', 1)")
+        sql.Execute("INSERT INTO h_service (s_id, s_name, s_price, sc_id, s_active) VALUES (71, N'Water', 5, 7, 1), (72, N'Snacks', 40, 7, 1)")
+        sql.Execute("INSERT INTO h_customer (ch_name) VALUES (N'Minibar Guest')")
+        sql.Execute("INSERT INTO h_bookings (b_no, apartmentid, customer_id, fromdate, gfromdate, gtodate, bookingclosed) SELECT 'B62', 62, ch_id, '2026-01-01', '2026-01-01', '2026-01-05', 0 FROM h_customer WHERE ch_name = N'Minibar Guest'")
+        Dim bookingId = Convert.ToInt32(Scalar("SELECT b_id FROM h_bookings WHERE b_no = 'B62'"))
+        sql.Execute($"INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) VALUES (62, '602', '602', 1, 'O', 1, 0, 62, {bookingId})")
+        steps("ServiceFRM") = Sub(f)
+                                  Dim service = CType(f, ServiceFRM)
+                                  service.PostToBooking_CHK.Checked = True
+                                  Press(Descendants(service).OfType(Of ServiceCategoryTile)().Single(Function(t) t.ServiceCategoryId = 7).PictureBox1)
+                                  Application.DoEvents()
+                                  service.DiscountAmtTextBox.Text = "10"
+                                  GetType(Control).GetMethod("OnLeave", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(service.DiscountAmtTextBox, {EventArgs.Empty})
+                                  service.Save_BTN.PerformClick()
+                              End Sub
+        steps("ServicesListForm") = Sub(f)
+                                        Dim list = CType(f, ServicesListForm)
+                                        list.DGV1.Rows(1).Cells("SelectColumn").Value = True
+                                        list.SelectButton.PerformClick()
+                                    End Sub
+        Dim main = SignIn()
+        ClickTile(main, "602", MouseButtons.Right)
+
+        main.btnAddService.PerformClick()
+
+        Dim saved = Scalar($"SELECT CAST(CAST(total_amt AS INT) AS NVARCHAR(10)) + '|' + CAST(CAST(discamt AS INT) AS NVARCHAR(10)) + '|' + CAST(CAST(netprice AS INT) AS NVARCHAR(10)) FROM h_ServiceTrans WHERE b_id = {bookingId}")?.ToString()
+        sql.Execute($"DELETE FROM h_ServiceTrans_d WHERE st_id IN (SELECT st_id FROM h_ServiceTrans WHERE b_id = {bookingId}); DELETE FROM h_ServiceTrans WHERE b_id = {bookingId}; DELETE FROM h_service WHERE sc_id = 7; DELETE FROM h_scategory WHERE sc_id = 7")
+        Assert.Equal("40|10|30", saved)
+    End Sub
+
+    ''' <summary>The Shomoos screen's open-stays choice lists the guests posted in and not out, also after a date range that found no bookings.</summary>
+    <Fact>
+    Public Sub OpenStaysChoiceListsThePostedGuestsAfterAnEmptyDateRange()
+        sql.Execute("UPDATE h_users SET u_flag4 = 1 WHERE loginname = 'admin'")
+        sql.Execute("INSERT INTO h_customer (ch_name, wh_id) VALUES (N'Posted Guest', 1)")
+        sql.Execute("INSERT INTO h_bookings (b_no, apartmentid, customer_id, wh_id, b_date, b_datetime, todate, bookingclosed, shin) SELECT 'SH5', 0, ch_id, 1, '2020-03-01', '2020-03-01 12:00:00', '2020-03-03', 1, '1' FROM h_customer WHERE ch_name = N'Posted Guest'")
+        Dim inRange As Integer = -1, listed As String() = Nothing
+        steps("fensatroForm") = Sub(f)
+                                    Dim shomoos = CType(f, fensatroForm)
+                                    shomoos.From_data.EditValue = New Date(2001, 1, 1)
+                                    shomoos.ToDate_data.EditValue = New Date(2001, 1, 2)
+                                    shomoos.btnDaily_rpt.PerformClick()
+                                    inRange = shomoos.BandedGridView1.RowCount
+                                    shomoos.ResourcesPopupCheckedListBoxControl3.SelectedIndex = 5
+                                    listed = Enumerable.Range(0, shomoos.BandedGridView1.RowCount).Select(Function(r) shomoos.BandedGridView1.GetRowCellValue(r, "B_No").ToString()).ToArray()
+                                End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem26)
+
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'SH5'; DELETE FROM h_customer WHERE ch_name = N'Posted Guest'")
+        Assert.Equal(0, inRange)
+        Assert.Contains("SH5", listed)
+    End Sub
+
+    ''' <summary>The rental contract printed from the closed stays' list gives what the guest paid with its halalas.</summary>
+    <Fact>
+    Public Sub ContractFromTheClosedStaysShowsThePaidAmountWithItsHalalas()
+        sql.Execute("UPDATE h_users SET u_flag4 = 1 WHERE loginname = 'admin'")
+        sql.Execute("INSERT INTO h_customer (ch_name, ch_block) VALUES (N'Contract Guest', 0)")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (82, '802', '802', 1, 'V', 1, 0, 82)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, b_datetime, apartmentid, customer_id, rental, days, fromdate, todate, gfromdate, gtodate, company_id, taxincluded, rentalamount, amountpaid, bookingclosed, checkoutdate) " &
+                    $"SELECT 'B82', '{Today.AddDays(-1):yyyy-MM-dd}', '{Today.AddDays(-1):yyyy-MM-dd}', 82, ch_id, 'd', 1, '{Today.AddDays(-1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(-1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', 0, 0, 200, 235.75, 1, '{Today:yyyy-MM-dd}' FROM h_customer WHERE ch_name = N'Contract Guest'")
+        Dim contract As String = Nothing
+        steps("frmBookingClosed") = Sub(f)
+                                        Dim list = CType(f, frmBookingClosed)
+                                        list.grdBookings.FocusedRowHandle = Enumerable.Range(0, list.grdBookings.RowCount).First(Function(r) list.grdBookings.GetRowCellValue(r, "B_No").ToString() = "B82")
+                                        list.SimpleButton3.PerformClick()
+                                    End Sub
+        steps("Sub_Reports") = Sub(f) contract = CType(f, Sub_Reports).DocumentViewer1.DocumentText
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem17)
+
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'B82'; DELETE FROM h_apartment WHERE a_id = 82; DELETE FROM h_customer WHERE ch_name = N'Contract Guest'")
+        Assert.Contains(contract.Split({Environment.NewLine}, StringSplitOptions.None), Function(l) l.Contains("المدفوع") AndAlso l.Contains("235.75"))
+    End Sub
 End Class

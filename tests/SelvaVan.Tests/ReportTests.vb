@@ -266,7 +266,80 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>The accounts hub's daily report finds the period's receipts when the user's culture writes dates in the Hijri calendar.</summary>
+    <Fact>
+    Public Sub AccountsDailyReportUnderTheSaudiCultureShowsThePeriodsReceipts()
+        sql.Execute("INSERT INTO h_DataBasesName (wh_id, city_id, db_name) VALUES (2, 1, 'RHotel_db')")
+        sql.Execute("INSERT INTO h_customer (ch_id, ch_name) VALUES (631, N'Guest 631')")
+        sql.Execute("INSERT INTO h_bookings (b_id, b_no, checked1, customer_id, apartmentid) VALUES (631, 'B631', 0, 631, 1)")
+        sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, total_received, receipt_mode, receivedfrom_id, apartment_id, checked1, u_datetime) VALUES (631, 'R631', '2026-07-14', 800, 'C', 631, 1, 0, '2026-07-14 10:00')")
+        gFlag8 = 1
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Using hub As New Main_reports_7sabat()
+            hub.Show()
+            hub.cbDataBase.EditValue = 2
+            hub.From_dtp.EditValue = #7/1/2026#
+            hub.ToDate_dtp.EditValue = #7/31/2026#
+            ' The Saudi culture writes dates in the Hijri calendar.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ar-SA")
+            Try
+                hub.btnDaily_rpt.PerformClick()
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Assert.Empty(messages)
+            Assert.Contains("R631", hub.DocumentViewer1.DocumentText)
+        End Using
+    End Sub
+
+    ''' <summary>The branch statistics show a room's year net of its refund, taken once however many receipts the booking has.</summary>
+    <Fact>
+    Public Sub BranchStatisticsShowARoomsYearNetOfItsRefund()
+        sql.Execute("INSERT INTO h_apartmenttype (atype_id, atype_name) VALUES (651, N'Type 651')")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, atype_id, a_active) VALUES (651, '651', 651, 1)")
+        sql.Execute("INSERT INTO h_bookings (b_id, b_no, b_date, checked1, apartmentid) VALUES (651, 'B651', '2024-03-01', 0, 651)")
+        sql.Execute("INSERT INTO h_receipts (b_id, receipt_no, receipt_date, receipt_fromdate, receipt_todate, total_received, apartment_id, checked1) VALUES (651, 'R651', '2024-03-01', '2024-03-01', '2024-03-31', 1000, 651, 0), (651, 'R652', '2024-04-01', '2024-04-01', '2024-04-30', 500, 651, 0)")
+        sql.Execute("INSERT INTO h_refunds (b_id, receipt_no, receipt_date, total_received, apartment_id) VALUES (651, 'F651', '2024-04-15', 200, 651)")
+        Using stats As New StasticBranch_Form()
+            stats.Show()
+            stats.btnYear2024.PerformClick()
+            CType(stats.FlowLayoutPanel1.Controls.Cast(Of Control)().Single(Function(c) c.Text.StartsWith("Type 651")), Button).PerformClick()
+
+            Dim room = stats.FlowLayoutPanel2.Controls.Cast(Of Control)().Single(Function(c) c.Text.StartsWith("651"))
+            Assert.Contains("Amount: 1,300.00", room.Text)
+        End Using
+    End Sub
+
+    ''' <summary>The targets screen lists nothing for a month without targets, instead of the month searched before.</summary>
+    <Fact>
+    Public Sub TargetsOfAMonthWithoutTargetsListNothing()
+        sql.Execute("INSERT INTO h_target (wh_id, city_id, target_date, target_num, max_percent, min_percent) VALUES (1, 1, '2026-02-01', 50000, 20, 10)")
+        Using targets As New TargetForm_Hesab()
+            targets.Show()
+            targets.FromDate_DTP.EditValue = #2/1/2026#
+            targets.SimpleButton1.PerformClick()
+            Assert.Equal(1, CType(targets.GridControl1.DataSource, DataTable).Rows.Count)
+
+            targets.FromDate_DTP.EditValue = #3/1/2026#
+            targets.SimpleButton1.PerformClick()
+            Assert.Empty(messages)
+            Assert.Empty(CType(targets.GridControl1.DataSource, DataTable).Rows)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         dialogCloser.Stop()
+    End Sub
+
+    ''' <summary>A right click on a column header of the head office's booking-sources screen is not taken for its footer.</summary>
+    <Fact>
+    Public Sub BookingSourcesScreenTakesARightClickOnAColumnHeader()
+        Using sources As New frm_BookingHR()
+            sources.Show()
+            Dim table = Descendants(sources.GridControl1).OfType(Of DataGridView)().First()
+            Dim header = table.GetCellDisplayRectangle(table.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Visible).Index, -1, False)
+            GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(table, {New MouseEventArgs(MouseButtons.Right, 1, header.X + header.Width \ 2, header.Y + header.Height \ 2, 0)})
+            Assert.True(sources.Visible)
+        End Using
     End Sub
 End Class
