@@ -645,7 +645,7 @@ Public Class BankForm
             If Not (rowIndex < 0) Then
                 Exp_ID.Text = DGV1.GetFocusedRowCellValue("exp_id")
                 Date_DTP.EditValue = Format(CDate(DGV1.GetRowCellValue(rowIndex, "exp_date")).ToString("yyyy/MM/dd"), "")
-                Amt_TXT.Text = Val(Convert.ToString(DGV1.GetRowCellValue(rowIndex, "exp_amt"), Globalization.CultureInfo.InvariantCulture))
+                Amt_TXT.Text = Val(DGV1.GetRowCellValue(rowIndex, "exp_amt").ToString)
 
                 If DGV1.GetRowCellValue(rowIndex, "expcat_id").ToString = 712 Then 'Ahly
                     CheckBox3.Checked = True

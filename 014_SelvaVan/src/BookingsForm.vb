@@ -148,10 +148,10 @@ Public Class BookingsForm
                 While (DR.Read())
                     ' The price total is floored to whole units. Lodging tax gets
                     ' gRoundingAdjustment added before rounding, and VAT uses banker's rounding.
-                    Dim nv_price As Decimal = FormatNumber(Math.Floor(Val(Convert.ToString(DR!v_price, System.Globalization.CultureInfo.InvariantCulture))), gRoundingShow)
-                    Dim nv_discount As Decimal = Math.Round(Val(Convert.ToString(DR!v_discount, System.Globalization.CultureInfo.InvariantCulture)), gRoundingShow)
-                    Dim nv_lodgingtax As Double = Math.Round(Val(Convert.ToString(DR!v_lodgingtax, System.Globalization.CultureInfo.InvariantCulture)) + CDbl(gRoundingAdjustment), gRoundingShow)
-                    Dim nv_vat As Decimal = Decimal.Round(CDec(Val(Convert.ToString(DR!v_vat, System.Globalization.CultureInfo.InvariantCulture))), gRoundingShow, MidpointRounding.ToEven)
+                    Dim nv_price As Decimal = FormatNumber(Math.Floor(Val(DR!v_price.ToString)), gRoundingShow)
+                    Dim nv_discount As Decimal = Math.Round(Val(DR!v_discount.ToString), gRoundingShow)
+                    Dim nv_lodgingtax As Double = Math.Round(Val(DR!v_lodgingtax.ToString) + CDbl(gRoundingAdjustment), gRoundingShow)
+                    Dim nv_vat As Decimal = Decimal.Round(CDec(Val(DR!v_vat.ToString)), gRoundingShow, MidpointRounding.ToEven)
 
                     ' When unchecked, taxes are added on top: total = price - discount + lodging
                     ' tax + VAT, e.g. 1000 - 0 + 25 + 153.75 = 1178.75. When checked, the taxes
@@ -224,25 +224,25 @@ Public Class BookingsForm
 
                     CompanyId = CInt(r!Company_id.ToString)
 
-                    RentalAmount_TXT.Text = Val(Convert.ToString(r!RentalAmount, System.Globalization.CultureInfo.InvariantCulture))
-                    Oldvalue_Rental = Math.Round(Val(Convert.ToString(r!RentalAmount, System.Globalization.CultureInfo.InvariantCulture)))
+                    RentalAmount_TXT.Text = Val(r!RentalAmount.ToString)
+                    Oldvalue_Rental = Math.Round(Val(r!RentalAmount.ToString))
 
-                    TotalAmt = Val(Convert.ToString(r!Total, System.Globalization.CultureInfo.InvariantCulture))
+                    TotalAmt = Val(r!Total.ToString)
 
-                    Discount_TXT.Text = Val(Convert.ToString(r!Discount, System.Globalization.CultureInfo.InvariantCulture))
+                    Discount_TXT.Text = Val(r!Discount.ToString)
                     ' The loaded discount is kept so the save can tell whether it changed and
                     ' stamp the discount date.
-                    xDiscount = Val(Convert.ToString(r!Discount, System.Globalization.CultureInfo.InvariantCulture))
-                    NetAmount = Val(Convert.ToString(r!NetAmount, System.Globalization.CultureInfo.InvariantCulture))
+                    xDiscount = Val(r!Discount.ToString)
+                    NetAmount = Val(r!NetAmount.ToString)
 
-                    TotalWithTax = Val(Convert.ToString(r!TotalWithTax, System.Globalization.CultureInfo.InvariantCulture))
-                    AmountPaid_TXT.Text = Val(Convert.ToString(r!AmountPaid, System.Globalization.CultureInfo.InvariantCulture))
-                    BalanceAmount = Val(Convert.ToString(r!BalanceAmount, System.Globalization.CultureInfo.InvariantCulture))
+                    TotalWithTax = Val(r!TotalWithTax.ToString)
+                    AmountPaid_TXT.Text = Val(r!AmountPaid.ToString)
+                    BalanceAmount = Val(r!BalanceAmount.ToString)
 
-                    VatRate = Val(Convert.ToString(r!VatRate, System.Globalization.CultureInfo.InvariantCulture))
-                    VatAmount = Val(Convert.ToString(r!VatAmount, System.Globalization.CultureInfo.InvariantCulture))
-                    LodgingTaxRate = Val(Convert.ToString(r!LodgingTaxRate, System.Globalization.CultureInfo.InvariantCulture))
-                    LodgingTaxAmount = Val(Convert.ToString(r!LodgingTaxAmount, System.Globalization.CultureInfo.InvariantCulture))
+                    VatRate = Val(r!VatRate.ToString)
+                    VatAmount = Val(r!VatAmount.ToString)
+                    LodgingTaxRate = Val(r!LodgingTaxRate.ToString)
+                    LodgingTaxAmount = Val(r!LodgingTaxAmount.ToString)
 
                     Dependants = Math.Round(Val(r!Dependants.ToString))
                     DiscountType_CMB.EditValue = Val(r!dt_id.ToString)

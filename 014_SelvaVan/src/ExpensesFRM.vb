@@ -598,7 +598,7 @@ Public Class ExpensesFRM
                 ' This assignment can fire Date_DTP_EditValueChanged and reload the grid. Later
                 ' reads still use the captured myRow.
                 Date_DTP.EditValue = DGV1.GetRowCellValue(myRow, "exp_date")
-                Amt_TXT.Text = Val(Convert.ToString(DGV1.GetRowCellValue(myRow, "exp_amt"), Globalization.CultureInfo.InvariantCulture))
+                Amt_TXT.Text = Val(DGV1.GetRowCellValue(myRow, "exp_amt").ToString)
                 Category_CMB.EditValue = DGV1.GetRowCellValue(myRow, "expcat_id").ToString
                 Desc_TXT.Text = DGV1.GetRowCellValue(myRow, "exp_desc").ToString
                 Exp_no.Text = DGV1.GetRowCellValue(myRow, "exp_no").ToString

@@ -243,9 +243,10 @@ Partial Public Class HBookingFrm
         MyForm.PersonId = _CustomerId
         Dim PreviousCaption = Label20.Text
         MyForm.ShowDialog()
+        Dim saved As Boolean = MyForm.RecordSaved
         MyForm.Dispose()
 
-        If MyForm.RecordSaved = True Then
+        If saved = True Then
 
             ' The changes are applied to this screen only after frmConfirm grants permission. On
             ' denial, SetCustomerInfo and the isdone setting are skipped.
@@ -425,7 +426,7 @@ Partial Public Class HBookingFrm
                 frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rw, "receipt_fromdate")
                 frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rw, "receipt_todate")
                 frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(rw, "Purpose").ToString
-                frm.AmtRcvd_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "total_received"), CultureInfo.InvariantCulture))
+                frm.AmtRcvd_TXT.Text = Val((grdReceipts.GetRowCellValue(rw, "total_received").ToString))
 
                 frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(rw, "Comments").ToString
                 frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(rw, "ue_name").ToString
@@ -447,7 +448,7 @@ Partial Public Class HBookingFrm
                 End If
 
                 frm.EnableVat_CHK.Checked = grdReceipts.GetRowCellValue(rw, "VatEnabled").ToString
-                frm.txtvat_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "Vat_Amount"), CultureInfo.InvariantCulture))
+                frm.txtvat_total.Text = Val((grdReceipts.GetRowCellValue(rw, "Vat_Amount").ToString))
 
                 ' The VAT box is checked from a positive amount, not from the VatEnabled column.
                 If Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "Vat_Amount"), CultureInfo.InvariantCulture)) > 0 Then
@@ -456,14 +457,14 @@ Partial Public Class HBookingFrm
                     frm.VAT_CHK.Checked = False
                 End If
 
-                frm.LodgingAmount_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount"), CultureInfo.InvariantCulture))
+                frm.LodgingAmount_TXT.Text = Val((grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount").ToString))
 
                 If Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount"), CultureInfo.InvariantCulture)) > 0 Then
                     frm.LodgingTax_CHK.Checked = True
                 Else
                     frm.LodgingTax_CHK.Checked = False
                 End If
-                frm.txtinvoice_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "total_received"), CultureInfo.InvariantCulture))
+                frm.txtinvoice_total.Text = Val((grdReceipts.GetRowCellValue(rw, "total_received").ToString))
 
 
                 ' Position 2 (type "O") is the only case that shows and fills the linked receipt.

@@ -43,7 +43,7 @@ Partial Public Class HBookingFrm
         ' Company_id stops the load here. Columns read through Val become 0 instead.
         _CustomerId = CInt(Sdr.Item("Customer_id").ToString)
         Hall_CMB.SelectedValue = Sdr.Item("apartmentid")
-        xDiscount = CDec(Val(Convert.ToString(Sdr.Item("Discount"), System.Globalization.CultureInfo.InvariantCulture)))
+        xDiscount = CDec(Val(Sdr.Item("Discount").ToString))
         ' Rental codes are h (hourly), d (daily) and m (monthly). Any other value leaves the radio
         ' buttons as they were.
         If Sdr.Item("Rental").ToString = "h" Then
@@ -83,12 +83,12 @@ Partial Public Class HBookingFrm
         DayPrice = CDec(Sdr.Item("NormalPrice").ToString)
         PeakPriceCheckBox.Checked = Sdr.Item("IsPeakPrice")
         PeakPrice = CInt(Val(Convert.ToString(Sdr.Item("PeakPrice"), System.Globalization.CultureInfo.InvariantCulture)))
-        RentalAmount_TXT.Text = Val(Convert.ToString(Sdr.Item("RentalAmount"), System.Globalization.CultureInfo.InvariantCulture))
+        RentalAmount_TXT.Text = Val(Sdr.Item("RentalAmount").ToString)
         TotalAmt = CDec(Val(Convert.ToString(Sdr.Item("Total"), System.Globalization.CultureInfo.InvariantCulture)))
-        Discount_TXT.Text = Val(Convert.ToString(Sdr.Item("Discount"), System.Globalization.CultureInfo.InvariantCulture))
+        Discount_TXT.Text = Val(Sdr.Item("Discount").ToString)
         NetAmount = CDec(Val(Convert.ToString(Sdr.Item("NetAmount"), System.Globalization.CultureInfo.InvariantCulture)))
         TotalWithTax = CDec(Val(Convert.ToString(Sdr.Item("TotalWithTax"), System.Globalization.CultureInfo.InvariantCulture)))
-        AmountPaid_TXT.Text = Val(Convert.ToString(Sdr.Item("AmountPaid"), System.Globalization.CultureInfo.InvariantCulture))
+        AmountPaid_TXT.Text = Val(Sdr.Item("AmountPaid").ToString)
         BalanceAmount = CDec(Val(Convert.ToString(Sdr.Item("BalanceAmount"), System.Globalization.CultureInfo.InvariantCulture)))
         VatRate = CDec(Val(Convert.ToString(Sdr.Item("VatRate"), System.Globalization.CultureInfo.InvariantCulture)))
         VatAmount = CDec(Val(Convert.ToString(Sdr.Item("VatAmount"), System.Globalization.CultureInfo.InvariantCulture)))

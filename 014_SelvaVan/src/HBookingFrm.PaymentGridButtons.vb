@@ -263,14 +263,14 @@ Partial Public Class HBookingFrm
             NewRefundform.EnableVat_CHK.Checked = grdRefunds.GetRowCellValue(rowHandle, "VatEnabled").ToString()
             ' Val returns 0 for empty or non-numeric cells, so these boxes show 0 rather than
             ' failing.
-            NewRefundform.txtvat_total.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rowHandle, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture))
-            NewRefundform.LodgingAmount_TXT.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rowHandle, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture))
-            NewRefundform.txtinvoice_total.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rowHandle, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
+            NewRefundform.txtvat_total.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "Vat_Amount").ToString())
+            NewRefundform.LodgingAmount_TXT.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "LodgingTaxAmount").ToString())
+            NewRefundform.txtinvoice_total.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "total_received").ToString())
             Received_from_id = Val(grdRefunds.GetRowCellValue(rowHandle, "ReceivedFrom_id").ToString())
 
             NewRefundform.ReceivedFromTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Received_From").ToString()
             NewRefundform.PurposeTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Purpose").ToString()
-            NewRefundform.AmtRcvd_TXT.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rowHandle, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
+            NewRefundform.AmtRcvd_TXT.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "total_received").ToString())
             NewRefundform.CommentsTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Comments").ToString()
 
             ' Only mode "C" is mapped. Other modes leave Mode_CMB as the form sets it.

@@ -156,12 +156,12 @@ Partial Public Class MainForm
                 cmd.Parameters.AddWithValue("@b_id", bookingId)
                 Using reader = cmd.ExecuteReader()
                     If reader.Read() Then
-                        objfrm.RentalAmount_TXT.Text = Val(Convert.ToString(reader(0), System.Globalization.CultureInfo.InvariantCulture)).ToString
-                        objfrm.txtNet.Text = Val(Convert.ToString(reader(1), System.Globalization.CultureInfo.InvariantCulture)).ToString
+                        objfrm.RentalAmount_TXT.Text = Val(reader(0).ToString).ToString
+                        objfrm.txtNet.Text = Val(reader(1).ToString).ToString
                     End If
                 End Using
             End Using
-            If tile IsNot Nothing Then objfrm.txtPaied.Text = Val(Convert.ToString(tile("TOT"), System.Globalization.CultureInfo.InvariantCulture)).ToString
+            If tile IsNot Nothing Then objfrm.txtPaied.Text = Val(tile("TOT").ToString).ToString
             objfrm.ShowDialog()
         End Using
         RefreshDataSet()

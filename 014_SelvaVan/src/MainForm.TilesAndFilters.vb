@@ -417,7 +417,7 @@ ORDER BY CASE WHEN isnumeric(a_name) = 1 THEN a_name ELSE 101 END, dbo.h_apartme
         Try
 
             today = Now.Date
-            start = today.ToString("MM/dd/yyyy")
+            start = today.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture)
 
             If MyFloorID = 0 Then
                 dv = New DataView(gDataset.Tables("Apartments"))

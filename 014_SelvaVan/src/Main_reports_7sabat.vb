@@ -75,8 +75,8 @@ Partial Public Class Main_reports_7sabat
                 cbDataBase.Properties.DisplayMember = "db_name"
 
                 cbDataBase.Properties.View.PopulateColumns(ds.Tables(0))
-                ' PopulateColumns is followed by setting column visibility so that only db_name shows, while
-                ' wh_id stays the ValueMember.
+                ' PopulateColumns is followed by setting column visibility so that only db_name
+                ' shows, while wh_id stays the ValueMember.
                 cbDataBase.Properties.View.Columns("wh_id").Visible = False
                 cbDataBase.Properties.View.Columns("db_name").Visible = True
                 cbDataBase.Properties.View.OptionsView.ShowColumnHeaders = False

@@ -125,7 +125,7 @@ Public Class NewRefundForm
                 ReceivedFromTextBox.Text = dr("received_from").ToString
                 PurposeTextBox.Text = dr("purpose").ToString
                 CommentsTextBox.Text = dr("comments").ToString
-                AmtRcvd_TXT.Text = Val(Convert.ToString(dr("total_received"), System.Globalization.CultureInfo.InvariantCulture)).ToString
+                AmtRcvd_TXT.Text = Val(dr("total_received").ToString).ToString
                 Receipt_CMB.Tag = dr("rcpt_id_used")
             End Using
         End Using
@@ -293,7 +293,7 @@ Public Class NewRefundForm
         If dt Is Nothing Then Exit Sub
         For Each row As DataRow In dt.Rows
             If row("R_ID").ToString = Receipt_CMB.EditValue.ToString Then
-                AmtRcvd_TXT.Text = Val(Convert.ToString(row("total_received"), System.Globalization.CultureInfo.InvariantCulture)).ToString
+                AmtRcvd_TXT.Text = Val(row("total_received").ToString).ToString
                 If row("Receipt_Type").ToString = "I" Then ReceiptType_CMB.SelectedIndex = 1
             End If
         Next

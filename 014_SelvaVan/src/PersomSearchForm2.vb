@@ -49,6 +49,7 @@ Public Class PersomSearchForm2
             Adapter.Fill(ds, "Query")
             GridControl1.DataSource = ds.Tables("Query")
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -56,7 +57,7 @@ Public Class PersomSearchForm2
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         MainForm.SplashScreenManager2.ShowWaitForm()
         PopulateGrid("Search")
-        MainForm.SplashScreenManager2.CloseWaitForm()
+        If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
     End Sub
 
     Private Sub RepositoryItemButtonSearch_Click(sender As Object, e As EventArgs) Handles RepositoryItemButtonSearch.Click

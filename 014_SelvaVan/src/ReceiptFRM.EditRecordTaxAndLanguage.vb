@@ -31,11 +31,11 @@ Partial Public Class ReceiptFRM
             ReceiptType_CMB.SelectedValue = reader("Receipt_Type").ToString
             Mode_CMB.SelectedValue = reader("Receipt_Mode").ToString
             EnableVat_CHK.Checked = CBool(reader("VatEnabled").ToString)
-            AmtRcvd_TXT.Text = CStr(Val(Convert.ToString(reader("Amount_Received"), System.Globalization.CultureInfo.InvariantCulture)))
+            AmtRcvd_TXT.Text = CStr(Val(reader("Amount_Received").ToString))
             ' Written after the amount so the stored VAT and lodging figures replace the ones
             ' CalcTax produced when AmtRcvd_TXT changed.
-            txtvat_total.Text = CStr(Val(Convert.ToString(reader("Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture)))
-            LodgingAmount_TXT.Text = CStr(Val(Convert.ToString(reader("LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture)))
+            txtvat_total.Text = CStr(Val(reader("Vat_Amount").ToString))
+            LodgingAmount_TXT.Text = CStr(Val(reader("LodgingTaxAmount").ToString))
             ApartmentId = CInt(Val(reader("Apartment_id").ToString))
             PersonId = CInt(Val(reader("ReceivedFrom_id").ToString))
             ReceivedFromTextBox.Text = reader("Received_From").ToString

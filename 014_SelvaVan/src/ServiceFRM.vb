@@ -670,8 +670,8 @@ Public Class ServiceFRM
 
         VatEnableCheckBox.Checked = _Rd("VatEnable").ToString
         VatRate = Val(Convert.ToString(_Rd("VatRate"), System.Globalization.CultureInfo.InvariantCulture))
-        VatAmt_TXT.Text = Val(Convert.ToString(_Rd("VatAmt"), System.Globalization.CultureInfo.InvariantCulture))
-        NetPrice_TXT.Text = Val(Convert.ToString(_Rd("NetPrice"), System.Globalization.CultureInfo.InvariantCulture))
+        VatAmt_TXT.Text = Val(_Rd("VatAmt").ToString)
+        NetPrice_TXT.Text = Val(_Rd("NetPrice").ToString)
 
         _Rd.Close()
 

@@ -36,118 +36,118 @@ Partial Public Class SyncUp
             Dim com2 As New SqlCommand(sql2, Conn)
             Using myreader2 As SqlDataReader = com2.ExecuteReader()
 
-            If myreader2.HasRows Then
+                If myreader2.HasRows Then
 
-                While myreader2.Read()
-                    Try
-                        ' NULL text columns are sent as empty strings. NULL numeric columns
-                        ' further down are sent as "0".
-                        Dim dv_id As String = CType(IIf(IsDBNull(myreader2("dv_id")), "", myreader2("dv_id")), String)
-                        Dim b_id As String = CType(IIf(IsDBNull(myreader2("b_id")), "", myreader2("b_id")), String)
-                        Dim a_id As String = CType(IIf(IsDBNull(myreader2("a_id")), "", myreader2("a_id")), String)
-
-
-                        ' Dates go out as year-month-day with a zero-padded month and day, so a
-                        ' month of 3 becomes "03". A NULL date is sent as the literal
-                        ' "0000-00-00".
-                        Dim dv_datetime As String = "0000-00-00"
-                        If IsDBNull(myreader2("dv_datetime")) Then
-                            dv_datetime = "0000-00-00"
-                        Else
-                            dv_datetime = CType(myreader2("dv_datetime"), Date).Year.ToString() + "-" + Format(CType(myreader2("dv_datetime"), Date).Month, "00") + "-" + Format(CType(myreader2("dv_datetime"), Date).Day, "00")
-                        End If
-
-                        Dim dv_date As String = ""
-                        If IsDBNull(myreader2("dv_date")) Then
-                            dv_date = "0000-00-00"
-                        Else
-                            dv_date = CType(myreader2("dv_date"), Date).Year.ToString() + "-" + Format(CType(myreader2("dv_date"), Date).Month, "00") + "-" + Format(CType(myreader2("dv_date"), Date).Day, "00")
-                        End If
+                    While myreader2.Read()
+                        Try
+                            ' NULL text columns are sent as empty strings. NULL numeric columns
+                            ' further down are sent as "0".
+                            Dim dv_id As String = CType(IIf(IsDBNull(myreader2("dv_id")), "", myreader2("dv_id")), String)
+                            Dim b_id As String = CType(IIf(IsDBNull(myreader2("b_id")), "", myreader2("b_id")), String)
+                            Dim a_id As String = CType(IIf(IsDBNull(myreader2("a_id")), "", myreader2("a_id")), String)
 
 
-                        ' All fields travel as GET query parameters, built by plain string
-                        ' concatenation.
-                        Dim ReqString = "dv_id=" & dv_id & "&b_id=" & b_id & "&a_id=" & a_id & "&dv_datetime=" & dv_datetime &
-                            "&dv_date=" & dv_date
-                        Dim dv_price As String = CType(IIf(IsDBNull(myreader2("dv_price")), "0", myreader2("dv_price")), String)
-                        Dim dv_discount As String = CType(IIf(IsDBNull(myreader2("dv_discount")), "0", myreader2("dv_discount")), String)
-                        Dim dv_lodgingtax As String = CType(IIf(IsDBNull(myreader2("dv_lodgingtax")), "0", myreader2("dv_lodgingtax")), String)
-                        Dim dv_vat As String = CType(IIf(IsDBNull(myreader2("dv_vat")), "0", myreader2("dv_vat")), String)
-
-                        Dim dv_total As String = CType(IIf(IsDBNull(myreader2("dv_total")), "0", myreader2("dv_total")), String)
-                        Dim dv_remarks As String = CType(IIf(IsDBNull(myreader2("dv_remarks")), "", myreader2("dv_remarks")), String)
-                        Dim dv_received As String = CType(IIf(IsDBNull(myreader2("dv_received")), "0", myreader2("dv_received")), String)
-                        Dim dv_pending As String = CType(IIf(IsDBNull(myreader2("dv_pending")), "0", myreader2("dv_pending")), String)
-
-                        Dim dv_approved As String = CType(IIf(IsDBNull(myreader2("dv_approved")), "0", myreader2("dv_approved")), String)
-                        Dim bdUserName As String = CType(IIf(IsDBNull(myreader2("bdUserName")), "", myreader2("bdUserName")), String)
-                        Dim wh_id As String = CType(IIf(IsDBNull(myreader2("wh_id")), "0", myreader2("wh_id")), String)
-                        Dim b_uploaded As String = CType(IIf(IsDBNull(myreader2("b_uploaded")), "0", myreader2("b_uploaded")), String)
-
-                        Dim ReqString2 = "&dv_price=" & dv_price & "&dv_discount=" & dv_discount & "&dv_lodgingtax=" & dv_lodgingtax & "&dv_vat=" & dv_vat
-                        Dim ReqString3 = "&dv_total=" & dv_total & "&dv_remarks=" & Uri.EscapeDataString(dv_remarks) & "&dv_received=" & dv_received & "&dv_pending=" & dv_pending
-                        Dim ReqString4 = "&dv_approved=" & dv_approved & "&bdUserName=" & Uri.EscapeDataString(bdUserName) & "&wh_id=" & wh_id & "&b_uploaded=" & b_uploaded
-
-                        Dim ReqString_F = ReqString & ReqString2 & ReqString3 & ReqString4
-
-                        ' A raw '#' would start a URL fragment, and everything after it would
-                        ' never reach the server. "%23" is its percent-encoded form.
-                        ReqString_F = ReqString_F.Replace("#", "%23")
-
-
-                        Dim webClient As New Net.WebClient()
-                        Dim xmlDoc As New XmlDocument()
-                        ' The request goes to a URL built from Address_Srvr plus the script name
-                        ' plus the query string.
-                        Dim resp As String = Address_Srvr & "bookingdays_xmladd.php?" & ReqString_F
-                        xmlDoc.LoadXml(webClient.DownloadString(resp))
-
-                        ' The server is expected to reply with "days" elements, each holding a
-                        ' "day" element whose text is "success" or "fail". If that element is
-                        ' missing, a NullReferenceException is raised and the row is logged by the
-                        ' catch below.
-                        Dim cusNodes As Xml.XmlNodeList = xmlDoc.GetElementsByTagName("days")
-
-                        For Each cusNode As Xml.XmlNode In cusNodes
-                            Dim state As String = cusNode.SelectSingleNode("descendant::day").InnerText
-                            ' Only an exact "success" marks the row. "fail" and any other text
-                            ' leave b_uploaded at 0.
-                            If state = "success" Then
-                                Dim updstr = "update h_bookingdays set b_uploaded=1 where dv_id=@dv_id"
-                                Dim comInsP = New SqlCommand(updstr, Conn)
-                                comInsP.Parameters.AddWithValue("@dv_id", dv_id)
-                                ' A timeout of 0 lets the update wait indefinitely instead of
-                                ' giving up after the default 30 seconds.
-                                comInsP.CommandTimeout = 0
-                                Dim resultsP As Integer = comInsP.ExecuteNonQuery
-
-                                add_item("         Uploaded: " & dv_id.ToString())
-
-                                ' This counts success nodes, not rows. A reply with two "success"
-                                ' nodes adds 2.
-                                rowsread += 1
-                            ElseIf state = "fail" Then
+                            ' Dates go out as year-month-day with a zero-padded month and day, so a
+                            ' month of 3 becomes "03". A NULL date is sent as the literal
+                            ' "0000-00-00".
+                            Dim dv_datetime As String = "0000-00-00"
+                            If IsDBNull(myreader2("dv_datetime")) Then
+                                dv_datetime = "0000-00-00"
+                            Else
+                                dv_datetime = CType(myreader2("dv_datetime"), Date).Year.ToString() + "-" + Format(CType(myreader2("dv_datetime"), Date).Month, "00") + "-" + Format(CType(myreader2("dv_datetime"), Date).Day, "00")
                             End If
-                        Next
-                    Catch ex As Exception
-                        ' Per-row failures (network, XML, update) are logged and the loop goes on
-                        ' to the next row.
-                        WriteLog("Upload Booking days:" & "1" & ":" & ex.Message)
-                    End Try
-                    ' Pauses 500 ms between requests, so 100 pending rows take at least 50
-                    ' seconds. DoEvents keeps the form responsive during that time.
-                    Threading.Thread.Sleep(500)
-                    Application.DoEvents()
 
-                    Try
-                        ' Going past PB2.Maximum throws. That exception is swallowed, so the bar
-                        ' simply stops at its maximum.
-                        PB2.Value += 1
-                    Catch ex As Exception
+                            Dim dv_date As String = ""
+                            If IsDBNull(myreader2("dv_date")) Then
+                                dv_date = "0000-00-00"
+                            Else
+                                dv_date = CType(myreader2("dv_date"), Date).Year.ToString() + "-" + Format(CType(myreader2("dv_date"), Date).Month, "00") + "-" + Format(CType(myreader2("dv_date"), Date).Day, "00")
+                            End If
 
-                    End Try
-                End While
-            End If
+
+                            ' All fields travel as GET query parameters, built by plain string
+                            ' concatenation.
+                            Dim ReqString = "dv_id=" & dv_id & "&b_id=" & b_id & "&a_id=" & a_id & "&dv_datetime=" & dv_datetime &
+                                "&dv_date=" & dv_date
+                            Dim dv_price As String = CType(IIf(IsDBNull(myreader2("dv_price")), "0", myreader2("dv_price")), String)
+                            Dim dv_discount As String = CType(IIf(IsDBNull(myreader2("dv_discount")), "0", myreader2("dv_discount")), String)
+                            Dim dv_lodgingtax As String = CType(IIf(IsDBNull(myreader2("dv_lodgingtax")), "0", myreader2("dv_lodgingtax")), String)
+                            Dim dv_vat As String = CType(IIf(IsDBNull(myreader2("dv_vat")), "0", myreader2("dv_vat")), String)
+
+                            Dim dv_total As String = CType(IIf(IsDBNull(myreader2("dv_total")), "0", myreader2("dv_total")), String)
+                            Dim dv_remarks As String = CType(IIf(IsDBNull(myreader2("dv_remarks")), "", myreader2("dv_remarks")), String)
+                            Dim dv_received As String = CType(IIf(IsDBNull(myreader2("dv_received")), "0", myreader2("dv_received")), String)
+                            Dim dv_pending As String = CType(IIf(IsDBNull(myreader2("dv_pending")), "0", myreader2("dv_pending")), String)
+
+                            Dim dv_approved As String = CType(IIf(IsDBNull(myreader2("dv_approved")), "0", myreader2("dv_approved")), String)
+                            Dim bdUserName As String = CType(IIf(IsDBNull(myreader2("bdUserName")), "", myreader2("bdUserName")), String)
+                            Dim wh_id As String = CType(IIf(IsDBNull(myreader2("wh_id")), "0", myreader2("wh_id")), String)
+                            Dim b_uploaded As String = CType(IIf(IsDBNull(myreader2("b_uploaded")), "0", myreader2("b_uploaded")), String)
+
+                            Dim ReqString2 = "&dv_price=" & dv_price & "&dv_discount=" & dv_discount & "&dv_lodgingtax=" & dv_lodgingtax & "&dv_vat=" & dv_vat
+                            Dim ReqString3 = "&dv_total=" & dv_total & "&dv_remarks=" & Uri.EscapeDataString(dv_remarks) & "&dv_received=" & dv_received & "&dv_pending=" & dv_pending
+                            Dim ReqString4 = "&dv_approved=" & dv_approved & "&bdUserName=" & Uri.EscapeDataString(bdUserName) & "&wh_id=" & wh_id & "&b_uploaded=" & b_uploaded
+
+                            Dim ReqString_F = ReqString & ReqString2 & ReqString3 & ReqString4
+
+                            ' A raw '#' would start a URL fragment, and everything after it would
+                            ' never reach the server. "%23" is its percent-encoded form.
+                            ReqString_F = ReqString_F.Replace("#", "%23")
+
+
+                            Dim webClient As New Net.WebClient()
+                            Dim xmlDoc As New XmlDocument()
+                            ' The request goes to a URL built from Address_Srvr plus the script name
+                            ' plus the query string.
+                            Dim resp As String = Address_Srvr & "bookingdays_xmladd.php?" & ReqString_F
+                            xmlDoc.LoadXml(webClient.DownloadString(resp))
+
+                            ' The server is expected to reply with "days" elements, each holding a
+                            ' "day" element whose text is "success" or "fail". If that element is
+                            ' missing, a NullReferenceException is raised and the row is logged by the
+                            ' catch below.
+                            Dim cusNodes As Xml.XmlNodeList = xmlDoc.GetElementsByTagName("days")
+
+                            For Each cusNode As Xml.XmlNode In cusNodes
+                                Dim state As String = cusNode.SelectSingleNode("descendant::day").InnerText
+                                ' Only an exact "success" marks the row. "fail" and any other text
+                                ' leave b_uploaded at 0.
+                                If state = "success" Then
+                                    Dim updstr = "update h_bookingdays set b_uploaded=1 where dv_id=@dv_id"
+                                    Dim comInsP = New SqlCommand(updstr, Conn)
+                                    comInsP.Parameters.AddWithValue("@dv_id", dv_id)
+                                    ' A timeout of 0 lets the update wait indefinitely instead of
+                                    ' giving up after the default 30 seconds.
+                                    comInsP.CommandTimeout = 0
+                                    Dim resultsP As Integer = comInsP.ExecuteNonQuery
+
+                                    add_item("         Uploaded: " & dv_id.ToString())
+
+                                    ' This counts success nodes, not rows. A reply with two "success"
+                                    ' nodes adds 2.
+                                    rowsread += 1
+                                ElseIf state = "fail" Then
+                                End If
+                            Next
+                        Catch ex As Exception
+                            ' Per-row failures (network, XML, update) are logged and the loop goes on
+                            ' to the next row.
+                            WriteLog("Upload Booking days:" & "1" & ":" & ex.Message)
+                        End Try
+                        ' Pauses 500 ms between requests, so 100 pending rows take at least 50
+                        ' seconds. DoEvents keeps the form responsive during that time.
+                        Threading.Thread.Sleep(500)
+                        Application.DoEvents()
+
+                        Try
+                            ' Going past PB2.Maximum throws. That exception is swallowed, so the bar
+                            ' simply stops at its maximum.
+                            PB2.Value += 1
+                        Catch ex As Exception
+
+                        End Try
+                    End While
+                End If
             End Using
 
             add_item(rowsread.ToString() + " Booking Days Uploaded......")

@@ -38,9 +38,9 @@ Partial Public Class SyncUp
             Using client As WebClient = New WebClient()
 
 
-            Dim mUrl = Address_Srvr & "internet-check.php"
+                Dim mUrl = Address_Srvr & "internet-check.php"
 
-            xmlresult.LoadXml(client.DownloadString(mUrl))
+                xmlresult.LoadXml(client.DownloadString(mUrl))
             End Using
             Dim nodes As XmlNodeList = xmlresult.GetElementsByTagName("Data")
 

@@ -241,44 +241,44 @@ Partial Public Class SyncUp
                                ostr2 + ostr3 + ostr4 + ostr5 + ostr6
 
                             Using oWebClient As New WebClient
-                            Dim xml As New XmlDocument
-                            ' The script name is appended directly, so Address_Srvr must end with
-                            ' the path separator.
-                            Dim URL As String = Address_Srvr & "booking_xmladd.php?" & str
-                            ' A network error or a reply that is not XML throws into the outer
-                            ' Catch. That shows a message box for this booking, logs it, and
-                            ' leaves b_uploaded as it was.
-                            xml.LoadXml(oWebClient.DownloadString(URL))
-                            Threading.Thread.Sleep(300)
-                            Dim nodes As XmlNodeList = xml.GetElementsByTagName("bookings")
-                            Threading.Thread.Sleep(300)
-                            ' Each <bookings> element is read for its first <booking> descendant.
-                            ' "success" sets b_uploaded to 1 and "fail" sets it to 0. Any other
-                            ' text leaves the row unchanged, so it is selected again on the next
-                            ' run.
-                            For Each node As XmlNode In nodes
-                                ' If there is no <booking> descendant, SelectSingleNode returns
-                                ' Nothing and .InnerText throws. The outer Catch then skips this
-                                ' booking without updating it.
-                                Dim dresult As String = node.SelectSingleNode("descendant::booking").InnerText
-                                WriteLog("booking upload result = " & dresult)
-                                Debug.Write(dresult)
-                                If dresult = "success" Then
-                                    Dim sup As String = "update h_bookings set b_uploaded=1 where b_id=@bid"
-                                    Using cmdup As New SqlCommand(sup, Conn)
-                                    cmdup.Parameters.AddWithValue("@bid", bid)
-                                    Dim mi As Integer = cmdup.ExecuteNonQuery
-                                    End Using
-                                    add_item("Uploaded: " & bid.ToString)
-                                ElseIf dresult = "fail" Then
-                                    Dim sup As String = "update h_bookings set b_uploaded=0 where b_id=@bid"
-                                    Using cmdup As New SqlCommand(sup, Conn)
-                                    cmdup.Parameters.AddWithValue("@bid", bid)
-                                    Dim mi As Integer = cmdup.ExecuteNonQuery
-                                    End Using
-                                    add_item("Failed: ")
-                                End If
-                            Next
+                                Dim xml As New XmlDocument
+                                ' The script name is appended directly, so Address_Srvr must end with
+                                ' the path separator.
+                                Dim URL As String = Address_Srvr & "booking_xmladd.php?" & str
+                                ' A network error or a reply that is not XML throws into the outer
+                                ' Catch. That shows a message box for this booking, logs it, and
+                                ' leaves b_uploaded as it was.
+                                xml.LoadXml(oWebClient.DownloadString(URL))
+                                Threading.Thread.Sleep(300)
+                                Dim nodes As XmlNodeList = xml.GetElementsByTagName("bookings")
+                                Threading.Thread.Sleep(300)
+                                ' Each <bookings> element is read for its first <booking> descendant.
+                                ' "success" sets b_uploaded to 1 and "fail" sets it to 0. Any other
+                                ' text leaves the row unchanged, so it is selected again on the next
+                                ' run.
+                                For Each node As XmlNode In nodes
+                                    ' If there is no <booking> descendant, SelectSingleNode returns
+                                    ' Nothing and .InnerText throws. The outer Catch then skips this
+                                    ' booking without updating it.
+                                    Dim dresult As String = node.SelectSingleNode("descendant::booking").InnerText
+                                    WriteLog("booking upload result = " & dresult)
+                                    Debug.Write(dresult)
+                                    If dresult = "success" Then
+                                        Dim sup As String = "update h_bookings set b_uploaded=1 where b_id=@bid"
+                                        Using cmdup As New SqlCommand(sup, Conn)
+                                            cmdup.Parameters.AddWithValue("@bid", bid)
+                                            Dim mi As Integer = cmdup.ExecuteNonQuery
+                                        End Using
+                                        add_item("Uploaded: " & bid.ToString)
+                                    ElseIf dresult = "fail" Then
+                                        Dim sup As String = "update h_bookings set b_uploaded=0 where b_id=@bid"
+                                        Using cmdup As New SqlCommand(sup, Conn)
+                                            cmdup.Parameters.AddWithValue("@bid", bid)
+                                            Dim mi As Integer = cmdup.ExecuteNonQuery
+                                        End Using
+                                        add_item("Failed: ")
+                                    End If
+                                Next
                             End Using
                         Catch ex As Exception
                             MessageBox.Show(ex.Message)

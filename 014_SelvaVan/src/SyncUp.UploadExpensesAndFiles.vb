@@ -244,6 +244,7 @@ Partial Public Class SyncUp
                     Else
                         WriteLog("Upload_backup finished with some problem. ")
                         add_item(Now.TimeOfDay.ToString & " Upload_backup finished with some problem")
+                        Return False
 
                     End If
 
@@ -257,7 +258,6 @@ Partial Public Class SyncUp
             WriteLog("Upload_backup could not be done. " & ex.Message)
             Return False
         End Try
-        ' True is returned here even when the FTP transfer itself reported failure.
         Thread.Sleep(500)
         System.Windows.Forms.Application.DoEvents()
 
@@ -298,21 +298,21 @@ Partial Public Class SyncUp
             Try
                 ' Get stream from file to be uploaded (will be uploaded into stream by following code).
                 Using _Stream_UploadTo As IO.Stream = _FtpWebRequest.GetRequestStream
-                ' Reads once before the loop; Read returning 0 marks end of file and stops the
-                ' loop.
-                Dim contentLen As Integer = _Stream_FileToUpload.Read(buff, 0, buffLength)
-                Dim totatBytesRead As Long = 0
-                While contentLen <> 0
-                    _Stream_UploadTo.Write(buff, 0, contentLen)
-                    contentLen = _Stream_FileToUpload.Read(buff, 0, buffLength)
-                    totatBytesRead = totatBytesRead + contentLen
-                    System.Windows.Forms.Application.DoEvents()
-                    PB1.Value = PB1.Value + 1
-                End While
+                    ' Reads once before the loop; Read returning 0 marks end of file and stops the
+                    ' loop.
+                    Dim contentLen As Integer = _Stream_FileToUpload.Read(buff, 0, buffLength)
+                    Dim totatBytesRead As Long = 0
+                    While contentLen <> 0
+                        _Stream_UploadTo.Write(buff, 0, contentLen)
+                        contentLen = _Stream_FileToUpload.Read(buff, 0, buffLength)
+                        totatBytesRead = totatBytesRead + contentLen
+                        System.Windows.Forms.Application.DoEvents()
+                        PB1.Value = PB1.Value + 1
+                    End While
 
 
-                _Stream_UploadTo.Close()
-                _Stream_UploadTo.Dispose()
+                    _Stream_UploadTo.Close()
+                    _Stream_UploadTo.Dispose()
                 End Using
 
                 _Stream_FileToUpload.Close()

@@ -304,130 +304,130 @@ Public Class frmBookingClosed
         Dim BookingsForm1 As BookingsForm = New BookingsForm
         Try
 
-        Dim SelectedRows = grdBookings.GetSelectedRows
-        Dim i As Integer = 0
-        Dim b_id = 0
-        Dim person_id = 0
-        Dim ApartmentId = 0
-        For Each RowHandle As Integer In SelectedRows
-            If RowHandle >= 0 Then
-                ' These two calls fill the editor's lookup combos before the values below are
-                ' assigned to them.
-                BookingsForm1.PopulateVp_id()
-                BookingsForm1.populate_Discount()
+            Dim SelectedRows = grdBookings.GetSelectedRows
+            Dim i As Integer = 0
+            Dim b_id = 0
+            Dim person_id = 0
+            Dim ApartmentId = 0
+            For Each RowHandle As Integer In SelectedRows
+                If RowHandle >= 0 Then
+                    ' These two calls fill the editor's lookup combos before the values below are
+                    ' assigned to them.
+                    BookingsForm1.PopulateVp_id()
+                    BookingsForm1.populate_Discount()
 
-                BookingsForm1.BookingDateTimePicker.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "B_date"), Date).ToString("yyyy/MM/dd"), "")
-                BookingsForm1.FromDate_DTP.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "FromDate"), Date).ToString("yyyy/MM/dd"), "")
-                BookingsForm1.ToDate_DTP.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "ToDate"), Date).ToString("yyyy/MM/dd"), "")
-                BookingsForm1.GFromDate_DTP.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "GFromDate"), Date).ToString("yyyy/MM/dd"), "")
-                BookingsForm1.GToDate_DTP.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "GToDate"), Date).ToString("yyyy/MM/dd"), "")
-                ' "hh" with "tt" gives a 12-hour clock with an AM/PM designator.
-                BookingsForm1.Time_DTP2.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "B_DateTime"), Date).ToString("yyyy/MM/dd hh:mm:ss tt"), "")
+                    BookingsForm1.BookingDateTimePicker.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "B_date"), Date).ToString("yyyy/MM/dd"), "")
+                    BookingsForm1.FromDate_DTP.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "FromDate"), Date).ToString("yyyy/MM/dd"), "")
+                    BookingsForm1.ToDate_DTP.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "ToDate"), Date).ToString("yyyy/MM/dd"), "")
+                    BookingsForm1.GFromDate_DTP.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "GFromDate"), Date).ToString("yyyy/MM/dd"), "")
+                    BookingsForm1.GToDate_DTP.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "GToDate"), Date).ToString("yyyy/MM/dd"), "")
+                    ' "hh" with "tt" gives a 12-hour clock with an AM/PM designator.
+                    BookingsForm1.Time_DTP2.EditValue = Format(CType(grdBookings.GetRowCellValue(RowHandle, "B_DateTime"), Date).ToString("yyyy/MM/dd hh:mm:ss tt"), "")
 
-                b_id = grdBookings.GetRowCellValue(RowHandle, "B_Id").ToString
-                BookingsForm1.txtBookingId.Text = b_id
-                BookingsForm1.BookingNo_TXT.Text = grdBookings.GetRowCellValue(RowHandle, "B_No").ToString()
-                ' The shared getCustomerFirstNameSTR receives the booking number here.
-                getCustomerFirstNameSTR = BookingsForm1.BookingNo_TXT.Text
+                    b_id = grdBookings.GetRowCellValue(RowHandle, "B_Id").ToString
+                    BookingsForm1.txtBookingId.Text = b_id
+                    BookingsForm1.BookingNo_TXT.Text = grdBookings.GetRowCellValue(RowHandle, "B_No").ToString()
+                    ' The shared getCustomerFirstNameSTR receives the booking number here.
+                    getCustomerFirstNameSTR = BookingsForm1.BookingNo_TXT.Text
 
-                ' Rental matches either the letter code or its Arabic word. Only "h" selects
-                ' hourly. Any other value leaves all three radio buttons as the editor set them.
-                If grdBookings.GetRowCellValue(RowHandle, "Rental").ToString = "h" Then
-                    BookingsForm1.Hourly_RB.Checked = True
-                ElseIf grdBookings.GetRowCellValue(RowHandle, "Rental").ToString = "d" Or grdBookings.GetRowCellValue(RowHandle, "Rental").ToString = "يومي" Then
-                    BookingsForm1.Daily_RB.Checked = True
-                ElseIf grdBookings.GetRowCellValue(RowHandle, "Rental").ToString = "m" Or grdBookings.GetRowCellValue(RowHandle, "Rental").ToString = "شهري" Then
-                    BookingsForm1.Monthly_RB.Checked = True
+                    ' Rental matches either the letter code or its Arabic word. Only "h" selects
+                    ' hourly. Any other value leaves all three radio buttons as the editor set them.
+                    If grdBookings.GetRowCellValue(RowHandle, "Rental").ToString = "h" Then
+                        BookingsForm1.Hourly_RB.Checked = True
+                    ElseIf grdBookings.GetRowCellValue(RowHandle, "Rental").ToString = "d" Or grdBookings.GetRowCellValue(RowHandle, "Rental").ToString = "يومي" Then
+                        BookingsForm1.Daily_RB.Checked = True
+                    ElseIf grdBookings.GetRowCellValue(RowHandle, "Rental").ToString = "m" Or grdBookings.GetRowCellValue(RowHandle, "Rental").ToString = "شهري" Then
+                        BookingsForm1.Monthly_RB.Checked = True
+                    End If
+
+                    BookingsForm1.CalendarComboBox.Text = grdBookings.GetRowCellValue(RowHandle, "Calendar").ToString
+                    BookingsForm1.Days_TXT.Text = grdBookings.GetRowCellValue(RowHandle, "Days").ToString
+                    BookingsForm1.username.Text = grdBookings.GetRowCellValue(RowHandle, "bdUserName").ToString
+
+                    ApartmentId = grdBookings.GetRowCellValue(RowHandle, "ApartmentId").ToString
+
+                    BookingsForm1.txtApartmentId.Text = grdBookings.GetRowCellValue(RowHandle, "ApartmentId").ToString
+
+
+                    BookingsForm1.CompanyId = grdBookings.GetRowCellValue(RowHandle, "Company_id").ToString
+
+
+                    BookingsForm1.LodgingTaxLabelValue.Text = grdBookings.GetRowCellValue(RowHandle, "LodgingTaxAmount").ToString
+                    ' Val reads the leading number with "." as the decimal sign and returns 0 for an
+                    ' empty cell. Example: Val("150.5") = 150.5 and Val("") = 0.
+                    BookingsForm1.VatLabelValue.Text = Val(grdBookings.GetRowCellValue(RowHandle, "VatAmount").ToString)
+                    BookingsForm1.RentalAmount_TXT.Text = Val(grdBookings.GetRowCellValue(RowHandle, "RentalAmount").ToString)
+                    BookingsForm1.Discount_TXT.Text = Val(grdBookings.GetRowCellValue(RowHandle, "Discount").ToString)
+                    BookingsForm1.TotalWithTax = Val(grdBookings.GetRowCellValue(RowHandle, "TotalWithTax").ToString)
+                    BookingsForm1.AmountPaid_TXT.Text = Val(grdBookings.GetRowCellValue(RowHandle, "AmountPaid").ToString)
+                    BookingsForm1.TaxIncluded_CHK.Checked = IIf(grdBookings.GetRowCellValue(RowHandle, "taxincluded") = 1, True, False)
+
+                    BookingsForm1.BalanceValue_LBL.Text = Val(grdBookings.GetRowCellValue(RowHandle, "b_calcbalance").ToString)
+                    ' Both radios are set explicitly so that exactly one is checked: "1" is new,
+                    ' anything else is old.
+                    If grdBookings.GetRowCellValue(RowHandle, "B_Key").ToString = "1" Then
+                        BookingsForm1.RadioNew.Checked = True
+                        BookingsForm1.RadioOld.Checked = False
+                    Else
+                        BookingsForm1.RadioNew.Checked = False
+                        BookingsForm1.RadioOld.Checked = True
+                    End If
+
+
+                    BookingsForm1.totS1.Text = grdBookings.GetRowCellValue(RowHandle, "s1").ToString
+
+                    Try
+                        ' If either assignment throws, visit purpose is reset to 0. This happens even
+                        ' when the failure came from the discount type after visit purpose was already
+                        ' set.
+                        BookingsForm1.VisitPurpose_CMB.EditValue = Val(grdBookings.GetRowCellValue(RowHandle, "vp_id").ToString)
+                        BookingsForm1.DiscountType_CMB.EditValue = Val(grdBookings.GetRowCellValue(RowHandle, "dt_id").ToString)
+                    Catch ex As Exception
+                        BookingsForm1.VisitPurpose_CMB.EditValue = 0
+                    End Try
+                    ' A closed booking disables SimpleButton1 unless gFlag2 is 1. An open booking
+                    ' enables it only when gFlag3 is 1.
+                    If grdBookings.GetRowCellValue(RowHandle, "BookingClosed").ToString = "True" And gFlag2 <> 1 Then
+                        BookingsForm1.SimpleButton1.Enabled = False
+                    End If
+                    If grdBookings.GetRowCellValue(RowHandle, "BookingClosed").ToString = "False" Then
+                        BookingsForm1.SimpleButton1.Enabled = (gFlag3 = 1)
+                    End If
+
+
+                    BookingsForm1.lblClosingDate.Text = grdBookings.GetRowCellValue(RowHandle, "checkoutdatetime2").ToString
+
+
                 End If
 
-                BookingsForm1.CalendarComboBox.Text = grdBookings.GetRowCellValue(RowHandle, "Calendar").ToString
-                BookingsForm1.Days_TXT.Text = grdBookings.GetRowCellValue(RowHandle, "Days").ToString
-                BookingsForm1.username.Text = grdBookings.GetRowCellValue(RowHandle, "bdUserName").ToString
 
-                ApartmentId = grdBookings.GetRowCellValue(RowHandle, "ApartmentId").ToString
-
-                BookingsForm1.txtApartmentId.Text = grdBookings.GetRowCellValue(RowHandle, "ApartmentId").ToString
-
-
-                BookingsForm1.CompanyId = grdBookings.GetRowCellValue(RowHandle, "Company_id").ToString
-
-
-                BookingsForm1.LodgingTaxLabelValue.Text = grdBookings.GetRowCellValue(RowHandle, "LodgingTaxAmount").ToString
-                ' Val reads the leading number with "." as the decimal sign and returns 0 for an
-                ' empty cell. Example: Val("150.5") = 150.5 and Val("") = 0.
-                BookingsForm1.VatLabelValue.Text = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "VatAmount"), System.Globalization.CultureInfo.InvariantCulture))
-                BookingsForm1.RentalAmount_TXT.Text = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "RentalAmount"), System.Globalization.CultureInfo.InvariantCulture))
-                BookingsForm1.Discount_TXT.Text = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "Discount"), System.Globalization.CultureInfo.InvariantCulture))
-                BookingsForm1.TotalWithTax = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "TotalWithTax"), System.Globalization.CultureInfo.InvariantCulture))
-                BookingsForm1.AmountPaid_TXT.Text = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "AmountPaid"), System.Globalization.CultureInfo.InvariantCulture))
-                BookingsForm1.TaxIncluded_CHK.Checked = IIf(grdBookings.GetRowCellValue(RowHandle, "taxincluded") = 1, True, False)
-
-                BookingsForm1.BalanceValue_LBL.Text = Val(Convert.ToString(grdBookings.GetRowCellValue(RowHandle, "b_calcbalance"), System.Globalization.CultureInfo.InvariantCulture))
-                ' Both radios are set explicitly so that exactly one is checked: "1" is new,
-                ' anything else is old.
-                If grdBookings.GetRowCellValue(RowHandle, "B_Key").ToString = "1" Then
-                    BookingsForm1.RadioNew.Checked = True
-                    BookingsForm1.RadioOld.Checked = False
-                Else
-                    BookingsForm1.RadioNew.Checked = False
-                    BookingsForm1.RadioOld.Checked = True
-                End If
-
-
-                BookingsForm1.totS1.Text = grdBookings.GetRowCellValue(RowHandle, "s1").ToString
-
+                ' This lookup sits outside the If. For a group row it reuses the b_id from the
+                ' previous data row, or 0 before any.
                 Try
-                    ' If either assignment throws, visit purpose is reset to 0. This happens even
-                    ' when the failure came from the discount type after visit purpose was already
-                    ' set.
-                    BookingsForm1.VisitPurpose_CMB.EditValue = Val(grdBookings.GetRowCellValue(RowHandle, "vp_id").ToString)
-                    BookingsForm1.DiscountType_CMB.EditValue = Val(grdBookings.GetRowCellValue(RowHandle, "dt_id").ToString)
-                Catch ex As Exception
-                    BookingsForm1.VisitPurpose_CMB.EditValue = 0
-                End Try
-                ' A closed booking disables SimpleButton1 unless gFlag2 is 1. An open booking
-                ' enables it only when gFlag3 is 1.
-                If grdBookings.GetRowCellValue(RowHandle, "BookingClosed").ToString = "True" And gFlag2 <> 1 Then
-                    BookingsForm1.SimpleButton1.Enabled = False
-                End If
-                If grdBookings.GetRowCellValue(RowHandle, "BookingClosed").ToString = "False" Then
-                    BookingsForm1.SimpleButton1.Enabled = (gFlag3 = 1)
-                End If
 
-
-                BookingsForm1.lblClosingDate.Text = grdBookings.GetRowCellValue(RowHandle, "checkoutdatetime2").ToString
-
-
-            End If
-
-
-            ' This lookup sits outside the If. For a group row it reuses the b_id from the
-            ' previous data row, or 0 before any.
-            Try
-
-                Dim FullBookingDataTable = New DataTable
-                ' Only an active apartment (a_active = 1) names the label. Otherwise, or on any
-                ' error, the label keeps its default.
-                Using CustomerNameAdaptor As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter("SELECT dbo.h_apartment.a_name, dbo.h_apartmenttype.atype_name, dbo.h_bookings.ApartmentId
+                    Dim FullBookingDataTable = New DataTable
+                    ' Only an active apartment (a_active = 1) names the label. Otherwise, or on any
+                    ' error, the label keeps its default.
+                    Using CustomerNameAdaptor As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter("SELECT dbo.h_apartment.a_name, dbo.h_apartmenttype.atype_name, dbo.h_bookings.ApartmentId
                          FROM  dbo.h_apartment INNER JOIN
                          dbo.h_apartmenttype ON dbo.h_apartment.atype_id = dbo.h_apartmenttype.atype_id INNER JOIN
                          dbo.h_bookings ON dbo.h_apartment.a_id = dbo.h_bookings.ApartmentId
                         WHERE (dbo.h_apartment.a_active = 1) AND  b_id = @b_id", Conn)
-                    CustomerNameAdaptor.SelectCommand.Parameters.AddWithValue("@b_id", b_id)
-                    CustomerNameAdaptor.Fill(FullBookingDataTable)
-                    If FullBookingDataTable.Rows.Count > 0 Then
+                        CustomerNameAdaptor.SelectCommand.Parameters.AddWithValue("@b_id", b_id)
+                        CustomerNameAdaptor.Fill(FullBookingDataTable)
+                        If FullBookingDataTable.Rows.Count > 0 Then
 
-                        BookingsForm1.ApartmentName_LBL.Text = FullBookingDataTable.Rows(0)("a_name").ToString
+                            BookingsForm1.ApartmentName_LBL.Text = FullBookingDataTable.Rows(0)("a_name").ToString
 
-                    End If
-                End Using
+                        End If
+                    End Using
 
-            Catch ex As Exception
-            End Try
+                Catch ex As Exception
+                End Try
 
-        Next
-        ' The wait form is closed before ShowDialog so it does not stay over the modal editor.
-        ' With no row selected, the editor opens empty.
+            Next
+            ' The wait form is closed before ShowDialog so it does not stay over the modal editor.
+            ' With no row selected, the editor opens empty.
         Finally
             MainForm.SplashScreenManager2.CloseWaitForm()
         End Try

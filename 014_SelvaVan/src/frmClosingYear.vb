@@ -232,7 +232,8 @@ Public Class frmClosingYear
                     Try
                         Dim xlWorkbook As Excel.Workbook = xlApp.Workbooks.Open(str)
                         ' The sheet is looked up by the name "Sheet". If the exported workbook uses
-                        ' another name this throws, and the catch skips the autofit and the message.
+                        ' another name this throws, Excel is closed in Finally, and the catch shows
+                        ' the error instead of the export message.
                         Dim xlWorkSheet1 As Excel.Worksheet = CType(xlWorkbook.Sheets("Sheet"), Excel.Worksheet)
 
                         ' A1:XFD1 spans all 16384 columns of an xlsx sheet, so every column gets

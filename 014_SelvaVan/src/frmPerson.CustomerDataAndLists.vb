@@ -21,82 +21,82 @@ Partial Public Class frmPerson
             Try
                 Using reader As SqlDataReader = command.ExecuteReader()
 
-                ' Check if a customer record exists
-                If reader.Read() Then
-                    ' Populate customer object with data from the query
-                    customer.ID = If(reader("ch_id") IsNot DBNull.Value, Convert.ToInt32(reader("ch_id")), 0)
-                    customer.Uploaded = If(reader("b_uploaded") IsNot DBNull.Value, Convert.ToInt32(reader("b_uploaded")), 0)
-                    customer.Number = If(reader("ch_no") IsNot DBNull.Value, reader("ch_no").ToString(), "")
-                    customer.Non = If(reader("ch_non") IsNot DBNull.Value, Convert.ToSingle(reader("ch_non")), 0)
-                    customer.Name = If(reader("ch_name") IsNot DBNull.Value, reader("ch_name").ToString(), "")
+                    ' Check if a customer record exists
+                    If reader.Read() Then
+                        ' Populate customer object with data from the query
+                        customer.ID = If(reader("ch_id") IsNot DBNull.Value, Convert.ToInt32(reader("ch_id")), 0)
+                        customer.Uploaded = If(reader("b_uploaded") IsNot DBNull.Value, Convert.ToInt32(reader("b_uploaded")), 0)
+                        customer.Number = If(reader("ch_no") IsNot DBNull.Value, reader("ch_no").ToString(), "")
+                        customer.Non = If(reader("ch_non") IsNot DBNull.Value, Convert.ToSingle(reader("ch_non")), 0)
+                        customer.Name = If(reader("ch_name") IsNot DBNull.Value, reader("ch_name").ToString(), "")
 
-                    customer.GuestTypeID = If(reader("gtype_id") IsNot DBNull.Value, Convert.ToInt32(reader("gtype_id")), 0)
-                    customer.NationalID = If(customer.GuestTypeID = 1, 194, If(reader("n_id") IsNot DBNull.Value, Convert.ToInt32(reader("n_id")), 0)) ' Default saudi arabia id 194 cause this n_id for national only
-                    ' Guest type 2 always gets ID type 4, whatever the column holds. This is the
-                    ' value Doc_TAB_SelectedIndexChanged uses for Iqama_TP.
-                    customer.IDType = If(customer.GuestTypeID = 2, 4, If(reader("id_type") IsNot DBNull.Value, Convert.ToInt32(reader("id_type")), 0))
+                        customer.GuestTypeID = If(reader("gtype_id") IsNot DBNull.Value, Convert.ToInt32(reader("gtype_id")), 0)
+                        customer.NationalID = If(customer.GuestTypeID = 1, 194, If(reader("n_id") IsNot DBNull.Value, Convert.ToInt32(reader("n_id")), 0)) ' Default saudi arabia id 194 cause this n_id for national only
+                        ' Guest type 2 always gets ID type 4, whatever the column holds. This is the
+                        ' value Doc_TAB_SelectedIndexChanged uses for Iqama_TP.
+                        customer.IDType = If(customer.GuestTypeID = 2, 4, If(reader("id_type") IsNot DBNull.Value, Convert.ToInt32(reader("id_type")), 0))
 
-                    customer.GuestCategoryID = If(reader("guest_categoryId") IsNot DBNull.Value, Convert.ToInt32(reader("guest_categoryId")), 0)
-                    customer.IDSerialID = If(reader("ch_idserial_id") IsNot DBNull.Value, Convert.ToInt32(reader("ch_idserial_id")), 0)
-                    customer.IDSerialP = If(reader("ch_idserial_p") IsNot DBNull.Value, Convert.ToInt32(reader("ch_idserial_p")), 0)
-                    customer.IDSerialF = If(reader("ch_idserial_f") IsNot DBNull.Value, Convert.ToInt32(reader("ch_idserial_f")), 0)
-                    customer.IDSerialI = If(reader("ch_idserial_i") IsNot DBNull.Value, Convert.ToInt32(reader("ch_idserial_i")), 0)
-                    customer.IDSerialG = If(reader("ch_idserial_g") IsNot DBNull.Value, Convert.ToInt32(reader("ch_idserial_g")), 0)
+                        customer.GuestCategoryID = If(reader("guest_categoryId") IsNot DBNull.Value, Convert.ToInt32(reader("guest_categoryId")), 0)
+                        customer.IDSerialID = If(reader("ch_idserial_id") IsNot DBNull.Value, Convert.ToInt32(reader("ch_idserial_id")), 0)
+                        customer.IDSerialP = If(reader("ch_idserial_p") IsNot DBNull.Value, Convert.ToInt32(reader("ch_idserial_p")), 0)
+                        customer.IDSerialF = If(reader("ch_idserial_f") IsNot DBNull.Value, Convert.ToInt32(reader("ch_idserial_f")), 0)
+                        customer.IDSerialI = If(reader("ch_idserial_i") IsNot DBNull.Value, Convert.ToInt32(reader("ch_idserial_i")), 0)
+                        customer.IDSerialG = If(reader("ch_idserial_g") IsNot DBNull.Value, Convert.ToInt32(reader("ch_idserial_g")), 0)
 
-                    customer.VisaNoP = If(reader("ch_visano_p") IsNot DBNull.Value, reader("ch_visano_p").ToString(), "")
+                        customer.VisaNoP = If(reader("ch_visano_p") IsNot DBNull.Value, reader("ch_visano_p").ToString(), "")
 
-                    customer.DocumentNumberID = If(reader("ch_docnum_id") IsNot DBNull.Value, reader("ch_docnum_id").ToString(), "")
-                    customer.DocumentNumberP = If(reader("ch_docnum_p") IsNot DBNull.Value, reader("ch_docnum_p").ToString(), "")
-                    customer.DocumentNumberF = If(reader("ch_docnum_f") IsNot DBNull.Value, reader("ch_docnum_f").ToString(), "")
-                    customer.DocumentNumberI = If(reader("ch_docnum_i") IsNot DBNull.Value, reader("ch_docnum_i").ToString(), "")
-                    customer.DocumentNumberG = If(reader("ch_docnum_g") IsNot DBNull.Value, reader("ch_docnum_g").ToString(), "")
+                        customer.DocumentNumberID = If(reader("ch_docnum_id") IsNot DBNull.Value, reader("ch_docnum_id").ToString(), "")
+                        customer.DocumentNumberP = If(reader("ch_docnum_p") IsNot DBNull.Value, reader("ch_docnum_p").ToString(), "")
+                        customer.DocumentNumberF = If(reader("ch_docnum_f") IsNot DBNull.Value, reader("ch_docnum_f").ToString(), "")
+                        customer.DocumentNumberI = If(reader("ch_docnum_i") IsNot DBNull.Value, reader("ch_docnum_i").ToString(), "")
+                        customer.DocumentNumberG = If(reader("ch_docnum_g") IsNot DBNull.Value, reader("ch_docnum_g").ToString(), "")
 
-                    customer.IssuePlaceID = If(reader("ch_issueplace_id") IsNot DBNull.Value, reader("ch_issueplace_id").ToString(), "")
-                    customer.IssuePlaceP = If(reader("ch_issueplace_p") IsNot DBNull.Value, reader("ch_issueplace_p").ToString(), "")
-                    customer.IssuePlaceF = If(reader("ch_issueplace_f") IsNot DBNull.Value, reader("ch_issueplace_f").ToString(), "")
-                    customer.IssuePlaceI = If(reader("ch_issueplace_i") IsNot DBNull.Value, reader("ch_issueplace_i").ToString(), "")
-                    customer.IssuePlaceG = If(reader("ch_issueplace_g") IsNot DBNull.Value, reader("ch_issueplace_g").ToString(), "")
+                        customer.IssuePlaceID = If(reader("ch_issueplace_id") IsNot DBNull.Value, reader("ch_issueplace_id").ToString(), "")
+                        customer.IssuePlaceP = If(reader("ch_issueplace_p") IsNot DBNull.Value, reader("ch_issueplace_p").ToString(), "")
+                        customer.IssuePlaceF = If(reader("ch_issueplace_f") IsNot DBNull.Value, reader("ch_issueplace_f").ToString(), "")
+                        customer.IssuePlaceI = If(reader("ch_issueplace_i") IsNot DBNull.Value, reader("ch_issueplace_i").ToString(), "")
+                        customer.IssuePlaceG = If(reader("ch_issueplace_g") IsNot DBNull.Value, reader("ch_issueplace_g").ToString(), "")
 
-                    ' A null expiry date reads as the current time, not as a missing date. Null
-                    ' numbers become 0, null text becomes "", and null attachments become an empty
-                    ' byte array.
-                    customer.ExpiryDateID = If(reader("ch_expdate_id") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_expdate_id")), DateTime.Now)
-                    customer.ExpiryDateP = If(reader("ch_expdate_p") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_expdate_p")), DateTime.Now)
-                    customer.ExpiryDateF = If(reader("ch_expdate_f") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_expdate_f")), DateTime.Now)
-                    customer.ExpiryDateI = If(reader("ch_expdate_i") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_expdate_i")), DateTime.Now)
-                    customer.ExpiryDateG = If(reader("ch_expdate_g") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_expdate_g")), DateTime.Now)
+                        ' A null expiry date reads as the current time, not as a missing date. Null
+                        ' numbers become 0, null text becomes "", and null attachments become an empty
+                        ' byte array.
+                        customer.ExpiryDateID = If(reader("ch_expdate_id") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_expdate_id")), DateTime.Now)
+                        customer.ExpiryDateP = If(reader("ch_expdate_p") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_expdate_p")), DateTime.Now)
+                        customer.ExpiryDateF = If(reader("ch_expdate_f") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_expdate_f")), DateTime.Now)
+                        customer.ExpiryDateI = If(reader("ch_expdate_i") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_expdate_i")), DateTime.Now)
+                        customer.ExpiryDateG = If(reader("ch_expdate_g") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_expdate_g")), DateTime.Now)
 
-                    customer.NoteID = If(reader("ch_note_id") IsNot DBNull.Value, reader("ch_note_id").ToString(), "")
-                    customer.NoteP = If(reader("ch_note_p") IsNot DBNull.Value, reader("ch_note_p").ToString(), "")
-                    customer.NoteF = If(reader("ch_note_f") IsNot DBNull.Value, reader("ch_note_f").ToString(), "")
-                    customer.NoteI = If(reader("ch_note_i") IsNot DBNull.Value, reader("ch_note_i").ToString(), "")
-                    customer.NoteG = If(reader("ch_note_g") IsNot DBNull.Value, reader("ch_note_g").ToString(), "")
-                    customer.MobileNumber = If(reader("ch_mobileno") IsNot DBNull.Value, reader("ch_mobileno").ToString(), "")
-                    customer.WorkPhone = If(reader("ch_workphone") IsNot DBNull.Value, reader("ch_workphone").ToString(), "")
-                    customer.Workplace = If(reader("ch_workplace") IsNot DBNull.Value, reader("ch_workplace").ToString(), "")
-                    customer.Email = If(reader("ch_email") IsNot DBNull.Value, reader("ch_email").ToString(), "")
-                    customer.Address = If(reader("ch_address") IsNot DBNull.Value, reader("ch_address").ToString(), "")
-                    customer.CommentsP = If(reader("ch_commentsp") IsNot DBNull.Value, reader("ch_commentsp").ToString(), "")
-                    customer.Comments = If(reader("ch_comments") IsNot DBNull.Value, reader("ch_comments").ToString(), "")
-                    customer.Block = If(reader("ch_block") IsNot DBNull.Value, Convert.ToInt32(reader("ch_block")), 0)
-                    customer.CompanyID = If(reader("cmp_id") IsNot DBNull.Value, Convert.ToInt32(reader("cmp_id")), 0)
+                        customer.NoteID = If(reader("ch_note_id") IsNot DBNull.Value, reader("ch_note_id").ToString(), "")
+                        customer.NoteP = If(reader("ch_note_p") IsNot DBNull.Value, reader("ch_note_p").ToString(), "")
+                        customer.NoteF = If(reader("ch_note_f") IsNot DBNull.Value, reader("ch_note_f").ToString(), "")
+                        customer.NoteI = If(reader("ch_note_i") IsNot DBNull.Value, reader("ch_note_i").ToString(), "")
+                        customer.NoteG = If(reader("ch_note_g") IsNot DBNull.Value, reader("ch_note_g").ToString(), "")
+                        customer.MobileNumber = If(reader("ch_mobileno") IsNot DBNull.Value, reader("ch_mobileno").ToString(), "")
+                        customer.WorkPhone = If(reader("ch_workphone") IsNot DBNull.Value, reader("ch_workphone").ToString(), "")
+                        customer.Workplace = If(reader("ch_workplace") IsNot DBNull.Value, reader("ch_workplace").ToString(), "")
+                        customer.Email = If(reader("ch_email") IsNot DBNull.Value, reader("ch_email").ToString(), "")
+                        customer.Address = If(reader("ch_address") IsNot DBNull.Value, reader("ch_address").ToString(), "")
+                        customer.CommentsP = If(reader("ch_commentsp") IsNot DBNull.Value, reader("ch_commentsp").ToString(), "")
+                        customer.Comments = If(reader("ch_comments") IsNot DBNull.Value, reader("ch_comments").ToString(), "")
+                        customer.Block = If(reader("ch_block") IsNot DBNull.Value, Convert.ToInt32(reader("ch_block")), 0)
+                        customer.CompanyID = If(reader("cmp_id") IsNot DBNull.Value, Convert.ToInt32(reader("cmp_id")), 0)
 
-                    customer.AttachmentID = If(reader("ch_image") IsNot DBNull.Value, DirectCast(reader("ch_image"), Byte()), New Byte() {})
-                    customer.AttachmentID = If(reader("ch_attachment_id") IsNot DBNull.Value, DirectCast(reader("ch_attachment_id"), Byte()), New Byte() {})
-                    customer.AttachmentP = If(reader("ch_attachment_p") IsNot DBNull.Value, DirectCast(reader("ch_attachment_p"), Byte()), New Byte() {})
-                    customer.AttachmentF = If(reader("ch_attachment_f") IsNot DBNull.Value, DirectCast(reader("ch_attachment_f"), Byte()), New Byte() {})
-                    customer.AttachmentI = If(reader("ch_attachment_i") IsNot DBNull.Value, DirectCast(reader("ch_attachment_i"), Byte()), New Byte() {})
-                    customer.AttachmentG = If(reader("ch_attachment_g") IsNot DBNull.Value, DirectCast(reader("ch_attachment_g"), Byte()), New Byte() {})
+                        customer.AttachmentID = If(reader("ch_image") IsNot DBNull.Value, DirectCast(reader("ch_image"), Byte()), New Byte() {})
+                        customer.AttachmentID = If(reader("ch_attachment_id") IsNot DBNull.Value, DirectCast(reader("ch_attachment_id"), Byte()), New Byte() {})
+                        customer.AttachmentP = If(reader("ch_attachment_p") IsNot DBNull.Value, DirectCast(reader("ch_attachment_p"), Byte()), New Byte() {})
+                        customer.AttachmentF = If(reader("ch_attachment_f") IsNot DBNull.Value, DirectCast(reader("ch_attachment_f"), Byte()), New Byte() {})
+                        customer.AttachmentI = If(reader("ch_attachment_i") IsNot DBNull.Value, DirectCast(reader("ch_attachment_i"), Byte()), New Byte() {})
+                        customer.AttachmentG = If(reader("ch_attachment_g") IsNot DBNull.Value, DirectCast(reader("ch_attachment_g"), Byte()), New Byte() {})
 
-                    customer.WarehouseID = If(reader("wh_id") IsNot DBNull.Value, Convert.ToInt32(reader("wh_id")), 0)
-                    customer.EnteredBy = If(reader("ch_enteredby") IsNot DBNull.Value, Convert.ToInt32(reader("ch_enteredby")), 0)
-                    ' A null entry time becomes DateTime.MinValue, unlike the expiry dates.
-                    customer.EnteredAt = If(reader("ch_enteredat") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_enteredat")), DateTime.MinValue)
-                    customer.Gender = If(reader("ch_gender") IsNot DBNull.Value, reader("ch_gender").ToString(), "")
-                    customer.Birthday = If(reader("ch_birthday") IsNot DBNull.Value, reader("ch_birthday").ToString(), "")
-                    customer.FloorID = If(reader("floor_id") IsNot DBNull.Value, Convert.ToInt32(reader("floor_id")), 0)
-                End If
-                reader.Close()
+                        customer.WarehouseID = If(reader("wh_id") IsNot DBNull.Value, Convert.ToInt32(reader("wh_id")), 0)
+                        customer.EnteredBy = If(reader("ch_enteredby") IsNot DBNull.Value, Convert.ToInt32(reader("ch_enteredby")), 0)
+                        ' A null entry time becomes DateTime.MinValue, unlike the expiry dates.
+                        customer.EnteredAt = If(reader("ch_enteredat") IsNot DBNull.Value, Convert.ToDateTime(reader("ch_enteredat")), DateTime.MinValue)
+                        customer.Gender = If(reader("ch_gender") IsNot DBNull.Value, reader("ch_gender").ToString(), "")
+                        customer.Birthday = If(reader("ch_birthday") IsNot DBNull.Value, reader("ch_birthday").ToString(), "")
+                        customer.FloorID = If(reader("floor_id") IsNot DBNull.Value, Convert.ToInt32(reader("floor_id")), 0)
+                    End If
+                    reader.Close()
                 End Using
             Catch ex As Exception
                 XtraMessageBox.Show("Error fetching customer data: " & ex.Message)

@@ -301,15 +301,15 @@ Public Class frmPricesRoom
             Using cmd As New SqlCommand("SELECT * from h_apartment WHERE atype_id =@atype_id AND  (a_active = 1) ", Conn)
                 cmd.Parameters.AddWithValue("@atype_id", SearchLookUpEdit2.EditValue)
                 Using Dr As SqlDataReader = cmd.ExecuteReader()
-                ' With several active rooms of the type, the loop leaves the last row's prices in
-                ' the dialog; with none, the price boxes stay empty.
-                While Dr.Read()
-                    frmPriceRoome.txtMaxDay.Text = Dr("a_price_d")
-                    frmPriceRoome.txtMinDay.Text = Dr("a_price_dm")
-                    frmPriceRoome.txtMaxMonth.Text = Dr("a_price_m")
-                    frmPriceRoome.txtMinMonth.Text = Dr("a_price_mm")
+                    ' With several active rooms of the type, the loop leaves the last row's prices in
+                    ' the dialog; with none, the price boxes stay empty.
+                    While Dr.Read()
+                        frmPriceRoome.txtMaxDay.Text = Dr("a_price_d")
+                        frmPriceRoome.txtMinDay.Text = Dr("a_price_dm")
+                        frmPriceRoome.txtMaxMonth.Text = Dr("a_price_m")
+                        frmPriceRoome.txtMinMonth.Text = Dr("a_price_mm")
 
-                End While
+                    End While
                 End Using
             End Using
         Catch ex As Exception

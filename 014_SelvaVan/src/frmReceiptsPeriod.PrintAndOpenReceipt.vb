@@ -254,181 +254,181 @@ Partial Public Class frmReceiptsPeriod
         Dim rec_id As Integer = 0
         Dim Pr_id As Integer = 0
         Try
-        ' Each selected row writes into the same frm fields, so the last valid selected row
-        ' decides what the form shows. The form is shown once, after the loop.
-        For Each selectedRow As Integer In rows
-            If Not selectedRow < 0 Then
-                ' The booking source list is filled before BookingSourceComboBox.EditValue is set
-                ' below.
-                frm.PopulateComboboxBS_Receipts()
-                ' The text is converted to Integer on assignment, so a non-numeric R_ID throws
-                ' here.
-                rec_id = grdReceipts.GetRowCellValue(selectedRow, "R_ID").ToString
-                frm.txttime_stamp.Value = grdReceipts.GetRowCellValue(selectedRow, "Receipt_date")
-                frm.Time_DTP_REC.EditValue = grdReceipts.GetRowCellValue(selectedRow, "Receipt_Time")
+            ' Each selected row writes into the same frm fields, so the last valid selected row
+            ' decides what the form shows. The form is shown once, after the loop.
+            For Each selectedRow As Integer In rows
+                If Not selectedRow < 0 Then
+                    ' The booking source list is filled before BookingSourceComboBox.EditValue is set
+                    ' below.
+                    frm.PopulateComboboxBS_Receipts()
+                    ' The text is converted to Integer on assignment, so a non-numeric R_ID throws
+                    ' here.
+                    rec_id = grdReceipts.GetRowCellValue(selectedRow, "R_ID").ToString
+                    frm.txttime_stamp.Value = grdReceipts.GetRowCellValue(selectedRow, "Receipt_date")
+                    frm.Time_DTP_REC.EditValue = grdReceipts.GetRowCellValue(selectedRow, "Receipt_Time")
 
-                bk_id = grdReceipts.GetRowCellValue(selectedRow, "B_Id").ToString
-                frm.txtBookingId.Text = bk_id ' data tansfer
-                frm.txtReceiptId.Text = rec_id ' data tansfer
+                    bk_id = grdReceipts.GetRowCellValue(selectedRow, "B_Id").ToString
+                    frm.txtBookingId.Text = bk_id ' data tansfer
+                    frm.txtReceiptId.Text = rec_id ' data tansfer
 
-                ' Only a value equal to 1 sets TaxIncluded, and any other value clears it.
-                frm.TaxIncluded = IIf(grdReceipts.GetRowCellValue(selectedRow, "rcpt_taxincluded") = 1, True, False)
-                frm.BookingSourceComboBox.EditValue = grdReceipts.GetRowCellValue(selectedRow, "BS_Id").ToString
-                frm.ReceiptNoTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Receipt_No").ToString
-                ' An unknown Receipt_Type leaves ReceiptType_CMB at its current index.
-                If grdReceipts.GetRowCellValue(selectedRow, "Receipt_Type") = "R" Then
-                    frm.ReceiptType_CMB.SelectedIndex = 0
-                ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Type") = "I" Then
-                    frm.ReceiptType_CMB.SelectedIndex = 1
-                ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Type") = "O" Then
-                    frm.ReceiptType_CMB.SelectedIndex = 2
+                    ' Only a value equal to 1 sets TaxIncluded, and any other value clears it.
+                    frm.TaxIncluded = IIf(grdReceipts.GetRowCellValue(selectedRow, "rcpt_taxincluded") = 1, True, False)
+                    frm.BookingSourceComboBox.EditValue = grdReceipts.GetRowCellValue(selectedRow, "BS_Id").ToString
+                    frm.ReceiptNoTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Receipt_No").ToString
+                    ' An unknown Receipt_Type leaves ReceiptType_CMB at its current index.
+                    If grdReceipts.GetRowCellValue(selectedRow, "Receipt_Type") = "R" Then
+                        frm.ReceiptType_CMB.SelectedIndex = 0
+                    ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Type") = "I" Then
+                        frm.ReceiptType_CMB.SelectedIndex = 1
+                    ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Type") = "O" Then
+                        frm.ReceiptType_CMB.SelectedIndex = 2
+                    End If
+                    If grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "C" Then ' INSERT CASH
+                        frm.Mode_CMB.SelectedIndex = 0
+                    ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "N" Then ' INSERT NET
+                        frm.Mode_CMB.SelectedIndex = 1
+                    ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "O" Then ' INSERT NET
+                        frm.Mode_CMB.SelectedIndex = 2
+                    ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "T" Then ' INSERT NET
+                        frm.Mode_CMB.SelectedIndex = 3
+                    End If
+
+                    Pr_id = Val(grdReceipts.GetRowCellValue(selectedRow, "ReceivedFrom_id").ToString)
+                    frm.txtPersonId.Text = Pr_id
+                    frm.ReceivedFromTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Received_From").ToString
+                    frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(selectedRow, "receipt_fromdate")
+                    frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(selectedRow, "receipt_todate")
+                    frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Purpose").ToString
+                    frm.AmtRcvd_TXT.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "total_received").ToString)
+                    frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(selectedRow, "Comments").ToString
+                    frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(selectedRow, "ue_name").ToString
+                    frm.TransNoTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Transaction_no").ToString
+                    ' DBNull counts as 0, so only a positive bank id is assigned to Bank_CMB.
+                    If IIf(IsDBNull(grdReceipts.GetRowCellValue(selectedRow, "ch_id_bank")), 0, grdReceipts.GetRowCellValue(selectedRow, "ch_id_bank")) > 0 Then
+                        frm.Bank_CMB.EditValue = grdReceipts.GetRowCellValue(selectedRow, "ch_id_bank")
+                    End If
+
+                    If grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "C" Then ' INSERT CASH
+                        frm.Mode_CMB.SelectedIndex = 0
+                    ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "N" Then ' INSERT NET
+                        frm.Mode_CMB.SelectedIndex = 1
+                    ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "O" Then ' INSERT NET
+                        frm.Mode_CMB.SelectedIndex = 2
+                    ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "T" Then ' INSERT NET
+                        frm.Mode_CMB.SelectedIndex = 3
+                    End If
+
+                    ' CBool accepts "True", "False" or numeric text. An empty string from DBNull
+                    ' throws InvalidCastException.
+                    frm.EnableVat_CHK.Checked = CBool(grdReceipts.GetRowCellValue(selectedRow, "VatEnabled").ToString)
+
+                    frm.txtvat_total.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount").ToString)
+                    ' Only a positive amount checks VAT_CHK, while zero or a negative amount unchecks
+                    ' it.
+                    If Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture)) > 0 Then
+                        frm.VAT_CHK.Checked = True
+                    Else
+                        frm.VAT_CHK.Checked = False
+                    End If
+
+
+                    frm.LodgingAmount_TXT.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount").ToString)
+
+                    If Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture)) > 0 Then ' IS THRE LODGING TAX OR VAT ON RECEIPT YES WE CHECK EM
+                        frm.LodgingTax_CHK.Checked = True
+                    Else
+                        frm.LodgingTax_CHK.Checked = False
+                    End If
+
+
+                    frm.txtinvoice_total.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "total_received").ToString)
+
+                    ' Index 2 is the "O" receipt type. Only that type shows ChRcpt_CMB.
+                    If frm.ReceiptType_CMB.SelectedIndex = 2 Then
+                        frm.ChRcpt_CMB.Visible = True
+                        frm.ChRcpt_CMB.EditValue = grdReceipts.GetRowCellValue(selectedRow, "ch_rcpt").ToString
+                    Else
+                        frm.ChRcpt_CMB.Visible = False
+                    End If
+
+                    ' Save is enabled when the receipt date is today and gFlag3 = 1, or for any date
+                    ' when gFlag2 = 1. For example, yesterday's receipt with gFlag3 = 1 and gFlag2 = 0
+                    ' stays read-only.
+                    Dim GridDT As Date = frm.txttime_stamp.Value.Date
+                    Dim SystemDT As Date = Date.Now.Date
+                    If Date.Compare(SystemDT, GridDT) = 0 AndAlso gFlag3 = 1 Then ' =0/ IS EQUAL  CONDITION
+                        frm.btnSave.Enabled = True
+                    ElseIf gFlag2 = 1 Then
+                        frm.btnSave.Enabled = True
+                    Else
+                        frm.btnSave.Enabled = False
+                    End If
+
+                    frm.txtUserName.Visible = True
+                    frm.txtUserName.Text = grdReceipts.GetRowCellValue(selectedRow, "u_name").ToString
+
+                    ' A postal_code of exactly "1" selects Female_RB_1, and every other value selects
+                    ' Male_RB_1.
+                    If grdReceipts.GetRowCellValue(selectedRow, "postal_code").ToString = "1" Then
+                        frm.Male_RB_1.Checked = False
+                        frm.Female_RB_1.Checked = True
+                    Else
+                        frm.Male_RB_1.Checked = True
+                        frm.Female_RB_1.Checked = False
+                    End If
+                    frm.txtTaxableAmount.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "before_tax").ToString) ' تحتوي فقط على Taxable Amount
+
+                    Dim RcType_FromGrid As Object = grdReceipts.GetRowCellValue(selectedRow, "RecType_Zatca") '"0" default if null
+                    Dim Rct_T As String
+
+                    ' DBNull and "0" both give "0". Any other value is used as its text.
+                    Rct_T = If(RcType_FromGrid IsNot DBNull.Value AndAlso RcType_FromGrid.ToString <> "0", RcType_FromGrid.ToString, "0")
+
+                    ' The flag stays True only while ComboInvType is set from the grid, and it is
+                    ' cleared again after the customer dialog.
+                    frm.suppressComboInvTypeEvent = True
+
+                    If Rct_T = "0" OrElse RcType_FromGrid Is DBNull.Value Then ' is company==true
+                        frm.ComboInvType.SelectedIndex = RecType_Zatca.Company
+                    Else
+                        frm.ComboInvType.SelectedIndex = RecType_Zatca.Individual
+
+                        ' **************GET THE PERSON DATA FROM GRID SO WE CONSTRUCT IT'S OBJECT ************
+                        Dim PersonFrm As CompanyForm = New CompanyForm()
+                        ' When the receipt has no h_customerCompany row, this returns an object with
+                        ' unset fields. CompanyForm opens modally before frm, once for each such
+                        ' selected row.
+                        Dim account As VAT.AccountingCustomerClass = GetCustomerDataByReceiptId(rec_id)
+                        ' Pass values to CompanyForm
+                        PersonFrm.PopulateCustomerData(account)
+                        ' **************GET THE PERSON DATA FROM GRID SO WE CONSTRUCT IT'S OBJECT ************
+
+                        PersonFrm.ShowDialog()
+                    End If
+                    frm.suppressComboInvTypeEvent = False
                 End If
-                If grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "C" Then ' INSERT CASH
-                    frm.Mode_CMB.SelectedIndex = 0
-                ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "N" Then ' INSERT NET
-                    frm.Mode_CMB.SelectedIndex = 1
-                ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "O" Then ' INSERT NET
-                    frm.Mode_CMB.SelectedIndex = 2
-                ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "T" Then ' INSERT NET
-                    frm.Mode_CMB.SelectedIndex = 3
-                End If
 
-                Pr_id = Val(grdReceipts.GetRowCellValue(selectedRow, "ReceivedFrom_id").ToString)
-                frm.txtPersonId.Text = Pr_id
-                frm.ReceivedFromTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Received_From").ToString
-                frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(selectedRow, "receipt_fromdate")
-                frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(selectedRow, "receipt_todate")
-                frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Purpose").ToString
-                frm.AmtRcvd_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
-                frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(selectedRow, "Comments").ToString
-                frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(selectedRow, "ue_name").ToString
-                frm.TransNoTextBox.Text = grdReceipts.GetRowCellValue(selectedRow, "Transaction_no").ToString
-                ' DBNull counts as 0, so only a positive bank id is assigned to Bank_CMB.
-                If IIf(IsDBNull(grdReceipts.GetRowCellValue(selectedRow, "ch_id_bank")), 0, grdReceipts.GetRowCellValue(selectedRow, "ch_id_bank")) > 0 Then
-                    frm.Bank_CMB.EditValue = grdReceipts.GetRowCellValue(selectedRow, "ch_id_bank")
-                End If
+                frm.SearchPersonPictureBox.Enabled = (gFlag2 = 1)
 
-                If grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "C" Then ' INSERT CASH
-                    frm.Mode_CMB.SelectedIndex = 0
-                ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "N" Then ' INSERT NET
-                    frm.Mode_CMB.SelectedIndex = 1
-                ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "O" Then ' INSERT NET
-                    frm.Mode_CMB.SelectedIndex = 2
-                ElseIf grdReceipts.GetRowCellValue(selectedRow, "Receipt_Mode") = "T" Then ' INSERT NET
-                    frm.Mode_CMB.SelectedIndex = 3
-                End If
+                ' This block sits outside the row-handle check, so it runs for every handle. For a
+                ' skipped negative handle it uses the bk_id from the previous row, or 0 if there was
+                ' none.
+                Try
+                    Dim dt_a As New DataTable
 
-                ' CBool accepts "True", "False" or numeric text. An empty string from DBNull
-                ' throws InvalidCastException.
-                frm.EnableVat_CHK.Checked = CBool(grdReceipts.GetRowCellValue(selectedRow, "VatEnabled").ToString)
-
-                frm.txtvat_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture))
-                ' Only a positive amount checks VAT_CHK, while zero or a negative amount unchecks
-                ' it.
-                If Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture)) > 0 Then
-                    frm.VAT_CHK.Checked = True
-                Else
-                    frm.VAT_CHK.Checked = False
-                End If
-
-
-                frm.LodgingAmount_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture))
-
-                If Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture)) > 0 Then ' IS THRE LODGING TAX OR VAT ON RECEIPT YES WE CHECK EM
-                    frm.LodgingTax_CHK.Checked = True
-                Else
-                    frm.LodgingTax_CHK.Checked = False
-                End If
-
-
-                frm.txtinvoice_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
-
-                ' Index 2 is the "O" receipt type. Only that type shows ChRcpt_CMB.
-                If frm.ReceiptType_CMB.SelectedIndex = 2 Then
-                    frm.ChRcpt_CMB.Visible = True
-                    frm.ChRcpt_CMB.EditValue = grdReceipts.GetRowCellValue(selectedRow, "ch_rcpt").ToString
-                Else
-                    frm.ChRcpt_CMB.Visible = False
-                End If
-
-                ' Save is enabled when the receipt date is today and gFlag3 = 1, or for any date
-                ' when gFlag2 = 1. For example, yesterday's receipt with gFlag3 = 1 and gFlag2 = 0
-                ' stays read-only.
-                Dim GridDT As Date = frm.txttime_stamp.Value.Date
-                Dim SystemDT As Date = Date.Now.Date
-                If Date.Compare(SystemDT, GridDT) = 0 AndAlso gFlag3 = 1 Then ' =0/ IS EQUAL  CONDITION
-                    frm.btnSave.Enabled = True
-                ElseIf gFlag2 = 1 Then
-                    frm.btnSave.Enabled = True
-                Else
-                    frm.btnSave.Enabled = False
-                End If
-
-                frm.txtUserName.Visible = True
-                frm.txtUserName.Text = grdReceipts.GetRowCellValue(selectedRow, "u_name").ToString
-
-                ' A postal_code of exactly "1" selects Female_RB_1, and every other value selects
-                ' Male_RB_1.
-                If grdReceipts.GetRowCellValue(selectedRow, "postal_code").ToString = "1" Then
-                    frm.Male_RB_1.Checked = False
-                    frm.Female_RB_1.Checked = True
-                Else
-                    frm.Male_RB_1.Checked = True
-                    frm.Female_RB_1.Checked = False
-                End If
-                frm.txtTaxableAmount.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(selectedRow, "before_tax"), System.Globalization.CultureInfo.InvariantCulture)) ' تحتوي فقط على Taxable Amount
-
-                Dim RcType_FromGrid As Object = grdReceipts.GetRowCellValue(selectedRow, "RecType_Zatca") '"0" default if null
-                Dim Rct_T As String
-
-                ' DBNull and "0" both give "0". Any other value is used as its text.
-                Rct_T = If(RcType_FromGrid IsNot DBNull.Value AndAlso RcType_FromGrid.ToString <> "0", RcType_FromGrid.ToString, "0")
-
-                ' The flag stays True only while ComboInvType is set from the grid, and it is
-                ' cleared again after the customer dialog.
-                frm.suppressComboInvTypeEvent = True
-
-                If Rct_T = "0" OrElse RcType_FromGrid Is DBNull.Value Then ' is company==true
-                    frm.ComboInvType.SelectedIndex = RecType_Zatca.Company
-                Else
-                    frm.ComboInvType.SelectedIndex = RecType_Zatca.Individual
-
-                    ' **************GET THE PERSON DATA FROM GRID SO WE CONSTRUCT IT'S OBJECT ************
-                    Dim PersonFrm As CompanyForm = New CompanyForm()
-                    ' When the receipt has no h_customerCompany row, this returns an object with
-                    ' unset fields. CompanyForm opens modally before frm, once for each such
-                    ' selected row.
-                    Dim account As VAT.AccountingCustomerClass = GetCustomerDataByReceiptId(rec_id)
-                    ' Pass values to CompanyForm
-                    PersonFrm.PopulateCustomerData(account)
-                    ' **************GET THE PERSON DATA FROM GRID SO WE CONSTRUCT IT'S OBJECT ************
-
-                    PersonFrm.ShowDialog()
-                End If
-                frm.suppressComboInvTypeEvent = False
-            End If
-
-            frm.SearchPersonPictureBox.Enabled = (gFlag2 = 1)
-
-            ' This block sits outside the row-handle check, so it runs for every handle. For a
-            ' skipped negative handle it uses the bk_id from the previous row, or 0 if there was
-            ' none.
-            Try
-                Dim dt_a As New DataTable
-
-                Using da_a As New SqlClient.SqlDataAdapter("SELECT dbo.h_apartment.a_name, dbo.h_apartmenttype.atype_name, dbo.h_bookings.ApartmentId
+                    Using da_a As New SqlClient.SqlDataAdapter("SELECT dbo.h_apartment.a_name, dbo.h_apartmenttype.atype_name, dbo.h_bookings.ApartmentId
                          FROM  dbo.h_apartment INNER JOIN
                          dbo.h_apartmenttype ON dbo.h_apartment.atype_id = dbo.h_apartmenttype.atype_id INNER JOIN
                          dbo.h_bookings ON dbo.h_apartment.a_id = dbo.h_bookings.ApartmentId
                         WHERE (dbo.h_apartment.a_active = 1) AND  b_id = " & bk_id, Conn)
-                    da_a.Fill(dt_a)
-                    If dt_a.Rows.Count > 0 Then
-                        frm.ApartmentName_LBL.Text = dt_a.Rows(0).Item("a_name").ToString
-                    End If
-                End Using
-            Catch ex As Exception
-            End Try
-        Next
+                        da_a.Fill(dt_a)
+                        If dt_a.Rows.Count > 0 Then
+                            frm.ApartmentName_LBL.Text = dt_a.Rows(0).Item("a_name").ToString
+                        End If
+                    End Using
+                Catch ex As Exception
+                End Try
+            Next
         Catch ex As Exception
             ' A row value that fails to convert ends the loop; the wait form is closed before the message.
             MainForm.SplashScreenManager2.CloseWaitForm()

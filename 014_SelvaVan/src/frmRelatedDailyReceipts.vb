@@ -157,16 +157,16 @@ Public Class frmRelatedDailyReceipts
 
                 frm.EnableVat_CHK.Checked = grdReceipts.GetRowCellValue(rh, "VatEnabled").ToString()
                 ' Val reads the leading number of the text; empty text gives 0.
-                frm.txtvat_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rh, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture))
-                frm.LodgingAmount_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rh, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture))
-                frm.txtinvoice_total.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rh, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
+                frm.txtvat_total.Text = Val(grdReceipts.GetRowCellValue(rh, "Vat_Amount").ToString())
+                frm.LodgingAmount_TXT.Text = Val(grdReceipts.GetRowCellValue(rh, "LodgingTaxAmount").ToString())
+                frm.txtinvoice_total.Text = Val(grdReceipts.GetRowCellValue(rh, "total_received").ToString())
                 receivedFromId = Val(grdReceipts.GetRowCellValue(rh, "ReceivedFrom_id").ToString())
                 frm.txtPersonId.Text = receivedFromId
                 frm.ReceivedFromTextBox.Text = grdReceipts.GetRowCellValue(rh, "Received_From").ToString()
                 frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rh, "receipt_fromdate")
                 frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rh, "receipt_todate")
                 frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(rh, "Purpose").ToString()
-                frm.AmtRcvd_TXT.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rh, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
+                frm.AmtRcvd_TXT.Text = Val(grdReceipts.GetRowCellValue(rh, "total_received").ToString())
                 frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(rh, "Comments").ToString()
                 frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(rh, "ue_name").ToString()
                 frm.TransNoTextBox.Text = grdReceipts.GetRowCellValue(rh, "Transaction_no").ToString()
@@ -207,7 +207,7 @@ Public Class frmRelatedDailyReceipts
                     frm.Female_RB_1.Checked = False
                 End If
 
-                frm.txtTaxableAmount.Text = Val(Convert.ToString(grdReceipts.GetRowCellValue(rh, "before_tax"), System.Globalization.CultureInfo.InvariantCulture))
+                frm.txtTaxableAmount.Text = Val(grdReceipts.GetRowCellValue(rh, "before_tax").ToString())
 
                 Dim RecType_Zatca As Object = grdReceipts.GetRowCellValue(rh, "RecType_Zatca")
                 ' NULL and "0" both become "0". Any other stored value is kept as text and selects
@@ -550,7 +550,7 @@ Public Class frmRelatedDailyReceipts
             Catch ex As Exception
 
             End Try
-            frm.AmtRcvd_TXT.Text = Val(Convert.ToString(RentalAmount, System.Globalization.CultureInfo.InvariantCulture)) ' Set the RentalAmount value in the receipt form
+            frm.AmtRcvd_TXT.Text = Val(RentalAmount.ToString()) ' Set the RentalAmount value in the receipt form
 
             ' Count the receipts of this booking
             Dim numReceipts As Integer = 0
@@ -625,13 +625,13 @@ Public Class frmRelatedDailyReceipts
                     frm.ReceiptType_CMB.SelectedIndex = 1
                 End If
                 frm.EnableVat_CHK.Checked = grdRefunds.GetRowCellValue(rh, "VatEnabled").ToString()
-                frm.txtvat_total.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rh, "Vat_Amount"), System.Globalization.CultureInfo.InvariantCulture))
-                frm.LodgingAmount_TXT.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rh, "LodgingTaxAmount"), System.Globalization.CultureInfo.InvariantCulture))
-                frm.txtinvoice_total.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rh, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
+                frm.txtvat_total.Text = Val(grdRefunds.GetRowCellValue(rh, "Vat_Amount").ToString())
+                frm.LodgingAmount_TXT.Text = Val(grdRefunds.GetRowCellValue(rh, "LodgingTaxAmount").ToString())
+                frm.txtinvoice_total.Text = Val(grdRefunds.GetRowCellValue(rh, "total_received").ToString())
                 ReceivedFrom_id = Val(grdRefunds.GetRowCellValue(rh, "ReceivedFrom_id").ToString())
                 frm.ReceivedFromTextBox.Text = grdRefunds.GetRowCellValue(rh, "Received_From").ToString()
                 frm.PurposeTextBox.Text = grdRefunds.GetRowCellValue(rh, "Purpose").ToString()
-                frm.AmtRcvd_TXT.Text = Val(Convert.ToString(grdRefunds.GetRowCellValue(rh, "total_received"), System.Globalization.CultureInfo.InvariantCulture))
+                frm.AmtRcvd_TXT.Text = Val(grdRefunds.GetRowCellValue(rh, "total_received").ToString())
                 frm.CommentsTextBox.Text = grdRefunds.GetRowCellValue(rh, "Comments").ToString()
                 If grdRefunds.GetRowCellValue(rh, "Receipt_Mode") = "C" Then
                     frm.Mode_CMB.SelectedIndex = 0

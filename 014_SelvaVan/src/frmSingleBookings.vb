@@ -1175,7 +1175,7 @@ order by receipt_date", Conn)
             End Try
 
 
-            Newform.AmtRcvd_TXT.Text = Val(Convert.ToString(RentalAmount, Globalization.CultureInfo.InvariantCulture))
+            Newform.AmtRcvd_TXT.Text = Val(RentalAmount.ToString)
             Newform.ReceivedFromTextBox.Text = Ch_name.ToString
             Dim iRcptsCnt As Integer = 0
             Dim Purpouse As String = ""
