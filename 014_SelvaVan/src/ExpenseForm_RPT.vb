@@ -112,11 +112,10 @@ ORDER BY exp_date", Conn)
             GridControl2.DataSource = dv
         End If
     End Sub
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25F, FontStyle.Bold)
     Private Sub GridView2_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles GridView2.CustomDrawFooterCell
 
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         ' The footer shows the sum rounded to whole units with thousands separators, e.g. 12345.6
         ' shows as "12,346", while the cells use N2.

@@ -17,6 +17,8 @@ Public Module GlobalModule
     Public Address_srvr As String = My.Settings.Address_srvr
     Public xmlUserPass As String = My.Settings.xmlUserPass
     Public gDataset As New DataSet
+    ''' <summary>The bold font the grids' footers are drawn in: made once and shared, not made on every draw.</summary>
+    Public ReadOnly gFooterFont As New Font("Tahoma", 8.25F, FontStyle.Bold)
 #End Region
 
 #Region "User, branch and period"

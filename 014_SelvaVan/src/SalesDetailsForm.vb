@@ -4,14 +4,13 @@ Imports DevExpress.XtraGrid
 
 Public Class SalesDetailsForm
     Private sumItem As GridColumnSummaryItem
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub SalesDetailsForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         GridView1.Columns("Total").Summary.Add(SummaryItemType.Sum, "Total", "{0}")
     End Sub
 
     Private Sub grd_V_CustomDrawFooterCell(ByVal sender As System.Object, ByVal e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
 
         ' Replaces the "{0}" format set in Load: the footer shows the sum rounded with separators,

@@ -60,10 +60,9 @@ Public Class SalesForm
             frm.ShowDialog()
         End Using
     End Sub
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grd_V_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grd_V.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         ' The footer shows whole numbers with grouping, e.g. 12345.6 is drawn as "12,346".
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)

@@ -39,11 +39,10 @@ Public Class TargetForm_Hesab
         GridControl1.Visible = True
 
     End Sub
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25F, FontStyle.Bold)
     Private Sub GridView1_CustomDrawFooterCell(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
 
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         ' Replaces the "{0}" format given to the summaries at load, so footer totals show whole
         ' numbers with thousands separators.

@@ -96,7 +96,6 @@ Partial Public Class frmPerson
                         customer.Birthday = If(reader("ch_birthday") IsNot DBNull.Value, reader("ch_birthday").ToString(), "")
                         customer.FloorID = If(reader("floor_id") IsNot DBNull.Value, Convert.ToInt32(reader("floor_id")), 0)
                     End If
-                    reader.Close()
                 End Using
             Catch ex As Exception
                 XtraMessageBox.Show("Error fetching customer data: " & ex.Message)

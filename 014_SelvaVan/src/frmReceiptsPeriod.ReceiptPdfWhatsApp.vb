@@ -168,7 +168,6 @@ Partial Public Class frmReceiptsPeriod
                             Dim encoding As New UTF8Encoding()
                             Dim bytes As Byte()
                             bytes = encoding.GetBytes(postData)
-                            Dim sr As StreamReader
                             request.Method = "POST"
                             request.ContentType = "application/x-www-form-urlencoded"
                             Using reqStream As Stream = request.GetRequestStream()
@@ -179,12 +178,10 @@ Partial Public Class frmReceiptsPeriod
                             ' reaches the success message, because the body only goes to the
                             ' console.
                             Using response As WebResponse = request.GetResponse()
-                                sr = New StreamReader(response.GetResponseStream())
-                                Using sr
+                                Using sr As New StreamReader(response.GetResponseStream())
                                     Console.WriteLine(sr.ReadToEnd())
                                 End Using
                             End Using
-                            sr.Close()
                         End Using
                     End Using
 
@@ -327,19 +324,16 @@ Partial Public Class frmReceiptsPeriod
                             Dim encoding As New UTF8Encoding()
                             Dim bytes As Byte()
                             bytes = encoding.GetBytes(postData)
-                            Dim sr As StreamReader
                             request.Method = "POST"
                             request.ContentType = "application/x-www-form-urlencoded"
                             Using reqStream As Stream = request.GetRequestStream()
                                 reqStream.Write(bytes, 0, bytes.Length)
                             End Using
                             Using response As WebResponse = request.GetResponse()
-                                sr = New StreamReader(response.GetResponseStream())
-                                Using sr
+                                Using sr As New StreamReader(response.GetResponseStream())
                                     Console.WriteLine(sr.ReadToEnd())
                                 End Using
                             End Using
-                            sr.Close()
                         End Using
                     End Using
 

@@ -280,13 +280,12 @@ Public Class frmSingleBookings
         isButtonClicked = True
         Get_Bookings_OUT()
     End Sub
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     ''' <summary>
     ''' The footer shows at most two decimals, so 1500.5 shows as 1500.5 and 1500.00 as 1500.
     ''' </summary>
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:0.##}", e.Info.SummaryItem.SummaryValue)
     End Sub

@@ -54,11 +54,10 @@ Public Class frm_BookingHR
         End Try
 
     End Sub
-    Private Shared ReadOnly footerFont As New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
 
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = System.Drawing.Color.Black
         ' The footer shows whole numbers with separators, e.g. 12345.6 as "12,346", while cells
         ' use N2.

@@ -59,11 +59,10 @@ Public Class frm_Bookingg
         Get_Booking()
     End Sub
 
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25F, FontStyle.Bold)
     Private Sub Booking_DGV_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles Booking_DGV.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
 
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         ' Footer shows whole numbers with grouping, e.g. 12345.6 shows as "12,346".
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)

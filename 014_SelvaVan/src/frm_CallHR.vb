@@ -62,10 +62,9 @@ Public Class frm_CallHR
         Get_Booking()
     End Sub
 
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         ' The footer shows the sum rounded with thousands separators, e.g. 12345.6 becomes
         ' "12,346"; the clipboard copy uses the raw SummaryValue and keeps the decimals.

@@ -58,12 +58,11 @@ Public Class frm_CallHR_Night
     Private Sub SimpleButton1_Click(sender As Object, e As EventArgs) Handles SimpleButton1.Click
         Get_Booking()
     End Sub
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(ByVal sender As Object, ByVal e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
 
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
 
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
 
         ' The footer shows the sum rounded to whole numbers, for example 1234.5 as "1,235". The

@@ -52,10 +52,9 @@ Public Class frm_GuardHR
         End Try
     End Sub
     Dim sumItem As GridColumnSummaryItem
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(ByVal sender As Object, ByVal e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         ' The footer shows the sum rounded with thousands separators. For example, 1234567.5
         ' displays as 1,234,568.

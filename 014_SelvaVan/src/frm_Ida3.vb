@@ -77,10 +77,9 @@ Public Class frm_Ida3
         Call Get_Weltenix()
     End Sub
 
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25F, FontStyle.Bold)
     Private Sub GridView1_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Blue
         Dim currentSummaryItem As DevExpress.XtraGrid.GridSummaryItem = TryCast(e.Info.SummaryItem, DevExpress.XtraGrid.GridSummaryItem)
         ' Footer shows the sum grouped and without decimals, e.g. 1234567.4 as "1,234,567".

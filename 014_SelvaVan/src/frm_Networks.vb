@@ -177,10 +177,9 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
         Call Get_Weltenix()
     End Sub
 
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         ' The footer shows whole numbers with thousands separators, e.g. 12345.6 shows as
         ' "12,346".
@@ -188,7 +187,7 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
     End Sub
     Private Sub gridview1_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
     End Sub

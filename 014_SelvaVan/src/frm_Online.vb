@@ -182,11 +182,10 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
         Get_Weltenix()
     End Sub
 
-    Private Shared ReadOnly footerFont As New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
 
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = System.Drawing.Color.Black
         ' Formats the sum with thousands separators, e.g. 1234567 shows as 1,234,567.
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
@@ -194,7 +193,7 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
     Private Sub gridview1_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
 
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = System.Drawing.Color.Black
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)
     End Sub

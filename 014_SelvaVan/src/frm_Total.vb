@@ -61,12 +61,11 @@ Public Class frm_Total
     End Sub
 
 
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25!, FontStyle.Bold)
     Private Sub Booking_DGV_CustomDrawFooterCell(ByVal sender As Object, ByVal e As FooterCellCustomDrawEventArgs) Handles Booking_DGV.CustomDrawFooterCell
         ' Enable text alignment.
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
         ' Style the footer cell grand total text.
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         ' Shows the sum with thousands separators and no decimals, so 12345.6 appears as "12,346".
         e.Info.DisplayText = e.Info.SummaryItem.GetFormatDisplayText("{0:#,##0}", e.Info.SummaryItem.SummaryValue)

@@ -157,10 +157,9 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
         Get_Weltenix()
     End Sub
 
-    Private Shared ReadOnly footerFont As New Drawing.Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(ByVal sender As Object, ByVal e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         ' The footer shows whole numbers with separators even though cells use N2. For example, a
         ' sum of 12345.678 shows as "12,346".

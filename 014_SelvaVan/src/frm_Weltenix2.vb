@@ -85,10 +85,9 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
         Get_Weltenix()
     End Sub
 
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub grdBookings_CustomDrawFooterCell(sender As Object, e As FooterCellCustomDrawEventArgs) Handles grdBookings.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = System.Drawing.Color.Black
         ' This replaces the "{0}" text given on Load. 1234.56 shows as 1,235, but the copy menu
         ' puts the raw SummaryValue on the clipboard.

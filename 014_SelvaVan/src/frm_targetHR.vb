@@ -35,10 +35,9 @@ Public Class frm_targetHR
         GridControl1.Visible = True
     End Sub
 
-    Private Shared ReadOnly footerFont As New Font("Tahoma", 8.25, FontStyle.Bold)
     Private Sub GridView1_CustomDrawFooterCell(sender As Object, e As DevExpress.XtraGrid.Views.Grid.FooterCellCustomDrawEventArgs) Handles GridView1.CustomDrawFooterCell
         e.Appearance.TextOptions.HAlignment = DevExpress.Utils.HorzAlignment.Center
-        e.Appearance.Font = footerFont
+        e.Appearance.Font = gFooterFont
         e.Appearance.ForeColor = Color.Black
         ' This replaces the "{0}" format given when the summaries were added, so totals show
         ' grouped and rounded to whole units: 1234567.8 becomes 1,234,568.
