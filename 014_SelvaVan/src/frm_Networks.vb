@@ -25,7 +25,9 @@ Public Class frm_Networks
         ' The footer sums are added once at load. The CustomDrawFooterCell handlers format them.
         grdBookings.Columns("Network").Summary.Add(DevExpress.Data.SummaryItemType.Sum, "Network", "{0}")
         GridView1.Columns("Network").Summary.Add(DevExpress.Data.SummaryItemType.Sum, "Network", "{0}")
-        MainForm.SplashScreenManager2.CloseWaitForm()
+        If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+            MainForm.SplashScreenManager2.CloseWaitForm()
+        End If
     End Sub
     Sub fillcomboxEdit()
         Try
@@ -36,6 +38,10 @@ Public Class frm_Networks
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
             CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
@@ -75,6 +81,10 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
                 GridControl1.DataSource = ds.Tables("Bookings")
                 MainForm.SplashScreenManager2.CloseWaitForm()
             Catch ex As Exception
+                If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                    MainForm.SplashScreenManager2.CloseWaitForm()
+                End If
+                XtraMessageBox.Show(ex.Message, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             End Try
         Else
@@ -117,6 +127,10 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
                 GridControl1.DataSource = ds.Tables("Bookings")
                 MainForm.SplashScreenManager2.CloseWaitForm()
             Catch ex As Exception
+                If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                    MainForm.SplashScreenManager2.CloseWaitForm()
+                End If
+                XtraMessageBox.Show(ex.Message, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             End Try
         End If
@@ -145,6 +159,10 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
             GridControl2.DataSource = ds_Details.Tables("Bookings_Details")
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
