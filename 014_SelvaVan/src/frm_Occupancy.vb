@@ -96,7 +96,10 @@ Public Class frm_Occupancy
 
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-            Exit Try
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
