@@ -43,6 +43,10 @@ Public Class frm_TotalBoo
             GridControl1.DataSource = ds_Details.Tables("Bookings_Details")
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 
