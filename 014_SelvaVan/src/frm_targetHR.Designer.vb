@@ -88,7 +88,7 @@ Partial Class frm_targetHR
         Me.GridColumn8.FieldName = "safy"
         Me.GridColumn8.Name = "GridColumn8"
         Me.GridColumn8.UnboundExpression = "[cash_amt] - Iif(IsNullOrEmpty([rf_amt]), 0, [rf_amt])"
-        Me.GridColumn8.UnboundType = DevExpress.Data.UnboundColumnType.[Integer]
+        Me.GridColumn8.UnboundType = DevExpress.Data.UnboundColumnType.Decimal
         Me.GridColumn8.Visible = True
         Me.GridColumn8.VisibleIndex = 1
         Me.GridColumn8.Width = 104
