@@ -255,6 +255,7 @@ Partial Public Class frmreceiptPreview
                 ' below is the one that uses the final state of every box.
                 VAT_CHK.Checked = True
                 LodgingTax_CHK.Checked = True
+                EnableVat_CHK.Checked = True
 
                 EnableVat_CHK.Enabled = (gFlag2 = 1)
 
@@ -341,7 +342,6 @@ Partial Public Class frmreceiptPreview
             Me.BeforeTax_TXT.Text = "0"
         End If
         If Me.TaxIncluded Then
-            Me.EnableVat_CHK.Checked = True
             If VAT_CHK.Checked Then
                 ' The received amount already includes VAT, so VAT is taken out rather than added
                 ' on. With an amount of 115 and VatRate 15: 115 − 115 × 100 / 115 = 15. Rounding
@@ -426,8 +426,8 @@ Partial Public Class frmreceiptPreview
             Me.txtTaxableAmount.Text = (bt + la).ToString()
         End If
 
-        ' With VAT switched off, every tax field is cleared and the invoice total is the received
-        ' amount exactly as typed.
+        ' With VAT switched off, every tax field is cleared, and the invoice total and the taxable
+        ' amount are the received amount exactly as typed.
         If Me.EnableVat_CHK.Checked = False Then
 
             LodgingAmtTemp = 0
@@ -438,6 +438,7 @@ Partial Public Class frmreceiptPreview
             Me.txtvat_total.Text = 0
             Me.LodgingAmount_TXT.Text = 0
             Me.txtinvoice_total.Text = Me.AmtRcvd_TXT.Text
+            Me.txtTaxableAmount.Text = Me.AmtRcvd_TXT.Text
         End If
         ' Receipt type 1 (the insurance wording in SetPurpose) carries no tax. This runs last, so
         ' it overrides both branches above, and the whole amount counts as taxable.
@@ -480,9 +481,9 @@ Partial Public Class frmreceiptPreview
                     str = str + "#شقة#" + ApartmentName_LBL.Text.ToString
                 End If
 
-                ' This runs after the type branches, so for gScreen 1 it replaces whatever text
-                ' they built. Type 2 then appends to it.
-                If GlobalModule.gScreen = 1 Then
+                ' This runs after the type branches, so for gScreen 1 it replaces the text they
+                ' built for every type but 0. Type 2 then appends to it.
+                If GlobalModule.gScreen = 1 AndAlso ReceiptType_CMB.SelectedIndex <> 0 Then
                     str = "دفعة من تامين " + FromDate_DTP_1.Text.ToString + " " + ApartmentName_LBL.Text
                 End If
                 If ReceiptType_CMB.SelectedIndex = 2 Then
@@ -518,7 +519,7 @@ Partial Public Class frmreceiptPreview
         CalcTax()
     End Sub
 
-    Private Sub VAT_CHK_CheckedChanged(sender As Object, e As EventArgs) Handles VAT_CHK.CheckedChanged
+    Private Sub VAT_CHK_CheckedChanged(sender As Object, e As EventArgs) Handles VAT_CHK.CheckedChanged, EnableVat_CHK.CheckedChanged
         CalcTax()
     End Sub
     Dim mChangeDateBasedAmt As Boolean = False
