@@ -94,7 +94,7 @@ Partial Public Class frmreceiptPreview
 
     ''' <summary>
     ''' Builds the invoice object from the form controls. If any step throws, the error is shown and
-    ''' the object is returned filled only up to that point, so callers can get a partial invoice.
+    ''' Nothing is returned, so callers never get a partial invoice.
     ''' </summary>
     Friend Function FillInv2(ByVal InvDate_Var As Date,
                              ByVal var_InvoiceTypeCode_Name As String, ByVal var_InovoiceTypeCode As String, Optional ByVal RefInvoiceForCreditAndDebit As String = "") As VAT.InvoiceResultClass
@@ -120,7 +120,7 @@ Partial Public Class frmreceiptPreview
                 ' 381 and 383 are the credit and debit note type codes, and only they get a
                 ' document reference.
                 If var_InovoiceTypeCode.ToString = "381" Or var_InovoiceTypeCode = "383" Then
-                    .InvoiceDocumentReference_ID = "555555"
+                    .InvoiceDocumentReference_ID = RefInvoiceForCreditAndDebit
                 End If
                 ' Sets the form-level ICV and pihContent values as well, so after this call they
                 ' hold the values used by the last invoice built.
@@ -146,7 +146,7 @@ Partial Public Class frmreceiptPreview
 
                 End With
                 ' Index 1 is business-to-business and needs CustomerInfo to be loaded. If it is
-                ' Nothing, the exception is caught and a partial invoice is returned. Any other
+                ' Nothing, the exception is caught and Nothing is returned. Any other
                 ' index, including -1, is treated as a consumer invoice with an empty buyer.
                 If ComboInvType.SelectedIndex = 1 Then  ''BtoB
                     With .CustomerClass_Var
@@ -262,8 +262,8 @@ Partial Public Class frmreceiptPreview
             End With
             Return args
         Catch ex As Exception
-            MsgBox(ex.Message, , MsgBoxStyle.Critical)
-            Return args
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
+            Return Nothing
         End Try
     End Function
 
@@ -272,7 +272,7 @@ Partial Public Class frmreceiptPreview
     ''' <summary>
     ''' Signs the invoice XML at the given path and writes the signed document back over that same
     ''' file. Returns True only when the signer reports success. Any exception, such as a missing
-    ''' file, bad XML or bad Base64, returns False with no message.
+    ''' file, bad XML or bad Base64, shows the error message and returns False.
     ''' </summary>
     Private Function SignInvoiceByFilePath(FilePath_var As String, SignWithPCSID As Boolean) As Boolean
         Try
@@ -343,6 +343,7 @@ Partial Public Class frmreceiptPreview
             Return False
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
             Return False
         End Try
     End Function

@@ -425,6 +425,7 @@ Partial Public Class frmreceiptPreview
     End Sub
     Private Sub ProcessInvoice_Simplified()
         Dim invResult As VAT.InvoiceResultClass = FillInv2(Now.Date, VAT.InovoiceTypeNameClass.List.Simplified, VAT.InovoiceTypeClass.List.InvoiceDoc, "")
+        If invResult Is Nothing Then Exit Sub
         Dim my7x As UblLarsen.Ubl2.InvoiceType = VAT.PopulateInvoiceWithSampleData_Invoice(invResult)
         Dim savedfile As String = Path.Combine("inv", invResult.ID & "_Simplified.xml")
         VAT.SaveXML_File(my7x, savedfile)
@@ -457,6 +458,7 @@ Partial Public Class frmreceiptPreview
     End Sub
     Private Sub ProcessInvoice_Standard()
         Dim invResult As VAT.InvoiceResultClass = FillInv2(Now.Date, VAT.InovoiceTypeNameClass.List.Standared, VAT.InovoiceTypeClass.List.InvoiceDoc, "")
+        If invResult Is Nothing Then Exit Sub
         Dim my7x As UblLarsen.Ubl2.InvoiceType = VAT.PopulateInvoiceWithSampleData_Invoice(invResult)
         Dim savedfile As String = Path.Combine("inv", invResult.ID & "_Standard.xml")
         VAT.SaveXML_File(my7x, savedfile)
