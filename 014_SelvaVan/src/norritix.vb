@@ -58,17 +58,17 @@ FROM dbo.Config
 CROSS JOIN dbo.nmtp_log
 INNER JOIN dbo.h_bookings ON dbo.nmtp_log.table_id = dbo.h_bookings.B_Id
 INNER JOIN h_ntmp_errorcode AS e ON nmtp_log.log_errorcodes = e.error_code
-WHERE dbo.h_bookings.B_date BETWEEN
- @FromDate and @ToDate "
+WHERE dbo.h_bookings.B_date >= @FromDate
+ AND dbo.h_bookings.B_date < @ToDate "
 
 
             If Not Conn.State = ConnectionState.Open Then Conn.Open()
 
             Dim adapter As New SqlDataAdapter(Spare, Conn)
-            ' Both bounds are cut to midnight, and BETWEEN includes both ends. For 5 to 7 the
-            ' range therefore ends at 7 00:00:00, and later bookings on the 7th fall outside it.
+            ' Both bounds are cut to midnight, and the upper bound is the day after the end date,
+            ' excluded. For 5 to 7 the range therefore covers the whole of the 7th.
             adapter.SelectCommand.Parameters.Add("@FromDate", SqlDbType.DateTime).Value = CDate(From_data.EditValue).Date
-            adapter.SelectCommand.Parameters.Add("@ToDate", SqlDbType.DateTime).Value = CDate(ToDate_data.EditValue).Date
+            adapter.SelectCommand.Parameters.Add("@ToDate", SqlDbType.DateTime).Value = CDate(ToDate_data.EditValue).Date.AddDays(1)
             adapter.Fill(k_Dataset, "norritix")
 
 
@@ -82,6 +82,7 @@ WHERE dbo.h_bookings.B_date BETWEEN
                 GridControl1.DataSource = k_Dataset.Tables("norritix")
             End If
         Catch ex As Exception
+            MessageBox.Show("حدث خطأ أثناء تحميل البيانات: " & ex.Message)
         Finally
             ' This closes the shared connection even if it was already open on entry.
             If Conn.State = ConnectionState.Open Then Conn.Close()
