@@ -288,7 +288,7 @@ Partial Class rpt_Masroofat
         Margins = New DevExpress.Drawing.DXMargins(82.0!, 37.0!, 26.45833!, 21.16667!)
         PageHeight = 2794
         PageWidth = 2159
-        ParameterPanelLayoutItems.AddRange(New DevExpress.XtraReports.Parameters.ParameterPanelLayoutItem() {New DevExpress.XtraReports.Parameters.ParameterLayoutItem(CityId, DevExpress.XtraReports.Parameters.Orientation.Horizontal), New DevExpress.XtraReports.Parameters.ParameterLayoutItem(Startdate, DevExpress.XtraReports.Parameters.Orientation.Horizontal)})
+        ParameterPanelLayoutItems.AddRange(New DevExpress.XtraReports.Parameters.ParameterPanelLayoutItem() {New DevExpress.XtraReports.Parameters.ParameterLayoutItem(CityId, DevExpress.XtraReports.Parameters.Orientation.Horizontal), New DevExpress.XtraReports.Parameters.ParameterLayoutItem(Startdate, DevExpress.XtraReports.Parameters.Orientation.Horizontal), New DevExpress.XtraReports.Parameters.ParameterLayoutItem(EndDate, DevExpress.XtraReports.Parameters.Orientation.Horizontal)})
         Parameters.AddRange(New DevExpress.XtraReports.Parameters.Parameter() {CityId, Startdate, EndDate})
         ReportUnit = DevExpress.XtraReports.UI.ReportUnit.TenthsOfAMillimeter
         RightToLeft = DevExpress.XtraReports.UI.RightToLeft.Yes
