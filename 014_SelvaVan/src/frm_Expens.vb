@@ -38,8 +38,14 @@ Public Class frm_Expens
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
             CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible = True Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
-        MainForm.SplashScreenManager2.CloseWaitForm()
+        If MainForm.SplashScreenManager2.IsSplashFormVisible = True Then
+            MainForm.SplashScreenManager2.CloseWaitForm()
+        End If
     End Sub
     Private Sub Get_Weltenix()
         MainForm.SplashScreenManager2.ShowWaitForm()
@@ -70,6 +76,10 @@ Public Class frm_Expens
             GridControl1.DataSource = ds.Tables("Bookings")
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible = True Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
