@@ -134,57 +134,67 @@ Public Class frm_GuardHR
 
             ' Open the SQL connection
             sqlConnection.Open()
+            ' The delete and the inserts are one transaction, committed once every row is in, so a
+            ' file that cannot be read or a row that fails leaves h_employee as it was.
+            Dim tran As SqlTransaction = sqlConnection.BeginTransaction()
+            sqlCommand.Transaction = tran
+            Dim excelConnection As OleDbConnection = Nothing
             Try
-                ' Runs before the workbook is opened, so a file that cannot be read leaves
-                ' h_employee empty. The reseed makes the reimported rows number from the start
-                ' again.
-                Using Cmd As New SqlCommand("DELETE FROM h_employee; DBCC CHECKIDENT (h_employee, RESEED, 0);", sqlConnection)
-                    Cmd.ExecuteNonQuery()
-                End Using
-            Catch ex As Exception
-                WriteLog("DELETE: FROM: h_employee:" & ex.Message)
+                Try
+                    ' The reseed makes the reimported rows number from the start again.
+                    Using Cmd As New SqlCommand("DELETE FROM h_employee; DBCC CHECKIDENT (h_employee, RESEED, 0);", sqlConnection, tran)
+                        Cmd.ExecuteNonQuery()
+                    End Using
+                Catch ex As Exception
+                    WriteLog("DELETE: FROM: h_employee:" & ex.Message)
+                End Try
+                ' Create a Excel connection string
+                Dim excelConnectionString As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & filePath & ";Extended Properties=""Excel 12.0 Xml;HDR=YES"";"
+
+                ' Create a OleDbConnection object
+                excelConnection = New OleDbConnection(excelConnectionString)
+
+                ' Open the OleDbConnection
+                excelConnection.Open()
+
+                ' Get the name of the sheet in the Excel file
+                Dim sheetName As String = excelConnection.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, Nothing).Rows(0)("TABLE_NAME").ToString()
+
+                ' Create a OleDbCommand object to query the Excel sheet
+                Dim command As OleDbCommand = New OleDbCommand("SELECT * FROM [" & sheetName & "]", excelConnection)
+
+                ' Create an OleDbDataReader to read data from the Excel sheet
+                Dim reader As OleDbDataReader = command.ExecuteReader()
+
+                ' Iterate over the rows to insert data into SQL Server
+                While reader.Read()
+                    ' Assuming the Excel columns match SQL columns
+                    sqlCommand.Parameters.AddWithValue("@no", reader(0))
+                    ' Columns are read by position, so the sheet found first must hold no, name,
+                    ' res_no and wh_id in that order. HDR=YES treats its first row as headers, and
+                    ' that row is not inserted.
+                    sqlCommand.Parameters.AddWithValue("@name", reader(1))
+                    sqlCommand.Parameters.AddWithValue("@res_no", reader(2))
+                    sqlCommand.Parameters.AddWithValue("@wh_id", reader(3))
+
+                    sqlCommand.ExecuteNonQuery()
+                    ' AddWithValue appends on every row, so without this clear the next row would add
+                    ' a second @no and the insert would fail.
+                    sqlCommand.Parameters.Clear()
+                End While
+
+                ' Close the Excel reader
+                reader.Close()
+                tran.Commit()
+            Catch
+                ' A transaction that the server already ended has no connection left to roll back.
+                If tran.Connection IsNot Nothing Then tran.Rollback()
+                Throw
+            Finally
+                ' Close the connections (closing the Excel connection also closes its reader)
+                If excelConnection IsNot Nothing Then excelConnection.Close()
+                sqlConnection.Close()
             End Try
-            ' Create a Excel connection string
-            Dim excelConnectionString As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & filePath & ";Extended Properties=""Excel 12.0 Xml;HDR=YES"";"
-
-            ' Create a OleDbConnection object
-            Dim excelConnection As OleDbConnection = New OleDbConnection(excelConnectionString)
-
-            ' Open the OleDbConnection
-            excelConnection.Open()
-
-            ' Get the name of the sheet in the Excel file
-            Dim sheetName As String = excelConnection.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, Nothing).Rows(0)("TABLE_NAME").ToString()
-
-            ' Create a OleDbCommand object to query the Excel sheet
-            Dim command As OleDbCommand = New OleDbCommand("SELECT * FROM [" & sheetName & "]", excelConnection)
-
-            ' Create an OleDbDataReader to read data from the Excel sheet
-            Dim reader As OleDbDataReader = command.ExecuteReader()
-
-            ' Iterate over the rows to insert data into SQL Server
-            While reader.Read()
-                ' Assuming the Excel columns match SQL columns
-                sqlCommand.Parameters.AddWithValue("@no", reader(0))
-                ' Columns are read by position, so the sheet found first must hold no, name,
-                ' res_no and wh_id in that order. HDR=YES treats its first row as headers, and
-                ' that row is not inserted.
-                sqlCommand.Parameters.AddWithValue("@name", reader(1))
-                sqlCommand.Parameters.AddWithValue("@res_no", reader(2))
-                sqlCommand.Parameters.AddWithValue("@wh_id", reader(3))
-
-                sqlCommand.ExecuteNonQuery()
-                ' AddWithValue appends on every row, so without this clear the next row would add
-                ' a second @no and the insert would fail.
-                sqlCommand.Parameters.Clear()
-            End While
-
-            ' Close the Excel reader
-            reader.Close()
-
-            ' Close the connections
-            excelConnection.Close()
-            sqlConnection.Close()
             XtraMessageBox.Show("الله ينور عليك يا فلان يا جامد", "حلو", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
