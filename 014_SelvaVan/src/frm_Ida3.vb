@@ -33,6 +33,7 @@ Public Class frm_Ida3
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
             CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -69,6 +70,10 @@ Public Class frm_Ida3
 
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
     End Sub
