@@ -49,6 +49,7 @@ Public Class frm_Ledger
 
         Catch ex As Exception
             If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
