@@ -28,7 +28,7 @@ Public Class frm_Booking_Online
 
             CheckedComboBoxEdit1.Properties.DisplayMember = "buld_name"
         Catch ex As Exception
-
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -177,6 +177,7 @@ Public Class frm_Booking_Online
                 MainForm.SplashScreenManager2.CloseWaitForm()
             Catch
             End Try
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
