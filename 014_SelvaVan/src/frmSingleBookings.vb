@@ -205,6 +205,7 @@ Public Class frmSingleBookings
             GridControl1.DataSource = ds.Tables("Bookings")
 
         Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
     ''' <summary>
