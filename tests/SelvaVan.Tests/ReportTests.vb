@@ -240,6 +240,25 @@ Public Class ReportTests
         Assert.Equal({"SelvaVan 620", "SelvaVan 630", "SelvaVan 640", "SelvaVan 2540", "SelvaVan"}, listed.ToArray())
     End Sub
 
+    ''' <summary>A search on the head office's expenses screen that cannot reach the database closes the wait form and says why.</summary>
+    <Fact>
+    Public Sub ExpensesSearchThatCannotReachTheDatabaseClosesTheWaitFormAndSaysWhy()
+        Dim reachable = Conn.ConnectionString
+        Using expenses As New frm_Expens()
+            expenses.Show()
+            ' Nothing answers on port 1.
+            Conn.Close()
+            Conn.ConnectionString = New SqlClient.SqlConnectionStringBuilder(reachable) With {.DataSource = "127.0.0.1,1", .ConnectTimeout = 1}.ConnectionString
+            Try
+                expenses.SimpleButton1.PerformClick()
+            Finally
+                Conn.ConnectionString = reachable
+            End Try
+            Assert.Empty(Application.OpenForms.OfType(Of MyWaitForm)())
+            Assert.Equal({"RENREVAN"}, messages.ToArray())
+        End Using
+    End Sub
+
     ''' <summary>J97: the annual closing lists the chosen year's months of the branch (the year goes to SQL as text).</summary>
     <Fact>
     Public Sub ClosingYearListsTheMonthsOfTheChosenYear()
