@@ -30,7 +30,9 @@ Public Class frm_TBank
         grdBookings.Columns("Network").Summary.Add(DevExpress.Data.SummaryItemType.Sum, "Network", "{0}")
         GridView1.Columns("Network").Summary.Add(DevExpress.Data.SummaryItemType.Sum, "Network", "{0}")
 
-        MainForm.SplashScreenManager2.CloseWaitForm()
+        If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+            MainForm.SplashScreenManager2.CloseWaitForm()
+        End If
     End Sub
     Public Sub fillcomboxEdit()
         Try
@@ -42,7 +44,10 @@ Public Class frm_TBank
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
             CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -80,6 +85,10 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
                 MainForm.SplashScreenManager2.CloseWaitForm()
 
             Catch ex As Exception
+                If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                    MainForm.SplashScreenManager2.CloseWaitForm()
+                End If
+                DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
         Else
@@ -118,6 +127,10 @@ group by a.Receipt_Date, wh_name,city_name, wh_id, wh_delivery order by wh_deliv
                 MainForm.SplashScreenManager2.CloseWaitForm()
 
             Catch ex As Exception
+                If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                    MainForm.SplashScreenManager2.CloseWaitForm()
+                End If
+                DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
         End If
@@ -149,6 +162,10 @@ where b_id > 0 and receipt_mode in ('T') AND checked1=0 and w.wh_id = @wh_id  an
             MainForm.SplashScreenManager2.CloseWaitForm()
 
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
