@@ -51,7 +51,10 @@ Public Class frm_Total
 
             MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
