@@ -32,11 +32,13 @@ Public Class frm_Online
         ' that the footer menu copies.
         grdBookings.Columns("Network").Summary.Add(DevExpress.Data.SummaryItemType.Sum, "Network", "{0}")
         GridView1.Columns("Network").Summary.Add(DevExpress.Data.SummaryItemType.Sum, "Network", "{0}")
-        MainForm.SplashScreenManager2.CloseWaitForm()
+        If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+            MainForm.SplashScreenManager2.CloseWaitForm()
+        End If
     End Sub
     ''' <summary>
     ''' wh_id is the value member, so the editor's EditValue becomes the list of checked building
-    ''' ids. If loading fails, the list stays empty and no message is shown.
+    ''' ids. If loading fails, the list stays empty and the error is shown.
     ''' </summary>
     Sub fillcomboxEdit()
         Try
@@ -47,6 +49,10 @@ Public Class frm_Online
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
             CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub Get_Weltenix()
