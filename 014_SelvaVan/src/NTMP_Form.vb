@@ -19,7 +19,7 @@ Public Class NTMP_Form
     Private ds_Log As New DataSet
     ''' <summary>
     ''' Builds the branch list with row 0 "[كل الفروع]" first. If the query fails, the combo is left
-    ''' without a data source and no message is shown.
+    ''' without a data source and the error is shown.
     ''' </summary>
     Private Sub PopulateMainBranch()
         Dim SQLString As String = ""
@@ -59,7 +59,7 @@ Public Class NTMP_Form
             MainBranchCMB.Properties.View.OptionsView.ShowColumnHeaders = False
 
         Catch ex As Exception
-
+            MessageBox.Show("Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -546,7 +546,9 @@ GROUP BY
         Try
             Call MainForm.SplashScreenManager2.ShowWaitForm()
             Call Get_Logs()
-            Call MainForm.SplashScreenManager2.CloseWaitForm()
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                Call MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
         Catch ex As Exception
 
         End Try
@@ -577,7 +579,10 @@ GROUP BY
 
             Show_Log.ShowDialog()
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            MessageBox.Show("Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -601,7 +606,7 @@ GROUP BY
 
             postdataForm.ShowDialog()
         Catch ex As Exception
-
+            MessageBox.Show("Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
