@@ -478,7 +478,12 @@ Partial Public Class MainForm
             SplashScreenManager2.CloseWaitForm()
             Me.Enabled = True
         Catch ex As Exception
-
+            If SplashScreenManager2.IsSplashFormVisible Then
+                SplashScreenManager2.CloseWaitForm()
+            End If
+            isNewCancelOutside = False
+            Me.Enabled = True
+            XtraMessageBox.Show(ex.Message)
         End Try
 
     End Sub
