@@ -285,6 +285,19 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>The booking department's totals screen, searched with its from-date box emptied, closes the wait form and tells why nothing was listed.</summary>
+    <Fact>
+    Public Sub TotalsSearchWithAnEmptyDateClosesTheWaitFormAndShowsTheError()
+        Using totals As New frm_Total()
+            totals.Show()
+            totals.From_dtp.EditValue = Nothing
+            totals.SimpleButton1.PerformClick()
+
+            Assert.Empty(Application.OpenForms.OfType(Of MyWaitForm)())
+            Assert.Equal({"RENREVAN"}, messages.ToArray())
+        End Using
+    End Sub
+
     ''' <summary>The accounts hub's daily report finds the period's receipts when the user's culture writes dates in the Hijri calendar.</summary>
     <Fact>
     Public Sub AccountsDailyReportUnderTheSaudiCultureShowsThePeriodsReceipts()
