@@ -252,7 +252,7 @@ Partial Public Class frmreceiptPreview
             Else
 
 
-                UpdateRecord_Receipts()
+                If Not UpdateRecord_Receipts() Then Exit Sub
                 If ComboInvType.SelectedIndex = 1 Then
                     GetCustomerDataByReceiptId(txtReceiptId.Text)
                     SaveOrUpdateCustomerCompanyInfo(CInt(txtReceiptId.Text))
@@ -262,46 +262,58 @@ Partial Public Class frmreceiptPreview
 
 
                 ' The wait form is shown and the form disabled until the event is raised. Both are
-                ' restored just before closing.
+                ' restored just before closing, or when a step fails, and then the form stays open.
                 MainForm.SplashScreenManager2.ShowWaitForm()
                 Me.Enabled = 0
-                FCalcRoomBalance(txtBookingId.Text)
                 Try
-                    ' The stay dates go into the SQL text as yyyy/MM/dd. b_uploaded is reset to 0
-                    ' together with them. A failure here is only logged and does not stop the rest
-                    ' of the save.
-                    Using Cmd As New SqlClient.SqlCommand("UPDATE h_bookings SET b_uploaded=0, FromDate='" & Format((CDate(FromDate_DTP_1.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture)), "") & "' ,ToDate='" & Format((CDate(ToDate_DTP_1.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture)), "") & "' WHERE B_Id= @B_Id ", Conn)
-                        Cmd.Parameters.AddWithValue("@B_Id", txtBookingId.Text.ToString)
-                        Cmd.ExecuteNonQuery()
-                    End Using
+                    FCalcRoomBalance(txtBookingId.Text)
+                    Try
+                        ' The stay dates go into the SQL text as yyyy/MM/dd. b_uploaded is reset to 0
+                        ' together with them. A failure here is only logged and does not stop the rest
+                        ' of the save.
+                        Using Cmd As New SqlClient.SqlCommand("UPDATE h_bookings SET b_uploaded=0, FromDate='" & Format((CDate(FromDate_DTP_1.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture)), "") & "' ,ToDate='" & Format((CDate(ToDate_DTP_1.EditValue).ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture)), "") & "' WHERE B_Id= @B_Id ", Conn)
+                            Cmd.Parameters.AddWithValue("@B_Id", txtBookingId.Text.ToString)
+                            Cmd.ExecuteNonQuery()
+                        End Using
+                    Catch ex As Exception
+                        WriteLog("h_bookings:BookingClosed=0:1:" & ex.Message)
+                    End Try
+
+                    ' Reloads the main form's data after the receipt and booking rows have changed.
+                    MainForm.RefreshDataSet()
+                    If gIsActiveZatca = True Then
+                        ' The path is relative, so the folder is created under the process's current
+                        ' directory. It must exist before the XML files are written into it.
+                        Dim folderPath As String = "inv"
+                        If Not Directory.Exists(folderPath) Then
+                            Directory.CreateDirectory(folderPath)
+                        End If
+
+
+                        If ComboInvType.SelectedIndex = 0 Then
+                            ProcessInvoice_Simplified()
+                        Else
+                            ProcessInvoice_Standard()
+
+                        End If
+                    End If
+
+                    ' The values come from the form controls, not from a re-read of the row. The keys
+                    ' mirror the column names of the UPDATE.
+                    Dim updatedData = GetUpdatedRowData()
+                    RaiseEvent RecordUpdated(CInt(txtReceiptId.Text), updatedData)
                 Catch ex As Exception
-                    WriteLog("h_bookings:BookingClosed=0:1:" & ex.Message)
+                    WriteLog("ReceiptFRM:btnSave:" & ex.Message)
+                    If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                        MainForm.SplashScreenManager2.CloseWaitForm()
+                    End If
+                    Me.Enabled = 1
+                    XtraMessageBox.Show(ex.Message)
+                    Exit Sub
                 End Try
-
-                ' Reloads the main form's data after the receipt and booking rows have changed.
-                MainForm.RefreshDataSet()
-                If gIsActiveZatca = True Then
-                    ' The path is relative, so the folder is created under the process's current
-                    ' directory. It must exist before the XML files are written into it.
-                    Dim folderPath As String = "inv"
-                    If Not Directory.Exists(folderPath) Then
-                        Directory.CreateDirectory(folderPath)
-                    End If
-
-
-                    If ComboInvType.SelectedIndex = 0 Then
-                        ProcessInvoice_Simplified()
-                    Else
-                        ProcessInvoice_Standard()
-
-                    End If
+                If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                    MainForm.SplashScreenManager2.CloseWaitForm()
                 End If
-
-                ' The values come from the form controls, not from a re-read of the row. The keys
-                ' mirror the column names of the UPDATE.
-                Dim updatedData = GetUpdatedRowData()
-                RaiseEvent RecordUpdated(CInt(txtReceiptId.Text), updatedData)
-                MainForm.SplashScreenManager2.CloseWaitForm()
                 Me.Enabled = 1
                 Me.Close()
             End If
@@ -314,7 +326,7 @@ Partial Public Class frmreceiptPreview
         rowData.Add("BS_Id", GetDataValue(BookingSourceComboBox.EditValue))
         rowData.Add("Receipt_No", GetDataValue(ReceiptNoTextBox.Text.ToString))
         rowData.Add("Receipt_date", txttime_stamp.Value)
-        rowData.Add("Receipt_Hdate", DateTimePicker1_ref.Value)
+        rowData.Add("Receipt_Hdate", If(BookingSourceComboBox.EditValue > 0, DateTimePicker1_ref.Value, txttime_stamp.Value))
         rowData.Add("Receipt_Time", Time_DTP_REC.EditValue)
         If ReceiptType_CMB.SelectedIndex = 0 Then
             rowData.Add("Receipt_Type", "R")
@@ -448,12 +460,17 @@ Partial Public Class frmreceiptPreview
         Dim eInvoiceQRGenerator As New Zatca.EInvoice.SDK.EInvoiceQRGenerator()
         Dim qrCodeResult As QRResult = eInvoiceQRGenerator.GenerateEInvoiceQRCode(certData)
 
-        ' Any failure while storing the QR is swallowed. CustomerInfo is cleared only when the
-        ' update succeeds.
+        ' Any failure while storing the QR is logged and reported. CustomerInfo is cleared only
+        ' when the update succeeds.
         Try
             UpdateReceipt(Val(txtReceiptId.Text), qrCodeResult.QR)
             CustomerInfo.Clear()
-        Catch
+        Catch ex As Exception
+            WriteLog("ReceiptFRM:ProcessInvoice_Simplified:" & ex.Message)
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show("The QR code could not be saved: " & ex.Message)
         End Try
     End Sub
     Private Sub ProcessInvoice_Standard()
@@ -481,7 +498,12 @@ Partial Public Class frmreceiptPreview
         Try
             UpdateReceipt(Val(txtReceiptId.Text), qrCodeResult.QR)
             CustomerInfo.Clear()
-        Catch
+        Catch ex As Exception
+            WriteLog("ReceiptFRM:ProcessInvoice_Standard:" & ex.Message)
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show("The QR code could not be saved: " & ex.Message)
         End Try
     End Sub
     ''' <summary>
