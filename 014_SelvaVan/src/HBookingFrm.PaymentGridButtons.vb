@@ -211,7 +211,8 @@ Partial Public Class HBookingFrm
                 XtraMessageBox.Show(ex.Message)
             End Try
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -235,72 +236,79 @@ Partial Public Class HBookingFrm
         Dim R_ID As Integer = 0
         Dim Received_from_id As Integer = 0
 
-        For Each rowHandle As Integer In selectedRows
+        Try
+            For Each rowHandle As Integer In selectedRows
 
-            ' Negative handles are group rows, which hold no refund data.
-            If rowHandle < 0 Then Continue For
-            R_ID = grdRefunds.GetRowCellValue(rowHandle, "R_ID").ToString()
-            NewRefundform.Label18.Text = R_ID
-            ' Only the day is kept. The time of day comes from
-            ' Receipt_Time on the next lines.
-            NewRefundform.ReceiptDateTimePicker.Value = CDate(grdRefunds.GetRowCellValue(rowHandle, "Receipt_date")).Date
-            Dim Receipt_date = NewRefundform.ReceiptDateTimePicker.Value
-            NewRefundform.Time_DTP2.Text = grdRefunds.GetRowCellValue(rowHandle, "Receipt_Time")
+                ' Negative handles are group rows, which hold no refund data.
+                If rowHandle < 0 Then Continue For
+                R_ID = grdRefunds.GetRowCellValue(rowHandle, "R_ID").ToString()
+                NewRefundform.Label18.Text = R_ID
+                ' Only the day is kept. The time of day comes from
+                ' Receipt_Time on the next lines.
+                NewRefundform.ReceiptDateTimePicker.Value = CDate(grdRefunds.GetRowCellValue(rowHandle, "Receipt_date")).Date
+                Dim Receipt_date = NewRefundform.ReceiptDateTimePicker.Value
+                NewRefundform.Time_DTP2.Text = grdRefunds.GetRowCellValue(rowHandle, "Receipt_Time")
 
-            b_id = grdRefunds.GetRowCellValue(rowHandle, "B_Id").ToString()
-            NewRefundform.ReceiptNoTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Receipt_No").ToString()
-            NewRefundform.BookingNoTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "b_no").ToString()
+                b_id = grdRefunds.GetRowCellValue(rowHandle, "B_Id").ToString()
+                NewRefundform.ReceiptNoTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Receipt_No").ToString()
+                NewRefundform.BookingNoTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "b_no").ToString()
 
-            ' Only "F" and "I" set the type. Any other value leaves the combo at the form's
-            ' default.
-            If grdRefunds.GetRowCellValue(rowHandle, "Receipt_Type") = "F" Then
-                NewRefundform.ReceiptType_CMB.SelectedIndex = 0
-            ElseIf grdRefunds.GetRowCellValue(rowHandle, "Receipt_Type") = "I" Then
-                NewRefundform.ReceiptType_CMB.SelectedIndex = 1
-            End If
+                ' Only "F" and "I" set the type. Any other value leaves the combo at the form's
+                ' default.
+                If grdRefunds.GetRowCellValue(rowHandle, "Receipt_Type") = "F" Then
+                    NewRefundform.ReceiptType_CMB.SelectedIndex = 0
+                ElseIf grdRefunds.GetRowCellValue(rowHandle, "Receipt_Type") = "I" Then
+                    NewRefundform.ReceiptType_CMB.SelectedIndex = 1
+                End If
 
-            ' Relies on the cell text converting to Boolean, such as "True" or "False".
-            NewRefundform.EnableVat_CHK.Checked = grdRefunds.GetRowCellValue(rowHandle, "VatEnabled").ToString()
-            ' Val returns 0 for empty or non-numeric cells, so these boxes show 0 rather than
-            ' failing.
-            NewRefundform.txtvat_total.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "Vat_Amount").ToString())
-            NewRefundform.LodgingAmount_TXT.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "LodgingTaxAmount").ToString())
-            NewRefundform.txtinvoice_total.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "total_received").ToString())
-            Received_from_id = Val(grdRefunds.GetRowCellValue(rowHandle, "ReceivedFrom_id").ToString())
+                ' Relies on the cell text converting to Boolean, such as "True" or "False".
+                NewRefundform.EnableVat_CHK.Checked = grdRefunds.GetRowCellValue(rowHandle, "VatEnabled").ToString()
+                ' Val returns 0 for empty or non-numeric cells, so these boxes show 0 rather than
+                ' failing.
+                NewRefundform.txtvat_total.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "Vat_Amount").ToString())
+                NewRefundform.LodgingAmount_TXT.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "LodgingTaxAmount").ToString())
+                NewRefundform.txtinvoice_total.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "total_received").ToString())
+                Received_from_id = Val(grdRefunds.GetRowCellValue(rowHandle, "ReceivedFrom_id").ToString())
 
-            NewRefundform.ReceivedFromTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Received_From").ToString()
-            NewRefundform.PurposeTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Purpose").ToString()
-            NewRefundform.AmtRcvd_TXT.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "total_received").ToString())
-            NewRefundform.CommentsTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Comments").ToString()
+                NewRefundform.ReceivedFromTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Received_From").ToString()
+                NewRefundform.PurposeTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Purpose").ToString()
+                NewRefundform.AmtRcvd_TXT.Text = Val(grdRefunds.GetRowCellValue(rowHandle, "total_received").ToString())
+                NewRefundform.CommentsTextBox.Text = grdRefunds.GetRowCellValue(rowHandle, "Comments").ToString()
 
-            ' Only mode "C" is mapped. Other modes leave Mode_CMB as the form sets it.
-            If grdRefunds.GetRowCellValue(rowHandle, "Receipt_Mode") = "C" Then NewRefundform.Mode_CMB.SelectedIndex = 0
+                ' Only mode "C" is mapped. Other modes leave Mode_CMB as the form sets it.
+                If grdRefunds.GetRowCellValue(rowHandle, "Receipt_Mode") = "C" Then NewRefundform.Mode_CMB.SelectedIndex = 0
 
-            Try
-                Dim aptTable As New DataTable()
+                Try
+                    Dim aptTable As New DataTable()
 
-                ' Only active apartments match. An inactive apartment or a missing booking leaves
-                ' the name box empty. Query errors are swallowed, so the form still opens.
-                Using adapter As New SqlClient.SqlDataAdapter("SELECT dbo.h_apartment.a_name, dbo.h_apartmenttype.atype_name, dbo.h_bookings.ApartmentId
+                    ' Only active apartments match. An inactive apartment or a missing booking leaves
+                    ' the name box empty. Query errors are swallowed, so the form still opens.
+                    Using adapter As New SqlClient.SqlDataAdapter("SELECT dbo.h_apartment.a_name, dbo.h_apartmenttype.atype_name, dbo.h_bookings.ApartmentId
                          FROM  dbo.h_apartment INNER JOIN
                          dbo.h_apartmenttype ON dbo.h_apartment.atype_id = dbo.h_apartmenttype.atype_id INNER JOIN
                          dbo.h_bookings ON dbo.h_apartment.a_id = dbo.h_bookings.ApartmentId
                         WHERE (dbo.h_apartment.a_active = 1) AND  b_id = @b_id", Conn)
-                    adapter.SelectCommand.Parameters.AddWithValue("@b_id", b_id)
-                    adapter.Fill(aptTable)
+                        adapter.SelectCommand.Parameters.AddWithValue("@b_id", b_id)
+                        adapter.Fill(aptTable)
 
-                    If aptTable.Rows.Count > 0 Then
+                        If aptTable.Rows.Count > 0 Then
 
-                        NewRefundform.ApartmentNameTextBox.Text = aptTable.Rows(0)("a_name").ToString()
+                            NewRefundform.ApartmentNameTextBox.Text = aptTable.Rows(0)("a_name").ToString()
 
-                    End If
-                End Using
+                        End If
+                    End Using
 
-            Catch ex As Exception
+                Catch ex As Exception
 
-            End Try
+                End Try
 
-        Next rowHandle
+            Next rowHandle
+        Catch ex As Exception
+            ' A row value that fails to convert ends the loop; the wait form is closed before the message.
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message)
+            Return
+        End Try
 
         ' Closed before ShowDialog, which blocks until the refund form is closed.
         MainForm.SplashScreenManager2.CloseWaitForm()
@@ -386,7 +394,8 @@ Partial Public Class HBookingFrm
                 XtraMessageBox.Show(ex.Message)
             End Try
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message)
         End Try
 
     End Sub
