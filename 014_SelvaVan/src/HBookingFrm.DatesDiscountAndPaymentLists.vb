@@ -388,142 +388,149 @@ Partial Public Class HBookingFrm
         Dim My_Rcpt_Id = 0
         Dim PersonId = 0
         Dim SRows As Integer() = grdReceipts.GetSelectedRows()
-        For Each rw As Integer In SRows
-            If Not rw < 0 Then
-                frm.PopulateComboboxBS_Receipts()
-                My_Rcpt_Id = CType(grdReceipts.GetRowCellValue(rw, "R_ID").ToString, Integer)
-                frm.txttime_stamp.Value = grdReceipts.GetRowCellValue(rw, "Receipt_date")
-                Dim aa As Date = frm.txttime_stamp.Value
-                frm.Time_DTP_REC.EditValue = grdReceipts.GetRowCellValue(rw, "Receipt_Time")
-                Booking_Id = CType(grdReceipts.GetRowCellValue(rw, "B_Id").ToString, Integer)
-                frm.txtBookingId.Text = Booking_Id
-                frm.txtReceiptId.Text = My_Rcpt_Id
+        Try
+            For Each rw As Integer In SRows
+                If Not rw < 0 Then
+                    frm.PopulateComboboxBS_Receipts()
+                    My_Rcpt_Id = CType(grdReceipts.GetRowCellValue(rw, "R_ID").ToString, Integer)
+                    frm.txttime_stamp.Value = grdReceipts.GetRowCellValue(rw, "Receipt_date")
+                    Dim aa As Date = frm.txttime_stamp.Value
+                    frm.Time_DTP_REC.EditValue = grdReceipts.GetRowCellValue(rw, "Receipt_Time")
+                    Booking_Id = CType(grdReceipts.GetRowCellValue(rw, "B_Id").ToString, Integer)
+                    frm.txtBookingId.Text = Booking_Id
+                    frm.txtReceiptId.Text = My_Rcpt_Id
 
-                frm.TaxIncluded = IIf(grdReceipts.GetRowCellValue(rw, "rcpt_taxincluded") = 1, True, False)
+                    frm.TaxIncluded = IIf(grdReceipts.GetRowCellValue(rw, "rcpt_taxincluded") = 1, True, False)
 
-                frm.BookingSourceComboBox.EditValue = grdReceipts.GetRowCellValue(rw, "BS_Id").ToString
-                frm.ReceiptNoTextBox.Text = grdReceipts.GetRowCellValue(rw, "Receipt_No").ToString
-                If grdReceipts.GetRowCellValue(rw, "Receipt_Type") = "R" Then
-                    frm.ReceiptType_CMB.SelectedIndex = 0
-                ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Type") = "I" Then
-                    frm.ReceiptType_CMB.SelectedIndex = 1
-                ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Type") = "O" Then
-                    frm.ReceiptType_CMB.SelectedIndex = 2
+                    frm.BookingSourceComboBox.EditValue = grdReceipts.GetRowCellValue(rw, "BS_Id").ToString
+                    frm.ReceiptNoTextBox.Text = grdReceipts.GetRowCellValue(rw, "Receipt_No").ToString
+                    If grdReceipts.GetRowCellValue(rw, "Receipt_Type") = "R" Then
+                        frm.ReceiptType_CMB.SelectedIndex = 0
+                    ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Type") = "I" Then
+                        frm.ReceiptType_CMB.SelectedIndex = 1
+                    ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Type") = "O" Then
+                        frm.ReceiptType_CMB.SelectedIndex = 2
+                    End If
+                    ' The modes C, N, O and T map to positions 0 to 3.
+                    If grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "C" Then
+                        frm.Mode_CMB.SelectedIndex = 0
+                    ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "N" Then
+                        frm.Mode_CMB.SelectedIndex = 1
+                    ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "O" Then
+                        frm.Mode_CMB.SelectedIndex = 2
+                    ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "T" Then
+                        frm.Mode_CMB.SelectedIndex = 3
+                    End If
+                    PersonId = CInt(Val((grdReceipts.GetRowCellValue(rw, "ReceivedFrom_id").ToString)))
+                    frm.txtPersonId.Text = PersonId
+                    frm.ReceivedFromTextBox.Text = grdReceipts.GetRowCellValue(rw, "Received_From").ToString
+                    frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rw, "receipt_fromdate")
+                    frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rw, "receipt_todate")
+                    frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(rw, "Purpose").ToString
+                    frm.AmtRcvd_TXT.Text = Val((grdReceipts.GetRowCellValue(rw, "total_received").ToString))
+
+                    frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(rw, "Comments").ToString
+                    frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(rw, "ue_name").ToString
+
+                    frm.TransNoTextBox.Text = grdReceipts.GetRowCellValue(rw, "Transaction_no").ToString
+                    ' A null bank id is treated as 0 and leaves the bank box unchanged.
+                    If IIf(IsDBNull(grdReceipts.GetRowCellValue(rw, "ch_id_bank")), 0, grdReceipts.GetRowCellValue(rw, "ch_id_bank")) > 0 Then
+                        frm.Bank_CMB.EditValue = grdReceipts.GetRowCellValue(rw, "ch_id_bank")
+                    End If
+
+                    If grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "C" Then
+                        frm.Mode_CMB.SelectedIndex = 0
+                    ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "N" Then
+                        frm.Mode_CMB.SelectedIndex = 1
+                    ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "O" Then
+                        frm.Mode_CMB.SelectedIndex = 2
+                    ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "T" Then
+                        frm.Mode_CMB.SelectedIndex = 3
+                    End If
+
+                    frm.EnableVat_CHK.Checked = grdReceipts.GetRowCellValue(rw, "VatEnabled").ToString
+                    frm.txtvat_total.Text = Val((grdReceipts.GetRowCellValue(rw, "Vat_Amount").ToString))
+
+                    ' The VAT box is checked from a positive amount, not from the VatEnabled column.
+                    If Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "Vat_Amount"), CultureInfo.InvariantCulture)) > 0 Then
+                        frm.VAT_CHK.Checked = True
+                    Else
+                        frm.VAT_CHK.Checked = False
+                    End If
+
+                    frm.LodgingAmount_TXT.Text = Val((grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount").ToString))
+
+                    If Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount"), CultureInfo.InvariantCulture)) > 0 Then
+                        frm.LodgingTax_CHK.Checked = True
+                    Else
+                        frm.LodgingTax_CHK.Checked = False
+                    End If
+                    frm.txtinvoice_total.Text = Val((grdReceipts.GetRowCellValue(rw, "total_received").ToString))
+
+
+                    ' Position 2 (type "O") is the only case that shows and fills the linked receipt.
+                    If frm.ReceiptType_CMB.SelectedIndex = 2 Then
+                        frm.ChRcpt_CMB.Visible = True
+                        frm.ChRcpt_CMB.EditValue = grdReceipts.GetRowCellValue(rw, "ch_rcpt").ToString
+                    Else
+                        frm.ChRcpt_CMB.Visible = False
+                    End If
+                    ' Receipts less than a day old can always be saved, but their key fields need
+                    ' gFlag3. Older ones need gFlag2 for everything. Example: a receipt dated the 5th
+                    ' at 00:00 viewed on the 5th at 18:00 gives the 6th at 00:00, which is later than
+                    ' now, so it counts as recent.
+                    If aa.AddDays(1) > DateTime.Now Then
+                        frm.btnSave.Enabled = True
+                        frm.Mode_CMB.Enabled = (gFlag3 = 1)
+                        frm.AmtRcvd_TXT.Enabled = (gFlag3 = 1)
+                        frm.ReceiptType_CMB.Enabled = (gFlag3 = 1)
+                    Else
+                        frm.btnSave.Enabled = (gFlag2 = 1)
+                        frm.Mode_CMB.Enabled = (gFlag2 = 1)
+                        frm.AmtRcvd_TXT.Enabled = (gFlag2 = 1)
+                        frm.ReceiptType_CMB.Enabled = (gFlag2 = 1)
+                    End If
+
+                    frm.txtUserName.Visible = True
+                    frm.txtUserName.Text = grdReceipts.GetRowCellValue(rw, "u_name").ToString
+
+                    ' A postal_code of "1" selects Female, and any other value selects Male.
+                    If (grdReceipts.GetRowCellValue(rw, "postal_code").ToString) = "1" Then
+                        frm.Male_RB_1.Checked = False
+                        frm.Female_RB_1.Checked = True
+                    Else
+                        frm.Male_RB_1.Checked = True
+                        frm.Female_RB_1.Checked = False
+                    End If
+
                 End If
-                ' The modes C, N, O and T map to positions 0 to 3.
-                If grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "C" Then
-                    frm.Mode_CMB.SelectedIndex = 0
-                ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "N" Then
-                    frm.Mode_CMB.SelectedIndex = 1
-                ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "O" Then
-                    frm.Mode_CMB.SelectedIndex = 2
-                ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "T" Then
-                    frm.Mode_CMB.SelectedIndex = 3
-                End If
-                PersonId = CInt(Val((grdReceipts.GetRowCellValue(rw, "ReceivedFrom_id").ToString)))
-                frm.txtPersonId.Text = PersonId
-                frm.ReceivedFromTextBox.Text = grdReceipts.GetRowCellValue(rw, "Received_From").ToString
-                frm.FromDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rw, "receipt_fromdate")
-                frm.ToDate_DTP_1.EditValue = grdReceipts.GetRowCellValue(rw, "receipt_todate")
-                frm.PurposeTextBox.Text = grdReceipts.GetRowCellValue(rw, "Purpose").ToString
-                frm.AmtRcvd_TXT.Text = Val((grdReceipts.GetRowCellValue(rw, "total_received").ToString))
+                frm.SearchPersonPictureBox.Enabled = (gFlag2 = 1)
 
-                frm.CommentsTextBox_1.Text = grdReceipts.GetRowCellValue(rw, "Comments").ToString
-                frm.txtBookingNo.Text = grdReceipts.GetRowCellValue(rw, "ue_name").ToString
-
-                frm.TransNoTextBox.Text = grdReceipts.GetRowCellValue(rw, "Transaction_no").ToString
-                ' A null bank id is treated as 0 and leaves the bank box unchanged.
-                If IIf(IsDBNull(grdReceipts.GetRowCellValue(rw, "ch_id_bank")), 0, grdReceipts.GetRowCellValue(rw, "ch_id_bank")) > 0 Then
-                    frm.Bank_CMB.EditValue = grdReceipts.GetRowCellValue(rw, "ch_id_bank")
-                End If
-
-                If grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "C" Then
-                    frm.Mode_CMB.SelectedIndex = 0
-                ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "N" Then
-                    frm.Mode_CMB.SelectedIndex = 1
-                ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "O" Then
-                    frm.Mode_CMB.SelectedIndex = 2
-                ElseIf grdReceipts.GetRowCellValue(rw, "Receipt_Mode") = "T" Then
-                    frm.Mode_CMB.SelectedIndex = 3
-                End If
-
-                frm.EnableVat_CHK.Checked = grdReceipts.GetRowCellValue(rw, "VatEnabled").ToString
-                frm.txtvat_total.Text = Val((grdReceipts.GetRowCellValue(rw, "Vat_Amount").ToString))
-
-                ' The VAT box is checked from a positive amount, not from the VatEnabled column.
-                If Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "Vat_Amount"), CultureInfo.InvariantCulture)) > 0 Then
-                    frm.VAT_CHK.Checked = True
-                Else
-                    frm.VAT_CHK.Checked = False
-                End If
-
-                frm.LodgingAmount_TXT.Text = Val((grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount").ToString))
-
-                If Val(Convert.ToString(grdReceipts.GetRowCellValue(rw, "LodgingTaxAmount"), CultureInfo.InvariantCulture)) > 0 Then
-                    frm.LodgingTax_CHK.Checked = True
-                Else
-                    frm.LodgingTax_CHK.Checked = False
-                End If
-                frm.txtinvoice_total.Text = Val((grdReceipts.GetRowCellValue(rw, "total_received").ToString))
-
-
-                ' Position 2 (type "O") is the only case that shows and fills the linked receipt.
-                If frm.ReceiptType_CMB.SelectedIndex = 2 Then
-                    frm.ChRcpt_CMB.Visible = True
-                    frm.ChRcpt_CMB.EditValue = grdReceipts.GetRowCellValue(rw, "ch_rcpt").ToString
-                Else
-                    frm.ChRcpt_CMB.Visible = False
-                End If
-                ' Receipts less than a day old can always be saved, but their key fields need
-                ' gFlag3. Older ones need gFlag2 for everything. Example: a receipt dated the 5th
-                ' at 00:00 viewed on the 5th at 18:00 gives the 6th at 00:00, which is later than
-                ' now, so it counts as recent.
-                If aa.AddDays(1) > DateTime.Now Then
-                    frm.btnSave.Enabled = True
-                    frm.Mode_CMB.Enabled = (gFlag3 = 1)
-                    frm.AmtRcvd_TXT.Enabled = (gFlag3 = 1)
-                    frm.ReceiptType_CMB.Enabled = (gFlag3 = 1)
-                Else
-                    frm.btnSave.Enabled = (gFlag2 = 1)
-                    frm.Mode_CMB.Enabled = (gFlag2 = 1)
-                    frm.AmtRcvd_TXT.Enabled = (gFlag2 = 1)
-                    frm.ReceiptType_CMB.Enabled = (gFlag2 = 1)
-                End If
-
-                frm.txtUserName.Visible = True
-                frm.txtUserName.Text = grdReceipts.GetRowCellValue(rw, "u_name").ToString
-
-                ' A postal_code of "1" selects Female, and any other value selects Male.
-                If (grdReceipts.GetRowCellValue(rw, "postal_code").ToString) = "1" Then
-                    frm.Male_RB_1.Checked = False
-                    frm.Female_RB_1.Checked = True
-                Else
-                    frm.Male_RB_1.Checked = True
-                    frm.Female_RB_1.Checked = False
-                End If
-
-            End If
-            frm.SearchPersonPictureBox.Enabled = (gFlag2 = 1)
-
-            Try
-                Dim dt As New DataTable
-                ' Booking_Id here is the last row read. Inactive apartments return no row, which
-                ' leaves the label unchanged.
-                Using ada As New SqlDataAdapter("SELECT dbo.h_apartment.a_name, dbo.h_apartmenttype.atype_name, dbo.h_bookings.ApartmentId
+                Try
+                    Dim dt As New DataTable
+                    ' Booking_Id here is the last row read. Inactive apartments return no row, which
+                    ' leaves the label unchanged.
+                    Using ada As New SqlDataAdapter("SELECT dbo.h_apartment.a_name, dbo.h_apartmenttype.atype_name, dbo.h_bookings.ApartmentId
                          FROM  dbo.h_apartment INNER JOIN
                          dbo.h_apartmenttype ON dbo.h_apartment.atype_id = dbo.h_apartmenttype.atype_id INNER JOIN
                          dbo.h_bookings ON dbo.h_apartment.a_id = dbo.h_bookings.ApartmentId
                         WHERE (dbo.h_apartment.a_active = 1) AND  b_id = " & Booking_Id, Conn)
-                    ada.Fill(dt)
+                        ada.Fill(dt)
 
-                    If dt.Rows.Count > 0 Then
-                        frm.ApartmentName_LBL.Text = dt.Rows(0)("a_name").ToString
-                    End If
-                End Using
-            Catch ex As Exception
+                        If dt.Rows.Count > 0 Then
+                            frm.ApartmentName_LBL.Text = dt.Rows(0)("a_name").ToString
+                        End If
+                    End Using
+                Catch ex As Exception
 
-            End Try
-        Next
+                End Try
+            Next
+        Catch ex As Exception
+            ' A row value that fails to convert ends the loop; the wait form is closed before the message.
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message)
+            Return
+        End Try
 
 
         ' The wait form is closed before the modal preview opens.
