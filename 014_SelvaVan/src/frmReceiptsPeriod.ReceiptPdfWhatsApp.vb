@@ -15,7 +15,7 @@ Partial Public Class frmReceiptsPeriod
     ''' only in the report class: rptRecSimple when RecType_Zatca is "0", rptRecCompany otherwise.
     ''' </summary>
     Private Sub RepositoryItemButtonPDF_Click(sender As Object, e As EventArgs) Handles RepositoryItemButtonPDF.Click
-        ' Errors outside the inner Try blocks end here silently, with no message.
+        ' Errors outside the inner Try blocks end in the outer Catch, which shows them.
         Try
             Dim gTotal_received As Decimal = 0
             Dim k As Integer = grdReceipts.FocusedRowHandle
@@ -353,7 +353,10 @@ Partial Public Class frmReceiptsPeriod
 
 
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
 
