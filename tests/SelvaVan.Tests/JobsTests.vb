@@ -557,6 +557,32 @@ Public Class JobsTests
         Assert.False(String.IsNullOrEmpty(qr))
     End Sub
 
+    ''' <summary>J55: a receipt opened from the receipts list and saved with VAT switched off keeps its whole amount and carries no VAT.</summary>
+    <Fact>
+    Public Sub ReceiptSavedWithVatSwitchedOffCarriesNoVat()
+        sql.Execute("INSERT INTO h_customer (ch_name) VALUES (N'No Vat Guest'); INSERT INTO h_apartment (a_id, a_name, a_status, a_active, a_active2) VALUES (653, '653', 'O', 1, 0)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, customer_id, apartmentid, fromdate, todate, bookingclosed, bs_id) SELECT 'V1', ch_id, 653, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0, 1 FROM h_customer WHERE ch_name = N'No Vat Guest'")
+        sql.Execute($"INSERT INTO h_receipts (b_id, receipt_no, receipt_date, receipt_hdate, receipt_type, receipt_mode, total_received, amount_received, vat_amount, checked1, u_id, wh_id, bs_id, receivedfrom_id, apartment_id, rcpt_taxincluded, receipt_fromdate, receipt_todate, vatenabled, vat_rate, lodgingtaxamount, receipt_time, RecType_Zatca) " &
+                    $"SELECT b_id, 'V-R1', '{Today:yyyy-MM-dd}', '{Today:yyyy-MM-dd}', 'R', 'C', 115, 115, 15, 0, 1, 1, 1, customer_id, 653, 1, fromdate, todate, 1, 15, 0, '10:00:00', 0 FROM h_bookings WHERE b_no = 'V1'")
+        steps("frmReceiptsPeriod") = Sub(f)
+                                         Dim receipts = CType(f, frmReceiptsPeriod)
+                                         receipts.grdReceipts.FocusedRowHandle = Enumerable.Range(0, receipts.grdReceipts.RowCount).First(Function(r) receipts.grdReceipts.GetRowCellValue(r, "Receipt_No").ToString() = "V-R1")
+                                         GetType(DevExpress.XtraEditors.Repository.RepositoryItem).GetMethod("RaiseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(receipts.RepositoryItemButtonSearch, {receipts.GridControl1, EventArgs.Empty})
+                                     End Sub
+        steps("frmreceiptPreview") = Sub(f)
+                                         Dim preview = CType(f, frmreceiptPreview)
+                                         ClickAsUser(preview.EnableVat_CHK)
+                                         preview.btnSave.PerformClick()
+                                     End Sub
+        Dim main = SignIn()
+
+        ClickItem(main.BarButtonItem9)
+
+        Dim saved = String.Join(" ", {"vatenabled", "vat_amount", "total_received", "before_tax"}.Select(Function(c) CDec(Scalar($"SELECT {c} FROM h_receipts WHERE receipt_no = 'V-R1'")).ToString("0.##", Globalization.CultureInfo.InvariantCulture)))
+        sql.Execute("DELETE FROM h_receipts WHERE receipt_no = 'V-R1'; DELETE FROM h_bookings WHERE b_no = 'V1'; DELETE FROM h_apartment WHERE a_id = 653; DELETE FROM h_customer WHERE ch_name = N'No Vat Guest'")
+        Assert.Equal("0 0 115 115", saved)
+    End Sub
+
     ''' <summary>The booking dialog paints the customer options panel's border and the line between the booking and the guest's side.</summary>
     <Fact>
     Public Sub BookingDialogPaintsItsBorderAndDividingLine()
