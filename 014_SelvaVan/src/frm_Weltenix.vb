@@ -95,7 +95,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
      left outer join  (
     select wh_id, sum([Oblalin1].[dbo].[vCombinedReceipts].Vat_Amount)  AS vat
     from [Oblalin1].[dbo].[vCombinedReceipts]
-    WHERE receipt_date between @FromDate and @ToDate  and receipt_date>='2023/01/01' and receipt_date<='2023/12/31' AND [Oblalin1].[dbo].[vCombinedReceipts].receipt_type  IN ('R', 'O', 'I') AND [Oblalin1].[dbo].[vCombinedReceipts].checked1=0
+    WHERE receipt_date between @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate AND [Oblalin1].[dbo].[vCombinedReceipts].receipt_type  IN ('R', 'O', 'I') AND [Oblalin1].[dbo].[vCombinedReceipts].checked1=0
     GROUP BY wh_id
     ) as vat on vat.wh_id = wh.wh_id
 
@@ -116,7 +116,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
 	 left outer join  (
     select wh_id, sum([Oblalin1].[dbo].[vCombinedReceipts].total_received-Vat_Amount-LodgingTaxAmount)  AS without_amt
     from [Oblalin1].[dbo].[vCombinedReceipts]
-    WHERE receipt_date between @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate and receipt_date<='2023/12/31' AND [Oblalin1].[dbo].[vCombinedReceipts].receipt_type  IN ('R', 'O', 'I') AND [Oblalin1].[dbo].[vCombinedReceipts].checked1=0
+    WHERE receipt_date between @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate AND [Oblalin1].[dbo].[vCombinedReceipts].receipt_type  IN ('R', 'O', 'I') AND [Oblalin1].[dbo].[vCombinedReceipts].checked1=0
     GROUP BY wh_id
     ) as without_amt on without_amt.wh_id = wh.wh_id
     ORDER BY wh.wh_delivery ASC"
@@ -146,9 +146,12 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
             MainForm.SplashScreenManager2.CloseWaitForm()
 
         Catch ex As Exception
-            ' The wait form is closed here as well so a failed query does not leave it open. No
-            ' message is shown.
-            MainForm.SplashScreenManager2.CloseWaitForm()
+            ' The wait form is closed here as well so a failed query does not leave it open, and
+            ' the error is shown.
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
