@@ -259,6 +259,23 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>The head office's branch takings show the VAT and the net of the year's receipts, not only those of 2023.</summary>
+    <Fact>
+    Public Sub BranchTakingsShowTheVatAndNetOfTheYearsReceipts()
+        sql.Execute("INSERT INTO h_receipts (receipt_no, receipt_date, receipt_type, receipt_mode, total_received, vat_amount, lodgingtaxamount, checked1, wh_id) VALUES ('W64', '2026-12-08', 'R', 'C', 1150, 150, 25, 0, 1)")
+        Using takings As New frm_Weltenix()
+            takings.Show()
+            takings.From_dtp.EditValue = #12/8/2026#
+            takings.ToDate_dtp.EditValue = #12/8/2026#
+            takings.SimpleButton1.PerformClick()
+            sql.Execute("DELETE FROM h_receipts WHERE receipt_no = 'W64'")
+
+            Dim row = CType(takings.GridControl1.DataSource, DataTable).Select("wh_name = 'SelvaVan'").Single()
+            Assert.Empty(messages)
+            Assert.Equal("1150|150|975", String.Join("|", {"cash_amt", "vat", "without_amt"}.Select(Function(c) If(IsDBNull(row(c)), "empty", CInt(row(c)).ToString()))))
+        End Using
+    End Sub
+
     ''' <summary>J97: the annual closing lists the chosen year's months of the branch (the year goes to SQL as text).</summary>
     <Fact>
     Public Sub ClosingYearListsTheMonthsOfTheChosenYear()
