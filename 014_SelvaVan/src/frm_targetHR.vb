@@ -64,8 +64,7 @@ Public Class frm_targetHR
 
         End Try
 
-        ' The wait form is closed after the Try, so it is dismissed whether the query succeeds or
-        ' throws.
+        ' The wait form is closed at the end of the Try, or in its Catch when the query throws.
         MainForm.SplashScreenManager2.ShowWaitForm()
         Try
 
@@ -123,15 +122,15 @@ Public Class frm_targetHR
             dt = FillDatatable(str)
 
 
-            ' An empty result leaves the previous data source and rows on the grid.
-            If dt.Rows.Count > 0 Then
-
-                GridControl1.DataSource = dt
-
-            End If
+            ' An empty result replaces the previous data source, so the grid shows no old rows.
+            GridControl1.DataSource = dt
+            MainForm.SplashScreenManager2.CloseWaitForm()
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
-        MainForm.SplashScreenManager2.CloseWaitForm()
     End Sub
     ''' <summary>
     ''' Commission is net revenue times the chosen rate divided by 1000. Net 50,000 under a 60,000
@@ -268,7 +267,7 @@ Public Class frm_targetHR
             report.Parameters("ParamWhName").Visible = False
 
             ' **3. تعبئة الداتا**
-            adapter.Fill(ds)
+            adapter.Fill(ds, "DataTable2")
             Dim dt As DataTable = ds.Tables(0)
             ' With no rows, a warning is shown and no report is built.
             If dt.Rows.Count = 0 Then
@@ -277,7 +276,7 @@ Public Class frm_targetHR
             End If
 
             ' **4. وصل الداتا بالتقرير**
-            report.DataSource = dt
+            report.DataSource = ds
             report.DataAdapter = adapter
             report.DataMember = "DataTable2"
 
@@ -328,10 +327,10 @@ Public Class frm_targetHR
                         xlApp.Quit()
                     End Try
 
+                    XtraMessageBox.Show("Data Exported to :" & vbCrLf & Me.SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
 
 
-                XtraMessageBox.Show("Data Exported to :" & vbCrLf & Me.SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' Clearing the name makes the next export dialog open without the previous file.
                 Me.SaveFileDialog1.FileName = Nothing
             End If
