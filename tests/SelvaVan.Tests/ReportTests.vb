@@ -376,6 +376,24 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>The HR targets screen lists nothing for a month without targets, instead of the month shown before.</summary>
+    <Fact>
+    Public Sub HrTargetsOfAMonthWithoutTargetsListNothing()
+        sql.Execute("INSERT INTO h_target (wh_id, city_id, target_date, target_num, max_percent, min_percent) VALUES (1, 1, '2026-06-01', 40000, 20, 10)")
+        Using targets As New frm_targetHR()
+            targets.Show()
+            targets.FromDate_DTP.EditValue = #6/1/2026#
+            targets.SimpleButton1.PerformClick()
+            Assert.Equal(1, CType(targets.GridControl1.DataSource, DataTable).Rows.Count)
+
+            targets.FromDate_DTP.EditValue = #7/1/2026#
+            targets.SimpleButton1.PerformClick()
+            sql.Execute("DELETE FROM h_target WHERE target_date = '2026-06-01'")
+            Assert.Empty(messages)
+            Assert.Empty(CType(targets.GridControl1.DataSource, DataTable).Rows)
+        End Using
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         dialogCloser.Stop()
     End Sub
