@@ -251,8 +251,8 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
             ' VB treats Nothing as an empty string when comparing, so this only requires a
             ' non-empty name.
             If SaveFileDialog1.ShowDialog = DialogResult.OK And SaveFileDialog1.FileName <> Nothing Then
-                ' A name not ending in ".xlsx", in any letter case, skips the export, yet the
-                ' message below is still shown.
+                ' A name not ending in ".xlsx", in any letter case, skips the export and its
+                ' message.
                 If SaveFileDialog1.FileName.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
                     Dim fileName As String = SaveFileDialog1.FileName.ToString
                     GridControl1.ExportToXlsx(fileName)
@@ -281,8 +281,8 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
                         oExcel.DisplayAlerts = False
                         oExcel.Quit()
                     End Try
+                    XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-                XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' Reset so the next dialog opens without the previous name.
                 SaveFileDialog1.FileName = Nothing
             End If
