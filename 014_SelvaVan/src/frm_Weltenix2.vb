@@ -183,9 +183,9 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
                         app.DisplayAlerts = False
                         app.Quit()
                     End Try
+                    DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
 
-                DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' The name is cleared so the next dialog opens without the last path.
                 SaveFileDialog1.FileName = vbNullString
             End If
