@@ -95,8 +95,8 @@ Public Class RebookingForm
                     ' The shared connection is reopened only if it is not already open.
                     If Conn.State = ConnectionState.Open = False Then Conn.Open()
                     ' The room is marked occupied and linked to the booking before the booking
-                    ' itself is reopened; each update has its own Try, so the next step runs
-                    ' whatever the outcome.
+                    ' itself is reopened; a failed update ends the rebook in the outer Catch,
+                    ' which shows the error.
                     Dim apartUpQ = "Update h_apartment Set a_status = 'O', Booking_id=@Booking_id Where a_id =@a_id"
                     Using apartUpCmd = New SqlCommand(apartUpQ, Conn)
                         apartUpCmd.Parameters.AddWithValue("@Booking_id", B_CMB.EditValue.ToString)
@@ -104,7 +104,7 @@ Public Class RebookingForm
                         apartUpCmd.ExecuteNonQuery()
                     End Using
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Try
                     'update the Bookings Table
@@ -117,7 +117,7 @@ Public Class RebookingForm
                         apartUpCmd.ExecuteNonQuery()
                     End Using
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 ' When the guest is moved, the log entry names the new room; the entry further
                 ' down is also written.
@@ -134,7 +134,7 @@ Public Class RebookingForm
                         apartUpCmd.ExecuteNonQuery()
                     End Using
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Try
                     'update the Bookings Table
@@ -145,7 +145,7 @@ Public Class RebookingForm
                         apartUpCmd.ExecuteNonQuery()
                     End Using
                 Catch ex As Exception
-
+                    Throw
                 End Try
             End If
             MainForm.SplashScreenManager2.CloseWaitForm()
@@ -164,7 +164,11 @@ Public Class RebookingForm
             Me.Close()
 
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            Me.Enabled = True
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
