@@ -802,6 +802,8 @@ Public Class frmRelatedDailyReceipts
             End Try
 
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
+            XtraMessageBox.Show(ex.Message)
         End Try
 
     End Sub
