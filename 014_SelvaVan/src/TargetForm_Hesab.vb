@@ -294,7 +294,7 @@ Public Class TargetForm_Hesab
             Xrpt.Parameters("ParamTo_Date").Visible = False
             Xrpt.Parameters("ParamWhName").Visible = False
 
-            da.Fill(ds)
+            da.Fill(ds, "DataTable2")
 
 
             Dim dtResults As DataTable = ds.Tables(0)
@@ -303,7 +303,7 @@ Public Class TargetForm_Hesab
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.[Warning])
                 Return
             End If
-            Xrpt.DataSource = dtResults
+            Xrpt.DataSource = ds
             Xrpt.DataAdapter = da
             Xrpt.DataMember = "DataTable2"
 
