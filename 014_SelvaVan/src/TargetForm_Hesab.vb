@@ -357,12 +357,9 @@ Public Class TargetForm_Hesab
                         excelApp.Quit()
                     End Try
 
+                    XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN",
+                                    MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-
-                ' This message is shown for any confirmed dialog, including when the extension
-                ' check above skipped the export.
-                XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN",
-                                MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
                 ' Clearing the name makes the next export start without the previous path.
                 SaveFileDialog1.FileName = Nothing
