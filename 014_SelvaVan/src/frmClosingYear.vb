@@ -246,10 +246,10 @@ Public Class frmClosingYear
                         xlApp.Quit()
                     End Try
 
+                    DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName.ToString, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
 
 
-                DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName.ToString, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' Clears the name so the next dialog opens empty.
                 SaveFileDialog1.FileName = Nothing
 
