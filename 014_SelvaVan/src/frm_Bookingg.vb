@@ -97,8 +97,8 @@ Public Class frm_Bookingg
                         Excel.Quit()
                     End Try
                     'End Auto fit
+                    XtraMessageBox.Show("Data Exported to :" + vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-                XtraMessageBox.Show("Data Exported to :" + vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' Reset so the next dialog opens without the last name.
                 SaveFileDialog1.FileName = Nothing
             End If
