@@ -114,8 +114,8 @@ Public Class frm_CallHR
                     Finally
                         oExcel.Quit()
                     End Try
+                    XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
-                XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 ' Clearing the name makes the dialog open empty next time.
                 SaveFileDialog1.FileName = Nothing
 
