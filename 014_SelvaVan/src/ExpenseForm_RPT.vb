@@ -193,7 +193,7 @@ ORDER BY exp_date", Conn)
             report.Parameters("ParamWh_name").Visible = False
 
 
-            ad.Fill(ds)
+            ad.Fill(ds, "DataTable2")
             Dim reportTable As DataTable = ds.Tables(0)
 
             ' With no rows the viewer is cleared and no dialog opens.
@@ -204,7 +204,7 @@ ORDER BY exp_date", Conn)
                 Exit Sub
             End If
 
-            report.DataSource = reportTable
+            report.DataSource = ds
             report.DataAdapter = ad
             report.DataMember = "DataTable2"
 
