@@ -79,7 +79,7 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
 
             ' Any failure from here on, including a connection that never opened, lands in the
             ' Catch and only shows its message.
-            Cmd.Fill(dt)
+            Cmd.Fill(dt, "DataTable8")
             Dim dt1 As DataTable = dt.Tables(0)
 
             ' Clearing DocumentSource first keeps the previous report from staying on screen under
@@ -90,7 +90,7 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
                 Exit Sub
             End If
 
-            rpt.DataSource = dt1
+            rpt.DataSource = dt
             rpt.DataAdapter = Cmd
             rpt.DataMember = "DataTable8"
 
@@ -141,7 +141,7 @@ ORDER BY Refunds.Receipt_No", Conn)
             rpt.Parameters("ParamTo_Date").Visible = False
             rpt.Parameters("ParamWh_name").Visible = False
 
-            Cmd.Fill(dt)
+            Cmd.Fill(dt, "DataTable9")
             Dim dt1 As DataTable = dt.Tables(0)
 
             ' Same empty-result handling as the receipts report: clear the viewer, warn, stop.
@@ -151,7 +151,7 @@ ORDER BY Refunds.Receipt_No", Conn)
                 Exit Sub
             End If
 
-            rpt.DataSource = dt1
+            rpt.DataSource = dt
             rpt.DataAdapter = Cmd
             rpt.DataMember = "DataTable9"
 
@@ -194,7 +194,7 @@ ORDER BY Refunds.Receipt_No", Conn)
             rpt.Parameters("ParamTo_Date").Visible = False
             rpt.Parameters("ParamWh_name").Visible = False
 
-            Cmd.Fill(dt)
+            Cmd.Fill(dt, "DataTable10")
             Dim dt1 As DataTable = dt.Tables(0)
 
             If dt1.Rows.Count = 0 Then
@@ -203,7 +203,7 @@ ORDER BY Refunds.Receipt_No", Conn)
                 Exit Sub
             End If
 
-            rpt.DataSource = dt1
+            rpt.DataSource = dt
             rpt.DataAdapter = Cmd
             rpt.DataMember = "DataTable10"
 
@@ -254,7 +254,7 @@ AND bk.checkoutdate BETWEEN @FromDate and @ToDate and bk.checkoutdate>=@gFromDat
             rpt.Parameters("ParamTo_Date").Visible = False
             rpt.Parameters("ParamWh_name").Visible = False
 
-            Cmd.Fill(dt)
+            Cmd.Fill(dt, "DataTable11")
             Dim dt1 As DataTable = dt.Tables(0)
 
             If dt1.Rows.Count = 0 Then
@@ -263,7 +263,7 @@ AND bk.checkoutdate BETWEEN @FromDate and @ToDate and bk.checkoutdate>=@gFromDat
                 Exit Sub
             End If
 
-            rpt.DataSource = dt1
+            rpt.DataSource = dt
             rpt.DataAdapter = Cmd
             rpt.DataMember = "DataTable11"
 
@@ -309,7 +309,7 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
             rpt.Parameters("ParamTo_Date").Visible = False
             rpt.Parameters("ParamWh_name").Visible = False
 
-            Cmd.Fill(dt)
+            Cmd.Fill(dt, "DataTable112")
             Dim dt1 As DataTable = dt.Tables(0)
 
             If dt1.Rows.Count = 0 Then
@@ -318,7 +318,7 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
                 Exit Sub
             End If
 
-            rpt.DataSource = dt1
+            rpt.DataSource = dt
             rpt.DataAdapter = Cmd
             rpt.DataMember = "DataTable112"
 
@@ -384,7 +384,7 @@ ORDER BY gFromDate", Conn)
             rpt.Parameters("ParamWh_name").Value = gWH_Name.ToString
             rpt.Parameters("ParamWh_name").Visible = False
 
-            Cmd.Fill(dt)
+            Cmd.Fill(dt, "DataTable4")
             Dim dt1 As DataTable = dt.Tables(0)
 
             If dt1.Rows.Count = 0 Then
@@ -393,7 +393,7 @@ ORDER BY gFromDate", Conn)
                 Exit Sub
             End If
 
-            rpt.DataSource = dt1
+            rpt.DataSource = dt
             rpt.DataAdapter = Cmd
             rpt.DataMember = "DataTable4"
 
