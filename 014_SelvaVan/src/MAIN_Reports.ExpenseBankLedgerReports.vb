@@ -61,7 +61,7 @@ ORDER BY exp_date"
             report.Parameters("ParamTo_Date").Visible = False
             report.Parameters("ParamWh_name").Visible = False
 
-            dagrdGrid.Fill(_dset)
+            dagrdGrid.Fill(_dset, "DataTable2")
             Dim dtbl As DataTable = _dset.Tables(0)
 
             ' Checking for rows before CreateDocument avoids showing an empty report.
@@ -78,7 +78,7 @@ ORDER BY exp_date"
             End If
 
 
-            report.DataSource = dtbl
+            report.DataSource = _dset
             report.DataAdapter = dagrdGrid
             report.DataMember = "DataTable2"
 
@@ -129,7 +129,7 @@ ORDER BY exp_date"
             report.Parameters("ParamTo_Date").Visible = False
             report.Parameters("ParamWh_name").Visible = False
 
-            dagrdGrid.Fill(_dset)
+            dagrdGrid.Fill(_dset, "DataTable3")
             Dim dtbl As DataTable = _dset.Tables(0)
 
             If dtbl.Rows.Count = 0 Then
@@ -141,7 +141,7 @@ ORDER BY exp_date"
                 Return
             End If
 
-            report.DataSource = dtbl
+            report.DataSource = _dset
             report.DataAdapter = dagrdGrid
             report.DataMember = "DataTable3"
 
@@ -199,7 +199,7 @@ ORDER BY gFromDate"
             report.Parameters("ParamTo_Date").Visible = False
             report.Parameters("ParamWh_name").Visible = False
 
-            dagrdGrid.Fill(_dset)
+            dagrdGrid.Fill(_dset, "DataTable4")
             Dim dtbl As DataTable = _dset.Tables(0)
 
             If dtbl.Rows.Count = 0 Then
@@ -211,7 +211,7 @@ ORDER BY gFromDate"
                 Return
             End If
 
-            report.DataSource = dtbl
+            report.DataSource = _dset
             report.DataAdapter = dagrdGrid
             report.DataMember = "DataTable4"
 
@@ -317,7 +317,7 @@ from h_expense AS expenses WHERE exp_date between @FromDate and @ToDate"
         report.Parameters("ParamWh_name").Visible = False
         report.Parameters("pOpeningBal").Visible = False
 
-        dagrdGrid.Fill(_dset)
+        dagrdGrid.Fill(_dset, "DataTable5")
         Dim dtbl As DataTable = _dset.Tables(0)
 
         If dtbl.Rows.Count = 0 Then
@@ -331,7 +331,7 @@ from h_expense AS expenses WHERE exp_date between @FromDate and @ToDate"
             Return
         End If
 
-        report.DataSource = dtbl
+        report.DataSource = _dset
         report.DataAdapter = dagrdGrid
         report.DataMember = "DataTable5"
 
@@ -390,7 +390,7 @@ ORDER BY Receipt_No"
             report.Parameters("ParamTo_Date").Visible = False
             report.Parameters("ParamWh_name").Visible = False
 
-            dagrdGrid.Fill(_dset)
+            dagrdGrid.Fill(_dset, "DataTable6")
             Dim dtbl As DataTable = _dset.Tables(0)
 
             If dtbl.Rows.Count = 0 Then
@@ -405,7 +405,7 @@ ORDER BY Receipt_No"
                 Return
             End If
 
-            report.DataSource = dtbl
+            report.DataSource = _dset
             report.DataAdapter = dagrdGrid
             report.DataMember = "DataTable6"
 
