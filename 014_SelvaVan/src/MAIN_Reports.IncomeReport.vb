@@ -73,7 +73,7 @@ group by a.Receipt_Date", Conn)
             xtr.Parameters("ParamTo_Date").Visible = False
             xtr.Parameters("ParamWh_name").Visible = False
 
-            da.Fill(dts)
+            da.Fill(dts, "DataTable6")
             Dim dt As DataTable = dts.Tables(0)
 
             ' Clearing the viewer keeps an earlier report from staying on screen when the new
@@ -84,7 +84,7 @@ group by a.Receipt_Date", Conn)
                 Exit Sub
             End If
 
-            xtr.DataSource = dt
+            xtr.DataSource = dts
             xtr.DataAdapter = da
             xtr.DataMember = "DataTable6"
 
