@@ -266,7 +266,7 @@ ORDER BY Receipt_Date  ASC
                 .Parameters("ParamFirstIda3").Visible = False
                 .Parameters("pOpeningBal").Visible = False
             End With
-            da4.Fill(ds3)
+            da4.Fill(ds3, "DataTable7")
             Dim table3 As DataTable = ds3.Tables(0)
             ' With no daily rows the viewer is cleared, a warning is shown, and no report is
             ' built.
@@ -276,7 +276,7 @@ ORDER BY Receipt_Date  ASC
                 Exit Sub
             End If
 
-            reprt4.DataSource = table3
+            reprt4.DataSource = ds3
             reprt4.DataAdapter = da4
             reprt4.DataMember = "DataTable7"
 
