@@ -224,7 +224,7 @@ ORDER BY Receipt_Date  ASC
             report.Parameters("ParamFirstIda3").Visible = False
             report.Parameters("pOpeningBal").Visible = False
 
-            DbAdapter2.Fill(Ds)
+            DbAdapter2.Fill(Ds, "DataTable7")
 
             Dim dt As DataTable = Ds.Tables(0)
 
@@ -236,7 +236,7 @@ ORDER BY Receipt_Date  ASC
                 Return
             End If
 
-            report.DataSource = dt
+            report.DataSource = Ds
             report.DataAdapter = DbAdapter2
             report.DataMember = "DataTable7"
 
