@@ -70,7 +70,7 @@ Partial Public Class MAIN_Reports
             rpt.Parameters("ParamFrom_Date").Visible = False
             rpt.Parameters("ParamTo_Date").Visible = False
             rpt.Parameters("ParamWh_name").Visible = False
-            da.Fill(ds)
+            da.Fill(ds, "DataTable112")
             Dim dt As DataTable = ds.Tables(0)
 
             ' A transfer row with no new room id is reported from a second query that takes the
@@ -84,7 +84,7 @@ Partial Public Class MAIN_Reports
                 ' Clearing keeps the existing table object, so dt holds the rows of the second
                 ' fill.
                 ds.Clear()
-                da.Fill(ds)
+                da.Fill(ds, "DataTable112")
             End If
 
             ' With no rows the viewer is emptied and the warning shown before the report is bound
@@ -96,7 +96,7 @@ Partial Public Class MAIN_Reports
             End If
 
 
-            rpt.DataSource = dt
+            rpt.DataSource = ds
             rpt.DataAdapter = da
             rpt.DataMember = "DataTable112"
 
@@ -164,7 +164,7 @@ FROM ((h_bookings AS Bookings LEFT JOIN h_apartment AS apartment ON Bookings.Apa
             rpt.Parameters("ParamFrom_Date").Visible = False
             rpt.Parameters("ParamTo_Date").Visible = False
             rpt.Parameters("ParamWh_name").Visible = False
-            da.Fill(ds)
+            da.Fill(ds, "DataTable11")
             Dim dt As DataTable = ds.Tables(0)
             If (dt.Rows.Count = 0) Then
                 DocumentViewer1.DocumentSource = ""
@@ -172,7 +172,7 @@ FROM ((h_bookings AS Bookings LEFT JOIN h_apartment AS apartment ON Bookings.Apa
                 Exit Sub
             End If
 
-            rpt.DataSource = dt
+            rpt.DataSource = ds
             rpt.DataAdapter = da
             rpt.DataMember = "DataTable11"
 
