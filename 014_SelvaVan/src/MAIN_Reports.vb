@@ -195,7 +195,7 @@ ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
             Report.Parameters.Item("ParamTo_Date").Visible = False
             Report.Parameters.Item("ParamWh_name").Visible = False
             Report.Parameters.Item("ParamGuard").Visible = False
-            SELECT_Reservation.Fill(DATA_Reservation)
+            SELECT_Reservation.Fill(DATA_Reservation, "DataTable1")
 
             Dim dt1 As DataTable = DATA_Reservation.Tables(0)
 
@@ -209,7 +209,7 @@ ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
                 Exit Sub
             End If
 
-            Report.DataSource = dt1
+            Report.DataSource = DATA_Reservation
             Report.DataAdapter = SELECT_Reservation
             Report.DataMember = "DataTable1"
             Dim printTool = New ReportPrintTool(Report, False)
