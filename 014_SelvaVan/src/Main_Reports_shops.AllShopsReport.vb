@@ -159,7 +159,7 @@ group by a.floor_name
 
             'End For Dynamic Fields Date
 
-            DA_r.Fill(DS_r)
+            DA_r.Fill(DS_r, "DataTable7")
             Dim DT_R As DataTable = DS_r.Tables(0)
 
             ' With no rows, the previous preview is cleared and a warning is shown instead of an
@@ -171,7 +171,7 @@ group by a.floor_name
                 Exit Sub
             End If
 
-            Report.DataSource = DT_R
+            Report.DataSource = DS_r
             Report.DataAdapter = DA_r
             ' This name must match the data member the report layout is bound to, or its fields
             ' show blank.
