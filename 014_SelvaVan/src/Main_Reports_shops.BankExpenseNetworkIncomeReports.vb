@@ -56,7 +56,7 @@ ORDER BY exp_date", Conn)
             report.Parameters("ParamWh_name").Visible = False
             report.Parameters("ParamFloorName").Visible = False
 
-            da.Fill(ds)
+            da.Fill(ds, "DataTable3")
             Dim dt As DataTable
             Dim pt As ReportPrintTool
 
@@ -68,7 +68,7 @@ ORDER BY exp_date", Conn)
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
-            report.DataSource = dt
+            report.DataSource = ds
             report.DataAdapter = da
             ' The member name differs by report: the bank and expense reports use DataTable3, and
             ' the network and income reports use DataTable6. Keep it paired with the report class
@@ -127,7 +127,7 @@ ORDER BY exp_date", Conn)
             report.Parameters("ParamWh_name").Visible = False
             report.Parameters("ParamFloorName").Visible = False
 
-            da.Fill(ds)
+            da.Fill(ds, "DataTable3")
             Dim dt As DataTable
             Dim pt As ReportPrintTool
 
@@ -137,7 +137,7 @@ ORDER BY exp_date", Conn)
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
-            report.DataSource = dt
+            report.DataSource = ds
             report.DataAdapter = da
             report.DataMember = "DataTable3"
             pt = New ReportPrintTool(report, False)
@@ -205,7 +205,7 @@ ORDER BY Receipt_No", Conn)
             report.Parameters("ParamWh_name").Visible = False
             report.Parameters("ParamFloorName").Visible = False
 
-            da.Fill(ds)
+            da.Fill(ds, "DataTable6")
             Dim dt As DataTable
             Dim pt As ReportPrintTool
 
@@ -215,7 +215,7 @@ ORDER BY Receipt_No", Conn)
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
-            report.DataSource = dt
+            report.DataSource = ds
             report.DataAdapter = da
             report.DataMember = "DataTable6"
             pt = New ReportPrintTool(report, False)
@@ -300,7 +300,7 @@ group by a.Receipt_Date", Conn)
             report.Parameters("ParamWh_name").Visible = False
             report.Parameters("ParamFloorName").Visible = False
 
-            da.Fill(ds)
+            da.Fill(ds, "DataTable6")
             Dim dt As DataTable
             Dim pt As ReportPrintTool
 
@@ -310,7 +310,7 @@ group by a.Receipt_Date", Conn)
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
-            report.DataSource = dt
+            report.DataSource = ds
             report.DataAdapter = da
             report.DataMember = "DataTable6"
             pt = New ReportPrintTool(report, False)
