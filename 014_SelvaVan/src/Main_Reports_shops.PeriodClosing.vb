@@ -164,7 +164,7 @@ ORDER BY Receipt_Date  ASC
             xtraReport.Parameters("ParamFirstIda3").Visible = False
 
             ' Any SQL error raised here goes to the Catch below and appears as a message box.
-            da.Fill(ds)
+            da.Fill(ds, "DataTable7")
             Dim dt As DataTable = ds.Tables(0)
             ' With no rows, the viewer is cleared and the method stops, so First_Ida3 is not shown
             ' even when it is nonzero.
@@ -174,7 +174,7 @@ ORDER BY Receipt_Date  ASC
                 DevExpress.XtraEditors.XtraMessageBox.Show(message, "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            xtraReport.DataSource = dt
+            xtraReport.DataSource = ds
             xtraReport.DataAdapter = da
             xtraReport.DataMember = "DataTable7"
             Dim printTool As New DevExpress.XtraReports.UI.ReportPrintTool(xtraReport, False)
