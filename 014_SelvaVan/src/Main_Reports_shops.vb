@@ -168,7 +168,7 @@ ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
             rpt.Parameters("ParamTo_Date").Visible = False
             rpt.Parameters("ParamWh_name").Visible = False
             rpt.Parameters("ParamFloorName").Visible = False
-            adapter.Fill(ds)
+            adapter.Fill(ds, "DataTable1")
 
             Dim dt As DataTable = ds.Tables(0)
 
@@ -179,7 +179,7 @@ ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", System.Windows.Forms.MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
-            rpt.DataSource = dt
+            rpt.DataSource = ds
             rpt.DataAdapter = adapter
             rpt.DataMember = "DataTable1"
             Dim printTool As ReportPrintTool = New ReportPrintTool(rpt, False)
