@@ -75,7 +75,7 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
             report.Parameters("ParamTo_Date").Visible = False
             report.Parameters("ParamWh_name").Visible = False
 
-            SelectCommand.Fill(DS)
+            SelectCommand.Fill(DS, "DataTable8")
             Dim ds_table As DataTable = DS.Tables(0)
             ' Clearing the viewer stops the previous report from staying on screen after a query
             ' that returned nothing.
@@ -85,7 +85,7 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            report.DataSource = ds_table
+            report.DataSource = DS
             report.DataAdapter = SelectCommand
             report.DataMember = "DataTable8"
             Dim tool As New ReportPrintTool(report, False)
@@ -144,7 +144,7 @@ ORDER BY Refunds.Receipt_No", Conn)
             report.Parameters("ParamTo_Date").Visible = False
             report.Parameters("ParamWh_name").Visible = False
 
-            SelectCommand.Fill(DS)
+            SelectCommand.Fill(DS, "DataTable9")
             Dim ds_table As DataTable = DS.Tables(0)
             ' Clearing the viewer stops the previous report from staying on screen after a query
             ' that returned nothing.
@@ -154,7 +154,7 @@ ORDER BY Refunds.Receipt_No", Conn)
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            report.DataSource = ds_table
+            report.DataSource = DS
             report.DataAdapter = SelectCommand
             report.DataMember = "DataTable9"
             Dim tool As New ReportPrintTool(report, False)
@@ -204,7 +204,7 @@ ORDER BY Refunds.Receipt_No", Conn)
             report.Parameters("ParamTo_Date").Visible = False
             report.Parameters("ParamWh_name").Visible = False
 
-            SelectCommand.Fill(DS)
+            SelectCommand.Fill(DS, "DataTable10")
             Dim ds_table As DataTable = DS.Tables(0)
             ' Clearing the viewer stops the previous report from staying on screen after a query
             ' that returned nothing.
@@ -214,7 +214,7 @@ ORDER BY Refunds.Receipt_No", Conn)
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            report.DataSource = ds_table
+            report.DataSource = DS
             report.DataAdapter = SelectCommand
             report.DataMember = "DataTable10"
             Dim tool As New ReportPrintTool(report, False)
@@ -270,7 +270,7 @@ AND bk.checkoutdate BETWEEN @FromDate and @ToDate and bk.checkoutdate>=@gFromDat
             report.Parameters("ParamTo_Date").Visible = False
             report.Parameters("ParamWh_name").Visible = False
 
-            SelectCommand.Fill(DS)
+            SelectCommand.Fill(DS, "DataTable11")
             Dim ds_table As DataTable = DS.Tables(0)
             ' Clearing the viewer stops the previous report from staying on screen after a query
             ' that returned nothing.
@@ -280,7 +280,7 @@ AND bk.checkoutdate BETWEEN @FromDate and @ToDate and bk.checkoutdate>=@gFromDat
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            report.DataSource = ds_table
+            report.DataSource = DS
             report.DataAdapter = SelectCommand
             report.DataMember = "DataTable11"
             Dim tool As New ReportPrintTool(report, False)
@@ -333,7 +333,7 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
             report.Parameters("ParamTo_Date").Visible = False
             report.Parameters("ParamWh_name").Visible = False
 
-            SelectCommand.Fill(DS)
+            SelectCommand.Fill(DS, "DataTable112")
             Dim ds_table As DataTable = DS.Tables(0)
             ' Clearing the viewer stops the previous report from staying on screen after a query
             ' that returned nothing.
@@ -343,7 +343,7 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            report.DataSource = ds_table
+            report.DataSource = DS
             report.DataAdapter = SelectCommand
             report.DataMember = "DataTable112"
             Dim tool As New ReportPrintTool(report, False)
