@@ -78,7 +78,7 @@ ORDER BY exp_date", Conn)
             xtraRep.Parameters("ParamFrom_Date").Visible = False ' Hide parmeters from the page report
             xtraRep.Parameters("ParamTo_Date").Visible = False ' Hide parmeters from the page report
             xtraRep.Parameters("ParamWh_name").Visible = False ' Hide parmeters from the page report
-            da.Fill(ds)
+            da.Fill(ds, "DataTable2")
             dt = ds.Tables(0)
             ' An empty result stops here before any data is bound to the report or shown in the
             ' viewer.
@@ -87,7 +87,7 @@ ORDER BY exp_date", Conn)
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            xtraRep.DataSource = dt
+            xtraRep.DataSource = ds
             xtraRep.DataAdapter = da
 
             xtraRep.DataMember = "DataTable2"
@@ -143,14 +143,14 @@ ORDER BY exp_date", Conn)
             xtraRep.Parameters("ParamFrom_Date").Visible = False ' Hide parmeters from the page report
             xtraRep.Parameters("ParamTo_Date").Visible = False ' Hide parmeters from the page report
             xtraRep.Parameters("ParamWh_name").Visible = False ' Hide parmeters from the page report
-            da.Fill(ds)
+            da.Fill(ds, "DataTable3")
             dt = ds.Tables(0)
             If dt.Rows.Count = 0 Then ' if query has no result / No data 
                 DocumentViewer1.DocumentSource = "" ''' if no data can be displayed after search, it will show the previous report
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            xtraRep.DataSource = dt
+            xtraRep.DataSource = ds
             xtraRep.DataAdapter = da
 
             xtraRep.DataMember = "DataTable3"
@@ -209,14 +209,14 @@ ORDER BY gFromDate", Conn)
             xtraRep.Parameters("ParamFrom_Date").Visible = False ' Hide parmeters from the page report
             xtraRep.Parameters("ParamTo_Date").Visible = False ' Hide parmeters from the page report
             xtraRep.Parameters("ParamWh_name").Visible = False ' Hide parmeters from the page report
-            da.Fill(ds)
+            da.Fill(ds, "DataTable4")
             dt = ds.Tables(0)
             If dt.Rows.Count = 0 Then ' if query has no result / No data 
                 DocumentViewer1.DocumentSource = "" ''' if no data can be displayed after search, it will show the previous report
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            xtraRep.DataSource = dt
+            xtraRep.DataSource = ds
             xtraRep.DataAdapter = da
 
             xtraRep.DataMember = "DataTable4"
@@ -319,7 +319,7 @@ from h_expense AS expenses WHERE exp_date between @FromDate and @ToDate", Conn)
             xtraRep.Parameters("ParamTo_Date").Visible = False ' Hide parmeters from the page report
             xtraRep.Parameters("ParamWh_name").Visible = False ' Hide parmeters from the page report
             xtraRep.Parameters("pOpeningBal").Visible = False ' Hide parmeters from the page report
-            da.Fill(ds)
+            da.Fill(ds, "DataTable5")
             dt = ds.Tables(0)
             If dt.Rows.Count = 0 Then ' if query has no result / No data 
                 DocumentViewer1.DocumentSource = "" ''' if no data can be displayed after search, it will show the previous report
@@ -329,7 +329,7 @@ from h_expense AS expenses WHERE exp_date between @FromDate and @ToDate", Conn)
                 XtraMessageBox.Show("كشف حساب النقدية حالياً " & vbCrLf & "------------------------" & vbCrLf & "(" & count_nums.ToString("#,0") & ")", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
-            xtraRep.DataSource = dt
+            xtraRep.DataSource = ds
             xtraRep.DataAdapter = da
 
             xtraRep.DataMember = "DataTable5"
@@ -394,14 +394,14 @@ ORDER BY Receipt_No", Conn)
             xtraRep.Parameters("ParamFrom_Date").Visible = False ' Hide parmeters from the page report
             xtraRep.Parameters("ParamTo_Date").Visible = False ' Hide parmeters from the page report
             xtraRep.Parameters("ParamWh_name").Visible = False ' Hide parmeters from the page report
-            da.Fill(ds)
+            da.Fill(ds, "DataTable6")
             dt = ds.Tables(0)
             If dt.Rows.Count = 0 Then ' if query has no result / No data 
                 DocumentViewer1.DocumentSource = "" ''' if no data can be displayed after search, it will show the previous report
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
-            xtraRep.DataSource = dt
+            xtraRep.DataSource = ds
             xtraRep.DataAdapter = da
 
             xtraRep.DataMember = "DataTable6"
