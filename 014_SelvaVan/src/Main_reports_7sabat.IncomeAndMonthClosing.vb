@@ -90,7 +90,7 @@ group by a.Receipt_Date", Conn)
             x.Parameters("ParamFrom_Date").Visible = False
             x.Parameters("ParamTo_Date").Visible = False
             x.Parameters("ParamWh_name").Visible = False
-            da.Fill(ds)
+            da.Fill(ds, "DataTable6")
             dTable = ds.Tables(0)
             ' When there are no rows, clear the viewer so an earlier report is not left on screen.
             If dTable.Rows.Count = 0 Then
@@ -103,7 +103,7 @@ group by a.Receipt_Date", Conn)
                 )
                 Exit Sub
             End If
-            x.DataSource = dTable
+            x.DataSource = ds
             x.DataAdapter = da
             x.DataMember = "DataTable6"
             Dim PrintTool As New ReportPrintTool(x, False)
@@ -280,7 +280,7 @@ ORDER BY Receipt_Date  ASC
             x.Parameters("ParamWh_name").Visible = False
             x.Parameters("ParamFirstIda3").Visible = False
 
-            da.Fill(ds)
+            da.Fill(ds, "DataTable7")
             dTable = ds.Tables(0)
             If dTable.Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
@@ -294,7 +294,7 @@ ORDER BY Receipt_Date  ASC
             End If
 
 
-            x.DataSource = dTable
+            x.DataSource = ds
             x.DataAdapter = da
             x.DataMember = "DataTable7"
             Dim PrintTool As New ReportPrintTool(x, False)
