@@ -214,7 +214,7 @@ Partial Public Class Main_reports_7sabat
             Report.Parameters("ParamWh_name").Visible = False
             Report.Parameters("ParamGuard").Visible = False
 
-            adapter.Fill(ds)
+            adapter.Fill(ds, "DataTable1")
             Dim dt As DataTable = ds.Tables(0) ' استلام الـ DataTable
 
             ' تحقق مما إذا كانت الجداول فارغة
@@ -225,7 +225,7 @@ Partial Public Class Main_reports_7sabat
                 Return
             End If
 
-            Report.DataSource = dt
+            Report.DataSource = ds
             Report.DataAdapter = adapter
             Report.DataMember = "DataTable1"
 
