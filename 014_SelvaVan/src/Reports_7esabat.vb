@@ -165,7 +165,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
             report.Parameters("ParamTo_Date").Visible = False
             report.Parameters("ParamWh_name").Visible = False
 
-            da.Fill(ds)
+            da.Fill(ds, "DataTable6")
             Dim dt As DataTable
             dt = ds.Tables(0)
             ' Since the rows come from the config view, a range with no receipts still returns
@@ -180,7 +180,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
                 Exit Sub
             End If
             MainForm.SplashScreenManager2.CloseWaitForm()
-            report.DataSource = dt
+            report.DataSource = ds
             report.DataAdapter = da
             report.DataMember = "DataTable6"
 
