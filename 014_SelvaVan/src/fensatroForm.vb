@@ -344,7 +344,7 @@ WHERE 1=1"
             r.Parameters("ParamTo_Date").Visible = False
             r.Parameters("ParamWh_name").Visible = False
 
-            dataAdapter.Fill(ds)
+            dataAdapter.Fill(ds, "DataTable2")
 
             Dim dt As DataTable = ds.Tables(0)
 
@@ -356,7 +356,7 @@ WHERE 1=1"
                 Return
             End If
 
-            r.DataSource = dt
+            r.DataSource = ds
             r.DataAdapter = dataAdapter
             r.DataMember = "DataTable2"
 
