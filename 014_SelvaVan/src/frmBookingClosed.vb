@@ -751,7 +751,7 @@ order by receipt_date"
             rpt.Parameters("ParamPhone").Visible = False
 
             ' Fill data set
-            sqlDataAdapter2.Fill(dataSet2)
+            sqlDataAdapter2.Fill(dataSet2, "DataTable2")
             ' Create data table
             Dim dataTable2 As DataTable = dataSet2.Tables(0)
             ' Data binding
@@ -760,7 +760,7 @@ order by receipt_date"
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return
             End If
-            rpt.DataSource = dataTable2
+            rpt.DataSource = dataSet2
             rpt.DataAdapter = sqlDataAdapter2
 
             rpt.DataMember = "DataTable2"
@@ -926,7 +926,7 @@ order by receipt_date"
             rpt.Parameters("ParamQR2").Visible = False
 
             ' Fill data set
-            sqlDataAdapter2.Fill(dataSet2)
+            sqlDataAdapter2.Fill(dataSet2, "DataTable2")
             ' Create data table
             Dim dataTable2 As DataTable = dataSet2.Tables(0)
             ' Data binding
@@ -934,7 +934,7 @@ order by receipt_date"
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return
             End If
-            rpt.DataSource = dataTable2
+            rpt.DataSource = dataSet2
             rpt.DataAdapter = sqlDataAdapter2
 
             rpt.DataMember = "DataTable2"
@@ -1047,7 +1047,7 @@ order by receipt_date"
             rpt.Parameters("ParameterTotal_received").Visible = False
 
             ' Fill data set
-            sqlDataAdapter2.Fill(dataSet2)
+            sqlDataAdapter2.Fill(dataSet2, "DataTable2")
             ' Create data table
             Dim dataTable2 As DataTable = dataSet2.Tables(0)
             ' Data binding
@@ -1055,7 +1055,7 @@ order by receipt_date"
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return
             End If
-            rpt.DataSource = dataTable2
+            rpt.DataSource = dataSet2
             rpt.DataAdapter = sqlDataAdapter2
             rpt.DataMember = "DataTable2"
 
