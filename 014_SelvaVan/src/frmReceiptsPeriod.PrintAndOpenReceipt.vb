@@ -92,7 +92,7 @@ Partial Public Class frmReceiptsPeriod
 
                         ' Fill runs before the row check, so an empty result is detected before
                         ' the preview opens.
-                        da.Fill(ds)
+                        da.Fill(ds, "DataTable1")
 
                         Dim dt As DataTable = ds.Tables(0)
 
@@ -102,7 +102,7 @@ Partial Public Class frmReceiptsPeriod
                             ' Return still runs the outer Finally, so the wait form is closed.
                             Return
                         End If
-                        report.DataSource = dt
+                        report.DataSource = ds
                         report.DataAdapter = da
                         report.DataMember = "DataTable1"
 
@@ -192,7 +192,7 @@ Partial Public Class frmReceiptsPeriod
                         report.Parameters("Paramcity_name").Visible = False
                         report.Parameters("Parampostal_code").Visible = False
 
-                        da.Fill(ds)
+                        da.Fill(ds, "DataTable1")
 
                         Dim dt As DataTable = ds.Tables(0)
 
@@ -201,7 +201,7 @@ Partial Public Class frmReceiptsPeriod
 
                             Return
                         End If
-                        report.DataSource = dt
+                        report.DataSource = ds
                         report.DataAdapter = da
                         report.DataMember = "DataTable1"
 
