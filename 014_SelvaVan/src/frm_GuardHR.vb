@@ -102,8 +102,8 @@ Public Class frm_GuardHR
                     Finally
                         app.Quit()
                     End Try
+                    XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-                XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
