@@ -139,8 +139,8 @@ Public Class frm_Ida3
                         workBook.DisplayAlerts = False
                         workBook.Quit()
                     End Try
+                    XtraMessageBox.Show("Data Exported to :" + vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-                XtraMessageBox.Show("Data Exported to :" + vbNewLine + SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
