@@ -110,8 +110,8 @@ Public Class frm_Ledger
                     End Try
 
 
+                    DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & ControlChars.CrLf + SaveFileDialog1.FileName, "RENREVAN", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information, Windows.Forms.MessageBoxDefaultButton.Button1)
                 End If
-                DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & ControlChars.CrLf + SaveFileDialog1.FileName, "RENREVAN", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information, Windows.Forms.MessageBoxDefaultButton.Button1)
                 ' Clears the name so the next export opens with an empty file name.
                 SaveFileDialog1.FileName = Nothing
             End If
