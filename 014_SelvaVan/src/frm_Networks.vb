@@ -268,8 +268,8 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
                         objApp.DisplayAlerts = False
                         objApp.Quit()
                     End Try
+                    XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-                XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ' FileName is reset because both export buttons share this dialog, so the next
                 ' export starts with an empty name.
                 SaveFileDialog1.FileName = Nothing
@@ -298,8 +298,8 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
                         objApp.DisplayAlerts = False
                         objApp.Quit()
                     End Try
+                    XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-                XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "Torreto", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception
