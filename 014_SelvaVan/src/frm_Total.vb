@@ -100,8 +100,8 @@ Public Class frm_Total
                         excelApp.Quit()
                     End Try
 
+                    DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & ControlChars.CrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
                 End If
-                DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & ControlChars.CrLf & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
 
                 ' Clearing the name stops the next dialog from offering the previous file.
                 SaveFileDialog1.FileName = Nothing
