@@ -170,10 +170,10 @@ ORDER BY w.wh_delivery"
                         oExcel.DisplayAlerts = False
                         oExcel.Quit()
                     End Try
+                    XtraMessageBox.Show("Data Exported to :
+" & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
                 End If
 
-                XtraMessageBox.Show("Data Exported to :
-" & SaveFileDialog1.FileName, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
                 ' Clears the name so the next dialog opens empty.
                 SaveFileDialog1.FileName = Nothing
             End If
