@@ -665,7 +665,7 @@ order by receipt_date", Conn)
             report.Parameters("ParamCh_name").Visible = False
             report.Parameters("ParamAddress").Visible = False
             report.Parameters("ParamPhone").Visible = False
-            Da.Fill(ds)
+            Da.Fill(ds, "DataTable2")
             Dim dt As DataTable = ds.Tables(0)
             ' An empty result shows a warning and no report.
             If dt.Rows.Count = 0 Then
@@ -673,7 +673,7 @@ order by receipt_date", Conn)
                 Return
             End If
 
-            report.DataSource = dt
+            report.DataSource = ds
             report.DataAdapter = Da
             ' "DataTable2" must match the data member the report was designed against, or no
             ' detail rows bind.
@@ -808,14 +808,14 @@ order by receipt_date", Conn)
             report.Parameters("ParamB_DateTime2").Visible = False
             report.Parameters("ParamQR2").Visible = False
 
-            Da.Fill(ds)
+            Da.Fill(ds, "DataTable2")
             Dim dt As DataTable = ds.Tables(0)
             If dt.Rows.Count = 0 Then
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
 
-            report.DataSource = dt
+            report.DataSource = ds
             report.DataAdapter = Da
             report.DataMember = "DataTable2"
             Dim PrintTool As DevExpress.XtraReports.UI.ReportPrintTool
@@ -893,14 +893,14 @@ order by receipt_date", Conn)
             report.Parameters("ParameterToDate").Visible = False
             report.Parameters("ParameterTotal_received").Visible = False
 
-            Da.Fill(ds)
+            Da.Fill(ds, "DataTable2")
             Dim dt As DataTable = ds.Tables(0)
             If dt.Rows.Count = 0 Then
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
 
-            report.DataSource = dt
+            report.DataSource = ds
             report.DataAdapter = Da
             report.DataMember = "DataTable2"
             Dim PrintTool As DevExpress.XtraReports.UI.ReportPrintTool
