@@ -350,14 +350,14 @@ Partial Public Class HBookingFrm
                 rpt1.Parameters("ParamWh_name").Visible = False
                 rpt1.Parameters("ParamWordsArab").Visible = False
                 rpt1.Parameters("ParamWordsEng").Visible = False
-                refundAdapter.Fill(ds)
+                refundAdapter.Fill(ds, "DataTable1")
                 Dim dt As DataTable = ds.Tables(0)
                 ' With no view rows, a warning is shown and no report is opened.
                 If dt.Rows.Count = 0 Then
                     XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Return
                 End If
-                rpt1.DataSource = dt
+                rpt1.DataSource = ds
                 rpt1.DataAdapter = refundAdapter
                 rpt1.DataMember = "DataTable1"
                 Dim printTool As New ReportPrintTool(rpt1, False)
