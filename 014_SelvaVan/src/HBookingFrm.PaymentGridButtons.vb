@@ -101,7 +101,7 @@ Partial Public Class HBookingFrm
                 xt.Parameters("Paramcity_name").Visible = False
                 xt.Parameters("Parampostal_code").Visible = False
 
-                da.Fill(ds)
+                da.Fill(ds, "DataTable1")
                 Dim dt = ds.Tables(0)
                 ' Check if there are rows in the DataTable
                 If dt.Rows.Count = 0 Then
@@ -112,7 +112,7 @@ Partial Public Class HBookingFrm
                     Exit Try
                 End If
 
-                xt.DataSource = dt
+                xt.DataSource = ds
                 xt.DataAdapter = da
                 xt.DataMember = "DataTable1"
 
@@ -187,7 +187,7 @@ Partial Public Class HBookingFrm
                 xt.Parameters("ParamWordsArab").Visible = False
                 xt.Parameters("ParamWordsEng").Visible = False
 
-                da.Fill(ds)
+                da.Fill(ds, "DataTable1")
                 Dim dt = ds.Tables(0)
                 ' Check if there are rows in the DataTable
                 If dt.Rows.Count = 0 Then
@@ -196,7 +196,7 @@ Partial Public Class HBookingFrm
                     Exit Try
                 End If
 
-                xt.DataSource = dt
+                xt.DataSource = ds
                 xt.DataAdapter = da
                 xt.DataMember = "DataTable1"
 
@@ -370,7 +370,7 @@ Partial Public Class HBookingFrm
                 xt.Parameters("ParamWordsArab").Visible = False
                 xt.Parameters("ParamWordsEng").Visible = False
 
-                da.Fill(ds)
+                da.Fill(ds, "DataTable1")
                 Dim dt = ds.Tables(0)
                 ' Check if there are rows in the DataTable
                 If dt.Rows.Count = 0 Then
@@ -379,7 +379,7 @@ Partial Public Class HBookingFrm
                     Exit Try
                 End If
 
-                xt.DataSource = dt
+                xt.DataSource = ds
                 xt.DataAdapter = da
                 xt.DataMember = "DataTable1"
 
