@@ -522,7 +522,7 @@ Public Class MainForm_7sabat
             rpt.Parameters("ParamFrom_Date").Visible = False
             rpt.Parameters("ParamTo_Date").Visible = False
 
-            adapter_main.Fill(ds_main)
+            adapter_main.Fill(ds_main, "DataTable2")
 
             Dim data_table As DataTable = ds_main.Tables(0)
             If data_table.Rows.Count = 0 Then
@@ -530,7 +530,7 @@ Public Class MainForm_7sabat
                 Exit Sub
             End If
 
-            rpt.DataSource = data_table
+            rpt.DataSource = ds_main
             rpt.DataAdapter = adapter_main
             rpt.DataMember = "DataTable2"
 
