@@ -96,7 +96,7 @@ Partial Public Class frmReceiptsPeriod
                     R.Parameters("ParamWordsArab").Visible = False
                     R.Parameters("ParamWordsEng").Visible = False
 
-                    A.Fill(DS)
+                    A.Fill(DS, "DataTable1")
 
                     Dim dt As DataTable
                     dt = DS.Tables(0)
@@ -107,7 +107,7 @@ Partial Public Class frmReceiptsPeriod
                         Exit Sub
                     End If
 
-                    R.DataSource = dt
+                    R.DataSource = DS
                     R.DataAdapter = A
                     R.DataMember = "DataTable1"
                     Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
@@ -263,7 +263,7 @@ Partial Public Class frmReceiptsPeriod
                     R.Parameters("ParamWordsArab").Visible = False
                     R.Parameters("ParamWordsEng").Visible = False
 
-                    A.Fill(DS)
+                    A.Fill(DS, "DataTable1")
 
                     Dim dt As DataTable
                     dt = DS.Tables(0)
@@ -273,7 +273,7 @@ Partial Public Class frmReceiptsPeriod
                         Exit Sub
                     End If
 
-                    R.DataSource = dt
+                    R.DataSource = DS
                     R.DataAdapter = A
                     R.DataMember = "DataTable1"
                     Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
