@@ -294,7 +294,7 @@ Public Class TargetForm_Hesab
             Xrpt.Parameters("ParamTo_Date").Visible = False
             Xrpt.Parameters("ParamWhName").Visible = False
 
-            da.Fill(ds)
+            da.Fill(ds, "DataTable2")
 
 
             Dim dtResults As DataTable = ds.Tables(0)
@@ -303,7 +303,7 @@ Public Class TargetForm_Hesab
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.[Warning])
                 Return
             End If
-            Xrpt.DataSource = dtResults
+            Xrpt.DataSource = ds
             Xrpt.DataAdapter = da
             Xrpt.DataMember = "DataTable2"
 
@@ -357,12 +357,9 @@ Public Class TargetForm_Hesab
                         excelApp.Quit()
                     End Try
 
+                    XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN",
+                                    MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 End If
-
-                ' This message is shown for any confirmed dialog, including when the extension
-                ' check above skipped the export.
-                XtraMessageBox.Show("Data Exported to :" & vbNewLine & SaveFileDialog1.FileName, "RENREVAN",
-                                MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
                 ' Clearing the name makes the next export start without the previous path.
                 SaveFileDialog1.FileName = Nothing

@@ -15,7 +15,7 @@ Partial Public Class frmReceiptsPeriod
     ''' only in the report class: rptRecSimple when RecType_Zatca is "0", rptRecCompany otherwise.
     ''' </summary>
     Private Sub RepositoryItemButtonPDF_Click(sender As Object, e As EventArgs) Handles RepositoryItemButtonPDF.Click
-        ' Errors outside the inner Try blocks end here silently, with no message.
+        ' Errors outside the inner Try blocks end in the outer Catch, which shows them.
         Try
             Dim gTotal_received As Decimal = 0
             Dim k As Integer = grdReceipts.FocusedRowHandle
@@ -96,7 +96,7 @@ Partial Public Class frmReceiptsPeriod
                     R.Parameters("ParamWordsArab").Visible = False
                     R.Parameters("ParamWordsEng").Visible = False
 
-                    A.Fill(DS)
+                    A.Fill(DS, "DataTable1")
 
                     Dim dt As DataTable
                     dt = DS.Tables(0)
@@ -107,7 +107,7 @@ Partial Public Class frmReceiptsPeriod
                         Exit Sub
                     End If
 
-                    R.DataSource = dt
+                    R.DataSource = DS
                     R.DataAdapter = A
                     R.DataMember = "DataTable1"
                     Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
@@ -263,7 +263,7 @@ Partial Public Class frmReceiptsPeriod
                     R.Parameters("ParamWordsArab").Visible = False
                     R.Parameters("ParamWordsEng").Visible = False
 
-                    A.Fill(DS)
+                    A.Fill(DS, "DataTable1")
 
                     Dim dt As DataTable
                     dt = DS.Tables(0)
@@ -273,7 +273,7 @@ Partial Public Class frmReceiptsPeriod
                         Exit Sub
                     End If
 
-                    R.DataSource = dt
+                    R.DataSource = DS
                     R.DataAdapter = A
                     R.DataMember = "DataTable1"
                     Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
@@ -353,7 +353,10 @@ Partial Public Class frmReceiptsPeriod
 
 
         Catch ex As Exception
-
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message)
         End Try
     End Sub
 

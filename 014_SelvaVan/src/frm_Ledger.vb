@@ -49,6 +49,7 @@ Public Class frm_Ledger
 
         Catch ex As Exception
             If MainForm.SplashScreenManager2.IsSplashFormVisible Then MainForm.SplashScreenManager2.CloseWaitForm()
+            DevExpress.XtraEditors.XtraMessageBox.Show(ex.Message, "RENREVAN", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -109,8 +110,8 @@ Public Class frm_Ledger
                     End Try
 
 
+                    DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & ControlChars.CrLf + SaveFileDialog1.FileName, "RENREVAN", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information, Windows.Forms.MessageBoxDefaultButton.Button1)
                 End If
-                DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & ControlChars.CrLf + SaveFileDialog1.FileName, "RENREVAN", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information, Windows.Forms.MessageBoxDefaultButton.Button1)
                 ' Clears the name so the next export opens with an empty file name.
                 SaveFileDialog1.FileName = Nothing
             End If

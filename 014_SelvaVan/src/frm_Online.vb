@@ -32,11 +32,13 @@ Public Class frm_Online
         ' that the footer menu copies.
         grdBookings.Columns("Network").Summary.Add(DevExpress.Data.SummaryItemType.Sum, "Network", "{0}")
         GridView1.Columns("Network").Summary.Add(DevExpress.Data.SummaryItemType.Sum, "Network", "{0}")
-        MainForm.SplashScreenManager2.CloseWaitForm()
+        If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+            MainForm.SplashScreenManager2.CloseWaitForm()
+        End If
     End Sub
     ''' <summary>
     ''' wh_id is the value member, so the editor's EditValue becomes the list of checked building
-    ''' ids. If loading fails, the list stays empty and no message is shown.
+    ''' ids. If loading fails, the list stays empty and the error is shown.
     ''' </summary>
     Sub fillcomboxEdit()
         Try
@@ -47,6 +49,10 @@ Public Class frm_Online
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
             CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"
         Catch ex As Exception
+            If MainForm.SplashScreenManager2.IsSplashFormVisible Then
+                MainForm.SplashScreenManager2.CloseWaitForm()
+            End If
+            XtraMessageBox.Show(ex.Message, "RENREVAN", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub Get_Weltenix()
@@ -270,8 +276,8 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
                     Finally
                         oExcel.Quit()
                     End Try
+                    DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
                 End If
-                DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
                 ' Cleared so the next save dialog starts without the previous name.
                 SaveFileDialog1.FileName = Nothing
             End If
@@ -306,8 +312,8 @@ where b_id > 0 and receipt_mode in ('O') AND checked1=0 and w.wh_id =@wh_id  and
                     Finally
                         oExcel.Quit()
                     End Try
+                    DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
                 End If
-                DevExpress.XtraEditors.XtraMessageBox.Show("Data Exported to :" & vbCrLf & SaveFileDialog1.FileName, "RENREVAN", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information, System.Windows.Forms.MessageBoxDefaultButton.Button1)
                 SaveFileDialog1.FileName = Nothing
             End If
         Catch ex As Exception

@@ -240,6 +240,42 @@ Public Class ReportTests
         Assert.Equal({"SelvaVan 620", "SelvaVan 630", "SelvaVan 640", "SelvaVan 2540", "SelvaVan"}, listed.ToArray())
     End Sub
 
+    ''' <summary>A search on the head office's expenses screen that cannot reach the database closes the wait form and says why.</summary>
+    <Fact>
+    Public Sub ExpensesSearchThatCannotReachTheDatabaseClosesTheWaitFormAndSaysWhy()
+        Dim reachable = Conn.ConnectionString
+        Using expenses As New frm_Expens()
+            expenses.Show()
+            ' Nothing answers on port 1.
+            Conn.Close()
+            Conn.ConnectionString = New SqlClient.SqlConnectionStringBuilder(reachable) With {.DataSource = "127.0.0.1,1", .ConnectTimeout = 1}.ConnectionString
+            Try
+                expenses.SimpleButton1.PerformClick()
+            Finally
+                Conn.ConnectionString = reachable
+            End Try
+            Assert.Empty(Application.OpenForms.OfType(Of MyWaitForm)())
+            Assert.Equal({"RENREVAN"}, messages.ToArray())
+        End Using
+    End Sub
+
+    ''' <summary>The head office's branch takings show the VAT and the net of the year's receipts, not only those of 2023.</summary>
+    <Fact>
+    Public Sub BranchTakingsShowTheVatAndNetOfTheYearsReceipts()
+        sql.Execute("INSERT INTO h_receipts (receipt_no, receipt_date, receipt_type, receipt_mode, total_received, vat_amount, lodgingtaxamount, checked1, wh_id) VALUES ('W64', '2026-12-08', 'R', 'C', 1150, 150, 25, 0, 1)")
+        Using takings As New frm_Weltenix()
+            takings.Show()
+            takings.From_dtp.EditValue = #12/8/2026#
+            takings.ToDate_dtp.EditValue = #12/8/2026#
+            takings.SimpleButton1.PerformClick()
+            sql.Execute("DELETE FROM h_receipts WHERE receipt_no = 'W64'")
+
+            Dim row = CType(takings.GridControl1.DataSource, DataTable).Select("wh_name = 'SelvaVan'").Single()
+            Assert.Empty(messages)
+            Assert.Equal("1150|150|975", String.Join("|", {"cash_amt", "vat", "without_amt"}.Select(Function(c) If(IsDBNull(row(c)), "empty", CInt(row(c)).ToString()))))
+        End Using
+    End Sub
+
     ''' <summary>J97: the annual closing lists the chosen year's months of the branch (the year goes to SQL as text).</summary>
     <Fact>
     Public Sub ClosingYearListsTheMonthsOfTheChosenYear()
@@ -263,6 +299,19 @@ Public Class ReportTests
             occupancy.Show()
             Dim row = CType(occupancy.GridControl1.DataSource, DataTable).Rows(0)
             Assert.Equal("SelvaVan|2|1", String.Join("|", row("wh_name"), row("LANSANOR_ghorfa"), row("ThreeRooms")))
+        End Using
+    End Sub
+
+    ''' <summary>The booking department's totals screen, searched with its from-date box emptied, closes the wait form and tells why nothing was listed.</summary>
+    <Fact>
+    Public Sub TotalsSearchWithAnEmptyDateClosesTheWaitFormAndShowsTheError()
+        Using totals As New frm_Total()
+            totals.Show()
+            totals.From_dtp.EditValue = Nothing
+            totals.SimpleButton1.PerformClick()
+
+            Assert.Empty(Application.OpenForms.OfType(Of MyWaitForm)())
+            Assert.Equal({"RENREVAN"}, messages.ToArray())
         End Using
     End Sub
 
@@ -322,6 +371,24 @@ Public Class ReportTests
 
             targets.FromDate_DTP.EditValue = #3/1/2026#
             targets.SimpleButton1.PerformClick()
+            Assert.Empty(messages)
+            Assert.Empty(CType(targets.GridControl1.DataSource, DataTable).Rows)
+        End Using
+    End Sub
+
+    ''' <summary>The HR targets screen lists nothing for a month without targets, instead of the month shown before.</summary>
+    <Fact>
+    Public Sub HrTargetsOfAMonthWithoutTargetsListNothing()
+        sql.Execute("INSERT INTO h_target (wh_id, city_id, target_date, target_num, max_percent, min_percent) VALUES (1, 1, '2026-06-01', 40000, 20, 10)")
+        Using targets As New frm_targetHR()
+            targets.Show()
+            targets.FromDate_DTP.EditValue = #6/1/2026#
+            targets.SimpleButton1.PerformClick()
+            Assert.Equal(1, CType(targets.GridControl1.DataSource, DataTable).Rows.Count)
+
+            targets.FromDate_DTP.EditValue = #7/1/2026#
+            targets.SimpleButton1.PerformClick()
+            sql.Execute("DELETE FROM h_target WHERE target_date = '2026-06-01'")
             Assert.Empty(messages)
             Assert.Empty(CType(targets.GridControl1.DataSource, DataTable).Rows)
         End Using
