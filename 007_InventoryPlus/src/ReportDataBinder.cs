@@ -163,13 +163,13 @@ internal partial class ReportDataBinder
             case 23:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, StaticHolder088.abcs());
-                    SelfInstanceHolder381.apee(ds2, "StockOutData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = StaticHolder088.abcs();
+                    ds2.Name = "StockOutData";
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
@@ -178,18 +178,18 @@ internal partial class ReportDataBinder
                         // Only containers that already hold an ObjectDataSource are rebound. The
                         // report layout must name its sources exactly "Company" or the report's
                         // data name, matched case-sensitively by Equals.
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
                             // If the existing source has a null name, Equals throws here, and the
                             // catch abandons the rest of the binding and the refresh.
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("StockOutData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -209,29 +209,29 @@ internal partial class ReportDataBinder
             case 24:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, ReportCacheCleaner.acwc());
-                    SelfInstanceHolder381.apee(ds2, "StockInData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = ReportCacheCleaner.acwc();
+                    ds2.Name = "StockInData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("StockInData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -250,29 +250,29 @@ internal partial class ReportDataBinder
             case 14:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, StaticHolder185.abke());
-                    SelfInstanceHolder381.apee(ds2, "StatementOfAccountsData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = StaticHolder185.abke();
+                    ds2.Name = "StatementOfAccountsData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("StatementOfAccountsData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -289,29 +289,29 @@ internal partial class ReportDataBinder
             case 16:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, eyw.ahia());
-                    SelfInstanceHolder381.apee(ds2, "TrialBalanceData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = eyw.ahia();
+                    ds2.Name = "TrialBalanceData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("TrialBalanceData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -327,29 +327,29 @@ internal partial class ReportDataBinder
             case 6:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, StaticHolder185.abke());
-                    SelfInstanceHolder381.apee(ds2, "StatementOfAccountsData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = StaticHolder185.abke();
+                    ds2.Name = "StatementOfAccountsData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("StatementOfAccountsData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -366,29 +366,29 @@ internal partial class ReportDataBinder
             case 22:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, exi.ahey());
-                    SelfInstanceHolder381.apee(ds2, "BillWiseProfitData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = exi.ahey();
+                    ds2.Name = "BillWiseProfitData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("BillWiseProfitData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -409,34 +409,34 @@ internal partial class ReportDataBinder
             case 28:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, ezt.ahju());
-                    SelfInstanceHolder381.apee(ds2, "SalesManReportData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = ezt.ahju();
+                    ds2.Name = "SalesManReportData";
 
                     // For id 28, the data is replaced with the stock-out list after the source has
                     // been named. Containers still match on "SalesManReportData" but receive that
                     // list. The ezt.ahju() result is computed and then discarded.
                     if (reportId == 28)
-                        SelfInstanceHolder380.apec(ds2, StaticHolder088.abcs());
+                        ds2.DataSource = StaticHolder088.abcs();
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("SalesManReportData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -453,29 +453,29 @@ internal partial class ReportDataBinder
             case 31:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, gkh.akeo());
-                    SelfInstanceHolder381.apee(ds2, "StockRegisterData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = gkh.akeo();
+                    ds2.Name = "StockRegisterData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("StockRegisterData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -492,29 +492,29 @@ internal partial class ReportDataBinder
             case 137:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, ghw.ajzs());
-                    SelfInstanceHolder381.apee(ds2, "ProfitAndLossData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = ghw.ajzs();
+                    ds2.Name = "ProfitAndLossData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("ProfitAndLossData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -530,29 +530,29 @@ internal partial class ReportDataBinder
             case 135:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, ghw.ajzs());
-                    SelfInstanceHolder381.apee(ds2, "ProfitAndLossData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = ghw.ajzs();
+                    ds2.Name = "ProfitAndLossData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("ProfitAndLossData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -568,29 +568,29 @@ internal partial class ReportDataBinder
             case 60:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, ewt.ahdu());
-                    SelfInstanceHolder381.apee(ds2, "DayBookReportData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = ewt.ahdu();
+                    ds2.Name = "DayBookReportData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("DayBookReportData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -606,29 +606,29 @@ internal partial class ReportDataBinder
             case 71:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, ReportCacheCleaner.acwc());
-                    SelfInstanceHolder381.apee(ds2, "StockInData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = ReportCacheCleaner.acwc();
+                    ds2.Name = "StockInData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("StockInData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }
@@ -644,29 +644,29 @@ internal partial class ReportDataBinder
             case 29:
                 try
                 {
-                    ObjectDataSource ds1 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds1, GetCompanyData());
-                    SelfInstanceHolder381.apee(ds1, "Company");
+                    ObjectDataSource ds1 = new ObjectDataSource();
+                    ds1.DataSource = GetCompanyData();
+                    ds1.Name = "Company";
 
-                    ObjectDataSource ds2 = InstanceHolder1542.aqea();
-                    SelfInstanceHolder380.apec(ds2, StaticHolder088.abcs());
-                    SelfInstanceHolder381.apee(ds2, "StockOutData");
+                    ObjectDataSource ds2 = new ObjectDataSource();
+                    ds2.DataSource = StaticHolder088.abcs();
+                    ds2.Name = "StockOutData";
 
 
                     var temps = reportObj.AllControls<DevExpress.XtraReports.UI.XRControl>().Where(c => c is IDataContainerBase).Select(c => c as IDataContainerBase).ToList();
                     InstanceHolder1552.aqec(temps, reportObj);
                     foreach (var c in temps)
                     {
-                        if (InstanceHolder1582.aqei(c) is ObjectDataSource)
+                        if (c.DataSource is ObjectDataSource)
                         {
-                            string name = InstanceHolder1592.aqek((ObjectDataSource)InstanceHolder1582.aqei(c));
+                            string name = ((ObjectDataSource)c.DataSource).Name;
                             if (name.Equals("StockOutData"))
                             {
-                                InstanceHolder1602.aqem(c, ds2);
+                                c.DataSource = ds2;
                             }
                             else if (name.Equals("Company"))
                             {
-                                InstanceHolder1602.aqem(c, ds1);
+                                c.DataSource = ds1;
                             }
                         }
                     }

@@ -2012,25 +2012,9 @@ public static partial class InstanceHolder146 {
 public static partial class InstanceHolder148 {
     public static int GetCount(System.Data.DataTable table) => default;   // MainViewModel.DashboardData.cs:136
 }
-// InstanceHolder1542   sites: ReportDataBinder.cs:167, ReportDataBinder.cs:171, ReportDataBinder.cs:213
-public static partial class InstanceHolder1542 {
-    public static DevExpress.DataAccess.ObjectBinding.ObjectDataSource aqea() => default;   // ReportDataBinder.cs:167, ReportDataBinder.cs:171, ReportDataBinder.cs:213
-}
 // InstanceHolder1552   sites: ReportDataBinder.cs:176, ReportDataBinder.cs:223, ReportDataBinder.cs:264
 public static partial class InstanceHolder1552 {
     public static void aqec(System.Collections.Generic.List<DevExpress.XtraReports.UI.IDataContainerBase> temps, DevExpress.XtraReports.UI.XtraReport reportObj) { }   // ReportDataBinder.cs:176, ReportDataBinder.cs:223, ReportDataBinder.cs:264
-}
-// InstanceHolder1582   sites: ReportDataBinder.cs:182, ReportDataBinder.cs:186, ReportDataBinder.cs:226
-public static partial class InstanceHolder1582 {
-    public static object aqei(DevExpress.XtraReports.UI.IDataContainerBase c) => default;   // ReportDataBinder.cs:182, ReportDataBinder.cs:186, ReportDataBinder.cs:226
-}
-// InstanceHolder1592   sites: ReportDataBinder.cs:186, ReportDataBinder.cs:228, ReportDataBinder.cs:269
-public static partial class InstanceHolder1592 {
-    public static string aqek(DevExpress.DataAccess.ObjectBinding.ObjectDataSource arg0) => default;   // ReportDataBinder.cs:186, ReportDataBinder.cs:228, ReportDataBinder.cs:269
-}
-// InstanceHolder1602   sites: ReportDataBinder.cs:189, ReportDataBinder.cs:193, ReportDataBinder.cs:231
-public static partial class InstanceHolder1602 {
-    public static void aqem(DevExpress.XtraReports.UI.IDataContainerBase c, DevExpress.DataAccess.ObjectBinding.ObjectDataSource ds2) { }   // ReportDataBinder.cs:189, ReportDataBinder.cs:193, ReportDataBinder.cs:231
 }
 // InstanceHolder1622   sites: ReportDataBinder.cs:201, ReportDataBinder.cs:241, ReportDataBinder.cs:282
 public static partial class InstanceHolder1622 {
@@ -3704,14 +3688,6 @@ public static partial class SelectItemType {
     public static decimal? Department { get; set; }   // CouponMasterDlg.xaml.cs:180, CouponMasterDlg.xaml.cs:280, CouponMasterDlg.xaml.cs:350
     public static decimal? Item { get; set; }   // CouponMasterDlg.xaml.cs:190, CouponMasterDlg.xaml.cs:363
     public static decimal? Percent { get; set; }   // CouponMasterDlg.xaml.cs:167, CouponMasterDlg.xaml.cs:203, CouponMasterDlg.xaml.cs:376
-}
-// SelfInstanceHolder380   sites: ReportDataBinder.cs:168, ReportDataBinder.cs:172, ReportDataBinder.cs:214
-public static partial class SelfInstanceHolder380 {
-    public static void apec(DevExpress.DataAccess.ObjectBinding.ObjectDataSource ds1, dynamic arg1) { }   // ReportDataBinder.cs:168, ReportDataBinder.cs:172, ReportDataBinder.cs:214
-}
-// SelfInstanceHolder381   sites: ReportDataBinder.cs:169, ReportDataBinder.cs:173, ReportDataBinder.cs:215
-public static partial class SelfInstanceHolder381 {
-    public static void apee(DevExpress.DataAccess.ObjectBinding.ObjectDataSource ds1, string arg1) { }   // ReportDataBinder.cs:169, ReportDataBinder.cs:173, ReportDataBinder.cs:215
 }
 // SeparatorProvider   sites: Estimation.xaml.cs:1113, Estimation.xaml.cs:1149
 public static partial class SeparatorProvider {
