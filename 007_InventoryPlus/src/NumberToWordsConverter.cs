@@ -24,7 +24,7 @@ internal class NumberToWordsConverter
         {
             fractionText = MessageFormatter2.zla(ResourceTable.GetString(257281), InstanceHolder2652.aqmo(SessionState.Current), ResourceTable.GetString(257291), LongToWords(CentsConverter.agoe(fraction)));
         }
-        return StringJoiner.zey(LongToWords(wholePart), fractionText, ResourceTable.GetString(257289));
+        return LongToWords(wholePart) + fractionText + ResourceTable.GetString(257289);
     }
 
     public static string LongToWords(long inputNumber)
@@ -37,11 +37,11 @@ internal class NumberToWordsConverter
 		}
 		long[] groups = new long[ConstantProvider.DecodeInt(8)];
 		long highestGroup = ConstantProvider.DecodeInt(0);
-		StringBuilder builder = StringBuilderFactory.aamq();
+		StringBuilder builder = new StringBuilder();
 		// A negative amount gets its word first and is then written from its absolute value.
 		if (inputNumber < ConstantProvider.DecodeInt(0))
 		{
-			SingletonHolder478.afpo(builder, ResourceTable.GetString(257302));
+			builder.Append(ResourceTable.GetString(257302));
 			inputNumber = -inputNumber;
 		}
 		string scaleText = ResourceTable.GetString(257311);
@@ -120,7 +120,7 @@ internal class NumberToWordsConverter
 			tensDigit -= ConstantProvider.DecodeInt(14) * hundreds;
 			if (hundreds > ConstantProvider.DecodeInt(0))
 			{
-				SingletonHolder478.afpo(builder, StringAppender.zdk(ones[hundreds], ResourceTable.GetString(257387)));
+				builder.Append(ones[hundreds] + ResourceTable.GetString(257387));
 			}
 			if (units > ConstantProvider.DecodeInt(0) || tensDigit > ConstantProvider.DecodeInt(0))
 			{
@@ -128,28 +128,28 @@ internal class NumberToWordsConverter
 				// or this is the lowest group.
 				if (hundreds > ConstantProvider.DecodeInt(0) || group == 0L)
 				{
-					SingletonHolder478.afpo(builder, "");
+					builder.Append("");
 				}
 				if (tensDigit == 0L)
 				{
-					SingletonHolder478.afpo(builder, ones[units]);
+					builder.Append(ones[units]);
 				}
 				else if (tensDigit == ConstantProvider.DecodeInt(1))
 				{
-					SingletonHolder478.afpo(builder, teens[units]);
+					builder.Append(teens[units]);
 				}
 				else
 				{
 					// The tens table is indexed with an offset because the first tens values are
 					// handled by the branches above.
-					SingletonHolder478.afpo(builder, StringAppender.zdk(tens[tensDigit - ConstantProvider.DecodeInt(4)], ones[units]));
+					builder.Append(tens[tensDigit - ConstantProvider.DecodeInt(4)] + ones[units]);
 				}
 			}
 			// The lowest group carries no scale word; higher groups take theirs from the scales
 			// table, shifted by one.
 			if (group != 0L)
 			{
-				SingletonHolder478.afpo(builder, scales[group - ConstantProvider.DecodeInt(1)]);
+				builder.Append(scales[group - ConstantProvider.DecodeInt(1)]);
 			}
 		}
 		return StringTrimmer.agfe(AddressText.zcw(builder), new char[ConstantProvider.DecodeInt(0)]);

@@ -3802,10 +3802,6 @@ public static partial class SingletonHolder475 {
 public static partial class SingletonHolder476 {
     public static void Apply(DevExpress.Xpf.Grid.GridControl grdInvoiceReport) { }   // InvoiceDetailsReport.xaml.cs:214, InvoiceDetailsReport.xaml.cs:275
 }
-// SingletonHolder478   sites: NumberToWordsConverter.cs:44, NumberToWordsConverter.cs:123, NumberToWordsConverter.cs:131
-public static partial class SingletonHolder478 {
-    internal static void afpo(System.Text.StringBuilder builder, dynamic arg1) { }   // NumberToWordsConverter.cs:44, NumberToWordsConverter.cs:123, NumberToWordsConverter.cs:131
-}
 // SingletonHolder536   sites: WhatsAppUtility.cs:238, WhatsAppUtility.cs:251
 public static partial class SingletonHolder536 {
     public static long afua(dynamic arg0) => default;   // WhatsAppUtility.cs:238, WhatsAppUtility.cs:251
@@ -4117,14 +4113,6 @@ public static partial class StoredProcedureHelperClass {
 public static partial class StreamTextReader {
     public static string ReadAll(System.IO.Stream reportStream) => ResourceText.Format("StreamTextReader.ReadAll", reportStream);   // InvoiceDetailsReport.xaml.cs:583
 }
-// StringAppender   sites: NumberToWordsConverter.cs:123, NumberToWordsConverter.cs:145
-public static partial class StringAppender {
-    public static dynamic zdk(string arg0, string arg1) => default;   // NumberToWordsConverter.cs:123, NumberToWordsConverter.cs:145
-}
-// StringBuilderFactory   sites: NumberToWordsConverter.cs:40
-public static partial class StringBuilderFactory {
-    internal static System.Text.StringBuilder aamq() => default;   // NumberToWordsConverter.cs:40
-}
 // StringCipher   sites: Utility.CustomFields.cs:367, Utility.CustomFields.cs:368
 public static partial class StringCipher {
     public static GetInstanceGroup GetInstance() => new GetInstanceGroup();   // Utility.CustomFields.cs:367, Utility.CustomFields.cs:368
@@ -4149,7 +4137,6 @@ public static partial class StringHelper {
 public static partial class StringJoiner {
     // the roles of the listed users (ids of the users' key, arg0, comma-separated), with any further condition after
     public static string UsersRoleWhere(string arg0, string arg1, string arg2) => "SELECT * FROM UsersRole WHERE UserID IN (" + (string.IsNullOrEmpty(arg1) ? "0" : arg1) + ") " + arg2;   // UserAuthenticator.cs:19
-    public static string zey(string arg0, string fractionText, string arg2) => ResourceText.Format("StringJoiner.zey", arg0, fractionText, arg2);   // NumberToWordsConverter.cs:27
 }
 // Strings   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:144, SalesViewModel.FromEstimateOrWorkOrder.cs:157, SalesViewModel.FromEstimateOrWorkOrder.cs:208
 public static partial class Strings {
