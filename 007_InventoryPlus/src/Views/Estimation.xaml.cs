@@ -84,12 +84,12 @@ namespace InventoryPlus.Views
             }
             RefreshScreen();
 
-            if (BranchCodeReader.zsc(InventoryPlus.Library.Utility.Instance.GetSystemParameterValue(1)) == 6)
+            if (Convert.ToInt32(InventoryPlus.Library.Utility.Instance.GetSystemParameterValue(1)) == 6)
             {
                 grpLocation.Label = SingletonHolder62.aejo();
                 Title = SingletonHolder317.afde();
             }
-            if (BranchCodeReader.zsc(InventoryPlus.Library.Utility.Instance.GetSystemParameterValue(1)) == 10)
+            if (Convert.ToInt32(InventoryPlus.Library.Utility.Instance.GetSystemParameterValue(1)) == 10)
             {
                 grpLocation.Label = SingletonHolder63.aejq();
                 Title = SingletonHolder317.afde();

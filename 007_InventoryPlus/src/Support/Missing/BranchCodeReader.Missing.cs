@@ -1,7 +1,0 @@
-// Members 007's code calls that no file of the first commit defines, written from their callers (names, parameter
-// and result types from the calling code; "sites" name the callers). Where the callers do not show the logic the
-// member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
-// OWN:BranchCodeReader   sites: 
-partial class BranchCodeReader {
-    public static int zsc(string arg0) => default;   // Estimation.xaml.cs:87, Estimation.xaml.cs:92
-}
