@@ -368,7 +368,7 @@ LEFT OUTER JOIN
                                 New_Load()
 
                                 Dim cmd As New SqlClient.SqlCommand("SELECT db_name FROM h_DataBasesName WHERE wh_id=@wh_id", Conn)
-                                cmd.Parameters.Add("@wh_id", SqlDbType.Int).Value = Convert.ToInt32(GlobalModule.gWh_ID)
+                                cmd.Parameters.Add("@wh_id", SqlDbType.Int).Value = GlobalModule.gWh_ID
                                 Dim dr1 As SqlClient.SqlDataReader = cmd.ExecuteReader
                                 ' If several rows match, the last one read wins.
                                 While dr1.Read

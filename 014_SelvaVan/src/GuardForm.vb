@@ -210,7 +210,7 @@ Public Class GuardForm
         view.Columns("wh_name").ColumnEdit = branchLookupEdit
     End Sub
     Private Sub cityLookupEdit_EditValueChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim view As GridView = TryCast(GridView3, GridView)
+        Dim view As GridView = GridView3
         Dim selectedRowHandle As Integer = view.FocusedRowHandle
         ' With no focused data row, the cell value is Nothing, which converts to 0. UpdateEmployee
         ' then returns without touching the database.
@@ -244,7 +244,7 @@ Public Class GuardForm
             ' A cleared selection converts to 0, which UpdateEmployee treats as no branch change.
             Dim selectedBranchId As Integer = Convert.ToInt32(branchEdit.EditValue)
 
-            Dim mainView As GridView = TryCast(GridView3, GridView)
+            Dim mainView As GridView = GridView3
             Dim selectedRowHandle As Integer = mainView.FocusedRowHandle
             Dim selid As Integer = Convert.ToInt32(mainView.GetRowCellValue(selectedRowHandle, "id"))
 
@@ -265,7 +265,7 @@ Public Class GuardForm
         Dim condition As Boolean = True
         Dim checkEdit As CheckEdit = DirectCast(sender, CheckEdit)
 
-        Dim mainView As GridView = TryCast(GridView3, GridView)
+        Dim mainView As GridView = GridView3
         Dim selectedRowHandle As Integer = mainView.FocusedRowHandle
 
         Dim selid As Integer = Convert.ToInt32(mainView.GetRowCellValue(selectedRowHandle, "id"))

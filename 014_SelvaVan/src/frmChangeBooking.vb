@@ -131,8 +131,8 @@ Public Class frmChangeBooking
     Private Function GetDays(ByVal startDate As Date, ByVal endDate As Date) As Integer
         Dim ts As TimeSpan = endDate.Subtract(startDate)
         Dim v As Integer = 0
-        If Convert.ToInt32(ts.Days) >= 0 Then
-            v = Convert.ToInt32(ts.Days)
+        If ts.Days >= 0 Then
+            v = ts.Days
         End If
         Return v
     End Function

@@ -90,7 +90,7 @@ Partial Public Class frmPerson
             ' rewritten on each row read.
             Dim cmd As New SqlCommand("SELECT db_name FROM h_DataBasesName WHERE wh_id=@wh_id", Conn)
 
-            cmd.Parameters.Add("@wh_id", SqlDbType.Int).Value = Convert.ToInt32(gWh_ID)
+            cmd.Parameters.Add("@wh_id", SqlDbType.Int).Value = gWh_ID
 
             Dim readerDB = cmd.ExecuteReader()
             While readerDB.Read()
@@ -379,7 +379,7 @@ Partial Public Class frmPerson
 
                         ' Req_id is written to Config only after a successful check-in. A
                         ' failed attempt leaves the stored request id as it was.
-                        Dim insertRe As Integer = InsertReqId_Private(gWh_ID, CLng(gReq_id))
+                        Dim insertRe As Integer = InsertReqId_Private(gWh_ID, gReq_id)
 
 
                         ' getPersonId is cleared here, on cancel and on closing, so each opening of the

@@ -72,8 +72,8 @@ Partial Public Class frmReceiptsPeriod
                 End Try
 
                 ' Both results are passed to the report as ParamWordsArab and ParamWordsEng.
-                gNumToWord = NumToWord(CDec(gTotal_received), 2, 0)
-                gNumToWord2 = NumToWord(CDec(gTotal_received), 2, 1)
+                gNumToWord = NumToWord(gTotal_received, 2, 0)
+                gNumToWord2 = NumToWord(gTotal_received, 2, 1)
                 Try
                     Dim A As New SqlDataAdapter("SELECT * FROM h_receiptsView WHERE [R_ID]= @r_id", Conn)
                     A.SelectCommand.Parameters.AddWithValue("@r_id", Rid)
@@ -240,8 +240,8 @@ Partial Public Class frmReceiptsPeriod
                     Exit Sub
                 End Try
 
-                gNumToWord = NumToWord(CDec(gTotal_received), 2, 0)
-                gNumToWord2 = NumToWord(CDec(gTotal_received), 2, 1)
+                gNumToWord = NumToWord(gTotal_received, 2, 0)
+                gNumToWord2 = NumToWord(gTotal_received, 2, 1)
                 Try
                     Dim A As New SqlDataAdapter("SELECT * FROM h_receiptsView WHERE [R_ID]= @r_id", Conn)
                     A.SelectCommand.Parameters.AddWithValue("@r_id", Rid)

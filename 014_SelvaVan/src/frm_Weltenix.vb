@@ -200,7 +200,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
 
     End Sub
     Private Sub grdBookings_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles grdBookings.MouseUp
-        Dim view As GridView = TryCast(CType(sender, GridView), GridView)
+        Dim view As GridView = CType(sender, GridView)
         Dim info As GridHitInfo = view.CalcHitInfo(e.Location)
         If info.InRowCell Then
             view.FocusedColumn = info.Column
@@ -209,7 +209,7 @@ FROM [Oblalin1].dbo.[vCombinedConfig] as wh
             view.ShowEditor()
             ' The grid is read-only, so the editor only displays the value. SelectAll followed by
             ' Select(0, 0) leaves nothing selected with the caret at the start.
-            Dim textEdit As TextEdit = TryCast(TryCast(CType(sender, GridView), GridView).ActiveEditor, TextEdit)
+            Dim textEdit As TextEdit = TryCast(CType(sender, GridView).ActiveEditor, TextEdit)
             If textEdit IsNot Nothing Then
                 textEdit.SelectAll()
                 textEdit.[Select](0, 0)

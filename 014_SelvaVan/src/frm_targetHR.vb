@@ -146,11 +146,11 @@ Public Class frm_targetHR
         ' A row exactly on target takes the MaxPer branch, because only a strict shortfall uses
         ' MinPer.
         If Collected_Amount < Actual_Amount Then
-            Return ((CDec(Collected_Amount) * MinPer) / 1000)
+            Return ((Collected_Amount * MinPer) / 1000)
         Else
 
 
-            Return ((CDec(Collected_Amount) * MaxPer) / 1000)
+            Return ((Collected_Amount * MaxPer) / 1000)
         End If
 
     End Function
