@@ -82,9 +82,8 @@ Public Class BankForm
         Dim wh_id As String = gWh_ID
         ' The QR code points the phone upload page at this branch through wh_id.
         Dim fileName As String = String.Format(My.Settings.HotelPortalAddress & "upload.html?wh_id={0}", wh_id)
-        Dim qrCodeData As String = $"{fileName}"
 
-        Dim qrCodeImage As Image = GenerateQRCode(qrCodeData)
+        Dim qrCodeImage As Image = GenerateQRCode(fileName)
         PictureBox1.Image = qrCodeImage
 
     End Sub
@@ -93,8 +92,7 @@ Public Class BankForm
     ''' </summary>
     Private Function GenerateInvoiceId() As String
         ' Generate a unique ID based on current date and time
-        Dim invoiceId As String = DateTime.Now.ToString("yyyyMMddHHmmss") & Guid.NewGuid().ToString("N")
-        Return invoiceId
+        Return DateTime.Now.ToString("yyyyMMddHHmmss") & Guid.NewGuid().ToString("N")
     End Function
     ''' <summary>
     ''' Blocks the calling thread on .Result until the response arrives. Any failure is rethrown as
@@ -105,8 +103,7 @@ Public Class BankForm
             Dim httpClient As New System.Net.Http.HttpClient()
             Dim response As System.Net.Http.HttpResponseMessage = httpClient.GetAsync($"{My.Settings.HotelPortalAddress}get_photo.php?wh_id={wh_id}").Result
             response.EnsureSuccessStatusCode()
-            Dim res As String = response.Content.ReadAsStringAsync().Result
-            Return res
+            Return response.Content.ReadAsStringAsync().Result
         Catch ex As Exception
             Throw New Exception("Failed to retrieve image filename: " & ex.Message)
         End Try

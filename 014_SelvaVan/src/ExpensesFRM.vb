@@ -73,10 +73,8 @@ Public Class ExpensesFRM
         Dim hotelID As String = CStr(gWh_ID)
         ' Format the URL with the hotel ID parameter
         Dim uploadLink As String = $"{My.Settings.PortalAddress}upload.html?wh_id={hotelID}"
-        ' Create the QR code content with the URL
-        Dim qrCodeContent As String = $"{uploadLink}"
         ' Generate the QR code
-        Dim qrCodeImage As Image = GenerateQRCode(qrCodeContent)
+        Dim qrCodeImage As Image = GenerateQRCode(uploadLink)
         ' Display the QR code in the PictureBox
         PictureBox1.Image = qrCodeImage
     End Sub
@@ -87,8 +85,7 @@ Public Class ExpensesFRM
     Private Function GenerateInvoiceId() As String
         Dim invoiceIdTimestamp = DateTime.Now.ToString("yyyyMMddHHmmss")
         Dim invoiceIdGuidPart = Guid.NewGuid().ToString("N")
-        Dim invoiceId As String = invoiceIdTimestamp + invoiceIdGuidPart
-        Return invoiceId
+        Return invoiceIdTimestamp + invoiceIdGuidPart
     End Function
 
     ''' <summary>
@@ -100,8 +97,7 @@ Public Class ExpensesFRM
             Dim client As New System.Net.Http.HttpClient()
             Dim response As System.Net.Http.HttpResponseMessage = client.GetAsync($"{My.Settings.PortalAddress}get_photo.php?wh_id={wh_id}").Result
             response.EnsureSuccessStatusCode()
-            Dim responseBody As String = response.Content.ReadAsStringAsync().Result
-            Return responseBody
+            Return response.Content.ReadAsStringAsync().Result
         Catch ex As Exception
             Throw New Exception("Failed to retrieve image filename: " & ex.Message)
         End Try

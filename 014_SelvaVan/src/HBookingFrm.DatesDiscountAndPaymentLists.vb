@@ -173,7 +173,6 @@ Partial Public Class HBookingFrm
     ''' </summary>
     Private Function ConvertToHijri(dv As DateTime, blnArabicChars As Boolean) As String
 
-        Dim IslamicDate As String
         ' DateTimeFormatInfo.MonthNames needs exactly 13 entries, so the thirteenth is left empty.
         Dim ArabicMonts() As String = {"Muharrem", "Safer", "Rebiülevvel", "Rebiülahir", "Cemaziyelevvel", "Cemaziyelahir",
             "Recep", "Şaban", "Ramazan", "Şevval", "Zilkade", "Zilhicce", ""}
@@ -194,8 +193,7 @@ Partial Public Class HBookingFrm
 
         ' The explicit format string is what is used here, and the Hijri era mark is appended
         ' after the year.
-        IslamicDate = dv.ToString("dddd , dd MMMM yyyy", MyDtInfo) + "هـ"
-        Return IslamicDate
+        Return dv.ToString("dddd , dd MMMM yyyy", MyDtInfo) + "هـ"
     End Function
 
     Private Sub GregorianFromDateTimePicker_ValueChanged(sender As System.Object, e As System.EventArgs) Handles GFromDate_DTP.ValueChanged

@@ -14,12 +14,10 @@ Public Class clsToolsWork
     ''' table.
     ''' </summary>
     Public Function FillDataview(ByVal sqlstr As String, Optional ByVal tbl$ = "0") As DataView
-        Dim dv As New DataView
         da = New SqlDataAdapter(sqlstr, cs)
         ds = New DataSet
         da.Fill(ds, tbl)
-        dv = New DataView(ds.Tables(tbl))
-        Return dv
+        Return New DataView(ds.Tables(tbl))
     End Function
 
     Public Function FillDatatable(ByVal sqlstr As String) As DataTable

@@ -13,12 +13,10 @@ Public Class clsWork
 #Region "----------------Functions-----------------"
 
     Public Function FillDataview(ByVal sqlstr As String, Optional ByVal tbl$ = "0") As DataView
-        Dim dv As New DataView
         da = New SqlDataAdapter(sqlstr, Conn)
         ds = New DataSet
         da.Fill(ds, tbl)
-        dv = New DataView(ds.Tables(tbl))
-        Return dv
+        Return New DataView(ds.Tables(tbl))
     End Function
 
     Public Function FillDatatable(ByVal sqlstr As String) As DataTable

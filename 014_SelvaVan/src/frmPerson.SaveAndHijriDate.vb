@@ -589,7 +589,6 @@ Partial Public Class frmPerson
     ''' </summary>
     Private Function UmAlQuraCalendarToGregorian(hijriYear As Integer, hijriMonth As Integer, hijriDay As Integer) As DateTime
         Dim hijriCalendar As New UmAlQuraCalendar()
-        Dim gregorianDate As DateTime = hijriCalendar.ToDateTime(hijriYear, hijriMonth, hijriDay, 0, 0, 0, 0)
-        Return gregorianDate
+        Return hijriCalendar.ToDateTime(hijriYear, hijriMonth, hijriDay, 0, 0, 0, 0)
     End Function
 End Class

@@ -125,8 +125,7 @@ Partial Public Class frmReceiptsPeriod
                     [option].ImageQuality = PdfJpegImageQuality.High
                     R.ExportToPdf(FullFilePath, [option])
 
-                    Dim ParseStr As String = FullFilePath
-                    Dim str() = ParseStr.Split(CChar("\"))
+                    Dim str() = FullFilePath.Split(CChar("\"))
                     Dim x As String = str(str.Length - 1)
                     Dim str1() = x.Split(CChar("_"))
                     ' The file name sent is the last underscore-separated part, normally
@@ -149,9 +148,7 @@ Partial Public Class frmReceiptsPeriod
                         cmd.Parameters.AddWithValue("@ch_id", grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, "ReceivedFrom_id"))
                         Using dr As SqlDataReader = cmd.ExecuteReader()
                             dr.Read()
-                            Dim PdfFilePath As String = (FullFilePath)
-
-                            Dim fileByteAsBase64 As Byte() = File.ReadAllBytes(PdfFilePath)
+                            Dim fileByteAsBase64 As Byte() = File.ReadAllBytes(FullFilePath)
                             Dim base64 As String = Convert.ToBase64String(fileByteAsBase64)
 
                             Dim request As HttpWebRequest = DirectCast(WebRequest.Create(My.Settings.UltraMsgApi & "YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
@@ -290,8 +287,7 @@ Partial Public Class frmReceiptsPeriod
                     [option].ImageQuality = PdfJpegImageQuality.High
                     R.ExportToPdf(FullFilePath, [option])
 
-                    Dim ParseStr As String = FullFilePath
-                    Dim str() = ParseStr.Split(CChar("\"))
+                    Dim str() = FullFilePath.Split(CChar("\"))
                     Dim x As String = str(str.Length - 1)
                     Dim str1() = x.Split(CChar("_"))
                     Dim PdfName As String = str1(str1.Length - 1)
@@ -307,9 +303,7 @@ Partial Public Class frmReceiptsPeriod
                         cmd.Parameters.AddWithValue("@ch_id", grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, "ReceivedFrom_id"))
                         Using dr As SqlDataReader = cmd.ExecuteReader()
                             dr.Read()
-                            Dim PdfFilePath As String = (FullFilePath)
-
-                            Dim fileByteAsBase64 As Byte() = File.ReadAllBytes(PdfFilePath)
+                            Dim fileByteAsBase64 As Byte() = File.ReadAllBytes(FullFilePath)
                             Dim base64 As String = Convert.ToBase64String(fileByteAsBase64)
 
                             Dim request As HttpWebRequest = DirectCast(WebRequest.Create(My.Settings.UltraMsgApi & "YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)

@@ -576,8 +576,7 @@ Partial Public Class frmreceiptPreview
             End Using
 
 
-            Dim y As Decimal = Math.Round(rentalamount, GlobalModule.gRoundingShow)
-            Return y
+            Return Math.Round(rentalamount, GlobalModule.gRoundingShow)
         Catch ex As Exception
             Return 0
 
