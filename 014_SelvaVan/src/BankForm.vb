@@ -856,15 +856,15 @@ Public Class BankForm
                             If dr("exp_image").ToString.Length > 0 Then picUploaded = UploadPic(Application.StartupPath + "\image\" & dr("exp_image"))
                             ' Loop over all results
                             For Each aXmlNodeval As System.Xml.XmlNode In aXmlNodeList
-                                Dim valx As String = aXmlNodeval.SelectSingleNode("descendant::expense").InnerText
-                                If valx = "success" AndAlso picUploaded Then
+                                Dim Result As String = aXmlNodeval.SelectSingleNode("descendant::expense").InnerText
+                                If Result = "success" AndAlso picUploaded Then
                                     Dim str2 As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat " &
                         " where exp_id=@exp_id"
                                     Dim cmd2 As New SqlClient.SqlCommand(str2, Conn)
                                     cmd2.Parameters.AddWithValue("@exp_uploadedat", SqlDbType.Int).Value = Date.Now
                                     cmd2.Parameters.AddWithValue("@exp_id", exp_id2.ToString)
                                     Dim rows As Integer = cmd2.ExecuteNonQuery 'Updating the rec
-                                ElseIf valx = "fail" Then
+                                ElseIf Result = "fail" Then
 
                                 End If
                             Next

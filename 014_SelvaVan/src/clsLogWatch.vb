@@ -53,21 +53,21 @@ Public Class clsLogWatch
     Sub DeletePerLogWatch()
 
         Logcmd = New SqlCommand
-        Dim dln = Now.AddMonths(-2)
+        Dim twoMonthsAgo = Now.AddMonths(-2)
         ' CInt rounds the fractional OADate to the nearest whole day. An afternoon value such as
         ' 45000.625 becomes 45001, so rows from day 45000 are deleted too. A morning value such as
         ' 45000.25 becomes 45000, and that day is kept.
-        Dim dayln As Integer = CInt(dln.ToOADate)
-        Logcmd = New SqlCommand("DELETE FROM tblLogWatch WHERE LogDateVal < " & dayln, Conn)
+        Dim twoMonthsAgoDay As Integer = CInt(twoMonthsAgo.ToOADate)
+        Logcmd = New SqlCommand("DELETE FROM tblLogWatch WHERE LogDateVal < " & twoMonthsAgoDay, Conn)
         ' Opened if closed and left open. Errors from either delete are raised to the caller.
         If Conn.State = ConnectionState.Closed Then Conn.Open()
         Logcmd.ExecuteNonQuery()
 
 
         ' Same rounding as the two-month cutoff, applied to a two-day cutoff.
-        Dim rej = Now.AddDays(-2)
-        Dim rejiz As Integer = CInt(rej.ToOADate)
-        Logcmd = New SqlCommand("DELETE FROM tblLogWatch WHERE LogDateVal < " & rejiz & " AND LogState='تسجيل الدخول' AND (LogState)<>' إعادة تسكين  '", Conn)
+        Dim twoDaysAgo = Now.AddDays(-2)
+        Dim twoDaysAgoDay As Integer = CInt(twoDaysAgo.ToOADate)
+        Logcmd = New SqlCommand("DELETE FROM tblLogWatch WHERE LogDateVal < " & twoDaysAgoDay & " AND LogState='تسجيل الدخول' AND (LogState)<>' إعادة تسكين  '", Conn)
         If Conn.State = ConnectionState.Closed Then Conn.Open()
         Logcmd.ExecuteNonQuery()
 

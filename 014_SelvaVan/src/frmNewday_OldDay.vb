@@ -719,13 +719,13 @@ WHERE        dbo.h_bookings.B_Id = @BookingId", Conn)
                             myaName = myReader("atype_name").ToString()
                             arName = myReader("a_name").ToString()
                             If Not IsDBNull(myReader("checkoutdatetime")) Then
-                                Dim dddtt As DateTime = myReader("checkoutdatetime")
-                                CheckOut_Date = dddtt.ToString("dd/MM/yyyy")
+                                Dim checkoutDateTime As DateTime = myReader("checkoutdatetime")
+                                CheckOut_Date = checkoutDateTime.ToString("dd/MM/yyyy")
                             Else
                             End If
                             If Not IsDBNull(myReader("checkoutdatetime")) Then
-                                Dim ddddtt As DateTime = myReader("checkoutdatetime")
-                                CheckOut_Time = ddddtt.ToString("hh:mm tt")
+                                Dim checkoutDateTime As DateTime = myReader("checkoutdatetime")
+                                CheckOut_Time = checkoutDateTime.ToString("hh:mm tt")
                             Else
                             End If
 

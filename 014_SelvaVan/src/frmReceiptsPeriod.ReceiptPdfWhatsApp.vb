@@ -17,7 +17,7 @@ Partial Public Class frmReceiptsPeriod
     Private Sub RepositoryItemButtonPDF_Click(sender As Object, e As EventArgs) Handles RepositoryItemButtonPDF.Click
         ' Errors outside the inner Try blocks end in the outer Catch, which shows them.
         Try
-            Dim gTotal_received As Decimal = 0
+            Dim TotalReceived As Decimal = 0
             Dim k As Integer = grdReceipts.FocusedRowHandle
             Dim Rid As Object = grdReceipts.GetRowCellValue(k, grdReceipts.Columns("R_ID"))
             Dim RecType_Zatca_Obj As Object = grdReceipts.GetRowCellValue(k, grdReceipts.Columns("RecType_Zatca"))
@@ -39,9 +39,9 @@ Partial Public Class frmReceiptsPeriod
                     WriteLog("L1:  Could not create folder.  " & folder & ex.Message)
                 End Try
 
-                Dim result131 As DialogResult = DevExpress.XtraEditors.XtraMessageBox.Show(" هل تريد إضافة رقم جديد لإرسال السند للعميل عبر واتس الآب؟", "", MessageBoxButtons.YesNo)
+                Dim result As DialogResult = DevExpress.XtraEditors.XtraMessageBox.Show(" هل تريد إضافة رقم جديد لإرسال السند للعميل عبر واتس الآب؟", "", MessageBoxButtons.YesNo)
 
-                If result131 = DialogResult.Yes Then
+                If result = DialogResult.Yes Then
                     ' Cleared first so that only a number entered in this dialog is used. An empty
                     ' value means the customer's stored mobile is used.
                     getWhatsApp_no = ""
@@ -59,7 +59,7 @@ Partial Public Class frmReceiptsPeriod
                             If dr.HasRows Then
                                 ' Val returns a Double, which is stored as a Decimal, so the
                                 ' fraction and totals above 32767 are kept.
-                                gTotal_received = Val(Convert.ToString(dr.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
+                                TotalReceived = Val(Convert.ToString(dr.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
 
                             End If
                         End Using
@@ -72,8 +72,8 @@ Partial Public Class frmReceiptsPeriod
                 End Try
 
                 ' Both results are passed to the report as ParamWordsArab and ParamWordsEng.
-                gNumToWord = NumToWord(gTotal_received, 2, 0)
-                gNumToWord2 = NumToWord(gTotal_received, 2, 1)
+                gNumToWord = NumToWord(TotalReceived, 2, 0)
+                gNumToWord2 = NumToWord(TotalReceived, 2, 1)
                 Try
                     Dim A As New SqlDataAdapter("SELECT * FROM h_receiptsView WHERE [R_ID]= @r_id", Conn)
                     A.SelectCommand.Parameters.AddWithValue("@r_id", Rid)
@@ -148,8 +148,8 @@ Partial Public Class frmReceiptsPeriod
                         cmd.Parameters.AddWithValue("@ch_id", grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, "ReceivedFrom_id"))
                         Using dr As SqlDataReader = cmd.ExecuteReader()
                             dr.Read()
-                            Dim fileByteAsBase64 As Byte() = File.ReadAllBytes(FullFilePath)
-                            Dim base64 As String = Convert.ToBase64String(fileByteAsBase64)
+                            Dim fileBytes As Byte() = File.ReadAllBytes(FullFilePath)
+                            Dim base64 As String = Convert.ToBase64String(fileBytes)
 
                             Dim request As HttpWebRequest = DirectCast(WebRequest.Create(My.Settings.UltraMsgApi & "YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
 
@@ -209,9 +209,9 @@ Partial Public Class frmReceiptsPeriod
                     WriteLog("L1:  Could not create folder.  " & folder & ex.Message)
                 End Try
 
-                Dim result131 As DialogResult = DevExpress.XtraEditors.XtraMessageBox.Show(" هل تريد إضافة رقم جديد لإرسال السند للعميل عبر واتس الآب؟", "", MessageBoxButtons.YesNo)
+                Dim result As DialogResult = DevExpress.XtraEditors.XtraMessageBox.Show(" هل تريد إضافة رقم جديد لإرسال السند للعميل عبر واتس الآب؟", "", MessageBoxButtons.YesNo)
 
-                If result131 = DialogResult.Yes Then
+                If result = DialogResult.Yes Then
                     getWhatsApp_no = ""
                     Dim frmWhatsApp As New WhatsAppForm
                     frmWhatsApp.ShowDialog()
@@ -225,7 +225,7 @@ Partial Public Class frmReceiptsPeriod
                         Using dr As SqlDataReader = cmdA.ExecuteReader()
                             dr.Read()
                             If dr.HasRows Then
-                                gTotal_received = Val(Convert.ToString(dr.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
+                                TotalReceived = Val(Convert.ToString(dr.Item("total_received"), System.Globalization.CultureInfo.InvariantCulture))
 
                             End If
                         End Using
@@ -237,8 +237,8 @@ Partial Public Class frmReceiptsPeriod
                     Exit Sub
                 End Try
 
-                gNumToWord = NumToWord(gTotal_received, 2, 0)
-                gNumToWord2 = NumToWord(gTotal_received, 2, 1)
+                gNumToWord = NumToWord(TotalReceived, 2, 0)
+                gNumToWord2 = NumToWord(TotalReceived, 2, 1)
                 Try
                     Dim A As New SqlDataAdapter("SELECT * FROM h_receiptsView WHERE [R_ID]= @r_id", Conn)
                     A.SelectCommand.Parameters.AddWithValue("@r_id", Rid)
@@ -303,8 +303,8 @@ Partial Public Class frmReceiptsPeriod
                         cmd.Parameters.AddWithValue("@ch_id", grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, "ReceivedFrom_id"))
                         Using dr As SqlDataReader = cmd.ExecuteReader()
                             dr.Read()
-                            Dim fileByteAsBase64 As Byte() = File.ReadAllBytes(FullFilePath)
-                            Dim base64 As String = Convert.ToBase64String(fileByteAsBase64)
+                            Dim fileBytes As Byte() = File.ReadAllBytes(FullFilePath)
+                            Dim base64 As String = Convert.ToBase64String(fileBytes)
 
                             Dim request As HttpWebRequest = DirectCast(WebRequest.Create(My.Settings.UltraMsgApi & "YOUR_INSTANCE_ID/messages/document"), HttpWebRequest)
 

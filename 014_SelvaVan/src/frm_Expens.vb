@@ -26,13 +26,13 @@ Public Class frm_Expens
 
     End Sub
     Sub fillcomboxEdit()
-        Dim dladp_z As SqlDataAdapter
+        Dim branchAdapter As SqlDataAdapter
         MainForm.SplashScreenManager2.ShowWaitForm()
         Try
-            dladp_z = New SqlDataAdapter("SELECT  wh_name , wh_id  FROM [Oblalin1].dbo.[vCombinedConfig] ORDER BY wh_delivery ", Conn)
-            Dim dtbl_z = New DataTable
-            dladp_z.Fill(dtbl_z)
-            CheckedComboBoxEdit1.Properties.DataSource = dtbl_z
+            branchAdapter = New SqlDataAdapter("SELECT  wh_name , wh_id  FROM [Oblalin1].dbo.[vCombinedConfig] ORDER BY wh_delivery ", Conn)
+            Dim branchTable = New DataTable
+            branchAdapter.Fill(branchTable)
+            CheckedComboBoxEdit1.Properties.DataSource = branchTable
             ' wh_id is the value that ends up in the grid's IN filter, and it must match the wh_id
             ' column of the search result.
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"

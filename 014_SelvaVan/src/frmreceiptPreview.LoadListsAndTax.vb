@@ -181,8 +181,8 @@ Partial Public Class frmreceiptPreview
         Catch ex As Exception
         End Try
         Dim paymentMeansCode As String
-        Dim cashIBt As String = Mode_CMB.SelectedIndex.ToString()
-        paymentMeansCode = GetPaymentMeansCode(cashIBt)
+        Dim paymentModeIndex As String = Mode_CMB.SelectedIndex.ToString()
+        paymentMeansCode = GetPaymentMeansCode(paymentModeIndex)
 
     End Sub
 

@@ -438,9 +438,9 @@ Partial Public Class frmreceiptPreview
     Private Sub ProcessInvoice_Simplified()
         Dim invResult As VAT.InvoiceResultClass = FillInv2(Now.Date, VAT.InovoiceTypeNameClass.List.Simplified, VAT.InovoiceTypeClass.List.InvoiceDoc, "")
         If invResult Is Nothing Then Exit Sub
-        Dim my7x As UblLarsen.Ubl2.InvoiceType = VAT.PopulateInvoiceWithSampleData_Invoice(invResult)
+        Dim invoice As UblLarsen.Ubl2.InvoiceType = VAT.PopulateInvoiceWithSampleData_Invoice(invResult)
         Dim savedfile As String = Path.Combine("inv", invResult.ID & "_Simplified.xml")
-        VAT.SaveXML_File(my7x, savedfile)
+        VAT.SaveXML_File(invoice, savedfile)
         SignInvoiceByFilePath(savedfile, True)
 
         ' fileSigned is the same path as savedfile, so the check and the load read whatever is at
@@ -476,9 +476,9 @@ Partial Public Class frmreceiptPreview
     Private Sub ProcessInvoice_Standard()
         Dim invResult As VAT.InvoiceResultClass = FillInv2(Now.Date, VAT.InovoiceTypeNameClass.List.Standared, VAT.InovoiceTypeClass.List.InvoiceDoc, "")
         If invResult Is Nothing Then Exit Sub
-        Dim my7x As UblLarsen.Ubl2.InvoiceType = VAT.PopulateInvoiceWithSampleData_Invoice(invResult)
+        Dim invoice As UblLarsen.Ubl2.InvoiceType = VAT.PopulateInvoiceWithSampleData_Invoice(invResult)
         Dim savedfile As String = Path.Combine("inv", invResult.ID & "_Standard.xml")
-        VAT.SaveXML_File(my7x, savedfile)
+        VAT.SaveXML_File(invoice, savedfile)
         SignInvoiceByFilePath(savedfile, True)
 
         ' As in the simplified flow, signing and reading use one path.
