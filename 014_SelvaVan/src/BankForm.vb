@@ -222,8 +222,8 @@ Public Class BankForm
                 ' The new number is the highest exp_non in the whole table plus one. With an empty
                 ' table the scalar is DBNull, Val("") is 0, and the first number is 1. A maximum
                 ' of 57 gives exp_no = gDocPrefix & "58".
-                Using Aas = New SqlClient.SqlCommand("select max(exp_non) as x from h_expense", Conn)
-                    Dim mEXPO = Aas.ExecuteScalar
+                Using mycom = New SqlClient.SqlCommand("select max(exp_non) as x from h_expense", Conn)
+                    Dim mEXPO = mycom.ExecuteScalar
                     mExp_NoN = (Val(mEXPO.ToString) + 1)
                 End Using
                 If IsDBNull(mExp_NoN) Then
@@ -299,9 +299,9 @@ Public Class BankForm
         Try
             If Attach_PIC.Image Is Nothing Then Exit Sub
             If Exp_ID.Text.Length > 0 Then
-                Using Aas = New SqlClient.SqlCommand("select exp_non as x from h_expense where exp_id=@exp_id", Conn)
-                    Aas.Parameters.AddWithValue("@exp_id", Exp_ID.Text)
-                    Dim mEXPO = Aas.ExecuteScalar
+                Using mycom = New SqlClient.SqlCommand("select exp_non as x from h_expense where exp_id=@exp_id", Conn)
+                    mycom.Parameters.AddWithValue("@exp_id", Exp_ID.Text)
+                    Dim mEXPO = mycom.ExecuteScalar
                     mExp_NoN = Val(mEXPO.ToString)
                 End Using
                 If IsDBNull(mExp_NoN) Then

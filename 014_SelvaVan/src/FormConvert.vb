@@ -55,7 +55,7 @@ Public Class FormConvert
         '================================= config =================================
         Dim i = 0
         Dim j = 0
-        Dim foo As String = ""
+        Dim insertSql As String = ""
 
         ' "order by 1" sorts by the first column returned by select *, so rows are inserted in
         ' that column's order.
@@ -68,12 +68,12 @@ Public Class FormConvert
                     ' shows up as the gap between them.
                     i += 1
                     Try
-                        foo = "insert into config ( firstdownload, wh_id, checkedoutdate, wh_checkouttime, wh_name, wh_docprefix, SetDefault, cfg_vatrate, cfg_lodgingtaxrate, startnum_booking, startnum_receipt, startnum_refund, startnum_service, wh_screen, wh_defaultexpensehead) values (" &
+                        insertSql = "insert into config ( firstdownload, wh_id, checkedoutdate, wh_checkouttime, wh_name, wh_docprefix, SetDefault, cfg_vatrate, cfg_lodgingtaxrate, startnum_booking, startnum_receipt, startnum_refund, startnum_service, wh_screen, wh_defaultexpensehead) values (" &
                                     "@firstdownload, @wh_id, @checkedoutdate, @wh_checkouttime, @wh_name, @wh_docprefix, @SetDefault, @cfg_vatrate, @cfg_lodgingtaxrate, @startnum_booking, @startnum_receipt, @startnum_refund, @startnum_service, @wh_screen, @wh_defaultexpensehead)"
 
                         ' Each row gets its own command. AddWithValue takes the SQL type from the
                         ' value read, and a DBNull value is sent as NULL.
-                        Using scommand As New SqlCommand(foo, sConn)
+                        Using scommand As New SqlCommand(insertSql, sConn)
                             scommand.Parameters.AddWithValue("@firstdownload", reader!firstdownload)
                             scommand.Parameters.AddWithValue("@wh_id", reader!wh_id)
                             scommand.Parameters.AddWithValue("@checkedoutdate", reader!checkedoutdate)
@@ -114,7 +114,7 @@ Public Class FormConvert
         '================================= history =================================
         Dim i = 0
         Dim j = 0
-        Dim foo As String = ""
+        Dim insertSql As String = ""
 
         Using command As New OleDbCommand("select * from h_abhistory order by 1", oConn)
 
@@ -125,10 +125,10 @@ Public Class FormConvert
                     ' later fails.
                     Label1.Text = "Transfering & " & i.ToString & " Records"
                     Try
-                        foo = "insert into h_abhistory ( b_id, a_id, fromdate, toDate, Days, cmp_id, Reason, changedatetime, o_Price, " &
+                        insertSql = "insert into h_abhistory ( b_id, a_id, fromdate, toDate, Days, cmp_id, Reason, changedatetime, o_Price, " &
                                                                                 "o_period, o_discount, o_lodgingtax, o_vat, o_total, UserName) VALUES (@b_id, @a_id, @fromdate, @toDate, @Days, @cmp_id, @Reason, @changedatetime, @o_Price, @o_period, @o_discount, @o_lodgingtax, @o_vat, @o_total, @UserName) "
 
-                        Using scommand As New SqlCommand(foo, sConn)
+                        Using scommand As New SqlCommand(insertSql, sConn)
                             scommand.Parameters.AddWithValue("@b_id", reader!b_id)
                             scommand.Parameters.AddWithValue("@a_id", reader!a_id)
                             ' The date is sent as a date value with the time of day removed, so
@@ -172,7 +172,7 @@ Public Class FormConvert
         '================================= h_apartment =================================
         Dim i = 0
         Dim j = 0
-        Dim foo As String = ""
+        Dim insertSql As String = ""
 
         Using command As New OleDbCommand("select * from h_apartment order by 1", oConn)
 
@@ -181,12 +181,12 @@ Public Class FormConvert
                     i += 1
                     Label1.Text = "Transfering & " & i.ToString & " Records"
                     Try
-                        foo = "insert into h_apartment ( a_id, a_name, a_name_ar, a_floorId, atype_id, a_noofrooms, a_price_dp, " &
+                        insertSql = "insert into h_apartment ( a_id, a_name, a_name_ar, a_floorId, atype_id, a_noofrooms, a_price_dp, " &
                                     "a_price_d, a_price_dm, a_price_m, a_price_mm, a_price_h, a_price_hm, a_status, a_active, a_remarks, " &
                                     "cmp_id, Booking_id, a_price_dpm, a_price_mp, a_price_mpm, a_price_mdp, a_price_mdpm) VALUES (@a_id, @a_name, @a_name_ar, @a_floorId, @atype_id, @a_noofrooms, @a_price_dp, " &
                                     "@a_price_d, @a_price_dm, @a_price_m, @a_price_mm, @a_price_h, @a_price_hm, @a_status, @a_active, @a_remarks, @cmp_id, @Booking_id, @a_price_dpm, @a_price_mp, @a_price_mpm, @a_price_mdp, @a_price_mdpm)"
 
-                        Using scommand As New SqlCommand(foo, sConn)
+                        Using scommand As New SqlCommand(insertSql, sConn)
                             scommand.Parameters.AddWithValue("@a_id", reader!a_id)
                             scommand.Parameters.AddWithValue("@a_name", reader!a_name)
                             scommand.Parameters.AddWithValue("@a_name_ar", reader!a_name_ar)
@@ -232,7 +232,7 @@ Public Class FormConvert
         '================================= apartmentFeature =================================
         Dim i = 0
         Dim j = 0
-        Dim foo As String = ""
+        Dim insertSql As String = ""
 
         Using command As New OleDbCommand("select * from h_apartmentfeature order by 1", oConn)
 
@@ -241,9 +241,9 @@ Public Class FormConvert
                     i += 1
                     Label1.Text = "Transfering & " & i.ToString & " Records"
                     Try
-                        foo = "insert into h_apartmentfeature (af_id, a_id, f_id, af_qty) VALUES (@af_id, @a_id, @f_id, @af_qty)"
+                        insertSql = "insert into h_apartmentfeature (af_id, a_id, f_id, af_qty) VALUES (@af_id, @a_id, @f_id, @af_qty)"
 
-                        Using scommand As New SqlCommand(foo, sConn)
+                        Using scommand As New SqlCommand(insertSql, sConn)
                             scommand.Parameters.AddWithValue("@af_id", reader!af_id)
                             scommand.Parameters.AddWithValue("@a_id", reader!a_id)
                             scommand.Parameters.AddWithValue("@f_id", reader!f_id)
@@ -275,7 +275,7 @@ Public Class FormConvert
         '================================= bookingdays =================================
         Dim i = 0
         Dim j = 0
-        Dim foo As String = ""
+        Dim insertSql As String = ""
 
         Using command As New OleDbCommand("select * from h_bookingdays order by 1", oConn)
 
@@ -284,11 +284,11 @@ Public Class FormConvert
                     i += 1
                     Label1.Text = "Transfering & " & i.ToString & " Records"
                     Try
-                        foo = "insert into h_bookingdays ( b_id, a_id, dv_date, dv_price, dv_discount, dv_lodgingtax, dv_vat, " &
+                        insertSql = "insert into h_bookingdays ( b_id, a_id, dv_date, dv_price, dv_discount, dv_lodgingtax, dv_vat, " &
                                         "dv_total, dv_remarks, dv_received, dv_pending, dv_approved, dv_datetime, bdUserName) VALUES (@b_id, @a_id, @dv_date, @dv_price, @dv_discount, @dv_lodgingtax, @dv_vat, " &
                                         "@dv_total, @dv_remarks, @dv_received, @dv_pending, @dv_approved, @dv_datetime, @bdUserName)"
 
-                        Using scommand As New SqlCommand(foo, sConn)
+                        Using scommand As New SqlCommand(insertSql, sConn)
                             scommand.Parameters.AddWithValue("@b_id", reader!b_id)
                             scommand.Parameters.AddWithValue("@a_id", reader!a_id)
                             ' Only the date part is kept, with no time of day.
