@@ -223,8 +223,7 @@ Public Class BankForm
                 ' table the scalar is DBNull, Val("") is 0, and the first number is 1. A maximum
                 ' of 57 gives exp_no = gDocPrefix & "58".
                 Using mycom = New SqlClient.SqlCommand("select max(exp_non) as x from h_expense", Conn)
-                    Dim mEXPO = mycom.ExecuteScalar
-                    mExp_NoN = (Val(mEXPO.ToString) + 1)
+                    mExp_NoN = (Val(mycom.ExecuteScalar.ToString) + 1)
                 End Using
                 If IsDBNull(mExp_NoN) Then
                     mExp_No = gDocPrefix + "1"
@@ -301,8 +300,7 @@ Public Class BankForm
             If Exp_ID.Text.Length > 0 Then
                 Using mycom = New SqlClient.SqlCommand("select exp_non as x from h_expense where exp_id=@exp_id", Conn)
                     mycom.Parameters.AddWithValue("@exp_id", Exp_ID.Text)
-                    Dim mEXPO = mycom.ExecuteScalar
-                    mExp_NoN = Val(mEXPO.ToString)
+                    mExp_NoN = Val(mycom.ExecuteScalar.ToString)
                 End Using
                 If IsDBNull(mExp_NoN) Then
                     mExp_No = gDocPrefix + "1"

@@ -182,9 +182,7 @@ Public Class frmBookingClosed
 
         Dim i As Integer = grdBookings.FocusedRowHandle
 
-        Dim Booking_Id = grdBookings.GetRowCellValue(i, grdBookings.Columns("B_Id"))
-
-        BookingId = Booking_Id
+        BookingId = grdBookings.GetRowCellValue(i, grdBookings.Columns("B_Id"))
 
         Dim view As DevExpress.XtraGrid.Views.Grid.GridView = TryCast(Me.grdBookings.GetDetailView(e.RowHandle, e.RelationIndex), DevExpress.XtraGrid.Views.Grid.GridView)
         If view IsNot Nothing Then

@@ -366,7 +366,7 @@ Public Class frmRelatedDailyReceipts
                     rpt.Parameters("ParamWordsArab").Visible = False
                     rpt.Parameters("ParamWordsEng").Visible = False
 
-                    Dim adat = Adapter.Fill(xDS, "DataTable1")
+                    Adapter.Fill(xDS, "DataTable1")
                     Dim dataTable As DataTable = xDS.Tables(0)
                     ' Returning inside the outer Try still runs its Finally, so the wait form is
                     ' closed on this path too.
@@ -462,7 +462,7 @@ Public Class frmRelatedDailyReceipts
                     rpt.Parameters("Paramcity_name").Visible = False
                     rpt.Parameters("Parampostal_code").Visible = False
 
-                    Dim adat = Adapter.Fill(xDS, "DataTable1")
+                    Adapter.Fill(xDS, "DataTable1")
                     Dim dataTable As DataTable = xDS.Tables(0)
                     If dataTable.Rows.Count = 0 Then
                         XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -776,7 +776,7 @@ Public Class frmRelatedDailyReceipts
                 rpt.Parameters("ParamWh_name").Visible = False
                 rpt.Parameters("ParamWordsArab").Visible = False
                 rpt.Parameters("ParamWordsEng").Visible = False
-                Dim adat = Adapter.Fill(xDS, "DataTable1")
+                Adapter.Fill(xDS, "DataTable1")
                 Dim dataTable As DataTable = xDS.Tables(0)
                 If dataTable.Rows.Count = 0 Then
                     XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)

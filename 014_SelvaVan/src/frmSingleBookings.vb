@@ -247,8 +247,7 @@ Public Class frmSingleBookings
     Private Sub GridView1_MasterRowExpanded(ByVal sender As Object, ByVal e As CustomMasterRowEventArgs) Handles grdBookings.MasterRowExpanded
 
         Dim rowHandle As Integer = grdBookings.FocusedRowHandle
-        Dim BookingIdValue = grdBookings.GetRowCellValue(rowHandle, grdBookings.Columns("B_Id"))
-        BookingId = CInt(BookingIdValue)
+        BookingId = CInt(grdBookings.GetRowCellValue(rowHandle, grdBookings.Columns("B_Id")))
         Dim view As GridView = TryCast(grdBookings.GetDetailView(e.RowHandle, e.RelationIndex), GridView)
 
         If view IsNot Nothing Then
