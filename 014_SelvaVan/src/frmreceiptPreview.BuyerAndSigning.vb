@@ -117,9 +117,8 @@ Partial Public Class frmreceiptPreview
                 .Note_Value = "sample"
                 .DocumentCurrencyCode_SAR = "SAR"
                 .TaxCurrencyCode_SAR = "SAR"
-                ' 381 and 383 are the credit and debit note type codes, and only they get a
-                ' document reference.
-                If var_InovoiceTypeCode.ToString = "381" Or var_InovoiceTypeCode = "383" Then
+                ' Only credit and debit notes get a document reference.
+                If var_InovoiceTypeCode.ToString = CStr(VAT.InovoiceTypeClass.List.CreditNote) Or var_InovoiceTypeCode = CStr(VAT.InovoiceTypeClass.List.DebitNote) Then
                     .InvoiceDocumentReference_ID = RefInvoiceForCreditAndDebit
                 End If
                 ' Sets the form-level ICV and pihContent values as well, so after this call they
@@ -186,7 +185,7 @@ Partial Public Class frmreceiptPreview
 
                 ' Credit and debit notes always use payment means code 10, whatever mode is
                 ' selected.
-                If var_InovoiceTypeCode.ToString = "381" Or var_InovoiceTypeCode = "383" Then
+                If var_InovoiceTypeCode.ToString = CStr(VAT.InovoiceTypeClass.List.CreditNote) Or var_InovoiceTypeCode = CStr(VAT.InovoiceTypeClass.List.DebitNote) Then
 
                     .PaymentMeans_Code = "10"
 
