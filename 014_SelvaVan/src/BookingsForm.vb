@@ -324,7 +324,7 @@ Public Class BookingsForm
         "ToDate = @ntodate," &
         "GFromDate = @gfromdate ," &
         "GToDate = @gtodate," &
-        "Days = " & CDbl(Val(Days_TXT.Text.ToString)) & "," &
+        "Days = " & Val(Days_TXT.Text.ToString) & "," &
         "ApartmentId = @apartmentid," &
         "Company_id =" & CompanyId.ToString & "," &
         "RentalAmount = " & Val(RentalAmount_TXT.Text).ToString & "," &

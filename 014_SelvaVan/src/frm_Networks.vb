@@ -261,7 +261,7 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
                         ' ExportToXlsx writes. Any failure goes to the Catch, which shows it.
                         mysheet = excelDoc.Sheets("Sheet")
                         ' Row 1 spans every column up to XFD, so all exported columns are autofitted.
-                        CType(mysheet, Microsoft.Office.Interop.Excel.Worksheet).Range("A1:XFD1").EntireColumn.AutoFit()
+                        mysheet.Range("A1:XFD1").EntireColumn.AutoFit()
                         excelDoc.Save()
                         excelDoc.Close()
                     Finally
@@ -291,7 +291,7 @@ where b_id > 0 and receipt_mode in ('N') AND checked1=0" & " and w.wh_id = @wh_i
                         Dim excelDoc As Microsoft.Office.Interop.Excel.Workbook = objApp.Workbooks.Open(filename)
                         Dim mysheet As Microsoft.Office.Interop.Excel.Worksheet
                         mysheet = excelDoc.Sheets("Sheet")
-                        CType(mysheet, Microsoft.Office.Interop.Excel.Worksheet).Range("A1:XFD1").EntireColumn.AutoFit()
+                        mysheet.Range("A1:XFD1").EntireColumn.AutoFit()
                         excelDoc.Save()
                         excelDoc.Close()
                     Finally
