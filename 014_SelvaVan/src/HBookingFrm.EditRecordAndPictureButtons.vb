@@ -562,14 +562,14 @@ Partial Public Class HBookingFrm
                         OLD_Discount = CDec(Val(Discount_TXT.Text))
                     Else
 
-                        OLD_Discount = CDec(CDec(OLD_RentalPrice * OLD_Period) / 100) * Val(Discount_TXT.Text)
+                        OLD_Discount = (OLD_RentalPrice * OLD_Period) / 100 * Val(Discount_TXT.Text)
                     End If
                     OLD_AfterDiscount = (OLD_RentalPrice * OLD_Period) - OLD_Discount
                     ' When tax is added on top, lodging tax is charged on the discounted price and
                     ' VAT on price plus lodging tax. For example 90 at 5% lodging gives 4.50, and
                     ' VAT 15% on 94.50 gives 14.175, rounded to gRounding places.
                     If taxIncluded_CHK.Checked = False Then
-                        OLD_LodgingTax = Math.Round((CDec(OLD_AfterDiscount * LodgingTaxRate) / 100), gRounding)
+                        OLD_LodgingTax = Math.Round(((OLD_AfterDiscount * LodgingTaxRate) / 100), gRounding)
                         OLD_Vat = Math.Round(((OLD_AfterDiscount + OLD_LodgingTax) * VatRate) / 100, gRounding)
                         OLD_WithTax = Decimal.Round(OLD_AfterDiscount + OLD_Vat + OLD_LodgingTax, gRounding, MidpointRounding.ToEven)
 
@@ -657,8 +657,8 @@ Partial Public Class HBookingFrm
         Dim fMonths As TimeSpan = endDate.Subtract(startDate)
         Dim fDays As Integer = 0
 
-        If Not Convert.ToInt32(fMonths.Days) < 0 Then
-            fDays = Convert.ToInt32(fMonths.Days)
+        If Not fMonths.Days < 0 Then
+            fDays = fMonths.Days
         End If
 
         Return fDays

@@ -59,8 +59,8 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
             ' time of day.
             Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
             Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
-            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", CDate(gFromDate).Date)
-            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", CDate(gTodate).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             Dim dt As New DataSet
             Dim rpt As XtraReport = New rptBalady
@@ -126,8 +126,8 @@ WHERE        (Refunds.Receipt_Type IN ('F', 'O')) AND Refunds.Receipt_date BETWE
 ORDER BY Refunds.Receipt_No", Conn)
             Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
             Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
-            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", CDate(gFromDate).Date)
-            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", CDate(gTodate).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             Dim dt As New DataSet
             Dim rpt As XtraReport = New rptRefunds
@@ -179,8 +179,8 @@ ORDER BY Refunds.Receipt_No", Conn)
                                        And Receipt_date BETWEEN @FromDate and @ToDate And (h_bookingSource.BS_ID)<>1 and Receipt_date>=@gFromDate and Receipt_date<=@gToDate", Conn)
             Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
             Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
-            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", CDate(gFromDate).Date)
-            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", CDate(gTodate).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             Dim dt As New DataSet
             Dim rpt As XtraReport = New rptBooking
@@ -239,8 +239,8 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
 AND bk.checkoutdate BETWEEN @FromDate and @ToDate and bk.checkoutdate>=@gFromDate and bk.checkoutdate<=@gToDate", Conn)
             Cmd.SelectCommand.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
             Cmd.SelectCommand.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
-            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", CDate(gFromDate).Date)
-            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", CDate(gTodate).Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+            Cmd.SelectCommand.Parameters.AddWithValue("@gToDate", gTodate.Date)
 
             Dim dt As New DataSet
             Dim rpt As XtraReport = New rptCheckOutCust

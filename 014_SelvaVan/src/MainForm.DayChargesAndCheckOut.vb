@@ -123,7 +123,7 @@ Partial Public Class MainForm
                                     ' tax 2.50, VAT 5.125 rounded half-to-even to 5.12, total
                                     ' 107.62.
                                     amount22 = Math.Round(((value1 + tax2) * 5) / 100, gRounding)
-                                    total2 = Math.Round(CDec(value1 + amount22 + tax2), gRounding, MidpointRounding.ToEven)
+                                    total2 = Math.Round(value1 + amount22 + tax2, gRounding, MidpointRounding.ToEven)
 
 
                                 Else
@@ -138,7 +138,7 @@ Partial Public Class MainForm
                                 If ds(x)("rental") = "m" Then
                                     ' A monthly rent is spread over 30 days and cut down to two
                                     ' places, for example 1000 / 30 = 33.333 → 33.33.
-                                    rent9raqam = CDec(rent9raqam / 30)
+                                    rent9raqam = rent9raqam / 30
                                     rent9raqam = RoundDown(rent9raqam, 2)
                                 End If
 
@@ -223,14 +223,14 @@ Partial Public Class MainForm
                                                 ' Monthly bookings may be stored as "m" or as
                                                 ' "شهري". Both get the 30-day split here, before the
                                                 ' taxes below are worked out.
-                                                rent9raqam = CDec(rent9raqam / 30)
+                                                rent9raqam = rent9raqam / 30
                                                 rent9raqam = RoundDown(rent9raqam, 2)
                                             End If
                                             value1 = rent9raqam * ta8yer
                                             If ReadAgain("taxincluded") = 0 Then
                                                 tax2 = Math.Round(Convert.ToDouble(value1) * 2.5 / 100, gRounding)
                                                 amount22 = Math.Round(((value1 + tax2) * 5) / 100, gRounding)
-                                                total2 = Math.Round(CDec(value1 + amount22 + tax2), gRounding, MidpointRounding.ToEven)
+                                                total2 = Math.Round(value1 + amount22 + tax2, gRounding, MidpointRounding.ToEven)
 
                                             Else
                                                 amount22 = Math.Round(Convert.ToDouble(value1) - (Convert.ToDouble(value1) * (100 / (100 + 5))), gRounding)

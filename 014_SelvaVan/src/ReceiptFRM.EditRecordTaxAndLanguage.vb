@@ -173,7 +173,7 @@ Partial Public Class ReceiptFRM
     Private Sub CalcTax()
         Dim TotalNoVatNoLodge As Double
         If IsNumeric(AmtRcvd_TXT.Text) = False Then
-            TotalNoVatNoLodge = CDbl("0")
+            TotalNoVatNoLodge = 0
         Else
             TotalNoVatNoLodge = CDbl(AmtRcvd_TXT.Text)
         End If

@@ -157,7 +157,7 @@ Partial Public Class ReceiptFRM
                     Using command As New SqlCommand(WhereClause, Conn)
                         Using reader As SqlDataReader = command.ExecuteReader
                             reader.Read()
-                            ReceiptNoTextBox.Text = gDocPrefix & CStr(reader("xrec")).ToString
+                            ReceiptNoTextBox.Text = gDocPrefix & CStr(reader("xrec"))
                         End Using
                     End Using
 

@@ -287,7 +287,7 @@ Partial Public Class ReceiptFRM
             cmd.Parameters.AddWithValue("@Receipt_Time", Time_DTP2.Value.ToLongTimeString)
             cmd.Parameters.AddWithValue("@Receipt_Type", Me.ReceiptType_CMB.SelectedValue.ToString)
             cmd.Parameters.AddWithValue("@Receipt_Mode", Me.Mode_CMB.SelectedValue)
-            cmd.Parameters.AddWithValue("@VatEnabled", CBool(Me.EnableVat_CHK.Checked))
+            cmd.Parameters.AddWithValue("@VatEnabled", Me.EnableVat_CHK.Checked)
 
             cmd.Parameters.AddWithValue("@total_received", Val(txtinvoice_total.Text).ToString)
             cmd.Parameters.AddWithValue("@Amount_Received", Val(Me.AmtRcvd_TXT.Text.ToString))

@@ -302,7 +302,7 @@ Public Class TransList
             Try
                 ' Get the document ID from the "r_id" column
                 Dim rId As Long = CLng(Me.DGV1.Item("r_id", Me.DGV1.CurrentRow.Index).Value.ToString())
-                Dim doc As String = CStr(Me.DGV1.Item("doc", Me.DGV1.CurrentRow.Index).Value.ToString())
+                Dim doc As String = Me.DGV1.Item("doc", Me.DGV1.CurrentRow.Index).Value.ToString()
 
                 Dim cReport As String
                 Dim rTitle As String

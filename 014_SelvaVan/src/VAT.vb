@@ -769,7 +769,7 @@ Module VAT
             ' off the totals below, and the amount is written as AllowanceTotalAmount.
             .AllowanceCharge = {
                 New UblLarsen.Ubl2.Cac.AllowanceChargeType() With {
-                    .ChargeIndicator = CBool("false"),
+                    .ChargeIndicator = False,
                     .AllowanceChargeReason = {InvoiceResultClass_var.AllowanceCharge_Var.AllowanceChargeReason},
                     .Amount = ToCurrency(CDec(Val(InvoiceResultClass_var.AllowanceCharge_Var.Amount))),
                     .TaxCategory = {New UblLarsen.Ubl2.Cac.TaxCategoryType() With {
