@@ -262,8 +262,7 @@ Public Class HideRoomForm
             ' and the database. For example, if the main room is set to True, each of its
             ' sub-rooms is set to False. A main room with no sub-rooms matches no rows here.
             If parentId = -1 Then
-                Dim newStateForChildren As Boolean = newIsActiveState
-                Dim oppositeStateForChildren As Boolean = Not newStateForChildren ' Opposite state
+                Dim oppositeStateForChildren As Boolean = Not newIsActiveState ' Opposite state
 
                 ' Update children rows in the DataGridView
                 For Each childRow As DataGridViewRow In DataGridView1.Rows

@@ -245,9 +245,7 @@ Public Class MainForm_7sabat
     End Sub
     Private Sub item_Click(sender As Object, e As EventArgs)
         If Not sumItem Is Nothing Then
-            Dim summaryTxt As String = sumItem.SummaryValue.ToString()
-
-            System.Windows.Forms.Clipboard.SetText(summaryTxt)
+            System.Windows.Forms.Clipboard.SetText(sumItem.SummaryValue.ToString())
         End If
     End Sub
 

@@ -263,8 +263,7 @@ Partial Public Class ReceiptFRM
   End Function
   Public Function ToByteArray(data As String) As Byte()
 
-    Dim byteArray As Byte() = System.Text.Encoding.UTF8.GetBytes(data)
-    Return byteArray
+    Return System.Text.Encoding.UTF8.GetBytes(data)
 
   End Function
 

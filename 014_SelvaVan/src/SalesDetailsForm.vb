@@ -33,8 +33,7 @@ Public Class SalesDetailsForm
     Private Sub item_Click(sender As Object, e As EventArgs)
         If Me.sumItem IsNot Nothing Then
             ' Copies the unrounded sum, not the footer text, so the clipboard gets "1234.5".
-            Dim strSum As String = sumItem.SummaryValue.ToString()
-            Clipboard.SetText(strSum)
+            Clipboard.SetText(sumItem.SummaryValue.ToString())
         End If
     End Sub
 End Class

@@ -83,8 +83,7 @@ Public Class SalesForm
         If sumItem IsNot Nothing Then
             ' This copies the raw sum, not the footer text, so 12345.6 is copied rather than
             ' "12,346".
-            Dim summaryValue As String = sumItem.SummaryValue.ToString()
-            Clipboard.SetText(summaryValue)
+            Clipboard.SetText(sumItem.SummaryValue.ToString())
         End If
     End Sub
 

@@ -66,8 +66,7 @@ Public Class TotalByKind
         If sumItem IsNot Nothing Then
             ' Copies the raw summary value, not the footer text, so 1234567 goes to the clipboard
             ' without the "1,234,567" separators.
-            Dim str As String = sumItem.SummaryValue.ToString()
-            Clipboard.SetText(str)
+            Clipboard.SetText(sumItem.SummaryValue.ToString())
         End If
     End Sub
 

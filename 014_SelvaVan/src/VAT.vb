@@ -988,8 +988,7 @@ Module VAT
             Dim json = JsonConvert.DeserializeObject(jsonString)
 
             ' Serialize the object back to a properly formatted JSON string with indentation
-            Dim result As String = JsonConvert.SerializeObject(json, Newtonsoft.Json.Formatting.Indented)
-            Return result
+            Return JsonConvert.SerializeObject(json, Newtonsoft.Json.Formatting.Indented)
         Catch ex As Exception
             ' If the input is not valid JSON, return an error message
             Return "Invalid JSON"

@@ -46,9 +46,8 @@ Public Class XML_Form
         ' The whole DataSet is written, refund tables included if present, and the file is
         ' overwritten each time.
         ds.WriteXml(xmlFilePath)
-        Dim path = xmlFilePath
 
-        Dim xm1 = XDocument.Load(path)
+        Dim xm1 = XDocument.Load(xmlFilePath)
 
         ' Conn is not opened here; ExecuteNonQuery needs it already open.
         Using cmd As New SqlCommand
