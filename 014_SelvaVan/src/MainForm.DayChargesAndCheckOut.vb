@@ -55,14 +55,14 @@ Partial Public Class MainForm
         Dim checkouttime As Integer
         Dim mNow_Time As Integer
         Dim mCheckoutTime As Integer
-        Dim rent9raqam As Decimal
-        Dim ta8yer As Short
-        Dim value1 As Decimal
+        Dim rent As Decimal
+        Dim factor As Short
+        Dim price As Decimal
         Dim value0 As Decimal
-        Dim amount22 As Decimal
+        Dim vat As Decimal
         Dim amount33 As Decimal
-        Dim tax2 As Decimal
-        Dim total2 As Decimal
+        Dim lodgingTax As Decimal
+        Dim dayTotal As Decimal
         Dim sqlstr As String
         Dim sqlstr5 As String
 
@@ -107,56 +107,56 @@ Partial Public Class MainForm
                             ' the server's GETDATE().
                             If ds_b_bookings.Rows.Count = 1 Then
 
-                                rent9raqam = ds(x)("rentalamount")
-                                ta8yer = 1
-                                value1 = 0
+                                rent = ds(x)("rentalamount")
+                                factor = 1
+                                price = 0
                                 value0 = 0
-                                amount22 = 0
+                                vat = 0
                                 amount33 = 0
-                                tax2 = 0
-                                total2 = 0
-                                value1 = rent9raqam * ta8yer
+                                lodgingTax = 0
+                                dayTotal = 0
+                                price = rent * factor
                                 If ds(x)("taxincluded") = 0 Then
-                                    tax2 = Math.Round(Convert.ToDouble(value1) * 2.5 / 100, gRounding)
+                                    lodgingTax = Math.Round(Convert.ToDouble(price) * 2.5 / 100, gRounding)
                                     ' With taxes added, lodging tax is 2.5% of the price and VAT
                                     ' is 5% of price plus lodging tax. At 100 with gRounding = 2:
                                     ' tax 2.50, VAT 5.125 rounded half-to-even to 5.12, total
                                     ' 107.62.
-                                    amount22 = Math.Round(((value1 + tax2) * 5) / 100, gRounding)
-                                    total2 = Math.Round(value1 + amount22 + tax2, gRounding, MidpointRounding.ToEven)
+                                    vat = Math.Round(((price + lodgingTax) * 5) / 100, gRounding)
+                                    dayTotal = Math.Round(price + vat + lodgingTax, gRounding, MidpointRounding.ToEven)
 
 
                                 Else
                                     ' With taxes included, VAT is split off first at 5/105, then
                                     ' lodging tax from the remainder at 2.5/102.5. At 105: VAT
                                     ' 5.00, then 100 - 97.56 = 2.44, and the total stays 105.
-                                    amount22 = Math.Round(Convert.ToDouble(value1) - (Convert.ToDouble(value1) * (100 / (100 + 5))), gRounding)
-                                    tax2 = Math.Round(Convert.ToDouble(value1 - amount22) - (Convert.ToDouble(value1 - amount22) * (100 / (100 + 2.5))), gRounding)
-                                    total2 = value1
+                                    vat = Math.Round(Convert.ToDouble(price) - (Convert.ToDouble(price) * (100 / (100 + 5))), gRounding)
+                                    lodgingTax = Math.Round(Convert.ToDouble(price - vat) - (Convert.ToDouble(price - vat) * (100 / (100 + 2.5))), gRounding)
+                                    dayTotal = price
                                 End If
 
                                 If ds(x)("rental") = "m" Then
                                     ' A monthly rent is spread over 30 days and cut down to two
                                     ' places, for example 1000 / 30 = 33.333 → 33.33.
-                                    rent9raqam = rent9raqam / 30
-                                    rent9raqam = RoundDown(rent9raqam, 2)
+                                    rent = rent / 30
+                                    rent = RoundDown(rent, 2)
                                 End If
 
 
-                                Dim dvcommand222 As New SqlClient.SqlCommand("insert into h_bookingdays (b_uploaded, dv_datetime, b_id, a_id, dv_date, dv_price, dv_lodgingtax, dv_vat, dv_total, bdUserName, wh_id) " &
+                                Dim dayInsertCmd As New SqlClient.SqlCommand("insert into h_bookingdays (b_uploaded, dv_datetime, b_id, a_id, dv_date, dv_price, dv_lodgingtax, dv_vat, dv_total, bdUserName, wh_id) " &
                                                     " values(NULL ," &
                                                     "CURRENT_TIMESTAMP," &
                                                     ds(x)("b_id") & ", " &
                                                       ds(x)("apartmentid") & ", " &
                                                       "GETDATE(), " &
-                                                  rent9raqam & ", " &
-                                                    tax2 & ", " &
-                                                    amount22 & ", " &
-                                                    total2 & "," &
+                                                  rent & ", " &
+                                                    lodgingTax & ", " &
+                                                    vat & ", " &
+                                                    dayTotal & "," &
                                                     "@bdUserName" & "," &
                                                       gWh_ID &
                                                 ")", Conn)
-                                dvcommand222.Parameters.AddWithValue("@bdUserName", My.Settings.UserName)
+                                dayInsertCmd.Parameters.AddWithValue("@bdUserName", My.Settings.UserName)
                                 ' The insert closes Conn only when it succeeds. This reopens Conn
                                 ' when the previous booking closed it.
                                 If Conn.State = ConnectionState.Closed Then
@@ -165,7 +165,7 @@ Partial Public Class MainForm
                                 End If
 
                                 Try
-                                    dvcommand222.ExecuteNonQuery()
+                                    dayInsertCmd.ExecuteNonQuery()
                                     Conn.Close()
                                 Catch ex As Exception
 
@@ -207,35 +207,35 @@ Partial Public Class MainForm
                                             ' booking is logged and skipped.
                                             sqlstr5 = "Select max(dv_date) as dvdate2 from h_bookingdays where b_id = " & ReadAgain("b_id")
                                             Dim lastDate As Date
-                                            Using cmd222 As New SqlClient.SqlCommand(sqlstr5, Conn)
-                                                lastDate = cmd222.ExecuteScalar
+                                            Using lastDateCmd As New SqlClient.SqlCommand(sqlstr5, Conn)
+                                                lastDate = lastDateCmd.ExecuteScalar
                                             End Using
                                             Dim ii As Integer = 1
-                                            rent9raqam = ReadAgain("rentalamount")
-                                            ta8yer = 1
-                                            value1 = 0
+                                            rent = ReadAgain("rentalamount")
+                                            factor = 1
+                                            price = 0
                                             value0 = 0
-                                            amount22 = 0
+                                            vat = 0
                                             amount33 = 0
-                                            tax2 = 0
-                                            total2 = 0
+                                            lodgingTax = 0
+                                            dayTotal = 0
                                             If ReadAgain("rental") = "m" Or ReadAgain("rental") = "شهري" Then
                                                 ' Monthly bookings may be stored as "m" or as
                                                 ' "شهري". Both get the 30-day split here, before the
                                                 ' taxes below are worked out.
-                                                rent9raqam = rent9raqam / 30
-                                                rent9raqam = RoundDown(rent9raqam, 2)
+                                                rent = rent / 30
+                                                rent = RoundDown(rent, 2)
                                             End If
-                                            value1 = rent9raqam * ta8yer
+                                            price = rent * factor
                                             If ReadAgain("taxincluded") = 0 Then
-                                                tax2 = Math.Round(Convert.ToDouble(value1) * 2.5 / 100, gRounding)
-                                                amount22 = Math.Round(((value1 + tax2) * 5) / 100, gRounding)
-                                                total2 = Math.Round(value1 + amount22 + tax2, gRounding, MidpointRounding.ToEven)
+                                                lodgingTax = Math.Round(Convert.ToDouble(price) * 2.5 / 100, gRounding)
+                                                vat = Math.Round(((price + lodgingTax) * 5) / 100, gRounding)
+                                                dayTotal = Math.Round(price + vat + lodgingTax, gRounding, MidpointRounding.ToEven)
 
                                             Else
-                                                amount22 = Math.Round(Convert.ToDouble(value1) - (Convert.ToDouble(value1) * (100 / (100 + 5))), gRounding)
-                                                tax2 = Math.Round(Convert.ToDouble(value1 - amount22) - (Convert.ToDouble(value1 - amount22) * (100 / (100 + 2.5))), gRounding)
-                                                total2 = value1
+                                                vat = Math.Round(Convert.ToDouble(price) - (Convert.ToDouble(price) * (100 / (100 + 5))), gRounding)
+                                                lodgingTax = Math.Round(Convert.ToDouble(price - vat) - (Convert.ToDouble(price - vat) * (100 / (100 + 2.5))), gRounding)
+                                                dayTotal = price
                                             End If
                                             ' This code is inside the mNow_Time >= mCheckoutTime
                                             ' branch, so the first case always holds and days are
@@ -257,10 +257,10 @@ Partial Public Class MainForm
                                                         ReadAgain("b_id") & ", " &
                                                           ReadAgain("apartmentid") & ", " &
                                                           "@dv_date , " &
-                                                      rent9raqam & ", " &
-                                                        tax2 & ", " &
-                                                        amount22 & ", " &
-                                                        total2 & "," &
+                                                      rent & ", " &
+                                                        lodgingTax & ", " &
+                                                        vat & ", " &
+                                                        dayTotal & "," &
                                                         "@bdUserName" & "," &
                                                           gWh_ID & "," &
                                                          "@floor_id)"
