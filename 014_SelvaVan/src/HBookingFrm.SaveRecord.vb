@@ -69,13 +69,13 @@ Partial Public Class HBookingFrm
             ' The next booking number is the highest b_non plus one. An empty table returns NULL,
             ' which gives 1. The visible booking number is that value with gDocPrefix in front.
             Using cmd_xy As New SqlClient.SqlCommand("Select max(b_non) as x from h_bookings with (updlock, holdlock)", Conn, tran)
-                Using reader88 As SqlClient.SqlDataReader = cmd_xy.ExecuteReader
-                    If reader88.HasRows Then
-                        reader88.Read()
-                        If IsDBNull(reader88.Item("x")) Then
+                Using reader As SqlClient.SqlDataReader = cmd_xy.ExecuteReader
+                    If reader.HasRows Then
+                        reader.Read()
+                        If IsDBNull(reader.Item("x")) Then
                             bk_non = 1
                         Else
-                            bk_non = Val(reader88.Item("x").ToString) + 1
+                            bk_non = Val(reader.Item("x").ToString) + 1
                         End If
                         BookingNo_TXT.Text = gDocPrefix & CStr(bk_non)
                     End If

@@ -98,7 +98,7 @@ Partial Public Class MainForm
                             ' Dates go out as year-month-day with month and day padded to two
                             ' digits, so month 3 becomes "03". The year is not padded here, but
                             ' couttime pads it to four digits.
-                            Dim BDatessss As String = CDate(rbu("B_date")).Year.ToString() & "-" & Format(CDate(rbu("B_date")).Month, "00") & "-" & Format(CDate(rbu("B_date")).Day, "00")
+                            Dim bookingDate As String = CDate(rbu("B_date")).Year.ToString() & "-" & Format(CDate(rbu("B_date")).Month, "00") & "-" & Format(CDate(rbu("B_date")).Day, "00")
                             ' This all-zero value is what the server receives when no checkout
                             ' time is stored. checkoutdate and bookdatime below follow the same
                             ' pattern.
@@ -138,7 +138,7 @@ Partial Public Class MainForm
 
                             ' The stored text fields in this first part, and bdUserName below, are
                             ' escaped. Other values are joined into the URL as they are.
-                            Dim Firstq As String = "b_id=" & Uri.EscapeDataString(Bid) & "&b_no=" & Uri.EscapeDataString(Bno) & "&B_Non=" & Uri.EscapeDataString(Bnon) & "&b_key=" & Uri.EscapeDataString(Bkey) & "&b_date=" & BDatessss & "&bs_id=" & Uri.EscapeDataString(Bsid) & "&customer_id=" & Uri.EscapeDataString(Cus) & "&ch_num=" & Uri.EscapeDataString(room) & "&rental=" & Uri.EscapeDataString(Rental) & "&calendar=" & Uri.EscapeDataString(Calendar) & "&hb_time_from=" & fromyear & "&hb_time_to=" & toyear & "&ucoutdt=" & couttime.ToString & "&checkoutdate=" & checkoutdate.ToString & "&B_DateTime=" & bookdatime.ToString & "&vp_id=" & vpid.ToString & "&hb_g_from=" & Gfromyear & "&hb_g_to=" & Gtoyear
+                            Dim Firstq As String = "b_id=" & Uri.EscapeDataString(Bid) & "&b_no=" & Uri.EscapeDataString(Bno) & "&B_Non=" & Uri.EscapeDataString(Bnon) & "&b_key=" & Uri.EscapeDataString(Bkey) & "&b_date=" & bookingDate & "&bs_id=" & Uri.EscapeDataString(Bsid) & "&customer_id=" & Uri.EscapeDataString(Cus) & "&ch_num=" & Uri.EscapeDataString(room) & "&rental=" & Uri.EscapeDataString(Rental) & "&calendar=" & Uri.EscapeDataString(Calendar) & "&hb_time_from=" & fromyear & "&hb_time_to=" & toyear & "&ucoutdt=" & couttime.ToString & "&checkoutdate=" & checkoutdate.ToString & "&B_DateTime=" & bookdatime.ToString & "&vp_id=" & vpid.ToString & "&hb_g_from=" & Gfromyear & "&hb_g_to=" & Gtoyear
                             Dim Hfromyear As String = IIf(IsDBNull(rbu("HFromDate")), "", rbu("hfromdate"))
                             Dim Htoyear As String = IIf(IsDBNull(rbu("HToDate")), "", rbu("htodate"))
                             Dim days As String = IIf(IsDBNull(rbu("Days")), "0", rbu("days"))

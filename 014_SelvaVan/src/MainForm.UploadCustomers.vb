@@ -206,17 +206,17 @@ Partial Public Class MainForm
                             ' If the reply has no customer element, SelectSingleNode returns
                             ' Nothing and the InnerText call throws, which is logged like any
                             ' other failure.
-                            Dim Sa As String = Node.SelectSingleNode("descendant::customer").InnerText
+                            Dim status As String = Node.SelectSingleNode("descendant::customer").InnerText
                             ' Only the exact text "success" marks the row. "fail" or any other
                             ' reply leaves it for the next run.
-                            If Sa = "success" Then
+                            If status = "success" Then
                                 ' After this update the row no longer matches the WHERE clause, so
                                 ' it is not sent again.
                                 Dim Com As SqlCommand = New SqlCommand("update h_customer set b_uploaded=1 where Ch_id=@Ch_id", Conn)
                                 Com.Parameters.AddWithValue("@Ch_id", Ch_id.ToString)
                                 Dim ren As Integer = Com.ExecuteNonQuery
 
-                            ElseIf Sa = "fail" Then
+                            ElseIf status = "fail" Then
                             End If
                         Next
 

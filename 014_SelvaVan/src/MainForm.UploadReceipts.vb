@@ -207,8 +207,8 @@ Partial Public Class MainForm
                             ' Only the text of the first receipt element under each receipts
                             ' element is checked. "fail" or any other value leaves b_uploaded at
                             ' 0.
-                            Dim opr As String = element.SelectSingleNode("descendant::receipt").InnerText
-                            If opr = "success" Then
+                            Dim status As String = element.SelectSingleNode("descendant::receipt").InnerText
+                            If status = "success" Then
                                 ' A failed update shows a message but still lets the loop go on,
                                 ' so the server may already hold a receipt that is still marked
                                 ' for upload.
@@ -216,7 +216,7 @@ Partial Public Class MainForm
                                 Else
                                     XtraMessageBox.Show("Some Error while uploading Receipt")
                                 End If
-                            ElseIf opr = "fail" Then
+                            ElseIf status = "fail" Then
                             End If
 
                         Next

@@ -999,8 +999,8 @@ Public Class SyncForm
 
                             Application.DoEvents()
                             If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                            Dim i_value11113 = tbl_Cmd11.ExecuteNonQuery
-                            If Not i_value11113 = -1 Then
+                            Dim rowsAffected = tbl_Cmd11.ExecuteNonQuery
+                            If Not rowsAffected = -1 Then
                                 add_item("AF Updated: " & xaf_id.ToString)
                             End If
                         Catch ex As Exception

@@ -124,11 +124,11 @@ Partial Public Class SyncUp
                         doc.LoadXml(wb.DownloadString(url))
                         Dim tmpNode As XmlNodeList = doc.GetElementsByTagName("refunds")
                         For Each node As XmlNode In tmpNode
-                            Dim mm As String = node.SelectSingleNode("descendant::refund").InnerText
+                            Dim status As String = node.SelectSingleNode("descendant::refund").InnerText
 
                             ' Only the exact text "success" marks the row. Any other reply leaves
                             ' it pending and writes nothing to the log.
-                            If mm = "success" Then
+                            If status = "success" Then
 
                                 Dim StrBooked As String =
                         "update h_refunds set b_uploaded=1, b_uploadedat=@b_uploadedat  where r_id=@r_id"
@@ -220,9 +220,9 @@ Partial Public Class SyncUp
                         doc.LoadXml(wb.DownloadString(url))
                         Dim tmpNode As XmlNodeList = doc.GetElementsByTagName("apartments")
                         For Each node As XmlNode In tmpNode
-                            Dim mm As String = node.SelectSingleNode("descendant::apartment").InnerText
+                            Dim status As String = node.SelectSingleNode("descendant::apartment").InnerText
 
-                            If mm = "success" Then
+                            If status = "success" Then
 
                                 Dim StrBooked As String =
                         "update h_apartment set b_uploaded=1  where a_id=@a_id"
@@ -234,7 +234,7 @@ Partial Public Class SyncUp
                             Else
                                 ' Any reply other than "success" is logged, and the row stays
                                 ' pending.
-                                WriteLog(mm)
+                                WriteLog(status)
                             End If
                         Next
                     Catch ex As Exception

@@ -84,14 +84,14 @@ Partial Public Class SyncUp
                         'apartments
                         encodedString = encodedString.Replace("#", "%23")
                         Dim webClient As New WebClient()
-                        Dim docom As New Xml.XmlDocument()
+                        Dim doc As New Xml.XmlDocument()
                         Dim srvr As String = Address_Srvr + "apartment_xmladd.php?" + encodedString
                         ' DownloadString sends a GET and throws on network or HTTP errors; the
                         ' Catch below logs the error and moves on to the next row.
                         Dim response = webClient.DownloadString(srvr)
-                        docom.LoadXml(response)
-                        Dim returnstud = docom.GetElementsByTagName("apartments")
-                        For Each nod As XmlNode In returnstud
+                        doc.LoadXml(response)
+                        Dim nodes = doc.GetElementsByTagName("apartments")
+                        For Each nod As XmlNode In nodes
                             ' The reply must hold an apartment element inside apartments; if it is
                             ' missing, SelectSingleNode returns Nothing, InnerText throws, and the
                             ' row is logged and left unsent.
@@ -203,12 +203,12 @@ Partial Public Class SyncUp
                         'months
                         encodedString = encodedString.Replace("#", "%23")
                         Dim webClient As New WebClient()
-                        Dim docom As New Xml.XmlDocument()
+                        Dim doc As New Xml.XmlDocument()
                         Dim srvr As String = Address_Srvr + "month_xmladd.php?" + encodedString
                         Dim response = webClient.DownloadString(srvr)
-                        docom.LoadXml(response)
-                        Dim returnstud = docom.GetElementsByTagName("months")
-                        For Each nod As XmlNode In returnstud
+                        doc.LoadXml(response)
+                        Dim nodes = doc.GetElementsByTagName("months")
+                        For Each nod As XmlNode In nodes
                             Dim status As String = nod.SelectSingleNode("descendant::month").InnerText
                             ' Any status other than "success" leaves the row unmarked and writes
                             ' nothing to the log.
@@ -326,12 +326,12 @@ Partial Public Class SyncUp
                         'logwatchs
                         encodedString = encodedString.Replace("#", "%23")
                         Dim webClient As New WebClient()
-                        Dim docom As New Xml.XmlDocument()
+                        Dim doc As New Xml.XmlDocument()
                         Dim srvr As String = Address_Srvr + "logwatch_xmladd.php?" + encodedString
                         Dim response = webClient.DownloadString(srvr)
-                        docom.LoadXml(response)
-                        Dim returnstud = docom.GetElementsByTagName("logwatchs")
-                        For Each nod As XmlNode In returnstud
+                        doc.LoadXml(response)
+                        Dim nodes = doc.GetElementsByTagName("logwatchs")
+                        For Each nod As XmlNode In nodes
                             Dim status As String = nod.SelectSingleNode("descendant::logwatch").InnerText
                             If status = "success" Then
                                 Dim snd_id As String = "update tblLogWatch set b_uploaded=1  where LogID=@LogID"

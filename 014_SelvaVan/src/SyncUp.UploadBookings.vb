@@ -63,7 +63,7 @@ Partial Public Class SyncUp
                             End Try
                             Dim ngen As String = "0"
                             Dim ngty As String = "0"
-                            Dim nn As String = "0"
+                            Dim n_id As String = "0"
                             Dim nplate As String = ""
                             Try
                                 Using cmdper As New SqlCommand("select ch_gender from h_bookings as b inner join h_customer as c on b.customer_id = c.ch_id where b_id = @bid", Conn)
@@ -91,7 +91,7 @@ Partial Public Class SyncUp
                                     cmdnn.Parameters.AddWithValue("@bid", bid)
                                     ' Same handling as gtype_id: DBNull is sent empty, and a
                                     ' missing row leaves "0".
-                                    nn = cmdnn.ExecuteScalar.ToString
+                                    n_id = cmdnn.ExecuteScalar.ToString
                                 End Using
                             Catch ex As Exception
                                 MsgBox("uploadbooking:3:" & ex.Message)
@@ -227,7 +227,7 @@ Partial Public Class SyncUp
                             Dim ostr5 As String = "&b_persons=" & bperson.ToString() &
                                         "&ch_gender=" & ngen.ToString() &
                                         "&gtype_id=" & ngty.ToString() &
-                                        "&n_id=" & nn.ToString() &
+                                        "&n_id=" & n_id.ToString() &
                                     "&bcout=" & bctime.ToString &
                                     "&hb_checkoutdate=" & bctdate.ToString &
                                     "&vpid=" & vpid.ToString() &

@@ -156,9 +156,9 @@ Partial Public Class SyncUp
                                 ' ToString turns a NULL gender into an empty string instead of throwing.
                                 Dim gender As String = Reader0("ch_gender").ToString
                                 Dim b_uploaded As String = IIf(IsDBNull(Reader0.Item("b_uploaded")), "0", Reader0.Item("b_uploaded"))
-                                Dim Ch_Syrian As String = IIf(IsDBNull(Reader0.Item("floor_id")), "0", Reader0.Item("floor_id"))
+                                Dim floor_id As String = IIf(IsDBNull(Reader0.Item("floor_id")), "0", Reader0.Item("floor_id"))
 
-                                Dim obj As String = "&gender=" & EncodeValue(gender) & "&b_uploaded=" & EncodeValue(b_uploaded) & "&floor_id=" & EncodeValue(Ch_Syrian)
+                                Dim obj As String = "&gender=" & EncodeValue(gender) & "&b_uploaded=" & EncodeValue(b_uploaded) & "&floor_id=" & EncodeValue(floor_id)
                                 ' Fields are joined in a fixed order into one query string, and each group
                                 ' already starts with its own "&".
                                 Dim param As String = nam & ch_full_name & ch_idserial & ch_docnum & ch_issueplace & ch_expdate & ch_note & opt & obj
