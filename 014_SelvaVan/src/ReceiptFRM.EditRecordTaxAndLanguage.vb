@@ -197,7 +197,6 @@ Partial Public Class ReceiptFRM
             Else
                 VatVal = 0
             End If
-            VatVal = VatVal
 
             If LodgingTax_CHK.Checked = True Then
                 ' Lodging is taken from what is left after VAT. At LodgingRate 5, 100 - 100 * 100
@@ -209,7 +208,6 @@ Partial Public Class ReceiptFRM
             Else
                 LodgeVal = 0
             End If
-            LodgeVal = LodgeVal
 
 
             LodgingAmount_TXT.Text = LodgeVal
