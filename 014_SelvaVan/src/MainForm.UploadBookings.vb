@@ -174,9 +174,9 @@ Partial Public Class MainForm
                             Dim discout_r_amt As String = IIf(IsDBNull(rbu("Discount_R_amt")), "0", rbu("discount_r_amt"))
                             Dim comments As String = IIf(IsDBNull(rbu("Comments")), "", rbu("comments"))
                             Dim dtid As String = IIf(IsDBNull(rbu("dt_id")), "0", rbu("dt_id"))
-                            Dim usdisc2 As String = IIf(IsDBNull(rbu("taxincluded")), "0", rbu("taxincluded"))
-                            Dim usdisc3 As String = IIf(IsDBNull(rbu("s1")), "0", rbu("s1"))
-                            Dim usdisc4 As String = IIf(IsDBNull(rbu("bdUserName")), "", rbu("bdUserName"))
+                            Dim taxincluded As String = IIf(IsDBNull(rbu("taxincluded")), "0", rbu("taxincluded"))
+                            Dim s1 As String = IIf(IsDBNull(rbu("s1")), "0", rbu("s1"))
+                            Dim bdUserName As String = IIf(IsDBNull(rbu("bdUserName")), "", rbu("bdUserName"))
                             ' An & in comments would start a new parameter, and a # would turn
                             ' everything after it into a URL fragment that is never sent. The whole
                             ' comment is escaped so it arrives whole.
@@ -187,7 +187,7 @@ Partial Public Class MainForm
                             ' Only rows with b_uploaded 0 or NULL reach this point, so this field
                             ' always carries the not-yet-uploaded state.
                             Dim qq As String = "&b_persons=" & Bpersons.ToString & "&ch_gender=" & GCode.ToString & "&gtype_id=" & GType.ToString & "&n_id=" & GN.ToString & "&bcout=" & couttime.ToString & "&hb_checkoutdate=" & checkoutdate.ToString & "&vpid=" & vpid.ToString & "&b_calcbalance=" & calcbalance.ToString & "&b_uploaded=" & b_uploaded.ToString & "&floor_id=" & floor_id.ToString
-                            Dim qqr As String = "&taxincluded=" & usdisc2.ToString & "&s1=" & usdisc3.ToString & "&bdUserName=" & Uri.EscapeDataString(usdisc4)
+                            Dim qqr As String = "&taxincluded=" & taxincluded.ToString & "&s1=" & s1.ToString & "&bdUserName=" & Uri.EscapeDataString(bdUserName)
 
                             ' The server receives the parts in the order they are concatenated.
                             ' Some values, such as couttime, checkoutdate and vpid, are sent twice

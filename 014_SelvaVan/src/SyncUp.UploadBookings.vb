@@ -193,7 +193,7 @@ Partial Public Class SyncUp
                                 "&totalwithtax=" & btotaltax &
                                 "&amountpaid=" & bamountpaid
 
-                            Dim baccount As String = IIf(IsDBNull(dtrs.Item("BalanceAmount")), "0", dtrs.Item("balanceamount"))
+                            Dim bbalance As String = IIf(IsDBNull(dtrs.Item("BalanceAmount")), "0", dtrs.Item("balanceamount"))
                             Dim bvatrate As String = IIf(IsDBNull(dtrs.Item("VatRate")), "0", dtrs.Item("vatrate"))
                             Dim bvatamount As String = IIf(IsDBNull(dtrs.Item("VatAmount")), "0", dtrs.Item("vatamount"))
                             Dim blodtaxrate As String = IIf(IsDBNull(dtrs.Item("LodgingTaxRate")), "0", dtrs.Item("lodgingtaxrate"))
@@ -210,7 +210,7 @@ Partial Public Class SyncUp
                             ' # would cut the URL off at a fragment. Numeric and date values are
                             ' appended as they are.
                             bcomments = Uri.EscapeDataString(bcomments)
-                            Dim ostr3 As String = "&balanceamount=" & baccount &
+                            Dim ostr3 As String = "&balanceamount=" & bbalance &
                                 "&vatrate=" & bvatrate &
                                 "&vatamount=" & bvatamount &
                                 "&lodgingtaxrate=" & blodtaxrate &

@@ -53,7 +53,7 @@ Partial Public Class SyncUp
 
                                 Dim ch_id As String = IIf(IsDBNull(Reader0.Item("ch_id")), "", Reader0.Item("ch_id"))
                                 Dim p_no As String = IIf(IsDBNull(Reader0.Item("ch_no")), "", Reader0.Item("ch_no"))
-                                Dim nat As String = IIf(IsDBNull(Reader0.Item("ch_Non")), "", Reader0.Item("ch_Non"))
+                                Dim ch_non As String = IIf(IsDBNull(Reader0.Item("ch_Non")), "", Reader0.Item("ch_Non"))
                                 Dim enter_date As String
                                 Dim User_Name As String = ""
 
@@ -68,7 +68,7 @@ Partial Public Class SyncUp
                                     enter_date = CDate(Reader0("ch_enteredat")).Year.ToString & "-" & Format(CDate(Reader0("ch_enteredat")).Month, "00") & "-" & Format(CDate(Reader0("ch_enteredat")).Day, "00")
                                 End If
 
-                                Dim nam As String = "ch_id2=" & EncodeValue(ch_id) & "&ch_no=" & EncodeValue(p_no) & "&ch_numn=" & EncodeValue(nat) & "&ch_enteredat=" & enter_date
+                                Dim nam As String = "ch_id2=" & EncodeValue(ch_id) & "&ch_no=" & EncodeValue(p_no) & "&ch_numn=" & EncodeValue(ch_non) & "&ch_enteredat=" & enter_date
 
                                 ' Id-like fields default to "0" when NULL, while text fields default to an
                                 ' empty string.
