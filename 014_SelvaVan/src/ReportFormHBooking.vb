@@ -16,24 +16,24 @@ Public Class ReportFormHBooking
         ' Set the parameter field values on the CrystalReportViewer (if any)
 
         Dim XParams As ParameterFields = New ParameterFields()
-        Dim StockNameToPass As ParameterField = New ParameterField()
+        Dim bookingIdParam As ParameterField = New ParameterField()
 
         ' Both parameters receive the same booking number. The names must match the report's
         ' parameter names exactly.
-        StockNameToPass.ParameterFieldName = "pB_id"
+        bookingIdParam.ParameterFieldName = "pB_id"
         Dim val As New ParameterDiscreteValue
 
         val.Value = QuotId
-        StockNameToPass.CurrentValues.Add(val)
-        XParams.Add(StockNameToPass)
+        bookingIdParam.CurrentValues.Add(val)
+        XParams.Add(bookingIdParam)
 
-        Dim StockNameToPass2 As ParameterField = New ParameterField()
-        StockNameToPass2.ParameterFieldName = "pB_id2"
+        Dim bookingIdParam2 As ParameterField = New ParameterField()
+        bookingIdParam2.ParameterFieldName = "pB_id2"
         Dim val2 As New ParameterDiscreteValue
 
         val2.Value = QuotId
-        StockNameToPass2.CurrentValues.Add(val2)
-        XParams.Add(StockNameToPass2)
+        bookingIdParam2.CurrentValues.Add(val2)
+        XParams.Add(bookingIdParam2)
 
         ' Parameters go on the viewer before SetDb assigns the report source, so the report opens
         ' without prompting for them.

@@ -155,7 +155,7 @@ GROUP BY
 
             ' Read each apartment type
             While reader.Read()
-                Dim h_article_name As String = reader("atype_name").ToString()
+                Dim apartmentTypeName As String = reader("atype_name").ToString()
                 Dim AtypeCount As Integer = Convert.ToInt32(reader("count_per_atype"))
                 Dim bookingCount As Integer = Convert.ToInt32(reader("booking_count"))
                 Dim totalAmountPaid As Decimal = Convert.ToDecimal(reader("total_amount_paid"))
@@ -164,7 +164,7 @@ GROUP BY
                 ' Create a button for each apartment type with displayed data
                 Dim apartmentTypeButton As New Guna2CircleButton()
 
-                apartmentTypeButton.Text = $"{h_article_name}{Environment.NewLine}Bookings: {bookingCount}{Environment.NewLine}Amount: {totalAmountPaid:0,0.00}{Environment.NewLine} ر.س"
+                apartmentTypeButton.Text = $"{apartmentTypeName}{Environment.NewLine}Bookings: {bookingCount}{Environment.NewLine}Amount: {totalAmountPaid:0,0.00}{Environment.NewLine} ر.س"
 
                 apartmentTypeButton.Size = New System.Drawing.Size(150, 150)
                 apartmentTypeButton.TextAlign = ContentAlignment.MiddleCenter

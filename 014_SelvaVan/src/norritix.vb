@@ -36,9 +36,9 @@ Public Class norritix
         k_Dataset.Clear()
         k_Dataset.Tables.Clear()
         Try
-            Dim Spare As String
+            Dim query As String
 
-            Spare = "SELECT 
+            query = "SELECT 
     REPLACE(B_No, '-', '') AS bookingNo,
     dbo.Config.wh_name, 
     dbo.nmtp_log.table_id, 
@@ -64,7 +64,7 @@ WHERE dbo.h_bookings.B_date >= @FromDate
 
             If Not Conn.State = ConnectionState.Open Then Conn.Open()
 
-            Dim adapter As New SqlDataAdapter(Spare, Conn)
+            Dim adapter As New SqlDataAdapter(query, Conn)
             ' Both bounds are cut to midnight, and the upper bound is the day after the end date,
             ' excluded. For 5 to 7 the range therefore covers the whole of the 7th.
             adapter.SelectCommand.Parameters.Add("@FromDate", SqlDbType.DateTime).Value = CDate(From_data.EditValue).Date
