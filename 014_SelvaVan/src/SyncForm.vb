@@ -1720,7 +1720,7 @@ Public Class SyncForm
         ' Maximum of 110. If you add or remove an advancing step, recheck the sum. A total above
         ' 110 makes the Value assignment throw, and the surrounding Catch turns that into a
         ' message box.
-        Dim Val As Integer = 100 / 17
+        Dim progressStep As Integer = 100 / 17
 
         If internet_conn = 1 Then
             Dim mFoundRecord As Int16 = 0
@@ -1733,7 +1733,7 @@ Public Class SyncForm
                 ' Each step sleeps 500 ms on the UI thread. Across the 21 steps that adds about
                 ' 10.5 s to every sync, on top of the downloads themselves.
                 Threading.Thread.Sleep(500)
-                Me.PB1.Value = Me.PB1.Value + Val
+                Me.PB1.Value = Me.PB1.Value + progressStep
                 Application.DoEvents()
             Catch ex As Exception
                 MsgBox(ex.Message)
@@ -1754,7 +1754,7 @@ Public Class SyncForm
                     Download_City()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1767,7 +1767,7 @@ Public Class SyncForm
                     MainForm.Upload_Booking()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1776,7 +1776,7 @@ Public Class SyncForm
                     MainForm.Upload_Receipt()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1785,7 +1785,7 @@ Public Class SyncForm
                     Download_Branch()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1794,7 +1794,7 @@ Public Class SyncForm
                     Download_Floor()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1805,7 +1805,7 @@ Public Class SyncForm
                     Download_Room()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1814,7 +1814,7 @@ Public Class SyncForm
                     Download_ApartmentType()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1834,7 +1834,7 @@ Public Class SyncForm
                     Download_FeatureCategory()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1843,7 +1843,7 @@ Public Class SyncForm
                     Download_Feature()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1852,7 +1852,7 @@ Public Class SyncForm
                     Download_BookingSource()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1861,7 +1861,7 @@ Public Class SyncForm
                     Download_GuestCategory()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1870,7 +1870,7 @@ Public Class SyncForm
                     Download_Nationality()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1879,7 +1879,7 @@ Public Class SyncForm
                     Download_Relation()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1897,7 +1897,7 @@ Public Class SyncForm
                     Download_ExpenseCategory()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
@@ -1907,7 +1907,7 @@ Public Class SyncForm
                     Download_Service()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
 
                 Catch ex As Exception
@@ -1917,7 +1917,7 @@ Public Class SyncForm
                     Download_ServiceCategory()
                     Application.DoEvents()
                     Threading.Thread.Sleep(500)
-                    Me.PB1.Value = Me.PB1.Value + Val
+                    Me.PB1.Value = Me.PB1.Value + progressStep
                     Application.DoEvents()
                 Catch ex As Exception
                     MsgBox(ex.Message)
