@@ -153,16 +153,16 @@ Partial Public Class MainForm
                             Dim picUploaded As Boolean = True
                             If dr("exp_image").ToString.Length > 0 Then picUploaded = UploadPic(Application.StartupPath & "\image\" & dr("exp_image"))
                             For Each row As XmlNode In table
-                                Dim v0 = row.SelectSingleNode("descendant::expense").InnerText
+                                Dim status = row.SelectSingleNode("descendant::expense").InnerText
                                 ' Only "success" with the picture, if any, sent marks the row. A "fail" reply, a
                                 ' failed picture or a reply with no expenses element leaves it pending.
-                                If v0 = "success" AndAlso picUploaded Then
+                                If status = "success" AndAlso picUploaded Then
                                     Dim v3 As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat  where exp_id=@exp_id"
                                     Dim cmd5 As New SqlCommand(v3, Conn)
                                     cmd5.Parameters.AddWithValue("@exp_uploadedat", SqlDbType.Int).Value = Date.Now
                                     cmd5.Parameters.AddWithValue("@exp_id", exp_id.ToString)
                                     Dim i = cmd5.ExecuteNonQuery()
-                                ElseIf v0 = "fail" Then
+                                ElseIf status = "fail" Then
                                 End If
                             Next
 

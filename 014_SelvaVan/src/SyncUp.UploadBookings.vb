@@ -260,17 +260,17 @@ Partial Public Class SyncUp
                                     ' If there is no <booking> descendant, SelectSingleNode returns
                                     ' Nothing and .InnerText throws. The outer Catch then skips this
                                     ' booking without updating it.
-                                    Dim dresult As String = node.SelectSingleNode("descendant::booking").InnerText
-                                    WriteLog("booking upload result = " & dresult)
-                                    Debug.Write(dresult)
-                                    If dresult = "success" Then
+                                    Dim status As String = node.SelectSingleNode("descendant::booking").InnerText
+                                    WriteLog("booking upload result = " & status)
+                                    Debug.Write(status)
+                                    If status = "success" Then
                                         Dim sup As String = "update h_bookings set b_uploaded=1 where b_id=@bid"
                                         Using cmdup As New SqlCommand(sup, Conn)
                                             cmdup.Parameters.AddWithValue("@bid", bid)
                                             Dim mi As Integer = cmdup.ExecuteNonQuery
                                         End Using
                                         add_item("Uploaded: " & bid.ToString)
-                                    ElseIf dresult = "fail" Then
+                                    ElseIf status = "fail" Then
                                         Dim sup As String = "update h_bookings set b_uploaded=0 where b_id=@bid"
                                         Using cmdup As New SqlCommand(sup, Conn)
                                             cmdup.Parameters.AddWithValue("@bid", bid)

@@ -132,8 +132,8 @@ Partial Public Class SyncUp
                             For Each node As XmlNode In nodes
                                 ' Only the exact text "success" with the image, if any, sent marks
                                 ' the row; "fail" or any other answer leaves it to be retried.
-                                Dim mYresult As String = node.SelectSingleNode("descendant::expense").InnerText
-                                If mYresult = "success" AndAlso picUploaded Then
+                                Dim status As String = node.SelectSingleNode("descendant::expense").InnerText
+                                If status = "success" AndAlso picUploaded Then
                                     Dim Updatejournal As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat  where exp_id=@exp_id"
                                     Dim cmdUpdatejournals As New SqlCommand(Updatejournal, Conn)
                                     cmdUpdatejournals.Parameters.AddWithValue("@exp_uploadedat", SqlDbType.Int).Value = DateTime.Now
@@ -142,7 +142,7 @@ Partial Public Class SyncUp
                                     Dim Updatejournalresult As Integer
                                     Updatejournalresult = cmdUpdatejournals.ExecuteNonQuery()
                                     add_item("         Uploaded: " & exp_no.ToString)
-                                ElseIf mYresult = "fail" Then
+                                ElseIf status = "fail" Then
                                 End If
                             Next
 
