@@ -144,7 +144,6 @@ Partial Public Class ReceiptFRM
 
     Dim phextxt As String = ""
     Dim tempString As String
-    Dim b64txt As String
 
     'Reset Global Variables
     decValue = 0
@@ -157,9 +156,7 @@ Partial Public Class ReceiptFRM
       phextxt = "0" & phextxt
     End If
 
-    b64txt = mtag & phextxt & tempString
-
-    Return b64txt
+    Return mtag & phextxt & tempString
 
   End Function
 
