@@ -80,11 +80,10 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
             ' Any failure from here on, including a connection that never opened, lands in the
             ' Catch and only shows its message.
             Cmd.Fill(dt, "DataTable8")
-            Dim dt1 As DataTable = dt.Tables(0)
 
             ' Clearing DocumentSource first keeps the previous report from staying on screen under
             ' the no-data warning.
-            If dt1.Rows.Count = 0 Then
+            If dt.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
@@ -97,7 +96,7 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
             Dim rpttool As New ReportPrintTool(rpt, False)
             rpttool.PreviewForm.PrintControl.SetPageView(1, 1)
             rpttool.Dispose()
-            ' CreateDocument builds the pages from dt1 before the report is handed to the viewer.
+            ' CreateDocument builds the pages from dt before the report is handed to the viewer.
             rpt.CreateDocument()
 
             DocumentViewer1.DocumentSource = rpt
@@ -142,10 +141,9 @@ ORDER BY Refunds.Receipt_No", Conn)
             rpt.Parameters("ParamWh_name").Visible = False
 
             Cmd.Fill(dt, "DataTable9")
-            Dim dt1 As DataTable = dt.Tables(0)
 
             ' Same empty-result handling as the receipts report: clear the viewer, warn, stop.
-            If dt1.Rows.Count = 0 Then
+            If dt.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
@@ -195,9 +193,8 @@ ORDER BY Refunds.Receipt_No", Conn)
             rpt.Parameters("ParamWh_name").Visible = False
 
             Cmd.Fill(dt, "DataTable10")
-            Dim dt1 As DataTable = dt.Tables(0)
 
-            If dt1.Rows.Count = 0 Then
+            If dt.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
@@ -255,9 +252,8 @@ AND bk.checkoutdate BETWEEN @FromDate and @ToDate and bk.checkoutdate>=@gFromDat
             rpt.Parameters("ParamWh_name").Visible = False
 
             Cmd.Fill(dt, "DataTable11")
-            Dim dt1 As DataTable = dt.Tables(0)
 
-            If dt1.Rows.Count = 0 Then
+            If dt.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
@@ -310,9 +306,8 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
             rpt.Parameters("ParamWh_name").Visible = False
 
             Cmd.Fill(dt, "DataTable112")
-            Dim dt1 As DataTable = dt.Tables(0)
 
-            If dt1.Rows.Count = 0 Then
+            If dt.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
@@ -385,9 +380,8 @@ ORDER BY gFromDate", Conn)
             rpt.Parameters("ParamWh_name").Visible = False
 
             Cmd.Fill(dt, "DataTable4")
-            Dim dt1 As DataTable = dt.Tables(0)
 
-            If dt1.Rows.Count = 0 Then
+            If dt.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub

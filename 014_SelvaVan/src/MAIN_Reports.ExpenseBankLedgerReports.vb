@@ -62,10 +62,9 @@ ORDER BY exp_date"
             report.Parameters("ParamWh_name").Visible = False
 
             dagrdGrid.Fill(_dset, "DataTable2")
-            Dim dtbl As DataTable = _dset.Tables(0)
 
             ' Checking for rows before CreateDocument avoids showing an empty report.
-            If dtbl.Rows.Count = 0 Then
+            If _dset.Tables(0).Rows.Count = 0 Then
 
                 ' Clearing the viewer keeps the previous report from staying on screen under the
                 ' "no data" warning.
@@ -130,9 +129,8 @@ ORDER BY exp_date"
             report.Parameters("ParamWh_name").Visible = False
 
             dagrdGrid.Fill(_dset, "DataTable3")
-            Dim dtbl As DataTable = _dset.Tables(0)
 
-            If dtbl.Rows.Count = 0 Then
+            If _dset.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 DevExpress.XtraEditors.XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير",
                                                           "تنبيه",
@@ -200,9 +198,8 @@ ORDER BY gFromDate"
             report.Parameters("ParamWh_name").Visible = False
 
             dagrdGrid.Fill(_dset, "DataTable4")
-            Dim dtbl As DataTable = _dset.Tables(0)
 
-            If dtbl.Rows.Count = 0 Then
+            If _dset.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 DevExpress.XtraEditors.XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير",
                                                           "",
@@ -318,9 +315,8 @@ from h_expense AS expenses WHERE exp_date between @FromDate and @ToDate"
         report.Parameters("pOpeningBal").Visible = False
 
         dagrdGrid.Fill(_dset, "DataTable5")
-        Dim dtbl As DataTable = _dset.Tables(0)
 
-        If dtbl.Rows.Count = 0 Then
+        If _dset.Tables(0).Rows.Count = 0 Then
             DocumentViewer1.DocumentSource = ""
             ' With format "#,0", 1234567 shows as "1,234,567", -500 as "-500", and zero as "0".
             DevExpress.XtraEditors.XtraMessageBox.Show("كشف حساب النقدية حالياً " & vbNewLine &
@@ -391,9 +387,8 @@ ORDER BY Receipt_No"
             report.Parameters("ParamWh_name").Visible = False
 
             dagrdGrid.Fill(_dset, "DataTable6")
-            Dim dtbl As DataTable = _dset.Tables(0)
 
-            If dtbl.Rows.Count = 0 Then
+            If _dset.Tables(0).Rows.Count = 0 Then
 
                 DocumentViewer1.DocumentSource = ""
 

@@ -74,11 +74,10 @@ group by a.Receipt_Date", Conn)
             xtr.Parameters("ParamWh_name").Visible = False
 
             da.Fill(dts, "DataTable6")
-            Dim dt As DataTable = dts.Tables(0)
 
             ' Clearing the viewer keeps an earlier report from staying on screen when the new
             ' range has no rows.
-            If dt.Rows.Count = 0 Then
+            If dts.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 DevExpress.XtraEditors.XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub

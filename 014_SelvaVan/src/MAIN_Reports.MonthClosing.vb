@@ -267,10 +267,9 @@ ORDER BY Receipt_Date  ASC
                 .Parameters("pOpeningBal").Visible = False
             End With
             da4.Fill(ds3, "DataTable7")
-            Dim table3 As DataTable = ds3.Tables(0)
             ' With no daily rows the viewer is cleared, a warning is shown, and no report is
             ' built.
-            If table3.Rows.Count = 0 Then
+            If ds3.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub

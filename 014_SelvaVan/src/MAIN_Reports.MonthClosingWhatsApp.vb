@@ -226,11 +226,9 @@ ORDER BY Receipt_Date  ASC
 
             DbAdapter2.Fill(Ds, "DataTable7")
 
-            Dim dt As DataTable = Ds.Tables(0)
-
             ' An empty result clears the viewer and returns before the wait form is shown, so no
             ' PDF is written and nothing is sent.
-            If dt.Rows.Count = 0 Then
+            If Ds.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 DevExpress.XtraEditors.XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return

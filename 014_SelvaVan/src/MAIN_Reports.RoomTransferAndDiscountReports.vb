@@ -165,8 +165,7 @@ FROM ((h_bookings AS Bookings LEFT JOIN h_apartment AS apartment ON Bookings.Apa
             rpt.Parameters("ParamTo_Date").Visible = False
             rpt.Parameters("ParamWh_name").Visible = False
             da.Fill(ds, "DataTable11")
-            Dim dt As DataTable = ds.Tables(0)
-            If (dt.Rows.Count = 0) Then
+            If (ds.Tables(0).Rows.Count = 0) Then
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub

@@ -197,9 +197,7 @@ ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
             Report.Parameters.Item("ParamGuard").Visible = False
             SELECT_Reservation.Fill(DATA_Reservation, "DataTable1")
 
-            Dim dt1 As DataTable = DATA_Reservation.Tables(0)
-
-            If dt1.Rows.Count = 0 Then
+            If DATA_Reservation.Tables(0).Rows.Count = 0 Then
                 ' Clears any earlier report so old figures are not shown with the warning.
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير",

@@ -522,8 +522,7 @@ Public Class MainForm_7sabat
 
             adapter_main.Fill(ds_main, "DataTable2")
 
-            Dim data_table As DataTable = ds_main.Tables(0)
-            If data_table.Rows.Count = 0 Then
+            If ds_main.Tables(0).Rows.Count = 0 Then
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If

@@ -160,11 +160,10 @@ group by a.floor_name
             'End For Dynamic Fields Date
 
             DA_r.Fill(DS_r, "DataTable7")
-            Dim DT_R As DataTable = DS_r.Tables(0)
 
             ' With no rows, the previous preview is cleared and a warning is shown instead of an
             ' empty report.
-            If DT_R.Rows.Count = 0 Then
+            If DS_r.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 

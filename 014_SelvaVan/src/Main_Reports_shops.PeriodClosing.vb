@@ -165,10 +165,9 @@ ORDER BY Receipt_Date  ASC
 
             ' Any SQL error raised here goes to the Catch below and appears as a message box.
             da.Fill(ds, "DataTable7")
-            Dim dt As DataTable = ds.Tables(0)
             ' With no rows, the viewer is cleared and the method stops, so First_Ida3 is not shown
             ' even when it is nonzero.
-            If dt.Rows.Count = 0 Then
+            If ds.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 Dim message As String = "لم يتم العثور على بيانات لعرضها في التقرير"
                 DevExpress.XtraEditors.XtraMessageBox.Show(message, "", MessageBoxButtons.OK, MessageBoxIcon.Warning)

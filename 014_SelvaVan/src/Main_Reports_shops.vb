@@ -170,11 +170,9 @@ ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
             rpt.Parameters("ParamFloorName").Visible = False
             adapter.Fill(ds, "DataTable1")
 
-            Dim dt As DataTable = ds.Tables(0)
-
             ' On an empty result the viewer is cleared and nothing is bound, so no stale report
             ' remains.
-            If dt.Rows.Count = 0 Then
+            If ds.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", System.Windows.Forms.MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return

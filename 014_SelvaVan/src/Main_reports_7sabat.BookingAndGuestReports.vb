@@ -76,10 +76,9 @@ AND (h_receipts.Receipt_date BETWEEN @FromDate and @ToDate and h_receipts.Receip
             report.Parameters("ParamWh_name").Visible = False
 
             SelectCommand.Fill(DS, "DataTable8")
-            Dim ds_table As DataTable = DS.Tables(0)
             ' Clearing the viewer stops the previous report from staying on screen after a query
             ' that returned nothing.
-            If ds_table.Rows.Count = 0 Then
+            If DS.Tables(0).Rows.Count = 0 Then
                 ' لا توجد بيانات لعرضها - إظهار رسالة للمستخدم
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -145,10 +144,9 @@ ORDER BY Refunds.Receipt_No", Conn)
             report.Parameters("ParamWh_name").Visible = False
 
             SelectCommand.Fill(DS, "DataTable9")
-            Dim ds_table As DataTable = DS.Tables(0)
             ' Clearing the viewer stops the previous report from staying on screen after a query
             ' that returned nothing.
-            If ds_table.Rows.Count = 0 Then
+            If DS.Tables(0).Rows.Count = 0 Then
                 ' لا توجد بيانات لعرضها - إظهار رسالة للمستخدم
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -205,10 +203,9 @@ ORDER BY Refunds.Receipt_No", Conn)
             report.Parameters("ParamWh_name").Visible = False
 
             SelectCommand.Fill(DS, "DataTable10")
-            Dim ds_table As DataTable = DS.Tables(0)
             ' Clearing the viewer stops the previous report from staying on screen after a query
             ' that returned nothing.
-            If ds_table.Rows.Count = 0 Then
+            If DS.Tables(0).Rows.Count = 0 Then
                 ' لا توجد بيانات لعرضها - إظهار رسالة للمستخدم
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -271,10 +268,9 @@ AND bk.checkoutdate BETWEEN @FromDate and @ToDate and bk.checkoutdate>=@gFromDat
             report.Parameters("ParamWh_name").Visible = False
 
             SelectCommand.Fill(DS, "DataTable11")
-            Dim ds_table As DataTable = DS.Tables(0)
             ' Clearing the viewer stops the previous report from staying on screen after a query
             ' that returned nothing.
-            If ds_table.Rows.Count = 0 Then
+            If DS.Tables(0).Rows.Count = 0 Then
                 ' لا توجد بيانات لعرضها - إظهار رسالة للمستخدم
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -334,10 +330,9 @@ INNER JOIN h_nationality ON Cust.n_id = h_nationality.n_id  WHERE bk.checked1=0 
             report.Parameters("ParamWh_name").Visible = False
 
             SelectCommand.Fill(DS, "DataTable112")
-            Dim ds_table As DataTable = DS.Tables(0)
             ' Clearing the viewer stops the previous report from staying on screen after a query
             ' that returned nothing.
-            If ds_table.Rows.Count = 0 Then
+            If DS.Tables(0).Rows.Count = 0 Then
                 ' لا توجد بيانات لعرضها - إظهار رسالة للمستخدم
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)

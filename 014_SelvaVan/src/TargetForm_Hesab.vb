@@ -297,9 +297,7 @@ Public Class TargetForm_Hesab
             da.Fill(ds, "DataTable2")
 
 
-            Dim dtResults As DataTable = ds.Tables(0)
-
-            If dtResults.Rows.Count = 0 Then
+            If ds.Tables(0).Rows.Count = 0 Then
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.[Warning])
                 Return
             End If
