@@ -667,8 +667,7 @@ Partial Public Class HBookingFrm
     Private Sub SetHoursDate()
         ' Convert.ToDateTime throws if the FromTime text cannot be parsed. Non-numeric hours add
         ' 0, so the end time equals the start time.
-        Dim f As Date = Convert.ToDateTime(FromTime.Text)
-        ToTime.Value = f.AddHours(Val(HoursTextBox.Text.ToString))
+        ToTime.Value = Convert.ToDateTime(FromTime.Text).AddHours(Val(HoursTextBox.Text.ToString))
 
     End Sub
 

@@ -60,8 +60,7 @@ Partial Public Class MAIN_Reports
 
             If UserDt.Rows.Count > 0 Then
                 For i As Integer = 0 To UserDt.Rows.Count - 1
-                    Dim PeriodName As String = UserDt.Rows(i)("period_name").ToString()
-                    CMB_YEAR.Properties.Items.Add(PeriodName)
+                    CMB_YEAR.Properties.Items.Add(UserDt.Rows(i)("period_name").ToString())
                 Next
                 ' This raises SelectedIndexChanged, which reads UserDt, so UserDt must be filled
                 ' first.

@@ -183,8 +183,7 @@ Partial Public Class MainForm
             UserDt = FillDatatable("SELECT period_id, period_name, period_shortname, period_fromdate, period_todate FROM h_financial ORDER BY period_shortname DESC")
             If UserDt.Rows.Count > 0 Then
                 For i = 0 To UserDt.Rows.Count - 1
-                    Dim item As String = UserDt.Rows(i)("period_name").ToString()
-                    CMB_YEAR.Properties.Items.Add(item)
+                    CMB_YEAR.Properties.Items.Add(UserDt.Rows(i)("period_name").ToString())
                 Next
                 ' Selecting the first item raises SelectedIndexChanged, so the newest period by
                 ' short name sets the globals at load time.

@@ -169,8 +169,7 @@ ORDER BY Receipt_Date  ASC
             ' even when it is nonzero.
             If ds.Tables(0).Rows.Count = 0 Then
                 DocumentViewer1.DocumentSource = ""
-                Dim message As String = "لم يتم العثور على بيانات لعرضها في التقرير"
-                DevExpress.XtraEditors.XtraMessageBox.Show(message, "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                DevExpress.XtraEditors.XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
             xtraReport.DataSource = ds

@@ -225,8 +225,7 @@ Public Class NewRefundForm
         If ReceiptId > 0 Then
             sql = "UPDATE h_refunds SET " & fields & ", ue_id = @u_id, ue_datetime = CURRENT_TIMESTAMP WHERE R_ID = @R_ID"
         Else
-            Dim number As Long = NextNumber()
-            ReceiptNoTextBox.Text = gDocPrefix & number.ToString
+            ReceiptNoTextBox.Text = gDocPrefix & NextNumber().ToString
             sql = "INSERT INTO h_refunds (B_Id, b_no, Receipt_No, Receipt_NoN, Receipt_date, Receipt_Time, Receipt_Type, Receipt_Mode, VatEnabled, total_received, Amount_Received, " &
                 "Vat_Rate, Vat_Amount, LodgingTaxRate, LodgingTaxAmount, Apartment_id, ReceivedFrom_id, Received_From, Purpose, Comments, rcpt_id_used, rcpt_taxincluded, " &
                 "u_id, u_name, u_datetime, wh_id, city_id, b_uploaded) VALUES (@B_Id, @b_no, @Receipt_No, @Receipt_NoN, @Receipt_date, @Receipt_Time, @Receipt_Type, " &

@@ -276,8 +276,7 @@ Partial Public Class PersonForm
             ' @@Identity returns the last identity value generated on this connection in any
             ' scope. It must run on the same open connection directly after the insert.
             cmd.CommandText = "Select @@Identity"
-            Dim NewCardID As Integer = cmd.ExecuteScalar()
-            PersonId = NewCardID
+            PersonId = cmd.ExecuteScalar()
             PersonName = mname
             RecordSaved = True
             cmd.Parameters.Clear()
