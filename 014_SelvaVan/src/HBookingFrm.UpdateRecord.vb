@@ -166,7 +166,7 @@ Partial Public Class HBookingFrm
                 Dim _nDiscount As Decimal
                 Dim _nNetAmont As Decimal
                 Dim _lnVatAmount As Decimal
-                Dim _OLD_check As String
+                Dim _daysUpdateSql As String
 
                 Try
                     _nRentalAmount = Val(RentalAmount_TXT.Text.ToString)
@@ -212,17 +212,17 @@ Partial Public Class HBookingFrm
                             _total = _nNetAmont
                         End If
 
-                        _OLD_check = ""
+                        _daysUpdateSql = ""
 
 
                         ' Only days dated today or later get the new price. Past days keep what
                         ' was already charged. The date is written as yyyy-MM-dd, a form SQL
                         ' Server reads the same under any language setting.
-                        _OLD_check = "update h_bookingdays set dv_price=" & _nRentalAmount.ToString(CultureInfo.InvariantCulture) & ", dv_discount=" & _nDiscount.ToString(CultureInfo.InvariantCulture) &
+                        _daysUpdateSql = "update h_bookingdays set dv_price=" & _nRentalAmount.ToString(CultureInfo.InvariantCulture) & ", dv_discount=" & _nDiscount.ToString(CultureInfo.InvariantCulture) &
                             ", dv_lodgingtax=" & _lodgingtax.ToString(CultureInfo.InvariantCulture) & ", dv_vat=" & _lnVatAmount.ToString(CultureInfo.InvariantCulture) & ", dv_total=" & _total.ToString(CultureInfo.InvariantCulture) &
                             " where b_id = " & BookingId.ToString &
                             " and dv_date >= '" & DateTime.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) & "'"
-                        Using daysCmd As New SqlClient.SqlCommand(_OLD_check, Conn)
+                        Using daysCmd As New SqlClient.SqlCommand(_daysUpdateSql, Conn)
                             daysCmd.ExecuteNonQuery()
                         End Using
                     End If
