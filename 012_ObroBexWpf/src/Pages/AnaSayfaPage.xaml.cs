@@ -102,51 +102,51 @@ namespace ObroBex.Wpf.Pages
 
             // Every query re-reads both pickers, so all range figures use the same dates as long
             // as nothing edits them mid-load.
-            var cm_1 = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.Fn_GunlereGoreSatiaCirosu(@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
+            var gunlereGoreCiro = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.Fn_GunlereGoreSatiaCirosu(@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
                 .ToList();
 
-            var cm_2 = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_GunlereGoreSatisCesitleri](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
+            var satisCesitleri = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_GunlereGoreSatisCesitleri](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
                 .ToList();
 
-            var cm_3 = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_ToplamMaliyet](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
+            var maliyetler = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_ToplamMaliyet](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
                 .ToList();
 
-            var cm_4 = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_GruplaraGoreTahsilatlar](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
+            var gruplaraGoreTahsilatlar = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_GruplaraGoreTahsilatlar](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
                 .ToList();
 
-            var cm_5 = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_GunlereGoreTahsilatlar](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
+            var gunlereGoreTahsilatlar = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_GunlereGoreTahsilatlar](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
                 .ToList();
 
-            var cm_6 = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_MarkalaraGoreSatislar](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
+            var markalaraGoreSatislar = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_MarkalaraGoreSatislar](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
                 .ToList();
 
-            var cm_7 = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_SaticilaraGoreToplam](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
+            var saticilaraGoreToplam = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_SaticilaraGoreToplam](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
                 .ToList();
 
-            var cm_8 = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_EnCokSatanUrunler](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
+            var enCokSatanUrunler = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_EnCokSatanUrunler](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
                 .ToList();
 
-            var cm_9 = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_GunSonuRaporu](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
+            var gunSonuRaporu = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_GunSonuRaporu](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
                 .ToList();
 
 
-            lbl_gunluk_ciro.Text = cm_1.Sum(a => a.NETTOTAL).ToPara();
-            lbl_satis_cesit_toplami.Text = cm_2.Sum(a => a.CESIT).ToString() + " Çeşit";
-            lbl_maliyet_toplam.Text = cm_3.Sum(a => a.MALIYET).ToPara();
+            lbl_gunluk_ciro.Text = gunlereGoreCiro.Sum(a => a.NETTOTAL).ToPara();
+            lbl_satis_cesit_toplami.Text = satisCesitleri.Sum(a => a.CESIT).ToString() + " Çeşit";
+            lbl_maliyet_toplam.Text = maliyetler.Sum(a => a.MALIYET).ToPara();
             // Profit is the range revenue minus the range cost, taken from two separate queries
             // over the same dates. For example, NETTOTAL 1500 less MALIYET 900 shows 600.
-            lbl_toplam_kar.Text = (cm_1.Sum(a => a.NETTOTAL) - cm_3.Sum(a => a.MALIYET)).ToPara();
+            lbl_toplam_kar.Text = (gunlereGoreCiro.Sum(a => a.NETTOTAL) - maliyetler.Sum(a => a.MALIYET)).ToPara();
 
             #region grafikler
             // The pie series are cleared before refilling for the same reason.
             gruplara_gore_tahsilatlar_chart.Series.Clear();
             gunlere_gore_tahsilatlar_chart.Series.Clear();
 
-            var groupbyGrup = cm_4.GroupBy(a => a.Group).ToList();
-            var groupbyGun = cm_5.GroupBy(a => a.T_TRCODE).ToList();
+            var groupbyGrup = gruplaraGoreTahsilatlar.GroupBy(a => a.Group).ToList();
+            var groupbyGun = gunlereGoreTahsilatlar.GroupBy(a => a.T_TRCODE).ToList();
             // Rows for the same Mark are summed into one column. Labels and values are added in
             // the same loop, so label i always names column i.
-            var a_6 = cm_6.GroupBy(a => a.Mark).ToList().Select(a => new GunlereGoreSatisCirosuDto()
+            var markaToplamlari = markalaraGoreSatislar.GroupBy(a => a.Mark).ToList().Select(a => new GunlereGoreSatisCirosuDto()
             {
                 Mark = a.Key,
                 TOPLAM = a.Sum(sa => sa.TOPLAM)
@@ -154,7 +154,7 @@ namespace ObroBex.Wpf.Pages
 
             // Rows are grouped by SALESMANREF, not by name, so two sellers with the same name
             // still get separate bars. The name is taken from the group's first row.
-            var a_7 = cm_7.GroupBy(a => a.SALESMANREF).ToList().Select(a => new GunlereGoreSatisCirosuDto()
+            var saticiToplamlari = saticilaraGoreToplam.GroupBy(a => a.SALESMANREF).ToList().Select(a => new GunlereGoreSatisCirosuDto()
             {
                 ADI_SOYADI = a.FirstOrDefault().ADI_SOYADI,
                 SALESMANREF = a.Key,
@@ -197,7 +197,7 @@ namespace ObroBex.Wpf.Pages
             // from stacking columns or labels.
             markalara_gore_satislar_chart.Series = new SeriesCollection();
             ChartValues<int> values = new ChartValues<int>();
-            foreach (var item in a_6)
+            foreach (var item in markaToplamlari)
             {
                 values.Add(item.TOPLAM.ToInt32());
                 marka_label.Labels.Add(item.Mark);
@@ -212,16 +212,16 @@ namespace ObroBex.Wpf.Pages
 
             satici_label.Labels = new List<string>();
             saticilara_gore_toplam_chart.Series = new SeriesCollection();
-            ChartValues<int> values_1 = new ChartValues<int>();
-            foreach (var item in a_7)
+            ChartValues<int> saticiDegerleri = new ChartValues<int>();
+            foreach (var item in saticiToplamlari)
             {
-                values_1.Add(item.TOPLAM.ToInt32());
+                saticiDegerleri.Add(item.TOPLAM.ToInt32());
                 satici_label.Labels.Add(item.ADI_SOYADI);
             }
             saticilara_gore_toplam_chart.Series.Add(new RowSeries
             {
                 Title = "Satıcılara Göre Satışlar",
-                Values = values_1
+                Values = saticiDegerleri
             });
 
 
@@ -230,7 +230,7 @@ namespace ObroBex.Wpf.Pages
 
             // Children are cleared so a reload replaces the list instead of appending to it.
             cok_satan_urunler.Children.Clear();
-            foreach (var item in cm_8.GroupBy(a => a.Name).ToList())
+            foreach (var item in enCokSatanUrunler.GroupBy(a => a.Name).ToList())
             {
                 Order o = new Order()
                 {
@@ -251,20 +251,20 @@ namespace ObroBex.Wpf.Pages
             {
                 UrunAdi = FisTuru.Nakit.StringValue(),
                 TOPLAM = "",
-                NETTOTAL = cm_9.Where(a => a.F_TRCODE == 7).Sum(a => a.NETTOTAL).ToPara()
+                NETTOTAL = gunSonuRaporu.Where(a => a.F_TRCODE == 7).Sum(a => a.NETTOTAL).ToPara()
 
             });
             gun_sonu_raporu_stack.Children.Add(new Order()
             {
                 UrunAdi = FisTuru.KrediKarti.StringValue(),
                 TOPLAM = "",
-                NETTOTAL = cm_9.Where(a => a.F_TRCODE == 2).Sum(a => a.NETTOTAL).ToPara()
+                NETTOTAL = gunSonuRaporu.Where(a => a.F_TRCODE == 2).Sum(a => a.NETTOTAL).ToPara()
 
             });
 
             // Only rows with F_TRCODE 7 are broken down by PAYMENTTYPE. These lines therefore add
             // up to the first (Nakit) line, and the KrediKarti rows get no breakdown.
-            foreach (var item in cm_9.Where(a => a.F_TRCODE == 7).GroupBy(a => a.PAYMENTTYPE).ToList())
+            foreach (var item in gunSonuRaporu.Where(a => a.F_TRCODE == 7).GroupBy(a => a.PAYMENTTYPE).ToList())
             {
                 Order o = new Order()
                 {
@@ -310,24 +310,24 @@ namespace ObroBex.Wpf.Pages
             // This re-queries with the dates the pickers hold at click time instead of reusing the
             // page's data, so the printout can differ from the screen if the dates changed without
             // pressing Getir. The rows built below must mirror the on-screen end-of-day report.
-            var d = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_GunSonuRaporu](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
+            var gunSonuRaporu = db.Database.SqlQuery<GunlereGoreSatisCirosuDto>($@"select * from dbo.[Fn_GunSonuRaporu](@date1,@date2)", new SqlParameter("date1", ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue)), new SqlParameter("date2", ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue)))
                 .ToList();
 
-            List<GunSonuReportDto> l = new List<GunSonuReportDto>();
-            l.Add(new GunSonuReportDto()
+            List<GunSonuReportDto> gunSonuSatirlari = new List<GunSonuReportDto>();
+            gunSonuSatirlari.Add(new GunSonuReportDto()
             {
                 OdemeAdi = FisTuru.Nakit.StringValue(),
-                TUTAR = d.Where(a => a.F_TRCODE == 7).Sum(a => a.NETTOTAL).ToPara()
+                TUTAR = gunSonuRaporu.Where(a => a.F_TRCODE == 7).Sum(a => a.NETTOTAL).ToPara()
             });
-            l.Add(new GunSonuReportDto()
+            gunSonuSatirlari.Add(new GunSonuReportDto()
             {
                 OdemeAdi = FisTuru.KrediKarti.StringValue(),
-                TUTAR = d.Where(a => a.F_TRCODE == 2).Sum(a => a.NETTOTAL).ToPara()
+                TUTAR = gunSonuRaporu.Where(a => a.F_TRCODE == 2).Sum(a => a.NETTOTAL).ToPara()
             });
 
-            foreach (var item in d.Where(a => a.F_TRCODE == 7).GroupBy(a => a.PAYMENTTYPE).ToList())
+            foreach (var item in gunSonuRaporu.Where(a => a.F_TRCODE == 7).GroupBy(a => a.PAYMENTTYPE).ToList())
             {
-                l.Add(new GunSonuReportDto()
+                gunSonuSatirlari.Add(new GunSonuReportDto()
                 {
                     OdemeAdi = item.FirstOrDefault().PAYMENTTYPEACIKLAMA,
                     TUTAR = item.Sum(a => a.NETTOTAL).ToPara()
@@ -336,7 +336,7 @@ namespace ObroBex.Wpf.Pages
 
             var report = new Report.GunSonuReport();
             report.PrinterName = TerminalAyar.ONDEGER_FIS_YAZICI;
-            report.DataSource = l;
+            report.DataSource = gunSonuSatirlari;
             // Report parameters get the dates as dd.MM.yyyy text.
             report.Parameters["Tarih1"].Value = ObjectToDateTimeConverter.TryConvertToDateTime(date_baslangic.EditValue).ToString("dd.MM.yyyy");
             report.Parameters["Tarih2"].Value = ObjectToDateTimeConverter.TryConvertToDateTime(date_bitis.EditValue).ToString("dd.MM.yyyy");
