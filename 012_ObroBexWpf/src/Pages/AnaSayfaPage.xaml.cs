@@ -251,20 +251,20 @@ namespace ObroBex.Wpf.Pages
             {
                 UrunAdi = FisTuru.Nakit.StringValue(),
                 TOPLAM = "",
-                NETTOTAL = gunSonuRaporu.Where(a => a.F_TRCODE == 7).Sum(a => a.NETTOTAL).ToPara()
+                NETTOTAL = gunSonuRaporu.Where(a => a.F_TRCODE == (int)FisTuru.PerakandeSatis).Sum(a => a.NETTOTAL).ToPara()
 
             });
             gun_sonu_raporu_stack.Children.Add(new Order()
             {
                 UrunAdi = FisTuru.KrediKarti.StringValue(),
                 TOPLAM = "",
-                NETTOTAL = gunSonuRaporu.Where(a => a.F_TRCODE == 2).Sum(a => a.NETTOTAL).ToPara()
+                NETTOTAL = gunSonuRaporu.Where(a => a.F_TRCODE == (int)FisTuru.PerakandeIade).Sum(a => a.NETTOTAL).ToPara()
 
             });
 
             // Only rows with F_TRCODE 7 are broken down by PAYMENTTYPE. These lines therefore add
             // up to the first (Nakit) line, and the KrediKarti rows get no breakdown.
-            foreach (var item in gunSonuRaporu.Where(a => a.F_TRCODE == 7).GroupBy(a => a.PAYMENTTYPE).ToList())
+            foreach (var item in gunSonuRaporu.Where(a => a.F_TRCODE == (int)FisTuru.PerakandeSatis).GroupBy(a => a.PAYMENTTYPE).ToList())
             {
                 Order o = new Order()
                 {
@@ -317,15 +317,15 @@ namespace ObroBex.Wpf.Pages
             gunSonuSatirlari.Add(new GunSonuReportDto()
             {
                 OdemeAdi = FisTuru.Nakit.StringValue(),
-                TUTAR = gunSonuRaporu.Where(a => a.F_TRCODE == 7).Sum(a => a.NETTOTAL).ToPara()
+                TUTAR = gunSonuRaporu.Where(a => a.F_TRCODE == (int)FisTuru.PerakandeSatis).Sum(a => a.NETTOTAL).ToPara()
             });
             gunSonuSatirlari.Add(new GunSonuReportDto()
             {
                 OdemeAdi = FisTuru.KrediKarti.StringValue(),
-                TUTAR = gunSonuRaporu.Where(a => a.F_TRCODE == 2).Sum(a => a.NETTOTAL).ToPara()
+                TUTAR = gunSonuRaporu.Where(a => a.F_TRCODE == (int)FisTuru.PerakandeIade).Sum(a => a.NETTOTAL).ToPara()
             });
 
-            foreach (var item in gunSonuRaporu.Where(a => a.F_TRCODE == 7).GroupBy(a => a.PAYMENTTYPE).ToList())
+            foreach (var item in gunSonuRaporu.Where(a => a.F_TRCODE == (int)FisTuru.PerakandeSatis).GroupBy(a => a.PAYMENTTYPE).ToList())
             {
                 gunSonuSatirlari.Add(new GunSonuReportDto()
                 {
