@@ -87,13 +87,13 @@ namespace ObroBex.BLL
                             // These defaults apply to any TRCODE not matched below: group 2, type
                             // 8, ledger type 38, sign 0. The blocks that follow override them per
                             // receipt type.
-                            var grpcode = short.Parse("2");
-                            short trcode = short.Parse("8");
-                            short intStatus = short.Parse("0");
-                            short sourceIndex = short.Parse("3");
-                            short CompInvTyp = short.Parse("4");
-                            short trcode2 = short.Parse("38");
-                            short sign = short.Parse("0");
+                            short grpcode = 2;
+                            short trcode = 8;
+                            short intStatus = 0;
+                            short sourceIndex = 3;
+                            short CompInvTyp = 4;
+                            short trcode2 = 38;
+                            short sign = 0;
 
                             // Mapping by receipt TRCODE: 1 sets group 1 and ledger code 31; 2 sets
                             // 32; 3 sets 33; 6 sets group 1 and 36; 7 sets 37. Codes 1 to 3 also
@@ -268,7 +268,7 @@ namespace ObroBex.BLL
                                 fat.TRACKNR = "";
                                 fat.LINEEXCTYP = 0;
                                 fat.TRADINGGRP = "";
-                                fat.GENEXCTYP = short.Parse("1");
+                                fat.GENEXCTYP = 1;
                                 fat.TEXTINC = 0;
                                 fat.SITEID = 0;
                                 fat.RECSTATUS = 1;
@@ -1037,9 +1037,7 @@ namespace ObroBex.BLL
                         // total.
                         LOGO_CLFLINE clfLine = new LOGO_CLFLINE();
 
-                        short br = short.Parse("0");
-
-                        clfLine.BRANCH = br;
+                        clfLine.BRANCH = 0;
                         clfLine.AMOUNT = fis.NETTOTAL;
                         clfLine.CLIENTREF = fis.CLIENTREF;
                         clfLine.DATE_ = fat.DATE_;

@@ -277,7 +277,7 @@ namespace ObroBex.BLL
             // Price times quantity less the discount rate over 100; for example, 10 × 3 at 5
             // gives 28.5.
             newFis.LINENET = ((newFis.PRICE * newFis.AMOUNT) * (100 - newFis.DISCOUNT)) / 100;
-            newFis.VATINC = Convert.ToInt16(1);
+            newFis.VATINC = 1;
             newFis.LINEEXP = fis.GENEXP1;//Fişin açıklaması satırın açıklamasına yazılacak.
             newFis.UOMREF = stok.UOMREF;
             newFis.USREF = stok.USREF;
