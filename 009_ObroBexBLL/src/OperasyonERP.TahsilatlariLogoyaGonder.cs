@@ -1,4 +1,5 @@
 using BaseClass;
+using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
 using ObroBex.DAL.Models.LogoModel;
 using System;
@@ -40,7 +41,7 @@ namespace ObroBex.BLL
                             {
                                 try
                                 {
-                                    if (tahsilat.TRCODE == 1)
+                                    if (tahsilat.TRCODE == (int)OdemeTipi.Nakit)
                                     {
                                         // If the ERP already holds an account line with this fiche
                                         // number and code, the collection is only marked as sent
@@ -79,7 +80,7 @@ namespace ObroBex.BLL
                                         new TahsilatRepository().Update(tahsilatTT);
                                     }
 
-                                    if (tahsilat.TRCODE == 70)
+                                    if (tahsilat.TRCODE == (int)OdemeTipi.Pos)
                                     {
                                         // Set before the duplicate check, so that the code 70
                                         // cleanup set is used even if the failure happens later.
@@ -115,7 +116,7 @@ namespace ObroBex.BLL
                                         new TahsilatRepository().Update(tahsilatTT);
                                     }
 
-                                    if (tahsilat.TRCODE == 2)
+                                    if (tahsilat.TRCODE == (int)OdemeTipi.NakitOdeme)
                                     {
                                         int clflineCount = new LogoClflineViewRepository().GetAll(a => a.TRANNO == tahsilat.FICHENO && a.TRCODE == 2).Count();
                                         if (clflineCount > 0)

@@ -57,7 +57,7 @@ namespace ObroBex.BLL
     
             // Default transaction code: 2 for a return, 7 for a sale. A non-null _trCode replaces
             // it.
-            _fis.TRCODE = IadeIslemi ? (short)2 : (short)7;
+            _fis.TRCODE = IadeIslemi ? (short)FisTuru.PerakandeIade : (short)FisTuru.PerakandeSatis;
             
             if(_trCode != null)
                 _fis.TRCODE = _trCode;
@@ -153,15 +153,15 @@ namespace ObroBex.BLL
                     //trcode 1, 2, 4, 13 veya 50 -> ioCode = 1 çünkü çıkış
                     //trcode 7, 11, 12 veya 51 -> ioCode = 4 çünkü giriş
 
-                    if (_trCode == 1) _ioCode = 1;
-                    else if (_trCode == 2) _ioCode = 1;
-                    else if (_trCode == 7) _ioCode = 4;
-                    else if (_trCode == 11) _ioCode = 4;
-                    else if (_trCode == 12) _ioCode = 4;
-                    else if (_trCode == 13) _ioCode = 1;
-                    else if (_trCode == 50) _ioCode = 1;
-                    else if (_trCode == 51) _ioCode = 4;
-                    else if (_trCode == 4) _ioCode = 1;
+                    if (_trCode == (int)FisTuru.SatinAlmaFaturasi) _ioCode = 1;
+                    else if (_trCode == (int)FisTuru.PerakandeIade) _ioCode = 1;
+                    else if (_trCode == (int)FisTuru.PerakandeSatis) _ioCode = 4;
+                    else if (_trCode == (int)FisTuru.FireFisi) _ioCode = 4;
+                    else if (_trCode == (int)FisTuru.SarfFisi) _ioCode = 4;
+                    else if (_trCode == (int)FisTuru.UretimFisi) _ioCode = 1;
+                    else if (_trCode == (int)FisTuru.SayimFazlasiFisi) _ioCode = 1;
+                    else if (_trCode == (int)FisTuru.SayimEksigiFisi) _ioCode = 4;
+                    else if (_trCode == (int)FisTuru.GiderFisi) _ioCode = 1;
 
                     // Line numbers start at 1 in basket order, so the third item gets line number
                     // 3.
@@ -199,7 +199,7 @@ namespace ObroBex.BLL
             newTahsilat.DATE_ = fis.DATE_;
             // A return always gets code 2; otherwise the payment type's numeric value becomes the
             // transaction code.
-            newTahsilat.TRCODE = IadeIslemi? (short)2  : (short)odemeTipi;//TEDİYE FİŞİ
+            newTahsilat.TRCODE = IadeIslemi? (short)OdemeTipi.NakitOdeme  : (short)odemeTipi;//TEDİYE FİŞİ
             newTahsilat.DOCODE = "";
             newTahsilat.SPECODE = "";
             newTahsilat.CYPHCODE = "";
@@ -236,7 +236,7 @@ namespace ObroBex.BLL
 
             // Same defaulting as the header: 2 for a return and 7 for a sale, unless _trCode is
             // given.
-            newFis.TRCODE = IadeIslemi ? (short)2 : (short)7;
+            newFis.TRCODE = IadeIslemi ? (short)FisTuru.PerakandeIade : (short)FisTuru.PerakandeSatis;
             if (_trCode != null)
                 newFis.TRCODE = _trCode;
             newFis.DATE_ = tarih;
@@ -260,7 +260,7 @@ namespace ObroBex.BLL
 
             // Only transaction code 1 takes the basket amount as the total; all other codes use
             // price times quantity.
-            if (fis.TRCODE == 1)
+            if (fis.TRCODE == (int)FisTuru.SatinAlmaFaturasi)
             {
                 newFis.TOTAL = Convert.ToDouble(sepetdekiUrun.Tutar);
 

@@ -186,7 +186,7 @@ namespace ObroBex.Wpf.Pages
         {
             // Only rows left after the grid's own filter and sort are exported, and of those only
             // TRCODE 1, the cash type in the menu; hidden rows are neither written nor marked.
-            List<DPV_TAHSILATLAR> gridListe = grid.DataController.GetAllFilteredAndSortedRows().Cast<DPV_TAHSILATLAR>().Where(a => a.TRCODE == 1).ToList();
+            List<DPV_TAHSILATLAR> gridListe = grid.DataController.GetAllFilteredAndSortedRows().Cast<DPV_TAHSILATLAR>().Where(a => a.TRCODE == (int)OdemeTipi.Nakit).ToList();
             if (gridListe.Count() == 0)
             {
                 JalmevexMessageBox.Alert("Aktarılacak Kayıt Bulunamadı");
@@ -302,7 +302,7 @@ namespace ObroBex.Wpf.Pages
         {
             // Same as the cash export but limited to TRCODE 70, the card type in the menu; the
             // voucher TYPE and PAYMENT.TRCODE below repeat that 70.
-            List<DPV_TAHSILATLAR> gridListe = grid.DataController.GetAllFilteredAndSortedRows().Cast<DPV_TAHSILATLAR>().Where(a => a.TRCODE == 70).ToList();
+            List<DPV_TAHSILATLAR> gridListe = grid.DataController.GetAllFilteredAndSortedRows().Cast<DPV_TAHSILATLAR>().Where(a => a.TRCODE == (int)OdemeTipi.Pos).ToList();
             if (gridListe.Count() == 0)
             {
                 JalmevexMessageBox.Alert("Aktarılacak Kayıt Bulunamadı");

@@ -8,6 +8,7 @@ using System.Windows.Controls;
 using System.Windows.Input;
 using DevExpress.Xpf.Editors.Helpers;
 using ObroBex.BLL;
+using ObroBex.DAL.Enums;
 using ObroBex.DAL.Models;
 using ObroBex.Wpf.Classes;
 
@@ -86,7 +87,7 @@ namespace ObroBex.Wpf.Popup
             this.Opacity = 0.9;
             // Only movements with TRCODE 7 open a receipt, which is looked up by the movement's
             // LOGICALREF.
-            if (_chfis.TRCODE == 7)
+            if (_chfis.TRCODE == (int)FisTuru.PerakandeSatis)
             {
                 var fis = new FislerViewRepository().GetAll(x => x.LOGICALREF == _chfis.LOGICALREF).FirstOrDefault();
                 JalmevexPopup popup = new JalmevexPopup(new SonSatisFisiPopup(fis), true);
