@@ -193,23 +193,23 @@ namespace ObroBex.Wpf.Pages
             this.FaturaTarihi.EditValue = _fatura.DATE_;
             Int16 _iocode = 0;
 
-            if (_fatura.TRCODE.Value == 1)
+            if (_fatura.TRCODE.Value == (int)FisTuru.SatinAlmaFaturasi)
                 _iocode = 1;
-            else if (_fatura.TRCODE.Value == 2)
+            else if (_fatura.TRCODE.Value == (int)FisTuru.PerakandeIade)
                 _iocode = 1;
-            else if (_fatura.TRCODE.Value == 7)
+            else if (_fatura.TRCODE.Value == (int)FisTuru.PerakandeSatis)
                 _iocode = 4;
-            else if (_fatura.TRCODE.Value == 11)
+            else if (_fatura.TRCODE.Value == (int)FisTuru.FireFisi)
                 _iocode = 4;
-            else if (_fatura.TRCODE.Value == 12)
+            else if (_fatura.TRCODE.Value == (int)FisTuru.SarfFisi)
                 _iocode = 4;
-            else if (_fatura.TRCODE.Value == 13)
+            else if (_fatura.TRCODE.Value == (int)FisTuru.UretimFisi)
                 _iocode = 1;
-            else if (_fatura.TRCODE.Value == 50)
+            else if (_fatura.TRCODE.Value == (int)FisTuru.SayimFazlasiFisi)
                 _iocode = 1;
-            else if (_fatura.TRCODE.Value == 51)
+            else if (_fatura.TRCODE.Value == (int)FisTuru.SayimEksigiFisi)
                 _iocode = 4;
-            else if (_fatura.TRCODE.Value == 4)
+            else if (_fatura.TRCODE.Value == (int)FisTuru.GiderFisi)
                 _iocode = 1;
 
             this.ComboFisTuru.EditValue = _fatura.TRCODE.Value;

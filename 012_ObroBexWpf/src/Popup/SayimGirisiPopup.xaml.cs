@@ -172,12 +172,12 @@ namespace ObroBex.Wpf.Popup
                     if ((s) == Sign.Giris)
                     {
                         ioCode = 1;
-                        trCode = 50;
+                        trCode = (short)FisTuru.SayimFazlasiFisi;
                     }
                     else
                     {
                         ioCode = 4;
-                        trCode = 51;
+                        trCode = (short)FisTuru.SayimEksigiFisi;
                     }
                     // Header totals stay zero. Quantity and money are carried by the single line
                     // below.
