@@ -38,11 +38,9 @@ namespace ObroBex.Wpf.Popup
                 {
                     odemebutonubasildi = true;
 
-                    string mesaj = "Yazarkasa baglı pos";
-
                     Inpos.InposExt.Login(timeout);
 
-                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj, Genel.AktifKullanici().ADI_SOYADI);
+                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Yazarkasa baglı pos", Genel.AktifKullanici().ADI_SOYADI);
 
                     // Reset before the loop so the first basket line is sent on its own with
                     // AddSaleItem.
@@ -89,9 +87,8 @@ namespace ObroBex.Wpf.Popup
                         {
                             error = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref totals);
 
-                            string mesaj11 = "Satış Satır eklendi pos";
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj11, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Satış Satır eklendi pos", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         // Reset after each line so the next basket line is also sent with
                         // AddSaleItem.
@@ -105,9 +102,8 @@ namespace ObroBex.Wpf.Popup
 
 
                     InposExt.EndSale(odemetipi);
-                    string mesaj1 = "Satis Sonlandı pos";
 
-                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj1, Genel.AktifKullanici().ADI_SOYADI);
+                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Satis Sonlandı pos", Genel.AktifKullanici().ADI_SOYADI);
 
 
                     // Dims this window while the modal confirmation popup is open. Opacity is
@@ -133,9 +129,8 @@ namespace ObroBex.Wpf.Popup
 
                         KasaOperasyonu(odemeTipi,receipt.zNo,receipt.receiptNo);
 
-                        string mesaj10 = "Satis Sonlandı kasa kapandı pos";
 
-                        new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj10, Genel.AktifKullanici().ADI_SOYADI);
+                        new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Satis Sonlandı kasa kapandı pos", Genel.AktifKullanici().ADI_SOYADI);
                     }
 
                     base.Opacity = 1;
@@ -203,9 +198,8 @@ namespace ObroBex.Wpf.Popup
             {
                 string receiptNo = "";
 
-                string mesaj = "Yazarkasa bağlandı";
 
-                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj, Genel.AktifKullanici().ADI_SOYADI);
+                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Yazarkasa bağlandı", Genel.AktifKullanici().ADI_SOYADI);
 
                 if (_anaEkran.bilgiFisiAktif == 1)
                 {
@@ -260,9 +254,8 @@ namespace ObroBex.Wpf.Popup
 
                             invoiceData.invoiceNo = invoiceNO;
 
-                            string mesaj9 = "Bilgi fişi açık işlem devam ediyor";
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj9, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Bilgi fişi açık işlem devam ediyor", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         else
                         {
@@ -288,9 +281,8 @@ namespace ObroBex.Wpf.Popup
                             string invoiceNO = INVNO.SABLONADI + DateTime.Today.Year.ToString() + sayac;
                             invoiceData.invoiceNo = invoiceNO;
 
-                            string mesaj8 = "Bilgi fişi kapalı işlem devam ediyor";
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj8, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Bilgi fişi kapalı işlem devam ediyor", Genel.AktifKullanici().ADI_SOYADI);
                         }
 
                         // One slip copy, and a delivery note is requested with the invoice.
@@ -343,9 +335,8 @@ namespace ObroBex.Wpf.Popup
                             if (error == InposExtError.Busy)
                             {
                                 errorSale = 0;
-                                string mesaj5 = "ödeme esnasında hata" + error.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj5, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "ödeme esnasında hata" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                         }
 
@@ -371,9 +362,8 @@ namespace ObroBex.Wpf.Popup
                             // the popup is shown.
                             InposExtError cute = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
 
-                            string mesaj7 = "ödeme esnasında hata 2" + cute.ToString();
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj7, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "ödeme esnasında hata 2" + cute.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
                     }
 
@@ -407,9 +397,8 @@ namespace ObroBex.Wpf.Popup
                                 // after EndSale.
                                 InposExtError cute = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
 
-                                string mesaj1 = "kasa ödeme " + cute.ToString() + " data:" + invoiceData.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj1, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "kasa ödeme " + cute.ToString() + " data:" + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
                             }
                         }
@@ -418,9 +407,8 @@ namespace ObroBex.Wpf.Popup
                     {
                         // The popup was not confirmed, so no payment is recorded and only the open
                         // state is logged.
-                        string mesaj3 = "ödeme açık";
 
-                        new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj3, Genel.AktifKullanici().ADI_SOYADI);
+                        new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "ödeme açık", Genel.AktifKullanici().ADI_SOYADI);
                     }
 
                     base.Opacity = 1;
@@ -448,9 +436,8 @@ namespace ObroBex.Wpf.Popup
                         {
                             Inpos.InposExt.StartSaleWithInvoice(timeout);
 
-                            string mesaj21 = "b0 Faturalı Satış başladı" + timeout.ToString();
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj21, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Faturalı Satış başladı" + timeout.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
 
                             if (seciliveresiye.EINVOICETYP == 1)
@@ -535,16 +522,14 @@ namespace ObroBex.Wpf.Popup
 
                                 item2.unit = Unit.Adet;
                                 InposExtError errortest = InposExt.AddSaleItem(timeout, ref item2, ref totals);
-                                string mesaj12 = "b0 Tek Ürün Eklendi" + errortest.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj12, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Tek Ürün Eklendi" + errortest.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                             else
                             {
                                 InposExtError errortest = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref totals);
-                                string mesaj1 = "b0 çoklu Ürün Eklendi" + errortest.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj1, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 çoklu Ürün Eklendi" + errortest.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
                             }
                             saleItems.count = 0;
@@ -560,9 +545,8 @@ namespace ObroBex.Wpf.Popup
                                 {
                                     errorSale = 0;
 
-                                    string mesaj11 = "b0 Ödeme Sonlandırılıyor" + error.ToString();
 
-                                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj11, Genel.AktifKullanici().ADI_SOYADI);
+                                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Ödeme Sonlandırılıyor" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                                 }
                             }
 
@@ -615,22 +599,19 @@ namespace ObroBex.Wpf.Popup
                                 {
                                     InposExtError cute = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
 
-                                    string mesaj12 = "b0 Kas ödeme Sonlandırıldı" + cute.ToString() + "data: " + invoiceData.ToString();
 
-                                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj12, Genel.AktifKullanici().ADI_SOYADI);
+                                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Kas ödeme Sonlandırıldı" + cute.ToString() + "data: " + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
                                 }
 
-                                string mesaj3 = "b0 Kas ödeme Sonlandırıldıdata: " + invoiceData.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj3, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Kas ödeme Sonlandırıldıdata: " + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                         }
                         else
                         {
-                            string mesaj13 = "b0 Popup kapatılmadı" + error.ToString();
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj13, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Popup kapatılmadı" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
 
                         base.Opacity = 1;
