@@ -287,16 +287,15 @@ namespace ObroBex.Wpf.Pages
             if (saveFileDialog.ShowDialog() == true)
             {
                 Genel.LoadingPanelOpen();
-                var deneme = grid;
                 var liste = new List<DPV_CARILER>();
 
                 await Task.Factory.StartNew(() =>
                 {
                     liste = new CarilerViewRepository().GetAll().ToList();
                 });
-                deneme.ItemsSource = liste;
-                deneme.RefreshData();
-                deneme.View = table;
+                grid.ItemsSource = liste;
+                grid.RefreshData();
+                grid.View = table;
                 table.ExportToXlsx(saveFileDialog.FileName);
                 Genel.LoadingPanelClose();
 

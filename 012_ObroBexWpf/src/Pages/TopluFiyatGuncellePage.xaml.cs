@@ -291,8 +291,7 @@ namespace ObroBex.Wpf.Pages
         private void table_CellValueChanged(object sender, CellValueChangedEventArgs e)
         {
 
-            var roww = grid.GetRow(e.RowHandle);
-            var items = roww as DPV_STOKLAR;
+            var items = grid.GetRow(e.RowHandle) as DPV_STOKLAR;
             if (items != null)
             {
                 GuncellenenListe.Add(items);

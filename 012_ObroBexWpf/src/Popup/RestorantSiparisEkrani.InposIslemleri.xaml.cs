@@ -67,8 +67,7 @@ namespace ObroBex.Wpf.Popup
                             item.multiplier = Convert.ToUInt32(item1.Miktar) * 1000;
 
 
-                            var tt = item.unitPrice.GetType();
-                            if (tt != typeof(Int32))
+                            if (item.unitPrice.GetType() != typeof(Int32))
                             {
                                 item.multiplier = 0;
                                 item.name = item1.Miktar.ToString() + "x" + item.name;
@@ -304,8 +303,7 @@ namespace ObroBex.Wpf.Popup
                             item.multiplier = Convert.ToUInt32(item1.Miktar) * 1000;
 
 
-                            var t = item.unitPrice.GetType();
-                            if (t  != typeof(Int32))
+                            if (item.unitPrice.GetType() != typeof(Int32))
                             {
                                 item.multiplier = 0;
                                 item.name = item1.Miktar.ToString() + "x" + item.name;
@@ -508,8 +506,7 @@ namespace ObroBex.Wpf.Popup
                                 item2.multiplier = Convert.ToUInt32(item1.Miktar) * 1000;
 
 
-                                var t = item2.unitPrice.GetType();
-                                if (t != typeof(Int32))
+                                if (item2.unitPrice.GetType() != typeof(Int32))
                                 {
                                     item2.multiplier = 0;
                                     item2.name = item1.Miktar.ToString() + "x" + item2.name;
