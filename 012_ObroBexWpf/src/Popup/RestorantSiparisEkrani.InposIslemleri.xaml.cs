@@ -234,10 +234,10 @@ namespace ObroBex.Wpf.Popup
                                 invoiceData.customerNo = seciliveresiye.TAXNR;
                             }
 
-                            int n = 1;
+                            int invoicetype = 1;
                             // Parsing "1" gives the InvoiceType whose value is 1. The other
                             // template branch parses "2" in the same way.
-                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), n.ToString());
+                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
                             string sayac = "0";
 
                             DP_FIS_SABLON INVNO = new FisSablonRepository().GetAll(x => x.SABLONID == 1).FirstOrDefault();
@@ -259,8 +259,8 @@ namespace ObroBex.Wpf.Popup
                         else
                         {
                             invoiceData.noType = (Inpos.CustomerNoType)0;
-                            int n = 2;
-                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), n.ToString());
+                            int invoicetype = 2;
+                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
 
                             // The personal number TCKNO wins when it is set. The tax number is
                             // used only when TCKNO is exactly empty.
@@ -451,8 +451,8 @@ namespace ObroBex.Wpf.Popup
                                     invoiceData.customerNo = seciliveresiye.TAXNR;
                                 }
 
-                                int n = 1;
-                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), n.ToString());
+                                int invoicetype = 1;
+                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
                                 string sayac = "0";
 
                                 // Template 1 is used for EINVOICETYP 1 and template 2 for all
@@ -468,8 +468,8 @@ namespace ObroBex.Wpf.Popup
                             else
                             {
                                 invoiceData.noType = (Inpos.CustomerNoType)0;
-                                int n = 2;
-                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), n.ToString());
+                                int invoicetype = 2;
+                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
 
                                 if (seciliveresiye.TCKNO == "")
                                 {

@@ -195,10 +195,10 @@ namespace ObroBex.Wpf.UserControls
                                 invoiceData.noType = Inpos.CustomerNoType.VknIdentify;
                                 invoiceData.customerNo = seciliveresiye.TAXNR;
                             }
-                            int aInt = 1;
+                            int invoicetype = 1;
                             // Enum.Parse accepts a numeric string and returns the InvoiceType
                             // member whose underlying value is 1.
-                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), aInt.ToString());
+                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
                             string sablonson = "0";
                             DP_FIS_SABLON fisSablonu = new FisSablonRepository().GetAll(x => x.SABLONID == 1).FirstOrDefault();
                             // This only reads the template counter and nothing here writes it
@@ -214,8 +214,8 @@ namespace ObroBex.Wpf.UserControls
                         else
                         {
                             invoiceData.noType = Inpos.CustomerNoType.TcIdentify;
-                            int aInt = 2;
-                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), aInt.ToString());
+                            int invoicetype = 2;
+                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
                             // Only an empty TCKNO falls back to TAXNR. The identity type set above
                             // stays TcIdentify either way.
                             if (seciliveresiye.TCKNO == "")
@@ -360,8 +360,8 @@ namespace ObroBex.Wpf.UserControls
                                     invoiceData.noType = Inpos.CustomerNoType.VknIdentify;
                                     invoiceData.customerNo = seciliveresiye.TAXNR;
                                 }
-                                int aInt = 1;
-                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), aInt.ToString());
+                                int invoicetype = 1;
+                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
                                 string sablonson = "0";
                                 DP_FIS_SABLON fisSablonu = new FisSablonRepository().GetAll(x => x.SABLONID == 1).FirstOrDefault();
                                 sablonson = (fisSablonu.SONNUMARA.Value + 1).ToString("D9");
@@ -371,8 +371,8 @@ namespace ObroBex.Wpf.UserControls
                             else
                             {
                                 invoiceData.noType = Inpos.CustomerNoType.TcIdentify;
-                                int aInt = 2;
-                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), aInt.ToString());
+                                int invoicetype = 2;
+                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
                                 if (seciliveresiye.TCKNO == "")
                                 {
                                     invoiceData.customerNo = seciliveresiye.TAXNR;
