@@ -557,14 +557,13 @@ namespace ObroBex.Wpf.UserControls
                 foreach (var urun in SepeturunListesi)
                 {
 
-                    var urun1 = urun;
                     // Each cart line's Tag must hold its DPV_STOKLAR. Any other value makes the
                     // cast throw.
-                    var stok = (DPV_STOKLAR)urun1.Tag;
+                    var stok = (DPV_STOKLAR)urun.Tag;
 
-                    urun1.IskontoOrani = decimal.Zero;
-                    urun1.IskontoTutar = decimal.Zero;
-                    urun1.BirimFiyatAyarla(Convert.ToDecimal(stok.Price1));
+                    urun.IskontoOrani = decimal.Zero;
+                    urun.IskontoTutar = decimal.Zero;
+                    urun.BirimFiyatAyarla(Convert.ToDecimal(stok.Price1));
                 }
 
                 foreach (UrunButton item in UrunlerGrid.Children)
@@ -615,12 +614,11 @@ namespace ObroBex.Wpf.UserControls
                     foreach (var urun in SepeturunListesi)
                     {
 
-                        var urun1 = urun;
-                        var stok = (DPV_STOKLAR)urun1.Tag;
+                        var stok = (DPV_STOKLAR)urun.Tag;
 
-                        urun1.IskontoOrani = decimal.Zero;
-                        urun1.IskontoTutar = decimal.Zero;
-                        urun1.BirimFiyatAyarla(Convert.ToDecimal(stok.Price0));
+                        urun.IskontoOrani = decimal.Zero;
+                        urun.IskontoTutar = decimal.Zero;
+                        urun.BirimFiyatAyarla(Convert.ToDecimal(stok.Price0));
                     }
 
                     foreach (UrunButton item in UrunlerGrid.Children)
@@ -643,12 +641,11 @@ namespace ObroBex.Wpf.UserControls
                 foreach (var urun in SepeturunListesi)
                 {
 
-                    var urun1 = urun;
-                    var stok = (DPV_STOKLAR)urun1.Tag;
+                    var stok = (DPV_STOKLAR)urun.Tag;
 
-                    urun1.IskontoOrani = decimal.Zero;
-                    urun1.IskontoTutar = decimal.Zero;
-                    urun1.BirimFiyatAyarla(Convert.ToDecimal(stok.Price2));
+                    urun.IskontoOrani = decimal.Zero;
+                    urun.IskontoTutar = decimal.Zero;
+                    urun.BirimFiyatAyarla(Convert.ToDecimal(stok.Price2));
                 }
 
                 foreach (UrunButton item in UrunlerGrid.Children)
@@ -669,8 +666,7 @@ namespace ObroBex.Wpf.UserControls
                 foreach (var urun in SepeturunListesi)
                 {
 
-                    var urun1 = urun;
-                    var stok = (DPV_STOKLAR)urun1.Tag;
+                    var stok = (DPV_STOKLAR)urun.Tag;
 
                     urun.IskontoOrani = decimal.Zero;
                     urun.IskontoTutar = decimal.Zero;
@@ -696,12 +692,11 @@ namespace ObroBex.Wpf.UserControls
                 foreach (var urun in SepeturunListesi)
                 {
 
-                    var urun1 = urun;
-                    var stok = (DPV_STOKLAR)urun1.Tag;
+                    var stok = (DPV_STOKLAR)urun.Tag;
 
-                    urun1.IskontoOrani = decimal.Zero;
-                    urun1.IskontoTutar = decimal.Zero;
-                    urun1.BirimFiyatAyarla(Convert.ToDecimal(stok.Price4));
+                    urun.IskontoOrani = decimal.Zero;
+                    urun.IskontoTutar = decimal.Zero;
+                    urun.BirimFiyatAyarla(Convert.ToDecimal(stok.Price4));
                 }
 
                 foreach (UrunButton item in UrunlerGrid.Children)
