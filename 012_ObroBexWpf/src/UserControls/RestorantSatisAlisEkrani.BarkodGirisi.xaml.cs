@@ -151,13 +151,13 @@ namespace ObroBex.Wpf.UserControls
                             // "2712345012507" gives the key "2712345" and 01250, which is 1250;
                             // with a divisor of 1000 that becomes 1.25.
                             var newBarKod = txtBarcode.Text.Substring(0, 7);
-                            var m = Convert.ToDecimal(txtBarcode.Text.Substring(7, 5));
+                            var miktar = Convert.ToDecimal(txtBarcode.Text.Substring(7, 5));
                             // A zero quantity field adds nothing and shows no message. The box is
                             // still cleared below.
-                            if (m != 0)
+                            if (miktar != 0)
                             {
                                 decimal miktarHesa = Convert.ToDecimal(txtBarcode.Text.Substring(7, 5)) / Convert.ToDecimal(kontrolBolen);
-                                var dpU = new DPV_STOKLAR();
+                                var stokUrun = new DPV_STOKLAR();
 
                                 // Extra barcodes are looked up with the full 13-character text.
                                 // When no extra barcode matches, the product is searched by the
@@ -167,20 +167,20 @@ namespace ObroBex.Wpf.UserControls
 
                                 if (stokkartEkBarkodList != null)
                                 {
-                                    dpU = new StoklarViewRepository().GetAll(a => a.Logicalref == stokkartEkBarkodList.STOK_ID).FirstOrDefault();
-                                    if (dpU == null)
+                                    stokUrun = new StoklarViewRepository().GetAll(a => a.Logicalref == stokkartEkBarkodList.STOK_ID).FirstOrDefault();
+                                    if (stokUrun == null)
                                     {
-                                        dpU = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
+                                        stokUrun = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
                                     }
                                 }
                                 else
                                 {
-                                    dpU = new StoklarViewRepository().GetAll(a => a.Barcode == newBarKod || a.Barcode2 == newBarKod).FirstOrDefault();
+                                    stokUrun = new StoklarViewRepository().GetAll(a => a.Barcode == newBarKod || a.Barcode2 == newBarKod).FirstOrDefault();
                                 }
 
-                                if (dpU != null)
+                                if (stokUrun != null)
                                 {
-                                    SepeteUrunEkle(dpU, miktarHesa, true);
+                                    SepeteUrunEkle(stokUrun, miktarHesa, true);
                                 }
                                 else
                                 {
@@ -223,26 +223,26 @@ namespace ObroBex.Wpf.UserControls
                             // A 13-character barcode without a flag prefix is an ordinary product
                             // barcode, added with quantity carpan.
                             string barkodUzun = txtBarcode.Text;
-                            DPV_STOKLAR dpU = new DPV_STOKLAR();
+                            DPV_STOKLAR stokUrun = new DPV_STOKLAR();
 
                             var stokkartEkBarkodList = new StokKartEkBarkodRepository().GetAll(x => x.BARCODE == txtBarcode.Text).FirstOrDefault();
 
                             if (stokkartEkBarkodList != null)
                             {
-                                dpU = new StoklarViewRepository().GetAll(a => a.Logicalref == stokkartEkBarkodList.STOK_ID).FirstOrDefault();
-                                if (dpU == null)
+                                stokUrun = new StoklarViewRepository().GetAll(a => a.Logicalref == stokkartEkBarkodList.STOK_ID).FirstOrDefault();
+                                if (stokUrun == null)
                                 {
-                                    dpU = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
+                                    stokUrun = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
                                 }
                             }
                             else
                             {
-                                dpU = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
+                                stokUrun = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
                             }
 
-                            if (dpU != null)
+                            if (stokUrun != null)
                             {
-                                SepeteUrunEkle(dpU, carpan);
+                                SepeteUrunEkle(stokUrun, carpan);
                             }
                             else
                             {
@@ -260,26 +260,26 @@ namespace ObroBex.Wpf.UserControls
                                         popup.ShowDialog();
                                         if (popup.DialogResult == true)
                                         {
-                                            DPV_STOKLAR st = new DPV_STOKLAR();
+                                            DPV_STOKLAR stokUrun2 = new DPV_STOKLAR();
 
                                             var stokkartEkBarkodList2 = new StokKartEkBarkodRepository().GetAll(x => x.BARCODE == txtBarcode.Text).FirstOrDefault();
 
                                             if (stokkartEkBarkodList2 != null)
                                             {
-                                                st = new StoklarViewRepository().GetAll(a => a.Logicalref == stokkartEkBarkodList2.STOK_ID).FirstOrDefault();
-                                                if (st == null)
+                                                stokUrun2 = new StoklarViewRepository().GetAll(a => a.Logicalref == stokkartEkBarkodList2.STOK_ID).FirstOrDefault();
+                                                if (stokUrun2 == null)
                                                 {
-                                                    st = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
+                                                    stokUrun2 = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
                                                 }
                                             }
                                             else
                                             {
-                                                st = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
+                                                stokUrun2 = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
                                             }
 
-                                            if (st != null)
+                                            if (stokUrun2 != null)
                                             {
-                                                SepeteUrunEkle(st);
+                                                SepeteUrunEkle(stokUrun2);
                                             }
                                         }
                                     }
@@ -300,8 +300,8 @@ namespace ObroBex.Wpf.UserControls
                         // unreadable quantity counts as zero. For example, "3*8690000000000" adds
                         // three of that barcode.
                         var barkodArr = txtBarcode.Text.Split('*');
-                        decimal m;
-                        decimal.TryParse(barkodArr[0].Replace(',', '.'), NumberStyles.Number, CultureInfo.InvariantCulture, out m);
+                        decimal miktar;
+                        decimal.TryParse(barkodArr[0].Replace(',', '.'), NumberStyles.Number, CultureInfo.InvariantCulture, out miktar);
                         var barkod = barkodArr[1];
 
                         // More than one '*' gives more than two parts, and that input is rejected
@@ -309,28 +309,28 @@ namespace ObroBex.Wpf.UserControls
                         if (barkodArr.Length == 2)
                         {
                             // Unlike a scale label, a zero quantity here is reported to the user.
-                            if (m != 0)
+                            if (miktar != 0)
                             {
-                                var dpU = new DPV_STOKLAR();
+                                var stokUrun = new DPV_STOKLAR();
 
                                 var stokkartEkBarkodList = new StokKartEkBarkodRepository().GetAll(x => x.BARCODE == barkod).FirstOrDefault();
 
                                 if (stokkartEkBarkodList != null)
                                 {
-                                    dpU = new StoklarViewRepository().GetAll(a => a.Logicalref == stokkartEkBarkodList.STOK_ID).FirstOrDefault();
-                                    if (dpU == null)
+                                    stokUrun = new StoklarViewRepository().GetAll(a => a.Logicalref == stokkartEkBarkodList.STOK_ID).FirstOrDefault();
+                                    if (stokUrun == null)
                                     {
-                                        dpU = new StoklarViewRepository().GetAll(a => a.Barcode == barkod || a.Barcode2 == barkod).FirstOrDefault();
+                                        stokUrun = new StoklarViewRepository().GetAll(a => a.Barcode == barkod || a.Barcode2 == barkod).FirstOrDefault();
                                     }
                                 }
                                 else
                                 {
-                                    dpU = new StoklarViewRepository().GetAll(a => a.Barcode == barkod || a.Barcode2 == barkod).FirstOrDefault();
+                                    stokUrun = new StoklarViewRepository().GetAll(a => a.Barcode == barkod || a.Barcode2 == barkod).FirstOrDefault();
                                 }
 
-                                if (dpU != null)
+                                if (stokUrun != null)
                                 {
-                                    SepeteUrunEkle(dpU, m);
+                                    SepeteUrunEkle(stokUrun, miktar);
                                 }
                                 else
                                 {
@@ -349,7 +349,7 @@ namespace ObroBex.Wpf.UserControls
                                                 if (Stokc != null)
                                                 {
                                                     // A card created from a "quantity*barcode" entry is
-                                                    // added without the typed quantity m.
+                                                    // added without the typed quantity miktar.
                                                     SepeteUrunEkle(Stokc);
                                                 }
                                             }
@@ -376,26 +376,26 @@ namespace ObroBex.Wpf.UserControls
                     }
                     else
                     {
-                        var dpU = new DPV_STOKLAR();
+                        var stokUrun = new DPV_STOKLAR();
 
                         var stokkartEkBarkodList = new StokKartEkBarkodRepository().GetAll(x => x.BARCODE == txtBarcode.Text).FirstOrDefault();
 
                         if (stokkartEkBarkodList != null)
                         {
-                            dpU = new StoklarViewRepository().GetAll(a => a.Logicalref == stokkartEkBarkodList.STOK_ID).FirstOrDefault();
-                            if (dpU == null)
+                            stokUrun = new StoklarViewRepository().GetAll(a => a.Logicalref == stokkartEkBarkodList.STOK_ID).FirstOrDefault();
+                            if (stokUrun == null)
                             {
-                                dpU = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
+                                stokUrun = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
                             }
                         }
                         else
                         {
-                            dpU = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
+                            stokUrun = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text || a.Barcode2 == txtBarcode.Text).FirstOrDefault();
                         }
 
-                        if (dpU != null)
+                        if (stokUrun != null)
                         {
-                            SepeteUrunEkle(dpU);
+                            SepeteUrunEkle(stokUrun);
                         }
                         else
                         {
