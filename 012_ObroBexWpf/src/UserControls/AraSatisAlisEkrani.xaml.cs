@@ -139,9 +139,8 @@ namespace ObroBex.Wpf.UserControls
                     // check uses toplamtutar as it is at assignment time, so the property must be
                     // set again to refresh it.
                     decimal riskLimiti = decimal.Parse(seciliveresiye.RISKLIMITI.ToString());
-                    var d = riskLimiti - decimal.Parse(seciliveresiye.BAKIYE.ToString());
-                    var s = (toplamtutar > d);
-                    if (s)
+                    var kalanLimit = riskLimiti - decimal.Parse(seciliveresiye.BAKIYE.ToString());
+                    if (toplamtutar > kalanLimit)
                         border_veresiye.Background = Brushes.Red;
                     else
                         border_veresiye.Background = Brushes.Orange;

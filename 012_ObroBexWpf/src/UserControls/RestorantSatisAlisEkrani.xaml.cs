@@ -192,13 +192,11 @@ public partial class RestorantSatisAlisEkrani : UserControl
 					// remaining figures.
 					lbl_veresiye.Text = seciliveresiye.DEFINITION_ + " <> " + ((seciliveresiye.LIMITKONTROL.GetValueOrDefault() != 3) ? ("Risk Limiti : " + seciliveresiye.RISKLIMITI.ToPara() + " | Bakiye: " + seciliveresiye.BAKIYE.ToPara() + " | Kalan: " + (seciliveresiye.RISKLIMITI - seciliveresiye.BAKIYE).ToPara()) : "");
 					btn_veresiye.IsEnabled = false;
-					double? rISKLIMITI = seciliveresiye.RISKLIMITI;
-					decimal d = Convert.ToDecimal(rISKLIMITI.GetValueOrDefault());
-					double bAKIYE = seciliveresiye.BAKIYE;
+					decimal riskLimiti = Convert.ToDecimal(seciliveresiye.RISKLIMITI.GetValueOrDefault());
 					// Remaining credit is the risk limit minus the balance, e.g. limit 1000 and
 					// balance 800 leave 200; a basket of 250 then turns the border red.
-					decimal num = d - Convert.ToDecimal(bAKIYE);
-					if (toplamtutar > num)
+					decimal kalanLimit = riskLimiti - Convert.ToDecimal(seciliveresiye.BAKIYE);
+					if (toplamtutar > kalanLimit)
 					{
 						border_veresiye.Background = Brushes.Red;
 					}
