@@ -249,18 +249,15 @@ namespace ObroBex.Wpf.UserControls
                     // including null, sends plain receipts.
                     if (Genel.AYARLAR.FIS_GONDERIM_TURU == 1)
                     {
-                        var x = new OperasyonERP();
-                        x.FaturalariLogoyaGonder();
+                        new OperasyonERP().FaturalariLogoyaGonder();
                     }
                     else if(Genel.AYARLAR.FIS_GONDERIM_TURU == 2)
                     {
-                        var x = new OperasyonERP();
-                        x.ToptanFisleriLogoyaGonder();
+                        new OperasyonERP().ToptanFisleriLogoyaGonder();
                     }
                     else
                     {
-                        var x = new OperasyonERP();
-                        x.FisleriLogoyaGonder();
+                        new OperasyonERP().FisleriLogoyaGonder();
                     }
                   
 
@@ -272,8 +269,7 @@ namespace ObroBex.Wpf.UserControls
                     
                     Genel.LoadingPanelOpen();
 
-                    var x = new OperasyonERP();
-                    x.TahsilatlariLogoyaGonder();
+                    new OperasyonERP().TahsilatlariLogoyaGonder();
 
                     Genel.LoadingPanelClose();
                 }
@@ -282,8 +278,7 @@ namespace ObroBex.Wpf.UserControls
                 {
                     Genel.LoadingPanelOpen();
 
-                    var x = new OperasyonERP();
-                    x.carileri_esitle_ERP();
+                    new OperasyonERP().carileri_esitle_ERP();
                     
                     Genel.LoadingPanelClose();
                 }
@@ -292,8 +287,7 @@ namespace ObroBex.Wpf.UserControls
                 {
                     Genel.LoadingPanelOpen();
                     
-                    var x = new OperasyonERP();
-                    x.stoklari_getir_ERP();
+                    new OperasyonERP().stoklari_getir_ERP();
 
                     Genel.LoadingPanelClose();
                 }
