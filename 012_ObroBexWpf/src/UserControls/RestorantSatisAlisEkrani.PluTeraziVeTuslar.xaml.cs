@@ -311,11 +311,11 @@ namespace ObroBex.Wpf.UserControls
                 terazi_border.Background = Brushes.LightGreen;
                 txt_terazi.Foreground = Brushes.Black;
 
-                string x = message.ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                string veri = message.ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                 try
                 {
-                    TeraziValue = Convert.ToDouble(x);
+                    TeraziValue = Convert.ToDouble(veri);
                     txt_terazi.Text = TeraziValue + "Kg";
                     terazi1flag = true;
                     Terazi1Sabitmi = true;
@@ -340,11 +340,11 @@ namespace ObroBex.Wpf.UserControls
 
                     // Only leading and trailing S/U letters are trimmed. For example, "S
                     // 1.234kg" becomes "1,234".
-                    string x = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                    string veri = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                     try
                     {
-                        TeraziValue = Convert.ToDouble(x);
+                        TeraziValue = Convert.ToDouble(veri);
                         txt_terazi.Text = TeraziValue + "Kg";
                         terazi1flag = true;
                         Terazi1Sabitmi = true;
@@ -367,12 +367,11 @@ namespace ObroBex.Wpf.UserControls
                     terazi_border.Background = Brushes.Red;
                     txt_terazi.Foreground = Brushes.White;
 
-                    string x = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                    string veri = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                     try
                     {
-                        double a = Convert.ToDouble(x);
-                        txt_terazi.Text = a + "Kg";
+                        txt_terazi.Text = Convert.ToDouble(veri) + "Kg";
                         terazi1flag = false;
                         Terazi1Sabitmi = false;
                     }
@@ -394,11 +393,11 @@ namespace ObroBex.Wpf.UserControls
 
                     // The weight is read from fixed positions 8 to 14. A line shorter than 15
                     // characters throws before the try.
-                    string x = message.Substring(8, 7).Replace(".", ",");
+                    string veri = message.Substring(8, 7).Replace(".", ",");
 
                     try
                     {
-                        TeraziValue = Convert.ToDouble(x);
+                        TeraziValue = Convert.ToDouble(veri);
                         txt_terazi.Text = TeraziValue + "Kg";
                         terazi1flag = true;
                         Terazi1Sabitmi = true;
@@ -421,9 +420,9 @@ namespace ObroBex.Wpf.UserControls
                     txt_terazi.Foreground = Brushes.White;
                     try
                     {
-                        string x = message.Substring(0, 9).Replace(".", ",").Replace(" ", "").Replace("+", "");
+                        string veri = message.Substring(0, 9).Replace(".", ",").Replace(" ", "").Replace("+", "");
 
-                        TeraziValue = Convert.ToDouble(x);
+                        TeraziValue = Convert.ToDouble(veri);
                         txt_terazi.Text = TeraziValue + "Kg";
                         terazi1flag = true;
                         Terazi1Sabitmi = true;
@@ -455,9 +454,9 @@ namespace ObroBex.Wpf.UserControls
                     txt_terazi.Foreground = Brushes.White;
                     try
                     {
-                        string x = result.Replace(".", ",");
+                        string veri = result.Replace(".", ",");
 
-                        TeraziValue = Convert.ToDouble(x);
+                        TeraziValue = Convert.ToDouble(veri);
                         txt_terazi.Text = TeraziValue + "Kg";
                         terazi1flag = true;
                         Terazi1Sabitmi = true;
@@ -497,11 +496,11 @@ namespace ObroBex.Wpf.UserControls
                                 txt_terazi.Background = Brushes.LightGreen;
                                 txt_terazi.Foreground = Brushes.Black;
 
-                                string x = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                                string veri = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                                 try
                                 {
-                                    TeraziValue = Convert.ToDouble(x);
+                                    TeraziValue = Convert.ToDouble(veri);
                                     txt_terazi.Text = TeraziValue + "Kg";
                                     Terazi1Sabitmi = true;
                                 }
@@ -519,12 +518,11 @@ namespace ObroBex.Wpf.UserControls
                                 txt_terazi.Background = Brushes.Red;
                                 txt_terazi.Foreground = Brushes.White;
 
-                                string x = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                                string veri = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                                 try
                                 {
-                                    double a = Convert.ToDouble(x);
-                                    txt_terazi.Text = a + "Kg";
+                                    txt_terazi.Text = Convert.ToDouble(veri) + "Kg";
                                     Terazi1Sabitmi = false;
                                 }
                                 catch (Exception ex)
