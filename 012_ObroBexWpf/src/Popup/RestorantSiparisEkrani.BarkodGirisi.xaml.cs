@@ -196,21 +196,21 @@ namespace ObroBex.Wpf.Popup
 
                                             // The new card is prefilled with the
                                             // seven-character prefix.
-                                            JalmevexPopup a = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
+                                            JalmevexPopup popup = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
                                             {
                                                 Barcode = barkod,
                                             }, true), true);
-                                            a.Baslik = "Stok Karti Ekle";
-                                            a.ShowDialog();
-                                            if (a.DialogResult == true)
+                                            popup.Baslik = "Stok Karti Ekle";
+                                            popup.ShowDialog();
+                                            if (popup.DialogResult == true)
                                             {
                                                 // After creation the lookup matches Barcode only,
                                                 // against the prefix. The product is added with
                                                 // the weighed amount.
-                                                var v = new StoklarViewRepository().GetAll(a => a.Barcode == barkod).FirstOrDefault();
-                                                if (v != null)
+                                                var newUrun = new StoklarViewRepository().GetAll(a => a.Barcode == barkod).FirstOrDefault();
+                                                if (newUrun != null)
                                                 {
-                                                    SepeteUrunEkle(v, tartim);
+                                                    SepeteUrunEkle(newUrun, tartim);
                                                 }
                                             }
                                         }
@@ -264,14 +264,14 @@ namespace ObroBex.Wpf.Popup
                                     {
 
                                         // Only this path also prefills Code with the scanned text.
-                                        JalmevexPopup a = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
+                                        JalmevexPopup popup = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
                                         {
                                             Barcode = txtBarcode.Text,
                                             Code = txtBarcode.Text,
                                         }, true), true);
-                                        a.Baslik = "Stok Karti Ekle";
-                                        a.ShowDialog();
-                                        if (a.DialogResult == true)
+                                        popup.Baslik = "Stok Karti Ekle";
+                                        popup.ShowDialog();
+                                        if (popup.DialogResult == true)
                                         {
                                             // After creating a 13-digit product, the full lookup
                                             // runs again, extra barcodes included. The product is
@@ -357,20 +357,20 @@ namespace ObroBex.Wpf.Popup
                                         if (result)
                                         {
 
-                                            JalmevexPopup a = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
+                                            JalmevexPopup popup = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
                                             {
                                                 Barcode = barkod,
                                             }, true), true);
-                                            a.Baslik = "Stok Karti Ekle";
-                                            a.ShowDialog();
-                                            if (a.DialogResult == true)
+                                            popup.Baslik = "Stok Karti Ekle";
+                                            popup.ShowDialog();
+                                            if (popup.DialogResult == true)
                                             {
                                                 // The product created here is added with the default
                                                 // quantity, not the typed one.
-                                                var v = new StoklarViewRepository().GetAll(a => a.Barcode == barkod || a.Barcode2 == barkod).FirstOrDefault();
-                                                if (v != null)
+                                                var newUrun = new StoklarViewRepository().GetAll(a => a.Barcode == barkod || a.Barcode2 == barkod).FirstOrDefault();
+                                                if (newUrun != null)
                                                 {
-                                                    SepeteUrunEkle(v);
+                                                    SepeteUrunEkle(newUrun);
                                                 }
                                             }
                                         }
@@ -428,19 +428,19 @@ namespace ObroBex.Wpf.Popup
                                 if (result)
                                 {
 
-                                    JalmevexPopup a = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
+                                    JalmevexPopup popup = new(new Popup.StokKartTanimlamaPopup(new DAL.Models.DP_STOKLAR()
                                     {
                                         Barcode = txtBarcode.Text,
                                     }, true), true);
-                                    a.Baslik = "Stok Karti Ekle";
-                                    a.ShowDialog();
-                                    if (a.DialogResult == true)
+                                    popup.Baslik = "Stok Karti Ekle";
+                                    popup.ShowDialog();
+                                    if (popup.DialogResult == true)
                                     {
                                         // This reload matches Barcode only, not Barcode2.
-                                        var v = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text).FirstOrDefault();
-                                        if (v != null)
+                                        var newUrun = new StoklarViewRepository().GetAll(a => a.Barcode == txtBarcode.Text).FirstOrDefault();
+                                        if (newUrun != null)
                                         {
-                                            SepeteUrunEkle(v);
+                                            SepeteUrunEkle(newUrun);
                                         }
                                     }
                                 }
