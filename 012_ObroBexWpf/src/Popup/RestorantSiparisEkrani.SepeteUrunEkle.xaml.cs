@@ -100,8 +100,8 @@ namespace ObroBex.Wpf.Popup
                                     // unless the caller suppressed the dialog.
                                     if (TeraziValue > 0)
                                     {
-                                        double Miktar1 = Math.Round(Convert.ToDouble(TeraziValue), 4);
-                                        i.Miktar += Convert.ToDecimal(Miktar1);
+                                        double roundedMiktar = Math.Round(Convert.ToDouble(TeraziValue), 4);
+                                        i.Miktar += Convert.ToDecimal(roundedMiktar);
                                     }
                                     else
                                     {
@@ -178,8 +178,8 @@ namespace ObroBex.Wpf.Popup
                                 // Without one, the line grows by exactly one unit.
                                 if (miktar != null)
                                 {
-                                    decimal Miktar1 = Math.Round(miktar.Value, 4);
-                                    i.Miktar += Miktar1;
+                                    decimal roundedMiktar = Math.Round(miktar.Value, 4);
+                                    i.Miktar += roundedMiktar;
                                 }
                                 else
                                 {
@@ -275,8 +275,8 @@ namespace ObroBex.Wpf.Popup
                                     {
                                         if (popup.GirilenMiktar > 0)
                                         {
-                                            decimal Miktar1 = Math.Round(popup.GirilenMiktar, 4);
-                                            item.Miktar = Convert.ToDecimal(Miktar1);
+                                            decimal roundedMiktar = Math.Round(popup.GirilenMiktar, 4);
+                                            item.Miktar = Convert.ToDecimal(roundedMiktar);
                                             item.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
 
                                             SepetLayoutEkle(item);
@@ -365,8 +365,8 @@ namespace ObroBex.Wpf.Popup
                                     // the total stays positive.
                                     if (popup.GirilenMiktar > 0)
                                     {
-                                        decimal Miktar1 = Math.Round(popup.GirilenMiktar, 4);
-                                        item.Miktar = Miktar1;
+                                        decimal roundedMiktar = Math.Round(popup.GirilenMiktar, 4);
+                                        item.Miktar = roundedMiktar;
                                         item.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
 
                                         SepetLayoutEkle(item);
