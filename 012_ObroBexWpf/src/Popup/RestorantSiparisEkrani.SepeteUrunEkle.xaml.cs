@@ -276,7 +276,7 @@ namespace ObroBex.Wpf.Popup
                                         if (popup.GirilenMiktar > 0)
                                         {
                                             decimal roundedMiktar = Math.Round(popup.GirilenMiktar, 4);
-                                            item.Miktar = Convert.ToDecimal(roundedMiktar);
+                                            item.Miktar = roundedMiktar;
                                             item.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
 
                                             SepetLayoutEkle(item);
