@@ -100,7 +100,7 @@ namespace ObroBex.Wpf.Popup
                                     // unless the caller suppressed the dialog.
                                     if (TeraziValue > 0)
                                     {
-                                        double roundedMiktar = Math.Round(Convert.ToDouble(TeraziValue), 4);
+                                        double roundedMiktar = Math.Round(TeraziValue, 4);
                                         i.Miktar += Convert.ToDecimal(roundedMiktar);
                                     }
                                     else
@@ -115,7 +115,7 @@ namespace ObroBex.Wpf.Popup
                                             if (miktarPopup.DialogResult == true)
                                             {
                                                 decimal sepetdekiMiktar = i.Miktar;
-                                                decimal girilenMiktar = Math.Round(Convert.ToDecimal(popup.GirilenMiktar), 4);
+                                                decimal girilenMiktar = Math.Round(popup.GirilenMiktar, 4);
                                                 sepetdekiMiktar = sepetdekiMiktar + girilenMiktar;
                                                 // The entered amount may be negative to reduce the
                                                 // line, but the resulting total must stay above
@@ -152,7 +152,7 @@ namespace ObroBex.Wpf.Popup
                                         if (miktarPopup.DialogResult == true)
                                         {
                                             decimal sepetdekiMiktar = i.Miktar;
-                                            decimal girilenMiktar = Math.Round(Convert.ToDecimal(popup.GirilenMiktar), 4);
+                                            decimal girilenMiktar = Math.Round(popup.GirilenMiktar, 4);
                                             sepetdekiMiktar = sepetdekiMiktar + girilenMiktar;
                                             if (sepetdekiMiktar > 0)
                                             {

@@ -342,10 +342,10 @@ namespace ObroBex.Wpf.UserControls
                     urunListesi.Add(new ObroBex.DAL.Dto.SepetdekiUrunlerFisi
                     {
                         UrunAdi = eklenenUrun.UrunAdi,
-                        Fiyat = decimal.Round(Convert.ToDecimal(eklenenUrun.BirimFiyati), 2, MidpointRounding.AwayFromZero).ToPara().Replace("₺", ""),
+                        Fiyat = decimal.Round(eklenenUrun.BirimFiyati, 2, MidpointRounding.AwayFromZero).ToPara().Replace("₺", ""),
                         Kdv = eklenenUrun.KDV.ToString(),
                         Adet = eklenenUrun.Miktar.ToString(),
-                        Tutar = decimal.Round(Convert.ToDecimal(eklenenUrun.Tutar), 2, MidpointRounding.AwayFromZero).ToPara().Replace("₺", "")
+                        Tutar = decimal.Round(eklenenUrun.Tutar, 2, MidpointRounding.AwayFromZero).ToPara().Replace("₺", "")
                     });
                 }
 
