@@ -253,8 +253,8 @@ namespace ObroBex.Wpf.Popup
                             // dropped without touching the basket.
                             if (TeraziValue > 0)
                             {
-                                double toplam1 = Math.Round(TeraziValue, 4);
-                                item.Miktar = Convert.ToDecimal(toplam1);
+                                double roundedMiktar = Math.Round(TeraziValue, 4);
+                                item.Miktar = Convert.ToDecimal(roundedMiktar);
                                 // The click handler is attached only to lines that are actually
                                 // added to the layout.
                                 item.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;

@@ -175,8 +175,8 @@ namespace ObroBex.Wpf.UserControls
                                 // check. A negative value lowers the existing line's quantity.
                                 if (miktar != null)
                                 {
-                                    decimal value1 = Math.Round(miktar.Value, 4);
-                                    Hareket.Miktar = Hareket.Miktar + value1;
+                                    decimal roundedMiktar = Math.Round(miktar.Value, 4);
+                                    Hareket.Miktar = Hareket.Miktar + roundedMiktar;
                                 }
                                 else
                                 {
@@ -248,8 +248,8 @@ namespace ObroBex.Wpf.UserControls
                             // falls back to manual entry.
                             if (TeraziValue > 0)
                             {
-                                double value1 = Math.Round((double)TeraziValue, 4);
-                                Hareket.Miktar = Convert.ToDecimal(value1);
+                                double roundedMiktar = Math.Round((double)TeraziValue, 4);
+                                Hareket.Miktar = Convert.ToDecimal(roundedMiktar);
                                 // The click handler is attached only to lines that are actually
                                 // added to the layout.
                                 Hareket.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
@@ -271,8 +271,8 @@ namespace ObroBex.Wpf.UserControls
 
                                     if (MiktarGiris.DialogResult == true)
                                     {
-                                        decimal value1 = Math.Round(MiktarGirisiPopup.GirilenMiktar, 4);
-                                        Hareket.Miktar = Convert.ToDecimal(value1);
+                                        decimal roundedMiktar = Math.Round(MiktarGirisiPopup.GirilenMiktar, 4);
+                                        Hareket.Miktar = Convert.ToDecimal(roundedMiktar);
                                         Hareket.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
                                         SepetLayoutEkle(Hareket);
                                         Hareket.TutarHesapla();
@@ -349,8 +349,8 @@ namespace ObroBex.Wpf.UserControls
                                         // negative one shows the alert and the line is discarded.
                                         if (MiktarGirisiPopup.GirilenMiktar > 0)
                                         {
-                                            decimal value1 = Math.Round(MiktarGirisiPopup.GirilenMiktar, 4);
-                                            Hareket.Miktar = Convert.ToDecimal(value1);
+                                            decimal roundedMiktar = Math.Round(MiktarGirisiPopup.GirilenMiktar, 4);
+                                            Hareket.Miktar = Convert.ToDecimal(roundedMiktar);
                                             Hareket.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
                                             SepetLayoutEkle(Hareket);
                                             Hareket.TutarHesapla();
