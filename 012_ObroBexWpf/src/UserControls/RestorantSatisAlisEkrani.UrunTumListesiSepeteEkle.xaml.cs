@@ -94,7 +94,7 @@ namespace ObroBex.Wpf.UserControls
                                         // The weight goes through double and is rounded to 4
                                         // places before the conversion to decimal. For example,
                                         // 1.23456 becomes 1.2346.
-                                        double value = Math.Round((double)TeraziValue, 4);
+                                        double value = Math.Round(TeraziValue, 4);
                                         Hareket.Miktar = Hareket.Miktar + Convert.ToDecimal(value);
                                     }
                                     else
@@ -248,7 +248,7 @@ namespace ObroBex.Wpf.UserControls
                             // falls back to manual entry.
                             if (TeraziValue > 0)
                             {
-                                double roundedMiktar = Math.Round((double)TeraziValue, 4);
+                                double roundedMiktar = Math.Round(TeraziValue, 4);
                                 Hareket.Miktar = Convert.ToDecimal(roundedMiktar);
                                 // The click handler is attached only to lines that are actually
                                 // added to the layout.
@@ -272,7 +272,7 @@ namespace ObroBex.Wpf.UserControls
                                     if (MiktarGiris.DialogResult == true)
                                     {
                                         decimal roundedMiktar = Math.Round(MiktarGirisiPopup.GirilenMiktar, 4);
-                                        Hareket.Miktar = Convert.ToDecimal(roundedMiktar);
+                                        Hareket.Miktar = roundedMiktar;
                                         Hareket.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
                                         SepetLayoutEkle(Hareket);
                                         Hareket.TutarHesapla();
@@ -350,7 +350,7 @@ namespace ObroBex.Wpf.UserControls
                                         if (MiktarGirisiPopup.GirilenMiktar > 0)
                                         {
                                             decimal roundedMiktar = Math.Round(MiktarGirisiPopup.GirilenMiktar, 4);
-                                            Hareket.Miktar = Convert.ToDecimal(roundedMiktar);
+                                            Hareket.Miktar = roundedMiktar;
                                             Hareket.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
                                             SepetLayoutEkle(Hareket);
                                             Hareket.TutarHesapla();
