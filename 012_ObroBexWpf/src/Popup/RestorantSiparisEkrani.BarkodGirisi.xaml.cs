@@ -221,7 +221,7 @@ namespace ObroBex.Wpf.Popup
                                         Classes.Genel.BeepPlay();
                                         // This alert shows the seven-character prefix, while the
                                         // confirm above shows the full text.
-                                        var result2 = JalmevexMessageBox.Alert($"{barkod} Barkodlu Ürün Bulunamadı");
+                                        JalmevexMessageBox.Alert($"{barkod} Barkodlu Ürün Bulunamadı");
 
                                     }
                                 }
@@ -302,7 +302,7 @@ namespace ObroBex.Wpf.Popup
                                 else
                                 {
                                     Classes.Genel.BeepPlay();
-                                    var result2 = JalmevexMessageBox.Alert($"{satir} Barkodlu Ürün Bulunamadı");
+                                    JalmevexMessageBox.Alert($"{satir} Barkodlu Ürün Bulunamadı");
                                 }
                                 // Barkodlu Ürün Bulunamadı
                             }
@@ -379,7 +379,7 @@ namespace ObroBex.Wpf.Popup
                                     else
                                     {
                                         Classes.Genel.BeepPlay();
-                                        var result2 = JalmevexMessageBox.Alert($"{barkod} Barkodlu Ürün Bulunamadı");
+                                        JalmevexMessageBox.Alert($"{barkod} Barkodlu Ürün Bulunamadı");
                                     }
                                 }
 
@@ -387,13 +387,13 @@ namespace ObroBex.Wpf.Popup
                             else
                             {
                                 Classes.Genel.BeepPlay();
-                                var result = JalmevexMessageBox.Alert($"Hatalı Barkod");
+                                JalmevexMessageBox.Alert($"Hatalı Barkod");
                             }
                         }
                         else
                         {
                             Classes.Genel.BeepPlay();
-                            var result = JalmevexMessageBox.Alert($"Hatalı Barkod");
+                            JalmevexMessageBox.Alert($"Hatalı Barkod");
                         }
                     }
                     else
@@ -449,7 +449,7 @@ namespace ObroBex.Wpf.Popup
                             else
                             {
                                 Classes.Genel.BeepPlay();
-                                var result2 = JalmevexMessageBox.Alert($"{txtBarcode.Text} Barkodlu Ürün Bulunamadı");
+                                JalmevexMessageBox.Alert($"{txtBarcode.Text} Barkodlu Ürün Bulunamadı");
                             }
                         }
                     }

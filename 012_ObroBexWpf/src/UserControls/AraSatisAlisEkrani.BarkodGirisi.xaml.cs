@@ -433,7 +433,7 @@ namespace ObroBex.Wpf.UserControls
                             else
                             {
                                 Genel.BeepPlay();
-                                bool sonuc1 = JalmevexMessageBox.Alert(txtBarcode.Text + " Barkodlu Ürün Bulunamadı");
+                                JalmevexMessageBox.Alert(txtBarcode.Text + " Barkodlu Ürün Bulunamadı");
                             }
                         }
                     }

@@ -421,7 +421,7 @@ namespace ObroBex.Wpf.UserControls
                             else
                             {
                                 Genel.BeepPlay();
-                                var ayni = JalmevexMessageBox.Alert(txtBarcode.Text + " Barkodlu Ürün Bulunamadı");
+                                JalmevexMessageBox.Alert(txtBarcode.Text + " Barkodlu Ürün Bulunamadı");
                             }
                         }
                     }
