@@ -190,8 +190,8 @@ namespace ObroBex.Wpf.UserControls
                                     if (Genel.AYARLAR.BAGIMSIZ_KULLANIM == false)
                                     {
                                         Genel.BeepPlay();
-                                        var ayni = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
-                                        if (ayni)
+                                        var result = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
+                                        if (result)
                                         {
                                             // The new stock card is prefilled with the full
                                             // 13-character label, not the 7-character key. The
@@ -249,8 +249,8 @@ namespace ObroBex.Wpf.UserControls
                                 if (Genel.AYARLAR.BAGIMSIZ_KULLANIM == false)
                                 {
                                     Genel.BeepPlay();
-                                    var ayni = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
-                                    if (ayni)
+                                    var result = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
+                                    if (result)
                                     {
                                         // Only this branch also copies the barcode into Code.
                                         // After the card is saved, the full extra-barcode lookup
@@ -337,8 +337,8 @@ namespace ObroBex.Wpf.UserControls
                                     if (Genel.AYARLAR.BAGIMSIZ_KULLANIM == false)
                                     {
                                         Genel.BeepPlay();
-                                        var ayni = JalmevexMessageBox.Confirm(barkod + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
-                                        if (ayni)
+                                        var result = JalmevexMessageBox.Confirm(barkod + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
+                                        if (result)
                                         {
                                             JalmevexPopup popup = new JalmevexPopup(new StokKartTanimlamaPopup(new DP_STOKLAR { Barcode = barkod }, true), true);
                                             popup.Baslik = "Stok Karti Ekle";
@@ -402,8 +402,8 @@ namespace ObroBex.Wpf.UserControls
                             if (Genel.AYARLAR.BAGIMSIZ_KULLANIM == false)
                             {
                                 Genel.BeepPlay();
-                                var ayni = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
-                                if (ayni)
+                                var result = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
+                                if (result)
                                 {
                                     JalmevexPopup popup = new JalmevexPopup(new StokKartTanimlamaPopup(new DP_STOKLAR { Barcode = txtBarcode.Text }, true), true);
                                     popup.Baslik = "Stok Karti Ekle";
