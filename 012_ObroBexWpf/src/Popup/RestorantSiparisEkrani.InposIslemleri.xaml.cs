@@ -381,10 +381,8 @@ namespace ObroBex.Wpf.Popup
                         // The Z and receipt numbers are read only after confirmation, so they come
                         // from the sale the register has just finished.
                         InposExt.SaleState(timeout, out state, ref totals, ref receipt);
-                        OdemeTipi odemeTipi1 = OdemeTipi.NAKIT;
-                        odemeTipi1 = odemeTipi;
 
-                        KasaOperasyonu(odemeTipi1, receipt.zNo, receipt.receiptNo);
+                        KasaOperasyonu(odemeTipi, receipt.zNo, receipt.receiptNo);
 
                         if (odemeTipi == OdemeTipi.KREDIKARTI)
                         {
@@ -585,10 +583,8 @@ namespace ObroBex.Wpf.Popup
                         if (Genel.PosSatisSonlandirPopup.DialogResult == true)
                         {
                             InposExt.SaleState(timeout, out state, ref totals, ref receipt);
-                            OdemeTipi odemeTipi1 = OdemeTipi.NAKIT;
-                            odemeTipi1 = odemeTipi;
 
-                            KasaOperasyonu(odemeTipi1, receipt.zNo, receipt.receiptNo);
+                            KasaOperasyonu(odemeTipi, receipt.zNo, receipt.receiptNo);
 
                             if (odemeTipi == OdemeTipi.KREDIKARTI)
                             {
