@@ -53,7 +53,7 @@ namespace ObroBex.Wpf.Popup
 
             Genel.LoadingPanelClose();
             UrunlerGrid.Visibility = Visibility.Hidden;
-            var genislik = Genel.CreateDynamicGrid(UrunlerGrid, serachResult.Count(), Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Genel.CreateDynamicGrid(UrunlerGrid, serachResult.Count(), Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
 
             UrunlerGrid.Visibility = Visibility.Visible;
             UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;
@@ -256,7 +256,7 @@ namespace ObroBex.Wpf.Popup
             if (AramaAktifMi == false)
             {
                 UrunlerGrid.Visibility = Visibility.Hidden;
-                var genislik = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count(), Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+                Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count(), Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
 
                 UrunlerGrid.Visibility = Visibility.Visible;
                 UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;

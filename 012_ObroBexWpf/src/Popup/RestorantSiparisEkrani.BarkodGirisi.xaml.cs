@@ -467,7 +467,7 @@ namespace ObroBex.Wpf.Popup
                     AramaAktifMi = false;
                     UrunlerGrid.Visibility = Visibility.Hidden;
                     // Butonların otomatik yerleşmesini ayarlayın.
-                    var da = Classes.Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Classes.Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+                    Classes.Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Classes.Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
                     UrunlerGrid.Visibility = Visibility.Visible;
                     UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;
                     PLUUrunDoldur(PLUUrunListesi.ToList());

@@ -303,7 +303,7 @@ namespace ObroBex.Wpf.Popup
             // The grid is kept hidden while it is rebuilt for the PLU count and configured column
             // count.
             UrunlerGrid.Visibility = Visibility.Hidden;
-            var gridLenght = Classes.Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count(), Classes.Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Classes.Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count(), Classes.Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
             UrunlerGrid.Visibility = Visibility.Visible;
             // The LayoutUpdated handler is detached before PLUUrunDoldur fills the grid.
             UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;

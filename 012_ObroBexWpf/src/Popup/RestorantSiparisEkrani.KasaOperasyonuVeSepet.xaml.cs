@@ -329,7 +329,7 @@ namespace ObroBex.Wpf.Popup
             UrunlerGrid.Visibility = Visibility.Hidden;
             // The grid is sized for the full PLU list rather than the filtered group, and it stays
             // hidden while it is rebuilt. SATIS_EKRANI_SUTUN_SAYISI must be set, or Value throws.
-            GridLength gridLength = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
             UrunlerGrid.Visibility = Visibility.Visible;
             UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;
             #endregion
@@ -514,7 +514,7 @@ namespace ObroBex.Wpf.Popup
                     #region SrüklenebilirPanelGridVisible
 
                     UrunlerGrid.Visibility = Visibility.Hidden;
-                    GridLength gridLength = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+                    Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
                     UrunlerGrid.Visibility = Visibility.Visible;
                     UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;
                     #endregion

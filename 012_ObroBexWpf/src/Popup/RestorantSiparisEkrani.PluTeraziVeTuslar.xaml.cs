@@ -65,7 +65,7 @@ namespace ObroBex.Wpf.Popup
             UrunlerGrid.Visibility = System.Windows.Visibility.Hidden;
             // The grid is hidden while being rebuilt and built again in UrunlerGrid_LayoutUpdated
             // once real widths are known.
-            var width = Classes.Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Classes.Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Classes.Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Classes.Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
             UrunlerGrid.Visibility = System.Windows.Visibility.Visible;
             UrunlerGrid.LayoutUpdated += UrunlerGrid_LayoutUpdated;
         }
@@ -123,7 +123,7 @@ namespace ObroBex.Wpf.Popup
             // is read here and not in InitializeGrid. It is 0 when the grid has no columns.
             Classes.Genel.PLUSutunGenisligi = UrunlerGrid.ColumnDefinitions.Count > 0 ? UrunlerGrid.ColumnDefinitions[0].ActualWidth : 0;
             UrunlerGrid.Visibility = System.Windows.Visibility.Hidden;
-            var width = Classes.Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Classes.Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Classes.Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Classes.Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
             UrunlerGrid.Visibility = System.Windows.Visibility.Visible;
             // Not awaited, so the handler returns before the buttons exist if pre-warming still
             // has to finish.

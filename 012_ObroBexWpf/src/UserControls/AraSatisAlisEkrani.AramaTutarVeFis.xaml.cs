@@ -57,7 +57,7 @@ namespace ObroBex.Wpf.UserControls
             }
             Genel.LoadingPanelClose();
             UrunlerGrid.Visibility = Visibility.Visible;
-            var genislik = Genel.CreateDynamicGrid(UrunlerGrid, serachResult.Count,Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Genel.CreateDynamicGrid(UrunlerGrid, serachResult.Count,Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
            UrunlerGrid.Visibility = Visibility.Hidden;
             UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;
             //Eğer sadece bir ürün bulda ise ona göre ürün işlemleri yapması gerekiyor. Ve ürün bulmuş ise ürüne çift basma işlemi olması gerekiyor.
@@ -279,7 +279,7 @@ namespace ObroBex.Wpf.UserControls
             if (!AramaAktifMi)
             {
                 UrunlerGrid.Visibility = Visibility.Visible;
-                var genislik = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+                Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
                 UrunlerGrid.Visibility = Visibility.Hidden;
                 UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;
 

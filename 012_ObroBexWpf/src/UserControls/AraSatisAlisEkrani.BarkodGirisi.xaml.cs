@@ -452,7 +452,7 @@ namespace ObroBex.Wpf.UserControls
                     //arama
                     AramaAktifMi = false;
                     UrunlerGrid.Visibility = Visibility.Hidden;
-                    var gridLenght = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count(), TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+                    Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count(), TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
                     UrunlerGrid.Visibility = Visibility.Visible;
                     // ContinueWith runs off the UI thread, so the Specode buttons are built
                     // through Dispatcher.Invoke.

@@ -89,7 +89,7 @@ namespace ObroBex.Wpf.UserControls
         private async void btn_plu_urun_goster_my_Click(object sender, RoutedEventArgs e)
         {
             UrunlerGrid.Visibility = Visibility.Hidden;
-            var panelWidth = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
             UrunlerGrid.Visibility = Visibility.Visible;
 
             // Removing a handler that was never attached is harmless in C#. After this, layout

@@ -318,7 +318,7 @@ namespace ObroBex.Wpf.UserControls
 		// The grid is hidden while it is rebuilt and shown again before the products are filled
 		// in.
 		UrunlerGrid.Visibility = System.Windows.Visibility.Hidden;
-		var genislik = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+		Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
 		
 		UrunlerGrid.Visibility = System.Windows.Visibility.Visible;
 
@@ -341,7 +341,7 @@ namespace ObroBex.Wpf.UserControls
 			.ThenBy(x => x.Name)
 			.ToList();	
 		UrunlerGrid.Visibility = System.Windows.Visibility.Hidden;
-		var genislik = Genel.CreateDynamicGrid(UrunlerGrid, liste.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+		Genel.CreateDynamicGrid(UrunlerGrid, liste.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
 
 		UrunlerGrid.Visibility = System.Windows.Visibility.Visible;
 		UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;

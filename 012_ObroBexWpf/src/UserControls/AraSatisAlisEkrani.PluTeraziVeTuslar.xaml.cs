@@ -65,7 +65,7 @@ namespace ObroBex.Wpf.UserControls
             // Layout hazırlanırken grid'i gizle
             UrunlerGrid.Visibility = Visibility.Hidden;
 
-            var grid = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
 
             // Şimdi visible yap, layout hazır
             UrunlerGrid.Visibility = Visibility.Visible;
@@ -122,7 +122,7 @@ namespace ObroBex.Wpf.UserControls
             // built twice. It is 0 when the grid has no columns.
             Genel.PLUSutunGenisligi = UrunlerGrid.ColumnDefinitions.Count > 0 ? UrunlerGrid.ColumnDefinitions[0].ActualWidth : 0;
             UrunlerGrid.Visibility = Visibility.Hidden;
-            var grid = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
             UrunlerGrid.Visibility = Visibility.Visible;
 
             // İlk 50 ürünü doldur

@@ -63,7 +63,7 @@ namespace ObroBex.Wpf.UserControls
             // The grid is hidden while its rows and columns are rebuilt for the result count, then
             // shown again.
             UrunlerGrid.Visibility = Visibility.Hidden;
-            GridLength genislik = Genel.CreateDynamicGrid(UrunlerGrid, serachResult.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Genel.CreateDynamicGrid(UrunlerGrid, serachResult.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
             UrunlerGrid.Visibility = Visibility.Visible;
 
             UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;
@@ -272,7 +272,7 @@ namespace ObroBex.Wpf.UserControls
             if (AramaAktifMi == false)
             {
                 UrunlerGrid.Visibility = Visibility.Hidden;
-                GridLength genislik2 = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+                Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
                 UrunlerGrid.Visibility = Visibility.Visible;
 
 

@@ -444,7 +444,7 @@ namespace ObroBex.Wpf.UserControls
                     // The grid is hidden while its rows and columns are recreated, then shown
                     // before it is filled.
                     UrunlerGrid.Visibility = Visibility.Hidden;
-                    var im = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+                    Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
                     UrunlerGrid.Visibility = Visibility.Visible;
                     // The layout handler is detached before the PLU buttons are filled in.
                     UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;

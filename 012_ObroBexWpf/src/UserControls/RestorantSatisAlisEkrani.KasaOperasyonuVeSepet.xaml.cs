@@ -324,7 +324,7 @@ namespace ObroBex.Wpf.UserControls
             UrunlerGrid.Visibility = Visibility.Hidden;
             // The grid is sized from the whole PLU list, not from the filtered category, so every
             // category gets as many cells as the full list.
-            GridLength gr = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
             UrunlerGrid.Visibility = Visibility.Visible;
             // Removing a handler that is not attached does nothing, so this is safe to repeat.
             UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;
@@ -611,7 +611,7 @@ namespace ObroBex.Wpf.UserControls
                 {
                     AramaAktifMi = false;
                     UrunlerGrid.Visibility = Visibility.Hidden;
-                    GridLength gr = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+                    Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count, Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
                     UrunlerGrid.Visibility = Visibility.Visible;
                     UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;
                     PLUUrunDoldur(PLUUrunListesi.ToList());
