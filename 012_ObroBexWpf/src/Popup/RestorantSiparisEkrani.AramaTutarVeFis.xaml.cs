@@ -184,8 +184,8 @@ namespace ObroBex.Wpf.Popup
                 // The register line is deleted only when the register is enabled and connected.
                 if (Genel.TerminalAyar.YAZARKASA_AKTIF == true && Genel.YazarKasaBaglandimi == true)
                 {
-                    var rt = new Inpos.InposEcrSaleTotals();
-                    var ent = Inpos.InposExt.DeleteSaleItem(timeout, (uint)unwantedSalekey, ref rt);
+                    var totals = new Inpos.InposEcrSaleTotals();
+                    var result = Inpos.InposExt.DeleteSaleItem(timeout, (uint)unwantedSalekey, ref totals);
                 }
                 TutarHesapla();
                 UpdateCustomerDisplay();
