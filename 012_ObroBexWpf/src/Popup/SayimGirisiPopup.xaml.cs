@@ -162,14 +162,14 @@ namespace ObroBex.Wpf.Popup
                     // trCode 51. If counted equals remaining, the Cikis branch is taken and the
                     // amount is 0.
                     decimal fark = Math.Abs(sayimmiktari - kalan);
-                    Sign s = sayimmiktari > kalan ? Sign.Giris : Sign.Cikis;
+                    Sign yon = sayimmiktari > kalan ? Sign.Giris : Sign.Cikis;
                     short ioCode = 0;
                     short trCode = 0;
                     // The document number is a 10-character slice of a new GUID. The header is
                     // read back by this number, so it must match the value just added.
                     string belgeno = Guid.NewGuid().ToString().Substring(0, 10);
                     DateTime tarih = DateTime.Now;
-                    if ((s) == Sign.Giris)
+                    if (yon == Sign.Giris)
                     {
                         ioCode = 1;
                         trCode = (short)FisTuru.SayimFazlasiFisi;
