@@ -1,6 +1,6 @@
 // Stand-in for the DevExpress format-rule model (XtraEditors FormatRuleBase / FormatConditionRule* kinds,
 // XtraGrid GridFormatRule and its collection) and the rule-manager contract the part
-// 003_DevExpressXtraEditorsFrames builds on (IFormatRule, RuleType). Written by helper dxreports from the
+// 003_DevExpressXtraEditorsFrames builds on (IFormatRule, RuleType). Written from the
 // callers: 003's FormatRule and SelvaVan's grid designers. Rules only hold their settings here.
 using System;
 using System.Collections;

@@ -1,5 +1,5 @@
-// Stand-in for DevExpress XtraGrid format rules (GridFormatRule; the view's FormatRules collection is dxwin's).
-// Written by helper dxreports from SelvaVan's grid designers (GridView.FormatRules.Add(GridFormatRule)).
+// Stand-in for DevExpress XtraGrid format rules (GridFormatRule; the view's FormatRules collection is in GridViews.cs).
+// Written from SelvaVan's grid designers (GridView.FormatRules.Add(GridFormatRule)).
 // The rules hold their settings; their conditions name no appearance, so they change nothing on screen.
 
 namespace DevExpress.XtraGrid

@@ -1,6 +1,6 @@
 // Stand-in for the DevExpress list box base classes (XtraEditors BaseListBoxControl, BaseImageListBoxControl)
 // and the HTML-template value context of list box items (XtraEditors.ViewInfo.ListBoxHtmlContext). Written
-// by helper dxreports from the callers in part 006_DevExpressXtraEditors. A list box lists its Items, or the
+// from the callers in part 006_DevExpressXtraEditors. A list box lists its Items, or the
 // rows of its DataSource; an image list box also gives each item's image.
 using System;
 using System.Collections;

@@ -1,6 +1,6 @@
 // Stand-in for the DevExpress localizer pattern (Utils.Localization.XtraLocalizer<T>, XtraEditors.Controls
 // Localizer/StringId): a table of UI strings per id, replaceable by assigning another active localizer.
-// Written by helper dxreports for part 003's FormatRule, which names its rules through it.
+// Written for part 003's FormatRule, which names its rules through it.
 using System.Collections.Generic;
 
 namespace DevExpress.Utils.Localization
@@ -12,13 +12,13 @@ namespace DevExpress.Utils.Localization
         protected virtual void PopulateStringTable() { }
         protected void AddString(T id, string text) => strings[id] = text;
         public virtual string GetLocalizedString(T id) => strings.TryGetValue(id, out var s) ? s : id.ToString();
-        // Added by helper dxwpf for 012_ObroBexWpf (App), which replaces the WPF message-box and grid texts this way.
+        // Added for 012_ObroBexWpf (App), which replaces the WPF message-box and grid texts this way.
         /// <summary>The localizer in use for the ids of T, as a program sets it (null until then).</summary>
         public static XtraLocalizer<T> Active { get; set; }
         public static void SetActiveLocalizerProvider(ActiveLocalizerProvider<T> provider) => Active = provider.GetActiveLocalizer();
     }
 
-    /// <summary>Hands out the active localizer (added by helper dxwpf for 012_ObroBexWpf).</summary>
+    /// <summary>Hands out the active localizer (added for 012_ObroBexWpf).</summary>
     public abstract class ActiveLocalizerProvider<T> where T : struct
     {
         readonly XtraLocalizer<T> localizer;
