@@ -32,7 +32,7 @@ namespace InvPlusDBProvider
             {
                 // Replaces the per-row CreditDays set in BuildPayment with the account's credit
                 // period, so call this after BuildPayment.
-                payment.CreditDays = (int)Head.CreditDays;
+                payment.CreditDays = Head.CreditDays;
                 // Days since the bill, counted from today's local date. For a bill dated 1 March
                 // checked on 11 March, this is 10. A bill dated in the future gives a negative
                 // value.

@@ -76,7 +76,7 @@ namespace InvPlusDBProvider
                         rt.rate_name = "ITEM RATE";
                         itm.Item_Rates.Add(rt);
                     }
-                    else if (rt.link_inv_id == (long)itm.ledger_id)
+                    else if (rt.link_inv_id == itm.ledger_id)
                     {
                         rt.rate_name = "LEDGER RATE";
                         itm.Item_Rates.Add(rt);

@@ -35,7 +35,7 @@ namespace InvPlusDBProvider
             {
                 // This overwrites the LedgerId that BuildPayment copied from the row, so the
                 // stamped payment always carries the header's ledger.
-                payment.LedgerId = (int)Head.LedgerId;
+                payment.LedgerId = Head.LedgerId;
                 TimeSpan age = BranchContext.Current.WorkingDate - payment.BillDate;
                 // TimeSpan.Days drops the fraction, so 36 hours gives 1. A bill dated after the
                 // working date gives a negative value.
@@ -66,7 +66,7 @@ namespace InvPlusDBProvider
                 // caller's item. Rates and Units must be non-null, or Where throws.
                 filter.Item.Rates = Rates.Where(filter.MatchesRate).ToList();
                 filter.Item.Uoms = Units.Where(filter.MatchesUom).ToList();
-                filter.Item.ItemGroup = ((IEnumerable<Item_groups>)BranchContext.Current.ItemGroups).FirstOrDefault(filter.MatchesItemGroup);
+                filter.Item.ItemGroup = BranchContext.Current.ItemGroups.FirstOrDefault(filter.MatchesItemGroup);
                 // An item whose group is not found in the branch's groups gets precision 1.
                 filter.Item.Precision = filter.Item.ItemGroup != null ? filter.Item.ItemGroup.Precision : 1;
             }

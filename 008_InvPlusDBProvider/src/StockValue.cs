@@ -31,7 +31,7 @@ namespace InvPlusDBProvider
                 + " order by RefDate",
                 new { ItemId = selectedItem.Item_Id, ToDate = toDate.ToString("yyyy-MM-dd"), Location = options ?? "" }).ToList();
 
-            int rateType = (int)(selectedItem.CostingMethod ?? (int)RateType.Purchase);
+            int rateType = selectedItem.CostingMethod ?? (int)RateType.Purchase;
             var filter = new StockReportFilter { Item = selectedItem, AsOfDate = toDate };
             var result = new List<Items_StockReports>();
             foreach (var batch in moves.GroupBy(m => new StockKey<long, string>(selectedItem.Item_Id, m.BatchNo ?? "")))
