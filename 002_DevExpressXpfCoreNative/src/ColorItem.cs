@@ -6,7 +6,7 @@ namespace DevExpress.Xpf.Core.Native {
             Color = color;
             // The image is rendered once here; both properties are get-only, so they never change
             // afterwards.
-            Image = WpfSvgRenderer.CreateImageSource(SvgImageBuilder.BuildFromString(BuildSvgContent(Color)), (Size?)null, (WpfSvgPalette)null, (string)null, (bool?)null, true);
+            Image = WpfSvgRenderer.CreateImageSource(SvgImageBuilder.BuildFromString(BuildSvgContent(Color)), null, null, null, null, true);
         }
         public string Color { get; }
         public ImageSource Image { get; }
