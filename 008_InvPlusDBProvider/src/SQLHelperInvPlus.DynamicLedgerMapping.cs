@@ -41,16 +41,16 @@ namespace InvPlusDBProvider
             internal General_Ledger MapLedger(object row)
             {
                 General_Ledger ledger = new General_Ledger();
-                ledger.head_name = ConvertTo<string>(GetMember(row, StringTable.bbl(20874)));
-                ledger.Debit = ConvertTo<decimal?>(InvokeConvert(StringTable.bbl(28273), GetMember(row, StringTable.bbl(28263))));
-                ledger.Credit = ConvertTo<decimal?>(InvokeConvert(StringTable.bbl(28273), GetMember(row, StringTable.bbl(28270))));
-                ledger.Trans_Date = ConvertTo<DateTime?>(InvokeConvert(StringTable.bbl(28264), GetMember(row, StringTable.bbl(28255))));
-                ledger.head_id = ConvertTo<long?>(InvokeConvert(StringTable.bbl(28248), GetMember(row, StringTable.bbl(28224))));
+                ledger.head_name = ConvertTo<string>(GetMember(row, StringTable.Get(20874)));
+                ledger.Debit = ConvertTo<decimal?>(InvokeConvert(StringTable.Get(28273), GetMember(row, StringTable.Get(28263))));
+                ledger.Credit = ConvertTo<decimal?>(InvokeConvert(StringTable.Get(28273), GetMember(row, StringTable.Get(28270))));
+                ledger.Trans_Date = ConvertTo<DateTime?>(InvokeConvert(StringTable.Get(28264), GetMember(row, StringTable.Get(28255))));
+                ledger.head_id = ConvertTo<long?>(InvokeConvert(StringTable.Get(28248), GetMember(row, StringTable.Get(28224))));
                 // Unlike the nullable targets above, this conversion to long has no null to fall
                 // back on, so a value the Convert method maps to null makes the row fail here.
-                ledger.LedgerID = ConvertTo<long>(InvokeConvert(StringTable.bbl(28248), GetMember(row, StringTable.bbl(28232))));
-                ledger.narration = ConvertTo<string>(GetMember(row, StringTable.bbl(28222)));
-                ledger.VOUCHER_NO = ConvertTo<string>(GetMember(row, StringTable.bbl(28216)));
+                ledger.LedgerID = ConvertTo<long>(InvokeConvert(StringTable.Get(28248), GetMember(row, StringTable.Get(28232))));
+                ledger.narration = ConvertTo<string>(GetMember(row, StringTable.Get(28222)));
+                ledger.VOUCHER_NO = ConvertTo<string>(GetMember(row, StringTable.Get(28216)));
                 return ledger;
             }
 

@@ -31,25 +31,25 @@ namespace InvPlusDBProvider
 
             internal bool CheckEntryFlag(General_Ledger entry)
             {
-                return entry.TableName == StringTable.bbl(28479);
+                return entry.TableName == StringTable.Get(28479);
             }
 
 
             internal void SetEntryFlag(General_Ledger entry)
             {
-                entry.PR = StringTable.bbl(28477);
+                entry.PR = StringTable.Get(28477);
             }
 
 
             internal bool CheckEntryStatus(General_Ledger entry)
             {
-                return entry.TableName == StringTable.bbl(28472);
+                return entry.TableName == StringTable.Get(28472);
             }
 
 
             internal void SetEntryStatus(General_Ledger entry)
             {
-                entry.PR = StringTable.bbl(28454);
+                entry.PR = StringTable.Get(28454);
             }
 
 

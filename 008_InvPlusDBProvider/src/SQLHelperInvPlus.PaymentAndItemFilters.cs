@@ -25,7 +25,7 @@ namespace InvPlusDBProvider
                 // A zero amount is not greater than zero, so it takes the second label, the same
                 // as a negative amount. The label text comes from the string table, not from this
                 // code.
-                payment.DrCr = row.Amount > 0 ? StringTable.bbl(27913) : StringTable.bbl(27914);
+                payment.DrCr = row.Amount > 0 ? StringTable.Get(27913) : StringTable.Get(27914);
                 payment.Paid = Convert.ToDecimal(row.Paid);
                 payment.LedgerId = Convert.ToInt32(row.LedgerId);
                 return payment;

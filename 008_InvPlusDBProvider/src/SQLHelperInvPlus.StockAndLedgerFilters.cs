@@ -29,7 +29,7 @@ namespace InvPlusDBProvider
                 // A zero comparison result means the as-of date equals the branch date. That
                 // choice picks which of the two status strings the report must carry.
                 bool sameDate = AsOfDate.CompareTo(BranchContext.Current.FinancialYear.StartDate) == 0;
-                return status == (sameDate ? StringTable.bbl(27814) : StringTable.bbl(27835));
+                return status == (sameDate ? StringTable.Get(27814) : StringTable.Get(27835));
             }
         }
 
@@ -174,14 +174,14 @@ namespace InvPlusDBProvider
                         char code = entryCode[EmbeddedResources.GetInt(1)];
                         if (code == EmbeddedResources.GetInt(51))
                         {
-                            if (entryCode == StringTable.bbl(27813))
+                            if (entryCode == StringTable.Get(27813))
                             {
                                 ledger.BookType = SingletonHolder398.coe();
                             }
                         }
                         else if (code == EmbeddedResources.GetInt(52))
                         {
-                            if (entryCode == StringTable.bbl(27808))
+                            if (entryCode == StringTable.Get(27808))
                             {
                                 ledger.BookType = SingletonHolder400.coi();
                             }
@@ -191,7 +191,7 @@ namespace InvPlusDBProvider
 
                 // This check runs after the code mapping, so when the field matches it overrides
                 // any kind set above and also sets the extra default.
-                if (ledger.TableName == StringTable.bbl(27823))
+                if (ledger.TableName == StringTable.Get(27823))
                 {
                     ledger.BookType = SingletonHolder407.cow();
                     ledger.head_name = SingletonHolder408.coy();

@@ -31,7 +31,7 @@ namespace InvPlusDBProvider
                  itemLst = lst.Where(itemFilter.MatchesItemId).ToList();
                  // The saleable split applies only when this company-level check passes; otherwise
                  // saleable and non-saleable rows are valued together.
-                 if (Company_Id == StringTable.bbl(8163))
+                 if (Company_Id == StringTable.Get(8163))
                  {
                      if (Is_Saleable == true)
                          itemLst = itemLst.Where(t => t.is_saleable == true).ToList();
@@ -109,7 +109,7 @@ namespace InvPlusDBProvider
 
                  itemLst = lst.Where(itemFilter.MatchesItemIdSecond).ToList();
 
-                 if (Company_Id == StringTable.bbl(8163))
+                 if (Company_Id == StringTable.Get(8163))
                  {
                      if (Is_Saleable == true)
                          itemLst = itemLst.Where(t => t.is_saleable == true).ToList();
@@ -195,7 +195,7 @@ namespace InvPlusDBProvider
              // single-company data runs the queries without it.
              if (BranchContext.Current.Branches.Count() > 1)
              {
-                 companyclause = StringTable.bbl(8174) + ResolvedBranchId.ToString();
+                 companyclause = StringTable.Get(8174) + ResolvedBranchId.ToString();
              }
 
              sb = new StringBuilder();
@@ -205,36 +205,36 @@ namespace InvPlusDBProvider
              // every other head gets the shorter form.
              if (head.HeadId == BranchContext.Current.LossAndProfitHeadId)
              {
-                 sb.Append(StringTable.bbl(8159));
+                 sb.Append(StringTable.Get(8159));
 
                  sb.Append(string.Format(SQLTraderTransactionOB, head.Head_Number, companyclause));
 
-                 sb.Append(StringTable.bbl(7339));
+                 sb.Append(StringTable.Get(7339));
                  obArgs = new object[5];
                  obArgs[0] = head.Head_Number;
                  obArgs[1] = BranchContext.Current.FinancialYear.StartDate.ToString("yyyy-MM-dd");
                  obArgs[2] = BranchContext.Current.FinancialYear.EndDate.ToString("yyyy-MM-dd");
-                 obArgs[3] = StringTable.bbl(7325);
+                 obArgs[3] = StringTable.Get(7325);
                  obArgs[4] = companyclause;
-                 sb.Append(string.Format(SQLTraderTransaction, obArgs) + StringTable.bbl(7306));
+                 sb.Append(string.Format(SQLTraderTransaction, obArgs) + StringTable.Get(7306));
 
-                 sb.Append(StringTable.bbl(7339));
+                 sb.Append(StringTable.Get(7339));
                  obArgs = new object[4];
                  obArgs[0] = head.Head_Number;
                  obArgs[1] = BranchContext.Current.FinancialYear.StartDate.ToString("yyyy-MM-dd");
                  obArgs[2] = BranchContext.Current.FinancialYear.EndDate.ToString("yyyy-MM-dd");
                  obArgs[3] = companyclause;
-                 sb.Append(string.Format(StringTable.bbl(7216), obArgs));
+                 sb.Append(string.Format(StringTable.Get(7216), obArgs));
 
-                 sb.Append(StringTable.bbl(7525));
+                 sb.Append(StringTable.Get(7525));
              }
              else
              {
-                 sb.Append(StringTable.bbl(7534));
+                 sb.Append(StringTable.Get(7534));
 
                  sb.Append(string.Format(SQLTraderTransactionOB, head.Head_Number, companyclause));
 
-                 sb.Append(StringTable.bbl(7339));
+                 sb.Append(StringTable.Get(7339));
                  obArgs = new object[5];
                  obArgs[0] = head.Head_Number;
                  obArgs[1] = BranchContext.Current.FinancialYear.StartDate.ToString("yyyy-MM-dd");
@@ -243,9 +243,9 @@ namespace InvPlusDBProvider
                  obArgs[4] = companyclause;
                  // This form strips a fragment from the transaction template and passes an empty
                  // string for the fourth argument, so its output differs from the branch above.
-                 sb.Append(string.Format(SQLTraderTransaction.Replace(StringTable.bbl(7441), ""), obArgs));
+                 sb.Append(string.Format(SQLTraderTransaction.Replace(StringTable.Get(7441), ""), obArgs));
 
-                 sb.Append(StringTable.bbl(7525));
+                 sb.Append(StringTable.Get(7525));
              }
 
              // The finished SQL text is logged before any task starts.

@@ -69,12 +69,12 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsGroupFlag20978(Items_StockReports item)
             {
-                return item.ItemGroupName == StringTable.bbl(20978);
+                return item.ItemGroupName == StringTable.Get(20978);
             }
 
             internal bool IsCategoryFlag20977(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20977);
+                return item.CategoryName == StringTable.Get(20977);
             }
 
             /// <summary>
@@ -89,7 +89,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20991(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20991);
+                return item.CategoryName == StringTable.Get(20991);
             }
 
             /// <summary>
@@ -103,7 +103,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20989(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20989);
+                return item.CategoryName == StringTable.Get(20989);
             }
 
             internal decimal GetPurchaseAmountB(Items_StockReports item)
@@ -113,7 +113,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20987(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20987);
+                return item.CategoryName == StringTable.Get(20987);
             }
 
             internal decimal GetPurchaseAmountC(Items_StockReports item)
@@ -123,7 +123,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20985(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20985);
+                return item.CategoryName == StringTable.Get(20985);
             }
 
             internal decimal GetPurchaseAmountD(Items_StockReports item)
@@ -133,7 +133,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20967(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20967);
+                return item.CategoryName == StringTable.Get(20967);
             }
 
             internal decimal GetPurchaseAmountE(Items_StockReports item)
@@ -143,7 +143,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20965(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20965);
+                return item.CategoryName == StringTable.Get(20965);
             }
 
             internal decimal GetPurchaseAmountF(Items_StockReports item)
@@ -153,7 +153,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20960(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20960);
+                return item.CategoryName == StringTable.Get(20960);
             }
 
             internal decimal GetPurchaseAmountG(Items_StockReports item)
@@ -163,7 +163,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20972(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20972);
+                return item.CategoryName == StringTable.Get(20972);
             }
 
             internal decimal GetPurchaseAmountH(Items_StockReports item)
@@ -173,7 +173,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20970(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20970);
+                return item.CategoryName == StringTable.Get(20970);
             }
 
             internal decimal GetSalesAmountB(Items_StockReports item)
@@ -183,7 +183,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20968(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20968);
+                return item.CategoryName == StringTable.Get(20968);
             }
 
             internal decimal GetSalesAmountC(Items_StockReports item)
@@ -193,7 +193,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20950(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20950);
+                return item.CategoryName == StringTable.Get(20950);
             }
 
             internal decimal GetSalesAmountD(Items_StockReports item)
@@ -203,7 +203,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20948(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20948);
+                return item.CategoryName == StringTable.Get(20948);
             }
 
             internal decimal GetSalesAmountE(Items_StockReports item)
@@ -213,7 +213,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20946(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20946);
+                return item.CategoryName == StringTable.Get(20946);
             }
 
             internal decimal GetSalesAmountF(Items_StockReports item)
@@ -223,7 +223,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20945(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20945);
+                return item.CategoryName == StringTable.Get(20945);
             }
 
             internal decimal GetSalesAmountG(Items_StockReports item)
@@ -233,7 +233,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20957(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20957);
+                return item.CategoryName == StringTable.Get(20957);
             }
 
             internal decimal GetSalesAmountH(Items_StockReports item)
@@ -243,7 +243,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20955(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20955);
+                return item.CategoryName == StringTable.Get(20955);
             }
 
             internal decimal GetPurchaseAmountI(Items_StockReports item)
@@ -253,7 +253,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20934(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20934);
+                return item.CategoryName == StringTable.Get(20934);
             }
 
             internal decimal GetPurchaseAmountJ(Items_StockReports item)
@@ -263,7 +263,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20930(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20930);
+                return item.CategoryName == StringTable.Get(20930);
             }
 
             internal decimal GetPurchaseAmountK(Items_StockReports item)
@@ -273,7 +273,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20928(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20928);
+                return item.CategoryName == StringTable.Get(20928);
             }
 
             internal decimal GetPurchaseAmountL(Items_StockReports item)
@@ -283,7 +283,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20942(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20942);
+                return item.CategoryName == StringTable.Get(20942);
             }
 
             internal decimal GetPurchaseAmountM(Items_StockReports item)
@@ -293,7 +293,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20940(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20940);
+                return item.CategoryName == StringTable.Get(20940);
             }
 
             internal decimal GetPurchaseAmountN(Items_StockReports item)
@@ -303,7 +303,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20938(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20938);
+                return item.CategoryName == StringTable.Get(20938);
             }
 
             internal decimal GetSalesAmountI(Items_StockReports item)
@@ -313,7 +313,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20937(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20937);
+                return item.CategoryName == StringTable.Get(20937);
             }
 
             internal decimal GetSalesAmountJ(Items_StockReports item)
@@ -323,7 +323,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20917(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20917);
+                return item.CategoryName == StringTable.Get(20917);
             }
 
             internal decimal GetSalesAmountK(Items_StockReports item)
@@ -333,7 +333,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20915(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20915);
+                return item.CategoryName == StringTable.Get(20915);
             }
 
             internal decimal GetSalesAmountL(Items_StockReports item)
@@ -343,7 +343,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20913(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20913);
+                return item.CategoryName == StringTable.Get(20913);
             }
 
             internal decimal GetSalesAmountM(Items_StockReports item)
@@ -353,7 +353,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20927(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20927);
+                return item.CategoryName == StringTable.Get(20927);
             }
 
             internal decimal GetSalesAmountN(Items_StockReports item)
@@ -363,7 +363,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20925(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20925);
+                return item.CategoryName == StringTable.Get(20925);
             }
 
             /// <summary>
@@ -376,7 +376,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20923(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20923);
+                return item.CategoryName == StringTable.Get(20923);
             }
 
             internal decimal GetReturnAmountB(Items_StockReports item)
@@ -386,7 +386,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20921(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20921);
+                return item.CategoryName == StringTable.Get(20921);
             }
 
             internal decimal GetReturnAmountC(Items_StockReports item)
@@ -396,7 +396,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20903(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20903);
+                return item.CategoryName == StringTable.Get(20903);
             }
 
             internal decimal GetReturnAmountD(Items_StockReports item)
@@ -406,7 +406,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20901(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20901);
+                return item.CategoryName == StringTable.Get(20901);
             }
 
             internal decimal GetReturnAmountE(Items_StockReports item)
@@ -416,7 +416,7 @@ namespace InvPlusDBProvider
 
             internal bool IsCategoryFlag20896(Items_StockReports item)
             {
-                return item.CategoryName == StringTable.bbl(20896);
+                return item.CategoryName == StringTable.Get(20896);
             }
 
             internal decimal GetReturnAmountF(Items_StockReports item)
@@ -579,9 +579,9 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsFlag20906Checked(Items_StockReports item)
             {
-                if (item.CategoryName == StringTable.bbl(20908))
+                if (item.CategoryName == StringTable.Get(20908))
                 {
-                    return item.ItemGroupName == StringTable.bbl(20906);
+                    return item.ItemGroupName == StringTable.Get(20906);
                 }
                 // This fallback compares a resource integer with zero, so it returns the same
                 // result for every item whose category does not match.
@@ -590,7 +590,7 @@ namespace InvPlusDBProvider
 
             internal bool IsGroupFlag20905(Items_StockReports item)
             {
-                return item.ItemGroupName == StringTable.bbl(20905);
+                return item.ItemGroupName == StringTable.Get(20905);
             }
 
             /// <summary>
@@ -600,13 +600,13 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsStockFlagCombo20894(Items_StockReports item)
             {
-                if (item.CategoryName == StringTable.bbl(20884)
-                    || item.CategoryName == StringTable.bbl(20882)
-                    || item.CategoryName == StringTable.bbl(20880))
+                if (item.CategoryName == StringTable.Get(20884)
+                    || item.CategoryName == StringTable.Get(20882)
+                    || item.CategoryName == StringTable.Get(20880))
                 {
                     return EmbeddedResources.GetInt(1) != 0;
                 }
-                return item.CategoryName == StringTable.bbl(20894);
+                return item.CategoryName == StringTable.Get(20894);
             }
 
             /// <summary>
@@ -656,16 +656,16 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsFlag20891Checked(Items_StockReports item)
             {
-                if (item.CategoryName == StringTable.bbl(20893))
+                if (item.CategoryName == StringTable.Get(20893))
                 {
-                    return item.ItemGroupName == StringTable.bbl(20891);
+                    return item.ItemGroupName == StringTable.Get(20891);
                 }
                 return EmbeddedResources.GetInt(0) != 0;
             }
 
             internal bool IsGroupFlag20870(Items_StockReports item)
             {
-                return item.ItemGroupName == StringTable.bbl(20870);
+                return item.ItemGroupName == StringTable.Get(20870);
             }
 
             /// <summary>
@@ -674,13 +674,13 @@ namespace InvPlusDBProvider
             /// </summary>
             internal bool IsStockFlagCombo20879(Items_StockReports item)
             {
-                if (item.CategoryName == StringTable.bbl(20869)
-                    || item.CategoryName == StringTable.bbl(20867)
-                    || item.CategoryName == StringTable.bbl(20865))
+                if (item.CategoryName == StringTable.Get(20869)
+                    || item.CategoryName == StringTable.Get(20867)
+                    || item.CategoryName == StringTable.Get(20865))
                 {
                     return EmbeddedResources.GetInt(1) != 0;
                 }
-                return item.CategoryName == StringTable.bbl(20879);
+                return item.CategoryName == StringTable.Get(20879);
             }
 
             /// <summary>

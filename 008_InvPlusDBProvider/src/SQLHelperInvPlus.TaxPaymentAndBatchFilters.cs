@@ -48,7 +48,7 @@ namespace InvPlusDBProvider
 
             internal bool IsPaymentPosted(Invoice_BillWise_payment payment)
             {
-                return payment.Tran_Type == StringTable.bbl(27657);
+                return payment.Tran_Type == StringTable.Get(27657);
             }
 
             internal void ApplyPaymentAmounts(Invoice_BillWise_payment payment)
@@ -65,7 +65,7 @@ namespace InvPlusDBProvider
             {
                 // Payments whose Tran_Type does not match this string fail immediately without
                 // reading the number.
-                if (!(payment.Tran_Type == StringTable.bbl(27895)))
+                if (!(payment.Tran_Type == StringTable.Get(27895)))
                 {
                     return EmbeddedResources.GetInt(0) != 0;
                 }
@@ -103,7 +103,7 @@ namespace InvPlusDBProvider
 
             internal bool IsPaymentSettled(Invoice_BillWise_payment payment)
             {
-                return payment.Tran_Type == StringTable.bbl(27893);
+                return payment.Tran_Type == StringTable.Get(27893);
             }
 
             /// <summary>
@@ -119,7 +119,7 @@ namespace InvPlusDBProvider
 
             internal bool IsPaymentComplete(Invoice_BillWise_payment payment)
             {
-                if (!(payment.Tran_Type == StringTable.bbl(27891)))
+                if (!(payment.Tran_Type == StringTable.Get(27891)))
                 {
                     return EmbeddedResources.GetInt(0) != 0;
                 }

@@ -11,8 +11,6 @@ namespace InvPlusDBProvider
         private static readonly Dictionary<int, string> table = new Dictionary<int, string>();
 
         internal static string Get(int id) => table.TryGetValue(id, out var value) ? value : string.Empty;
-
-        internal static string bbl(int id) => Get(id);
     }
 
     /// <summary>Lookup of the provider's numeric constants by id (same table source, absent: 0).</summary>
