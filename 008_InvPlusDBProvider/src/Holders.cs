@@ -1,8 +1,5 @@
-using Business.Data;
-
-// One-call helpers still called in place of a value: the zero-argument ones stand for strings the
-// first code kept hidden; cja, cjc and cjg read a decimal that their callers treat as nullable
-// ("?? decimal.Zero"), so the read cannot stand there in place of the call.
+// One-call helpers still called in place of a value: they stand for strings the first code kept
+// hidden.
 namespace InvPlusDBProvider
 {
     // an empty head name
@@ -16,9 +13,4 @@ namespace InvPlusDBProvider
     internal static class SingletonHolder404 { internal static string coq() => "Receipt"; }
     internal static class SingletonHolder405 { internal static string cos() => "Sales"; }
     internal static class SingletonHolder407 { internal static string cow() => "Transfer"; }
-
-    // stock report rows
-    internal static class SingletonHolder331 { internal static decimal? cja(Items_StockReports r) => r.MinStock; }
-    internal static class SingletonHolder332 { internal static decimal? cjc(Items_StockReports r) => r.MaxStock; }
-    internal static class SingletonHolder334 { internal static decimal? cjg(Items_StockReports r) => r.LeadTime; }
 }

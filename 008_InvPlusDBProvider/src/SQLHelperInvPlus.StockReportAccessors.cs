@@ -539,12 +539,12 @@ namespace InvPlusDBProvider
             /// </summary>
             internal decimal GetMinStock(Items_StockReports item)
             {
-                return SingletonHolder331.cja(item) ?? decimal.Zero;
+                return item.MinStock;
             }
 
             internal decimal GetMaxStock(Items_StockReports item)
             {
-                return SingletonHolder332.cjc(item) ?? decimal.Zero;
+                return item.MaxStock;
             }
 
             internal decimal GetReorderQty(Items_StockReports item)
@@ -554,7 +554,7 @@ namespace InvPlusDBProvider
 
             internal decimal GetLeadTime(Items_StockReports item)
             {
-                return SingletonHolder334.cjg(item) ?? decimal.Zero;
+                return item.LeadTime;
             }
 
             internal decimal GetCostAdjustment(Items_StockReports item)
