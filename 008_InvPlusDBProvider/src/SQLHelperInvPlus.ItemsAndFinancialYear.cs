@@ -11,7 +11,6 @@ namespace InvPlusDBProvider
     public partial class SQLHelperInvPlus : ISqlHelper
     {
         private static readonly NLog.Logger logger = NLog.LogManager.GetCurrentClassLogger();
-        private static string cachedLabel = "";
         public Items getItem(long Id)
         {
             logger.Debug(Properties.Resources.FS_getItemStart);

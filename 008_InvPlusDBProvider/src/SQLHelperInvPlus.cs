@@ -177,12 +177,10 @@ namespace InvPlusDBProvider
         {
             if (BranchContext.Current.Settings.IsEnabled && BranchContext.Current.Settings.IsActive)
             {
-                cachedLabel = StringTable.Get(7893);
-                return cachedLabel;
+                return StringTable.Get(7893);
             }
 
-            cachedLabel = StringTable.Get(7886);
-            return cachedLabel;
+            return StringTable.Get(7886);
         }
 
         #endregion
