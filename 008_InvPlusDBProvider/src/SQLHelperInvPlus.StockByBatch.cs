@@ -124,11 +124,10 @@ namespace InvPlusDBProvider
 
             if (exceptions.Count() > 0)
             {
-                var E = exceptions.GetEnumerator();
-                while (E.MoveNext())
+                var enumerator = exceptions.GetEnumerator();
+                while (enumerator.MoveNext())
                 {
-                    var exceptionERR = E.Current;
-                    logger.Error(exceptionERR);
+                    logger.Error(enumerator.Current);
                 }
             }
             logger.Info("فحص انتهاء الصلاحية");
