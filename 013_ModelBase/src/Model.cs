@@ -192,11 +192,11 @@ namespace ModelBase
         {
             // DirtyState is read from the entity, so it has to be captured before the swap and
             // then written onto the new entity, or the new entity's own state would replace it.
-            var pDs = this.DirtyState;
+            var dirtyState = this.DirtyState;
             PrimaryEntity = primaryEntity;
 
             if (retainDirtyState)
-                this.DirtyState = pDs;
+                this.DirtyState = dirtyState;
         }
     }
 
