@@ -47,29 +47,24 @@ namespace InvPlusDBProvider
     }
 
     /// <summary>Voucher types whose ledger sign is booked the other way round.</summary>
-    internal class G
+    internal class ReversedVoucherTypes
     {
         internal readonly string[] TransferTypes = { "TRANSFER", "STOCK_TRANSFER", "MISC_TRANSFER" };
-    }
-
-    internal static class InstanceClass
-    {
-        internal static G NewG() => new G();
     }
 
     internal static class LDHelper
     {
         /// <summary>Every row of an account kept the other way round has debit and credit swapped.</summary>
-        internal static List<General_Ledger> ReverseSignOtherMode(G g, List<General_Ledger> ledgers)
+        internal static List<General_Ledger> ReverseSignOtherMode(ReversedVoucherTypes voucherTypes, List<General_Ledger> ledgers)
         {
             foreach (var l in ledgers.Where(l => l != null)) Swap(l);
             return ledgers;
         }
 
         /// <summary>Only the transfer rows have debit and credit swapped.</summary>
-        internal static List<General_Ledger> ReverseSignMiscInvsTransfer(G g, List<General_Ledger> ledgers)
+        internal static List<General_Ledger> ReverseSignMiscInvsTransfer(ReversedVoucherTypes voucherTypes, List<General_Ledger> ledgers)
         {
-            foreach (var l in ledgers.Where(l => l != null && g.TransferTypes.Contains((l.VOUCHER_TYPE ?? "").ToUpperInvariant()))) Swap(l);
+            foreach (var l in ledgers.Where(l => l != null && voucherTypes.TransferTypes.Contains((l.VOUCHER_TYPE ?? "").ToUpperInvariant()))) Swap(l);
             return ledgers;
         }
 

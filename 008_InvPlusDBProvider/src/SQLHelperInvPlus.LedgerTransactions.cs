@@ -130,11 +130,11 @@ namespace InvPlusDBProvider
 			// runs after merging, so special rows are adjusted too.
 			if (Constants.GetDefaultMLAccount(Constants.GetFirm()) == head.Account_Number)
 			{
-				tempLedger= LDHelper.ReverseSignOtherMode(InstanceClass.NewG(), tempLedger);
+				tempLedger= LDHelper.ReverseSignOtherMode(new ReversedVoucherTypes(), tempLedger);
 			}
 			else
 			{
-				tempLedger = LDHelper.ReverseSignMiscInvsTransfer(InstanceClass.NewG(), tempLedger);
+				tempLedger = LDHelper.ReverseSignMiscInvsTransfer(new ReversedVoucherTypes(), tempLedger);
 			}
 			return tempLedger;
 		}

@@ -306,11 +306,11 @@ namespace InvPlusDBProvider
              // The same head comparison chooses how the combined ledger is post-processed.
              if (head.HeadId == BranchContext.Current.LossAndProfitHeadId)
              {
-                 context.Ledger = LDHelper.ReverseSignOtherMode(InstanceClass.NewG(), new List<General_Ledger> { context.Ledger })[0];
+                 context.Ledger = LDHelper.ReverseSignOtherMode(new ReversedVoucherTypes(), new List<General_Ledger> { context.Ledger })[0];
              }
              else
              {
-                 context.Ledger = LDHelper.ReverseSignMiscInvsTransfer(InstanceClass.NewG(), new List<General_Ledger> { context.Ledger })[0];
+                 context.Ledger = LDHelper.ReverseSignMiscInvsTransfer(new ReversedVoucherTypes(), new List<General_Ledger> { context.Ledger })[0];
 
              }
 
