@@ -1,5 +1,6 @@
-// Stand-in for the DevExpress.XtraGrid views (BaseView, ColumnView, GridView, BandedGridView,
-// CardView, TileView), their option objects and event arguments, written from SelvaVan's callers.
+// Stand-in for the DevExpress.XtraGrid view bases (BaseView, ColumnView; GridView, BandedGridView,
+// CardView and TileView are in GridBandedCardTileViews.cs), their option objects and event arguments,
+// written from SelvaVan's callers.
 // A view reads the rows of its data source; a row handle is the row's position in the view (the
 // grid's display order). Values are read from and written to the data source rows.
 using System;
