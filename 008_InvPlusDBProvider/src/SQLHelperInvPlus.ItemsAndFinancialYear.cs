@@ -11,7 +11,6 @@ namespace InvPlusDBProvider
     public partial class SQLHelperInvPlus : ISqlHelper
     {
         private static readonly NLog.Logger logger = NLog.LogManager.GetCurrentClassLogger();
-        private static string cachedLabel = "";
         public Items getItem(long Id)
         {
             logger.Debug(Properties.Resources.FS_getItemStart);
@@ -76,7 +75,7 @@ namespace InvPlusDBProvider
                         rt.rate_name = "ITEM RATE";
                         itm.Item_Rates.Add(rt);
                     }
-                    else if (rt.link_inv_id == (long)itm.ledger_id)
+                    else if (rt.link_inv_id == itm.ledger_id)
                     {
                         rt.rate_name = "LEDGER RATE";
                         itm.Item_Rates.Add(rt);

@@ -82,9 +82,8 @@ Public Class BankForm
         Dim wh_id As String = gWh_ID
         ' The QR code points the phone upload page at this branch through wh_id.
         Dim fileName As String = String.Format(My.Settings.HotelPortalAddress & "upload.html?wh_id={0}", wh_id)
-        Dim qrCodeData As String = $"{fileName}"
 
-        Dim qrCodeImage As Image = GenerateQRCode(qrCodeData)
+        Dim qrCodeImage As Image = GenerateQRCode(fileName)
         PictureBox1.Image = qrCodeImage
 
     End Sub
@@ -93,8 +92,7 @@ Public Class BankForm
     ''' </summary>
     Private Function GenerateInvoiceId() As String
         ' Generate a unique ID based on current date and time
-        Dim invoiceId As String = DateTime.Now.ToString("yyyyMMddHHmmss") & Guid.NewGuid().ToString("N")
-        Return invoiceId
+        Return DateTime.Now.ToString("yyyyMMddHHmmss") & Guid.NewGuid().ToString("N")
     End Function
     ''' <summary>
     ''' Blocks the calling thread on .Result until the response arrives. Any failure is rethrown as
@@ -105,8 +103,7 @@ Public Class BankForm
             Dim httpClient As New System.Net.Http.HttpClient()
             Dim response As System.Net.Http.HttpResponseMessage = httpClient.GetAsync($"{My.Settings.HotelPortalAddress}get_photo.php?wh_id={wh_id}").Result
             response.EnsureSuccessStatusCode()
-            Dim res As String = response.Content.ReadAsStringAsync().Result
-            Return res
+            Return response.Content.ReadAsStringAsync().Result
         Catch ex As Exception
             Throw New Exception("Failed to retrieve image filename: " & ex.Message)
         End Try
@@ -225,9 +222,8 @@ Public Class BankForm
                 ' The new number is the highest exp_non in the whole table plus one. With an empty
                 ' table the scalar is DBNull, Val("") is 0, and the first number is 1. A maximum
                 ' of 57 gives exp_no = gDocPrefix & "58".
-                Using Aas = New SqlClient.SqlCommand("select max(exp_non) as x from h_expense", Conn)
-                    Dim mEXPO = Aas.ExecuteScalar
-                    mExp_NoN = (Val(mEXPO.ToString) + 1)
+                Using mycom = New SqlClient.SqlCommand("select max(exp_non) as x from h_expense", Conn)
+                    mExp_NoN = (Val(mycom.ExecuteScalar.ToString) + 1)
                 End Using
                 If IsDBNull(mExp_NoN) Then
                     mExp_No = gDocPrefix + "1"
@@ -302,10 +298,9 @@ Public Class BankForm
         Try
             If Attach_PIC.Image Is Nothing Then Exit Sub
             If Exp_ID.Text.Length > 0 Then
-                Using Aas = New SqlClient.SqlCommand("select exp_non as x from h_expense where exp_id=@exp_id", Conn)
-                    Aas.Parameters.AddWithValue("@exp_id", Exp_ID.Text)
-                    Dim mEXPO = Aas.ExecuteScalar
-                    mExp_NoN = Val(mEXPO.ToString)
+                Using mycom = New SqlClient.SqlCommand("select exp_non as x from h_expense where exp_id=@exp_id", Conn)
+                    mycom.Parameters.AddWithValue("@exp_id", Exp_ID.Text)
+                    mExp_NoN = Val(mycom.ExecuteScalar.ToString)
                 End Using
                 If IsDBNull(mExp_NoN) Then
                     mExp_No = gDocPrefix + "1"
@@ -859,15 +854,15 @@ Public Class BankForm
                             If dr("exp_image").ToString.Length > 0 Then picUploaded = UploadPic(Application.StartupPath + "\image\" & dr("exp_image"))
                             ' Loop over all results
                             For Each aXmlNodeval As System.Xml.XmlNode In aXmlNodeList
-                                Dim valx As String = aXmlNodeval.SelectSingleNode("descendant::expense").InnerText
-                                If valx = "success" AndAlso picUploaded Then
+                                Dim Result As String = aXmlNodeval.SelectSingleNode("descendant::expense").InnerText
+                                If Result = "success" AndAlso picUploaded Then
                                     Dim str2 As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat " &
                         " where exp_id=@exp_id"
                                     Dim cmd2 As New SqlClient.SqlCommand(str2, Conn)
                                     cmd2.Parameters.AddWithValue("@exp_uploadedat", SqlDbType.Int).Value = Date.Now
                                     cmd2.Parameters.AddWithValue("@exp_id", exp_id2.ToString)
                                     Dim rows As Integer = cmd2.ExecuteNonQuery 'Updating the rec
-                                ElseIf valx = "fail" Then
+                                ElseIf Result = "fail" Then
 
                                 End If
                             Next

@@ -69,25 +69,23 @@ Partial Public Class HBookingFrm
             ' The next booking number is the highest b_non plus one. An empty table returns NULL,
             ' which gives 1. The visible booking number is that value with gDocPrefix in front.
             Using cmd_xy As New SqlClient.SqlCommand("Select max(b_non) as x from h_bookings with (updlock, holdlock)", Conn, tran)
-                Using reader88 As SqlClient.SqlDataReader = cmd_xy.ExecuteReader
-                    If reader88.HasRows Then
-                        reader88.Read()
-                        If IsDBNull(reader88.Item("x")) Then
+                Using reader As SqlClient.SqlDataReader = cmd_xy.ExecuteReader
+                    If reader.HasRows Then
+                        reader.Read()
+                        If IsDBNull(reader.Item("x")) Then
                             bk_non = 1
                         Else
-                            bk_non = Val(reader88.Item("x").ToString) + 1
+                            bk_non = Val(reader.Item("x").ToString) + 1
                         End If
                         BookingNo_TXT.Text = gDocPrefix & CStr(bk_non)
                     End If
                 End Using
             End Using
-            Dim sqlQuery As String
             ' The discountdate column is included only when the discount box differs from
             ' xDiscount. The check at the parameter block below must use the same condition, or
             ' the column and value lists will not match. The tax-included flag is written into the
             ' SQL as a literal 1 or 0, not as a parameter.
-            Dim cmd99 = "insert into h_Bookings (b_datetime,B_date,B_No,B_Non,BS_Id,Customer_id, ch_no ,Rental,Calendar,FromDate,ToDate,GFromDate,GToDate,Days,PeakDays,FromTime,ToTime,Hours,Months,ApartmentId,NormalPrice,IsPeakPrice,Company_id,u_id,PeakPrice,RentalAmount,Total,Discount,NetAmount,TotalWithTax,AmountPaid,BalanceAmount,VatRate,VatAmount,LodgingTaxRate,LodgingTaxAmount,Dependants,dt_id, taxincluded, s1, s2, s3, s4, s5, s6, HDate, wh_id, discountreason " & IIf(Val(Discount_TXT.Text.ToString) <> CDbl(xDiscount), ", discountdate", "") & ", comments " & ") values (@b_datetime" & ",@B_date, @B_No,@B_non,@BS_Id,@Customer_id,@ch_num,@Rental,@Calendar,@FromDate,@ToDate,@GFromDate,@GToDate, @Days,@PeakDays" & ",@FromTime,@ToTime,@Hours,@Months,@ApartmentId,@NormalPrice,@IsPeakPrice,@Company_id" & ",@u_id,@PeakPrice,@RentalAmount,@Total,@Discount,@NetAmount,@TotalWithTax,@AmountPaid,@BalanceAmount" & ",@VatRate,@VatAmount,@LodgingTaxRate,@LodgingTaxAmount,@Dependants,@dt_id, " & IIf(TaxIncluded_CHK.Checked, 1, 0).ToString & ",@s1, @s2, @s3, @s4, @s5, @s6, @HDate,@wh_id, @discountreason " & IIf(CDbl(xDiscount) <> Val(Discount_TXT.Text.ToString), ",@discountdate", "") & ", @note_txt" & ")"
-            sqlQuery = cmd99
+            Dim sqlQuery As String = "insert into h_Bookings (b_datetime,B_date,B_No,B_Non,BS_Id,Customer_id, ch_no ,Rental,Calendar,FromDate,ToDate,GFromDate,GToDate,Days,PeakDays,FromTime,ToTime,Hours,Months,ApartmentId,NormalPrice,IsPeakPrice,Company_id,u_id,PeakPrice,RentalAmount,Total,Discount,NetAmount,TotalWithTax,AmountPaid,BalanceAmount,VatRate,VatAmount,LodgingTaxRate,LodgingTaxAmount,Dependants,dt_id, taxincluded, s1, s2, s3, s4, s5, s6, HDate, wh_id, discountreason " & IIf(Val(Discount_TXT.Text.ToString) <> CDbl(xDiscount), ", discountdate", "") & ", comments " & ") values (@b_datetime" & ",@B_date, @B_No,@B_non,@BS_Id,@Customer_id,@ch_num,@Rental,@Calendar,@FromDate,@ToDate,@GFromDate,@GToDate, @Days,@PeakDays" & ",@FromTime,@ToTime,@Hours,@Months,@ApartmentId,@NormalPrice,@IsPeakPrice,@Company_id" & ",@u_id,@PeakPrice,@RentalAmount,@Total,@Discount,@NetAmount,@TotalWithTax,@AmountPaid,@BalanceAmount" & ",@VatRate,@VatAmount,@LodgingTaxRate,@LodgingTaxAmount,@Dependants,@dt_id, " & IIf(TaxIncluded_CHK.Checked, 1, 0).ToString & ",@s1, @s2, @s3, @s4, @s5, @s6, @HDate,@wh_id, @discountreason " & IIf(CDbl(xDiscount) <> Val(Discount_TXT.Text.ToString), ",@discountdate", "") & ", @note_txt" & ")"
             cmd.Transaction = tran
             cmd.CommandText = sqlQuery
             cmd.Parameters.AddWithValue("@B_DateTime", Time_DTP2.Value)

@@ -60,8 +60,7 @@ Partial Public Class MAIN_Reports
 
             If UserDt.Rows.Count > 0 Then
                 For i As Integer = 0 To UserDt.Rows.Count - 1
-                    Dim PeriodName As String = UserDt.Rows(i)("period_name").ToString()
-                    CMB_YEAR.Properties.Items.Add(PeriodName)
+                    CMB_YEAR.Properties.Items.Add(UserDt.Rows(i)("period_name").ToString())
                 Next
                 ' This raises SelectedIndexChanged, which reads UserDt, so UserDt must be filled
                 ' first.
@@ -197,9 +196,7 @@ ORDER BY receipts.receipt_date, 1,  u_datetime", Conn)
             Report.Parameters.Item("ParamGuard").Visible = False
             SELECT_Reservation.Fill(DATA_Reservation, "DataTable1")
 
-            Dim dt1 As DataTable = DATA_Reservation.Tables(0)
-
-            If dt1.Rows.Count = 0 Then
+            If DATA_Reservation.Tables(0).Rows.Count = 0 Then
                 ' Clears any earlier report so old figures are not shown with the warning.
                 DocumentViewer1.DocumentSource = ""
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير",

@@ -245,9 +245,7 @@ Public Class MainForm_7sabat
     End Sub
     Private Sub item_Click(sender As Object, e As EventArgs)
         If Not sumItem Is Nothing Then
-            Dim summaryTxt As String = sumItem.SummaryValue.ToString()
-
-            System.Windows.Forms.Clipboard.SetText(summaryTxt)
+            System.Windows.Forms.Clipboard.SetText(sumItem.SummaryValue.ToString())
         End If
     End Sub
 
@@ -524,8 +522,7 @@ Public Class MainForm_7sabat
 
             adapter_main.Fill(ds_main, "DataTable2")
 
-            Dim data_table As DataTable = ds_main.Tables(0)
-            If data_table.Rows.Count = 0 Then
+            If ds_main.Tables(0).Rows.Count = 0 Then
                 XtraMessageBox.Show("لم يتم العثور على بيانات لعرضها في التقرير", "تنبيه", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If

@@ -63,7 +63,7 @@ Partial Public Class SyncUp
                             End Try
                             Dim ngen As String = "0"
                             Dim ngty As String = "0"
-                            Dim nn As String = "0"
+                            Dim n_id As String = "0"
                             Dim nplate As String = ""
                             Try
                                 Using cmdper As New SqlCommand("select ch_gender from h_bookings as b inner join h_customer as c on b.customer_id = c.ch_id where b_id = @bid", Conn)
@@ -91,7 +91,7 @@ Partial Public Class SyncUp
                                     cmdnn.Parameters.AddWithValue("@bid", bid)
                                     ' Same handling as gtype_id: DBNull is sent empty, and a
                                     ' missing row leaves "0".
-                                    nn = cmdnn.ExecuteScalar.ToString
+                                    n_id = cmdnn.ExecuteScalar.ToString
                                 End Using
                             Catch ex As Exception
                                 MsgBox("uploadbooking:3:" & ex.Message)
@@ -193,7 +193,7 @@ Partial Public Class SyncUp
                                 "&totalwithtax=" & btotaltax &
                                 "&amountpaid=" & bamountpaid
 
-                            Dim baccount As String = IIf(IsDBNull(dtrs.Item("BalanceAmount")), "0", dtrs.Item("balanceamount"))
+                            Dim bbalance As String = IIf(IsDBNull(dtrs.Item("BalanceAmount")), "0", dtrs.Item("balanceamount"))
                             Dim bvatrate As String = IIf(IsDBNull(dtrs.Item("VatRate")), "0", dtrs.Item("vatrate"))
                             Dim bvatamount As String = IIf(IsDBNull(dtrs.Item("VatAmount")), "0", dtrs.Item("vatamount"))
                             Dim blodtaxrate As String = IIf(IsDBNull(dtrs.Item("LodgingTaxRate")), "0", dtrs.Item("lodgingtaxrate"))
@@ -210,7 +210,7 @@ Partial Public Class SyncUp
                             ' # would cut the URL off at a fragment. Numeric and date values are
                             ' appended as they are.
                             bcomments = Uri.EscapeDataString(bcomments)
-                            Dim ostr3 As String = "&balanceamount=" & baccount &
+                            Dim ostr3 As String = "&balanceamount=" & bbalance &
                                 "&vatrate=" & bvatrate &
                                 "&vatamount=" & bvatamount &
                                 "&lodgingtaxrate=" & blodtaxrate &
@@ -227,7 +227,7 @@ Partial Public Class SyncUp
                             Dim ostr5 As String = "&b_persons=" & bperson.ToString() &
                                         "&ch_gender=" & ngen.ToString() &
                                         "&gtype_id=" & ngty.ToString() &
-                                        "&n_id=" & nn.ToString() &
+                                        "&n_id=" & n_id.ToString() &
                                     "&bcout=" & bctime.ToString &
                                     "&hb_checkoutdate=" & bctdate.ToString &
                                     "&vpid=" & vpid.ToString() &
@@ -260,17 +260,17 @@ Partial Public Class SyncUp
                                     ' If there is no <booking> descendant, SelectSingleNode returns
                                     ' Nothing and .InnerText throws. The outer Catch then skips this
                                     ' booking without updating it.
-                                    Dim dresult As String = node.SelectSingleNode("descendant::booking").InnerText
-                                    WriteLog("booking upload result = " & dresult)
-                                    Debug.Write(dresult)
-                                    If dresult = "success" Then
+                                    Dim status As String = node.SelectSingleNode("descendant::booking").InnerText
+                                    WriteLog("booking upload result = " & status)
+                                    Debug.Write(status)
+                                    If status = "success" Then
                                         Dim sup As String = "update h_bookings set b_uploaded=1 where b_id=@bid"
                                         Using cmdup As New SqlCommand(sup, Conn)
                                             cmdup.Parameters.AddWithValue("@bid", bid)
                                             Dim mi As Integer = cmdup.ExecuteNonQuery
                                         End Using
                                         add_item("Uploaded: " & bid.ToString)
-                                    ElseIf dresult = "fail" Then
+                                    ElseIf status = "fail" Then
                                         Dim sup As String = "update h_bookings set b_uploaded=0 where b_id=@bid"
                                         Using cmdup As New SqlCommand(sup, Conn)
                                             cmdup.Parameters.AddWithValue("@bid", bid)

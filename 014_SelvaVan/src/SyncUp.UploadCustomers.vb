@@ -53,7 +53,7 @@ Partial Public Class SyncUp
 
                                 Dim ch_id As String = IIf(IsDBNull(Reader0.Item("ch_id")), "", Reader0.Item("ch_id"))
                                 Dim p_no As String = IIf(IsDBNull(Reader0.Item("ch_no")), "", Reader0.Item("ch_no"))
-                                Dim nat As String = IIf(IsDBNull(Reader0.Item("ch_Non")), "", Reader0.Item("ch_Non"))
+                                Dim ch_non As String = IIf(IsDBNull(Reader0.Item("ch_Non")), "", Reader0.Item("ch_Non"))
                                 Dim enter_date As String
                                 Dim User_Name As String = ""
 
@@ -68,7 +68,7 @@ Partial Public Class SyncUp
                                     enter_date = CDate(Reader0("ch_enteredat")).Year.ToString & "-" & Format(CDate(Reader0("ch_enteredat")).Month, "00") & "-" & Format(CDate(Reader0("ch_enteredat")).Day, "00")
                                 End If
 
-                                Dim nam As String = "ch_id2=" & EncodeValue(ch_id) & "&ch_no=" & EncodeValue(p_no) & "&ch_numn=" & EncodeValue(nat) & "&ch_enteredat=" & enter_date
+                                Dim nam As String = "ch_id2=" & EncodeValue(ch_id) & "&ch_no=" & EncodeValue(p_no) & "&ch_numn=" & EncodeValue(ch_non) & "&ch_enteredat=" & enter_date
 
                                 ' Id-like fields default to "0" when NULL, while text fields default to an
                                 ' empty string.
@@ -156,9 +156,9 @@ Partial Public Class SyncUp
                                 ' ToString turns a NULL gender into an empty string instead of throwing.
                                 Dim gender As String = Reader0("ch_gender").ToString
                                 Dim b_uploaded As String = IIf(IsDBNull(Reader0.Item("b_uploaded")), "0", Reader0.Item("b_uploaded"))
-                                Dim Ch_Syrian As String = IIf(IsDBNull(Reader0.Item("floor_id")), "0", Reader0.Item("floor_id"))
+                                Dim floor_id As String = IIf(IsDBNull(Reader0.Item("floor_id")), "0", Reader0.Item("floor_id"))
 
-                                Dim obj As String = "&gender=" & EncodeValue(gender) & "&b_uploaded=" & EncodeValue(b_uploaded) & "&floor_id=" & EncodeValue(Ch_Syrian)
+                                Dim obj As String = "&gender=" & EncodeValue(gender) & "&b_uploaded=" & EncodeValue(b_uploaded) & "&floor_id=" & EncodeValue(floor_id)
                                 ' Fields are joined in a fixed order into one query string, and each group
                                 ' already starts with its own "&".
                                 Dim param As String = nam & ch_full_name & ch_idserial & ch_docnum & ch_issueplace & ch_expdate & ch_note & opt & obj

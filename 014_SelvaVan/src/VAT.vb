@@ -769,7 +769,7 @@ Module VAT
             ' off the totals below, and the amount is written as AllowanceTotalAmount.
             .AllowanceCharge = {
                 New UblLarsen.Ubl2.Cac.AllowanceChargeType() With {
-                    .ChargeIndicator = CBool("false"),
+                    .ChargeIndicator = False,
                     .AllowanceChargeReason = {InvoiceResultClass_var.AllowanceCharge_Var.AllowanceChargeReason},
                     .Amount = ToCurrency(CDec(Val(InvoiceResultClass_var.AllowanceCharge_Var.Amount))),
                     .TaxCategory = {New UblLarsen.Ubl2.Cac.TaxCategoryType() With {
@@ -988,8 +988,7 @@ Module VAT
             Dim json = JsonConvert.DeserializeObject(jsonString)
 
             ' Serialize the object back to a properly formatted JSON string with indentation
-            Dim result As String = JsonConvert.SerializeObject(json, Newtonsoft.Json.Formatting.Indented)
-            Return result
+            Return JsonConvert.SerializeObject(json, Newtonsoft.Json.Formatting.Indented)
         Catch ex As Exception
             ' If the input is not valid JSON, return an error message
             Return "Invalid JSON"

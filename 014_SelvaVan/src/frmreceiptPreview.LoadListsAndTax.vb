@@ -181,8 +181,8 @@ Partial Public Class frmreceiptPreview
         Catch ex As Exception
         End Try
         Dim paymentMeansCode As String
-        Dim cashIBt As String = Mode_CMB.SelectedIndex.ToString()
-        paymentMeansCode = GetPaymentMeansCode(cashIBt)
+        Dim paymentModeIndex As String = Mode_CMB.SelectedIndex.ToString()
+        paymentMeansCode = GetPaymentMeansCode(paymentModeIndex)
 
     End Sub
 
@@ -576,8 +576,7 @@ Partial Public Class frmreceiptPreview
             End Using
 
 
-            Dim y As Decimal = Math.Round(rentalamount, GlobalModule.gRoundingShow)
-            Return y
+            Return Math.Round(rentalamount, GlobalModule.gRoundingShow)
         Catch ex As Exception
             Return 0
 

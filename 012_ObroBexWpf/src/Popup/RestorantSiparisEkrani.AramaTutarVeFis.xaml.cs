@@ -53,7 +53,7 @@ namespace ObroBex.Wpf.Popup
 
             Genel.LoadingPanelClose();
             UrunlerGrid.Visibility = Visibility.Hidden;
-            var genislik = Genel.CreateDynamicGrid(UrunlerGrid, serachResult.Count(), Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+            Genel.CreateDynamicGrid(UrunlerGrid, serachResult.Count(), Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
 
             UrunlerGrid.Visibility = Visibility.Visible;
             UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;
@@ -184,8 +184,8 @@ namespace ObroBex.Wpf.Popup
                 // The register line is deleted only when the register is enabled and connected.
                 if (Genel.TerminalAyar.YAZARKASA_AKTIF == true && Genel.YazarKasaBaglandimi == true)
                 {
-                    var rt = new Inpos.InposEcrSaleTotals();
-                    var ent = Inpos.InposExt.DeleteSaleItem(timeout, (uint)unwantedSalekey, ref rt);
+                    var totals = new Inpos.InposEcrSaleTotals();
+                    var result = Inpos.InposExt.DeleteSaleItem(timeout, (uint)unwantedSalekey, ref totals);
                 }
                 TutarHesapla();
                 UpdateCustomerDisplay();
@@ -256,7 +256,7 @@ namespace ObroBex.Wpf.Popup
             if (AramaAktifMi == false)
             {
                 UrunlerGrid.Visibility = Visibility.Hidden;
-                var genislik = Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count(), Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
+                Genel.CreateDynamicGrid(UrunlerGrid, PLUUrunListesi.Count(), Genel.TerminalAyar.SATIS_EKRANI_SUTUN_SAYISI.Value);
 
                 UrunlerGrid.Visibility = Visibility.Visible;
                 UrunlerGrid.LayoutUpdated -= UrunlerGrid_LayoutUpdated;

@@ -38,11 +38,9 @@ namespace ObroBex.Wpf.Popup
                 {
                     odemebutonubasildi = true;
 
-                    string mesaj = "Yazarkasa baglı pos";
-
                     Inpos.InposExt.Login(timeout);
 
-                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj, Genel.AktifKullanici().ADI_SOYADI);
+                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Yazarkasa baglı pos", Genel.AktifKullanici().ADI_SOYADI);
 
                     // Reset before the loop so the first basket line is sent on its own with
                     // AddSaleItem.
@@ -69,8 +67,7 @@ namespace ObroBex.Wpf.Popup
                             item.multiplier = Convert.ToUInt32(item1.Miktar) * 1000;
 
 
-                            var tt = item.unitPrice.GetType();
-                            if (tt != typeof(Int32))
+                            if (item.unitPrice.GetType() != typeof(Int32))
                             {
                                 item.multiplier = 0;
                                 item.name = item1.Miktar.ToString() + "x" + item.name;
@@ -89,9 +86,8 @@ namespace ObroBex.Wpf.Popup
                         {
                             error = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref totals);
 
-                            string mesaj11 = "Satış Satır eklendi pos";
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj11, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Satış Satır eklendi pos", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         // Reset after each line so the next basket line is also sent with
                         // AddSaleItem.
@@ -105,9 +101,8 @@ namespace ObroBex.Wpf.Popup
 
 
                     InposExt.EndSale(odemetipi);
-                    string mesaj1 = "Satis Sonlandı pos";
 
-                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj1, Genel.AktifKullanici().ADI_SOYADI);
+                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Satis Sonlandı pos", Genel.AktifKullanici().ADI_SOYADI);
 
 
                     // Dims this window while the modal confirmation popup is open. Opacity is
@@ -133,9 +128,8 @@ namespace ObroBex.Wpf.Popup
 
                         KasaOperasyonu(odemeTipi,receipt.zNo,receipt.receiptNo);
 
-                        string mesaj10 = "Satis Sonlandı kasa kapandı pos";
 
-                        new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj10, Genel.AktifKullanici().ADI_SOYADI);
+                        new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Satis Sonlandı kasa kapandı pos", Genel.AktifKullanici().ADI_SOYADI);
                     }
 
                     base.Opacity = 1;
@@ -203,9 +197,8 @@ namespace ObroBex.Wpf.Popup
             {
                 string receiptNo = "";
 
-                string mesaj = "Yazarkasa bağlandı";
 
-                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj, Genel.AktifKullanici().ADI_SOYADI);
+                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Yazarkasa bağlandı", Genel.AktifKullanici().ADI_SOYADI);
 
                 if (_anaEkran.bilgiFisiAktif == 1)
                 {
@@ -241,10 +234,10 @@ namespace ObroBex.Wpf.Popup
                                 invoiceData.customerNo = seciliveresiye.TAXNR;
                             }
 
-                            int n = 1;
+                            int invoicetype = 1;
                             // Parsing "1" gives the InvoiceType whose value is 1. The other
                             // template branch parses "2" in the same way.
-                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), n.ToString());
+                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
                             string sayac = "0";
 
                             DP_FIS_SABLON INVNO = new FisSablonRepository().GetAll(x => x.SABLONID == 1).FirstOrDefault();
@@ -260,15 +253,14 @@ namespace ObroBex.Wpf.Popup
 
                             invoiceData.invoiceNo = invoiceNO;
 
-                            string mesaj9 = "Bilgi fişi açık işlem devam ediyor";
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj9, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Bilgi fişi açık işlem devam ediyor", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         else
                         {
                             invoiceData.noType = (Inpos.CustomerNoType)0;
-                            int n = 2;
-                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), n.ToString());
+                            int invoicetype = 2;
+                            invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
 
                             // The personal number TCKNO wins when it is set. The tax number is
                             // used only when TCKNO is exactly empty.
@@ -288,9 +280,8 @@ namespace ObroBex.Wpf.Popup
                             string invoiceNO = INVNO.SABLONADI + DateTime.Today.Year.ToString() + sayac;
                             invoiceData.invoiceNo = invoiceNO;
 
-                            string mesaj8 = "Bilgi fişi kapalı işlem devam ediyor";
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj8, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Bilgi fişi kapalı işlem devam ediyor", Genel.AktifKullanici().ADI_SOYADI);
                         }
 
                         // One slip copy, and a delivery note is requested with the invoice.
@@ -312,8 +303,7 @@ namespace ObroBex.Wpf.Popup
                             item.multiplier = Convert.ToUInt32(item1.Miktar) * 1000;
 
 
-                            var t = item.unitPrice.GetType();
-                            if (t  != typeof(Int32))
+                            if (item.unitPrice.GetType() != typeof(Int32))
                             {
                                 item.multiplier = 0;
                                 item.name = item1.Miktar.ToString() + "x" + item.name;
@@ -343,9 +333,8 @@ namespace ObroBex.Wpf.Popup
                             if (error == InposExtError.Busy)
                             {
                                 errorSale = 0;
-                                string mesaj5 = "ödeme esnasında hata" + error.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj5, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "ödeme esnasında hata" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                         }
 
@@ -371,9 +360,8 @@ namespace ObroBex.Wpf.Popup
                             // the popup is shown.
                             InposExtError cute = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
 
-                            string mesaj7 = "ödeme esnasında hata 2" + cute.ToString();
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj7, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "ödeme esnasında hata 2" + cute.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
                     }
 
@@ -393,10 +381,8 @@ namespace ObroBex.Wpf.Popup
                         // The Z and receipt numbers are read only after confirmation, so they come
                         // from the sale the register has just finished.
                         InposExt.SaleState(timeout, out state, ref totals, ref receipt);
-                        OdemeTipi odemeTipi1 = OdemeTipi.NAKIT;
-                        odemeTipi1 = odemeTipi;
 
-                        KasaOperasyonu(odemeTipi1, receipt.zNo, receipt.receiptNo);
+                        KasaOperasyonu(odemeTipi, receipt.zNo, receipt.receiptNo);
 
                         if (odemeTipi == OdemeTipi.KREDIKARTI)
                         {
@@ -407,9 +393,8 @@ namespace ObroBex.Wpf.Popup
                                 // after EndSale.
                                 InposExtError cute = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
 
-                                string mesaj1 = "kasa ödeme " + cute.ToString() + " data:" + invoiceData.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj1, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "kasa ödeme " + cute.ToString() + " data:" + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
                             }
                         }
@@ -418,9 +403,8 @@ namespace ObroBex.Wpf.Popup
                     {
                         // The popup was not confirmed, so no payment is recorded and only the open
                         // state is logged.
-                        string mesaj3 = "ödeme açık";
 
-                        new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj3, Genel.AktifKullanici().ADI_SOYADI);
+                        new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "ödeme açık", Genel.AktifKullanici().ADI_SOYADI);
                     }
 
                     base.Opacity = 1;
@@ -448,9 +432,8 @@ namespace ObroBex.Wpf.Popup
                         {
                             Inpos.InposExt.StartSaleWithInvoice(timeout);
 
-                            string mesaj21 = "b0 Faturalı Satış başladı" + timeout.ToString();
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj21, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Faturalı Satış başladı" + timeout.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
 
                             if (seciliveresiye.EINVOICETYP == 1)
@@ -466,8 +449,8 @@ namespace ObroBex.Wpf.Popup
                                     invoiceData.customerNo = seciliveresiye.TAXNR;
                                 }
 
-                                int n = 1;
-                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), n.ToString());
+                                int invoicetype = 1;
+                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
                                 string sayac = "0";
 
                                 // Template 1 is used for EINVOICETYP 1 and template 2 for all
@@ -483,8 +466,8 @@ namespace ObroBex.Wpf.Popup
                             else
                             {
                                 invoiceData.noType = (Inpos.CustomerNoType)0;
-                                int n = 2;
-                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), n.ToString());
+                                int invoicetype = 2;
+                                invoiceData.invoiceType = (Inpos.InvoiceType)Enum.Parse(typeof(Inpos.InvoiceType), invoicetype.ToString());
 
                                 if (seciliveresiye.TCKNO == "")
                                 {
@@ -521,8 +504,7 @@ namespace ObroBex.Wpf.Popup
                                 item2.multiplier = Convert.ToUInt32(item1.Miktar) * 1000;
 
 
-                                var t = item2.unitPrice.GetType();
-                                if (t != typeof(Int32))
+                                if (item2.unitPrice.GetType() != typeof(Int32))
                                 {
                                     item2.multiplier = 0;
                                     item2.name = item1.Miktar.ToString() + "x" + item2.name;
@@ -535,16 +517,14 @@ namespace ObroBex.Wpf.Popup
 
                                 item2.unit = Unit.Adet;
                                 InposExtError errortest = InposExt.AddSaleItem(timeout, ref item2, ref totals);
-                                string mesaj12 = "b0 Tek Ürün Eklendi" + errortest.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj12, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Tek Ürün Eklendi" + errortest.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                             else
                             {
                                 InposExtError errortest = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref totals);
-                                string mesaj1 = "b0 çoklu Ürün Eklendi" + errortest.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj1, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 çoklu Ürün Eklendi" + errortest.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
                             }
                             saleItems.count = 0;
@@ -560,9 +540,8 @@ namespace ObroBex.Wpf.Popup
                                 {
                                     errorSale = 0;
 
-                                    string mesaj11 = "b0 Ödeme Sonlandırılıyor" + error.ToString();
 
-                                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj11, Genel.AktifKullanici().ADI_SOYADI);
+                                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Ödeme Sonlandırılıyor" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                                 }
                             }
 
@@ -604,10 +583,8 @@ namespace ObroBex.Wpf.Popup
                         if (Genel.PosSatisSonlandirPopup.DialogResult == true)
                         {
                             InposExt.SaleState(timeout, out state, ref totals, ref receipt);
-                            OdemeTipi odemeTipi1 = OdemeTipi.NAKIT;
-                            odemeTipi1 = odemeTipi;
 
-                            KasaOperasyonu(odemeTipi1, receipt.zNo, receipt.receiptNo);
+                            KasaOperasyonu(odemeTipi, receipt.zNo, receipt.receiptNo);
 
                             if (odemeTipi == OdemeTipi.KREDIKARTI)
                             {
@@ -615,22 +592,19 @@ namespace ObroBex.Wpf.Popup
                                 {
                                     InposExtError cute = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
 
-                                    string mesaj12 = "b0 Kas ödeme Sonlandırıldı" + cute.ToString() + "data: " + invoiceData.ToString();
 
-                                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj12, Genel.AktifKullanici().ADI_SOYADI);
+                                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Kas ödeme Sonlandırıldı" + cute.ToString() + "data: " + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
                                 }
 
-                                string mesaj3 = "b0 Kas ödeme Sonlandırıldıdata: " + invoiceData.ToString();
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj3, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Kas ödeme Sonlandırıldıdata: " + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                         }
                         else
                         {
-                            string mesaj13 = "b0 Popup kapatılmadı" + error.ToString();
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, mesaj13, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Popup kapatılmadı" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
 
                         base.Opacity = 1;

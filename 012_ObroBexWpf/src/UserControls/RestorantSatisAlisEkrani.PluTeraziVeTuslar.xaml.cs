@@ -311,11 +311,11 @@ namespace ObroBex.Wpf.UserControls
                 terazi_border.Background = Brushes.LightGreen;
                 txt_terazi.Foreground = Brushes.Black;
 
-                string x = message.ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                string veri = message.ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                 try
                 {
-                    TeraziValue = Convert.ToDouble(x);
+                    TeraziValue = Convert.ToDouble(veri);
                     txt_terazi.Text = TeraziValue + "Kg";
                     terazi1flag = true;
                     Terazi1Sabitmi = true;
@@ -340,11 +340,11 @@ namespace ObroBex.Wpf.UserControls
 
                     // Only leading and trailing S/U letters are trimmed. For example, "S
                     // 1.234kg" becomes "1,234".
-                    string x = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                    string veri = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                     try
                     {
-                        TeraziValue = Convert.ToDouble(x);
+                        TeraziValue = Convert.ToDouble(veri);
                         txt_terazi.Text = TeraziValue + "Kg";
                         terazi1flag = true;
                         Terazi1Sabitmi = true;
@@ -367,12 +367,11 @@ namespace ObroBex.Wpf.UserControls
                     terazi_border.Background = Brushes.Red;
                     txt_terazi.Foreground = Brushes.White;
 
-                    string x = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                    string veri = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                     try
                     {
-                        double a = Convert.ToDouble(x);
-                        txt_terazi.Text = a + "Kg";
+                        txt_terazi.Text = Convert.ToDouble(veri) + "Kg";
                         terazi1flag = false;
                         Terazi1Sabitmi = false;
                     }
@@ -394,11 +393,11 @@ namespace ObroBex.Wpf.UserControls
 
                     // The weight is read from fixed positions 8 to 14. A line shorter than 15
                     // characters throws before the try.
-                    string x = message.Substring(8, 7).Replace(".", ",");
+                    string veri = message.Substring(8, 7).Replace(".", ",");
 
                     try
                     {
-                        TeraziValue = Convert.ToDouble(x);
+                        TeraziValue = Convert.ToDouble(veri);
                         txt_terazi.Text = TeraziValue + "Kg";
                         terazi1flag = true;
                         Terazi1Sabitmi = true;
@@ -421,9 +420,9 @@ namespace ObroBex.Wpf.UserControls
                     txt_terazi.Foreground = Brushes.White;
                     try
                     {
-                        string x = message.Substring(0, 9).Replace(".", ",").Replace(" ", "").Replace("+", "");
+                        string veri = message.Substring(0, 9).Replace(".", ",").Replace(" ", "").Replace("+", "");
 
-                        TeraziValue = Convert.ToDouble(x);
+                        TeraziValue = Convert.ToDouble(veri);
                         txt_terazi.Text = TeraziValue + "Kg";
                         terazi1flag = true;
                         Terazi1Sabitmi = true;
@@ -455,9 +454,9 @@ namespace ObroBex.Wpf.UserControls
                     txt_terazi.Foreground = Brushes.White;
                     try
                     {
-                        string x = result.Replace(".", ",");
+                        string veri = result.Replace(".", ",");
 
-                        TeraziValue = Convert.ToDouble(x);
+                        TeraziValue = Convert.ToDouble(veri);
                         txt_terazi.Text = TeraziValue + "Kg";
                         terazi1flag = true;
                         Terazi1Sabitmi = true;
@@ -497,11 +496,11 @@ namespace ObroBex.Wpf.UserControls
                                 txt_terazi.Background = Brushes.LightGreen;
                                 txt_terazi.Foreground = Brushes.Black;
 
-                                string x = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                                string veri = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                                 try
                                 {
-                                    TeraziValue = Convert.ToDouble(x);
+                                    TeraziValue = Convert.ToDouble(veri);
                                     txt_terazi.Text = TeraziValue + "Kg";
                                     Terazi1Sabitmi = true;
                                 }
@@ -519,12 +518,11 @@ namespace ObroBex.Wpf.UserControls
                                 txt_terazi.Background = Brushes.Red;
                                 txt_terazi.Foreground = Brushes.White;
 
-                                string x = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
+                                string veri = message.Trim(new char[] { 'S' }).Trim(new char[] { 'U' }).Trim().ToLower().Replace("kg", "").Replace(".", ",").Replace(" ", "");
 
                                 try
                                 {
-                                    double a = Convert.ToDouble(x);
-                                    txt_terazi.Text = a + "Kg";
+                                    txt_terazi.Text = Convert.ToDouble(veri) + "Kg";
                                     Terazi1Sabitmi = false;
                                 }
                                 catch (Exception ex)
@@ -557,14 +555,13 @@ namespace ObroBex.Wpf.UserControls
                 foreach (var urun in SepeturunListesi)
                 {
 
-                    var urun1 = urun;
                     // Each cart line's Tag must hold its DPV_STOKLAR. Any other value makes the
                     // cast throw.
-                    var stok = (DPV_STOKLAR)urun1.Tag;
+                    var stok = (DPV_STOKLAR)urun.Tag;
 
-                    urun1.IskontoOrani = decimal.Zero;
-                    urun1.IskontoTutar = decimal.Zero;
-                    urun1.BirimFiyatAyarla(Convert.ToDecimal(stok.Price1));
+                    urun.IskontoOrani = decimal.Zero;
+                    urun.IskontoTutar = decimal.Zero;
+                    urun.BirimFiyatAyarla(Convert.ToDecimal(stok.Price1));
                 }
 
                 foreach (UrunButton item in UrunlerGrid.Children)
@@ -615,12 +612,11 @@ namespace ObroBex.Wpf.UserControls
                     foreach (var urun in SepeturunListesi)
                     {
 
-                        var urun1 = urun;
-                        var stok = (DPV_STOKLAR)urun1.Tag;
+                        var stok = (DPV_STOKLAR)urun.Tag;
 
-                        urun1.IskontoOrani = decimal.Zero;
-                        urun1.IskontoTutar = decimal.Zero;
-                        urun1.BirimFiyatAyarla(Convert.ToDecimal(stok.Price0));
+                        urun.IskontoOrani = decimal.Zero;
+                        urun.IskontoTutar = decimal.Zero;
+                        urun.BirimFiyatAyarla(Convert.ToDecimal(stok.Price0));
                     }
 
                     foreach (UrunButton item in UrunlerGrid.Children)
@@ -643,12 +639,11 @@ namespace ObroBex.Wpf.UserControls
                 foreach (var urun in SepeturunListesi)
                 {
 
-                    var urun1 = urun;
-                    var stok = (DPV_STOKLAR)urun1.Tag;
+                    var stok = (DPV_STOKLAR)urun.Tag;
 
-                    urun1.IskontoOrani = decimal.Zero;
-                    urun1.IskontoTutar = decimal.Zero;
-                    urun1.BirimFiyatAyarla(Convert.ToDecimal(stok.Price2));
+                    urun.IskontoOrani = decimal.Zero;
+                    urun.IskontoTutar = decimal.Zero;
+                    urun.BirimFiyatAyarla(Convert.ToDecimal(stok.Price2));
                 }
 
                 foreach (UrunButton item in UrunlerGrid.Children)
@@ -669,8 +664,7 @@ namespace ObroBex.Wpf.UserControls
                 foreach (var urun in SepeturunListesi)
                 {
 
-                    var urun1 = urun;
-                    var stok = (DPV_STOKLAR)urun1.Tag;
+                    var stok = (DPV_STOKLAR)urun.Tag;
 
                     urun.IskontoOrani = decimal.Zero;
                     urun.IskontoTutar = decimal.Zero;
@@ -696,12 +690,11 @@ namespace ObroBex.Wpf.UserControls
                 foreach (var urun in SepeturunListesi)
                 {
 
-                    var urun1 = urun;
-                    var stok = (DPV_STOKLAR)urun1.Tag;
+                    var stok = (DPV_STOKLAR)urun.Tag;
 
-                    urun1.IskontoOrani = decimal.Zero;
-                    urun1.IskontoTutar = decimal.Zero;
-                    urun1.BirimFiyatAyarla(Convert.ToDecimal(stok.Price4));
+                    urun.IskontoOrani = decimal.Zero;
+                    urun.IskontoTutar = decimal.Zero;
+                    urun.BirimFiyatAyarla(Convert.ToDecimal(stok.Price4));
                 }
 
                 foreach (UrunButton item in UrunlerGrid.Children)

@@ -2012,25 +2012,9 @@ public static partial class InstanceHolder146 {
 public static partial class InstanceHolder148 {
     public static int GetCount(System.Data.DataTable table) => default;   // MainViewModel.DashboardData.cs:136
 }
-// InstanceHolder1542   sites: ReportDataBinder.cs:167, ReportDataBinder.cs:171, ReportDataBinder.cs:213
-public static partial class InstanceHolder1542 {
-    public static DevExpress.DataAccess.ObjectBinding.ObjectDataSource aqea() => default;   // ReportDataBinder.cs:167, ReportDataBinder.cs:171, ReportDataBinder.cs:213
-}
 // InstanceHolder1552   sites: ReportDataBinder.cs:176, ReportDataBinder.cs:223, ReportDataBinder.cs:264
 public static partial class InstanceHolder1552 {
     public static void aqec(System.Collections.Generic.List<DevExpress.XtraReports.UI.IDataContainerBase> temps, DevExpress.XtraReports.UI.XtraReport reportObj) { }   // ReportDataBinder.cs:176, ReportDataBinder.cs:223, ReportDataBinder.cs:264
-}
-// InstanceHolder1582   sites: ReportDataBinder.cs:182, ReportDataBinder.cs:186, ReportDataBinder.cs:226
-public static partial class InstanceHolder1582 {
-    public static object aqei(DevExpress.XtraReports.UI.IDataContainerBase c) => default;   // ReportDataBinder.cs:182, ReportDataBinder.cs:186, ReportDataBinder.cs:226
-}
-// InstanceHolder1592   sites: ReportDataBinder.cs:186, ReportDataBinder.cs:228, ReportDataBinder.cs:269
-public static partial class InstanceHolder1592 {
-    public static string aqek(DevExpress.DataAccess.ObjectBinding.ObjectDataSource arg0) => default;   // ReportDataBinder.cs:186, ReportDataBinder.cs:228, ReportDataBinder.cs:269
-}
-// InstanceHolder1602   sites: ReportDataBinder.cs:189, ReportDataBinder.cs:193, ReportDataBinder.cs:231
-public static partial class InstanceHolder1602 {
-    public static void aqem(DevExpress.XtraReports.UI.IDataContainerBase c, DevExpress.DataAccess.ObjectBinding.ObjectDataSource ds2) { }   // ReportDataBinder.cs:189, ReportDataBinder.cs:193, ReportDataBinder.cs:231
 }
 // InstanceHolder1622   sites: ReportDataBinder.cs:201, ReportDataBinder.cs:241, ReportDataBinder.cs:282
 public static partial class InstanceHolder1622 {
@@ -3705,14 +3689,6 @@ public static partial class SelectItemType {
     public static decimal? Item { get; set; }   // CouponMasterDlg.xaml.cs:190, CouponMasterDlg.xaml.cs:363
     public static decimal? Percent { get; set; }   // CouponMasterDlg.xaml.cs:167, CouponMasterDlg.xaml.cs:203, CouponMasterDlg.xaml.cs:376
 }
-// SelfInstanceHolder380   sites: ReportDataBinder.cs:168, ReportDataBinder.cs:172, ReportDataBinder.cs:214
-public static partial class SelfInstanceHolder380 {
-    public static void apec(DevExpress.DataAccess.ObjectBinding.ObjectDataSource ds1, dynamic arg1) { }   // ReportDataBinder.cs:168, ReportDataBinder.cs:172, ReportDataBinder.cs:214
-}
-// SelfInstanceHolder381   sites: ReportDataBinder.cs:169, ReportDataBinder.cs:173, ReportDataBinder.cs:215
-public static partial class SelfInstanceHolder381 {
-    public static void apee(DevExpress.DataAccess.ObjectBinding.ObjectDataSource ds1, string arg1) { }   // ReportDataBinder.cs:169, ReportDataBinder.cs:173, ReportDataBinder.cs:215
-}
 // SeparatorProvider   sites: Estimation.xaml.cs:1113, Estimation.xaml.cs:1149
 public static partial class SeparatorProvider {
     public static string ztu() => default;   // Estimation.xaml.cs:1113, Estimation.xaml.cs:1149
@@ -3825,10 +3801,6 @@ public static partial class SingletonHolder475 {
 // SingletonHolder476   sites: InvoiceDetailsReport.xaml.cs:214, InvoiceDetailsReport.xaml.cs:275
 public static partial class SingletonHolder476 {
     public static void Apply(DevExpress.Xpf.Grid.GridControl grdInvoiceReport) { }   // InvoiceDetailsReport.xaml.cs:214, InvoiceDetailsReport.xaml.cs:275
-}
-// SingletonHolder478   sites: NumberToWordsConverter.cs:44, NumberToWordsConverter.cs:123, NumberToWordsConverter.cs:131
-public static partial class SingletonHolder478 {
-    internal static void afpo(System.Text.StringBuilder builder, dynamic arg1) { }   // NumberToWordsConverter.cs:44, NumberToWordsConverter.cs:123, NumberToWordsConverter.cs:131
 }
 // SingletonHolder536   sites: WhatsAppUtility.cs:238, WhatsAppUtility.cs:251
 public static partial class SingletonHolder536 {
@@ -4141,14 +4113,6 @@ public static partial class StoredProcedureHelperClass {
 public static partial class StreamTextReader {
     public static string ReadAll(System.IO.Stream reportStream) => ResourceText.Format("StreamTextReader.ReadAll", reportStream);   // InvoiceDetailsReport.xaml.cs:583
 }
-// StringAppender   sites: NumberToWordsConverter.cs:123, NumberToWordsConverter.cs:145
-public static partial class StringAppender {
-    public static dynamic zdk(string arg0, string arg1) => default;   // NumberToWordsConverter.cs:123, NumberToWordsConverter.cs:145
-}
-// StringBuilderFactory   sites: NumberToWordsConverter.cs:40
-public static partial class StringBuilderFactory {
-    internal static System.Text.StringBuilder aamq() => default;   // NumberToWordsConverter.cs:40
-}
 // StringCipher   sites: Utility.CustomFields.cs:367, Utility.CustomFields.cs:368
 public static partial class StringCipher {
     public static GetInstanceGroup GetInstance() => new GetInstanceGroup();   // Utility.CustomFields.cs:367, Utility.CustomFields.cs:368
@@ -4173,7 +4137,6 @@ public static partial class StringHelper {
 public static partial class StringJoiner {
     // the roles of the listed users (ids of the users' key, arg0, comma-separated), with any further condition after
     public static string UsersRoleWhere(string arg0, string arg1, string arg2) => "SELECT * FROM UsersRole WHERE UserID IN (" + (string.IsNullOrEmpty(arg1) ? "0" : arg1) + ") " + arg2;   // UserAuthenticator.cs:19
-    public static string zey(string arg0, string fractionText, string arg2) => ResourceText.Format("StringJoiner.zey", arg0, fractionText, arg2);   // NumberToWordsConverter.cs:27
 }
 // Strings   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:144, SalesViewModel.FromEstimateOrWorkOrder.cs:157, SalesViewModel.FromEstimateOrWorkOrder.cs:208
 public static partial class Strings {
