@@ -86,15 +86,15 @@ namespace InventoryPlus.ViewModel
             else
             {
                 // FirstOrDefault followed by Head_Name throws if no head matches IsHeaderHead. The
-                // same holds for fg on line 86 when a line's Head_Id has no match in HeadsColl.
+                // same holds for head in the loop below when a line's Head_Id has no match in HeadsColl.
                 mainHead = HeadsColl.Where(state.IsHeaderHead).FirstOrDefault().Head_Name;
 
                 foreach (var itm in Voucher)
                 {
-                    var fg = HeadsColl
+                    var head = HeadsColl
                         .Where(s => s.Id == itm.Head_Id)
                         .FirstOrDefault();
-                    itm.Undo = Library.Utility.GetStringForPrinting(fg.Head_Name) +
+                    itm.Undo = Library.Utility.GetStringForPrinting(head.Head_Name) +
                                (Library.Utility.GetStringForPrinting(itm.Remarks).Length > 0
                                    ? (" (" + itm.Remarks)
                                    : "");
@@ -106,28 +106,28 @@ namespace InventoryPlus.ViewModel
 
                     // Ledger figures are taken across all branches, and they replace Head_Rate_1
                     // and Credit on the voucher line itself, not on a copy.
-                    var kl = RepositoryServiceRouter.Instance.GetLedgerBalanceForAllBranches(fg);
-                    itm.Head_Rate_1 = kl.OpeningBalance;
-                    itm.Credit = kl.LedgerBalance;
+                    var ledgerBalance = RepositoryServiceRouter.Instance.GetLedgerBalanceForAllBranches(head);
+                    itm.Head_Rate_1 = ledgerBalance.OpeningBalance;
+                    itm.Credit = ledgerBalance.LedgerBalance;
                     itm.Inv_Date =
                         (itm.Cheque_Date ?? itm.Inv_Date ?? DateTime.Now).Date
                         .Add((itm.Inv_Date ?? DateTime.Now).TimeOfDay);
                 }
 
-                var kkk = Library.Utility.CreateVRAObject();
-                kkk.FillCompanyInformations(CompanyInfo);
-                kkk.FillVoucher(Voucher.Where(s => s.Debit > 0).ToList());
-                kkk.CreateAging(mainHead);
-                kkk.Title(SecurityStuffs.GetUserName(SecurityStuffs.GetUserId()) +
+                var printVRA = Library.Utility.CreateVRAObject();
+                printVRA.FillCompanyInformations(CompanyInfo);
+                printVRA.FillVoucher(Voucher.Where(s => s.Debit > 0).ToList());
+                printVRA.CreateAging(mainHead);
+                printVRA.Title(SecurityStuffs.GetUserName(SecurityStuffs.GetUserId()) +
                           ResourceTable.GetString(78669) +
                           NumberToWordsConverter.DecimalToCurrencyWords(
                               Voucher.Sum(s => s.Debit).GetValueOrDefault()));
-                kkk.FillVoucherType(Header);
+                printVRA.FillVoucherType(Header);
                 // Bill-wise adjustments are read from the first voucher line only. The Count check
                 // keeps an empty voucher from indexing Voucher[0].
                 if (Voucher.Count() > 0 && Voucher[0].Inv_BillWise_payment != null)
                 {
-                    kkk.FillAdjustment(Voucher[0].Inv_BillWise_payment
+                    printVRA.FillAdjustment(Voucher[0].Inv_BillWise_payment
                         .Where(s => s.debit > 0)
                         .ToList());
                 }
@@ -145,7 +145,7 @@ namespace InventoryPlus.ViewModel
 
                 Library.Utility.CreateFolderIfNotExists(typeof(VRA_Print));
                 state.rptVoucher.LoadLayout(printStream2);
-                state.rptVoucher.DataSource = new List<VRA_Print> { kkk };
+                state.rptVoucher.DataSource = new List<VRA_Print> { printVRA };
                 state.head = HeadsColl.Where(state.HasNonZeroVoucherHead).FirstOrDefault();
                 state.amount = Voucher.Sum(s => s.Debit).GetValueOrDefault().ToString(Library.Utility.Currency);
             }
