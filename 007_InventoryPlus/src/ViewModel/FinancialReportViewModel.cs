@@ -80,17 +80,17 @@ namespace InventoryPlus.ViewModel
         /// Returns a head's balance and its side as of toDate. If no ledger rows exist, the balance
         /// stays 0 and the side keeps the resource default set at the start.
         /// </summary>
-        private void GetLedgerBalance(DateTime toDate, Heads objHead, out decimal ob, out string obtype)
+        private void GetLedgerBalance(DateTime toDate, Heads objHead, out decimal balance, out string balanceSide)
         {
-            ob = 0;
-            obtype = ResourceTable.GetString(104828);
+            balance = 0;
+            balanceSide = ResourceTable.GetString(104828);
             // When toDate is the login date, the balance is summed across all branches. For any
             // other date, the current branch's ledger is read from the login date to toDate.
             if (toDate.Date == Library.Utility.Instance.LoginDate.Date)
             {
                 var objLedger = ServiceFactory.General_Ledger.GetLedgerBalanceForAllBranches(objHead);
-                ob = objLedger.balance ?? 0;
-                obtype = objLedger.dc;
+                balance = objLedger.balance ?? 0;
+                balanceSide = objLedger.dc;
             }
             else
             {
@@ -98,8 +98,8 @@ namespace InventoryPlus.ViewModel
                 // The last ledger row carries the running balance, so only that row is read. An
                 // empty list leaves the defaults in place.
                 if(ListobjLedger.Count>0) { 
-                    ob =  ListobjLedger[ListobjLedger.Count - 1].balance ?? 0;
-                obtype = ListobjLedger[ListobjLedger.Count - 1].dc;
+                    balance =  ListobjLedger[ListobjLedger.Count - 1].balance ?? 0;
+                balanceSide = ListobjLedger[ListobjLedger.Count - 1].dc;
                 }
             }
 
@@ -111,18 +111,18 @@ namespace InventoryPlus.ViewModel
         /// </summary>
         public List<General_Ledger> trial_balance(DateTime toDate)
         {
-            decimal ob = 0;
+            decimal balance = 0;
             List<General_Ledger> objGeneral_Ledgers = new List<General_Ledger>();
-            string obtype = "C";
+            string balanceSide = "C";
 
             foreach (var objHead in HeadColl)
             {
-                ob = 0;
-                obtype = "C";
-                // ob and obtype are reset before each call, but the out parameters overwrite them
+                balance = 0;
+                balanceSide = "C";
+                // balance and balanceSide are reset before each call, but the out parameters overwrite them
                 // anyway. The side returned decides which column the amount goes in.
-                GetLedgerBalance(toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                GetLedgerBalance(toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger
                     {
@@ -130,15 +130,15 @@ namespace InventoryPlus.ViewModel
                         head_id = objHead.ID
                     };
 
-                    if (obtype == "C")
+                    if (balanceSide == "C")
                     {
-                        obj.debit = ob;
+                        obj.debit = balance;
                         obj.credit = 0;
                     }
                     else
                     {
                         obj.debit = 0;
-                        obj.credit = ob;
+                        obj.credit = balance;
                     }
 
                     obj.head_group_id = objHead.head_group_id;
@@ -193,30 +193,30 @@ namespace InventoryPlus.ViewModel
 
         /// <summary>
         /// Gives a head's movement within the period: the balance on the day before fromDate
-        /// compared with the balance at toDate. The result is always non-negative, and obtype takes
+        /// compared with the balance at toDate. The result is always non-negative, and balanceSide takes
         /// the closing side when the two sides differ.
         /// </summary>
-        private void GetLedgerBalanceForProfitandLoss(DateTime fromDate, DateTime toDate, Heads objHead, out decimal ob, out string obtype)
+        private void GetLedgerBalanceForProfitandLoss(DateTime fromDate, DateTime toDate, Heads objHead, out decimal balance, out string balanceSide)
         {
             decimal closing = 0;
             string type = "";
-            GetLedgerBalance(fromDate.AddDays(-1), objHead, out ob, out obtype);
+            GetLedgerBalance(fromDate.AddDays(-1), objHead, out balance, out balanceSide);
             GetLedgerBalance(toDate, objHead, out closing, out type);
             // If the sides differ, the amounts are added and the closing side is kept. For
             // example, opening 500 D and closing 200 C give 500 + 200 = 700 on side C.
-            if (obtype != type)
+            if (balanceSide != type)
             {
-                ob = ob + closing;
-                obtype = type;
+                balance = balance + closing;
+                balanceSide = type;
             }
             else
             {
                 // On the same side, the opening is taken from the closing. For example, opening
                 // 500 D and closing 800 D give 300 D. A fall from 800 to 500 also gives 300
                 // because of the Abs that follows.
-                ob = closing - ob;
+                balance = closing - balance;
             }
-            ob = Math.Abs(ob);
+            balance = Math.Abs(balance);
         }
 
         /// <summary>
@@ -230,8 +230,8 @@ namespace InventoryPlus.ViewModel
             List<General_Ledger> objGeneral_Ledgers = new List<General_Ledger>();
             List<General_Ledger> objGeneral_LedgersC = new List<General_Ledger>();
             decimal count = 0;
-            decimal ob = 0;
-            string obtype = "D";
+            decimal balance = 0;
+            string balanceSide = "D";
             #region Opening Stock
             // Opening stock is always added as the first debit row, even when it is zero.
             decimal OpeningStock = Expenses(fromDate, toDate);
@@ -246,18 +246,18 @@ namespace InventoryPlus.ViewModel
             List<long> objHeads = groups_ledger(ResourceTable.GetString(104858));
             foreach (var objHead in HeadColl.Where(s => objHeads.Contains(s.ID)).ToList())
             {
-                ob = 0;
-                obtype = "D";
-                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                balance = 0;
+                balanceSide = "D";
+                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger();
                     obj.header = objHead.head_name;
                     obj.head_id = objHead.ID;
                     obj.head_group_id = objHead.head_group_id;
                     obj.Heads_groups = HeadsGroupsColl.Where(s => s.ID == objHead.head_group_id).Select(s => s.group_name).DefaultIfEmpty("").FirstOrDefault();
-                    obj.balance = ob;
-                    if (obtype == "D")
+                    obj.balance = balance;
+                    if (balanceSide == "D")
                     {
                         objGeneral_Ledgers.Add(obj);
                     }
@@ -270,18 +270,18 @@ namespace InventoryPlus.ViewModel
             objHeads = groups_ledger(ResourceTable.GetString(104959));
             foreach (var objHead in HeadColl.Where(s => objHeads.Contains(s.ID)).ToList())
             {
-                ob = 0;
-                obtype = "D";
-                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                balance = 0;
+                balanceSide = "D";
+                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger();
                     obj.header = objHead.head_name;
                     obj.head_id = objHead.ID;
                     obj.head_group_id = objHead.head_group_id;
                     obj.Heads_groups = ResourceTable.GetString(104909);
-                    obj.balance = ob;
-                    if (obtype == "D")
+                    obj.balance = balance;
+                    if (balanceSide == "D")
                     {
                         objGeneral_Ledgers.Add(obj);
                     }
@@ -294,18 +294,18 @@ namespace InventoryPlus.ViewModel
             objHeads = groups_ledger(ResourceTable.GetString(104925));
             foreach (var objHead in HeadColl.Where(s => objHeads.Contains(s.ID)).ToList())
             {
-                ob = 0;
-                obtype = "D";
-                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                balance = 0;
+                balanceSide = "D";
+                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger();
                     obj.header = objHead.head_name;
                     obj.head_id = objHead.ID;
                     obj.head_group_id = objHead.head_group_id;
                     obj.Heads_groups = HeadsGroupsColl.Where(s => s.ID == objHead.head_group_id).Select(s => s.group_name).DefaultIfEmpty("").FirstOrDefault();
-                    obj.balance = ob;
-                    if (obtype == "D")
+                    obj.balance = balance;
+                    if (balanceSide == "D")
                     {
                         objGeneral_Ledgers.Add(obj);
                     }
@@ -330,18 +330,18 @@ namespace InventoryPlus.ViewModel
             objHeads = groups_ledger(ResourceTable.GetString(104507));
             foreach (var objHead in HeadColl.Where(s => objHeads.Contains(s.ID)).ToList())
             {
-                ob = 0;
-                obtype = "D";
-                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                balance = 0;
+                balanceSide = "D";
+                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger();
                     obj.header = objHead.head_name;
                     obj.head_id = objHead.ID;
                     obj.head_group_id = objHead.head_group_id;
                     obj.Heads_groups = ResourceTable.GetString(104459);
-                    obj.balance = ob;
-                    if (obtype == "D")
+                    obj.balance = balance;
+                    if (balanceSide == "D")
                     {
                         objGeneral_Ledgers.Add(obj);
                     }
@@ -431,18 +431,18 @@ namespace InventoryPlus.ViewModel
             objHeads = group_items(ResourceTable.GetString(104628));
             foreach (var objHead in HeadColl.Where(s => objHeads.Contains(s.ID)).ToList())
             {
-                ob = 0;
-                obtype = "D";
-                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                balance = 0;
+                balanceSide = "D";
+                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger();
                     obj.header = objHead.head_name;
                     obj.head_id = objHead.ID;
                     obj.head_group_id = objHead.head_group_id;
                     obj.Heads_groups = ResourceTable.GetString(104579);
-                    obj.balance = ob;
-                    if (obtype == "D")
+                    obj.balance = balance;
+                    if (balanceSide == "D")
                     {
                         objGeneral_Ledgers.Add(obj);
                     }
@@ -455,18 +455,18 @@ namespace InventoryPlus.ViewModel
             objHeads = groups_ledger(ResourceTable.GetString(104586));
             foreach (var objHead in HeadColl.Where(s => objHeads.Contains(s.ID)).ToList())
             {
-                ob = 0;
-                obtype = "D";
-                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                balance = 0;
+                balanceSide = "D";
+                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger();
                     obj.header = objHead.head_name;
                     obj.head_id = objHead.ID;
                     obj.head_group_id = objHead.head_group_id;
                     obj.Heads_groups = ResourceTable.GetString(104606);
-                    obj.balance = ob;
-                    if (obtype == "D")
+                    obj.balance = balance;
+                    if (balanceSide == "D")
                     {
                         objGeneral_Ledgers.Add(obj);
                     }
@@ -479,18 +479,18 @@ namespace InventoryPlus.ViewModel
             objHeads = group_items(ResourceTable.GetString(104684));
             foreach (var objHead in HeadColl.Where(s => objHeads.Contains(s.ID)).ToList())
             {
-                ob = 0;
-                obtype = "D";
-                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                balance = 0;
+                balanceSide = "D";
+                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger();
                     obj.header = objHead.head_name;
                     obj.head_id = objHead.ID;
                     obj.head_group_id = objHead.head_group_id;
                     obj.Heads_groups = ResourceTable.GetString(104693);
-                    obj.balance = ob;
-                    if (obtype == "D")
+                    obj.balance = balance;
+                    if (balanceSide == "D")
                     {
                         objGeneral_Ledgers.Add(obj);
                     }
@@ -503,18 +503,18 @@ namespace InventoryPlus.ViewModel
             objHeads = groups_ledger(ResourceTable.GetString(104702));
             foreach (var objHead in HeadColl.Where(s => objHeads.Contains(s.ID)).ToList())
             {
-                ob = 0;
-                obtype = "D";
-                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                balance = 0;
+                balanceSide = "D";
+                GetLedgerBalanceForProfitandLoss(fromDate, toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger();
                     obj.header = objHead.head_name;
                     obj.head_id = objHead.ID;
                     obj.head_group_id = objHead.head_group_id;
                     obj.Heads_groups = ResourceTable.GetString(104652);
-                    obj.balance = ob;
-                    if (obtype == "D")
+                    obj.balance = balance;
+                    if (balanceSide == "D")
                     {
                         objGeneral_Ledgers.Add(obj);
                     }
@@ -628,28 +628,28 @@ namespace InventoryPlus.ViewModel
             List<General_Ledger> objGeneral_Ledgers = new List<General_Ledger>();
             List<General_Ledger> objGeneral_LedgersC = new List<General_Ledger>();
             decimal count = 0;
-            decimal ob = 0;
-            string obtype = "C";
+            decimal balance = 0;
+            string balanceSide = "C";
             #region Group Item
             // These group names are literal strings, not resource lookups, so they must match
             // group_name ignoring case.
             List<long> objHeads = groups_ledger("Sundry Debtors");
             foreach (var objHead in HeadColl.Where(s => objHeads.Contains(s.ID)).ToList())
             {
-                ob = 0;
-                obtype = "C";
-                GetLedgerBalance(toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                balance = 0;
+                balanceSide = "C";
+                GetLedgerBalance(toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger();
                     obj.header = objHead.head_name;
                     obj.head_id = objHead.ID;
                     obj.head_group_id = objHead.head_group_id;
                     obj.Heads_groups = HeadsGroupsColl.Where(s => s.ID == objHead.head_group_id).Select(s => s.group_name).DefaultIfEmpty("").FirstOrDefault();
-                    obj.balance = ob;
+                    obj.balance = balance;
                     // Here side C goes to the first list, the reverse of the D test used in
                     // profit_loss.
-                    if (obtype == "C")
+                    if (balanceSide == "C")
                     {
                         objGeneral_Ledgers.Add(obj);
                     }
@@ -663,18 +663,18 @@ namespace InventoryPlus.ViewModel
             objHeads = groups_ledger("Current Assets");
             foreach (var objHead in HeadColl.Where(s => objHeads.Contains(s.ID)).ToList())
             {
-                ob = 0;
-                obtype = "C";
-                GetLedgerBalance(toDate, objHead, out ob, out obtype);
-                if (ob != 0)
+                balance = 0;
+                balanceSide = "C";
+                GetLedgerBalance(toDate, objHead, out balance, out balanceSide);
+                if (balance != 0)
                 {
                     var obj = new General_Ledger();
                     obj.header = objHead.head_name;
                     obj.head_id = objHead.ID;
                     obj.head_group_id = objHead.head_group_id;
                     obj.Heads_groups = HeadsGroupsColl.Where(s => s.ID == objHead.head_group_id).Select(s => s.group_name).DefaultIfEmpty("").FirstOrDefault();
-                    obj.balance = ob;
-                    if (obtype == "C")
+                    obj.balance = balance;
+                    if (balanceSide == "C")
                     {
                         objGeneral_Ledgers.Add(obj);
                     }
