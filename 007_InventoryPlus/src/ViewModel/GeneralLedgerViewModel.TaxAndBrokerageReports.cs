@@ -149,10 +149,10 @@ namespace InventoryPlus.ViewModel
 
                             // Each broker opens its own connection and re-runs the view rebuild,
                             // so the cost grows with the number of brokers.
-                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
+                            var connection = InvPlusDbHelper.Instance.CreateDbConnection();
                             // SUM over no matching rows returns NULL, which maps to a null decimal
                             // and becomes 0 here.
-                            decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
+                            decimal Amount1 = connection.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
                             
                             brokerReport.TotalCharges = Amount1 ;
                             // The rate is stored on the report as it was used in the commission
@@ -170,10 +170,10 @@ namespace InventoryPlus.ViewModel
                                     Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  = @AccountLedgerId 
                                     and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate ";
 
-                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
+                            var connection = InvPlusDbHelper.Instance.CreateDbConnection();
                             // TenantId is bound both into the schema names and as a parameter,
                             // because the account head join also filters on it.
-                            decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
+                            decimal Amount1 = connection.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
 
                             brokerReport.TotalCharges = Amount1;
                             brokerReport.TaxRate = BrokerageReceivable;
@@ -279,10 +279,10 @@ namespace InventoryPlus.ViewModel
                         and CAST(w.Date as date) >= @FromDate
                         and CAST(w.Date as date) <= @ToDate AND IfImpactAccount=1";
                             
-                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
+                            var connection = InvPlusDbHelper.Instance.CreateDbConnection();
                             // The result is the same null-to-zero mapping as for the other
                             // queries.
-                            decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
+                            decimal Amount1 = connection.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
 
                             decimal Amount2,Amount3;
                             // Both extra amounts are always zero here, so the total equals the
@@ -302,8 +302,8 @@ namespace InventoryPlus.ViewModel
                                     Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  = @AccountLedgerId 
                                     and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate ";
 
-                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
-                            decimal Amount1 = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
+                            var connection = InvPlusDbHelper.Instance.CreateDbConnection();
+                            decimal Amount1 = connection.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
                             decimal Amount2, Amount3;
                             Amount2 = Amount3 = 0m;
 
@@ -394,10 +394,10 @@ namespace InventoryPlus.ViewModel
                             and CAST(w.Date as date) <= @ToDate 
                             and IIF(w.BranchType='PatientBalancePaymentFinal',1,0)=1 and IfImpactAccount=1";
 
-                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
+                            var connection = InvPlusDbHelper.Instance.CreateDbConnection();
                             // A sum of no rows is stored as 0, not null, so the non-zero check
                             // below decides whether a commission is computed.
-                            brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
+                            brokerReport.TotalCharges = connection.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
                             brokerReport.TaxRate = BrokerageReceivable;
                         }
 
@@ -411,8 +411,8 @@ namespace InventoryPlus.ViewModel
                                 Inner Join [w_{brokerReport.TenantId}].xAccountLedger_Data As AcLedger ON AcLedger.AccountLedgerId = Acch.DefaultAccountLedgerId 
                                 Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  = @AccountLedgerId 
                                 and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate";
-                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
-                            brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
+                            var connection = InvPlusDbHelper.Instance.CreateDbConnection();
+                            brokerReport.TotalCharges = connection.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
                             brokerReport.TaxRate = BrokerageReceivable;
                         }
 
@@ -501,8 +501,8 @@ namespace InventoryPlus.ViewModel
                             and w.AgentLedgerId = @AgentLedgerId and w.VoucherType !='Sale'
                             and CAST(w.Date as date) >= @FromDate
                             and CAST(w.Date as date) <= @ToDate AND IfImpactAccount=1";
-                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
-                            brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
+                            var connection = InvPlusDbHelper.Instance.CreateDbConnection();
+                            brokerReport.TotalCharges = connection.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
                             brokerReport.TaxRate = BrokerageReceivable;
                         }
                         if (rate == 1)
@@ -516,8 +516,8 @@ namespace InventoryPlus.ViewModel
                                 Where GENERATORSUMMARY.BranchType = @type and AcLedger.AccountLedgerId  =@AccountLedgerId 
                                 and InvoiceDate >= @FromDate and InvoiceDate <= @ToDate";
 
-                            var Db = InvPlusDbHelper.Instance.CreateDbConnection();
-                            brokerReport.TotalCharges = Db.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
+                            var connection = InvPlusDbHelper.Instance.CreateDbConnection();
+                            brokerReport.TotalCharges = connection.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
                             brokerReport.TaxRate = BrokerageReceivable;
                         }
 
