@@ -20,13 +20,13 @@ namespace InventoryPlus.Service
                 Items existing = null;
                 // Application.Current must exist on this path, unlike OnAllItemsChangedTrigger,
                 // which handles a missing dispatcher.
-                var ui = System.Windows.Application.Current;
-                if (!ui.Dispatcher.CheckAccess())
+                var app = System.Windows.Application.Current;
+                if (!app.Dispatcher.CheckAccess())
                 {
                     // The cached lists are ObservableCollections and must be changed on the UI
                     // thread. This call blocks until the nested call has run there, then returns
                     // its result.
-                    ui.Dispatcher.Invoke(() => existing = UpdateItemInCache(item, TriggerEvent));
+                    app.Dispatcher.Invoke(() => existing = UpdateItemInCache(item, TriggerEvent));
                     return existing;
                 }
 
@@ -86,10 +86,10 @@ namespace InventoryPlus.Service
         {
             try
             {
-                var ui = System.Windows.Application.Current;
-                if (!ui.Dispatcher.CheckAccess())
+                var app = System.Windows.Application.Current;
+                if (!app.Dispatcher.CheckAccess())
                 {
-                    ui.Dispatcher.Invoke(() => RemoveItemFromCache(itemId));
+                    app.Dispatcher.Invoke(() => RemoveItemFromCache(itemId));
                     return;
                 }
 
@@ -225,8 +225,8 @@ namespace InventoryPlus.Service
             try
             {
                 // With no application dispatcher, handlers run on the calling thread.
-                var ui = System.Windows.Application.Current?.Dispatcher;
-                if (ui == null || ui.CheckAccess())
+                var dispatcher = System.Windows.Application.Current?.Dispatcher;
+                if (dispatcher == null || dispatcher.CheckAccess())
                 {
                     // Copying to a local means a concurrent unsubscribe cannot null the field
                     // between the check and the call.
@@ -240,7 +240,7 @@ namespace InventoryPlus.Service
                 {
                     // Unlike the update and remove paths, this queues asynchronously, so handlers
                     // run after the caller has returned.
-                    ui.BeginInvoke(new Action(() =>
+                    dispatcher.BeginInvoke(new Action(() =>
                     {
                         var handler = ItemChanged;
                         if (handler != null)
