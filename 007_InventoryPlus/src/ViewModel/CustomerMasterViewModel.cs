@@ -237,10 +237,10 @@ namespace InventoryPlus.ViewModel
         public void RefreshCustomers(bool refresh = false)
         {
             logger.Info("Refreshing customers");
-            var hs = ServiceFactory.Accounting.GetCustomers(refresh);
+            var customerHeads = ServiceFactory.Accounting.GetCustomers(refresh);
             // A null result from GetCustomers is treated as an empty list so the merge below still
             // runs.
-            IEnumerable<Business.Data.Heads> customers = hs ?? Enumerable.Empty<Business.Data.Heads>();
+            IEnumerable<Business.Data.Heads> customers = customerHeads ?? Enumerable.Empty<Business.Data.Heads>();
             IEnumerable<Business.Data.Heads> cashledger = ServiceFactory.Accounting.GetCashLedgers(false);
             if (cashledger == null)
             {

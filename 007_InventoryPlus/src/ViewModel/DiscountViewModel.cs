@@ -290,10 +290,10 @@ namespace InventoryPlus.ViewModel
                     try
                     {
 
-                        var sb1 = new StringBuilder();
+                        var deleteItemsSql = new StringBuilder();
                         // SaveDiscountCoupon runs this first and then writes the coupon's linked
                         // items again, so the ones stored for it are removed here.
-                        sb1.AppendLine("Delete From Discount_Items Where Discount_Coupon_ID = {0}".FormatString(SelectedItem.Discount_Coupon_ID));
+                        deleteItemsSql.AppendLine("Delete From Discount_Items Where Discount_Coupon_ID = {0}".FormatString(SelectedItem.Discount_Coupon_ID));
 
                         SelectedItem.LastEdit_By_UserID = InventoryPlus.Library.Utility.Instance.CurrentIdentity.LoginUserId;
 
@@ -355,7 +355,7 @@ namespace InventoryPlus.ViewModel
 
                         // The first argument true selects update; the trace text is empty when
                         // auditing is off or the XML build failed.
-                        ServiceFactory.BusinessData.SaveDiscountCoupon(true, sb1.ConvertToString(), SelectedItem, oldValues.ConvertToString());
+                        ServiceFactory.BusinessData.SaveDiscountCoupon(true, deleteItemsSql.ConvertToString(), SelectedItem, oldValues.ConvertToString());
 
                         ServiceFactory.BusinessData.UpdateDiscountCouponInCache(SelectedItem);
 

@@ -306,12 +306,12 @@ namespace InventoryPlus.ViewModel
                         .ToList();
 
                 //Retreive Currency and country Region
-                var Var = CultureInfo.GetCultures(CultureTypes.InstalledWin32Cultures);
+                var cultures = CultureInfo.GetCultures(CultureTypes.InstalledWin32Cultures);
 
                 // Builds one entry per currency English name from every installed specific
                 // culture; neutral cultures are skipped, and cultures whose LCID cannot make a
                 // RegionInfo are dropped instead of ending the query.
-                CurrencyDetailColl = Var.Where(c => (c.IsNeutralCulture == false))
+                CurrencyDetailColl = cultures.Where(c => (c.IsNeutralCulture == false))
                     .Select(culture =>
                     {
                         try

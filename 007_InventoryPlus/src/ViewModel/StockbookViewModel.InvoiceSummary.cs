@@ -70,20 +70,20 @@ namespace InventoryPlus.ViewModel
                 if (InvoiceSummaryColl.Count > 0)
                 {
                     var cashLedgerIds = new HashSet<long>(ServiceFactory.Accounting.GetCashLedgers(false).Select(h => h.ledger_id));
-                    var s1 = InvoiceSummaryColl.Where(s => !string.IsNullOrEmpty(s.RevisionNo)
+                    var cashSales = InvoiceSummaryColl.Where(s => !string.IsNullOrEmpty(s.RevisionNo)
                         && cashLedgerIds.Contains(s.LedgerId)
                         && s.CompanyId.GetValueOrDefault(0) > 0
                         && (s.Document_Type == ResourceTable.GetString(73363) || s.Document_Type == ResourceTable.GetString(73361))).ToList();
 
-                    if (s1.Count > 0)
+                    if (cashSales.Count > 0)
                     {
-                        foreach (var sales in s1.Where(IsInvoiceSummaryMatch))
+                        foreach (var sales in cashSales.Where(IsInvoiceSummaryMatch))
                         {
-                            Customer_Master cs = ServiceFactory.BusinessData.GetCustomerMasterById(sales.CompanyId.GetValueOrDefault(0));
-                            sales.PartyName = cs.Customer_name + ResourceTable.GetString(66844);
-                            sales.TallyHeadName = cs.Country_name;
-                            sales.TallyCustomerName = cs.Gst_number;
-                            sales.StateName = cs.State_name;
+                            Customer_Master customer = ServiceFactory.BusinessData.GetCustomerMasterById(sales.CompanyId.GetValueOrDefault(0));
+                            sales.PartyName = customer.Customer_name + ResourceTable.GetString(66844);
+                            sales.TallyHeadName = customer.Country_name;
+                            sales.TallyCustomerName = customer.Gst_number;
+                            sales.StateName = customer.State_name;
                         }
                     }
                 }
