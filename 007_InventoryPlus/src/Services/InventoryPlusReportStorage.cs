@@ -53,9 +53,9 @@ namespace InventoryPlus.Services
         {
             try
             {
-                var __report = new XtraReport();
+                var report = new XtraReport();
                 if (_currentReport == null)
-                    return __report;
+                    return report;
 
                 byte[] layoutData = null;
                 // Layout_Data is used only when Layout_Data_Is_Null is not set and Layout_Data holds
@@ -72,15 +72,15 @@ namespace InventoryPlus.Services
 
                 if (layoutData != null)
                 {
-                    using (var __stream = new System.IO.MemoryStream(layoutData))
+                    using (var stream = new System.IO.MemoryStream(layoutData))
                     {
                         // The false argument is passed through to LoadLayoutFromXml unchanged in
                         // every load path of this class.
-                        __report.LoadLayoutFromXml(__stream, false);
+                        report.LoadLayoutFromXml(stream, false);
                     }
                 }
 
-                return __report;
+                return report;
             }
             catch (Exception ex)
             {
@@ -115,28 +115,28 @@ namespace InventoryPlus.Services
         {
             try
             {
-                DXOpenFileDialog __openFileDialog = new DXOpenFileDialog();
-                __openFileDialog.Multiselect = false;
-                __openFileDialog.OpenFileDialogMode = OpenFileDialogMode.Files;
-                __openFileDialog.Filter = "Layout Files (*.repx)|*.repx";
-                __openFileDialog.DefaultExt = "repx";
-                __openFileDialog.Title = "Open report";
+                DXOpenFileDialog openFileDialog = new DXOpenFileDialog();
+                openFileDialog.Multiselect = false;
+                openFileDialog.OpenFileDialogMode = OpenFileDialogMode.Files;
+                openFileDialog.Filter = "Layout Files (*.repx)|*.repx";
+                openFileDialog.DefaultExt = "repx";
+                openFileDialog.Title = "Open report";
 
-                bool? result = __openFileDialog.ShowDialog();
+                bool? result = openFileDialog.ShowDialog();
                 if (result == true)
                 {
                     // The busy indicator starts once the user confirms the dialog. No path in this
                     // method ends it.
                     UiHelper.BeginBusyCheck();
-                    string __filePath = __openFileDialog.FileName;
-                    if (File.Exists(__filePath))
+                    string filePath = openFileDialog.FileName;
+                    if (File.Exists(filePath))
                     {
                         try
                         {
                             byte[] reportData;
                             if (_currentReport != null)
                             {
-                                reportData = File.ReadAllBytes(__filePath);
+                                reportData = File.ReadAllBytes(filePath);
                                 _currentReport.report_data = reportData;
                                 // Setting this flag along with report_data is repeated in Save and
                                 // SetData. Load, CreateNew and GetData all read the flag before
@@ -164,7 +164,7 @@ namespace InventoryPlus.Services
                             }
                             else
                             {
-                                return __filePath;
+                                return filePath;
                             }
                         }
                         catch (Exception ex)
@@ -211,17 +211,17 @@ namespace InventoryPlus.Services
             {
                 if (!string.IsNullOrWhiteSpace(url) && System.IO.File.Exists(url) && url.EndsWith(".repx"))
                 {
-                    var __report = new XtraReport();
-                    using (var __stream = System.IO.File.OpenRead(url))
+                    var report = new XtraReport();
+                    using (var stream = System.IO.File.OpenRead(url))
                     {
-                        __report.LoadLayoutFromXml(__stream, false);
+                        report.LoadLayoutFromXml(stream, false);
                     }
-                    return __report;
+                    return report;
                 }
 
                 if (_currentReport != null)
                 {
-                    var __report = new XtraReport();
+                    var report = new XtraReport();
                     byte[] layoutData = null;
                     if (!_currentReport.Layout_Data_Is_Null && _currentReport.Layout_Data != null)
                     {
@@ -243,11 +243,11 @@ namespace InventoryPlus.Services
 
                     if (layoutData != null)
                     {
-                        using (var __stream = new System.IO.MemoryStream(layoutData))
+                        using (var stream = new System.IO.MemoryStream(layoutData))
                         {
-                            __report.LoadLayoutFromXml(__stream, false);
+                            report.LoadLayoutFromXml(stream, false);
                         }
-                        return __report;
+                        return report;
                     }
                 }
 
@@ -278,57 +278,57 @@ namespace InventoryPlus.Services
                 {
                     if (reportProvider != null)
                     {
-                        XtraReport __reportToSave = null;
+                        XtraReport reportToSave = null;
                         try
                         {
                             // A provider failure is swallowed and treated as having nothing to
                             // save. The method then returns the URL as if the save had happened.
-                            __reportToSave = reportProvider.GetReport(url);
+                            reportToSave = reportProvider.GetReport(url);
                         }
                         catch
                         {
                         }
 
-                        if (__reportToSave != null)
+                        if (reportToSave != null)
                         {
                             // Save As only writes a .repx file. It never updates or persists the
                             // record, so the stored layout keeps its previous content.
                             if (saveAs)
                             {
-                                var __saveFileDialog = new DXSaveFileDialog();
-                                __saveFileDialog.FilterIndex = 1;
-                                __saveFileDialog.DefaultExt = "repx";
-                                __saveFileDialog.Filter = "Layout files (*.repx)|*.repx";
-                                __saveFileDialog.Title = "Save layout";
+                                var saveFileDialog = new DXSaveFileDialog();
+                                saveFileDialog.FilterIndex = 1;
+                                saveFileDialog.DefaultExt = "repx";
+                                saveFileDialog.Filter = "Layout files (*.repx)|*.repx";
+                                saveFileDialog.Title = "Save layout";
 
                                 if (!string.IsNullOrWhiteSpace(reportTitle))
                                 {
-                                    __saveFileDialog.FileName = reportTitle;
+                                    saveFileDialog.FileName = reportTitle;
                                 }
                                 else
                                 {
                                     if (string.IsNullOrWhiteSpace(_currentReport.Name) == false)
                                     {
-                                        __saveFileDialog.FileName = _currentReport.Name;
+                                        saveFileDialog.FileName = _currentReport.Name;
                                     }
                                 }
 
-                                bool? result = __saveFileDialog.ShowDialog();
+                                bool? result = saveFileDialog.ShowDialog();
                                 if (result == true)
                                 {
-                                    string __filePath = __saveFileDialog.FileName;
+                                    string filePath = saveFileDialog.FileName;
                                     try
                                     {
-                                        using (var __stream = System.IO.File.Create(__filePath))
+                                        using (var stream = System.IO.File.Create(filePath))
                                         {
-                                            __reportToSave.SaveLayoutToXml(__stream);
+                                            reportToSave.SaveLayoutToXml(stream);
                                         }
 
-                                        MessageBox.Show("Report saved successfully to: " + __filePath, "Success", MessageBoxButton.OK, MessageBoxImage.Information);
+                                        MessageBox.Show("Report saved successfully to: " + filePath, "Success", MessageBoxButton.OK, MessageBoxImage.Information);
                                         // The file path becomes the designer's URL from here on.
                                         // Later calls to Load with it read the file, and
                                         // CanSetData rejects it.
-                                        return __filePath;
+                                        return filePath;
                                     }
                                     catch (Exception ex)
                                     {
@@ -342,12 +342,12 @@ namespace InventoryPlus.Services
                             }
                             else
                             {
-                                using (var __stream = new System.IO.MemoryStream())
+                                using (var stream = new System.IO.MemoryStream())
                                 {
-                                    __reportToSave.SaveLayoutToXml(__stream);
+                                    reportToSave.SaveLayoutToXml(stream);
                                     // ToArray copies the buffer before the stream is disposed, so
                                     // the record does not depend on the stream.
-                                    _currentReport.report_data = __stream.ToArray();
+                                    _currentReport.report_data = stream.ToArray();
                                     _currentReport.Layout_Data_Is_Null = true;
 
                                     if (InventoryPlus.Library.Utility.Instance?.CurrentIdentity != null)
@@ -464,15 +464,15 @@ namespace InventoryPlus.Services
         /// <returns>A dictionary mapping URLs to report display names.</returns>
         public Dictionary<string, string> GetUrls()
         {
-            var __urls = new System.Collections.Generic.Dictionary<string, string>();
+            var urls = new System.Collections.Generic.Dictionary<string, string>();
             try
             {
                 if (_currentReport != null)
                 {
-                    string __identifier = GetReportIdentifier(_currentReport);
+                    string identifier = GetReportIdentifier(_currentReport);
                     // There is at most one entry. Add would throw only on a duplicate key, which
                     // cannot happen with a single insert.
-                    __urls.Add(__identifier, _currentReport.Name);
+                    urls.Add(identifier, _currentReport.Name);
                 }
             }
             catch (Exception ex)
@@ -480,7 +480,7 @@ namespace InventoryPlus.Services
                 _logger.Error(ex, "GetUrls - Unhandled error in GetUrls: " + ex.Message);
             }
 
-            return __urls;
+            return urls;
         }
 
         /// <summary>
@@ -496,12 +496,12 @@ namespace InventoryPlus.Services
                 // are ignored silently, with no exception.
                 if (_currentReport != null && CanSetData(url))
                 {
-                    using (var __stream = new System.IO.MemoryStream())
+                    using (var stream = new System.IO.MemoryStream())
                     {
                         // A null report throws here. The exception is logged and rethrown to the
                         // caller.
-                        report.SaveLayoutToXml(__stream);
-                        _currentReport.report_data = __stream.ToArray();
+                        report.SaveLayoutToXml(stream);
+                        _currentReport.report_data = stream.ToArray();
                         _currentReport.Layout_Data_Is_Null = true;
 
                         if (InventoryPlus.Library.Utility.Instance?.CurrentIdentity != null)
