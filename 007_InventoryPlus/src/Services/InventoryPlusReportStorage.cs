@@ -541,7 +541,7 @@ namespace InventoryPlus.Services
             // The identifier mixes Id and Name, so renaming the record changes it. CanSetData then
             // stops matching URLs built before the rename. For Id 12 and Name "Stock", the
             // identifier is "InventoryPlus_12_Stock".
-            return string.Format("InventoryPlus_{0}_{1}", (object)report.Id, report.Name);
+            return string.Format("InventoryPlus_{0}_{1}", report.Id, report.Name);
         }
     }
 }

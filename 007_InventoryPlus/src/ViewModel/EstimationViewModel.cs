@@ -1186,7 +1186,7 @@ using InventoryPlus.Library;
                 ",SearchCondition = ",
                 condition ?? "",
                 ResourceTable.GetString(109492))).
-                Take((int)limit.Int()).
+                Take(limit.Int()).
                 ToList();
 
             foreach (var itm in data)

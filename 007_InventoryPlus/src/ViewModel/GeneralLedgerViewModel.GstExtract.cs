@@ -122,7 +122,7 @@ namespace InventoryPlus.ViewModel
                         clsGSTExtract transaction = (clsGSTExtract)rsltEnr.Current;
                         // This makes one lookup per linked row, so the same customer is fetched
                         // again for each of its transactions.
-                        Customer_Master customer = ServiceFactory.BusinessData.GetCustomerMasterById((long)transaction.supplier_id);
+                        Customer_Master customer = ServiceFactory.BusinessData.GetCustomerMasterById(transaction.supplier_id);
                         // If no customer is found, the row is kept and just isn't enriched.
                         if (customer != null)
                         {
@@ -186,7 +186,7 @@ namespace InventoryPlus.ViewModel
                     while (rsltEnr.MoveNext())
                     {
                         clsGSTExtract transaction = (clsGSTExtract)rsltEnr.Current;
-                        Customer_Master customer = ServiceFactory.BusinessData.GetCustomerMasterById((long)transaction.supplier_id);
+                        Customer_Master customer = ServiceFactory.BusinessData.GetCustomerMasterById(transaction.supplier_id);
                         if (customer != null)
                         {
                             if (customer.Register_No != null && customer.Register_No != "") transaction.gst_reg_no = customer.Register_No;

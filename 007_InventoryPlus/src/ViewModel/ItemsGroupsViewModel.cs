@@ -148,7 +148,7 @@ namespace InventoryPlus.ViewModel
                 from int item in Enum.GetValues(typeof(InventoryType)).Cast
                 <int>() select new ChoiceList()
                 { 
-                    ListCode = (int)item,
+                    ListCode = item,
                     ListName = ((InventoryType)item).ToString()
                 });
 

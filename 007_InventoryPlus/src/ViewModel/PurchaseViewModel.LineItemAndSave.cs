@@ -265,7 +265,7 @@ namespace InventoryPlus.ViewModel
                 var selectedItem = ItemsGroups.Where(x => x.id == selectedInv.item_id).FirstOrDefault();
                 if (selectedItem != null && selectedItem.id > 0)
                 {
-                    if ((string)selectedItem.brn_prefix != null)
+                    if (selectedItem.brn_prefix != null)
                     {
                         if (SelectedPurchaseHeader.genseries > 0)
                         {
@@ -277,9 +277,9 @@ namespace InventoryPlus.ViewModel
 
                             shortcuttender = tender.shortcut ?? tender.h_desc;
                         }
-                        if ((string)selectedItem.brn_prefix != null)
+                        if (selectedItem.brn_prefix != null)
                         {
-                            var header = ((string)selectedItem.brn_prefix)[4].ToString();
+                            var header = selectedItem.brn_prefix[4].ToString();
                             if (header == "B")
                             {
                                 batchno = (decimal)selectedInv.batch_no;
