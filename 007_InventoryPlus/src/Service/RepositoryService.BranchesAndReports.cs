@@ -141,8 +141,7 @@ namespace InventoryPlus.Service
 
         public async Task<BusinessDataSet> GetBusinessMasterDataSetAsync(long branchId)
         {
-            var item = new BusinessDataSet();
-            return item;
+            return new BusinessDataSet();
         }
 
         public async Task<MasterDataSet> GetMasterDataSetAsync(long branchId)

@@ -222,8 +222,7 @@ namespace InventoryPlus.Service
         {
             using (IDbConnection con = Business.Controller.GetConnection(Source.MainDatabase))
             {
-                var OHead = (from d in con.Query<Heads>($"select * from Heads where HeadId ={Id}") select d).FirstOrDefault();
-                return OHead;
+                return (from d in con.Query<Heads>($"select * from Heads where HeadId ={Id}") select d).FirstOrDefault();
             }
         }
 

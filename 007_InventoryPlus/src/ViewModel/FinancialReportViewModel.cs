@@ -789,8 +789,7 @@ namespace InventoryPlus.ViewModel
         {
             // Group names are matched ignoring case with ToLower. An unknown name returns an empty
             // list, not an error.
-            var objHead = HeadColl.Where(s => HeadsGroupsColl.Where(hs => hs.group_name.ToLower() == gname.ToLower()).Select(hs => hs.ID).Contains(s.head_group_id)).Select(s => s.ID).ToList();
-            return objHead;
+            return HeadColl.Where(s => HeadsGroupsColl.Where(hs => hs.group_name.ToLower() == gname.ToLower()).Select(hs => hs.ID).Contains(s.head_group_id)).Select(s => s.ID).ToList();
         }
         /// <summary>
         /// Rebuilds the stock book's item report list. Items are processed in batches of 500, run

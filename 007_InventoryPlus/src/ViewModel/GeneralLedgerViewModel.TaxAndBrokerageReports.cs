@@ -152,9 +152,7 @@ namespace InventoryPlus.ViewModel
                             var connection = InvPlusDbHelper.Instance.CreateDbConnection();
                             // SUM over no matching rows returns NULL, which maps to a null decimal
                             // and becomes 0 here.
-                            decimal Amount1 = connection.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
-                            
-                            brokerReport.TotalCharges = Amount1 ;
+                            brokerReport.TotalCharges = connection.Query<decimal?>(SqlQuery1, new { AgentLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type }).FirstOrDefault() ?? 0m;
                             // The rate is stored on the report as it was used in the commission
                             // below, before any Purchase adjustment.
                             brokerReport.TaxRate = BrokerageReceivable;
@@ -173,9 +171,7 @@ namespace InventoryPlus.ViewModel
                             var connection = InvPlusDbHelper.Instance.CreateDbConnection();
                             // TenantId is bound both into the schema names and as a parameter,
                             // because the account head join also filters on it.
-                            decimal Amount1 = connection.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
-
-                            brokerReport.TotalCharges = Amount1;
+                            brokerReport.TotalCharges = connection.Query<decimal?>(SqlQuery1, new { AccountLedgerId = s.AccountLedgerId, FromDate = fromDate, ToDate = toDate, type = type, TenantId = brokerReport.TenantId }).FirstOrDefault() ?? 0m;
                             brokerReport.TaxRate = BrokerageReceivable;
                         }
 
