@@ -253,15 +253,15 @@ namespace InventoryPlus.Service
             string limit,
             string options = "")
         {
-            var _classInstance = new BranchSqlHelper(branchId);
-            var r = StockManager.GetStockByBatch(_classInstance, selectedItem,
+            var branchSqlHelper = new BranchSqlHelper(branchId);
+            var result = StockManager.GetStockByBatch(branchSqlHelper, selectedItem,
                 selectedSalesItems,
                 purchaseWhere,
                 salesWhere,
                 limit,
                 options);
-            _classInstance.CloseDb(0);
-            return r;
+            branchSqlHelper.CloseDb(0);
+            return result;
         }
 
         /// <summary>
@@ -271,10 +271,10 @@ namespace InventoryPlus.Service
         /// <returns></returns>
         public decimal GetStockByQty(long branchId, Items selectedItem, string options = "")
         {
-            var _classInstance = new BranchSqlHelper(branchId);
-            var r = StockManager.GetStockByQty(_classInstance, selectedItem, options);
-            _classInstance.CloseDb(0);
-            return r;
+            var branchSqlHelper = new BranchSqlHelper(branchId);
+            var result = StockManager.GetStockByQty(branchSqlHelper, selectedItem, options);
+            branchSqlHelper.CloseDb(0);
+            return result;
         }
         /// <summary>
         /// Get items available in the bills to adjust purchase stock
@@ -284,10 +284,10 @@ namespace InventoryPlus.Service
         public List<Sales_Ledger> GetBatchInSalesInvoice(long branchId, Items selectedItem)
         {
 
-            var _classInstance = new BranchSqlHelper(branchId);
-            var r = StockManager.GetBatchInSalesInvoice(_classInstance, selectedItem);
-            _classInstance.CloseDb(0);
-            return r;
+            var branchSqlHelper = new BranchSqlHelper(branchId);
+            var result = StockManager.GetBatchInSalesInvoice(branchSqlHelper, selectedItem);
+            branchSqlHelper.CloseDb(0);
+            return result;
         }
         public IEnumerable<Sales_header> GetSales_Header(string selectQuery)
         {
@@ -336,7 +336,7 @@ namespace InventoryPlus.Service
         }
         public long ExecuteScalar(string query)
         {
-            long r = 0;
+            long result = 0;
             using (var conn = InvPlusDbHelper.Instance.GetDbConnection())
             {
                 conn.Open();
@@ -344,7 +344,7 @@ namespace InventoryPlus.Service
                 {
                     try
                     {
-                        r = conn.ExecuteScalar<long>(query, null, trans);
+                        result = conn.ExecuteScalar<long>(query, null, trans);
                         trans.Commit();
                     }
                     catch (Exception ex)
@@ -355,7 +355,7 @@ namespace InventoryPlus.Service
                     }
                 }
             }
-            return r;
+            return result;
         }
 
 

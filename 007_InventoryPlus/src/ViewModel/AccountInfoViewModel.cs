@@ -137,13 +137,13 @@ namespace InventoryPlus.ViewModel
         {
             // A new account starts inactive with a debit-side opening balance. Its Id is left at
             // the default, which keeps delete disabled.
-            Heads l = new Heads();
-            l.IsActive = false;
-            l.OpeningBalance = default;
-            l.Dc = GeneralConstants.OPENING_BALANCE_DEBIT;
-            l.IsDefault = 1;
-            l.IsModified = false;
-            SelectedItem = l;
+            Heads newHead = new Heads();
+            newHead.IsActive = false;
+            newHead.OpeningBalance = default;
+            newHead.Dc = GeneralConstants.OPENING_BALANCE_DEBIT;
+            newHead.IsDefault = 1;
+            newHead.IsModified = false;
+            SelectedItem = newHead;
         }
 
         /// <summary>

@@ -226,13 +226,13 @@ namespace InventoryPlus.ViewModel
         }
         private void LoadUserRole()
         {
-            var r = Enum.GetValues(typeof(AccessRights)).Cast<AccessRights>()
+            var roles = Enum.GetValues(typeof(AccessRights)).Cast<AccessRights>()
                            .Select(role => new UsersRole
                            {
                                AccessRights = role.ToString(),
                                EnumId = (int)role
                            }).OrderBy(s => s.AccessRights);
-            RoleColl = new ObservableCollection<UsersRole>(r.ToList());
+            RoleColl = new ObservableCollection<UsersRole>(roles.ToList());
         }
 
         public void LoadSecurityQuestions()
