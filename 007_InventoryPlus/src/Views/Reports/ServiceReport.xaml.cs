@@ -79,10 +79,10 @@ namespace InventoryPlus.Views.Reports
                 var servicesGroups = ServiceFactory.Inventory.GetItemsGroups(false).Where(s => s.item_type_id == ((int)ItemType.Services) && !s.is_Service);
                 var services = ServiceFactory.Inventory.GetAllItems(false).Where(i => servicesGroups.Any(g => g.item_groups_id == i.item_groups_id)).Select(itm =>
                 {
-                    var fr = new ChoiceList();
-                    fr.itemId = itm.item_id;
-                    fr.itemName = itm.item_name ?? string.Empty;
-                    return fr;
+                    var choice = new ChoiceList();
+                    choice.itemId = itm.item_id;
+                    choice.itemName = itm.item_name ?? string.Empty;
+                    return choice;
                 }).OrderBy(c => Convert.ToString(c.itemName)).ToList();
                 this._cmbProductFilter = services;
                 this._cmbProductFilter.Insert(0, new ChoiceList() { itemId = 0, itemName = "All" });
@@ -90,10 +90,10 @@ namespace InventoryPlus.Views.Reports
                 IEnumerable<dynamic> assignees = ServiceFactory.BusinessData.GetBrokers(false) ?? Enumerable.Empty<dynamic>();
                 this._cmbTechnicianFilter = assignees.Select(emp =>
                 {
-                    var fr = new ChoiceList();
-                    fr.itemId = Convert.ToInt32(emp.itemId);
-                    fr.itemName = (emp.itemName ?? string.Empty).ToString();
-                    return fr;
+                    var choice = new ChoiceList();
+                    choice.itemId = Convert.ToInt32(emp.itemId);
+                    choice.itemName = (emp.itemName ?? string.Empty).ToString();
+                    return choice;
                 }).OrderBy(c => Convert.ToString(c.itemName)).ToList();
                 this._cmbTechnicianFilter.Insert(0, new ChoiceList() { itemId = 0, itemName = "All" });
 
@@ -118,9 +118,9 @@ namespace InventoryPlus.Views.Reports
                 serviceStatusList = serviceStatusList.Distinct().ToList();
                 var serviceStatus = serviceStatusList.Select(lst =>
                 {
-                    var fr = new ChoiceList();
-                    fr.itemName = lst ?? string.Empty;
-                    return fr;
+                    var choice = new ChoiceList();
+                    choice.itemName = lst ?? string.Empty;
+                    return choice;
                 }).ToList();
                 this._cmbStatusFilter = serviceStatus;
                 this._cmbStatusFilter.Insert(0, new ChoiceList() { itemId = 0, itemName = "All" });
@@ -130,9 +130,9 @@ namespace InventoryPlus.Views.Reports
                 var customStatusList = defaultStatusList.Distinct().OrderBy(s => s).ToList();
                 var customStatus = customStatusList.Select(lst =>
                 {
-                    var fr = new ChoiceList();
-                    fr.itemName = lst ?? string.Empty;
-                    return fr;
+                    var choice = new ChoiceList();
+                    choice.itemName = lst ?? string.Empty;
+                    return choice;
                 }).ToList();
                 this._cmbGrdStstus = customStatus.OrderBy(c => Convert.ToString(c.itemName)).ToList();
 
@@ -141,33 +141,33 @@ namespace InventoryPlus.Views.Reports
                 var customers = ServiceFactory.Accounting.GetCustomers(false);
                 var cmbGrdCustomer = customers.Select(emp =>
                 {
-                    var fr = new Heads();
-                    fr.item_id = emp.item_id;
+                    var choice = new Heads();
+                    choice.item_id = emp.item_id;
                     // Mobile_number is reused as a source tag (CUSTOMER, MASTER, CASH) that
                     // GetProcedureConstraints reads to tell the sources apart.
-                    fr.Mobile_number = "CUSTOMER";
-                    fr.Head_Name = emp.Head_Name ?? string.Empty;
-                    return fr;
+                    choice.Mobile_number = "CUSTOMER";
+                    choice.Head_Name = emp.Head_Name ?? string.Empty;
+                    return choice;
                 }).OrderBy(c => c.Head_Name).ToList();
 
                 var custList = ServiceFactory.BusinessData.GetCustomerMasters(false);
                 var cmbCustomer = custList.Select(emp =>
                 {
-                    var fr = new Heads();
-                    fr.item_id = emp.item_Id;
-                    fr.Mobile_number = "MASTER";
-                    fr.Head_Name = emp.customerName ?? string.Empty;
-                    return fr;
+                    var choice = new Heads();
+                    choice.item_id = emp.item_Id;
+                    choice.Mobile_number = "MASTER";
+                    choice.Head_Name = emp.customerName ?? string.Empty;
+                    return choice;
                 }).OrderBy(c => c.Head_Name).ToList();
 
                 var cashLedgers = ServiceFactory.Accounting.GetCashLedgers(false);
                 var cmbCustomerLedgers = cashLedgers.Select(emp =>
                 {
-                    var fr = new Heads();
-                    fr.item_id = emp.item_id;
-                    fr.Mobile_number = "CASH";
-                    fr.Head_Name = emp.Head_Name ?? string.Empty;
-                    return fr;
+                    var choice = new Heads();
+                    choice.item_id = emp.item_id;
+                    choice.Mobile_number = "CASH";
+                    choice.Head_Name = emp.Head_Name ?? string.Empty;
+                    return choice;
                 }).OrderBy(c => c.Head_Name).ToList();
 
                 this._cmbGrdCustName = cmbGrdCustomer;
