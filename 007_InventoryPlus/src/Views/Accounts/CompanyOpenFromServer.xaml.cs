@@ -159,7 +159,7 @@ namespace InventoryPlus.Views.Accounts
                 }
 
                 var SourcePath = System.IO.Directory.GetDirectories(txtServer.EditValue.ToString());
-                var l = new List<RecentCompannies>();
+                var companies = new List<RecentCompannies>();
                 foreach (string path in SourcePath)
                 {
                     // The whole attribute set must equal exactly Directory, so folders that also
@@ -168,19 +168,19 @@ namespace InventoryPlus.Views.Accounts
                     {
 
 
-                        var c = new RecentCompannies();
-                        c.CompanyName = Path.GetFileName(path);
-                        c.FullPath = path;
-                        c.ModifiedDate = System.IO.Directory.GetLastWriteTime(path);
+                        var company = new RecentCompannies();
+                        company.CompanyName = Path.GetFileName(path);
+                        company.FullPath = path;
+                        company.ModifiedDate = System.IO.Directory.GetLastWriteTime(path);
 
-                        l.Add(c);
+                        companies.Add(company);
                     }
                 }
 
                 // Newest first, so the most recently written company folder is at the top of the
                 // grid.
-                l = l.OrderByDescending(s => s.ModifiedDate).ToList();
-                grdCompany.ItemsSource = l;
+                companies = companies.OrderByDescending(s => s.ModifiedDate).ToList();
+                grdCompany.ItemsSource = companies;
             }
             catch (Exception ex)
             {
@@ -211,22 +211,22 @@ namespace InventoryPlus.Views.Accounts
                 {
                     Process.Start(process);
 
-                    var ts = new ProcessStartInfo("netsh", "wlan show networks mode=bssid");
-                    ts.CreateNoWindow = true;
-                    ts.UseShellExecute = false;
-                    ts.RedirectStandardOutput = true;
+                    var netshInfo = new ProcessStartInfo("netsh", "wlan show networks mode=bssid");
+                    netshInfo.CreateNoWindow = true;
+                    netshInfo.UseShellExecute = false;
+                    netshInfo.RedirectStandardOutput = true;
 
                     bool found = false;
-                    using (var pro = Process.Start(ts))
+                    using (var netsh = Process.Start(netshInfo))
                     {
-                        var op = pro.StandardOutput.ReadToEnd();
+                        var output = netsh.StandardOutput.ReadToEnd();
                         // The output is read to the end before waiting, so a full redirected pipe
                         // cannot block the child while this thread waits for it to exit.
-                        pro.WaitForExit();
+                        netsh.WaitForExit();
 
                         // Spaces are removed before the search, so a listed network name with
                         // spaces between these letters still matches.
-                        found = op.Replace(" ", "").Contains("InvPlus");
+                        found = output.Replace(" ", "").Contains("InvPlus");
                     }
 
                     if (found == false)
