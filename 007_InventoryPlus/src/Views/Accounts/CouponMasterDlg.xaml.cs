@@ -96,8 +96,8 @@ namespace InventoryPlus.Views.Accounts
 
         private void btnDeleteClick(object sender, RoutedEventArgs e)
         {
-            Discount_Coupon d = Vm.SelectedItem;
-            if (d is null) return;
+            Discount_Coupon coupon = Vm.SelectedItem;
+            if (coupon is null) return;
 
             if (!InventoryPlus.Library.AccessControlService.Instance.IsGranted(Constants.AccessRights.CanModifySetting))
             {
@@ -313,7 +313,7 @@ namespace InventoryPlus.Views.Accounts
         {
             // This handler is shared by both usage-limit combos, so it casts sender and does not
             // name a specific control.
-            DevExpress.Xpf.Editors.ComboBoxEdit cbe = sender as DevExpress.Xpf.Editors.ComboBoxEdit;
+            DevExpress.Xpf.Editors.ComboBoxEdit comboBox = sender as DevExpress.Xpf.Editors.ComboBoxEdit;
 
             // Typed text that is not already listed is added to ValidTimes as a new choice, but
             // only if it parses as an integer. The choice uses the number as both id and
@@ -329,7 +329,7 @@ namespace InventoryPlus.Views.Accounts
             if (Vm.ValidTimes.Where(s => s.pd_description == e.DisplayText).Count() > 0)
                 if (int.TryParse(e.DisplayText, out int value))
                 {
-                    cbe.EditValue = e.DisplayText.ToInt();
+                    comboBox.EditValue = e.DisplayText.ToInt();
                 }
         }
 
@@ -385,8 +385,8 @@ namespace InventoryPlus.Views.Accounts
             if (Vm.SelectedItem == null)
                 return;
 
-            object o = cmbLoyaltyType.SelectedItem;
-            if (o == null)
+            object loyaltyType = cmbLoyaltyType.SelectedItem;
+            if (loyaltyType == null)
                 return;
 
             lblAmountType.Content = (cmbLoyaltyType.SelectedItem as ChoiceList)?.pd_description;
@@ -439,13 +439,13 @@ namespace InventoryPlus.Views.Accounts
             oXtraReport.LoadLayout(stream);
             oXtraReport.DataSource = Vm.DiscountCouponColl;
 
-            DxPreview p = DxPreview.GetInstance();
+            DxPreview preview = DxPreview.GetInstance();
             // The document is generated before it is assigned to the preview. The preview opens
             // modal and topmost.
             oXtraReport.CreateDocument();
-            p.PreviewControl.DocumentSource = oXtraReport;
-            p.Topmost = true;
-            p.ShowDialog();
+            preview.PreviewControl.DocumentSource = oXtraReport;
+            preview.Topmost = true;
+            preview.ShowDialog();
         }
 
         private void btnChangeCode_Click(object sender, RoutedEventArgs e)

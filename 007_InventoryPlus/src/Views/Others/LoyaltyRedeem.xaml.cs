@@ -147,13 +147,13 @@ namespace InventoryPlus.Views.Others
             if (MessageBox.Show(CancelButtonProvider.GetMessage(), AppTitleProvider.GetTitle(), MessageBoxButton.YesNo, MessageBoxImage.Question) == MessageBoxResult.No)
                 return;
 
-            Discount_Coupon d = Vm.DiscountColl.Where(s => s.GetDiscountCatogary() == Vm.SelectedSalesHeader.GetDiscountCatogary()).FirstOrDefault();
+            Discount_Coupon coupon = Vm.DiscountColl.Where(s => s.GetDiscountCatogary() == Vm.SelectedSalesHeader.GetDiscountCatogary()).FirstOrDefault();
 
             // The amount is stored for any discount category; points are stored only for
             // "Loyalty", truncated to a whole number.
             Vm.SelectedSalesHeader.SetLoyaltyRedeemAmount(txtRedeemAmount.Value);
 
-            if (d != null && d.GetDiscountCatogary() == "Loyalty")
+            if (coupon != null && coupon.GetDiscountCatogary() == "Loyalty")
             {
                 Vm.SelectedSalesHeader.SetLoyaltyRedeemPoints(Convert.ToInt32(txtRedeemQty.Value));
             }
