@@ -92,9 +92,9 @@ namespace InventoryPlus.Views
 
         private void BtnSave_Click(object sender, RoutedEventArgs e)
         {
-            bool g = AccessControlService.Instance.IsGranted(Business.Data.Constants.AccessRights.ManageDatabase);
+            bool canManageDatabase = AccessControlService.Instance.IsGranted(Business.Data.Constants.AccessRights.ManageDatabase);
 
-            if (g == false)
+            if (canManageDatabase == false)
             {
                 System.Windows.MessageBox.Show("Sorry you do not have permission to do this.!", "InventoryPlus", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return;

@@ -490,10 +490,10 @@ namespace InventoryPlus.Views.Accounts
                 Process statusProcess = Process.Start(statusInfo);
                 using (statusProcess)
                 {
-                    var ldw = statusProcess.StandardOutput.ReadToEnd();
+                    var answer = statusProcess.StandardOutput.ReadToEnd();
                     statusProcess.WaitForExit();
 
-                    if (ldw.Trim().Equals("Second", StringComparison.OrdinalIgnoreCase))
+                    if (answer.Trim().Equals("Second", StringComparison.OrdinalIgnoreCase))
                     {
                         System.Windows.MessageBox.Show("Direct you to live support", "Done", MessageBoxButton.OK, MessageBoxImage.Information);
                     }

@@ -99,8 +99,8 @@ namespace InventoryPlus.Views.CustomControl
                 List<int> array3;
                 // Both casts assume the editor held a date before and after the change. A cleared
                 // value would make the cast throw.
-                DateTime dtn = (DateTime)e.NewValue;
-                DateTime dto = (DateTime)e.OldValue;
+                DateTime newDate = (DateTime)e.NewValue;
+                DateTime oldDate = (DateTime)e.OldValue;
                 DateTime dttemp;
                 string filters = "AddMonth";
                 array2 = filters.Split('d');
@@ -108,22 +108,22 @@ namespace InventoryPlus.Views.CustomControl
                 slst = array3;
                 // The start date may be moved freely when the old date is before the login date or
                 // the company has no transactions. Otherwise a new start needs the wizard.
-                if ((dto < Library.Utility.Instance.LoginDate)
+                if ((oldDate < Library.Utility.Instance.LoginDate)
                     || (Library.Utility.Instance.IsCompanyTransPresent(this.Vm.Company) == false))
                 {
-                    if (slst.Contains(dtn.Month))
+                    if (slst.Contains(newDate.Month))
                     {
-                        dttemp = new DateTime(dtn.Year, dtn.Month, 1);
+                        dttemp = new DateTime(newDate.Year, newDate.Month, 1);
                         // The year ends the day before the same month a year later. For example,
                         // 15 Apr 2024 gives a start of 1 Apr 2024 and an end of 31 Mar 2025.
                         txtFyearToDate.EditValue = dttemp.AddYears(1).AddDays(-1);
-                        if (dtn.Month == 12)
+                        if (newDate.Month == 12)
                         {
                             array2 = "AddMonth".Split('d');
                             array3 = array2.Select(str => int.Parse(str)).ToList();
-                            if (array3.Contains(dtn.Day))
+                            if (array3.Contains(newDate.Day))
                             {
-                                dttemp = new DateTime(dtn.Year, dtn.Month, dtn.Day);
+                                dttemp = new DateTime(newDate.Year, newDate.Month, newDate.Day);
                                 // In this December case the end date is the same day one year
                                 // later rather than the last day of the month.
                                 txtFyearToDate.EditValue = dttemp.AddYears(1);
@@ -148,7 +148,7 @@ namespace InventoryPlus.Views.CustomControl
                 }
                 else
                 {
-                    if (slst.Contains(dtn.Month) == false)
+                    if (slst.Contains(newDate.Month) == false)
                     {
                         txtFyearFromDate.EditValue = Library.Common.FinancialYearUpdateDate;
                     }

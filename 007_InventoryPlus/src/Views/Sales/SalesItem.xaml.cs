@@ -297,14 +297,14 @@ namespace InventoryPlus.Views.Sales
 
         void LastPriceInformation_EditValueChanged(object sender, DevExpress.Xpf.Editors.EditValueChangedEventArgs e)
         {
-            var sb = sender as TextEdit;
+            var textEdit = sender as TextEdit;
             // Edits raised while the window is still loading are ignored.
             if (!IsLoaded)
                 return;
-            if (sb == null)
+            if (textEdit == null)
                 return;
 
-            if (StringHelper.Equals(StringHelper.Trim(sb.Name), "txtsplFld1") && Convert.ToInt32(Library.Utility.Instance.GetSystemParameterValue(1)) == 8)
+            if (StringHelper.Equals(StringHelper.Trim(textEdit.Name), "txtsplFld1") && Convert.ToInt32(Library.Utility.Instance.GetSystemParameterValue(1)) == 8)
             {
                 var material = salesLedger;
                 // ProfitPercentage is stored as a whole-number difference rather than a
@@ -313,7 +313,7 @@ namespace InventoryPlus.Views.Sales
                 material.ProfitPercentage = (Convert.ToInt64(material.SellingRate) - Convert.ToInt64(material.UnitPrice)).ToString();
             }
 
-            if (StringHelper.Equals(StringHelper.Trim(sb.Name), "txtsplFld2") && Convert.ToInt32(Library.Utility.Instance.GetSystemParameterValue(1)) == 8)
+            if (StringHelper.Equals(StringHelper.Trim(textEdit.Name), "txtsplFld2") && Convert.ToInt32(Library.Utility.Instance.GetSystemParameterValue(1)) == 8)
             {
                 var material = salesLedger;
                 material.ProfitPercentage = (Convert.ToInt64(material.SellingRate) - Convert.ToInt64(material.UnitPrice)).ToString();

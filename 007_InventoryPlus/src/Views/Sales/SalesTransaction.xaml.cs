@@ -190,14 +190,14 @@ namespace InventoryPlus.Views.Sales
 
         private async void Button_Click(object sender, RoutedEventArgs e)
         {
-            var b = sender as Button;
-            if (b == null)
+            var button = sender as Button;
+            if (button == null)
                 return;
 
             // Grid cell buttons carry an x:Name, so they are routed by Name; toolbar buttons have
             // none and are routed by Tag. Matching uses Contains, so "btnBulkDelInv" takes the
             // delete path and "btnBulkPrint" the print path.
-            string name = string.IsNullOrEmpty(b.Name) ? Convert.ToString(b.Tag) : b.Name;
+            string name = string.IsNullOrEmpty(button.Name) ? Convert.ToString(button.Tag) : button.Name;
 
             if (name.Contains("Search"))
             {
