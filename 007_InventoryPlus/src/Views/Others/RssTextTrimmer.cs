@@ -15,19 +15,19 @@ namespace InventoryPlus.Views.Others
 			{
 				return null;
 			}
-			int num = 130;
-			int num2 = 0;
+			int maxLength = 130;
+			int length = 0;
 			string text = "";
 			text = value.ToString().Replace(ResourceTable.GetString(17568), string.Empty);
 			text = text.Replace(ResourceTable.GetString(17500), "").Replace(ResourceTable.GetString(17570), "");
-			num2 = text.Length;
-			if (num2 == 0)
+			length = text.Length;
+			if (length == 0)
 			{
 				return null;
 			}
-			if (num2 >= num)
+			if (length >= maxLength)
 			{
-				text = text.Substring(0, num);
+				text = text.Substring(0, maxLength);
 				// Backs off to the last separator within the cut so a word is not split; if none
 				// is found the 130-character cut stands.
 				int index = text.LastIndexOf(ResourceTable.GetString(17576));

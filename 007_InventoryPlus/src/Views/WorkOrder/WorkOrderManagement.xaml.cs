@@ -31,18 +31,18 @@ namespace InventoryPlus.Views.WorkOrder
     {
         #region Fields     
         private EstimationTransaction estTransaction = null;
-        private InventoryPlus.ViewModel.WorkOrderViewModel wov;
+        private InventoryPlus.ViewModel.WorkOrderViewModel vm;
         #endregion
         #region Properties       
         public WorkOrderViewModel Vm
         {
             get
             {
-                return wov;
+                return vm;
             }
             private set
             {
-                wov = value;
+                vm = value;
             }
         }
         #endregion
