@@ -109,53 +109,53 @@ namespace InventoryPlus.Views.Inventory
 
             // The group decides how stock is separated. The group is dereferenced right away, so
             // every item must belong to an existing group.
-            Item_groups obj = ServiceFactory.Inventory.GetItemsGroupById(selectedItem.item_group_id);
-            selectedItem.separate_inventory_flag = obj.separate_inventory_flag;
+            Item_groups itemGroup = ServiceFactory.Inventory.GetItemsGroupById(selectedItem.item_group_id);
+            selectedItem.separate_inventory_flag = itemGroup.separate_inventory_flag;
             // Batch-tracked items ask the user to pick an existing batch; other items get a fresh
             // line with a quantity of 1. The three flag checks that follow are separate ifs, not
             // else-ifs, so exactly one adds a line only while the flag values stay distinct.
-            if (obj.separate_inventory_flag == (int)SeperateInventoryFlag.Batch)
+            if (itemGroup.separate_inventory_flag == (int)SeperateInventoryFlag.Batch)
             {
-                selectedItem.expiry_flag = obj.expiry_flag ?? false;
+                selectedItem.expiry_flag = itemGroup.expiry_flag ?? false;
                 Sales_Ledger stockledger = GetStockByBatch(selectedItem);
-                Stock_Register_Ledger sv = CreateLedger(selectedItem);
+                Stock_Register_Ledger ledger = CreateLedger(selectedItem);
 
                 // A chosen batch overrides the defaults from CreateLedger. The quantity starts at
                 // that batch's whole current stock, not at 1.
                 if (stockledger != null)
                 {
-                    sv.serial_no = stockledger.serial_no;
-                    sv.batch_no = stockledger.batch_no;
-                    sv.mfd_dt = stockledger.mfd_dt;
-                    sv.exp_dt = stockledger.exp_dt;
-                    sv.part_no = stockledger.part_no;
-                    sv.quantity = stockledger.current_stock;
-                    sv.current_stock = stockledger.current_stock;
-                    sv.mrp = stockledger.mrp;
-                    sv.purchase_cost = stockledger.purchase_cost;
-                    sv.cost = stockledger.cost;
-                    sv.exp_dt = stockledger.exp_dt;
-                    sv.total_amount = (sv.quantity ?? 0) * (sv.cost ?? 0);
+                    ledger.serial_no = stockledger.serial_no;
+                    ledger.batch_no = stockledger.batch_no;
+                    ledger.mfd_dt = stockledger.mfd_dt;
+                    ledger.exp_dt = stockledger.exp_dt;
+                    ledger.part_no = stockledger.part_no;
+                    ledger.quantity = stockledger.current_stock;
+                    ledger.current_stock = stockledger.current_stock;
+                    ledger.mrp = stockledger.mrp;
+                    ledger.purchase_cost = stockledger.purchase_cost;
+                    ledger.cost = stockledger.cost;
+                    ledger.exp_dt = stockledger.exp_dt;
+                    ledger.total_amount = (ledger.quantity ?? 0) * (ledger.cost ?? 0);
                 }
-                else if (obj != null && obj.auto_batch_flag && string.IsNullOrEmpty(sv.batch_no))
+                else if (itemGroup != null && itemGroup.auto_batch_flag && string.IsNullOrEmpty(ledger.batch_no))
                 {
-                    sv.batch_no = Utility.Instance.BuildItemLabel(obj, selectedItem, "", 0);
+                    ledger.batch_no = Utility.Instance.BuildItemLabel(itemGroup, selectedItem, "", 0);
                 }
-                sv.separate_inventory_flag = (int)SeperateInventoryFlag.Batch;
-                Vm.StockLedger.Add(sv);
+                ledger.separate_inventory_flag = (int)SeperateInventoryFlag.Batch;
+                Vm.StockLedger.Add(ledger);
                 grdSource.Columns[LocalHelper.SaleFrmTxt25700].Visible = true;
                 grdSource.Columns[LocalHelper.SaleFrmTxt25629].Visible = true;
-                if (obj.expiry_flag ?? false)
+                if (itemGroup.expiry_flag ?? false)
                 {
                     grdSource.Columns[LocalHelper.SaleFrmTxt25715].Visible = true;
                 }
-                if (!grdSource.Columns[LocalHelper.SaleFrmTxt25721].Visible && obj.mfd_flag)
+                if (!grdSource.Columns[LocalHelper.SaleFrmTxt25721].Visible && itemGroup.mfd_flag)
                 {
                     grdSource.Columns[LocalHelper.SaleFrmTxt25721].ShowInColumnChooser = true;
                     grdSource.Columns[LocalHelper.SaleFrmTxt25721].Visible = true;
                 }
             }
-            if (obj.separate_inventory_flag == (int)SeperateInventoryFlag.None)
+            if (itemGroup.separate_inventory_flag == (int)SeperateInventoryFlag.None)
             {
                 // The stock figure comes from this branch, whatever location is selected on the
                 // screen.
@@ -163,24 +163,24 @@ namespace InventoryPlus.Views.Inventory
                                                                                               selectedItem, string.Empty);
                 {
                     selectedItem.current_stock = currentQty;
-                    Stock_Register_Ledger x = CreateLedger(selectedItem);
+                    Stock_Register_Ledger ledger = CreateLedger(selectedItem);
                     {
-                        x.separate_inventory_flag = (int)SeperateInventoryFlag.None;
+                        ledger.separate_inventory_flag = (int)SeperateInventoryFlag.None;
                     }
-                    Vm.StockLedger.Add(x);
+                    Vm.StockLedger.Add(ledger);
                 }
             }
 
-            if (obj.separate_inventory_flag == (int)SeperateInventoryFlag.Location)
+            if (itemGroup.separate_inventory_flag == (int)SeperateInventoryFlag.Location)
             {
                 // Location-tracked items show a stock of 1 on the new line instead of a looked-up
                 // figure.
                 selectedItem.current_stock = 1;
-                Stock_Register_Ledger x = CreateLedger(selectedItem);
+                Stock_Register_Ledger ledger = CreateLedger(selectedItem);
                 {
-                    x.separate_inventory_flag = (int)SeperateInventoryFlag.Location;
+                    ledger.separate_inventory_flag = (int)SeperateInventoryFlag.Location;
                 }
-                Vm.StockLedger.Add(x);
+                Vm.StockLedger.Add(ledger);
             }
             return true;
         }
@@ -210,35 +210,35 @@ namespace InventoryPlus.Views.Inventory
         }
         private Stock_Register_Ledger CreateLedger(Items selectedItem)
         {
-            var sv = ServiceFactory.Inventory.CreateStockRegisterLedger();
-            sv.unit_id = selectedItem.unit_id;
-            sv.stock_register_type = Vm.MaterialMovementType;
-            sv.item_id = selectedItem.Id;
-            sv.item_name = selectedItem.item_name;
-            sv.quantity = 1;
+            var ledger = ServiceFactory.Inventory.CreateStockRegisterLedger();
+            ledger.unit_id = selectedItem.unit_id;
+            ledger.stock_register_type = Vm.MaterialMovementType;
+            ledger.item_id = selectedItem.Id;
+            ledger.item_name = selectedItem.item_name;
+            ledger.quantity = 1;
 
             // Cloud users see the item's purchase cost. Everyone else sees the cost per unit in
             // the purchase cost column, as well as in cost.
             if (Utility.Instance.ValidateCloudUser(ServiceFactory.InventoryPlus.InventoryPlusID))
-                sv.purchase_cost = selectedItem.purchase_cost ?? 0;
+                ledger.purchase_cost = selectedItem.purchase_cost ?? 0;
             else
-                sv.purchase_cost = selectedItem.cost_per_unit ?? 0;
-            sv.cost = selectedItem.cost_per_unit ?? 0;
-            sv.mrp = selectedItem.mrp;
-            sv.cost = selectedItem.cost_per_unit.GetValueOrDefault();
-            sv.current_stock = selectedItem.current_stock;
-            sv.is_new = true;
-            sv.ItemEntity = selectedItem;
-            sv.part_no = selectedItem.part_no;
+                ledger.purchase_cost = selectedItem.cost_per_unit ?? 0;
+            ledger.cost = selectedItem.cost_per_unit ?? 0;
+            ledger.mrp = selectedItem.mrp;
+            ledger.cost = selectedItem.cost_per_unit.GetValueOrDefault();
+            ledger.current_stock = selectedItem.current_stock;
+            ledger.is_new = true;
+            ledger.ItemEntity = selectedItem;
+            ledger.part_no = selectedItem.part_no;
             // The line total is quantity times cost, and a missing value counts as 0. For example,
             // 1 × 12.50 gives 12.50. GridView_CellValueChanged keeps this in step after edits.
-            sv.total_amount = (sv.quantity ?? 0) * (sv.cost ?? 0);
-            sv.unit_name = Utility.Instance.GetUnitTypeName(sv.unit_id);
+            ledger.total_amount = (ledger.quantity ?? 0) * (ledger.cost ?? 0);
+            ledger.unit_name = Utility.Instance.GetUnitTypeName(ledger.unit_id);
 
             // When the unit id matches no unit type, the abbreviation falls back to an empty
             // string rather than null.
-            sv.unit_abbr = Service.ServiceFactory.Inventory.GetUnitType(false).Where(s => s.Id == sv.unit_id).Select(s => s.unit_abbr).DefaultIfEmpty("").FirstOrDefault();
-            return sv;
+            ledger.unit_abbr = Service.ServiceFactory.Inventory.GetUnitType(false).Where(s => s.Id == ledger.unit_id).Select(s => s.unit_abbr).DefaultIfEmpty("").FirstOrDefault();
+            return ledger;
         }
 
         /// <summary>

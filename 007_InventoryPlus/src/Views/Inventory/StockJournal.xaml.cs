@@ -454,31 +454,31 @@ namespace InventoryPlus.Views.Inventory
             // dialog, and so on. When an add succeeds, the last row of the grid is taken to be the
             // row just added and its quantity is scaled. For example, a BOM quantity of 2 with a
             // txtQty of 5 gives Qty 10.
-            foreach (BOM_Details s1 in Vm.BOMDetailColl.Where(s => s.BOMId == selectedBOMID))
+            foreach (BOM_Details bomLine in Vm.BOMDetailColl.Where(s => s.BOMId == selectedBOMID))
             {
-                if (s1.BOM_Type == (long)BOMType.Required)
+                if (bomLine.BOM_Type == (long)BOMType.Required)
                 {
                     // If the add is refused (out of stock, or the batch dialog is cancelled), that
                     // BOM line is skipped and the remaining lines are still processed.
-                    if (this.AddSourceItem(s1.ItemCode) == true && Vm.StockLedgerSource.Count > 0)
+                    if (this.AddSourceItem(bomLine.ItemCode) == true && Vm.StockLedgerSource.Count > 0)
                     {
                         var added = Vm.StockLedgerSource[Vm.StockLedgerSource.Count - 1];
-                        added.Qty = s1.Quantity * qty;
+                        added.Qty = bomLine.Quantity * qty;
                         added.Amount = (added.Qty ?? 0) * (added.UnitRate ?? 0);
 
-                        added.FieldName = s1.BatchCode;
+                        added.FieldName = bomLine.BatchCode;
 
                     }
                 }
-                if (s1.BOM_Type == (long)BOMType.Produced)
+                if (bomLine.BOM_Type == (long)BOMType.Produced)
                 {
-                    if (this.AddTargetItem(s1.ItemCode) == true && Vm.StockLedgerTarget.Count > 0)
+                    if (this.AddTargetItem(bomLine.ItemCode) == true && Vm.StockLedgerTarget.Count > 0)
                     {
                         var added = Vm.StockLedgerTarget[Vm.StockLedgerTarget.Count - 1];
-                        added.Qty = s1.Quantity * qty;
+                        added.Qty = bomLine.Quantity * qty;
                         added.Amount = (added.Qty ?? 0) * (added.UnitRate ?? 0);
 
-                        added.FieldName = s1.BatchCode;
+                        added.FieldName = bomLine.BatchCode;
 
                     }
                 }
