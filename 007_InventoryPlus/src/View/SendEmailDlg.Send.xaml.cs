@@ -135,26 +135,26 @@ namespace InventoryPlus.View
             {
                 // Attachments found on disk are read from file; otherwise their in-memory bytes
                 // are used, and entries with neither are skipped.
-                foreach (MailAttachment _command in AttachmentColl)
+                foreach (MailAttachment _attachment in AttachmentColl)
                 {
-                    string _fullName = Path.Combine(_command.Path, _command.Filename);
+                    string _fullName = Path.Combine(_attachment.Path, _attachment.Filename);
 
                     if (File.Exists(_fullName) == true)
                     {
                         // Entries are named by file name only, so two attachments with the same
                         // name from different folders both get that name.
-                        ZipArchiveEntry _zip = _zipArchive.CreateEntry(_command.Filename, CompressionLevel.Optimal);
+                        ZipArchiveEntry _zip = _zipArchive.CreateEntry(_attachment.Filename, CompressionLevel.Optimal);
                         using (Stream _stream = _zip.Open())
                         {
-                            using (FileStream _fsCommand = File.OpenRead(_fullName))
-                                await _fsCommand.CopyToAsync(_stream);
+                            using (FileStream _fileStream = File.OpenRead(_fullName))
+                                await _fileStream.CopyToAsync(_stream);
                         }
                     }
-                    else if(_command.DataByte != null)
+                    else if(_attachment.DataByte != null)
                     {
-                        ZipArchiveEntry _zip = _zipArchive.CreateEntry(_command.Filename, CompressionLevel.Optimal);
+                        ZipArchiveEntry _zip = _zipArchive.CreateEntry(_attachment.Filename, CompressionLevel.Optimal);
                         using (Stream _stream = _zip.Open())
-                            await _stream.WriteAsync(_command.DataByte, 0, _command.DataByte.Length);
+                            await _stream.WriteAsync(_attachment.DataByte, 0, _attachment.DataByte.Length);
                     }
                 }
 

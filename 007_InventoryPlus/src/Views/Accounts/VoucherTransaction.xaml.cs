@@ -126,25 +126,25 @@ namespace InventoryPlus.Views.Accounts
                             return;
                        // Selected rows are read as PURCHASEVOUCHER, so bulk delete applies to
                        // purchase vouchers only.
-                       var r=grdVRA.GetSelectedEntities<PURCHASEVOUCHER>();
-                        StringBuilder _strb = new StringBuilder();
-                        foreach(PURCHASEVOUCHER it in r)
+                       var vouchers=grdVRA.GetSelectedEntities<PURCHASEVOUCHER>();
+                        StringBuilder deletedBills = new StringBuilder();
+                        foreach(PURCHASEVOUCHER voucher in vouchers)
                         {
                             // Each voucher is deleted on its own; a failure is logged and the loop
                             // moves on, so a partial delete lists only the bill numbers that
                             // succeeded.
                             try {
-                                (new PurchaseVoucherDelete(it)).Delete();
-                                _strb.Append(String.Format("{0}, ", it.billNo));
+                                (new PurchaseVoucherDelete(voucher)).Delete();
+                                deletedBills.Append(String.Format("{0}, ", voucher.billNo));
                             }
                             catch(Exception _e)
                             {
                                 LogHelper.Instance.Error(_e.Message);
                             }
                         }
-                        if(_strb.Length>0)
+                        if(deletedBills.Length>0)
                         {
-                            MsgBoxHelper.MsgBoxInfo("Deleted Bills " + _strb);
+                            MsgBoxHelper.MsgBoxInfo("Deleted Bills " + deletedBills);
                         }
                     }
                         break;

@@ -95,13 +95,13 @@ namespace InventoryPlus.Views.CustomControl
         {
             // The checks below run in order, and each failing branch writes a corrected value back
             // to the row before it marks the cell invalid.
-            Business.Data.Item_uom obj = e.Row as Business.Data.Item_uom;
-            var itemUoms = Vm.ItemUom.Where(s => s.Unit_type_Code == obj.Unit_type_Code).ToList();
+            Business.Data.Item_uom uom = e.Row as Business.Data.Item_uom;
+            var itemUoms = Vm.ItemUom.Where(s => s.Unit_type_Code == uom.Unit_type_Code).ToList();
             // Check for duplicates
             if (e.Source.GetCellValue(e.Cell.RowHandle, DevExpress.Xpf.Grid.GridControl.IsNewItemRowColumnName).Equals(false) && itemUoms != null)
             {
                 // Any other row whose unit code matches counts; the row being edited does not.
-                if (null != itemUoms.FirstOrDefault(s => !ReferenceEquals(s, obj) && s.Unit_type_Code == obj.Unit_type_Code) && e.Cell.Row is Business.Data.Item_uom x)
+                if (null != itemUoms.FirstOrDefault(s => !ReferenceEquals(s, uom) && s.Unit_type_Code == uom.Unit_type_Code) && e.Cell.Row is Business.Data.Item_uom x)
                 {
                     x.Conversion = 0;
                     e.Source.SetCellValue(e.Cell.RowHandle, e.Column, false);
@@ -111,34 +111,34 @@ namespace InventoryPlus.Views.CustomControl
             }
             // The new-item row is skipped so that a half-filled row is not rejected while it is
             // still being typed.
-            if (e.Source.GetCellValue(e.Cell.RowHandle, DevExpress.Xpf.Grid.GridControl.IsNewItemRowColumnName).Equals(false) && null != obj && obj.Conversion <= 0)
+            if (e.Source.GetCellValue(e.Cell.RowHandle, DevExpress.Xpf.Grid.GridControl.IsNewItemRowColumnName).Equals(false) && null != uom && uom.Conversion <= 0)
             {
                 e.Source.SetCellValue(e.Cell.RowHandle, e.Column, 0);
                 e.IsValid = false;
                 e.ErrorContent = "Conversion must be greater than zero.";
             }
-            else if (e.Source.GetCellValue(e.Cell.RowHandle, DevExpress.Xpf.Grid.GridControl.IsNewItemRowColumnName).Equals(false) && Vm.SelectedItem.Unit_Code == obj.Unit_type_Code)
+            else if (e.Source.GetCellValue(e.Cell.RowHandle, DevExpress.Xpf.Grid.GridControl.IsNewItemRowColumnName).Equals(false) && Vm.SelectedItem.Unit_Code == uom.Unit_type_Code)
             {
                 // The conversion is forced to 1 when the item's own unit is picked as a compound
                 // unit.
-                obj.Conversion = 1;
+                uom.Conversion = 1;
                 e.Source.SetCellValue(e.Cell.RowHandle, e.Column, true);
                 e.IsValid = false;
                 e.ErrorContent = "Item can not be the smallest unit in the compound unit.";
             }
-            else if (e.Source.GetCellValue(e.Cell.RowHandle, DevExpress.Xpf.Grid.GridControl.IsNewItemRowColumnName).Equals(false) && null != obj && obj.Unit_type != null)
+            else if (e.Source.GetCellValue(e.Cell.RowHandle, DevExpress.Xpf.Grid.GridControl.IsNewItemRowColumnName).Equals(false) && null != uom && uom.Unit_type != null)
             {
                 // The conversion must equal the unit type's multiplier. A mismatch is replaced
                 // with the multiplier, and the message shows the value put in its place.
-                if (obj.Conversion != Convert.ToDecimal(obj.Unit_type.Multiplyier))
+                if (uom.Conversion != Convert.ToDecimal(uom.Unit_type.Multiplyier))
                 {
-                    obj.Conversion = Convert.ToDecimal(obj.Unit_type.Multiplyier);
+                    uom.Conversion = Convert.ToDecimal(uom.Unit_type.Multiplyier);
                     e.Source.SetCellValue(e.Cell.RowHandle, e.Column, true);
                     e.IsValid = false;
-                    e.ErrorContent = $"{obj.Conversion} is actual multiplier";
+                    e.ErrorContent = $"{uom.Conversion} is actual multiplier";
                 }
 
-                else if (obj.Conversion <= 0)
+                else if (uom.Conversion <= 0)
                 {
                     e.Source.SetCellValue(e.Cell.RowHandle, e.Column, 0);
                     e.IsValid = false;

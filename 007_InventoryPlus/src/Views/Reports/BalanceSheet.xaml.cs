@@ -80,24 +80,24 @@ namespace InventoryPlus.Views.Reports {
 			// With 5 asset rows and 3 liability rows you get 5 rows, and rows 4 and 5 keep
 			// AmountCredit 0.
 			for (int i = 0; assets.Count > i || liability.Count > i; i++) {
-				Profit_Loss obj = new Profit_Loss();
-				obj.Amount = 0;
-				obj.AmountCredit = 0;
+				Profit_Loss row = new Profit_Loss();
+				row.Amount = 0;
+				row.AmountCredit = 0;
 				if (i < assets.Count) {
-					obj.Nominal = assets[i].Nominal;
-					obj.AccountName = assets[i].AccountName;
-					obj.Description = assets[i].Description;
-					obj.Code = assets[i].Code;
-					obj.Amount = assets[i].Amount;
+					row.Nominal = assets[i].Nominal;
+					row.AccountName = assets[i].AccountName;
+					row.Description = assets[i].Description;
+					row.Code = assets[i].Code;
+					row.Amount = assets[i].Amount;
 				}
 				if (i < liability.Count) {
-					obj.NominalCredit = liability[i].NominalCredit;
-					obj.AccountNameCredit = liability[i].AccountNameCredit;
-					obj.DescriptionCredit = liability[i].DescriptionCredit;
-					obj.CodeCredit = liability[i].CodeCredit;
-					obj.AmountCredit = liability[i].AmountCredit;
+					row.NominalCredit = liability[i].NominalCredit;
+					row.AccountNameCredit = liability[i].AccountNameCredit;
+					row.DescriptionCredit = liability[i].DescriptionCredit;
+					row.CodeCredit = liability[i].CodeCredit;
+					row.AmountCredit = liability[i].AmountCredit;
 				}
-				this.ProfitLoss.Add(obj);
+				this.ProfitLoss.Add(row);
 			}
             // Print reads ProfitLoss, so it is enabled only after an extraction has filled it.
             btnPrint.IsEnabled = true;
