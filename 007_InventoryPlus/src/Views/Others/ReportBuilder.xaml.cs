@@ -109,15 +109,13 @@ namespace InventoryPlus.Views.Others
                 // first one present wins.
                 if (SelectedReportsInfo.IsRpx && SelectedReportsInfo.Rpx != null)
                 {
-                    var xyz = new MemoryStream(SelectedReportsInfo.Rpx);
-                    OpenReport(xyz, SelectedReportsInfo.ReportName);
+                    OpenReport(new MemoryStream(SelectedReportsInfo.Rpx), SelectedReportsInfo.ReportName);
                     return;
                 }
 
                 if (SelectedReportsInfo.lpx != null)
                 {
-                    var xyz = new MemoryStream(SelectedReportsInfo.lpx);
-                    OpenReport(xyz, SelectedReportsInfo.ReportName);
+                    OpenReport(new MemoryStream(SelectedReportsInfo.lpx), SelectedReportsInfo.ReportName);
                     return;
                 }
 
