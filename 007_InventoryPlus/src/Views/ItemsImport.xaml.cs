@@ -308,7 +308,7 @@ namespace InventoryPlus.Views
                         purchaseInvoice.department_id = 1;
                         if (!string.IsNullOrEmpty(record["List Room (name)"].ToString()))
                         {
-                            purchaseInvoice.department_id = ServiceFactory.MasterData.GetLocations(false).Where(it => it.department_name.Trim().ToLower() == record["List Room (name)"].ToString().Trim().ToLower()).Select(it => (long)it.department_id).DefaultIfEmpty(1).FirstOrDefault();
+                            purchaseInvoice.department_id = ServiceFactory.MasterData.GetLocations(false).Where(it => it.department_name.Trim().ToLower() == record["List Room (name)"].ToString().Trim().ToLower()).Select(it => it.department_id).DefaultIfEmpty(1).FirstOrDefault();
                         }
                         if (!string.IsNullOrEmpty(record["Quantity"].ToString()))
                         {
@@ -349,7 +349,7 @@ namespace InventoryPlus.Views
                             }
                             else
                             {
-                                purchaseInvoice.measurement_unit = ServiceFactory.Inventory.GetUnitType(false).Where(it => string.Equals(it.unit_name.Trim(), record["UOM Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase) || string.Equals(it.unit_code.Trim(), record["UOM Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase)).Select(it => (long)it.unit_id).DefaultIfEmpty(1).First();
+                                purchaseInvoice.measurement_unit = ServiceFactory.Inventory.GetUnitType(false).Where(it => string.Equals(it.unit_name.Trim(), record["UOM Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase) || string.Equals(it.unit_code.Trim(), record["UOM Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase)).Select(it => it.unit_id).DefaultIfEmpty(1).First();
                             }
                         }
                         saleInvoices.Add(purchaseInvoice);
@@ -414,7 +414,7 @@ namespace InventoryPlus.Views
                         {
                             // An unknown group name silently falls back to group 1; a warning is
                             // logged only when the cell is empty.
-                            impItm.ig_id = ServiceFactory.Inventory.GetItemsGroups(false).Where(it => it.ig_name.Trim().ToLower() == record["Group (name)"].ToString().Trim().ToLower()).Select(it => (long)it.ig_id).DefaultIfEmpty(1).FirstOrDefault();
+                            impItm.ig_id = ServiceFactory.Inventory.GetItemsGroups(false).Where(it => it.ig_name.Trim().ToLower() == record["Group (name)"].ToString().Trim().ToLower()).Select(it => it.ig_id).DefaultIfEmpty(1).FirstOrDefault();
                         }
                         if (string.IsNullOrEmpty(record["Unit (name)"].ToString()))
                         {
@@ -423,7 +423,7 @@ namespace InventoryPlus.Views
                         }
                         else
                         {
-                            impItm.unit = ServiceFactory.Inventory.GetUnitType(false).Where(it => string.Equals(it.unit_name.Trim(), record["Unit (name)"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase) || string.Equals(it.unit_code.Trim(), record["Unit (name)"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase)).Select(it => (long)it.unit_id).DefaultIfEmpty(1).First();
+                            impItm.unit = ServiceFactory.Inventory.GetUnitType(false).Where(it => string.Equals(it.unit_name.Trim(), record["Unit (name)"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase) || string.Equals(it.unit_code.Trim(), record["Unit (name)"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase)).Select(it => it.unit_id).DefaultIfEmpty(1).First();
                         }
                         if (!string.IsNullOrEmpty(record["Brand"].ToString()))
                         {
@@ -527,7 +527,7 @@ namespace InventoryPlus.Views
                         newPriceInfo.tax_id = 1;
                         if (!string.IsNullOrEmpty(record["Tax"].ToString()))
                         {
-                            newPriceInfo.tax_id = Vm.TaxInformationsColl.Where(it => string.Equals(it.tax_code, record["Tax"].ToString(), StringComparison.CurrentCultureIgnoreCase)).Select(it => (long)it.tax_id).DefaultIfEmpty(1).FirstOrDefault();
+                            newPriceInfo.tax_id = Vm.TaxInformationsColl.Where(it => string.Equals(it.tax_code, record["Tax"].ToString(), StringComparison.CurrentCultureIgnoreCase)).Select(it => it.tax_id).DefaultIfEmpty(1).FirstOrDefault();
                         }
                         if (!string.IsNullOrEmpty(record["Tax-1"].ToString()))
                         {
@@ -540,7 +540,7 @@ namespace InventoryPlus.Views
                         {
                             // An unknown category gives 0 from DefaultIfEmpty(), not the fallback
                             // 1 that group, unit and tax use.
-                            impItm.category_id = Vm.ItemsCategories.Where(it => string.Equals(it.category_name, record["Category"].ToString(), StringComparison.CurrentCultureIgnoreCase)).Select(it => (long)it.category_id).DefaultIfEmpty().FirstOrDefault();
+                            impItm.category_id = Vm.ItemsCategories.Where(it => string.Equals(it.category_name, record["Category"].ToString(), StringComparison.CurrentCultureIgnoreCase)).Select(it => it.category_id).DefaultIfEmpty().FirstOrDefault();
                         }
                         if (!string.IsNullOrEmpty(record["Barcode"].ToString()))
                         {
@@ -584,7 +584,7 @@ namespace InventoryPlus.Views
                         {
                             // An unknown UOM unit falls back to the item's own unit instead of 1;
                             // the base unit lookup below does the same.
-                            newItemUOM.unit_type_id = ServiceFactory.Inventory.GetUnitType(false).Where(it => string.Equals(it.unit_name.Trim(), record["UOM Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase) || string.Equals(it.unit_code.Trim(), record["UOM Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase)).Select(it => (long)it.unit_id).DefaultIfEmpty(impItm.unit).First();
+                            newItemUOM.unit_type_id = ServiceFactory.Inventory.GetUnitType(false).Where(it => string.Equals(it.unit_name.Trim(), record["UOM Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase) || string.Equals(it.unit_code.Trim(), record["UOM Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase)).Select(it => it.unit_id).DefaultIfEmpty(impItm.unit).First();
                         }
                         newItemUOM.converter = 0;
                         if (!string.IsNullOrEmpty(record["UOM Converter"].ToString()))
@@ -600,7 +600,7 @@ namespace InventoryPlus.Views
                         }
                         if (!string.IsNullOrEmpty(record["UOM Base Unit"].ToString()))
                         {
-                            newItemUOM.base_unit_id = ServiceFactory.Inventory.GetUnitType(false).Where(it => string.Equals(it.unit_name.Trim(), record["UOM Base Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase) || string.Equals(it.unit_code.Trim(), record["UOM Base Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase)).Select(it => (long)it.unit_id).DefaultIfEmpty(impItm.unit).First();
+                            newItemUOM.base_unit_id = ServiceFactory.Inventory.GetUnitType(false).Where(it => string.Equals(it.unit_name.Trim(), record["UOM Base Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase) || string.Equals(it.unit_code.Trim(), record["UOM Base Unit"].ToString().Trim(), StringComparison.CurrentCultureIgnoreCase)).Select(it => it.unit_id).DefaultIfEmpty(impItm.unit).First();
                         }
                         newItemUOM.selling_price = 0;
                         if (!string.IsNullOrEmpty(record["UOM Sale Price"].ToString()))
@@ -683,7 +683,7 @@ namespace InventoryPlus.Views
                             newPriceInfo2.tax_id = 1;
                             if (!string.IsNullOrEmpty(record["Tax -1"].ToString()))
                             {
-                                newPriceInfo2.tax_id = Vm.TaxInformationsColl.Where(it => string.Equals(it.tax_code, record["Tax -1"].ToString(), StringComparison.CurrentCultureIgnoreCase)).Select(it => (long)it.tax_id).DefaultIfEmpty(1).FirstOrDefault();
+                                newPriceInfo2.tax_id = Vm.TaxInformationsColl.Where(it => string.Equals(it.tax_code, record["Tax -1"].ToString(), StringComparison.CurrentCultureIgnoreCase)).Select(it => it.tax_id).DefaultIfEmpty(1).FirstOrDefault();
                             }
                             if (!string.IsNullOrEmpty(record["Tax-1 -1"].ToString()))
                             {

@@ -75,11 +75,11 @@ namespace InventoryPlus.Views
 
                     var uomQtyList = Service.ServiceFactory.Inventory.GetUnitType(forceReload: false).Where(x => x.id == selectedItem.UnitId);
                     // When the item's unit type is not found, a unit quantity of 1 leaves the
-                    // weight undivided. The int cast drops any fraction of unit_qty.
+                    // weight undivided.
                     var uomQty = uomQtyList.DefaultIfEmpty(new Unit_type
                     {
                       unit_qty = 1,
-                    }).Select(x => (int)x.unit_qty).FirstOrDefault();
+                    }).Select(x => x.unit_qty).FirstOrDefault();
 
                     inlineItemQty = inlineItemQty / uomQty;
 
