@@ -248,7 +248,7 @@ namespace InventoryPlus.Views.Reports
                         // over the item's.
                         SetSelectedProductItem(itm.ItemId, objPurchaseReport);
                         objPurchaseReport.SalePrice = itm.SalePrice.GetValueOrDefault(decimal.Zero);
-                        objPurchaseReport.PurchaseTransactionNo = (long)itm.TransactionNo;
+                        objPurchaseReport.PurchaseTransactionNo = itm.TransactionNo;
                         objPurchaseReport.PurchaseDate = itm.InvoiceDate;
                         if (itm.ExpiryDate.HasValue)
                         {
@@ -317,7 +317,7 @@ namespace InventoryPlus.Views.Reports
                         // order sale price overrides.
                         SetSelectedProductItem(itm.ItemId, objReport);
                         objReport.SalePrice = itm.SalePrice.GetValueOrDefault(decimal.Zero);
-                        objReport.PurchaseTransactionNo = (long)itm.TransactionNo;
+                        objReport.PurchaseTransactionNo = itm.TransactionNo;
                         ObjbarcodeReportList.Add(objReport);
 
                     }

@@ -167,7 +167,7 @@ namespace InventoryPlus.Views.WorkOrder
             var selectedItem = RepositoryServiceRouter.Instance.GetItemById(Id);
             if (selectedItem == null) return false;
 
-            var itemGroup = ServiceFactory.Inventory.GetItemsGroupById((long)selectedItem.Item_Group_Id);
+            var itemGroup = ServiceFactory.Inventory.GetItemsGroupById(selectedItem.Item_Group_Id);
             selectedItem.Item_Type = itemGroup.Group_Type;
 
             if (itemGroup.Group_Type == (int)ItemGroupTypes.Batch)
