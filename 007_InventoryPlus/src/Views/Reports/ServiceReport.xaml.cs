@@ -77,14 +77,13 @@ namespace InventoryPlus.Views.Reports
             try
             {
                 var servicesGroups = ServiceFactory.Inventory.GetItemsGroups(false).Where(s => s.item_type_id == ((int)ItemType.Services) && !s.is_Service);
-                var services = ServiceFactory.Inventory.GetAllItems(false).Where(i => servicesGroups.Any(g => g.item_groups_id == i.item_groups_id)).Select(itm =>
+                this._cmbProductFilter = ServiceFactory.Inventory.GetAllItems(false).Where(i => servicesGroups.Any(g => g.item_groups_id == i.item_groups_id)).Select(itm =>
                 {
                     var choice = new ChoiceList();
                     choice.itemId = itm.item_id;
                     choice.itemName = itm.item_name ?? string.Empty;
                     return choice;
                 }).OrderBy(c => Convert.ToString(c.itemName)).ToList();
-                this._cmbProductFilter = services;
                 this._cmbProductFilter.Insert(0, new ChoiceList() { itemId = 0, itemName = "All" });
 
                 IEnumerable<dynamic> assignees = ServiceFactory.BusinessData.GetBrokers(false) ?? Enumerable.Empty<dynamic>();
