@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Views.AboutUSDlg   sites: 
 namespace InventoryPlus.Views {
 partial class AboutUSDlg {
-    internal void SetOwner(InventoryPlus.Views.LoginWindow arg0) => Owner = arg0;   // LoginWindow.xaml.cs:195
+    internal void SetOwner(InventoryPlus.Views.LoginWindow owner) => Owner = owner;   // LoginWindow.xaml.cs:195
 }
 }

@@ -23,11 +23,11 @@ partial class App {
     internal void InitializeComponent() { }   // Program.cs:31
     internal static MessageBoxGroup MessageBox { get; set; } = new MessageBoxGroup();   // MainWindow.StartupAndLogin.cs:233
     public partial class MessageBoxGroup {
-        public void ShowWarning(string p0, string p1) => System.Windows.MessageBox.Show(p0, p1, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Warning);
+        public void ShowWarning(string message, string title) => System.Windows.MessageBox.Show(message, title, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Warning);
     }
     internal static void MsgBox(string message, string title, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(message, title, oK, information);   // SendEmailDlg.ResponseAndScreenshot.xaml.cs:34, SendEmailDlg.ResponseAndScreenshot.xaml.cs:50, SendEmailDlg.ResponseAndScreenshot.xaml.cs:56
     internal static string ResourceNameSpace { get; set; }   // CompanyOpenFromServer.xaml.cs:187, CompanyOpenFromServer.xaml.cs:194, CompanyOpenFromServer.xaml.cs:234
     // the text in the user's language; no translation table is in the repository, so the text stands as written
-    internal static string Tr(string arg0) => arg0;   // ReportScheduling.xaml.cs:70, ReportScheduling.xaml.cs:73, ReportScheduling.xaml.cs:113
+    internal static string Tr(string text) => text;   // ReportScheduling.xaml.cs:70, ReportScheduling.xaml.cs:73, ReportScheduling.xaml.cs:113
 }
 }

@@ -15,7 +15,7 @@ internal static partial class MissingExtensions {
     // a text, or the given default where it is empty (CallSiteHolder.SyncData.cs:320)
     public static string DefaultIfEmpty(this string value, string defaultValue) => string.IsNullOrEmpty(value) ? defaultValue : value;
     public static void AddDesignerParameters(this DevExpress.XtraReports.UI.XtraReport value, string reportName) { }   // ReportBuilder.xaml.cs:144
-    public static void AddItems(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Generic.List<Business.Data.Items_StockReports> arg0) { if (arg0 != null) value.AddRange(arg0); }   // ProcessReportDelivery.cs:86
+    public static void AddItems(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Generic.List<Business.Data.Items_StockReports> items) { if (items != null) value.AddRange(items); }   // ProcessReportDelivery.cs:86
     // fills the list and selects its first entry
     public static void AddItemsAndSetSelectedItem(this DevExpress.Xpf.Editors.ComboBoxEdit value, dynamic langColl) { value.ItemsSource = (System.Collections.IEnumerable)langColl; value.SelectedIndex = 0; }   // frmUsers.xaml.cs:53, frmUsers.xaml.cs:54, frmUsers.xaml.cs:55
     // the table's rows
@@ -34,14 +34,14 @@ internal static partial class MissingExtensions {
     public static string ConvertToString(this System.Text.StringBuilder value) => value?.ToString() ?? string.Empty;   // DiscountViewModel.cs:358, DiscountViewModel.cs:358
     public static int Count(this long value) => default;   // RepositoryService.ItemsAndPurchases.cs:295
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> CustomQuerySingle(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, string arg0) => default;   // SalesViewModel.FromEstimateOrWorkOrder.cs:56, SalesViewModel.FromEstimateOrWorkOrder.cs:133, SalesViewModel.FromEstimateOrWorkOrder.cs:177
-    public static void DebugThis(this NLog.Logger value, string arg0) => value.Debug(arg0);   // AppStartup.PluginLoading.cs:138, AppStartup.PluginLoading.cs:148, AppStartup.PluginLoading.cs:149
+    public static void DebugThis(this NLog.Logger value, string message) => value.Debug(message);   // AppStartup.PluginLoading.cs:138, AppStartup.PluginLoading.cs:148, AppStartup.PluginLoading.cs:149
     public static string Description(this Business.Data.Constants.SyncModule value) => GetDescriptionOrValue(value);   // LocationsViewModel.cs:455
     public static string DescriptiveName(this Business.Data.Constants.BrokerageType value) => GetDescriptionOrValue(value);   // SalesViewModel.OnLoad.cs:46
     // drops the loaded rates
     public static void Dispose(this System.Collections.Generic.List<Business.Data.Item_rates> value) => value.Clear();   // ViewModelFactory.cs:350
     // the value's text equals the other's, letter case aside   SalesEntry.xaml.cs:69, SalesEntry.xaml.cs:71
     public static bool EqualsEx(this object value, object item) => string.Equals(value?.ToString(), item?.ToString(), System.StringComparison.OrdinalIgnoreCase);
-    public static void ErrorThis(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // AppStartup.PluginLoading.cs:114, AppStartup.PluginLoading.cs:126, AppStartup.PluginLoading.cs:156
+    public static void ErrorThis(this NLog.Logger value, System.Exception ex, string message) => value.Error(ex, message);   // AppStartup.PluginLoading.cs:114, AppStartup.PluginLoading.cs:126, AppStartup.PluginLoading.cs:156
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.LoadAndClear.cs:154, PurchaseViewModel.LoadAndClear.cs:155
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> FilterCustomFields(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // EstimationViewModel.cs:616, EstimationViewModel.cs:618
     // the company header (company_Info row) of the open company
@@ -68,14 +68,14 @@ internal static partial class MissingExtensions {
     public static object GetLoyaltyBalance(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:44, LoyaltyRedeem.xaml.cs:67
     public static dynamic GetLoyaltyRedeemAmount(this Business.Data.Sales_header value) => default;   // LoyaltyRedeem.xaml.cs:67, LoyaltyRedeem.xaml.cs:76
     // a message of the language's table by key; the tables are not in the repository, so the key (as ResourceText gives it)
-    public static string GetMessage(this System.Windows.Markup.XmlLanguage value, string arg0) => ResourceText.Get(arg0);   // Home.Loading.xaml.cs:104
+    public static string GetMessage(this System.Windows.Markup.XmlLanguage value, string key) => ResourceText.Get(key);   // Home.Loading.xaml.cs:104
     // the text itself ("" for none)
     public static string GetString(this string value) => value ?? string.Empty;   // UsersForgetPassword.xaml.cs:41, UsersForgetPassword.xaml.cs:45, UsersForgetPassword.xaml.cs:45
     // the text trimmed ("" for none)
     public static string GetTrimmedIfNoString(this string value) => value?.Trim() ?? string.Empty;   // Purchase.Delete.xaml.cs:64
     public static dynamic GetValidationExceptions(this System.Exception value) => default;   // SalesViewModel.ShareInvoice.cs:139
     public static dynamic GetValueOrDefault(this string value, dynamic today = default) => default;   // GeneralLedgerViewModel.BrokerLedgerRows.cs:23, SalesViewModel.AddressCheckAndPrintCopies.cs:80, SalesViewModel.AddressCheckAndPrintCopies.cs:82
-    public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string arg1) => value.Error(ex, arg1);   // MasterDataService.ListCacheAddRemove.cs:55, MasterDataService.ListCacheAddRemove.cs:87, MasterDataService.ListCacheAddRemove.cs:116
+    public static void HandleExceptions(this NLog.Logger value, System.Exception ex, string message) => value.Error(ex, message);   // MasterDataService.ListCacheAddRemove.cs:55, MasterDataService.ListCacheAddRemove.cs:87, MasterDataService.ListCacheAddRemove.cs:116
     public static bool IsCash(this Business.Data.Heads value) => default;   // LoyaltyRedeem.xaml.cs:73
     // a value is still required: the text is empty
     public static bool IsRequired(this string value) => string.IsNullOrWhiteSpace(value);   // SettingsViewModel.cs:336, SettingsViewModel.cs:350, SettingsViewModel.cs:361

@@ -8,7 +8,7 @@ partial class GSTExtract {
     internal void ExportGstExtract3() { }   // GSTExtract.WriteAndExtract.xaml.cs:197
     internal void PrepareGstReport() { }   // GSTExtract.WriteAndExtract.xaml.cs:181
     // a value as the extract shows it
-    internal object GetDisplayValue(dynamic arg0) => arg0;   // GSTExtract.HsnB2cSection.cs:102
+    internal object GetDisplayValue(dynamic value) => value;   // GSTExtract.HsnB2cSection.cs:102
     internal object GetPlaceOfSupply(dynamic vatNo) => default;   // GSTExtract.B2clSection.xaml.cs:72
     internal object GetStateName(dynamic gSTState) => getState(System.Convert.ToString(gSTState));   // GSTExtract.ExportRow.cs:64
     // the window's view model (GeneralLedgerViewModel.GSTExtract builds each section's rows)

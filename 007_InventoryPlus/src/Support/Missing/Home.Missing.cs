@@ -36,7 +36,7 @@ partial class Home {
     // the login date the page shows (grpLogin)
     internal void SetLoginInformation() => txtLoginDate.EditValue = InventoryPlus.Library.Utility.Instance.LoginDate;   // Home.Loading.xaml.cs:105
     internal dynamic SetWaitIndicator() => default;   // Home.Loading.xaml.cs:149
-    internal void ShowWaitIndicator(string arg0) { dxWait.Content = arg0; dxWait.DeferedVisibility = true; }   // Home.Loading.xaml.cs:104
+    internal void ShowWaitIndicator(string text) { dxWait.Content = text; dxWait.DeferedVisibility = true; }   // Home.Loading.xaml.cs:104
     internal readonly object syncRoot = new object();   // guards cancellationTokenSource   // Home.Loading.xaml.cs:77, Home.Dashboard.xaml.cs:170, Home.xaml.cs:74
     internal void UpdateSalesData(dynamic arg0) { }   // Home.BackgroundImage.xaml.cs:276
     internal ViewModel2Group ViewModel2 { get; set; } = new ViewModel2Group();   // Home.ConnectAndBackupStatus.xaml.cs:484

@@ -11,7 +11,7 @@ partial class MainViewModel {
     internal dynamic Fetch_short_access(dynamic selectedDbLibrary, dynamic tRANGUID) => default;   // MainViewModel.cs:180, MainViewModel.cs:180
     internal dynamic GetDashboardData(dynamic data) => default;   // Dashboard.xaml.cs:178
     // raises PropertyChanged for the property (BindableBase)
-    internal void OnPropertyChanged(string arg0) => RaisePropertyChanged(arg0);   // MainViewModel.cs:182, MainViewModel.cs:210, MainViewModel.cs:211
+    internal void OnPropertyChanged(string propertyName) => RaisePropertyChanged(propertyName);   // MainViewModel.cs:182, MainViewModel.cs:210, MainViewModel.cs:211
     // the menu's manual sync: the file sync starts now (it imports the files waiting in this branch's folder and watches it)
     internal System.Threading.Tasks.Task SyncData() => System.Threading.Tasks.Task.Run(() => SyncService.Instance.StartSync(false));   // MainWindow.DialogHandlers.xaml.cs:25
     internal void UpdateDefaultLinetoXml() { }   // MainViewModel.Properties.cs:526

@@ -5,7 +5,7 @@
 namespace InventoryPlus {
 partial class App {
 partial class MessageBoxGroup {
-    internal void Show(string arg0, string arg1, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage error) => System.Windows.MessageBox.Show(arg0, arg1, oK, error);   // App.xaml.cs:117, App.xaml.cs:124, App.xaml.cs:225
+    internal void Show(string message, string title, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage error) => System.Windows.MessageBox.Show(message, title, oK, error);   // App.xaml.cs:117, App.xaml.cs:124, App.xaml.cs:225
 }
 }
 }

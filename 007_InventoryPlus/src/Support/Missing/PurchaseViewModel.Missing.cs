@@ -47,7 +47,7 @@ partial class PurchaseViewModel {
     internal string NetWithoutVatCost { get; set; }   // PurchaseViewModel.ExcelImport.cs:181
     internal string OfferDiscountRate { get; set; }   // PurchaseViewModel.ExcelImport.cs:302
     // raises PropertyChanged for the property (BindableBase)
-    internal void OnPropertyChanged(string arg0) => RaisePropertyChanged(arg0);   // PurchaseViewModel.LineItemAndSave.cs:348
+    internal void OnPropertyChanged(string propertyName) => RaisePropertyChanged(propertyName);   // PurchaseViewModel.LineItemAndSave.cs:348
     internal string PalletNo { get; set; }   // PurchaseViewModel.ExcelImport.cs:426
     internal string PaymentType { get; set; }   // PurchaseViewModel.ExcelImport.cs:436
     internal dynamic PlacesOfSupply { get; set; }   // PurchaseViewModel.ReportLayoutAndCsv.cs:75

@@ -11,7 +11,7 @@ partial class SalesEntry {
         internal dynamic aaeq(SessionState p0) => default;
     }
     // runs the work on the page's UI thread: at once when already there, else queued to it
-    internal void CheckBeginInvokeOnUI(System.Action arg0) { if (Dispatcher.CheckAccess()) arg0(); else Dispatcher.BeginInvoke(arg0); }   // SalesEntry.DragDropAndDispose.xaml.cs:220
+    internal void CheckBeginInvokeOnUI(System.Action action) { if (Dispatcher.CheckAccess()) action(); else Dispatcher.BeginInvoke(action); }   // SalesEntry.DragDropAndDispose.xaml.cs:220
     internal dbProviderFactoryGroup dbProviderFactory { get; set; } = new dbProviderFactoryGroup();   // SalesEntry.SearchKeys.xaml.cs:198, SalesEntry.SearchKeys.xaml.cs:211
     public partial class dbProviderFactoryGroup {
         public dynamic MethodByName(string p0, dynamic p1, dynamic p2, string p3 = default) => default;

@@ -60,12 +60,12 @@ partial class SalesViewModel {
     internal dfpGroup dfp { get; set; } = new dfpGroup();   // SalesViewModel.PrintAndReset.cs:33, SalesViewModel.PrintAndReset.cs:33
     // the bill settings of the defaults: print the bill after a sale, preview it instead, the printer, the copies
     public partial class dfpGroup {
-        public bool? advs(Business.Data.defaults p0) => SettingFlag(p0?.Voucher_Print);
+        public bool? advs(Business.Data.defaults settings) => SettingFlag(settings?.Voucher_Print);
         internal static bool? SettingFlag(string value) => string.IsNullOrEmpty(value) ? (bool?)null : value == "1" || value.Equals("Y", System.StringComparison.OrdinalIgnoreCase) || value.Equals(bool.TrueString, System.StringComparison.OrdinalIgnoreCase);
     }
     internal ejfGroup ejf { get; set; } = new ejfGroup();   // SalesViewModel.PrintAndReset.cs:39, SalesViewModel.PrintAndReset.cs:39
     public partial class ejfGroup {
-        public bool? agcy(Business.Data.defaults p0) => dfpGroup.SettingFlag(p0?.Voucher_Preview);
+        public bool? agcy(Business.Data.defaults settings) => dfpGroup.SettingFlag(settings?.Voucher_Preview);
     }
     internal object ExchangeRate { get; set; }   // SalesViewModel.cs:377, SalesViewModel.cs:383
     internal dynamic GetCompanyData() => default;   // SalesViewModel.BillPrintRows.cs:51
@@ -77,7 +77,7 @@ partial class SalesViewModel {
     }
     internal hgaGroup hga { get; set; } = new hgaGroup();   // SalesViewModel.PrintAndReset.cs:54, SalesViewModel.PrintAndReset.cs:59
     public partial class hgaGroup {
-        public int alvu(Business.Data.defaults p0) => int.TryParse(p0?.PrintCopies, out int copies) ? copies : 1;
+        public int alvu(Business.Data.defaults settings) => int.TryParse(settings?.PrintCopies, out int copies) ? copies : 1;
     }
     internal hhuGroup hhu { get; set; } = new hhuGroup();   // SalesViewModel.PrintAndReset.cs:69, SalesViewModel.PrintAndReset.cs:73, SalesViewModel.PrintAndReset.cs:77
     public partial class hhuGroup {
@@ -114,9 +114,9 @@ partial class SalesViewModel {
     // the open company's defaults (the session holds them), written back through the repository
     public partial class settingFuncGroup {
         public Business.Data.defaults GetdefaultValues(string p0) => SessionState.Current.Settings;
-        public void UpdateDefaultSettings(string p0, Business.Data.defaults p1) {
-            SessionState.Current.Settings = p1;
-            RepositoryServiceRouter.Instance.SaveDefaults("", p1, "");
+        public void UpdateDefaultSettings(string p0, Business.Data.defaults settings) {
+            SessionState.Current.Settings = settings;
+            RepositoryServiceRouter.Instance.SaveDefaults("", settings, "");
         }
     }
     internal dynamic Settings { get; set; }   // SalesEntry.Toolbar.xaml.cs:283

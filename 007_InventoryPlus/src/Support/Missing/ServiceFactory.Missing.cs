@@ -175,8 +175,8 @@ partial class ServiceFactory {
     internal static TransactionGroup Transaction { get; set; } = new TransactionGroup();   // PurchaseViewModel.LineItemAndSave.cs:223, PurchaseViewModel.LineItemAndSave.cs:226, StockbookViewModel.StockSummary.cs:95
     public partial class TransactionGroup {
         public System.Collections.Generic.IEnumerable<Business.Data.stUnits> GetIssueVoucher_issue(long p0, dynamic p1, dynamic p2, int p3, int p4) => default;
-        // the item's stock per batch for the period at the location of that name (p4; "ALL" for every location)
-        public dynamic StockReport(dynamic p0, dynamic p1, System.DateTime p2, System.DateTime p3, string p4) => BranchSqlHelper.Instance.GetStockReports(p1, p2, p3, p4);
+        // the item's stock per batch for the period at the location of that name (locationName; "ALL" for every location)
+        public dynamic StockReport(dynamic p0, dynamic item, System.DateTime fromDate, System.DateTime toDate, string locationName) => BranchSqlHelper.Instance.GetStockReports(item, fromDate, toDate, locationName);
     }
     internal static WcfClientGroup WcfClient { get; set; } = new WcfClientGroup();   // SalesViewModel.PaymentButtonsAndEstimate.cs:94, SalesViewModel.PaymentButtonsAndEstimate.cs:173, SalesViewModel.PaymentButtonsAndEstimate.cs:189
     public partial class WcfClientGroup {

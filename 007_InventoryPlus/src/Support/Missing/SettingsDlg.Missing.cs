@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Views.SettingsDlg   sites: 
 namespace InventoryPlus.Views {
 partial class SettingsDlg {
-    internal void SetOwner(InventoryPlus.MainWindow arg0) => Owner = arg0;   // LoginWindow.xaml.cs:264
+    internal void SetOwner(InventoryPlus.MainWindow owner) => Owner = owner;   // LoginWindow.xaml.cs:264
 }
 }

@@ -365,7 +365,7 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     public Business.Data.Items GetItem(long item_Id) => getItem(item_Id);   // StockbookViewModel.DelegatesAndUomMatchers.cs:427, StockSummaryReport.xaml.cs:305
     public Business.Data.Items GetItemById(long id) => getItem(id);   // ItemDetailsViewModel.cs:187, ItemDetailsViewModel.cs:930, PurchaseOrderAutoGenerate.xaml.cs:672
     // the period ends on the first date and begins on the second
-    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime arg2, string fil) => getStockValueByItem(itm, arg2, dtCurrentDate, fil);   // StockbookViewModel.MonthlyStockAndInvoices.cs:41
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime fromDate, string fil) => getStockValueByItem(itm, fromDate, dtCurrentDate, fil);   // StockbookViewModel.MonthlyStockAndInvoices.cs:41
     public System.Collections.Generic.List<dynamic> GetMonthlySale(Business.Data.Items itm, object arg1, object arg2, string arg3, string arg4, string arg5) => new System.Collections.Generic.List<dynamic>();   // StockbookViewModel.MonthlyStockAndInvoices.cs:73, StockbookViewModel.MonthlyStockAndInvoices.cs:75
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseBillPayments(Business.Data.Heads head, string type, string filter) => getVendorTranBalance(head, type, filter);   // FinancialYearWizard.xaml.cs:685, FinancialYearWizard.xaml.cs:1141
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseDueBills(Business.Data.Heads selectedCustomer, string type, string filter) => getVendorTranBalance(selectedCustomer, type, filter);   // Voucher.cs:710
@@ -558,10 +558,10 @@ public static partial class ClassUtils {
 // ClientHelper   sites: SalesEntry.GridCells.xaml.cs:175, SalesEntry.GridCells.xaml.cs:175, SalesEntry.GridCells.xaml.cs:178
 // arithmetic on the nullable amounts of a sales line (a missing amount counts as 0), rounded to the company's decimals
 public static partial class ClientHelper {
-    public static decimal? DivideOperator(decimal? arg0, int arg1) => (arg0 ?? 0) / arg1;   // SalesEntry.GridCells.xaml.cs:175
-    public static decimal? MultiplyOperator(decimal? gross, decimal? arg1) => (gross ?? 0) * (arg1 ?? 0);   // SalesEntry.GridCells.xaml.cs:175
-    public static decimal? RoundValue(decimal? arg0) => System.Math.Round(arg0 ?? 0, SessionState.Current.Company.Decimal_Places, System.MidpointRounding.AwayFromZero);   // SalesEntry.GridCells.xaml.cs:180
-    public static decimal? SubtractOperator(decimal? gross, decimal? arg1) => (gross ?? 0) - (arg1 ?? 0);   // SalesEntry.GridCells.xaml.cs:178
+    public static decimal? DivideOperator(decimal? value, int divisor) => (value ?? 0) / divisor;   // SalesEntry.GridCells.xaml.cs:175
+    public static decimal? MultiplyOperator(decimal? gross, decimal? rate) => (gross ?? 0) * (rate ?? 0);   // SalesEntry.GridCells.xaml.cs:175
+    public static decimal? RoundValue(decimal? value) => System.Math.Round(value ?? 0, SessionState.Current.Company.Decimal_Places, System.MidpointRounding.AwayFromZero);   // SalesEntry.GridCells.xaml.cs:180
+    public static decimal? SubtractOperator(decimal? gross, decimal? discount) => (gross ?? 0) - (discount ?? 0);   // SalesEntry.GridCells.xaml.cs:178
 }
 // ClientMessageResource   sites: TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:215, TradersDlg.xaml.cs:215
 public static partial class ClientMessageResource {
@@ -828,7 +828,7 @@ public static partial class CompanyInfoToDateSetter {
 // CompanyManager   sites: SendEmailDlg.xaml.cs:115
 public static partial class CompanyManager {
     // the company row of that id
-    public static Business.Data.company GetCompanyItem(long arg0) => System.Linq.Enumerable.FirstOrDefault(Dapper.SqlMapper.Query<Business.Data.company>(InvPlusDbHelper.Instance.Connection, "SELECT * FROM company WHERE company_id = @id", new { id = arg0 }));   // SendEmailDlg.xaml.cs:115
+    public static Business.Data.company GetCompanyItem(long companyId) => System.Linq.Enumerable.FirstOrDefault(Dapper.SqlMapper.Query<Business.Data.company>(InvPlusDbHelper.Instance.Connection, "SELECT * FROM company WHERE company_id = @id", new { id = companyId }));   // SendEmailDlg.xaml.cs:115
 }
 // CompanyServices   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:120, StockbookViewModel.MonthlyStockAndInvoices.cs:154, StockbookViewModel.MonthlyStockAndInvoices.cs:194
 public static partial class CompanyServices {
@@ -1131,7 +1131,7 @@ public static partial class CustomTooltip {
 // CWMessageBox   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:144
 public partial class CWMessageBox {
     public static CWMessageBox Instance { get; set; } = new CWMessageBox();
-    public void Show(object arg0, string arg1, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(System.Convert.ToString(arg0), arg1, oK, information);   // SalesViewModel.FromEstimateOrWorkOrder.cs:144
+    public void Show(object message, string title, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(System.Convert.ToString(message), title, oK, information);   // SalesViewModel.FromEstimateOrWorkOrder.cs:144
 }
 // cyf   sites: 
 public partial class cyf {
@@ -1440,7 +1440,7 @@ public static partial class DialogInitializer {
 // DialogSizeSetter   sites: MainWindow.cs:28
 public static partial class DialogSizeSetter {
     // the dialog's height (its width is set on the next line)
-    public static void Apply(InventoryPlus.Views.Sales.SalesDlg salesDialog, double arg1) => salesDialog.Height = arg1;   // MainWindow.cs:28
+    public static void Apply(InventoryPlus.Views.Sales.SalesDlg salesDialog, double height) => salesDialog.Height = height;   // MainWindow.cs:28
 }
 // DiscountCouponType   sites: CouponMasterDlg.xaml.cs:137, CouponMasterDlg.xaml.cs:144, CouponMasterDlg.xaml.cs:151
 public static partial class DiscountCouponType {
@@ -1696,7 +1696,7 @@ public static partial class FinancialYearService {
 }
 // FlexiMessageBox   sites: PurchaseViewModel.CsvImportAndBillRows.cs:23
 public static partial class FlexiMessageBox {
-    public static void ShowMessageBoxOk(string arg0, object fileIcon) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.OK, fileIcon is System.Windows.MessageBoxImage image ? image : System.Windows.MessageBoxImage.None);   // PurchaseViewModel.CsvImportAndBillRows.cs:23
+    public static void ShowMessageBoxOk(string message, object fileIcon) => System.Windows.MessageBox.Show(message, string.Empty, System.Windows.MessageBoxButton.OK, fileIcon is System.Windows.MessageBoxImage image ? image : System.Windows.MessageBoxImage.None);   // PurchaseViewModel.CsvImportAndBillRows.cs:23
 }
 // FormCaption   sites: UCCustomFields.xaml.cs:74, UCCustomFields.xaml.cs:77
 public static partial class FormCaption {
@@ -2359,7 +2359,7 @@ public static partial class Localization {
     public partial class LocalizeGroup {
         public MessageCommonLocalizationGroup MessageCommonLocalization { get; set; } = new MessageCommonLocalizationGroup();
         public partial class MessageCommonLocalizationGroup {
-            public string MsgDeleteConfirmationMessage(string p0) => ResourceText.Format("MessageCommonLocalizationGroup.MsgDeleteConfirmationMessage", p0);
+            public string MsgDeleteConfirmationMessage(string name) => ResourceText.Format("MessageCommonLocalizationGroup.MsgDeleteConfirmationMessage", name);
             public string MsgSecurityRestricted => ResourceText.Get("MessageCommonLocalizationGroup.MsgSecurityRestricted");
         }
     }
@@ -2626,7 +2626,7 @@ public static partial class LabelResources {
 }
 // Labels   sites: SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73
 public static partial class Labels {
-    public static string getLabel(int arg0) => ResourceText.Format("Labels.getLabel", arg0);   // SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73
+    public static string getLabel(int labelId) => ResourceText.Format("Labels.getLabel", labelId);   // SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73
 }
 // Landlord   sites: LocationsViewModel.cs:139
 public static partial class Landlord {
@@ -2648,7 +2648,7 @@ public static partial class LanguageConstant {
 }
 // LanguageLocalization   sites: MainWindow.MenuValidation.xaml.cs:147, MainWindow.MenuValidation.xaml.cs:300
 public static partial class LanguageLocalization {
-    public static string Translate(string arg0) => ResourceText.Format("LanguageLocalization.Translate", arg0);   // MainWindow.MenuValidation.xaml.cs:147, MainWindow.MenuValidation.xaml.cs:300
+    public static string Translate(string text) => ResourceText.Format("LanguageLocalization.Translate", text);   // MainWindow.MenuValidation.xaml.cs:147, MainWindow.MenuValidation.xaml.cs:300
 }
 // Languages   sites: Purchase.Delete.xaml.cs:51, Purchase.Delete.xaml.cs:54, Purchase.Delete.xaml.cs:57
 public static partial class Languages {
@@ -2919,11 +2919,11 @@ public partial class Message {
 }
 // MessageBoxPresenter   sites: MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
 public static partial class MessageBoxPresenter {
-    public static System.Windows.MessageBoxResult Show(string arg0, string arg1, System.Windows.MessageBoxButton arg2, System.Windows.MessageBoxImage arg3) => System.Windows.MessageBox.Show(arg0, arg1, arg2, arg3);   // MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
+    public static System.Windows.MessageBoxResult Show(string messageBoxText, string caption, System.Windows.MessageBoxButton button, System.Windows.MessageBoxImage icon) => System.Windows.MessageBox.Show(messageBoxText, caption, button, icon);   // MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
 }
 // MessageBoxService   sites: WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
 public static partial class MessageBoxService {
-    public static System.Windows.MessageBoxResult ShowMessage(string arg0, object databaseName, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning = default) => System.Windows.MessageBox.Show(arg0, System.Convert.ToString(databaseName), oK, warning);   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
+    public static System.Windows.MessageBoxResult ShowMessage(string message, object databaseName, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning = default) => System.Windows.MessageBox.Show(message, System.Convert.ToString(databaseName), oK, warning);   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
 }
 // MessageBoxTitle   sites: SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73, SalesEntry.Save.xaml.cs:78
 public static partial class MessageBoxTitle {
@@ -3503,7 +3503,7 @@ public partial class ResourceFactory {
 }
 // ResourceHelper   sites: EditImageEditMode.xaml.cs:41, EditImageEditMode.xaml.cs:48, ItemsFoundInTransactions.xaml.cs:63
 public static partial class ResourceHelper {
-    public static string Find(string arg0) => ResourceText.Format("ResourceHelper.Find", arg0);   // ItemsFoundInTransactions.xaml.cs:63
+    public static string Find(string text) => ResourceText.Format("ResourceHelper.Find", text);   // ItemsFoundInTransactions.xaml.cs:63
     public static string Translate(DevExpress.Xpf.Editors.EditorStringId oK) => ResourceText.Format("ResourceHelper.Translate", oK);   // EditImageEditMode.xaml.cs:41, EditImageEditMode.xaml.cs:48
 }
 // ResponseHandler   sites: SendEmailDlg.cs:106, SendEmailDlg.cs:106
@@ -4136,7 +4136,7 @@ public static partial class StringHelper {
 // StringJoiner   sites: NumberToWordsConverter.cs:27, UserAuthenticator.cs:19
 public static partial class StringJoiner {
     // the roles of the listed users (ids of the users' key, arg0, comma-separated), with any further condition after
-    public static string UsersRoleWhere(string arg0, string arg1, string arg2) => "SELECT * FROM UsersRole WHERE UserID IN (" + (string.IsNullOrEmpty(arg1) ? "0" : arg1) + ") " + arg2;   // UserAuthenticator.cs:19
+    public static string UsersRoleWhere(string arg0, string userIds, string condition) => "SELECT * FROM UsersRole WHERE UserID IN (" + (string.IsNullOrEmpty(userIds) ? "0" : userIds) + ") " + condition;   // UserAuthenticator.cs:19
 }
 // Strings   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:144, SalesViewModel.FromEstimateOrWorkOrder.cs:157, SalesViewModel.FromEstimateOrWorkOrder.cs:208
 public static partial class Strings {
@@ -4404,7 +4404,7 @@ public static partial class Utils {
         public string GetInterpolatedResource(string p0, string p1) => default;
     }
     // a flag as the number text the heads keep (IncludeFC: "1" or "0")
-    public static string ToInt(bool arg0) => arg0 ? "1" : "0";   // AccountInfoViewModel.cs:196, AccountInfoViewModel.cs:227
+    public static string ToInt(bool value) => value ? "1" : "0";   // AccountInfoViewModel.cs:196, AccountInfoViewModel.cs:227
     // a value as a number (none: 0)
     public static long ToLong(object value) => value == null ? 0 : value.ToLong();   // AccountInfoViewModel.cs:96, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:125
 }

@@ -4,6 +4,6 @@
 // OWN:InventoryPlus.Views.UsersForgetPassword   sites: 
 namespace InventoryPlus.Views {
 partial class UsersForgetPassword {
-    internal void SetOwner(InventoryPlus.Views.LoginWindow arg0) => Owner = arg0;   // LoginWindow.xaml.cs:372
+    internal void SetOwner(InventoryPlus.Views.LoginWindow owner) => Owner = owner;   // LoginWindow.xaml.cs:372
 }
 }

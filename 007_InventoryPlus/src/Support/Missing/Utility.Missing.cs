@@ -207,12 +207,12 @@ partial class Utility {
     public void LoadThemeforDesignView() { }   // MainViewModel.Properties.cs:395
     public static string LocalSettingsPath { get; set; }   // MainViewModel.Properties.cs:507
     public static long Location { get; set; }   // SalesViewModel.OnLoad.cs:48
-    public void LogAccess(NLog.Logger logger, System.Exception ex, string arg2) => logger.Error(ex, arg2);   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
+    public void LogAccess(NLog.Logger logger, System.Exception ex, string message) => logger.Error(ex, message);   // EstimationViewModel.cs:933, EstimationViewModel.cs:1001, EstimationViewModel.cs:1161
     public string LoggedInUser { get; set; }   // BrokerageViewModel.cs:181, BrokerageViewModel.cs:213, BrokerageViewModel.cs:227
     public long LoginCompany { get; set; }   // GledgerReport.xaml.cs:181, GledgerReport.xaml.cs:189, GledgerReport.xaml.cs:195
     public static dynamic LogMessage(System.Exception ex, string arg1) => default;   // PurchaseViewModel.LineItemAndSave.cs:524
     public dynamic MachineName { get; set; }   // RepositoryService.CompanySettings.cs:271, RepositoryService.CompanySettings.cs:272
-    public static System.Windows.MessageBoxResult MessageBoxShowWithYesNo(string arg0) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // UCItemDetailsStockOB.xaml.cs:113
+    public static System.Windows.MessageBoxResult MessageBoxShowWithYesNo(string message) => System.Windows.MessageBox.Show(message, string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // UCItemDetailsStockOB.xaml.cs:113
     public static string MESSAGETITLE { get; set; }   // TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:261, TradersDlg.xaml.cs:302
     public string ModifiedUser { get; set; }   // RepositoryService.TaxEmailSmsPayment.cs:46, RepositoryService.TaxEmailSmsPayment.cs:246, RepositoryService.TaxEmailSmsPayment.cs:340
     public static bool MultipleLocations { get; set; }   // StockMonthlyReport.xaml.cs:57
@@ -239,13 +239,13 @@ partial class Utility {
     public static dynamic Scrub(dynamic emailMailServer) => default;   // SettingsEmail.xaml.cs:63, SettingsEmail.xaml.cs:64, SettingsEmail.xaml.cs:65
     public static Business.Data.ChoiceList SelectedReportLayout { get; set; }   // Voucher.cs:562
     public dynamic SerialNumber() => default;   // MainWindow.MenuValidation.xaml.cs:274
-    public void ShowMessageBox(string arg0, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(arg0, string.Empty, oK, information);   // EstimationTransaction.xaml.cs:137
+    public void ShowMessageBox(string message, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(message, string.Empty, oK, information);   // EstimationTransaction.xaml.cs:137
     public static System.Windows.MessageBoxResult ShowMessageBoxConfirmation(object strSaveRecord, object appName, System.Windows.MessageBoxButton yesNo, System.Windows.MessageBoxImage warning) => System.Windows.MessageBox.Show(System.Convert.ToString(strSaveRecord), System.Convert.ToString(appName), yesNo, warning);   // CouponMasterDlg.xaml.cs:81, CouponMasterDlg.xaml.cs:222, CouponMasterDlg.xaml.cs:240
     public static void ShowMessageBoxError(object msgSecurityRestricted) => System.Windows.MessageBox.Show(System.Convert.ToString(msgSecurityRestricted), string.Empty, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Error);   // CouponMasterDlg.xaml.cs:105, CouponMasterDlg.xaml.cs:124, CouponMasterDlg.xaml.cs:131
     public static void ShowMessageBoxSuccess(object strRecordDeleted) => System.Windows.MessageBox.Show(System.Convert.ToString(strRecordDeleted), string.Empty, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Information);   // CouponMasterDlg.xaml.cs:116, CouponMasterDlg.xaml.cs:227, CouponMasterDlg.xaml.cs:245
-    public static System.Windows.MessageBoxResult ShowMessageBoxYesNo(object arg0) => System.Windows.MessageBox.Show(System.Convert.ToString(arg0), string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // CouponMasterDlg.xaml.cs:109
+    public static System.Windows.MessageBoxResult ShowMessageBoxYesNo(object message) => System.Windows.MessageBox.Show(System.Convert.ToString(message), string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // CouponMasterDlg.xaml.cs:109
     public void Throw() { }   // MainViewModel.cs:191
-    public int ToInt(string arg0) => int.TryParse(arg0, out int value) ? value : 0;   // PropertySettings.cs:132, PropertySettings.cs:927, PropertySettings.cs:1135
+    public int ToInt(string text) => int.TryParse(text, out int value) ? value : 0;   // PropertySettings.cs:132, PropertySettings.cs:927, PropertySettings.cs:1135
     public static object ToSqlLiteral(System.DateTime dateTime) => default;   // SalesbyCashier.xaml.cs:104, SalesbyCashier.xaml.cs:104
     public string ToTitleCase(string name) => name == null ? null : System.Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(name);   // TradersViewModel.cs:280
     public dynamic TranderColl { get; set; }   // ViewModelLocator.cs:557

@@ -7,7 +7,7 @@ partial class VoucherViewModel {
     internal System.Action<Business.Data.General_Ledger> AssignHeadName { get; set; }   // VoucherViewModel.cs:383
     internal string JV { get; set; }   // VoucherViewModel.AddNew.cs:26
     // raises PropertyChanged for the property (BindableBase)
-    internal void OnPropertyChanged(string arg0) => RaisePropertyChanged(arg0);   // VoucherViewModel.Load.cs:168, VoucherViewModel.Load.cs:169, VoucherViewModel.Load.cs:175
+    internal void OnPropertyChanged(string propertyName) => RaisePropertyChanged(propertyName);   // VoucherViewModel.Load.cs:168, VoucherViewModel.Load.cs:169, VoucherViewModel.Load.cs:175
     internal string PV { get; set; }   // VoucherViewModel.AddNew.cs:17
     internal string RV { get; set; }   // VoucherViewModel.AddNew.cs:17
 }
