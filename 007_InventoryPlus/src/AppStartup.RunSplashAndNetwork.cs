@@ -116,8 +116,7 @@ internal static partial class AppStartup
                 RenderOptions.ProcessRenderMode = RenderMode.SoftwareOnly;
                 // Lowers the default frame rate of every Timeline in the process to 31, which
                 // reduces CPU load while rendering in software.
-                FrameworkPropertyMetadata propertyMetadata = new FrameworkPropertyMetadata(31);
-                Timeline.DesiredFrameRateProperty.OverrideMetadata(typeof(Timeline), propertyMetadata);
+                Timeline.DesiredFrameRateProperty.OverrideMetadata(typeof(Timeline), new FrameworkPropertyMetadata(31));
             }
         }
         catch

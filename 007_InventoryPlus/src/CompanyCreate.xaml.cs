@@ -31,8 +31,7 @@ namespace InventoryPlus
         {
             InitializeComponent();
             Loaded += (s, e) => {
-                XmlLanguage xl = XmlLanguage.GetLanguage(System.Globalization.CultureInfo.CurrentCulture.IetfLanguageTag);
-                Language = xl;
+                Language = XmlLanguage.GetLanguage(System.Globalization.CultureInfo.CurrentCulture.IetfLanguageTag);
 
                 txtServer.Text = new System.IO.FileInfo(System.Reflection.Assembly.GetExecutingAssembly().Location).DirectoryName + @"\Data\";
                 cmbBusinessType.ItemsSource = ((software_type[])Enum.GetValues(typeof(software_type))).Cast<software_type>()

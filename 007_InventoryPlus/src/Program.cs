@@ -84,8 +84,7 @@ namespace InventoryPlus
                 }
                 else if (args != null && args.Length > 0 && args[0] == ProjectConstant.IS_FORCE_UPGRADE)
                 {
-                    Task syncTask = ReportSyncService.Instance.SyncPendingFilesAsync();
-                    Task.WaitAll(syncTask);
+                    Task.WaitAll(ReportSyncService.Instance.SyncPendingFilesAsync());
                     result = true;
                 }
             }

@@ -216,8 +216,7 @@ internal static class UiHelper
         BeginBusyCheck();
         PrintableControlLink printableControlLink = new PrintableControlLink((TableView)gridControl.View);
         // Margins are in hundredths of an inch, so for example 2 is 0.02 inch.
-        Margins margins = new Margins(2, 1, 1, 2);
-        printableControlLink.Margins = margins;
+        printableControlLink.Margins = new Margins(2, 1, 1, 2);
         DxPreview documentPreviewWindow = DxPreview.GetInstance();
         documentPreviewWindow.PreviewControl.DocumentSource = printableControlLink;
         // Both the link and the preview window are set to landscape so the preview matches the

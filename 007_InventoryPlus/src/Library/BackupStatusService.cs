@@ -234,8 +234,7 @@ namespace InventoryPlus.Library
             try
             {
                 // Use existing backup mechanism
-                var success = await BackupManager.Instance.RunBackupAsync(true, new System.Threading.CancellationToken());
-                return success;
+                return await BackupManager.Instance.RunBackupAsync(true, new System.Threading.CancellationToken());
             }
             catch (Exception ex)
             {

@@ -85,8 +85,7 @@ namespace InventoryPlus.Library
         {
             if (ex != null && Enabled)
             {
-                ExceptionTelemetry et = new ExceptionTelemetry(ex);
-                _telemetry.TrackException(et);
+                _telemetry.TrackException(new ExceptionTelemetry(ex));
                 Flush(); //Makes sure it is sent to the cloud immediately
             }
         }

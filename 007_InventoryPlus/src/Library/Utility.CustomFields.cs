@@ -374,8 +374,7 @@ namespace InventoryPlus.Library
             // A null unit is looked up as 0.
             float? sz = ServiceFactory.Inventory.GetUnitTypeById(unit.GetValueOrDefault())?.Conversion_factor;
             // A missing size falls back to 1, giving "x1"; a size of 12 gives "x12".
-            var szx= $"{prefixValue}{sz.GetValueOrDefault(1f)}";
-            return szx;
+            return $"{prefixValue}{sz.GetValueOrDefault(1f)}";
         }
     }
 }

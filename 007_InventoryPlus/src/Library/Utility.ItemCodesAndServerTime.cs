@@ -284,8 +284,7 @@ namespace InventoryPlus.Library
                 {
                     response.EnsureSuccessStatusCode();
 
-                    var fetchedData = await response.Content.ReadAsStringAsync();
-                    return fetchedData;
+                    return await response.Content.ReadAsStringAsync();
                 }
             }
         }
