@@ -239,10 +239,10 @@ internal class ReportSyncService
                 {
                     if (this.ReadFile(dest, out string content))
                     {
-                        var syncOjb = Newtonsoft.Json.JsonConvert.DeserializeObject<SyncObject>(content);
+                        var syncObject = Newtonsoft.Json.JsonConvert.DeserializeObject<SyncObject>(content);
 
                         //-- pass to business class for processing --
-                        InventoryPlus.ViewModel.ViewModelFactory.GetSchedulingViewModel().ProcessOnlineReport(syncOjb);
+                        InventoryPlus.ViewModel.ViewModelFactory.GetSchedulingViewModel().ProcessOnlineReport(syncObject);
 
                         // Remove the copy file after we successfully read it.
                         File.Delete(dest);

@@ -30,12 +30,12 @@ internal partial class UserAuthenticator : AuthenticatorBase
                 }
             }
         }
-        var user2 = _usersDB.FirstOrDefault(u => u.Username.Trim().ToLower() == username.Trim().ToLower() && u.Password == ClassUtils.FilterString(clearTextPassword));
+        var matchingUser = _usersDB.FirstOrDefault(u => u.Username.Trim().ToLower() == username.Trim().ToLower() && u.Password == ClassUtils.FilterString(clearTextPassword));
 
-        if (user2 == null)
+        if (matchingUser == null)
             throw new System.Security.SecurityException("نام کاربری  یا کلمه عبور اشتباه است"); 
 
-        return new UserSession(user2.oid, user2.Branch_Id,user2.Default_Loc_Id, user2.Username, user2.Email, user2.LocalCulture, user2.SelectedTheme, user2.arad, user2.UserRoles?.Select(s => s.RoleName)?.ToArray());
+        return new UserSession(matchingUser.oid, matchingUser.Branch_Id,matchingUser.Default_Loc_Id, matchingUser.Username, matchingUser.Email, matchingUser.LocalCulture, matchingUser.SelectedTheme, matchingUser.arad, matchingUser.UserRoles?.Select(s => s.RoleName)?.ToArray());
 
 
     }
