@@ -8,7 +8,7 @@ partial class DxPreview {
     internal void Init() { }   // InvoiceDetailsReport.xaml.cs:515
     internal bool IsContentLoaded { get; set; }   // WorkOrderReport.xaml.cs:158
     internal bool IsPopupWindow { get; set; }   // GledgerReport.xaml.cs:264
-    internal bool Landscape { get; set; }   // UiHelper.cs:226
+    internal bool Landscape { get; set; }   // UiHelper.cs:225
     internal bool RunDesigner { get; set; }   // StockJournalReport.xaml.cs:112
     // shows the window on the report its preview control holds
     internal void Show(bool contentLoaded) { IsContentLoaded = contentLoaded; Show(); }   // InvoiceDetailsReport.xaml.cs:514, ServiceReport.xaml.cs:318

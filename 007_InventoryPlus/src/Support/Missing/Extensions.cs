@@ -3,7 +3,7 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // EXT   sites: 
 internal static partial class MissingExtensions {
-    // an enum value's [Description] text, else its name (CompanyCreate.xaml.cs:39)
+    // an enum value's [Description] text, else its name (CompanyCreate.xaml.cs:38)
     public static string GetDescriptionOrValue(this System.Enum value) {
         var field = value.GetType().GetField(value.ToString());
         var attr = field == null ? null : (System.ComponentModel.DescriptionAttribute)System.Attribute.GetCustomAttribute(field, typeof(System.ComponentModel.DescriptionAttribute));
@@ -14,7 +14,7 @@ internal static partial class MissingExtensions {
     public static System.Text.StringBuilder Sb(this string value) => new System.Text.StringBuilder(value);
     // a text, or the given default where it is empty (CallSiteHolder.SyncData.cs:320)
     public static string DefaultIfEmpty(this string value, string defaultValue) => string.IsNullOrEmpty(value) ? defaultValue : value;
-    public static void AddDesignerParameters(this DevExpress.XtraReports.UI.XtraReport value, string reportName) { }   // ReportBuilder.xaml.cs:144
+    public static void AddDesignerParameters(this DevExpress.XtraReports.UI.XtraReport value, string reportName) { }   // ReportBuilder.xaml.cs:142
     public static void AddItems(this System.Collections.Generic.List<Business.Data.Items_StockReports> value, System.Collections.Generic.List<Business.Data.Items_StockReports> items) { if (items != null) value.AddRange(items); }   // ProcessReportDelivery.cs:86
     // fills the list and selects its first entry
     public static void AddItemsAndSetSelectedItem(this DevExpress.Xpf.Editors.ComboBoxEdit value, dynamic langColl) { value.ItemsSource = (System.Collections.IEnumerable)langColl; value.SelectedIndex = 0; }   // frmUsers.xaml.cs:53, frmUsers.xaml.cs:54, frmUsers.xaml.cs:55

@@ -36,7 +36,7 @@ partial class PropertySettings {
         public bool EnableStockAdjustment { get; set; }
         public bool EnableStockJournal { get; set; }
     }
-    public static bool IsClientInfoActive(Business.Data.InvPlusClientsInfo s) => s.IsActive;   // AppStartup.RunSplashAndNetwork.cs:161, AppStartup.RunSplashAndNetwork.cs:300
+    public static bool IsClientInfoActive(Business.Data.InvPlusClientsInfo s) => s.IsActive;   // AppStartup.RunSplashAndNetwork.cs:160, AppStartup.RunSplashAndNetwork.cs:299
     // the item groups the item screens offer (the inventory service's collection, a copy of its list: the list is read
     // first, as the groups window reads it, so it is there after a new start), unless a list was set
     public System.Collections.ObjectModel.ObservableCollection<Business.Data.Item_groups> ItemsGroups {

@@ -86,9 +86,9 @@ public static partial class AppDB {
 public static partial class AppDirectoryProvider {
     public static dynamic zkg() => default;   // LabelWizards.xaml.cs:51
 }
-// ApplicationAccess   sites: RepositoryService.BranchesAndReports.cs:206
+// ApplicationAccess   sites: RepositoryService.BranchesAndReports.cs:205
 public static partial class ApplicationAccess {
-    public static dynamic Saas { get; set; }   // RepositoryService.BranchesAndReports.cs:206
+    public static dynamic Saas { get; set; }   // RepositoryService.BranchesAndReports.cs:205
 }
 // ApplicationExtensions   sites: LabelInfoDlg.xaml.cs:62
 public static partial class ApplicationExtensions {
@@ -211,9 +211,9 @@ public partial class AppUtility {
     public static AppUtility Instance { get; set; } = new AppUtility();
     public System.Collections.IEnumerable BankTypeColl(Business.Data.defaults defaults) => default;   // UCDefaultsSettings.xaml.cs:37
 }
-// AppVariables   sites: CompanyCreate.xaml.cs:163, CompanyCreate.xaml.cs:170, CompanyCreate.xaml.cs:176
+// AppVariables   sites: CompanyCreate.xaml.cs:162, CompanyCreate.xaml.cs:169, CompanyCreate.xaml.cs:175
 public static partial class AppVariables {
-    public static string toStr { get; set; }   // CompanyCreate.xaml.cs:163, CompanyCreate.xaml.cs:170, CompanyCreate.xaml.cs:176
+    public static string toStr { get; set; }   // CompanyCreate.xaml.cs:162, CompanyCreate.xaml.cs:169, CompanyCreate.xaml.cs:175
 }
 // AuditLogService   sites: ItemsGroupsViewModel.cs:238, ItemsGroupsViewModel.cs:239, ItemsGroupsViewModel.cs:288
 public static partial class AuditLogService {
@@ -403,7 +403,7 @@ namespace Business {
 public static partial class Controller {
     // a new connection to the company database (the callers open it), and a transaction on an open one
     public static System.Data.IDbConnection GetConnection(object mainDatabase) => InvPlusDbHelper.Instance.GetNewConnection();   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:146, RepositoryService.WorkOrdersAndBrokerage.cs:223
-    public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => con.BeginTransaction();   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:237
+    public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => con.BeginTransaction();   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:236
 }
 }
 // Business.Data.Extentions   sites: TradersDlg.xaml.cs:243
@@ -438,11 +438,11 @@ public static partial class Product {
     public static string Packing { get; set; }   // ItemsDetail.xaml.cs:458, ItemsDetail.xaml.cs:493
 }
 }
-// Business.Data.Report   sites: ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
+// Business.Data.Report   sites: ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:298
 namespace Business.Data {
 public static partial class Report {
     // the report types of print layouts: work orders are type 10 (the work-order report's default layout)
-    public enum Report_Type { WorkOrders = 10 }   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
+    public enum Report_Type { WorkOrders = 10 }   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:298
 }
 }
 // Business.Data.Resources   sites: ReportSchedulingOptionDlg.xaml.cs:67, ReportSchedulingOptionDlg.xaml.cs:80
@@ -871,10 +871,10 @@ public static partial class ConfigurationSetting {
         public dynamic company_id { get; set; }
     }
 }
-// ConfigurationVM   sites: Utility.ItemCodesAndServerTime.cs:368, Utility.ItemCodesAndServerTime.cs:368
+// ConfigurationVM   sites: Utility.ItemCodesAndServerTime.cs:367, Utility.ItemCodesAndServerTime.cs:367
 public partial class ConfigurationVM {
     public partial class Config_Js {
-        public void UpdateTimeZone() { }   // Utility.ItemCodesAndServerTime.cs:369
+        public void UpdateTimeZone() { }   // Utility.ItemCodesAndServerTime.cs:368
     }
 }
 // ConfirmationResources   sites: PhysicalStock.xaml.cs:246, PhysicalStock.xaml.cs:277, PhysicalStock.xaml.cs:280
@@ -923,7 +923,7 @@ public static partial class ControlFinder {
 // Controller   sites: 
 public partial class Controller {
     public System.Data.IDbConnection GetConnection(dynamic mainDatabase) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:146, RepositoryService.WorkOrdersAndBrokerage.cs:223
-    public System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:237
+    public System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:236
 }
 // ControlReader   sites: GSTExtract.HsnB2cSection.cs:50, GSTExtract.HsnB2cSection.cs:50, GSTExtract.CdnrSection.xaml.cs:26
 public static partial class ControlReader {
@@ -1554,11 +1554,11 @@ public partial class epr {
 public partial class ept {
     public static string agpw(Business.Data.Email_Settings settings) => default;   // WhatsAppUtility.cs:206
 }
-// ERPConst   sites: Utility.ItemCodesAndServerTime.cs:143, Utility.ItemCodesAndServerTime.cs:144, Utility.ItemCodesAndServerTime.cs:410
+// ERPConst   sites: Utility.ItemCodesAndServerTime.cs:143, Utility.ItemCodesAndServerTime.cs:144, Utility.ItemCodesAndServerTime.cs:409
 public static partial class ERPConst {
     public static string autonumQuery { get; set; }   // Utility.ItemCodesAndServerTime.cs:144
     public static string autonumUpdateQuery { get; set; }   // Utility.ItemCodesAndServerTime.cs:143
-    public static dynamic UserDefinedErrMsg { get; set; }   // Utility.ItemCodesAndServerTime.cs:410
+    public static dynamic UserDefinedErrMsg { get; set; }   // Utility.ItemCodesAndServerTime.cs:409
 }
 // ErrorIcon   sites: InventoryService.TermSearch.cs:44, InventoryService.TermSearch.cs:83, InventoryService.TermSearch.cs:118
 public static partial class ErrorIcon {
@@ -1768,7 +1768,7 @@ public partial class Global {
     public static string FY_StartYear => CurrentCompany?.FiscalYearStart.Year.ToString();   // StockbookViewModel.StockSummary.cs:84
     public static long GetBatchDefaultValue() => default;   // PhysicalStock.xaml.cs:172
     public static object GetDefaultDataStoragePath() => default;   // FinancialYearWizard.xaml.cs:525
-    public static decimal GetDefaultValue(string arg0) => default;   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:88, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:89, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:233
+    public static decimal GetDefaultValue(string arg0) => default;   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:88, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:89, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:229
     public static dynamic GetIPAddress() => default;   // AccountInfoViewModel.cs:264, AccountInfoViewModel.cs:311
     public static string GetStagingDirectoryPath() => default;   // FinancialYearWizard.xaml.cs:510, FinancialYearWizard.xaml.cs:512, FinancialYearWizard.xaml.cs:517
     public static string GetTitle() => default;   // FinancialYearWizard.xaml.cs:317, FinancialYearWizard.xaml.cs:323, FinancialYearWizard.xaml.cs:436
@@ -1783,7 +1783,7 @@ public partial class Global {
     public static string MsgCaption { get; set; }   // PhysicalStock.xaml.cs:246, PhysicalStock.xaml.cs:277, PhysicalStock.xaml.cs:290
     public static long? OwnerLocationID { get; set; }   // StockbookViewModel.StockSummary.cs:46
     public long PurchaseGroupId { get; set; }   // SettingsViewModel.cs:296
-    public static decimal RoundTo { get; set; }   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:188, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:190, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:198
+    public static decimal RoundTo { get; set; }   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:184, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:186, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:194
     public long SalesGroupId { get; set; }   // SettingsViewModel.cs:297
     public static SessionGroup Session { get; set; } = new SessionGroup();   // SalesViewModel.Totals.cs:32, SalesViewModel.Totals.cs:67, SalesViewModel.Totals.cs:69
     public partial class SessionGroup {
@@ -2084,10 +2084,10 @@ public static partial class InstanceHolder2652 {
 public static partial class ItemTagReader {
     public static string GetTag(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:129
 }
-// InstanceVM   sites: Utility.ItemCodesAndServerTime.cs:359
+// InstanceVM   sites: Utility.ItemCodesAndServerTime.cs:358
 public partial class InstanceVM {
     public static InstanceVM Instance { get; set; } = new InstanceVM();
-    public vsbGroup vsb { get; set; } = new vsbGroup();   // Utility.ItemCodesAndServerTime.cs:359
+    public vsbGroup vsb { get; set; } = new vsbGroup();   // Utility.ItemCodesAndServerTime.cs:358
     public partial class vsbGroup {
         public dynamic ConfData { get; set; }
     }
@@ -3089,9 +3089,9 @@ public static partial class Mtx {
     // the last day of the open company's financial year
     public static System.DateTime getLastFyDate() => Global.CurrentCompany.FiscalYearStart.AddYears(1).AddDays(-1);   // StockbookViewModel.StockSummary.cs:85
 }
-// Mvx   sites: ReportBuilder.xaml.cs:125
+// Mvx   sites: ReportBuilder.xaml.cs:123
 public static partial class Mvx {
-    public static dynamic ResolvePath() => default;   // ReportBuilder.xaml.cs:125
+    public static dynamic ResolvePath() => default;   // ReportBuilder.xaml.cs:123
 }
 // NetWorkCredentials   sites: NetworkShare.cs:15, NetworkShare.cs:104, NetworkShare.cs:146
 public partial class NetWorkCredentials {
@@ -3408,7 +3408,7 @@ public static partial class RegistrationStatus {
 }
 // Report   sites: 
 public partial class Report {
-    public Report_TypeGroup Report_Type { get; set; } = new Report_TypeGroup();   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
+    public Report_TypeGroup Report_Type { get; set; } = new Report_TypeGroup();   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:298
     public partial class Report_TypeGroup {
         public dynamic WorkOrders { get; set; }
     }
@@ -3826,7 +3826,7 @@ public static partial class SingletonHolder8 {
 public static partial class SiteContext {
     public static dynamic CurrentSite { get; set; }   // Purchase.ItemLookup.xaml.cs:340, Purchase.ItemLookup.xaml.cs:380, Purchase.ItemLookup.xaml.cs:394
 }
-// software_type   sites: CompanyCreate.xaml.cs:38, CompanyCreate.xaml.cs:38, CompanyCreate.xaml.cs:38
+// software_type   sites: CompanyCreate.xaml.cs:37, CompanyCreate.xaml.cs:37, CompanyCreate.xaml.cs:37
 // the kinds of business a new company is made for (CompanyCreate's list); the chosen value is the Business_Type the
 // company-creation steps switch on (MainViewModel.cs:73)
 public enum software_type {
@@ -4408,10 +4408,10 @@ public static partial class Utils {
     // a value as a number (none: 0)
     public static long ToLong(object value) => value == null ? 0 : value.ToLong();   // AccountInfoViewModel.cs:96, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:125
 }
-// UtilsManager   sites: RepositoryService.BranchesAndReports.cs:206
+// UtilsManager   sites: RepositoryService.BranchesAndReports.cs:205
 public partial class UtilsManager {
     public static UtilsManager Instance { get; set; } = new UtilsManager();
-    public dynamic ApplicationAccessLevel { get; set; }   // RepositoryService.BranchesAndReports.cs:206
+    public dynamic ApplicationAccessLevel { get; set; }   // RepositoryService.BranchesAndReports.cs:205
 }
 // V1Crypto   sites: VoucherViewModel.DeleteAndLayout.cs:35
 public partial class V1Crypto {
@@ -4424,10 +4424,10 @@ public static partial class Validations {
 }
 // ValueLabel   sites: SalesEntry.Save.xaml.cs:76
 public enum ValueLabel { YES }
-// Variables   sites: RepositoryService.BranchesAndReports.cs:77, RepositoryService.BranchesAndReports.cs:177, RepositoryService.BranchesAndReports.cs:187
+// Variables   sites: RepositoryService.BranchesAndReports.cs:77, RepositoryService.BranchesAndReports.cs:176, RepositoryService.BranchesAndReports.cs:186
 public static partial class Variables {
     public static dynamic TBL_defaults { get; set; }   // RepositoryService.BranchesAndReports.cs:77
-    public static string TBL_Reports { get; set; }   // RepositoryService.BranchesAndReports.cs:177, RepositoryService.BranchesAndReports.cs:187, RepositoryService.BranchesAndReports.cs:208
+    public static string TBL_Reports { get; set; }   // RepositoryService.BranchesAndReports.cs:176, RepositoryService.BranchesAndReports.cs:186, RepositoryService.BranchesAndReports.cs:207
 }
 // VarSession   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:27, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:29, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:33
 public static partial class VarSession {
@@ -4435,7 +4435,7 @@ public static partial class VarSession {
     public partial class DefaultsGroup {
         public string HSNCodePrefix { get; set; }
     }
-    public static UserGroup User { get; set; } = new UserGroup();   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:98, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:241, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:357
+    public static UserGroup User { get; set; } = new UserGroup();   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:98, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:237, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:353
     public partial class UserGroup {
         public long ActiveTenantId { get; set; }
     }

@@ -44,7 +44,7 @@ partial class Utility {
     // the countries to pick a company's region from, by English name (CompanyCreate selects the culture's RegionInfo.EnglishName)
     public System.Collections.Generic.List<Business.Data.ChoiceList> CountryList() => System.Linq.Enumerable.ToList(System.Linq.Enumerable.Select(
         System.Linq.Enumerable.OrderBy(System.Linq.Enumerable.Distinct(System.Linq.Enumerable.Select(System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.SpecificCultures), c => new System.Globalization.RegionInfo(c.Name).EnglishName)), n => n),
-        n => new Business.Data.ChoiceList { Name = n, Value = n }));   // CompanyCreate.xaml.cs:52, SettingsViewModel.cs:264
+        n => new Business.Data.ChoiceList { Name = n, Value = n }));   // CompanyCreate.xaml.cs:51, SettingsViewModel.cs:264
     public static void CreateFolderIfNotExists(System.Type arg0) { }   // VoucherViewModel.Print.cs:153
     public static Business.Data.VRA_Print CreateVRAObject() => default;   // VoucherViewModel.Print.cs:60, VoucherViewModel.Print.cs:124
     public dynamic CreditSalesBillId { get; set; }   // SalesSettingsProxies.cs:90, ReportConfigViewModel.cs:183
