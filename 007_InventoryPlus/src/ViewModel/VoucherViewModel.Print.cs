@@ -61,7 +61,7 @@ namespace InventoryPlus.ViewModel
                 printVRA.FillCompanyInformations(CompanyInfo);
                 printVRA.FillVoucher(Adjustment.ToList());
                 // The amount in words is taken from the sum of Credit over the adjustment lines,
-                // while the printed amount on line 75 sums Debit over Voucher.
+                // while the printed amount below sums Debit over Voucher.
                 printVRA.Title(SecurityStuffs.GetUserName(SecurityStuffs.GetUserId()) +
                                ResourceTable.GetString(78669) +
                                NumberToWordsConverter.DecimalToCurrencyWords(
