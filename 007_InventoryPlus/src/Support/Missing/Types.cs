@@ -86,9 +86,9 @@ public static partial class AppDB {
 public static partial class AppDirectoryProvider {
     public static dynamic zkg() => default;   // LabelWizards.xaml.cs:51
 }
-// ApplicationAccess   sites: RepositoryService.BranchesAndReports.cs:206
+// ApplicationAccess   sites: RepositoryService.BranchesAndReports.cs:205
 public static partial class ApplicationAccess {
-    public static dynamic Saas { get; set; }   // RepositoryService.BranchesAndReports.cs:206
+    public static dynamic Saas { get; set; }   // RepositoryService.BranchesAndReports.cs:205
 }
 // ApplicationExtensions   sites: LabelInfoDlg.xaml.cs:62
 public static partial class ApplicationExtensions {
@@ -211,9 +211,9 @@ public partial class AppUtility {
     public static AppUtility Instance { get; set; } = new AppUtility();
     public System.Collections.IEnumerable BankTypeColl(Business.Data.defaults defaults) => default;   // UCDefaultsSettings.xaml.cs:37
 }
-// AppVariables   sites: CompanyCreate.xaml.cs:163, CompanyCreate.xaml.cs:170, CompanyCreate.xaml.cs:176
+// AppVariables   sites: CompanyCreate.xaml.cs:162, CompanyCreate.xaml.cs:169, CompanyCreate.xaml.cs:175
 public static partial class AppVariables {
-    public static string toStr { get; set; }   // CompanyCreate.xaml.cs:163, CompanyCreate.xaml.cs:170, CompanyCreate.xaml.cs:176
+    public static string toStr { get; set; }   // CompanyCreate.xaml.cs:162, CompanyCreate.xaml.cs:169, CompanyCreate.xaml.cs:175
 }
 // AuditLogService   sites: ItemsGroupsViewModel.cs:238, ItemsGroupsViewModel.cs:239, ItemsGroupsViewModel.cs:288
 public static partial class AuditLogService {
@@ -365,7 +365,7 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     public Business.Data.Items GetItem(long item_Id) => getItem(item_Id);   // StockbookViewModel.DelegatesAndUomMatchers.cs:427, StockSummaryReport.xaml.cs:305
     public Business.Data.Items GetItemById(long id) => getItem(id);   // ItemDetailsViewModel.cs:187, ItemDetailsViewModel.cs:930, PurchaseOrderAutoGenerate.xaml.cs:672
     // the period ends on the first date and begins on the second
-    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime arg2, string fil) => getStockValueByItem(itm, arg2, dtCurrentDate, fil);   // StockbookViewModel.MonthlyStockAndInvoices.cs:41
+    public System.Collections.Generic.List<Business.Data.Items_StockReports> GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime fromDate, string fil) => getStockValueByItem(itm, fromDate, dtCurrentDate, fil);   // StockbookViewModel.MonthlyStockAndInvoices.cs:41
     public System.Collections.Generic.List<dynamic> GetMonthlySale(Business.Data.Items itm, object arg1, object arg2, string arg3, string arg4, string arg5) => new System.Collections.Generic.List<dynamic>();   // StockbookViewModel.MonthlyStockAndInvoices.cs:73, StockbookViewModel.MonthlyStockAndInvoices.cs:75
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseBillPayments(Business.Data.Heads head, string type, string filter) => getVendorTranBalance(head, type, filter);   // FinancialYearWizard.xaml.cs:685, FinancialYearWizard.xaml.cs:1141
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseDueBills(Business.Data.Heads selectedCustomer, string type, string filter) => getVendorTranBalance(selectedCustomer, type, filter);   // Voucher.cs:710
@@ -403,7 +403,7 @@ namespace Business {
 public static partial class Controller {
     // a new connection to the company database (the callers open it), and a transaction on an open one
     public static System.Data.IDbConnection GetConnection(object mainDatabase) => InvPlusDbHelper.Instance.GetNewConnection();   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:146, RepositoryService.WorkOrdersAndBrokerage.cs:223
-    public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => con.BeginTransaction();   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:237
+    public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => con.BeginTransaction();   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:236
 }
 }
 // Business.Data.Extentions   sites: TradersDlg.xaml.cs:243
@@ -438,11 +438,11 @@ public static partial class Product {
     public static string Packing { get; set; }   // ItemsDetail.xaml.cs:458, ItemsDetail.xaml.cs:493
 }
 }
-// Business.Data.Report   sites: ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
+// Business.Data.Report   sites: ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:298
 namespace Business.Data {
 public static partial class Report {
     // the report types of print layouts: work orders are type 10 (the work-order report's default layout)
-    public enum Report_Type { WorkOrders = 10 }   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
+    public enum Report_Type { WorkOrders = 10 }   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:298
 }
 }
 // Business.Data.Resources   sites: ReportSchedulingOptionDlg.xaml.cs:67, ReportSchedulingOptionDlg.xaml.cs:80
@@ -558,10 +558,10 @@ public static partial class ClassUtils {
 // ClientHelper   sites: SalesEntry.GridCells.xaml.cs:175, SalesEntry.GridCells.xaml.cs:175, SalesEntry.GridCells.xaml.cs:178
 // arithmetic on the nullable amounts of a sales line (a missing amount counts as 0), rounded to the company's decimals
 public static partial class ClientHelper {
-    public static decimal? DivideOperator(decimal? arg0, int arg1) => (arg0 ?? 0) / arg1;   // SalesEntry.GridCells.xaml.cs:175
-    public static decimal? MultiplyOperator(decimal? gross, decimal? arg1) => (gross ?? 0) * (arg1 ?? 0);   // SalesEntry.GridCells.xaml.cs:175
-    public static decimal? RoundValue(decimal? arg0) => System.Math.Round(arg0 ?? 0, SessionState.Current.Company.Decimal_Places, System.MidpointRounding.AwayFromZero);   // SalesEntry.GridCells.xaml.cs:180
-    public static decimal? SubtractOperator(decimal? gross, decimal? arg1) => (gross ?? 0) - (arg1 ?? 0);   // SalesEntry.GridCells.xaml.cs:178
+    public static decimal? DivideOperator(decimal? value, int divisor) => (value ?? 0) / divisor;   // SalesEntry.GridCells.xaml.cs:175
+    public static decimal? MultiplyOperator(decimal? gross, decimal? rate) => (gross ?? 0) * (rate ?? 0);   // SalesEntry.GridCells.xaml.cs:175
+    public static decimal? RoundValue(decimal? value) => System.Math.Round(value ?? 0, SessionState.Current.Company.Decimal_Places, System.MidpointRounding.AwayFromZero);   // SalesEntry.GridCells.xaml.cs:180
+    public static decimal? SubtractOperator(decimal? gross, decimal? discount) => (gross ?? 0) - (discount ?? 0);   // SalesEntry.GridCells.xaml.cs:178
 }
 // ClientMessageResource   sites: TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:215, TradersDlg.xaml.cs:215
 public static partial class ClientMessageResource {
@@ -828,7 +828,7 @@ public static partial class CompanyInfoToDateSetter {
 // CompanyManager   sites: SendEmailDlg.xaml.cs:115
 public static partial class CompanyManager {
     // the company row of that id
-    public static Business.Data.company GetCompanyItem(long arg0) => System.Linq.Enumerable.FirstOrDefault(Dapper.SqlMapper.Query<Business.Data.company>(InvPlusDbHelper.Instance.Connection, "SELECT * FROM company WHERE company_id = @id", new { id = arg0 }));   // SendEmailDlg.xaml.cs:115
+    public static Business.Data.company GetCompanyItem(long companyId) => System.Linq.Enumerable.FirstOrDefault(Dapper.SqlMapper.Query<Business.Data.company>(InvPlusDbHelper.Instance.Connection, "SELECT * FROM company WHERE company_id = @id", new { id = companyId }));   // SendEmailDlg.xaml.cs:115
 }
 // CompanyServices   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:120, StockbookViewModel.MonthlyStockAndInvoices.cs:154, StockbookViewModel.MonthlyStockAndInvoices.cs:194
 public static partial class CompanyServices {
@@ -871,10 +871,10 @@ public static partial class ConfigurationSetting {
         public dynamic company_id { get; set; }
     }
 }
-// ConfigurationVM   sites: Utility.ItemCodesAndServerTime.cs:368, Utility.ItemCodesAndServerTime.cs:368
+// ConfigurationVM   sites: Utility.ItemCodesAndServerTime.cs:367, Utility.ItemCodesAndServerTime.cs:367
 public partial class ConfigurationVM {
     public partial class Config_Js {
-        public void UpdateTimeZone() { }   // Utility.ItemCodesAndServerTime.cs:369
+        public void UpdateTimeZone() { }   // Utility.ItemCodesAndServerTime.cs:368
     }
 }
 // ConfirmationResources   sites: PhysicalStock.xaml.cs:246, PhysicalStock.xaml.cs:277, PhysicalStock.xaml.cs:280
@@ -923,7 +923,7 @@ public static partial class ControlFinder {
 // Controller   sites: 
 public partial class Controller {
     public System.Data.IDbConnection GetConnection(dynamic mainDatabase) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:23, RepositoryService.WorkOrdersAndBrokerage.cs:146, RepositoryService.WorkOrdersAndBrokerage.cs:223
-    public System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:237
+    public System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => default;   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:236
 }
 // ControlReader   sites: GSTExtract.HsnB2cSection.cs:50, GSTExtract.HsnB2cSection.cs:50, GSTExtract.CdnrSection.xaml.cs:26
 public static partial class ControlReader {
@@ -1131,7 +1131,7 @@ public static partial class CustomTooltip {
 // CWMessageBox   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:144
 public partial class CWMessageBox {
     public static CWMessageBox Instance { get; set; } = new CWMessageBox();
-    public void Show(object arg0, string arg1, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(System.Convert.ToString(arg0), arg1, oK, information);   // SalesViewModel.FromEstimateOrWorkOrder.cs:144
+    public void Show(object message, string title, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage information) => System.Windows.MessageBox.Show(System.Convert.ToString(message), title, oK, information);   // SalesViewModel.FromEstimateOrWorkOrder.cs:144
 }
 // cyf   sites: 
 public partial class cyf {
@@ -1440,7 +1440,7 @@ public static partial class DialogInitializer {
 // DialogSizeSetter   sites: MainWindow.cs:28
 public static partial class DialogSizeSetter {
     // the dialog's height (its width is set on the next line)
-    public static void Apply(InventoryPlus.Views.Sales.SalesDlg salesDialog, double arg1) => salesDialog.Height = arg1;   // MainWindow.cs:28
+    public static void Apply(InventoryPlus.Views.Sales.SalesDlg salesDialog, double height) => salesDialog.Height = height;   // MainWindow.cs:28
 }
 // DiscountCouponType   sites: CouponMasterDlg.xaml.cs:137, CouponMasterDlg.xaml.cs:144, CouponMasterDlg.xaml.cs:151
 public static partial class DiscountCouponType {
@@ -1554,11 +1554,11 @@ public partial class epr {
 public partial class ept {
     public static string agpw(Business.Data.Email_Settings settings) => default;   // WhatsAppUtility.cs:206
 }
-// ERPConst   sites: Utility.ItemCodesAndServerTime.cs:143, Utility.ItemCodesAndServerTime.cs:144, Utility.ItemCodesAndServerTime.cs:410
+// ERPConst   sites: Utility.ItemCodesAndServerTime.cs:143, Utility.ItemCodesAndServerTime.cs:144, Utility.ItemCodesAndServerTime.cs:409
 public static partial class ERPConst {
     public static string autonumQuery { get; set; }   // Utility.ItemCodesAndServerTime.cs:144
     public static string autonumUpdateQuery { get; set; }   // Utility.ItemCodesAndServerTime.cs:143
-    public static dynamic UserDefinedErrMsg { get; set; }   // Utility.ItemCodesAndServerTime.cs:410
+    public static dynamic UserDefinedErrMsg { get; set; }   // Utility.ItemCodesAndServerTime.cs:409
 }
 // ErrorIcon   sites: InventoryService.TermSearch.cs:44, InventoryService.TermSearch.cs:83, InventoryService.TermSearch.cs:118
 public static partial class ErrorIcon {
@@ -1696,7 +1696,7 @@ public static partial class FinancialYearService {
 }
 // FlexiMessageBox   sites: PurchaseViewModel.CsvImportAndBillRows.cs:23
 public static partial class FlexiMessageBox {
-    public static void ShowMessageBoxOk(string arg0, object fileIcon) => System.Windows.MessageBox.Show(arg0, string.Empty, System.Windows.MessageBoxButton.OK, fileIcon is System.Windows.MessageBoxImage image ? image : System.Windows.MessageBoxImage.None);   // PurchaseViewModel.CsvImportAndBillRows.cs:23
+    public static void ShowMessageBoxOk(string message, object fileIcon) => System.Windows.MessageBox.Show(message, string.Empty, System.Windows.MessageBoxButton.OK, fileIcon is System.Windows.MessageBoxImage image ? image : System.Windows.MessageBoxImage.None);   // PurchaseViewModel.CsvImportAndBillRows.cs:23
 }
 // FormCaption   sites: UCCustomFields.xaml.cs:74, UCCustomFields.xaml.cs:77
 public static partial class FormCaption {
@@ -1768,7 +1768,7 @@ public partial class Global {
     public static string FY_StartYear => CurrentCompany?.FiscalYearStart.Year.ToString();   // StockbookViewModel.StockSummary.cs:84
     public static long GetBatchDefaultValue() => default;   // PhysicalStock.xaml.cs:172
     public static object GetDefaultDataStoragePath() => default;   // FinancialYearWizard.xaml.cs:525
-    public static decimal GetDefaultValue(string arg0) => default;   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:88, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:89, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:233
+    public static decimal GetDefaultValue(string arg0) => default;   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:88, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:89, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:229
     public static dynamic GetIPAddress() => default;   // AccountInfoViewModel.cs:264, AccountInfoViewModel.cs:311
     public static string GetStagingDirectoryPath() => default;   // FinancialYearWizard.xaml.cs:510, FinancialYearWizard.xaml.cs:512, FinancialYearWizard.xaml.cs:517
     public static string GetTitle() => default;   // FinancialYearWizard.xaml.cs:317, FinancialYearWizard.xaml.cs:323, FinancialYearWizard.xaml.cs:436
@@ -1783,7 +1783,7 @@ public partial class Global {
     public static string MsgCaption { get; set; }   // PhysicalStock.xaml.cs:246, PhysicalStock.xaml.cs:277, PhysicalStock.xaml.cs:290
     public static long? OwnerLocationID { get; set; }   // StockbookViewModel.StockSummary.cs:46
     public long PurchaseGroupId { get; set; }   // SettingsViewModel.cs:296
-    public static decimal RoundTo { get; set; }   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:188, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:190, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:198
+    public static decimal RoundTo { get; set; }   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:184, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:186, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:194
     public long SalesGroupId { get; set; }   // SettingsViewModel.cs:297
     public static SessionGroup Session { get; set; } = new SessionGroup();   // SalesViewModel.Totals.cs:32, SalesViewModel.Totals.cs:67, SalesViewModel.Totals.cs:69
     public partial class SessionGroup {
@@ -2084,10 +2084,10 @@ public static partial class InstanceHolder2652 {
 public static partial class ItemTagReader {
     public static string GetTag(Business.Data.Items i) => default;   // InventoryService.LoadersAndMatchers.cs:129
 }
-// InstanceVM   sites: Utility.ItemCodesAndServerTime.cs:359
+// InstanceVM   sites: Utility.ItemCodesAndServerTime.cs:358
 public partial class InstanceVM {
     public static InstanceVM Instance { get; set; } = new InstanceVM();
-    public vsbGroup vsb { get; set; } = new vsbGroup();   // Utility.ItemCodesAndServerTime.cs:359
+    public vsbGroup vsb { get; set; } = new vsbGroup();   // Utility.ItemCodesAndServerTime.cs:358
     public partial class vsbGroup {
         public dynamic ConfData { get; set; }
     }
@@ -2359,7 +2359,7 @@ public static partial class Localization {
     public partial class LocalizeGroup {
         public MessageCommonLocalizationGroup MessageCommonLocalization { get; set; } = new MessageCommonLocalizationGroup();
         public partial class MessageCommonLocalizationGroup {
-            public string MsgDeleteConfirmationMessage(string p0) => ResourceText.Format("MessageCommonLocalizationGroup.MsgDeleteConfirmationMessage", p0);
+            public string MsgDeleteConfirmationMessage(string name) => ResourceText.Format("MessageCommonLocalizationGroup.MsgDeleteConfirmationMessage", name);
             public string MsgSecurityRestricted => ResourceText.Get("MessageCommonLocalizationGroup.MsgSecurityRestricted");
         }
     }
@@ -2626,7 +2626,7 @@ public static partial class LabelResources {
 }
 // Labels   sites: SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73
 public static partial class Labels {
-    public static string getLabel(int arg0) => ResourceText.Format("Labels.getLabel", arg0);   // SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73
+    public static string getLabel(int labelId) => ResourceText.Format("Labels.getLabel", labelId);   // SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73
 }
 // Landlord   sites: LocationsViewModel.cs:139
 public static partial class Landlord {
@@ -2648,7 +2648,7 @@ public static partial class LanguageConstant {
 }
 // LanguageLocalization   sites: MainWindow.MenuValidation.xaml.cs:147, MainWindow.MenuValidation.xaml.cs:300
 public static partial class LanguageLocalization {
-    public static string Translate(string arg0) => ResourceText.Format("LanguageLocalization.Translate", arg0);   // MainWindow.MenuValidation.xaml.cs:147, MainWindow.MenuValidation.xaml.cs:300
+    public static string Translate(string text) => ResourceText.Format("LanguageLocalization.Translate", text);   // MainWindow.MenuValidation.xaml.cs:147, MainWindow.MenuValidation.xaml.cs:300
 }
 // Languages   sites: Purchase.Delete.xaml.cs:51, Purchase.Delete.xaml.cs:54, Purchase.Delete.xaml.cs:57
 public static partial class Languages {
@@ -2919,11 +2919,11 @@ public partial class Message {
 }
 // MessageBoxPresenter   sites: MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
 public static partial class MessageBoxPresenter {
-    public static System.Windows.MessageBoxResult Show(string arg0, string arg1, System.Windows.MessageBoxButton arg2, System.Windows.MessageBoxImage arg3) => System.Windows.MessageBox.Show(arg0, arg1, arg2, arg3);   // MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
+    public static System.Windows.MessageBoxResult Show(string messageBoxText, string caption, System.Windows.MessageBoxButton button, System.Windows.MessageBoxImage icon) => System.Windows.MessageBox.Show(messageBoxText, caption, button, icon);   // MainWindow.cs:109, MainWindow.cs:123, MainWindow.cs:139
 }
 // MessageBoxService   sites: WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
 public static partial class MessageBoxService {
-    public static System.Windows.MessageBoxResult ShowMessage(string arg0, object databaseName, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning = default) => System.Windows.MessageBox.Show(arg0, System.Convert.ToString(databaseName), oK, warning);   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
+    public static System.Windows.MessageBoxResult ShowMessage(string message, object databaseName, System.Windows.MessageBoxButton oK, System.Windows.MessageBoxImage warning = default) => System.Windows.MessageBox.Show(message, System.Convert.ToString(databaseName), oK, warning);   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
 }
 // MessageBoxTitle   sites: SalesEntry.Save.xaml.cs:66, SalesEntry.Save.xaml.cs:73, SalesEntry.Save.xaml.cs:78
 public static partial class MessageBoxTitle {
@@ -3089,9 +3089,9 @@ public static partial class Mtx {
     // the last day of the open company's financial year
     public static System.DateTime getLastFyDate() => Global.CurrentCompany.FiscalYearStart.AddYears(1).AddDays(-1);   // StockbookViewModel.StockSummary.cs:85
 }
-// Mvx   sites: ReportBuilder.xaml.cs:125
+// Mvx   sites: ReportBuilder.xaml.cs:123
 public static partial class Mvx {
-    public static dynamic ResolvePath() => default;   // ReportBuilder.xaml.cs:125
+    public static dynamic ResolvePath() => default;   // ReportBuilder.xaml.cs:123
 }
 // NetWorkCredentials   sites: NetworkShare.cs:15, NetworkShare.cs:104, NetworkShare.cs:146
 public partial class NetWorkCredentials {
@@ -3408,7 +3408,7 @@ public static partial class RegistrationStatus {
 }
 // Report   sites: 
 public partial class Report {
-    public Report_TypeGroup Report_Type { get; set; } = new Report_TypeGroup();   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:299
+    public Report_TypeGroup Report_Type { get; set; } = new Report_TypeGroup();   // ServiceReport.xaml.cs:60, ServiceReport.xaml.cs:298
     public partial class Report_TypeGroup {
         public dynamic WorkOrders { get; set; }
     }
@@ -3503,7 +3503,7 @@ public partial class ResourceFactory {
 }
 // ResourceHelper   sites: EditImageEditMode.xaml.cs:41, EditImageEditMode.xaml.cs:48, ItemsFoundInTransactions.xaml.cs:63
 public static partial class ResourceHelper {
-    public static string Find(string arg0) => ResourceText.Format("ResourceHelper.Find", arg0);   // ItemsFoundInTransactions.xaml.cs:63
+    public static string Find(string text) => ResourceText.Format("ResourceHelper.Find", text);   // ItemsFoundInTransactions.xaml.cs:63
     public static string Translate(DevExpress.Xpf.Editors.EditorStringId oK) => ResourceText.Format("ResourceHelper.Translate", oK);   // EditImageEditMode.xaml.cs:41, EditImageEditMode.xaml.cs:48
 }
 // ResponseHandler   sites: SendEmailDlg.cs:106, SendEmailDlg.cs:106
@@ -3826,7 +3826,7 @@ public static partial class SingletonHolder8 {
 public static partial class SiteContext {
     public static dynamic CurrentSite { get; set; }   // Purchase.ItemLookup.xaml.cs:340, Purchase.ItemLookup.xaml.cs:380, Purchase.ItemLookup.xaml.cs:394
 }
-// software_type   sites: CompanyCreate.xaml.cs:38, CompanyCreate.xaml.cs:38, CompanyCreate.xaml.cs:38
+// software_type   sites: CompanyCreate.xaml.cs:37, CompanyCreate.xaml.cs:37, CompanyCreate.xaml.cs:37
 // the kinds of business a new company is made for (CompanyCreate's list); the chosen value is the Business_Type the
 // company-creation steps switch on (MainViewModel.cs:73)
 public enum software_type {
@@ -4136,7 +4136,7 @@ public static partial class StringHelper {
 // StringJoiner   sites: NumberToWordsConverter.cs:27, UserAuthenticator.cs:19
 public static partial class StringJoiner {
     // the roles of the listed users (ids of the users' key, arg0, comma-separated), with any further condition after
-    public static string UsersRoleWhere(string arg0, string arg1, string arg2) => "SELECT * FROM UsersRole WHERE UserID IN (" + (string.IsNullOrEmpty(arg1) ? "0" : arg1) + ") " + arg2;   // UserAuthenticator.cs:19
+    public static string UsersRoleWhere(string arg0, string userIds, string condition) => "SELECT * FROM UsersRole WHERE UserID IN (" + (string.IsNullOrEmpty(userIds) ? "0" : userIds) + ") " + condition;   // UserAuthenticator.cs:19
 }
 // Strings   sites: SalesViewModel.FromEstimateOrWorkOrder.cs:144, SalesViewModel.FromEstimateOrWorkOrder.cs:157, SalesViewModel.FromEstimateOrWorkOrder.cs:208
 public static partial class Strings {
@@ -4404,14 +4404,14 @@ public static partial class Utils {
         public string GetInterpolatedResource(string p0, string p1) => default;
     }
     // a flag as the number text the heads keep (IncludeFC: "1" or "0")
-    public static string ToInt(bool arg0) => arg0 ? "1" : "0";   // AccountInfoViewModel.cs:196, AccountInfoViewModel.cs:227
+    public static string ToInt(bool value) => value ? "1" : "0";   // AccountInfoViewModel.cs:196, AccountInfoViewModel.cs:227
     // a value as a number (none: 0)
     public static long ToLong(object value) => value == null ? 0 : value.ToLong();   // AccountInfoViewModel.cs:96, AccountInfoViewModel.cs:125, AccountInfoViewModel.cs:125
 }
-// UtilsManager   sites: RepositoryService.BranchesAndReports.cs:206
+// UtilsManager   sites: RepositoryService.BranchesAndReports.cs:205
 public partial class UtilsManager {
     public static UtilsManager Instance { get; set; } = new UtilsManager();
-    public dynamic ApplicationAccessLevel { get; set; }   // RepositoryService.BranchesAndReports.cs:206
+    public dynamic ApplicationAccessLevel { get; set; }   // RepositoryService.BranchesAndReports.cs:205
 }
 // V1Crypto   sites: VoucherViewModel.DeleteAndLayout.cs:35
 public partial class V1Crypto {
@@ -4424,10 +4424,10 @@ public static partial class Validations {
 }
 // ValueLabel   sites: SalesEntry.Save.xaml.cs:76
 public enum ValueLabel { YES }
-// Variables   sites: RepositoryService.BranchesAndReports.cs:77, RepositoryService.BranchesAndReports.cs:177, RepositoryService.BranchesAndReports.cs:187
+// Variables   sites: RepositoryService.BranchesAndReports.cs:77, RepositoryService.BranchesAndReports.cs:176, RepositoryService.BranchesAndReports.cs:186
 public static partial class Variables {
     public static dynamic TBL_defaults { get; set; }   // RepositoryService.BranchesAndReports.cs:77
-    public static string TBL_Reports { get; set; }   // RepositoryService.BranchesAndReports.cs:177, RepositoryService.BranchesAndReports.cs:187, RepositoryService.BranchesAndReports.cs:208
+    public static string TBL_Reports { get; set; }   // RepositoryService.BranchesAndReports.cs:176, RepositoryService.BranchesAndReports.cs:186, RepositoryService.BranchesAndReports.cs:207
 }
 // VarSession   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:27, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:29, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:33
 public static partial class VarSession {
@@ -4435,7 +4435,7 @@ public static partial class VarSession {
     public partial class DefaultsGroup {
         public string HSNCodePrefix { get; set; }
     }
-    public static UserGroup User { get; set; } = new UserGroup();   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:98, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:241, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:357
+    public static UserGroup User { get; set; } = new UserGroup();   // GeneralLedgerViewModel.TaxAndBrokerageReports.cs:98, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:237, GeneralLedgerViewModel.TaxAndBrokerageReports.cs:353
     public partial class UserGroup {
         public long ActiveTenantId { get; set; }
     }

@@ -31,18 +31,18 @@ namespace InventoryPlus.Views.WorkOrder
     {
         #region Fields     
         private EstimationTransaction estTransaction = null;
-        private InventoryPlus.ViewModel.WorkOrderViewModel wov;
+        private InventoryPlus.ViewModel.WorkOrderViewModel vm;
         #endregion
         #region Properties       
         public WorkOrderViewModel Vm
         {
             get
             {
-                return wov;
+                return vm;
             }
             private set
             {
-                wov = value;
+                vm = value;
             }
         }
         #endregion
@@ -167,7 +167,7 @@ namespace InventoryPlus.Views.WorkOrder
             var selectedItem = RepositoryServiceRouter.Instance.GetItemById(Id);
             if (selectedItem == null) return false;
 
-            var itemGroup = ServiceFactory.Inventory.GetItemsGroupById((long)selectedItem.Item_Group_Id);
+            var itemGroup = ServiceFactory.Inventory.GetItemsGroupById(selectedItem.Item_Group_Id);
             selectedItem.Item_Type = itemGroup.Group_Type;
 
             if (itemGroup.Group_Type == (int)ItemGroupTypes.Batch)
