@@ -750,14 +750,14 @@ Public Class ExpensesFRM
                             ' "03" and "07" regardless of the culture.
                             Dim Exp_date As String = CDate(dr("exp_date")).Year.ToString & "-" & Format(CDate(dr("exp_date")).Month, "00") & "-" & Format(CDate(dr("exp_date")).Day, "00")
 
-                            Dim expids2 As String = "exp_id2=" & EncodeQueryValue(expid) & "&exp_vatpercent=" & EncodeQueryValue(exp_vatpercent) & "&exp_no=" & EncodeQueryValue(exp_no) & "&exp_non=" & EncodeQueryValue(expNON) & "&exp_date=" & EncodeQueryValue(Exp_date)
+                            Dim exp_nokey_str As String = "exp_id2=" & EncodeQueryValue(expid) & "&exp_vatpercent=" & EncodeQueryValue(exp_vatpercent) & "&exp_no=" & EncodeQueryValue(exp_no) & "&exp_non=" & EncodeQueryValue(expNON) & "&exp_date=" & EncodeQueryValue(Exp_date)
                             Dim exp_desc As String = IIf(IsDBNull(dr("exp_desc")) = True, "", dr("exp_desc"))
                             Dim expcat_id As String = IIf(IsDBNull(dr("expcat_id")) = True, "", dr("expcat_id"))
                             Dim expcat_id2 As String = IIf(IsDBNull(dr("expcat_id2")) = True, "", dr("expcat_id2"))
                             Dim exp_amt As String = IIf(IsDBNull(dr("exp_amt")) = True, "", dr("exp_amt"))
                             Dim exp_vatamt As String = IIf(IsDBNull(dr("exp_vatamt")) = True, "", dr("exp_vatamt"))
                             Dim wh_id As String = IIf(IsDBNull(dr("wh_id")) = True, "", dr("wh_id"))
-                            Dim exps1 As String = "&exp_desc=" & EncodeQueryValue(exp_desc.ToString) & "&expcat_id=" & EncodeQueryValue(expcat_id) & "&exp_amt=" & EncodeQueryValue(exp_amt) & "&exp_vatamt=" & EncodeQueryValue(exp_vatamt) & "&wh_id=" & EncodeQueryValue(wh_id)
+                            Dim exp_data_str As String = "&exp_desc=" & EncodeQueryValue(exp_desc.ToString) & "&expcat_id=" & EncodeQueryValue(expcat_id) & "&exp_amt=" & EncodeQueryValue(exp_amt) & "&exp_vatamt=" & EncodeQueryValue(exp_vatamt) & "&wh_id=" & EncodeQueryValue(wh_id)
                             Dim u_ID As String = IIf(IsDBNull(dr("u_ID")) = True, "", dr("u_ID"))
                             Dim u_Name As String = IIf(IsDBNull(dr("u_Name")) = True, "", dr("u_Name"))
                             Dim u_datetime_hijri As String = IIf(IsDBNull(dr("exp_receipt")) = True, "", dr("exp_receipt"))
@@ -769,7 +769,7 @@ Public Class ExpensesFRM
                                 u_datetime = CDate(dr("u_datetime")).Year.ToString & "-" & Format(CDate(dr("u_datetime")).Month, "00") & "-" & Format(CDate(dr("u_datetime")).Day, "00") & " " & Format(CDate(dr("u_datetime")).Hour, "00") & ":" & Format(CDate(dr("u_datetime")).Minute, "00") & ":" & Format(CDate(dr("u_datetime")).Second, "00")
                             End If
                             Dim uE_ID As String = IIf(IsDBNull(dr("uE_ID")) = True, "0", dr("uE_ID"))
-                            Dim us As String = "&u_id=" & EncodeQueryValue(u_ID) & "&u_name=" & EncodeQueryValue(u_Name) & "&u_datetime=" & EncodeQueryValue(u_datetime) & "&ue_id=" & EncodeQueryValue(uE_ID)
+                            Dim user_str As String = "&u_id=" & EncodeQueryValue(u_ID) & "&u_name=" & EncodeQueryValue(u_Name) & "&u_datetime=" & EncodeQueryValue(u_datetime) & "&ue_id=" & EncodeQueryValue(uE_ID)
                             Dim ueName As String = IIf(IsDBNull(dr("ue_Name")) = True, "", dr("ue_Name"))
                             Dim ue_datetime As String = "0000-00-00 00:00:00"
                             If IsDBNull(dr("ue_datetime")) = False Then
@@ -778,35 +778,35 @@ Public Class ExpensesFRM
 
 
                             ' A NULL exp_image is sent as an empty value.
-                            Dim ue_image_withvat_wh_id_exp_receipt As String = "&ue_name=" + EncodeQueryValue(ueName.Trim) + "&ue_datetime=" + EncodeQueryValue(ue_datetime) + "&exp_image=" + EncodeQueryValue(dr("exp_image").ToString) + "&wh_id_external=" + EncodeQueryValue(dr("wh_id_external").ToString) + "&expcat_id2=" + EncodeQueryValue(dr("expcat_id2").ToString)
+                            Dim user_update_str As String = "&ue_name=" + EncodeQueryValue(ueName.Trim) + "&ue_datetime=" + EncodeQueryValue(ue_datetime) + "&exp_image=" + EncodeQueryValue(dr("exp_image").ToString) + "&wh_id_external=" + EncodeQueryValue(dr("wh_id_external").ToString) + "&expcat_id2=" + EncodeQueryValue(dr("expcat_id2").ToString)
                             'Adding the new fields
                             Dim exp_withvat As String = IIf(IsDBNull(dr("exp_withvat")) = True, "", dr("exp_withvat"))
                             Dim Exp_sup_name As String = IIf(IsDBNull(dr("Exp_sup_name")) = True, "", dr("Exp_sup_name"))
                             Dim exp_invno As String = IIf(IsDBNull(dr("exp_invno")) = True, "", dr("exp_invno"))
                             Dim exp_vatnum As String = IIf(IsDBNull(dr("exp_vatnum")) = True, "", dr("exp_vatnum"))
-                            Dim exp_withvat_Sup_nam_InvNo_Vatnum As String = "&exp_withvat=" & EncodeQueryValue(exp_withvat.ToString) & "&exp_sup_name=" & EncodeQueryValue(Exp_sup_name.ToString) & "&exp_invno=" & EncodeQueryValue(exp_invno.ToString) & "&exp_vatnum=" & EncodeQueryValue(exp_vatnum.ToString)
+                            Dim supplier_str As String = "&exp_withvat=" & EncodeQueryValue(exp_withvat.ToString) & "&exp_sup_name=" & EncodeQueryValue(Exp_sup_name.ToString) & "&exp_invno=" & EncodeQueryValue(exp_invno.ToString) & "&exp_vatnum=" & EncodeQueryValue(exp_vatnum.ToString)
 
-                            Dim uexp As String = "&exp_receipt=" & EncodeQueryValue(u_datetime_hijri) & "&gversion=" & EncodeQueryValue(gVersion.ToString) & "&b_uploaded=" & EncodeQueryValue(b_uploaded)
+                            Dim receipt_str As String = "&exp_receipt=" & EncodeQueryValue(u_datetime_hijri) & "&gversion=" & EncodeQueryValue(gVersion.ToString) & "&b_uploaded=" & EncodeQueryValue(b_uploaded)
 
-                            Dim ss As String = expids2 & exps1 & us & ue_image_withvat_wh_id_exp_receipt & exp_withvat_Sup_nam_InvNo_Vatnum & uexp
+                            Dim TotalStr As String = exp_nokey_str & exp_data_str & user_str & user_update_str & supplier_str & receipt_str
 
-                            ss = ss.Replace("#", "%23")
+                            TotalStr = TotalStr.Replace("#", "%23")
                             Dim webClient = New WebClient()
-                            Dim foodItems As New XmlDocument()
-                            Dim s As String = Address_srvr & "expense_xmladd.php?" & ss
+                            Dim replyXml As New XmlDocument()
+                            Dim url As String = Address_srvr & "expense_xmladd.php?" & TotalStr
                             ' The reply must be XML. A non-XML reply throws and leaves the row
                             ' unsent.
-                            foodItems.LoadXml(webClient.DownloadString(s))
+                            replyXml.LoadXml(webClient.DownloadString(url))
 
-                            Dim bookNodeList As XmlNodeList = foodItems.GetElementsByTagName("expenses")
+                            Dim expenseNodes As XmlNodeList = replyXml.GetElementsByTagName("expenses")
                             ' uploading image picture to the server
                             Dim picUploaded As Boolean = True
                             If dr("exp_image").ToString.Length > 0 Then
                                 picUploaded = UploadPic(Application.StartupPath & "\image\" & dr("exp_image"))
                             End If
                             ' getting information about expenses successfuly uploaded to the server or failed
-                            For Each bookNode As XmlNode In bookNodeList
-                                Dim Result As String = bookNode.SelectSingleNode("descendant::expense").InnerText
+                            For Each expenseNode As XmlNode In expenseNodes
+                                Dim Result As String = expenseNode.SelectSingleNode("descendant::expense").InnerText
                                 ' Only "success" with the image uploaded marks the row sent. "fail" or a missing node
                                 ' leaves it for the next save to retry.
                                 If Result = "success" AndAlso picUploaded Then
