@@ -767,7 +767,7 @@ Public Class BankForm
     ''' </summary>
     Private Sub Upload_Expense()
 
-        Dim aStr As String
+        Dim sql As String
         '============================= exp ==============================================================
         Try
             Dim xml_exp_ID As String = ""
@@ -777,20 +777,20 @@ Public Class BankForm
             Else
                 Conn.Open()
             End If
-            Dim C1 As UInteger = 0
+            Dim mCount As UInteger = 0
 
             Try
-                ' Count Number of Records C1
+                ' Count Number of Records mCount
                 Using cmd As New SqlClient.SqlCommand("Select count(*) from h_expense where  b_uploaded=0 or b_uploaded is null", Conn)
-                    ' C1 stays 0 on error, so no rows are sent in that run.
-                    C1 = cmd.ExecuteScalar
+                    ' mCount stays 0 on error, so no rows are sent in that run.
+                    mCount = cmd.ExecuteScalar
                 End Using
             Catch ex As Exception
             End Try
 
-            If C1 > 0 Then ' If Count Exp C1 > 0
-                aStr = "Select * from h_expense where  b_uploaded=0 or b_uploaded is null order by exp_id "
-                Dim cmd As New SqlClient.SqlCommand(aStr, Conn)
+            If mCount > 0 Then ' If Count Exp mCount > 0
+                sql = "Select * from h_expense where  b_uploaded=0 or b_uploaded is null order by exp_id "
+                Dim cmd As New SqlClient.SqlCommand(sql, Conn)
                 Dim cnn As String = Conn.ConnectionString
                 Dim dr As SqlClient.SqlDataReader = cmd.ExecuteReader
                 If dr.HasRows Then
@@ -843,18 +843,18 @@ Public Class BankForm
                             ' "#" would start a URL fragment and cut off the rest of the query, so
                             ' it is escaped.
                             TotalStr = TotalStr.Replace("#", "%23")
-                            Dim amyWC As New System.Net.WebClient
-                            Dim axml As New System.Xml.XmlDocument
-                            Dim axmlstr As String = Address_srvr & "expense_xmladd.php?" & TotalStr
-                            axml.LoadXml(amyWC.DownloadString(axmlstr))
-                            Dim aXmlNodeList As System.Xml.XmlNodeList = axml.GetElementsByTagName("expenses")
+                            Dim webClient As New System.Net.WebClient
+                            Dim replyXml As New System.Xml.XmlDocument
+                            Dim url As String = Address_srvr & "expense_xmladd.php?" & TotalStr
+                            replyXml.LoadXml(webClient.DownloadString(url))
+                            Dim expenseNodes As System.Xml.XmlNodeList = replyXml.GetElementsByTagName("expenses")
                             ' The image is uploaded before the reply is checked, so a row that is
                             ' retried uploads its image again.
                             Dim picUploaded As Boolean = True
                             If dr("exp_image").ToString.Length > 0 Then picUploaded = UploadPic(Application.StartupPath + "\image\" & dr("exp_image"))
                             ' Loop over all results
-                            For Each aXmlNodeval As System.Xml.XmlNode In aXmlNodeList
-                                Dim Result As String = aXmlNodeval.SelectSingleNode("descendant::expense").InnerText
+                            For Each expenseNode As System.Xml.XmlNode In expenseNodes
+                                Dim Result As String = expenseNode.SelectSingleNode("descendant::expense").InnerText
                                 If Result = "success" AndAlso picUploaded Then
                                     Dim str2 As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat " &
                         " where exp_id=@exp_id"
