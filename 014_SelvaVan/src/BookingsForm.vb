@@ -371,13 +371,13 @@ Public Class BookingsForm
             End Using
 
             '...Recalculate days start from new value of rental price
-            Dim vamt As Decimal = Val(RentalAmount_TXT.Text.ToString)
-            Dim vdamt As Decimal = 0
+            Dim dayPrice As Decimal = Val(RentalAmount_TXT.Text.ToString)
+            Dim dayDiscount As Decimal = 0
             Dim vQty As Short = 1
-            Dim rVal As Decimal = 0
-            Dim vlt As Decimal = 0
-            Dim vv As Decimal = 0
-            Dim vtt As Decimal = 0
+            Dim dayNet As Decimal = 0
+            Dim dayLodgingTax As Decimal = 0
+            Dim dayVat As Decimal = 0
+            Dim dayTotal As Decimal = 0
 
             ' Day rows are repriced only when the entered rent differs from the stored one.
             ' Otherwise the existing day rows keep their amounts.
@@ -386,48 +386,48 @@ Public Class BookingsForm
                 If Monthly_RB.Checked = True Then
                     ' A monthly rent is spread over a fixed 30 days, e.g. 3000 a month becomes 100
                     ' a day.
-                    vamt = vamt / 30
+                    dayPrice = dayPrice / 30
                 End If
 
                 'Value for Discount
                 If DiscountType_CMB.EditValue = 0 Then
                     ' Discount type 0 is a fixed amount per day. Any other type is a percentage of
                     ' the day price, e.g. 10 on a day price of 100 gives 10.
-                    vdamt = Val(Discount_TXT.Text.ToString)
+                    dayDiscount = Val(Discount_TXT.Text.ToString)
                 Else
-                    vdamt = (vamt * vQty / 100) * Val(Discount_TXT.Text.ToString)
+                    dayDiscount = (dayPrice * vQty / 100) * Val(Discount_TXT.Text.ToString)
 
                 End If
 
                 'Net amount after rounding for try check
-                rVal = vamt * vQty - vdamt
+                dayNet = dayPrice * vQty - dayDiscount
 
                 If Not TaxIncluded_CHK.Checked Then
 
                     ' Taxes are added on top here. Lodging tax is charged on the net day price,
                     ' and VAT on net plus lodging tax. With 100 net, 2.5% and 15%: lodging 2.5,
                     ' VAT 15.375, total 117.875 before rounding to gRounding.
-                    vlt = Math.Round((rVal * LodgingTaxRate) / 100, gRounding)
-                    vv = Math.Round((rVal + vlt) * VatRate / 100, gRounding)
-                    vtt = Decimal.Round(rVal + vv + vlt, gRounding, MidpointRounding.ToEven)
+                    dayLodgingTax = Math.Round((dayNet * LodgingTaxRate) / 100, gRounding)
+                    dayVat = Math.Round((dayNet + dayLodgingTax) * VatRate / 100, gRounding)
+                    dayTotal = Decimal.Round(dayNet + dayVat + dayLodgingTax, gRounding, MidpointRounding.ToEven)
                 Else
                     ' The price already holds the taxes here, so VAT is taken out of the gross
                     ' first, then lodging tax out of what is left. The day total stays the gross.
                     ' 117.875 at 15% leaves 102.5 with VAT 15.375, and 102.5 at 2.5% gives lodging
                     ' tax 2.5.
-                    vv = Math.Round(rVal - (rVal * (100 / (100 + VatRate))), gRounding)
-                    vlt = Math.Round(rVal - vv - ((rVal - vv) * (100 / (100 + LodgingTaxRate))), gRounding)
-                    vtt = rVal
+                    dayVat = Math.Round(dayNet - (dayNet * (100 / (100 + VatRate))), gRounding)
+                    dayLodgingTax = Math.Round(dayNet - dayVat - ((dayNet - dayVat) * (100 / (100 + LodgingTaxRate))), gRounding)
+                    dayTotal = dayNet
                 End If
                 Dim q As String = ""
                 ' Only days dated today or later get the new price. Earlier days keep what was
                 ' already charged.
                 q = "update h_bookingdays" &
-                        " set dv_price=" & vamt.ToString &
-                        ", dv_discount=" & vdamt.ToString &
-                        ", dv_lodgingtax=" & vlt.ToString &
-                        ", dv_vat=" & vv.ToString &
-                        ", dv_total=" & vtt.ToString &
+                        " set dv_price=" & dayPrice.ToString &
+                        ", dv_discount=" & dayDiscount.ToString &
+                        ", dv_lodgingtax=" & dayLodgingTax.ToString &
+                        ", dv_vat=" & dayVat.ToString &
+                        ", dv_total=" & dayTotal.ToString &
                         " where b_id = @b_id and dv_date >= '" & Date.Today.ToString("yyyy-MM-dd", System.Globalization.CultureInfo.InvariantCulture) & "'"
                 Using xCmd As New SqlClient.SqlCommand(q, Conn)
                     xCmd.Parameters.AddWithValue("@b_id", txtBookingId.Text.ToString)
