@@ -392,7 +392,7 @@ Partial Public Class HBookingFrm
                     frm.PopulateComboboxBS_Receipts()
                     My_Rcpt_Id = CType(grdReceipts.GetRowCellValue(rw, "R_ID").ToString, Integer)
                     frm.txttime_stamp.Value = grdReceipts.GetRowCellValue(rw, "Receipt_date")
-                    Dim aa As Date = frm.txttime_stamp.Value
+                    Dim receiptDate As Date = frm.txttime_stamp.Value
                     frm.Time_DTP_REC.EditValue = grdReceipts.GetRowCellValue(rw, "Receipt_Time")
                     Booking_Id = CType(grdReceipts.GetRowCellValue(rw, "B_Id").ToString, Integer)
                     frm.txtBookingId.Text = Booking_Id
@@ -477,7 +477,7 @@ Partial Public Class HBookingFrm
                     ' gFlag3. Older ones need gFlag2 for everything. Example: a receipt dated the 5th
                     ' at 00:00 viewed on the 5th at 18:00 gives the 6th at 00:00, which is later than
                     ' now, so it counts as recent.
-                    If aa.AddDays(1) > DateTime.Now Then
+                    If receiptDate.AddDays(1) > DateTime.Now Then
                         frm.btnSave.Enabled = True
                         frm.Mode_CMB.Enabled = (gFlag3 = 1)
                         frm.AmtRcvd_TXT.Enabled = (gFlag3 = 1)

@@ -811,12 +811,12 @@ order by receipt_date"
             ' Sums every receipt of the booking with no checked1 filter, so the QR totals can
             ' differ from the payments statement. With no receipts, SUM gives one row of NULLs:
             ' HasRows is still true and both totals are taken as zero.
-            Dim mysql5 As String = "SELECT sum([total_received]) as paid, " _
+            Dim paidSql As String = "SELECT sum([total_received]) as paid, " _
              & " sum([Vat_Amount]) as VAT" _
               & " from h_receipts WHERE [B_Id]= @BookingId"
 
 
-            Using cmd_mysql As New SqlCommand(mysql5, Conn)
+            Using cmd_mysql As New SqlCommand(paidSql, Conn)
                 cmd_mysql.Parameters.AddWithValue("@BookingId", BookingId)
                 Using rd_Mysql As SqlDataReader = cmd_mysql.ExecuteReader
                     rd_Mysql.Read()
@@ -987,10 +987,10 @@ order by receipt_date"
         Try
 
             ' Sets the first date printed on the contract.
-            Dim mysql51 As String = "SELECT TOP 1 [receipt_fromdate] as FirstDate from h_receipts WHERE [B_Id]= @BookingId"
+            Dim firstReceiptSql As String = "SELECT TOP 1 [receipt_fromdate] as FirstDate from h_receipts WHERE [B_Id]= @BookingId"
 
 
-            Using cmd_mysql As New SqlCommand(mysql51, Conn)
+            Using cmd_mysql As New SqlCommand(firstReceiptSql, Conn)
                 cmd_mysql.Parameters.AddWithValue("@BookingId", BookingId)
                 ' With no receipts, Read returns false, HasRows is false and FirstDate stays "".
                 Using rd_Mysql As SqlDataReader = cmd_mysql.ExecuteReader

@@ -14,7 +14,7 @@ Public Class frmCountAprtmentBooking
             ' Rows are refilled by position starting at 0, so old rows must be cleared first.
             Me.grdBooking.Rows.Clear()
             dt = New DataTable
-            Dim P1 As String = 0
+            Dim countSql As String = 0
             Dim sql As String = ""
             ' The indexes follow the order of the cboSortBy items (0 = booking count through 4 =
             ' balance). Any other index leaves sql empty, so no ORDER BY is added.
@@ -53,16 +53,16 @@ Public Class frmCountAprtmentBooking
 
             ' INNER JOIN means apartments with no bookings never appear, and only active
             ' apartments are counted.
-            P1 = "SELECT h_bookings.ApartmentId, h_apartment.a_name, Count(h_bookings.B_Id) AS CountB_Id, Sum(h_bookings.Days) AS SumDays, Sum(h_bookings.Total) AS BookingTotal, Sum(h_bookings.AmountPaid) AS BookingAmountPaid, SUM([Total])-SUM([AmountPaid]) AS BookingNet FROM h_apartment INNER JOIN h_bookings ON h_apartment.a_id = h_bookings.ApartmentId  WHERE h_apartment.a_active=1 GROUP BY h_bookings.ApartmentId, h_apartment.a_name"
+            countSql = "SELECT h_bookings.ApartmentId, h_apartment.a_name, Count(h_bookings.B_Id) AS CountB_Id, Sum(h_bookings.Days) AS SumDays, Sum(h_bookings.Total) AS BookingTotal, Sum(h_bookings.AmountPaid) AS BookingAmountPaid, SUM([Total])-SUM([AmountPaid]) AS BookingNet FROM h_apartment INNER JOIN h_bookings ON h_apartment.a_id = h_bookings.ApartmentId  WHERE h_apartment.a_active=1 GROUP BY h_bookings.ApartmentId, h_apartment.a_name"
             ' DtAll holds the totals for every active apartment, ignoring the name filter.
             DtAll = New DataTable
-            DtAll = MDC.FillDatatable(P1)
+            DtAll = MDC.FillDatatable(countSql)
             ' The name filter sits in HAVING, which works because a_name is a GROUP BY column.
             ' Doubling single quotes keeps typed apostrophes inside the SQL literal. The sort
             ' clause must come after HAVING.
-            P1 = "SELECT h_bookings.ApartmentId, h_apartment.a_name, Count(h_bookings.B_Id) AS CountB_Id, Sum(h_bookings.Days) AS SumDays, Sum(h_bookings.Total) AS BookingTotal, Sum(h_bookings.AmountPaid) AS BookingAmountPaid, SUM([Total])-SUM([AmountPaid]) AS BookingNet FROM h_apartment INNER JOIN h_bookings ON h_apartment.a_id = h_bookings.ApartmentId WHERE h_apartment.a_active=1  " _
+            countSql = "SELECT h_bookings.ApartmentId, h_apartment.a_name, Count(h_bookings.B_Id) AS CountB_Id, Sum(h_bookings.Days) AS SumDays, Sum(h_bookings.Total) AS BookingTotal, Sum(h_bookings.AmountPaid) AS BookingAmountPaid, SUM([Total])-SUM([AmountPaid]) AS BookingNet FROM h_apartment INNER JOIN h_bookings ON h_apartment.a_id = h_bookings.ApartmentId WHERE h_apartment.a_active=1  " _
             & " GROUP BY h_bookings.ApartmentId, h_apartment.a_name HAVING h_apartment.a_name LIKE '%" & txtCustomer.Text.Replace("'", "''") & "%' " & sql
-            dt = MDC.FillDatatable(P1)
+            dt = MDC.FillDatatable(countSql)
             If dt.Rows.Count > 0 Then
                 For id As Integer = 0 To dt.Rows.Count - 1
                     Me.grdBooking.Rows.Add()

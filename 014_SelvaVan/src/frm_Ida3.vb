@@ -26,9 +26,9 @@ Public Class frm_Ida3
     Sub fillcomboxEdit()
 
         Try
-            Dim cmd9 As New SqlDataAdapter("SELECT  wh_name , wh_id  FROM [Oblalin1].dbo.[vCombinedConfig] ORDER BY wh_delivery ", Conn)
+            Dim branchAdapter As New SqlDataAdapter("SELECT  wh_name , wh_id  FROM [Oblalin1].dbo.[vCombinedConfig] ORDER BY wh_delivery ", Conn)
             Dim dt As New DataTable()
-            cmd9.Fill(dt)
+            branchAdapter.Fill(dt)
             CheckedComboBoxEdit1.Properties.DataSource = dt
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
             CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"

@@ -42,10 +42,10 @@ Public Class frm_Online
     ''' </summary>
     Sub fillcomboxEdit()
         Try
-            Dim dtb1 As New SqlDataAdapter("SELECT  wh_name , wh_id  FROM [Oblalin1].dbo.[vCombinedConfig] ORDER BY wh_delivery ", Conn)
-            Dim dtb As New DataTable
-            dtb1.Fill(dtb)
-            CheckedComboBoxEdit1.Properties.DataSource = dtb
+            Dim branchAdapter As New SqlDataAdapter("SELECT  wh_name , wh_id  FROM [Oblalin1].dbo.[vCombinedConfig] ORDER BY wh_delivery ", Conn)
+            Dim branchTable As New DataTable
+            branchAdapter.Fill(branchTable)
+            CheckedComboBoxEdit1.Properties.DataSource = branchTable
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
             CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"
         Catch ex As Exception

@@ -371,18 +371,18 @@ Partial Public Class frmreceiptPreview
 
             ' This is the net rent. With the figures above, 115 − 4.76 − 15 = 95.24.
             Me.BeforeTax_TXT.Text = amt - LodgingAmtTemp - VatAmt
-            Dim bt As Decimal
-            Dim la As Decimal
+            Dim beforeTax As Decimal
+            Dim lodgingAmount As Decimal
             ' Try to parse the text to decimal
-            If Decimal.TryParse(Me.BeforeTax_TXT.Text, bt) = False Then
-                bt = 0 ' Default value if parsing fails
+            If Decimal.TryParse(Me.BeforeTax_TXT.Text, beforeTax) = False Then
+                beforeTax = 0 ' Default value if parsing fails
             End If
-            If Decimal.TryParse(Me.LodgingAmount_TXT.Text, la) = False Then
-                la = 0 ' Default value if parsing fails
+            If Decimal.TryParse(Me.LodgingAmount_TXT.Text, lodgingAmount) = False Then
+                lodgingAmount = 0 ' Default value if parsing fails
             End If
 
             ' Set the taxable amount to the sum
-            Me.txtTaxableAmount.Text = (bt + la).ToString()
+            Me.txtTaxableAmount.Text = (beforeTax + lodgingAmount).ToString()
         Else
 
             Dim LodgingAmtWork As Double
@@ -412,18 +412,18 @@ Partial Public Class frmreceiptPreview
 
             Me.txtvat_total.Text = VatAmt
             txtinvoice_total.Text = Round(amt + VatAmt + LodgingAmtTemp, gRoundingShow, MidpointRounding.ToEven)
-            Dim bt As Decimal
-            Dim la As Decimal
+            Dim beforeTax As Decimal
+            Dim lodgingAmount As Decimal
             ' Try to parse the text to decimal
-            If Decimal.TryParse(Me.BeforeTax_TXT.Text, bt) = False Then
-                bt = 0 ' Default value if parsing fails
+            If Decimal.TryParse(Me.BeforeTax_TXT.Text, beforeTax) = False Then
+                beforeTax = 0 ' Default value if parsing fails
             End If
-            If Decimal.TryParse(Me.LodgingAmount_TXT.Text, la) = False Then
-                la = 0 ' Default value if parsing fails
+            If Decimal.TryParse(Me.LodgingAmount_TXT.Text, lodgingAmount) = False Then
+                lodgingAmount = 0 ' Default value if parsing fails
             End If
 
             ' Set the taxable amount to the sum
-            Me.txtTaxableAmount.Text = (bt + la).ToString()
+            Me.txtTaxableAmount.Text = (beforeTax + lodgingAmount).ToString()
         End If
 
         ' With VAT switched off, every tax field is cleared, and the invoice total and the taxable
