@@ -150,7 +150,7 @@ Public Class BookingsForm
                     ' gRoundingAdjustment added before rounding, and VAT uses banker's rounding.
                     Dim nv_price As Decimal = FormatNumber(Math.Floor(Val(DR!v_price.ToString)), gRoundingShow)
                     Dim nv_discount As Decimal = Math.Round(Val(DR!v_discount.ToString), gRoundingShow)
-                    Dim nv_lodgingtax As Double = Math.Round(Val(DR!v_lodgingtax.ToString) + CDbl(gRoundingAdjustment), gRoundingShow)
+                    Dim nv_lodgingtax As Double = Math.Round(Val(DR!v_lodgingtax.ToString) + gRoundingAdjustment, gRoundingShow)
                     Dim nv_vat As Decimal = Decimal.Round(CDec(Val(DR!v_vat.ToString)), gRoundingShow, MidpointRounding.ToEven)
 
                     ' When unchecked, taxes are added on top: total = price - discount + lodging
@@ -343,7 +343,7 @@ Public Class BookingsForm
         "taxincluded=" & IIf(TaxIncluded_CHK.Checked, 1, 0).ToString & "," &
          "B_Key=" & IIf(RadioNew.Checked = True, 1, 0).ToString & "," &
          "discountreason=@discountreason" &
-         IIf(CDbl(xDiscount) <> Val(Discount_TXT.Text.ToString), ", discountdate=@discountdate ", " ") &
+         IIf(xDiscount <> Val(Discount_TXT.Text.ToString), ", discountdate=@discountdate ", " ") &
          ", vp_id=@vp_id" &
          ", s1=" & Val(totS1.Text).ToString &
          ", b_uploaded= 0" &
@@ -364,7 +364,7 @@ Public Class BookingsForm
                 ' The discount date is set only when the discount differs from the loaded value.
                 ' The parameter is added under the same test the SQL text uses, so both must
                 ' change together.
-                If CDbl(xDiscount) <> Val(Discount_TXT.Text.ToString) Then
+                If xDiscount <> Val(Discount_TXT.Text.ToString) Then
                     sqlCmd1.Parameters.AddWithValue("@discountdate", DateValue(Now))
                 End If
                 sqlCmd1.ExecuteNonQuery()
@@ -381,7 +381,7 @@ Public Class BookingsForm
 
             ' Day rows are repriced only when the entered rent differs from the stored one.
             ' Otherwise the existing day rows keep their amounts.
-            If CDbl(OLD_RentalPrice) <> Val(RentalAmount_TXT.Text.ToString) Then
+            If OLD_RentalPrice <> Val(RentalAmount_TXT.Text.ToString) Then
 
                 If Monthly_RB.Checked = True Then
                     ' A monthly rent is spread over a fixed 30 days, e.g. 3000 a month becomes 100
