@@ -24,7 +24,7 @@ Public Class CompanyPopulate_FORM
         Dim con As New SqlCommand
         Dim ds As DataSet
         Dim dt As DataTable
-        Dim D2 As DataTable
+        Dim companies As DataTable
         Dim DV As DataView
         Dim BS As New System.Windows.Forms.BindingSource
 
@@ -45,9 +45,9 @@ Public Class CompanyPopulate_FORM
         dt = ds.Tables("h_customerCompany")
         ' The distinct flag drops rows that match in all twelve columns. Two companies that differ
         ' only in phone both still appear.
-        D2 = dt.DefaultView.ToTable(True, "CRN", "StreetName", "BuildingNumber", "PlotIdentification", "CitySubdivisionName", "CityName", "PostalCode", "CountrySubEntity", "CountryCode", "RegistrationName", "TaxRecord", "Phone")
+        companies = dt.DefaultView.ToTable(True, "CRN", "StreetName", "BuildingNumber", "PlotIdentification", "CitySubdivisionName", "CityName", "PostalCode", "CountrySubEntity", "CountryCode", "RegistrationName", "TaxRecord", "Phone")
 
-        DV = New DataView(D2)
+        DV = New DataView(companies)
 
         BS.DataSource = DV
         Me.GridControl1.DataSource = DV

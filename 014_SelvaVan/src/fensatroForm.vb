@@ -586,13 +586,13 @@ WHERE 1=1"
             ' focused that row. StartLongOperation does the same.
             Dim selectedRowHandle As Integer = BandedGridView1.FocusedRowHandle
             If selectedRowHandle >= 0 Then
-                Dim b As Integer = Convert.ToInt32(BandedGridView1.GetRowCellValue(selectedRowHandle, BandedGridView1.Columns("B_Id")))
+                Dim selectedBookingId As Integer = Convert.ToInt32(BandedGridView1.GetRowCellValue(selectedRowHandle, BandedGridView1.Columns("B_Id")))
 
                 ' Query to fetch values from h_bookingsDependant table and join with h_customer
                 Dim dependantsQuery As String = "SELECT BD_id, checkin_date, checkout_date, c.ch_name  
                                 FROM h_bookingsDependant 
                                 LEFT JOIN h_customer c ON h_bookingsDependant.ch_id = c.ch_id
-                                WHERE B_Id = " & b & " AND sh_esc_in > 0"
+                                WHERE B_Id = " & selectedBookingId & " AND sh_esc_in > 0"
 
                 ' Execute the query to fetch dependants' details
                 Dim dependantsData As DataTable = New DataTable()

@@ -130,11 +130,11 @@ Public Class frmChangeBooking
     ''' </summary>
     Private Function GetDays(ByVal startDate As Date, ByVal endDate As Date) As Integer
         Dim ts As TimeSpan = endDate.Subtract(startDate)
-        Dim v As Integer = 0
+        Dim days As Integer = 0
         If ts.Days >= 0 Then
-            v = ts.Days
+            days = ts.Days
         End If
-        Return v
+        Return days
     End Function
 
 End Class

@@ -547,13 +547,13 @@ Partial Public Class frmreceiptPreview
             Dim str As String = "select * from h_bookings where b_id = " & Val(txtBookingId.Text).ToString
 
             Dim rentalamount As Decimal
-            Dim v As Short
+            Dim days As Short
 
             rentalamount = 0
             ' The days between the two dates are counted, so the 1st to the 11th gives 10. The
             ' count is a Short, so more than 32767 days throws, and the catch makes the amount 0.
-            v = DateDiff(DateInterval.Day, Me.FromDate_DTP_1.EditValue, Me.ToDate_DTP_1.EditValue)
-            XtraForm1.LBLdays.Text = v
+            days = DateDiff(DateInterval.Day, Me.FromDate_DTP_1.EditValue, Me.ToDate_DTP_1.EditValue)
+            XtraForm1.LBLdays.Text = days
 
             ' ExecuteReader needs Conn to be open already, because this method never opens it. Any
             ' failure returns 0. If several rows come back, the last one sets the amount.
@@ -567,9 +567,9 @@ Partial Public Class frmreceiptPreview
                         ' picked, gives 1000. Any other value of rental is taken as a daily rate
                         ' and multiplied by the days.
                         If dr.Item("rental") = "m" Then
-                            rentalamount = Math.Round(((dr.Item("rentalamount") / dr.Item("days")) * v), GlobalModule.gRounding)
+                            rentalamount = Math.Round(((dr.Item("rentalamount") / dr.Item("days")) * days), GlobalModule.gRounding)
                         Else
-                            rentalamount = Math.Round(((dr.Item("rentalamount")) * v), GlobalModule.gRounding)
+                            rentalamount = Math.Round(((dr.Item("rentalamount")) * days), GlobalModule.gRounding)
                         End If
                     End While
                 End Using

@@ -25,7 +25,7 @@ Partial Public Class frmreceiptPreview
             Dim cm As New SqlClient.SqlCommand
             Dim ReceivedFrom As String = ReceivedFromTextBox.Text
 
-            Dim y As String
+            Dim updateSql As String
             cm.Connection = Conn
 
             Dim BNo_2 As String = ""
@@ -66,7 +66,7 @@ Partial Public Class frmreceiptPreview
             ' Only BankID (an Integer) and Val(txtReceiptId.Text) are concatenated into the SQL,
             ' so only numbers reach the text. An empty receipt id gives Val = 0, and the WHERE
             ' then matches R_id = 0.
-            y = "Update h_receipts Set BS_Id=@BS_Id,Receipt_No = @Receipt_No,Receipt_date = @Receipt_date,Receipt_Hdate = @Receipt_Hdate,Receipt_Time = @Receipt_Time,Receipt_Type = @Receipt_Type" &
+            updateSql = "Update h_receipts Set BS_Id=@BS_Id,Receipt_No = @Receipt_No,Receipt_date = @Receipt_date,Receipt_Hdate = @Receipt_Hdate,Receipt_Time = @Receipt_Time,Receipt_Type = @Receipt_Type" &
                 ",Receipt_Mode = @Receipt_Mode" &
                 ",VatEnabled = @VatEnabled" &
                 ",total_received=@total_received" &
@@ -74,7 +74,7 @@ Partial Public Class frmreceiptPreview
             ",Vat_Rate = @Vat_Rate,Vat_Amount = @Vat_Amount" &
             ",LodgingTaxRate = @LodgingTaxRate,LodgingTaxAmount = @LodgingTaxAmount" &
             ",ReceivedFrom_id = @ReceivedFrom_id,Received_From = @Received_From,Purpose = @Purpose,Comments = @Comments,Transaction_no = @Transaction_no,receipt_fromdate=@receipt_fromdate , receipt_todate=@receipt_todate , ch_rcpt=@ch_rcpt, ch_id_bank=" & BankID.ToString & ", ue_name=@ue_name , b_uploaded=@b_uploaded , b_arrivaldate=@b_arrivaldate , checked1=@checked1, postal_code=@postal_code, before_tax=@before_tax, RecType_Zatca=@RecType_Zatca where R_id = " & Val(txtReceiptId.Text).ToString
-            cm = New SqlClient.SqlCommand(y, Conn)
+            cm = New SqlClient.SqlCommand(updateSql, Conn)
             cm.Parameters.AddWithValue("@BS_Id", GetDataValue(BookingSourceComboBox.EditValue))
             cm.Parameters.AddWithValue("@Receipt_No", GetDataValue(ReceiptNoTextBox.Text.ToString))
 
