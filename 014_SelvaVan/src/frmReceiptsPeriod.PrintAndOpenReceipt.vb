@@ -34,7 +34,6 @@ Partial Public Class frmReceiptsPeriod
 
             MainForm.SplashScreenManager2.ShowWaitForm()
             Dim TotalReceived As Decimal = 0
-            Dim ReceiptNoOulye As String
 
             Dim focusedRowHandle = grdReceipts.FocusedRowHandle
             Dim ReceiId As Object = grdReceipts.GetRowCellValue(focusedRowHandle, grdReceipts.Columns("R_ID"))

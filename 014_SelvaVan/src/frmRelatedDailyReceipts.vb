@@ -612,7 +612,6 @@ Public Class frmRelatedDailyReceipts
                 frm.Label18.Text = RefundId
                 ' The date is assigned as a date, whatever order the culture reads day and month in.
                 frm.ReceiptDateTimePicker.Value = CDate(grdRefunds.GetRowCellValue(rh, "Receipt_date")).Date
-                Dim t As Date = frm.ReceiptDateTimePicker.Value
                 frm.Time_DTP2.Text = grdRefunds.GetRowCellValue(rh, "Receipt_Time")
                 B_Id = grdRefunds.GetRowCellValue(rh, "B_Id").ToString
                 frm.ReceiptNoTextBox.Text = grdRefunds.GetRowCellValue(rh, "Receipt_No").ToString()
