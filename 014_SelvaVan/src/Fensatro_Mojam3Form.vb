@@ -285,7 +285,7 @@ LEFT OUTER JOIN
                 Dim messageForm As New CustomMessageBoxForm("shnNoTransToday_94 Successful result no: " & result, "shnNoTransToday_94", If(res = 0, Color.Green, Color.Red))
                 messageForm.ShowDialog()
 
-                Dim a As Integer = GlobalModule.InsertReqId(gWh_ID, gReq_id)
+                Dim updatedRows As Integer = GlobalModule.InsertReqId(gWh_ID, gReq_id)
 
             Else
                 Dim messageForm As New CustomMessageBoxForm("shnNoTransToday_94 Failed result no: " & result, "shnNoTransToday_94", If(res = 0, Color.Green, Color.Red))
@@ -397,7 +397,7 @@ LEFT OUTER JOIN
 
                                         messageForm.ShowDialog()
 
-                                        Dim a As Integer = GlobalModule.InsertReqId(gWh_ID, gReq_id)
+                                        Dim updatedRows As Integer = GlobalModule.InsertReqId(gWh_ID, gReq_id)
 
                                     Else
                                         Dim messageForm As New CustomMessageBoxForm("shnCheckin_94 Failed result no: " & result, "shnCheckin_94", If(res = 0, Color.Green, Color.Red))
@@ -447,7 +447,7 @@ LEFT OUTER JOIN
 
                                         messageForm.ShowDialog()
 
-                                        Dim a As Integer = GlobalModule.InsertReqId(gWh_ID, gReq_id)
+                                        Dim updatedRows As Integer = GlobalModule.InsertReqId(gWh_ID, gReq_id)
 
                                     Else
                                         Dim messageForm As New CustomMessageBoxForm("shnCheckout_94 Failed result no: " & result, "shnCheckout_94", If(res = 0, Color.Green, Color.Red))

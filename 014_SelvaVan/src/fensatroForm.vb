@@ -391,7 +391,7 @@ WHERE 1=1"
                 Dim customMessageBox As New CustomMessageBoxForm("shnNoTransToday_94 Successful result no: " & rRes, "shnNoTransToday_94", If(rResult = 0, Color.Green, Color.Red))
                 customMessageBox.ShowDialog()
                 ' Save 
-                Dim InsertId As Integer = InsertReqId(gWh_ID, gReq_id)
+                Dim updatedRows As Integer = InsertReqId(gWh_ID, gReq_id)
 
 
             Else
@@ -454,7 +454,7 @@ WHERE 1=1"
                                         MainForm.SplashScreenManager2.CloseWaitForm()
                                         customMessageBox.ShowDialog()
                                         ' Save 
-                                        Dim InsertId As Integer = InsertReqId(gWh_ID, gReq_id)
+                                        Dim updatedRows As Integer = InsertReqId(gWh_ID, gReq_id)
 
 
                                     Else
@@ -505,7 +505,7 @@ WHERE 1=1"
                                         MainForm.SplashScreenManager2.CloseWaitForm()
                                         customMessageBox.ShowDialog()
                                         ' Save 
-                                        Dim InsertId As Integer = InsertReqId(gWh_ID, gReq_id)
+                                        Dim updatedRows As Integer = InsertReqId(gWh_ID, gReq_id)
 
                                     Else
                                         ' response is -1 Then
