@@ -18,9 +18,9 @@ Partial Public Class frmReceiptsPeriod
         ' Errors outside the inner Try blocks end in the outer Catch, which shows them.
         Try
             Dim TotalReceived As Decimal = 0
-            Dim k As Integer = grdReceipts.FocusedRowHandle
-            Dim Rid As Object = grdReceipts.GetRowCellValue(k, grdReceipts.Columns("R_ID"))
-            Dim RecType_Zatca_Obj As Object = grdReceipts.GetRowCellValue(k, grdReceipts.Columns("RecType_Zatca"))
+            Dim focusedRowHandle As Integer = grdReceipts.FocusedRowHandle
+            Dim Rid As Object = grdReceipts.GetRowCellValue(focusedRowHandle, grdReceipts.Columns("R_ID"))
+            Dim RecType_Zatca_Obj As Object = grdReceipts.GetRowCellValue(focusedRowHandle, grdReceipts.Columns("RecType_Zatca"))
 
 
             ' A missing or NULL cell value is treated as "0", so it gets the simple layout.
@@ -75,28 +75,28 @@ Partial Public Class frmReceiptsPeriod
                 gNumToWord = NumToWord(TotalReceived, 2, 0)
                 gNumToWord2 = NumToWord(TotalReceived, 2, 1)
                 Try
-                    Dim A As New SqlDataAdapter("SELECT * FROM h_receiptsView WHERE [R_ID]= @r_id", Conn)
-                    A.SelectCommand.Parameters.AddWithValue("@r_id", Rid)
+                    Dim receiptAdapter As New SqlDataAdapter("SELECT * FROM h_receiptsView WHERE [R_ID]= @r_id", Conn)
+                    receiptAdapter.SelectCommand.Parameters.AddWithValue("@r_id", Rid)
 
                     Dim DS As New DataSet
-                    Dim R As XtraReport = New rptRecSimple
+                    Dim receiptReport As XtraReport = New rptRecSimple
                     ' With RequestParameters off and the parameters hidden, the viewer shows the
                     ' report without prompting for these values.
-                    R.RequestParameters = False
+                    receiptReport.RequestParameters = False
 
-                    R.Parameters("ParamPhone").Value = gPhone.ToString
-                    R.Parameters("ParamAddress").Value = gAddress.ToString
-                    R.Parameters("ParamWh_name").Value = gWH_Name.ToString
-                    R.Parameters("ParamWordsArab").Value = gNumToWord
-                    R.Parameters("ParamWordsEng").Value = gNumToWord2
+                    receiptReport.Parameters("ParamPhone").Value = gPhone.ToString
+                    receiptReport.Parameters("ParamAddress").Value = gAddress.ToString
+                    receiptReport.Parameters("ParamWh_name").Value = gWH_Name.ToString
+                    receiptReport.Parameters("ParamWordsArab").Value = gNumToWord
+                    receiptReport.Parameters("ParamWordsEng").Value = gNumToWord2
 
-                    R.Parameters("ParamPhone").Visible = False
-                    R.Parameters("ParamAddress").Visible = False
-                    R.Parameters("ParamWh_name").Visible = False
-                    R.Parameters("ParamWordsArab").Visible = False
-                    R.Parameters("ParamWordsEng").Visible = False
+                    receiptReport.Parameters("ParamPhone").Visible = False
+                    receiptReport.Parameters("ParamAddress").Visible = False
+                    receiptReport.Parameters("ParamWh_name").Visible = False
+                    receiptReport.Parameters("ParamWordsArab").Visible = False
+                    receiptReport.Parameters("ParamWordsEng").Visible = False
 
-                    A.Fill(DS, "DataTable1")
+                    receiptAdapter.Fill(DS, "DataTable1")
 
                     Dim dt As DataTable
                     dt = DS.Tables(0)
@@ -107,15 +107,15 @@ Partial Public Class frmReceiptsPeriod
                         Exit Sub
                     End If
 
-                    R.DataSource = DS
-                    R.DataAdapter = A
-                    R.DataMember = "DataTable1"
-                    Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
+                    receiptReport.DataSource = DS
+                    receiptReport.DataAdapter = receiptAdapter
+                    receiptReport.DataMember = "DataTable1"
+                    Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(receiptReport, False)
                     PrintTool.Dispose()
                     ' The document is built once and reused by the viewer and by the PDF export.
-                    R.CreateDocument()
+                    receiptReport.CreateDocument()
                     Dim FullFilePath As String = ""
-                    MAIN_Reports.DocumentViewer1.DocumentSource = R
+                    MAIN_Reports.DocumentViewer1.DocumentSource = receiptReport
 
                     ' HH is the 24-hour clock, so 13:05:09 and 01:05:09 stamp differently.
                     FullFilePath = Application.StartupPath & "\PDF\" & Format(Now, "HHmmss") & "_" & SafeFileNamePart(grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("a_name"))) & "_" & SafeFileNamePart(gFinancial_name) & "_" & SafeFileNamePart(grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("Received_From"))) & ".pdf"
@@ -123,11 +123,11 @@ Partial Public Class frmReceiptsPeriod
                     Dim [option] = New PdfExportOptions()
                     [option].DocumentOptions().Application = "koko"
                     [option].ImageQuality = PdfJpegImageQuality.High
-                    R.ExportToPdf(FullFilePath, [option])
+                    receiptReport.ExportToPdf(FullFilePath, [option])
 
                     Dim str() = FullFilePath.Split(CChar("\"))
-                    Dim x As String = str(str.Length - 1)
-                    Dim str1() = x.Split(CChar("_"))
+                    Dim pdfFileName As String = str(str.Length - 1)
+                    Dim str1() = pdfFileName.Split(CChar("_"))
                     ' The file name sent is the last underscore-separated part, normally
                     ' Received_From plus ".pdf". A name that itself contains "_" keeps only the
                     ' text after its last underscore.
@@ -240,27 +240,27 @@ Partial Public Class frmReceiptsPeriod
                 gNumToWord = NumToWord(TotalReceived, 2, 0)
                 gNumToWord2 = NumToWord(TotalReceived, 2, 1)
                 Try
-                    Dim A As New SqlDataAdapter("SELECT * FROM h_receiptsView WHERE [R_ID]= @r_id", Conn)
-                    A.SelectCommand.Parameters.AddWithValue("@r_id", Rid)
+                    Dim receiptAdapter As New SqlDataAdapter("SELECT * FROM h_receiptsView WHERE [R_ID]= @r_id", Conn)
+                    receiptAdapter.SelectCommand.Parameters.AddWithValue("@r_id", Rid)
 
                     Dim DS As New DataSet
                     ' The company layout takes the same parameters and data as the simple one.
-                    Dim R As XtraReport = New rptRecCompany
-                    R.RequestParameters = False
+                    Dim receiptReport As XtraReport = New rptRecCompany
+                    receiptReport.RequestParameters = False
 
-                    R.Parameters("ParamPhone").Value = gPhone.ToString
-                    R.Parameters("ParamAddress").Value = gAddress.ToString
-                    R.Parameters("ParamWh_name").Value = gWH_Name.ToString
-                    R.Parameters("ParamWordsArab").Value = gNumToWord
-                    R.Parameters("ParamWordsEng").Value = gNumToWord2
+                    receiptReport.Parameters("ParamPhone").Value = gPhone.ToString
+                    receiptReport.Parameters("ParamAddress").Value = gAddress.ToString
+                    receiptReport.Parameters("ParamWh_name").Value = gWH_Name.ToString
+                    receiptReport.Parameters("ParamWordsArab").Value = gNumToWord
+                    receiptReport.Parameters("ParamWordsEng").Value = gNumToWord2
 
-                    R.Parameters("ParamPhone").Visible = False
-                    R.Parameters("ParamAddress").Visible = False
-                    R.Parameters("ParamWh_name").Visible = False
-                    R.Parameters("ParamWordsArab").Visible = False
-                    R.Parameters("ParamWordsEng").Visible = False
+                    receiptReport.Parameters("ParamPhone").Visible = False
+                    receiptReport.Parameters("ParamAddress").Visible = False
+                    receiptReport.Parameters("ParamWh_name").Visible = False
+                    receiptReport.Parameters("ParamWordsArab").Visible = False
+                    receiptReport.Parameters("ParamWordsEng").Visible = False
 
-                    A.Fill(DS, "DataTable1")
+                    receiptAdapter.Fill(DS, "DataTable1")
 
                     Dim dt As DataTable
                     dt = DS.Tables(0)
@@ -270,14 +270,14 @@ Partial Public Class frmReceiptsPeriod
                         Exit Sub
                     End If
 
-                    R.DataSource = DS
-                    R.DataAdapter = A
-                    R.DataMember = "DataTable1"
-                    Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
+                    receiptReport.DataSource = DS
+                    receiptReport.DataAdapter = receiptAdapter
+                    receiptReport.DataMember = "DataTable1"
+                    Dim PrintTool = New DevExpress.XtraReports.UI.ReportPrintTool(receiptReport, False)
                     PrintTool.Dispose()
-                    R.CreateDocument()
+                    receiptReport.CreateDocument()
                     Dim FullFilePath As String = ""
-                    MAIN_Reports.DocumentViewer1.DocumentSource = R
+                    MAIN_Reports.DocumentViewer1.DocumentSource = receiptReport
 
                     ' Same file naming as the simple branch, with the 24-hour stamp.
                     FullFilePath = Application.StartupPath & "\PDF\" & Format(Now, "HHmmss") & "_" & SafeFileNamePart(grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("a_name"))) & "_" & SafeFileNamePart(gFinancial_name) & "_" & SafeFileNamePart(grdReceipts.GetRowCellValue(grdReceipts.FocusedRowHandle, ("Received_From"))) & ".pdf"
@@ -285,11 +285,11 @@ Partial Public Class frmReceiptsPeriod
                     Dim [option] = New PdfExportOptions()
                     [option].DocumentOptions().Application = "koko"
                     [option].ImageQuality = PdfJpegImageQuality.High
-                    R.ExportToPdf(FullFilePath, [option])
+                    receiptReport.ExportToPdf(FullFilePath, [option])
 
                     Dim str() = FullFilePath.Split(CChar("\"))
-                    Dim x As String = str(str.Length - 1)
-                    Dim str1() = x.Split(CChar("_"))
+                    Dim pdfFileName As String = str(str.Length - 1)
+                    Dim str1() = pdfFileName.Split(CChar("_"))
                     Dim PdfName As String = str1(str1.Length - 1)
 
                     If Conn.State <> ConnectionState.Open Then
