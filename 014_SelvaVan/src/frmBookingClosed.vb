@@ -151,9 +151,7 @@ Public Class frmBookingClosed
 
         Da.SelectCommand = New SqlCommand(Sql, Conn)
         Da.Fill(Ds)
-        Dim N As UInt32 = Ds.Rows.Count
-
-        XtraMessageBox.Show(N)
+        XtraMessageBox.Show(Ds.Rows.Count)
         Conn.Close()
         Return Ds
     End Function
