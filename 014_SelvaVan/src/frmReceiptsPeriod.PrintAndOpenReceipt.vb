@@ -378,16 +378,16 @@ Partial Public Class frmReceiptsPeriod
                     frm.txtTaxableAmount.Text = Val(grdReceipts.GetRowCellValue(selectedRow, "before_tax").ToString) ' تحتوي فقط على Taxable Amount
 
                     Dim RcType_FromGrid As Object = grdReceipts.GetRowCellValue(selectedRow, "RecType_Zatca") '"0" default if null
-                    Dim Rct_T As String
+                    Dim RecTypeText As String
 
                     ' DBNull and "0" both give "0". Any other value is used as its text.
-                    Rct_T = If(RcType_FromGrid IsNot DBNull.Value AndAlso RcType_FromGrid.ToString <> "0", RcType_FromGrid.ToString, "0")
+                    RecTypeText = If(RcType_FromGrid IsNot DBNull.Value AndAlso RcType_FromGrid.ToString <> "0", RcType_FromGrid.ToString, "0")
 
                     ' The flag stays True only while ComboInvType is set from the grid, and it is
                     ' cleared again after the customer dialog.
                     frm.suppressComboInvTypeEvent = True
 
-                    If Rct_T = "0" OrElse RcType_FromGrid Is DBNull.Value Then ' is company==true
+                    If RecTypeText = "0" OrElse RcType_FromGrid Is DBNull.Value Then ' is company==true
                         frm.ComboInvType.SelectedIndex = RecType_Zatca.Company
                     Else
                         frm.ComboInvType.SelectedIndex = RecType_Zatca.Individual
