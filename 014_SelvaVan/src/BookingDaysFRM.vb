@@ -249,14 +249,14 @@ Public Class BookingDaysFRM
             End Using
             Dim mExtraPayment As Decimal = mPaid
 
-            Dim mC As Integer = 0
+            Dim mNights As Integer = 0
             mQ = "select min(gfromdate) as gfromdate, max(gtodate) as gtodate from h_bookings where b_id=" & pBookingID.ToString
             Dim mFDate As Date
             Using mCMD2 As New SqlClient.SqlCommand(mQ, Conn)
                 Using mDW As SqlClient.SqlDataReader = mCMD2.ExecuteReader
                     While mDW.Read
                         mFDate = mDW("gfromdate")
-                        mC = DateDiff(DateInterval.Day, mFDate, mDW("GToDate"))
+                        mNights = DateDiff(DateInterval.Day, mFDate, mDW("GToDate"))
                     End While
                 End Using
             End Using
@@ -267,8 +267,8 @@ Public Class BookingDaysFRM
                 mCMD3.ExecuteNonQuery()
             End Using
 
-            Dim mU As String = ""
-            Dim mUValue As Object
+            Dim mUpdateSql As String = ""
+            Dim mDayReceived As Object
             Using mCMD As New SqlClient.SqlCommand("select * from h_bookingdays where b_id = " & pBookingID.ToString & " order by dv_date ", Conn)
 
                 Using mDW As SqlClient.SqlDataReader = mCMD.ExecuteReader
@@ -277,20 +277,20 @@ Public Class BookingDaysFRM
                         ' example, 250 over nights of 100 gives 100, 100, 50, and the rest stay 0.
                         If mExtraPayment > 0 Then
                             If mExtraPayment >= mDW("dv_total") Then
-                                mU = "update h_bookingdays set dv_received = @received where dv_id = @id"
-                                mUValue = mDW("dv_total")
+                                mUpdateSql = "update h_bookingdays set dv_received = @received where dv_id = @id"
+                                mDayReceived = mDW("dv_total")
                                 mExtraPayment = mExtraPayment - mDW("dv_total")
                             Else
-                                mU = "update h_bookingdays set dv_received = @received where dv_id = @id"
-                                mUValue = mExtraPayment
+                                mUpdateSql = "update h_bookingdays set dv_received = @received where dv_id = @id"
+                                mDayReceived = mExtraPayment
                                 mExtraPayment = 0.0
                             End If
 
                             ' The update runs while mDW is still open on Conn, which SqlClient
                             ' allows only when the connection has MultipleActiveResultSets
                             ' enabled.
-                            Using mCmd2 As New SqlClient.SqlCommand(mU, Conn)
-                                mCmd2.Parameters.AddWithValue("@received", mUValue)
+                            Using mCmd2 As New SqlClient.SqlCommand(mUpdateSql, Conn)
+                                mCmd2.Parameters.AddWithValue("@received", mDayReceived)
                                 mCmd2.Parameters.AddWithValue("@id", mDW("dv_id"))
                                 mCmd2.ExecuteNonQuery()
                             End Using
