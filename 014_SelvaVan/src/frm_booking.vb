@@ -27,10 +27,10 @@ Public Class frm_booking
     Public Sub fillcomboxEdit()
         Try
             Dim associatedAdapter = New SqlDataAdapter("SELECT  wh_name , wh_id  FROM [Baha1].dbo.[vCombinedConfig] ORDER BY wh_delivery ", Conn)
-            Dim dTab1 As New DataTable()
-            associatedAdapter.Fill(dTab1)
+            Dim branchTable As New DataTable()
+            associatedAdapter.Fill(branchTable)
 
-            CheckedComboBoxEdit1.Properties.DataSource = dTab1
+            CheckedComboBoxEdit1.Properties.DataSource = branchTable
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
             CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"
 
@@ -75,12 +75,12 @@ ORDER BY w.wh_delivery"
         End Try
     End Sub
     Private Sub CheckedComboBoxEdit1_Popup(sender As Object, e As EventArgs) Handles CheckedComboBoxEdit1.Popup
-        Dim ifrm As CheckedComboBoxEdit = TryCast(sender, CheckedComboBoxEdit)
-        Dim f As CheckedPopupContainerForm = ifrm.GetPopupEditForm()
+        Dim editor As CheckedComboBoxEdit = TryCast(sender, CheckedComboBoxEdit)
+        Dim popupForm As CheckedPopupContainerForm = editor.GetPopupEditForm()
         ' Popup fires on every opening, so the handler is removed before it is added again. This
         ' keeps OK from running the filter more than once per click.
-        RemoveHandler f.OkButton.Click, AddressOf OkButton_Click
-        AddHandler f.OkButton.Click, AddressOf OkButton_Click
+        RemoveHandler popupForm.OkButton.Click, AddressOf OkButton_Click
+        AddHandler popupForm.OkButton.Click, AddressOf OkButton_Click
     End Sub
     Private Sub OkButton_Click(sender As Object, e As EventArgs)
 
