@@ -344,12 +344,12 @@ Public Class frmSingleBookings
 
             For Each rowHandle As Integer In selectedRows
                 If rowHandle >= 0 Then
-                    Dim F As New XtraForm1
-                    F.ApartmentId = grdBookings.GetRowCellValue(rowHandle, "ApartmentId").ToString()
-                    F.BookingId = grdBookings.GetRowCellValue(rowHandle, "B_Id").ToString()
+                    Dim bookingForm As New XtraForm1
+                    bookingForm.ApartmentId = grdBookings.GetRowCellValue(rowHandle, "ApartmentId").ToString()
+                    bookingForm.BookingId = grdBookings.GetRowCellValue(rowHandle, "B_Id").ToString()
                     ' For a bit column, ToString gives "True" or "False", which the check further
                     ' down compares against.
-                    F.BookingClosed = grdBookings.GetRowCellValue(rowHandle, "BookingClosed").ToString()
+                    bookingForm.BookingClosed = grdBookings.GetRowCellValue(rowHandle, "BookingClosed").ToString()
 
                     Dim CheckOutDateTime As Object = grdBookings.GetRowCellValue(rowHandle, "checkoutdatetime2")
 
@@ -372,16 +372,16 @@ Public Class frmSingleBookings
                                             WHERE (dbo.h_apartment.a_active = 1) AND  b_id = " & grdBookings.GetRowCellValue(rowHandle, "B_Id").ToString(), Conn)
                             Da.Fill(dt)
                             If dt.Rows.Count > 0 Then
-                                F.lblTypeName.Text = dt.Rows(0)("atype_name").ToString()
+                                bookingForm.lblTypeName.Text = dt.Rows(0)("atype_name").ToString()
                             End If
                         End Using
                     Catch
                     End Try
-                    F.ApartmentName_LBL.Text = grdBookings.GetRowCellValue(rowHandle, "a_name").ToString()
-                    F.PersonId = grdBookings.GetRowCellValue(rowHandle, "Customer_id").ToString()
+                    bookingForm.ApartmentName_LBL.Text = grdBookings.GetRowCellValue(rowHandle, "a_name").ToString()
+                    bookingForm.PersonId = grdBookings.GetRowCellValue(rowHandle, "Customer_id").ToString()
                     ' gFlag2 = 1 forces the booking screen to be enabled.
                     If gFlag2 = 1 Then
-                        F.Enabled = True
+                        bookingForm.Enabled = True
                     End If
                     Dim dateCheckout As String
                     If CheckOutDateTime Is Nothing OrElse CheckOutDateTime Is DBNull.Value Then
@@ -391,13 +391,13 @@ Public Class frmSingleBookings
                         dateCheckout = CheckOutDateTime2.ToString("yyyy/MM/dd") & vbCrLf & CheckOutDateTime2.ToString("hh:mm:ss tt")
                     End If
 
-                    If F.BookingClosed = "True" Then
-                        F.txtCh_no.Visible = True
+                    If bookingForm.BookingClosed = "True" Then
+                        bookingForm.txtCh_no.Visible = True
 
-                        F.txtCh_no.Text = dateCheckout
+                        bookingForm.txtCh_no.Text = dateCheckout
                     End If
                     MainForm.SplashScreenManager2.CloseWaitForm()
-                    F.ShowDialog()
+                    bookingForm.ShowDialog()
                     GridControl1.Enabled = True
                 End If
             Next
@@ -1093,13 +1093,13 @@ order by receipt_date", Conn)
         Dim selBookingId As Integer = 0
         Dim selPersonId As Integer = 0
         Dim selApartmentId As Integer = 0
-        Dim totateStr As String = "d"
+        Dim ToDateStr As String = "d"
         Dim selectedRows() As Integer = grdBookings.GetSelectedRows()
         For Each rowHandle As Integer In selectedRows
             selApartmentId = grdBookings.GetRowCellValue(rowHandle, "ApartmentId").ToString()
             selBookingId = grdBookings.GetRowCellValue(rowHandle, "B_Id").ToString()
             selPersonId = grdBookings.GetRowCellValue(rowHandle, "Customer_id").ToString()
-            totateStr = grdBookings.GetRowCellValue(rowHandle, "ToDate").ToString()
+            ToDateStr = grdBookings.GetRowCellValue(rowHandle, "ToDate").ToString()
             Ch_name = grdBookings.GetRowCellValue(rowHandle, "ch_name").ToString()
 
         Next
@@ -1188,15 +1188,15 @@ order by receipt_date", Conn)
             ' there are none, the pickers keep the values XtraForm1 gave them.
             If iRcptsCnt > 0 Then
                 If BD_Rental = "m" Then
-                    Newform.FromDate_DTP_1.Value = totateStr
-                    Newform.ToDate_DTP_1.Value = CDate(totateStr).AddDays(30)
+                    Newform.FromDate_DTP_1.Value = ToDateStr
+                    Newform.ToDate_DTP_1.Value = CDate(ToDateStr).AddDays(30)
 
                 Else
-                    Newform.FromDate_DTP_1.Value = totateStr
-                    Newform.ToDate_DTP_1.Value = CDate(totateStr).AddDays(1)
+                    Newform.FromDate_DTP_1.Value = ToDateStr
+                    Newform.ToDate_DTP_1.Value = CDate(ToDateStr).AddDays(1)
                 End If
-                Newform.FromDate_DTP_1.Value = totateStr
-                Newform.ToDate_DTP_1.Value = CDate(totateStr).AddDays(1)
+                Newform.FromDate_DTP_1.Value = ToDateStr
+                Newform.ToDate_DTP_1.Value = CDate(ToDateStr).AddDays(1)
             End If
 
             Dim fromDateValue As Date = Newform.FromDate_DTP_1.Value
