@@ -260,9 +260,9 @@ Public Class frmBookingClosed
     Public Sub fillcomboxEdit()
         Try
             Dim adp As SqlDataAdapter = New SqlDataAdapter("SELECT  FName , u_ID  FROM h_users WHERE u_disabled=0 ", Conn)
-            Dim tblc As New DataTable()
-            adp.Fill(tblc)
-            CheckedComboBoxEdit1.Properties.DataSource = tblc
+            Dim userTable As New DataTable()
+            adp.Fill(userTable)
+            CheckedComboBoxEdit1.Properties.DataSource = userTable
             CheckedComboBoxEdit1.Properties.ValueMember = "u_ID"
             CheckedComboBoxEdit1.Properties.DisplayMember = "FName"
 
@@ -1081,9 +1081,9 @@ order by receipt_date"
     ''' </summary>
     Private Sub grdBookings_RowStyle(sender As Object, e As RowStyleEventArgs) Handles grdBookings.RowStyle
         Dim View As GridView = TryCast(sender, GridView)
-        Dim flag1 = CType(View.GetRowCellValue(e.RowHandle, "BookingClosed"), Boolean)
-        If flag1 = CType("True", Boolean) Then
-            e.Appearance.BackColor = If(flag1, Color.LightSalmon, Color.LightGreen)
+        Dim isClosed = CType(View.GetRowCellValue(e.RowHandle, "BookingClosed"), Boolean)
+        If isClosed = CType("True", Boolean) Then
+            e.Appearance.BackColor = If(isClosed, Color.LightSalmon, Color.LightGreen)
         End If
     End Sub
     ''' <summary>
