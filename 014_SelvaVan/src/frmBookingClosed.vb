@@ -1082,7 +1082,7 @@ order by receipt_date"
     Private Sub grdBookings_RowStyle(sender As Object, e As RowStyleEventArgs) Handles grdBookings.RowStyle
         Dim View As GridView = TryCast(sender, GridView)
         Dim isClosed = CType(View.GetRowCellValue(e.RowHandle, "BookingClosed"), Boolean)
-        If isClosed = CType("True", Boolean) Then
+        If isClosed = True Then
             e.Appearance.BackColor = If(isClosed, Color.LightSalmon, Color.LightGreen)
         End If
     End Sub
