@@ -127,7 +127,7 @@ Public Class CompanyInfoForm
         If txtvat.Text = "" Then
             ' An emptied VAT field becomes "0" on leaving it, so saving then writes "0" rather
             ' than empty text.
-            txtvat.Text = CStr(0)
+            txtvat.Text = "0"
         End If
 
 

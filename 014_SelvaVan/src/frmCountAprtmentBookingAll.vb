@@ -13,7 +13,7 @@ Public Class frmCountAprtmentBookingAll
     Sub Fillgrd()
         grdBooking.Rows.Clear()
         dt = New DataTable
-        Dim Str As String = CStr(0)
+        Dim Str As String = "0"
         Dim MyOrderBy As String = ""
         ' Branch order must match the cboSortBy item order. An index outside 0–4 leaves MyOrderBy
         ' empty, so the rows come back in no set order.
