@@ -38,8 +38,8 @@ Partial Public Class MainForm
 
                             Try
 
-                                Dim qrp As String = "select count(*) as  B_Persons from h_bookingsdependant where b_id = @b_id"
-                                Using qpo As New SqlCommand(qrp, Conn)
+                                Dim personsSql As String = "select count(*) as  B_Persons from h_bookingsdependant where b_id = @b_id"
+                                Using qpo As New SqlCommand(personsSql, Conn)
                                     qpo.Parameters.AddWithValue("@b_id", Bid.ToString)
                                     ' The count covers dependants only, so the main guest is added
                                     ' next. For example, 2 dependant rows give Bpersons = 3. If
@@ -55,8 +55,8 @@ Partial Public Class MainForm
                             Dim GN As String = "0"
                             Dim ShortName As String = ""
                             Try
-                                Dim Ggendr As String = "select ch_gender from h_bookings as b inner join h_customer as c on b.customer_id = c.ch_id where b_id = @b_id"
-                                Using qgender As New SqlCommand(Ggendr, Conn)
+                                Dim genderSql As String = "select ch_gender from h_bookings as b inner join h_customer as c on b.customer_id = c.ch_id where b_id = @b_id"
+                                Using qgender As New SqlCommand(genderSql, Conn)
                                     qgender.Parameters.AddWithValue("@b_id", Bid.ToString)
                                     ' A NULL gender converts to an empty string and becomes "1".
                                     ' If no customer row matches, ExecuteScalar returns Nothing,
@@ -70,8 +70,8 @@ Partial Public Class MainForm
                             End Try
 
                             Try
-                                Dim Ggtype As String = "select gtype_id from h_bookings as b inner join h_customer as c on b.customer_id = c.ch_id where b_id = @b_id"
-                                Using qgtype As New SqlCommand(Ggtype, Conn)
+                                Dim gtypeSql As String = "select gtype_id from h_bookings as b inner join h_customer as c on b.customer_id = c.ch_id where b_id = @b_id"
+                                Using qgtype As New SqlCommand(gtypeSql, Conn)
                                     qgtype.Parameters.AddWithValue("@b_id", Bid.ToString)
                                     ' Unlike gender, a NULL here is sent as an empty string. A
                                     ' missing row leaves the default "0".
@@ -82,8 +82,8 @@ Partial Public Class MainForm
                             End Try
 
                             Try
-                                Dim GNat As String = "select n_id from h_bookings as b inner join h_customer as c on b.customer_id = c.ch_id where b_id = @b_id"
-                                Using qNat As New SqlCommand(GNat, Conn)
+                                Dim nationalitySql As String = "select n_id from h_bookings as b inner join h_customer as c on b.customer_id = c.ch_id where b_id = @b_id"
+                                Using qNat As New SqlCommand(nationalitySql, Conn)
                                     qNat.Parameters.AddWithValue("@b_id", Bid.ToString)
                                     GN = qNat.ExecuteScalar.ToString
                                 End Using
@@ -193,37 +193,37 @@ Partial Public Class MainForm
                             ' Some values, such as couttime, checkoutdate and vpid, are sent twice
                             ' under different names.
                             Dim firstpost As String = Firstq & qrytwo & qtqry & qryg & usdisc & qq & qqr
-                            Dim xmll As New Xml.XmlDocument
-                            Dim ui As String = Address_srvr & "booking_xmladd.php?" & firstpost
+                            Dim doc As New Xml.XmlDocument
+                            Dim url As String = Address_srvr & "booking_xmladd.php?" & firstpost
                             ' This sends an HTTP GET, and the reply must parse as XML. A network
                             ' error or a reply that is not XML throws, and the catch at the end of
                             ' the loop skips this booking.
                             Using wcl As New Net.WebClient
-                                xmll.LoadXml(wcl.DownloadString(ui))
+                                doc.LoadXml(wcl.DownloadString(url))
                             End Using
                             Threading.Thread.Sleep(300)
-                            Dim xmldtl As Xml.XmlNodeList = xmll.GetElementsByTagName("bookings")
+                            Dim xmldtl As Xml.XmlNodeList = doc.GetElementsByTagName("bookings")
                             Threading.Thread.Sleep(300)
                             For Each nd As Xml.XmlNode In xmldtl
                                 ' If a bookings node has no booking descendant, SelectSingleNode
                                 ' returns Nothing and InnerText throws, which skips the booking
                                 ' like any other error.
-                                Dim strr As String = nd.SelectSingleNode("descendant::booking").InnerText
-                                WriteLog("booking upload result = " & strr)
-                                Debug.Write(strr)
+                                Dim status As String = nd.SelectSingleNode("descendant::booking").InnerText
+                                WriteLog("booking upload result = " & status)
+                                Debug.Write(status)
                                 ' Only the exact texts "success" and "fail" change the flag. Any
                                 ' other reply leaves b_uploaded as it was, so the row is selected
                                 ' again next time.
-                                If strr = "success" Then
-                                    Dim up As String = "update h_bookings set b_uploaded=1 where b_id=@b_id"
-                                    Dim qup As New SqlCommand(up, Conn)
-                                    qup.Parameters.AddWithValue("@b_id", Bid.ToString)
-                                    Dim uprows As Integer = qup.ExecuteNonQuery
-                                ElseIf strr = "fail" Then
-                                    Dim up As String = "update h_bookings set b_uploaded=0 where b_id=@b_id"
-                                    Dim qup As New SqlCommand(up, Conn)
-                                    qup.Parameters.AddWithValue("@b_id", Bid.ToString)
-                                    Dim uprows As Integer = qup.ExecuteNonQuery
+                                If status = "success" Then
+                                    Dim updateSql As String = "update h_bookings set b_uploaded=1 where b_id=@b_id"
+                                    Dim updateCmd As New SqlCommand(updateSql, Conn)
+                                    updateCmd.Parameters.AddWithValue("@b_id", Bid.ToString)
+                                    Dim uprows As Integer = updateCmd.ExecuteNonQuery
+                                ElseIf status = "fail" Then
+                                    Dim updateSql As String = "update h_bookings set b_uploaded=0 where b_id=@b_id"
+                                    Dim updateCmd As New SqlCommand(updateSql, Conn)
+                                    updateCmd.Parameters.AddWithValue("@b_id", Bid.ToString)
+                                    Dim uprows As Integer = updateCmd.ExecuteNonQuery
                                 End If
                             Next
                         Catch ex As Exception

@@ -28,19 +28,19 @@ Partial Public Class MainForm
             ' closes it.
             If Conn.State = ConnectionState.Open = False Then Conn.Open()
 
-            Dim cc As UInt32 = 0
+            Dim pendingCount As UInt32 = 0
             Try
                 Using Cm As New SqlClient.SqlCommand("Select count(*) from h_customer WHERE b_uploaded = 0 or  b_uploaded is null", Conn)
-                    cc = Cm.ExecuteScalar
+                    pendingCount = Cm.ExecuteScalar
                 End Using
             Catch ex As Exception
             End Try
 
             ' The same WHERE clause as the count, so the reader returns exactly the rows still
             ' waiting. The ORDER BY sends them in ch_id order.
-            Dim S As String = "Select * from h_customer where b_uploaded = 0 or b_uploaded is null order by ch_id "
+            Dim selectSql As String = "Select * from h_customer where b_uploaded = 0 or b_uploaded is null order by ch_id "
 
-            Using Cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand(S, Conn)
+            Using Cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand(selectSql, Conn)
             Dim Rd As SqlClient.SqlDataReader
 
             Rd = Cmd.ExecuteReader
@@ -200,8 +200,8 @@ Partial Public Class MainForm
                         post_data.LoadXml(srvr.DownloadString((URL)))
                         End Using
 
-                        Dim divs As Xml.XmlNodeList = post_data.GetElementsByTagName("customers")
-                        For Each Node As XmlNode In divs
+                        Dim customerNodes As Xml.XmlNodeList = post_data.GetElementsByTagName("customers")
+                        For Each Node As XmlNode In customerNodes
 
                             ' If the reply has no customer element, SelectSingleNode returns
                             ' Nothing and the InnerText call throws, which is logged like any
@@ -212,9 +212,9 @@ Partial Public Class MainForm
                             If status = "success" Then
                                 ' After this update the row no longer matches the WHERE clause, so
                                 ' it is not sent again.
-                                Dim Com As SqlCommand = New SqlCommand("update h_customer set b_uploaded=1 where Ch_id=@Ch_id", Conn)
-                                Com.Parameters.AddWithValue("@Ch_id", Ch_id.ToString)
-                                Dim ren As Integer = Com.ExecuteNonQuery
+                                Dim updateCmd As SqlCommand = New SqlCommand("update h_customer set b_uploaded=1 where Ch_id=@Ch_id", Conn)
+                                updateCmd.Parameters.AddWithValue("@Ch_id", Ch_id.ToString)
+                                Dim ren As Integer = updateCmd.ExecuteNonQuery
 
                             ElseIf status = "fail" Then
                             End If

@@ -21,22 +21,22 @@ Partial Public Class MainForm
             Dim s1 As String = ""
             Dim s2 As String = ""
             Dim sSQL As String
-            Dim v As UInteger
+            Dim pendingCount As UInteger
 
             If Conn.State <> ConnectionState.Open Then Conn.Open()
-            v = 0
+            pendingCount = 0
             Try
                 Using cmd = New SqlCommand("Select count(*) from h_expense where  " _
                                       & "b_uploaded=0 or b_uploaded is null", Conn)
-                    ' If this count query throws, the error is logged, v stays 0 and the whole
+                    ' If this count query throws, the error is logged, pendingCount stays 0 and the whole
                     ' upload is skipped for this run.
-                    v = cmd.ExecuteScalar()
+                    pendingCount = cmd.ExecuteScalar()
                 End Using
             Catch ex As Exception
                 WriteLog(ex.Message)
             End Try
 
-            If v > 0 Then
+            If pendingCount > 0 Then
                 Dim sql As String = "Select * from h_expense where  " _
                                       & "b_uploaded=0 or b_uploaded is null order by exp_id "
 
@@ -139,12 +139,12 @@ Partial Public Class MainForm
                             ' fragment and cut off every field after it.
                             s = s.Replace("#", "%23")
                             Dim document = New XmlDocument
-                            Dim uurl = Address_srvr & "expense_xmladd.php?" & s
+                            Dim url = Address_srvr & "expense_xmladd.php?" & s
                             ' A failed request or a reply that is not XML throws here. The handler
                             ' at the end of the loop catches it, so the row keeps b_uploaded unset
                             ' and is retried on the next run.
                             Using client = New WebClient
-                                document.LoadXml(client.DownloadString(uurl))
+                                document.LoadXml(client.DownloadString(url))
                             End Using
                             Dim table = document.GetElementsByTagName("expenses")
 
@@ -157,11 +157,11 @@ Partial Public Class MainForm
                                 ' Only "success" with the picture, if any, sent marks the row. A "fail" reply, a
                                 ' failed picture or a reply with no expenses element leaves it pending.
                                 If status = "success" AndAlso picUploaded Then
-                                    Dim v3 As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat  where exp_id=@exp_id"
-                                    Dim cmd5 As New SqlCommand(v3, Conn)
-                                    cmd5.Parameters.AddWithValue("@exp_uploadedat", SqlDbType.Int).Value = Date.Now
-                                    cmd5.Parameters.AddWithValue("@exp_id", exp_id.ToString)
-                                    Dim i = cmd5.ExecuteNonQuery()
+                                    Dim updateSql As String = "update h_expense set b_uploaded=1, exp_uploadedat=@exp_uploadedat  where exp_id=@exp_id"
+                                    Dim updateCmd As New SqlCommand(updateSql, Conn)
+                                    updateCmd.Parameters.AddWithValue("@exp_uploadedat", SqlDbType.Int).Value = Date.Now
+                                    updateCmd.Parameters.AddWithValue("@exp_id", exp_id.ToString)
+                                    Dim i = updateCmd.ExecuteNonQuery()
                                 ElseIf status = "fail" Then
                                 End If
                             Next

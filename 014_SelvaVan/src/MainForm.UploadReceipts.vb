@@ -178,8 +178,8 @@ Partial Public Class MainForm
                         ' The server gets 1 only when rcpt_taxincluded equals 1, and 0 for any
                         ' other value, together with the client's gVersion.
                         Dim rcpt_taxincluded As String = "&rcpt_taxincluded=" & IIf(readerdata("rcpt_taxincluded") = 1, 1, 0).ToString & "&gversion=" & gVersion.ToString
-                        Dim strrfrm As String = ""
-                        strrfrm = "&r_fdate=" & CDate(readerdata("Receipt_fromdate")).Year.ToString & "-" & Format(CDate(readerdata("Receipt_fromdate")).Month, "00") & "-" & Format(CDate(readerdata("Receipt_fromdate")).Day, "00") & "&r_tdate=" & CDate(readerdata("Receipt_todate")).Year.ToString & "-" & Format(CDate(readerdata("Receipt_todate")).Month, "00") & "-" & Format(CDate(readerdata("Receipt_todate")).Day, "00")
+                        Dim receiptPeriod As String = ""
+                        receiptPeriod = "&r_fdate=" & CDate(readerdata("Receipt_fromdate")).Year.ToString & "-" & Format(CDate(readerdata("Receipt_fromdate")).Month, "00") & "-" & Format(CDate(readerdata("Receipt_fromdate")).Day, "00") & "&r_tdate=" & CDate(readerdata("Receipt_todate")).Year.ToString & "-" & Format(CDate(readerdata("Receipt_todate")).Month, "00") & "-" & Format(CDate(readerdata("Receipt_todate")).Day, "00")
 
                         Dim bs_id As String = IIf(IsDBNull(readerdata("bs_id")) = True, "1", readerdata("bs_id"))
                         Dim ue_name As String = IIf(IsDBNull(readerdata("ue_name")) = True, "", readerdata("ue_name"))
@@ -191,7 +191,7 @@ Partial Public Class MainForm
 
                         Dim sdata8 As String = "&bs_id=" & bs_id & "&ue_name=" & Uri.EscapeDataString(ue_name) & "&checked1=" & checked1 & "&b_uploaded=" & b_uploaded & "&floor_id=" & floor_id
 
-                        Dim sdata As String = sdata1 & sdata2 & sdata3 & sdata4 & sdata5 & sdata6 & sdata7 & rcpt_taxincluded & strrfrm & sdata8
+                        Dim sdata As String = sdata1 & sdata2 & sdata3 & sdata4 & sdata5 & sdata6 & sdata7 & rcpt_taxincluded & receiptPeriod & sdata8
 
                         ' An unescaped # would start the URL fragment, and everything after it
                         ' would not reach the server as query data.
