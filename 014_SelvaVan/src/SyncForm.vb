@@ -257,10 +257,10 @@ Public Class SyncForm
                         ' sync runs on the UI thread inside the timer tick.
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd.ExecuteNonQuery
+                        Dim rowsAffected = tbl_Cmd.ExecuteNonQuery
                         ' ExecuteNonQuery returns -1 only when the server reports no row count. A
                         ' statement that matched nothing returns 0 and is still logged as updated.
-                        If Not i_value11 = -1 Then
+                        If Not rowsAffected = -1 Then
                             add_item("Config  Updated: " & xwh_name.ToString)
                         End If
                     Catch ex As Exception
@@ -301,7 +301,7 @@ Public Class SyncForm
             add_item("Cannot Download Floor Data....... Please Sync Process Again.")
             Return Nothing
         End If
-        Dim i_Value1 As Integer = 0
+        Dim replyCount As Integer = 0
 
         Dim wc As New System.Net.WebClient
         wc.Encoding = System.Text.Encoding.UTF8
@@ -311,8 +311,8 @@ Public Class SyncForm
         xmlDoc.LoadXml(wc.DownloadString(xmlReturn))
         Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("AllData")
         For Each node As XmlNode In nodeList
-            i_Value1 = node.SelectSingleNode("descendant::i_value").InnerText
-            If i_Value1 > 0 Then
+            replyCount = node.SelectSingleNode("descendant::i_value").InnerText
+            If replyCount > 0 Then
                 For Each element As Xml.XmlElement In node
                     Try
                         Dim xfloor_id As String = element.SelectSingleNode("descendant::floor_id").InnerText
@@ -321,21 +321,21 @@ Public Class SyncForm
                         Dim xshow_order As String = element.SelectSingleNode("descendant::show_order").InnerText
                         Dim xwh_id As String = element.SelectSingleNode("descendant::wh_id").InnerText
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_floor (floor_id,floor_name,floor_name_ar, show_order, wh_id)" &
                             "values(@floor_id,@floor_name,@floor_name_ar,@show_order, @wh_id )"
-                        tbl_Cmd11.Parameters.AddWithValue("@floor_id", SqlDbType.Int).Value = xfloor_id
-                        tbl_Cmd11.Parameters.AddWithValue("@floor_name", SqlDbType.Text).Value = xfloor_name
-                        tbl_Cmd11.Parameters.AddWithValue("@floor_name_ar", SqlDbType.Text).Value = xfloor_name_ar
-                        tbl_Cmd11.Parameters.AddWithValue("@show_order", SqlDbType.Text).Value = xshow_order
+                        rowCmd.Parameters.AddWithValue("@floor_id", SqlDbType.Int).Value = xfloor_id
+                        rowCmd.Parameters.AddWithValue("@floor_name", SqlDbType.Text).Value = xfloor_name
+                        rowCmd.Parameters.AddWithValue("@floor_name_ar", SqlDbType.Text).Value = xfloor_name_ar
+                        rowCmd.Parameters.AddWithValue("@show_order", SqlDbType.Text).Value = xshow_order
                         ' wh_id is stored per row as the server sends it, not taken from mWH_ID.
-                        tbl_Cmd11.Parameters.AddWithValue("@wh_id", SqlDbType.Text).Value = xwh_id
+                        rowCmd.Parameters.AddWithValue("@wh_id", SqlDbType.Text).Value = xwh_id
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("Floor Updated: " & xfloor_name.ToString)
                         End If
                     Catch ex As Exception
@@ -386,7 +386,7 @@ Public Class SyncForm
                 ' it are already empty, the method leaves before the download, and Timer1_Tick
                 ' shows the error.
                 tbl_Cmd.CommandText = "Delete From h_apartment"
-                Dim i_Value1 = tbl_Cmd.ExecuteNonQuery
+                Dim deletedRows = tbl_Cmd.ExecuteNonQuery
 
                 Using cmd = New SqlCommand("delete from h_receipts", Conn)
                     cmd.ExecuteNonQuery()
@@ -483,12 +483,12 @@ Public Class SyncForm
                         Dim xstatus As String = element.SelectSingleNode("descendant::a_status").InnerText.ToUpper
                         Dim xremarks As String = element.SelectSingleNode("descendant::a_remarks").InnerText
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
                         ' After a full clear, every row takes the insert path. Otherwise only
                         ' rooms the lookup did not find are inserted.
                         If chk_room = "yes" Or FoundRecord = False Then
-                            tbl_Cmd11.CommandText =
+                            rowCmd.CommandText =
                                 "Insert into h_apartment (a_id,a_name,a_name_ar,a_floorid,atype_id,a_noofrooms, " &
                                 "a_price_dp, a_price_d, a_price_dm, a_price_m, a_price_mm, a_price_h, a_price_hm, " &
                                 "a_active, a_status, a_remarks)" &
@@ -496,47 +496,47 @@ Public Class SyncForm
                                 "@a_price_dp, @a_price_d, @a_price_dm, @a_price_m, @a_price_mm, @a_price_h, @a_price_hm, " &
                                 "@a_active, @a_status, @a_remarks) " &
                                 ""
-                            tbl_Cmd11.Parameters.AddWithValue("@a_id", SqlDbType.Int).Value = xRoom_No
-                            tbl_Cmd11.Parameters.AddWithValue("@a_name", SqlDbType.Text).Value = xapartment_name
-                            tbl_Cmd11.Parameters.AddWithValue("@a_name_ar", SqlDbType.Text).Value = xapartment_name_ar
-                            tbl_Cmd11.Parameters.AddWithValue("@a_floorid", SqlDbType.Int).Value = xFloor_No
-                            tbl_Cmd11.Parameters.AddWithValue("@atype_id", SqlDbType.Text).Value = xapartment_type_id
-                            tbl_Cmd11.Parameters.AddWithValue("@a_noofrooms", SqlDbType.Text).Value = xroom_no_of
-                            tbl_Cmd11.Parameters.AddWithValue("@a_price_dp", SqlDbType.Int).Value = x_price_dp
-                            tbl_Cmd11.Parameters.AddWithValue("@a_price_d", SqlDbType.Text).Value = x_price_d
-                            tbl_Cmd11.Parameters.AddWithValue("@a_price_dm", SqlDbType.Text).Value = x_price_dm
-                            tbl_Cmd11.Parameters.AddWithValue("@a_price_m", SqlDbType.Int).Value = x_price_m
-                            tbl_Cmd11.Parameters.AddWithValue("@a_price_mm", SqlDbType.Text).Value = x_price_mm
-                            tbl_Cmd11.Parameters.AddWithValue("@a_price_h", SqlDbType.Text).Value = x_price_h
-                            tbl_Cmd11.Parameters.AddWithValue("@a_price_hm", SqlDbType.Int).Value = x_price_hm
+                            rowCmd.Parameters.AddWithValue("@a_id", SqlDbType.Int).Value = xRoom_No
+                            rowCmd.Parameters.AddWithValue("@a_name", SqlDbType.Text).Value = xapartment_name
+                            rowCmd.Parameters.AddWithValue("@a_name_ar", SqlDbType.Text).Value = xapartment_name_ar
+                            rowCmd.Parameters.AddWithValue("@a_floorid", SqlDbType.Int).Value = xFloor_No
+                            rowCmd.Parameters.AddWithValue("@atype_id", SqlDbType.Text).Value = xapartment_type_id
+                            rowCmd.Parameters.AddWithValue("@a_noofrooms", SqlDbType.Text).Value = xroom_no_of
+                            rowCmd.Parameters.AddWithValue("@a_price_dp", SqlDbType.Int).Value = x_price_dp
+                            rowCmd.Parameters.AddWithValue("@a_price_d", SqlDbType.Text).Value = x_price_d
+                            rowCmd.Parameters.AddWithValue("@a_price_dm", SqlDbType.Text).Value = x_price_dm
+                            rowCmd.Parameters.AddWithValue("@a_price_m", SqlDbType.Int).Value = x_price_m
+                            rowCmd.Parameters.AddWithValue("@a_price_mm", SqlDbType.Text).Value = x_price_mm
+                            rowCmd.Parameters.AddWithValue("@a_price_h", SqlDbType.Text).Value = x_price_h
+                            rowCmd.Parameters.AddWithValue("@a_price_hm", SqlDbType.Int).Value = x_price_hm
 
-                            tbl_Cmd11.Parameters.AddWithValue("@a_active", SqlDbType.Int).Value = xActive
+                            rowCmd.Parameters.AddWithValue("@a_active", SqlDbType.Int).Value = xActive
                             ' New rooms always start with status "V". The a_status sent by the
                             ' server is not what gets stored.
-                            tbl_Cmd11.Parameters.AddWithValue("@a_status", SqlDbType.Text).Value = "V"
-                            tbl_Cmd11.Parameters.AddWithValue("@a_remarks", SqlDbType.Text).Value = xremarks
+                            rowCmd.Parameters.AddWithValue("@a_status", SqlDbType.Text).Value = "V"
+                            rowCmd.Parameters.AddWithValue("@a_remarks", SqlDbType.Text).Value = xremarks
                         Else
                             ' The update leaves the price columns and a_status untouched, so local
                             ' status and prices survive a sync. Only name, floor, type, room
                             ' count, active flag and remarks follow the server.
-                            tbl_Cmd11.CommandText =
+                            rowCmd.CommandText =
                                 "update h_apartment set a_id=@a_id, a_name=@a_name, a_name_ar=@a_name_ar, " &
                                 " a_floorid=@a_floorid, atype_id=@atype_id, a_noofrooms=@a_noofrooms, " &
                                 " a_active=@a_active, " &
                                 " a_remarks=@a_remarks  where a_id = @a_id"
-                            tbl_Cmd11.Parameters.AddWithValue("@a_id", SqlDbType.Int).Value = xRoom_No
-                            tbl_Cmd11.Parameters.AddWithValue("@a_name", SqlDbType.Text).Value = xapartment_name
-                            tbl_Cmd11.Parameters.AddWithValue("@a_name_ar", SqlDbType.Text).Value = xapartment_name_ar
-                            tbl_Cmd11.Parameters.AddWithValue("@a_floorid", SqlDbType.Int).Value = xFloor_No
-                            tbl_Cmd11.Parameters.AddWithValue("@atype_id", SqlDbType.Text).Value = xapartment_type_id
-                            tbl_Cmd11.Parameters.AddWithValue("@a_noofrooms", SqlDbType.Text).Value = xroom_no_of
-                            tbl_Cmd11.Parameters.AddWithValue("@a_active", SqlDbType.Text).Value = xActive
-                            tbl_Cmd11.Parameters.AddWithValue("@a_remarks", SqlDbType.Text).Value = xremarks
+                            rowCmd.Parameters.AddWithValue("@a_id", SqlDbType.Int).Value = xRoom_No
+                            rowCmd.Parameters.AddWithValue("@a_name", SqlDbType.Text).Value = xapartment_name
+                            rowCmd.Parameters.AddWithValue("@a_name_ar", SqlDbType.Text).Value = xapartment_name_ar
+                            rowCmd.Parameters.AddWithValue("@a_floorid", SqlDbType.Int).Value = xFloor_No
+                            rowCmd.Parameters.AddWithValue("@atype_id", SqlDbType.Text).Value = xapartment_type_id
+                            rowCmd.Parameters.AddWithValue("@a_noofrooms", SqlDbType.Text).Value = xroom_no_of
+                            rowCmd.Parameters.AddWithValue("@a_active", SqlDbType.Text).Value = xActive
+                            rowCmd.Parameters.AddWithValue("@a_remarks", SqlDbType.Text).Value = xremarks
                         End If
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("Room Updated: " & xapartment_name.ToString)
                         End If
                     Catch ex As Exception
@@ -572,7 +572,7 @@ Public Class SyncForm
         End If
 
 
-        Dim i_Value1 As Integer = 0
+        Dim replyCount As Integer = 0
 
         Dim wc As New System.Net.WebClient
         wc.Encoding = System.Text.Encoding.UTF8
@@ -582,8 +582,8 @@ Public Class SyncForm
         xmlDoc.LoadXml(wc.DownloadString(xmlReturn))
         Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("AllData")
         For Each node As XmlNode In nodeList
-            i_Value1 = node.SelectSingleNode("descendant::i_value").InnerText
-            If i_Value1 > 0 Then
+            replyCount = node.SelectSingleNode("descendant::i_value").InnerText
+            If replyCount > 0 Then
                 For Each element As Xml.XmlElement In node
                     Try
                         Dim xatype_id As String = element.SelectSingleNode("descendant::atype_id").InnerText
@@ -591,18 +591,18 @@ Public Class SyncForm
                         Dim xatype_name_ar As String = element.SelectSingleNode("descendant::atype_name_ar").InnerText
 
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText = "Insert into h_apartmenttype (atype_id,atype_name,atype_name_ar)" &
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText = "Insert into h_apartmenttype (atype_id,atype_name,atype_name_ar)" &
                         "values(@atype_id,@atype_name,@atype_name_ar  )"
-                        tbl_Cmd11.Parameters.AddWithValue("@atype_id", SqlDbType.Int).Value = xatype_id
-                        tbl_Cmd11.Parameters.AddWithValue("@atype_name", SqlDbType.Text).Value = xatype_name
-                        tbl_Cmd11.Parameters.AddWithValue("@atype_name_ar", SqlDbType.Text).Value = xatype_name_ar
+                        rowCmd.Parameters.AddWithValue("@atype_id", SqlDbType.Int).Value = xatype_id
+                        rowCmd.Parameters.AddWithValue("@atype_name", SqlDbType.Text).Value = xatype_name
+                        rowCmd.Parameters.AddWithValue("@atype_name_ar", SqlDbType.Text).Value = xatype_name_ar
 
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("AType Updated: " & xatype_name.ToString)
                         End If
                     Catch ex As Exception
@@ -633,7 +633,7 @@ Public Class SyncForm
             add_item("Cannot Download Visit Purpose Data....... Please Sync Process Again.")
             Return Nothing
         End If
-        Dim i_Value1 As Integer = 0
+        Dim replyCount As Integer = 0
 
         Dim wc As New System.Net.WebClient
         wc.Encoding = System.Text.Encoding.UTF8
@@ -643,8 +643,8 @@ Public Class SyncForm
         xmlDoc.LoadXml(wc.DownloadString(xmlReturn))
         Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("AllData")
         For Each node As XmlNode In nodeList
-            i_Value1 = node.SelectSingleNode("descendant::i_value").InnerText
-            If i_Value1 > 0 Then
+            replyCount = node.SelectSingleNode("descendant::i_value").InnerText
+            If replyCount > 0 Then
                 For Each element As Xml.XmlElement In node
                     Try
                         Dim xvp_id = element.SelectSingleNode("descendant::vp_id").InnerText
@@ -652,18 +652,18 @@ Public Class SyncForm
                         Dim xvp_name_ar As String = element.SelectSingleNode("descendant::vp_name_ar").InnerText
 
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_visitpurpose (vp_id, vp_name , vp_name_ar)" &
                             "values(@vp_id,@vp_name,@vp_name_ar  )"
-                        tbl_Cmd11.Parameters.AddWithValue("@vp_id", SqlDbType.Int).Value = xvp_id
-                        tbl_Cmd11.Parameters.AddWithValue("@vp_name", SqlDbType.Text).Value = xvp_name
-                        tbl_Cmd11.Parameters.AddWithValue("@vp_name_ar", SqlDbType.Text).Value = xvp_name_ar
+                        rowCmd.Parameters.AddWithValue("@vp_id", SqlDbType.Int).Value = xvp_id
+                        rowCmd.Parameters.AddWithValue("@vp_name", SqlDbType.Text).Value = xvp_name
+                        rowCmd.Parameters.AddWithValue("@vp_name_ar", SqlDbType.Text).Value = xvp_name_ar
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("Visit Purpose Updated: " & xvp_name.ToString)
                         End If
                     Catch ex As Exception
@@ -697,7 +697,7 @@ Public Class SyncForm
                 add_item("Cannot Download Booking Source Data....... Please Sync Process Again.")
                 Return Nothing
             End If
-            Dim i_Value1 As Integer = 0
+            Dim replyCount As Integer = 0
 
             Dim wc As New System.Net.WebClient
             Dim xmlDoc As New Xml.XmlDocument
@@ -707,26 +707,26 @@ Public Class SyncForm
             xmlDoc.LoadXml(wc.DownloadString(xmlReturn))
             Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("AllData")
             For Each node As XmlNode In nodeList
-                i_Value1 = node.SelectSingleNode("descendant::i_value").InnerText
-                If i_Value1 > 0 Then
+                replyCount = node.SelectSingleNode("descendant::i_value").InnerText
+                If replyCount > 0 Then
                     For Each element As Xml.XmlElement In node
                         Try
                             Dim xbs_id As String = element.SelectSingleNode("descendant::bs_id").InnerText
                             Dim xbs_name As String = element.SelectSingleNode("descendant::bs_name").InnerText
                             Dim xbs_name_ar As String = element.SelectSingleNode("descendant::bs_name_ar").InnerText
                             '-----------------------------------------------------------
-                            Dim tbl_Cmd11 = New SqlCommand
-                            tbl_Cmd11.Connection = Conn
-                            tbl_Cmd11.CommandText =
+                            Dim rowCmd = New SqlCommand
+                            rowCmd.Connection = Conn
+                            rowCmd.CommandText =
                                 "Insert into h_bookingsource (bs_id,bs_name,bs_name_ar)" &
                                 "values(@bs_id,@bs_name,@bs_name_ar )"
-                            tbl_Cmd11.Parameters.AddWithValue("@bs_id", SqlDbType.Int).Value = xbs_id
-                            tbl_Cmd11.Parameters.AddWithValue("@bs_name", SqlDbType.Text).Value = xbs_name
-                            tbl_Cmd11.Parameters.AddWithValue("@bs_name_ar", SqlDbType.Text).Value = xbs_name_ar
+                            rowCmd.Parameters.AddWithValue("@bs_id", SqlDbType.Int).Value = xbs_id
+                            rowCmd.Parameters.AddWithValue("@bs_name", SqlDbType.Text).Value = xbs_name
+                            rowCmd.Parameters.AddWithValue("@bs_name_ar", SqlDbType.Text).Value = xbs_name_ar
                             Application.DoEvents()
                             If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                            Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                            If Not i_value11 = -1 Then
+                            Dim rowsAffected = rowCmd.ExecuteNonQuery
+                            If Not rowsAffected = -1 Then
                                 add_item("BS Updated: " & xbs_name.ToString)
                             End If
                         Catch ex As Exception
@@ -766,7 +766,7 @@ Public Class SyncForm
             add_item("Cannot Download GC Data....... Please Sync Process Again.")
             Return Nothing
         End If
-        Dim i_Value1 As Integer = 0
+        Dim replyCount As Integer = 0
 
         Dim wc As New System.Net.WebClient
         wc.Encoding = System.Text.Encoding.UTF8
@@ -776,26 +776,26 @@ Public Class SyncForm
         xmlDoc.LoadXml(wc.DownloadString(xmlReturn))
         Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("AllData")
         For Each node As XmlNode In nodeList
-            i_Value1 = node.SelectSingleNode("descendant::i_value").InnerText
-            If i_Value1 > 0 Then
+            replyCount = node.SelectSingleNode("descendant::i_value").InnerText
+            If replyCount > 0 Then
                 For Each element As Xml.XmlElement In node
                     Try
                         Dim xgc_id As String = element.SelectSingleNode("descendant::gc_id").InnerText
                         Dim xgc_name As String = element.SelectSingleNode("descendant::gc_name").InnerText
                         Dim xgc_name_ar As String = element.SelectSingleNode("descendant::gc_name_ar").InnerText
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_guestcategory (gc_id,gc_name,gc_name_ar)" &
                             "values(@gc_id,@gc_name,@gc_name_ar )"
-                        tbl_Cmd11.Parameters.AddWithValue("@gc_id", SqlDbType.Int).Value = xgc_id
-                        tbl_Cmd11.Parameters.AddWithValue("@gc_name", SqlDbType.Text).Value = xgc_name
-                        tbl_Cmd11.Parameters.AddWithValue("@gc_name_ar", SqlDbType.Text).Value = xgc_name_ar
+                        rowCmd.Parameters.AddWithValue("@gc_id", SqlDbType.Int).Value = xgc_id
+                        rowCmd.Parameters.AddWithValue("@gc_name", SqlDbType.Text).Value = xgc_name
+                        rowCmd.Parameters.AddWithValue("@gc_name_ar", SqlDbType.Text).Value = xgc_name_ar
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("GC Updated: " & xgc_name.ToString)
                         End If
                     Catch ex As Exception
@@ -828,7 +828,7 @@ Public Class SyncForm
             add_item("Cannot Download FC Data....... Please Sync Process Again.")
             Return Nothing
         End If
-        Dim i_Value1 As Integer = 0
+        Dim replyCount As Integer = 0
 
         Dim wc As New System.Net.WebClient
         wc.Encoding = System.Text.Encoding.UTF8
@@ -838,26 +838,26 @@ Public Class SyncForm
         xmlDoc.LoadXml(wc.DownloadString(xmlReturn))
         Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("AllData")
         For Each node As XmlNode In nodeList
-            i_Value1 = node.SelectSingleNode("descendant::i_value").InnerText
-            If i_Value1 > 0 Then
+            replyCount = node.SelectSingleNode("descendant::i_value").InnerText
+            If replyCount > 0 Then
                 For Each element As Xml.XmlElement In node
                     Try
                         Dim xfc_id As String = element.SelectSingleNode("descendant::fc_id").InnerText
                         Dim xfc_name As String = element.SelectSingleNode("descendant::fc_name").InnerText
                         Dim xfc_name_ar As String = element.SelectSingleNode("descendant::fc_name_ar").InnerText
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_featurecategory (fc_id,fc_name,fc_name_ar)" &
                             "values(@fc_id,@fc_name,@fc_name_ar )"
-                        tbl_Cmd11.Parameters.AddWithValue("@fc_id", SqlDbType.Int).Value = xfc_id
-                        tbl_Cmd11.Parameters.AddWithValue("@fc_name", SqlDbType.Text).Value = xfc_name
-                        tbl_Cmd11.Parameters.AddWithValue("@fc_name_ar", SqlDbType.Text).Value = xfc_name_ar
+                        rowCmd.Parameters.AddWithValue("@fc_id", SqlDbType.Int).Value = xfc_id
+                        rowCmd.Parameters.AddWithValue("@fc_name", SqlDbType.Text).Value = xfc_name
+                        rowCmd.Parameters.AddWithValue("@fc_name_ar", SqlDbType.Text).Value = xfc_name_ar
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("FC Updated: " & xfc_name.ToString)
                         End If
                     Catch ex As Exception
@@ -914,23 +914,23 @@ Public Class SyncForm
                             Dim xf_showorder As String = element.SelectSingleNode("descendant::f_showorder").InnerText
                             Dim xf_active As String = element.SelectSingleNode("descendant::f_active").InnerText
                             '-----------------------------------------------------------
-                            Dim tbl_Cmd11 = New SqlCommand
-                            tbl_Cmd11.Connection = Conn
-                            tbl_Cmd11.CommandText =
+                            Dim rowCmd = New SqlCommand
+                            rowCmd.Connection = Conn
+                            rowCmd.CommandText =
                                 "Insert into h_feature (f_id,f_name,f_name_ar, fc_id, f_option, f_option2, f_showorder, f_active)" &
                                 "values(@f_id,@f_name,@f_name_ar, @fc_id, @f_option, @f_option2, @f_showorder, @f_active )"
-                            tbl_Cmd11.Parameters.AddWithValue("@f_id", SqlDbType.Int).Value = xf_id
-                            tbl_Cmd11.Parameters.AddWithValue("@f_name", SqlDbType.Text).Value = xf_name
-                            tbl_Cmd11.Parameters.AddWithValue("@f_name_ar", SqlDbType.Text).Value = xf_name_ar
-                            tbl_Cmd11.Parameters.AddWithValue("@fc_id", SqlDbType.Text).Value = xfc_id
-                            tbl_Cmd11.Parameters.AddWithValue("@f_option", SqlDbType.Int).Value = xf_option
-                            tbl_Cmd11.Parameters.AddWithValue("@f_option2", SqlDbType.Text).Value = xf_option2
-                            tbl_Cmd11.Parameters.AddWithValue("@f_showorder", SqlDbType.Text).Value = xf_showorder
-                            tbl_Cmd11.Parameters.AddWithValue("@f_active", SqlDbType.Bit).Value = xf_active
+                            rowCmd.Parameters.AddWithValue("@f_id", SqlDbType.Int).Value = xf_id
+                            rowCmd.Parameters.AddWithValue("@f_name", SqlDbType.Text).Value = xf_name
+                            rowCmd.Parameters.AddWithValue("@f_name_ar", SqlDbType.Text).Value = xf_name_ar
+                            rowCmd.Parameters.AddWithValue("@fc_id", SqlDbType.Text).Value = xfc_id
+                            rowCmd.Parameters.AddWithValue("@f_option", SqlDbType.Int).Value = xf_option
+                            rowCmd.Parameters.AddWithValue("@f_option2", SqlDbType.Text).Value = xf_option2
+                            rowCmd.Parameters.AddWithValue("@f_showorder", SqlDbType.Text).Value = xf_showorder
+                            rowCmd.Parameters.AddWithValue("@f_active", SqlDbType.Bit).Value = xf_active
                             Application.DoEvents()
                             If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                            Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                            If Not i_value11 = -1 Then
+                            Dim rowsAffected = rowCmd.ExecuteNonQuery
+                            If Not rowsAffected = -1 Then
                                 add_item("Feature Updated: " & xf_name.ToString)
                             End If
                         Catch ex As Exception
@@ -975,7 +975,7 @@ Public Class SyncForm
                     Dim tbl_Cmd = New SqlCommand
                     tbl_Cmd.Connection = Conn
                     tbl_Cmd.CommandText = "Delete From h_apartmentfeature "
-                    Dim i_value11 = tbl_Cmd.ExecuteNonQuery
+                    Dim deletedRows = tbl_Cmd.ExecuteNonQuery
 
                     For Each element As Xml.XmlElement In node
 
@@ -988,18 +988,18 @@ Public Class SyncForm
 
 
                             '-----------------------------------------------------------
-                            Dim tbl_Cmd11 = New SqlCommand
-                            tbl_Cmd11.Connection = Conn
-                            tbl_Cmd11.CommandText =
+                            Dim rowCmd = New SqlCommand
+                            rowCmd.Connection = Conn
+                            rowCmd.CommandText =
                                 "Insert into h_apartmentfeature  ( a_id, f_id, af_qty)" &
                                 "values( @a_id, @f_id, @af_qty )"
-                            tbl_Cmd11.Parameters.AddWithValue("@a_id", SqlDbType.Text).Value = xa_id
-                            tbl_Cmd11.Parameters.AddWithValue("@f_id", SqlDbType.Text).Value = xf_id
-                            tbl_Cmd11.Parameters.AddWithValue("@af_qty", SqlDbType.Text).Value = xaf_qty
+                            rowCmd.Parameters.AddWithValue("@a_id", SqlDbType.Text).Value = xa_id
+                            rowCmd.Parameters.AddWithValue("@f_id", SqlDbType.Text).Value = xf_id
+                            rowCmd.Parameters.AddWithValue("@af_qty", SqlDbType.Text).Value = xaf_qty
 
                             Application.DoEvents()
                             If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                            Dim rowsAffected = tbl_Cmd11.ExecuteNonQuery
+                            Dim rowsAffected = rowCmd.ExecuteNonQuery
                             If Not rowsAffected = -1 Then
                                 add_item("AF Updated: " & xaf_id.ToString)
                             End If
@@ -1038,7 +1038,7 @@ Public Class SyncForm
             add_item("Cannot Download Nationality Data....... Please Sync Process Again.")
             Return Nothing
         End If
-        Dim i_Value1 As Integer = 0
+        Dim replyCount As Integer = 0
 
         Dim wc As New System.Net.WebClient
         wc.Encoding = System.Text.Encoding.UTF8
@@ -1048,8 +1048,8 @@ Public Class SyncForm
         xmlDoc.LoadXml(wc.DownloadString(xmlReturn))
         Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("AllData")
         For Each node As XmlNode In nodeList
-            i_Value1 = node.SelectSingleNode("descendant::i_value").InnerText
-            If i_Value1 > 0 Then
+            replyCount = node.SelectSingleNode("descendant::i_value").InnerText
+            If replyCount > 0 Then
                 For Each element As Xml.XmlElement In node
                     Try
                         Dim xnationality_id As String = element.SelectSingleNode("descendant::n_id").InnerText
@@ -1057,20 +1057,20 @@ Public Class SyncForm
                         Dim xnationality_name_ar As String = element.SelectSingleNode("descendant::n_name_ar").InnerText
                         Dim xn_default As String = element.SelectSingleNode("descendant::n_default").InnerText
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_nationality(n_id,n_name,n_name_ar, n_default)" &
                             "values(@n_id,@n_name,@n_name_ar,@n_default )"
-                        tbl_Cmd11.Parameters.AddWithValue("@n_id", SqlDbType.Int).Value = xnationality_id
-                        tbl_Cmd11.Parameters.AddWithValue("@n_name", SqlDbType.Text).Value = xnationality_name
-                        tbl_Cmd11.Parameters.AddWithValue("@n_name_ar", SqlDbType.Text).Value = xnationality_name_ar
-                        tbl_Cmd11.Parameters.AddWithValue("@n_default", SqlDbType.Text).Value = xn_default
+                        rowCmd.Parameters.AddWithValue("@n_id", SqlDbType.Int).Value = xnationality_id
+                        rowCmd.Parameters.AddWithValue("@n_name", SqlDbType.Text).Value = xnationality_name
+                        rowCmd.Parameters.AddWithValue("@n_name_ar", SqlDbType.Text).Value = xnationality_name_ar
+                        rowCmd.Parameters.AddWithValue("@n_default", SqlDbType.Text).Value = xn_default
 
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("Nationality Updated: " & xnationality_name.ToString)
                         End If
                     Catch ex As Exception
@@ -1103,7 +1103,7 @@ Public Class SyncForm
             add_item("Cannot Download Dis Data....... Please Sync Process Again.")
             Return Nothing
         End If
-        Dim i_Value1 As Integer = 0
+        Dim replyCount As Integer = 0
 
         Dim wc As New System.Net.WebClient
         wc.Encoding = System.Text.Encoding.UTF8
@@ -1113,24 +1113,24 @@ Public Class SyncForm
         xmlDoc.LoadXml(wc.DownloadString(xmlReturn))
         Dim nodeList As XmlNodeList = xmlDoc.GetElementsByTagName("AllData")
         For Each node As XmlNode In nodeList
-            i_Value1 = node.SelectSingleNode("descendant::i_value").InnerText
-            If i_Value1 > 0 Then
+            replyCount = node.SelectSingleNode("descendant::i_value").InnerText
+            If replyCount > 0 Then
                 For Each element As Xml.XmlElement In node
                     Try
                         Dim xDis_id As String = element.SelectSingleNode("descendant::dis_id").InnerText
                         Dim xdis_name As String = element.SelectSingleNode("descendant::dis_name").InnerText
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_Discounttype (Dt_id, Dt_name )" &
                             "values(@dis_id,@dis_name )"
-                        tbl_Cmd11.Parameters.AddWithValue("@dis_id", SqlDbType.Int).Value = xDis_id
-                        tbl_Cmd11.Parameters.AddWithValue("@dis_name", SqlDbType.Text).Value = xdis_name
+                        rowCmd.Parameters.AddWithValue("@dis_id", SqlDbType.Int).Value = xDis_id
+                        rowCmd.Parameters.AddWithValue("@dis_name", SqlDbType.Text).Value = xdis_name
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("DiscountType Updated: " & xdis_name.ToString)
                         End If
                     Catch ex As Exception
@@ -1170,10 +1170,10 @@ Public Class SyncForm
                 Dim tbl_Cmd = New SqlCommand
                 tbl_Cmd.Connection = Conn
                 tbl_Cmd.CommandText = "Delete From h_custrelation "
-                Dim i_Value1 = tbl_Cmd.ExecuteNonQuery
+                Dim deletedRows = tbl_Cmd.ExecuteNonQuery
                 ' A -1 here leaves the method with the table cleared by nothing and no rows
                 ' inserted.
-                If i_Value1 = -1 Then
+                If deletedRows = -1 Then
                     add_item("Cannot Download relation Data....... Please Sync Process Again.")
                     Return Nothing
                 End If
@@ -1187,17 +1187,17 @@ Public Class SyncForm
                         xr_ar = element.SelectSingleNode("descendant::r_name_ar").InnerText
 
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_custrelation(cr_id,cr_name,cr_name_ar ) values(@cr_id,@cr_name, @cr_name_ar)"
-                        tbl_Cmd11.Parameters.AddWithValue("@cr_id", SqlDbType.Int).Value = xr_id
-                        tbl_Cmd11.Parameters.AddWithValue("@cr_name", SqlDbType.Text).Value = xr_name
-                        tbl_Cmd11.Parameters.AddWithValue("@cr_name_ar", SqlDbType.NText).Value = xr_ar
+                        rowCmd.Parameters.AddWithValue("@cr_id", SqlDbType.Int).Value = xr_id
+                        rowCmd.Parameters.AddWithValue("@cr_name", SqlDbType.Text).Value = xr_name
+                        rowCmd.Parameters.AddWithValue("@cr_name_ar", SqlDbType.NText).Value = xr_ar
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("Relation Updated: " & xr_name.ToString)
                         End If
                     Catch ex As Exception
@@ -1233,7 +1233,7 @@ Public Class SyncForm
             Dim tbl_Cmd = New SqlCommand
             tbl_Cmd.Connection = Conn
             tbl_Cmd.CommandText = "Delete From h_expcat "
-            Dim i_Value1 = tbl_Cmd.ExecuteNonQuery
+            Dim deletedRows = tbl_Cmd.ExecuteNonQuery
 
             i_Value = node.SelectSingleNode("descendant::i_value").InnerText
             If i_Value > 0 Then
@@ -1246,20 +1246,20 @@ Public Class SyncForm
                         Dim xid_bank As String = element.SelectSingleNode("descendant::ch_id_bank").InnerText
 
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_expcat (expcat_id,expcat_name, expcat_external, ch_rcpt, ch_id_bank)" &
                             "values(@expcat_id,@expcat_name, @expcat_external, @ch_rcpt, @ch_id_bank )"
-                        tbl_Cmd11.Parameters.AddWithValue("@expcat_id", SqlDbType.Int).Value = xexpcat_id
-                        tbl_Cmd11.Parameters.AddWithValue("@expcat_name", SqlDbType.Text).Value = xexpcat_name
-                        tbl_Cmd11.Parameters.AddWithValue("@expcat_external", SqlDbType.Text).Value = xexpcat_external
-                        tbl_Cmd11.Parameters.AddWithValue("@ch_rcpt", SqlDbType.Text).Value = xch_rcpt
-                        tbl_Cmd11.Parameters.AddWithValue("@ch_id_bank", SqlDbType.Text).Value = xid_bank
+                        rowCmd.Parameters.AddWithValue("@expcat_id", SqlDbType.Int).Value = xexpcat_id
+                        rowCmd.Parameters.AddWithValue("@expcat_name", SqlDbType.Text).Value = xexpcat_name
+                        rowCmd.Parameters.AddWithValue("@expcat_external", SqlDbType.Text).Value = xexpcat_external
+                        rowCmd.Parameters.AddWithValue("@ch_rcpt", SqlDbType.Text).Value = xch_rcpt
+                        rowCmd.Parameters.AddWithValue("@ch_id_bank", SqlDbType.Text).Value = xid_bank
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("ExpCat Updated: " & xexpcat_name.ToString)
                         End If
                     Catch ex As Exception
@@ -1299,7 +1299,7 @@ Public Class SyncForm
                 Dim tbl_Cmd = New SqlCommand
                 tbl_Cmd.Connection = Conn
                 tbl_Cmd.CommandText = "Delete From h_branch "
-                Dim i_Value1 = tbl_Cmd.ExecuteNonQuery
+                Dim deletedRows = tbl_Cmd.ExecuteNonQuery
 
                 For Each element As Xml.XmlElement In node
 
@@ -1309,17 +1309,17 @@ Public Class SyncForm
                         Dim xwh_name As String = element.SelectSingleNode("descendant::wh_name").InnerText
 
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_branch (wh_id, wh_name)" &
                             "values(@wh_id,@wh_name  )"
-                        tbl_Cmd11.Parameters.AddWithValue("@wh_id", SqlDbType.Int).Value = xwh_id
-                        tbl_Cmd11.Parameters.AddWithValue("@wh_name", SqlDbType.Text).Value = xwh_name
+                        rowCmd.Parameters.AddWithValue("@wh_id", SqlDbType.Int).Value = xwh_id
+                        rowCmd.Parameters.AddWithValue("@wh_name", SqlDbType.Text).Value = xwh_name
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("Branch Updated: " & xwh_name.ToString)
                         End If
                     Catch ex As Exception
@@ -1369,18 +1369,18 @@ Public Class SyncForm
                             Dim xgtype_name As String = element.SelectSingleNode("descendant::gtype_name").InnerText
                             Dim xgtype_name_ar As String = element.SelectSingleNode("descendant::gtype_name_ar").InnerText
                             '-----------------------------------------------------------
-                            Dim tbl_Cmd11 = New SqlCommand
-                            tbl_Cmd11.Connection = Conn
-                            tbl_Cmd11.CommandText =
+                            Dim rowCmd = New SqlCommand
+                            rowCmd.Connection = Conn
+                            rowCmd.CommandText =
                                 "Insert into h_guesttype (gtype_id,gtype_name, gtype_name_ar )" &
                                 "values(@gtype_id,@gtype_name, @gtype_name_ar )"
-                            tbl_Cmd11.Parameters.AddWithValue("@gtype_id", SqlDbType.Int).Value = xgtype_id
-                            tbl_Cmd11.Parameters.AddWithValue("@gtype_name", SqlDbType.Text).Value = xgtype_name
-                            tbl_Cmd11.Parameters.AddWithValue("@gtype_name_ar", SqlDbType.Text).Value = xgtype_name_ar
+                            rowCmd.Parameters.AddWithValue("@gtype_id", SqlDbType.Int).Value = xgtype_id
+                            rowCmd.Parameters.AddWithValue("@gtype_name", SqlDbType.Text).Value = xgtype_name
+                            rowCmd.Parameters.AddWithValue("@gtype_name_ar", SqlDbType.Text).Value = xgtype_name_ar
                             Application.DoEvents()
                             If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                            Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                            If Not i_value11 = -1 Then
+                            Dim rowsAffected = rowCmd.ExecuteNonQuery
+                            If Not rowsAffected = -1 Then
                                 add_item("guesttyp Updated: " & xgtype_name.ToString)
                             End If
                         Catch ex As Exception
@@ -1429,18 +1429,18 @@ Public Class SyncForm
                             Dim xgtype_name As String = element.SelectSingleNode("descendant::doc_name").InnerText
                             Dim xgtype_name_ar As String = element.SelectSingleNode("descendant::doc_name_ar").InnerText
                             '-----------------------------------------------------------
-                            Dim tbl_Cmd11 = New SqlCommand
-                            tbl_Cmd11.Connection = Conn
-                            tbl_Cmd11.CommandText =
+                            Dim rowCmd = New SqlCommand
+                            rowCmd.Connection = Conn
+                            rowCmd.CommandText =
                                 "Insert into h_Idtypes (IT_ID,it_name, it_name2)" &
                                 "values(@IT_ID,@it_name,@it_name2 )"
-                            tbl_Cmd11.Parameters.AddWithValue("@IT_ID", SqlDbType.Int).Value = xgtype_id
-                            tbl_Cmd11.Parameters.AddWithValue("@it_name", SqlDbType.Text).Value = xgtype_name
-                            tbl_Cmd11.Parameters.AddWithValue("@it_name2", SqlDbType.Text).Value = xgtype_name_ar
+                            rowCmd.Parameters.AddWithValue("@IT_ID", SqlDbType.Int).Value = xgtype_id
+                            rowCmd.Parameters.AddWithValue("@it_name", SqlDbType.Text).Value = xgtype_name
+                            rowCmd.Parameters.AddWithValue("@it_name2", SqlDbType.Text).Value = xgtype_name_ar
                             Application.DoEvents()
                             If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                            Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                            If Not i_value11 = -1 Then
+                            Dim rowsAffected = rowCmd.ExecuteNonQuery
+                            If Not rowsAffected = -1 Then
                                 add_item("Idtypes Updated: " & xgtype_name.ToString)
                             End If
                         Catch ex As Exception
@@ -1480,7 +1480,7 @@ Public Class SyncForm
                 Dim tbl_Cmd = New SqlCommand
                 tbl_Cmd.Connection = Conn
                 tbl_Cmd.CommandText = "Delete From h_city "
-                Dim i_Value1 = tbl_Cmd.ExecuteNonQuery
+                Dim deletedRows = tbl_Cmd.ExecuteNonQuery
 
                 For Each element As Xml.XmlElement In node
 
@@ -1493,20 +1493,20 @@ Public Class SyncForm
                         Dim xr_id As String = element.SelectSingleNode("descendant::r_id").InnerText
 
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_city (city_id, city_name, city_active, city_show_order, r_id)" &
                             "values(@city_id,@city_name,@city_active,@city_show_order,@r_id)"
-                        tbl_Cmd11.Parameters.AddWithValue("@city_id", SqlDbType.Int).Value = xCity_Id
-                        tbl_Cmd11.Parameters.AddWithValue("@city_name", SqlDbType.Text).Value = xcity_name
-                        tbl_Cmd11.Parameters.AddWithValue("@city_active", SqlDbType.Int).Value = xcity_active
-                        tbl_Cmd11.Parameters.AddWithValue("@city_show_order", SqlDbType.Text).Value = xcity_show_order
-                        tbl_Cmd11.Parameters.AddWithValue("@r_id", SqlDbType.Text).Value = xr_id
+                        rowCmd.Parameters.AddWithValue("@city_id", SqlDbType.Int).Value = xCity_Id
+                        rowCmd.Parameters.AddWithValue("@city_name", SqlDbType.Text).Value = xcity_name
+                        rowCmd.Parameters.AddWithValue("@city_active", SqlDbType.Int).Value = xcity_active
+                        rowCmd.Parameters.AddWithValue("@city_show_order", SqlDbType.Text).Value = xcity_show_order
+                        rowCmd.Parameters.AddWithValue("@r_id", SqlDbType.Text).Value = xr_id
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("City Updated: " & xcity_name.ToString)
                         End If
                     Catch ex As Exception
@@ -1545,8 +1545,8 @@ Public Class SyncForm
                 Dim tbl_Cmd = New SqlCommand
                 tbl_Cmd.Connection = Conn
                 tbl_Cmd.CommandText = "Delete From h_service "
-                Dim i_Value1 = tbl_Cmd.ExecuteNonQuery
-                If i_Value1 = -1 Then
+                Dim deletedRows = tbl_Cmd.ExecuteNonQuery
+                If deletedRows = -1 Then
                     add_item("Cannot Download services....... Please Sync Process Again.")
                     Return Nothing
                 End If
@@ -1563,24 +1563,24 @@ Public Class SyncForm
                         Dim xs_active As String = element.SelectSingleNode("descendant::s_active").InnerText
 
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
-                        tbl_Cmd11.CommandText =
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
+                        rowCmd.CommandText =
                             "Insert into h_service(s_id, s_name,  sc_id, s_price, s_active ) " &
                             "values(@s_id, @s_name,  @sc_id, @s_price, @s_active)"
-                        tbl_Cmd11.Parameters.AddWithValue("@s_id", SqlDbType.Int).Value = xs_id
-                        tbl_Cmd11.Parameters.AddWithValue("@s_name", SqlDbType.Text).Value = xs_name
-                        tbl_Cmd11.Parameters.AddWithValue("@sc_id", SqlDbType.Text).Value = xsc_id
+                        rowCmd.Parameters.AddWithValue("@s_id", SqlDbType.Int).Value = xs_id
+                        rowCmd.Parameters.AddWithValue("@s_name", SqlDbType.Text).Value = xs_name
+                        rowCmd.Parameters.AddWithValue("@sc_id", SqlDbType.Text).Value = xsc_id
                         ' CInt rounds to the nearest integer, with ties going to even: "12.5"
                         ' becomes 12, "13.5" becomes 14 and "12.6" becomes 13. Text that is not a
                         ' number in the current culture throws, and the row is skipped.
-                        tbl_Cmd11.Parameters.AddWithValue("@s_price", SqlDbType.Int).Value = CInt(xs_price)
-                        tbl_Cmd11.Parameters.AddWithValue("@s_active", SqlDbType.Int).Value = xs_active
+                        rowCmd.Parameters.AddWithValue("@s_price", SqlDbType.Int).Value = CInt(xs_price)
+                        rowCmd.Parameters.AddWithValue("@s_active", SqlDbType.Int).Value = xs_active
 
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("Services Updated: " & xs_name.ToString)
                         End If
                     Catch ex As Exception
@@ -1649,23 +1649,23 @@ Public Class SyncForm
                         End If
 
                         '-----------------------------------------------------------
-                        Dim tbl_Cmd11 = New SqlCommand
-                        tbl_Cmd11.Connection = Conn
+                        Dim rowCmd = New SqlCommand
+                        rowCmd.Connection = Conn
                         ' The delete and insert go in one batch under a single ExecuteNonQuery,
                         ' and the returned count covers both statements. sc_active is written as 1
                         ' for every downloaded category.
-                        tbl_Cmd11.CommandText =
+                        rowCmd.CommandText =
                             "delete from h_scategory where sc_id = @sc_id;" &
                             "Insert into h_scategory(sc_id, sc_name, sc_name_ar, sc_image, sc_active ) " &
                             "values(@sc_id, @sc_name,  @sc_name_ar,@sc_image, 1)"
-                        tbl_Cmd11.Parameters.AddWithValue("@sc_id", SqlDbType.Int).Value = xsc_id
-                        tbl_Cmd11.Parameters.AddWithValue("@sc_name", SqlDbType.Text).Value = xsc_name
-                        tbl_Cmd11.Parameters.AddWithValue("@sc_name_ar", SqlDbType.Text).Value = xsc_Name_ar
-                        tbl_Cmd11.Parameters.AddWithValue("@sc_image", SqlDbType.Text).Value = fileByte
+                        rowCmd.Parameters.AddWithValue("@sc_id", SqlDbType.Int).Value = xsc_id
+                        rowCmd.Parameters.AddWithValue("@sc_name", SqlDbType.Text).Value = xsc_name
+                        rowCmd.Parameters.AddWithValue("@sc_name_ar", SqlDbType.Text).Value = xsc_Name_ar
+                        rowCmd.Parameters.AddWithValue("@sc_image", SqlDbType.Text).Value = fileByte
                         Application.DoEvents()
                         If Not Conn.State = ConnectionState.Open Then Conn.Open()
-                        Dim i_value11 = tbl_Cmd11.ExecuteNonQuery
-                        If Not i_value11 = -1 Then
+                        Dim rowsAffected = rowCmd.ExecuteNonQuery
+                        If Not rowsAffected = -1 Then
                             add_item("Service Category Updated: " & xsc_name.ToString)
                         End If
                     Catch ex As Exception
