@@ -50,7 +50,7 @@ Partial Public Class MAIN_Reports
         Dim openingCr As Decimal = 0
 
         ' SQL statement to calculate sum of Dr and Cr based on the condition
-        Dim open3 As String = "SELECT 
+        Dim openingSql As String = "SELECT 
     SUM(Dr) AS SumDr,
     SUM(Cr) AS SumCr
 FROM (
@@ -82,7 +82,7 @@ FROM (
 ) AS Subquery"
 
         ' Execute the SQL command
-        Using cmd As New SqlClient.SqlCommand(open3, Conn)
+        Using cmd As New SqlClient.SqlCommand(openingSql, Conn)
             ' Rows must fall in both the picked range and the gFromDate to gTodate range, so only
             ' their overlap counts. For example, picking the 1st to the 31st with a global range
             ' of the 10th to the 20th reads only the 10th to the 20th.
@@ -118,17 +118,17 @@ FROM (
 
         ' Uses the same category list as the BANK column below. TOP 1 returns the first deposit's
         ' amount, not a total, and this query is bounded only by the picked range.
-        Dim str2 As String = "
+        Dim firstIda3Sql As String = "
 SELECT  TOP 1  ( exp_amt) as exp_amt2 
 FROM h_expense 
 where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToDate
 ORDER BY exp_Date ASC"
-        Dim firstIda32 As Decimal = 0
-        Using cmd As New SqlClient.SqlCommand(str2, Conn)
+        Dim pFirstIda3 As Decimal = 0
+        Using cmd As New SqlClient.SqlCommand(firstIda3Sql, Conn)
             cmd.Parameters.Add("@FromDate", SqlDbType.Date).Value = CDate(From_dtp.EditValue)
             cmd.Parameters.Add("@ToDate", SqlDbType.Date).Value = CDate(ToDate_dtp.EditValue)
             ' Val returns a Double, which is widened into the Decimal.
-            firstIda32 = Val(cmd.ExecuteScalar)
+            pFirstIda3 = Val(cmd.ExecuteScalar)
         End Using
         Try
 
@@ -140,7 +140,7 @@ ORDER BY exp_Date ASC"
             ' go to BANK when their category is in the list and to FAWATEER otherwise, so each
             ' expense lands in exactly one of the two. The refund branch for Totalref is not
             ' bounded by gFromDate and gTodate.
-            Dim da4 As New SqlClient.SqlDataAdapter("select a. Receipt_Date
+            Dim dailyAdapter As New SqlClient.SqlDataAdapter("select a. Receipt_Date
 , sum(TotalRec) AS TotalRec
 , sum(Totalref) AS Totalref
 , sum(NETWORK) AS NETWORK
@@ -234,16 +234,16 @@ group by a.Receipt_Date
 ORDER BY Receipt_Date  ASC
 ", Conn)
             ' The parameter names must match the @ names in the query text above.
-            da4.SelectCommand.Parameters.Add("@FromDate", SqlDbType.Date).Value = CDate(From_dtp.EditValue)
-            da4.SelectCommand.Parameters.Add("@ToDate", SqlDbType.Date).Value = CDate(ToDate_dtp.EditValue)
-            da4.SelectCommand.Parameters.Add("@gFromDate", SqlDbType.Date).Value = gFromDate
-            da4.SelectCommand.Parameters.Add("@gToDate", SqlDbType.Date).Value = gTodate
+            dailyAdapter.SelectCommand.Parameters.Add("@FromDate", SqlDbType.Date).Value = CDate(From_dtp.EditValue)
+            dailyAdapter.SelectCommand.Parameters.Add("@ToDate", SqlDbType.Date).Value = CDate(ToDate_dtp.EditValue)
+            dailyAdapter.SelectCommand.Parameters.Add("@gFromDate", SqlDbType.Date).Value = gFromDate
+            dailyAdapter.SelectCommand.Parameters.Add("@gToDate", SqlDbType.Date).Value = gTodate
 
 
             Dim ds3 As DataSet = New DataSet() ' Create a new DataSet instance
-            Dim reprt4 As XtraReport = New rptClosingMonth()
+            Dim report As XtraReport = New rptClosingMonth()
 
-            With reprt4
+            With report
 
                 ' Parameter values are set in code, so the preview must not prompt for them.
                 .RequestParameters = False
@@ -253,7 +253,7 @@ ORDER BY Receipt_Date  ASC
 
                 .Parameters("ParamWh_name").Value = gWH_Name.ToString
                 .Parameters("ParamFinalResult").Value = finalResult
-                .Parameters("ParamFirstIda3").Value = firstIda32
+                .Parameters("ParamFirstIda3").Value = pFirstIda3
                 .Parameters("pOpeningBal").Value = OpeningBal
 
                 ' Hidden so the values set in code cannot be edited in the viewer's parameter
@@ -266,7 +266,7 @@ ORDER BY Receipt_Date  ASC
                 .Parameters("ParamFirstIda3").Visible = False
                 .Parameters("pOpeningBal").Visible = False
             End With
-            da4.Fill(ds3, "DataTable7")
+            dailyAdapter.Fill(ds3, "DataTable7")
             ' With no daily rows the viewer is cleared, a warning is shown, and no report is
             ' built.
             If ds3.Tables(0).Rows.Count = 0 Then
@@ -275,18 +275,18 @@ ORDER BY Receipt_Date  ASC
                 Exit Sub
             End If
 
-            reprt4.DataSource = ds3
-            reprt4.DataAdapter = da4
-            reprt4.DataMember = "DataTable7"
+            report.DataSource = ds3
+            report.DataAdapter = dailyAdapter
+            report.DataMember = "DataTable7"
 
 
-            Dim pt2 As ReportPrintTool = New ReportPrintTool(reprt4, False)
+            Dim pt2 As ReportPrintTool = New ReportPrintTool(report, False)
             pt2.PreviewForm.PrintControl.SetPageView(1, 1)
             pt2.Dispose()
             ' Pages are generated before the report is handed to the viewer, so the viewer shows a
             ' finished document.
-            reprt4.CreateDocument()
-            DocumentViewer1.DocumentSource = reprt4
+            report.CreateDocument()
+            DocumentViewer1.DocumentSource = report
 
         Catch ex As Exception
             XtraMessageBox.Show(ex.Message)

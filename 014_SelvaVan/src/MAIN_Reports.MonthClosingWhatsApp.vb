@@ -79,7 +79,7 @@ Partial Public Class MAIN_Reports
 
         End Using
 
-        Dim sqlString_asas = "
+        Dim firstIda3Sql = "
 SELECT  TOP 1  ( exp_amt) as exp_amt2 
 FROM h_expense 
 where  expcat_id in (712, 713, 714, 715) AND exp_Date BETWEEN @FromDate and @ToDate
@@ -87,7 +87,7 @@ ORDER BY exp_Date ASC"
 
         ' Nothing for a Decimal is 0.
         Dim pFirstIda3 As Decimal = Nothing
-        Using cmdr = New SqlClient.SqlCommand(sqlString_asas, Conn)
+        Using cmdr = New SqlClient.SqlCommand(firstIda3Sql, Conn)
 
             cmdr.Parameters.Add("@FromDate", SqlDbType.Date).Value = CDate(From_dtp.EditValue)
             cmdr.Parameters.Add("@ToDate", SqlDbType.Date).Value = CDate(ToDate_dtp.EditValue)
@@ -104,7 +104,7 @@ ORDER BY exp_Date ASC"
             ' Every branch fills one amount column and zeros the rest, so grouping by date sums
             ' each category per day. UNION ALL matches columns by position, not alias, so every
             ' branch must keep the first branch's column order, with Cash last.
-            Dim DbAdapter2 = New SqlClient.SqlDataAdapter(
+            Dim dailyAdapter = New SqlClient.SqlDataAdapter(
 "select a. Receipt_Date
 , sum(TotalRec) AS TotalRec
 , sum(Totalref) AS Totalref
@@ -198,12 +198,12 @@ where  receipt_type in ('F') AND Receipt_Date BETWEEN @FromDate and @ToDate and 
 group by a.Receipt_Date
 ORDER BY Receipt_Date  ASC
 ", Conn)
-            DbAdapter2.SelectCommand.Parameters.Add("@FromDate", SqlDbType.Date).Value = CDate(From_dtp.EditValue)
-            DbAdapter2.SelectCommand.Parameters.Add("@ToDate", SqlDbType.Date).Value = CDate(ToDate_dtp.EditValue)
+            dailyAdapter.SelectCommand.Parameters.Add("@FromDate", SqlDbType.Date).Value = CDate(From_dtp.EditValue)
+            dailyAdapter.SelectCommand.Parameters.Add("@ToDate", SqlDbType.Date).Value = CDate(ToDate_dtp.EditValue)
             ' Rows must fall inside both the picked range and the global gFromDate to gToDate
             ' window.
-            DbAdapter2.SelectCommand.Parameters.Add("@gFromDate", SqlDbType.Date).Value = gFromDate
-            DbAdapter2.SelectCommand.Parameters.Add("@gToDate", SqlDbType.Date).Value = gTodate
+            dailyAdapter.SelectCommand.Parameters.Add("@gFromDate", SqlDbType.Date).Value = gFromDate
+            dailyAdapter.SelectCommand.Parameters.Add("@gToDate", SqlDbType.Date).Value = gTodate
 
             Dim Ds As DataSet = New DataSet
             Dim report As XtraReport = New rptClosingMonth()
@@ -224,7 +224,7 @@ ORDER BY Receipt_Date  ASC
             report.Parameters("ParamFirstIda3").Visible = False
             report.Parameters("pOpeningBal").Visible = False
 
-            DbAdapter2.Fill(Ds, "DataTable7")
+            dailyAdapter.Fill(Ds, "DataTable7")
 
             ' An empty result clears the viewer and returns before the wait form is shown, so no
             ' PDF is written and nothing is sent.
@@ -235,7 +235,7 @@ ORDER BY Receipt_Date  ASC
             End If
 
             report.DataSource = Ds
-            report.DataAdapter = DbAdapter2
+            report.DataAdapter = dailyAdapter
             report.DataMember = "DataTable7"
 
 
@@ -295,8 +295,8 @@ ORDER BY Receipt_Date  ASC
             mainPDFPath.GetRequestStream().Write(Data, 0, Data.Length)
             ' GetResponse throws on an error status, which lands in the handler below. Otherwise
             ' the reply is only written to the console, and success is reported whatever it says.
-            Dim sr1 As New StreamReader(mainPDFPath.GetResponse().GetResponseStream())
-            Console.WriteLine(sr1.ReadToEnd())
+            Dim replyReader As New StreamReader(mainPDFPath.GetResponse().GetResponseStream())
+            Console.WriteLine(replyReader.ReadToEnd())
             MainForm.SplashScreenManager2.CloseWaitForm()
 
             DevExpress.XtraEditors.XtraMessageBox.Show("تم إرسال الملف بنجاح", "PDF", MessageBoxButtons.OK, MessageBoxIcon.Information)
