@@ -530,22 +530,22 @@ Partial Public Class PersonForm
             GuestType_CMB.DisplayMember = "Text"
             GuestType_CMB.ValueMember = "Value"
 
-            Dim oTable1 As New DataTable
-            oTable1.Columns.Add("Text", GetType(System.String))
-            oTable1.Columns.Add("Value", GetType(System.Int32))
+            Dim guestTypes As New DataTable
+            guestTypes.Columns.Add("Text", GetType(System.String))
+            guestTypes.Columns.Add("Value", GetType(System.Int32))
 
 
             While dr.Read
 
                 If gLang = "ar" Then
-                    oTable1.Rows.Add(dr("gtype_name_ar").ToString, dr("gtype_id"))
+                    guestTypes.Rows.Add(dr("gtype_name_ar").ToString, dr("gtype_id"))
                 Else
-                    oTable1.Rows.Add(dr("gtype_name").ToString, dr("gtype_id"))
+                    guestTypes.Rows.Add(dr("gtype_name").ToString, dr("gtype_id"))
                 End If
 
             End While
 
-            GuestType_CMB.DataSource = oTable1
+            GuestType_CMB.DataSource = guestTypes
             ' Setting SelectedIndex to 0 throws when the table has no rows, which ends the method
             ' through the Catch.
             GuestType_CMB.SelectedIndex = 0
@@ -564,14 +564,14 @@ Partial Public Class PersonForm
 
             dr = cmd.ExecuteReader
 
-            Dim oTable2 As New DataTable
-            oTable2.Columns.Add("Text", GetType(System.String))
-            oTable2.Columns.Add("Value", GetType(System.Int32))
+            Dim nationalities As New DataTable
+            nationalities.Columns.Add("Text", GetType(System.String))
+            nationalities.Columns.Add("Value", GetType(System.Int32))
 
 
             While dr.Read
 
-                oTable2.Rows.Add(dr("n_name1").ToString, dr("n_id"))
+                nationalities.Rows.Add(dr("n_name1").ToString, dr("n_id"))
 
                 ' If several rows have n_default set, the last one read wins. A NULL n_default
                 ' makes CBool throw.
@@ -582,7 +582,7 @@ Partial Public Class PersonForm
             End While
 
 
-            Nationality_CMB.DataSource = oTable2
+            Nationality_CMB.DataSource = nationalities
 
             Nationality_CMB.DisplayMember = "Text"
             Nationality_CMB.ValueMember = "Value"
@@ -600,18 +600,18 @@ Partial Public Class PersonForm
             GuestCategoryComboBox.DisplayMember = "Text"
             GuestCategoryComboBox.ValueMember = "Value"
 
-            Dim oTable4 As New DataTable
-            oTable4.Columns.Add("Text", GetType(System.String))
-            oTable4.Columns.Add("Value", GetType(System.Int32))
+            Dim guestCategories As New DataTable
+            guestCategories.Columns.Add("Text", GetType(System.String))
+            guestCategories.Columns.Add("Value", GetType(System.Int32))
 
 
             While dr.Read
 
-                oTable4.Rows.Add(dr("gc_name").ToString, dr("gc_id"))
+                guestCategories.Rows.Add(dr("gc_name").ToString, dr("gc_id"))
 
             End While
 
-            GuestCategoryComboBox.DataSource = oTable4
+            GuestCategoryComboBox.DataSource = guestCategories
             GuestCategoryComboBox.SelectedIndex = 0
 
 

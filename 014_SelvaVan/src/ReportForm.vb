@@ -227,13 +227,13 @@ Public Class ReportForm
                 oTable.LogOnInfo.ConnectionInfo = oConInf
                 oTable.ApplyLogOnInfo(oTable.LogOnInfo)
             Next
-            Dim oTable2 As Table
+            Dim subTable As Table
             ' Subreport tables are not in the main report's table list, so without this loop
             ' subreports keep the connection stored in the template.
             For Each oRpt As ReportDocument In oReport.Subreports
-                For Each oTable2 In oRpt.Database.Tables
-                    oTable2.LogOnInfo.ConnectionInfo = oConInf
-                    oTable2.ApplyLogOnInfo(oTable2.LogOnInfo)
+                For Each subTable In oRpt.Database.Tables
+                    subTable.LogOnInfo.ConnectionInfo = oConInf
+                    subTable.ApplyLogOnInfo(subTable.LogOnInfo)
                 Next
             Next
 
@@ -301,11 +301,11 @@ Public Class ReportForm
                 oTable.LogOnInfo.ConnectionInfo = oConInf
                 oTable.ApplyLogOnInfo(oTable.LogOnInfo)
             Next
-            Dim oTable2 As Table
+            Dim subTable As Table
             For Each oRpt As ReportDocument In oReport.Subreports
-                For Each oTable2 In oRpt.Database.Tables
-                    oTable2.LogOnInfo.ConnectionInfo = oConInf
-                    oTable2.ApplyLogOnInfo(oTable2.LogOnInfo)
+                For Each subTable In oRpt.Database.Tables
+                    subTable.LogOnInfo.ConnectionInfo = oConInf
+                    subTable.ApplyLogOnInfo(subTable.LogOnInfo)
                 Next
             Next
             If CrystalReportViewer1.LogOnInfo IsNot Nothing Then
