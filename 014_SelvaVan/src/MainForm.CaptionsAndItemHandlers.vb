@@ -227,10 +227,10 @@ Partial Public Class MainForm
     Public Sub fillcomboxEdit()
         Try
             Dim associatedAdapter = New SqlDataAdapter("SELECT  wh_name , wh_id  FROM [Baha1].dbo.[vCombinedConfig] ORDER BY wh_delivery ", Conn)
-            Dim dTab1 As New DataTable()
-            associatedAdapter.Fill(dTab1)
+            Dim branchTable As New DataTable()
+            associatedAdapter.Fill(branchTable)
 
-            CheckedComboBoxEdit1.Properties.DataSource = dTab1
+            CheckedComboBoxEdit1.Properties.DataSource = branchTable
             CheckedComboBoxEdit1.Properties.ValueMember = "wh_id"
             CheckedComboBoxEdit1.Properties.DisplayMember = "wh_name"
 

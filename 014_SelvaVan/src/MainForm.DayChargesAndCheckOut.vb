@@ -64,13 +64,13 @@ Partial Public Class MainForm
         Dim lodgingTax As Decimal
         Dim dayTotal As Decimal
         Dim sqlstr As String
-        Dim sqlstr5 As String
+        Dim daySql As String
 
         mNow_Time = (Now.Hour * 60) + Now.Minute
 
 
         sqlstr = ""
-        sqlstr5 = ""
+        daySql = ""
 
         Try
             Using sqlCmd As New System.Data.SqlClient.SqlCommand("select checkedoutdate, wh_checkouttime  from config", Conn)
@@ -205,12 +205,12 @@ Partial Public Class MainForm
                                             ' A booking with no h_bookingdays rows returns NULL
                                             ' here. Assigning that to a Date throws, so the
                                             ' booking is logged and skipped.
-                                            sqlstr5 = "Select max(dv_date) as dvdate2 from h_bookingdays where b_id = " & ReadAgain("b_id")
+                                            daySql = "Select max(dv_date) as dvdate2 from h_bookingdays where b_id = " & ReadAgain("b_id")
                                             Dim lastDate As Date
-                                            Using lastDateCmd As New SqlClient.SqlCommand(sqlstr5, Conn)
+                                            Using lastDateCmd As New SqlClient.SqlCommand(daySql, Conn)
                                                 lastDate = lastDateCmd.ExecuteScalar
                                             End Using
-                                            Dim ii As Integer = 1
+                                            Dim dayOffset As Integer = 1
                                             rent = ReadAgain("rentalamount")
                                             factor = 1
                                             price = 0
@@ -250,8 +250,8 @@ Partial Public Class MainForm
                                             ' three rows. The date goes through a short-date
                                             ' string and back to drop the time part, so it depends
                                             ' on the current culture parsing its own format.
-                                            Do While CDate(DateAdd(DateInterval.Day, ii, lastDate).ToShortDateString()) <= newdv_date
-                                                sqlstr5 = "insert into h_bookingdays (b_uploaded, dv_datetime, b_id, a_id, dv_date, dv_price, dv_lodgingtax, dv_vat, dv_total, bdUserName, wh_id, floor_id) " &
+                                            Do While CDate(DateAdd(DateInterval.Day, dayOffset, lastDate).ToShortDateString()) <= newdv_date
+                                                daySql = "insert into h_bookingdays (b_uploaded, dv_datetime, b_id, a_id, dv_date, dv_price, dv_lodgingtax, dv_vat, dv_total, bdUserName, wh_id, floor_id) " &
                                                         " values(NULL, " &
                                                         "GETDATE()," &
                                                         ReadAgain("b_id") & ", " &
@@ -264,11 +264,11 @@ Partial Public Class MainForm
                                                         "@bdUserName" & "," &
                                                           gWh_ID & "," &
                                                          "@floor_id)"
-                                                Using cmd2 As New SqlClient.SqlCommand(sqlstr5, Conn)
+                                                Using cmd2 As New SqlClient.SqlCommand(daySql, Conn)
                                                     ' The SqlDbType passed to AddWithValue is only an
                                                     ' initial value. The .Value set right after replaces
                                                     ' it.
-                                                    cmd2.Parameters.AddWithValue("@dv_date", SqlDbType.Date).Value = DateAdd(DateInterval.Day, ii, lastDate)
+                                                    cmd2.Parameters.AddWithValue("@dv_date", SqlDbType.Date).Value = DateAdd(DateInterval.Day, dayOffset, lastDate)
                                                     ' Only warehouse 860 stores MyFloorID. Every other
                                                     ' warehouse stores floor 0.
                                                     If gWh_ID = 860 Then
@@ -286,7 +286,7 @@ Partial Public Class MainForm
                                                 ' count and gtodate to tomorrow: with gfromdate on
                                                 ' the 1st and today the 4th, days = 3 + 1 = 4 and
                                                 ' gtodate = the 5th.
-                                                sqlstr5 = "UPDATE h_bookings set  " &
+                                                daySql = "UPDATE h_bookings set  " &
                                           "days= datediff( DAY , gfromdate, convert( date, getdate())) " &
                                           " + 1, " &
                                           " gtodate = DateAdd(Day, 1,  Convert( Date, getdate())) " &
@@ -294,14 +294,14 @@ Partial Public Class MainForm
                                                 ' The room balance is recalculated after each posted
                                                 ' day, not once per booking.
                                                 FCalcRoomBalance(ReadAgain("b_id"))
-                                                ii += 1
+                                                dayOffset += 1
                                             Loop
 
 
-                                            ' If the loop posted no day, sqlstr5 still holds the
+                                            ' If the loop posted no day, daySql still holds the
                                             ' SELECT max(dv_date) query, so this runs that SELECT
                                             ' and no booking is updated.
-                                            Using cmd3 As New SqlClient.SqlCommand(sqlstr5, Conn)
+                                            Using cmd3 As New SqlClient.SqlCommand(daySql, Conn)
                                                 cmd3.ExecuteNonQuery()
                                             End Using
                                         Catch ex4 As Exception

@@ -77,13 +77,13 @@ Partial Public Class MainForm
 
         Else
             '2-----------------------------------------------------------------------
-            Dim en_n As String = ""
+            Dim boardSql As String = ""
             Dim en_name As String = ""
 
             Try
                 ' A UNION takes its column names from the first branch. The unnamed and v_total
                 ' columns below therefore still land in x and Total.
-                en_n = "SELECT a.a_id, a.a_name, a.a_name_ar, a.a_floorId, a.a_price_dp, a.a_price_d, a.a_price_dm, a.a_price_m, a.a_price_mm, a.a_price_h, a.a_price_hm, a.a_price_daily, a.a_price_monthly, a.a_status, a.Booking_id, b.GToDate, atype.atype_name, b.fromdate,c.ch_name," &
+                boardSql = "SELECT a.a_id, a.a_name, a.a_name_ar, a.a_floorId, a.a_price_dp, a.a_price_d, a.a_price_dm, a.a_price_m, a.a_price_mm, a.a_price_h, a.a_price_hm, a.a_price_daily, a.a_price_monthly, a.a_status, a.Booking_id, b.GToDate, atype.atype_name, b.fromdate,c.ch_name," &
                         " b.Customer_id, b.b_calcbalance, b.rental, b.GFromDate, b.Calendar, a.Roomcolor, a.atype_id, b.rental_n, x.b_id," &
                         " Sum(x.x) AS TOT, SUM(Total) AS MyTOTAL, SUM(Total) - Sum(x.x) AS NET" &
                 " FROM dbo.h_apartment AS a" &
@@ -111,8 +111,8 @@ Partial Public Class MainForm
                     en_name = "ORDER BY show_order"
                 End If
 
-                en_n = en_n & en_name
-                adapter = New SqlClient.SqlDataAdapter(en_n, Conn)
+                boardSql = boardSql & en_name
+                adapter = New SqlClient.SqlDataAdapter(boardSql, Conn)
                 adapter.Fill(gDataset, "Apartments")
             Catch ex As Exception
 
@@ -234,20 +234,20 @@ Partial Public Class MainForm
     Public Shared Sub ReOrganise(ByVal panel As FlowLayoutPanel)
         Dim intWidth As Integer = 0
         Dim intHeight As Integer = 0
-        Dim CTRLCOUNT As Integer = 0
+        Dim controlCount As Integer = 0
         Dim ctrl As Control = Nothing
 
         'IMPORTANT PART
         panel.SuspendLayout()
 
         'GETS CONTROLS COUNT
-        CTRLCOUNT = panel.Controls.Count
+        controlCount = panel.Controls.Count
 
         'WIDTH OF A CONTROL TIMES THE CONTROLS COUNT
         For Each ctrl In panel.Controls()
             ' Each pass overwrites intWidth. The result is the last control's width times the
             ' count: four buttons with the last one 40 wide give 160. An empty panel gets width 0.
-            intWidth = ctrl.Width * CTRLCOUNT
+            intWidth = ctrl.Width * controlCount
         Next ctrl
 
         'ASSIGN
