@@ -564,8 +564,8 @@ Partial Public Class HBookingFrm
         ' A failure here is swallowed, and Hall_CMB stays unfilled. The list is ordered by name,
         ' so index 0 is the first apartment alphabetically.
         Try
-            Dim sql3 As String = "SELECT a_id, a_name   FROM h_apartment order by a_name"
-            Using cmd3 As SqlCommand = New SqlCommand(sql3, Conn)
+            Dim apartmentsSql As String = "SELECT a_id, a_name   FROM h_apartment order by a_name"
+            Using cmd3 As SqlCommand = New SqlCommand(apartmentsSql, Conn)
                 Using dr3 As SqlDataReader = cmd3.ExecuteReader()
                     Hall_CMB.Items.Clear()
                     Dim ApartmentList = New DataTable()

@@ -53,12 +53,12 @@ Partial Public Class HBookingFrm
             End If
             Dim cmd As New SqlClient.SqlCommand
             cmd.Connection = Conn
-            Dim c2 As String = ""
+            Dim customerChNo As String = ""
             Try
                 ' If this lookup fails, the error is swallowed and the booking is saved with an
                 ' empty customer number.
                 Using cmd2 As New SqlClient.SqlCommand("select ch_no from h_customer where ch_id=" & _CustomerId, Conn)
-                    c2 = cmd2.ExecuteScalar()
+                    customerChNo = cmd2.ExecuteScalar()
                 End Using
 
             Catch ex99 As Exception
@@ -96,7 +96,7 @@ Partial Public Class HBookingFrm
             cmd.Parameters.AddWithValue("@Customer_id", _CustomerId)
 
 
-            cmd.Parameters.AddWithValue("@ch_num", c2)
+            cmd.Parameters.AddWithValue("@ch_num", customerChNo)
             If Hourly_RB.Checked Then
                 cmd.Parameters.AddWithValue("@Rental", "h")
             ElseIf Daily_RB.Checked Then

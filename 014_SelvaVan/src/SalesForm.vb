@@ -22,10 +22,10 @@ Public Class SalesForm
         End Try
         Try
             Dim sqlText As String = ""
-            Dim AdaptersT As New SqlClient.SqlDataAdapter
+            Dim servicesAdapter As New SqlClient.SqlDataAdapter
             sqlText = "SELECT * from h_ServiceTrans"
-            AdaptersT = New SqlClient.SqlDataAdapter(sqlText, Conn)
-            AdaptersT.Fill(s_Dataset, "Services")
+            servicesAdapter = New SqlClient.SqlDataAdapter(sqlText, Conn)
+            servicesAdapter.Fill(s_Dataset, "Services")
         Catch ex As Exception
             XtraMessageBox.Show(ex.Message)
         End Try
