@@ -142,21 +142,21 @@ Partial Public Class ReceiptFRM
   ''' </summary>
   Public Function convertTohex(mtag As String, mtxt As String) As String
 
-    Dim phextxt As String = ""
-    Dim tempString As String
+    Dim lengthHex As String = ""
+    Dim valueHex As String
 
     'Reset Global Variables
     decValue = 0
 
     'Convert to Hex Define Tag Hex +0d+00000011 
-    tempString = StrToHex(mtxt)
-    phextxt = Hex(decValue)
+    valueHex = StrToHex(mtxt)
+    lengthHex = Hex(decValue)
     ' Pads the length to two digits, so 5 gives "05".
-    If Len(phextxt) = 1 Then
-      phextxt = "0" & phextxt
+    If Len(lengthHex) = 1 Then
+      lengthHex = "0" & lengthHex
     End If
 
-    Return mtag & phextxt & tempString
+    Return mtag & lengthHex & valueHex
 
   End Function
 
