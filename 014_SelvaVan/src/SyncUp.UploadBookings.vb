@@ -61,15 +61,15 @@ Partial Public Class SyncUp
                             Catch ex As Exception
                                 bperson = 1
                             End Try
-                            Dim ngen As String = "0"
-                            Dim ngty As String = "0"
+                            Dim GCode As String = "0"
+                            Dim GType As String = "0"
                             Dim n_id As String = "0"
-                            Dim nplate As String = ""
+                            Dim ShortName As String = ""
                             Try
                                 Using cmdper As New SqlCommand("select ch_gender from h_bookings as b inner join h_customer as c on b.customer_id = c.ch_id where b_id = @bid", Conn)
                                     cmdper.Parameters.AddWithValue("@bid", bid)
-                                    ngen = cmdper.ExecuteScalar.ToString
-                                    If Len(ngen) < 1 Then ngen = "1"
+                                    GCode = cmdper.ExecuteScalar.ToString
+                                    If Len(GCode) < 1 Then GCode = "1"
 
                                 End Using
                             Catch ex As Exception
@@ -80,7 +80,7 @@ Partial Public Class SyncUp
                                     cmdgt.Parameters.AddWithValue("@bid", bid)
                                     ' A DBNull gtype_id becomes an empty string and is sent empty.
                                     ' A missing customer row throws and leaves the default "0".
-                                    ngty = cmdgt.ExecuteScalar.ToString
+                                    GType = cmdgt.ExecuteScalar.ToString
 
                                 End Using
                             Catch ex As Exception
@@ -97,7 +97,7 @@ Partial Public Class SyncUp
                                 MsgBox("uploadbooking:3:" & ex.Message)
                             End Try
 
-                            Dim porder As Int16 = 2
+                            Dim defaultVpId As Int16 = 2
                             Dim bno As String = IIf(IsDBNull(dtrs.Item("B_No")), "", dtrs.Item("b_no"))
                             Dim bnon As String = IIf(IsDBNull(dtrs.Item("B_Non")), "", dtrs.Item("B_Non"))
                             Dim bkey As String = IIf(IsDBNull(dtrs.Item("B_key")), "", dtrs.Item("b_key"))
@@ -225,8 +225,8 @@ Partial Public Class SyncUp
                             Dim ostr4 As String = "&wh_id=" & gWh_ID.ToString() &
                              "&bookingclosed=" & bbookinclosed.ToString()
                             Dim ostr5 As String = "&b_persons=" & bperson.ToString() &
-                                        "&ch_gender=" & ngen.ToString() &
-                                        "&gtype_id=" & ngty.ToString() &
+                                        "&ch_gender=" & GCode.ToString() &
+                                        "&gtype_id=" & GType.ToString() &
                                         "&n_id=" & n_id.ToString() &
                                     "&bcout=" & bctime.ToString &
                                     "&hb_checkoutdate=" & bctdate.ToString &
