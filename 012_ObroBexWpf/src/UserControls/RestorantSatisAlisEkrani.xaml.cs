@@ -134,11 +134,10 @@ public partial class RestorantSatisAlisEkrani : UserControl
 			}
 			secilisepet = value;
 			secilisepet.IsSecilimi = true;
-			DPV_STOKLAR dPV_STOKLAR = (DPV_STOKLAR)secilisepet.Tag;
-			string pLU = dPV_STOKLAR.PLU;
+			DPV_STOKLAR stok = (DPV_STOKLAR)secilisepet.Tag;
 			// The item's Tag must hold a DPV_STOKLAR; a PLU of "2" marks a weighed product, the
 			// only kind that gets the scale button.
-			if (pLU == "2")
+			if (stok.PLU == "2")
 			{
 				btn_sepet_urun_terazi.Visibility = Visibility.Visible;
 			}
@@ -441,12 +440,12 @@ public partial class RestorantSatisAlisEkrani : UserControl
 		}
 		MouseMove += AraSatis_MouseMove;
 		Loaded += AraSatis_Loaded;
-		bool? mUSTERI_EKRANI_AKTIF = Genel.AYARLAR.MUSTERI_EKRANI_AKTIF;
-		if (mUSTERI_EKRANI_AKTIF.HasValue )
+		bool? musteriEkraniAktif = Genel.AYARLAR.MUSTERI_EKRANI_AKTIF;
+		if (musteriEkraniAktif.HasValue )
 		{
-			mUSTERI_EKRANI_AKTIF = Genel.AYARLAR.MUSTERI_EKRANI_AKTIF;
+			musteriEkraniAktif = Genel.AYARLAR.MUSTERI_EKRANI_AKTIF;
 			// The customer display is started on Loaded only when the setting is explicitly true.
-			if (mUSTERI_EKRANI_AKTIF == true)
+			if (musteriEkraniAktif == true)
 			{
 				Loaded += delegate
 				{
