@@ -213,19 +213,18 @@ namespace ObroBex.BLL
 
             string hostName = ayarlar.ERP_SQL_ADRESS;
             string Sifre = ayarlar.ERP_SQL_PASSWORD;
-            // Despite the name Db, this holds the SQL user and is used as the user id.
-            string Db = ayarlar.ERP_SQL_USER;
+            string sqlUser = ayarlar.ERP_SQL_USER;
             string DbName = ayarlar.ERP_DBNAME;
 
             // Firm and period numbers are passed to the model constructor as strings.
-            ObroBexLogoModel context2 = new ObroBexLogoModel(ayarlar.ERP_FIRMA_NO.ToString(), ayarlar.ERP_FIRMA_DONEM_NO.ToString());
+            ObroBexLogoModel erpContext = new ObroBexLogoModel(ayarlar.ERP_FIRMA_NO.ToString(), ayarlar.ERP_FIRMA_DONEM_NO.ToString());
 
-            var connectionString = string.Format("data source={0};initial catalog={1};persist security info=True;user id={2};password={3};TrustServerCertificate=True;", hostName, DbName, Db, Sifre);
+            var connectionString = string.Format("data source={0};initial catalog={1};persist security info=True;user id={2};password={3};TrustServerCertificate=True;", hostName, DbName, sqlUser, Sifre);
             // The connection string replaces whatever the context was constructed with, so the
             // settings row decides which server and database are used.
-            context2.Database.Connection.ConnectionString = connectionString;
+            erpContext.Database.Connection.ConnectionString = connectionString;
 
-            return context2;
+            return erpContext;
 
         }
 

@@ -68,14 +68,14 @@ namespace ObroBex.Wpf.Popup
             var user = ayar.ERP_SQL_USER;
             var db = ayar.ERP_DBNAME;
 
-            ObroBexLogoModel context2 = new ObroBexLogoModel(ayar.ERP_FIRMA_NO.ToString(), ayar.ERP_FIRMA_DONEM_NO.ToString());
-            context2.Configuration.ProxyCreationEnabled = false;
-            context2.Configuration.LazyLoadingEnabled = false;
+            ObroBexLogoModel erpContext = new ObroBexLogoModel(ayar.ERP_FIRMA_NO.ToString(), ayar.ERP_FIRMA_DONEM_NO.ToString());
+            erpContext.Configuration.ProxyCreationEnabled = false;
+            erpContext.Configuration.LazyLoadingEnabled = false;
 
             string erpString = string.Format("data source={0};initial catalog={1};persist security info=True;user id={2};password={3};TrustServerCertificate=True;", address, db, user, password);
 
-            context2.Database.Connection.ConnectionString = erpString;
-            return context2;
+            erpContext.Database.Connection.ConnectionString = erpString;
+            return erpContext;
         }
         /// <summary>
         /// This is async void and is not awaited by the constructor, so CODE is filled in after
