@@ -92,7 +92,7 @@ namespace ObroBex.BLL
                             short intStatus = 0;
                             short sourceIndex = 3;
                             short CompInvTyp = 4;
-                            short trcode2 = 38;
+                            short clfTrcode = 38;
                             short sign = 0;
 
                             // Mapping by receipt TRCODE: 1 sets group 1 and ledger code 31; 2 sets
@@ -105,7 +105,7 @@ namespace ObroBex.BLL
                                 trcode = 1;
                                 intStatus = 12;
                                 sourceIndex = 1;
-                                trcode2 = 31;
+                                clfTrcode = 31;
                                 sign = 1;
                                 CompInvTyp = 1;
                             }
@@ -114,7 +114,7 @@ namespace ObroBex.BLL
                                 trcode = 2;
                                 intStatus = 12;
                                 sourceIndex = 1;
-                                trcode2 = 32;
+                                clfTrcode = 32;
                                 sign = 1;
                                 CompInvTyp = 1;
                             }
@@ -124,19 +124,19 @@ namespace ObroBex.BLL
                                 sourceIndex = 1;
                                 CompInvTyp = 1;
                                 intStatus = 12;
-                                trcode2 = 33;
+                                clfTrcode = 33;
                                 sign = 1;
                             }
                             if (fis.TRCODE == 6)
                             {
                                 grpcode = 1;
                                 trcode = 6;
-                                trcode2 = 36;
+                                clfTrcode = 36;
                             }
                             if (fis.TRCODE == 7)
                             {
                                 trcode = 7;
-                                trcode2 = 37;
+                                clfTrcode = 37;
                             }
                             // convertedDate falls back to the current time only for the packed
                             // time fields. DATE_ itself is read with .Value below, so a receipt
@@ -1032,7 +1032,7 @@ namespace ObroBex.BLL
                             throw;
                         }
 
-                        // Customer ledger line: ledger type trcode2 and sign both come from the
+                        // Customer ledger line: ledger type clfTrcode and sign both come from the
                         // TRCODE mapping above. Amount and transaction net are the receipt's net
                         // total.
                         LOGO_CLFLINE clfLine = new LOGO_CLFLINE();
@@ -1041,7 +1041,7 @@ namespace ObroBex.BLL
                         clfLine.AMOUNT = fis.NETTOTAL;
                         clfLine.CLIENTREF = fis.CLIENTREF;
                         clfLine.DATE_ = fat.DATE_;
-                        clfLine.TRCODE = trcode2;
+                        clfLine.TRCODE = clfTrcode;
                         clfLine.SOURCEFREF = logoInvoice.LOGICALREF;
                         // Ledger time is taken from the stored invoice, so it matches the
                         // invoice's packed time.

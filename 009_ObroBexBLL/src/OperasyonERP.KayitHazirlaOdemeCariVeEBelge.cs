@@ -216,12 +216,12 @@ namespace ObroBex.BLL
             LOGO_EARCHIVEDET erpEarchiveDet = new LOGO_EARCHIVEDET();
 
             // INSTEADOFDESP is 0 unless the customer record carries a value.
-            short instead1 = 0;
+            short insteadOfDesp = 0;
             if (cari != null)
             {
                 if (cari.INSTEADOFDESP.HasValue)
                 {
-                    instead1 = cari.INSTEADOFDESP.Value;
+                    insteadOfDesp = cari.INSTEADOFDESP.Value;
                 }
             }
 
@@ -268,7 +268,7 @@ namespace ObroBex.BLL
             erpEarchiveDet.TOWN = cari.TOWN == null ? "" : cari.TOWN; //varchar(40)
             erpEarchiveDet.EMAILADDR = cari.EMAILADDR == null ? "" : cari.EMAILADDR; //varchar(127)
             erpEarchiveDet.ISPERCURR = 0; //tinyint
-            erpEarchiveDet.INSTEADOFDESP = instead1; //tinyint
+            erpEarchiveDet.INSTEADOFDESP = insteadOfDesp; //tinyint
             erpEarchiveDet.TAXOFFICE = cari.TAXOFFICE == null ? "" : cari.TAXOFFICE; //varchar(40)
             erpEarchiveDet.TELCODES1 = cari.TELCODES1 == null ? "" : cari.TELCODES1; //varchar(10)
             erpEarchiveDet.TELCODES2 = cari.TELCODES2 == null ? "" : cari.TELCODES2; //varchar(10)
@@ -307,25 +307,25 @@ namespace ObroBex.BLL
         {
             LOGO_EINVOICEDET erpLOGO_EINVOICEDET = new LOGO_EINVOICEDET();
 
-            short einvoicetyp1 = 0;
-            // profileid1 is never reassigned, so every row gets profile 1.
-            short profileid1 = 1; // INVOICE ---- 2-? basic, 3-? tamilge, 4-? SGK
+            short einvoiceTyp = 0;
+            // profileId is never reassigned, so every row gets profile 1.
+            short profileId = 1; // INVOICE ---- 2-? basic, 3-? tamilge, 4-? SGK
 
             // A customer EINVOICETYP of exactly 1 gives 2; any other value, including 0 or null,
             // gives 1.
             if (cari.EINVOICETYP == 1)
             {
-                einvoicetyp1 = 2; //EARCHIVE
+                einvoiceTyp = 2; //EARCHIVE
             }
             else
             {
-                einvoicetyp1 = 1; //EINVOICE
+                einvoiceTyp = 1; //EINVOICE
             }
 
             erpLOGO_EINVOICEDET.INVOICEREF = invoiceRef;
             erpLOGO_EINVOICEDET.STFREF = stficheRef;
-            erpLOGO_EINVOICEDET.EINVOICETYP = einvoicetyp1; //tinyint
-            erpLOGO_EINVOICEDET.PROFILEID = profileid1; //tinyint
+            erpLOGO_EINVOICEDET.EINVOICETYP = einvoiceTyp; //tinyint
+            erpLOGO_EINVOICEDET.PROFILEID = profileId; //tinyint
             erpLOGO_EINVOICEDET.ESTATUS = 0; //tinyint
             erpLOGO_EINVOICEDET.EDESCRIPTION = ""; //varchar(200)
             erpLOGO_EINVOICEDET.EDURATION = 0; //float
