@@ -276,8 +276,8 @@ namespace ObroBex.Wpf.Popup
                         serial1.WriteTimeout = 5000;
                         string ESCSequence = "KEY17";
                         string endLine = "\r\n";// \n 0x0A -   \r 0x0D
-                        byte[] write1 = { 0xAF };
-                        byte[] write2 = { 0x23 };
+                        byte[] dara = { 0xAF };
+                        byte[] sifirla = { 0x23 };
 
                         try
                         {
@@ -285,7 +285,7 @@ namespace ObroBex.Wpf.Popup
                             // them. A null or closed port sends nothing and shows nothing.
                             serial1.Write(ESCSequence);
                             Thread.Sleep(1);
-                            serial1.Write(write1, 0, 1);
+                            serial1.Write(dara, 0, 1);
                             Thread.Sleep(1);
                             serial1.Write(endLine);
                             Thread.Sleep(1);

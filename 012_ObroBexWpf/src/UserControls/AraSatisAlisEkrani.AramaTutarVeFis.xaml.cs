@@ -675,20 +675,20 @@ namespace ObroBex.Wpf.UserControls
                 if (serial1.IsOpen == true)
                 {
                     serial1.WriteTimeout = 5000;
-                    string key1 = "KEY17";
-                    string key2 = "\r\n";
-                    byte[] data = { 0xaf };
-                    byte[] dara = { 0x23 };
+                    string ESCSequence = "KEY17";
+                    string endLine = "\r\n";
+                    byte[] dara = { 0xaf };
+                    byte[] sifirla = { 0x23 };
                     try
                     {
                         // The text, the single byte and the line end go out as three separate
                         // writes with 1 ms pauses between them. With the 5000 ms write timeout, a
                         // scale that does not take the data ends in the catch below.
-                        serial1.Write(key1);
+                        serial1.Write(ESCSequence);
                         System.Threading.Thread.Sleep(1);
-                        serial1.Write(data, 0, 1);
+                        serial1.Write(dara, 0, 1);
                         System.Threading.Thread.Sleep(1);
-                        serial1.Write(key2);
+                        serial1.Write(endLine);
                         System.Threading.Thread.Sleep(1);
                     }
                     catch

@@ -192,17 +192,17 @@ namespace ObroBex.Wpf.UserControls
                     // the single byte, then CRLF, with short pauses so the scale reads them as
                     // separate parts.
                     serial1.WriteTimeout = 5000;
-                    String miktarUnit = "KEY17";
-                    string sonek = "\r\n";
+                    String ESCSequence = "KEY17";
+                    string endLine = "\r\n";
                     Byte[] dara = new Byte[] { 0xAF };
                     Byte[] sifirla = new Byte[] { 0x23 };
                     try
                     {
-                        serial1.Write(miktarUnit);
+                        serial1.Write(ESCSequence);
                         Thread.Sleep(1);
                         serial1.Write(dara, 0, 1);
                         Thread.Sleep(1);
-                        serial1.Write(sonek);
+                        serial1.Write(endLine);
                         Thread.Sleep(1);
 
                     }
