@@ -333,8 +333,7 @@ namespace ObroBex.Wpf.Popup
             {
                 // A relative path, so it is resolved against the process working directory. A
                 // missing file shows as an alert.
-                var path = "eylem.cmd";
-                Process.Start(path);
+                Process.Start("eylem.cmd");
             }
             catch (Exception ex)
             {

@@ -120,8 +120,7 @@ namespace ObroBex.Wpf.UserControls
             {
                 // A relative name, so it is resolved from the current working directory. Any
                 // failure to start it is shown as an alert and the sale screen carries on.
-                var microsoftLink = "eylem.cmd";
-                Process.Start(microsoftLink);
+                Process.Start("eylem.cmd");
             }
             catch (Exception ex)
             {

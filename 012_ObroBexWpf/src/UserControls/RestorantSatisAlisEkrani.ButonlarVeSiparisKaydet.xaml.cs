@@ -276,10 +276,9 @@ namespace ObroBex.Wpf.UserControls
         {
             try
             {
-                var label3 = "eylem.cmd";
                 // Starts the command file from the working directory to open the cash drawer. If
                 // the start fails, the error text is shown.
-                System.Diagnostics.Process.Start(label3); // Kasa Çekmecesini Açmak için gerekli komut
+                System.Diagnostics.Process.Start("eylem.cmd"); // Kasa Çekmecesini Açmak için gerekli komut
 
             }
             catch (Exception ex)
