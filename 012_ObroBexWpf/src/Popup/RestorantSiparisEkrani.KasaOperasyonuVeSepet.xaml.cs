@@ -223,17 +223,17 @@ namespace ObroBex.Wpf.Popup
                             OdemeTipi odemetipi = tutar.FirstOrDefault().OdemeTipi;
                             // The device gets the summed amount of each payment group, so two cash
                             // entries of 30 and 20 are sent as one cash payment of 5000.
-                            decimal tutar2 = tutar.Sum(a => a.TahsilatEdilenTutar);
+                            decimal toplam = tutar.Sum(a => a.TahsilatEdilenTutar);
 
                             if (odemetipi == OdemeTipi.NAKIT)
                             {
-                                error = Inpos.InposExt.AddPayment((PaymentType)1, Convert.ToUInt64(tutar2 * 100));
+                                error = Inpos.InposExt.AddPayment((PaymentType)1, Convert.ToUInt64(toplam * 100));
                             }
                             if (odemetipi == OdemeTipi.KREDIKARTI)
                             {
                                 // Card payments are sent with type 0 and then handed to
                                 // inPosIslemi. Only cash and card reach the device.
-                                error = Inpos.InposExt.AddPayment(0, Convert.ToUInt64(tutar2 * 100));
+                                error = Inpos.InposExt.AddPayment(0, Convert.ToUInt64(toplam * 100));
                                 inPosIslemi(odemetipi);
                             }
                         }

@@ -214,14 +214,14 @@ namespace ObroBex.Wpf.UserControls
                             OdemeTipi odemeTipi = odememodu.FirstOrDefault().OdemeTipi;
                             // The register gets the sum of every collection in the group, in minor
                             // units: 100 cash plus 50 cash is sent as 15000.
-                            decimal dtutar = odememodu.Sum(a => a.TahsilatEdilenTutar);
+                            decimal toplam = odememodu.Sum(a => a.TahsilatEdilenTutar);
                             if (odemeTipi == OdemeTipi.Nakit)
                             {
-                                error = InposExt.AddPayment(Inpos.PaymentType.Nakit, Convert.ToUInt64(dtutar * 100));
+                                error = InposExt.AddPayment(Inpos.PaymentType.Nakit, Convert.ToUInt64(toplam * 100));
                             }
                             if (odemeTipi == OdemeTipi.Kart)
                             {
-                                error = InposExt.AddPayment(Inpos.PaymentType.KrediKarti, Convert.ToUInt64(dtutar * 100));
+                                error = InposExt.AddPayment(Inpos.PaymentType.KrediKarti, Convert.ToUInt64(toplam * 100));
                                 inPosIslemi(odemeTipi);
                             }
                         }
