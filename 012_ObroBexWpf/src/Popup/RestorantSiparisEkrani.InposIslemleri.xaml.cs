@@ -314,12 +314,12 @@ namespace ObroBex.Wpf.Popup
                             item.section = item1.KDV == 0 ? (byte)(1) : item1.KDV == 1 ? (byte)2 : item1.KDV == 10 ? (byte)3 : (byte)4;
 
                             item.unit = Unit.Adet;
-                            InposExtError errortest = InposExt.AddSaleItem(timeout, ref item, ref totals);
+                            InposExtError tekSonuc = InposExt.AddSaleItem(timeout, ref item, ref totals);
                             new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "Yazarkasa tek ürün gönderildi", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         else
                         {
-                            InposExtError errortest = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref totals);
+                            InposExtError cokluSonuc = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref totals);
                         }
                         saleItems.count = 0;
                     }
@@ -358,10 +358,10 @@ namespace ObroBex.Wpf.Popup
                         {
                             // Non-card payments close the invoice straight after EndSale, before
                             // the popup is shown.
-                            InposExtError cute = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
+                            InposExtError faturaSonucu = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
 
 
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "ödeme esnasında hata 2" + cute.ToString(), Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "ödeme esnasında hata 2" + faturaSonucu.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
                     }
 
@@ -391,10 +391,10 @@ namespace ObroBex.Wpf.Popup
                                 // For a card payment the invoice is closed only after the operator
                                 // confirms the payment popup. Other payment types close it right
                                 // after EndSale.
-                                InposExtError cute = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
+                                InposExtError faturaSonucu = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
 
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "kasa ödeme " + cute.ToString() + " data:" + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "kasa ödeme " + faturaSonucu.ToString() + " data:" + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
                             }
                         }
@@ -516,15 +516,15 @@ namespace ObroBex.Wpf.Popup
 
 
                                 item2.unit = Unit.Adet;
-                                InposExtError errortest = InposExt.AddSaleItem(timeout, ref item2, ref totals);
+                                InposExtError tekSonuc = InposExt.AddSaleItem(timeout, ref item2, ref totals);
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Tek Ürün Eklendi" + errortest.ToString(), Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Tek Ürün Eklendi" + tekSonuc.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                             else
                             {
-                                InposExtError errortest = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref totals);
+                                InposExtError cokluSonuc = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref totals);
 
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 çoklu Ürün Eklendi" + errortest.ToString(), Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 çoklu Ürün Eklendi" + cokluSonuc.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
                             }
                             saleItems.count = 0;
@@ -565,7 +565,7 @@ namespace ObroBex.Wpf.Popup
 
                             if (_anaEkran.bilgiFisiAktif == 1)
                             {
-                                InposExtError cute = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
+                                InposExtError faturaSonucu = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
                             }
                         }
 
@@ -590,10 +590,10 @@ namespace ObroBex.Wpf.Popup
                             {
                                 if (_anaEkran.bilgiFisiAktif == 1)
                                 {
-                                    InposExtError cute = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
+                                    InposExtError faturaSonucu = Inpos.InposExt.EndSaleWithInvoice(ref invoiceData);
 
 
-                                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Kas ödeme Sonlandırıldı" + cute.ToString() + "data: " + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
+                                    new OperasyonManager().Log_Olustur(LogIslemTuru.SATIS, "b0 Kas ödeme Sonlandırıldı" + faturaSonucu.ToString() + "data: " + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
 
                                 }
 

@@ -256,12 +256,12 @@ namespace ObroBex.Wpf.UserControls
                             itm.discountAmount = 0;
                             itm.section = itemsepet.KDV == 0 ? (byte)1 : itemsepet.KDV == 1 ? (byte)2 : itemsepet.KDV == 10 ? (byte)3 : (byte)4;
                             itm.unit = Inpos.Unit.Adet;
-                            InposExtError errr = InposExt.AddSaleItem(timeout, ref itm, ref total);
+                            InposExtError tekSonuc = InposExt.AddSaleItem(timeout, ref itm, ref total);
                             new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "Yazarkasa tek ürün gönderildi", Genel.AktifKullanici().ADI_SOYADI);
                         }
                         else
                         {
-                            InposExtError errr = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref total);
+                            InposExtError cokluSonuc = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref total);
                         }
                         saleItems.count = 0;
                     }
@@ -294,8 +294,8 @@ namespace ObroBex.Wpf.UserControls
                         {
                             // The result is written to the log only. A failed invoice close does
                             // not stop the popup or the till entry.
-                            InposExtError errr = InposExt.EndSaleWithInvoice(ref invoiceData);
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "ödeme esnasında hata 2" + errr.ToString(), Genel.AktifKullanici().ADI_SOYADI);
+                            InposExtError faturaSonucu = InposExt.EndSaleWithInvoice(ref invoiceData);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "ödeme esnasında hata 2" + faturaSonucu.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
                     }
                     this.Opacity = 0.50;
@@ -316,8 +316,8 @@ namespace ObroBex.Wpf.UserControls
                                 // Here EndSaleWithInvoice runs after KasaOperasyonu. The till
                                 // entry already holds the z and receipt numbers, whatever this
                                 // call returns.
-                                InposExtError errr = InposExt.EndSaleWithInvoice(ref invoiceData);
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "kasa ödeme " + errr.ToString() + " data:" + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
+                                InposExtError faturaSonucu = InposExt.EndSaleWithInvoice(ref invoiceData);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "kasa ödeme " + faturaSonucu.ToString() + " data:" + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                         }
                     }
@@ -412,13 +412,13 @@ namespace ObroBex.Wpf.UserControls
                                 itm2.discountAmount = 0;
                                 itm2.section = itemsepet.KDV == 0 ? (byte)1 : itemsepet.KDV == 1 ? (byte)2 : itemsepet.KDV == 10 ? (byte)3 : (byte)4;
                                 itm2.unit = Inpos.Unit.Adet;
-                                InposExtError errr = InposExt.AddSaleItem(timeout, ref itm2, ref total);
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 Tek Ürün Eklendi" + errr.ToString(), Genel.AktifKullanici().ADI_SOYADI);
+                                InposExtError tekSonuc = InposExt.AddSaleItem(timeout, ref itm2, ref total);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 Tek Ürün Eklendi" + tekSonuc.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                             else
                             {
-                                InposExtError errr = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref total);
-                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 çoklu Ürün Eklendi" + errr.ToString(), Genel.AktifKullanici().ADI_SOYADI);
+                                InposExtError cokluSonuc = InposExt.AddMultipleSaleItems(timeout, ref saleItems, ref total);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 çoklu Ürün Eklendi" + cokluSonuc.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                             saleItems.count = 0;
                         }
@@ -444,7 +444,7 @@ namespace ObroBex.Wpf.UserControls
                             InposExt.EndSale(odemeTipi == OdemeTipi.NAKIT ? PaymentType.Nakit : odemeTipi == OdemeTipi.KREDI_KARTI ? PaymentType.Kart : odemeTipi == OdemeTipi.PARA_PUANI ? PaymentType.Cari : PaymentType.AcikHesap);
                             if (_anaEkran.bilgiFisiAktif == 1)
                             {
-                                InposExtError errr = InposExt.EndSaleWithInvoice(ref invoiceData);
+                                InposExtError faturaSonucu = InposExt.EndSaleWithInvoice(ref invoiceData);
                             }
                         }
                         this.Opacity = 0.50;
@@ -464,8 +464,8 @@ namespace ObroBex.Wpf.UserControls
                             {
                                 if (_anaEkran.bilgiFisiAktif == 1)
                                 {
-                                    InposExtError errr = InposExt.EndSaleWithInvoice(ref invoiceData);
-                                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 Kas ödeme Sonlandırıldı" + errr.ToString() + "data: " + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
+                                    InposExtError faturaSonucu = InposExt.EndSaleWithInvoice(ref invoiceData);
+                                    new OperasyonManager().Log_Olustur(LogIslemTuru.POS_Yazarkasa_Satislari, "b0 Kas ödeme Sonlandırıldı" + faturaSonucu.ToString() + "data: " + invoiceData.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                                 }
                                 // This line is logged for every PARA_PUANI sale, whether or not
                                 // the invoice path ran.
