@@ -482,9 +482,7 @@ namespace ObroBex.Wpf.Popup
 
                 }
 
-                var sonuc2 = Classes.JalmevexMessageBox.Confirm("Tahsilatlar gönderilecek. Onaylıyormusunuz ?");
-
-                if (sonuc2)
+                if (Classes.JalmevexMessageBox.Confirm("Tahsilatlar gönderilecek. Onaylıyormusunuz ?"))
                 {
                     Classes.Genel.LoadingPanelOpen();
                     new OperasyonERP().TahsilatlariLogoyaGonder();

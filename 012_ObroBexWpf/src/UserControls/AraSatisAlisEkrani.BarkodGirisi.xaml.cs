@@ -211,8 +211,8 @@ namespace ObroBex.Wpf.UserControls
                                     if (AYARLAR.BAGIMSIZ_KULLANIM == false)
                                     {
                                         Genel.BeepPlay();
-                                        bool sonuc1 = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
-                                        if (sonuc1)
+                                        bool result = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
+                                        if (result)
                                         {
                                             // The new card is prefilled with the 7-character
                                             // prefix. It is then looked up by Barcode only and
@@ -268,8 +268,8 @@ namespace ObroBex.Wpf.UserControls
                                 if (AYARLAR.BAGIMSIZ_KULLANIM == false)
                                 {
                                     Genel.BeepPlay();
-                                    bool sonuc1 = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
-                                    if (sonuc1)
+                                    bool result = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
+                                    if (result)
                                     {
                                         // Here the card is prefilled with the scanned text as both
                                         // Barcode and Code. After saving, the full
@@ -347,8 +347,8 @@ namespace ObroBex.Wpf.UserControls
                                     if (AYARLAR.BAGIMSIZ_KULLANIM == false)
                                     {
                                         Genel.BeepPlay();
-                                        bool sonuc1 = JalmevexMessageBox.Confirm(barkod + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
-                                        if (sonuc1)
+                                        bool result = JalmevexMessageBox.Confirm(barkod + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
+                                        if (result)
                                         {
                                             JalmevexPopup popup = new JalmevexPopup(new StokKartTanimlamaPopup(new DP_STOKLAR() { Barcode = barkod }, true), true);
                                             popup.Baslik = "Stok Karti Ekle";
@@ -412,8 +412,8 @@ namespace ObroBex.Wpf.UserControls
                             if (AYARLAR.BAGIMSIZ_KULLANIM == false)
                             {
                                 Genel.BeepPlay();
-                                bool sonuc1 = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
-                                if (sonuc1)
+                                bool result = JalmevexMessageBox.Confirm(txtBarcode.Text + " Barkodlu Ürün Bulunamadı \n Eklemek İstermisiniz ?");
+                                if (result)
                                 {
                                     JalmevexPopup popup = new JalmevexPopup(new StokKartTanimlamaPopup(new DP_STOKLAR() { Barcode = txtBarcode.Text }, true), true);
                                     popup.Baslik = "Stok Karti Ekle";
