@@ -108,8 +108,7 @@ namespace ObroBex.Wpf.UserControls
                             var invoiceno = sablonBilgileri.SABLONADI + DateTime.Today.Year + sonNumara;
 
                             data.invoiceNo = invoiceno;
-                            var msg = "Bilgi fişi açık işlem devam ediyor";
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msg,
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "Bilgi fişi açık işlem devam ediyor",
                                 Genel.AktifKullanici().ADI_SOYADI);
                         }
                         else
@@ -139,8 +138,7 @@ namespace ObroBex.Wpf.UserControls
                             var invoiceno = sablonBilgileri.SABLONADI + DateTime.Today.Year + sonNumara;
 
                             data.invoiceNo = invoiceno;
-                            var msg = "Bilgi fişi kapalı işlem devam ediyor";
-                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msg,
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "Bilgi fişi kapalı işlem devam ediyor",
                                 Genel.AktifKullanici().ADI_SOYADI);
                             #endregion
                         }
@@ -195,7 +193,7 @@ namespace ObroBex.Wpf.UserControls
                             // Every line is sent as a piece, whatever the stock unit is.
                             item.unit = Unit.piece;
                             InposExt.AddSaleItem(timeout, ref item, ref totals);
-                            var msgba = "Yazarkasa tek ürün gönderildi"; new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msgba, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "Yazarkasa tek ürün gönderildi", Genel.AktifKullanici().ADI_SOYADI);
 
                         }
 
@@ -216,7 +214,7 @@ namespace ObroBex.Wpf.UserControls
                             if (error == InposExtError.TransactionFailed)
                             {
                                 sayac = 0;
-                                var msgwhile = "ödeme esnasında hata" + error.ToString(); new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msgwhile, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "ödeme esnasında hata" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                                 
 
@@ -245,7 +243,7 @@ namespace ObroBex.Wpf.UserControls
                         if (_anaEkran.bilgiFisiAktif == 1)
                         {
                             var faturaSonucu = InposExt.EndSaleWithInvoice(ref data);
-                            var msg = "ödeme esnasında hata 2" + faturaSonucu.ToString(); new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msg, Genel.AktifKullanici().ADI_SOYADI);
+                            new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "ödeme esnasında hata 2" + faturaSonucu.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                         }
                        
 
@@ -297,7 +295,7 @@ namespace ObroBex.Wpf.UserControls
                             if (_anaEkran.bilgiFisiAktif == 1)
                             {
                                 var faturaSonucu = InposExt.EndSaleWithInvoice(ref data);
-                                var msg = "kasa ödeme " + faturaSonucu.ToString()+" data:"+data.ToString(); new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msg, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "kasa ödeme " + faturaSonucu.ToString()+" data:"+data.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                                
                         }
@@ -307,7 +305,7 @@ namespace ObroBex.Wpf.UserControls
                     {
                         // The popup was not confirmed, so nothing is booked and the sale is only
                         // logged as open.
-                        var msg = "ödeme açık"; new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msg, Genel.AktifKullanici().ADI_SOYADI);
+                        new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "ödeme açık", Genel.AktifKullanici().ADI_SOYADI);
 
                     }
                     this.Opacity = 1;
@@ -429,7 +427,7 @@ namespace ObroBex.Wpf.UserControls
                             if (error == InposExtError.TransactionFailed)
                             {
                                 sayac = 0;
-                                var msgwhile = "b0 Ödeme Sonlandırılıyor" + error.ToString(); new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, msgwhile, Genel.AktifKullanici().ADI_SOYADI);
+                                new OperasyonManager().Log_Olustur(LogIslemTuru.Yazarkasa, "b0 Ödeme Sonlandırılıyor" + error.ToString(), Genel.AktifKullanici().ADI_SOYADI);
                             }
                         }
                         // Payment mapping: Nakit → Cash, Kredi → Check, TicketRestaurant →
