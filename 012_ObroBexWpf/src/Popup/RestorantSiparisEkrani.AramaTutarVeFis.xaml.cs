@@ -166,7 +166,7 @@ namespace ObroBex.Wpf.Popup
                 Genel.LoadingPanelOpen();
                 // The log is written before the item leaves the basket, so it records the item's
                 // values at the moment of removal.
-                var loglama = new OperasyonManager().Log_Olustur(LogIslemTuru.FisSilme, logBody, Genel.AktifKullanici().ADI_SOYADI);
+                new OperasyonManager().Log_Olustur(LogIslemTuru.FisSilme, logBody, Genel.AktifKullanici().ADI_SOYADI);
                 Genel.LoadingPanelClose();
                 // Capture the basket position before SepetLayoutCikar removes the item, because
                 // the fiscal register deletes the sale line by this index and the position no

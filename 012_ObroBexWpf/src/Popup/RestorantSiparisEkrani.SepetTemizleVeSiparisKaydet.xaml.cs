@@ -115,7 +115,7 @@ namespace ObroBex.Wpf.Popup
             {
                 // The loading panel stays open only while the log record is written.
                 Genel.LoadingPanelOpen();
-                DP_LOG logkaydi = new OperasyonManager().Log_Olustur(LogIslemTuru.SiparisIptal, list, Genel.AktifKullanici().ADI_SOYADI);
+                new OperasyonManager().Log_Olustur(LogIslemTuru.SiparisIptal, list, Genel.AktifKullanici().ADI_SOYADI);
                 Genel.LoadingPanelClose();
             }
             this.SepetLayout.Children.Clear();

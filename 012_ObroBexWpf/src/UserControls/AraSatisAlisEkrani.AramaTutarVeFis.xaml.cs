@@ -172,7 +172,7 @@ namespace ObroBex.Wpf.UserControls
                 Genel.LoadingPanelOpen();
                 // Written before the item is removed, so the log holds the line as it stood in the
                 // basket.
-                var log = new OperasyonManager().Log_Olustur(DAL.Enums.LogIslemTuru.SepettenUrunCikmasi, loglist, Genel.AktifKullanici().ADI_SOYADI);
+                new OperasyonManager().Log_Olustur(DAL.Enums.LogIslemTuru.SepettenUrunCikmasi, loglist, Genel.AktifKullanici().ADI_SOYADI);
                 Genel.LoadingPanelClose();
                 // Read before SepetLayoutCikar, so it is the item's position before removal, and
                 // that position is what DeleteSaleItem receives. If the item is not in the list,

@@ -308,7 +308,7 @@ namespace ObroBex.Wpf.UserControls
             {
 
                 ObroBex.Wpf.Classes.Genel.LoadingPanelOpen();
-                DP_LOG log2 = new OperasyonManager().Log_Olustur(DAL.Enums.LogIslemTuru.SepetIptal, sepetliste, ObroBex.Wpf.Classes.Genel.AktifKullanici().ADI_SOYADI);
+                new OperasyonManager().Log_Olustur(DAL.Enums.LogIslemTuru.SepetIptal, sepetliste, ObroBex.Wpf.Classes.Genel.AktifKullanici().ADI_SOYADI);
                 ObroBex.Wpf.Classes.Genel.LoadingPanelClose();
             }
 

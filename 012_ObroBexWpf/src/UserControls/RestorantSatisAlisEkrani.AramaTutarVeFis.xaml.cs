@@ -184,7 +184,7 @@ namespace ObroBex.Wpf.UserControls
                       a.Barcode1)
               ).ToList());
                 Genel.LoadingPanelOpen();
-                var log = new OperasyonManager().Log_Olustur(
+                new OperasyonManager().Log_Olustur(
                     LogIslemTuru.Silindi,
                     eski_detaylar,
                     Genel.AktifKullanici().ADI_SOYADI);

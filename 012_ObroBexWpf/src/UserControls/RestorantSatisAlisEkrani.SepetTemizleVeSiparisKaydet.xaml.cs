@@ -38,7 +38,7 @@ namespace ObroBex.Wpf.UserControls
                 Genel.LoadingPanelOpen();
                 // Only the cancel-all path passes true; the log stores the snapshot and the active
                 // user's name under the cancellation type.
-                DP_LOG xlog = new OperasyonManager().Log_Olustur(LogIslemTuru.MusaAdisyonIptal, list, Genel.AktifKullanici().ADI_SOYADI);
+                new OperasyonManager().Log_Olustur(LogIslemTuru.MusaAdisyonIptal, list, Genel.AktifKullanici().ADI_SOYADI);
                 Genel.LoadingPanelClose();
             }
 
