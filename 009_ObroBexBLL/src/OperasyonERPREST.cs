@@ -271,9 +271,7 @@ namespace ObroBex.BLL
 
         public RestSonuc CariListesiLOGO()
         {
-            var siparisVeDetaylari = HttpGet("CariListesiLOGO");
-
-            return siparisVeDetaylari;
+            return HttpGet("CariListesiLOGO");
         }
 
 

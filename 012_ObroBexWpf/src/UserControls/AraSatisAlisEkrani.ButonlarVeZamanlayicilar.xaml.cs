@@ -70,8 +70,7 @@ namespace ObroBex.Wpf.UserControls
                         pencere.ShowDialog();
                         if (pencere.DialogResult == true)
                         {
-                            var id = popup.SecilenBankaLogicalref;
-                            aktifSeciliBankaId = id;
+                            aktifSeciliBankaId = popup.SecilenBankaLogicalref;
                             PosSatisOk = 1;
                         }
                     }
