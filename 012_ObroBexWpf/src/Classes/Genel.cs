@@ -437,9 +437,9 @@ namespace ObroBex.Wpf.Classes
 
                 if (osk.Any())
                     return;
-                bool flag = false;
-                Genel.IsWow64Process(Process.GetCurrentProcess().Handle, out flag);
-                if (flag)
+                bool isWow64 = false;
+                Genel.IsWow64Process(Process.GetCurrentProcess().Handle, out isWow64);
+                if (isWow64)
                 {
                     IntPtr OldValue = IntPtr.Zero;
                     bool ret = Genel.Wow64DisableWow64FsRedirection(out OldValue);

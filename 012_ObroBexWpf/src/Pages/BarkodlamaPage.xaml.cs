@@ -312,9 +312,9 @@ namespace ObroBex.Wpf.Pages
             int currentRowHandle = grid.View.FocusedRowHandle;
             if (lst.Count == 1)
             {
-                var log = lst[0].StokKartiView.Logicalref;
+                var logicalref = lst[0].StokKartiView.Logicalref;
 
-                stok = new StokKartRepository().FirstOrDefault(a => a.Logicalref == log);
+                stok = new StokKartRepository().FirstOrDefault(a => a.Logicalref == logicalref);
             }
             else
                 stok = new StokKartRepository().FirstOrDefault(a => a.Logicalref == seciliStok.Logicalref);

@@ -579,8 +579,8 @@ namespace ObroBex.Wpf.Pages
                     if (ComboFisTuru.EditValue != null && (ComboFisTuru.EditValue.ToString() == "7" || ComboFisTuru.EditValue.ToString() == "2"))
                     {
 
-                        var birimfiyatixx =decimal.Round( decimal.Parse( seciliStok.Price1.Value.ToString()) / ((KdvOrani / 100) + 1), 2, MidpointRounding.AwayFromZero);
-                        this.StokAlisFiyati.EditValue = birimfiyatixx;
+                        var birimFiyati =decimal.Round( decimal.Parse( seciliStok.Price1.Value.ToString()) / ((KdvOrani / 100) + 1), 2, MidpointRounding.AwayFromZero);
+                        this.StokAlisFiyati.EditValue = birimFiyati;
                     }
                     else
                     {

@@ -265,8 +265,8 @@ namespace ObroBex.Wpf.Pages
             // enables btn_Guncelle.
             if (lst.Count == 1) 
             {
-                int log = lst[0].StokKartiView.Logicalref;
-                stok = new StokKartRepository().FirstOrDefault(a => a.Logicalref == log);
+                int logicalref = lst[0].StokKartiView.Logicalref;
+                stok = new StokKartRepository().FirstOrDefault(a => a.Logicalref == logicalref);
             }
             else
                 stok = new StokKartRepository().FirstOrDefault(a => a.Logicalref == seciliStok.Logicalref);

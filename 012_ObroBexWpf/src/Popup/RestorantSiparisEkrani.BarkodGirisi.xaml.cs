@@ -148,12 +148,12 @@ namespace ObroBex.Wpf.Popup
                             // barcode.
                             var barkod = txtBarcode.Text.Substring(0, 7);
                             // 5 hanelik kilo bilgisi
-                            var quntity = Convert.ToDecimal(txtBarcode.Text.Substring(7, 5));
+                            var miktar = Convert.ToDecimal(txtBarcode.Text.Substring(7, 5));
                             // The value is the five characters from index 7, and the 13th
                             // character is ignored. If they are not digits, Convert throws. A
                             // value of zero adds nothing and shows no message, and the box is
                             // still cleared.
-                            if (quntity != 0)
+                            if (miktar != 0)
                             {
                                 // The chosen divisor must be non-zero, or the division throws.
                                 // For example, "2112345012505" gives barkod "2112345" and value
