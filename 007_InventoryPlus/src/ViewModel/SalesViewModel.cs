@@ -256,8 +256,7 @@ namespace InventoryPlus.ViewModel
             {
                 // A null value is ignored and the current header is kept, but the change
                 // notification is still raised.
-                bool flag = value != null;
-                if (flag)
+                if (value != null)
                 {
                     this.selectedSalesHeader = value;
                 }
@@ -310,9 +309,8 @@ namespace InventoryPlus.ViewModel
             {
                 // Text longer than 12 characters, such as "USD 1234567.89" (14), gets the smaller
                 // font "27" so it fits. Shorter text gets "30".
-                bool flag = this.NetAmountString.Length > 12;
                 string result;
-                if (flag)
+                if (this.NetAmountString.Length > 12)
                 {
                     result = "27";
                 }
@@ -328,9 +326,8 @@ namespace InventoryPlus.ViewModel
         {
             get
             {
-                bool flag = this.SelectedSalesHeader != null;
                 string result;
-                if (flag)
+                if (this.SelectedSalesHeader != null)
                 {
                     // The currency code, a space and the amount are joined, formatted to the
                     // configured number of decimals.
@@ -362,9 +359,8 @@ namespace InventoryPlus.ViewModel
             {
                 // When the alternative currency is switched off, this is always 0 and nothing else
                 // is read.
-                bool flag = !ConfigurationFunc.GetAlternativeCurrencyStatus(Database.InvPlusConnectionString);
                 decimal result;
-                if (flag)
+                if (!ConfigurationFunc.GetAlternativeCurrencyStatus(Database.InvPlusConnectionString))
                 {
                     result = 0m;
                 }
@@ -373,15 +369,13 @@ namespace InventoryPlus.ViewModel
                     // Dividing by a zero exchange rate would throw, so both the rate and the
                     // amount before tax must be non-zero. If either is zero, or no header is
                     // selected, the amount is 0.
-                    bool flag2 = this.SelectedSalesHeader != null && Convert.ToDecimal(AmountBeforeTax) != 0m && Convert.ToDecimal(ExchangeRate) != 0m;
-                    if (flag2)
+                    if (this.SelectedSalesHeader != null && Convert.ToDecimal(AmountBeforeTax) != 0m && Convert.ToDecimal(ExchangeRate) != 0m)
                     {
                         // Worked example: an amount before tax of 100 at an exchange rate of 4
                         // gives 25, which the next step shows as 25.01. Multiplying by 1 leaves
                         // the value unchanged.
                         decimal num = Convert.ToDecimal(AmountBeforeTax) * Convert.ToDecimal(1) / Convert.ToDecimal(ExchangeRate);
-                        bool flag3 = num > 0m;
-                        if (flag3)
+                        if (num > 0m)
                         {
                             // A cent is added only to positive results, so zero and negative
                             // amounts are never adjusted.
@@ -497,8 +491,7 @@ namespace InventoryPlus.ViewModel
             get
             {
                 // Only an empty string is replaced by "Sales". A null value is returned as null.
-                bool flag = this.salesType == string.Empty;
-                if (flag)
+                if (this.salesType == string.Empty)
                 {
                     this.salesType = "Sales";
                 }
@@ -521,11 +514,9 @@ namespace InventoryPlus.ViewModel
             {
                 // The backing field is compared directly, so any value other than exactly "Sales"
                 // gives the estimate label. That includes "SalesCredit", null and empty.
-                bool flag = this.salesType == "Sales";
-                if (flag)
+                if (this.salesType == "Sales")
                 {
-                    bool flag2 = SettingsProperties.IsFrench(Globals.CacheLanguage);
-                    if (flag2)
+                    if (SettingsProperties.IsFrench(Globals.CacheLanguage))
                     {
                         transactionDescription = "Facture: ";
                     }
@@ -536,8 +527,7 @@ namespace InventoryPlus.ViewModel
                 }
                 else
                 {
-                    bool flag3 = SettingsProperties.IsFrench(Globals.CacheLanguage);
-                    if (flag3)
+                    if (SettingsProperties.IsFrench(Globals.CacheLanguage))
                     {
                         transactionDescription = "Offre: ";
                     }
@@ -633,8 +623,7 @@ namespace InventoryPlus.ViewModel
                 // The name is read from the database on every access. The language-file text is
                 // used only when that name is null or empty.
                 this.brokerageLabel = defFunc.GetBrokerageName(Database.InvPlusConnectionString);
-                bool flag = string.IsNullOrEmpty(this.brokerageLabel);
-                if (flag)
+                if (string.IsNullOrEmpty(this.brokerageLabel))
                 {
                     this.brokerageLabel = XMLExtraction.Sales_TabName(Globals.CacheLanguage, "Brokerage_Label");
                 }
@@ -649,16 +638,14 @@ namespace InventoryPlus.ViewModel
                 loyaltyBalanceLabel = "";
                 // The label stays empty unless a customer is selected, coupons are loaded, the
                 // customer has a name and the loyalty balance is above zero.
-                bool flag = IsCustomerSelected && DiscountColl != null && !string.IsNullOrEmpty(SelectedCustomer.item_name) && SelectedCustomer.discount_vs_loyalty > 0m;
-                if (flag)
+                if (IsCustomerSelected && DiscountColl != null && !string.IsNullOrEmpty(SelectedCustomer.item_name) && SelectedCustomer.discount_vs_loyalty > 0m)
                 {
                     // Only the first coupon matching the current sales number is considered. This
                     // reads SelectedSalesHeader, so a header must be set when a customer is
                     // selected.
                     Discount_Coupon discount_Coupon = DiscountColl.Where((Discount_Coupon s) => s.sales_number == SelectedSalesHeader.sales_number).FirstOrDefault();
                     // The balance is shown only when the coupon's active value is 7.
-                    bool flag2 = discount_Coupon != null && discount_Coupon.active == 7;
-                    if (flag2)
+                    if (discount_Coupon != null && discount_Coupon.active == 7)
                     {
                         loyaltyBalanceLabel = " " + XMLExtraction.Sales_TabName(Globals.CacheLanguage, "Loyalty_Balance_Label") + " " + SelectedCustomer.discount_vs_loyalty.ToString();
                         int type_of_discount = discount_Coupon.type_of_discount;

@@ -11,7 +11,7 @@ partial class SalesViewModel {
         SalesInvoice.Add(line);
         grdSales.CurrentItem = line;
     }
-    internal object AmountBeforeTax { get; set; }   // SalesViewModel.cs:377, SalesViewModel.cs:383
+    internal object AmountBeforeTax { get; set; }   // SalesViewModel.cs:372, SalesViewModel.cs:377
     // loads the bill layout into BillReport through LoadReportStateMachine (the cached report unless a reload is asked for)
     internal System.Threading.Tasks.Task BuildReportLayoutAsyc(bool needReload) {   // SalesViewModel.PrintAndReset.cs:31, UCDefaultsSettings.xaml.cs:150, SalesDetails.xaml.cs:405
         var stateMachine = new LoadReportStateMachine { Builder = System.Runtime.CompilerServices.AsyncTaskMethodBuilder.Create(), State = -1, needReload = needReload, ViewModel = this };
@@ -47,7 +47,7 @@ partial class SalesViewModel {
     // the line's amount with tax, in whole units upwards (0 for no line): above 0 when the line holds a sale
     internal int CalculateNetAmount(Business.Data.Sales_Ledger line) => line == null ? 0 : (int)System.Math.Ceiling(line.Amount + line.Tax_amount);   // SalesEntry.SearchKeys.xaml.cs:275
     internal System.Collections.Generic.List<Business.Data.Heads> CustomerColl { get; set; }   // ReportBuilderDataSource.cs:60, SearchCustomer.xaml.cs:34
-    internal defFuncGroup defFunc { get; set; } = new defFuncGroup();   // SalesViewModel.cs:640
+    internal defFuncGroup defFunc { get; set; } = new defFuncGroup();   // SalesViewModel.cs:625
     public partial class defFuncGroup {
         public string GetBrokerageName(string p0) => default;
     }
@@ -67,7 +67,7 @@ partial class SalesViewModel {
     public partial class ejfGroup {
         public bool? agcy(Business.Data.defaults settings) => dfpGroup.SettingFlag(settings?.Voucher_Preview);
     }
-    internal object ExchangeRate { get; set; }   // SalesViewModel.cs:377, SalesViewModel.cs:383
+    internal object ExchangeRate { get; set; }   // SalesViewModel.cs:372, SalesViewModel.cs:377
     internal dynamic GetCompanyData() => default;   // SalesViewModel.BillPrintRows.cs:51
     internal System.Threading.Tasks.Task<System.Collections.Generic.List<dynamic>> GetPhysicalSalesItemStock_new(Business.Data.Heads customer) => System.Threading.Tasks.Task.FromResult(new System.Collections.Generic.List<dynamic>());   // SalesViewModel.PaymentButtonsAndEstimate.cs:86
     internal System.Threading.Tasks.Task<System.Collections.Generic.List<dynamic>> GetPhysicalSalesItemStockFromEstimation(long id) => System.Threading.Tasks.Task.FromResult(new System.Collections.Generic.List<dynamic>());   // SalesViewModel.PaymentButtonsAndEstimate.cs:85
@@ -102,7 +102,7 @@ partial class SalesViewModel {
     internal void InitializeVM() { }   // ReportBuilderDataSource.cs:61
     internal int LastActiveGrid { get; set; }   // SalesEntry.ItemSearch.xaml.cs:31
     // the bill's net amount, as CalcualteTotalAmount leaves it on the header
-    internal decimal NetAmount => SelectedSalesHeader?.Net_amount ?? 0;   // SalesViewModel.cs:338
+    internal decimal NetAmount => SelectedSalesHeader?.Net_amount ?? 0;   // SalesViewModel.cs:334
     // raises PropertyChanged for the property (BindableBase)
     internal void OnPropertyChanged(string name) => RaisePropertyChanged(name);   // SalesViewModel.cs:157, SalesViewModel.cs:170, SalesViewModel.cs:185
     // the screen's load and a saved bill's reset: every list the sale binds to, then a blank sale
