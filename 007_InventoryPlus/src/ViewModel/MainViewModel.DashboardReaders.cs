@@ -59,10 +59,8 @@ namespace InventoryPlus.ViewModel
                     Parent.data.No_Sales_Days = APilist.Count;
 
                     // A missing or NULL value becomes 0.
-                    var Balanc = rlt.Read<decimal?>().FirstOrDefault();
-                    Parent.data.Balance = Balanc.GetValueOrDefault();
-                    var Balanc1 = rlt.Read<decimal?>().FirstOrDefault();
-                    Parent.data.Balance1 = Balanc1.GetValueOrDefault();
+                    Parent.data.Balance = rlt.Read<decimal?>().FirstOrDefault().GetValueOrDefault();
+                    Parent.data.Balance1 = rlt.Read<decimal?>().FirstOrDefault().GetValueOrDefault();
 
                     Parent.data.Invoice_Count = rlt.Read<long>().FirstOrDefault();
                     Parent.data.Invoice_Retail_Amount = rlt.Read<decimal>().FirstOrDefault();

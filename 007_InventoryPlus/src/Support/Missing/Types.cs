@@ -3105,9 +3105,9 @@ public partial class NetWorkCredentials {
 public static partial class Nlogger {
     public static string Caption { get; set; }   // PurchaseOptions.xaml.cs:59, PurchaseOptions.xaml.cs:79
 }
-// NLogger   sites: MainViewModel.DashboardReaders.cs:128
+// NLogger   sites: MainViewModel.DashboardReaders.cs:126
 public static partial class NLogger {
-    public static void Error(NLog.Logger logger, System.Exception ex, string arg2) { }   // MainViewModel.DashboardReaders.cs:128
+    public static void Error(NLog.Logger logger, System.Exception ex, string arg2) { }   // MainViewModel.DashboardReaders.cs:126
 }
 // NLogLogger   sites: VoucherViewModel.cs:301
 public static partial class NLogLogger {
