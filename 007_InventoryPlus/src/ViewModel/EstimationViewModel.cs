@@ -1477,13 +1477,13 @@ using InventoryPlus.Library;
 
             List<Item_Category> Category = new List<Item_Category>();
 
-            var _VMF = ViewModelFactory.GetEstimationViewModel();
-            PriceInformationsColl = _VMF.PriceInformationsColl;
-            InvoiceTemplateColl = _VMF.InvoiceTemplateColl;
-            BrokerColl = _VMF.BrokerColl;
-            WorkOrderSettings = _VMF.WorkOrderSettings;
-            TaxInformationsColl = _VMF.TaxInformationsColl;
-            CategoryColl = _VMF.CategoryColl;
+            var factoryViewModel = ViewModelFactory.GetEstimationViewModel();
+            PriceInformationsColl = factoryViewModel.PriceInformationsColl;
+            InvoiceTemplateColl = factoryViewModel.InvoiceTemplateColl;
+            BrokerColl = factoryViewModel.BrokerColl;
+            WorkOrderSettings = factoryViewModel.WorkOrderSettings;
+            TaxInformationsColl = factoryViewModel.TaxInformationsColl;
+            CategoryColl = factoryViewModel.CategoryColl;
 
             if (SelectedEstimationHeader.Customer_id == 0)
             {

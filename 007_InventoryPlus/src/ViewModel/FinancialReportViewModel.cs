@@ -778,9 +778,9 @@ namespace InventoryPlus.ViewModel
             var Groups = group_items(gpname);
             // Each nested group is expanded by its own group_name, so any depth of nesting is
             // covered.
-            foreach (var gps in HeadsGroupsColl.Where(s => s.sub_head_groups.ToLower() == gpname.ToLower()).ToList())
+            foreach (var subGroup in HeadsGroupsColl.Where(s => s.sub_head_groups.ToLower() == gpname.ToLower()).ToList())
             {
-                Groups.AddRange(groups_ledger(gps.group_name));
+                Groups.AddRange(groups_ledger(subGroup.group_name));
             }
             return Groups;
         }

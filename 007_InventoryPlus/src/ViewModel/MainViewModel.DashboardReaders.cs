@@ -38,12 +38,12 @@ namespace InventoryPlus.ViewModel
 
                 // Each Read below takes the next result set in the order the query returns them,
                 // so adding or moving a SELECT in the query means moving the matching Read too.
-                using (SqlMapper.GridReader rlt = InvPlusDbHelper.Instance.invDB.QueryMultiple(query.ToString()))
+                using (SqlMapper.GridReader resultSets = InvPlusDbHelper.Instance.invDB.QueryMultiple(query.ToString()))
                 {
-                    List<Sales_payment> Cash_Balance = rlt.Read<Sales_payment>().ToList();
+                    List<Sales_payment> Cash_Balance = resultSets.Read<Sales_payment>().ToList();
                     // The second result set is summed, and a non-zero total is added to the
                     // payment list as one extra entry dated now.
-                    decimal Chk_Balance = rlt.Read<decimal>().Sum();
+                    decimal Chk_Balance = resultSets.Read<decimal>().Sum();
                     if (Chk_Balance != 0m)
                     {
                         Cash_Balance.Add(new Sales_payment
@@ -54,25 +54,25 @@ namespace InventoryPlus.ViewModel
                     }
                     Parent.data.Cash_Balance = Cash_Balance;
 
-                    List<string> APilist = rlt.Read<string>().ToList();
+                    List<string> APilist = resultSets.Read<string>().ToList();
                     // Only the number of rows matters here, not the strings themselves.
                     Parent.data.No_Sales_Days = APilist.Count;
 
                     // A missing or NULL value becomes 0.
-                    Parent.data.Balance = rlt.Read<decimal?>().FirstOrDefault().GetValueOrDefault();
-                    Parent.data.Balance1 = rlt.Read<decimal?>().FirstOrDefault().GetValueOrDefault();
+                    Parent.data.Balance = resultSets.Read<decimal?>().FirstOrDefault().GetValueOrDefault();
+                    Parent.data.Balance1 = resultSets.Read<decimal?>().FirstOrDefault().GetValueOrDefault();
 
-                    Parent.data.Invoice_Count = rlt.Read<long>().FirstOrDefault();
-                    Parent.data.Invoice_Retail_Amount = rlt.Read<decimal>().FirstOrDefault();
+                    Parent.data.Invoice_Count = resultSets.Read<long>().FirstOrDefault();
+                    Parent.data.Invoice_Retail_Amount = resultSets.Read<decimal>().FirstOrDefault();
 
-                    decimal Sales = rlt.Read<decimal>().FirstOrDefault();
-                    decimal Cost = rlt.Read<decimal>().FirstOrDefault();
+                    decimal Sales = resultSets.Read<decimal>().FirstOrDefault();
+                    decimal Cost = resultSets.Read<decimal>().FirstOrDefault();
                     // For example, sales of 1200 and cost of 900 give a gross profit of 300.
                     Parent.data.Gross_Profit = Sales - Cost;
 
-                    Parent.data.Repair_Count = rlt.Read<long>().FirstOrDefault();
-                    Parent.data.Repair_Retail_Amount = rlt.Read<decimal>().FirstOrDefault();
-                    Parent.data.Fee = rlt.Read<decimal>().FirstOrDefault();
+                    Parent.data.Repair_Count = resultSets.Read<long>().FirstOrDefault();
+                    Parent.data.Repair_Retail_Amount = resultSets.Read<decimal>().FirstOrDefault();
+                    Parent.data.Fee = resultSets.Read<decimal>().FirstOrDefault();
                 }
                 return Parent.data;
             }

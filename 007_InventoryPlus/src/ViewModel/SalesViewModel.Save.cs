@@ -116,18 +116,18 @@ namespace InventoryPlus.ViewModel
                                 ResourceTable.GetString(98127), OldSelectedSalesHeader.Transaction_Date.ToString(),
                                 ResourceTable.GetString(97809)));
 
-                            Estimation_header ehc = RepositoryServiceRouter.Instance.GetEstimation_header(string.Concat(
+                            Estimation_header estimationHeader = RepositoryServiceRouter.Instance.GetEstimation_header(string.Concat(
                                 ResourceTable.GetString(97812), SessionManager.Current.CompanyId.ToString(),
                                 ResourceTable.GetString(97866), SelectedSalesHeader.Sales_Header_PKey.ToString(),
                                 ResourceTable.GetString(97793), InvPlusDbHelper.Instance.DatabaseName,
                                 ResourceTable.GetString(97886), InvPlusDbHelper.Instance.DatabaseName,
                                 ResourceTable.GetString(98127), SelectedSalesHeader.Transaction_Date.ToString(),
                                 ResourceTable.GetString(97966))).FirstOrDefault();
-                            if (ehc != null)
+                            if (estimationHeader != null)
                             {
                                 trans.Append(string.Concat(
-                                    ResourceTable.GetString(97971), ehc.Estimation_header_PKey.ToString(),
-                                    ResourceTable.GetString(98022), ehc.Transaction_date.DBDateTimeString(),
+                                    ResourceTable.GetString(97971), estimationHeader.Estimation_header_PKey.ToString(),
+                                    ResourceTable.GetString(98022), estimationHeader.Transaction_date.DBDateTimeString(),
                                     ResourceTable.GetString(98035), SelectedSalesHeader.Sales_Header_PKey.ToString(),
                                     ResourceTable.GetString(97793), InvPlusDbHelper.Instance.DatabaseName,
                                     ResourceTable.GetString(97803), SelectedSalesHeader.Transaction_Date.DBDateString(),

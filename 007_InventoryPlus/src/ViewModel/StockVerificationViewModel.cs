@@ -119,13 +119,13 @@ namespace InventoryPlus.ViewModel
 
         public void RefreshJournal()
         {
-            Stock_register_header vr = ModelDataFactory.GetStock_register_header();
-            vr.voucher_no = DefaultSettings.voucher_running_no == 0 ? 1 : DefaultSettings.voucher_running_no;
-            vr.ref_date = Utility.Instance.LoginDate;
-            vr.transaction_type = JournalType;
-            vr.currency_id = GlobalProperty.GetProperty().CurrencyID;
+            Stock_register_header header = ModelDataFactory.GetStock_register_header();
+            header.voucher_no = DefaultSettings.voucher_running_no == 0 ? 1 : DefaultSettings.voucher_running_no;
+            header.ref_date = Utility.Instance.LoginDate;
+            header.transaction_type = JournalType;
+            header.currency_id = GlobalProperty.GetProperty().CurrencyID;
 
-            SelectedStockheader = vr;
+            SelectedStockheader = header;
 
             StockLedger = ModelDataFactory.GetStock_Register_LedgerEntry();
 

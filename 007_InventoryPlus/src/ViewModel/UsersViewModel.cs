@@ -471,7 +471,7 @@ namespace InventoryPlus.ViewModel
             {
                 try
                 {
-                    string sm = @"INSERT INTO AuditTrail (AuditModule,  BranchId ,  MachineCode ,  AuditOperation ,  Date ,  UserId ,  ShortNote) VALUES ( "
+                    string auditSql = @"INSERT INTO AuditTrail (AuditModule,  BranchId ,  MachineCode ,  AuditOperation ,  Date ,  UserId ,  ShortNote) VALUES ( "
                         + UsersAuditModule + ","
                     + Utility.Instance.CurrentBranch.Id + ","
                     + Common.Utilities.Extensions.GetHdIndSerialNumber().Quote() + ","
@@ -481,7 +481,7 @@ namespace InventoryPlus.ViewModel
                     + shortNote.Quote() +
                     "); ";
 
-                    RepositoryServiceRouter.Instance.Execute(sm);
+                    RepositoryServiceRouter.Instance.Execute(auditSql);
                 }
                 catch
                 {

@@ -266,15 +266,15 @@ public partial class SalesImport : ThemedWindow
             Vm.SelectedSalesHeader.CustomerTra = Vm.SelectedCustomer.CustomerDetails.CUSTOMERNO;
             Vm.SelectedSalesHeader.InvoiceDate = InventoryPlus.Library.Utility.Instance.LoginDate;
             Vm.SelectedSalesHeader.DiAmount = Vm.DefaultSettings.DEFAULT_DISCOUNT;
-            foreach (var sg in objSales)
+            foreach (var salesLine in objSales)
             {
-                Vm.SalesInvoice.Add(sg);
+                Vm.SalesInvoice.Add(salesLine);
                 // The invoice number, date and discount are copied from the header to each line
                 // before its amount is worked out, so the calculation sees the header values.
-                sg.InvNo = Vm.SelectedSalesHeader.InvNo;
-                sg.INVDATE = Vm.SelectedSalesHeader.InvoiceDate;
-                sg.DiscPercentage = Vm.SelectedSalesHeader.DiAmount;
-                Vm.CalculateItemAmount(sg);
+                salesLine.InvNo = Vm.SelectedSalesHeader.InvNo;
+                salesLine.INVDATE = Vm.SelectedSalesHeader.InvoiceDate;
+                salesLine.DiscPercentage = Vm.SelectedSalesHeader.DiAmount;
+                Vm.CalculateItemAmount(salesLine);
             }
 
             Vm.CalcualteTotalAmount();

@@ -82,25 +82,25 @@ namespace InventoryPlus.Views.Reports
             // database accepts literally.
             ObservableCollection<Business.Data.Stock_Register_Ledger> stock = RepositoryServiceRouter.Instance.GetStock_Register_Ledger(_where).ToObservableCollection<Business.Data.Stock_Register_Ledger>();
 
-            foreach (Business.Data.Stock_Register_Ledger ss in stock)
+            foreach (Business.Data.Stock_Register_Ledger ledgerLine in stock)
             {
-                var item = Service.ServiceFactory.Inventory.GetItemById(ss.Item_ID);
+                var item = Service.ServiceFactory.Inventory.GetItemById(ledgerLine.Item_ID);
                 // A missing item gives an empty name rather than null, so the grid and report
                 // never show a null item name.
-                ss.Item_Name = ((item != null) ? item.Item_Name : null);
-                if (ss.Item_Name == null) { ss.Item_Name = ""; }
+                ledgerLine.Item_Name = ((item != null) ? item.Item_Name : null);
+                if (ledgerLine.Item_Name == null) { ledgerLine.Item_Name = ""; }
 
                 // A missing multiplier or quantity counts as zero, so for example 2 × 5 gives 10
                 // but null × 5 gives 0.
-                ss.Incoimg_Stock = (ss.IN_Stock_Qty_Multiplier ?? 0m) * (ss.IN_Quantity ?? 0m);
-                ss.Unit_Type_Name = InventoryPlus.Library.Utility.Instance.GetUnitTypeName(ss.Unit_Type_ID);
+                ledgerLine.Incoimg_Stock = (ledgerLine.IN_Stock_Qty_Multiplier ?? 0m) * (ledgerLine.IN_Quantity ?? 0m);
+                ledgerLine.Unit_Type_Name = InventoryPlus.Library.Utility.Instance.GetUnitTypeName(ledgerLine.Unit_Type_ID);
 
                 // Adjustment rows subtract the outgoing quantity while all other rows add it, so
                 // IN 10 and OUT 3 give 7 here and 13 otherwise.
-                if (ss.Transaction_Code == "ADJUSTMENT_CODE")
-                    ss.Balance_Quantity = (ss.IN_Quantity ?? 0m) - (ss.OUT_Quantity ?? 0m);
+                if (ledgerLine.Transaction_Code == "ADJUSTMENT_CODE")
+                    ledgerLine.Balance_Quantity = (ledgerLine.IN_Quantity ?? 0m) - (ledgerLine.OUT_Quantity ?? 0m);
                 else
-                    ss.Balance_Quantity = (ss.IN_Quantity ?? 0m) + (ss.OUT_Quantity ?? 0m);
+                    ledgerLine.Balance_Quantity = (ledgerLine.IN_Quantity ?? 0m) + (ledgerLine.OUT_Quantity ?? 0m);
             }
 
             dsInvoiceReport.SourceData = stock;
