@@ -124,8 +124,7 @@ namespace InventoryPlus.ViewModel
         /// </summary>
         public void onLoadBOM()
         {
-            IEnumerable<Constants.BOM_Type> _BOMTypeValues = Enum.GetValues(typeof(Constants.BOM_Type)).Cast<Constants.BOM_Type>();
-            BOMType = _BOMTypeValues.Select(_stockType => 
+            BOMType = Enum.GetValues(typeof(Constants.BOM_Type)).Cast<Constants.BOM_Type>().Select(_stockType => 
                 {
                     // Build each BOM_Type into a data structure to conform to the DataSource of the combobox
                     ChoiceList cItem = new ChoiceList();

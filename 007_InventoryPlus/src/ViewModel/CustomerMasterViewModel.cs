@@ -411,8 +411,7 @@ namespace InventoryPlus.ViewModel
             if (NewHead != null && CustomerColl != null)
             {
                 // A head missing from CustomerColl is passed to IsHeadDataChanged as null.
-                var head = CustomerColl.Where(s => s.Head_id == NewData.Head_id).FirstOrDefault();
-                return InventoryPlus.Library.Utility.Instance.IsHeadDataChanged(head, NewHead);
+                return InventoryPlus.Library.Utility.Instance.IsHeadDataChanged(CustomerColl.Where(s => s.Head_id == NewData.Head_id).FirstOrDefault(), NewHead);
 
             }
             return false;

@@ -333,8 +333,7 @@ namespace InventoryPlus.ViewModel
                     // Only an opening bracket is added before the head code, so the progress text
                     // reads like "Name(CODE".
                     var strHeadCode = headItm.Str_head_code.IsNullEmptyOrWhitespaceString() ? "" : "(" + headItm.Str_head_code;
-                    var strProg = headname + strHeadCode;
-                    progress.Report(strProg);
+                    progress.Report(headname + strHeadCode);
                 }
                 #region Load transactions only when required is required to avoid unnecessary load of data
                 if (ShowOnlyBalance == false)
@@ -407,8 +406,7 @@ namespace InventoryPlus.ViewModel
                             // result is null, which is not equal to 0, so the row is also kept.
                             decimal? ficGrandbalance = openingBal.fic_deb_bal - openingBal.fic_cre_bal;
                             decimal? localGrandbalance = ficGrandbalance - openingBal.lc_rate;
-                            decimal gbal = 0;
-                            if (localGrandbalance != gbal)
+                            if (localGrandbalance != 0m)
                             {
                                 leds.Add(openingBal);
                             }

@@ -86,8 +86,7 @@ namespace InventoryPlus.ViewModel
                 try
                 {
                     DataTable table = new DataTable();
-                    DataColumnCollection cols = table.Columns;
-                    cols.AddRange(new DataColumn[] { new DataColumn("Cash_Balance", typeof(int)),
+                    table.Columns.AddRange(new DataColumn[] { new DataColumn("Cash_Balance", typeof(int)),
                                                          new DataColumn("Bank_Balance", typeof(int)),
                                                          new DataColumn("Balance", typeof(decimal)) });
 

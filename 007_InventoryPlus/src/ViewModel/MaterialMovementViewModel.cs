@@ -258,8 +258,7 @@ namespace InventoryPlus.ViewModel
             if (ServiceFactory.Inventory.RecordCount(@"SELECT COUNT(*) FROM Ledger_tracking A JOIN Stock_register_header B ON A.Trsid = B.Material_movement_id 
                 join Stock_Register_Ledger ls on ls.Material_movement_id = A.Trsid where A.Location_Id=" + ApplicationSettings.Session.SessionLocation.LocationId + " and Trsid=" + Id + " and Takendate='" + ref_dt.ToString("yyyy/MM/dd") + "' and Material_movement_type=" + _materialMovementType + "") > 0)
             {
-                Stock_register_header stockheaderTemp = ServiceFactory.Inventory.GetStock_register_header(@"SELECT A.* FROM Ledger_tracking A JOIN Stock_register_header B ON A.Trsid = B.Material_movement_id join Stock_Register_Ledger ls on ls.Material_movement_id = A.Trsid  where A.Location_Id=" + ApplicationSettings.Session.SessionLocation.LocationId + " and Trsid=" + Id + " and Takendate='" + ref_dt.ToString("yyyy/MM/dd") + "' and Material_movement_type=" + _materialMovementType + "", 0, 1).FirstOrDefault();
-                SelectedStockheader = stockheaderTemp;
+                SelectedStockheader = ServiceFactory.Inventory.GetStock_register_header(@"SELECT A.* FROM Ledger_tracking A JOIN Stock_register_header B ON A.Trsid = B.Material_movement_id join Stock_Register_Ledger ls on ls.Material_movement_id = A.Trsid  where A.Location_Id=" + ApplicationSettings.Session.SessionLocation.LocationId + " and Trsid=" + Id + " and Takendate='" + ref_dt.ToString("yyyy/MM/dd") + "' and Material_movement_type=" + _materialMovementType + "", 0, 1).FirstOrDefault();
                 string where_condition = OtherGlobal.MaterialMovementModule.GeneralSettings.LedgerTrackingColumn + "='" + Id + "' and Takendate='" + ref_dt.ToString("yyyy/MM/dd") + "' AND Material_movement_type=" + _materialMovementType + "";
                 StockLedger = ServiceFactory.Inventory.GetStock_Register_Ledger(ServiceFactory.Inventory.GetStock_register_header(@"SELECT A.* FROM Stock_register_header A JOIN Ledger_tracking B ON A.Material_movement_id = B.Trsid WHERE " + where_condition + "").FirstOrDefault()?.Material_movement_id, true, ApplicationSettings.Session.SessionLocation.LocationId).ToObservableCollection();
                 foreach (Stock_Register_Ledger stockRegisterLedger in StockLedger)
@@ -283,8 +282,7 @@ namespace InventoryPlus.ViewModel
             _materialReportHeader = new Stock_register_header();
             if (ServiceFactory.Inventory.RecordCount(@"SELECT COUNT(*) FROM Ledger_tracking A JOIN Stock_register_header B ON A.Trsid = B.Material_movement_id join Stock_Register_Ledger ls on ls.Material_movement_id = A.Trsid where A.Location_Id=" + ApplicationSettings.Session.SessionLocation.LocationId + " and Trsid=" + Id + " and Takendate='" + ref_dt.ToString("yyyy/MM/dd") + "' and Material_movement_type=" + _materialMovementType + "") > 0)
             {
-                Stock_register_header stockheaderTemp = ServiceFactory.Inventory.GetStock_register_header(@"SELECT * FROM Ledger_tracking A JOIN Stock_register_header B ON A.Trsid = B.Material_movement_id where A.Location_Id=" + ApplicationSettings.Session.SessionLocation.LocationId + " and Trsid=" + Id + " and Takendate='" + ref_dt.ToString("yyyy/MM/dd") + "' and Material_movement_type=" + _materialMovementType + "", 0, 1).FirstOrDefault();
-                SelectedStockheader = stockheaderTemp;
+                SelectedStockheader = ServiceFactory.Inventory.GetStock_register_header(@"SELECT * FROM Ledger_tracking A JOIN Stock_register_header B ON A.Trsid = B.Material_movement_id where A.Location_Id=" + ApplicationSettings.Session.SessionLocation.LocationId + " and Trsid=" + Id + " and Takendate='" + ref_dt.ToString("yyyy/MM/dd") + "' and Material_movement_type=" + _materialMovementType + "", 0, 1).FirstOrDefault();
                 string where_condition = OtherGlobal.MaterialMovementModule.GeneralSettings.LedgerTrackingColumn + "='" + Id + "' and Takendate='" + ref_dt.ToString("yyyy/MM/dd") + "' AND Material_movement_type=" + _materialMovementType + "";
                 StockLedger = ServiceFactory.Inventory.GetStock_Register_Ledger(ServiceFactory.Inventory.GetStock_register_header(@"SELECT A.* FROM Stock_register_header A JOIN Ledger_tracking B ON A.Material_movement_id = B.Trsid WHERE " + where_condition + "").FirstOrDefault()?.Material_movement_id, true, ApplicationSettings.Session.SessionLocation.LocationId).ToObservableCollection();
                 foreach (Stock_Register_Ledger stockRegisterLedger in StockLedger)
@@ -728,8 +726,7 @@ namespace InventoryPlus.ViewModel
             }
             try
             {
-                List<PrintMaterialMovementNote> inTransactionReports = GetPrintReportDataSource();
-                _materialInNote.DataSource = inTransactionReports;
+                _materialInNote.DataSource = GetPrintReportDataSource();
                 if (OtherGlobal.MaterialMovementModule.GeneralSettings.PrintMaterialMovementNoteInLaserPrinter)
                 {
                     if (!OtherGlobal.MaterialMovementModule.GeneralSettings.PrintPreviewAfterSaveMaterialTransferIn)
@@ -774,8 +771,7 @@ namespace InventoryPlus.ViewModel
             }
             try
             {
-                List<PrintMaterialMovementNote> outTransactionReports = GetPrintReportDataSource();
-                _materialOutNote.DataSource = outTransactionReports;
+                _materialOutNote.DataSource = GetPrintReportDataSource();
                 if (OtherGlobal.MaterialMovementModule.GeneralSettings.PrintMaterialMovementNoteInLaserPrinter)
                 {
                     if (!OtherGlobal.MaterialMovementModule.GeneralSettings.PrintPreviewAfterSaveMaterialTransferOut)

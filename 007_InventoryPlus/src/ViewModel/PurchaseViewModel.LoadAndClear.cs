@@ -125,8 +125,7 @@ namespace InventoryPlus.ViewModel
             var stockRetrace = Task.Factory.StartNew(() =>
             {
                 DatabaseProvider.ClearDatabaseCache();
-                InventoryCalculation calInventoryObj = new InventoryCalculation();
-                calInventoryObj.TraceTransaction(1);
+                new InventoryCalculation().TraceTransaction(1);
             });
 
             var layoutBuild = Task.Factory.StartNew(() => { BuildReportLayoutAsync(); });

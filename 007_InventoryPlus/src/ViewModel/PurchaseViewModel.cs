@@ -458,8 +458,7 @@ namespace InventoryPlus.ViewModel
             BuildReportLayoutAsync();
             // These are invoice templates available for printing, assigned through the property so
             // the view is notified.
-            ObservableCollection<Reports_Info> filecoll = InventoryPlus.Library.Utility.Instance.GetReports(ConstantProvider.DecodeInt(13)).ToObservableCollection<Reports_Info>();
-            InvoiceTemplateColl = filecoll;
+            InvoiceTemplateColl = InventoryPlus.Library.Utility.Instance.GetReports(ConstantProvider.DecodeInt(13)).ToObservableCollection<Reports_Info>();
             this.GridLayout = ServiceFactory.MasterData.GetMasterDataSet(false).Layout_Infos.Where(s => s.Trans_type == modelpurchase._404("MisqAB4zKiwiLB4WKAcj") && s.Style_Name == modelpurchase._404("PhwRECAwNi8sFzIRGRQAGDsmKhsNOg==")).FirstOrDefault();
             // Tax information is copied into a list once at start, so later master-data changes
             // are not seen until OnInitialise runs again.

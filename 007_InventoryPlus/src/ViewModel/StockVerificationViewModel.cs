@@ -152,8 +152,7 @@ namespace InventoryPlus.ViewModel
 
                 foreach (Stock_Register_Ledger item in StockLedger)
                 {
-                    var itemResult = getItem(item.Item_ref_no);
-                    item.ItemDetail = itemResult;
+                    item.ItemDetail = getItem(item.Item_ref_no);
                     item.mrp = Convert.ToDecimal(ServiceFactory.Inventory.GetItemById(item.Item_ref_no).sales_rate);
                     item.unit_name = Utility.Instance.GetUnitTypeName(item.unit_ref_no);
                     item.amount = (item.mrp ?? 0m) * (item.new_qty ?? 0m);

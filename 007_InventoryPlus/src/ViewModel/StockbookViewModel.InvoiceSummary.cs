@@ -121,8 +121,7 @@ namespace InventoryPlus.ViewModel
                     });
                 }
             });
-            var cashTempPartyArray = ServiceFactory.Accounting.GetAllHeads(false);
-            var partyArray = cashTempPartyArray.OrderBy(s => s.ledger_id).ToArray();
+            var partyArray = ServiceFactory.Accounting.GetAllHeads(false).OrderBy(s => s.ledger_id).ToArray();
 
             Parallel.ForEach(InvoiceSummaryColl, currentItem =>
             {

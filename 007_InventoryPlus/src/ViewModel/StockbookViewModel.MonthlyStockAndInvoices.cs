@@ -38,8 +38,7 @@ namespace InventoryPlus.ViewModel
 
                 while (EndofCalculation.Subtract(dtCurrentDate).Days > 0)
                 {
-                    var StockByDate = BranchSqlHelper.Instance.GetListofStocksByDate(Itm, dtCurrentDate, dtCurrentDate.AddDays(-daysPerStep).AddDays(+1), locationCondition);
-                    Items_StockReportsColl.AddRange(StockByDate);
+                    Items_StockReportsColl.AddRange(BranchSqlHelper.Instance.GetListofStocksByDate(Itm, dtCurrentDate, dtCurrentDate.AddDays(-daysPerStep).AddDays(+1), locationCondition));
                     dtCurrentDate = dtCurrentDate.AddDays(-daysPerStep);
                 }
 

@@ -328,8 +328,7 @@ namespace InventoryPlus.ViewModel
                     SelectedItem.BranchId = Utility.Instance.GetSelectedBranchId();
                 }
                 SelectedItem.UsersRole = RoleColl.Where(s => s.IsEnabled == true).ToList();
-                var id = RepositoryServiceRouter.Instance.SaveUser(false, "", SelectedItem, "");
-                SelectedItem.Id = id;
+                SelectedItem.Id = RepositoryServiceRouter.Instance.SaveUser(false, "", SelectedItem, "");
             }
             catch (Exception ex)
             {

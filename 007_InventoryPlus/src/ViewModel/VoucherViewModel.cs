@@ -360,8 +360,7 @@ namespace InventoryPlus.ViewModel
 
             if (!string.IsNullOrEmpty(Bankvalues) && !string.IsNullOrEmpty(condition))
             {
-                var arrrowids = Bankvalues.Split(',').Select(s => s.Trim().ToLower());
-                if (!arrrowids.Any(new string[] { condition.ToLower() }.Contains))
+                if (!Bankvalues.Split(',').Select(s => s.Trim().ToLower()).Any(new string[] { condition.ToLower() }.Contains))
                 {
                     strvalues = string.IsNullOrEmpty(strvalues) ? Bankvalues : strvalues + "," + Bankvalues;
                 }

@@ -276,8 +276,7 @@ namespace InventoryPlus.ViewModel
 
             LoadAllCustomers();
 
-            List<Reports_Info> InvoiceTemplateAllList = InventoryPlus.Library.Utility.Instance.Get_PrintReport_Info(8);
-            InvoiceTemplateColl = InvoiceTemplateAllList.Where(s => s.GetMenutype() == "36").ToObservableCollection();
+            InvoiceTemplateColl = InventoryPlus.Library.Utility.Instance.Get_PrintReport_Info(8).Where(s => s.GetMenutype() == "36").ToObservableCollection();
             Print_Copies = 1;
 
             if (InventoryPlus.Service.ServiceFactory.Accounting != null)

@@ -10,7 +10,7 @@ partial class BusinessDataService {
     public System.Data.IDbConnection DBHelper() => InvPlusDbHelper.Instance.GetNewConnection();   // TradersViewModel.cs:416
     // the coupon cache's log texts
     internal string ErrorLoadingDiscountCoupon => ResourceText.Get("BusinessDataService.ErrorLoadingDiscountCoupon");   // BusinessDataService.NameSearch.cs:114
-    public long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor) => default;   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
+    public long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor) => default;   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:595
     // the items linked to coupons, by a condition on Discount_Items
     public System.Collections.Generic.List<Business.Data.Discount_Items> GetDiscount_Items(string condition) =>   // DiscountViewModel.cs:103
         System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetDiscount_Items("select * from Discount_Items where " + condition));

@@ -18,7 +18,7 @@ partial class DxPreview {
     internal bool ShowInTaskBar { get; set; }   // PersonIncharge.xaml.cs:345
     internal bool ShowMaximizeButton { get; set; }   // MaterialMovementReport.xaml.cs:120
     internal void ShowPreview(bool arg0 = default) { }   // SalesbyCashier.xaml.cs:221, StockMonthlyReport.xaml.cs:160, TrialBalance.xaml.cs:85
-    internal bool ShowPreviewActivePage { get; set; }   // WorkOrderViewModel.cs:736
+    internal bool ShowPreviewActivePage { get; set; }   // WorkOrderViewModel.cs:735
     internal void ShowPreviewDialog() { }   // SalesbyCashier.xaml.cs:222
     internal bool ShowPrintStatusDialog { get; set; }   // StockMonthlyReport.xaml.cs:159
     internal bool Value { get; set; }   // VoucherViewModel.Print.cs:167

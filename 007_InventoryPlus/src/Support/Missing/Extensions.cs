@@ -42,7 +42,7 @@ internal static partial class MissingExtensions {
     // the value's text equals the other's, letter case aside   SalesEntry.xaml.cs:69, SalesEntry.xaml.cs:71
     public static bool EqualsEx(this object value, object item) => string.Equals(value?.ToString(), item?.ToString(), System.StringComparison.OrdinalIgnoreCase);
     public static void ErrorThis(this NLog.Logger value, System.Exception ex, string message) => value.Error(ex, message);   // AppStartup.PluginLoading.cs:114, AppStartup.PluginLoading.cs:126, AppStartup.PluginLoading.cs:156
-    public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.LoadAndClear.cs:154, PurchaseViewModel.LoadAndClear.cs:155
+    public static System.Collections.Generic.List<Business.Data.Custom_field_master> Filter(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1) => default;   // PurchaseViewModel.LoadAndClear.cs:153, PurchaseViewModel.LoadAndClear.cs:154
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> FilterCustomFields(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // EstimationViewModel.cs:616, EstimationViewModel.cs:618
     // the company header (company_Info row) of the open company
     public static Business.Data.company_Info FirstOrDefault(this Business.Data.company value) => RepositoryServiceRouter.Instance.GetCompanyHeader("select * from company_Info");   // Utility.Reports.cs:174
@@ -52,7 +52,7 @@ internal static partial class MissingExtensions {
     public static dynamic Get(this DevExpress.Xpf.Editors.DateEdit value) => default;   // GSTExtract.HsnSection.xaml.cs:28, GSTExtract.HsnSection.xaml.cs:28
     public static dynamic GetAuditDataOnUpate(this System.Text.StringBuilder value, string old, Business.Data.Heads selectedItem) => default;   // AccountInfoViewModel.cs:261, AccountInfoViewModel.cs:308
     public static long GetColumnNameFromFriendlyName(this Business.Data.Custom_field_master value) => default;   // SalesDetails.xaml.cs:205
-    public static System.Collections.Generic.List<Business.Data.Custom_field_master> GetCustomFieldMasterHeader(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // WorkOrderViewModel.cs:339, WorkOrderViewModel.cs:342
+    public static System.Collections.Generic.List<Business.Data.Custom_field_master> GetCustomFieldMasterHeader(this System.Collections.Generic.List<Business.Data.Custom_field_master> value, int arg0, int arg1, int arg2) => default;   // WorkOrderViewModel.cs:338, WorkOrderViewModel.cs:341
     public static string GetDataForCustomModifyHistory(this System.Text.StringBuilder value) => default;   // BrokerageViewModel.cs:236, BrokerageViewModel.cs:276
     public static string GetDescription(this Business.Data.Constants.SyncModule value) => GetDescriptionOrValue(value);   // DBSync.cs:189
     public static string GetDescription(this Business.Data.Constants.SyncOperations value) => GetDescriptionOrValue(value);   // DBSync.cs:189
@@ -83,7 +83,7 @@ internal static partial class MissingExtensions {
     public static decimal? IsRounding(this decimal value, dynamic decimals) => System.Math.Round(value, (int)System.Convert.ToInt32(decimals));   // GeneralLedgerViewModel.BrokerLedgerRows.cs:93
     public static dynamic LanguageString(this long value) => default;   // PurchaseItem.xaml.cs:120
     public static void LoadLayoutFromStream(this DevExpress.XtraReports.UI.XtraReport value, System.IO.Stream stream) => StaticHolder356.LoadLayout(value, stream);   // ServiceReport.xaml.cs:309
-    public static dynamic QueryParser(this string value, string arg0) => default;   // MaterialMovementViewModel.cs:863
+    public static dynamic QueryParser(this string value, string arg0) => default;   // MaterialMovementViewModel.cs:859
     public static void RefreshSplFieldsValue(this System.Windows.Controls.ContentControl value, Business.Data.Purchase_invoice selectedPurchaseInvoice) { }   // PurchaseItem.xaml.cs:168, PurchaseItem.xaml.cs:169, PurchaseItem.xaml.cs:170
     public static void ResetSerial(this System.Collections.ObjectModel.ObservableCollection<Business.Data.Heads> value, int arg0, Business.Data.Heads arg1) { }   // BrokerageViewModel.cs:130, BrokerageViewModel.cs:141
     public static void SetDiscountValue(this Business.Data.Discount_Coupon value, decimal arg0) { }   // LoyaltyRedeem.xaml.cs:55
@@ -94,7 +94,7 @@ internal static partial class MissingExtensions {
     // the text of an enum value: its [Description], else its name (SettingsViewModel.cs:301, 305, 397)
     public static string StringValueOf(this System.Enum value) => GetDescriptionOrValue(value);
     // the text as a field inside a quoted SQL literal (quotes doubled), as Utility.EscapeQuotes writes it
-    public static string ToDbField(this string value) => value?.Replace("'", "''");   // WorkOrderViewModel.cs:660, WorkOrderViewModel.cs:702, WorkOrderViewModel.cs:706
+    public static string ToDbField(this string value) => value?.Replace("'", "''");   // WorkOrderViewModel.cs:659, WorkOrderViewModel.cs:701, WorkOrderViewModel.cs:705
     public static System.Collections.Generic.List<dynamic> ToList(this Business.Data.Item_Bundle value) => default;   // PurchaseOrderAutoGenerate.xaml.cs:550
     public static System.Collections.Generic.List<dynamic> ToList(this long value) => default;   // RepositoryService.ItemsAndPurchases.cs:262
     public static dynamic ToList<T0>(this System.Collections.Generic.IEnumerable<Business.Data.Sales_Ledger> value) => default;   // SalesViewModel.Search.cs:47, SalesViewModel.Search.cs:74

@@ -6,7 +6,7 @@ namespace InventoryPlus.Service {
 partial interface IBusinessDataService {
     System.Data.IDbConnection Connection { get; }   // StockbookViewModel.ExpiredStockAndEstimates.cs:22, StockbookViewModel.ExpiredStockAndEstimates.cs:131, StockbookViewModel.ExpiredStockAndEstimates.cs:139
     System.Data.IDbConnection DBHelper();   // TradersViewModel.cs:416
-    long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor);   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
+    long GetBSIDFromTableConstants(dynamic ledgerSundryDebtor);   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:595
     System.Collections.Generic.List<Business.Data.Discount_Items> GetDiscount_Items(string condition);   // DiscountViewModel.cs:103
     string GetLastCreatedBrokerCode();   // BrokerageViewModel.cs:180
     Business.Data.Service_Schedule GetServiceSchedule(string serviceDetailId);   // RepositoryService.WorkOrdersAndBrokerage.cs:78

@@ -16,11 +16,11 @@ partial interface IInventoryService {
     Business.Data.Purchase_header GetPurchaseInvoiceHeader(System.DateTime? tdate, int voc_type, long veh_no);   // PurchaseViewModel.LineItemAndSave.cs:438
     Business.Data.Purchase_header GetPurchaseInvoiceHeaderAdditional(long arg0);   // PurchaseViewModel.LineItemAndSave.cs:416
     System.DateTime GetServerDate();   // StockbookReport.xaml.cs:56
-    System.Collections.Generic.List<dynamic> GetStock_register_header(dynamic arg0, int arg1 = default, int arg2 = default);   // MaterialMovementViewModel.cs:261, MaterialMovementViewModel.cs:264, MaterialMovementViewModel.cs:286
-    dynamic GetStock_Register_Ledger(dynamic arg0, bool arg1, dynamic locationId);   // MaterialMovementViewModel.cs:264, MaterialMovementViewModel.cs:289
+    System.Collections.Generic.List<dynamic> GetStock_register_header(dynamic arg0, int arg1 = default, int arg2 = default);   // MaterialMovementViewModel.cs:261, MaterialMovementViewModel.cs:263, MaterialMovementViewModel.cs:285
+    dynamic GetStock_Register_Ledger(dynamic arg0, bool arg1, dynamic locationId);   // MaterialMovementViewModel.cs:263, MaterialMovementViewModel.cs:287
     dynamic GetUnitRow(long arg0);   // PurchaseViewModel.LineItemAndSave.cs:53
     bool IsAccountLocked(System.DateTime? voc_date);   // PurchaseViewModel.LineItemAndSave.cs:390
-    int RecordCount(dynamic arg0);   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:284, PurchaseViewModel.LineItemAndSave.cs:368
+    int RecordCount(dynamic arg0);   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:283, PurchaseViewModel.LineItemAndSave.cs:368
     void SaveLayoutInfo(Business.Data.Layout_Info layoutInfo, bool arg1 = default);   // Utility.CustomFields.cs:308, Utility.CustomFields.cs:319
 }
 }

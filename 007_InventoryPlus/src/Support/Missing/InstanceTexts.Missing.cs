@@ -5,15 +5,15 @@
 namespace InventoryPlus {
 partial class LocalResources {
 partial class InstanceTexts {
-    internal string CASH_SALE() => ResourceText.Format("InstanceTexts.CASH_SALE");   // StockbookViewModel.MonthlyStockAndInvoices.cs:255
-    internal string CONTRA() => ResourceText.Format("InstanceTexts.CONTRA");   // StockbookViewModel.MonthlyStockAndInvoices.cs:271
-    internal string CREDIT_NOTE() => ResourceText.Format("InstanceTexts.CREDIT_NOTE");   // StockbookViewModel.MonthlyStockAndInvoices.cs:250
-    internal string CREDIT_SALE() => ResourceText.Format("InstanceTexts.CREDIT_SALE");   // StockbookViewModel.MonthlyStockAndInvoices.cs:259
-    internal string PAYMENT() => ResourceText.Format("InstanceTexts.PAYMENT");   // StockbookViewModel.MonthlyStockAndInvoices.cs:268
-    internal string PURCHASE_QUOTATION() => ResourceText.Format("InstanceTexts.PURCHASE_QUOTATION");   // StockbookViewModel.MonthlyStockAndInvoices.cs:274
-    internal string RECEIPT() => ResourceText.Format("InstanceTexts.RECEIPT");   // StockbookViewModel.MonthlyStockAndInvoices.cs:265
-    internal string SALE_RETURN() => ResourceText.Format("InstanceTexts.SALE_RETURN");   // StockbookViewModel.MonthlyStockAndInvoices.cs:247
-    internal string SALES_QUOTATION() => ResourceText.Format("InstanceTexts.SALES_QUOTATION");   // StockbookViewModel.MonthlyStockAndInvoices.cs:277
+    internal string CASH_SALE() => ResourceText.Format("InstanceTexts.CASH_SALE");   // StockbookViewModel.MonthlyStockAndInvoices.cs:254
+    internal string CONTRA() => ResourceText.Format("InstanceTexts.CONTRA");   // StockbookViewModel.MonthlyStockAndInvoices.cs:270
+    internal string CREDIT_NOTE() => ResourceText.Format("InstanceTexts.CREDIT_NOTE");   // StockbookViewModel.MonthlyStockAndInvoices.cs:249
+    internal string CREDIT_SALE() => ResourceText.Format("InstanceTexts.CREDIT_SALE");   // StockbookViewModel.MonthlyStockAndInvoices.cs:258
+    internal string PAYMENT() => ResourceText.Format("InstanceTexts.PAYMENT");   // StockbookViewModel.MonthlyStockAndInvoices.cs:267
+    internal string PURCHASE_QUOTATION() => ResourceText.Format("InstanceTexts.PURCHASE_QUOTATION");   // StockbookViewModel.MonthlyStockAndInvoices.cs:273
+    internal string RECEIPT() => ResourceText.Format("InstanceTexts.RECEIPT");   // StockbookViewModel.MonthlyStockAndInvoices.cs:264
+    internal string SALE_RETURN() => ResourceText.Format("InstanceTexts.SALE_RETURN");   // StockbookViewModel.MonthlyStockAndInvoices.cs:246
+    internal string SALES_QUOTATION() => ResourceText.Format("InstanceTexts.SALES_QUOTATION");   // StockbookViewModel.MonthlyStockAndInvoices.cs:276
 }
 }
 }

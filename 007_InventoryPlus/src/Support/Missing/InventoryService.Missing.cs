@@ -36,8 +36,8 @@ partial class InventoryService {
     public Business.Data.Purchase_header GetPurchaseInvoiceHeader(System.DateTime? tdate, int voc_type, long veh_no) => default;   // PurchaseViewModel.LineItemAndSave.cs:438
     public Business.Data.Purchase_header GetPurchaseInvoiceHeaderAdditional(long arg0) => default;   // PurchaseViewModel.LineItemAndSave.cs:416
     public System.DateTime GetServerDate() => default;   // StockbookReport.xaml.cs:56
-    public System.Collections.Generic.List<dynamic> GetStock_register_header(dynamic arg0, int arg1 = default, int arg2 = default) => default;   // MaterialMovementViewModel.cs:261, MaterialMovementViewModel.cs:264, MaterialMovementViewModel.cs:286
-    public dynamic GetStock_Register_Ledger(dynamic arg0, bool arg1, dynamic locationId) => default;   // MaterialMovementViewModel.cs:264, MaterialMovementViewModel.cs:289
+    public System.Collections.Generic.List<dynamic> GetStock_register_header(dynamic arg0, int arg1 = default, int arg2 = default) => default;   // MaterialMovementViewModel.cs:261, MaterialMovementViewModel.cs:263, MaterialMovementViewModel.cs:285
+    public dynamic GetStock_Register_Ledger(dynamic arg0, bool arg1, dynamic locationId) => default;   // MaterialMovementViewModel.cs:263, MaterialMovementViewModel.cs:287
     public dynamic GetUnitRow(long arg0) => default;   // PurchaseViewModel.LineItemAndSave.cs:53
     public bool IsAccountLocked(System.DateTime? voc_date) => default;   // PurchaseViewModel.LineItemAndSave.cs:390
     internal itemServiceGroup itemService { get; set; } = new itemServiceGroup();   // InventoryService.GettersAndSearch.cs:44, InventoryService.GettersAndSearch.cs:70
@@ -49,7 +49,7 @@ partial class InventoryService {
         public System.Collections.Generic.List<Business.Data.Unit_type> GetUnitType() =>
             System.Linq.Enumerable.ToList(RepositoryServiceRouter.Instance.GetUnit_typeAsync("select * from Unit_type where ifnull(IsDeleted, 0) = 0").GetAwaiter().GetResult());
     }
-    public int RecordCount(dynamic arg0) => default;   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:284, PurchaseViewModel.LineItemAndSave.cs:368
+    public int RecordCount(dynamic arg0) => default;   // MaterialMovementViewModel.cs:258, MaterialMovementViewModel.cs:283, PurchaseViewModel.LineItemAndSave.cs:368
     internal System.Threading.Tasks.Task SaveItemsAsync(dynamic items, System.Threading.CancellationToken cancellationToken) => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.Reload.cs:209, InventoryService.cs:106, InventoryService.cs:111
     public void SaveLayoutInfo(Business.Data.Layout_Info layoutInfo, bool arg1 = default) { }   // Utility.CustomFields.cs:308, Utility.CustomFields.cs:319
     internal System.Threading.Tasks.Task UpdateItemsUomAsync(System.Collections.ObjectModel.ObservableCollection<Business.Data.Items> items) => System.Threading.Tasks.Task.CompletedTask;   // InventoryService.cs:195, InventoryService.cs:203

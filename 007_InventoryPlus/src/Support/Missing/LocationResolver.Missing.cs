@@ -3,5 +3,5 @@
 // member keeps a default body (auto-property, default result); resource texts go through ResourceText (the key).
 // OWN:LocationResolver   sites: 
 static partial class LocationResolver {
-    internal static long GetDefaultLocation(SessionState arg0) => default;   // PurchaseViewModel.cs:508
+    internal static long GetDefaultLocation(SessionState arg0) => default;   // PurchaseViewModel.cs:507
 }

@@ -39,7 +39,7 @@ partial class PurchaseViewModel {
     internal string LossOrExcessQty { get; set; }   // PurchaseViewModel.ExcelImport.cs:263
     internal string ManuDate { get; set; }   // PurchaseViewModel.ExcelImport.cs:116
     internal dynamic Merge(string arg0) => default;   // PurchaseViewModel.LineItemAndSave.cs:469
-    internal modelpurchaseGroup modelpurchase { get; set; } = new modelpurchaseGroup();   // PurchaseViewModel.cs:463, PurchaseViewModel.cs:463
+    internal modelpurchaseGroup modelpurchase { get; set; } = new modelpurchaseGroup();   // PurchaseViewModel.cs:462, PurchaseViewModel.cs:462
     public partial class modelpurchaseGroup {
         public string _404(string p0) => default;
     }

@@ -5,8 +5,8 @@
 namespace InventoryPlus.ViewModel {
 partial class MainViewModel {
 partial class ReportBuilder2 {
-    public string dateString { get; set; }   // MainViewModel.DashboardReaders.cs:101, MainViewModel.DashboardSummaries.cs:60, MainViewModel.DashboardSummaries.cs:68
-    public System.DateTime loginDate { get; set; }   // MainViewModel.DashboardReaders.cs:101, MainViewModel.DashboardReaders.cs:101, MainViewModel.DashboardReaders.cs:112
+    public string dateString { get; set; }   // MainViewModel.DashboardReaders.cs:100, MainViewModel.DashboardSummaries.cs:60, MainViewModel.DashboardSummaries.cs:68
+    public System.DateTime loginDate { get; set; }   // MainViewModel.DashboardReaders.cs:100, MainViewModel.DashboardReaders.cs:100, MainViewModel.DashboardReaders.cs:111
     public BackupRefreshContext Parent { get; set; }   // MainViewModel.DashboardReaders.cs:36, MainViewModel.DashboardSummaries.cs:46
     public System.Text.StringBuilder query { get; set; }   // MainViewModel.DashboardReaders.cs:41, MainViewModel.DashboardSummaries.cs:65, MainViewModel.DashboardSummaries.cs:67
 }

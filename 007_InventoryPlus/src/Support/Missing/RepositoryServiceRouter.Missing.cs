@@ -29,7 +29,7 @@ partial class RepositoryServiceRouter {
             return System.Linq.Enumerable.ToList(Dapper.SqlMapper.Query<T>(connection, sql, new { key = System.Convert.ToString(key) }));
     }
     // the lines of a bill whose header is saved, under the bill's id, in their order (read back by BOMItemsViewModel)
-    public void SaveBomDetails(Business.Data.BOM_Header selectedBOMItem, System.Collections.Generic.List<Business.Data.BOM_Details> details) {   // BOMItemsViewModel.cs:178, BOMItemsViewModel.cs:179, BOMItemsViewModel.cs:209
+    public void SaveBomDetails(Business.Data.BOM_Header selectedBOMItem, System.Collections.Generic.List<Business.Data.BOM_Details> details) {   // BOMItemsViewModel.cs:177, BOMItemsViewModel.cs:178, BOMItemsViewModel.cs:208
         using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
         using (var transaction = connection.BeginTransaction()) {
             for (int i = 0; i < details.Count; i++) {

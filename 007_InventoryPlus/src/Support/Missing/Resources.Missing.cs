@@ -6,8 +6,8 @@ namespace InventoryPlus {
 partial class LocalResources {
 partial class Resources {
     internal static string AppTitle => ResourceText.Get("Resources.AppTitle");   // SalesbyCashier.xaml.cs:160
-    internal static string MaterialTransferIn => ResourceText.Get("Resources.MaterialTransferIn");   // MaterialMovementViewModel.cs:837
-    internal static string MaterialTransferOut => ResourceText.Get("Resources.MaterialTransferOut");   // MaterialMovementViewModel.cs:838
+    internal static string MaterialTransferIn => ResourceText.Get("Resources.MaterialTransferIn");   // MaterialMovementViewModel.cs:833
+    internal static string MaterialTransferOut => ResourceText.Get("Resources.MaterialTransferOut");   // MaterialMovementViewModel.cs:834
 }
 }
 }

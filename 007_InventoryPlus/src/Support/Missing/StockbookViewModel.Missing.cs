@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.ViewModel.StockbookViewModel   sites: 
 namespace InventoryPlus.ViewModel {
 partial class StockbookViewModel {
-    internal System.Action<Business.Data.Sales_Ledger> AssignUnitTypeNameToLedger { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:282
+    internal System.Action<Business.Data.Sales_Ledger> AssignUnitTypeNameToLedger { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:281
     internal void Fill_Stockbook_Header(System.DateTime fromDate, System.DateTime toDate, System.Collections.Generic.List<Business.Data.Items> items) { }   // ProcessReportDelivery.cs:134
     internal void GetAllSubGroups() { }   // ProcessReportDelivery.cs:129
     internal System.Func<Business.Data.InvoiceSummaryReport, bool> IsInvoiceSummaryMatch { get; set; }   // StockbookViewModel.InvoiceSummary.cs:80

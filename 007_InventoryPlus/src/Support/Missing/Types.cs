@@ -159,8 +159,8 @@ public partial class ApplicationSettings {
         }
         public System.Collections.Generic.List<Business.Data.Unit_type> UnitTypes { get; set; }
     }
-    public static long Terminal_CompanySelect { get; set; } = Business.Data.Constants.DefaultCompanyId();   // WorkOrderViewModel.cs:304, WorkOrderViewModel.cs:326, WorkOrderViewModel.cs:365
-    public static long Terminal_LocationId { get; set; }   // WorkOrderViewModel.cs:306
+    public static long Terminal_CompanySelect { get; set; } = Business.Data.Constants.DefaultCompanyId();   // WorkOrderViewModel.cs:303, WorkOrderViewModel.cs:325, WorkOrderViewModel.cs:364
+    public static long Terminal_LocationId { get; set; }   // WorkOrderViewModel.cs:305
     public static dynamic UserName { get; set; }   // ProcessReportDelivery.cs:122, ProcessReportDelivery.cs:143
 }
 // ApplicationState   sites: 
@@ -226,7 +226,7 @@ public static partial class AuditModules {
     public static string Contra { get; set; }   // VoucherViewModel.Save.cs:321
     public static string VoucherEntry { get; set; }   // VoucherViewModel.Save.cs:324
 }
-// AuditOperation   sites: UsersViewModel.cs:364, UsersViewModel.cs:384, UsersViewModel.cs:411
+// AuditOperation   sites: UsersViewModel.cs:363, UsersViewModel.cs:383, UsersViewModel.cs:410
 public enum AuditOperation { Modified = 2, Deleted = 3 }
 // AuditTrailPrefixProvider   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:55, ReportsViewModel.cs:141, ReportsViewModel.cs:170
 public static partial class AuditTrailPrefixProvider {
@@ -354,19 +354,19 @@ public partial class BranchSqlHelper : InvPlusDBProvider.SQLHelperInvPlus {
     public string BranchFilter { get; set; }   // SalesViewModel.DiscountsAndLookups.cs:198
     // the helper works on the provider's shared connection: nothing of its own to close
     public void CloseDb(int arg0) { }   // RepositoryService.cs:263, RepositoryService.cs:276, RepositoryService.cs:289
-    public void CloseSqlConnection() { }   // GeneralLedgerViewModel.cs:346
+    public void CloseSqlConnection() { }   // GeneralLedgerViewModel.cs:345
     // the helper keeps no per-company cache of its own: nothing to clear
     public void ClearCache(long companyId) { }   // MainViewModel.BranchAndRecentCompany.cs:37
     public void Dispose() { }   // RepositoryService.ItemsAndPurchases.cs:166, RepositoryService.ItemsAndPurchases.cs:181
     public System.Collections.Generic.List<Business.Data.Items_StockReports> GetBasicStockInfo(Business.Data.Items itm, System.DateTime currDt, System.DateTime currDt2, string includeStockForLocations) => getStockValueByItem(itm, currDt, currDt2, includeStockForLocations);   // StockbookViewModel.ItemWiseStock.cs:35, StockbookViewModel.ItemWiseStock.cs:74
-    public Business.Data.Items GetFirstLevelItem(long id) => getItem(id);   // StockbookViewModel.MonthlyStockAndInvoices.cs:22, StockbookViewModel.MonthlyStockAndInvoices.cs:68
+    public Business.Data.Items GetFirstLevelItem(long id) => getItem(id);   // StockbookViewModel.MonthlyStockAndInvoices.cs:22, StockbookViewModel.MonthlyStockAndInvoices.cs:67
     public Business.Data.General_Ledger GetHeadBalance(Business.Data.Heads head) => getLedgerBalance(head);   // RepositoryService.ItemsAndPurchases.cs:164, RepositoryService.ItemsAndPurchases.cs:178
     public System.Collections.Generic.List<Business.Data.Sales_Ledger> GetInvoiceLedger_Size(Business.Data.Items itm, object arg1, string arg2, string arg3, string arg4, string includeStockForLocations) => new System.Collections.Generic.List<Business.Data.Sales_Ledger>();   // StockbookViewModel.ItemWiseStock.cs:44
     public Business.Data.Items GetItem(long item_Id) => getItem(item_Id);   // StockbookViewModel.DelegatesAndUomMatchers.cs:427, StockSummaryReport.xaml.cs:305
     public Business.Data.Items GetItemById(long id) => getItem(id);   // ItemDetailsViewModel.cs:187, ItemDetailsViewModel.cs:930, PurchaseOrderAutoGenerate.xaml.cs:672
     // the period ends on the first date and begins on the second
     public System.Collections.Generic.List<Business.Data.Items_StockReports> GetListofStocksByDate(Business.Data.Items itm, System.DateTime dtCurrentDate, System.DateTime fromDate, string fil) => getStockValueByItem(itm, fromDate, dtCurrentDate, fil);   // StockbookViewModel.MonthlyStockAndInvoices.cs:41
-    public System.Collections.Generic.List<dynamic> GetMonthlySale(Business.Data.Items itm, object arg1, object arg2, string arg3, string arg4, string arg5) => new System.Collections.Generic.List<dynamic>();   // StockbookViewModel.MonthlyStockAndInvoices.cs:73, StockbookViewModel.MonthlyStockAndInvoices.cs:75
+    public System.Collections.Generic.List<dynamic> GetMonthlySale(Business.Data.Items itm, object arg1, object arg2, string arg3, string arg4, string arg5) => new System.Collections.Generic.List<dynamic>();   // StockbookViewModel.MonthlyStockAndInvoices.cs:72, StockbookViewModel.MonthlyStockAndInvoices.cs:74
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseBillPayments(Business.Data.Heads head, string type, string filter) => getVendorTranBalance(head, type, filter);   // FinancialYearWizard.xaml.cs:685, FinancialYearWizard.xaml.cs:1141
     public System.Collections.Generic.List<Business.Data.Invoice_BillWise_payment> GetPurchaseDueBills(Business.Data.Heads selectedCustomer, string type, string filter) => getVendorTranBalance(selectedCustomer, type, filter);   // Voucher.cs:710
     public System.DateTime? GetRate(Business.Data.Items item, string rate) => default;   // StockbookViewModel.ExpiredStockAndEstimates.cs:118
@@ -500,10 +500,10 @@ public partial class BusinessLogics {
         }
     }
 }
-// BusinessVariables   sites: GeneralLedgerViewModel.cs:437
+// BusinessVariables   sites: GeneralLedgerViewModel.cs:435
 public static partial class BusinessVariables {
     // the branch of this session (the audit trail lists its rows)
-    public static string currentBranchId => UserSession.Current.BranchId.ToString();   // GeneralLedgerViewModel.cs:437
+    public static string currentBranchId => UserSession.Current.BranchId.ToString();   // GeneralLedgerViewModel.cs:435
 }
 // Bussinesstype   sites: SalesDetails.xaml.cs:114, SalesDetails.xaml.cs:120, SalesDetails.xaml.cs:128
 public static partial class Bussinesstype {
@@ -633,11 +633,11 @@ public static partial class Common {
     public static string GetDefaultBrokerageLabel() => default;   // EstimationViewModel.cs:369
 }
 }
-// Common.CommonHelper   sites: StockbookViewModel.InvoiceSummary.cs:96, StockbookViewModel.InvoiceSummary.cs:134
+// Common.CommonHelper   sites: StockbookViewModel.InvoiceSummary.cs:96, StockbookViewModel.InvoiceSummary.cs:133
 namespace Common {
 public static partial class CommonHelper {
     public static decimal? GetBillTotalHead() => default;   // StockbookViewModel.InvoiceSummary.cs:96
-    public static void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, Business.Data.Heads head) { }   // StockbookViewModel.InvoiceSummary.cs:134
+    public static void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, Business.Data.Heads head) { }   // StockbookViewModel.InvoiceSummary.cs:133
 }
 }
 // Common.DatabaseInfo   sites: MainViewModel.RegistrationAndBackup.cs:203, MainViewModel.RegistrationAndBackup.cs:239
@@ -724,8 +724,8 @@ public partial class CommonData {
         public dynamic Bundle { get; set; }
         public dynamic Service { get; set; }
     }
-    public static object LogInUserId { get; set; }   // VoucherViewModel.cs:302, VoucherViewModel.cs:372, VoucherViewModel.cs:376
-    public ProfitInstanceGroup ProfitInstance { get; set; } = new ProfitInstanceGroup();   // VoucherViewModel.cs:372, VoucherViewModel.cs:376, VoucherViewModel.cs:381
+    public static object LogInUserId { get; set; }   // VoucherViewModel.cs:302, VoucherViewModel.cs:371, VoucherViewModel.cs:375
+    public ProfitInstanceGroup ProfitInstance { get; set; } = new ProfitInstanceGroup();   // VoucherViewModel.cs:371, VoucherViewModel.cs:375, VoucherViewModel.cs:380
     public partial class ProfitInstanceGroup {
         public dynamic PK { get; set; }
     }
@@ -743,7 +743,7 @@ public partial class CommonHelper {
         public string GetValueYN(System.Windows.Controls.CheckBox p0) => default;
     }
     public decimal? GetBillTotalHead() => default;   // StockbookViewModel.InvoiceSummary.cs:96
-    public void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, byte arg1) { }   // StockbookViewModel.InvoiceSummary.cs:134
+    public void InvoiceSummaryHeadWise(Business.Data.InvoiceSummaryReport currentItem, byte arg1) { }   // StockbookViewModel.InvoiceSummary.cs:133
 }
 // CommonMessages   sites: ItemsBOM.xaml.cs:83, ItemsBOM.xaml.cs:127, ItemsBOM.xaml.cs:137
 public static partial class CommonMessages {
@@ -794,9 +794,9 @@ public partial class CommonSetings {
     public static CommonSetings Instance { get; set; } = new CommonSetings();
     public long branchid => InventoryPlus.Library.Utility.Instance.GetSelectedBranchId();   // the selected branch; RepositoryService.EstimationsHeadsOrders.cs:356, RepositoryService.EstimationsHeadsOrders.cs:372
 }
-// CommonSort   sites: VoucherViewModel.cs:372, VoucherViewModel.cs:376, VoucherViewModel.cs:381
+// CommonSort   sites: VoucherViewModel.cs:371, VoucherViewModel.cs:375, VoucherViewModel.cs:380
 public static partial class CommonSort {
-    public static string GetSortExpression(System.Collections.Generic.KeyValuePair<string, string> arg0, System.Collections.Generic.KeyValuePair<string, string> arg1, System.Collections.Generic.KeyValuePair<string, string> arg2, System.Collections.Generic.KeyValuePair<string, string> arg3, System.Collections.Generic.KeyValuePair<string, string> arg4, System.Collections.Generic.KeyValuePair<string, string> arg5 = default, System.Collections.Generic.KeyValuePair<string, string> arg6 = default) => default;   // VoucherViewModel.cs:372, VoucherViewModel.cs:376, VoucherViewModel.cs:381
+    public static string GetSortExpression(System.Collections.Generic.KeyValuePair<string, string> arg0, System.Collections.Generic.KeyValuePair<string, string> arg1, System.Collections.Generic.KeyValuePair<string, string> arg2, System.Collections.Generic.KeyValuePair<string, string> arg3, System.Collections.Generic.KeyValuePair<string, string> arg4, System.Collections.Generic.KeyValuePair<string, string> arg5 = default, System.Collections.Generic.KeyValuePair<string, string> arg6 = default) => default;   // VoucherViewModel.cs:371, VoucherViewModel.cs:375, VoucherViewModel.cs:380
 }
 // Company   sites: 
 public partial class Company {
@@ -812,9 +812,9 @@ public static partial class CompanyInfoDateSetter {
     public static void Set(Business.Data.company_Info arg0, System.DateTime dateTime) { }   // StockJournalReport.xaml.cs:96
     public static void SetDate(Business.Data.company_Info arg0, System.DateTime dateTime) { }   // TrialBalance.xaml.cs:66
 }
-// CompanyInfoReader   sites: PurchaseViewModel.cs:477
+// CompanyInfoReader   sites: PurchaseViewModel.cs:476
 public static partial class CompanyInfoReader {
-    internal static Business.Data.company_Info Read(SessionState arg0) => default;   // PurchaseViewModel.cs:477
+    internal static Business.Data.company_Info Read(SessionState arg0) => default;   // PurchaseViewModel.cs:476
 }
 // CompanyInfoSetter   sites: ReportDataBinder.cs:46
 public static partial class CompanyInfoSetter {
@@ -830,16 +830,16 @@ public static partial class CompanyManager {
     // the company row of that id
     public static Business.Data.company GetCompanyItem(long companyId) => System.Linq.Enumerable.FirstOrDefault(Dapper.SqlMapper.Query<Business.Data.company>(InvPlusDbHelper.Instance.Connection, "SELECT * FROM company WHERE company_id = @id", new { id = companyId }));   // SendEmailDlg.xaml.cs:115
 }
-// CompanyServices   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:120, StockbookViewModel.MonthlyStockAndInvoices.cs:154, StockbookViewModel.MonthlyStockAndInvoices.cs:194
+// CompanyServices   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:119, StockbookViewModel.MonthlyStockAndInvoices.cs:153, StockbookViewModel.MonthlyStockAndInvoices.cs:193
 public static partial class CompanyServices {
-    public static CompanyGroups Company() => new CompanyGroups();   // StockbookViewModel.MonthlyStockAndInvoices.cs:120, StockbookViewModel.MonthlyStockAndInvoices.cs:154
+    public static CompanyGroups Company() => new CompanyGroups();   // StockbookViewModel.MonthlyStockAndInvoices.cs:119, StockbookViewModel.MonthlyStockAndInvoices.cs:153
     public partial class CompanyGroups {
         public NameGroup Name { get; set; } = new NameGroup();
         public partial class NameGroup {
             public string QualifiedName() => default;
         }
     }
-    public static GetByCompany_IdGroup GetByCompany_Id(long arg0) => new GetByCompany_IdGroup();   // StockbookViewModel.MonthlyStockAndInvoices.cs:194, StockbookViewModel.MonthlyStockAndInvoices.cs:197
+    public static GetByCompany_IdGroup GetByCompany_Id(long arg0) => new GetByCompany_IdGroup();   // StockbookViewModel.MonthlyStockAndInvoices.cs:193, StockbookViewModel.MonthlyStockAndInvoices.cs:196
     public partial class GetByCompany_IdGroup {
         public CMP_GSTNGroup CMP_GSTN() => new CMP_GSTNGroup();
         public partial class CMP_GSTNGroup {
@@ -905,16 +905,16 @@ public static partial class Connstr {
 public static partial class Constant {
     public static int LICENCE_NOTIFICATION_DAY_COUNT { get; set; }   // Home.xaml.cs:166
 }
-// ConstantService   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:123, StockbookViewModel.MonthlyStockAndInvoices.cs:124, StockbookViewModel.MonthlyStockAndInvoices.cs:125
+// ConstantService   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:122, StockbookViewModel.MonthlyStockAndInvoices.cs:123, StockbookViewModel.MonthlyStockAndInvoices.cs:124
 public static partial class ConstantService {
-    public static dynamic Custom_field_details { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:125, StockbookViewModel.MonthlyStockAndInvoices.cs:159
-    public static dynamic Items { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:124, StockbookViewModel.MonthlyStockAndInvoices.cs:158
-    public static dynamic SalesLedgerComputed { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:123, StockbookViewModel.MonthlyStockAndInvoices.cs:157
+    public static dynamic Custom_field_details { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:124, StockbookViewModel.MonthlyStockAndInvoices.cs:158
+    public static dynamic Items { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:123, StockbookViewModel.MonthlyStockAndInvoices.cs:157
+    public static dynamic SalesLedgerComputed { get; set; }   // StockbookViewModel.MonthlyStockAndInvoices.cs:122, StockbookViewModel.MonthlyStockAndInvoices.cs:156
 }
-// ControlExtension   sites: MaterialMovementViewModel.cs:193, MaterialMovementViewModel.cs:214, MaterialMovementViewModel.cs:733
+// ControlExtension   sites: MaterialMovementViewModel.cs:193, MaterialMovementViewModel.cs:214, MaterialMovementViewModel.cs:730
 public static partial class ControlExtension {
-    public static void Print(DevExpress.XtraReports.UI.XtraReport _materialInNote) { }   // MaterialMovementViewModel.cs:733, MaterialMovementViewModel.cs:741, MaterialMovementViewModel.cs:780
-    public static void SetPrintDefaultPrinterName(DevExpress.XtraReports.UI.XtraReport _materialOutNote, dynamic defaultPrinterNameForAll) { }   // MaterialMovementViewModel.cs:193, MaterialMovementViewModel.cs:214, MaterialMovementViewModel.cs:742
+    public static void Print(DevExpress.XtraReports.UI.XtraReport _materialInNote) { }   // MaterialMovementViewModel.cs:730, MaterialMovementViewModel.cs:738, MaterialMovementViewModel.cs:776
+    public static void SetPrintDefaultPrinterName(DevExpress.XtraReports.UI.XtraReport _materialOutNote, dynamic defaultPrinterNameForAll) { }   // MaterialMovementViewModel.cs:193, MaterialMovementViewModel.cs:214, MaterialMovementViewModel.cs:739
 }
 // ControlFinder   sites: AppStartup.Launch.cs:117
 public static partial class ControlFinder {
@@ -997,12 +997,12 @@ public partial class CustomIdentity : System.Security.Principal.IIdentity {
     public string AuthenticationType => "InventoryPlus";
     public long BranchId { get; set; }   // ItemsCategoryViewModel.cs:125, ItemsCategoryViewModel.cs:143, ItemsCategoryViewModel.cs:170
     public long EmployeeId { get; set; }   // PriceInformationDlg.xaml.cs:66, PriceInformationDlg.xaml.cs:107
-    public long Id { get; set; }   // StockVerificationViewModel.cs:191, StockVerificationViewModel.cs:193, StockVerificationViewModel.cs:251
+    public long Id { get; set; }   // StockVerificationViewModel.cs:190, StockVerificationViewModel.cs:192, StockVerificationViewModel.cs:250
     public object ID { get; set; }   // VoucherViewModel.DeleteAndLayout.cs:38
     public bool IsAuthenticated { get; set; }   // SyncService.cs:88
     public long LoginUserId { get; set; }   // DiscountViewModel.cs:233, DiscountViewModel.cs:237, DiscountViewModel.cs:298
     public long MachineId { get; set; }   // RepositoryService.ReportsAndLayouts.cs:49
-    public string MainLoc_FK { get; set; }   // BOMItemsViewModel.cs:150
+    public string MainLoc_FK { get; set; }   // BOMItemsViewModel.cs:149
     public string Name { get; set; }   // PropertySettings.cs:116, PurchaseViewModel.TaxSummary.cs:21, SalesViewModel.PrintMaster.cs:26
     public long UserId { get; set; }   // MainWindow.NewCompanyAndMenuClicks.xaml.cs:199, MainWindow.NewCompanyAndMenuClicks.xaml.cs:220, EstimationViewModel.cs:417
     public long UserID { get; set; }   // MainViewModel.StartupChecks.cs:68, SchedulingViewModel.cs:440, FinancialYearWizard.xaml.cs:851
@@ -1148,10 +1148,10 @@ public partial class DAL {
         }
     }
 }
-// DalForFileLib   sites: GeneralLedgerViewModel.cs:345
+// DalForFileLib   sites: GeneralLedgerViewModel.cs:344
 public static partial class DalForFileLib {
     // the head's ledger rows between the dates, read through the branch's provider
-    public static System.Collections.Generic.List<Business.Data.General_Ledger> FindHeads(BranchSqlHelper locaLDataEngine, Business.Data.Heads headItm, System.DateTime fromDate, System.DateTime toDate) => locaLDataEngine.getLedgerTransactions(headItm, fromDate, toDate);   // GeneralLedgerViewModel.cs:345
+    public static System.Collections.Generic.List<Business.Data.General_Ledger> FindHeads(BranchSqlHelper locaLDataEngine, Business.Data.Heads headItm, System.DateTime fromDate, System.DateTime toDate) => locaLDataEngine.getLedgerTransactions(headItm, fromDate, toDate);   // GeneralLedgerViewModel.cs:344
 }
 // DapperORM   sites: GeneralLedgerViewModel.GstExtract.cs:59, GeneralLedgerViewModel.GstExtract.cs:64, GeneralLedgerViewModel.GstExtract.cs:69
 public static partial class DapperORM {
@@ -1456,9 +1456,9 @@ public static partial class DLL {
         public int GetPosShowLocations(dynamic p0) => default;
     }
 }
-// DocumentPreviewExtension   sites: MaterialMovementViewModel.cs:736, MaterialMovementViewModel.cs:783
+// DocumentPreviewExtension   sites: MaterialMovementViewModel.cs:733, MaterialMovementViewModel.cs:779
 public static partial class DocumentPreviewExtension {
-    public static void SetDocument(InventoryPlus.Views.DxPreview previewIn) { }   // MaterialMovementViewModel.cs:736, MaterialMovementViewModel.cs:783
+    public static void SetDocument(InventoryPlus.Views.DxPreview previewIn) { }   // MaterialMovementViewModel.cs:733, MaterialMovementViewModel.cs:779
 }
 // DomainContext   sites: MainWindow.MenuValidation.xaml.cs:87, MainWindow.MenuValidation.xaml.cs:113, MainWindow.MenuValidation.xaml.cs:118
 public static partial class DomainContext {
@@ -1608,9 +1608,9 @@ public static partial class ExtensionMethods {
 public partial class Extentions {
     public dynamic GetTradersTypeName(Business.Data.Heads selectedItem) => default;   // TradersDlg.xaml.cs:243
 }
-// FastReportHelper   sites: StockVerificationViewModel.cs:350
+// FastReportHelper   sites: StockVerificationViewModel.cs:349
 public static partial class FastReportHelper {
-    public static dynamic CurrentReportType { get; set; }   // StockVerificationViewModel.cs:350
+    public static dynamic CurrentReportType { get; set; }   // StockVerificationViewModel.cs:349
 }
 // FCMessageBox   sites: UsersPassword_Change.xaml.cs:30, UsersPassword_Change.xaml.cs:37, UsersPassword_Change.xaml.cs:44
 public static partial class FCMessageBox {
@@ -1690,9 +1690,9 @@ public static partial class FinancialYearConstants {
     public static object UpdateFinancialYear { get; set; }   // UCFinancialYear.xaml.cs:209
     public static string UpdateFinancialYearDatabaseTitle { get; set; }   // UCFinancialYear.xaml.cs:236
 }
-// FinancialYearService   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:73
+// FinancialYearService   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:72
 public static partial class FinancialYearService {
-    public static string GetFinancialNumber() => default;   // StockbookViewModel.MonthlyStockAndInvoices.cs:73
+    public static string GetFinancialNumber() => default;   // StockbookViewModel.MonthlyStockAndInvoices.cs:72
 }
 // FlexiMessageBox   sites: PurchaseViewModel.CsvImportAndBillRows.cs:23
 public static partial class FlexiMessageBox {
@@ -2103,9 +2103,9 @@ public static partial class InvEngine {
         public dynamic Process_UploadData(System.Collections.Generic.List<Business.Data.UploadDataContract> p0, dynamic p1, long p2) => default;
     }
 }
-// InventoryCalculation   sites: PurchaseViewModel.LoadAndClear.cs:129, PurchaseViewModel.LoadAndClear.cs:129
+// InventoryCalculation   sites: PurchaseViewModel.LoadAndClear.cs:128, PurchaseViewModel.LoadAndClear.cs:128
 public partial class InventoryCalculation {
-    public void TraceTransaction(int arg0) { }   // PurchaseViewModel.LoadAndClear.cs:130
+    public void TraceTransaction(int arg0) { }   // PurchaseViewModel.LoadAndClear.cs:129
 }
 // InventoryController   sites: InventoryService.Reload.cs:91, InventoryService.Reload.cs:104, InventoryService.Reload.cs:117
 public static partial class InventoryController {
@@ -2238,11 +2238,11 @@ public static partial class Common {
     public static dynamic StartNewFinancialYear { get; set; }   // UCFinancialYear.xaml.cs:58, UCFinancialYear.xaml.cs:80
 }
 }
-// InventoryPlus.Library.CommonData   sites: VoucherViewModel.cs:372, VoucherViewModel.cs:372, VoucherViewModel.cs:376
+// InventoryPlus.Library.CommonData   sites: VoucherViewModel.cs:371, VoucherViewModel.cs:371, VoucherViewModel.cs:375
 namespace InventoryPlus.Library {
 public static partial class CommonData {
-    public static object LogInUserId { get; set; }   // VoucherViewModel.cs:372, VoucherViewModel.cs:376, VoucherViewModel.cs:381
-    public static ProfitInstanceGroup ProfitInstance { get; set; } = new ProfitInstanceGroup();   // VoucherViewModel.cs:372, VoucherViewModel.cs:376, VoucherViewModel.cs:381
+    public static object LogInUserId { get; set; }   // VoucherViewModel.cs:371, VoucherViewModel.cs:375, VoucherViewModel.cs:380
+    public static ProfitInstanceGroup ProfitInstance { get; set; } = new ProfitInstanceGroup();   // VoucherViewModel.cs:371, VoucherViewModel.cs:375, VoucherViewModel.cs:380
     public partial class ProfitInstanceGroup {
         public dynamic PK { get; set; }
     }
@@ -2576,9 +2576,9 @@ public enum ItemOfferEnum { BundleProduct }
 public static partial class ItemsErrorMessages {
     public static string ItemNameNotBlank => ResourceText.Get("ItemsErrorMessages.ItemNameNotBlank");   // ItemsBOM.xaml.cs:109
 }
-// ItemServices   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:195
+// ItemServices   sites: StockbookViewModel.MonthlyStockAndInvoices.cs:194
 public static partial class ItemServices {
-    public static string GetStockKeepingUnitName(long arg0) => default;   // StockbookViewModel.MonthlyStockAndInvoices.cs:195
+    public static string GetStockKeepingUnitName(long arg0) => default;   // StockbookViewModel.MonthlyStockAndInvoices.cs:194
 }
 // ItemSupplierReader   sites: InventoryService.LoadersAndMatchers.cs:124
 public static partial class ItemSupplierReader {
@@ -2668,12 +2668,12 @@ public static partial class Languages {
     }
     public static string Thongbao => ResourceText.Get("Languages.Thongbao");   // SalesEntry.Refresh.xaml.cs:94
 }
-// LaserPrintSettings   sites: MaterialMovementViewModel.cs:405, MaterialMovementViewModel.cs:445, MaterialMovementViewModel.cs:614
+// LaserPrintSettings   sites: MaterialMovementViewModel.cs:403, MaterialMovementViewModel.cs:443, MaterialMovementViewModel.cs:612
 public partial class LaserPrintSettings {
     public static LaserPrintSettings Instance { get; set; } = new LaserPrintSettings();
-    public dynamic DefaultPrinterNameForAll { get; set; }   // MaterialMovementViewModel.cs:742, MaterialMovementViewModel.cs:789
-    public string DisplayNameMaterialIn { get; set; }   // MaterialMovementViewModel.cs:405, MaterialMovementViewModel.cs:445
-    public string DisplayNameMaterialOut { get; set; }   // MaterialMovementViewModel.cs:614, MaterialMovementViewModel.cs:676
+    public dynamic DefaultPrinterNameForAll { get; set; }   // MaterialMovementViewModel.cs:739, MaterialMovementViewModel.cs:785
+    public string DisplayNameMaterialIn { get; set; }   // MaterialMovementViewModel.cs:403, MaterialMovementViewModel.cs:443
+    public string DisplayNameMaterialOut { get; set; }   // MaterialMovementViewModel.cs:612, MaterialMovementViewModel.cs:674
 }
 // LCL   sites: StockbookViewModel.LedgerHelpers.cs:72, StockbookViewModel.LedgerHelpers.cs:76, StockbookViewModel.LedgerHelpers.cs:80
 public static partial class LCL {
@@ -2763,9 +2763,9 @@ public static partial class LocalHelper {
 public static partial class LocalizationContext {
     public static object zts() => default;   // Estimation.xaml.cs:313, Estimation.xaml.cs:853
 }
-// LocalizationMGR   sites: GeneralLedgerViewModel.cs:357, GeneralLedgerViewModel.cs:358, GeneralLedgerViewModel.cs:366
+// LocalizationMGR   sites: GeneralLedgerViewModel.cs:356, GeneralLedgerViewModel.cs:357, GeneralLedgerViewModel.cs:365
 public static partial class LocalizationMGR {
-    public static dynamic GetString(string arg0) => default;   // GeneralLedgerViewModel.cs:357, GeneralLedgerViewModel.cs:358, GeneralLedgerViewModel.cs:366
+    public static dynamic GetString(string arg0) => default;   // GeneralLedgerViewModel.cs:356, GeneralLedgerViewModel.cs:357, GeneralLedgerViewModel.cs:365
 }
 // Localize   sites: CouponMasterDlg.xaml.cs:81, CouponMasterDlg.xaml.cs:116, CouponMasterDlg.xaml.cs:222
 public static partial class Localize {
@@ -3105,9 +3105,9 @@ public partial class NetWorkCredentials {
 public static partial class Nlogger {
     public static string Caption { get; set; }   // PurchaseOptions.xaml.cs:59, PurchaseOptions.xaml.cs:79
 }
-// NLogger   sites: MainViewModel.DashboardReaders.cs:126
+// NLogger   sites: MainViewModel.DashboardReaders.cs:125
 public static partial class NLogger {
-    public static void Error(NLog.Logger logger, System.Exception ex, string arg2) { }   // MainViewModel.DashboardReaders.cs:126
+    public static void Error(NLog.Logger logger, System.Exception ex, string arg2) { }   // MainViewModel.DashboardReaders.cs:125
 }
 // NLogLogger   sites: VoucherViewModel.cs:301
 public static partial class NLogLogger {
@@ -3141,9 +3141,9 @@ public static partial class Operations {
         public int AddNew => 1;   // the save PurchaseViewModel.Save checks as 1
     }
 }
-// OtherGlobal   sites: MaterialMovementViewModel.cs:156, MaterialMovementViewModel.cs:263, MaterialMovementViewModel.cs:288
+// OtherGlobal   sites: MaterialMovementViewModel.cs:156, MaterialMovementViewModel.cs:262, MaterialMovementViewModel.cs:286
 public static partial class OtherGlobal {
-    public static MaterialMovementModuleGroup MaterialMovementModule { get; set; } = new MaterialMovementModuleGroup();   // MaterialMovementViewModel.cs:156, MaterialMovementViewModel.cs:263, MaterialMovementViewModel.cs:288
+    public static MaterialMovementModuleGroup MaterialMovementModule { get; set; } = new MaterialMovementModuleGroup();   // MaterialMovementViewModel.cs:156, MaterialMovementViewModel.cs:262, MaterialMovementViewModel.cs:286
     public partial class MaterialMovementModuleGroup {
         public GeneralSettingsGroup GeneralSettings { get; set; } = new GeneralSettingsGroup();
         public partial class GeneralSettingsGroup {
@@ -3267,15 +3267,15 @@ public partial class PreferenceManager {
     public bool ManageLocation { get; set; }   // StockJournal.xaml.cs:57
     public bool ShowReorderAlert { get; set; }   // StockJournal.xaml.cs:229
 }
-// PreviewControlExtension   sites: MaterialMovementViewModel.cs:734, MaterialMovementViewModel.cs:781
+// PreviewControlExtension   sites: MaterialMovementViewModel.cs:731, MaterialMovementViewModel.cs:777
 public static partial class PreviewControlExtension {
-    public static void SetReport(DevExpress.Xpf.Printing.DocumentPreviewControl previewControl, DevExpress.XtraReports.UI.XtraReport _materialInNote) { }   // MaterialMovementViewModel.cs:734, MaterialMovementViewModel.cs:781
+    public static void SetReport(DevExpress.Xpf.Printing.DocumentPreviewControl previewControl, DevExpress.XtraReports.UI.XtraReport _materialInNote) { }   // MaterialMovementViewModel.cs:731, MaterialMovementViewModel.cs:777
 }
 // PricingType   sites: ItemsDetail.xaml.cs:474, ItemsDetail.xaml.cs:481, ItemsDetail.xaml.cs:481
 public enum PricingType { LiveCachePrice, ProductWise, QtyOrWeightWise }
-// PrintControlExtension   sites: MaterialMovementViewModel.cs:735, MaterialMovementViewModel.cs:782
+// PrintControlExtension   sites: MaterialMovementViewModel.cs:732, MaterialMovementViewModel.cs:778
 public static partial class PrintControlExtension {
-    public static void SetIsCurrentViewChanging(InventoryPlus.Views.DxPreview previewIn, bool arg1) { }   // MaterialMovementViewModel.cs:735, MaterialMovementViewModel.cs:782
+    public static void SetIsCurrentViewChanging(InventoryPlus.Views.DxPreview previewIn, bool arg1) { }   // MaterialMovementViewModel.cs:732, MaterialMovementViewModel.cs:778
 }
 // PrintState   sites: VoucherViewModel.Print.cs:25, VoucherViewModel.Print.cs:25
 public partial class PrintState {
@@ -3293,9 +3293,9 @@ public partial class PrintState {
 public static partial class ProcessCompanies {
     public static System.Collections.Generic.List<Business.Data.Custom_field_master> getCustomFieldMasterByModule(System.Collections.Generic.IEnumerable<Business.Data.Custom_field_master> arg0, int arg1) => default;   // MaterialMovementViewModel.cs:175, MaterialMovementViewModel.cs:176
 }
-// ProcessMasterColl   sites: MaterialMovementViewModel.cs:862
+// ProcessMasterColl   sites: MaterialMovementViewModel.cs:858
 public static partial class ProcessMasterColl {
-    public static void GetRecordExists() { }   // MaterialMovementViewModel.cs:862
+    public static void GetRecordExists() { }   // MaterialMovementViewModel.cs:858
 }
 // Product   sites: 
 public partial class Product {
@@ -3479,9 +3479,9 @@ public static partial class ReportSummaryGetter {
 }
 // ReportTypes   sites: ReportConfigViewModel.cs:138, ReportConfigViewModel.cs:138
 public enum ReportTypes { }   // ReportConfigViewModel.cs:138 lists its members (none is named in the code)
-// ReportViewType   sites: StockVerificationViewModel.cs:350
+// ReportViewType   sites: StockVerificationViewModel.cs:349
 public static partial class ReportViewType {
-    public static dynamic RetailerInvoice { get; set; }   // StockVerificationViewModel.cs:350
+    public static dynamic RetailerInvoice { get; set; }   // StockVerificationViewModel.cs:349
 }
 // Resource   sites: SalesEntry.ItemSearch.xaml.cs:48, SalesEntry.ItemSearch.xaml.cs:54, SalesEntry.ItemSearch.xaml.cs:59
 public partial class Resource {
@@ -3526,7 +3526,7 @@ public partial class ResultPair<T0,T1> {
 public static partial class RoleKey {
     public static string Developer { get; set; }   // SalesEntry.GridCells.xaml.cs:45
 }
-// RowState   sites: VoucherViewModel.cs:376, VoucherViewModel.cs:381
+// RowState   sites: VoucherViewModel.cs:375, VoucherViewModel.cs:380
 public enum RowState { Normal }
 // RowValues`4   sites: MainViewModel.DashboardData.cs:248
 public partial class RowValues<T0,T1,T2,T3> {
@@ -3618,9 +3618,9 @@ public static partial class SaveModes {
 }
 // SaveType   sites: DiscountViewModel.cs:225, DiscountViewModel.cs:286
 public enum SaveType { New = 1, Update = 2 }
-// ScheduleConstantsDiamondType   sites: WorkOrderViewModel.cs:425
+// ScheduleConstantsDiamondType   sites: WorkOrderViewModel.cs:424
 public static partial class ScheduleConstantsDiamondType {
-    public static dynamic Center { get; set; }   // WorkOrderViewModel.cs:425
+    public static dynamic Center { get; set; }   // WorkOrderViewModel.cs:424
 }
 // ScheduleStatus   sites: ProcessReportDelivery.cs:56, ProcessReportDelivery.cs:75
 public static partial class ScheduleStatus {
@@ -3968,9 +3968,9 @@ public static partial class StaticHolder234 {
 public static partial class StaticHolder237 {
     public static void Apply(DevExpress.Xpf.Grid.GridColumn column, bool arg1) { }   // InvoiceDetailsReport.xaml.cs:136, InvoiceDetailsReport.xaml.cs:139, InvoiceDetailsReport.xaml.cs:152
 }
-// StaticHolder254   sites: StockbookViewModel.InvoiceSummary.cs:129
+// StaticHolder254   sites: StockbookViewModel.InvoiceSummary.cs:128
 public static partial class StaticHolder254 {
-    public static Business.Data.Heads CreateHead() => default;   // StockbookViewModel.InvoiceSummary.cs:129
+    public static Business.Data.Heads CreateHead() => default;   // StockbookViewModel.InvoiceSummary.cs:128
 }
 // StaticHolder306   sites: PurchaseViewModel.Predicates.cs:62
 public static partial class StaticHolder306 {
@@ -4175,9 +4175,9 @@ public enum SubscriptionType { Laundry }
 public static partial class SuperIcon {
     public static string SearchProblem { get; set; }   // InventoryService.TermSearch.cs:62, InventoryService.TermSearch.cs:101, InventoryService.TermSearch.cs:136
 }
-// TableConstants   sites: WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
+// TableConstants   sites: WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:595
 public static partial class TableConstants {
-    public static dynamic ledgerSundryDebtor { get; set; }   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:596
+    public static dynamic ledgerSundryDebtor { get; set; }   // WorkOrderViewModel.cs:242, WorkOrderViewModel.cs:595
 }
 // TableKeyToken   sites: MainViewModel.Properties.cs:491, MainViewModel.Properties.cs:494, MainViewModel.Properties.cs:507
 public static partial class TableKeyToken {
@@ -4306,10 +4306,10 @@ public static partial class UploadValueGetter {
 }
 // UserAccessIds   sites: ReportsViewModel.cs:81, ReportsViewModel.cs:164
 public enum UserAccessIds { Approve_Sales_Invoice }   // ReportsViewModel.cs:81, ReportsViewModel.cs:164
-// UserHelper   sites: UsersViewModel.cs:352
+// UserHelper   sites: UsersViewModel.cs:351
 public static partial class UserHelper {
     // gives the role to the user of that id (the save then writes it under the user)
-    public static Business.Data.UsersRole UpdateUserRole(Business.Data.UsersRole s, long id) { s.Users_ID = id; return s; }   // UsersViewModel.cs:352
+    public static Business.Data.UsersRole UpdateUserRole(Business.Data.UsersRole s, long id) { s.Users_ID = id; return s; }   // UsersViewModel.cs:351
 }
 // UserMessages   sites: SalesDetails.xaml.cs:260, SalesDetails.xaml.cs:260, SalesDetails.xaml.cs:272
 public static partial class UserMessages {
@@ -4472,9 +4472,9 @@ public partial class VocSeries {
         }
     }
 }
-// Voucher_Type   sites: VoucherViewModel.cs:376
+// Voucher_Type   sites: VoucherViewModel.cs:375
 public static partial class Voucher_Type {
-    public static object Payment { get; set; }   // VoucherViewModel.cs:376
+    public static object Payment { get; set; }   // VoucherViewModel.cs:375
 }
 // VoucherSource   sites: TaxReport.xaml.cs:175, TaxReport.xaml.cs:183, TaxReport.xaml.cs:191
 public static partial class VoucherSource {

@@ -49,7 +49,7 @@ partial class Utility {
     public static Business.Data.VRA_Print CreateVRAObject() => default;   // VoucherViewModel.Print.cs:60, VoucherViewModel.Print.cs:124
     public dynamic CreditSalesBillId { get; set; }   // SalesSettingsProxies.cs:90, ReportConfigViewModel.cs:183
     // the branch the program works in (its id is the selected branch), among the branches of the open company
-    public Business.Data.Branch_Info CurrentBranch => System.Linq.Enumerable.FirstOrDefault(global::GlobalProperty.Instance.BranchInfo, b => b.BranchID == GetSelectedBranchId()) ?? new Business.Data.Branch_Info { BranchID = GetSelectedBranchId() };   // UsersViewModel.cs:474, MaterialOutRegister.xaml.cs:55, MaterialOutRegister.xaml.cs:59
+    public Business.Data.Branch_Info CurrentBranch => System.Linq.Enumerable.FirstOrDefault(global::GlobalProperty.Instance.BranchInfo, b => b.BranchID == GetSelectedBranchId()) ?? new Business.Data.Branch_Info { BranchID = GetSelectedBranchId() };   // UsersViewModel.cs:473, MaterialOutRegister.xaml.cs:55, MaterialOutRegister.xaml.cs:59
     public static long CurrentBranchId { get; set; }   // MaterialOutRegister.xaml.cs:182, MaterialOutRegister.xaml.cs:219
     public dynamic CurrentBranchID { get; set; }   // UnitViewModel.cs:182, UnitViewModel.cs:230
     public dynamic CurrentFirm { get; set; }   // NotificationCustomer.xaml.cs:199, NotificationCustomer.xaml.cs:219, NotificationCustomer.xaml.cs:224
@@ -58,7 +58,7 @@ partial class Utility {
         public long LocationId { get; set; }
     }
     public dynamic CustomerColl { get; set; }   // ViewModelLocator.cs:558
-    public Business.Data.Customer_Master CustomerMaster2Object(Business.Data.Heads selectedCustomer) => default;   // WorkOrderViewModel.cs:602
+    public Business.Data.Customer_Master CustomerMaster2Object(Business.Data.Heads selectedCustomer) => default;   // WorkOrderViewModel.cs:601
     public System.Collections.Generic.List<Business.Data.ChoiceList> CustomizableReport(int arg0) => default;   // StockSummaryReport.xaml.cs:341
     public static dynamic DatabaseName { get; set; }   // WorkOrderTransaction.xaml.cs:83, WorkOrder_Options.xaml.cs:59, WorkOrder_Options.xaml.cs:64
     public static decimal? DecimalZero => decimal.Zero;   // VoucherViewModel.Print.cs:105
@@ -171,7 +171,7 @@ partial class Utility {
         } while (System.Threading.Interlocked.CompareExchange(ref lastUniqueIntegerId, next, last) != last);
         return next;
     }   // DBSyncObject.Upload.cs:555
-    public static string GetUserNameOrCodeById(string createdby) => default;   // MaterialMovementViewModel.cs:406, MaterialMovementViewModel.cs:446, MaterialMovementViewModel.cs:615
+    public static string GetUserNameOrCodeById(string createdby) => default;   // MaterialMovementViewModel.cs:404, MaterialMovementViewModel.cs:444, MaterialMovementViewModel.cs:613
     public static GetUserSettingsGroup GetUserSettings() => new GetUserSettingsGroup();   // MainWindow.NewCompanyAndMenuClicks.xaml.cs:216, MainWindow.NewCompanyAndMenuClicks.xaml.cs:219
     public partial class GetUserSettingsGroup {
         public string ThemeName { get; set; }

@@ -4,7 +4,7 @@
 // OWN:InventoryPlus.ViewModel.VoucherViewModel   sites: 
 namespace InventoryPlus.ViewModel {
 partial class VoucherViewModel {
-    internal System.Action<Business.Data.General_Ledger> AssignHeadName { get; set; }   // VoucherViewModel.cs:383
+    internal System.Action<Business.Data.General_Ledger> AssignHeadName { get; set; }   // VoucherViewModel.cs:382
     internal string JV { get; set; }   // VoucherViewModel.AddNew.cs:26
     // raises PropertyChanged for the property (BindableBase)
     internal void OnPropertyChanged(string propertyName) => RaisePropertyChanged(propertyName);   // VoucherViewModel.Load.cs:168, VoucherViewModel.Load.cs:169, VoucherViewModel.Load.cs:175
