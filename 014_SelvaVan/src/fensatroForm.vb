@@ -391,7 +391,7 @@ WHERE 1=1"
                 Dim customMessageBox As New CustomMessageBoxForm("shnNoTransToday_94 Successful result no: " & rRes, "shnNoTransToday_94", If(rResult = 0, Color.Green, Color.Red))
                 customMessageBox.ShowDialog()
                 ' Save 
-                Dim InsertId As Integer = InsertReqId(gWh_ID, gReq_id)
+                Dim updatedRows As Integer = InsertReqId(gWh_ID, gReq_id)
 
 
             Else
@@ -454,7 +454,7 @@ WHERE 1=1"
                                         MainForm.SplashScreenManager2.CloseWaitForm()
                                         customMessageBox.ShowDialog()
                                         ' Save 
-                                        Dim InsertId As Integer = InsertReqId(gWh_ID, gReq_id)
+                                        Dim updatedRows As Integer = InsertReqId(gWh_ID, gReq_id)
 
 
                                     Else
@@ -505,7 +505,7 @@ WHERE 1=1"
                                         MainForm.SplashScreenManager2.CloseWaitForm()
                                         customMessageBox.ShowDialog()
                                         ' Save 
-                                        Dim InsertId As Integer = InsertReqId(gWh_ID, gReq_id)
+                                        Dim updatedRows As Integer = InsertReqId(gWh_ID, gReq_id)
 
                                     Else
                                         ' response is -1 Then
@@ -586,13 +586,13 @@ WHERE 1=1"
             ' focused that row. StartLongOperation does the same.
             Dim selectedRowHandle As Integer = BandedGridView1.FocusedRowHandle
             If selectedRowHandle >= 0 Then
-                Dim b As Integer = Convert.ToInt32(BandedGridView1.GetRowCellValue(selectedRowHandle, BandedGridView1.Columns("B_Id")))
+                Dim selectedBookingId As Integer = Convert.ToInt32(BandedGridView1.GetRowCellValue(selectedRowHandle, BandedGridView1.Columns("B_Id")))
 
                 ' Query to fetch values from h_bookingsDependant table and join with h_customer
                 Dim dependantsQuery As String = "SELECT BD_id, checkin_date, checkout_date, c.ch_name  
                                 FROM h_bookingsDependant 
                                 LEFT JOIN h_customer c ON h_bookingsDependant.ch_id = c.ch_id
-                                WHERE B_Id = " & b & " AND sh_esc_in > 0"
+                                WHERE B_Id = " & selectedBookingId & " AND sh_esc_in > 0"
 
                 ' Execute the query to fetch dependants' details
                 Dim dependantsData As DataTable = New DataTable()

@@ -151,9 +151,7 @@ Public Class frmBookingClosed
 
         Da.SelectCommand = New SqlCommand(Sql, Conn)
         Da.Fill(Ds)
-        Dim N As UInt32 = Ds.Rows.Count
-
-        XtraMessageBox.Show(N)
+        XtraMessageBox.Show(Ds.Rows.Count)
         Conn.Close()
         Return Ds
     End Function
@@ -262,9 +260,9 @@ Public Class frmBookingClosed
     Public Sub fillcomboxEdit()
         Try
             Dim adp As SqlDataAdapter = New SqlDataAdapter("SELECT  FName , u_ID  FROM h_users WHERE u_disabled=0 ", Conn)
-            Dim tblc As New DataTable()
-            adp.Fill(tblc)
-            CheckedComboBoxEdit1.Properties.DataSource = tblc
+            Dim userTable As New DataTable()
+            adp.Fill(userTable)
+            CheckedComboBoxEdit1.Properties.DataSource = userTable
             CheckedComboBoxEdit1.Properties.ValueMember = "u_ID"
             CheckedComboBoxEdit1.Properties.DisplayMember = "FName"
 
@@ -811,12 +809,12 @@ order by receipt_date"
             ' Sums every receipt of the booking with no checked1 filter, so the QR totals can
             ' differ from the payments statement. With no receipts, SUM gives one row of NULLs:
             ' HasRows is still true and both totals are taken as zero.
-            Dim mysql5 As String = "SELECT sum([total_received]) as paid, " _
+            Dim paidSql As String = "SELECT sum([total_received]) as paid, " _
              & " sum([Vat_Amount]) as VAT" _
               & " from h_receipts WHERE [B_Id]= @BookingId"
 
 
-            Using cmd_mysql As New SqlCommand(mysql5, Conn)
+            Using cmd_mysql As New SqlCommand(paidSql, Conn)
                 cmd_mysql.Parameters.AddWithValue("@BookingId", BookingId)
                 Using rd_Mysql As SqlDataReader = cmd_mysql.ExecuteReader
                     rd_Mysql.Read()
@@ -987,10 +985,10 @@ order by receipt_date"
         Try
 
             ' Sets the first date printed on the contract.
-            Dim mysql51 As String = "SELECT TOP 1 [receipt_fromdate] as FirstDate from h_receipts WHERE [B_Id]= @BookingId"
+            Dim firstReceiptSql As String = "SELECT TOP 1 [receipt_fromdate] as FirstDate from h_receipts WHERE [B_Id]= @BookingId"
 
 
-            Using cmd_mysql As New SqlCommand(mysql51, Conn)
+            Using cmd_mysql As New SqlCommand(firstReceiptSql, Conn)
                 cmd_mysql.Parameters.AddWithValue("@BookingId", BookingId)
                 ' With no receipts, Read returns false, HasRows is false and FirstDate stays "".
                 Using rd_Mysql As SqlDataReader = cmd_mysql.ExecuteReader
@@ -1083,9 +1081,9 @@ order by receipt_date"
     ''' </summary>
     Private Sub grdBookings_RowStyle(sender As Object, e As RowStyleEventArgs) Handles grdBookings.RowStyle
         Dim View As GridView = TryCast(sender, GridView)
-        Dim flag1 = CType(View.GetRowCellValue(e.RowHandle, "BookingClosed"), Boolean)
-        If flag1 = CType("True", Boolean) Then
-            e.Appearance.BackColor = If(flag1, Color.LightSalmon, Color.LightGreen)
+        Dim isClosed = CType(View.GetRowCellValue(e.RowHandle, "BookingClosed"), Boolean)
+        If isClosed = True Then
+            e.Appearance.BackColor = If(isClosed, Color.LightSalmon, Color.LightGreen)
         End If
     End Sub
     ''' <summary>

@@ -371,18 +371,18 @@ Partial Public Class frmreceiptPreview
 
             ' This is the net rent. With the figures above, 115 − 4.76 − 15 = 95.24.
             Me.BeforeTax_TXT.Text = amt - LodgingAmtTemp - VatAmt
-            Dim bt As Decimal
-            Dim la As Decimal
+            Dim beforeTax As Decimal
+            Dim lodgingAmount As Decimal
             ' Try to parse the text to decimal
-            If Decimal.TryParse(Me.BeforeTax_TXT.Text, bt) = False Then
-                bt = 0 ' Default value if parsing fails
+            If Decimal.TryParse(Me.BeforeTax_TXT.Text, beforeTax) = False Then
+                beforeTax = 0 ' Default value if parsing fails
             End If
-            If Decimal.TryParse(Me.LodgingAmount_TXT.Text, la) = False Then
-                la = 0 ' Default value if parsing fails
+            If Decimal.TryParse(Me.LodgingAmount_TXT.Text, lodgingAmount) = False Then
+                lodgingAmount = 0 ' Default value if parsing fails
             End If
 
             ' Set the taxable amount to the sum
-            Me.txtTaxableAmount.Text = (bt + la).ToString()
+            Me.txtTaxableAmount.Text = (beforeTax + lodgingAmount).ToString()
         Else
 
             Dim LodgingAmtWork As Double
@@ -412,18 +412,18 @@ Partial Public Class frmreceiptPreview
 
             Me.txtvat_total.Text = VatAmt
             txtinvoice_total.Text = Round(amt + VatAmt + LodgingAmtTemp, gRoundingShow, MidpointRounding.ToEven)
-            Dim bt As Decimal
-            Dim la As Decimal
+            Dim beforeTax As Decimal
+            Dim lodgingAmount As Decimal
             ' Try to parse the text to decimal
-            If Decimal.TryParse(Me.BeforeTax_TXT.Text, bt) = False Then
-                bt = 0 ' Default value if parsing fails
+            If Decimal.TryParse(Me.BeforeTax_TXT.Text, beforeTax) = False Then
+                beforeTax = 0 ' Default value if parsing fails
             End If
-            If Decimal.TryParse(Me.LodgingAmount_TXT.Text, la) = False Then
-                la = 0 ' Default value if parsing fails
+            If Decimal.TryParse(Me.LodgingAmount_TXT.Text, lodgingAmount) = False Then
+                lodgingAmount = 0 ' Default value if parsing fails
             End If
 
             ' Set the taxable amount to the sum
-            Me.txtTaxableAmount.Text = (bt + la).ToString()
+            Me.txtTaxableAmount.Text = (beforeTax + lodgingAmount).ToString()
         End If
 
         ' With VAT switched off, every tax field is cleared, and the invoice total and the taxable
@@ -547,13 +547,13 @@ Partial Public Class frmreceiptPreview
             Dim str As String = "select * from h_bookings where b_id = " & Val(txtBookingId.Text).ToString
 
             Dim rentalamount As Decimal
-            Dim v As Short
+            Dim days As Short
 
             rentalamount = 0
             ' The days between the two dates are counted, so the 1st to the 11th gives 10. The
             ' count is a Short, so more than 32767 days throws, and the catch makes the amount 0.
-            v = DateDiff(DateInterval.Day, Me.FromDate_DTP_1.EditValue, Me.ToDate_DTP_1.EditValue)
-            XtraForm1.LBLdays.Text = v
+            days = DateDiff(DateInterval.Day, Me.FromDate_DTP_1.EditValue, Me.ToDate_DTP_1.EditValue)
+            XtraForm1.LBLdays.Text = days
 
             ' ExecuteReader needs Conn to be open already, because this method never opens it. Any
             ' failure returns 0. If several rows come back, the last one sets the amount.
@@ -567,9 +567,9 @@ Partial Public Class frmreceiptPreview
                         ' picked, gives 1000. Any other value of rental is taken as a daily rate
                         ' and multiplied by the days.
                         If dr.Item("rental") = "m" Then
-                            rentalamount = Math.Round(((dr.Item("rentalamount") / dr.Item("days")) * v), GlobalModule.gRounding)
+                            rentalamount = Math.Round(((dr.Item("rentalamount") / dr.Item("days")) * days), GlobalModule.gRounding)
                         Else
-                            rentalamount = Math.Round(((dr.Item("rentalamount")) * v), GlobalModule.gRounding)
+                            rentalamount = Math.Round(((dr.Item("rentalamount")) * days), GlobalModule.gRounding)
                         End If
                     End While
                 End Using

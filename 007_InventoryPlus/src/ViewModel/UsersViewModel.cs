@@ -328,8 +328,7 @@ namespace InventoryPlus.ViewModel
                     SelectedItem.BranchId = Utility.Instance.GetSelectedBranchId();
                 }
                 SelectedItem.UsersRole = RoleColl.Where(s => s.IsEnabled == true).ToList();
-                var id = RepositoryServiceRouter.Instance.SaveUser(false, "", SelectedItem, "");
-                SelectedItem.Id = id;
+                SelectedItem.Id = RepositoryServiceRouter.Instance.SaveUser(false, "", SelectedItem, "");
             }
             catch (Exception ex)
             {
@@ -471,7 +470,7 @@ namespace InventoryPlus.ViewModel
             {
                 try
                 {
-                    string sm = @"INSERT INTO AuditTrail (AuditModule,  BranchId ,  MachineCode ,  AuditOperation ,  Date ,  UserId ,  ShortNote) VALUES ( "
+                    string auditSql = @"INSERT INTO AuditTrail (AuditModule,  BranchId ,  MachineCode ,  AuditOperation ,  Date ,  UserId ,  ShortNote) VALUES ( "
                         + UsersAuditModule + ","
                     + Utility.Instance.CurrentBranch.Id + ","
                     + Common.Utilities.Extensions.GetHdIndSerialNumber().Quote() + ","
@@ -481,7 +480,7 @@ namespace InventoryPlus.ViewModel
                     + shortNote.Quote() +
                     "); ";
 
-                    RepositoryServiceRouter.Instance.Execute(sm);
+                    RepositoryServiceRouter.Instance.Execute(auditSql);
                 }
                 catch
                 {

@@ -70,8 +70,7 @@ namespace ObroBex.Wpf.UserControls
                         pencere.ShowDialog();
                         if (pencere.DialogResult == true)
                         {
-                            var id = popup.SecilenBankaLogicalref;
-                            aktifSeciliBankaId = id;
+                            aktifSeciliBankaId = popup.SecilenBankaLogicalref;
                             PosSatisOk = 1;
                         }
                     }
@@ -120,8 +119,7 @@ namespace ObroBex.Wpf.UserControls
             {
                 // A relative name, so it is resolved from the current working directory. Any
                 // failure to start it is shown as an alert and the sale screen carries on.
-                var microsoftLink = "eylem.cmd";
-                Process.Start(microsoftLink);
+                Process.Start("eylem.cmd");
             }
             catch (Exception ex)
             {
