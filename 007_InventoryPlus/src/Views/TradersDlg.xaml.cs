@@ -206,15 +206,11 @@ namespace InventoryPlus.Views
             if (Vm.SelectedItem == null)
                 return;
 
-            // Delete goes ahead if the user holds either the Delete or the Insert right; only a
-            // user lacking both is stopped.
+            // Delete goes ahead only if the user holds the Delete right.
             if (!AccessControlService.Instance.IsGranted(AccessRights.Delete))
             {
-                if (!AccessControlService.Instance.IsGranted(AccessRights.Insert))
-                {
-                    MessageBox.Show(ClientMessageResource.NoAffectingRowsSave, ClientMessageResource.Title_Trader, MessageBoxButton.OK, MessageBoxImage.Information);
-                    return;
-                }
+                MessageBox.Show(ClientMessageResource.NoAffectingRowsSave, ClientMessageResource.Title_Trader, MessageBoxButton.OK, MessageBoxImage.Information);
+                return;
             }
 
             nTotalAccounts = nTotalInv = nTotalPay = 0;
