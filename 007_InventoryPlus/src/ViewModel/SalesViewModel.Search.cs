@@ -23,7 +23,7 @@ namespace InventoryPlus.ViewModel
             logger.Debug("Initializing Search invoice");
             var lstUsers = RepositoryServiceRouter.Instance.GetUsers("SELECT * FROM USERS");
             List<Sales_header> lstTransactions = RepositoryServiceRouter.Instance.GetSales_Header("SP_SEARCHSALESHEADER " + AppSettings.SelectedOrganizationId +
-                ",'SEARCHALL', '', '"+ condition + "'," + SalesType + ",0").Take(Convert.ToInt32(displayTotalTransactions)).ToList();
+                ",'SEARCHALL', '', "+ condition.Quote() + "," + SalesType + ",0").Take(Convert.ToInt32(displayTotalTransactions)).ToList();
 
             foreach (var itm in lstTransactions)
             {
