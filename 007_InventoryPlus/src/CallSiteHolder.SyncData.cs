@@ -80,7 +80,7 @@ internal partial class CallSiteHolder
 
         if (module == Business.Data.Constants.SyncModule.Employees && operations != Business.Data.Constants.SyncOperations.Delete)
         { // Employee insert
-            return ServiceFactory.DBFactory.Connection.Query<Business.Data.Locations>("SELECT * FROM Locations where Guid=@Id", new { Id }).FirstOrDefault();
+            return ServiceFactory.DBFactory.Connection.Query<Business.Data.Users>("SELECT * FROM Users where Guid=@Id", new { Id }).FirstOrDefault();
         }
         if (module == Business.Data.Constants.SyncModule.Employees && operations == Business.Data.Constants.SyncOperations.Delete)
         { //Employee Delete
