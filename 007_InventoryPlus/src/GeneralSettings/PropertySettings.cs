@@ -286,11 +286,10 @@ namespace InventoryPlus.GeneralSettings
 			{
 				wOLabel = value;
 				SetProperty(() => wOLabel, value);
-				// In this setter, listeners are notified before the value is saved. Handlers that
-				// re-read the property therefore see the new field value, and the getter re-reads
-				// the parameter record just updated.
-				base.RaisePropertyChanged(() => WOLabel);
+				// The value is saved before listeners are notified, so handlers that re-read the
+				// property get the new label from the parameter record just updated.
 				SaveSystemParameter(ConstantProvider.DecodeInt(22), value);
+				base.RaisePropertyChanged(() => WOLabel);
 			}
 		}
 
