@@ -258,6 +258,23 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ABoundViewReadsTheNewWorkOrderNoteFormatWhenItIsChanged()
+        {
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into SystemParameter (param_id, parm_name, param_value) values (@id, 'WOSalesImportNoteFormat', 'WO {0}')", new { id = ConstantProvider.DecodeInt(136) });
+            ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult();
+            SignIn("admin", "admin");
+            var settings = GeneralSettings.PropertySettings.Instance;
+            // a binding re-reads the property when told it changed
+            string shown = null;
+            System.ComponentModel.PropertyChangedEventHandler binding = (s, e) => { if (e.PropertyName == nameof(settings.WOSalesImportNoteFormat)) shown = settings.WOSalesImportNoteFormat; };
+            settings.PropertyChanged += binding;
+            try { settings.WOSalesImportNoteFormat = "Job {0}"; }
+            finally { settings.PropertyChanged -= binding; }
+            Assert.Equal("Job {0}", shown);
+        }
+
+        [Fact]
         public void WorkOrderSettingsAreSavedAndReadBack()
         {
             // the work-order screen's load, then the options window's fields and its Save

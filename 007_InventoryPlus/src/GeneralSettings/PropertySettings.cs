@@ -1156,9 +1156,9 @@ namespace InventoryPlus.GeneralSettings
 			{
 				wOSalesImportNoteFormat = value;
 				SetProperty(() => wOSalesImportNoteFormat, value);
-				// As with WOLabel, the notification is raised before the save.
-				base.RaisePropertyChanged(() => WOSalesImportNoteFormat);
+				// As with WOLabel, the value is saved before the notification is raised.
 				SaveSystemParameter(ConstantProvider.DecodeInt(136), value);
+				base.RaisePropertyChanged(() => WOSalesImportNoteFormat);
 			}
 		}
 
