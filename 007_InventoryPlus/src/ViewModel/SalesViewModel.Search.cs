@@ -71,7 +71,7 @@ namespace InventoryPlus.ViewModel
         {
             logger.Debug("Initializing Search items in sales");
             string excludeCurrentSale = IsEdit == true ? "AND sinv_sh_id != '" + SelectedSalesHeader.sh_id + "'" : "";
-            var lstResult = RepositoryServiceRouter.Instance.GetSales_Ledger("SP_SALES_LEDGER "+ AppSettings.SelectedOrganizationId + ",'SEARCIHITEMSBYIDS' , '" + item_Id + "', '" + head_Id+"','', '"+ excludeCurrentSale + "',0").Take(108).ToList<Sales_invoice>();
+            var lstResult = RepositoryServiceRouter.Instance.GetSales_Ledger("SP_SALES_LEDGER "+ AppSettings.SelectedOrganizationId + ",'SEARCIHITEMSBYIDS' , " + item_Id.Quote() + ", " + head_Id.Quote() + ",'', "+ excludeCurrentSale.Quote() + ",0").Take(108).ToList<Sales_invoice>();
             logger.Debug("Ending Search items in sales");
             return lstResult;
         }
