@@ -4,8 +4,8 @@ Imports DevExpress.XtraEditors
 Partial Public Class PersonForm
     Inherits System.Windows.Forms.Form
 
-    Public Property IdTypesTable As DataTable
-    Public Property IdTypeDictionary As Dictionary(Of String, Integer)
+    Public Property IdTypesTable As DataTable = New DataTable()
+    Public Property IdTypeDictionary As New Dictionary(Of String, Integer)
     Public Property CloseForm As Boolean
 
     Public Property IsBlocked As Boolean

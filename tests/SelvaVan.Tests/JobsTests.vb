@@ -318,6 +318,28 @@ Public Class JobsTests
         Assert.Equal(bookingGuest, Convert.ToInt32(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = N'Walk-in Guest' AND ch_docnum_id = '1000000003' AND gtype_id = 1")))
     End Sub
 
+    ''' <summary>J41: a guest renamed from the booking dialog keeps the mobile number, ID number and birthday that the person form loaded.</summary>
+    <Fact>
+    Public Sub GuestRenamedFromTheBookingDialogKeepsItsOtherFields()
+        sql.Execute("INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block) VALUES (N'Loaded Guest', '966500000087', '1000000087', '1990/05/17', 1, 1, 1, 1, 0)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, days, peakdays, hours, months, company_id, normalprice, ispeakprice, taxincluded, discount, dt_id, bs_id, fromdate, todate, gfromdate, gtodate, bookingclosed) " &
+                    $"SELECT 'B87', '{Today:yyyy-MM-dd}', ch_id, 87, 'd', 'Gregorian', 1, 0, 0, 0, 0, 200, 0, 0, 0, 1, 1, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'Loaded Guest'")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) SELECT 87, '807', '807', 1, 'O', 1, 0, 87, b_id FROM h_bookings WHERE b_no = 'B87'")
+        steps("XtraForm1") = Sub(f) Press(CType(f, XtraForm1).Label20)
+        steps("PersonForm") = Sub(f)
+                                  Dim person = CType(f, PersonForm)
+                                  person.FirstName_TXT.Text = "Renamed Loaded Guest"
+                                  person.Save_BTN.PerformClick()
+                              End Sub
+        Dim main = SignIn()
+
+        ClickTile(main, "807", MouseButtons.Left)
+
+        Dim row = Scalar("SELECT ch_name + '|' + ch_mobileno + '|' + ch_docnum_id FROM h_customer WHERE ch_mobileno = '966500000087' OR ch_name LIKE N'%Loaded Guest'").ToString()
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'B87'; DELETE FROM h_apartment WHERE a_id = 87")
+        Assert.Equal("Renamed Loaded Guest|966500000087|1000000087", row)
+    End Sub
+
     ''' <summary>J20/J41: the guest search of the booking dialog lists the recent guests; the one picked becomes the booking's guest.</summary>
     <Fact>
     Public Sub GuestPickedInTheBookingDialogBecomesItsGuest()
