@@ -236,6 +236,16 @@ Partial Public Class HBookingFrm
         ' Without a linked customer there is no person to edit.
         If Not _CustomerId > 0 Then Exit Sub
 
+        ' The person form stores the changes itself, so frmConfirm grants permission before it
+        ' opens. On denial it does not open, and SetCustomerInfo and the isdone setting are skipped.
+        Using MyForm2 As New frmConfirm
+            MyForm2.ShowDialog()
+            If MyForm2.MyUserPrems = False Then
+                MsgBox("فشلت عملية الحفظ")
+                Exit Sub
+            End If
+        End Using
+
         Dim MyForm As New PersonForm
         MyForm.EditModeLabel.Text = "Edit"
         MyForm.PersonId = _CustomerId
@@ -245,17 +255,6 @@ Partial Public Class HBookingFrm
         MyForm.Dispose()
 
         If saved = True Then
-
-            ' The changes are applied to this screen only after frmConfirm grants permission. On
-            ' denial, SetCustomerInfo and the isdone setting are skipped.
-            Using MyForm2 As New frmConfirm
-                MyForm2.ShowDialog()
-                If MyForm2.MyUserPrems = False Then
-                    MsgBox("فشلت عملية الحفظ")
-                    Exit Sub
-                End If
-            End Using
-
             SetCustomerInfo()
             My.Settings.isdone = True
         End If

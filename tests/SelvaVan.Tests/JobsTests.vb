@@ -318,6 +318,34 @@ Public Class JobsTests
         Assert.Equal(bookingGuest, Convert.ToInt32(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = N'Walk-in Guest' AND ch_docnum_id = '1000000003' AND gtype_id = 1")))
     End Sub
 
+    ''' <summary>J41: a guest edited from the booking dialog of an occupied room is not stored when the supervisor's permission is not given.</summary>
+    <Fact>
+    Public Sub GuestEditedFromTheBookingDialogWithoutPermissionIsNotStored()
+        sql.Execute("INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block) VALUES (N'Unconfirmed Guest', '966500000084', '1000000084', '1990/05/17', 1, 1, 1, 1, 0)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, days, peakdays, hours, months, company_id, normalprice, ispeakprice, taxincluded, discount, dt_id, bs_id, fromdate, todate, gfromdate, gtodate, bookingclosed) " &
+                    $"SELECT 'B84', '{Today:yyyy-MM-dd}', ch_id, 84, 'd', 'Gregorian', 1, 0, 0, 0, 0, 200, 0, 0, 0, 1, 1, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'Unconfirmed Guest'")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) SELECT 84, '804', '804', 1, 'O', 1, 0, 84, b_id FROM h_bookings WHERE b_no = 'B84'")
+        steps("XtraForm1") = Sub(f) Press(CType(f, XtraForm1).Label20)
+        steps("PersonForm") = Sub(f)
+                                  Dim person = CType(f, PersonForm)
+                                  person.FirstName_TXT.Text = "Renamed Guest"
+                                  person.Mobile_TXT.Text = "966500000084"
+                                  person.IdNum_TXT.Text = "1000000084"
+                                  person.txtBirthday.Text = "1990/05/17"
+                                  person.Save_BTN.PerformClick()
+                              End Sub
+        ' The user has no supervisor's password and closes the permission dialog.
+        steps("frmConfirm") = Sub(f) f.Close()
+        Dim main = SignIn()
+
+        ClickTile(main, "804", MouseButtons.Left)
+
+        Dim name = Scalar("SELECT ch_name FROM h_customer WHERE ch_docnum_id = '1000000084'").ToString()
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'B84'; DELETE FROM h_apartment WHERE a_id = 84")
+        Assert.Contains("فشلت عملية الحفظ", messages)
+        Assert.Equal("Unconfirmed Guest", name)
+    End Sub
+
     ''' <summary>J41: a guest renamed from the booking dialog keeps the mobile number, ID number and birthday that the person form loaded.</summary>
     <Fact>
     Public Sub GuestRenamedFromTheBookingDialogKeepsItsOtherFields()
