@@ -109,21 +109,22 @@ Public Class DependantTile
     ''' </summary>
     Private Sub Label1_Click(sender As Object, e As EventArgs) Handles Label1.Click, Label2.Click, CustomerPictureBox.Click
         If DependantId > 0 Then
+            Using v As New frmConfirm
+                v.ShowDialog()
+                ' The person form stores the changes itself, so when confirmation fails it does not
+                ' open, the tile keeps its old data and isdone is not set.
+                If Not v.MyUserPrems Then
+                    MsgBox("فشلت عملية الحفظ")
+                    Exit Sub
+                End If
+            End Using
+
             Using f As New PersonForm()
                 f.EditModeLabel.Text = "Edit"
                 f.PersonId = DependantId
                 f.ShowDialog()
 
                 If f.RecordSaved Then
-                    Using v As New frmConfirm
-                        v.ShowDialog()
-                        ' When confirmation fails, the tile keeps its old data and isdone is not set.
-                        If Not v.MyUserPrems Then
-                            MsgBox("فشلت عملية الحفظ")
-                            Exit Sub
-                        End If
-                    End Using
-
                     SetCustomerInfo()
                     My.Settings.isdone = True
                 End If

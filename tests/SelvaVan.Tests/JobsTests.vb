@@ -368,6 +368,35 @@ Public Class JobsTests
         Assert.Equal("Renamed Loaded Guest|966500000087|1000000087", row)
     End Sub
 
+    ''' <summary>J41: a companion edited from its tile in the booking dialog is not stored when the supervisor's permission is not given.</summary>
+    <Fact>
+    Public Sub CompanionEditedFromTheBookingDialogWithoutPermissionIsNotStored()
+        sql.Execute("INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block) VALUES (N'Unconfirmed Companion', '966500000085', '1000000085', '1990/05/17', 1, 1, 1, 1, 0), (N'Host Guest', '966500000086', '1000000086', '1990/05/17', 1, 1, 1, 1, 0)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, days, peakdays, hours, months, company_id, normalprice, ispeakprice, taxincluded, discount, dt_id, bs_id, fromdate, todate, gfromdate, gtodate, bookingclosed) " &
+                    $"SELECT 'B85', '{Today:yyyy-MM-dd}', ch_id, 85, 'd', 'Gregorian', 1, 0, 0, 0, 0, 200, 0, 0, 0, 1, 1, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'Host Guest'")
+        sql.Execute("INSERT INTO h_bookingsDependant (b_id, ch_id, company_id, rel_id) SELECT b_id, (SELECT ch_id FROM h_customer WHERE ch_name = N'Unconfirmed Companion'), 0, 0 FROM h_bookings WHERE b_no = 'B85'")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) SELECT 85, '805', '805', 1, 'O', 1, 0, 85, b_id FROM h_bookings WHERE b_no = 'B85'")
+        steps("XtraForm1") = Sub(f) Press(CType(f, XtraForm1).DependantsFlowLayoutPanel.Controls.OfType(Of DependantTile)().Single().Label1)
+        steps("PersonForm") = Sub(f)
+                                  Dim person = CType(f, PersonForm)
+                                  person.FirstName_TXT.Text = "Renamed Companion"
+                                  person.Mobile_TXT.Text = "966500000085"
+                                  person.IdNum_TXT.Text = "1000000085"
+                                  person.txtBirthday.Text = "1990/05/17"
+                                  person.Save_BTN.PerformClick()
+                              End Sub
+        ' The user has no supervisor's password and closes the permission dialog.
+        steps("frmConfirm") = Sub(f) f.Close()
+        Dim main = SignIn()
+
+        ClickTile(main, "805", MouseButtons.Left)
+
+        Dim name = Scalar("SELECT ch_name FROM h_customer WHERE ch_docnum_id = '1000000085'").ToString()
+        sql.Execute("DELETE FROM h_bookingsDependant WHERE b_id IN (SELECT b_id FROM h_bookings WHERE b_no = 'B85'); DELETE FROM h_bookings WHERE b_no = 'B85'; DELETE FROM h_apartment WHERE a_id = 85")
+        Assert.Contains("فشلت عملية الحفظ", messages)
+        Assert.Equal("Unconfirmed Companion", name)
+    End Sub
+
     ''' <summary>J20/J41: the guest search of the booking dialog lists the recent guests; the one picked becomes the booking's guest.</summary>
     <Fact>
     Public Sub GuestPickedInTheBookingDialogBecomesItsGuest()
