@@ -111,7 +111,7 @@ Partial Class frmConnectionDBData
         '
         'txtPassword
         '
-        Me.txtPassword.EditValue = "YOUR_DB_PASSWORD"
+        Me.txtPassword.EditValue = Global.SelvaVan.My.MySettings.Default.XPassword
         Me.txtPassword.Location = New System.Drawing.Point(45, 206)
         Me.txtPassword.Name = "txtPassword"
         Me.txtPassword.Properties.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
@@ -123,7 +123,7 @@ Partial Class frmConnectionDBData
         '
         'txtUser
         '
-        Me.txtUser.EditValue = "dbuser"
+        Me.txtUser.EditValue = Global.SelvaVan.My.MySettings.Default.XUserID
         Me.txtUser.Location = New System.Drawing.Point(46, 178)
         Me.txtUser.Name = "txtUser"
         Me.txtUser.Properties.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)

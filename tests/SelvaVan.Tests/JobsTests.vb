@@ -518,6 +518,27 @@ Public Class JobsTests
         Assert.Equal(screens, opened.ToArray())
     End Sub
 
+    ''' <summary>The building picker connects to the building picked with the login of the program's settings, and keeps that login.</summary>
+    <Fact>
+    Public Sub BuildingPickerKeepsTheLoginOfTheSettings()
+        sql.Execute("UPDATE h_users SET u_flag8 = 1 WHERE loginname = 'admin'")
+        steps("frmConnectionDBData") = Sub(f)
+                                           Dim picker = CType(f, frmConnectionDBData)
+                                           picker.cbDataBase.EditValue = 1
+                                           picker.btnSave.PerformClick()
+                                       End Sub
+        SignIn()
+
+        Using picker As New frmConnectionDBData
+            picker.ShowDialog()
+        End Using
+
+        Dim login = New SqlConnectionStringBuilder(Conn.ConnectionString).UserID & "|" & Global.SelvaVan.My.MySettings.Default.XUserID & "|" & Global.SelvaVan.My.MySettings.Default.XDatabase
+        Global.SelvaVan.My.MySettings.Default.XUserID = "sa"
+        Global.SelvaVan.My.MySettings.Default.XPassword = "SelvaVanTest1"
+        Assert.Equal("sa|sa|RHotel_db", login)
+    End Sub
+
     ''' <summary>btnYawmia, enabled by the user's flag 4, shows today's daily report of the buildings.</summary>
     <Fact>
     Public Sub DailyReportShowsTodaysTakingsOfTheBuilding()
