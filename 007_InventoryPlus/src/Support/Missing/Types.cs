@@ -406,10 +406,10 @@ public static partial class Controller {
     public static System.Data.IDbTransaction GetTransaction(System.Data.IDbConnection con, bool arg1) => con.BeginTransaction();   // RepositoryService.WorkOrdersAndBrokerage.cs:26, RepositoryService.WorkOrdersAndBrokerage.cs:149, RepositoryService.WorkOrdersAndBrokerage.cs:236
 }
 }
-// Business.Data.Extentions   sites: TradersDlg.xaml.cs:243
+// Business.Data.Extentions   sites: TradersDlg.xaml.cs:239
 namespace Business.Data {
 public static partial class Extentions {
-    public static dynamic GetTradersTypeName(Business.Data.Heads selectedItem) => default;   // TradersDlg.xaml.cs:243
+    public static dynamic GetTradersTypeName(Business.Data.Heads selectedItem) => default;   // TradersDlg.xaml.cs:239
 }
 }
 // Business.Data.Helper   sites: RepositoryService.CompanySettings.cs:262, RepositoryService.CompanySettings.cs:267, RepositoryService.CompanySettings.cs:269
@@ -563,22 +563,22 @@ public static partial class ClientHelper {
     public static decimal? RoundValue(decimal? value) => System.Math.Round(value ?? 0, SessionState.Current.Company.Decimal_Places, System.MidpointRounding.AwayFromZero);   // SalesEntry.GridCells.xaml.cs:180
     public static decimal? SubtractOperator(decimal? gross, decimal? discount) => (gross ?? 0) - (discount ?? 0);   // SalesEntry.GridCells.xaml.cs:178
 }
-// ClientMessageResource   sites: TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:215, TradersDlg.xaml.cs:215
+// ClientMessageResource   sites: TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:212, TradersDlg.xaml.cs:212
 public static partial class ClientMessageResource {
-    public static string DeleteConfirmation => ResourceText.Get("ClientMessageResource.DeleteConfirmation");   // TradersDlg.xaml.cs:243
-    public static string DeleteMessage => ResourceText.Get("ClientMessageResource.DeleteMessage");   // TradersDlg.xaml.cs:250
-    public static string DuplicateCustomerID => ResourceText.Get("ClientMessageResource.DuplicateCustomerID");   // TradersDlg.xaml.cs:298, TradersDlg.xaml.cs:318
-    public static string NoAffectingRowsSave => ResourceText.Get("ClientMessageResource.NoAffectingRowsSave");   // TradersDlg.xaml.cs:215, TradersDlg.xaml.cs:275, TradersDlg.xaml.cs:285
+    public static string DeleteConfirmation => ResourceText.Get("ClientMessageResource.DeleteConfirmation");   // TradersDlg.xaml.cs:239
+    public static string DeleteMessage => ResourceText.Get("ClientMessageResource.DeleteMessage");   // TradersDlg.xaml.cs:246
+    public static string DuplicateCustomerID => ResourceText.Get("ClientMessageResource.DuplicateCustomerID");   // TradersDlg.xaml.cs:294, TradersDlg.xaml.cs:314
+    public static string NoAffectingRowsSave => ResourceText.Get("ClientMessageResource.NoAffectingRowsSave");   // TradersDlg.xaml.cs:212, TradersDlg.xaml.cs:271, TradersDlg.xaml.cs:281
     public static string ReloadAccountsConfirmation => ResourceText.Get("ClientMessageResource.ReloadAccountsConfirmation");   // TradersDlg.xaml.cs:78
-    public static string SaveConfirmation => ResourceText.Get("ClientMessageResource.SaveConfirmation");   // TradersDlg.xaml.cs:302
-    public static string SaveMessage => ResourceText.Get("ClientMessageResource.SaveMessage");   // TradersDlg.xaml.cs:307
-    public static string Title_Trader => ResourceText.Get("ClientMessageResource.Title_Trader");   // TradersDlg.xaml.cs:215, TradersDlg.xaml.cs:228, TradersDlg.xaml.cs:233
-    public static string TraderIsFoundInAccounts => ResourceText.Get("ClientMessageResource.TraderIsFoundInAccounts");   // TradersDlg.xaml.cs:228
-    public static string TraderIsFoundInInvoice => ResourceText.Get("ClientMessageResource.TraderIsFoundInInvoice");   // TradersDlg.xaml.cs:233
-    public static string TraderIsFoundInPayroll => ResourceText.Get("ClientMessageResource.TraderIsFoundInPayroll");   // TradersDlg.xaml.cs:238
-    public static string TraderNamerequired => ResourceText.Get("ClientMessageResource.TraderNamerequired");   // TradersDlg.xaml.cs:261
-    public static string UpdateConfirmation => ResourceText.Get("ClientMessageResource.UpdateConfirmation");   // TradersDlg.xaml.cs:321
-    public static string UpdateMessage => ResourceText.Get("ClientMessageResource.UpdateMessage");   // TradersDlg.xaml.cs:326
+    public static string SaveConfirmation => ResourceText.Get("ClientMessageResource.SaveConfirmation");   // TradersDlg.xaml.cs:298
+    public static string SaveMessage => ResourceText.Get("ClientMessageResource.SaveMessage");   // TradersDlg.xaml.cs:303
+    public static string Title_Trader => ResourceText.Get("ClientMessageResource.Title_Trader");   // TradersDlg.xaml.cs:212, TradersDlg.xaml.cs:224, TradersDlg.xaml.cs:229
+    public static string TraderIsFoundInAccounts => ResourceText.Get("ClientMessageResource.TraderIsFoundInAccounts");   // TradersDlg.xaml.cs:224
+    public static string TraderIsFoundInInvoice => ResourceText.Get("ClientMessageResource.TraderIsFoundInInvoice");   // TradersDlg.xaml.cs:229
+    public static string TraderIsFoundInPayroll => ResourceText.Get("ClientMessageResource.TraderIsFoundInPayroll");   // TradersDlg.xaml.cs:234
+    public static string TraderNamerequired => ResourceText.Get("ClientMessageResource.TraderNamerequired");   // TradersDlg.xaml.cs:257
+    public static string UpdateConfirmation => ResourceText.Get("ClientMessageResource.UpdateConfirmation");   // TradersDlg.xaml.cs:317
+    public static string UpdateMessage => ResourceText.Get("ClientMessageResource.UpdateMessage");   // TradersDlg.xaml.cs:322
 }
 // ClockNow   sites: MainViewModel.DashboardData.cs:266, MainViewModel.DashboardData.cs:280
 public static partial class ClockNow {
@@ -983,9 +983,9 @@ public static partial class Custom_Field_Page {
 }
 // CustomerID   sites: SalesEntry.Save.xaml.cs:47, SalesEntry.Save.xaml.cs:56
 public enum CustomerID { Cash }
-// CustomersImport   sites: TradersDlg.xaml.cs:402
+// CustomersImport   sites: TradersDlg.xaml.cs:398
 public partial class CustomersImport {
-    public void ShowDialog() { }   // TradersDlg.xaml.cs:402
+    public void ShowDialog() { }   // TradersDlg.xaml.cs:398
 }
 // CustomFieldType   sites: UCCustomFields.xaml.cs:164
 public static partial class CustomFieldType {
@@ -1606,7 +1606,7 @@ public static partial class ExtensionMethods {
 }
 // Extentions   sites: 
 public partial class Extentions {
-    public dynamic GetTradersTypeName(Business.Data.Heads selectedItem) => default;   // TradersDlg.xaml.cs:243
+    public dynamic GetTradersTypeName(Business.Data.Heads selectedItem) => default;   // TradersDlg.xaml.cs:239
 }
 // FastReportHelper   sites: StockVerificationViewModel.cs:349
 public static partial class FastReportHelper {
@@ -3382,13 +3382,13 @@ public partial class QueryDictionary {
         public string UPDATE_TRANSACTION_ASSIGN_VOUCHER_DINING_TABLE_ID_TO_DININGTABLE_ID { get; set; } = NoStep;
     }
 }
-// QueryHelper   sites: PropertySettings.cs:127, PropertySettings.cs:275, PropertySettings.cs:523
+// QueryHelper   sites: PropertySettings.cs:127, PropertySettings.cs:275, PropertySettings.cs:522
 public static partial class QueryHelper {
-    public static System.Collections.Generic.List<Business.Data.SystemParameter> WhereEquals<T0>(string arg0, int arg1) => default;   // PropertySettings.cs:127, PropertySettings.cs:275, PropertySettings.cs:523
+    public static System.Collections.Generic.List<Business.Data.SystemParameter> WhereEquals<T0>(string arg0, int arg1) => default;   // PropertySettings.cs:127, PropertySettings.cs:275, PropertySettings.cs:522
 }
 // QuickHelper   sites: TradersDlg.xaml.cs:58, TradersDlg.xaml.cs:58, TradersDlg.xaml.cs:74
 public static partial class QuickHelper {
-    public static System.Windows.Input.Key GetCurrentKey(System.Windows.Input.KeyEventArgs e) => default;   // TradersDlg.xaml.cs:58, TradersDlg.xaml.cs:74, TradersDlg.xaml.cs:353
+    public static System.Windows.Input.Key GetCurrentKey(System.Windows.Input.KeyEventArgs e) => default;   // TradersDlg.xaml.cs:58, TradersDlg.xaml.cs:74, TradersDlg.xaml.cs:349
     public static System.Windows.Input.ModifierKeys GetCurrentModifierKeys() => default;   // TradersDlg.xaml.cs:58
 }
 // RegionData   sites: MainViewModel.RegistrationAndBackup.cs:188, MainViewModel.RegistrationAndBackup.cs:188

@@ -30,7 +30,7 @@ partial class Utility {
     public long CompanyId { get; set; }   // PurchaseViewModel.LoadAndClear.cs:33, PurchaseViewModel.LoadAndClear.cs:38, PurchaseViewModel.LoadAndClear.cs:104
     public dynamic CompanyID { get; set; }   // MainViewModel.StartupChecks.cs:62, MainViewModel.StartupChecks.cs:66
     public dynamic CompanyInfo { get; set; }   // SalesSettingsProxies.cs:173, SalesSettingsProxies.cs:174, SalesSettingsProxies.cs:175
-    public dynamic CompareTwoStrings(string inventoryCompany, string companyName) => default;   // BackupManager.cs:469
+    public dynamic CompareTwoStrings(string inventoryCompany, string companyName) => default;   // BackupManager.cs:470
     public static string COMPID { get; set; }   // PurchaseViewModel.LineItemAndSave.cs:361, PurchaseViewModel.LineItemAndSave.cs:368
     public string ConnectionString { get; set; }   // ConfigureSQLServer.xaml.cs:51
     public void ControlCustom(DevExpress.Xpf.Editors.TextEdit txtFld1, Business.Data.Custom_field_master cfield) { }   // SearchCustomer.xaml.cs:67, SearchCustomer.xaml.cs:72, SearchCustomer.xaml.cs:77
@@ -213,7 +213,7 @@ partial class Utility {
     public static dynamic LogMessage(System.Exception ex, string arg1) => default;   // PurchaseViewModel.LineItemAndSave.cs:524
     public dynamic MachineName { get; set; }   // RepositoryService.CompanySettings.cs:271, RepositoryService.CompanySettings.cs:272
     public static System.Windows.MessageBoxResult MessageBoxShowWithYesNo(string message) => System.Windows.MessageBox.Show(message, string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // UCItemDetailsStockOB.xaml.cs:113
-    public static string MESSAGETITLE { get; set; }   // TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:261, TradersDlg.xaml.cs:302
+    public static string MESSAGETITLE { get; set; }   // TradersDlg.xaml.cs:78, TradersDlg.xaml.cs:257, TradersDlg.xaml.cs:298
     public string ModifiedUser { get; set; }   // RepositoryService.TaxEmailSmsPayment.cs:46, RepositoryService.TaxEmailSmsPayment.cs:246, RepositoryService.TaxEmailSmsPayment.cs:340
     public static bool MultipleLocations { get; set; }   // StockMonthlyReport.xaml.cs:57
     // opens the page in the default browser (as Home opens its other links)
@@ -245,7 +245,7 @@ partial class Utility {
     public static void ShowMessageBoxSuccess(object strRecordDeleted) => System.Windows.MessageBox.Show(System.Convert.ToString(strRecordDeleted), string.Empty, System.Windows.MessageBoxButton.OK, System.Windows.MessageBoxImage.Information);   // CouponMasterDlg.xaml.cs:116, CouponMasterDlg.xaml.cs:227, CouponMasterDlg.xaml.cs:245
     public static System.Windows.MessageBoxResult ShowMessageBoxYesNo(object message) => System.Windows.MessageBox.Show(System.Convert.ToString(message), string.Empty, System.Windows.MessageBoxButton.YesNo, System.Windows.MessageBoxImage.Question);   // CouponMasterDlg.xaml.cs:109
     public void Throw() { }   // MainViewModel.cs:191
-    public int ToInt(string text) => int.TryParse(text, out int value) ? value : 0;   // PropertySettings.cs:132, PropertySettings.cs:927, PropertySettings.cs:1135
+    public int ToInt(string text) => int.TryParse(text, out int value) ? value : 0;   // PropertySettings.cs:132, PropertySettings.cs:926, PropertySettings.cs:1134
     public static object ToSqlLiteral(System.DateTime dateTime) => default;   // SalesbyCashier.xaml.cs:104, SalesbyCashier.xaml.cs:104
     public string ToTitleCase(string name) => name == null ? null : System.Globalization.CultureInfo.CurrentCulture.TextInfo.ToTitleCase(name);   // TradersViewModel.cs:280
     public dynamic TranderColl { get; set; }   // ViewModelLocator.cs:557
