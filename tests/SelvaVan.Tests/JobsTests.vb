@@ -318,6 +318,85 @@ Public Class JobsTests
         Assert.Equal(bookingGuest, Convert.ToInt32(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = N'Walk-in Guest' AND ch_docnum_id = '1000000003' AND gtype_id = 1")))
     End Sub
 
+    ''' <summary>J41: a guest edited from the booking dialog of an occupied room is not stored when the supervisor's permission is not given.</summary>
+    <Fact>
+    Public Sub GuestEditedFromTheBookingDialogWithoutPermissionIsNotStored()
+        sql.Execute("INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block) VALUES (N'Unconfirmed Guest', '966500000084', '1000000084', '1990/05/17', 1, 1, 1, 1, 0)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, days, peakdays, hours, months, company_id, normalprice, ispeakprice, taxincluded, discount, dt_id, bs_id, fromdate, todate, gfromdate, gtodate, bookingclosed) " &
+                    $"SELECT 'B84', '{Today:yyyy-MM-dd}', ch_id, 84, 'd', 'Gregorian', 1, 0, 0, 0, 0, 200, 0, 0, 0, 1, 1, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'Unconfirmed Guest'")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) SELECT 84, '804', '804', 1, 'O', 1, 0, 84, b_id FROM h_bookings WHERE b_no = 'B84'")
+        steps("XtraForm1") = Sub(f) Press(CType(f, XtraForm1).Label20)
+        steps("PersonForm") = Sub(f)
+                                  Dim person = CType(f, PersonForm)
+                                  person.FirstName_TXT.Text = "Renamed Guest"
+                                  person.Mobile_TXT.Text = "966500000084"
+                                  person.IdNum_TXT.Text = "1000000084"
+                                  person.txtBirthday.Text = "1990/05/17"
+                                  person.Save_BTN.PerformClick()
+                              End Sub
+        ' The user has no supervisor's password and closes the permission dialog.
+        steps("frmConfirm") = Sub(f) f.Close()
+        Dim main = SignIn()
+
+        ClickTile(main, "804", MouseButtons.Left)
+
+        Dim name = Scalar("SELECT ch_name FROM h_customer WHERE ch_docnum_id = '1000000084'").ToString()
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'B84'; DELETE FROM h_apartment WHERE a_id = 84")
+        Assert.Contains("فشلت عملية الحفظ", messages)
+        Assert.Equal("Unconfirmed Guest", name)
+    End Sub
+
+    ''' <summary>J41: a guest renamed from the booking dialog keeps the mobile number, ID number and birthday that the person form loaded.</summary>
+    <Fact>
+    Public Sub GuestRenamedFromTheBookingDialogKeepsItsOtherFields()
+        sql.Execute("INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block) VALUES (N'Loaded Guest', '966500000087', '1000000087', '1990/05/17', 1, 1, 1, 1, 0)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, days, peakdays, hours, months, company_id, normalprice, ispeakprice, taxincluded, discount, dt_id, bs_id, fromdate, todate, gfromdate, gtodate, bookingclosed) " &
+                    $"SELECT 'B87', '{Today:yyyy-MM-dd}', ch_id, 87, 'd', 'Gregorian', 1, 0, 0, 0, 0, 200, 0, 0, 0, 1, 1, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'Loaded Guest'")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) SELECT 87, '807', '807', 1, 'O', 1, 0, 87, b_id FROM h_bookings WHERE b_no = 'B87'")
+        steps("XtraForm1") = Sub(f) Press(CType(f, XtraForm1).Label20)
+        steps("PersonForm") = Sub(f)
+                                  Dim person = CType(f, PersonForm)
+                                  person.FirstName_TXT.Text = "Renamed Loaded Guest"
+                                  person.Save_BTN.PerformClick()
+                              End Sub
+        Dim main = SignIn()
+
+        ClickTile(main, "807", MouseButtons.Left)
+
+        Dim row = Scalar("SELECT ch_name + '|' + ch_mobileno + '|' + ch_docnum_id FROM h_customer WHERE ch_mobileno = '966500000087' OR ch_name LIKE N'%Loaded Guest'").ToString()
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'B87'; DELETE FROM h_apartment WHERE a_id = 87")
+        Assert.Equal("Renamed Loaded Guest|966500000087|1000000087", row)
+    End Sub
+
+    ''' <summary>J41: a companion edited from its tile in the booking dialog is not stored when the supervisor's permission is not given.</summary>
+    <Fact>
+    Public Sub CompanionEditedFromTheBookingDialogWithoutPermissionIsNotStored()
+        sql.Execute("INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block) VALUES (N'Unconfirmed Companion', '966500000085', '1000000085', '1990/05/17', 1, 1, 1, 1, 0), (N'Host Guest', '966500000086', '1000000086', '1990/05/17', 1, 1, 1, 1, 0)")
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, days, peakdays, hours, months, company_id, normalprice, ispeakprice, taxincluded, discount, dt_id, bs_id, fromdate, todate, gfromdate, gtodate, bookingclosed) " &
+                    $"SELECT 'B85', '{Today:yyyy-MM-dd}', ch_id, 85, 'd', 'Gregorian', 1, 0, 0, 0, 0, 200, 0, 0, 0, 1, 1, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'Host Guest'")
+        sql.Execute("INSERT INTO h_bookingsDependant (b_id, ch_id, company_id, rel_id) SELECT b_id, (SELECT ch_id FROM h_customer WHERE ch_name = N'Unconfirmed Companion'), 0, 0 FROM h_bookings WHERE b_no = 'B85'")
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) SELECT 85, '805', '805', 1, 'O', 1, 0, 85, b_id FROM h_bookings WHERE b_no = 'B85'")
+        steps("XtraForm1") = Sub(f) Press(CType(f, XtraForm1).DependantsFlowLayoutPanel.Controls.OfType(Of DependantTile)().Single().Label1)
+        steps("PersonForm") = Sub(f)
+                                  Dim person = CType(f, PersonForm)
+                                  person.FirstName_TXT.Text = "Renamed Companion"
+                                  person.Mobile_TXT.Text = "966500000085"
+                                  person.IdNum_TXT.Text = "1000000085"
+                                  person.txtBirthday.Text = "1990/05/17"
+                                  person.Save_BTN.PerformClick()
+                              End Sub
+        ' The user has no supervisor's password and closes the permission dialog.
+        steps("frmConfirm") = Sub(f) f.Close()
+        Dim main = SignIn()
+
+        ClickTile(main, "805", MouseButtons.Left)
+
+        Dim name = Scalar("SELECT ch_name FROM h_customer WHERE ch_docnum_id = '1000000085'").ToString()
+        sql.Execute("DELETE FROM h_bookingsDependant WHERE b_id IN (SELECT b_id FROM h_bookings WHERE b_no = 'B85'); DELETE FROM h_bookings WHERE b_no = 'B85'; DELETE FROM h_apartment WHERE a_id = 85")
+        Assert.Contains("فشلت عملية الحفظ", messages)
+        Assert.Equal("Unconfirmed Companion", name)
+    End Sub
+
     ''' <summary>J20/J41: the guest search of the booking dialog lists the recent guests; the one picked becomes the booking's guest.</summary>
     <Fact>
     Public Sub GuestPickedInTheBookingDialogBecomesItsGuest()
@@ -437,6 +516,27 @@ Public Class JobsTests
         Next
 
         Assert.Equal(screens, opened.ToArray())
+    End Sub
+
+    ''' <summary>The building picker connects to the building picked with the login of the program's settings, and keeps that login.</summary>
+    <Fact>
+    Public Sub BuildingPickerKeepsTheLoginOfTheSettings()
+        sql.Execute("UPDATE h_users SET u_flag8 = 1 WHERE loginname = 'admin'")
+        steps("frmConnectionDBData") = Sub(f)
+                                           Dim picker = CType(f, frmConnectionDBData)
+                                           picker.cbDataBase.EditValue = 1
+                                           picker.btnSave.PerformClick()
+                                       End Sub
+        SignIn()
+
+        Using picker As New frmConnectionDBData
+            picker.ShowDialog()
+        End Using
+
+        Dim login = New SqlConnectionStringBuilder(Conn.ConnectionString).UserID & "|" & Global.SelvaVan.My.MySettings.Default.XUserID & "|" & Global.SelvaVan.My.MySettings.Default.XDatabase
+        Global.SelvaVan.My.MySettings.Default.XUserID = "sa"
+        Global.SelvaVan.My.MySettings.Default.XPassword = "SelvaVanTest1"
+        Assert.Equal("sa|sa|RHotel_db", login)
     End Sub
 
     ''' <summary>btnYawmia, enabled by the user's flag 4, shows today's daily report of the buildings.</summary>

@@ -23,7 +23,7 @@ namespace InventoryPlus.ViewModel
             logger.Debug("Initializing Search invoice");
             var lstUsers = RepositoryServiceRouter.Instance.GetUsers("SELECT * FROM USERS");
             List<Sales_header> lstTransactions = RepositoryServiceRouter.Instance.GetSales_Header("SP_SEARCHSALESHEADER " + AppSettings.SelectedOrganizationId +
-                ",'SEARCHALL', '', '"+ condition + "'," + SalesType + ",0").Take(Convert.ToInt32(displayTotalTransactions)).ToList();
+                ",'SEARCHALL', '', "+ condition.Quote() + "," + SalesType + ",0").Take(Convert.ToInt32(displayTotalTransactions)).ToList();
 
             foreach (var itm in lstTransactions)
             {
@@ -71,7 +71,7 @@ namespace InventoryPlus.ViewModel
         {
             logger.Debug("Initializing Search items in sales");
             string excludeCurrentSale = IsEdit == true ? "AND sinv_sh_id != '" + SelectedSalesHeader.sh_id + "'" : "";
-            var lstResult = RepositoryServiceRouter.Instance.GetSales_Ledger("SP_SALES_LEDGER "+ AppSettings.SelectedOrganizationId + ",'SEARCIHITEMSBYIDS' , '" + item_Id + "', '" + head_Id+"','', '"+ excludeCurrentSale + "',0").Take(108).ToList<Sales_invoice>();
+            var lstResult = RepositoryServiceRouter.Instance.GetSales_Ledger("SP_SALES_LEDGER "+ AppSettings.SelectedOrganizationId + ",'SEARCIHITEMSBYIDS' , " + item_Id.Quote() + ", " + head_Id.Quote() + ",'', "+ excludeCurrentSale.Quote() + ",0").Take(108).ToList<Sales_invoice>();
             logger.Debug("Ending Search items in sales");
             return lstResult;
         }
