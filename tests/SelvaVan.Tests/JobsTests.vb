@@ -318,13 +318,18 @@ Public Class JobsTests
         Assert.Equal(bookingGuest, Convert.ToInt32(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = N'Walk-in Guest' AND ch_docnum_id = '1000000003' AND gtype_id = 1")))
     End Sub
 
+    ''' <summary>A room numbered 8NN (id NN) occupied by a one-day booking BNN of the named guest.</summary>
+    Private Sub OccupiedRoom(id As Integer, guest As String)
+        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, days, peakdays, hours, months, company_id, normalprice, ispeakprice, taxincluded, discount, dt_id, bs_id, fromdate, todate, gfromdate, gtodate, bookingclosed) " &
+                    $"SELECT 'B{id}', '{Today:yyyy-MM-dd}', ch_id, {id}, 'd', 'Gregorian', 1, 0, 0, 0, 0, 200, 0, 0, 0, 1, 1, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'{guest}'")
+        sql.Execute($"INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) SELECT {id}, '{id + 720}', '{id + 720}', 1, 'O', 1, 0, {id}, b_id FROM h_bookings WHERE b_no = 'B{id}'")
+    End Sub
+
     ''' <summary>J41: a guest edited from the booking dialog of an occupied room is not stored when the supervisor's permission is not given.</summary>
     <Fact>
     Public Sub GuestEditedFromTheBookingDialogWithoutPermissionIsNotStored()
         sql.Execute("INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block) VALUES (N'Unconfirmed Guest', '966500000084', '1000000084', '1990/05/17', 1, 1, 1, 1, 0)")
-        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, days, peakdays, hours, months, company_id, normalprice, ispeakprice, taxincluded, discount, dt_id, bs_id, fromdate, todate, gfromdate, gtodate, bookingclosed) " &
-                    $"SELECT 'B84', '{Today:yyyy-MM-dd}', ch_id, 84, 'd', 'Gregorian', 1, 0, 0, 0, 0, 200, 0, 0, 0, 1, 1, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'Unconfirmed Guest'")
-        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) SELECT 84, '804', '804', 1, 'O', 1, 0, 84, b_id FROM h_bookings WHERE b_no = 'B84'")
+        OccupiedRoom(84, "Unconfirmed Guest")
         steps("XtraForm1") = Sub(f) Press(CType(f, XtraForm1).Label20)
         steps("PersonForm") = Sub(f)
                                   Dim person = CType(f, PersonForm)
@@ -350,9 +355,7 @@ Public Class JobsTests
     <Fact>
     Public Sub GuestRenamedFromTheBookingDialogKeepsItsOtherFields()
         sql.Execute("INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block) VALUES (N'Loaded Guest', '966500000087', '1000000087', '1990/05/17', 1, 1, 1, 1, 0)")
-        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, days, peakdays, hours, months, company_id, normalprice, ispeakprice, taxincluded, discount, dt_id, bs_id, fromdate, todate, gfromdate, gtodate, bookingclosed) " &
-                    $"SELECT 'B87', '{Today:yyyy-MM-dd}', ch_id, 87, 'd', 'Gregorian', 1, 0, 0, 0, 0, 200, 0, 0, 0, 1, 1, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'Loaded Guest'")
-        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) SELECT 87, '807', '807', 1, 'O', 1, 0, 87, b_id FROM h_bookings WHERE b_no = 'B87'")
+        OccupiedRoom(87, "Loaded Guest")
         steps("XtraForm1") = Sub(f) Press(CType(f, XtraForm1).Label20)
         steps("PersonForm") = Sub(f)
                                   Dim person = CType(f, PersonForm)
@@ -372,10 +375,8 @@ Public Class JobsTests
     <Fact>
     Public Sub CompanionEditedFromTheBookingDialogWithoutPermissionIsNotStored()
         sql.Execute("INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block) VALUES (N'Unconfirmed Companion', '966500000085', '1000000085', '1990/05/17', 1, 1, 1, 1, 0), (N'Host Guest', '966500000086', '1000000086', '1990/05/17', 1, 1, 1, 1, 0)")
-        sql.Execute($"INSERT INTO h_bookings (b_no, b_date, customer_id, apartmentid, rental, calendar, days, peakdays, hours, months, company_id, normalprice, ispeakprice, taxincluded, discount, dt_id, bs_id, fromdate, todate, gfromdate, gtodate, bookingclosed) " &
-                    $"SELECT 'B85', '{Today:yyyy-MM-dd}', ch_id, 85, 'd', 'Gregorian', 1, 0, 0, 0, 0, 200, 0, 0, 0, 1, 1, '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', '{Today:yyyy-MM-dd}', '{Today.AddDays(1):yyyy-MM-dd}', 0 FROM h_customer WHERE ch_name = N'Host Guest'")
+        OccupiedRoom(85, "Host Guest")
         sql.Execute("INSERT INTO h_bookingsDependant (b_id, ch_id, company_id, rel_id) SELECT b_id, (SELECT ch_id FROM h_customer WHERE ch_name = N'Unconfirmed Companion'), 0, 0 FROM h_bookings WHERE b_no = 'B85'")
-        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order, booking_id) SELECT 85, '805', '805', 1, 'O', 1, 0, 85, b_id FROM h_bookings WHERE b_no = 'B85'")
         steps("XtraForm1") = Sub(f) Press(CType(f, XtraForm1).DependantsFlowLayoutPanel.Controls.OfType(Of DependantTile)().Single().Label1)
         steps("PersonForm") = Sub(f)
                                   Dim person = CType(f, PersonForm)
