@@ -290,11 +290,11 @@ namespace InventoryPlus.Service
             {
                 get
                 {
-                    // A store that was never refreshed, or was released, reports false.
+                    // A store that was never refreshed, or was released, counts as expired.
                     if (!LastRefreshed.HasValue)
-                        return false;
+                        return true;
 
-                    return DateTime.Now - LastRefreshed.Value < Config.CacheExpiry;
+                    return DateTime.Now - LastRefreshed.Value >= Config.CacheExpiry;
                 }
             }
 

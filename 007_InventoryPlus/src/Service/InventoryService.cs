@@ -63,9 +63,9 @@ namespace InventoryPlus.Service
         public int TotalItemBundlesCount => cache.ItemBundleCollection?.Count ?? 0;
         public int TotalSalesQuicklinksCount => cache.QuickLinks?.Count ?? 0;
         /// <summary>
-        /// This returns the store's IsExpired value unchanged.
+        /// The cache is valid while the store has not expired.
         /// </summary>
-        public bool IsCacheValid => cache.IsExpired;
+        public bool IsCacheValid => !cache.IsExpired;
 
         #endregion
 
