@@ -68,6 +68,17 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void SavedMasterDataIsTheSetTheServiceHandsOut()
+        {
+            // a set read as the load reads it, the company renamed, saved through the service
+            var set = RepositoryServiceRouter.Instance.GetMasterDataSetAsync(UserSession.Current.BranchId).Result;
+            set.company.CompanyName = "Acme Wholesale";
+            MasterDataService.Instance.SaveMasterData(set, default).Wait();
+            try { Assert.Equal("Acme Wholesale", ServiceFactory.MasterData.GetCompanySettings().CompanyName); }
+            finally { ServiceFactory.MasterData.LoadMasterDataAsync(true).GetAwaiter().GetResult(); }
+        }
+
+        [Fact]
         public void TheFinancialYearListAndTheTitleNameTheCompanysYear()
         {
             // as the main window fills its year switcher after the sign-in (LoginWindow_Closed)

@@ -25,7 +25,7 @@ namespace InventoryPlus.Service
         {
             try
             {
-                Task taskSaveMasterData = Task.Factory.StartNew(() => MasterDataCache.CacheData(), cancellationToken);
+                Task taskSaveMasterData = Task.Factory.StartNew(() => { lock (syncRoot) cache.SetMasterData(masterData, cancellationToken); }, cancellationToken);
                 await taskSaveMasterData;
             }
             catch (OperationCanceledException)

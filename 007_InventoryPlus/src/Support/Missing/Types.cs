@@ -2887,10 +2887,6 @@ public static partial class Manage {
     // the item's name (the filtered item list is ordered by it)
     public static string GetName(Business.Data.Items s) => s?.ItemName;   // InventoryService.LoadAndSearch.cs:134
 }
-// MasterDataCache   sites: MasterDataService.Save.cs:28
-public static partial class MasterDataCache {
-    public static dynamic CacheData() => default;   // MasterDataService.Save.cs:28
-}
 // MasterDataServiceExtension   sites: MasterDataService.cs:128
 public static partial class MasterDataServiceExtension {
     // the bank accounts (account heads) of the open company; none while the account heads cannot be read (their query
