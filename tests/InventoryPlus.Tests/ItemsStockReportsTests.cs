@@ -119,6 +119,25 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ReportVersionsPastFifteenDropTheOldestOfTheirType()
+        {
+            // a report's versions as the report builder's view model saves them: one of type 2, then sixteen of type 1
+            var report = new Reports_Info { Report_Details_Id = DateTime.Now.Ticks, Report_Name = "Invoice" };
+            var vm = new ReportConfigViewModel();
+            var first = new DateTime(2026, 1, 1);
+            report.Last_Issued_Date = first;
+            vm.SaveReportVersion(report, 2);
+            for (int day = 1; day <= 16; day++)
+            {
+                report.Last_Issued_Date = first.AddDays(day);
+                vm.SaveReportVersion(report, 1);
+            }
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                Assert.Equal(new[] { 0 }.Concat(Enumerable.Range(2, 15)).Select(d => first.AddDays(d)),
+                    connection.Query<DateTime>("select Last_Issued_Date from Reports_Info_version where Report_Details_Id = @Id order by Last_Issued_Date", new { Id = report.Report_Details_Id }));
+        }
+
+        [Fact]
         public void ReportBuilderReadsTheSavedLayoutOverTheOldOne()
         {
             // a save stores the layout in report_data and marks the old Layout_Data as null

@@ -312,7 +312,7 @@ namespace InventoryPlus.Service
                             "select Last_Issued_Date from Reports_Info_version where Report_Details_Id = " + rpt.Report_Details_Id +
                             " and Version_Type = " + versionType + " order by Last_Issued_Date desc" + ";"; 
 
-                        var versionDates = conn.Query<DateTime>(versionDatesSql).Select(s => "'" + s.SqlUTCDateFormatWithDateTime() + "'").Take(recordCount - 15);
+                        var versionDates = conn.Query<DateTime>(versionDatesSql).Select(s => "'" + s.SqlUTCDateFormatWithDateTime() + "'").Skip(15);
 
                         string versionDateList = String.Join(",", versionDates.ToArray());
                         if (!String.IsNullOrEmpty(versionDateList))
