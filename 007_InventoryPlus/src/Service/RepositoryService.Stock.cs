@@ -118,7 +118,7 @@ namespace InventoryPlus.Service
 
 						if (stockJournal.Stock_Register.Count > 0)
 						{
-							conn.Insert(stockJournal);
+							conn.Update(stockJournal);
 						}
 
 						if (stockJournal.Stock_Register.Count > 0)
@@ -286,7 +286,7 @@ namespace InventoryPlus.Service
 
 						if (stockJournal.Stock_Register_Ledger.Count > 0)
 						{
-							conn.Insert(stockJournal);
+							conn.Update(stockJournal);
 						}
 
 						if (stockJournal.Stock_Register_Ledger.Count > 0)
