@@ -100,6 +100,19 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void BrokerOfASaleIsFoundInUseAndNotTheBrokerOfTheSalesOwnId()
+        {
+            // a sale through broker 4 (the sales save is hidden SQL: its header row is written as it is stored)
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into Sales_header (ID, BrokerageID) values (1, 4)");
+            // the broker window's delete check (BrokerageDlg's btnDelete_Click) for broker 4, then for broker 1
+            var vm = ViewModelFactory.GetBrokerageViewModel();
+            vm.IsTraderExistInInvoice(4, out long broker4);
+            vm.IsTraderExistInInvoice(1, out long broker1);
+            Assert.Equal((1L, 0L), (broker4, broker1));
+        }
+
+        [Fact]
         public void CouponIsSavedAndDeleted()
         {
             // as DiscountViewModel.Save calls the service: a new coupon, then the delete (an edit with IsDeleted)

@@ -155,8 +155,8 @@ namespace InventoryPlus.ViewModel
 
         public void IsTraderExistInInvoice(long Id , out long sales)
         {            
-            // Counts rows in sales whose Id equals the given value.
-            sales = RepositoryServiceRouter.Instance.RecordCount("select Id from sales where Id =" + Id);
+            // Counts the sales headers whose BrokerageID is the given broker's Id.
+            sales = RepositoryServiceRouter.Instance.RecordCount("select count(*) from Sales_header where BrokerageID =" + Id);
 
         }
 
