@@ -156,6 +156,18 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void StockBooksWeeklyReportCountsEachWeeksSevenDays()
+        {
+            long cumin = SaveItem("Cumin", Spices, Kg);
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into Stock_Register_Ledger (Item_Id, ref_date, IN_Quantity, OUT_Quantity) values (@cumin, '2024-05-01', 10, 0), (@cumin, '2024-05-03', 0, 4)", new { cumin });
+            // Reports, Stock Book: the item picked over a fortnight (StockbookReport's ItemSelected), not detailed
+            var weeks = ReportingServiceClient.Instance.GetItemWiseStock(BranchSqlHelper.Instance.GetItem(cumin), new DateTime(2024, 5, 1), new DateTime(2024, 5, 14), false);
+            Assert.Equal(new[] { (new DateTime(2024, 5, 1), 0m, 10m, 4m), (new DateTime(2024, 5, 8), 6m, 0m, 0m) },
+                weeks.Select(w => (w.WK_DATE, w.OpeningQty.Value, w.ReceivedQty.Value, w.IssuedQty.Value)));
+        }
+
+        [Fact]
         public void StockReportOfOneLocationCountsThatLocationOnly()
         {
             long rice = SaveItem("Basmati", Spices, Kg);

@@ -30,9 +30,9 @@ namespace InventoryPlus.ViewModel
                 {
                     itmGrp = new List<Item_groups> { ServiceFactory.Inventory.GetItemsGroupById(Itm.itmgrpId) };
                 }
-                // Both date arguments are currDt, so each pass queries stock for that single start
-                // date.
-                var tempItmStockReports = BranchSqlHelper.Instance.GetBasicStockInfo(Itm, currDt, currDt, includeStockForLocations);
+                // Each pass queries stock for its own week, from currDt to six days later, ending
+                // at toDate when the range ends sooner.
+                var tempItmStockReports = BranchSqlHelper.Instance.GetBasicStockInfo(Itm, currDt, currDt.AddDays(6) < toDate ? currDt.AddDays(6) : toDate, includeStockForLocations);
                 if (IncludeDetailedStock)
                 {
                     // Taken when the group lookup returns one entry; only then is GroupIsBulk set
