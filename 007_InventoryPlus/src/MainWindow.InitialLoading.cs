@@ -93,10 +93,17 @@ namespace InventoryPlus
 
         /// <summary>
         /// The handler is async void, so everything after the first await runs after Closing has
-        /// returned; e.Cancel set later has no effect on this close.
+        /// returned. On a server connection the close is therefore cancelled before the backup is
+        /// awaited, and the window is closed again once shutdown has finished; that second Closing
+        /// (isLoaded already set) goes straight to OnWindowClosing.
         /// </summary>
         private async void MainWindow_Closing(object sender, CancelEventArgs e)
         {
+            if (this.isLoaded)
+            {
+                this.OnWindowClosing(e);
+                return;
+            }
             SplashScreenManager splash = null;
             try
             {
@@ -125,6 +132,8 @@ namespace InventoryPlus
                 this.isLoaded = true;
                 if ((int)InvPlusDbHelper.Instance.DatabaseType == (int)AppConnectionSources.READ_FROM_WCFSERVER)
                 {
+                    // The window stays open until the backup below has finished.
+                    e.Cancel = true;
                     // A failure while disconnecting or backing up is logged and shown, but
                     // shutdown still goes on to the next steps.
                     try
@@ -167,6 +176,12 @@ namespace InventoryPlus
                 catch
                 {
                 }
+            }
+            // A close held for the backup is made again once this handler has returned.
+            if (e.Cancel)
+            {
+                this.Dispatcher.BeginInvoke(new Action(this.Close));
+                return;
             }
             this.OnWindowClosing(e);
         }
