@@ -28,7 +28,7 @@ namespace InventoryPlus
                 ViewModel.IsBusy = false;
                 return;
             }
-            await Dispatcher.InvokeAsync<Task>(StartupAsync);
+            await await Dispatcher.InvokeAsync<Task>(StartupAsync);
         }
 
         private async Task<bool> TryOpenCompanyAsync()
