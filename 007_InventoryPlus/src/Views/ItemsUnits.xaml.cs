@@ -145,10 +145,10 @@ namespace InventoryPlus.Views
             if (Vm.SelectedUnitItem != null)
             {
                 // Names match case-insensitively after trimming, so " Kg" and "kg" count as
-                // duplicates. The check runs against every loaded unit, including the one being
+                // duplicates. The check runs against every other loaded unit, not the one being
                 // edited.
                 if (Vm.SelectedUnitItem.Name != null &&
-                    Vm.UnitType.Where(s => s.Name.Trim().ToLower() == Vm.SelectedUnitItem.Name.Trim().ToLower()).Count() > 0)
+                    Vm.UnitType.Where(s => s.UnitTypeID != Vm.SelectedUnitItem.UnitTypeID && s.Name.Trim().ToLower() == Vm.SelectedUnitItem.Name.Trim().ToLower()).Count() > 0)
                 {
                     DialogHelper.ShowDialog(Properties.Resources.UnitName, Properties.Resources.Warning);
                     return;
