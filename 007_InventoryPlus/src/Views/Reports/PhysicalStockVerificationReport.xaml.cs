@@ -95,12 +95,12 @@ namespace InventoryPlus.Views.Reports
                 ledgerLine.Incoimg_Stock = (ledgerLine.IN_Stock_Qty_Multiplier ?? 0m) * (ledgerLine.IN_Quantity ?? 0m);
                 ledgerLine.Unit_Type_Name = InventoryPlus.Library.Utility.Instance.GetUnitTypeName(ledgerLine.Unit_Type_ID);
 
-                // Adjustment rows subtract the outgoing quantity while all other rows add it, so
-                // IN 10 and OUT 3 give 7 here and 13 otherwise.
+                // Adjustment rows and all other rows alike subtract the outgoing quantity, so IN 10
+                // and OUT 3 give 7.
                 if (ledgerLine.Transaction_Code == "ADJUSTMENT_CODE")
                     ledgerLine.Balance_Quantity = (ledgerLine.IN_Quantity ?? 0m) - (ledgerLine.OUT_Quantity ?? 0m);
                 else
-                    ledgerLine.Balance_Quantity = (ledgerLine.IN_Quantity ?? 0m) + (ledgerLine.OUT_Quantity ?? 0m);
+                    ledgerLine.Balance_Quantity = (ledgerLine.IN_Quantity ?? 0m) - (ledgerLine.OUT_Quantity ?? 0m);
             }
 
             dsInvoiceReport.SourceData = stock;
