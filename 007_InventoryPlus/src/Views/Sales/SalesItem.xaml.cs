@@ -184,12 +184,11 @@ namespace InventoryPlus.Views.Sales
             txtDiscountPercentage.IsEnabled = false;
             if (cmbDiscountType.SelectedIndex == 0)
             {
-                if (txtDiscountAmount.Value != 0)
+                if (txtDiscountAmount.Value != 0 && saleEntity.TotalCalculatedDiscAmt != 0)
                 {
                     // For "On Net Amount" the percentage is amount / TotalCalculatedDiscAmt * 100,
                     // rounded to DefaultRoundingPoint places. For example, 25 on a base of 200
-                    // with 2 places gives 12.50. A zero base makes decimal division throw
-                    // DivideByZeroException.
+                    // with 2 places gives 12.50. A zero base leaves the percentage as it is.
                     saleEntity.DiscountPercentage = Math.Round(
                         (txtDiscountAmount.Value /
                         saleEntity.TotalCalculatedDiscAmt) *
@@ -201,10 +200,10 @@ namespace InventoryPlus.Views.Sales
             {
                 if (cmbDiscountType.SelectedIndex == 1)
                 {
-                    if (txtDiscountAmount.Value != 0)
+                    if (txtDiscountAmount.Value != 0 && (saleEntity.TotalSales ?? 0) != 0)
                     {
                         // For "On Sales Amount" the base is TotalSales, and a null total counts as
-                        // 0, so the same division by zero applies when TotalSales is null or 0.
+                        // 0, so a null or zero TotalSales likewise leaves the percentage as it is.
                         saleEntity.DiscountPercentage = Math.Round(
                             (txtDiscountAmount.Value /
                             (saleEntity.TotalSales ?? 0)) *
