@@ -113,11 +113,11 @@ namespace InventoryPlus.Views
                 this.btnResetPermission.Content = Application.Current.Resources["ResetPermissionLabelReset"].ToString();
             }
 
-            // The unit price column is touched only while the role flag is set. Inside this block
-            // the flag is true, so the column is always made editable here, whatever IsEnable is.
+            // The unit price column is touched only while the role flag is set, and is then
+            // locked or made editable with IsEnable like the columns above.
             if (EnableSellingPriceValidationRole)
             {
-                 GridControlExtension.SetReadOnlyColumn(this.grdSales, "ColUnitPrice", EnableSellingPriceValidationRole == false);
+                 GridControlExtension.SetReadOnlyColumn(this.grdSales, "ColUnitPrice", IsEnable == false);
 
             }
             // Layout editing and saving follow the same permission as the price, tax and discount
