@@ -16,8 +16,8 @@ namespace InventoryPlus.Properties {
 partial class Resources {
     internal static string ACCESS_DENIED_TXT => ResourceText.Get("Resources.ACCESS_DENIED_TXT");   // ItemsUnits.xaml.cs:95, ItemsUnits.xaml.cs:123
     internal static string AccessDeniedMsg => ResourceText.Get("Resources.AccessDeniedMsg");   // ItemsUnits.xaml.cs:95, ItemsUnits.xaml.cs:123
-    internal static string AppTitle => ResourceText.Get("Resources.AppTitle");   // MainWindow.InitialLoading.cs:101, ItemsUnits.xaml.cs:132, ItemsUnits.xaml.cs:161
-    internal static string CloseConfirmation => ResourceText.Get("Resources.CloseConfirmation");   // MainWindow.InitialLoading.cs:101
+    internal static string AppTitle => ResourceText.Get("Resources.AppTitle");   // MainWindow.InitialLoading.cs:108, ItemsUnits.xaml.cs:132, ItemsUnits.xaml.cs:161
+    internal static string CloseConfirmation => ResourceText.Get("Resources.CloseConfirmation");   // MainWindow.InitialLoading.cs:108
     internal static string Common_NoAccessRights => ResourceText.Get("Resources.Common_NoAccessRights");   // Purchase.SaveLoadImport.xaml.cs:33, Purchase.SaveLoadImport.xaml.cs:94
     internal static string Common_Title => ResourceText.Get("Resources.Common_Title");   // Purchase.SaveLoadImport.xaml.cs:33, Purchase.SaveLoadImport.xaml.cs:94
     internal static string Confirmation => ResourceText.Get("Resources.Confirmation");   // ItemsUnits.xaml.cs:102, PurchaseImport.xaml.cs:196

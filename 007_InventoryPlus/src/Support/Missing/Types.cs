@@ -1356,7 +1356,7 @@ public static partial class DbLoader {
 }
 // DBMatConnection   sites: AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313, SalesItem.xaml.cs:196
 public partial class DBMatConnection {
-    public static dynamic DefaultRoundingPoint { get; set; }   // SalesItem.xaml.cs:196, SalesItem.xaml.cs:211, SalesItem.xaml.cs:247
+    public static dynamic DefaultRoundingPoint { get; set; }   // SalesItem.xaml.cs:195, SalesItem.xaml.cs:211, SalesItem.xaml.cs:247
     public char GetAuditRecord(dynamic heads, dynamic arg1, dynamic arg2, dynamic arg3, dynamic arg4, dynamic arg5) => default;   // AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313
 }
 // DbQueryExpression   sites: SalesViewModel.FindSale.cs:35, SalesViewModel.FindSale.cs:54, SalesViewModel.FindSale.cs:73
@@ -4126,7 +4126,7 @@ public static partial class StringExtension {
 public static partial class StringHelper {
     public static new bool Equals(object value, object other) => string.Equals(value?.ToString(), other?.ToString(), System.StringComparison.Ordinal);   // SalesItem.xaml.cs:105, SalesItem.xaml.cs:117, SalesItem.xaml.cs:156
     public static bool IsNullOrWhitespace(object value) => string.IsNullOrWhiteSpace(System.Convert.ToString(value));   // SalesItem.xaml.cs:57
-    public static int ToInteger(object value) => int.TryParse(System.Convert.ToString(value, System.Globalization.CultureInfo.InvariantCulture), System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, out int number) ? number : 0;   // SalesItem.xaml.cs:196, SalesItem.xaml.cs:211, SalesItem.xaml.cs:247
+    public static int ToInteger(object value) => int.TryParse(System.Convert.ToString(value, System.Globalization.CultureInfo.InvariantCulture), System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, out int number) ? number : 0;   // SalesItem.xaml.cs:195, SalesItem.xaml.cs:211, SalesItem.xaml.cs:247
     public static string Trim(object value) => System.Convert.ToString(value)?.Trim();   // SalesItem.xaml.cs:156, SalesItem.xaml.cs:156, SalesItem.xaml.cs:307
 }
 // StringJoiner   sites: NumberToWordsConverter.cs:27, UserAuthenticator.cs:19

@@ -4,7 +4,7 @@
 // OWN:UserAuthenticator   sites: 
 partial class UserAuthenticator {
     // exists? Authenticate
-    public void Authenticate() { }   // MainWindow.InitialLoading.cs:192
+    public void Authenticate() { }   // MainWindow.InitialLoading.cs:207
     // signs the user out of this run's principal (after a password change; before switching the financial year)
     public void Logout() => (System.Threading.Thread.CurrentPrincipal as CustomPrincipal)?.Logout();   // UsersPassword_Change.xaml.cs:57
     public void LogOut() => Logout();   // MainWindow.LoginAndYearSwitch.xaml.cs:80
