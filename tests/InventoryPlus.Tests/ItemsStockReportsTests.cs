@@ -119,6 +119,25 @@ namespace InventoryPlus.Tests
         }
 
         [Fact]
+        public void ReportVersionsPastFifteenDropTheOldestOfTheirType()
+        {
+            // a report's versions as the report builder's view model saves them: one of type 2, then sixteen of type 1
+            var report = new Reports_Info { Report_Details_Id = DateTime.Now.Ticks, Report_Name = "Invoice" };
+            var vm = new ReportConfigViewModel();
+            var first = new DateTime(2026, 1, 1);
+            report.Last_Issued_Date = first;
+            vm.SaveReportVersion(report, 2);
+            for (int day = 1; day <= 16; day++)
+            {
+                report.Last_Issued_Date = first.AddDays(day);
+                vm.SaveReportVersion(report, 1);
+            }
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                Assert.Equal(new[] { 0 }.Concat(Enumerable.Range(2, 15)).Select(d => first.AddDays(d)),
+                    connection.Query<DateTime>("select Last_Issued_Date from Reports_Info_version where Report_Details_Id = @Id order by Last_Issued_Date", new { Id = report.Report_Details_Id }));
+        }
+
+        [Fact]
         public void ReportBuilderReadsTheSavedLayoutOverTheOldOne()
         {
             // a save stores the layout in report_data and marks the old Layout_Data as null
@@ -134,6 +153,18 @@ namespace InventoryPlus.Tests
             var rows = ViewModelFactory.GetStockbookViewModel().GetAllItemsStock(items, new DateTime(2024, 4, 1), new DateTime(2025, 3, 31));
             Assert.Equal(new[] { ("Mustard oil", Oils.GroupName, Litre.Name), ("Pepper", Spices.GroupName, Kg.Name) },
                 rows.Select(r => (r.Name, r.ItemGroupName, r.UnitType)));
+        }
+
+        [Fact]
+        public void StockBooksWeeklyReportCountsEachWeeksSevenDays()
+        {
+            long cumin = SaveItem("Cumin", Spices, Kg);
+            using (var connection = InvPlusDbHelper.Instance.CreateDbConnection())
+                connection.Execute("insert into Stock_Register_Ledger (Item_Id, ref_date, IN_Quantity, OUT_Quantity) values (@cumin, '2024-05-01', 10, 0), (@cumin, '2024-05-03', 0, 4)", new { cumin });
+            // Reports, Stock Book: the item picked over a fortnight (StockbookReport's ItemSelected), not detailed
+            var weeks = ReportingServiceClient.Instance.GetItemWiseStock(BranchSqlHelper.Instance.GetItem(cumin), new DateTime(2024, 5, 1), new DateTime(2024, 5, 14), false);
+            Assert.Equal(new[] { (new DateTime(2024, 5, 1), 0m, 10m, 4m), (new DateTime(2024, 5, 8), 6m, 0m, 0m) },
+                weeks.Select(w => (w.WK_DATE, w.OpeningQty.Value, w.ReceivedQty.Value, w.IssuedQty.Value)));
         }
 
         [Fact]
