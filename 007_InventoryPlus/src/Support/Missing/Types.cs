@@ -1354,9 +1354,9 @@ public static partial class DbLoader {
     // the branch the program works in, among the branches of the open company (none when it is not among them)
     public static object GetActiveBranch() => System.Linq.Enumerable.FirstOrDefault(global::GlobalProperty.Instance.BranchInfo, b => b.BranchID == InventoryPlus.Library.Utility.Instance.GetSelectedBranchId());   // MainWindow.MenuValidation.xaml.cs:202
 }
-// DBMatConnection   sites: AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313, SalesItem.xaml.cs:196
+// DBMatConnection   sites: AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313, SalesItem.xaml.cs:195
 public partial class DBMatConnection {
-    public static dynamic DefaultRoundingPoint { get; set; }   // SalesItem.xaml.cs:195, SalesItem.xaml.cs:211, SalesItem.xaml.cs:247
+    public static dynamic DefaultRoundingPoint { get; set; }   // SalesItem.xaml.cs:195, SalesItem.xaml.cs:210, SalesItem.xaml.cs:246
     public char GetAuditRecord(dynamic heads, dynamic arg1, dynamic arg2, dynamic arg3, dynamic arg4, dynamic arg5) => default;   // AccountInfoViewModel.cs:266, AccountInfoViewModel.cs:313
 }
 // DbQueryExpression   sites: SalesViewModel.FindSale.cs:35, SalesViewModel.FindSale.cs:54, SalesViewModel.FindSale.cs:73
@@ -3430,9 +3430,9 @@ public enum ReportIdItem { DiscountCoupon }
 public static partial class ReportItemConfigurer {
     public static void SetLabel(Business.Data.InvoiceSummaryReport s, string arg1) { }   // StockbookViewModel.DelegatesAndUomMatchers.cs:254, StockbookViewModel.DelegatesAndUomMatchers.cs:260, StockbookViewModel.DelegatesAndUomMatchers.cs:266
 }
-// ReportLoader   sites: AppStartup.ShutdownSteps.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.InitialLoading.cs:235
+// ReportLoader   sites: AppStartup.ShutdownSteps.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.InitialLoading.cs:250
 public static partial class ReportLoader {
-    internal static void ClearLoadedReport(InvPlusDbHelper instance) { }   // AppStartup.ShutdownSteps.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.InitialLoading.cs:235
+    internal static void ClearLoadedReport(InvPlusDbHelper instance) { }   // AppStartup.ShutdownSteps.cs:150, InvPlusDbHelper.Members.cs:138, MainWindow.InitialLoading.cs:250
 }
 // ReportPrimaryGetter   sites: GeneralLedgerViewModel.TaxAndBrokerageReports.cs:40, PurchaseViewModel.Calculations.cs:167, StockbookViewModel.InvoiceSummary.cs:100
 public static partial class ReportPrimaryGetter {
@@ -4126,8 +4126,8 @@ public static partial class StringExtension {
 public static partial class StringHelper {
     public static new bool Equals(object value, object other) => string.Equals(value?.ToString(), other?.ToString(), System.StringComparison.Ordinal);   // SalesItem.xaml.cs:105, SalesItem.xaml.cs:117, SalesItem.xaml.cs:156
     public static bool IsNullOrWhitespace(object value) => string.IsNullOrWhiteSpace(System.Convert.ToString(value));   // SalesItem.xaml.cs:57
-    public static int ToInteger(object value) => int.TryParse(System.Convert.ToString(value, System.Globalization.CultureInfo.InvariantCulture), System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, out int number) ? number : 0;   // SalesItem.xaml.cs:195, SalesItem.xaml.cs:211, SalesItem.xaml.cs:247
-    public static string Trim(object value) => System.Convert.ToString(value)?.Trim();   // SalesItem.xaml.cs:156, SalesItem.xaml.cs:156, SalesItem.xaml.cs:307
+    public static int ToInteger(object value) => int.TryParse(System.Convert.ToString(value, System.Globalization.CultureInfo.InvariantCulture), System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, out int number) ? number : 0;   // SalesItem.xaml.cs:195, SalesItem.xaml.cs:210, SalesItem.xaml.cs:246
+    public static string Trim(object value) => System.Convert.ToString(value)?.Trim();   // SalesItem.xaml.cs:156, SalesItem.xaml.cs:156, SalesItem.xaml.cs:306
 }
 // StringJoiner   sites: NumberToWordsConverter.cs:27, UserAuthenticator.cs:19
 public static partial class StringJoiner {
