@@ -97,10 +97,7 @@ namespace InventoryPlus.Views.Reports
 
                 // Adjustment rows and all other rows alike subtract the outgoing quantity, so IN 10
                 // and OUT 3 give 7.
-                if (ledgerLine.Transaction_Code == "ADJUSTMENT_CODE")
-                    ledgerLine.Balance_Quantity = (ledgerLine.IN_Quantity ?? 0m) - (ledgerLine.OUT_Quantity ?? 0m);
-                else
-                    ledgerLine.Balance_Quantity = (ledgerLine.IN_Quantity ?? 0m) - (ledgerLine.OUT_Quantity ?? 0m);
+                ledgerLine.Balance_Quantity = (ledgerLine.IN_Quantity ?? 0m) - (ledgerLine.OUT_Quantity ?? 0m);
             }
 
             dsInvoiceReport.SourceData = stock;
