@@ -39,6 +39,11 @@ namespace ObroBex.Wpf.Pages
         public DAL.Models.DP_AYARLAR Parametre { get; set; }
         private string fis_UstImage;
         private readonly System.Threading.SemaphoreSlim kaydetKilidi = new System.Threading.SemaphoreSlim(1, 1);
+        /// <summary>
+        /// Set while the checkboxes are ticked in code for the chosen user, so
+        /// RaporCheckBox_CheckedChanged doesn't save those intermediate states.
+        /// </summary>
+        private bool kullaniciRaporlariYukleniyor;
         public class TeraziTuru
         {
             public int Index { get; set; }
@@ -596,6 +601,11 @@ namespace ObroBex.Wpf.Pages
         /// </summary>
         private async void RaporCheckBox_CheckedChanged(object sender, DevExpress.Xpf.Editors.EditValueChangedEventArgs e)
         {
+            if (kullaniciRaporlariYukleniyor)
+            {
+                return;
+            }
+
             try
             {
                 if (cmb_kullanicilar.SelectedItem == null)
@@ -621,6 +631,8 @@ namespace ObroBex.Wpf.Pages
         {
             try
             {
+                kullaniciRaporlariYukleniyor = true;
+
                 // All boxes are cleared first so that ticks from the previously selected user do
                 // not carry over.
                 foreach (DevExpress.Xpf.Editors.CheckEdit checkBox in sp_raporlar.Children)
@@ -650,6 +662,10 @@ namespace ObroBex.Wpf.Pages
             catch (Exception ex)
             {
                 System.Diagnostics.Debug.WriteLine("Kullanıcı raporları güncellenirken hata: " + ex.Message);
+            }
+            finally
+            {
+                kullaniciRaporlariYukleniyor = false;
             }
         }
 
