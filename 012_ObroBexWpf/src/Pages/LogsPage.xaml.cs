@@ -31,9 +31,6 @@ namespace ObroBex.Wpf.Pages
         }
         private void UserControl_Loaded(object sender, RoutedEventArgs e)
         {
-            // This runs before the dates below are set, so the first load uses whatever the date
-            // editors hold at this point.
-            ListeDoldur();
             var kaynaklar = MyEnum.EnumToList<LogIslemTuru>().Select(a=> new ComboDto { Adi = MyEnum.StringValue(a), Id = (int)a }).ToList();
             // The blank entry with Id -1 lets the user clear the type filter.
             kaynaklar.Insert(0, new ComboDto { Id = -1, Adi = "" });
@@ -41,6 +38,7 @@ namespace ObroBex.Wpf.Pages
             ComboLogTuru.RefreshData();
             date_baslangic.EditValue = DateTime.Now.Date;
             date_bitis.EditValue = DateTime.Now.Date;
+            ListeDoldur();
         }
 
         public async void ListeDoldur()
