@@ -258,9 +258,9 @@ namespace ObroBex.Wpf.UserControls
                             }
                             else
                             {
-                                // With no weight and the popup suppressed or cancelled, the new
-                                // line is dropped. It is never added to the basket and never gets
-                                // the click handler.
+                                // With no weight and the popup suppressed or cancelled, or a zero
+                                // or negative entry, the new line is dropped. It is never added
+                                // to the basket and never gets the click handler.
                                 if (!miktarPencereAcma ?? true)
                                 {
                                     Opacity = 0.9;
@@ -271,11 +271,18 @@ namespace ObroBex.Wpf.UserControls
 
                                     if (MiktarGiris.DialogResult == true)
                                     {
-                                        decimal roundedMiktar = Math.Round(MiktarGirisiPopup.GirilenMiktar, 4);
-                                        Hareket.Miktar = roundedMiktar;
-                                        Hareket.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
-                                        SepetLayoutEkle(Hareket);
-                                        Hareket.TutarHesapla();
+                                        if (MiktarGirisiPopup.GirilenMiktar > 0)
+                                        {
+                                            decimal roundedMiktar = Math.Round(MiktarGirisiPopup.GirilenMiktar, 4);
+                                            Hareket.Miktar = roundedMiktar;
+                                            Hareket.JalmevexSepetItemClick += İtem_JalmevexSepetItemClick;
+                                            SepetLayoutEkle(Hareket);
+                                            Hareket.TutarHesapla();
+                                        }
+                                        else
+                                        {
+                                            JalmevexMessageBox.Alert("0 dan Büyük Miktar Girmelisiniz");
+                                        }
                                     }
                                     Opacity = 1;
                                     MiktarGirisiPopup = null;
