@@ -85,7 +85,7 @@ Partial Public Class MainForm
                 ' columns below therefore still land in x and Total.
                 boardSql = "SELECT a.a_id, a.a_name, a.a_name_ar, a.a_floorId, a.a_price_dp, a.a_price_d, a.a_price_dm, a.a_price_m, a.a_price_mm, a.a_price_h, a.a_price_hm, a.a_price_daily, a.a_price_monthly, a.a_status, a.Booking_id, b.GToDate, atype.atype_name, b.fromdate,c.ch_name," &
                         " b.Customer_id, b.b_calcbalance, b.rental, b.GFromDate, b.Calendar, a.Roomcolor, a.atype_id, b.rental_n, x.b_id," &
-                        " Sum(x.x) AS TOT, SUM(Total) AS MyTOTAL, SUM(Total) - Sum(x.x) AS NET" &
+                        " Sum(x.x) AS TOT, SUM(x.Total) AS MyTOTAL, SUM(x.Total) - Sum(x.x) AS NET" &
                 " FROM dbo.h_apartment AS a" &
                 " LEFT JOIN dbo.h_bookings AS b ON a.Booking_id = b.B_Id" &
                 " LEFT JOIN dbo.h_customer AS c ON b.Customer_id = c.ch_id" &
@@ -103,7 +103,7 @@ Partial Public Class MainForm
                 " WHERE (a.a_status IN ('O', 'C', 'V', 'M', 'T')) AND (a.a_active = 1)" &
                 " AND (a.a_active2 = 0)" &
                 " GROUP BY a.a_id, a.a_name, a.a_name_ar, a.a_floorId, a.a_price_dp, a.a_price_d, a.a_price_dm, a.a_price_m, a.a_price_mm, a.a_price_h, a.a_price_hm, a.a_price_daily, a.a_price_monthly," &
-                " a.a_status, a.Booking_id, b.GToDate, atype.atype_name, b.fromdate, c.ch_name, b.Customer_id, b.b_calcbalance, b.rental, b.GFromDate, b.Calendar, a.Roomcolor, a.atype_id, b.rental_n "
+                " a.a_status, a.Booking_id, b.GToDate, atype.atype_name, b.fromdate, c.ch_name, b.Customer_id, b.b_calcbalance, b.rental, b.GFromDate, b.Calendar, a.Roomcolor, a.atype_id, b.rental_n, x.b_id, a.show_order "
 
                 If gwh_oclock_name = 1 Then
                     en_name = "ORDER BY a_id"

@@ -75,6 +75,23 @@ Public Class MainFormTests
         Assert.Contains(seen, Function(f) TypeOf f Is SyncForm AndAlso f.Text = "Sync can not be done")
     End Sub
 
+    ''' <summary>The room board filled for a login other than id 1 lists the rooms too.</summary>
+    <Fact>
+    Public Sub BoardOfAnotherLoginListsTheRooms()
+        Dim main = SignIn()
+        sql.Execute("INSERT INTO h_apartment (a_id, a_name, a_name_ar, a_floorid, a_status, a_active, a_active2, show_order) VALUES (66, '660', '660', 1, 'V', 1, 0, 66)")
+
+        gLogin_id = 2
+        Try
+            main.PopulateApartments(0, "")
+        Finally
+            gLogin_id = 1
+            sql.Execute("DELETE FROM h_apartment WHERE a_id = 66")
+        End Try
+
+        Assert.Contains(CType(main.GridControl1.DataSource, DataTable).Rows.Cast(Of DataRow)(), Function(r) r("a_name").ToString() = "660")
+    End Sub
+
     ''' <summary>Disposes the forms the test opened, without closing them (their close handlers end the program).</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         closer.Stop()
