@@ -66,7 +66,7 @@ Partial Public Class PersonForm
                 cmd.Parameters.AddWithValue("@ch_expdate_i", IIf(String.IsNullOrEmpty(IqamaExpiryDateTimePicker.Value), DBNull.Value, IqamaExpiryDateTimePicker.Value))
                 cmd.Parameters.AddWithValue("@ch_expdate_g", IIf(String.IsNullOrEmpty(GccExpiryDateTimePicker.Value), DBNull.Value, GccExpiryDateTimePicker.Value))
 
-                cmd.Parameters.AddWithValue("@ch_note_id", PassportNoteTextBox.Text.ToString)
+                cmd.Parameters.AddWithValue("@ch_note_id", IdNoteTextBox.Text.ToString)
                 cmd.Parameters.AddWithValue("@ch_note_p", PassportNoteTextBox.Text.ToString)
                 cmd.Parameters.AddWithValue("@ch_note_f", FamilyIdNoteTextBox.Text.ToString)
                 cmd.Parameters.AddWithValue("@ch_note_i", IqamaNoteTextBox.Text.ToString)
@@ -341,7 +341,7 @@ Partial Public Class PersonForm
                         IqamaExpiryDateTimePicker.Text = dr("ch_expdate_i").ToString
                         GccExpiryDateTimePicker.Text = dr("ch_expdate_g").ToString
 
-                        PassportNoteTextBox.Text = dr("ch_note_id").ToString
+                        IdNoteTextBox.Text = dr("ch_note_id").ToString
                         PassportNoteTextBox.Text = dr("ch_note_p").ToString
                         FamilyIdNoteTextBox.Text = dr("ch_note_f").ToString
                         IqamaNoteTextBox.Text = dr("ch_note_i").ToString

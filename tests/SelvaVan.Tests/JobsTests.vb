@@ -371,6 +371,28 @@ Public Class JobsTests
         Assert.Equal("Renamed Loaded Guest|966500000087|1000000087", row)
     End Sub
 
+    ''' <summary>J41: a guest saved from the booking dialog keeps the ID card's note and the passport's note apart.</summary>
+    <Fact>
+    Public Sub GuestSavedFromTheBookingDialogKeepsItsIdAndPassportNotes()
+        sql.Execute("INSERT INTO h_customer (ch_name, ch_mobileno, ch_docnum_id, ch_birthday, gtype_id, id_type, n_id, ch_idserial_id, ch_block, ch_note_id, ch_note_p) VALUES (N'Noted Guest', '966500000088', '1000000088', '1990/05/17', 1, 1, 1, 1, 0, N'ID note', N'Passport note')")
+        OccupiedRoom(88, "Noted Guest")
+        Dim shown As String = Nothing
+        steps("XtraForm1") = Sub(f) Press(CType(f, XtraForm1).Label20)
+        steps("PersonForm") = Sub(f)
+                                  Dim person = CType(f, PersonForm)
+                                  shown = person.IdNoteTextBox.Text & "|" & person.PassportNoteTextBox.Text
+                                  person.Save_BTN.PerformClick()
+                              End Sub
+        Dim main = SignIn()
+
+        ClickTile(main, "808", MouseButtons.Left)
+
+        Dim notes = Scalar("SELECT ch_note_id + '|' + ch_note_p FROM h_customer WHERE ch_docnum_id = '1000000088'").ToString()
+        sql.Execute("DELETE FROM h_bookings WHERE b_no = 'B88'; DELETE FROM h_apartment WHERE a_id = 88")
+        Assert.Equal("ID note|Passport note", shown)
+        Assert.Equal("ID note|Passport note", notes)
+    End Sub
+
     ''' <summary>J41: a companion edited from its tile in the booking dialog is not stored when the supervisor's permission is not given.</summary>
     <Fact>
     Public Sub CompanionEditedFromTheBookingDialogWithoutPermissionIsNotStored()
