@@ -116,8 +116,7 @@ Partial Public Class MAIN_Reports
         Dim sql_str1 As String
         Dim SumGuard As Decimal
         Try
-            ' A failure to open is reported here and the report is not run, since the scalar query
-            ' below runs outside any Try.
+            ' A failure to open is reported here and the report is not run.
             If Conn.State <> ConnectionState.Open Then OpenConn()
         Catch ex As Exception
             XtraMessageBox.Show(ex.Message)
@@ -134,15 +133,20 @@ WHERE receipts .checked1=0
 AND receipts.postal_code=1
 AND receipts.receipt_date BETWEEN @FromDate and @ToDate and receipt_date>=@gFromDate and receipt_date<=@gToDate"
         SumGuard = 0
-        Using cmd1 As New SqlCommand(sql_str1, Conn)
-            cmd1.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
-            cmd1.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
-            cmd1.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
-            cmd1.Parameters.AddWithValue("@gToDate", gTodate.Date)
-            ' SUM over no rows yields NULL, which ToString turns into an empty string, and Val of
-            ' that gives 0.
-            SumGuard = Val(Convert.ToString(cmd1.ExecuteScalar, System.Globalization.CultureInfo.InvariantCulture))
-        End Using
+        Try
+            Using cmd1 As New SqlCommand(sql_str1, Conn)
+                cmd1.Parameters.AddWithValue("@FromDate", CDate(From_dtp.EditValue).Date)
+                cmd1.Parameters.AddWithValue("@ToDate", CDate(ToDate_dtp.EditValue).Date)
+                cmd1.Parameters.AddWithValue("@gFromDate", gFromDate.Date)
+                cmd1.Parameters.AddWithValue("@gToDate", gTodate.Date)
+                ' SUM over no rows yields NULL, which ToString turns into an empty string, and Val of
+                ' that gives 0.
+                SumGuard = Val(Convert.ToString(cmd1.ExecuteScalar, System.Globalization.CultureInfo.InvariantCulture))
+            End Using
+        Catch ex As Exception
+            XtraMessageBox.Show(ex.Message)
+            Exit Sub
+        End Try
 
         Try
 

@@ -50,6 +50,18 @@ Public Class ReportTests
         End Using
     End Sub
 
+    ''' <summary>The branch hub's daily report asked with its from-date box emptied shows the error instead of failing the click.</summary>
+    <Fact>
+    Public Sub DailyReportWithAnEmptyDateShowsTheError()
+        Using hub As New MAIN_Reports()
+            hub.Show()
+            hub.From_dtp.EditValue = Nothing
+            hub.btnDaily_rpt.PerformClick()
+
+            Assert.Single(messages)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DailyReportUnderTheSaudiCultureShowsThePeriodsReceipts()
         sql.Execute("INSERT INTO h_customer (ch_id, ch_name) VALUES (621, N'Guest 621')")
