@@ -81,7 +81,7 @@ Partial Public Class frmPerson
                         customer.Block = If(reader("ch_block") IsNot DBNull.Value, Convert.ToInt32(reader("ch_block")), 0)
                         customer.CompanyID = If(reader("cmp_id") IsNot DBNull.Value, Convert.ToInt32(reader("cmp_id")), 0)
 
-                        customer.AttachmentID = If(reader("ch_image") IsNot DBNull.Value, DirectCast(reader("ch_image"), Byte()), New Byte() {})
+                        customer.Image = If(reader("ch_image") IsNot DBNull.Value, DirectCast(reader("ch_image"), Byte()), New Byte() {})
                         customer.AttachmentID = If(reader("ch_attachment_id") IsNot DBNull.Value, DirectCast(reader("ch_attachment_id"), Byte()), New Byte() {})
                         customer.AttachmentP = If(reader("ch_attachment_p") IsNot DBNull.Value, DirectCast(reader("ch_attachment_p"), Byte()), New Byte() {})
                         customer.AttachmentF = If(reader("ch_attachment_f") IsNot DBNull.Value, DirectCast(reader("ch_attachment_f"), Byte()), New Byte() {})

@@ -800,6 +800,23 @@ Public Class JobsTests
         End Using
     End Sub
 
+    ''' <summary>A guest's data read for the guest form carries the guest's stored photo, and the ID card scan as its own.</summary>
+    <Fact>
+    Public Sub GuestDataCarriesTheStoredPhoto()
+        sql.Execute("INSERT INTO h_customer (ch_name, wh_id, ch_image, ch_attachment_id) VALUES (N'Photo Guest', 1, 0x010203, 0x0405)")
+        Dim id = Convert.ToInt32(Scalar("SELECT ch_id FROM h_customer WHERE ch_name = N'Photo Guest'"))
+        Try
+            Using person As New frmPerson()
+                Dim data = person.GetCustomerData(id, 1)
+
+                Assert.Equal(New Byte() {1, 2, 3}, data.Image)
+                Assert.Equal(New Byte() {4, 5}, data.AttachmentID)
+            End Using
+        Finally
+            sql.Execute($"DELETE FROM h_customer WHERE ch_id = {id}")
+        End Try
+    End Sub
+
     ''' <summary>A discount given on a service posted to a room's booking lowers the net price the booking is charged.</summary>
     <Fact>
     Public Sub DiscountedServiceIsSavedWithItsNetPrice()
