@@ -52,7 +52,7 @@ namespace ObroBex.BLL
                                             var tahsilatT = new TahsilatRepository().GetAll(a => a.ID == tahsilat.ID).LastOrDefault();
                                             tahsilatT.STATUS = 1;
                                             new TahsilatRepository().Update(tahsilatT);
-                                            return;
+                                            continue;
                                         }
 
                                         new LogoClflineViewRepository().Add(kayitHazirlaCLFLINE(tahsilat, null, 1, 10, 1));
@@ -91,7 +91,7 @@ namespace ObroBex.BLL
                                             var tahsilatT = new TahsilatRepository().GetAll(a => a.ID == tahsilat.ID).LastOrDefault();
                                             tahsilatT.STATUS = 1;
                                             new TahsilatRepository().Update(tahsilatT);
-                                            return;
+                                            continue;
                                         }
 
                                         new LogoClficheViewRepository().Add(kayitHazirlaCLFICHE(tahsilat, 70));
@@ -124,7 +124,7 @@ namespace ObroBex.BLL
                                             var tahsilatT = new TahsilatRepository().GetAll(a => a.ID == tahsilat.ID).LastOrDefault();
                                             tahsilatT.STATUS = 1;
                                             new TahsilatRepository().Update(tahsilatT);
-                                            return;
+                                            continue;
                                         }
 
                                         new LogoClflineViewRepository().Add(kayitHazirlaCLFLINE(tahsilat, null, 2, 10, 1));

@@ -105,5 +105,20 @@ namespace ObroBex.Tests
             Assert.Equal(kasa, Erp("SELECT FICHEREF FROM LG_001_01_PAYTRANS WHERE TRCODE = 1"));
             Assert.Equal((short)1, new TahsilatRepository().GetAll().Single().STATUS);
         }
+
+        [Fact]
+        public void NakitTahsilat_LogodaCariSatiriOlanAtlanirSonrakilerYineGonderilir()
+        {
+            var su = UrunEkle("SU", 5);
+            var birinci = SatisYap(OdemeTipi.Nakit, Cari(), false, Kalem(su, 1));
+            var ikinci = SatisYap(OdemeTipi.Nakit, Cari(), false, Kalem(su, 2));
+            Sql.Calistir(Sql.ErpVeritabani, "INSERT INTO LG_001_01_CLFLINE (TRANNO, TRCODE) VALUES (@no, 1)", new SqlParameter("@no", birinci.FICHENO));
+
+            new OperasyonERP().TahsilatlariLogoyaGonder();
+
+            Assert.Equal(1, Erp("SELECT COUNT(*) FROM LG_001_01_CLFLINE WHERE TRANNO = @no", birinci.FICHENO));
+            Assert.Equal(1, Erp("SELECT COUNT(*) FROM LG_001_01_KSLINES WHERE TRANNO = @no AND TRCODE = 11", ikinci.FICHENO));
+            Assert.All(new TahsilatRepository().GetAll(), t => Assert.Equal((short)1, t.STATUS));
+        }
     }
 }
