@@ -19,7 +19,7 @@ namespace InvPlusDBProvider
             logger.Info("getStockByBatch: " + selectedItem.Item_Name);
 
             if (options == "")
-                options = " and Items_Unit.Main_Unit=1" + selectedItem.Item_Id.ToString();
+                options = " and Items_Unit.Main_Unit=1";
             if (options.Trim() == ("and Items_Unit.Main_Unit=1"))
                 options = "";
             selectedSalesItems = selectedSalesItems ?? new List<Sales_Ledger>();
