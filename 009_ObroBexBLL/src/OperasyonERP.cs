@@ -211,11 +211,6 @@ namespace ObroBex.BLL
                 try
                 {
 
-                    contextLocal.Database.ExecuteSqlCommand("TRUNCATE TABLE DP_STOKLAR");
-                    // The truncate is committed here, before any insert. If anything below fails,
-                    // DP_STOKLAR stays empty until the next successful run.
-                    transaction.Commit();
-
                     List<DP_STOKLAR> list = new List<DP_STOKLAR>(); 
                     foreach (var erp in erp_stoklar)
                     {
@@ -278,6 +273,11 @@ namespace ObroBex.BLL
                         stok.Unitname = erp.Unitname;
                         list.Add(stok);
                     }
+
+                    // The truncate is committed only once every row is built, so a row that fails to
+                    // build leaves DP_STOKLAR as it was. The bulk insert below runs after the commit.
+                    contextLocal.Database.ExecuteSqlCommand("TRUNCATE TABLE DP_STOKLAR");
+                    transaction.Commit();
 
                     // This is a bulk insert through EntityFramework.Utilities that bypasses
                     // SaveChanges, so the rows are written in one batch instead of being tracked

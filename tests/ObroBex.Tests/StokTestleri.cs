@@ -52,5 +52,18 @@ namespace ObroBex.Tests
             Assert.Equal(42.5, stok.Price0);
             Assert.True(stok.ACTIVE);
         }
+
+        [Fact]
+        public void StoklariGetir_YuklemeHataVerirseYerelKartlarKalir()
+        {
+            UrunEkle("ESKI", 1);
+            // an ERP product whose price was never changed has no price change date
+            Sql.Calistir(Sql.ErpVeritabani,
+                "INSERT INTO OBROBEX_STOKLAR (Code, Name, VAT, Unitname, Barcode, Price0, ErpId, Kisim, Amount) VALUES ('ELMA', 'ELMA AMASYA', 10, 'KG', '2000001', 42.5, 901, 1, 12)");
+
+            Assert.ThrowsAny<Exception>(() => new OperasyonERP().stoklari_getir_ERP());
+
+            Assert.Equal("ESKI", new StoklarViewRepository().GetAll().Single().Code);
+        }
     }
 }
